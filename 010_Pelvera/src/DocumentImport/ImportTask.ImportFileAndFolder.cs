@@ -72,7 +72,7 @@ namespace DocumentImport
                     // In header mode no folder is created or changed; only the record and the
                     // progress count are written, and the method returns true early.
                     if (IncludeHeaders) {
-                        if (targetSource.__ncaf97de34d89f8a7e0b0c006()) {
+                        if (targetSource.ObjectExists()) {
                             // A retry writes no new entry for a folder that already exists, so it
                             // is not listed twice.
                             if (!isRetry) {
@@ -178,7 +178,7 @@ namespace DocumentImport
                         vx = contentType;
                         // The folder does not exist yet, so it is created here. The else branch
                         // handles a folder that already exists.
-                        if (!targetSource.__ncaf97de34d89f8a7e0b0c006()) {
+                        if (!targetSource.ObjectExists()) {
                             // Template path: the content type starts with the bqf prefix, xw
                             // allows templates (dos), and the request asks for one.
                             if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
@@ -509,7 +509,7 @@ namespace DocumentImport
                     // throws.
                     fileName = filePath.Substring(filePath.LastIndexOf(Resources.Messages.Й()) + 1);
                     folderPath = filePath.Substring(0, filePath.LastIndexOf(Resources.Messages.Й()));
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006())
+                    if (fileItem.ObjectExists())
                     {
                         string baseName = fileName;
                         int counter = 0;
@@ -541,7 +541,7 @@ namespace DocumentImport
                             fileName = fileName.Trim() + extension;
                             newPath = folderPath + Resources.Messages.Й() + fileName;
                             fileItem = parentSet.r0cFN(fileName, newPath);
-                        } while (fileItem.__ncaf97de34d89f8a7e0b0c006());
+                        } while (fileItem.ObjectExists());
                     }
                 }
                 // The context points at the renamed item so the check-in and the upload target the
@@ -631,7 +631,7 @@ namespace DocumentImport
                 existingItem = resultSet.FFk8VZ(relativePath);
                 // A folder is created when the lookup finds nothing; an existing one is updated in
                 // place.
-                if (!existingItem.__ncaf97de34d89f8a7e0b0c006()) {
+                if (!existingItem.ObjectExists()) {
                     try {
                         folderSource = resultSet.Ifpm9(relativePath);
                         // With UpdateTopFolderOnly, a target that resolves to the library root

@@ -114,7 +114,7 @@ namespace DocumentImport
                     if (ImportSettings.dkx.IncludeDeleted)
                     {
                         DateTime changedSince;
-                        if (item.__ncaf97de34d89f8a7e0b0c006())
+                        if (item.ObjectExists())
                         {
                             // The stored time is parsed with the invariant culture and treated as
                             // UTC. If it cannot be parsed, the current UTC time is used and a log
@@ -146,7 +146,7 @@ namespace DocumentImport
                     {
                         item.ResetStatus();
                         string modifiedText;
-                        if (item.__ncaf97de34d89f8a7e0b0c006())
+                        if (item.ObjectExists())
                         {
                             // Reporter is looked up by a composite key made of the item value and
                             // the path. When no row is found, modifiedText falls back to MinValue.
@@ -414,7 +414,7 @@ namespace DocumentImport
                     // This skip applies when xv is 0, IncludeAdded is off, and the item check is
                     // true. It uses code 20, or 8 when headers are included, and logs by folder
                     // rather than by file.
-                    if (((int) xv == 0 && !ImportSettings.dkx.IncludeAdded && item.__ncaf97de34d89f8a7e0b0c006()))
+                    if (((int) xv == 0 && !ImportSettings.dkx.IncludeAdded && item.ObjectExists()))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
                         {

@@ -476,7 +476,7 @@ namespace DocumentImport
                     hasTokens = true;
                     // When the item's check is false, every placeholder resolves to
                     // DateTime.MinValue instead of a real date.
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (fileItem.ObjectExists() == true)
                     {
                         // The value is parsed as invariant-culture UTC. If parsing fails, the
                         // current UTC time is used and the item is logged, so the import goes on.
@@ -502,7 +502,7 @@ namespace DocumentImport
                 {
                     hasTokens = true;
                     fileItem.ResetStatus();
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (fileItem.ObjectExists() == true)
                     {
                         // The lookup uses the table's primary key, which must be exactly (item
                         // key, objectGUID); otherwise Find throws. Column 1 of the found row holds
@@ -538,7 +538,7 @@ namespace DocumentImport
                 if (TargetSchema.Contains(Messages.cbz()) == true)
                 {
                     hasTokens = true;
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (fileItem.ObjectExists() == true)
                     {
                         if (!DateTime.TryParse(fileItem.__n0fc594b1c5bd7c30c6eac959().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
                         {
@@ -560,7 +560,7 @@ namespace DocumentImport
                 if (TargetSchema.Contains(Messages.ccc()) == true)
                 {
                     hasTokens = true;
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (fileItem.ObjectExists() == true)
                     {
                         DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.__na125081a0ea7a5c88b26f709(), currentObject });
                         if (metadataRow != null)
@@ -614,7 +614,7 @@ namespace DocumentImport
                 if (TargetSchema.Contains(Messages.cbw()) == true)
                 {
                     hasTokens = true;
-                    if (source.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (source.ObjectExists() == true)
                     {
                         if (!DateTime.TryParse(source.__nd0fc033fe0615cbd05cb88c8().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
                         {
@@ -636,7 +636,7 @@ namespace DocumentImport
                 {
                     hasTokens = true;
                     DataRow metadataRow = null;
-                    if (source.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (source.ObjectExists() == true)
                     {
                         metadataRow = Reporter.Rows.Find(new object[] { source.__na125081a0ea7a5c88b26f709(), currentObject });
                         if (metadataRow != null)
@@ -666,7 +666,7 @@ namespace DocumentImport
                 if (TargetSchema.Contains(Messages.cbz()) == true)
                 {
                     hasTokens = true;
-                    if (source.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (source.ObjectExists() == true)
                     {
                         if (!DateTime.TryParse(source.__n0fc594b1c5bd7c30c6eac959().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
                         {
@@ -687,7 +687,7 @@ namespace DocumentImport
                 {
                     hasTokens = true;
                     DataRow metadataRow = null;
-                    if (source.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (source.ObjectExists() == true)
                     {
                         metadataRow = Reporter.Rows.Find(new object[] { source.__na125081a0ea7a5c88b26f709(), currentObject });
                         if (metadataRow != null)

@@ -269,7 +269,7 @@ namespace DocumentImport
 						{
 							item = this.resultStream.r0cFN(list.Vr9RTZ(), list.__n8de5f258ea26856270be522a());
 						
-							if (item.__ncaf97de34d89f8a7e0b0c006())
+							if (item.ObjectExists())
 							{
 								task.ImportFolderItems(item, (int)this.index, this.builtInColumnValues, "", option);
 							}
@@ -453,7 +453,7 @@ namespace DocumentImport
 							{
 								item = resultStream.__n605f9407d1c0af6311c4b237(list.Vr9RTZ(), list.__n8de5f258ea26856270be522a());
 					
-								if (item.__ncaf97de34d89f8a7e0b0c006())
+								if (item.ObjectExists())
 								{
 									// Progress is advanced and reported here only when
 									// ImportFolderItems returns false.

@@ -71,7 +71,7 @@ namespace RemoteSiteModel
         public string GetId() { return UniqueIds.From(_file.ListItemProperties).ToString(); }
         public System.Version GetObjectVersion() { return _file.Version; }
         /// <summary>True where the document exists on the server (it has its dates).</summary>
-        public bool __ncaf97de34d89f8a7e0b0c006() { return _file.Exists; }
+        public bool ObjectExists() { return _file.Exists; }
         public bool IsExportable() { return _file.Exists; }
         public ExportContext GetList() { return GetParentList(); }
         public RemoteObjectType GetChangeType() { return RemoteObjectType.File; }
@@ -120,7 +120,7 @@ namespace RemoteSiteModel
         public string __na125081a0ea7a5c88b26f709() { return _item.AbsoluteUrl; }
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _item.TimeCreated; }
         public DateTime __nd0fc033fe0615cbd05cb88c8() { return _item.TimeModified; }
-        public bool __ncaf97de34d89f8a7e0b0c006() { return _item.ID > 0; }
+        public bool ObjectExists() { return _item.ID > 0; }
         public ExportContext GetList() { return GetParentList(); }
         public SPWeb GetParentWeb() { return _item.ParentWeb; }
         public RemoteObjectType GetChangeType() { return _item.ObjectType; }
@@ -168,7 +168,7 @@ namespace RemoteSiteModel
         public string BYp5WZ() { return _folder.Name; }
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _folder.TimeCreated; }
         public DateTime __nd0fc033fe0615cbd05cb88c8() { return _folder.TimeModified; }
-        public bool __ncaf97de34d89f8a7e0b0c006() { return _folder.Exists; }
+        public bool ObjectExists() { return _folder.Exists; }
         public ExportContext GetList() { return GetContext(); }
         public ListNode GetWeb() { return new ListNode(_folder.ParentWeb); }
         public ExportItemInfo GetFolder() { return this; }

@@ -906,7 +906,7 @@ namespace ListExport
 				{
 					this.qyHdm = true;
 					DateTime value;
-					if (record.__ncaf97de34d89f8a7e0b0c006())
+					if (record.ObjectExists())
 					{
 						// One second is added to the stored time so items changed at exactly the
 						// last run's time are not fetched again. A record without history uses
@@ -927,7 +927,7 @@ namespace ListExport
 					// history.
 					record.ResetStatus();
 					string value;
-					if (record.__ncaf97de34d89f8a7e0b0c006())
+					if (record.ObjectExists())
 					{
 						// Exactly one matching row in gw is required. Column 1 holds the date and
 						// column 3 an extra value. Zero rows or several rows fall back to
@@ -966,7 +966,7 @@ namespace ListExport
 				{
 					this.qyHdm = true;
 					DateTime value;
-					if (record.__ncaf97de34d89f8a7e0b0c006())
+					if (record.ObjectExists())
 					{
 						value = record.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
 					}
@@ -980,7 +980,7 @@ namespace ListExport
 				{
 					this.qyHdm = true;
 					string value;
-					if (record.__ncaf97de34d89f8a7e0b0c006())
+					if (record.ObjectExists())
 					{
 						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.__na125081a0ea7a5c88b26f709()));
 						if (array2 != null && array2.Length == 1)
@@ -1033,7 +1033,7 @@ namespace ListExport
 				{
 					this.qyHdm = true;
 					DateTime value;
-					if (item.__ncaf97de34d89f8a7e0b0c006())
+					if (item.ObjectExists())
 					{
 						value = item.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
 					}
@@ -1049,7 +1049,7 @@ namespace ListExport
 					this.qyHdm = true;
 					item.ResetStatus();
 					string value;
-					if (item.__ncaf97de34d89f8a7e0b0c006())
+					if (item.ObjectExists())
 					{
 						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.__na125081a0ea7a5c88b26f709()));
 						if (array != null && array.Length == 1)
@@ -1084,7 +1084,7 @@ namespace ListExport
 				{
 					this.qyHdm = true;
 					DateTime value;
-					if (item.__ncaf97de34d89f8a7e0b0c006())
+					if (item.ObjectExists())
 					{
 						value = item.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
 					}
@@ -1098,7 +1098,7 @@ namespace ListExport
 				{
 					this.qyHdm = true;
 					string value;
-					if (item.__ncaf97de34d89f8a7e0b0c006())
+					if (item.ObjectExists())
 					{
 						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.__na125081a0ea7a5c88b26f709()));
 						if (array2 != null && array2.Length == 1)

@@ -1030,7 +1030,7 @@ namespace ListExport
                                 ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Т(), itemResult.__n8de5f258ea26856270be522a());
                                 // Only items that pass this check are exported; the others are
                                 // just logged.
-                                if (exportItem.__ncaf97de34d89f8a7e0b0c006())
+                                if (exportItem.ObjectExists())
                                 {
                                     ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.У(), itemResult.__n8de5f258ea26856270be522a());
 

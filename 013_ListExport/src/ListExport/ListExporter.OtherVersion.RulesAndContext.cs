@@ -581,7 +581,7 @@ namespace ListExport
             ModifiedBy = string.Empty;
             try
             {
-                if (lstProperty.__ncaf97de34d89f8a7e0b0c006())
+                if (lstProperty.ObjectExists())
                 {
                     ItemCreatedDate = lstProperty.__n0fc594b1c5bd7c30c6eac959();
                     ItemModifiedDate = lstProperty.__nd0fc033fe0615cbd05cb88c8();
@@ -681,7 +681,7 @@ namespace ListExport
             ModifiedBy = string.Empty;
             try
             {
-                if (lstProperty.__ncaf97de34d89f8a7e0b0c006())
+                if (lstProperty.ObjectExists())
                 {
                     ItemCreatedDate = lstProperty.__n0fc594b1c5bd7c30c6eac959();
                     ItemModifiedDate = lstProperty.__nd0fc033fe0615cbd05cb88c8();

@@ -836,7 +836,7 @@ namespace ListExport
 
                         // Only items that pass the check are counted in GfrrfZ and exported. Any
                         // other result is logged.
-                        if (csomItem != null && csomItem.__ncaf97de34d89f8a7e0b0c006())
+                        if (csomItem != null && csomItem.ObjectExists())
                         {
                             this.pq.GfrrfZ++;
 

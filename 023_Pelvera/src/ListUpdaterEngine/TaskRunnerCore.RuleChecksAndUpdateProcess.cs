@@ -858,7 +858,7 @@ namespace ListUpdaterEngine
                             // A missing folder is only created when the CreateUnavailableFolders
                             // option is on. If ky cannot create it, the row gets -2 and the handle
                             // is disposed before the loop moves on.
-                            if (!newList.__ncaf97de34d89f8a7e0b0c006() && gn.FolderOptions.CreateUnavailableFolders)
+                            if (!newList.ObjectExists() && gn.FolderOptions.CreateUnavailableFolders)
                             {
                                 if (!ky(ref newList))
                                 {

@@ -438,7 +438,7 @@ namespace ListUpdaterEngine
 			this.ea = string.Empty;
 			try
 			{
-				if (item.__ncaf97de34d89f8a7e0b0c006())
+				if (item.ObjectExists())
 				{
 					this.dk = 0.0;
 					this.createdDate = item.__n0fc594b1c5bd7c30c6eac959();
@@ -504,7 +504,7 @@ namespace ListUpdaterEngine
 			string mappedColumnsResult = string.Empty;
 			string metadataResult = string.Empty;
 			rows = this.GetMetadataRows(itemKey);
-			if (item.__ncaf97de34d89f8a7e0b0c006())
+			if (item.ObjectExists())
 			{
 				item.__nbcc0a91c7bd58cc4d081c7cc();
 			}

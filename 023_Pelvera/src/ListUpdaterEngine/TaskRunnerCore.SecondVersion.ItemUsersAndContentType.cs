@@ -756,7 +756,7 @@ namespace ListUpdaterEngine
             this.du = string.Empty;
             try
             {
-                if (listItem.__ncaf97de34d89f8a7e0b0c006())
+                if (listItem.ObjectExists())
                 {
                     this.itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
                     this.dr = listItem.__nd0fc033fe0615cbd05cb88c8();

@@ -631,7 +631,7 @@ namespace ListUpdaterEngine
                                     folderUrl = folderUrl.Substring(0,folderUrl.LastIndexOf("/"));
                                 }
                                 RemoteSiteModel.LibraryFolder folder = gp.Ifpm9(folderUrl);
-                                if (!folder.__ncaf97de34d89f8a7e0b0c006()) // if not avail then create
+                                if (!folder.ObjectExists()) // if not avail then create
                                 {
                                     // When folder creation is off, fl stays null and the row goes
                                     // on to processing with a null target.
@@ -848,7 +848,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                if ((folder != null && folder.__ncaf97de34d89f8a7e0b0c006()))
+                if ((folder != null && folder.ObjectExists()))
                 {
                     returnValue = folder.__ndf5894248ff3adc33abd630f();                   
                     targetObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem;
@@ -913,7 +913,7 @@ namespace ListUpdaterEngine
 
 						subFolderUrl = string.Concat(folder.RelativeUrl, "/", fileLocation);                               
 						folder = gp.Ifpm9(subFolderUrl);
-						if ((!folder.__ncaf97de34d89f8a7e0b0c006()))
+						if ((!folder.ObjectExists()))
 						{
 							if ((!jo(ref folder)))
 							{

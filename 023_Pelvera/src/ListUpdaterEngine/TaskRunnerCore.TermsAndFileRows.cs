@@ -685,7 +685,7 @@ namespace ListUpdaterEngine
 
 			try
 			{
-				if (spFile.__ncaf97de34d89f8a7e0b0c006())
+				if (spFile.ObjectExists())
 				{
 					ho = 0;
 					createdDate = spFile.__n0fc594b1c5bd7c30c6eac959();
@@ -752,7 +752,7 @@ namespace ListUpdaterEngine
 			string lookupResult = string.Empty;
 			rows = mf(filePath);
 
-			if (spFile.__ncaf97de34d89f8a7e0b0c006())
+			if (spFile.ObjectExists())
 			{
 				spFile.__nbcc0a91c7bd58cc4d081c7cc();
 			}

@@ -653,7 +653,7 @@ namespace ListUpdaterEngine
                                 return false;
 
                             case TaskRunnerCore.ItemActionOptions.UpdateOrCreate:
-                                return item.__ncaf97de34d89f8a7e0b0c006();
+                                return item.ObjectExists();
 
                             case TaskRunnerCore.ItemActionOptions.OverwriteItem:
                                 return false;

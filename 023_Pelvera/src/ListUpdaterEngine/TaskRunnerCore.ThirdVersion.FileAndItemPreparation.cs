@@ -24,7 +24,7 @@ namespace ListUpdaterEngine
 
             // ee is set by HandleExistingFile once the existing-file decision has been made. So
             // this reset runs only when that decision has not run yet for this file.
-            if (file.__ncaf97de34d89f8a7e0b0c006() && !ee)
+            if (file.ObjectExists() && !ee)
             {
                 // The reset applies only when the user chose to overwrite, either for existing
                 // files or for files checked out by others. With any other option the current
@@ -274,7 +274,7 @@ namespace ListUpdaterEngine
 
             // For list items, the reset runs whenever the existing-item decision has not yet run.
             // No overwrite option is checked here.
-            if (item.__ncaf97de34d89f8a7e0b0c006() && !ee)
+            if (item.ObjectExists() && !ee)
             {
                 item.__nbcc0a91c7bd58cc4d081c7cc();
             }
@@ -567,7 +567,7 @@ namespace ListUpdaterEngine
             MtVniZ(file);
             // ed records whether the file already exists before metadata is applied. hd is set
             // only in that case.
-            ed = file.__ncaf97de34d89f8a7e0b0c006();
+            ed = file.ObjectExists();
             if (ed)
             {
                 hd = file.GetObjectVersion().ToString();
@@ -771,7 +771,7 @@ namespace ListUpdaterEngine
             gz = item.__na125081a0ea7a5c88b26f709();
             ls(item);
             ZOFov(item);
-            ed = item.__ncaf97de34d89f8a7e0b0c006();
+            ed = item.ObjectExists();
             if (ed)
             {
                 hd = item.GetObjectVersion().ToString();
@@ -957,7 +957,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private bool HandleExistingFile(__n39ffb7a14bf91d51421f087a file, double progress)
         {
-            if (!file.__ncaf97de34d89f8a7e0b0c006())
+            if (!file.ObjectExists())
             {
                 ee = true;
                 ResultNumber = 1;
@@ -975,7 +975,7 @@ namespace ListUpdaterEngine
                     case ExistingFileSettingsOptions.DontOverwrite:
                         // DontOverwrite returns true with status 2 and adds the progress share.
                         // The caller has to use ResultNumber to avoid writing the file.
-                        if (file.__ncaf97de34d89f8a7e0b0c006())
+                        if (file.ObjectExists())
                         {
                             ResultNumber = 2;
                             awv += progress;
@@ -1024,7 +1024,7 @@ namespace ListUpdaterEngine
                                 case CheckedOutUserOptions.LeaveAsIs:
                                     // LeaveAsIs skips the file and counts it in hl. This branch
                                     // returns false, unlike DontOverwrite.
-                                    if (file.__ncaf97de34d89f8a7e0b0c006())
+                                    if (file.ObjectExists())
                                     {
                                         ResultNumber = 2;
                                         ha = u.aop();
@@ -1086,7 +1086,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private bool HandleExistingListItem(__n5b65c8d2f999be42dfda165b item, double progress)
         {
-            if (!item.__ncaf97de34d89f8a7e0b0c006())
+            if (!item.ObjectExists())
             {
                 ee = true;
                 ResultNumber = 1;

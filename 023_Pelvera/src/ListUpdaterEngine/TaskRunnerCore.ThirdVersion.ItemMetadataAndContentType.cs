@@ -349,7 +349,7 @@ namespace ListUpdaterEngine {
                             case ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.CreateNew:
                                 return false;
                             case ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.UpdateOrCreate:
-                                return item.__ncaf97de34d89f8a7e0b0c006();
+                                return item.ObjectExists();
                             default:
                                 return true;
                         }

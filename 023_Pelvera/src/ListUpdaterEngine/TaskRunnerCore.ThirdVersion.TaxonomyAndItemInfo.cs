@@ -493,7 +493,7 @@ namespace ListUpdaterEngine {
             ex = string.Empty;
             eu = string.Empty;
             try {
-                if (file.__ncaf97de34d89f8a7e0b0c006()) {
+                if (file.ObjectExists()) {
                     eh = file.__naca6d4e37debfe7d592652fd();
                     createdDate = file.__n0fc594b1c5bd7c30c6eac959();
                     ei = file.__nd0fc033fe0615cbd05cb88c8();
@@ -526,7 +526,7 @@ namespace ListUpdaterEngine {
             ex = string.Empty;
             eu = string.Empty;
             try {
-                if (item.__ncaf97de34d89f8a7e0b0c006()) {
+                if (item.ObjectExists()) {
                     // The size stays 0 for list items.
                     eh = 0d;
                     createdDate = item.__n0fc594b1c5bd7c30c6eac959();
@@ -561,7 +561,7 @@ namespace ListUpdaterEngine {
                     listItem = source.__n0e1977c003de40bf4804af25();
                     // A null list item throws into the catch below, and the defaults set above
                     // stay in place.
-                    if (listItem.__ncaf97de34d89f8a7e0b0c006()) {
+                    if (listItem.ObjectExists()) {
                         itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
                         en = listItem.__nd0fc033fe0615cbd05cb88c8();
                         eo = listItem.BYp5WZ();
@@ -570,7 +570,7 @@ namespace ListUpdaterEngine {
                         itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
                         ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
                     }
-                } else if (source.__ncaf97de34d89f8a7e0b0c006()) {
+                } else if (source.ObjectExists()) {
                     itemCreatedDate = source.__n0fc594b1c5bd7c30c6eac959();
                     en = source.__nd0fc033fe0615cbd05cb88c8();
                     eo = source.RpBinZ();

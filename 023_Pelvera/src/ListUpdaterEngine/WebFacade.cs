@@ -1040,7 +1040,7 @@ namespace ListUpdaterEngine
                     {
                         if (_UpdatedRecently && _supportSPO)
                         {
-                            if (File.__ncaf97de34d89f8a7e0b0c006())
+                            if (File.ObjectExists())
                             {
                                 // In the qu and qt branches _retValue stays true, because the call
                                 // results are not checked.
@@ -1067,7 +1067,7 @@ namespace ListUpdaterEngine
                 }
                 else if (_UpdatedRecently)
                 {
-                    if (File.__ncaf97de34d89f8a7e0b0c006() && _MdRule.FileOptions.VersionSuppressRequired)
+                    if (File.ObjectExists() && _MdRule.FileOptions.VersionSuppressRequired)
                     {
                         _listManager.qu(File, true);
                     }
@@ -1075,7 +1075,7 @@ namespace ListUpdaterEngine
                     {
                         // Records the check result before SaveMetadata so that the status is reset only
                         // when the check was false before the save.
-                        bool errorMessages = !File.__ncaf97de34d89f8a7e0b0c006();
+                        bool errorMessages = !File.ObjectExists();
 
                         _retValue = File.SaveMetadata();
 
@@ -1371,7 +1371,7 @@ namespace ListUpdaterEngine
                             case ItemActionOptions.CreateNew:
                                 return false;
                             case ItemActionOptions.UpdateOrCreate:
-                                return colItem.__ncaf97de34d89f8a7e0b0c006();
+                                return colItem.ObjectExists();
                             case ItemActionOptions.UpdateAll:
                             default: return true;
                         }

@@ -441,7 +441,7 @@ Namespace DataConnections
         End Function
 
         ''' <summary>Whether the library stands on the web.</summary>
-        Public Function __ncaf97de34d89f8a7e0b0c006() As Boolean
+        Public Function ObjectExists() As Boolean
             Return _library IsNot Nothing AndAlso _library.GetID() <> Guid.Empty
         End Function
 

@@ -95,7 +95,7 @@ Namespace RemoteSiteModel
         Public ReadOnly Property Library As Pelvera.Dockit.RemoteList
 
         ''' <summary>Whether the library stands on the web.</summary>
-        Public Function __ncaf97de34d89f8a7e0b0c006() As Boolean
+        Public Function ObjectExists() As Boolean
             Return Library IsNot Nothing AndAlso Library.GetID() <> Guid.Empty
         End Function
 

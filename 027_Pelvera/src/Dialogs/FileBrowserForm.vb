@@ -1286,7 +1286,7 @@ Public Class FileBrowserForm
                 End If
                 Try
                     folder = shareDirectory.Ifpm9(url)
-                    If folder IsNot Nothing AndAlso folder.__ncaf97de34d89f8a7e0b0c006 Then
+                    If folder IsNot Nothing AndAlso folder.ObjectExists Then
                         isValid = True
                     Else
                         isValid = False

@@ -1302,7 +1302,7 @@ Public Class ImportForm
                     Try
                         array_collection = _web.Ifpm9(strsourcepath)
 
-                        If Not array_collection Is Nothing AndAlso array_collection.__ncaf97de34d89f8a7e0b0c006() Then
+                        If Not array_collection Is Nothing AndAlso array_collection.ObjectExists() Then
                             validatedpath = True
                         Else
                             validatedpath = False

@@ -70,7 +70,7 @@ namespace App.Importing
 				{
 					if (Iok3gZ)
 					{
-						if (spTargetItem.__ncaf97de34d89f8a7e0b0c006())
+						if (spTargetItem.ObjectExists())
 						{
 							if (!isCompleted)
 							{
@@ -93,7 +93,7 @@ namespace App.Importing
 					{
 						fileSystemInfo = (RemoteSiteModel.ContentTypeId) retCtxObject.Sources[0].wcGBFZ;
 						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bpc(), Export.Data.ImportMessages.bpd());
-						if (!spTargetItem.__ncaf97de34d89f8a7e0b0c006())
+						if (!spTargetItem.ObjectExists())
 						{
 							// The first branch is taken only when the source type starts with the
 							// value from bpe(), eq is set and its flag is on, and the response
@@ -411,7 +411,7 @@ namespace App.Importing
 					// and control passes to the outer catch.
 					completeItemName = spCtxValue.Substring(spCtxValue.LastIndexOf(Export.Data.ImportMessages.bow()) + 1);
 					subParentPath = spCtxValue.Substring(0, spCtxValue.LastIndexOf(Export.Data.ImportMessages.bow()));
-					if (webObj.__ncaf97de34d89f8a7e0b0c006())
+					if (webObj.ObjectExists())
 					{
 						string nmAtnr = completeItemName;
 						int cnt = 0;
@@ -452,7 +452,7 @@ namespace App.Importing
 							completeItemName = completeItemName.Trim() + strExt;
 							subOldItemName = subParentPath + Export.Data.ImportMessages.bow() + completeItemName;
 							webObj = identity.r0cFN(completeItemName, subOldItemName);
-						} while (webObj.__ncaf97de34d89f8a7e0b0c006());
+						} while (webObj.ObjectExists());
 					}
 				}
 				spCtxObject.Request = webObj;
@@ -536,7 +536,7 @@ namespace App.Importing
 				nwCurPath = GetRelativePath(identity, exErrorMsg);
 				llItemProps = GetDataRowValues(exErrorMsg, exErrorMsg, llCtxObj.MaxItems, true);
 				wbObj = identity.FFk8VZ(nwCurPath);
-				if (!wbObj.__ncaf97de34d89f8a7e0b0c006())
+				if (!wbObj.ObjectExists())
 				{
 					try
 					{
@@ -814,7 +814,7 @@ namespace App.Importing
 					lstObj = migObj.Envelope as RemoteSiteModel.ContentItem;
 					identity = lstObj.GetList();
 					strVl = Export.Data.ImportMessages.bol();
-					if (!lstObj.__ncaf97de34d89f8a7e0b0c006())
+					if (!lstObj.ObjectExists())
 					{
 						// A folder that fails the check is logged with priority -702. Its list
 						// object is disposed here, because the method returns before the shared

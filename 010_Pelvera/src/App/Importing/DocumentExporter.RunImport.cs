@@ -784,7 +784,7 @@ namespace App.Importing
                                   // GetDataRowValues is called again for every segment, and each
                                   // call replaces migrationProperties.
                                   migrationProperties = this.GetDataRowValues(folderName, path, num3, true);
-                                  if (!functionMM3.__ncaf97de34d89f8a7e0b0c006())
+                                  if (!functionMM3.ObjectExists())
                                   {
                                       ResponseState segmentState = new ResponseState();
                                       segmentState.Title = folderName;

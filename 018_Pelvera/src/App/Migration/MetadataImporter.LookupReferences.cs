@@ -231,7 +231,7 @@ namespace App.Migration
                 // which is the workflow name plus the suffix.
                 DocumentFile assoXpcDoc = ControlFlowList.r0cFN(assoDocLoc, string.Concat(assoLibDocLoc, Strings.bme(), assoDocLoc));
 
-                if (!assoXpcDoc.__ncaf97de34d89f8a7e0b0c006())
+                if (!assoXpcDoc.ObjectExists())
                 {
                     Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clb(), new object[] { Strings.clc(), SourceWfDetails.Name, SrcWfName });
 
@@ -278,7 +278,7 @@ namespace App.Migration
 
                 // When the history file is absent, srcHistListXml stays null and is passed on as
                 // null.
-                if (hisXpcDoc.__ncaf97de34d89f8a7e0b0c006())
+                if (hisXpcDoc.ObjectExists())
                 {
                     _xmlStream = OpenDocumentStream(hisXpcDoc, ControlFlowList);
 
@@ -322,7 +322,7 @@ namespace App.Migration
                 string wfLibDocumentLocation = string.Concat(ControlFlowList.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), SrcWfName);
 
                 DocumentFile wfXpcDoc = ControlFlowList.r0cFN(wfDocumentLocation, string.Concat(wfLibDocumentLocation, Strings.bme(), wfDocumentLocation));
-                if (!wfXpcDoc.__ncaf97de34d89f8a7e0b0c006())
+                if (!wfXpcDoc.ObjectExists())
                 {
                     Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clg(), new object[] { Strings.clc(), SourceWfDetails.Name, SrcWfName });
 
@@ -418,7 +418,7 @@ namespace App.Migration
                 string wfConfitLibDocLoc = string.Concat(ControlFlowList.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), SrcWfName);
 
                 DocumentFile wfConfigXpcDoc = ControlFlowList.r0cFN(wfConfigDocLoc, string.Concat(wfConfitLibDocLoc, Strings.bme(), wfConfigDocLoc));
-                if (wfConfigXpcDoc.__ncaf97de34d89f8a7e0b0c006())
+                if (wfConfigXpcDoc.ObjectExists())
                 {
                     Stream _xmlStream = OpenDocumentStream(wfConfigXpcDoc, ControlFlowList);
 

@@ -178,13 +178,13 @@ namespace App.Migration
 
                 // kn records that the target did not exist. In LastNVersions mode a rename is then
                 // done only once per item.
-                if (!targetFile.__ncaf97de34d89f8a7e0b0c006())
+                if (!targetFile.ObjectExists())
                     kn = true;
 
                 // NewVersions mode uploads only when the source was modified later than the
                 // target, or when its version number is higher. newVersionAccepted remembers a positive
                 // decision so that later versions of the same item skip this test.
-                if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions && !newVersionAccepted)
+                if (targetFile.ObjectExists() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions && !newVersionAccepted)
                 {
                     bool isNewerVersion = false;
                     targetFile.GetObjectVersion().ToString();
@@ -209,7 +209,7 @@ namespace App.Migration
                     newVersionAccepted = shouldUpload;
                     Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
                 }
-                else if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.PrependOrAppend)
+                else if (targetFile.ObjectExists() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.PrependOrAppend)
                 {
                     if (ExportConfig.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion)
                         targetFile = cIeY8Z(targetFile, exportItem);
@@ -258,7 +258,7 @@ namespace App.Migration
                     else if ((object)listItem == null && AwEuw == 0 && ExportConfig.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion)
                         targetFile = cIeY8Z(targetFile, exportItem);
                 }
-                else if (targetFile.__ncaf97de34d89f8a7e0b0c006() && migrateOnFallback)
+                else if (targetFile.ObjectExists() && migrateOnFallback)
                 {
                     bool isNewerVersion = false;
                     // The result of this call is discarded.
@@ -326,7 +326,7 @@ namespace App.Migration
                             bool versioningEnabled = list.EnableVersioning;
                             bool minorVersionsEnabled = list.EnableMinorVersions;
                             Microsoft.SharePoint.Client.File file = null;
-                            if (!targetFile.__ncaf97de34d89f8a7e0b0c006())
+                            if (!targetFile.ObjectExists())
                             {
                                 file = list.RootFolder.Files.AddTemplateFile(targetFile.GetObjectUrl(), Microsoft.SharePoint.Client.TemplateFileType.WikiPage);
                                 created = true;
@@ -430,7 +430,7 @@ namespace App.Migration
 
                 // Post-upload work runs only when the target now exists, so a failed or skipped
                 // upload registers no alerts, workflows or permissions.
-                if (succeeded && gn && targetFile.__ncaf97de34d89f8a7e0b0c006())
+                if (succeeded && gn && targetFile.ObjectExists())
                 {
                     if (SiteSettings.__nc70b9b68fafe49b265fd7b7b() == 117 && targetFile.RpBinZ().EndsWith(Strings.cmn(), System.StringComparison.InvariantCultureIgnoreCase))
                         SiteSettings.GetWeb().VnG6EZ(targetFile.__na125081a0ea7a5c88b26f709());
@@ -714,7 +714,7 @@ namespace App.Migration
                                 targetFile.__n36ae2ca89cc5856aeffc43a5("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
                         }
 
-                        if (succeeded && targetFile.__ncaf97de34d89f8a7e0b0c006())
+                        if (succeeded && targetFile.ObjectExists())
                             SyncFileMetadata(targetFile);
                     }
                     catch (System.Exception ex)

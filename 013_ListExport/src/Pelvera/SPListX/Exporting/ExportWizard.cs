@@ -33,7 +33,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // When this check is false the defaults set above are kept and nothing is logged.
-                if (listMetadataDocument.__ncaf97de34d89f8a7e0b0c006())
+                if (listMetadataDocument.ObjectExists())
                 {
                     createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
                     modifiedDate = listMetadataDocument.__nd0fc033fe0615cbd05cb88c8();
@@ -117,7 +117,7 @@ namespace Pelvera.SPListX.Exporting
             modifiedByName = string.Empty;
             try
             {
-                if (listMetadataDocument.__ncaf97de34d89f8a7e0b0c006())
+                if (listMetadataDocument.ObjectExists())
                 {
                     createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
                     modifiedDate = listMetadataDocument.__nd0fc033fe0615cbd05cb88c8();

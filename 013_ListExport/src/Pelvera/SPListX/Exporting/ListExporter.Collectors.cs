@@ -689,7 +689,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         persistedViews = currentList.Ifpm9(collectResult.yOvfbZ());
 
-                        if (persistedViews != null && persistedViews.__ncaf97de34d89f8a7e0b0c006())
+                        if (persistedViews != null && persistedViews.ObjectExists())
                         {
                             // mw is incremented before use, so the first folder message carries 1.
                             String message = String.Format(b.ar.vi(), QhSTl, ++mw);
@@ -1146,7 +1146,7 @@ namespace Pelvera.SPListX.Exporting
                         // exported.
                         persistedViews = currentList.FFk8VZ(collectResult.yOvfbZ());
 
-                        if (persistedViews != null && persistedViews.__ncaf97de34d89f8a7e0b0c006())
+                        if (persistedViews != null && persistedViews.ObjectExists())
                         {
                             ne.jv(nd, collectResult.Vr9RTZ(), 1, persistedViews, ViewGuid);                            
                         }

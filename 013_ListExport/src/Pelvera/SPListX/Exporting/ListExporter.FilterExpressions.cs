@@ -542,7 +542,7 @@ namespace Pelvera.SPListX.Exporting
                     this.qyHdm = true;
                     // Without a previous run, MinValue is used, so the date condition selects
                     // every item.
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         // One second is added so items stamped exactly at the last run time are
                         // not exported again. For example, 10:00:00 becomes 10:00:01.
@@ -564,7 +564,7 @@ namespace Pelvera.SPListX.Exporting
                     // Status is reset only when this placeholder is present, before the stored
                     // date is looked up.
                     e.ResetStatus();
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         // Looks up this list's row in fr by the value from e. Only a single match
                         // is used; none or several fall back to MinValue.
@@ -591,7 +591,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DateTime lastRun;
                     this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
                     }
@@ -608,7 +608,7 @@ namespace Pelvera.SPListX.Exporting
                     DataRow[] rows = null;
                     string dateText;
                     this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
                         if ((rows != null) && (rows.Length == 1))
@@ -658,7 +658,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DateTime lastRun;
                     this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         lastRun = e.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
                     }
@@ -674,7 +674,7 @@ namespace Pelvera.SPListX.Exporting
                     string dateText;
                     this.qyHdm = true;
                     e.ResetStatus();
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
                         if ((rows != null) && (rows.Length == 1))
@@ -697,7 +697,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DateTime lastRun;
                     this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
                     }
@@ -712,7 +712,7 @@ namespace Pelvera.SPListX.Exporting
                     DataRow[] rows = null;
                     string dateText;
                     this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
                         if ((rows != null) && (rows.Length == 1))
@@ -761,7 +761,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DateTime lastRun;
                     this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         lastRun = e.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
                     }
@@ -777,7 +777,7 @@ namespace Pelvera.SPListX.Exporting
                     string dateText;
                     this.qyHdm = true;
                     e.ResetStatus();
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
                         if ((rows != null) && (rows.Length == 1))
@@ -800,7 +800,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DateTime lastRun;
                     this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
                     }
@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
                     DataRow[] rows = null;
                     string dateText;
                     this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
                         if ((rows != null) && (rows.Length == 1))

@@ -1016,7 +1016,7 @@ namespace Pelvera.SPListX.Exporting
 
         /// <summary>
         /// Reads the item's properties into the fields used by nr. The date fields default to now,
-        /// and they are only set from the item when item.__ncaf97de34d89f8a7e0b0c006() is true.
+        /// and they are only set from the item when item.ObjectExists() is true.
         /// </summary>
         private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
         {
@@ -1031,7 +1031,7 @@ namespace Pelvera.SPListX.Exporting
             hb = string.Empty;
             try
             {
-                if (item.__ncaf97de34d89f8a7e0b0c006())
+                if (item.ObjectExists())
                 {
                     WHr13Z = item.__n0fc594b1c5bd7c30c6eac959();
                     gr = item.__nd0fc033fe0615cbd05cb88c8();

@@ -590,7 +590,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qyHdm = true;
                     DateTime firstCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         // The cutoff is one second after the stored time, so 10:00:00 becomes
                         // 10:00:01. If the earlier check is false, DateTime.MinValue is used
@@ -614,7 +614,7 @@ namespace Pelvera.SPListX.Exporting
                     // The status is reset before the earlier check is read again for this
                     // placeholder.
                     source.ResetStatus();
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
                         // The previous export is used only when exactly one row matches this
@@ -658,7 +658,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qyHdm = true;
                     DateTime secondCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
                     }
@@ -673,7 +673,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qyHdm = true;
                     string lastValue;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
                         if (matchingRows != null && matchingRows.Length == 1)
@@ -724,7 +724,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qyHdm = true;
                     DateTime firstCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         firstCutoff = source.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1);
                     }
@@ -741,7 +741,7 @@ namespace Pelvera.SPListX.Exporting
                     string lastValue;
 
                     source.ResetStatus();
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
                         if (matchingRows != null && matchingRows.Length == 1)
@@ -774,7 +774,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qyHdm = true;
                     DateTime secondCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
                     }
@@ -788,7 +788,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qyHdm = true;
 
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
                         if (matchingRows != null && matchingRows.Length == 1)
@@ -840,7 +840,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qyHdm = true;
                     DateTime firstCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         firstCutoff = source.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1);
                     }
@@ -858,7 +858,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // The status is reset before the earlier check is read again for this lookup.
                     source.ResetStatus();
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
                         if (matchingRows != null && matchingRows.Length == 1)
@@ -882,7 +882,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qyHdm = true;
                     DateTime secondCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
                     }
@@ -895,7 +895,7 @@ namespace Pelvera.SPListX.Exporting
                 if (hk.Contains(bg.bfs()))
                 {
                     qyHdm = true;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
                         if (matchingRows != null && matchingRows.Length == 1)

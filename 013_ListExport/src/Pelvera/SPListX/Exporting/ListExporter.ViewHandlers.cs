@@ -184,7 +184,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							listItem = currentList.r0cFN(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
 						}
-						if (listItem.__ncaf97de34d89f8a7e0b0c006())
+						if (listItem.ObjectExists())
 						{
 							td.oz(G5yZ2, itemResult.Vr9RTZ(), 1d, listItem, viewGuid, QhSTl);
 						}
@@ -560,7 +560,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							foldeListItemr = currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
 						}
-						if (null != foldeListItemr && foldeListItemr.__ncaf97de34d89f8a7e0b0c006())
+						if (null != foldeListItemr && foldeListItemr.ObjectExists())
 						{
 							tj.GfrrfZ++;
 							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();

@@ -300,7 +300,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             rows = jq(key);
             // An existing entry is handled with __nbcc0a91c7bd58cc4d081c7cc only when either
             // overwrite option is chosen, and never when fc is set.
-            if (listItem.__ncaf97de34d89f8a7e0b0c006() && !fc)
+            if (listItem.ObjectExists() && !fc)
             {
                 if (dr.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.Overwrite || dr.FileOptions.UserCheckedOutAction == Pelvera.XPlica.Exporting.Model.FileOptions.CheckedOutUserOptions.Overwrite)
                 {
@@ -501,7 +501,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (IsRomWSAccessible)
                         {
-                            if (listItem.__ncaf97de34d89f8a7e0b0c006())
+                            if (listItem.ObjectExists())
                             {
                                 dz.UpdateListItem(listItem, _versionSuppressRequired, updateDetails);
                             }
@@ -524,7 +524,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     listItem.__n99d790ba6c131d657552087c(s8MOg.p.aax());
 
-                    if (listItem.__ncaf97de34d89f8a7e0b0c006())
+                    if (listItem.ObjectExists())
                     {
                         if (dv.__nc70b9b68fafe49b265fd7b7b() == 108 || dv.__nc70b9b68fafe49b265fd7b7b() == 103)
                         {
@@ -536,7 +536,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 // isNew is read before SaveMetadata so that it describes the item before
                                 // it is saved.
-                                bool isNew = !listItem.__ncaf97de34d89f8a7e0b0c006();
+                                bool isNew = !listItem.ObjectExists();
                                 succeeded = listItem.SaveMetadata();
 
                                 if (isNew)
@@ -557,7 +557,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (UUlxKZ)
                         {
-                            bool isNew = !listItem.__ncaf97de34d89f8a7e0b0c006();
+                            bool isNew = !listItem.ObjectExists();
                             succeeded = listItem.SaveMetadata();
 
                             if (isNew)
@@ -638,7 +638,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     listItem.StageMetadataValue(s8MOg.p.Һ(), fr);
 
-                    if (listItem.__ncaf97de34d89f8a7e0b0c006())
+                    if (listItem.ObjectExists())
                     {
                         dz.UpdateListItemByID(listItem, _versionSuppressRequired);
                     }

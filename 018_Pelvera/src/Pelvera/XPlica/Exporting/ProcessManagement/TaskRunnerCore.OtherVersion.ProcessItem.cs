@@ -743,7 +743,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         r61hVZ.__n39ffb7a14bf91d51421f087a spftp_currentserveritem = sTargetList.r0cFN(item_Name, itemsettings.__n67ac09b0dd1dbc46bcbe3dee() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + item_Name);
                         // With NewVersions, an existing target file is overwritten only when the
                         // source is strictly newer. Equal times skip it.
-                        if (spftp_currentserveritem.__ncaf97de34d89f8a7e0b0c006() && sMigrationSettings.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions) {
+                        if (spftp_currentserveritem.ObjectExists() && sMigrationSettings.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions) {
                             is_import_ok = System.DateTime.Compare(sModifiedTime, spftp_currentserveritem.__nd0fc033fe0615cbd05cb88c8()) > 0;
                         }
                         // is_import_ok only gates document libraries. For other list types the
