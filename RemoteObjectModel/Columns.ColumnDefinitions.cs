@@ -82,7 +82,7 @@ namespace RemoteSiteModel
         }
 
         /// <summary>The column with this internal name, else the one with this title; null when none.</summary>
-        public ColumnDefinition __ne4c57ab5376b93f4b1464415(string name)
+        public ColumnDefinition GetByInternalNameOrTitle(string name)
         {
             foreach (ColumnDefinition column in this)
             {

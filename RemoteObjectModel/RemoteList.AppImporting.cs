@@ -9,7 +9,7 @@ namespace RemoteSiteModel
         /// list has no such field.</summary>
         public string GetFieldInternalName(string name)
         {
-            RemoteListField field = GetListFields().__ne4c57ab5376b93f4b1464415(name);
+            RemoteListField field = GetListFields().GetByInternalNameOrTitle(name);
             return field != null ? field.GetInternalName() : name;
         }
     }

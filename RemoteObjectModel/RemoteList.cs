@@ -129,7 +129,7 @@ namespace RemoteSiteModel
         }
 
         /// <summary>The field with this internal name, else the one with this title; null when none.</summary>
-        public RemoteListField __ne4c57ab5376b93f4b1464415(string name)
+        public RemoteListField GetByInternalNameOrTitle(string name)
         {
             foreach (RemoteListField field in _fields)
             {

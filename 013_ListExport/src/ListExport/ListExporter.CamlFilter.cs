@@ -30,9 +30,9 @@ namespace ListExport
 						// display name first, so the column match below finds them.
 						if (string.Equals(field.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2082(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2092(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2102(), StringComparison.InvariantCultureIgnoreCase))
 						{
-							if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+							if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
 							{
-								field.DisplayName = this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+								field.DisplayName = this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 							}
 						}
 						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.GetListFields()))
@@ -120,9 +120,9 @@ namespace ListExport
 							// empty, which then matches no column.
 							if (string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.InternalName, StringTable.ReadStringAt16732Len18(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+								if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+									titleName = this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
@@ -435,9 +435,9 @@ namespace ListExport
 						{
 							if (string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.InternalName, StringTable.ReadStringAt16732Len18(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+								if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+									titleName = this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}

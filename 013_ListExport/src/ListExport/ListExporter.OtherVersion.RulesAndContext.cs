@@ -760,7 +760,7 @@ namespace ListExport
                         {
                             XmlAttribute xtTypeAttr = xElement.GetAttributeNode(ExportStrings.aek());
 
-                            FieldMapping objMetaHeader = ExportConfig.GetListFields().__ne4c57ab5376b93f4b1464415(new Guid(xtTypeAttr.Value));
+                            FieldMapping objMetaHeader = ExportConfig.GetListFields().GetByInternalNameOrTitle(new Guid(xtTypeAttr.Value));
                             if (xElement.InnerText.Contains(ExportStrings.bhk()))
                             {
                                 xElement.InnerText = xElement.InnerText.Replace(ExportStrings.bhk(), ExportStrings.agf());

@@ -503,9 +503,9 @@ namespace ListExport
                             // With no view and no filter, the query depends on which of the two
                             // fields the list has. The first is checked first, and if neither
                             // exists the query is empty.
-                            if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+                            if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
                                 query.iNo03Z(StringTable.ReadText061());
-                            else if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
+                            else if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt2556Len14()) != null)
                                 query.iNo03Z(StringTable.ReadText048());
                             else
                                 query.iNo03Z(string.Empty);
@@ -762,9 +762,9 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+                            if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
                                 query.iNo03Z(StringTable.ReadText047());
-                            else if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
+                            else if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt2556Len14()) != null)
                                 query.iNo03Z(StringTable.ReadText048());
                             else
                                 query.iNo03Z(string.Empty);

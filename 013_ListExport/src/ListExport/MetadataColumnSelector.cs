@@ -140,7 +140,7 @@ namespace ListExport
                                     // ItemSource use, and adds that column even if the filter
                                     // above rejected it. Dictionary.Add throws when the key is
                                     // already present; that throw is caught and logged.
-                                    defaultColumn = libraryIdentity.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.Ж());
+                                    defaultColumn = libraryIdentity.GetListFields().GetByInternalNameOrTitle(StringTable.Ж());
                                     if (defaultColumn != null && !uu.Contains(defaultColumn))
                                     {
                                         uu.Add(defaultColumn);

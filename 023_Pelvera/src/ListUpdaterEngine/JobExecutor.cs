@@ -219,7 +219,7 @@ namespace ListUpdaterEngine
                     this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        FieldDefinition createdByField = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.έ());
+                        FieldDefinition createdByField = this.fq.GetListFields().GetByInternalNameOrTitle(u.έ());
                         // Both halves of this condition reduce to userID >= 0, so errorMessage has
                         // no effect here. A failed lookup whose ID is 0 or less than zero still
                         // writes when it is 0.
@@ -376,7 +376,7 @@ namespace ListUpdaterEngine
                     this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        FieldDefinition modifiedByField = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.ΰ());
+                        FieldDefinition modifiedByField = this.fq.GetListFields().GetByInternalNameOrTitle(u.ΰ());
                         if ((string.IsNullOrEmpty(errorMessage) && userID >= 0) || userID >= 0)
                         {
                             // Writes es, then returns. This is the last step, so the return only
@@ -503,7 +503,7 @@ namespace ListUpdaterEngine
                         case ContentTypeOptions.Default:
                             if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                             {
-                                contentType = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                contentType = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -527,7 +527,7 @@ namespace ListUpdaterEngine
                             }
                             else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                             {
-                                contentType = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                contentType = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                             }
                             else
                             {
@@ -595,7 +595,7 @@ namespace ListUpdaterEngine
                     case ContentTypeOptions.Default:
                         if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                         {
-                            this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                            this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                         }
                         break;
 
@@ -631,7 +631,7 @@ namespace ListUpdaterEngine
                         }
                         else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                         {
-                            this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                            this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                         }
                         else
                         {
@@ -690,7 +690,7 @@ namespace ListUpdaterEngine
                         case ContentTypeOptions.Default:
                             if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -761,7 +761,7 @@ namespace ListUpdaterEngine
                         case ContentTypeOptions.Default:
                             if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -784,7 +784,7 @@ namespace ListUpdaterEngine
                             }
                             else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                             }
                             else
                             {

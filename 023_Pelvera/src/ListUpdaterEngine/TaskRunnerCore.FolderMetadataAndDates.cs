@@ -708,7 +708,7 @@ namespace ListUpdaterEngine
 					// as Unspecified and a rule date as Utc; gr is always left in Utc.
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						RemoteSiteModel.RemoteListField attribute = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.acb());
+						RemoteSiteModel.RemoteListField attribute = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
@@ -886,7 +886,7 @@ namespace ListUpdaterEngine
 					}
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						RemoteSiteModel.RemoteListField attribute2 = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.Р());
+						RemoteSiteModel.RemoteListField attribute2 = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);

@@ -511,7 +511,7 @@ namespace ListUpdaterEngine
                     // and flags set above are recorded either way.
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField createdField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.acb());
+                        RemoteSiteModel.RemoteListField createdField = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
                         // Equality with DateTime.MinValue is what picks the branch. When createdDateUtc
                         // still holds the value derived from baseDate, the computed createdDate is
                         // written with Unspecified kind. When it holds the item's own value from
@@ -677,7 +677,7 @@ namespace ListUpdaterEngine
 
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField modifiedField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.Р());
+                        RemoteSiteModel.RemoteListField modifiedField = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
                         // hq equal to MinValue writes the computed hp with Unspecified kind.
                         // Otherwise the item's own modified date is written as UTC.
                         if (hq.CompareTo(DateTime.MinValue) == 0)

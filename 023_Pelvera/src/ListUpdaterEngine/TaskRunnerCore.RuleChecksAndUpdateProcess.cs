@@ -957,14 +957,14 @@ namespace ListUpdaterEngine
                 _referenceField = null;
                 if (gr.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.adw());
+                    _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.adw());
                 }
                 else
                 {
-                    _referenceField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.К());
+                    _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.К());
                     if (_referenceField == null)
                     {
-                        _referenceField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.aqd());
+                        _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.aqd());
                     }
                 }
             }

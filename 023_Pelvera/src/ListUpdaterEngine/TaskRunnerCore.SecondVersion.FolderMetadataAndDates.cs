@@ -786,7 +786,7 @@ namespace ListUpdaterEngine
                     // is then reset to Utc. A field value is written as Utc.
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        RemoteSiteModel.RemoteListField createdColumn = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ahl());
+                        RemoteSiteModel.RemoteListField createdColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
@@ -947,7 +947,7 @@ namespace ListUpdaterEngine
                     }
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        RemoteSiteModel.RemoteListField modifiedColumn = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ua());
+                        RemoteSiteModel.RemoteListField modifiedColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);

@@ -208,7 +208,7 @@ namespace ListUpdaterEngine
                     // positive.
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField authorField = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ί());
+                        RemoteSiteModel.RemoteListField authorField = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.Ί());
                         // The first clause adds nothing to the second. The write depends only on
                         // createdById > 0, as in the editor block below.
                         if ((string.IsNullOrEmpty(createdByError) && createdById > 0) || createdById > 0)
@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                     }
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField editorField = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ώ());
+                        RemoteSiteModel.RemoteListField editorField = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.Ώ());
                         // As for the author field, the editor is written only for a strictly
                         // positive id.
                         if ((string.IsNullOrEmpty(modifiedByError) && modifiedById > 0) || modifiedById > 0)
@@ -431,7 +431,7 @@ namespace ListUpdaterEngine
                             {
                                 // The Default option sets gs to the list's first content type and
                                 // writes nothing to the item.
-                                this.gs = this.gp.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.gs = this.gp.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
@@ -509,7 +509,7 @@ namespace ListUpdaterEngine
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
                             if (this.gp.__nbdad10256f4eaa36bf307de3() != null && this.gp.__nbdad10256f4eaa36bf307de3().Count > 0)
                             {
-                                this.gs = this.gp.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.gs = this.gp.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
@@ -531,7 +531,7 @@ namespace ListUpdaterEngine
                             {
                                 if (this.gp.__nbdad10256f4eaa36bf307de3() != null && this.gp.__nbdad10256f4eaa36bf307de3().Count > 0)
                                 {
-                                    this.gs = this.gp.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                    this.gs = this.gp.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                                 }
                                 else
                                 {
@@ -558,7 +558,7 @@ namespace ListUpdaterEngine
                             this.dj = true;
                             // This assumes the list has at least one content type. An empty
                             // collection throws here and is logged by the catch.
-                            this.el = a.y.ajn() + this.gp.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
+                            this.el = a.y.ajn() + this.gp.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
                         }
                     }
                     if (!string.IsNullOrEmpty(this.el) && !this.dj)

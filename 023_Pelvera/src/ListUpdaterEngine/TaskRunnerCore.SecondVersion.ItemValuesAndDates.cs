@@ -511,7 +511,7 @@ namespace ListUpdaterEngine
                     }
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        createdField = gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ahl());
+                        createdField = gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
                         // A MinValue createdDateUtc means no source date was read. createdDate is written with
                         // the Unspecified kind so it is not shifted, and the kind is then set back
                         // to Utc.
@@ -683,7 +683,7 @@ namespace ListUpdaterEngine
                     }
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        modifiedField = gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ua());
+                        modifiedField = gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
                         // Unlike createdDateUtc, dm is never reset at the start of this method. A value
                         // from an earlier item can still hold, and it makes this branch write that
                         // stale date.

@@ -741,14 +741,14 @@ namespace ListUpdaterEngine
                 _referenceField = null;
                 if (gp.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gp.GetListFields().__ne4c57ab5376b93f4b1464415("Reference"); 
+                    _referenceField = gp.GetListFields().GetByInternalNameOrTitle("Reference"); 
                 }
                 else
                 {
-                    _referenceField = gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.tv());
+                    _referenceField = gp.GetListFields().GetByInternalNameOrTitle(a.y.tv());
                     if ((_referenceField == null))
                     {
-                        _referenceField = gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.adf());
+                        _referenceField = gp.GetListFields().GetByInternalNameOrTitle(a.y.adf());
                     }
                 }
             }

@@ -481,7 +481,7 @@ namespace ListUpdaterEngine {
                     // The field is written only when the check on e passes. Otherwise the user is
                     // resolved and logged but never stored.
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        RemoteSiteModel.RemoteListField SharePointUser = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.έ());
+                        RemoteSiteModel.RemoteListField SharePointUser = this.fq.GetListFields().GetByInternalNameOrTitle(u.έ());
                         // Both halves require an ID above zero, so any resolved ID is written,
                         // including when a note about the alternate user is present.
                         if (((string.IsNullOrEmpty(createdByError) && (createdByUserId > 0)) 
@@ -652,7 +652,7 @@ namespace ListUpdaterEngine {
                     this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, modifiedByError);
                     this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        RemoteSiteModel.RemoteListField modifiedByField = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.ΰ());
+                        RemoteSiteModel.RemoteListField modifiedByField = this.fq.GetListFields().GetByInternalNameOrTitle(u.ΰ());
                         // The condition reduces to modifiedByUserId > 0. Any positive ID is
                         // written, whether or not a note was logged.
                         if (((string.IsNullOrEmpty(modifiedByError) && (modifiedByUserId > 0)) 

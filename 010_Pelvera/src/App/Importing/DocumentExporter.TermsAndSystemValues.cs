@@ -252,7 +252,7 @@ namespace App.Importing
                         case ContentTypeOptions.UseExistingContentTypes:
                             if (itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
                             {
-                                contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case ContentTypeOptions.UseSpecifiedSameContentTypeForAllFiles:
@@ -301,7 +301,7 @@ namespace App.Importing
                                 // has none.
                                 if (itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
                                 {
-                                    contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                    contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                                 }
                                 else
                                 {
@@ -353,7 +353,7 @@ namespace App.Importing
                 // whose identity has content types never ends up without one.
                 if (contentTypeId == null && itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
                 {
-                    contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                    contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
                 }
             }
             catch (Exception ex)

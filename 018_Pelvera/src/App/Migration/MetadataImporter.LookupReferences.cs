@@ -188,7 +188,7 @@ namespace App.Migration
 
                         if (node.Attributes[Strings.bep()] != null)
                         {
-                            _mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(node.Attributes[Strings.bep()].Value);
+                            _mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(node.Attributes[Strings.bep()].Value);
                         }
 
                         if (_mappedNode != null)
@@ -197,7 +197,7 @@ namespace App.Migration
                         }
                         else if (hisList != null)
                         {
-                            ContentTypeNode _srcNode = hisList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(node.Attributes[Strings.bep()].Value);
+                            ContentTypeNode _srcNode = hisList.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(node.Attributes[Strings.bep()].Value);
                             string _prevListPath = ItemLookup.__nbdad10256f4eaa36bf307de3().__n2ecfd0ecc76e720b98bf77ec(_srcNode.ANwih());
                             if (!string.IsNullOrEmpty(_prevListPath))
                             {
@@ -601,7 +601,7 @@ namespace App.Migration
                             // target. If no mapping exists, the path returned for the source field
                             // is used when it is non-empty. Otherwise the original value stays.
                             ContentTypeNode srcNode = taskList.__nbdad10256f4eaa36bf307de3().__n40286cf408967f614f96c18d(attr.Value);
-                            ContentTypeNode mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(srcNode.__ne4a280d20f0fb19bff4121a7);
+                            ContentTypeNode mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(srcNode.__ne4a280d20f0fb19bff4121a7);
                             if (mappedNode != null)
                             {
                                 attr.Value = mappedNode.Id.ToString();

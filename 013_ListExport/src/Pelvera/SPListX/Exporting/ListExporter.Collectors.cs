@@ -113,13 +113,13 @@ namespace Pelvera.SPListX.Exporting
                             // With no view and no user query, the query depends on which of two
                             // fields the list has. The b.ar.uz() field is checked first, and a
                             // list with neither field gets an empty query.
-                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
                                 mn.iNo03Z(b.ar.vh());
                             }
                             else
                             {
-                                if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
                                     mn.iNo03Z(b.ar.vc());
                                 }
@@ -481,13 +481,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
                                 mv.iNo03Z(b.ar.va());
                             }
                             else
                             {
-                                if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
                                     mv.iNo03Z(b.ar.vc());
                                 }
@@ -946,13 +946,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
                                 ni.iNo03Z(b.ar.vh());
                             }
                             else
                             {
-                                if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
                                     ni.iNo03Z(b.ar.vc());
                                 }

@@ -737,8 +737,8 @@ namespace Pelvera.SPListX.Exporting
                                             }
 
                                             ks = bg.axy();
-                                            LoggedObjectPath = version.__ne4c57ab5376b93f4b1464415().__na125081a0ea7a5c88b26f709();
-                                            kt = version.__ne4c57ab5376b93f4b1464415().__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                            LoggedObjectPath = version.GetByInternalNameOrTitle().__na125081a0ea7a5c88b26f709();
+                                            kt = version.GetByInternalNameOrTitle().__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                                             lf = pj(item);
                                             OOkLy = 0;
                                             ResultNumber = 0;
@@ -778,7 +778,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (permissionTask != null)
                                                     jh = permissionTask.Result;
 
-                                                jf += pl(version.__ne4c57ab5376b93f4b1464415().GetList(), version.__n90d944290d5a871ef9c998ce(),
+                                                jf += pl(version.GetByInternalNameOrTitle().GetList(), version.__n90d944290d5a871ef9c998ce(),
                                                         version.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(),
                                                         "", jobId, false, null);
                                             }

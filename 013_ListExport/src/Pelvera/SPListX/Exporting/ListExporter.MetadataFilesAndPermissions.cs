@@ -98,7 +98,7 @@ namespace Pelvera.SPListX.Exporting
                     if (list.woNtw().ALLRTZ(viewId))
                     {
                         {
-                            view = list.woNtw().__ne4c57ab5376b93f4b1464415(viewId);
+                            view = list.woNtw().GetByInternalNameOrTitle(viewId);
                             viewName = view.BYp5WZ();
                             var viewColumns = new List<RemoteSiteModel.RemoteListField>();
                             hy = new Hashtable();

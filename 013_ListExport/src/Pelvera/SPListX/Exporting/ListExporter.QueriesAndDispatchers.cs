@@ -293,7 +293,7 @@ namespace Pelvera.SPListX.Exporting
                             // neither exists, the query is left empty.
                             if (
                                 currentList.GetListFields()
-                                      .__ne4c57ab5376b93f4b1464415(bg.abi())
+                                      .GetByInternalNameOrTitle(bg.abi())
                                 != null
                             )
                             {
@@ -301,7 +301,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else if (
                                 currentList.GetListFields()
-                                      .__ne4c57ab5376b93f4b1464415(bg.abk())
+                                      .GetByInternalNameOrTitle(bg.abk())
                                 != null
                             )
                             {

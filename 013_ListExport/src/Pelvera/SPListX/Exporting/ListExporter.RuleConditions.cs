@@ -55,9 +55,9 @@ namespace Pelvera.SPListX.Exporting
                         if (string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bgn(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase)
                             || string.Equals(rule.SubRules.InternalName, bg.abi(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
                             {
-                                modifiedByName = currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
+                                modifiedByName = currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()).GetDisplayName();
                             }
                             // modifiedByName is declared outside the loop. If the lookup returns
                             // null, DisplayName gets the value found for an earlier rule, or an
@@ -277,9 +277,9 @@ namespace Pelvera.SPListX.Exporting
                         if (string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bgn(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase)
                             || string.Equals(rule.SubRules.InternalName, bg.abi(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
                             {
-                                modifiedByName = currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
+                                modifiedByName = currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()).GetDisplayName();
                             }
                             rule.SubRules.DisplayName = modifiedByName;
                         }

@@ -680,7 +680,7 @@ namespace Pelvera.SPListX.Exporting
                 RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 eView = null;
                 if (eListManager.woNtw().ALLRTZ(ViewId))
                 {
-                    eView = eListManager.woNtw().__ne4c57ab5376b93f4b1464415(ViewId);
+                    eView = eListManager.woNtw().GetByInternalNameOrTitle(ViewId);
                     viewScope.Bmtde = eView.BYp5WZ();
                     List<RemoteSiteModel.RemoteListField> viewFields = new List<RemoteSiteModel.RemoteListField>();
                     gb = new Hashtable();

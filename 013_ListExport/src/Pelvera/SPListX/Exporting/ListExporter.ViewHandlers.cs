@@ -263,11 +263,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Without a view or a filter, the field named by abi is preferred over
                             // abk; with neither field the query is empty.
-                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
                             {
                                 query.iNo03Z(bg.abj());
                             }
-                            else if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
+                            else if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abk()) != null)
                             {
                                 query.iNo03Z(bg.abl());
                             }
@@ -490,11 +490,11 @@ namespace Pelvera.SPListX.Exporting
 						
 						if (string.IsNullOrEmpty(bIbmf))
 						{
-							if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+							if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
 							{
 								query.iNo03Z(bg.aed());
 							}
-							else if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
+							else if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abk()) != null)
 							{
 								query.iNo03Z(bg.abl());
 							}

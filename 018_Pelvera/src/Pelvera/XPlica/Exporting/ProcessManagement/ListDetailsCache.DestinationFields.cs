@@ -208,19 +208,19 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 // A lookup that does not find the name returns null, so each fixed name is added
                 // only for the lists that contain it.
-                IContentTypeField sHiddenNoteField = _sourceList.GetListFields().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adm());
+                IContentTypeField sHiddenNoteField = _sourceList.GetListFields().GetByInternalNameOrTitle(XPlicaListManagement15.br.adm());
                 if (sHiddenNoteField != null)
                     _taxonomyHiddenNoteFields.Add(sHiddenNoteField);
 
-                IContentTypeField sHiddenNoteMultiField = _sourceList.GetListFields().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adn());
+                IContentTypeField sHiddenNoteMultiField = _sourceList.GetListFields().GetByInternalNameOrTitle(XPlicaListManagement15.br.adn());
                 if (sHiddenNoteMultiField != null)
                     _taxonomyHiddenNoteFields.Add(sHiddenNoteMultiField);
 
-                IContentTypeField dHiddenNoteField = _destinationList.GetListFields().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adm());
+                IContentTypeField dHiddenNoteField = _destinationList.GetListFields().GetByInternalNameOrTitle(XPlicaListManagement15.br.adm());
                 if (dHiddenNoteField != null)
                     _taxonomyHiddenNoteFields.Add(dHiddenNoteField);
 
-                IContentTypeField dHiddenNoteMultiField = _destinationList.GetListFields().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adn());
+                IContentTypeField dHiddenNoteMultiField = _destinationList.GetListFields().GetByInternalNameOrTitle(XPlicaListManagement15.br.adn());
                 if (dHiddenNoteMultiField != null)
                     _taxonomyHiddenNoteFields.Add(dHiddenNoteMultiField);
 

@@ -130,8 +130,8 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
             {
                 // The lookup is by name on the destination's field collection. If no field has
                 // that name, the result may be null, and nothing here checks for it.
-                rh = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ї());
-                sdTYiZ = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ј());
+                rh = qw.GetListFields().GetByInternalNameOrTitle(a.y.Ї());
+                sdTYiZ = qw.GetListFields().GetByInternalNameOrTitle(a.y.Ј());
             }
             catch (Exception ex)
             {
@@ -713,13 +713,13 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 // The two named fields are appended only when they exist. A list without them
                 // still builds without error.
-                RemoteSiteModel.RemoteListField fileLeafRef = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.σ());
+                RemoteSiteModel.RemoteListField fileLeafRef = qw.GetListFields().GetByInternalNameOrTitle(a.y.σ());
                 if (fileLeafRef != null)
                 {
                     rg.Add(fileLeafRef);
                 }
 
-                RemoteSiteModel.RemoteListField fileRef = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.τ());
+                RemoteSiteModel.RemoteListField fileRef = qw.GetListFields().GetByInternalNameOrTitle(a.y.τ());
                 if (fileRef != null)
                 {
                     rg.Add(fileRef);
