@@ -851,7 +851,7 @@ namespace ListExport
         public static string __n1c5b1d8e326d96069b1abf1a(this RemoteSiteModel.ExportContext list) { return string.Empty; }
         public static int gZyGOZ(this RemoteSiteModel.ExportContext list) { return list.GetObjectType(); }
         /// <summary>The content types of the list (one version-history row each).</summary>
-        public static List<RemoteSiteModel.ContentTypeInfo> __nbdad10256f4eaa36bf307de3(this RemoteSiteModel.ExportContext list)
+        public static List<RemoteSiteModel.ContentTypeInfo> GetContentTypes(this RemoteSiteModel.ExportContext list)
         {
             List<RemoteSiteModel.ContentTypeInfo> types = new List<RemoteSiteModel.ContentTypeInfo>();
             foreach (SPContentType contentType in list.List.ContentTypes)

@@ -94,7 +94,7 @@ namespace ListExport
                     // The first version in the sequence is flagged true and every later one false,
                     // so the flag depends on the order this sequence returns. Reordering it would
                     // mark a different version.
-                    foreach (RemoteSiteModel.ContentTypeInfo versionHistoryUnit in pObj.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.ContentTypeInfo versionHistoryUnit in pObj.GetContentTypes())
                     {
                         _VerHistoryTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 

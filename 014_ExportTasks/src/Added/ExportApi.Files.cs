@@ -304,7 +304,7 @@ namespace ExportApi
         public string ReadTitle() => List.Title;
 
         /// <summary>The list's content types, read.</summary>
-        public async Task<IList<ContentItem>> __nbdad10256f4eaa36bf307de3()
+        public async Task<IList<ContentItem>> GetContentTypes()
         {
             using (Microsoft.SharePoint.Client.ClientContext context = List.ParentWeb.Context.CreateClientContext(List.ParentWeb.Url))
             {
@@ -439,7 +439,7 @@ namespace ExportApi
 {
     public partial class ExportOptions
     {
-        public Task<IList<ContentItem>> GetContentTypesAsync() => __nbdad10256f4eaa36bf307de3();
+        public Task<IList<ContentItem>> GetContentTypesAsync() => GetContentTypes();
     }
 
     public partial class ExportContext

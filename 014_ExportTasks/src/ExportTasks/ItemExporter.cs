@@ -1034,7 +1034,7 @@ namespace ExportTasks
 					}
 				}
 
-				var contentItems = await session.GetList().__nbdad10256f4eaa36bf307de3();
+				var contentItems = await session.GetList().GetContentTypes();
 
 				if (!string.IsNullOrEmpty(permissionName))
 				{

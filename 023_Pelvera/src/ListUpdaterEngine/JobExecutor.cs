@@ -501,9 +501,9 @@ namespace ListUpdaterEngine
                     switch (this.fl.Metadata.FileContentTypeOption)
                     {
                         case ContentTypeOptions.Default:
-                            if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                contentType = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                contentType = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -525,9 +525,9 @@ namespace ListUpdaterEngine
                                 string contentTypeName = lookupRow[this.fl.Metadata.FileContentType].ToString();
                                 contentType = this.FindContentType(contentTypeName);
                             }
-                            else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            else if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                contentType = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                contentType = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             else
                             {
@@ -564,7 +564,7 @@ namespace ListUpdaterEngine
                 result = null;
                 if (contentTypeName != null)
                 {
-                    foreach (ContentTypeDefinition contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                    foreach (ContentTypeDefinition contentType in this.fq.GetContentTypes())
                     {
                         if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, CultureInfo.InvariantCulture) == 0)
                         {
@@ -593,9 +593,9 @@ namespace ListUpdaterEngine
                 switch (this.fl.Metadata.FileContentTypeOption)
                 {
                     case ContentTypeOptions.Default:
-                        if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                        if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                         {
-                            this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                            this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                         }
                         break;
 
@@ -629,9 +629,9 @@ namespace ListUpdaterEngine
                                 this.fd = u.aaq() + this.fl.Metadata.FileContentType + u.aar();
                             }
                         }
-                        else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                        else if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                         {
-                            this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                            this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                         }
                         else
                         {
@@ -688,9 +688,9 @@ namespace ListUpdaterEngine
                     switch (this.fl.Metadata.FolderContentTypeOption)
                     {
                         case ContentTypeOptions.Default:
-                            if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -759,9 +759,9 @@ namespace ListUpdaterEngine
                     switch (this.fl.Metadata.FileContentTypeOption)
                     {
                         case ContentTypeOptions.Default:
-                            if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -782,9 +782,9 @@ namespace ListUpdaterEngine
                                 string lookupContentType = this.fe[this.fl.Metadata.FileContentType].ToString();
                                 this.fd = this.ApplyContentType(item, lookupContentType, isFolder);
                             }
-                            else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            else if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             else
                             {

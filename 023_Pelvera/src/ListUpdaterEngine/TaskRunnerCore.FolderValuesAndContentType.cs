@@ -323,7 +323,7 @@ namespace ListUpdaterEngine
 
 				if (contentTypeName != null)
 				{
-					foreach (ContentTypeDefinition contentType in gr.__nbdad10256f4eaa36bf307de3())
+					foreach (ContentTypeDefinition contentType in gr.GetContentTypes())
 					{
 						if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, CultureInfo.InvariantCulture) == 0)
 						{

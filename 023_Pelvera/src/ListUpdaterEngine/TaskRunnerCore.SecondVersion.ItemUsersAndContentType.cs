@@ -427,11 +427,11 @@ namespace ListUpdaterEngine
                     switch (this.gl.Metadata.FolderContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
-                            if (this.gp.__nbdad10256f4eaa36bf307de3() != null && this.gp.__nbdad10256f4eaa36bf307de3().Count > 0)
+                            if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
                             {
                                 // The Default option sets gs to the list's first content type and
                                 // writes nothing to the item.
-                                this.gs = this.gp.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
@@ -507,9 +507,9 @@ namespace ListUpdaterEngine
                     switch (this.gl.Metadata.FileContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
-                            if (this.gp.__nbdad10256f4eaa36bf307de3() != null && this.gp.__nbdad10256f4eaa36bf307de3().Count > 0)
+                            if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
                             {
-                                this.gs = this.gp.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
@@ -529,9 +529,9 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                if (this.gp.__nbdad10256f4eaa36bf307de3() != null && this.gp.__nbdad10256f4eaa36bf307de3().Count > 0)
+                                if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
                                 {
-                                    this.gs = this.gp.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                    this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
                                 }
                                 else
                                 {
@@ -558,7 +558,7 @@ namespace ListUpdaterEngine
                             this.dj = true;
                             // This assumes the list has at least one content type. An empty
                             // collection throws here and is logged by the catch.
-                            this.el = a.y.ajn() + this.gp.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
+                            this.el = a.y.ajn() + this.gp.GetContentTypes().GetByInternalNameOrTitle(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
                         }
                     }
                     if (!string.IsNullOrEmpty(this.el) && !this.dj)
@@ -591,7 +591,7 @@ namespace ListUpdaterEngine
                 {
                     if (isFolder)
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
@@ -620,7 +620,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {

@@ -561,7 +561,7 @@ namespace App.Importing
 					ContentModel.ContentFile file = null;
 					file = currentItem as ContentModel.ContentFile;
 					identity = ((ContentModel.ContentFile)currentItem).GetList();
-					foreach (ContentModel.ContentTypeId candidate in identity.__nbdad10256f4eaa36bf307de3())
+					foreach (ContentModel.ContentTypeId candidate in identity.GetContentTypes())
 					{
 						if (String.Compare(candidate.__ne4a280d20f0fb19bff4121a7, name.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 						{
@@ -589,7 +589,7 @@ namespace App.Importing
 					ContentModel.ContentItem contentItem = null;
 					contentItem = currentItem as ContentModel.ContentItem;
 					identity = ((ContentModel.ContentItem)currentItem).GetList();
-					foreach (ContentModel.ContentTypeId candidate in identity.__nbdad10256f4eaa36bf307de3())
+					foreach (ContentModel.ContentTypeId candidate in identity.GetContentTypes())
 					{
 						if (String.Compare(candidate.__ne4a280d20f0fb19bff4121a7, name.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 						{

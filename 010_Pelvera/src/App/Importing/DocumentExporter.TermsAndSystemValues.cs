@@ -250,9 +250,9 @@ namespace App.Importing
                     switch (ef.MetadataSettings.FileContentTypeOption)
                     {
                         case ContentTypeOptions.UseExistingContentTypes:
-                            if (itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
+                            if (itemIdentity.GetContentTypes() != null && itemIdentity.GetContentTypes().Count > 0)
                             {
-                                contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                contentTypeId = itemIdentity.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case ContentTypeOptions.UseSpecifiedSameContentTypeForAllFiles:
@@ -299,9 +299,9 @@ namespace App.Importing
                                 // If the file property cannot be read, the site default is the
                                 // file identity's first content type, or null when the identity
                                 // has none.
-                                if (itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
+                                if (itemIdentity.GetContentTypes() != null && itemIdentity.GetContentTypes().Count > 0)
                                 {
-                                    contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                                    contentTypeId = itemIdentity.GetContentTypes().GetByInternalNameOrTitle(0);
                                 }
                                 else
                                 {
@@ -351,9 +351,9 @@ namespace App.Importing
                 }
                 // This final fallback applies to every option, even when ef is null, so a file
                 // whose identity has content types never ends up without one.
-                if (contentTypeId == null && itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
+                if (contentTypeId == null && itemIdentity.GetContentTypes() != null && itemIdentity.GetContentTypes().Count > 0)
                 {
-                    contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(0);
+                    contentTypeId = itemIdentity.GetContentTypes().GetByInternalNameOrTitle(0);
                 }
             }
             catch (Exception ex)

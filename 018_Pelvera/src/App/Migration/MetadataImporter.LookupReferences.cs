@@ -188,7 +188,7 @@ namespace App.Migration
 
                         if (node.Attributes[Strings.bep()] != null)
                         {
-                            _mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(node.Attributes[Strings.bep()].Value);
+                            _mappedNode = ItemLookup.GetContentTypes().GetByInternalNameOrTitle(node.Attributes[Strings.bep()].Value);
                         }
 
                         if (_mappedNode != null)
@@ -197,8 +197,8 @@ namespace App.Migration
                         }
                         else if (hisList != null)
                         {
-                            ContentTypeNode _srcNode = hisList.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(node.Attributes[Strings.bep()].Value);
-                            string _prevListPath = ItemLookup.__nbdad10256f4eaa36bf307de3().__n2ecfd0ecc76e720b98bf77ec(_srcNode.ANwih());
+                            ContentTypeNode _srcNode = hisList.GetContentTypes().GetByInternalNameOrTitle(node.Attributes[Strings.bep()].Value);
+                            string _prevListPath = ItemLookup.GetContentTypes().__n2ecfd0ecc76e720b98bf77ec(_srcNode.ANwih());
                             if (!string.IsNullOrEmpty(_prevListPath))
                             {
                                 node.Attributes[Strings.cma()].Value = _prevListPath;
@@ -600,15 +600,15 @@ namespace App.Migration
                             // The field is located on the source task list and then mapped on the
                             // target. If no mapping exists, the path returned for the source field
                             // is used when it is non-empty. Otherwise the original value stays.
-                            ContentTypeNode srcNode = taskList.__nbdad10256f4eaa36bf307de3().__n40286cf408967f614f96c18d(attr.Value);
-                            ContentTypeNode mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(srcNode.__ne4a280d20f0fb19bff4121a7);
+                            ContentTypeNode srcNode = taskList.GetContentTypes().__n40286cf408967f614f96c18d(attr.Value);
+                            ContentTypeNode mappedNode = ItemLookup.GetContentTypes().GetByInternalNameOrTitle(srcNode.__ne4a280d20f0fb19bff4121a7);
                             if (mappedNode != null)
                             {
                                 attr.Value = mappedNode.Id.ToString();
                             }
                             else
                             {
-                                string prevPath = ItemLookup.__nbdad10256f4eaa36bf307de3().__n2ecfd0ecc76e720b98bf77ec(srcNode.ANwih());
+                                string prevPath = ItemLookup.GetContentTypes().__n2ecfd0ecc76e720b98bf77ec(srcNode.ANwih());
                                 if (!string.IsNullOrEmpty(prevPath))
                                 {
                                     attr.Value = prevPath;

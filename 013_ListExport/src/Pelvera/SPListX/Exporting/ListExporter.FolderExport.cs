@@ -468,7 +468,7 @@ namespace Pelvera.SPListX.Exporting {
                             permissionTask = factory.StartNew(permissionReader);
                         }
                         kt = closure.folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                        contentType = currentList.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(closure.folder.__na9ab47c819acd40444456dc7());
+                        contentType = currentList.GetContentTypes().GetByInternalNameOrTitle(closure.folder.__na9ab47c819acd40444456dc7());
                         // For lists of type 0, every folder is exported as an item. For type 1,
                         // exportAsItem stays false in both outcomes of the inner check.
                         if (currentList.__n44743630dc4ac83e8f128480() == 1) {

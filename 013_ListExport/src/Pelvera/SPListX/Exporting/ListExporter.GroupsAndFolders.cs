@@ -309,7 +309,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 folderProcessed = true;
                                 dy = folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                listSettings = currentList.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(folder.__na9ab47c819acd40444456dc7());
+                                listSettings = currentList.GetContentTypes().GetByInternalNameOrTitle(folder.__na9ab47c819acd40444456dc7());
                                 if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
                                     if (listSettings != null && !listSettings.Id.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511())

@@ -167,7 +167,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 fileCreationReponse = true;
                                 dp = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.__nbdad10256f4eaa36bf307de3().GetByInternalNameOrTitle(listItem.__na9ab47c819acd40444456dc7());
+                                RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.GetContentTypes().GetByInternalNameOrTitle(listItem.__na9ab47c819acd40444456dc7());
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
                                 // leave it false, so those items take the metadata-file path
