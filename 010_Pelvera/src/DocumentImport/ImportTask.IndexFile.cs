@@ -119,7 +119,7 @@ namespace DocumentImport
                             // The stored time is parsed with the invariant culture and treated as
                             // UTC. If it cannot be parsed, the current UTC time is used and a log
                             // entry is written.
-                            if (!DateTime.TryParse(item.__nd0fc033fe0615cbd05cb88c8().ToString(),
+                            if (!DateTime.TryParse(item.GetTimeModified().ToString(),
                                 (System.IFormatProvider) System.Globalization.CultureInfo.InvariantCulture,
                                 (DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal), out changedSince))
                             {

@@ -480,7 +480,7 @@ namespace DocumentImport
                     {
                         // The value is parsed as invariant-culture UTC. If parsing fails, the
                         // current UTC time is used and the item is logged, so the import goes on.
-                        if (!DateTime.TryParse(fileItem.__nd0fc033fe0615cbd05cb88c8().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
+                        if (!DateTime.TryParse(fileItem.GetTimeModified().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
                         {
                             curDt = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
@@ -616,7 +616,7 @@ namespace DocumentImport
                     hasTokens = true;
                     if (source.ObjectExists() == true)
                     {
-                        if (!DateTime.TryParse(source.__nd0fc033fe0615cbd05cb88c8().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
+                        if (!DateTime.TryParse(source.GetTimeModified().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
                         {
                             curDt = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()

@@ -63,7 +63,7 @@ namespace RemoteSiteModel
         public string RpBinZ() { return _file.Name; }
         public Hashtable GetListItemProperties() { return _file.ListItemProperties; }
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _file.TimeCreated; }
-        public DateTime __nd0fc033fe0615cbd05cb88c8() { return _file.TimeModified; }
+        public DateTime GetTimeModified() { return _file.TimeModified; }
         public string nQbPw() { return _file.Author; }
         public string __n8656618e6938e81df7f94dcc() { return _file.ModifiedBy; }
         public int GetObjectId() { return _file.ID; }
@@ -119,7 +119,7 @@ namespace RemoteSiteModel
     {
         public string __na125081a0ea7a5c88b26f709() { return _item.AbsoluteUrl; }
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _item.TimeCreated; }
-        public DateTime __nd0fc033fe0615cbd05cb88c8() { return _item.TimeModified; }
+        public DateTime GetTimeModified() { return _item.TimeModified; }
         public bool ObjectExists() { return _item.ID > 0; }
         public ExportContext GetList() { return GetParentList(); }
         public SPWeb GetParentWeb() { return _item.ParentWeb; }
@@ -167,7 +167,7 @@ namespace RemoteSiteModel
         public string __na125081a0ea7a5c88b26f709() { return _folder.AbsoluteUrl; }
         public string BYp5WZ() { return _folder.Name; }
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _folder.TimeCreated; }
-        public DateTime __nd0fc033fe0615cbd05cb88c8() { return _folder.TimeModified; }
+        public DateTime GetTimeModified() { return _folder.TimeModified; }
         public bool ObjectExists() { return _folder.Exists; }
         public ExportContext GetList() { return GetContext(); }
         public ListNode GetWeb() { return new ListNode(_folder.ParentWeb); }

@@ -911,7 +911,7 @@ namespace ListExport
 						// One second is added to the stored time so items changed at exactly the
 						// last run's time are not fetched again. A record without history uses
 						// DateTime.MinValue.
-						value = record.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+						value = record.GetTimeModified().AddSeconds(1.0);
 					}
 					else
 					{
@@ -1035,7 +1035,7 @@ namespace ListExport
 					DateTime value;
 					if (item.ObjectExists())
 					{
-						value = item.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+						value = item.GetTimeModified().AddSeconds(1.0);
 					}
 					else
 					{

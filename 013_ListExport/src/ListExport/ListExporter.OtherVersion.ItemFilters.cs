@@ -55,7 +55,7 @@ namespace ListExport
                 {
                     item = (ExportBatch)entry;
                     createdDate = item.__n0fc594b1c5bd7c30c6eac959();
-                    modifiedDate = item.__nd0fc033fe0615cbd05cb88c8();
+                    modifiedDate = item.GetTimeModified();
                     isViewExport = false;
                     ReadSearchOptions(item, ref canCheckin, ref canDelete);
                     sourceConvertedUrl = item.__na125081a0ea7a5c88b26f709();

@@ -584,7 +584,7 @@ namespace ListExport
                 if (lstProperty.ObjectExists())
                 {
                     ItemCreatedDate = lstProperty.__n0fc594b1c5bd7c30c6eac959();
-                    ItemModifiedDate = lstProperty.__nd0fc033fe0615cbd05cb88c8();
+                    ItemModifiedDate = lstProperty.GetTimeModified();
                     FileName2 = lstProperty.RpBinZ();
                     // The extension is whatever follows the last dot; a name with no dot keeps an
                     // empty extension. For example, "a.b.docx" gives "docx" and "a.b".
@@ -628,7 +628,7 @@ namespace ListExport
             {
                 FolderName = folderProperty.RpBinZ();
                 FolderCreatedDate = folderProperty.__n0fc594b1c5bd7c30c6eac959();
-                FolderModifiedDate = folderProperty.__nd0fc033fe0615cbd05cb88c8();
+                FolderModifiedDate = folderProperty.GetTimeModified();
                 FolderAuthor = folderProperty.__na9ab47c819acd40444456dc7();
                 FolderEditor = folderProperty.__n4c7869d08b6753c8fb8f4e0c();
                 // The parent's path length is cut off the front to get the path relative to the
@@ -684,7 +684,7 @@ namespace ListExport
                 if (lstProperty.ObjectExists())
                 {
                     ItemCreatedDate = lstProperty.__n0fc594b1c5bd7c30c6eac959();
-                    ItemModifiedDate = lstProperty.__nd0fc033fe0615cbd05cb88c8();
+                    ItemModifiedDate = lstProperty.GetTimeModified();
                     FileName2 = GetSourceUrl(lstProperty);
                     int num = FileName2.LastIndexOf('.');
                     if (num > -1)

@@ -812,7 +812,7 @@ namespace ListUpdaterEngine
 						string text8 = "";
 						try
 						{
-							ht = e.__nd0fc033fe0615cbd05cb88c8();
+							ht = e.GetTimeModified();
 						}
 						catch (Exception ex7)
 						{

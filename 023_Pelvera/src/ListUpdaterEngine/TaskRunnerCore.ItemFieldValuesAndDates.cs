@@ -616,7 +616,7 @@ namespace ListUpdaterEngine
                                 {
                                     // Only these options read the modified date from the item into
                                     // hq. The other options leave hq as it was.
-                                    hq = item.__nd0fc033fe0615cbd05cb88c8();
+                                    hq = item.GetTimeModified();
                                 }
                                 catch (Exception ex)
                                 {

@@ -442,7 +442,7 @@ namespace ListUpdaterEngine
 				{
 					this.dk = 0.0;
 					this.createdDate = item.__n0fc594b1c5bd7c30c6eac959();
-					this.dl = item.__nd0fc033fe0615cbd05cb88c8();
+					this.dl = item.GetTimeModified();
 					this.ec = item.BYp5WZ();
 					// The text after the last '.' in ec is used as the extension. With
 					// "report.final.docx" the result is "docx". If there is no '.', LastIndexOf

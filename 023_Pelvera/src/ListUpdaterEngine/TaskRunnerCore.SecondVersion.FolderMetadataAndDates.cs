@@ -883,7 +883,7 @@ namespace ListUpdaterEngine
                             System.String modifiedFieldText = "";
                             try
                             {
-                                this.dq = e.__nd0fc033fe0615cbd05cb88c8();
+                                this.dq = e.GetTimeModified();
                             }
                             catch (System.Exception ex)
                             {

@@ -759,7 +759,7 @@ namespace ListUpdaterEngine
                 if (listItem.ObjectExists())
                 {
                     this.itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
-                    this.dr = listItem.__nd0fc033fe0615cbd05cb88c8();
+                    this.dr = listItem.GetTimeModified();
                     this.ds = listItem.RpBinZ();
                     Rvpqe = listItem.__na9ab47c819acd40444456dc7();
                     this.du = listItem.__n4c7869d08b6753c8fb8f4e0c();

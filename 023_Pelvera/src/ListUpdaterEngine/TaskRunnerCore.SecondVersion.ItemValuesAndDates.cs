@@ -615,7 +615,7 @@ namespace ListUpdaterEngine
                             {
                                 // Only dm is filled from the source document. The write step below
                                 // checks dm, not dl.
-                                dm = item.__nd0fc033fe0615cbd05cb88c8();
+                                dm = item.GetTimeModified();
                             }
                             catch (Exception ex)
                             {

@@ -689,7 +689,7 @@ namespace ListUpdaterEngine
 				{
 					ho = 0;
 					createdDate = spFile.__n0fc594b1c5bd7c30c6eac959();
-					hp = spFile.__nd0fc033fe0615cbd05cb88c8();
+					hp = spFile.GetTimeModified();
 					ig = spFile.BYp5WZ();
 					// This is the text after the last dot: "report.final.docx" gives "docx". A
 					// name with no dot gives the whole name, because LastIndexOf returns -1.

@@ -623,7 +623,7 @@ namespace ListUpdaterEngine
                             {
                                 // For this option the modified date is read from the source file
                                 // into ej.
-                                ej = sourceFile.__nd0fc033fe0615cbd05cb88c8();
+                                ej = sourceFile.GetTimeModified();
                             }
                             catch(Exception ex)
                             {

@@ -496,7 +496,7 @@ namespace ListUpdaterEngine {
                 if (file.ObjectExists()) {
                     eh = file.__naca6d4e37debfe7d592652fd();
                     createdDate = file.__n0fc594b1c5bd7c30c6eac959();
-                    ei = file.__nd0fc033fe0615cbd05cb88c8();
+                    ei = file.GetTimeModified();
                     ew = file.RpBinZ();
                     // The text after the last '.' is used: "report.docx" gives "docx". With no
                     // dot, LastIndexOf returns -1, so the whole name is used: "README" gives
@@ -530,7 +530,7 @@ namespace ListUpdaterEngine {
                     // The size stays 0 for list items.
                     eh = 0d;
                     createdDate = item.__n0fc594b1c5bd7c30c6eac959();
-                    ei = item.__nd0fc033fe0615cbd05cb88c8();
+                    ei = item.GetTimeModified();
                     ew = item.BYp5WZ();
                     y0wycZ = ew.Substring(ew.LastIndexOf('.') + 1, ew.Length - (ew.LastIndexOf('.') + 1));
                     ex = item.__na9ab47c819acd40444456dc7();
@@ -563,7 +563,7 @@ namespace ListUpdaterEngine {
                     // stay in place.
                     if (listItem.ObjectExists()) {
                         itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
-                        en = listItem.__nd0fc033fe0615cbd05cb88c8();
+                        en = listItem.GetTimeModified();
                         eo = listItem.BYp5WZ();
                         Rvpqe = listItem.__na9ab47c819acd40444456dc7();
                         eq = listItem.__n4c7869d08b6753c8fb8f4e0c();
@@ -572,7 +572,7 @@ namespace ListUpdaterEngine {
                     }
                 } else if (source.ObjectExists()) {
                     itemCreatedDate = source.__n0fc594b1c5bd7c30c6eac959();
-                    en = source.__nd0fc033fe0615cbd05cb88c8();
+                    en = source.GetTimeModified();
                     eo = source.RpBinZ();
                     Rvpqe = source.__na9ab47c819acd40444456dc7();
                     eq = source.__n4c7869d08b6753c8fb8f4e0c();

@@ -57,7 +57,7 @@ namespace App.Migration
                         wPSmDZ = documentFile.__naca6d4e37debfe7d592652fd();
                         itemStatus = documentFile.__n53024a1aa48d930a7d22293a();
                         itemCreated = documentFile.__n0fc594b1c5bd7c30c6eac959();
-                        itemModified = documentFile.__nd0fc033fe0615cbd05cb88c8();
+                        itemModified = documentFile.GetTimeModified();
                         itemTitle = documentFile.nQbPw();
                         itemDisplayName = documentFile.__n8656618e6938e81df7f94dcc();
                         itemVersion = documentFile.PFGFDZ();
@@ -205,9 +205,9 @@ namespace App.Migration
 
                     // A strictly later modified date wins on its own. Equal dates fall back to the
                     // version comparison.
-                    shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
+                    shouldUpload = System.DateTime.Compare(itemModified, targetFile.GetTimeModified()) > 0 ? true : isNewerVersion;
                     newVersionAccepted = shouldUpload;
-                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.GetTimeModified(), isNewerVersion);
                 }
                 else if (targetFile.ObjectExists() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.PrependOrAppend)
                 {
@@ -281,10 +281,10 @@ namespace App.Migration
                         }
                     }
 
-                    shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
+                    shouldUpload = System.DateTime.Compare(itemModified, targetFile.GetTimeModified()) > 0 ? true : isNewerVersion;
 
                     Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmj(),
-                        itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
+                        itemModified, targetFile.GetTimeModified(), isNewerVersion);
 
                     if (!shouldUpload)
                     {

@@ -36,7 +36,7 @@ namespace Pelvera.SPListX.Exporting
                 if (listMetadataDocument.ObjectExists())
                 {
                     createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
-                    modifiedDate = listMetadataDocument.__nd0fc033fe0615cbd05cb88c8();
+                    modifiedDate = listMetadataDocument.GetTimeModified();
                     // fileName is not reset at the top, so a later throw leaves it with an
                     // earlier value.
                     fileName = listMetadataDocument.RpBinZ();
@@ -120,7 +120,7 @@ namespace Pelvera.SPListX.Exporting
                 if (listMetadataDocument.ObjectExists())
                 {
                     createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
-                    modifiedDate = listMetadataDocument.__nd0fc033fe0615cbd05cb88c8();
+                    modifiedDate = listMetadataDocument.GetTimeModified();
                     fileName = GetListItemFileName(listMetadataDocument);
                     // LastIndexOf returns -1 when there is no dot, and -1 + 1 makes the start
                     // index 0. A name without a dot therefore yields the whole name as its
@@ -201,7 +201,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 siteTitle = sites.RpBinZ();
                 siteCreatedDate = sites.__n0fc594b1c5bd7c30c6eac959();
-                siteModifiedDate = sites.__nd0fc033fe0615cbd05cb88c8();
+                siteModifiedDate = sites.GetTimeModified();
                 siteCreatedByName = sites.__na9ab47c819acd40444456dc7();
                 siteModifiedByName = sites.__n4c7869d08b6753c8fb8f4e0c();
                 // This is the site path with the parent path prefix removed. The depth is computed

@@ -228,7 +228,7 @@ namespace Pelvera.SPListX.Exporting {
                         result = result.Replace("$GUID", Guid.NewGuid().ToString("N"));
                         result = result.Replace("$UniqueId", sourceFileInstance.GetList().BYp5WZ());
                         result = result.Replace("$CreatedDate", sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString("dd-MM-yyyy"));
-                        result = result.Replace("$ModifiedDate", sourceFileInstance.__nd0fc033fe0615cbd05cb88c8().ToString("dd-MM-yyyy"));
+                        result = result.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         result = result.Replace("$FileName", to.DBT0IZ(sourceFileInstance.nQbPw()));
                         result = result.Replace("$Extension", to.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
                         result = result.Replace("$MajorVersion", sourceFileInstance.GetObjectId().ToString());
@@ -852,7 +852,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
                         tagToReplace = tagToReplace.Replace("$CreatedDate", sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString("dd-MM-yyyy"));
-                        tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceFileInstance.__nd0fc033fe0615cbd05cb88c8().ToString("dd-MM-yyyy"));
+                        tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$GUID", Guid.NewGuid().ToString("N"));
                         tagToReplace = tagToReplace.Replace("$FileName", this.owner.DBT0IZ(sourceFileInstance.nQbPw()));
                         tagToReplace = tagToReplace.Replace("$Extension", this.owner.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
@@ -1038,7 +1038,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
                         tagToReplace = tagToReplace.Replace("$CreatedDate", sourceAttachmentInstance.__n0fc594b1c5bd7c30c6eac959().ToString(bg.aby()));
-                        tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceAttachmentInstance.__nd0fc033fe0615cbd05cb88c8().ToString(bg.aby()));
+                        tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceAttachmentInstance.GetTimeModified().ToString(bg.aby()));
                         tagToReplace = tagToReplace.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
                         tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceAttachmentInstance.GetObjectVersion().ToString());
 

@@ -227,7 +227,7 @@ namespace Pelvera.SPListX.Exporting
                                                     }
 
                                                     createdDate = version.zer9I().__n0fc594b1c5bd7c30c6eac959(); 
-                                                    modifiedDate = version.zer9I().__nd0fc033fe0615cbd05cb88c8(); 
+                                                    modifiedDate = version.zer9I().GetTimeModified(); 
 
                                                     // The per-row fields are reset on every version so a
                                                     // failure on one version is not reported for the
@@ -400,7 +400,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     // latestHandled is set only when the filter passes. A file
                                     // that fails it can still be marked skipped below.
-                                    if (ql(-1, file.GetObjectVersion(), file.__nd0fc033fe0615cbd05cb88c8()))
+                                    if (ql(-1, file.GetObjectVersion(), file.GetTimeModified()))
                                     {
                                         latestHandled = true;
 
@@ -415,7 +415,7 @@ namespace Pelvera.SPListX.Exporting
                                                 isSkipped = false;
 
                                                 createdDate = file.__n0fc594b1c5bd7c30c6eac959();
-                                                modifiedDate = file.__nd0fc033fe0615cbd05cb88c8();
+                                                modifiedDate = file.GetTimeModified();
 
                                                 string latestPath = string.Empty;
                                                 latestPath = System.IO.Path.Combine(folderPath, file.RpBinZ());
@@ -836,7 +836,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                            ql(-1, item.GetObjectVersion(), item.__nd0fc033fe0615cbd05cb88c8())) 
+                            ql(-1, item.GetObjectVersion(), item.GetTimeModified())) 
                         {
 
                                 isSkipped = false;
@@ -1067,7 +1067,7 @@ namespace Pelvera.SPListX.Exporting
                     if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
                     {
                         createdDate = item.__n0fc594b1c5bd7c30c6eac959();
-                        modifiedDate = item.__nd0fc033fe0615cbd05cb88c8();
+                        modifiedDate = item.GetTimeModified();
 
                         // The OOkLy flag is cleared for list template code 108.
                         if ((int)item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)

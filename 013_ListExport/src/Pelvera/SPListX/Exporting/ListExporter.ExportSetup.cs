@@ -62,7 +62,7 @@ namespace Pelvera.SPListX.Exporting
                         location = (RemoteSiteModel.LibraryFolder)source;
 
                         createdDate = location.__n0fc594b1c5bd7c30c6eac959();
-                        modifiedDate = location.__nd0fc033fe0615cbd05cb88c8();
+                        modifiedDate = location.GetTimeModified();
                         exportFileOnly = false;
                         // qh may clear includeItem or includeFiles for this location. Those flags
                         // later decide in qj what gets exported.

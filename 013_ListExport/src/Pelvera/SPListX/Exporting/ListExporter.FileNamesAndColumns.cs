@@ -98,7 +98,7 @@ namespace Pelvera.SPListX.Exporting
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
 					strValue = strValue.Replace(be.ahl(), item.__n0fc594b1c5bd7c30c6eac959().ToString(be.ahd()));
-					strValue = strValue.Replace(be.ahm(), item.__nd0fc033fe0615cbd05cb88c8().ToString(be.ahd()));
+					strValue = strValue.Replace(be.ahm(), item.GetTimeModified().ToString(be.ahd()));
 					// A new Guid is made on every call, so the same item never gets the same value
 					// for this placeholder twice.
 					strValue = strValue.Replace(be.ahk(), Guid.NewGuid().ToString(be.ќ()));
@@ -313,7 +313,7 @@ namespace Pelvera.SPListX.Exporting
 						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
 							createdDate = streamExport.__n0fc594b1c5bd7c30c6eac959();
-							modifiedDate = streamExport.__nd0fc033fe0615cbd05cb88c8();
+							modifiedDate = streamExport.GetTimeModified();
 						}
 						try
 						{

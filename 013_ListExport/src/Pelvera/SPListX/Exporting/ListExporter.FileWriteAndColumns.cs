@@ -42,7 +42,7 @@ namespace Pelvera.SPListX.Exporting
                         if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
                             sourceCreatedDate = fileItem.__n0fc594b1c5bd7c30c6eac959();
-                            sourceModifiedDate = fileItem.__nd0fc033fe0615cbd05cb88c8();
+                            sourceModifiedDate = fileItem.GetTimeModified();
                         }
                         try
                         {

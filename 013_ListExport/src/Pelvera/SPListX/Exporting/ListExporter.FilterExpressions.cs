@@ -546,7 +546,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // One second is added so items stamped exactly at the last run time are
                         // not exported again. For example, 10:00:00 becomes 10:00:01.
-                        lastRun = e.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+                        lastRun = e.GetTimeModified().AddSeconds(1.0);
                     }
                     else
                     {
@@ -660,7 +660,7 @@ namespace Pelvera.SPListX.Exporting
                     this.qyHdm = true;
                     if (e.ObjectExists())
                     {
-                        lastRun = e.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+                        lastRun = e.GetTimeModified().AddSeconds(1.0);
                     }
                     else
                     {
@@ -763,7 +763,7 @@ namespace Pelvera.SPListX.Exporting
                     this.qyHdm = true;
                     if (e.ObjectExists())
                     {
-                        lastRun = e.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+                        lastRun = e.GetTimeModified().AddSeconds(1.0);
                     }
                     else
                     {

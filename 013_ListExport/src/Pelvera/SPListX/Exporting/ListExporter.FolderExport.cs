@@ -89,7 +89,7 @@ namespace Pelvera.SPListX.Exporting {
                                 break;
                             }
                             timestamps.Add(parentFolders[index].__n0fc594b1c5bd7c30c6eac959());
-                            timestamps.Add(parentFolders[index].__nd0fc033fe0615cbd05cb88c8());
+                            timestamps.Add(parentFolders[index].GetTimeModified());
                             folderTimestamps.Add(timestampPath, timestamps);
                             timestampPath = timestampPath.Substring(0, timestampPath.LastIndexOf(bg.acq()));
                             index++;

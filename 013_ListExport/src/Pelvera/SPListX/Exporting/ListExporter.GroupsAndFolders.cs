@@ -243,7 +243,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         folder = (RemoteSiteModel.LibraryFolder)source;
                         createdDate = folder.__n0fc594b1c5bd7c30c6eac959();
-                        modifiedDate = folder.__nd0fc033fe0615cbd05cb88c8();
+                        modifiedDate = folder.GetTimeModified();
                         exportItemFolder = false;
                         createSubFolder = createSubFolder && (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                         GetChildCounts(folder, ref hasItems, ref hasSubFolders);

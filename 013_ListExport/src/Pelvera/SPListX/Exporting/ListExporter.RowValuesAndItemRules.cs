@@ -1034,7 +1034,7 @@ namespace Pelvera.SPListX.Exporting
                 if (item.ObjectExists())
                 {
                     WHr13Z = item.__n0fc594b1c5bd7c30c6eac959();
-                    gr = item.__nd0fc033fe0615cbd05cb88c8();
+                    gr = item.GetTimeModified();
                     gq = item.RpBinZ();
                     // The extension is whatever follows the last dot, and hc is the name before
                     // it. hc is not cleared above, so a name without a dot keeps the previous hc.

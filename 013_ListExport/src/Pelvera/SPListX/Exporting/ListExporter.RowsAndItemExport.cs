@@ -621,7 +621,7 @@ namespace Pelvera.SPListX.Exporting
                                                 break;
                                             }
                                             t_CreatedTimeVersion = t_versionItemSPListX.zer9I().__n0fc594b1c5bd7c30c6eac959();
-                                            t_ModifiedTimeVersion = t_versionItemSPListX.zer9I().__nd0fc033fe0615cbd05cb88c8();
+                                            t_ModifiedTimeVersion = t_versionItemSPListX.zer9I().GetTimeModified();
                                             // Status fields are cleared so each reported version
                                             // row starts without the previous version's values.
                                             this.ResultNumber = 0;
@@ -770,7 +770,7 @@ namespace Pelvera.SPListX.Exporting
                             || (this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificVersions
                                         || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificDateVersions
                                             || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.MajorVersions)
-                                                && lc(-1, t_ItemSPListX.GetObjectVersion(), t_ItemSPListX.__nd0fc033fe0615cbd05cb88c8()))
+                                                && lc(-1, t_ItemSPListX.GetObjectVersion(), t_ItemSPListX.GetTimeModified()))
                         {
                             try
                             {
@@ -958,7 +958,7 @@ namespace Pelvera.SPListX.Exporting
                if (fz.FileOptions.ExportPhysicalFile)
                {
                    DateTime t_CreatedTimeVersion = p_listItem.__n0fc594b1c5bd7c30c6eac959();
-                   DateTime t_ModifiedTimeVersion = p_listItem.__nd0fc033fe0615cbd05cb88c8();
+                   DateTime t_ModifiedTimeVersion = p_listItem.GetTimeModified();
 
                    if (!a.u.pg(p_folderPath))
                        a.u.lDpGfZ(p_folderPath);

@@ -595,7 +595,7 @@ namespace Pelvera.SPListX.Exporting
                         // The cutoff is one second after the stored time, so 10:00:00 becomes
                         // 10:00:01. If the earlier check is false, DateTime.MinValue is used
                         // instead, which imposes no lower bound.
-                        firstCutoff = source.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1);
+                        firstCutoff = source.GetTimeModified().AddSeconds(1);
                     }
                     else
                     {
@@ -726,7 +726,7 @@ namespace Pelvera.SPListX.Exporting
                     DateTime firstCutoff;
                     if (source.ObjectExists())
                     {
-                        firstCutoff = source.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1);
+                        firstCutoff = source.GetTimeModified().AddSeconds(1);
                     }
                     else
                     {
@@ -842,7 +842,7 @@ namespace Pelvera.SPListX.Exporting
                     DateTime firstCutoff;
                     if (source.ObjectExists())
                     {
-                        firstCutoff = source.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1);
+                        firstCutoff = source.GetTimeModified().AddSeconds(1);
                     }
                     else
                     {

@@ -59,7 +59,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         listItem = (RemoteSiteModel.LibraryFolder)obj;
                         createdDate = listItem.__n0fc594b1c5bd7c30c6eac959();
-                        modifiedDate = listItem.__nd0fc033fe0615cbd05cb88c8();
+                        modifiedDate = listItem.GetTimeModified();
                         isViewItemsExport = false;
                         // The item folder is kept only when the caller asked for it and the item
                         // has content, or when empty items still get a top-level folder.

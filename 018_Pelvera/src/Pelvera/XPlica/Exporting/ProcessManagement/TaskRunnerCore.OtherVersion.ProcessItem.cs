@@ -156,7 +156,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             // The current version is always copied for LatestVersion,
                             // PreviousVersions and LastNVersions. For any other version type it is
                             // copied only when haspreviousversion, given the index -1, accepts it.
-                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LastNVersions || haspreviousversion(-1, s_list.GetObjectVersion(), s_list.__nd0fc033fe0615cbd05cb88c8())) {
+                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LastNVersions || haspreviousversion(-1, s_list.GetObjectVersion(), s_list.GetTimeModified())) {
                                 try {
                                     if (CanProceed && !forcesuspendreqqueted) {
                                         processedprogress += currentimportingitemid;
@@ -685,7 +685,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         sIsMajorVersion = spfile.GetObjectVersion().Minor == 0;
                         sVersionLevel = spfile.__n53024a1aa48d930a7d22293a();
                         sIsInSecondaryStorage = spfile.__n0fc594b1c5bd7c30c6eac959();
-                        sModifiedTime = spfile.__nd0fc033fe0615cbd05cb88c8();
+                        sModifiedTime = spfile.GetTimeModified();
                         sItemOwner = spfile.nQbPw();
                         sVersionComments = spfile.__n8656618e6938e81df7f94dcc();
                         sVersionAuthor = spfile.__na9ab47c819acd40444456dc7();
@@ -744,7 +744,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         // With NewVersions, an existing target file is overwritten only when the
                         // source is strictly newer. Equal times skip it.
                         if (spftp_currentserveritem.ObjectExists() && sMigrationSettings.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions) {
-                            is_import_ok = System.DateTime.Compare(sModifiedTime, spftp_currentserveritem.__nd0fc033fe0615cbd05cb88c8()) > 0;
+                            is_import_ok = System.DateTime.Compare(sModifiedTime, spftp_currentserveritem.GetTimeModified()) > 0;
                         }
                         // is_import_ok only gates document libraries. For other list types the
                         // item is always imported.
