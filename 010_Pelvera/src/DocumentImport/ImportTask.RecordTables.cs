@@ -540,7 +540,7 @@ namespace DocumentImport
                     hasTokens = true;
                     if (fileItem.ObjectExists() == true)
                     {
-                        if (!DateTime.TryParse(fileItem.__n0fc594b1c5bd7c30c6eac959().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
+                        if (!DateTime.TryParse(fileItem.GetTimeCreated().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
                         {
                             dtVal = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
@@ -668,7 +668,7 @@ namespace DocumentImport
                     hasTokens = true;
                     if (source.ObjectExists() == true)
                     {
-                        if (!DateTime.TryParse(source.__n0fc594b1c5bd7c30c6eac959().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
+                        if (!DateTime.TryParse(source.GetTimeCreated().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
                         {
                             dtVal = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()

@@ -62,7 +62,7 @@ namespace RemoteSiteModel
         public string __na125081a0ea7a5c88b26f709() { return _file.AbsoluteUrl; }
         public string RpBinZ() { return _file.Name; }
         public Hashtable GetListItemProperties() { return _file.ListItemProperties; }
-        public DateTime __n0fc594b1c5bd7c30c6eac959() { return _file.TimeCreated; }
+        public DateTime GetTimeCreated() { return _file.TimeCreated; }
         public DateTime GetTimeModified() { return _file.TimeModified; }
         public string nQbPw() { return _file.Author; }
         public string __n8656618e6938e81df7f94dcc() { return _file.ModifiedBy; }
@@ -118,7 +118,7 @@ namespace RemoteSiteModel
     public partial class ExportItem
     {
         public string __na125081a0ea7a5c88b26f709() { return _item.AbsoluteUrl; }
-        public DateTime __n0fc594b1c5bd7c30c6eac959() { return _item.TimeCreated; }
+        public DateTime GetTimeCreated() { return _item.TimeCreated; }
         public DateTime GetTimeModified() { return _item.TimeModified; }
         public bool ObjectExists() { return _item.ID > 0; }
         public ExportContext GetList() { return GetParentList(); }
@@ -166,7 +166,7 @@ namespace RemoteSiteModel
         public string FullPath { get { return _folder.FolderUrl; } }
         public string __na125081a0ea7a5c88b26f709() { return _folder.AbsoluteUrl; }
         public string BYp5WZ() { return _folder.Name; }
-        public DateTime __n0fc594b1c5bd7c30c6eac959() { return _folder.TimeCreated; }
+        public DateTime GetTimeCreated() { return _folder.TimeCreated; }
         public DateTime GetTimeModified() { return _folder.TimeModified; }
         public bool ObjectExists() { return _folder.Exists; }
         public ExportContext GetList() { return GetContext(); }

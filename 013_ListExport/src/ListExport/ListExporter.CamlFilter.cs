@@ -968,7 +968,7 @@ namespace ListExport
 					DateTime value;
 					if (record.ObjectExists())
 					{
-						value = record.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+						value = record.GetTimeCreated().AddSeconds(1.0);
 					}
 					else
 					{
@@ -1086,7 +1086,7 @@ namespace ListExport
 					DateTime value;
 					if (item.ObjectExists())
 					{
-						value = item.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+						value = item.GetTimeCreated().AddSeconds(1.0);
 					}
 					else
 					{

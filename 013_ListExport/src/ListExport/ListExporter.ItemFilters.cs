@@ -54,7 +54,7 @@ namespace ListExport
                     spItem = (SharePointObjects.ExportItemInfo)objEntity;
                     // Only list items carry real created and modified dates; they are captured now
                     // because the finally block applies them after the export steps.
-                    createdDateTime = spItem.__n0fc594b1c5bd7c30c6eac959(); modifiedDateTime = spItem.GetTimeModified();
+                    createdDateTime = spItem.GetTimeCreated(); modifiedDateTime = spItem.GetTimeModified();
                     isFolder = false;
                     this.ReadItemExportFlags(spItem, ref isToCreateParentFolder, ref isSPPageExport);
                 }

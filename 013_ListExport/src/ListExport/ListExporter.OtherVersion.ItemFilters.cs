@@ -54,7 +54,7 @@ namespace ListExport
                 if (typeof(ExportBatch).Equals(entry.GetType()))
                 {
                     item = (ExportBatch)entry;
-                    createdDate = item.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = item.GetTimeCreated();
                     modifiedDate = item.GetTimeModified();
                     isViewExport = false;
                     ReadSearchOptions(item, ref canCheckin, ref canDelete);

@@ -583,7 +583,7 @@ namespace ListExport
             {
                 if (lstProperty.ObjectExists())
                 {
-                    ItemCreatedDate = lstProperty.__n0fc594b1c5bd7c30c6eac959();
+                    ItemCreatedDate = lstProperty.GetTimeCreated();
                     ItemModifiedDate = lstProperty.GetTimeModified();
                     FileName2 = lstProperty.RpBinZ();
                     // The extension is whatever follows the last dot; a name with no dot keeps an
@@ -627,7 +627,7 @@ namespace ListExport
             try
             {
                 FolderName = folderProperty.RpBinZ();
-                FolderCreatedDate = folderProperty.__n0fc594b1c5bd7c30c6eac959();
+                FolderCreatedDate = folderProperty.GetTimeCreated();
                 FolderModifiedDate = folderProperty.GetTimeModified();
                 FolderAuthor = folderProperty.__na9ab47c819acd40444456dc7();
                 FolderEditor = folderProperty.__n4c7869d08b6753c8fb8f4e0c();
@@ -683,7 +683,7 @@ namespace ListExport
             {
                 if (lstProperty.ObjectExists())
                 {
-                    ItemCreatedDate = lstProperty.__n0fc594b1c5bd7c30c6eac959();
+                    ItemCreatedDate = lstProperty.GetTimeCreated();
                     ItemModifiedDate = lstProperty.GetTimeModified();
                     FileName2 = GetSourceUrl(lstProperty);
                     int num = FileName2.LastIndexOf('.');

@@ -630,7 +630,7 @@ namespace ListUpdaterEngine
 						string text4 = "";
 						try
 						{
-							hr = e.__n0fc594b1c5bd7c30c6eac959();
+							hr = e.GetTimeCreated();
 						}
 						catch (Exception ex3)
 						{

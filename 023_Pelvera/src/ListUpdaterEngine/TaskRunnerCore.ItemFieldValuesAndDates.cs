@@ -438,7 +438,7 @@ namespace ListUpdaterEngine
                                     // Only the two Original options read the date from the item.
                                     // If the read fails, createdDateUtc goes back to MinValue, so the
                                     // computed-date branch is taken when writing.
-                                    createdDateUtc = item.__n0fc594b1c5bd7c30c6eac959();
+                                    createdDateUtc = item.GetTimeCreated();
                                 }
                                 catch (Exception ex)
                                 {

@@ -441,7 +441,7 @@ namespace ListUpdaterEngine
 				if (item.ObjectExists())
 				{
 					this.dk = 0.0;
-					this.createdDate = item.__n0fc594b1c5bd7c30c6eac959();
+					this.createdDate = item.GetTimeCreated();
 					this.dl = item.GetTimeModified();
 					this.ec = item.BYp5WZ();
 					// The text after the last '.' in ec is used as the extension. With

@@ -717,7 +717,7 @@ namespace ListUpdaterEngine
                             System.String createdFieldText = "";
                             try
                             {
-                                this.dn = e.__n0fc594b1c5bd7c30c6eac959();
+                                this.dn = e.GetTimeCreated();
                             }
                             catch (System.Exception ex)
                             {

@@ -758,7 +758,7 @@ namespace ListUpdaterEngine
             {
                 if (listItem.ObjectExists())
                 {
-                    this.itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
+                    this.itemCreatedDate = listItem.GetTimeCreated();
                     this.dr = listItem.GetTimeModified();
                     this.ds = listItem.RpBinZ();
                     Rvpqe = listItem.__na9ab47c819acd40444456dc7();

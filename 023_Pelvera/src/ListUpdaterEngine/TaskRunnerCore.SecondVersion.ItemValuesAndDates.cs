@@ -438,7 +438,7 @@ namespace ListUpdaterEngine
                             {
                                 // Only createdDateUtc is set from the source document. createdDate keeps its
                                 // earlier value, and the non-MinValue branch below writes createdDateUtc.
-                                createdDateUtc = item.__n0fc594b1c5bd7c30c6eac959();
+                                createdDateUtc = item.GetTimeCreated();
                             }
                             catch (Exception ex)
                             {

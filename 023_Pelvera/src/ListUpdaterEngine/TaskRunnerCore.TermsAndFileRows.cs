@@ -688,7 +688,7 @@ namespace ListUpdaterEngine
 				if (spFile.ObjectExists())
 				{
 					ho = 0;
-					createdDate = spFile.__n0fc594b1c5bd7c30c6eac959();
+					createdDate = spFile.GetTimeCreated();
 					hp = spFile.GetTimeModified();
 					ig = spFile.BYp5WZ();
 					// This is the text after the last dot: "report.final.docx" gives "docx". A

@@ -506,7 +506,7 @@ namespace ListUpdaterEngine
                             {
                                 // For this option the created date is read from the source file
                                 // into createdDateUtc, not into createdDate.
-                                createdDateUtc = sourceFile.__n0fc594b1c5bd7c30c6eac959();
+                                createdDateUtc = sourceFile.GetTimeCreated();
                             }
                             catch(Exception ex)
                             {

@@ -495,7 +495,7 @@ namespace ListUpdaterEngine {
             try {
                 if (file.ObjectExists()) {
                     eh = file.__naca6d4e37debfe7d592652fd();
-                    createdDate = file.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = file.GetTimeCreated();
                     ei = file.GetTimeModified();
                     ew = file.RpBinZ();
                     // The text after the last '.' is used: "report.docx" gives "docx". With no
@@ -529,7 +529,7 @@ namespace ListUpdaterEngine {
                 if (item.ObjectExists()) {
                     // The size stays 0 for list items.
                     eh = 0d;
-                    createdDate = item.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = item.GetTimeCreated();
                     ei = item.GetTimeModified();
                     ew = item.BYp5WZ();
                     y0wycZ = ew.Substring(ew.LastIndexOf('.') + 1, ew.Length - (ew.LastIndexOf('.') + 1));
@@ -562,7 +562,7 @@ namespace ListUpdaterEngine {
                     // A null list item throws into the catch below, and the defaults set above
                     // stay in place.
                     if (listItem.ObjectExists()) {
-                        itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
+                        itemCreatedDate = listItem.GetTimeCreated();
                         en = listItem.GetTimeModified();
                         eo = listItem.BYp5WZ();
                         Rvpqe = listItem.__na9ab47c819acd40444456dc7();
@@ -571,7 +571,7 @@ namespace ListUpdaterEngine {
                         ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
                     }
                 } else if (source.ObjectExists()) {
-                    itemCreatedDate = source.__n0fc594b1c5bd7c30c6eac959();
+                    itemCreatedDate = source.GetTimeCreated();
                     en = source.GetTimeModified();
                     eo = source.RpBinZ();
                     Rvpqe = source.__na9ab47c819acd40444456dc7();

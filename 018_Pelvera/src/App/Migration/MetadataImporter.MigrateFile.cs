@@ -56,7 +56,7 @@ namespace App.Migration
                         itemSize = ve(documentFile.__naca6d4e37debfe7d592652fd());
                         wPSmDZ = documentFile.__naca6d4e37debfe7d592652fd();
                         itemStatus = documentFile.__n53024a1aa48d930a7d22293a();
-                        itemCreated = documentFile.__n0fc594b1c5bd7c30c6eac959();
+                        itemCreated = documentFile.GetTimeCreated();
                         itemModified = documentFile.GetTimeModified();
                         itemTitle = documentFile.nQbPw();
                         itemDisplayName = documentFile.__n8656618e6938e81df7f94dcc();
@@ -103,7 +103,7 @@ namespace App.Migration
                         itemSize = ve(listItem.__naca6d4e37debfe7d592652fd());
                         wPSmDZ = listItem.__naca6d4e37debfe7d592652fd();
                         itemStatus = listItem.__n53024a1aa48d930a7d22293a();
-                        itemCreated = listItem.zer9I().__n0fc594b1c5bd7c30c6eac959();
+                        itemCreated = listItem.zer9I().GetTimeCreated();
                         itemModified = listItem.GetCreated();
                         itemTitle = listItem.zer9I().nQbPw();
                         itemDisplayName = listItem.__n0d26c979d233b36a5ede87a3();

@@ -35,7 +35,7 @@ namespace Pelvera.SPListX.Exporting
                 // When this check is false the defaults set above are kept and nothing is logged.
                 if (listMetadataDocument.ObjectExists())
                 {
-                    createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = listMetadataDocument.GetTimeCreated();
                     modifiedDate = listMetadataDocument.GetTimeModified();
                     // fileName is not reset at the top, so a later throw leaves it with an
                     // earlier value.
@@ -119,7 +119,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 if (listMetadataDocument.ObjectExists())
                 {
-                    createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = listMetadataDocument.GetTimeCreated();
                     modifiedDate = listMetadataDocument.GetTimeModified();
                     fileName = GetListItemFileName(listMetadataDocument);
                     // LastIndexOf returns -1 when there is no dot, and -1 + 1 makes the start
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 siteTitle = sites.RpBinZ();
-                siteCreatedDate = sites.__n0fc594b1c5bd7c30c6eac959();
+                siteCreatedDate = sites.GetTimeCreated();
                 siteModifiedDate = sites.GetTimeModified();
                 siteCreatedByName = sites.__na9ab47c819acd40444456dc7();
                 siteModifiedByName = sites.__n4c7869d08b6753c8fb8f4e0c();

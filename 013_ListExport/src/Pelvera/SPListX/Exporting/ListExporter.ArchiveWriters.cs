@@ -227,7 +227,7 @@ namespace Pelvera.SPListX.Exporting {
                         // never match.
                         result = result.Replace("$GUID", Guid.NewGuid().ToString("N"));
                         result = result.Replace("$UniqueId", sourceFileInstance.GetList().BYp5WZ());
-                        result = result.Replace("$CreatedDate", sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString("dd-MM-yyyy"));
+                        result = result.Replace("$CreatedDate", sourceFileInstance.GetTimeCreated().ToString("dd-MM-yyyy"));
                         result = result.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         result = result.Replace("$FileName", to.DBT0IZ(sourceFileInstance.nQbPw()));
                         result = result.Replace("$Extension", to.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
@@ -851,7 +851,7 @@ namespace Pelvera.SPListX.Exporting {
 
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
-                        tagToReplace = tagToReplace.Replace("$CreatedDate", sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString("dd-MM-yyyy"));
+                        tagToReplace = tagToReplace.Replace("$CreatedDate", sourceFileInstance.GetTimeCreated().ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$GUID", Guid.NewGuid().ToString("N"));
                         tagToReplace = tagToReplace.Replace("$FileName", this.owner.DBT0IZ(sourceFileInstance.nQbPw()));
@@ -1037,7 +1037,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$ParentItemId", sourceAttachmentInstance.GetWeb().BYp5WZ());
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
-                        tagToReplace = tagToReplace.Replace("$CreatedDate", sourceAttachmentInstance.__n0fc594b1c5bd7c30c6eac959().ToString(bg.aby()));
+                        tagToReplace = tagToReplace.Replace("$CreatedDate", sourceAttachmentInstance.GetTimeCreated().ToString(bg.aby()));
                         tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceAttachmentInstance.GetTimeModified().ToString(bg.aby()));
                         tagToReplace = tagToReplace.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
                         tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceAttachmentInstance.GetObjectVersion().ToString());

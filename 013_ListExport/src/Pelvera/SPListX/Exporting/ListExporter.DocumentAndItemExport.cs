@@ -226,7 +226,7 @@ namespace Pelvera.SPListX.Exporting
                                                         break; 
                                                     }
 
-                                                    createdDate = version.zer9I().__n0fc594b1c5bd7c30c6eac959(); 
+                                                    createdDate = version.zer9I().GetTimeCreated(); 
                                                     modifiedDate = version.zer9I().GetTimeModified(); 
 
                                                     // The per-row fields are reset on every version so a
@@ -414,7 +414,7 @@ namespace Pelvera.SPListX.Exporting
                                                 jg = true;
                                                 isSkipped = false;
 
-                                                createdDate = file.__n0fc594b1c5bd7c30c6eac959();
+                                                createdDate = file.GetTimeCreated();
                                                 modifiedDate = file.GetTimeModified();
 
                                                 string latestPath = string.Empty;
@@ -1066,7 +1066,7 @@ namespace Pelvera.SPListX.Exporting
                     // metadata is off, because otherwise the metadata row covers the item.
                     if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
                     {
-                        createdDate = item.__n0fc594b1c5bd7c30c6eac959();
+                        createdDate = item.GetTimeCreated();
                         modifiedDate = item.GetTimeModified();
 
                         // The OOkLy flag is cleared for list template code 108.

@@ -61,7 +61,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         location = (RemoteSiteModel.LibraryFolder)source;
 
-                        createdDate = location.__n0fc594b1c5bd7c30c6eac959();
+                        createdDate = location.GetTimeCreated();
                         modifiedDate = location.GetTimeModified();
                         exportFileOnly = false;
                         // qh may clear includeItem or includeFiles for this location. Those flags

@@ -97,7 +97,7 @@ namespace Pelvera.SPListX.Exporting
 					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
-					strValue = strValue.Replace(be.ahl(), item.__n0fc594b1c5bd7c30c6eac959().ToString(be.ahd()));
+					strValue = strValue.Replace(be.ahl(), item.GetTimeCreated().ToString(be.ahd()));
 					strValue = strValue.Replace(be.ahm(), item.GetTimeModified().ToString(be.ahd()));
 					// A new Guid is made on every call, so the same item never gets the same value
 					// for this placeholder twice.
@@ -312,7 +312,7 @@ namespace Pelvera.SPListX.Exporting
 						// time stays in place until the dates passed in are used at the end.
 						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
-							createdDate = streamExport.__n0fc594b1c5bd7c30c6eac959();
+							createdDate = streamExport.GetTimeCreated();
 							modifiedDate = streamExport.GetTimeModified();
 						}
 						try
@@ -345,7 +345,7 @@ namespace Pelvera.SPListX.Exporting
 						ge = mq(streamVersionExport.__naca6d4e37debfe7d592652fd());
 						dy = ge.ToString();
 
-						createdDate = streamVersionExport.zer9I().__n0fc594b1c5bd7c30c6eac959();
+						createdDate = streamVersionExport.zer9I().GetTimeCreated();
 						modifiedDate = streamVersionExport.GetCreated();
 						try
 						{

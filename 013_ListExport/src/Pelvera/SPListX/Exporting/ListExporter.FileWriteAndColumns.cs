@@ -41,7 +41,7 @@ namespace Pelvera.SPListX.Exporting
                         // other types the caller's createdDate and modifiedDate are used later.
                         if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
-                            sourceCreatedDate = fileItem.__n0fc594b1c5bd7c30c6eac959();
+                            sourceCreatedDate = fileItem.GetTimeCreated();
                             sourceModifiedDate = fileItem.GetTimeModified();
                         }
                         try
@@ -69,7 +69,7 @@ namespace Pelvera.SPListX.Exporting
                         eh = gr.ToString();
                         // A version's created date comes from its parent file, while its modified
                         // date is the version's own.
-                        sourceCreatedDate = versionItem.zer9I().__n0fc594b1c5bd7c30c6eac959();
+                        sourceCreatedDate = versionItem.zer9I().GetTimeCreated();
                         sourceModifiedDate = versionItem.GetCreated();
                         try
                         {

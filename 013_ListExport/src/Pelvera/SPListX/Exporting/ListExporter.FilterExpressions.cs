@@ -593,7 +593,7 @@ namespace Pelvera.SPListX.Exporting
                     this.qyHdm = true;
                     if (e.ObjectExists())
                     {
-                        lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+                        lastRun = e.GetTimeCreated().AddSeconds(1.0);
                     }
                     else
                     {
@@ -699,7 +699,7 @@ namespace Pelvera.SPListX.Exporting
                     this.qyHdm = true;
                     if (e.ObjectExists())
                     {
-                        lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+                        lastRun = e.GetTimeCreated().AddSeconds(1.0);
                     }
                     else
                     {
@@ -802,7 +802,7 @@ namespace Pelvera.SPListX.Exporting
                     this.qyHdm = true;
                     if (e.ObjectExists())
                     {
-                        lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+                        lastRun = e.GetTimeCreated().AddSeconds(1.0);
                     }
                     else
                     {

@@ -88,7 +88,7 @@ namespace Pelvera.SPListX.Exporting {
                             if (index >= parentFolders.Count) {
                                 break;
                             }
-                            timestamps.Add(parentFolders[index].__n0fc594b1c5bd7c30c6eac959());
+                            timestamps.Add(parentFolders[index].GetTimeCreated());
                             timestamps.Add(parentFolders[index].GetTimeModified());
                             folderTimestamps.Add(timestampPath, timestamps);
                             timestampPath = timestampPath.Substring(0, timestampPath.LastIndexOf(bg.acq()));

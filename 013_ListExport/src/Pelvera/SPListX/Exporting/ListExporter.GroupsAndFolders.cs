@@ -242,7 +242,7 @@ namespace Pelvera.SPListX.Exporting
                     if (typeof(RemoteSiteModel.LibraryFolder).Equals(source.GetType()))
                     {
                         folder = (RemoteSiteModel.LibraryFolder)source;
-                        createdDate = folder.__n0fc594b1c5bd7c30c6eac959();
+                        createdDate = folder.GetTimeCreated();
                         modifiedDate = folder.GetTimeModified();
                         exportItemFolder = false;
                         createSubFolder = createSubFolder && (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems);

@@ -1033,7 +1033,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 if (item.ObjectExists())
                 {
-                    WHr13Z = item.__n0fc594b1c5bd7c30c6eac959();
+                    WHr13Z = item.GetTimeCreated();
                     gr = item.GetTimeModified();
                     gq = item.RpBinZ();
                     // The extension is whatever follows the last dot, and hc is the name before

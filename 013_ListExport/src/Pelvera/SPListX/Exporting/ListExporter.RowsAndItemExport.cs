@@ -620,7 +620,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // latest-version block checks azy again itself.
                                                 break;
                                             }
-                                            t_CreatedTimeVersion = t_versionItemSPListX.zer9I().__n0fc594b1c5bd7c30c6eac959();
+                                            t_CreatedTimeVersion = t_versionItemSPListX.zer9I().GetTimeCreated();
                                             t_ModifiedTimeVersion = t_versionItemSPListX.zer9I().GetTimeModified();
                                             // Status fields are cleared so each reported version
                                             // row starts without the previous version's values.
@@ -957,7 +957,7 @@ namespace Pelvera.SPListX.Exporting
            {
                if (fz.FileOptions.ExportPhysicalFile)
                {
-                   DateTime t_CreatedTimeVersion = p_listItem.__n0fc594b1c5bd7c30c6eac959();
+                   DateTime t_CreatedTimeVersion = p_listItem.GetTimeCreated();
                    DateTime t_ModifiedTimeVersion = p_listItem.GetTimeModified();
 
                    if (!a.u.pg(p_folderPath))

@@ -660,7 +660,7 @@ namespace Pelvera.SPListX.Exporting
                     DateTime secondCutoff;
                     if (source.ObjectExists())
                     {
-                        secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
+                        secondCutoff = source.GetTimeCreated().AddSeconds(1);
                     }
                     else
                     {
@@ -776,7 +776,7 @@ namespace Pelvera.SPListX.Exporting
                     DateTime secondCutoff;
                     if (source.ObjectExists())
                     {
-                        secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
+                        secondCutoff = source.GetTimeCreated().AddSeconds(1);
                     }
                     else
                     {
@@ -884,7 +884,7 @@ namespace Pelvera.SPListX.Exporting
                     DateTime secondCutoff;
                     if (source.ObjectExists())
                     {
-                        secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
+                        secondCutoff = source.GetTimeCreated().AddSeconds(1);
                     }
                     else
                     {

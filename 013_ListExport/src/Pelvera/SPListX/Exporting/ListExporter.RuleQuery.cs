@@ -58,7 +58,7 @@ namespace Pelvera.SPListX.Exporting
                     if (typeof(RemoteSiteModel.LibraryFolder).Equals(obj.GetType()))
                     {
                         listItem = (RemoteSiteModel.LibraryFolder)obj;
-                        createdDate = listItem.__n0fc594b1c5bd7c30c6eac959();
+                        createdDate = listItem.GetTimeCreated();
                         modifiedDate = listItem.GetTimeModified();
                         isViewItemsExport = false;
                         // The item folder is kept only when the caller asked for it and the item

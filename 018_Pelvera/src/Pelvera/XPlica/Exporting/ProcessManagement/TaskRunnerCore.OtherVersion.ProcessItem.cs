@@ -684,7 +684,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         sVersion = spfile.GetObjectVersion().ToString();
                         sIsMajorVersion = spfile.GetObjectVersion().Minor == 0;
                         sVersionLevel = spfile.__n53024a1aa48d930a7d22293a();
-                        sIsInSecondaryStorage = spfile.__n0fc594b1c5bd7c30c6eac959();
+                        sIsInSecondaryStorage = spfile.GetTimeCreated();
                         sModifiedTime = spfile.GetTimeModified();
                         sItemOwner = spfile.nQbPw();
                         sVersionComments = spfile.__n8656618e6938e81df7f94dcc();
@@ -710,7 +710,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         // major and 3.2 is not.
                         sIsMajorVersion = spversion_f.GetObjectId().Minor == 0;
                         sVersionLevel = spversion_f.__n53024a1aa48d930a7d22293a();
-                        sIsInSecondaryStorage = spversion_f.zer9I().__n0fc594b1c5bd7c30c6eac959();
+                        sIsInSecondaryStorage = spversion_f.zer9I().GetTimeCreated();
                         sModifiedTime = spversion_f.GetCreated();
                         sItemOwner = spversion_f.zer9I().nQbPw();
                         sVersionComments = spversion_f.__n0d26c979d233b36a5ede87a3();
