@@ -268,7 +268,7 @@ namespace ListExport
         public static string __na125081a0ea7a5c88b26f709(this ExportContext list) { return RemoteSiteModel.RemoteObjectResolver.ListUrl(list.GetParentWeb(), list.List); }
         public static string BYp5WZ(this ExportContext list) { return list.GetTitle(); }
         public static Guid GetObjectId(this ExportContext list) { return list.GetId(); }
-        public static int __nc70b9b68fafe49b265fd7b7b(this ExportContext list) { return list.GetBaseTemplate(); }
+        public static int GetListTemplateId(this ExportContext list) { return list.GetBaseTemplate(); }
         /// <summary>The web's time zone bias in minutes.</summary>
         public static int b3xyB(this ExportContext list) { return list.GetTimeZoneBias(); }
         public static int GetTimeZoneBias(this ExportContext list) { return (int)TimeZone.CurrentTimeZone.GetUtcOffset(DateTime.Now).TotalMinutes * -1; }

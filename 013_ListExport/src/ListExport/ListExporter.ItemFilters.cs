@@ -188,7 +188,7 @@ namespace ListExport
                         #region Creating Item Folders
                         // Items whose GetList() code is 108 never take the export path here; the
                         // else branch handles them as pages.
-                        if (isExportConditionSatisfied && spItem.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                        if (isExportConditionSatisfied && spItem.GetList().GetListTemplateId() != 108)
                         {
                             if (_exportSettings.FolderOptions.CreateTopLevelFolderForEmptyListItems || ExportEnvironment.__n44743630dc4ac83e8f128480() != 1)
                             {
@@ -221,7 +221,7 @@ namespace ListExport
                         else
                         {
                             #region Community Page export
-                            if (spItem.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                            if (spItem.GetList().GetListTemplateId() == 108)
                             {
                                 string sPPageFolderPath = this.itemAppendedPath;
                                 // The appended path is briefly cut back to its parent so the row

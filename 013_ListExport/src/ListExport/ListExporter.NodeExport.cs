@@ -263,12 +263,12 @@ namespace ListExport
                                     // Type 101 turns appending on after the rebuild, so later
                                     // lists skip this block; any other type rebuilds on each list
                                     // while appending stays off.
-                                    if (ExportSettings.appendCustomCamlQuery == false && currentList.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    if (ExportSettings.appendCustomCamlQuery == false && currentList.GetListTemplateId() == 101)
                                     {
                                         mm();
                                         ExportSettings.appendCustomCamlQuery = true;
                                     }
-                                    else if (ExportSettings.appendCustomCamlQuery == false && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                    else if (ExportSettings.appendCustomCamlQuery == false && currentList.GetListTemplateId() != 101)
                                     {
                                         mm();
                                     }

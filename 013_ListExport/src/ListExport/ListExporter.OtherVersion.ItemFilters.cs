@@ -203,7 +203,7 @@ namespace ListExport
 
                         // Entries whose GetList type code is 108 always take the else branch, even
                         // when UseDefaults is true.
-                        if (UseDefaults && item.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                        if (UseDefaults && item.GetList().GetListTemplateId() != 108)
                         {
                             if (ExportSettings.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                             {
@@ -229,7 +229,7 @@ namespace ListExport
                         }
                         else
                         {
-                            if (item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                            if (item.GetList().GetListTemplateId() == 108)
                             {
                                 // hk is shortened to its parent path only for the RemoveItemRow
                                 // call and is then restored. The restore must stay after the call,

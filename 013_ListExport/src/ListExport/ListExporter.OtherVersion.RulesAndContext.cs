@@ -549,7 +549,7 @@ namespace ListExport
             {
                 if (lstProperty != null)
                 {
-                    ListId = lstProperty.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    ListId = lstProperty.GetListTemplateId().ToString();
                     WebId = lstProperty.__n44743630dc4ac83e8f128480().ToString();
                     RelativeUrl2 = lstProperty.RootFolder().RelativeUrl;
                     ParentItemId = lstProperty.BYp5WZ();
@@ -598,7 +598,7 @@ namespace ListExport
                     ModifiedBy = lstProperty.__n4c7869d08b6753c8fb8f4e0c();
                     ItemNumber = lstProperty.__naca6d4e37debfe7d592652fd();
                     ParentItemId = lstProperty.GetList().BYp5WZ();
-                    ListId = lstProperty.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    ListId = lstProperty.GetList().GetListTemplateId().ToString();
                     WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();
                     ItemUrl = lstProperty.GetObjectUrl();
                     RelativeUrl2 = lstProperty.__nd8854e557838932bfe799d76().RelativeUrl;
@@ -694,7 +694,7 @@ namespace ListExport
                     Author = lstProperty.__na9ab47c819acd40444456dc7();
                     ModifiedBy = lstProperty.__n4c7869d08b6753c8fb8f4e0c();
                     ParentItemId = lstProperty.GetList().BYp5WZ();
-                    ListId = lstProperty.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    ListId = lstProperty.GetList().GetListTemplateId().ToString();
                     WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();
                     ItemUrl = lstProperty.GetObjectUrl();
                     RelativeUrl2 = lstProperty.__nd8854e557838932bfe799d76().RelativeUrl;

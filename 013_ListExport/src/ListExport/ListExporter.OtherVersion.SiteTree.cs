@@ -633,12 +633,12 @@ namespace ListExport
                                 // template 101 sets it, later lists skip both branches.
                                 if (ExportSettings.ItemRuleSettings.ItemFilterQuery == string.Empty && ExportSettings.ItemMetadataRules.Count > 0 || ExportSettings.FolderRuleSettings.FolderFilterQuery == string.Empty && ExportSettings.FolderMetadataRules.Count > 0)
                                 {
-                                    if (!ExportSettings.appendCustomCamlQuery && currentList.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    if (!ExportSettings.appendCustomCamlQuery && currentList.GetListTemplateId() == 101)
                                     {
                                         RemoveDefaultRules();
                                         ExportSettings.appendCustomCamlQuery = true;
                                     }
-                                    else if (!ExportSettings.appendCustomCamlQuery && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                    else if (!ExportSettings.appendCustomCamlQuery && currentList.GetListTemplateId() != 101)
                                     {
                                         RemoveDefaultRules();
                                     }

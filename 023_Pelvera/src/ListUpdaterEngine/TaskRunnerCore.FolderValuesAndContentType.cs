@@ -377,7 +377,7 @@ namespace ListUpdaterEngine
 			{
 				if (reference != null)
 				{
-					listTemplateId = reference.__nc70b9b68fafe49b265fd7b7b().ToString();
+					listTemplateId = reference.GetListTemplateId().ToString();
 					listBaseType = reference.__n44743630dc4ac83e8f128480().ToString();
 				}
 			}

@@ -471,7 +471,7 @@ namespace ListUpdaterEngine {
             listBaseType = string.Empty;
             try {
                 if ((object)source != null) {
-                    listTemplateId = source.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listTemplateId = source.GetListTemplateId().ToString();
                     listBaseType = source.__n44743630dc4ac83e8f128480().ToString();
                 }
             } catch (System.Exception ex) {

@@ -59,7 +59,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.GetListTemplateId() != 101)
                         {
                             skipReason = string.Empty;
                             skipItem = false;
@@ -125,7 +125,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the folder still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.GetListTemplateId() != 101)
                         {
                             skipReason = string.Empty;
                             skipFolder = false;
@@ -186,7 +186,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.GetListTemplateId() != 101)
                         {
                             skipReason = string.Empty;
                             skipItem = false;
@@ -220,19 +220,19 @@ namespace App.Migration
         {
             if (dvy)
             {
-                if (element.__nc70b9b68fafe49b265fd7b7b() != 117)
+                if (element.GetListTemplateId() != 117)
                 {
                     // && binds tighter than ||, so this passes when IsHidden() is false, or when the
                     // element is type 116 and master page import is set to all pages, or when it
                     // is type 123 and theme import is set to all pages. Type 117 was already
                     // turned away above.
-                    if (!element.IsHidden() || element.__nc70b9b68fafe49b265fd7b7b() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.__nc70b9b68fafe49b265fd7b7b() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
+                    if (!element.IsHidden() || element.GetListTemplateId() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.GetListTemplateId() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
                     {
                         // When lists are imported, every element that passed the check above
                         // migrates. Types 116 and 123 first go through te.
                         if(ExportConfig.SiteOptions.ImportList)
                         {
-                            if (element.__nc70b9b68fafe49b265fd7b7b() == 116 || element.__nc70b9b68fafe49b265fd7b7b() == 123)
+                            if (element.GetListTemplateId() == 116 || element.GetListTemplateId() == 123)
                             {
                                 // te runs before MigrateItem for these types, so its work is in
                                 // place before the item is transferred.
@@ -244,7 +244,7 @@ namespace App.Migration
                         { 
                             // Without list import, only master page or theme elements whose option
                             // is set to import all pages are migrated.
-                            if (element.__nc70b9b68fafe49b265fd7b7b() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.__nc70b9b68fafe49b265fd7b7b() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
+                            if (element.GetListTemplateId() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.GetListTemplateId() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
                             {
                                 te(element, source, target);
                                 MigrateItem(element, target, source);

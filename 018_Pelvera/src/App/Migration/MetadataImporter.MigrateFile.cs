@@ -432,7 +432,7 @@ namespace App.Migration
                 // upload registers no alerts, workflows or permissions.
                 if (succeeded && gn && targetFile.ObjectExists())
                 {
-                    if (SiteSettings.__nc70b9b68fafe49b265fd7b7b() == 117 && targetFile.RpBinZ().EndsWith(Strings.cmn(), System.StringComparison.InvariantCultureIgnoreCase))
+                    if (SiteSettings.GetListTemplateId() == 117 && targetFile.RpBinZ().EndsWith(Strings.cmn(), System.StringComparison.InvariantCultureIgnoreCase))
                         SiteSettings.GetWeb().VnG6EZ(targetFile.__na125081a0ea7a5c88b26f709());
 
                     // The ContainsKey guards let several versions of one item register alert and

@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting
                     fileSize = listMetadataDocument.__naca6d4e37debfe7d592652fd();
                     listTitle = listMetadataDocument.GetList().BYp5WZ();
                     listTemplateId =
-                        listMetadataDocument.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                        listMetadataDocument.GetList().GetListTemplateId().ToString();
                     listBaseType =
                         listMetadataDocument.GetList().__n44743630dc4ac83e8f128480().ToString();
                     // Removing the list's path length from the front turns the document path into
@@ -130,7 +130,7 @@ namespace Pelvera.SPListX.Exporting
                     createdByName = listMetadataDocument.__na9ab47c819acd40444456dc7();
                     modifiedByName = listMetadataDocument.__n4c7869d08b6753c8fb8f4e0c();
                     listTitle = listMetadataDocument.GetList().BYp5WZ();
-                    listTemplateId = listMetadataDocument.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listTemplateId = listMetadataDocument.GetList().GetListTemplateId().ToString();
                     listBaseType = listMetadataDocument.GetList().__n44743630dc4ac83e8f128480().ToString();
                     relativePath = listMetadataDocument.__na125081a0ea7a5c88b26f709().Remove(0, listMetadataDocument.GetList().__na125081a0ea7a5c88b26f709().Length);
                     parentRelativeUrl = listMetadataDocument.__nd8854e557838932bfe799d76().RelativeUrl;

@@ -722,7 +722,7 @@ namespace Pelvera.SPListX.Exporting
                             
                             // Versions are skipped for LatestVersion and for list template code
                             // 112, whose history is not walked.
-                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.GetList().__nc70b9b68fafe49b265fd7b7b() != 112)
+                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.GetList().GetListTemplateId() != 112)
                             {
                             
                                 using (RemoteSiteModel.pFFjOZ versions = item.SLiTX())
@@ -1070,7 +1070,7 @@ namespace Pelvera.SPListX.Exporting
                         modifiedDate = item.GetTimeModified();
 
                         // The OOkLy flag is cleared for list template code 108.
-                        if ((int)item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                        if ((int)item.GetList().GetListTemplateId() == 108)
                         {
                             OOkLy = 0;
 

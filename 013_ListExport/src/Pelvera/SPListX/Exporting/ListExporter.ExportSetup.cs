@@ -151,7 +151,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             // 108 marks a document set. Document sets never take this branch; they
                             // go to the else branch, which trims the path and may package them.
-                            if (this.umLokZ && location.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (this.umLokZ && location.GetList().GetListTemplateId() != 108)
                             {
                                 if (this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || (currentList.__n44743630dc4ac83e8f128480() != 1))
                                 {
@@ -181,7 +181,7 @@ namespace Pelvera.SPListX.Exporting
                                 // The directory is set once from the path with its last segment
                                 // removed, so the document set lands at the parent level. ku is
                                 // then restored to the full path.
-                                if (location.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                                if (location.GetList().GetListTemplateId() == 108)
                                 {
                                     //Trim for Document set folder
                                     string currentPath = ku;

@@ -548,7 +548,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 // SharePoint 2007 sites ignore the filter unless the list template is 101, so the
                 // request is sent unfiltered.
-                if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.GetListTemplateId() != 101) {
                     clImz = string.Empty;
                     hi = false;
                 }
@@ -590,7 +590,7 @@ namespace Pelvera.SPListX.Exporting {
                     } else {
                         clImz = bg.abj();
                     }
-                    if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                    if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.GetListTemplateId() != 101) {
                         clImz = string.Empty;
                         hi = false;
                     }
@@ -640,7 +640,7 @@ namespace Pelvera.SPListX.Exporting {
                 } else {
                     clImz = bg.aed();
                 }
-                if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.GetListTemplateId() != 101) {
                     clImz = string.Empty;
                     hh = false;
                 }

@@ -345,7 +345,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                             }
 
-                            if (umLokZ && folder.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (umLokZ && folder.GetList().GetListTemplateId() != 108)
                             {
                                 if (createSubFolder && fz.FileOptions.ExportPhysicalFile)
                                 {

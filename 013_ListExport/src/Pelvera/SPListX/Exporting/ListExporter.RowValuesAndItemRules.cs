@@ -999,7 +999,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 if (list != null)
                 {
-                    listTemplateId = list.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listTemplateId = list.GetListTemplateId().ToString();
                     listBaseType = list.__n44743630dc4ac83e8f128480().ToString();
                     oAwdGZ = list.RootFolder().RelativeUrl;
                     gy = list.BYp5WZ();
@@ -1048,7 +1048,7 @@ namespace Pelvera.SPListX.Exporting
                     hb = item.__n4c7869d08b6753c8fb8f4e0c();
                     jc = item.__naca6d4e37debfe7d592652fd();
                     gy = item.GetList().BYp5WZ();
-                    listTemplateId = item.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listTemplateId = item.GetList().GetListTemplateId().ToString();
                     listBaseType = item.GetList().__n44743630dc4ac83e8f128480().ToString();
                     hOgfZZ = item.GetObjectUrl();
                     oAwdGZ = item.__nd8854e557838932bfe799d76().RelativeUrl;

@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting
                             // Items whose GetList type value is 108 never create a folder here.
                             // They go to the else branch, which calls CZZm0Z with dq temporarily
                             // cut back by one path segment.
-                            if (umLokZ == true && listItem.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (umLokZ == true && listItem.GetList().GetListTemplateId() != 108)
                             {
                                 if (createItemFolder && hc.FileOptions.ExportPhysicalFile)
                                 {
@@ -514,7 +514,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                if (listItem.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                                if (listItem.GetList().GetListTemplateId() == 108)
                                 {
                                     string listRootFolder = dq;
                                     // dq is expected to contain the be.ζ() separator. LastIndexOf
@@ -633,7 +633,7 @@ namespace Pelvera.SPListX.Exporting
                             // On an SP2007 site the rule query is dropped unless the currentList type
                             // value is 101, so every item is requested unfiltered.
                             if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                                && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                && currentList.GetListTemplateId() != 101)
                             {
                                 clImz = String.Empty;
                                 ga = false;
@@ -693,7 +693,7 @@ namespace Pelvera.SPListX.Exporting
                             }
 
                             if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                                && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                && currentList.GetListTemplateId() != 101)
                             {
                                 clImz = String.Empty;
                                 ga = false;
@@ -768,7 +768,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                            && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                            && currentList.GetListTemplateId() != 101)
                         {
                             clImz = String.Empty;
                             fz = false;

@@ -70,12 +70,12 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     // Once an entry whose type value is 101 is seen, the flag is
                                     // set, and later entries skip of() entirely.
-                                    if (hw.appendCustomCamlQuery == false && listInfo.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    if (hw.appendCustomCamlQuery == false && listInfo.GetListTemplateId() == 101)
                                     {
                                         of();
                                         hw.appendCustomCamlQuery = true;
                                     }
-                                    else if (hw.appendCustomCamlQuery == false && listInfo.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                    else if (hw.appendCustomCamlQuery == false && listInfo.GetListTemplateId() != 101)
                                         of();
                                 }
                                 nn(hw.FolderMetadataRules);

@@ -526,7 +526,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     if (listItem.ObjectExists())
                     {
-                        if (dv.__nc70b9b68fafe49b265fd7b7b() == 108 || dv.__nc70b9b68fafe49b265fd7b7b() == 103)
+                        if (dv.GetListTemplateId() == 108 || dv.GetListTemplateId() == 103)
                         {
                             dz.UpdateListItem(listItem, true);
                         }

@@ -462,7 +462,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 // With no match, the column name stays empty, sLoadReferenceFromConfig stays true,
                 // and a reference message naming the list is built for the log.
                 if (string.IsNullOrEmpty(sSourceColumnName)) {
-                    sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlbZ + sSourceList.__nc70b9b68fafe49b265fd7b7b().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwqbZ;
+                    sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlbZ + sSourceList.GetListTemplateId().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwqbZ;
                     ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, sErrorMessage, sSourceList.__n44743630dc4ac83e8f128480().ToString());
                 }
             } catch (Exception e) {
@@ -505,7 +505,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                     if (string.IsNullOrEmpty(sSourceColumnName)) {
                         sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjbZ + sSourceList.__na125081a0ea7a5c88b26f709() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
-                        ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwmaZ, sSourceList.__na125081a0ea7a5c88b26f709(), sSourceList.__nc70b9b68fafe49b265fd7b7b().ToString());
+                        ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwmaZ, sSourceList.__na125081a0ea7a5c88b26f709(), sSourceList.GetListTemplateId().ToString());
                     }
                 }
             } catch (Exception e) {
