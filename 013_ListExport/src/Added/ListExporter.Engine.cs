@@ -5,8 +5,8 @@ global using ColumnCollectionView = ListExport.MetadataColumnSelector;
 global using DocumentRecord = RemoteSiteModel.DocumentRecord;
 global using ExportFileVersion = RemoteSiteModel.ExportFileVersion;
 global using ExportItem = RemoteSiteModel.ExportItem;
-global using ExportView = RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62;
-global using ListViewDefinition = RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62;
+global using ExportView = RemoteSiteModel.ListViewInfo;
+global using ListViewDefinition = RemoteSiteModel.ListViewInfo;
 global using ViewQueryBuilder = RemoteSiteModel.__n0d77f28bb91e25be3b67b950;
 global using ExportItemResult = ExportModel.ExportItemResult;
 global using ListItemFileResult = ExportModel.ListItemFileResult;
@@ -330,7 +330,7 @@ namespace ListExport
     // What the engine's list view requests call on an item handler (each handler holds these).
     public partial interface IListItemExportHandler
     {
-        void Prepare(ListExporter owner, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath);
+        void Prepare(ListExporter owner, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath);
         RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query);
         void Export(ExportModel.ExportItemResult itemResult);
     }
@@ -660,7 +660,7 @@ namespace ListExport
         }
 
         /// <summary>Creates a folder entry's folder; the destination moves into it.</summary>
-        private void ExportFolderEntry(bool isFolder, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, ref string destPath, ExportItemInfo itemInfo, ref bool applyFolderTime)
+        private void ExportFolderEntry(bool isFolder, RemoteSiteModel.ListViewInfo view, ref string destPath, ExportItemInfo itemInfo, ref bool applyFolderTime)
         {
             if (isFolder && _exportSettings.FileOptions.ExportPhysicalFile && !Directory.Exists(destPath))
             {
@@ -670,7 +670,7 @@ namespace ListExport
         }
 
         /// <summary>Exports the item's metadata row (its files go with the view's requests); false when it failed.</summary>
-        private bool QueueExportRequests(RemoteSiteModel.ExportItemInfo item, bool result, bool isPageExport, bool createParentFolder, string fileName, string destPath, string parentFolderPath, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, double fileSize, ExportItemInfo itemInfo)
+        private bool QueueExportRequests(RemoteSiteModel.ExportItemInfo item, bool result, bool isPageExport, bool createParentFolder, string fileName, string destPath, string parentFolderPath, RemoteSiteModel.ListViewInfo view, double fileSize, ExportItemInfo itemInfo)
         {
             try
             {

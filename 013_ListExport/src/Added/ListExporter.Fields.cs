@@ -555,7 +555,7 @@ namespace ListExport
             private ListExporter pq;
             private int pr;
             private int ps;
-            private RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 yfvVX;
+            private RemoteSiteModel.ListViewInfo yfvVX;
         }
 
         partial class FolderRequestPayload
@@ -565,13 +565,13 @@ namespace ListExport
             private string pj;
             private ListExporter pk;
             private int pl;
-            private RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 yfvVX;
+            private RemoteSiteModel.ListViewInfo yfvVX;
         }
 
         partial class ItemExporter
         {
             private RemoteSiteModel.ExportContext sourceList;
-            private RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view;
+            private RemoteSiteModel.ListViewInfo view;
         }
 
         partial class SearchResultExporter

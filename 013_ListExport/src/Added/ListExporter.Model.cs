@@ -565,23 +565,23 @@ namespace ListExport
     }
 
     /// <summary>The views of a list.</summary>
-    public class ListViews : IEnumerable<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62>
+    public class ListViews : IEnumerable<RemoteSiteModel.ListViewInfo>
     {
-        private readonly List<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62> views = new List<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62>();
-        private readonly RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 defaultView;
+        private readonly List<RemoteSiteModel.ListViewInfo> views = new List<RemoteSiteModel.ListViewInfo>();
+        private readonly RemoteSiteModel.ListViewInfo defaultView;
 
         public ListViews(SPList list)
         {
             foreach (SPView view in list.Views)
             {
-                var wrapped = new RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62(view);
+                var wrapped = new RemoteSiteModel.ListViewInfo(view);
                 views.Add(wrapped);
                 if (view.IsDefaultView) defaultView = wrapped;
             }
         }
 
-        public RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 GetDefaultView() { return defaultView; }
-        public IEnumerator<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62> GetEnumerator() { return views.GetEnumerator(); }
+        public RemoteSiteModel.ListViewInfo GetDefaultView() { return defaultView; }
+        public IEnumerator<RemoteSiteModel.ListViewInfo> GetEnumerator() { return views.GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return views.GetEnumerator(); }
     }
 
@@ -809,7 +809,7 @@ namespace ListExport
             foreach (SPView view in list.List.Views)
             {
                 List<RemoteSiteModel.ColumnDefinition> viewColumns = new List<RemoteSiteModel.ColumnDefinition>();
-                string fields = new RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62(view).__n7833a596e91f83b1fc5ecb62();
+                string fields = new RemoteSiteModel.ListViewInfo(view).__n7833a596e91f83b1fc5ecb62();
                 foreach (RemoteSiteModel.ColumnDefinition column in columns)
                 {
                     if (fields.IndexOf("\"" + column.GetInternalName() + "\"", StringComparison.Ordinal) >= 0) viewColumns.Add(column);

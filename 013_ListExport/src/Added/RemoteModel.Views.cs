@@ -11,11 +11,11 @@ using Pelvera.SharePoint.Remoting;
 namespace RemoteSiteModel
 {
     /// <summary>A view of a list.</summary>
-    public class __nbe7a1d185e6dabc5b06fcc62
+    public class ListViewInfo
     {
         private readonly SPView _view;
 
-        public __nbe7a1d185e6dabc5b06fcc62(SPView view)
+        public ListViewInfo(SPView view)
         {
             _view = view;
         }

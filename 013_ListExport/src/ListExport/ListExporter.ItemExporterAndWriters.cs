@@ -322,7 +322,7 @@ namespace ListExport
             /// <param name="view">View of the source list</param>
             /// <param name="destinationUrl">Destination of the export</param>
             /// <param name="parentENodePath">Path of the parent node</param>
-            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath)
             {
                 // Initializing variables declared at global level.
                 runner = runnerCore;

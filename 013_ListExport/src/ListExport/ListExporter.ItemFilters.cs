@@ -23,7 +23,7 @@ namespace ListExport
         /// <param name="spWeb">Web object</param>
         /// <param name="itemInfo">Export item details</param>
         /// <returns>bool</returns>
-        private bool ExportListItem(string siteUrl, string destinationPath, bool isTopLevelFolderCreationRequired, double fileSize, object objEntity, SharePointObjects.__nbe7a1d185e6dabc5b06fcc62 spWeb, ExportItemInfo itemInfo)
+        private bool ExportListItem(string siteUrl, string destinationPath, bool isTopLevelFolderCreationRequired, double fileSize, object objEntity, SharePointObjects.ListViewInfo spWeb, ExportItemInfo itemInfo)
         {
 
             // Both timestamps start at the current time, so a folder, or an entity of neither

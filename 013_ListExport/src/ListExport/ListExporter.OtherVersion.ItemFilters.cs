@@ -28,7 +28,7 @@ namespace ListExport
         /// retained dates even on those early returns.
         /// </summary>
         private bool ExportItem(string itemUrl, string folderPath, bool createFolder, double depth, object entry,
-           RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 parentFolder, ListExporter.ExportState state)
+           RemoteSiteModel.ListViewInfo parentFolder, ListExporter.ExportState state)
         {
             bool hasError = false;
             bool folderCreated = false, isViewExport = false;

@@ -447,7 +447,7 @@ namespace ListExport
             /// <summary>
             /// type:Item
             /// </summary>
-            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath)
             {
                 this.pk = runnerCore;
                 this.currentList = sourceList;
@@ -712,7 +712,7 @@ namespace ListExport
             /// <summary>
             /// type:Folder
             /// </summary>
-            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath)
             {
                 this.pq = runnerCore;
                 this.po = sourceList.__na125081a0ea7a5c88b26f709();

@@ -562,7 +562,7 @@ namespace Encryption
 		/// <param name="viewDetail">Specifies the detail of the view that need to be added</param>
 		/// <param name="viewResult">Exception Message when failed</param>
 		/// <returns>Guid of the added view</returns>
-		public string AddView(string listGuidOrName, __nbe7a1d185e6dabc5b06fcc62 viewDetail, ref string viewResult)
+		public string AddView(string listGuidOrName, ListViewInfo viewDetail, ref string viewResult)
 		{
 			List<string> fieldsList = null;
 			string guidView = string.Empty;
@@ -655,7 +655,7 @@ namespace Encryption
 		/// <param name="listGuidOrName">GUID or the Name of the list where the view detail will be updated</param>
 		/// <param name="viewDetail">Specifies the detail of the view that need to be updated</param>
 		/// <param name="viewResult">Exception Message when failed</param>
-		public void UpdateView(string listGuidOrName, __nbe7a1d185e6dabc5b06fcc62 viewDetail, ref string viewResult)
+		public void UpdateView(string listGuidOrName, ListViewInfo viewDetail, ref string viewResult)
 		{
 			List<string> fieldsList = null;
 			if (atl != null)

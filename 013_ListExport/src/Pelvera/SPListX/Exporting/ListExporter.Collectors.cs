@@ -29,7 +29,7 @@ namespace Pelvera.SPListX.Exporting
         {            
             #region Internal constructor
             internal j(ListExporter collector, string url, string relativeUrl, 
-                string viewFilesBasePath, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount)
+                string viewFilesBasePath, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount)
             {
                 mj = collector;
                 
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting
         private partial class k : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
         {
             #region Internal constructor
-            internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount, String exportlistName)
+            internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount, String exportlistName)
             {
                 mr = collector;
                 
@@ -877,7 +877,7 @@ namespace Pelvera.SPListX.Exporting
             /// there.
             /// </summary>
             internal n(ListExporter collector, string url, string relativeUrl, 
-                string viewFilesBasePath, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount)
+                string viewFilesBasePath, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount)
             {
                 ne = collector;
                 

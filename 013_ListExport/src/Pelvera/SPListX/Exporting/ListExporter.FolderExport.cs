@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting {
         /// callers go on to build their paths from it. It returns false only if an exception was
         /// thrown.
         /// </summary>
-        private bool ExportListRootFolder(bool createFolder, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
+        private bool ExportListRootFolder(bool createFolder, RemoteSiteModel.ListViewInfo list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
             bool succeeded = false;
             bool folderRequested = false;
             System.Guid listId = list != null ? list.GetObjectId() : System.Guid.Empty;
@@ -517,7 +517,7 @@ namespace Pelvera.SPListX.Exporting {
         /// reports its own counters through pp(), or through the folder request handler. It returns
         /// false when content import is turned off or limited to the top level, and true otherwise.
         /// </summary>
-        private bool ExportListContents(RemoteSiteModel.LibraryFolder folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 list, double progressShare, ListExporter.ah location) {
+        private bool ExportListContents(RemoteSiteModel.LibraryFolder folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, RemoteSiteModel.ListViewInfo list, double progressShare, ListExporter.ah location) {
             if (hw.FolderOptions.DoNotImportAnyContent) {
                 return false;
             }

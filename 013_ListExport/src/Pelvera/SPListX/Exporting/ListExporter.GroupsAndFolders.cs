@@ -204,7 +204,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 listItem, ListExporter.i status)
+        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, RemoteSiteModel.ListViewInfo listItem, ListExporter.i status)
         {
             bool success = true;
             bool folderProcessed = false;

@@ -1035,7 +1035,7 @@ namespace Pelvera.SPListX.Exporting
         private bool ExportItemMetadata(string sItemUrl, string sListUrl, bool bFolder, double lfileSize, object gItemId, string gContentId)
         {
             bool blnReturn = false;
-            System.Collections.Generic.List<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62> SPDFolderListofListCol = new System.Collections.Generic.List<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62>();
+            System.Collections.Generic.List<RemoteSiteModel.ListViewInfo> SPDFolderListofListCol = new System.Collections.Generic.List<RemoteSiteModel.ListViewInfo>();
             try
             {
 
@@ -1063,7 +1063,7 @@ namespace Pelvera.SPListX.Exporting
                 if (SPDFolderListofListCol.Count > 0)
                 {
                     int viewNumber = 0;
-                    foreach (RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 columns in SPDFolderListofListCol)
+                    foreach (RemoteSiteModel.ListViewInfo columns in SPDFolderListofListCol)
                     {
                         // Before each view, XewKZ is reset and the writer is closed and cleared,
                         // so mBsTm opens a fresh writer for that view.

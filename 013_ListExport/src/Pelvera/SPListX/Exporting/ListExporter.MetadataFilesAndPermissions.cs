@@ -94,7 +94,7 @@ namespace Pelvera.SPListX.Exporting
             if (!viewId.Equals(System.Guid.Empty))
             {
                 {
-                    RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view;
+                    RemoteSiteModel.ListViewInfo view;
                     if (list.woNtw().ALLRTZ(viewId))
                     {
                         {

@@ -190,7 +190,7 @@ namespace Pelvera.SPListX.Exporting
             public void Prepare(
                 ListExporter runnerCore,
                 RemoteSiteModel.SiteList sourceList,
-                RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view,
+                RemoteSiteModel.ListViewInfo view,
                 string destinationUrl, string parentENodePath
             )
             {

@@ -677,7 +677,7 @@ namespace Pelvera.SPListX.Exporting
             ListViewInformation listViewInformation = new ListViewInformation();
             if (!ViewId.Equals(System.Guid.Empty))
             {
-                RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 eView = null;
+                RemoteSiteModel.ListViewInfo eView = null;
                 if (eListManager.woNtw().ALLRTZ(ViewId))
                 {
                     eView = eListManager.woNtw().GetByInternalNameOrTitle(ViewId);

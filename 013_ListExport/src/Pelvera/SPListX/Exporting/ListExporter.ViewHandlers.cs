@@ -300,7 +300,7 @@ namespace Pelvera.SPListX.Exporting
 			/// <param name="view">              The view.</param>
 			/// <param name="destinationUrl">    The destination URL.</param>
 			/// <param name="parentENodePath">   The parent E node path.</param>
-			public void Prepare(ListExporter runnerCore, SiteList sourceList, __nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+			public void Prepare(ListExporter runnerCore, SiteList sourceList, ListViewInfo view, string destinationUrl, string parentENodePath)
 			{
 				
 				td = runnerCore;
@@ -435,7 +435,7 @@ namespace Pelvera.SPListX.Exporting
 			/// <param name="view">              The view.</param>
 			/// <param name="destinationUrl">    The destination URL.</param>
 			/// <param name="parentENodePath">   The parent E node path.</param>
-			public void Prepare(ListExporter runnerCore, SiteList sourceList, __nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+			public void Prepare(ListExporter runnerCore, SiteList sourceList, ListViewInfo view, string destinationUrl, string parentENodePath)
 			{
 				tj = runnerCore;
 				// Unlike the file handler, the list and its manager are taken from the runner
