@@ -809,7 +809,7 @@ namespace ListExport
             foreach (SPView view in list.List.Views)
             {
                 List<RemoteSiteModel.ColumnDefinition> viewColumns = new List<RemoteSiteModel.ColumnDefinition>();
-                string fields = new RemoteSiteModel.ListViewInfo(view).__n7833a596e91f83b1fc5ecb62();
+                string fields = new RemoteSiteModel.ListViewInfo(view).GetViewFieldsXml();
                 foreach (RemoteSiteModel.ColumnDefinition column in columns)
                 {
                     if (fields.IndexOf("\"" + column.GetInternalName() + "\"", StringComparison.Ordinal) >= 0) viewColumns.Add(column);

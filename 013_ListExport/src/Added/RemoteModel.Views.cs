@@ -33,7 +33,7 @@ namespace RemoteSiteModel
         public Guid GetObjectId() { return _view.ID; }
 
         public __n0d77f28bb91e25be3b67b950 GetQuery() { return iNqwMZ(); }
-        public string GetViewFields() { return __n7833a596e91f83b1fc5ecb62(); }
+        public string GetViewFields() { return GetViewFieldsXml(); }
 
         /// <summary>The view's query.</summary>
         public __n0d77f28bb91e25be3b67b950 iNqwMZ()
@@ -44,7 +44,7 @@ namespace RemoteSiteModel
         }
 
         /// <summary>The view's fields as a ViewFields fragment.</summary>
-        public string __n7833a596e91f83b1fc5ecb62()
+        public string GetViewFieldsXml()
         {
             XmlElement node = _view.xml;
             if (node == null) return string.Empty;

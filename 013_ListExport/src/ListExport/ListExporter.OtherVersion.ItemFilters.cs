@@ -220,7 +220,7 @@ namespace ListExport
                             // At this point the item has already been exported. The early return
                             // skips EnsureFolder and queuing, but the outer finally still applies
                             // the folder dates.
-                            if (parentFolder != null && parentFolder.__n7833a596e91f83b1fc5ecb62() && !isViewExport)
+                            if (parentFolder != null && parentFolder.GetViewFieldsXml() && !isViewExport)
                             {
                                 Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.aze(), a.ExportStrings.acg(), string.Format(a.ExportStrings.azf(), parentFolder.BYp5WZ()));
                                 return false;

@@ -615,7 +615,7 @@ namespace Encryption
 						}
 
 						tempDetail.ViewData = viewDetail.__n761527143db9ab933ea7622c();
-						tempDetail.Scope = viewDetail.__n7833a596e91f83b1fc5ecb62();
+						tempDetail.Scope = viewDetail.GetViewFieldsXml();
 						tempDetail.PersonalView = viewDetail.oEJqi();
 						tempDetail.MobileDefaultView = viewDetail.elNZW();
 						tempDetail.DefaultView = viewDetail.nEBhLZ();
@@ -686,7 +686,7 @@ namespace Encryption
 						tempDetail.ViewFields = fieldsList.ToArray();
 						tempDetail.ViewQuery = viewDetail.iNqwMZ().iNqwMZ();
 						tempDetail.ViewData = viewDetail.__n761527143db9ab933ea7622c();
-						tempDetail.Scope = viewDetail.__n7833a596e91f83b1fc5ecb62();
+						tempDetail.Scope = viewDetail.GetViewFieldsXml();
 						tempDetail.PersonalView = viewDetail.oEJqi();
 						tempDetail.MobileDefaultView = viewDetail.elNZW();
 						tempDetail.DefaultView = viewDetail.nEBhLZ();

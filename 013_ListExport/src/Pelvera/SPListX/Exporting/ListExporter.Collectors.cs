@@ -91,7 +91,7 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
@@ -99,7 +99,7 @@ namespace Pelvera.SPListX.Exporting
                             // __nd0dc69db8dcfebf47986b5ae; only the query text differs between
                             // them.
                             mn.iNo03Z(b.ar.uy() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
                         }
                     }
 
@@ -139,12 +139,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
                             mn.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
                         }
                     }
                 }
@@ -465,12 +465,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
                             mv.iNo03Z(b.ar.ª() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
                         }
                     }
 
@@ -507,12 +507,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
                             mv.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
                         }
                     }
                 }
@@ -930,12 +930,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
                             ni.iNo03Z(b.ar.uy() + CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
                         }
                     }
 
@@ -972,12 +972,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
                             ni.iNo03Z(CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
                         }
                     }
                 }

@@ -166,7 +166,7 @@ namespace Pelvera.SPListX.Exporting
                                 // Stops when the parent flags the item and more than just the file
                                 // is being exported. The reason is logged, and false makes the
                                 // caller skip to the next item.
-                                if (parentItem != null && parentItem.__n7833a596e91f83b1fc5ecb62() && !exportFileOnly)
+                                if (parentItem != null && parentItem.GetViewFieldsXml() && !exportFileOnly)
                                 {
                                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                         bg.aox(),

@@ -440,7 +440,7 @@ namespace Pelvera.SPListX.Exporting
                                     ey = 0d;
                                     ex = 0d;
                                 }
-                                if (listItem != null && listItem.__n7833a596e91f83b1fc5ecb62() && !exportItemFolder)
+                                if (listItem != null && listItem.GetViewFieldsXml() && !exportItemFolder)
                                 {
                                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vz(), b.ar.wa(), string.Format(b.ar.wb(), listItem.BYp5WZ()));
                                     return false;

@@ -261,7 +261,7 @@ namespace Pelvera.SPListX.Exporting
                             // The view's field list is applied only in the branches where a view
                             // is set.
                             query.__nd0dc69db8dcfebf47986b5ae(
-                                yfvVX.__n7833a596e91f83b1fc5ecb62()
+                                yfvVX.GetViewFieldsXml()
                             );
                         }
                         else
@@ -277,7 +277,7 @@ namespace Pelvera.SPListX.Exporting
                             );
 
                             query.__nd0dc69db8dcfebf47986b5ae(
-                                yfvVX.__n7833a596e91f83b1fc5ecb62()
+                                yfvVX.GetViewFieldsXml()
                             );
                         }
                     }
@@ -326,7 +326,7 @@ namespace Pelvera.SPListX.Exporting
                             query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
 
                             query.__nd0dc69db8dcfebf47986b5ae(
-                                yfvVX.__n7833a596e91f83b1fc5ecb62()
+                                yfvVX.GetViewFieldsXml()
                             );
                         }
                         else
@@ -339,7 +339,7 @@ namespace Pelvera.SPListX.Exporting
                             );
 
                             query.__nd0dc69db8dcfebf47986b5ae(
-                                yfvVX.__n7833a596e91f83b1fc5ecb62()
+                                yfvVX.GetViewFieldsXml()
                             );
                         }
                     }

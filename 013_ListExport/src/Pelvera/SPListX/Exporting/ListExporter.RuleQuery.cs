@@ -374,7 +374,7 @@ namespace Pelvera.SPListX.Exporting
                                 // This return happens before the subfolder block and before any
                                 // item or folder request is queued. The outer finally still runs
                                 // and may stamp dates on saveDirectory.
-                                if (listItemHasFolderStructureInformationFlag != null && listItemHasFolderStructureInformationFlag.__n7833a596e91f83b1fc5ecb62() && (!isViewItemsExport))
+                                if (listItemHasFolderStructureInformationFlag != null && listItemHasFolderStructureInformationFlag.GetViewFieldsXml() && (!isViewItemsExport))
                                 {
                                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.aub(), be.als(), string.Format(be.auc(), listItemHasFolderStructureInformationFlag.BYp5WZ()));
                                     return false;
