@@ -179,7 +179,7 @@ namespace DocumentImport
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
-				this.viewQuery = new RemoteSiteModel.__n0d77f28bb91e25be3b67b950();
+				this.viewQuery = new RemoteSiteModel.ItemRequestQuery();
 				// The query text depends on the server's version family. SPVO365 servers get the
 				// same query here and in FolderDownloadRequest; other servers get a different
 				// query for each request type.
@@ -224,7 +224,7 @@ namespace DocumentImport
 				get { return System.Guid.Empty; }
 			}
 		
-			public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 ViewQuery
+			public RemoteSiteModel.ItemRequestQuery ViewQuery
 			{
 				get { return viewQuery; }
 			}
@@ -357,7 +357,7 @@ namespace DocumentImport
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
-				this.viewQuery = new RemoteSiteModel.__n0d77f28bb91e25be3b67b950();
+				this.viewQuery = new RemoteSiteModel.ItemRequestQuery();
 				if (this.web.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPVO365)
 				{
 					this.viewQuery.iNo03Z(Messages.ber());
@@ -397,7 +397,7 @@ namespace DocumentImport
 				get { return System.Guid.Empty; }
 			}
 		
-			public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 ViewQuery
+			public RemoteSiteModel.ItemRequestQuery ViewQuery
 			{
 				get { return viewQuery; }
 			}

@@ -7,7 +7,7 @@ global using ExportFileVersion = RemoteSiteModel.ExportFileVersion;
 global using ExportItem = RemoteSiteModel.ExportItem;
 global using ExportView = RemoteSiteModel.ListViewInfo;
 global using ListViewDefinition = RemoteSiteModel.ListViewInfo;
-global using ViewQueryBuilder = RemoteSiteModel.__n0d77f28bb91e25be3b67b950;
+global using ViewQueryBuilder = RemoteSiteModel.ItemRequestQuery;
 global using ExportItemResult = ExportModel.ExportItemResult;
 global using ListItemFileResult = ExportModel.ListItemFileResult;
 using System;
@@ -331,7 +331,7 @@ namespace ListExport
     public partial interface IListItemExportHandler
     {
         void Prepare(ListExporter owner, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath);
-        RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query);
+        RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query);
         void Export(ExportModel.ExportItemResult itemResult);
     }
 

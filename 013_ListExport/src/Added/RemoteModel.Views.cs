@@ -32,13 +32,13 @@ namespace RemoteSiteModel
         public Guid GetId() { return _view.ID; }
         public Guid GetObjectId() { return _view.ID; }
 
-        public __n0d77f28bb91e25be3b67b950 GetQuery() { return iNqwMZ(); }
+        public ItemRequestQuery GetQuery() { return iNqwMZ(); }
         public string GetViewFields() { return GetViewFieldsXml(); }
 
         /// <summary>The view's query.</summary>
-        public __n0d77f28bb91e25be3b67b950 iNqwMZ()
+        public ItemRequestQuery iNqwMZ()
         {
-            __n0d77f28bb91e25be3b67b950 query = new __n0d77f28bb91e25be3b67b950();
+            ItemRequestQuery query = new ItemRequestQuery();
             query.iNo03Z(_view.Query == null ? string.Empty : _view.Query.Query);
             return query;
         }
@@ -57,13 +57,13 @@ namespace RemoteSiteModel
     }
 
     /// <summary>The CAML query, view fields and query options an item request is made with.</summary>
-    public class __n0d77f28bb91e25be3b67b950
+    public class ItemRequestQuery
     {
         public string QueryText { get; private set; }
         public string ViewFields { get; private set; }
         public string QueryOptions { get; private set; }
 
-        public __n0d77f28bb91e25be3b67b950()
+        public ItemRequestQuery()
         {
             QueryText = string.Empty;
             ViewFields = string.Empty;

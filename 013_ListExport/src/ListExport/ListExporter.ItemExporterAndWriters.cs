@@ -236,7 +236,7 @@ namespace ListExport
             /// </summary>
             /// <param name="query">Instance of query for export</param>
             /// <returns>Query object with fields which has to be retrieved also their values have to fetch</returns>
-            public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query)
+            public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
             {
                 // For SPO and newer the query text is prefixed, while older servers take the query
                 // as is.

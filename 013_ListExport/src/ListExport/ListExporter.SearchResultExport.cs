@@ -466,7 +466,7 @@ namespace ListExport
                 this.bIbmf = this.pk.clImz;
             }
 
-            public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query)
+            public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
             {
                 // The value is checked against 2 to choose between two ways of building the query.
                 // In the branch for values below 2, only the filter text is used, without the view
@@ -731,7 +731,7 @@ namespace ListExport
                 this.bIbmf = this.pq.clImz;
             }
 
-            public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query)
+            public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
             {
                 if (this.ppyWz.GetObjectVersion().GetServerFamily() >= 2)
                 {

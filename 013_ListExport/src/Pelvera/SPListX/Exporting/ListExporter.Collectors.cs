@@ -50,7 +50,7 @@ namespace Pelvera.SPListX.Exporting
                 
                 String CAML = mj.clImz;
 
-                mn = new __n0d77f28bb91e25be3b67b950();
+                mn = new ItemRequestQuery();
                 if (viewInformation != null)
                 {
                     viewGuid = viewInformation.GetObjectId();                    
@@ -281,7 +281,7 @@ namespace Pelvera.SPListX.Exporting
                 get { return viewGuid; }
             }
 
-            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            public ItemRequestQuery ViewQuery
             {
                 get { return mn; }
             }
@@ -430,7 +430,7 @@ namespace Pelvera.SPListX.Exporting
                 
                 String CAML = mr.clImz;
 
-                mv = new __n0d77f28bb91e25be3b67b950();
+                mv = new ItemRequestQuery();
                 if (viewInformation != null)
                 {
                     // The view object is kept so OnCollect can pass it on to mBsTm.
@@ -625,7 +625,7 @@ namespace Pelvera.SPListX.Exporting
                 get { return viewGuid; }
             }
 
-            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            public ItemRequestQuery ViewQuery
             {
                 get { return mv; }
             }
@@ -896,7 +896,7 @@ namespace Pelvera.SPListX.Exporting
                 
                 String CAML = ne.clImz;
 
-                ni = new __n0d77f28bb91e25be3b67b950();
+                ni = new ItemRequestQuery();
                 if (viewInformation != null)
                 {
                     viewGuid = viewInformation.GetObjectId();
@@ -1087,7 +1087,7 @@ namespace Pelvera.SPListX.Exporting
                 get { return viewGuid; }
             }
 
-            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            public ItemRequestQuery ViewQuery
             {
                 get { return ni; }
             }

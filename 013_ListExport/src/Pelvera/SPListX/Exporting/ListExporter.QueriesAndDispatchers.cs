@@ -221,8 +221,8 @@ namespace Pelvera.SPListX.Exporting
             /// <param name="query"> The query.</param>
             ///
             /// <returns> The query.</returns>
-            public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(
-                ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query
+            public RemoteSiteModel.ItemRequestQuery GetQueryString(
+                ref RemoteSiteModel.ItemRequestQuery query
             )
             {
                 // This branch depends on the integer value of the version-like property of the

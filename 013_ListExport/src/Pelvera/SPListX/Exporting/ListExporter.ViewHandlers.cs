@@ -226,7 +226,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 			}
 
-			public __n0d77f28bb91e25be3b67b950 GetQueryString(ref __n0d77f28bb91e25be3b67b950 query)
+			public ItemRequestQuery GetQueryString(ref ItemRequestQuery query)
 			{
 				// From level 2 up, the query strings start with the prefix abh when no view is
 				// set.
@@ -454,7 +454,7 @@ namespace Pelvera.SPListX.Exporting
 				bIbmf = tj.clImz;
 			}
 
-			public __n0d77f28bb91e25be3b67b950 GetQueryString(ref __n0d77f28bb91e25be3b67b950 query)
+			public ItemRequestQuery GetQueryString(ref ItemRequestQuery query)
 			{
 				if ((int)ppyWz.GetObjectVersion().GetServerFamily() >= 2)
 				{
