@@ -77,8 +77,8 @@ namespace RemoteSiteModel
         public string iNqwMZ() { return QueryText; }
         public string GetText() { return QueryText; }
         /// <summary>Sets the view fields.</summary>
-        public void __nd0dc69db8dcfebf47986b5ae(string viewFields) { ViewFields = viewFields ?? string.Empty; }
-        public void SetViewFields(string viewFields) { __nd0dc69db8dcfebf47986b5ae(viewFields); }
+        public void SetViewFieldsXml(string viewFields) { ViewFields = viewFields ?? string.Empty; }
+        public void SetViewFields(string viewFields) { SetViewFieldsXml(viewFields); }
         public void SetQueryOptions(string options) { QueryOptions = options ?? string.Empty; }
     }
 }

@@ -485,12 +485,12 @@ namespace ListExport
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
                             query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.GetViewFieldsXml());
+                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
                             query.iNo03Z(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.GetViewFieldsXml());
+                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
                 }
@@ -518,12 +518,12 @@ namespace ListExport
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
                             query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.GetViewFieldsXml());
+                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
                             query.iNo03Z(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.GetViewFieldsXml());
+                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
                 }
@@ -747,12 +747,12 @@ namespace ListExport
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
                             query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.GetViewFieldsXml());
+                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
                             query.iNo03Z(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.GetViewFieldsXml());
+                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
                 }
@@ -777,12 +777,12 @@ namespace ListExport
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
                             query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.GetViewFieldsXml());
+                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
                             query.iNo03Z(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.GetViewFieldsXml());
+                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
                 }

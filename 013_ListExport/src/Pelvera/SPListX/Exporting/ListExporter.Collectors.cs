@@ -91,15 +91,15 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
+                            mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
                             // Both branches that use a view also copy the view setting through
-                            // __nd0dc69db8dcfebf47986b5ae; only the query text differs between
+                            // SetViewFieldsXml; only the query text differs between
                             // them.
                             mn.iNo03Z(b.ar.uy() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
+                            mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
 
@@ -139,12 +139,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
+                            mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
                             mn.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
+                            mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
                 }
@@ -465,12 +465,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
+                            mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
                             mv.iNo03Z(b.ar.ª() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
+                            mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
 
@@ -507,12 +507,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
+                            mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
                             mv.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.GetViewFieldsXml());
+                            mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
                 }
@@ -930,12 +930,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+                            ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
                             ni.iNo03Z(b.ar.uy() + CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+                            ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                     }
 
@@ -972,12 +972,12 @@ namespace Pelvera.SPListX.Exporting
                         if (String.IsNullOrEmpty(CAML))
                         {
                             ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+                            ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
                             ni.iNo03Z(CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+                            ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                     }
                 }

@@ -260,7 +260,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // The view's field list is applied only in the branches where a view
                             // is set.
-                            query.__nd0dc69db8dcfebf47986b5ae(
+                            query.SetViewFieldsXml(
                                 yfvVX.GetViewFieldsXml()
                             );
                         }
@@ -276,7 +276,7 @@ namespace Pelvera.SPListX.Exporting
                                 )
                             );
 
-                            query.__nd0dc69db8dcfebf47986b5ae(
+                            query.SetViewFieldsXml(
                                 yfvVX.GetViewFieldsXml()
                             );
                         }
@@ -325,7 +325,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
 
-                            query.__nd0dc69db8dcfebf47986b5ae(
+                            query.SetViewFieldsXml(
                                 yfvVX.GetViewFieldsXml()
                             );
                         }
@@ -338,7 +338,7 @@ namespace Pelvera.SPListX.Exporting
                                 )
                             );
 
-                            query.__nd0dc69db8dcfebf47986b5ae(
+                            query.SetViewFieldsXml(
                                 yfvVX.GetViewFieldsXml()
                             );
                         }

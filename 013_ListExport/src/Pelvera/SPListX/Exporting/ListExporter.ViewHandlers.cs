@@ -246,12 +246,12 @@ namespace Pelvera.SPListX.Exporting
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
 						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
 						query.iNo03Z(bg.abh() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 				}
                 //SPListManager without Caml
@@ -280,12 +280,12 @@ namespace Pelvera.SPListX.Exporting
                     else if (string.IsNullOrEmpty(bIbmf))
                     {
                         query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-                        query.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+                        query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                     }
                     else
                     {
                         query.iNo03Z(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
-                        query.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+                        query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                     }
                 }
 
@@ -474,12 +474,12 @@ namespace Pelvera.SPListX.Exporting
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
 						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
 						query.iNo03Z(bg.aec() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 				}
 				else
@@ -506,12 +506,12 @@ namespace Pelvera.SPListX.Exporting
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
 						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
 						query.iNo03Z(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.GetViewFieldsXml());
+						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 
 				}
