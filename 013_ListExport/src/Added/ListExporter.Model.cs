@@ -65,7 +65,7 @@ namespace RemoteSiteModel
         public DateTime GetTimeCreated() { return _file.TimeCreated; }
         public DateTime GetTimeModified() { return _file.TimeModified; }
         public string nQbPw() { return _file.Author; }
-        public string __n8656618e6938e81df7f94dcc() { return _file.ModifiedBy; }
+        public string GetLastModifiedBy() { return _file.ModifiedBy; }
         public int GetObjectId() { return _file.ID; }
         public string __n4c7869d08b6753c8fb8f4e0c() { return UniqueIds.From(_file.ListItemProperties).ToString(); }
         public string GetId() { return UniqueIds.From(_file.ListItemProperties).ToString(); }

@@ -231,7 +231,7 @@ namespace ListExport
                     ClearOutput();
                     // A list has no real dates or item number, so it gets the current time for
                     // both dates and 1 as its number.
-                    FillExportRow(DateTime.Now, DateTime.Now, 1.0, lstProperty.BYp5WZ(), lstProperty.RootFolder().__na9ab47c819acd40444456dc7(), FileExtension, FileNameWithoutExtension, ModifiedBy, lstProperty.RootFolder().__n8656618e6938e81df7f94dcc(), lstProperty.RootFolder().__n8656618e6938e81df7f94dcc(), WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, ExportStrings.ahy());
+                    FillExportRow(DateTime.Now, DateTime.Now, 1.0, lstProperty.BYp5WZ(), lstProperty.RootFolder().__na9ab47c819acd40444456dc7(), FileExtension, FileNameWithoutExtension, ModifiedBy, lstProperty.RootFolder().GetLastModifiedBy(), lstProperty.RootFolder().GetLastModifiedBy(), WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, ExportStrings.ahy());
                     string painAway = string.Empty;
 
                     MetadataRuleValidationResult metadataRuleValidationResult = EvaluateRule(out painAway, this.ListFilter, null);

@@ -260,7 +260,7 @@ namespace ListExport
                         tagName = tagName.Replace(StringTable.ReadStringAt6276Len12(), Guid.NewGuid().ToString(StringTable.қ()));
 
                         tagName = tagName.Replace(StringTable.ReadText064(), owner.FormatOwnerName(sourceFileInstance.nQbPw()));
-                        tagName = tagName.Replace(StringTable.ReadText065(), owner.FormatOwnerName(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
+                        tagName = tagName.Replace(StringTable.ReadText065(), owner.FormatOwnerName(sourceFileInstance.GetLastModifiedBy()));
 
                         tagName = tagName.Replace(StringTable.ReadText066(), sourceFileInstance.GetObjectId().ToString());
                         tagName = tagName.Replace(StringTable.ReadText067(), sourceFileInstance.__n4c7869d08b6753c8fb8f4e0c().ToString());

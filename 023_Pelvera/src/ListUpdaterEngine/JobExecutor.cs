@@ -277,7 +277,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                         case SystemUserUpdateOptions.IncludeRunasAccount:
-                            this.modifiedByAccount = folder.__n8656618e6938e81df7f94dcc();
+                            this.modifiedByAccount = folder.GetLastModifiedBy();
                             this.ez = this.fq.GetWeb().FindUserId(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)

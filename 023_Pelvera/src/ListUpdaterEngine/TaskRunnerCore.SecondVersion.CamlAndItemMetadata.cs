@@ -451,7 +451,7 @@ namespace ListUpdaterEngine
 					this.ed = item.__na9ab47c819acd40444456dc7();
 					this.ea = item.__n4c7869d08b6753c8fb8f4e0c();
 					this.BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.nQbPw());
-					this.PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.__n8656618e6938e81df7f94dcc());
+					this.PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.GetLastModifiedBy());
 				}
 			}
 			catch (Exception ex)

@@ -766,7 +766,7 @@ namespace ListUpdaterEngine
                     // Only the part returned by umsqI is kept from each raw user value, not the
                     // full string.
                     itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
-                    this.dt = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
+                    this.dt = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.GetLastModifiedBy());
                 }
             }
             catch (System.Exception ex)

@@ -697,7 +697,7 @@ namespace ListUpdaterEngine
 					ih = spFile.__na9ab47c819acd40444456dc7();
 					id = spFile.__n4c7869d08b6753c8fb8f4e0c();
 					BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(spFile.nQbPw());
-					PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(spFile.__n8656618e6938e81df7f94dcc());
+					PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(spFile.GetLastModifiedBy());
 				}
 			}
 			catch (Exception ex)

@@ -210,7 +210,7 @@ namespace ListUpdaterEngine {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.MigrationUser:
                             // MigrationUser takes the name from e, the migration account. This
                             // option exists only for modified by.
-                            this.et = e.__n8656618e6938e81df7f94dcc();
+                            this.et = e.GetLastModifiedBy();
                             this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
@@ -538,7 +538,7 @@ namespace ListUpdaterEngine {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.MigrationUser:
                             // MigrationUser resolves to the account running the migration, taken
                             // from e.
-                            this.et = e.__n8656618e6938e81df7f94dcc();
+                            this.et = e.GetLastModifiedBy();
                             this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {

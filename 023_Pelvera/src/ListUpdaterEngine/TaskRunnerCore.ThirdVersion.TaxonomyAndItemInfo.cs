@@ -505,7 +505,7 @@ namespace ListUpdaterEngine {
                     ex = file.__na9ab47c819acd40444456dc7();
                     eu = file.__n4c7869d08b6753c8fb8f4e0c();
                     BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(file.nQbPw());
-                    PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(file.__n8656618e6938e81df7f94dcc());
+                    PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(file.GetLastModifiedBy());
                 }
             } catch (System.Exception error) {
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
@@ -536,7 +536,7 @@ namespace ListUpdaterEngine {
                     ex = item.__na9ab47c819acd40444456dc7();
                     eu = item.__n4c7869d08b6753c8fb8f4e0c();
                     BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.nQbPw());
-                    PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.__n8656618e6938e81df7f94dcc());
+                    PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.GetLastModifiedBy());
                 }
             } catch (System.Exception error) {
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.apa(), error.Message);
@@ -568,7 +568,7 @@ namespace ListUpdaterEngine {
                         Rvpqe = listItem.__na9ab47c819acd40444456dc7();
                         eq = listItem.__n4c7869d08b6753c8fb8f4e0c();
                         itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
-                        ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
+                        ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.GetLastModifiedBy());
                     }
                 } else if (source.ObjectExists()) {
                     itemCreatedDate = source.GetTimeCreated();
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine {
                     Rvpqe = source.__na9ab47c819acd40444456dc7();
                     eq = source.__n4c7869d08b6753c8fb8f4e0c();
                     itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.nQbPw());
-                    ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.__n8656618e6938e81df7f94dcc());
+                    ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.GetLastModifiedBy());
                 }
             } catch (System.Exception error) {
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);

@@ -59,7 +59,7 @@ namespace App.Migration
                         itemCreated = documentFile.GetTimeCreated();
                         itemModified = documentFile.GetTimeModified();
                         itemTitle = documentFile.nQbPw();
-                        itemDisplayName = documentFile.__n8656618e6938e81df7f94dcc();
+                        itemDisplayName = documentFile.GetLastModifiedBy();
                         itemVersion = documentFile.PFGFDZ();
                         itemLevel = documentFile.__n857ece109a0b8f81cde4a137();
                         itemOwner = documentFile.__na9ab47c819acd40444456dc7();

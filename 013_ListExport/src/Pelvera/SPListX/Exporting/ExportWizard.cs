@@ -79,13 +79,13 @@ namespace Pelvera.SPListX.Exporting
                         createdByLogin = listMetadataDocument.nQbPw();
                     }
 
-                    if(listMetadataDocument.__n8656618e6938e81df7f94dcc().Contains(b.ar.μ()))
+                    if(listMetadataDocument.GetLastModifiedBy().Contains(b.ar.μ()))
                     {
-                        modifiedByLogin = listMetadataDocument.__n8656618e6938e81df7f94dcc().Substring(listMetadataDocument.__n8656618e6938e81df7f94dcc().IndexOf(b.ar.μ()) + 1);
+                        modifiedByLogin = listMetadataDocument.GetLastModifiedBy().Substring(listMetadataDocument.GetLastModifiedBy().IndexOf(b.ar.μ()) + 1);
                     }
                     else
                     {
-                        modifiedByLogin = listMetadataDocument.__n8656618e6938e81df7f94dcc();
+                        modifiedByLogin = listMetadataDocument.GetLastModifiedBy();
                     }
                 }
             } catch (System.Exception listMetadataCollectionError)
@@ -144,13 +144,13 @@ namespace Pelvera.SPListX.Exporting
                             createdByLogin = listMetadataDocument.nQbPw();
                         }
 
-                        if (listMetadataDocument.__n8656618e6938e81df7f94dcc().Contains(b.ar.μ()))
+                        if (listMetadataDocument.GetLastModifiedBy().Contains(b.ar.μ()))
                         {
-                            modifiedByLogin = listMetadataDocument.__n8656618e6938e81df7f94dcc().Substring(listMetadataDocument.__n8656618e6938e81df7f94dcc().IndexOf(b.ar.μ()) + 1);
+                            modifiedByLogin = listMetadataDocument.GetLastModifiedBy().Substring(listMetadataDocument.GetLastModifiedBy().IndexOf(b.ar.μ()) + 1);
                         }
                         else
                         {
-                            modifiedByLogin = listMetadataDocument.__n8656618e6938e81df7f94dcc();
+                            modifiedByLogin = listMetadataDocument.GetLastModifiedBy();
                         }
                 }
             } catch (System.Exception listItemsCollectionError)
@@ -224,13 +224,13 @@ namespace Pelvera.SPListX.Exporting
                     siteCreatedByLogin = sites.nQbPw();
                 }
 
-                if (sites.__n8656618e6938e81df7f94dcc().Contains(b.ar.μ()))
+                if (sites.GetLastModifiedBy().Contains(b.ar.μ()))
                 {
-                    siteModifiedByLogin = sites.__n8656618e6938e81df7f94dcc().Substring(sites.__n8656618e6938e81df7f94dcc().IndexOf(b.ar.μ()) + 1);
+                    siteModifiedByLogin = sites.GetLastModifiedBy().Substring(sites.GetLastModifiedBy().IndexOf(b.ar.μ()) + 1);
                 }
                 else
                 {
-                    siteModifiedByLogin = sites.__n8656618e6938e81df7f94dcc();
+                    siteModifiedByLogin = sites.GetLastModifiedBy();
                 }
             } catch (System.Exception siteCollectionError)
             {

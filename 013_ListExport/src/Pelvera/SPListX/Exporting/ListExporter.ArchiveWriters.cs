@@ -230,7 +230,7 @@ namespace Pelvera.SPListX.Exporting {
                         result = result.Replace("$CreatedDate", sourceFileInstance.GetTimeCreated().ToString("dd-MM-yyyy"));
                         result = result.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         result = result.Replace("$FileName", to.DBT0IZ(sourceFileInstance.nQbPw()));
-                        result = result.Replace("$Extension", to.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
+                        result = result.Replace("$Extension", to.DBT0IZ(sourceFileInstance.GetLastModifiedBy()));
                         result = result.Replace("$MajorVersion", sourceFileInstance.GetObjectId().ToString());
                         result = result.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
 
@@ -855,7 +855,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$GUID", Guid.NewGuid().ToString("N"));
                         tagToReplace = tagToReplace.Replace("$FileName", this.owner.DBT0IZ(sourceFileInstance.nQbPw()));
-                        tagToReplace = tagToReplace.Replace("$Extension", this.owner.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
+                        tagToReplace = tagToReplace.Replace("$Extension", this.owner.DBT0IZ(sourceFileInstance.GetLastModifiedBy()));
                         tagToReplace = tagToReplace.Replace("$MajorVersion", sourceFileInstance.GetObjectId().ToString());
                         tagToReplace = tagToReplace.Replace("$MinorVersion", sourceFileInstance.__n4c7869d08b6753c8fb8f4e0c().ToString());
                         tagToReplace = tagToReplace.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));

@@ -103,7 +103,7 @@ namespace Pelvera.SPListX.Exporting
 					// for this placeholder twice.
 					strValue = strValue.Replace(be.ahk(), Guid.NewGuid().ToString(be.ќ()));
 					strValue = strValue.Replace(be.akc(), DBT0IZ(item.nQbPw()));
-					strValue = strValue.Replace(be.akd(), DBT0IZ(item.__n8656618e6938e81df7f94dcc()));
+					strValue = strValue.Replace(be.akd(), DBT0IZ(item.GetLastModifiedBy()));
 					// The indexer result is converted with ToString without a null check. A
 					// missing property throws, and the catch below then returns whatever was built
 					// so far.

@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                 if (hw.ListRuleSettings.ApplyExportCondition && hw.MetadataRules.Count > 0)
                 {
                     pXiaR();
-                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.RootFolder().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.RootFolder().__n8656618e6938e81df7f94dcc(), list.RootFolder().__n8656618e6938e81df7f94dcc(), listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.RootFolder().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.RootFolder().GetLastModifiedBy(), list.RootFolder().GetLastModifiedBy(), listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                     var error = string.Empty;
                     MetadataRuleValidationResult result = nt(out error, he, null);
                     if (result == MetadataRuleValidationResult.Satisfied && hw.ListRuleSettings.ExportIfRuleSatisfied)

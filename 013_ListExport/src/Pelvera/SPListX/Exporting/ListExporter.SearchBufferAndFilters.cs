@@ -1069,7 +1069,7 @@ namespace Pelvera.SPListX.Exporting
                         // The timestamp is taken at the time this method is called, not at the
                         // start of the export run.
                         eventTitle = eventTitle.Replace(b.ar.adw(), System.DateTime.Now.ToString(b.ar.adx()));
-                        eventTitle = eventTitle.Replace(b.ar.ael(), kb(documentSetVersion.__n8656618e6938e81df7f94dcc()));
+                        eventTitle = eventTitle.Replace(b.ar.ael(), kb(documentSetVersion.GetLastModifiedBy()));
                         eventTitle = eventTitle.Replace(b.ar.aek(), kb(documentSetVersion.nQbPw()));
                     }
                     else if (remoteObjectType == RemoteObjectType.Folder)
@@ -1081,7 +1081,7 @@ namespace Pelvera.SPListX.Exporting
                         eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), folder.__na9ab47c819acd40444456dc7());
                         eventTitle = eventTitle.Replace(b.ar.adw(), System.DateTime.Now.ToString(b.ar.adx()));
-                        eventTitle = eventTitle.Replace(b.ar.ael(), kb(folder.__n8656618e6938e81df7f94dcc()));
+                        eventTitle = eventTitle.Replace(b.ar.ael(), kb(folder.GetLastModifiedBy()));
                         eventTitle = eventTitle.Replace(b.ar.aek(), kb(folder.nQbPw()));
                     }
                 }

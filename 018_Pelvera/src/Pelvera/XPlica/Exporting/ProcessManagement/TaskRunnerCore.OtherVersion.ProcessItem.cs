@@ -687,7 +687,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         sIsInSecondaryStorage = spfile.GetTimeCreated();
                         sModifiedTime = spfile.GetTimeModified();
                         sItemOwner = spfile.nQbPw();
-                        sVersionComments = spfile.__n8656618e6938e81df7f94dcc();
+                        sVersionComments = spfile.GetLastModifiedBy();
                         sVersionAuthor = spfile.__na9ab47c819acd40444456dc7();
                         sIsArchiveVersion = spfile.__n4c7869d08b6753c8fb8f4e0c();
                         sItemProperties = spfile.__n0d3891ea263c6e4fd46ec63c();
