@@ -2,7 +2,7 @@
 ' first commit holds, written from its calls or joined to the built classes that do the same under other names:
 ' - WizardViews.BackgroundTaskRunner / TaskEventArgs: 027's WizardViews.BackgroundTask (017's ProcessStatusUpdater) and its
 '   ProgressEventArgs, with the start event under the name the page handles;
-' - __n8831e52a606fea458d2c00e5.WebConnection: 027's ConnectionTypes.ClientConnection (032's
+' - RemoteConnection.WebConnection: 027's ConnectionTypes.ClientConnection (032's
 '   HttpRequestManager), whose connect hands out the connected web as RemoteSiteModel.ConnectedSiteInfo
 '   (027's ConnectionTypes.SiteItemInfo: its URL, Dispose) with the object found at a URL and the server's version;
 '   a site that can't be opened is RemoteSiteModel.SiteOpenException;
@@ -51,7 +51,7 @@ Namespace WizardViews
 
 End Namespace
 
-Namespace __n8831e52a606fea458d2c00e5
+Namespace RemoteConnection
 
     ''' <summary>The site connection (027's ClientConnection) handing out the connected web as the page holds it.</summary>
     Public Class WebConnection

@@ -25,7 +25,7 @@ Public Class RecordSearchForm
     Private selectedFieldValue As String = String.Empty
     Private selectedEncodedKey As String = String.Empty
 
-    Public Sub New(ByVal serializedDocumentId As String, ByVal connector As __n8831e52a606fea458d2c00e5.SiteConnector, ByVal fieldMap As RemoteSiteModel.FieldMapping)
+    Public Sub New(ByVal serializedDocumentId As String, ByVal connector As RemoteConnection.SiteConnector, ByVal fieldMap As RemoteSiteModel.FieldMapping)
         InitializeComponent()
         ' The count label stays hidden until a search has run.
         MatchedRecordLabel.Visible = False

@@ -24,7 +24,7 @@ Public Class DestinationSitePage
     ''' </summary>
     Dim retryConnect As Integer = 0
     Dim siteSupported As Boolean = False
-    Dim connection As __n8831e52a606fea458d2c00e5.WebConnection
+    Dim connection As RemoteConnection.WebConnection
 #End Region
 
 #Region "Constructor"
@@ -374,7 +374,7 @@ Public Class DestinationSitePage
                     Me.remoteSite = Nothing
                 End If
 
-                connection = New __n8831e52a606fea458d2c00e5.WebConnection(Me.credentials, ExportTaskViews.ap.acp, Me.settings.DestinationSite.Provider, Nothing)
+                connection = New RemoteConnection.WebConnection(Me.credentials, ExportTaskViews.ap.acp, Me.settings.DestinationSite.Provider, Nothing)
                 connection.UseClientObjectModel(Me.settings.DestinationSite.UseCsomApi)
                 Me.remoteSite = connection.ConnectToWeb(siteUrl, "")
                 ' The URL reported by the server replaces the stored URL. ConnectToSite also puts

@@ -1023,7 +1023,7 @@ namespace ListUpdaterEngine
         /// This method is used to get the document url
         /// </summary>
         /// <param name="exportObject">exportObject</param>
-        private void GetDocUrl(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb exportObject)
+        private void GetDocUrl(RemoteConnection.__n9d3725be7786878e408922eb exportObject)
         {
             if(exportObject != null)
             {

@@ -225,7 +225,7 @@ namespace ListUpdaterEngine
 
         private bool bav { get { return false; } }
 
-        private RemoteSiteModel.SiteList wcqjtZ(string fileName, __n8831e52a606fea458d2c00e5.WebConnection connection, ref string errormessage)
+        private RemoteSiteModel.SiteList wcqjtZ(string fileName, RemoteConnection.WebConnection connection, ref string errormessage)
         {
             RemoteSiteModel.ConnectedSiteInfo reader = null;
             RemoteSiteModel.SiteList document = null;

@@ -692,7 +692,7 @@ namespace ListUpdaterEngine
                             TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
                             eaBt();
 
-                            gm = new __n8831e52a606fea458d2c00e5.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
+                            gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
                             gm.UseClientObjectModel(gn.DestinationSite.UseCsomApi);
                             gr = wcqjtZ(gk, gm, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb

@@ -461,7 +461,7 @@ namespace ListUpdaterEngine
                                 // A new request context is built for each site change. It is told
                                 // whether to use the client object model API before the site is
                                 // opened.
-                                gk = new __n8831e52a606fea458d2c00e5.WebConnection(
+                                gk = new RemoteConnection.WebConnection(
                                     cq
                                     , cr(), IpjYiZ 
                                     , gl.DestinationSite.Provider, null);

@@ -434,7 +434,7 @@ namespace ListUpdaterEngine
         /// Dispatches on the exact runtime type. GetType equality does not match derived types. An
         /// item of any other type is left unchanged, and outputValue stays null.
         /// </summary>
-        private void SetFieldValue(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
+        private void SetFieldValue(RemoteConnection.__n9d3725be7786878e408922eb item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             outputValue = null;
             try

@@ -753,7 +753,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Sets the location and the name of the given item for use in columns and rule evaluation. 
         /// </summary>
-        private void ls(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb e)
+        private void ls(RemoteConnection.__n9d3725be7786878e408922eb e)
         {
             if (e != null)
             {

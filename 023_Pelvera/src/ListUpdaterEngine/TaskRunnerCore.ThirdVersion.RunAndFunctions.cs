@@ -153,7 +153,7 @@ namespace ListUpdaterEngine
         /// it also sets the list's batch size and builds the list reader. Returns null on any
         /// failure, with the SOAP detail or message kept in ResultRemarks.
         /// </summary>
-        private RemoteSiteModel.SiteList GetListObject(string listUrl, __n8831e52a606fea458d2c00e5.WebConnection processor, SharePointEnvironment environment)
+        private RemoteSiteModel.SiteList GetListObject(string listUrl, RemoteConnection.WebConnection processor, SharePointEnvironment environment)
         {
             RemoteSiteModel.ConnectedSiteInfo site = null;
             RemoteSiteModel.SiteList listObject = null;

@@ -1,6 +1,6 @@
 namespace ListUpdaterEngine {
     public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct {
-        internal string ie(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb listItem, RemoteSiteModel.RemoteListField field, string value, out string termValue) {
+        internal string ie(RemoteConnection.__n9d3725be7786878e408922eb listItem, RemoteSiteModel.RemoteListField field, string value, out string termValue) {
             // This value is only a placeholder. Both taxonomy branches overwrite it from the field
             // before any lookup.
             int lcid = 100;

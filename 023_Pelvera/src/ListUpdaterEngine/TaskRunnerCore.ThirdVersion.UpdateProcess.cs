@@ -11,7 +11,7 @@ using Pelvera.Windows.Application;
 using LogAccess;
 using __n69dfa637ed187d595d4ec424;
 using __n7c39e98d38fce0853e82c4d1;
-using __n8831e52a606fea458d2c00e5;
+using RemoteConnection;
 using __n974c715118d440903e19d2c3;
 using __n996edcd1924174a0acd96828;
 using RemoteSiteModel;

@@ -380,7 +380,7 @@ namespace App.Importing
 			CallContext spCtxObject = null;
 			ItemInfo errorLog = null;
 			SyncRequest retCtxObject = null;
-			__n8831e52a606fea458d2c00e5.DocumentItem currentMigObject = null;
+			RemoteConnection.DocumentItem currentMigObject = null;
 			try
 			{
 				spCtxObject = context;
@@ -601,7 +601,7 @@ namespace App.Importing
 		/// end set in a fixed order: can-continue first, then cancellation, then the evaluation
 		/// limit.
 		/// </summary>
-		private bool ProcessEntry(__n8831e52a606fea458d2c00e5.DocumentItem entry, int itemId, Dictionary<string, object> itemProps, string prefix, FolderOption folderOption)
+		private bool ProcessEntry(RemoteConnection.DocumentItem entry, int itemId, Dictionary<string, object> itemProps, string prefix, FolderOption folderOption)
 		{
 			RemoteSiteModel.ContentFile webObj = null;
 			RemoteSiteModel.ContentItem lstObj = null;

@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 //// Getting the service from server
-                sapWrapper = new __n8831e52a606fea458d2c00e5.WebConnection(serverName, GetPassword(), allScopes.SourceSite.Provider, connectionOptions);
+                sapWrapper = new RemoteConnection.WebConnection(serverName, GetPassword(), allScopes.SourceSite.Provider, connectionOptions);
                 string siteError = string.Empty;
                 siteConnection = sapWrapper.ConnectToWeb(siteUrl, ref siteError);
 

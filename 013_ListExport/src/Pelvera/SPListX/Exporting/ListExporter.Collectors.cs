@@ -3,7 +3,7 @@ namespace Pelvera.SPListX.Exporting
     using BtMNGZ;
     using b = BtMNGZ.ar;
     using __nb4d7df16034c50d179745818;
-    using __n8831e52a606fea458d2c00e5;
+    using RemoteConnection;
     using LogAccess;
     using RemoteSiteModel;
     using TextUtilities;

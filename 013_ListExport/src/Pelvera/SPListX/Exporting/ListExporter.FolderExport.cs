@@ -494,7 +494,7 @@ namespace Pelvera.SPListX.Exporting {
                                     jh = permissionTask.Result;
                                 }
                                 if (hw.Metadata.CreateMetadataFile) {
-                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.__n90d944290d5a871ef9c998ce(), closure.folder.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
+                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.__n90d944290d5a871ef9c998ce(), closure.folder.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (RemoteConnection.__n9d3725be7786878e408922eb)null);
                                 }
                                 po(closure.folder.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
                             }

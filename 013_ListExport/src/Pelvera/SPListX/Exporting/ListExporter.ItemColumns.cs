@@ -1,7 +1,7 @@
 using LogAccess;
 using __na963f81adc3205f5338c655e;
 using RemoteSiteModel;
-using __n8831e52a606fea458d2c00e5;
+using RemoteConnection;
 using Microsoft.SharePoint.Client;
 using System;
 using System.Collections;

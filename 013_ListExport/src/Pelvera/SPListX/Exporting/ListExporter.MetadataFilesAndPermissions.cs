@@ -17,7 +17,7 @@ namespace Pelvera.SPListX.Exporting
         /// text is left in ResultRemarks. objectType is reset first, so a caller that receives null still
         /// sees the reset value and not one left over from a previous call.
         /// </summary>
-        private object WLqt4Z(string url, __n8831e52a606fea458d2c00e5.WebConnection session, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType)
+        private object WLqt4Z(string url, RemoteConnection.WebConnection session, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType)
         {
             object remoteObject = null;
             try

@@ -355,7 +355,7 @@ namespace Pelvera.SPListX.Exporting
             /// </summary>
             ///
             /// <param name="itemResult"> The item result.</param>
-            public void Export(__n8831e52a606fea458d2c00e5.__nd9172e51a80f0712c934a77b itemResult)
+            public void Export(RemoteConnection.__nd9172e51a80f0712c934a77b itemResult)
             {
                 // Items flagged this way are skipped before any bookkeeping. The same check is
                 // repeated after the first-item setup and the continue check.
@@ -382,7 +382,7 @@ namespace Pelvera.SPListX.Exporting
                         // InvalidCastException is raised, which the outer catch logs, so the item
                         // is not exported.
                         tx.bqo
-                            = ((__n8831e52a606fea458d2c00e5.__nac89c6f4c3baaaebcfa10cd7)itemResult)
+                            = ((RemoteConnection.__nac89c6f4c3baaaebcfa10cd7)itemResult)
                               .__nf39aa3e85a3b7f8f08a00fcd();
 
                         tx.bqp = ty++;
@@ -605,8 +605,8 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private partial class ag : __nb4d7df16034c50d179745818.IIPHnZ, __n8831e52a606fea458d2c00e5.dgJFgZ,
-                           __n8831e52a606fea458d2c00e5.__nf0dd661e32956137fd58a1ea, __n8831e52a606fea458d2c00e5.weXdf
+        private partial class ag : __nb4d7df16034c50d179745818.IIPHnZ, RemoteConnection.dgJFgZ,
+                           RemoteConnection.__nf0dd661e32956137fd58a1ea, RemoteConnection.weXdf
         {
             internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.TT5nA query,
                         Pelvera.SharePoint.Remoting.Search.SearchServiceType serviceType)
@@ -656,7 +656,7 @@ namespace Pelvera.SPListX.Exporting
             ///
             /// <param name="result"> The result.</param>
             public void OnCollect(
-                __n8831e52a606fea458d2c00e5.__nac89c6f4c3baaaebcfa10cd7 result)
+                RemoteConnection.__nac89c6f4c3baaaebcfa10cd7 result)
             {
                 // The start time is logged before the cast, so the entry is written even when the
                 // cast below fails.

@@ -10,7 +10,7 @@ using System.IO;
 using System.Globalization;
 using __na963f81adc3205f5338c655e;
 using Logger = LogAccess.ErrorLogAccess;
-using VersionSelector = __n8831e52a606fea458d2c00e5.WebConnection;
+using VersionSelector = RemoteConnection.WebConnection;
 
 namespace Pelvera.SPListX.Exporting
 {

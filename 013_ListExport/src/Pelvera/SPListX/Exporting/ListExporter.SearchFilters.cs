@@ -394,7 +394,7 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                this.hv = new __n8831e52a606fea458d2c00e5.WebConnection(gf, gi(), gh, hw.SourceSite.Provider, OVau3Z);
+                this.hv = new RemoteConnection.WebConnection(gf, gi(), gh, hw.SourceSite.Provider, OVau3Z);
                 this.hv.SetConnectionType(ConnectionType.COM);
                 System.String errorMsg = String.Empty;
                 jw = hv.ConnectToWeb(webUrl, ref errorMsg, null);

@@ -622,7 +622,7 @@ namespace Pelvera.SPListX.Exporting
         /// does it fall back to the request manager's own lookup. On error it returns null and
         /// records the reason in ResultRemarks.
         /// </summary>
-        private object GetRequestObject(String ListUrl, __n8831e52a606fea458d2c00e5.WebConnection requestManager, ref RemoteObjectType objectType)
+        private object GetRequestObject(String ListUrl, RemoteConnection.WebConnection requestManager, ref RemoteObjectType objectType)
         {
             object requestObject = null;
             try

@@ -8,7 +8,7 @@ namespace Pelvera.SPListX.Exporting
 	using Pelvera.SPListX.Exporting;
 	using LogAccess;
 	using RemoteSiteModel;
-	using __n8831e52a606fea458d2c00e5;
+	using RemoteConnection;
 	using Pelvera.SPListX.Exporting.ProcessManagement;
 	using System.Data;
 	using System.IO;
