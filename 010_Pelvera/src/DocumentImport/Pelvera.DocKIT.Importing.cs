@@ -267,7 +267,7 @@ namespace DocumentImport
 					{
 						if (!list.__n51b0e44f0f36780eba9f2d55())
 						{
-							item = this.resultStream.r0cFN(list.Vr9RTZ(), list.__n8de5f258ea26856270be522a());
+							item = this.resultStream.r0cFN(list.Vr9RTZ(), list.GetResultListId());
 						
 							if (item.ObjectExists())
 							{
@@ -451,7 +451,7 @@ namespace DocumentImport
 						{
 							if (list.__n51b0e44f0f36780eba9f2d55())
 							{
-								item = resultStream.__n605f9407d1c0af6311c4b237(list.Vr9RTZ(), list.__n8de5f258ea26856270be522a());
+								item = resultStream.__n605f9407d1c0af6311c4b237(list.Vr9RTZ(), list.GetResultListId());
 					
 								if (item.ObjectExists())
 								{

@@ -114,7 +114,7 @@ namespace ExportModel
         public string Vr9RTZ() { return Path; }
         public string yOvfbZ() { return Url; }
         public string GetListId() { return ListId; }
-        public string __n8de5f258ea26856270be522a() { return ListId; }
+        public string GetResultListId() { return ListId; }
         public string GetItemId() { return ItemId; }
         public string __nf457fafc7f1021add2ce0ef8() { return ItemId; }
         public IDictionary GetFieldValues() { return FieldValues; }

@@ -957,15 +957,15 @@ namespace ListExport
                 // The request type follows the traverser setting. It is what is used to throttle
                 // the request manager when buffering is off.
                 RequestType requestType = this.xp.ExportSettings.UseCacheBasedTraverser ? RequestType.CacheBasedItems : RequestType.AddPresetFields;
-                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.М(), itemResult.__n8de5f258ea26856270be522a());
+                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.М(), itemResult.GetResultListId());
                 // A result flagged this way is recorded as an error item and gets no file export.
                 // The run carries on unless buffering is off, in which case the requests are
                 // throttled and the method returns.
                 if (itemResult.__n83be6f4b1570971df1679649())
                 {
-                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Н(), itemResult.__n8de5f258ea26856270be522a());
-                    xp.ListRootUrl = itemResult.__n8de5f258ea26856270be522a();
-                    xp.hj = itemResult.__n8de5f258ea26856270be522a();
+                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Н(), itemResult.GetResultListId());
+                    xp.ListRootUrl = itemResult.GetResultListId();
+                    xp.hj = itemResult.GetResultListId();
                     xp.hv = string.Empty;
                     xp.yNelrZ = itemResult.zlo9I();
                     xp.hn = ExportStrings.Ί();       // metadata column mapped file error...
@@ -973,7 +973,7 @@ namespace ListExport
                     xp.WriteItemSummary();
                     if (!xp.IsBufferingEnabled)
                     {
-                        ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.__n8de5f258ea26856270be522a());
+                        ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.GetResultListId());
                         // already enough data got collected. delay the overall process to give sometime for printing already generated data
                         xp.ppyWz.RequestManager.ZYKeJ(requestType);
                         return;
@@ -981,7 +981,7 @@ namespace ListExport
                 }
                 else
                 {
-                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.П(), itemResult.__n8de5f258ea26856270be522a());
+                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.П(), itemResult.GetResultListId());
                     try
                     {
                         succeeded = true;
@@ -989,7 +989,7 @@ namespace ListExport
                         // CompletedWeight to 0 and xq to 1, so the block never runs again.
                         if (xq == 0)
                         {
-                            ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Р(), itemResult.__n8de5f258ea26856270be522a());
+                            ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Р(), itemResult.GetResultListId());
                             // update progress value
                             xp.CompletedWeight = 0;
 
@@ -1003,7 +1003,7 @@ namespace ListExport
                         // verify if enough data collection requirements has been achieved
                         if (!xp.IsBufferingEnabled)
                         {
-                            ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.__n8de5f258ea26856270be522a());
+                            ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.GetResultListId());
                             // already enough data got collected
                             xp.ppyWz.RequestManager.ZYKeJ(requestType);
                             return;
@@ -1014,7 +1014,7 @@ namespace ListExport
                             try
                             {
                                 xp.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
-                                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.С(), itemResult.__n8de5f258ea26856270be522a());
+                                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.С(), itemResult.GetResultListId());
                                 // Servers older than 2010 deliver the item as an XmlNode. Newer
                                 // servers deliver separate fields and a property dictionary.
                                 if ((int)ExportConfig.GetWeb().GetObjectVersion().GetServerFamily() < (int)ServerVersion.SPServerVersion2010)
@@ -1023,16 +1023,16 @@ namespace ListExport
                                 }
                                 else
                                 {
-                                    exportItem = ExportConfig.r0cFN(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
+                                    exportItem = ExportConfig.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
                                 }
 
 
-                                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Т(), itemResult.__n8de5f258ea26856270be522a());
+                                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Т(), itemResult.GetResultListId());
                                 // Only items that pass this check are exported; the others are
                                 // just logged.
                                 if (exportItem.ObjectExists())
                                 {
-                                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.У(), itemResult.__n8de5f258ea26856270be522a());
+                                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.У(), itemResult.GetResultListId());
 
                                     // _isFileEntry is set from _isFolderEntry for this item.
                                     if (xp._isFolderEntry)
@@ -1060,7 +1060,7 @@ namespace ListExport
                                 else
                                 {
                                     // no data to export to file system
-                                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Ч(), itemResult.__n8de5f258ea26856270be522a());
+                                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Ч(), itemResult.GetResultListId());
                                 }
                             }
                             catch (Exception ex)
@@ -1102,7 +1102,7 @@ namespace ListExport
                         ExportLogger.GetLogger().WriteToLog(ExportStrings.bxd(), ExportStrings.Ш(), ex.Message);
                     }
                 }
-                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Щ(), itemResult.__n8de5f258ea26856270be522a());
+                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Щ(), itemResult.GetResultListId());
             }
         }
     }

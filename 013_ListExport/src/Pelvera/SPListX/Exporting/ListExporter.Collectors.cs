@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // A false return counts as one more failure on mr.azs and triggers
                             // mr.Lrplb().
-                            if (!mr.mBsTm(collectResult.__n8de5f258ea26856270be522a(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, yfvVX,
+                            if (!mr.mBsTm(collectResult.GetResultListId(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, yfvVX,
                                 new i(message)))
                             {
                                 mr.azs += 1;

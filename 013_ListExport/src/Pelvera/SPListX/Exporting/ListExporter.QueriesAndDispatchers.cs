@@ -439,7 +439,7 @@ namespace Pelvera.SPListX.Exporting
                                 = tx.currentList
                                     .__nfa66ca5b2f4facc246ff30ee(
                                         itemResult.Vr9RTZ(),
-                                        itemResult.__n8de5f258ea26856270be522a(),
+                                        itemResult.GetResultListId(),
                                         itemResult.__nf457fafc7f1021add2ce0ef8(),
                                         (Dictionary<string, object>)itemResult
                                             .__n314288376d006b03f9e8c2b5(),

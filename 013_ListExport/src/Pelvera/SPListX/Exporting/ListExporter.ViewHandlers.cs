@@ -182,7 +182,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							listItem = currentList.r0cFN(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
+							listItem = currentList.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
 						}
 						if (listItem.ObjectExists())
 						{
@@ -558,7 +558,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							foldeListItemr = currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
+							foldeListItemr = currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
 						}
 						if (null != foldeListItemr && foldeListItemr.ObjectExists())
 						{
@@ -572,7 +572,7 @@ namespace Pelvera.SPListX.Exporting
 
 							// When mBsTm returns false, bqp is increased here so the processed
 							// count still moves on.
-							if (!tj.mBsTm(itemResult.__n8de5f258ea26856270be522a(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, yfvVX, new ah(currentENodePath)))
+							if (!tj.mBsTm(itemResult.GetResultListId(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, yfvVX, new ah(currentENodePath)))
 							{
 								tj.bqp++;
 								tj.Lrplb();
