@@ -116,7 +116,7 @@ namespace ExportModel
         public string GetListId() { return ListId; }
         public string GetResultListId() { return ListId; }
         public string GetItemId() { return ItemId; }
-        public string __nf457fafc7f1021add2ce0ef8() { return ItemId; }
+        public string GetResultItemId() { return ItemId; }
         public IDictionary GetFieldValues() { return FieldValues; }
         /// <summary>The item's level in the folder tree.</summary>
         public string zlo9I() { return Level.ToString(System.Globalization.CultureInfo.InvariantCulture); }

@@ -1023,7 +1023,7 @@ namespace ListExport
                                 }
                                 else
                                 {
-                                    exportItem = ExportConfig.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
+                                    exportItem = ExportConfig.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
                                 }
 
 
@@ -1048,9 +1048,9 @@ namespace ListExport
                                     string UserDefinedFolderPath = string.Empty;
                                     // The user-defined folder is optional. It stays empty when the
                                     // field dictionary has no matching key.
-                                    if (itemResult.__nf457fafc7f1021add2ce0ef8().ContainsKey(ExportStrings.Ф()))
+                                    if (itemResult.GetResultItemId().ContainsKey(ExportStrings.Ф()))
                                     {
-                                        UserDefinedFolderPath = itemResult.__nf457fafc7f1021add2ce0ef8()[ExportStrings.Ф()].ToString();
+                                        UserDefinedFolderPath = itemResult.GetResultItemId()[ExportStrings.Ф()].ToString();
                                     }
                                     #endregion
                                     this._ItemID = itemResult.zlo9I();

@@ -440,7 +440,7 @@ namespace Pelvera.SPListX.Exporting
                                     .__nfa66ca5b2f4facc246ff30ee(
                                         itemResult.Vr9RTZ(),
                                         itemResult.GetResultListId(),
-                                        itemResult.__nf457fafc7f1021add2ce0ef8(),
+                                        itemResult.GetResultItemId(),
                                         (Dictionary<string, object>)itemResult
                                             .__n314288376d006b03f9e8c2b5(),
                                         int.Parse(
