@@ -121,7 +121,7 @@ namespace ExportModel
         /// <summary>The item's level in the folder tree.</summary>
         public string zlo9I() { return Level.ToString(System.Globalization.CultureInfo.InvariantCulture); }
         public int Level { get; set; }
-        public IDictionary __n314288376d006b03f9e8c2b5() { return FieldValues; }
+        public IDictionary GetResultFieldValues() { return FieldValues; }
         public XmlElement GetItemElement() { return ItemElement; }
         public object GetRawData() { return ItemElement; }
         public bool __n51b0e44f0f36780eba9f2d55() { return IsFolder; }

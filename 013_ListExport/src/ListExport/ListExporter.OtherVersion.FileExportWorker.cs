@@ -1023,7 +1023,7 @@ namespace ListExport
                                 }
                                 else
                                 {
-                                    exportItem = ExportConfig.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
+                                    exportItem = ExportConfig.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
                                 }
 
 

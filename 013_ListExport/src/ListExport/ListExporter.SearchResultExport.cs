@@ -578,7 +578,7 @@ namespace ListExport
                         }
                         else
                         {
-                            csomItem = this.pk.currentList.__nfa66ca5b2f4facc246ff30ee(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
+                            csomItem = this.pk.currentList.__nfa66ca5b2f4facc246ff30ee(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
                         }
 
                         if (csomItem != null)
@@ -831,7 +831,7 @@ namespace ListExport
                         }
                         else
                         {
-                            csomItem = this.currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
+                            csomItem = this.currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
                         }
 
                         // Only items that pass the check are counted in GfrrfZ and exported. Any

@@ -442,7 +442,7 @@ namespace Pelvera.SPListX.Exporting
                                         itemResult.GetResultListId(),
                                         itemResult.GetResultItemId(),
                                         (Dictionary<string, object>)itemResult
-                                            .__n314288376d006b03f9e8c2b5(),
+                                            .GetResultFieldValues(),
                                         int.Parse(
                                             itemResult.zlo9I(),
                                             CultureInfo.InvariantCulture

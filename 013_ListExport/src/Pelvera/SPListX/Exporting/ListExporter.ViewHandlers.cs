@@ -182,7 +182,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							listItem = currentList.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.__n314288376d006b03f9e8c2b5());
+							listItem = currentList.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
 						}
 						if (listItem.ObjectExists())
 						{
@@ -558,7 +558,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							foldeListItemr = currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.__n314288376d006b03f9e8c2b5());
+							foldeListItemr = currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
 						}
 						if (null != foldeListItemr && foldeListItemr.ObjectExists())
 						{
