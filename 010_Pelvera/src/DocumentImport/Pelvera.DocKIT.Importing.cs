@@ -265,7 +265,7 @@ namespace DocumentImport
 					
 					try
 					{
-						if (!list.__n51b0e44f0f36780eba9f2d55())
+						if (!list.IsFolderResult())
 						{
 							item = this.resultStream.r0cFN(list.Vr9RTZ(), list.GetResultListId());
 						
@@ -424,7 +424,7 @@ namespace DocumentImport
 
 				// Proceeds only when this check is true. FolderUploadRequest.OnCollect proceeds
 				// only when it is false.
-				if (list.__n51b0e44f0f36780eba9f2d55())
+				if (list.IsFolderResult())
 				{
 					try
 					{
@@ -449,7 +449,7 @@ namespace DocumentImport
 						item = null;
 						try
 						{
-							if (list.__n51b0e44f0f36780eba9f2d55())
+							if (list.IsFolderResult())
 							{
 								item = resultStream.__n605f9407d1c0af6311c4b237(list.Vr9RTZ(), list.GetResultListId());
 					

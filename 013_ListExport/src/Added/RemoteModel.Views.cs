@@ -124,7 +124,7 @@ namespace ExportModel
         public IDictionary GetResultFieldValues() { return FieldValues; }
         public XmlElement GetItemElement() { return ItemElement; }
         public object GetRawData() { return ItemElement; }
-        public bool __n51b0e44f0f36780eba9f2d55() { return IsFolder; }
+        public bool IsFolderResult() { return IsFolder; }
     }
 
     /// <summary>The first result of a request: it carries the number of items the request will collect.</summary>

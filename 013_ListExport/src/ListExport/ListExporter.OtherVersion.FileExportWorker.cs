@@ -947,7 +947,7 @@ namespace ListExport
             public void Export(IItemResult itemResult)
             {
                 // verify if it is the end-of-file marker. nothing needs to be done..
-                if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                if (itemResult.IsFolderResult())
                 {
                     return;
                 }

@@ -536,7 +536,7 @@ namespace ListExport
             /// </summary>
             public void Export(ExportModel.ExportItemResult itemResult)
             {
-                if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                if (itemResult.IsFolderResult())
                     return;
                 bool succeeded = true;
                 try
@@ -561,7 +561,7 @@ namespace ListExport
                         return;
                     }
 
-                    if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                    if (itemResult.IsFolderResult())
                         return;
 
                     System.IO.Path.Combine(this.pj, itemResult.Vr9RTZ());
@@ -816,7 +816,7 @@ namespace ListExport
                     }
 
 
-                    if (!itemResult.__n51b0e44f0f36780eba9f2d55())
+                    if (!itemResult.IsFolderResult())
                         return;
 
                     System.IO.Path.Combine(this.pp, itemResult.Vr9RTZ());

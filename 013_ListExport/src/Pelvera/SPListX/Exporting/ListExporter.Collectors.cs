@@ -332,7 +332,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     // Results for which this flag is true are skipped here; class k returns on the
                     // opposite value, so it handles only those results.
-                    if (collectResult.__n51b0e44f0f36780eba9f2d55())
+                    if (collectResult.IsFolderResult())
                     {
                         return;
                     }
@@ -677,7 +677,7 @@ namespace Pelvera.SPListX.Exporting
                         mr.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_BINARY);
                         return;
                     }
-                    if (!collectResult.__n51b0e44f0f36780eba9f2d55())
+                    if (!collectResult.IsFolderResult())
                     {
                         return;
                     }
@@ -1131,7 +1131,7 @@ namespace Pelvera.SPListX.Exporting
                         ne.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
                         return;
                     }
-                    if (collectResult.__n51b0e44f0f36780eba9f2d55())
+                    if (collectResult.IsFolderResult())
                     {
                         return;
                     }

@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // Items flagged this way are skipped before any bookkeeping. The same check is
                 // repeated after the first-item setup and the continue check.
-                if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                if (itemResult.IsFolderResult())
                 {
                     return;
                 }
@@ -397,7 +397,7 @@ namespace Pelvera.SPListX.Exporting
                         return;
                     }
 
-                    if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                    if (itemResult.IsFolderResult())
                     {
                         return;
                     }

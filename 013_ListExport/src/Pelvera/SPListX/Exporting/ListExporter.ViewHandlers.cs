@@ -144,7 +144,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// This handler returns at once for items the check flags, which the folder handler
 				// keeps instead.
-				if (itemResult.__n51b0e44f0f36780eba9f2d55())
+				if (itemResult.IsFolderResult())
 				{
 					return;
 				}
@@ -544,7 +544,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 					// Only items that pass this check are folders worth exporting; all others are
 					// skipped.
-					if (!itemResult.__n51b0e44f0f36780eba9f2d55())
+					if (!itemResult.IsFolderResult())
 					{
 						return;
 					}
