@@ -596,7 +596,7 @@ namespace ListExport
                     }
                     Author = lstProperty.__na9ab47c819acd40444456dc7();
                     ModifiedBy = lstProperty.__n4c7869d08b6753c8fb8f4e0c();
-                    ItemNumber = lstProperty.__naca6d4e37debfe7d592652fd();
+                    ItemNumber = lstProperty.GetObjectSize();
                     ParentItemId = lstProperty.GetList().BYp5WZ();
                     ListId = lstProperty.GetList().GetListTemplateId().ToString();
                     WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();

@@ -28,7 +28,7 @@ namespace ExportApi
 
         public string GetItemName() => Target.Name;
 
-        public Task<long> __naca6d4e37debfe7d592652fd() => Target.Size;
+        public Task<long> GetObjectSize() => Target.Size;
 
         public bool SupportsFeature(FeatureSupported feature) => Target.HasSupport((SPAttachmentCache.FeatureSupported)feature);
 
@@ -51,7 +51,7 @@ namespace ExportApi
         /// <summary>The file the version belongs to.</summary>
         public ExportFile GetContainingFile() => new ExportFile(Target.ContainingItem);
 
-        public long __naca6d4e37debfe7d592652fd() => Target.Size;
+        public long GetObjectSize() => Target.Size;
 
         /// <summary>The version's address.</summary>
         public string GetVersionUrl() => Target.VersionUrl;
@@ -89,7 +89,7 @@ namespace ExportApi
 
         public Task<string> GetItemName() => Target.Name;
 
-        public Task<long> __naca6d4e37debfe7d592652fd() => Target.Size;
+        public Task<long> GetObjectSize() => Target.Size;
 
         public Task<Guid> GetUniqueIdAsync() => Target.UniqueId;
 

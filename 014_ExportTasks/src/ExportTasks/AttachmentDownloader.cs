@@ -84,7 +84,7 @@ namespace ExportTasks
                 // Builds the address the HTTP route requests from the library path and the
                 // server-relative path.
                 _FilePath = Converters.TextConverter.BuildKey(new Uri(libraryPath), serverRelativePath);
-                _FileSize = await _Attachment.__naca6d4e37debfe7d592652fd();
+                _FileSize = await _Attachment.GetObjectSize();
 
                 _HyperActionRow.ByteCount = _FileSize;
                 _TotalFileSize = _HyperActionRow.ByteCount;

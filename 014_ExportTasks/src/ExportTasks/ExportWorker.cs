@@ -51,7 +51,7 @@ namespace ExportTasks
                     // Byte and item totals are added before any version filter runs, so they count
                     // every version looked at, including ones skipped later. Interlocked is used
                     // because these counters live on shared task and session objects.
-                    fileStatistics.ByteCount = currentVersion.__naca6d4e37debfe7d592652fd();
+                    fileStatistics.ByteCount = currentVersion.GetObjectSize();
                     Interlocked.Add(ref task.ExportSettings.ItemDataRecord.TotalSize, fileStatistics.ByteCount);
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
                     Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
@@ -399,8 +399,8 @@ namespace ExportTasks
                         {
                             Interlocked.Increment(ref task.Session.TransferTally.AttemptTally);
                             Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.RowCount);
-                            Interlocked.Add(ref task.ExportSettings.ItemDataRecord.ExportedSize, currentVersion.__naca6d4e37debfe7d592652fd());
-                            Interlocked.Add(ref task.Session.TransferTally.TotalByteCount, currentVersion.__naca6d4e37debfe7d592652fd());
+                            Interlocked.Add(ref task.ExportSettings.ItemDataRecord.ExportedSize, currentVersion.GetObjectSize());
+                            Interlocked.Add(ref task.Session.TransferTally.TotalByteCount, currentVersion.GetObjectSize());
                             fileStatistics.Author = targetPath;
                             task.HasVersions = true;
                             if (!task.Session.csg)

@@ -494,7 +494,7 @@ namespace ListUpdaterEngine {
             eu = string.Empty;
             try {
                 if (file.ObjectExists()) {
-                    eh = file.__naca6d4e37debfe7d592652fd();
+                    eh = file.GetObjectSize();
                     createdDate = file.GetTimeCreated();
                     ei = file.GetTimeModified();
                     ew = file.RpBinZ();

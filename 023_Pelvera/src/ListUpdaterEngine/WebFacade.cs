@@ -956,7 +956,7 @@ namespace ListUpdaterEngine
 
                 _retValue = colItem.SaveMetadata();
                 _UpdateSuccessMsg = colItem.GetObjectVersion().ToString();
-                _exceptionMsg = colItem.__naca6d4e37debfe7d592652fd().ToString();
+                _exceptionMsg = colItem.GetObjectSize().ToString();
             }
             catch (Exception _ex)
             {

@@ -803,7 +803,7 @@ namespace App.Importing
 					startProStat += clearMsg;
 					webObj.ResetStatus();
 					// The size is converted to a long before being passed to BytesToKilobytes.
-					errorLog.Weight = BytesToKilobytes(Convert.ToInt64(webObj.__naca6d4e37debfe7d592652fd()));
+					errorLog.Weight = BytesToKilobytes(Convert.ToInt64(webObj.GetObjectSize()));
 					errorLog.Status = webObj.GetObjectVersion().ToString();
 					errorLog.Tag = reportMsg;
 					errorLog.Category = startProStat;

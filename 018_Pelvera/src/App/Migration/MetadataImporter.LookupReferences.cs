@@ -492,7 +492,7 @@ namespace App.Migration
 
                     // A stream is opened only when this check is false. When it is true, strm
                     // stays null and callers treat the file as unreadable.
-                    lbIsWfConfigFile = ve(xpFile.__naca6d4e37debfe7d592652fd()) > dvw && !gnRTuZ;
+                    lbIsWfConfigFile = ve(xpFile.GetObjectSize()) > dvw && !gnRTuZ;
 
                     isfileSizeLargerthan80k = !lbIsWfConfigFile;
 

@@ -53,8 +53,8 @@ namespace App.Migration
                         // branch.
                         isMajorVersion = documentFile.GetObjectVersion().Minor == 0;
                         SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && isMajorVersion;
-                        itemSize = ve(documentFile.__naca6d4e37debfe7d592652fd());
-                        wPSmDZ = documentFile.__naca6d4e37debfe7d592652fd();
+                        itemSize = ve(documentFile.GetObjectSize());
+                        wPSmDZ = documentFile.GetObjectSize();
                         itemStatus = documentFile.__n53024a1aa48d930a7d22293a();
                         itemCreated = documentFile.GetTimeCreated();
                         itemModified = documentFile.GetTimeModified();
@@ -100,8 +100,8 @@ namespace App.Migration
                         eh = listItem.GetObjectId().ToString();
                         isMajorVersion = listItem.GetObjectId().Minor == 0;
                         SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && isMajorVersion;
-                        itemSize = ve(listItem.__naca6d4e37debfe7d592652fd());
-                        wPSmDZ = listItem.__naca6d4e37debfe7d592652fd();
+                        itemSize = ve(listItem.GetObjectSize());
+                        wPSmDZ = listItem.GetObjectSize();
                         itemStatus = listItem.__n53024a1aa48d930a7d22293a();
                         itemCreated = listItem.zer9I().GetTimeCreated();
                         itemModified = listItem.GetCreated();

@@ -53,7 +53,7 @@ namespace Pelvera.SPListX.Exporting
 
                     createdByName = listMetadataDocument.__na9ab47c819acd40444456dc7();
                     modifiedByName = listMetadataDocument.__n4c7869d08b6753c8fb8f4e0c();
-                    fileSize = listMetadataDocument.__naca6d4e37debfe7d592652fd();
+                    fileSize = listMetadataDocument.GetObjectSize();
                     listTitle = listMetadataDocument.GetList().BYp5WZ();
                     listTemplateId =
                         listMetadataDocument.GetList().GetListTemplateId().ToString();

@@ -111,7 +111,7 @@ namespace Pelvera.SPListX.Exporting
                             ld = bg.aek();
                             la = System.DateTime.Now;
                             kv = "";
-                            lt = ot(file.__naca6d4e37debfe7d592652fd());
+                            lt = ot(file.GetObjectSize());
                             
                             versionKey = "";
 
@@ -252,7 +252,7 @@ namespace Pelvera.SPListX.Exporting
                                                           ql(-1, version.GetObjectId(), version.GetCreated()))
                                                     {
                                                         ld = version.GetObjectId().ToString();
-                                                        jc = ot(version.__naca6d4e37debfe7d592652fd());
+                                                        jc = ot(version.GetObjectSize());
                                                         lc = jc.ToString();
 
                                                         // Counts and sizes are raised only for versions that
@@ -306,10 +306,10 @@ namespace Pelvera.SPListX.Exporting
                                                                 isWritten = writer.WriteStream(packagePath, version, out isWritten, createdDate, modifiedDate);
                                                             }
 
-                                                            E0Sjd += (ulong)file.__naca6d4e37debfe7d592652fd();
+                                                            E0Sjd += (ulong)file.GetObjectSize();
                                                             
                                                             if (isWritten)
-                                                                jf += version.__naca6d4e37debfe7d592652fd();
+                                                                jf += version.GetObjectSize();
                                                         }
 
 
@@ -457,10 +457,10 @@ namespace Pelvera.SPListX.Exporting
                                                     }
 
 
-                                                    E0Sjd += (ulong)file.__naca6d4e37debfe7d592652fd();
+                                                    E0Sjd += (ulong)file.GetObjectSize();
 
                                                     if (isWritten)
-                                                        jf += file.__naca6d4e37debfe7d592652fd();
+                                                        jf += file.GetObjectSize();
                                                 }
 
 
@@ -1130,7 +1130,7 @@ namespace Pelvera.SPListX.Exporting
 
 
                         
-                                E0Sjd += (ulong)attachment.__naca6d4e37debfe7d592652fd();
+                                E0Sjd += (ulong)attachment.GetObjectSize();
                                 
 
                                 if (isWritten)

@@ -342,7 +342,7 @@ namespace Pelvera.SPListX.Exporting
 						fileURL = streamVersionExport.GetObjectUrl();
 						dq = fileName;
 						dz = streamVersionExport.GetObjectId().ToString();
-						ge = mq(streamVersionExport.__naca6d4e37debfe7d592652fd());
+						ge = mq(streamVersionExport.GetObjectSize());
 						dy = ge.ToString();
 
 						createdDate = streamVersionExport.zer9I().GetTimeCreated();

@@ -65,7 +65,7 @@ namespace Pelvera.SPListX.Exporting
                         sourceUrl = versionItem.GetObjectUrl();
                         dz = targetPath;
                         ei = versionItem.GetObjectId().ToString();
-                        gr = jq(versionItem.__naca6d4e37debfe7d592652fd());
+                        gr = jq(versionItem.GetObjectSize());
                         eh = gr.ToString();
                         // A version's created date comes from its parent file, while its modified
                         // date is the version's own.

@@ -1046,7 +1046,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     gv = item.__na9ab47c819acd40444456dc7();
                     hb = item.__n4c7869d08b6753c8fb8f4e0c();
-                    jc = item.__naca6d4e37debfe7d592652fd();
+                    jc = item.GetObjectSize();
                     gy = item.GetList().BYp5WZ();
                     listTemplateId = item.GetList().GetListTemplateId().ToString();
                     listBaseType = item.GetList().__n44743630dc4ac83e8f128480().ToString();

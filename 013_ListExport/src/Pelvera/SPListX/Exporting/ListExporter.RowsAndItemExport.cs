@@ -655,7 +655,7 @@ namespace Pelvera.SPListX.Exporting
                                                     versionExportPath = p_itemExportPath;
                                                 }
                                                 this.ei = t_versionItemSPListX.GetObjectId().ToString();
-                                                this.gr = jq(t_versionItemSPListX.__naca6d4e37debfe7d592652fd());
+                                                this.gr = jq(t_versionItemSPListX.GetObjectSize());
                                                 this.eh = this.gr.ToString();
                                                 fd++;
                                                 this.totalSize = this.totalSize + this.gr;

@@ -428,7 +428,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 succeeded = file.SaveMetadata();
 
                 itemStatus = file.GetObjectVersion().ToString();
-                itemVersion = file.__naca6d4e37debfe7d592652fd().ToString();
+                itemVersion = file.GetObjectSize().ToString();
             }
             catch (System.Exception ex)
             {
