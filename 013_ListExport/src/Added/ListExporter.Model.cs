@@ -675,7 +675,7 @@ namespace ListExport
         }
 
         /// <summary>Shows (true) or hides the busy marquee while the server is called.</summary>
-        public static void __n41967ed5386bbc900e9d3e90(this App.Core.EventPublisher publisher, bool busy)
+        public static void ShowServerBusy(this App.Core.EventPublisher publisher, bool busy)
         {
             publisher.RaiseLoadedChanged(busy);
         }

@@ -380,7 +380,7 @@ namespace ListExport
                     // returned object is cast below according to the type that comes back, so the
                     // cast and the type must always match.
                     objSearchResults = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objType);
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    TaskRunnerEventSource.ShowServerBusy(false);
                     Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
                     if (objType == SPD.RequestManagement.RemoteObjectType.Web)
                     {
@@ -639,7 +639,7 @@ namespace ListExport
                         }
                     }
                 }
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
                 // A default ExportResult is treated like Complete, which covers object types that
                 // set no branch result, for example the unrecognised type handled just above.
                 if (fe == ExportResult.Complete || fe == default(ExportResult))
@@ -738,7 +738,7 @@ namespace ListExport
                         objectResult = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
                     }
 
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    TaskRunnerEventSource.ShowServerBusy(false);
 
                     // Webs and folders are fully enumerated only when SearchEnumeration is All;
                     // otherwise they fall through with no row added and no result set.
@@ -996,7 +996,7 @@ namespace ListExport
                 // PublishProgress runs before the summary is written, and only on the search path.
                 PublishProgress();
 
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
 
                 if (fe == ExportResult.Complete || fe == default(ExportResult))
                 {

@@ -717,7 +717,7 @@ namespace ListExport
                     xo.hk = Path.Combine(xo.eg, Path.GetFileName(fileUrl));
                     xo.ExportToFile();
                     xo.ia = "";
-                    xo.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    xo.TaskRunnerEventSource.ShowServerBusy(false);
 
                     // A URL whose file name has no extension is not saved and is not counted, but
                     // the finally block still writes the summary.
@@ -1013,7 +1013,7 @@ namespace ListExport
                             // export raw item content data ..
                             try
                             {
-                                xp.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                                xp.TaskRunnerEventSource.ShowServerBusy(false);
                                 ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.С(), itemResult.GetResultListId());
                                 // Servers older than 2010 deliver the item as an XmlNode. Newer
                                 // servers deliver separate fields and a property dictionary.

@@ -52,7 +52,7 @@ namespace ListExport
                         if (this.pv.lastListUrl == string.Empty || (string.Compare(this.pv.lastListUrl, this.pv.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.ObjectUrl.ToLower(), this.pv.lastListUrl.ToLower() + StringTable.ReadText026())))
                         {
 
-                            this.pv.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                            this.pv.TaskRunnerEventSource.ShowServerBusy(true);
 
                             this.pv.dn = StringTable.ReadText027();
                             this.pv.dp = StringTable.ReadText028();

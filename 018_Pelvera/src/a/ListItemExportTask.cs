@@ -175,7 +175,7 @@ namespace a {
                 try {
                     vj.jg = false;
                     vj.jf = false;
-                    vj.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                    vj.TaskRunnerEventSource.ShowServerBusy(true);
                     // A pending status message is replaced and published only when one is set.
                     bool flag = !string.IsNullOrEmpty(vj.N5FvlZ);
                     if (flag) {
@@ -231,7 +231,7 @@ namespace a {
                     }
                     vj.eaBt();
                     // Raised after eaBt so the listener sees the updated status and position.
-                    vj.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                    vj.TaskRunnerEventSource.ShowServerBusy(true);
                 } catch (Exception ex) {
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.џ(), bo.Ґ(), ex.Message);
                 }

@@ -689,7 +689,7 @@ namespace ListUpdaterEngine
                             // Paired with the false call after the try block. Every failure path
                             // in between leaves by continue, so that false call never runs for
                             // them.
-                            TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                            TaskRunnerEventSource.ShowServerBusy(true);
                             eaBt();
 
                             gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
@@ -810,7 +810,7 @@ namespace ListUpdaterEngine
                             WriteItemResult();
                             continue;
                         }
-                        TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                        TaskRunnerEventSource.ShowServerBusy(false);
                     }
 
                     // ku locates the target for gk within the open list gr and sets js to its

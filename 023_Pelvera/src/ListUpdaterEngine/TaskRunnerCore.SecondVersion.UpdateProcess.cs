@@ -456,7 +456,7 @@ namespace ListUpdaterEngine
                                     gp.Dispose();
                                     gp = null;
                                 }
-                                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                                TaskRunnerEventSource.ShowServerBusy(true);
                                 eaBt();
                                 // A new request context is built for each site change. It is told
                                 // whether to use the client object model API before the site is
@@ -592,7 +592,7 @@ namespace ListUpdaterEngine
                             }
                             // This call runs only on the path that succeeded. Every failure path
                             // leaves the loop with continue before it is reached.
-                            TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                            TaskRunnerEventSource.ShowServerBusy(false);
                         }
                         // GetTargetObject returns null when the path does not resolve on the open
                         // site. fm receives the kind of object that was found.

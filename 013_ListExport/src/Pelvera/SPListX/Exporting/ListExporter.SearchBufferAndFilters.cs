@@ -817,7 +817,7 @@ namespace Pelvera.SPListX.Exporting
                                     CultureInfo.InvariantCulture) != 0) &&
                                     !TextUtilities.__nf9f807550aebec68990221df.__n23ba5b2611ecc51b6cc8f592(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
                                 {
-                                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                                    TaskRunnerEventSource.ShowServerBusy(true);
                                     dw = b.ar.ais();
                                     dx = b.ar.ait();
                                     LoggedObjectPath = ObjectUrl;

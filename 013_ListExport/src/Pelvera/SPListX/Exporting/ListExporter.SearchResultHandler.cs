@@ -40,7 +40,7 @@ namespace Pelvera.SPListX.Exporting
 						tc.Lrplb();
 						tc.lk = "";
 
-						tc.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+						tc.TaskRunnerEventSource.ShowServerBusy(false);
 
 						// Names with no extension are skipped entirely, leaving status untouched
 						// apart from the reset above, yet the finally block still runs.

@@ -157,7 +157,7 @@ namespace Pelvera.SPListX.Exporting
                     RemoteObjectType objectType = default(RemoteObjectType);
                     // The remote type reported through objectType chooses which branch below runs.
                     object remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    TaskRunnerEventSource.ShowServerBusy(false);
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
                     {
@@ -345,7 +345,7 @@ namespace Pelvera.SPListX.Exporting
                         pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                     }
                 }
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
                 // An unset result (zero) is treated like Complete here, so a run where no object
                 // type branch assigned a result still gets a final status chosen from failedCount and
                 // lm.
@@ -413,7 +413,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
                     }
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    TaskRunnerEventSource.ShowServerBusy(false);
                     // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder
                     // and item branches also set afv themselves.
                     if (hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow || objectType < RemoteObjectType.SPWeb)
@@ -596,7 +596,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 // PublishProgress runs for every search hit, even when no branch ran.
                 PublishProgress();
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
                 if (mh == ExportResult.Complete || mh == 0)
                 {
                     if (failedCount > 0)

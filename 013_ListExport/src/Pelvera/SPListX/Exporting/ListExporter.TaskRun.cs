@@ -73,7 +73,7 @@ namespace Pelvera.SPListX.Exporting
                     RemoteObjectType objectType = (RemoteObjectType)0;
                     object requestObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
 
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    TaskRunnerEventSource.ShowServerBusy(false);
 
                     // ep takes the ahl value for search by method, and for any object type below
                     // 2. Otherwise it takes the ahm value.
@@ -278,7 +278,7 @@ namespace Pelvera.SPListX.Exporting
                 }
 
                 PublishProgress();
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
 
                 // Incomplete is never assigned in this method, but fl can already hold it from
                 // earlier processing. It then gets the same status text as Complete.

@@ -173,7 +173,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 					try
 					{
-						td.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+						td.TaskRunnerEventSource.ShowServerBusy(false);
 
 						// Get spListItem
 						if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
