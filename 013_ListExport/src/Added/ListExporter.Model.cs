@@ -761,7 +761,7 @@ namespace RemoteSiteModel
     /// <summary>A version label ("2.1") as a version.</summary>
     public static class VersionLabelValue
     {
-        public static System.Version __n22fe675f5c16046c8ba132da(string label)
+        public static System.Version ParseLabel(string label)
         {
             System.Version version;
             if (string.IsNullOrEmpty(label)) return new System.Version(0, 0);

@@ -677,7 +677,7 @@ namespace ListExport
             else if (isItemEligibleForExport && this._exportSettings.FileOptions.VersionType == FileOptions.ExportVersionType.SpecificVersions)
             {
                 // The range bounds are inclusive at both ends.
-                return (itemVersion >= SharePointObjects.VersionLabelValue.__n22fe675f5c16046c8ba132da(this._exportSettings.FileOptions.VersionStartRange.ToString()) && itemVersion <= SharePointObjects.VersionLabelValue.__n22fe675f5c16046c8ba132da(this._exportSettings.FileOptions.VersionEndRange.ToString()));
+                return (itemVersion >= SharePointObjects.VersionLabelValue.ParseLabel(this._exportSettings.FileOptions.VersionStartRange.ToString()) && itemVersion <= SharePointObjects.VersionLabelValue.ParseLabel(this._exportSettings.FileOptions.VersionEndRange.ToString()));
             }
             else if (isItemEligibleForExport && this._exportSettings.FileOptions.VersionType == FileOptions.ExportVersionType.SpecificDateVersions)
             {

@@ -700,7 +700,7 @@ namespace ListExport
             else if (include && ExportSettings.FileOptions.VersionType == FileOptions.ExportVersionType.SpecificVersions)
             {
                 // Both range ends are inclusive.
-                return (version >= VersionLabelValue.__n22fe675f5c16046c8ba132da(ExportSettings.FileOptions.VersionStartRange.ToString()) && version <= VersionLabelValue.__n22fe675f5c16046c8ba132da(ExportSettings.FileOptions.VersionEndRange.ToString()));
+                return (version >= VersionLabelValue.ParseLabel(ExportSettings.FileOptions.VersionStartRange.ToString()) && version <= VersionLabelValue.ParseLabel(ExportSettings.FileOptions.VersionEndRange.ToString()));
             }
             else if (include && ExportSettings.FileOptions.VersionType == FileOptions.ExportVersionType.SpecificDateVersions)
             {

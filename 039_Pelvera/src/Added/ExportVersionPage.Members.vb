@@ -12,7 +12,7 @@ Namespace RemoteSiteModel
         End Sub
 
         ''' <summary>The version of a label ("1", "2.5", …); a label that is no version reads as 0.0.0.0.</summary>
-        Public Shared Function __n22fe675f5c16046c8ba132da(ByVal label As String) As VersionLabelValue
+        Public Shared Function ParseLabel(ByVal label As String) As VersionLabelValue
             Return New VersionLabelValue(Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.VersionHelper.GetVersion(label))
         End Function
 

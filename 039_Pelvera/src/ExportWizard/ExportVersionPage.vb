@@ -75,11 +75,11 @@ Partial Public Class ExportVersionPage
 
                     ' The stored bounds are kept in startVersion and endVersion, so Save still has
                     ' them if Validate never runs.
-                    startVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(exportFileOptions.VersionStartRange)
-                    endVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(exportFileOptions.VersionEndRange)
+                    startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(exportFileOptions.VersionStartRange)
+                    endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(exportFileOptions.VersionEndRange)
 
-                    StartRangeTextBox.Text = CStr(IIf(startVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()), "", startVersion.ToString))
-                    EndRangeTextBox.Text = CStr(IIf(endVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()), "", endVersion.ToString))
+                    StartRangeTextBox.Text = CStr(IIf(startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()), "", startVersion.ToString))
+                    EndRangeTextBox.Text = CStr(IIf(endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()), "", endVersion.ToString))
 
                 Case FileOptions.ExportVersionType.NVersion
                     SpecificRadio.Checked = True
@@ -109,17 +109,17 @@ Partial Public Class ExportVersionPage
         ' Control.Enabled is also false when a parent panel is disabled, so this branch runs only
         ' when Specific and Range are both checked; the same holds for the two branches below.
         If StartRangeTextBox.Enabled And EndRangeTextBox.Enabled Then
-            startVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(StartRangeTextBox.Text.Trim)
-            endVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(EndRangeTextBox.Text.Trim)
+            startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(StartRangeTextBox.Text.Trim)
+            endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(EndRangeTextBox.Text.Trim)
 
             ' A bound equal to the value parsed from Strings2.ªЬ() counts as blank, the same way
             ' Load shows it. One blank bound is allowed, but not both.
-            If startVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()) AndAlso endVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()) Then
+            If startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()) AndAlso endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()) Then
                 ShowFieldError(StartRangeTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 StartRangeTextBox.Focus()
                 StartRangeTextBox.SelectAll()
-            ElseIf Not (startVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ())) AndAlso Not (endVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ())) AndAlso startVersion > endVersion Then
+            ElseIf Not (startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ())) AndAlso Not (endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ())) AndAlso startVersion > endVersion Then
                 ShowFieldError(EndRangeTextBox, Strings2.ªа(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 EndRangeTextBox.Focus()
@@ -178,8 +178,8 @@ Partial Public Class ExportVersionPage
 
                     ' The boxes are refilled from the parsed values, so they show the normalized
                     ' form and a blank bound stays empty.
-                    StartRangeTextBox.Text = CStr(IIf(startVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()), "", startVersion.ToString))
-                    EndRangeTextBox.Text = CStr(IIf(endVersion = RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()), "", endVersion.ToString))
+                    StartRangeTextBox.Text = CStr(IIf(startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()), "", startVersion.ToString))
+                    EndRangeTextBox.Text = CStr(IIf(endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()), "", endVersion.ToString))
                 ElseIf NumberRadio.Checked = True Then
                     exportFileOptions.VersionType = FileOptions.ExportVersionType.NVersion
                     exportFileOptions.VersionStartRange = CStr(0)

@@ -347,10 +347,10 @@ namespace Pelvera.SPListX.Exporting
                 // VersionLabelValue before comparison. For example, with a range from 1.0 to 2.0, both 1.0
                 // and 2.0 qualify.
                 return (version >=
-                       RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da
+                       RemoteSiteModel.VersionLabelValue.ParseLabel
                            (fz.FileOptions.VersionStartRange.ToString()) &&
                        version <=
-                       RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(fz.FileOptions.VersionEndRange.ToString
+                       RemoteSiteModel.VersionLabelValue.ParseLabel(fz.FileOptions.VersionEndRange.ToString
                            ()));
             }
             if (canExport && fz.FileOptions.VersionType ==

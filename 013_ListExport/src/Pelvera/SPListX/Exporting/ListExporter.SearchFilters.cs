@@ -297,8 +297,8 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The range includes both ends. The bounds are parsed from the start and end range
                 // values of the settings.
-                return ((vn >= RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionStartRange.ToString())
-                    && vn <= RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionEndRange.ToString())));
+                return ((vn >= RemoteSiteModel.VersionLabelValue.ParseLabel(hw.FileOptions.VersionStartRange.ToString())
+                    && vn <= RemoteSiteModel.VersionLabelValue.ParseLabel(hw.FileOptions.VersionEndRange.ToString())));
             }
             else if (bProceed && hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions)
             {
