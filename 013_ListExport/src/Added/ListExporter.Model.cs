@@ -361,7 +361,7 @@ namespace ListExport
         public static FolderNode B6Xkh(this ListNode node) { return new FolderNode(node.Web, null); }
 
         /// <summary>The list, folder, item or document a url of the web points at, and its kind.</summary>
-        public static object __n86160922911807d518cf89cb(this ListNode node, string url, ref RemoteObjectType objectType)
+        public static object GetObjectAtUrl(this ListNode node, string url, ref RemoteObjectType objectType)
         {
             return RemoteSiteModel.RemoteObjectResolver.ResolveInWeb(node.Web, url, ref objectType);
         }

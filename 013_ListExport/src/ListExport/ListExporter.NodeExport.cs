@@ -379,7 +379,7 @@ namespace ListExport
                     // objType is passed by reference with Empty as its start value, and the
                     // returned object is cast below according to the type that comes back, so the
                     // cast and the type must always match.
-                    objSearchResults = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objType);
+                    objSearchResults = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objType);
                     TaskRunnerEventSource.ShowServerBusy(false);
                     Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
                     if (objType == SPD.RequestManagement.RemoteObjectType.Web)
@@ -735,7 +735,7 @@ namespace ListExport
                     // type, it must also pass the matching object.
                     if (objectType == SPD.RequestManagement.RemoteObjectType.Empty)
                     {
-                        objectResult = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
+                        objectResult = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objectType);
                     }
 
                     TaskRunnerEventSource.ShowServerBusy(false);

@@ -103,7 +103,7 @@ Namespace RemoteSiteModel
 
         ''' <summary>The object at a URL of this web (the web itself, a list, a folder or a file) and its kind; Nothing and
         ''' Unknown when nothing is there.</summary>
-        Public Function __n86160922911807d518cf89cb(ByVal url As String, ByRef objectType As RemoteObjectType) As Object
+        Public Function GetObjectAtUrl(ByVal url As String, ByRef objectType As RemoteObjectType) As Object
             objectType = RemoteObjectType.Unknown
             If String.IsNullOrEmpty(url) Then Return Nothing
             Dim target As String = url.Trim().TrimEnd("/"c)

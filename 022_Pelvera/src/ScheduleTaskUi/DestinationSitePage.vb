@@ -384,9 +384,9 @@ Public Class DestinationSitePage
                 ' Without PF7lmZ the object is resolved from the entered address; otherwise it is
                 ' resolved from the saved target library URL.
                 If String.IsNullOrEmpty(Me.settings.PF7lmZ) Then
-                    Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.siteUrl, Me.objectType)
+                    Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.siteUrl, Me.objectType)
                 Else
-                    Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
+                    Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
                 End If
                 If Not Me.browseDialog Is Nothing Then
                     Me.browseDialog.FoundObjectType = Me.objectType
@@ -449,9 +449,9 @@ Public Class DestinationSitePage
 
         If Not Me.remoteSite Is Nothing Then
             If String.IsNullOrEmpty(Me.settings.PF7lmZ) Then
-                Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.siteUrl, Me.objectType)
+                Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.siteUrl, Me.objectType)
             Else
-                Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
+                Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
             End If
             If Not Me.browseDialog Is Nothing Then
                 Me.browseDialog.FoundObjectType = Me.objectType
@@ -536,7 +536,7 @@ Public Class DestinationSitePage
                     End If
                 End If
                 Me.UrlTextBox.Tag = Me.browseDialog.ConnectedUrl
-                Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
+                Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
                 ' The buffer is emptied on every OK and refilled only when the box is rewritten
                 ' with the library URL. It therefore holds either the last URL written here or
                 ' nothing.

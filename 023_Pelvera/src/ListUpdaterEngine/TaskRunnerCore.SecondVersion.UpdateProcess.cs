@@ -791,7 +791,7 @@ namespace ListUpdaterEngine
                     else
                     {
                         gb = targetPath;
-                        result = gp.__n86160922911807d518cf89cb(targetPath,ref remoteObjectType);  
+                        result = gp.GetObjectAtUrl(targetPath,ref remoteObjectType);  
                         cachedTargetObjectType = remoteObjectType;
                         gc = result;
                     }

@@ -11,7 +11,7 @@ Namespace ReferenceSelection
 
     ''' <summary>The site the reference settings dialog reads a list's fields from.</summary>
     Public Interface IRemoteSessionSource
-        Function __n86160922911807d518cf89cb(ByVal url As String, ByRef objectType As RemoteObjectType) As RemoteResponse
+        Function GetObjectAtUrl(ByVal url As String, ByRef objectType As RemoteObjectType) As RemoteResponse
     End Interface
 
     ''' <summary>An opened site (032's SPWeb) as the reference settings dialog reads it.</summary>
@@ -24,7 +24,7 @@ Namespace ReferenceSelection
             Me.web = web
         End Sub
 
-        Public Function __n86160922911807d518cf89cb(ByVal url As String, ByRef objectType As RemoteObjectType) As RemoteResponse Implements IRemoteSessionSource.__n86160922911807d518cf89cb
+        Public Function GetObjectAtUrl(ByVal url As String, ByRef objectType As RemoteObjectType) As RemoteResponse Implements IRemoteSessionSource.GetObjectAtUrl
             Return web.GetRemoteObject(url, objectType)
         End Function
     End Class

@@ -464,7 +464,7 @@ Partial Public Class ReferenceSettingsDialog
             Dim client As SiteClient = New SiteClient(Me.credentials, ContextFactory.zy())
 
             Me.sessionSource = client.ConnectToWeb(webUrl, "")
-            response = CType(Me.sessionSource.__n86160922911807d518cf89cb(webUrl, objectType), RemoteResponse)
+            response = CType(Me.sessionSource.GetObjectAtUrl(webUrl, objectType), RemoteResponse)
 
             ' List results are used as they are. For form results, the fields are taken from the
             ' returned form data.

@@ -29,10 +29,10 @@ namespace Pelvera.SPListX.Exporting
                         ppyWz = session.ConnectToWeb(url, ref message, (WizardViews.__nf8556c77ce787ead4d373311)null);
                         // This first tries the connection opened for this address. If that yields
                         // nothing, it falls back to the object resolver of the session.
-                        remoteObject = ppyWz.__n86160922911807d518cf89cb(url, ref objectType);
+                        remoteObject = ppyWz.GetObjectAtUrl(url, ref objectType);
                         if (remoteObject == null)
                         {
-                            remoteObject = session.__n54c1ce1ba6fc50634c15c081().__n86160922911807d518cf89cb(url, ref objectType);
+                            remoteObject = session.__n54c1ce1ba6fc50634c15c081().GetObjectAtUrl(url, ref objectType);
                         }
                     }
                 }

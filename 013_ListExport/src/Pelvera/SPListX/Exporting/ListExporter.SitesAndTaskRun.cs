@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
                     RemoteObjectType objectType = default(RemoteObjectType);
                     // The remote type reported through objectType chooses which branch below runs.
-                    object remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
+                    object remoteObject = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objectType);
                     TaskRunnerEventSource.ShowServerBusy(false);
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
                     // up here by URL.
                     if (objectType == default(RemoteObjectType))
                     {
-                        remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
+                        remoteObject = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objectType);
                     }
                     TaskRunnerEventSource.ShowServerBusy(false);
                     // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder

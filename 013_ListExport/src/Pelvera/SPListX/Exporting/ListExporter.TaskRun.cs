@@ -71,7 +71,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
 
                     RemoteObjectType objectType = (RemoteObjectType)0;
-                    object requestObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
+                    object requestObject = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objectType);
 
                     TaskRunnerEventSource.ShowServerBusy(false);
 
@@ -632,11 +632,11 @@ namespace Pelvera.SPListX.Exporting
 
                 ppyWz = requestManager.ConnectToWeb(ListUrl, ref eListManagersTempFileName);
 
-                requestObject = ppyWz.__n86160922911807d518cf89cb(ListUrl, ref objectType);
+                requestObject = ppyWz.GetObjectAtUrl(ListUrl, ref objectType);
 
                 if (requestObject == null)
                 {
-                    requestObject = requestManager.__n54c1ce1ba6fc50634c15c081().__n86160922911807d518cf89cb(ListUrl, ref objectType);
+                    requestObject = requestManager.__n54c1ce1ba6fc50634c15c081().GetObjectAtUrl(ListUrl, ref objectType);
                 }
             }
             catch (System.Web.Services.Protocols.SoapException ex)
