@@ -43,14 +43,14 @@ namespace RemoteSiteModel
     }
 
     /// <summary>The column definitions of a list.</summary>
-    public class __n456d25e4a4fa10c95adecd8b : List<ColumnDefinition>
+    public class ColumnDefinitions : List<ColumnDefinition>
     {
-        public __n456d25e4a4fa10c95adecd8b()
+        public ColumnDefinitions()
         {
         }
 
         /// <summary>The columns as the non-generic collection 013's engine walks them in.</summary>
-        public static explicit operator System.Collections.CollectionBase(__n456d25e4a4fa10c95adecd8b columns)
+        public static explicit operator System.Collections.CollectionBase(ColumnDefinitions columns)
         {
             return new ColumnItems(columns);
         }
@@ -63,7 +63,7 @@ namespace RemoteSiteModel
             }
         }
 
-        public __n456d25e4a4fa10c95adecd8b(SPFieldCollection fields)
+        public ColumnDefinitions(SPFieldCollection fields)
         {
             foreach (SPField field in fields)
             {
@@ -100,7 +100,7 @@ namespace RemoteSiteModel
     public class ExportContext
     {
         private readonly SPList _list;
-        private __n456d25e4a4fa10c95adecd8b _columns;
+        private ColumnDefinitions _columns;
 
         public ExportContext(SPList list)
         {
@@ -114,9 +114,9 @@ namespace RemoteSiteModel
         }
 
         /// <summary>The list's columns, read once from the server.</summary>
-        public __n456d25e4a4fa10c95adecd8b GetListFields()
+        public ColumnDefinitions GetListFields()
         {
-            if (_columns == null) _columns = new __n456d25e4a4fa10c95adecd8b(_list.Fields);
+            if (_columns == null) _columns = new ColumnDefinitions(_list.Fields);
             return _columns;
         }
 

@@ -36,7 +36,7 @@ namespace ListExporter.Tests
             string fileUrl = "";
             SPWeb web = site.CreateManager().Connect(site.SiteUrl, ref fileUrl, null);
             SPList list = web.Lists[StandInSite.ListTitle];
-            var columns = new RemoteSiteModel.__n456d25e4a4fa10c95adecd8b(list.Fields);
+            var columns = new RemoteSiteModel.ColumnDefinitions(list.Fields);
             string query = string.Empty;
             skipped = false;
             CamlRuleBuilder.ApplyRules(rules, ref query, columns, ref skipped);

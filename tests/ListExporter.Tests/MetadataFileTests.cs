@@ -44,7 +44,7 @@ namespace ListExporter.Tests
             string fileUrl = "";
             SPWeb web = site.CreateManager().Connect(site.SiteUrl, ref fileUrl, null);
             SPList list = web.Lists[StandInSite.ListTitle];
-            return new RemoteSiteModel.__n456d25e4a4fa10c95adecd8b(list.Fields)
+            return new RemoteSiteModel.ColumnDefinitions(list.Fields)
                 .Where(c => c.GetFieldName() == "Title" || c.GetFieldName() == "DueDate").ToList();
         }
 

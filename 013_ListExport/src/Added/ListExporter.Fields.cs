@@ -591,11 +591,11 @@ namespace ListExport
         /// <summary>The item/folder CAML filter (filterQuery, built by ApplyFilterRules) under the name the item handlers read it by.</summary>
         private string clImz { get { return filterQuery; } set { filterQuery = value; } }
         private int fileCollection;
-        private RemoteSiteModel.__n456d25e4a4fa10c95adecd8b filterProperties;
+        private RemoteSiteModel.ColumnDefinitions filterProperties;
         private string gc;
         private int GfrrfZ;
         private ExportModel.RemoteClientFactory hd;
-        private RemoteSiteModel.__n456d25e4a4fa10c95adecd8b listColumns;
+        private RemoteSiteModel.ColumnDefinitions listColumns;
         private bool isAccountExportExceeded;
         private bool isItemSkipped;
         private string itemAppendedPath;

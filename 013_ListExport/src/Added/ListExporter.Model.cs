@@ -283,8 +283,8 @@ namespace ListExport
         public static string FolderToSaveOutput(this ExportContext list) { return list.GetServerRelativeUrl(); }
         public static string GetFileName(this ExportContext list) { return list.GetTitle(); }
         public static string GetLogicalPath(this ExportContext list) { return list.GetServerRelativeUrl(); }
-        public static __n456d25e4a4fa10c95adecd8b GetColumnDetails(this ExportContext list) { return list.GetListFields(); }
-        public static __n456d25e4a4fa10c95adecd8b GetExportColumns(this ExportContext list) { return list.GetListFields(); }
+        public static ColumnDefinitions GetColumnDetails(this ExportContext list) { return list.GetListFields(); }
+        public static ColumnDefinitions GetExportColumns(this ExportContext list) { return list.GetListFields(); }
         public static ListNode KsvQaZOf(this ExportContext list) { return list.GetWeb(); }
         public static SPWeb GetCurrentWeb(this ExportContext list) { return list.GetParentWeb(); }
         public static ExportContext GetList(this ExportContext list) { return list; }
@@ -588,9 +588,9 @@ namespace ListExport
     /// <summary>The columns of a list by their id.</summary>
     public class ColumnMappings
     {
-        private readonly RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns;
+        private readonly RemoteSiteModel.ColumnDefinitions columns;
 
-        public ColumnMappings(RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns)
+        public ColumnMappings(RemoteSiteModel.ColumnDefinitions columns)
         {
             this.columns = columns;
         }
@@ -805,7 +805,7 @@ namespace ListExport
 
         public ViewColumns(RemoteSiteModel.ExportContext list)
         {
-            RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns = list.GetListFields();
+            RemoteSiteModel.ColumnDefinitions columns = list.GetListFields();
             foreach (SPView view in list.List.Views)
             {
                 List<RemoteSiteModel.ColumnDefinition> viewColumns = new List<RemoteSiteModel.ColumnDefinition>();

@@ -133,7 +133,7 @@ namespace App.ExportFilters {
         /// between successive calls from ApplyRules. A null composite together with a null
         /// expression means the chain starts fresh, and the query is rebuilt whole on each call.
         /// </summary>
-        public static void ApplyExportRule(Pelvera.SPListX.Exporting.Model.ExportRules rule, ref RuleExpression expression, ref CompositeRule composite, ref string query, RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns, ref bool skipped)
+        public static void ApplyExportRule(Pelvera.SPListX.Exporting.Model.ExportRules rule, ref RuleExpression expression, ref CompositeRule composite, ref string query, RemoteSiteModel.ColumnDefinitions columns, ref bool skipped)
         {
             try
             {
@@ -902,7 +902,7 @@ namespace App.ExportFilters {
         /// operator and value (after the end delimiter). The field name and type come only from a
         /// matching column; with no match they keep their incoming values.
         /// </summary>
-        private static void ParseRule(string rule, ref string joinOperator, ref string fieldName, ref string fieldType, ref string fieldValue, ref string operatorText, RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns)
+        private static void ParseRule(string rule, ref string joinOperator, ref string fieldName, ref string fieldType, ref string fieldValue, ref string operatorText, RemoteSiteModel.ColumnDefinitions columns)
         {
             try
             {
@@ -1147,7 +1147,7 @@ namespace App.ExportFilters {
         /// One shared state runs through all the rules, so their order decides how they nest. The
         /// query holds only the result of the last call.
         /// </summary>
-        public static void ApplyRules(List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, ref string query, RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns, ref bool skipped)
+        public static void ApplyRules(List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, ref string query, RemoteSiteModel.ColumnDefinitions columns, ref bool skipped)
         {
             try
             {
@@ -1306,7 +1306,7 @@ namespace App.ExportFilters {
         /// The first column whose name or second name matches, ignoring case, wins. The result is
         /// null when none match.
         /// </summary>
-        private static RemoteSiteModel.ColumnDefinition FindColumn(RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns, string name)
+        private static RemoteSiteModel.ColumnDefinition FindColumn(RemoteSiteModel.ColumnDefinitions columns, string name)
         {
             RemoteSiteModel.ColumnDefinition column = null;
             foreach (RemoteSiteModel.ColumnDefinition candidate in columns)
