@@ -104,7 +104,7 @@ namespace ExportHostModel
             return Path.GetDirectoryName(Pelvera.SPListX.TaskBase.TasksRoot) + Path.DirectorySeparatorChar;
         }
 
-        public static string __n7e8286fcb9486e9e54fdd690()
+        public static string GetSettingsFolder()
         {
             return GetSettingsPath();
         }

@@ -408,7 +408,7 @@ namespace ListExport
 
                     // define target file to save mapped path credentials
                     string assemblyName = string.Format(ExportStrings.bxe(), ExportPaths.sgjZ0Z());
-                    string filePath = Path.Combine(ExportPaths.__n7e8286fcb9486e9e54fdd690(), assemblyName);
+                    string filePath = Path.Combine(ExportPaths.GetSettingsFolder(), assemblyName);
                     DataSet pathEnumerator = new DataSet();
 
                     // U9QmoZ keeps the path root, which is shared with MatchesRootRow. It is

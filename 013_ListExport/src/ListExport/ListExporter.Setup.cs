@@ -116,9 +116,9 @@ namespace ListExport
             {
                 // The stored template is loaded only when both its folder and its file exist;
                 // otherwise the default template set in the constructor stays.
-                if (Directory.Exists(string.Concat(ExportHostModel.PathValidator.__n7e8286fcb9486e9e54fdd690(), StringTable.ReadText291())) && File.Exists(string.Concat(ExportHostModel.PathValidator.__n7e8286fcb9486e9e54fdd690(), StringTable.ReadText292())))
+                if (Directory.Exists(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText291())) && File.Exists(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText292())))
                 {
-                    this.templateManager = ExportHostModel.ServiceLocator<TemplateManager>.gsv3p(string.Concat(ExportHostModel.PathValidator.__n7e8286fcb9486e9e54fdd690(), StringTable.ReadText292()));
+                    this.templateManager = ExportHostModel.ServiceLocator<TemplateManager>.gsv3p(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText292()));
                 }
             }
 

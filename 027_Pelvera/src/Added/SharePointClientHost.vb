@@ -54,7 +54,7 @@ Namespace NameRules
         End Function
 
         ''' <summary>The program's data folder (016's Pelvera.DMS.TaskManager.CommonAppDataPath).</summary>
-        Public Shared Function __n7e8286fcb9486e9e54fdd690() As String
+        Public Shared Function GetSettingsFolder() As String
             Return Pelvera.DMS.TaskManager.CommonAppDataPath
         End Function
     End Class

@@ -379,9 +379,9 @@ Partial Public Class SsoDashboardForm
                 Dim dataSetFilePath As String
                 Dim fileName As String = String.Format(UiText.gha(), _
                                                        NameRules.PathRules.sgjZ0Z())
-                dataSetFilePath = Path.Combine(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690(), fileName)
-                If Not Directory.Exists(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690()) Then
-                    Directory.CreateDirectory(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690())
+                dataSetFilePath = Path.Combine(NameRules.PathRules.GetSettingsFolder(), fileName)
+                If Not Directory.Exists(NameRules.PathRules.GetSettingsFolder()) Then
+                    Directory.CreateDirectory(NameRules.PathRules.GetSettingsFolder())
                 End If
                 ' An existing file is truncated, so a shorter list leaves no old content at the
                 ' end.
@@ -404,9 +404,9 @@ Partial Public Class SsoDashboardForm
                 Dim dataSetFilePath As String
                 Dim fileName As String = String.Format(UiText.gha(), _
                                                        NameRules.PathRules.sgjZ0Z())
-                dataSetFilePath = Path.Combine(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690(), fileName)
+                dataSetFilePath = Path.Combine(NameRules.PathRules.GetSettingsFolder(), fileName)
                 If File.Exists(dataSetFilePath) Then
-                    m_webSsoDataTable.ReadXml(Path.Combine(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690(), dataSetFilePath))
+                    m_webSsoDataTable.ReadXml(Path.Combine(NameRules.PathRules.GetSettingsFolder(), dataSetFilePath))
                 End If
             End If
         Catch ex As Exception
