@@ -169,7 +169,7 @@ namespace DocumentImport
                                         }
                                         string segmentName = BuildFolderName(itemPath, segment, string.Empty, true, null, ref isValidName, ref rejectReason, true);
                                         string segmentPath = targetUrl + Messages.Й() + segmentName;
-                                        DocumentSource segmentSource = ResultStream.__n605f9407d1c0af6311c4b237(segmentName, segmentPath);
+                                        DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
                                         segmentRequest.dnk = itemPath;
                                         segmentRequest.dnl = sourceRoot;
@@ -383,7 +383,7 @@ namespace DocumentImport
                                     {
                                         string segmentName = BuildFolderName(itemPath, segment, string.Empty, true, null, ref isValidName, ref rejectReason, true);
                                         targetFolderPath = targetUrl + Messages.Й() + segmentName;
-                                        DocumentSource segmentSource = ResultStream.__n605f9407d1c0af6311c4b237(segmentName, targetFolderPath);
+                                        DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, targetFolderPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
                                         segmentRequest.dnk = itemPath;
                                         segmentRequest.dnl = sourceRoot;
@@ -431,7 +431,7 @@ namespace DocumentImport
                     try
                     {
                         targetFolderPath = targetUrl + Messages.Й() + targetFolderName;
-                        folderSource = ResultStream.__n605f9407d1c0af6311c4b237(targetFolderName, targetFolderPath);
+                        folderSource = ResultStream.GetItemAtUrl(targetFolderName, targetFolderPath);
                     }
                     catch (System.Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.bue(), itemPath, ex.Message); }
                     try
@@ -765,7 +765,7 @@ namespace DocumentImport
                                     }
                                     string segmentName = BuildFolderName(itemPath, segment, string.Empty, true, null, ref isValidName, ref rejectReason, true);
                                     string segmentPath = targetUrl + Messages.Й() + segmentName;
-                                    DocumentSource segmentSource = ResultStream.__n605f9407d1c0af6311c4b237(segmentName, segmentPath);
+                                    DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                     fields = FindRecordFields(itemPath, sourceRoot, jobIndex, true);
                                     FileImportRequest segmentRequest = new FileImportRequest();
                                     segmentRequest.dnk = itemPath;

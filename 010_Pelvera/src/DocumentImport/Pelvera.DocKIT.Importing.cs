@@ -451,7 +451,7 @@ namespace DocumentImport
 						{
 							if (list.IsFolderResult())
 							{
-								item = resultStream.__n605f9407d1c0af6311c4b237(list.Vr9RTZ(), list.GetResultListId());
+								item = resultStream.GetItemAtUrl(list.Vr9RTZ(), list.GetResultListId());
 					
 								if (item.ObjectExists())
 								{

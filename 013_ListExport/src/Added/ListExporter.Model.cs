@@ -323,7 +323,7 @@ namespace ListExport
             return new ExportItemInfo(list.List.GetFolder(url));
         }
 
-        public static ExportItemInfo __n605f9407d1c0af6311c4b237(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields)
+        public static ExportItemInfo GetItemAtUrl(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields)
         {
             return new ExportItemInfo(list.List.GetFolder(url));
         }

@@ -831,7 +831,7 @@ namespace ListExport
                         }
                         else
                         {
-                            csomItem = this.currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
+                            csomItem = this.currentList.GetItemAtUrl(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
                         }
 
                         // Only items that pass the check are counted in GfrrfZ and exported. Any

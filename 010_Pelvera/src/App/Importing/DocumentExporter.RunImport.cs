@@ -406,7 +406,7 @@ namespace App.Importing
                                   }
                                   string str33 = this.BuildFolderName(folderName, str32, string.Empty, true, null, ref nameValid, ref msg);
                                   string str34 = directoryRelativeUrl + ImportMessages.bow() + str33;
-                                  functionMM = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str32, str34);
+                                  functionMM = this.libraryIdentity.GetItemAtUrl(str32, str34);
                                   ResponseState state = new ResponseState();
                                   state.Title = folderName;
                                   state.Message = path;
@@ -554,7 +554,7 @@ namespace App.Importing
                               {
                                   string str40 = this.BuildFolderName(folderName, segment, string.Empty, true, null, ref nameValid, ref msg);
                                   str39 = directoryRelativeUrl + ImportMessages.bow() + str40;
-                                  functionMM = this.libraryIdentity.__n605f9407d1c0af6311c4b237(segment, str39);
+                                  functionMM = this.libraryIdentity.GetItemAtUrl(segment, str39);
                                   ResponseState state = new ResponseState();
                                   state.Title = folderName;
                                   state.Message = path;
@@ -604,7 +604,7 @@ namespace App.Importing
                   {
                       // str38 is still empty here if BuildFolderName threw earlier.
                       str39 = directoryRelativeUrl + ImportMessages.bow() + str38;
-                      functionMinFile = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str38, str39);
+                      functionMinFile = this.libraryIdentity.GetItemAtUrl(str38, str39);
                   }    
                   catch (Exception exception9)
                   {
@@ -780,7 +780,7 @@ namespace App.Importing
                                   }
                                   string str46 = this.BuildFolderName(folderName, str47, string.Empty, true, null, ref nameValid, ref msg);
                                   string str48 = directoryRelativeUrl + ImportMessages.bow() + str46;
-                                  ContentItem functionMM3 = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str47, str48);
+                                  ContentItem functionMM3 = this.libraryIdentity.GetItemAtUrl(str47, str48);
                                   // GetDataRowValues is called again for every segment, and each
                                   // call replaces migrationProperties.
                                   migrationProperties = this.GetDataRowValues(folderName, path, num3, true);

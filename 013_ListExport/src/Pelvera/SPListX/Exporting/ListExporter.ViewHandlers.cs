@@ -558,7 +558,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							foldeListItemr = currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
+							foldeListItemr = currentList.GetItemAtUrl(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
 						}
 						if (null != foldeListItemr && foldeListItemr.ObjectExists())
 						{
