@@ -46,7 +46,7 @@ namespace RemoteSiteModel
         /// <summary>The folder's name.</summary>
         public string GetName() { return _folder == null ? string.Empty : _folder.Name; }
         /// <summary>The web node the folder is in.</summary>
-        public ListNode __na9c51d66dec2fd0f9b7d6684() { return new ListNode(_web); }
+        public ListNode GetWebNode() { return new ListNode(_web); }
         /// <summary>The sub-folders.</summary>
         public NodeCollection __n28273976d8f756900d80353c()
         {

@@ -164,7 +164,7 @@ namespace ListExport
                 }
 
 
-                if (ExportListEntries(d.__na9c51d66dec2fd0f9b7d6684(), strrootfolder, ref strSPURL, ref strListname, strErrPath) == ListExporter.ProcessState.Break)
+                if (ExportListEntries(d.GetWebNode(), strrootfolder, ref strSPURL, ref strListname, strErrPath) == ListExporter.ProcessState.Break)
                     return;
 
 

@@ -414,7 +414,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().GetObjectUrl().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(web.GetWebNode().GetObjectUrl().Replace(web.GetWebNode().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -429,7 +429,7 @@ namespace ListExport
                                         {
                                             continue;
                                         }
-                                        if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().GetObjectUrl().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(web.GetWebNode().GetObjectUrl().Replace(web.GetWebNode().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -444,7 +444,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().GetObjectUrl().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(web.GetWebNode().GetObjectUrl().Replace(web.GetWebNode().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -456,7 +456,7 @@ namespace ListExport
                                     }
                                     if (!ruleMatched)
                                     {
-                                        if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().GetObjectUrl().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(web.GetWebNode().GetObjectUrl().Replace(web.GetWebNode().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -474,7 +474,7 @@ namespace ListExport
                         {
                             if (string.Equals(ruleOperator, a.ExportStrings.Ι(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                             {
-                                if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                if (!string.Equals(web.GetWebNode().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     ruleMatched = true;
                                     continue;
@@ -488,7 +488,7 @@ namespace ListExport
                                 {
                                     continue;
                                 }
-                                if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                if (!string.Equals(web.GetWebNode().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     ruleMatched = true;
                                     continue;
@@ -499,7 +499,7 @@ namespace ListExport
                         }
                         if (string.Equals(ruleOperator, a.ExportStrings.Ι(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                         {
-                            if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(web.GetWebNode().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                             {
                                 ruleMatched = true;
                                 continue;
@@ -513,7 +513,7 @@ namespace ListExport
                             {
                                 continue;
                             }
-                            if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(web.GetWebNode().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                             {
                                 ruleMatched = true;
                                 continue;
@@ -552,12 +552,12 @@ namespace ListExport
                     }
                     if (isTopLevel)
                     {
-                        if (ExportSettings.SiteTraversalOptions.ExportSiteoption != Pelvera.SPListX.Exporting.Model.SiteOptions.ExportSiteOption.ExportAllSubsites && ExportSiteLists(web.__na9c51d66dec2fd0f9b7d6684(), exportPath, ref sourceUrl, ref listUrl, fileName) == ListExporter.ProcessState.Break)
+                        if (ExportSettings.SiteTraversalOptions.ExportSiteoption != Pelvera.SPListX.Exporting.Model.SiteOptions.ExportSiteOption.ExportAllSubsites && ExportSiteLists(web.GetWebNode(), exportPath, ref sourceUrl, ref listUrl, fileName) == ListExporter.ProcessState.Break)
                         {
                             return;
                         }
                     }
-                    else if (ExportSiteLists(web.__na9c51d66dec2fd0f9b7d6684(), exportPath, ref sourceUrl, ref listUrl, fileName) == ListExporter.ProcessState.Break)
+                    else if (ExportSiteLists(web.GetWebNode(), exportPath, ref sourceUrl, ref listUrl, fileName) == ListExporter.ProcessState.Break)
                     {
                         return;
                     }
