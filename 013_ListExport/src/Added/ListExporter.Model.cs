@@ -48,7 +48,7 @@ namespace RemoteSiteModel
         /// <summary>The web node the folder is in.</summary>
         public ListNode GetWebNode() { return new ListNode(_web); }
         /// <summary>The sub-folders.</summary>
-        public NodeCollection __n28273976d8f756900d80353c()
+        public NodeCollection GetSubFolderNodes()
         {
             List<FolderNode> nodes = new List<FolderNode>();
             if (_folder != null)

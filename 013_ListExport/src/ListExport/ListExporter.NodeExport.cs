@@ -168,7 +168,7 @@ namespace ListExport
                     return;
 
 
-                foreach (RemoteSiteModel.FolderNode subfiles in (CollectionBase)d.__n28273976d8f756900d80353c())
+                foreach (RemoteSiteModel.FolderNode subfiles in (CollectionBase)d.GetSubFolderNodes())
                 {
                     try
                     {

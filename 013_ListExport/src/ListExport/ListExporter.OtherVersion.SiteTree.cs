@@ -566,7 +566,7 @@ namespace ListExport
                 {
                     return;
                 }
-                foreach (RemoteSiteModel.WebNode childWeb in web.__n28273976d8f756900d80353c())
+                foreach (RemoteSiteModel.WebNode childWeb in web.GetSubFolderNodes())
                 {
                     try
                     {

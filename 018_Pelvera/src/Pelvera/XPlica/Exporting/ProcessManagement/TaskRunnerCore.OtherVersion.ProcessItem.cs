@@ -252,7 +252,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         r61hVZ.__na19a8af2e4d59f1f55aa12f5 FindMatchingListItem(r61hVZ.__na19a8af2e4d59f1f55aa12f5 s_current_this_list_item, r61hVZ.__na19a8af2e4d59f1f55aa12f5 s_selected_list_item) {
             r61hVZ.__na19a8af2e4d59f1f55aa12f5 arg_settings = null;
             try {
-                foreach (r61hVZ.__na19a8af2e4d59f1f55aa12f5 item in s_selected_list_item.__n28273976d8f756900d80353c()) {
+                foreach (r61hVZ.__na19a8af2e4d59f1f55aa12f5 item in s_selected_list_item.GetSubFolderNodes()) {
                     if (string.Equals(item.GetName(), s_current_this_list_item.GetName(), StringComparison.InvariantCultureIgnoreCase)) {
                         arg_settings = item;
                         break;
