@@ -99,7 +99,7 @@ namespace ExportApi
 
         public Task<IList<ExportVersion>> SLiTX() => GetVersionsAsync();
 
-        public Task<IList<ExportAttachment>> __nfc0d25438ea2676ecba47270() => GetAttachmentsAsync();
+        public Task<IList<ExportAttachment>> GetAttachmentList() => GetAttachmentsAsync();
 
         public bool HasAttachments() => Target.HasAttachments;
 

@@ -481,7 +481,7 @@ namespace ExportTasks
                     FileSystem.LongPathFile2.CreateDirectory(System.IO.Path.Combine(this.exportFolder, this.SessionGuid.ToString()));
                 }
                 
-                System.Collections.Generic.IList<ExportApi.ExportAttachment> attachments = await this.ExportedFile.__nfc0d25438ea2676ecba47270();
+                System.Collections.Generic.IList<ExportApi.ExportAttachment> attachments = await this.ExportedFile.GetAttachmentList();
 
                 // The expected-download counter is raised by the whole batch up front, before any
                 // download starts.

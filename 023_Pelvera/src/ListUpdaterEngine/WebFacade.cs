@@ -1178,7 +1178,7 @@ namespace ListUpdaterEngine
                                 }
                                 else
                                 {
-                                    _retLogMsg = File.__nfc0d25438ea2676ecba47270().JDuol(_value.Trim());
+                                    _retLogMsg = File.GetAttachmentList().JDuol(_value.Trim());
                                     if (!string.IsNullOrEmpty(_retLogMsg))
                                     {
                                         _sbLog.AppendLine(@"<li>" + _value + @" : " + _retLogMsg + @"</li>");
@@ -1197,7 +1197,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     // No explicit version settings given, so add all version fields to User defined log message
-                    _colItem = File.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f();
+                    _colItem = File.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f();
                     // This branch always reads the fields through the file, even when
                     // _UpdatedRecently is set.
                     foreach (string _val in _colItem)
@@ -1206,7 +1206,7 @@ namespace ListUpdaterEngine
                         {
                             if (!string.IsNullOrEmpty(_val))
                             {
-                                _retLogMsg = File.__nfc0d25438ea2676ecba47270().JDuol(_val.Trim());
+                                _retLogMsg = File.GetAttachmentList().JDuol(_val.Trim());
                                 if (!string.IsNullOrEmpty(_retLogMsg))
                                 {
                                     _sbLog.AppendLine(@"<li>" + _val + @" : " + _retLogMsg + @"</li>");

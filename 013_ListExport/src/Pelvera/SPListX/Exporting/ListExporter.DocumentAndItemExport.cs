@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && currentList.__n44743630dc4ac83e8f128480() != 1)    
                          {
 
-                            if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && ResultNumber == 1)
+                            if (item.GetAttachmentList() != null && item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && ResultNumber == 1)
                             {
                              
                                 if (isNested == false)
@@ -1064,7 +1064,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // With no attachments, nothing is packed. The skip reason is logged only when
                     // metadata is off, because otherwise the metadata row covers the item.
-                    if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
+                    if (item.GetAttachmentList() != null && item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
                     {
                         createdDate = item.GetTimeCreated();
                         modifiedDate = item.GetTimeModified();
@@ -1098,13 +1098,13 @@ namespace Pelvera.SPListX.Exporting
                         string stagingPath = folderPath + bg.axw();
 
 
-                        foreach (string attachmentName in item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f())
+                        foreach (string attachmentName in item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f())
                         {
 
                             try
                             {
 
-                                attachment = item.__nfc0d25438ea2676ecba47270().QmDoL(attachmentName);
+                                attachment = item.GetAttachmentList().QmDoL(attachmentName);
                                 LoggedObjectPath = attachment.__na125081a0ea7a5c88b26f709();
                                 jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
                                 lc = jc.ToString();
