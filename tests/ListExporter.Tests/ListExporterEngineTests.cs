@@ -146,7 +146,7 @@ namespace ListExporter.Tests
             typeof(ListExport.ListExporter).GetMethod("ExportMetadata", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(RemoteSiteModel.ExportContext), typeof(Guid), typeof(string) }, null)
                 .Invoke(exporter, new object[] { new RemoteSiteModel.ExportContext(library), Guid.Empty, "" });
             // The run's closing step closes the metadata file.
-            exporter.__n62b29913badc1e235d352426();
+            exporter.CloseExport();
 
             string metadataFile = Assert.Single(Directory.GetFiles(output));
             var document = new System.Xml.XmlDocument();
@@ -225,7 +225,7 @@ namespace ListExporter.Tests
 
             // The first item row opens the metadata file (ExportMetadata) and writes its header.
             exporter.ExportItem(output, document.Name, 1, new RemoteSiteModel.DocumentRecord(document), Guid.Empty, "");
-            exporter.__n62b29913badc1e235d352426();
+            exporter.CloseExport();
             return File.ReadAllLines(Assert.Single(Directory.GetFiles(output, "*.csv")));
         }
 

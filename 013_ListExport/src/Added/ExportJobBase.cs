@@ -47,7 +47,7 @@ namespace ListExport
         internal abstract void ExportItems();
 
         /// <summary>Closes the writers and connections of the run.</summary>
-        internal virtual void __n62b29913badc1e235d352426()
+        internal virtual void CloseExport()
         {
         }
 
@@ -64,7 +64,7 @@ namespace ListExport
             }
             finally
             {
-                __n62b29913badc1e235d352426();
+                CloseExport();
             }
         }
     }

@@ -1051,7 +1051,7 @@ namespace ListExport
         ///<summary>
         /// Closes the writers and connections used in the export process.
         ///</summary>
-        internal override void __n62b29913badc1e235d352426()
+        internal override void CloseExport()
         {
             try
             {

@@ -996,7 +996,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             }
             // The closing step runs even when preparation fails or the loop stops early.
-            __n62b29913badc1e235d352426();
+            CloseExport();
         }
 
         /// <summary>

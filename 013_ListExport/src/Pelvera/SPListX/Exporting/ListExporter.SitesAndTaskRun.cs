@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting
         /// object. A failure to close still emits the progress and status steps through the finally
         /// block.
         /// </summary>
-        internal override void __n62b29913badc1e235d352426()
+        internal override void CloseExport()
         {
             try
             {

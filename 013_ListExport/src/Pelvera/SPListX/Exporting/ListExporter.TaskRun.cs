@@ -326,7 +326,7 @@ namespace Pelvera.SPListX.Exporting
         /// counted. The metadata writer must be closed before currentList is disposed, because the
         /// recovery path in finally still reads currentList.
         /// </summary>
-        internal override void __n62b29913badc1e235d352426()
+        internal override void CloseExport()
         {
             #region Logging data into output files
 
