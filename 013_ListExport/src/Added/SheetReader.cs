@@ -115,7 +115,7 @@ namespace DataReaders
     internal static class SheetReader
     {
         /// <summary>Number of data rows of a sheet.</summary>
-        public static long __nca44371d43233502944d7ab6(string fileName, string sheetName, ref string message)
+        public static long GetRowCount(string fileName, string sheetName, ref string message)
         {
             return App.ExportFilters.SheetReader.GetRows(fileName, sheetName, ref message);
         }

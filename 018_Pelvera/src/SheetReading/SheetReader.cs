@@ -162,7 +162,7 @@ namespace SheetReading {
 				isError = true;
 			} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 				try {
-                    count = SheetReaders.WorkbookReader.__nca44371d43233502944d7ab6(fieldContent.FileName, fieldContent.SheetName, ref strMessage);
+                    count = SheetReaders.WorkbookReader.GetRowCount(fieldContent.FileName, fieldContent.SheetName, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 					isError = true;

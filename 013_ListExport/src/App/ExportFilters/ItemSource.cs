@@ -360,7 +360,7 @@ namespace App.ExportFilters
                         // are counted by SheetImporter on the first column.
                         if (Path.GetExtension(path).Equals(StringTable.А()))
                         {
-                            rowCount = DataReaders.SheetReader.__nca44371d43233502944d7ab6(path, sheetName, ref message);
+                            rowCount = DataReaders.SheetReader.GetRowCount(path, sheetName, ref message);
                         }
                         else
                         {

@@ -39,7 +39,7 @@ namespace App.Views
             {
                 try
                 {
-                    metadataTable = ExcelImporter.__na6ef1e51e6f1236497c60285(file, password, 1, 1, ref errorMessage); if (string.IsNullOrEmpty(errorMessage)) ExcelImporter.__nca44371d43233502944d7ab6(file, password, ref errorMessage);
+                    metadataTable = ExcelImporter.__na6ef1e51e6f1236497c60285(file, password, 1, 1, ref errorMessage); if (string.IsNullOrEmpty(errorMessage)) ExcelImporter.GetRowCount(file, password, ref errorMessage);
                 }
                 catch (Exception ex) { error = true; errorMessage = ex.Message; }
             }
