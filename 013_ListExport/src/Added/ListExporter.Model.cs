@@ -307,7 +307,7 @@ namespace ListExport
         }
 
         /// <summary>An item of the list by its url.</summary>
-        public static ExportItem __nb6187859d86067ddf0365e9c(this ExportContext list, string url)
+        public static ExportItem GetItemByUrl(this ExportContext list, string url)
         {
             return new ExportItem(list.List.GetItem(url));
         }

@@ -574,7 +574,7 @@ namespace ListExport
                         // not a number, and that failure is recorded as status -11.
                         if (this.currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
                         {
-                            csomItem = this.currentList.__nb6187859d86067ddf0365e9c(itemResult.yOvfbZ());
+                            csomItem = this.currentList.GetItemByUrl(itemResult.yOvfbZ());
                         }
                         else
                         {

@@ -343,7 +343,7 @@ namespace Pelvera.SPListX.Exporting
 
                     try
                     {
-                        persistedViews = currentList.__nb6187859d86067ddf0365e9c(collectResult.yOvfbZ());
+                        persistedViews = currentList.GetItemByUrl(collectResult.yOvfbZ());
 
                         if (persistedViews != null)
                         {

@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
                             // This may return null. That case is logged below, but it is not
                             // counted as a failure.
                             xmlNode
-                                = currentList.__nb6187859d86067ddf0365e9c(
+                                = currentList.GetItemByUrl(
                                       itemResult.yOvfbZ()
                                   );
                         }
