@@ -312,7 +312,7 @@ namespace ListExport
             return new ExportItem(list.List.GetItem(url));
         }
 
-        public static ExportItem __nfa66ca5b2f4facc246ff30ee(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields, int level)
+        public static ExportItem GetResultItem(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields, int level)
         {
             return new ExportItem(list.List.GetItem(url));
         }

@@ -437,7 +437,7 @@ namespace Pelvera.SPListX.Exporting
                             // that into a failed item with code -11.
                             xmlNode
                                 = tx.currentList
-                                    .__nfa66ca5b2f4facc246ff30ee(
+                                    .GetResultItem(
                                         itemResult.Vr9RTZ(),
                                         itemResult.GetResultListId(),
                                         itemResult.GetResultItemId(),
