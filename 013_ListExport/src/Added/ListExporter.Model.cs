@@ -342,7 +342,7 @@ namespace ListExport
         }
 
         /// <summary>The lists of the web that the CAML query selects (all of them where it selects none).</summary>
-        public static WebListCollection __n8a6a254d3c7a65a15dbc8b2c(this ListNode node, string query)
+        public static WebListCollection QueryLists(this ListNode node, string query)
         {
             List<ExportContext> lists = new List<ExportContext>();
             foreach (SPList list in node.Web.Lists) lists.Add(new ExportContext(list));

@@ -221,7 +221,7 @@ namespace ListExport
                     if (!string.IsNullOrEmpty(strQuery))
                     {
 
-                        oLists = oWebinformation.__n8a6a254d3c7a65a15dbc8b2c(strQuery);
+                        oLists = oWebinformation.QueryLists(strQuery);
                     }
                     else
                     {

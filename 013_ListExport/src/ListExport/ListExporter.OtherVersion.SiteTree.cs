@@ -602,7 +602,7 @@ namespace ListExport
                     string listQuery = c.u.tb(ExportSettings.MetadataRules, ExportSettings.ListRuleSettings.ExportIfRuleSatisfied);
                     if (!string.IsNullOrEmpty(listQuery))
                     {
-                        lists = site.__n8a6a254d3c7a65a15dbc8b2c(listQuery);
+                        lists = site.QueryLists(listQuery);
                     }
                     else
                     {

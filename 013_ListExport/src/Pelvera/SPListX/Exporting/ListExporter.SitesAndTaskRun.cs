@@ -43,7 +43,7 @@ namespace Pelvera.SPListX.Exporting
                     // having no condition.
                     string exportCondition = b.g.cf(hw.MetadataRules, hw.ListRuleSettings.ExportIfRuleSatisfied);
                     if (!string.IsNullOrEmpty(exportCondition))
-                        webs = sites.__n8a6a254d3c7a65a15dbc8b2c(exportCondition);
+                        webs = sites.QueryLists(exportCondition);
                     else
                         webs = sites.GetLists();
                 }
