@@ -86,7 +86,7 @@ namespace CryptoHelper
         }
 
         /// <summary>True where the value starts with the prefix (a url that lies under another).</summary>
-        public static bool __n23ba5b2611ecc51b6cc8f592(string value, string prefix)
+        public static bool StartsWithOrdinal(string value, string prefix)
         {
             return (value ?? string.Empty).StartsWith(prefix ?? string.Empty, System.StringComparison.Ordinal);
         }

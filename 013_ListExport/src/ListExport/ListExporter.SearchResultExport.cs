@@ -49,7 +49,7 @@ namespace ListExport
                         // yet, or the new target differs from it (case-insensitive, invariant
                         // culture) and the helper check on the lower-cased values fails. Otherwise
                         // the currentList and ppyWz left by the previous call are reused as they are.
-                        if (this.pv.lastListUrl == string.Empty || (string.Compare(this.pv.lastListUrl, this.pv.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.ObjectUrl.ToLower(), this.pv.lastListUrl.ToLower() + StringTable.ReadText026())))
+                        if (this.pv.lastListUrl == string.Empty || (string.Compare(this.pv.lastListUrl, this.pv.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.StartsWithOrdinal(this.pv.ObjectUrl.ToLower(), this.pv.lastListUrl.ToLower() + StringTable.ReadText026())))
                         {
 
                             this.pv.TaskRunnerEventSource.ShowServerBusy(true);
