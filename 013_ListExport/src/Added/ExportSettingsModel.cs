@@ -63,7 +63,7 @@ namespace ExportSettingsModel
         }
 
         /// <summary>Adds an exported folder to the task's and the product's counters.</summary>
-        public static void __n65f00f7251479e7f22027be3(object taskName, object taskType, object createdOn)
+        public static void UpdateFolderProcessed(object taskName, object taskType, object createdOn)
         {
             ProductStatisticsManager.IncrementFolderCount(Convert.ToString(taskName), taskType, Convert.ToString(createdOn));
         }
