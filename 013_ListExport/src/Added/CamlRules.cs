@@ -30,7 +30,7 @@ namespace App.ExportFilters
         /// <summary>Both rules (And), as the engine ListExporter joins two rule groups.</summary>
         public static CompositeRule bm(CompositeRule first, CompositeRule second) { return RuleGroup.bz(new[] { first, second }); }
         /// <summary>Either rule (Or).</summary>
-        public static CompositeRule bl(CompositeRule first, CompositeRule second) { return RuleGroup.xTt9XZ(new[] { first, second }); }
+        public static CompositeRule bl(CompositeRule first, CompositeRule second) { return RuleGroup.JoinOr(new[] { first, second }); }
 
         public static implicit operator RuleExpression(CompositeRule rule)
         {
@@ -117,7 +117,7 @@ namespace App.ExportFilters
         /// <summary>And.</summary>
         public static CompositeRule bz(CompositeRule[] rules) { return Join("And", rules); }
         /// <summary>Or.</summary>
-        public static CompositeRule xTt9XZ(CompositeRule[] rules) { return Join("Or", rules); }
+        public static CompositeRule JoinOr(CompositeRule[] rules) { return Join("Or", rules); }
     }
 
     public partial class CamlRuleBuilder

@@ -477,7 +477,7 @@ namespace ListExport
                                 if (string.Equals(CamlRuleBuilder.TrimmedMatch, StringTable.в()))
                                     compositeRule = RuleGroup.bz(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
                                 else
-                                    compositeRule = RuleGroup.xTt9XZ(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
+                                    compositeRule = RuleGroup.JoinOr(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
                                 filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.ToCaml() + StringTable.ReadStringAt2600Len16();
                                 compositeRule = null;
                                 ruleExpression = null;

@@ -231,7 +231,7 @@ namespace App.ExportFilters {
 
         /// <summary>
         /// Joins the previous single expression with a new comparison. The first join operator
-        /// chooses the bz group and the second chooses xTt9XZ. An unknown join or operator returns
+        /// chooses the bz group and the second chooses JoinOr. An unknown join or operator returns
         /// null, and the caller then keeps the query it had.
         /// </summary>
         private static CompositeRule BuildCompositeRule(RuleExpression left, string joinOperator, string operatorText, string fieldName, string fieldType, string fieldValue)
@@ -323,27 +323,27 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt29620Len4()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.і()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.з()))
                     {
@@ -351,15 +351,15 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.br(fieldName) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.br(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -367,7 +367,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
@@ -377,7 +377,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                         }
                         else
                         {
@@ -385,7 +385,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -394,7 +394,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                 }
             }
@@ -496,27 +496,27 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt29620Len4()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.і()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.з()))
                     {
@@ -524,15 +524,15 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.br(fieldName) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.br(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -540,7 +540,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
@@ -550,7 +550,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                         }
                         else
                         {
@@ -558,7 +558,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -567,7 +567,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                 }
             }
