@@ -28,7 +28,7 @@ namespace App.ExportFilters
         }
 
         /// <summary>Both rules (And), as the engine ListExporter joins two rule groups.</summary>
-        public static CompositeRule bm(CompositeRule first, CompositeRule second) { return RuleGroup.bz(new[] { first, second }); }
+        public static CompositeRule bm(CompositeRule first, CompositeRule second) { return RuleGroup.JoinAnd(new[] { first, second }); }
         /// <summary>Either rule (Or).</summary>
         public static CompositeRule bl(CompositeRule first, CompositeRule second) { return RuleGroup.JoinOr(new[] { first, second }); }
 
@@ -115,7 +115,7 @@ namespace App.ExportFilters
         }
 
         /// <summary>And.</summary>
-        public static CompositeRule bz(CompositeRule[] rules) { return Join("And", rules); }
+        public static CompositeRule JoinAnd(CompositeRule[] rules) { return Join("And", rules); }
         /// <summary>Or.</summary>
         public static CompositeRule JoinOr(CompositeRule[] rules) { return Join("Or", rules); }
     }

@@ -475,7 +475,7 @@ namespace ListExport
                                 // With one group, that group is joined to the last single rule
                                 // expression, and both builders are then cleared.
                                 if (string.Equals(CamlRuleBuilder.TrimmedMatch, StringTable.в()))
-                                    compositeRule = RuleGroup.bz(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
+                                    compositeRule = RuleGroup.JoinAnd(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
                                 else
                                     compositeRule = RuleGroup.JoinOr(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
                                 filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.ToCaml() + StringTable.ReadStringAt2600Len16();

@@ -231,7 +231,7 @@ namespace App.ExportFilters {
 
         /// <summary>
         /// Joins the previous single expression with a new comparison. The first join operator
-        /// chooses the bz group and the second chooses JoinOr. An unknown join or operator returns
+        /// chooses the JoinAnd group and the second chooses JoinOr. An unknown join or operator returns
         /// null, and the caller then keeps the query it had.
         /// </summary>
         private static CompositeRule BuildCompositeRule(RuleExpression left, string joinOperator, string operatorText, string fieldName, string fieldType, string fieldValue)
@@ -243,27 +243,27 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt29620Len4()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.і()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.з()))
                     {
@@ -271,15 +271,15 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.br(fieldName) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.br(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -287,7 +287,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
@@ -299,7 +299,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                         }
                         else
                         {
@@ -307,7 +307,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -316,7 +316,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                 }
                 else if (string.Equals(joinOperator, StringTable.д()))
@@ -418,27 +418,27 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt29620Len4()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.і()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.з()))
                     {
@@ -446,15 +446,15 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.br(fieldName) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.br(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -462,7 +462,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
@@ -472,7 +472,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                         }
                         else
                         {
@@ -480,7 +480,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -489,7 +489,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                 }
                 else if (string.Equals(joinOperator, StringTable.д()))
@@ -731,32 +731,32 @@ namespace App.ExportFilters {
                 if (string.Equals(rangeName, StringTable.ReadStringAt42700Len18(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.WithinThisWeek, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt40652Len20(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.WithinThisMonth, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt40184Len18(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.WithinLastWeek, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt39854Len20(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.WithinLastMonth, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt38254Len22(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.LastOneWeek, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt29776Len24(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.LastTwoWeek, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
             }
             catch (Exception exception)
