@@ -185,11 +185,11 @@ namespace DocumentImport
 				// query for each request type.
 				if (this.web.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPVO365)
 				{
-					this.viewQuery.iNo03Z(Messages.ber());
+					this.viewQuery.SetQueryText(Messages.ber());
 				}
 				else
 				{
-					this.viewQuery.iNo03Z(Messages.bew());
+					this.viewQuery.SetQueryText(Messages.bew());
 				}
 			}
 		
@@ -360,11 +360,11 @@ namespace DocumentImport
 				this.viewQuery = new RemoteSiteModel.ItemRequestQuery();
 				if (this.web.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPVO365)
 				{
-					this.viewQuery.iNo03Z(Messages.ber());
+					this.viewQuery.SetQueryText(Messages.ber());
 				}
 				else
 				{
-					this.viewQuery.iNo03Z(Messages.bes());
+					this.viewQuery.SetQueryText(Messages.bes());
 				}
 			}
 		

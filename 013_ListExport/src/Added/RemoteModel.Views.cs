@@ -39,7 +39,7 @@ namespace RemoteSiteModel
         public ItemRequestQuery iNqwMZ()
         {
             ItemRequestQuery query = new ItemRequestQuery();
-            query.iNo03Z(_view.Query == null ? string.Empty : _view.Query.Query);
+            query.SetQueryText(_view.Query == null ? string.Empty : _view.Query.Query);
             return query;
         }
 
@@ -71,8 +71,8 @@ namespace RemoteSiteModel
         }
 
         /// <summary>Sets the CAML query (its Where/OrderBy part).</summary>
-        public void iNo03Z(string query) { QueryText = query ?? string.Empty; }
-        public void SetQuery(string query) { iNo03Z(query); }
+        public void SetQueryText(string query) { QueryText = query ?? string.Empty; }
+        public void SetQuery(string query) { SetQueryText(query); }
         /// <summary>The CAML query.</summary>
         public string iNqwMZ() { return QueryText; }
         public string GetText() { return QueryText; }

@@ -476,20 +476,20 @@ namespace ListExport
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
-                            query.iNo03Z(StringTable.ReadText045());
+                            query.SetQueryText(StringTable.ReadText045());
                         else
-                            query.iNo03Z(StringTable.ReadText045() + this.bIbmf);
+                            query.SetQueryText(StringTable.ReadText045() + this.bIbmf);
                     }
                     else
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(this.yfvVX.iNqwMZ().iNqwMZ());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.iNo03Z(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.SetQueryText(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -504,25 +504,25 @@ namespace ListExport
                             // fields the list has. The first is checked first, and if neither
                             // exists the query is empty.
                             if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
-                                query.iNo03Z(StringTable.ReadText061());
+                                query.SetQueryText(StringTable.ReadText061());
                             else if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt2556Len14()) != null)
-                                query.iNo03Z(StringTable.ReadText048());
+                                query.SetQueryText(StringTable.ReadText048());
                             else
-                                query.iNo03Z(string.Empty);
+                                query.SetQueryText(string.Empty);
                         }
                         else
-                            query.iNo03Z(this.bIbmf);
+                            query.SetQueryText(this.bIbmf);
                     }
                     else
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(this.yfvVX.iNqwMZ().iNqwMZ());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.iNo03Z(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -738,20 +738,20 @@ namespace ListExport
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
-                            query.iNo03Z(StringTable.ReadText045());
+                            query.SetQueryText(StringTable.ReadText045());
                         else
-                            query.iNo03Z(StringTable.ReadText046() + this.bIbmf);
+                            query.SetQueryText(StringTable.ReadText046() + this.bIbmf);
                     }
                     else
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(this.yfvVX.iNqwMZ().iNqwMZ());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.iNo03Z(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.SetQueryText(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -763,25 +763,25 @@ namespace ListExport
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
                             if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
-                                query.iNo03Z(StringTable.ReadText047());
+                                query.SetQueryText(StringTable.ReadText047());
                             else if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt2556Len14()) != null)
-                                query.iNo03Z(StringTable.ReadText048());
+                                query.SetQueryText(StringTable.ReadText048());
                             else
-                                query.iNo03Z(string.Empty);
+                                query.SetQueryText(string.Empty);
                         }
                         else
-                            query.iNo03Z(this.bIbmf);
+                            query.SetQueryText(this.bIbmf);
                     }
                     else
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(this.yfvVX.iNqwMZ().iNqwMZ());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.iNo03Z(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }

@@ -77,11 +77,11 @@ namespace Pelvera.SPListX.Exporting
                     {                        
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mn.iNo03Z(b.ar.uy());
+                            mn.SetQueryText(b.ar.uy());
                         }
                         else
                         {
-                            mn.iNo03Z(b.ar.uy() + CAML);
+                            mn.SetQueryText(b.ar.uy() + CAML);
                         }
                     }
                     else
@@ -90,7 +90,7 @@ namespace Pelvera.SPListX.Exporting
                         // second setting are taken as they are.
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
+                            mn.SetQueryText(viewInformation.iNqwMZ().iNqwMZ());
                             mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
@@ -98,7 +98,7 @@ namespace Pelvera.SPListX.Exporting
                             // Both branches that use a view also copy the view setting through
                             // SetViewFieldsXml; only the query text differs between
                             // them.
-                            mn.iNo03Z(b.ar.uy() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mn.SetQueryText(b.ar.uy() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
                             mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
@@ -115,35 +115,35 @@ namespace Pelvera.SPListX.Exporting
                             // list with neither field gets an empty query.
                             if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
-                                mn.iNo03Z(b.ar.vh());
+                                mn.SetQueryText(b.ar.vh());
                             }
                             else
                             {
                                 if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
-                                    mn.iNo03Z(b.ar.vc());
+                                    mn.SetQueryText(b.ar.vc());
                                 }
                                 else
                                 {
-                                    mn.iNo03Z(String.Empty);
+                                    mn.SetQueryText(String.Empty);
                                 }
                             }
                         }
                         else
                         {
-                            mn.iNo03Z(CAML);
+                            mn.SetQueryText(CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
+                            mn.SetQueryText(viewInformation.iNqwMZ().iNqwMZ());
                             mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mn.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mn.SetQueryText(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
                             mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
@@ -453,23 +453,23 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mv.iNo03Z(b.ar.uy());
+                            mv.SetQueryText(b.ar.uy());
                         }
                         else
                         {
-                            mv.iNo03Z(b.ar.ª() + CAML);
+                            mv.SetQueryText(b.ar.ª() + CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
+                            mv.SetQueryText(viewInformation.iNqwMZ().iNqwMZ());
                             mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mv.iNo03Z(b.ar.ª() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mv.SetQueryText(b.ar.ª() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
                             mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
@@ -483,35 +483,35 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
-                                mv.iNo03Z(b.ar.va());
+                                mv.SetQueryText(b.ar.va());
                             }
                             else
                             {
                                 if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
-                                    mv.iNo03Z(b.ar.vc());
+                                    mv.SetQueryText(b.ar.vc());
                                 }
                                 else
                                 {
-                                    mv.iNo03Z(String.Empty);
+                                    mv.SetQueryText(String.Empty);
                                 }
                             }
                         }
                         else
                         {
-                            mv.iNo03Z(CAML);
+                            mv.SetQueryText(CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
+                            mv.SetQueryText(viewInformation.iNqwMZ().iNqwMZ());
                             mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mv.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mv.SetQueryText(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
                             mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
@@ -918,23 +918,23 @@ namespace Pelvera.SPListX.Exporting
                     {                        
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.iNo03Z(b.ar.uy());
+                            ni.SetQueryText(b.ar.uy());
                         }
                         else
                         {
-                            ni.iNo03Z(b.ar.uy() + CAML);
+                            ni.SetQueryText(b.ar.uy() + CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                            ni.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
                             ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            ni.iNo03Z(b.ar.uy() + CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
+                            ni.SetQueryText(b.ar.uy() + CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
                             ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -948,35 +948,35 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
-                                ni.iNo03Z(b.ar.vh());
+                                ni.SetQueryText(b.ar.vh());
                             }
                             else
                             {
                                 if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
-                                    ni.iNo03Z(b.ar.vc());
+                                    ni.SetQueryText(b.ar.vc());
                                 }
                                 else
                                 {
-                                    ni.iNo03Z(String.Empty);
+                                    ni.SetQueryText(String.Empty);
                                 }
                             }
                         }
                         else
                         {
-                            ni.iNo03Z(CAML);
+                            ni.SetQueryText(CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                            ni.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
                             ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            ni.iNo03Z(CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
+                            ni.SetQueryText(CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
                             ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                     }

@@ -239,11 +239,11 @@ namespace Pelvera.SPListX.Exporting
                         if (string.IsNullOrEmpty(bIbmf))
                         {
                             // With no view and no custom filter, the query is the prefix alone.
-                            query.iNo03Z(bg.abh());
+                            query.SetQueryText(bg.abh());
                         }
                         else
                         {
-                            query.iNo03Z(
+                            query.SetQueryText(
                                 string.Concat(
                                     bg.abh(), bIbmf
                                 )
@@ -256,7 +256,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // With a view but no custom filter, the view's query is used raw,
                             // without the prefix. Only the merged form gets it.
-                            query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
 
                             // The view's field list is applied only in the branches where a view
                             // is set.
@@ -266,7 +266,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            query.iNo03Z(
+                            query.SetQueryText(
                                 string.Concat(
                                     bg.abh(),
                                     MergeQuery(
@@ -297,7 +297,7 @@ namespace Pelvera.SPListX.Exporting
                                 != null
                             )
                             {
-                                query.iNo03Z(bg.abj());
+                                query.SetQueryText(bg.abj());
                             }
                             else if (
                                 currentList.GetListFields()
@@ -305,25 +305,25 @@ namespace Pelvera.SPListX.Exporting
                                 != null
                             )
                             {
-                                query.iNo03Z(bg.abl());
+                                query.SetQueryText(bg.abl());
                             }
                             else
                             {
-                                query.iNo03Z(string.Empty);
+                                query.SetQueryText(string.Empty);
                             }
                         }
                         else
                         {
                             // Below version 2, the custom filter is used verbatim, with no prefix
                             // and no view.
-                            query.iNo03Z(bIbmf);
+                            query.SetQueryText(bIbmf);
                         }
                     }
                     else
                     {
                         if (string.IsNullOrEmpty(bIbmf))
                         {
-                            query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
 
                             query.SetViewFieldsXml(
                                 yfvVX.GetViewFieldsXml()
@@ -331,7 +331,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            query.iNo03Z(
+                            query.SetQueryText(
                                 MergeQuery(
                                     yfvVX.iNqwMZ().iNqwMZ(),
                                     bIbmf

@@ -235,22 +235,22 @@ namespace Pelvera.SPListX.Exporting
                     
                     if (viewGuid.Equals(Guid.Empty))
                     {
-						query.iNo03Z(bg.abh());
+						query.SetQueryText(bg.abh());
 						if (!string.IsNullOrEmpty(bIbmf)){
 							
 							// With a filter, the earlier call is followed by a second one that
 							// adds the filter after the prefix.
-							query.iNo03Z(bg.abh() + bIbmf);
+							query.SetQueryText(bg.abh() + bIbmf);
 						}
                     }
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
-						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+						query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.iNo03Z(bg.abh() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.SetQueryText(bg.abh() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 				}
@@ -265,26 +265,26 @@ namespace Pelvera.SPListX.Exporting
                             // abk; with neither field the query is empty.
                             if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
                             {
-                                query.iNo03Z(bg.abj());
+                                query.SetQueryText(bg.abj());
                             }
                             else if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abk()) != null)
                             {
-                                query.iNo03Z(bg.abl());
+                                query.SetQueryText(bg.abl());
                             }
                             else
-								query.iNo03Z(String.Empty);
+								query.SetQueryText(String.Empty);
                         }else
-                            query.iNo03Z(bIbmf);
+                            query.SetQueryText(bIbmf);
 
                     }
                     else if (string.IsNullOrEmpty(bIbmf))
                     {
-                        query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                        query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
                         query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                     }
                     else
                     {
-                        query.iNo03Z(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+                        query.SetQueryText(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
                         query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                     }
                 }
@@ -462,23 +462,23 @@ namespace Pelvera.SPListX.Exporting
 					{
 						if (string.IsNullOrEmpty(bIbmf))
 						{
-							query.iNo03Z(bg.abh());
+							query.SetQueryText(bg.abh());
 						}
 						else
 						{
 							// Folder queries use the prefix aec when a filter is present, not abh
 							// as the file handler does.
-							query.iNo03Z(bg.aec() + bIbmf);
+							query.SetQueryText(bg.aec() + bIbmf);
 						}
 					}
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
-						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+						query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.iNo03Z(bg.aec() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.SetQueryText(bg.aec() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 				}
@@ -492,25 +492,25 @@ namespace Pelvera.SPListX.Exporting
 						{
 							if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
 							{
-								query.iNo03Z(bg.aed());
+								query.SetQueryText(bg.aed());
 							}
 							else if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abk()) != null)
 							{
-								query.iNo03Z(bg.abl());
+								query.SetQueryText(bg.abl());
 							}
 							else
-								query.iNo03Z(String.Empty);
+								query.SetQueryText(String.Empty);
 						}else
-							query.iNo03Z(bIbmf);
+							query.SetQueryText(bIbmf);
 					}
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
-						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+						query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.iNo03Z(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.SetQueryText(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 
