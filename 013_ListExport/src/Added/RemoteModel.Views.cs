@@ -32,11 +32,11 @@ namespace RemoteSiteModel
         public Guid GetId() { return _view.ID; }
         public Guid GetObjectId() { return _view.ID; }
 
-        public ItemRequestQuery GetQuery() { return iNqwMZ(); }
+        public ItemRequestQuery GetQuery() { return GetCamlQuery(); }
         public string GetViewFields() { return GetViewFieldsXml(); }
 
         /// <summary>The view's query.</summary>
-        public ItemRequestQuery iNqwMZ()
+        public ItemRequestQuery GetCamlQuery()
         {
             ItemRequestQuery query = new ItemRequestQuery();
             query.SetQueryText(_view.Query == null ? string.Empty : _view.Query.Query);
@@ -74,7 +74,7 @@ namespace RemoteSiteModel
         public void SetQueryText(string query) { QueryText = query ?? string.Empty; }
         public void SetQuery(string query) { SetQueryText(query); }
         /// <summary>The CAML query.</summary>
-        public string iNqwMZ() { return QueryText; }
+        public string GetCamlQuery() { return QueryText; }
         public string GetText() { return QueryText; }
         /// <summary>Sets the view fields.</summary>
         public void SetViewFieldsXml(string viewFields) { ViewFields = viewFields ?? string.Empty; }

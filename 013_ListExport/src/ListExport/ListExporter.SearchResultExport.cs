@@ -484,12 +484,12 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            query.SetQueryText(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.SetQueryText(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.bIbmf));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -517,12 +517,12 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            query.SetQueryText(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.bIbmf));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -746,12 +746,12 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            query.SetQueryText(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.SetQueryText(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.bIbmf));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -776,12 +776,12 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            query.SetQueryText(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.bIbmf));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }

@@ -599,7 +599,7 @@ namespace Encryption
 						tempDetail.Title = viewDetail.BYp5WZ();
 						tempDetail.ViewFields = fieldsList.ToArray();
 
-						string temp = viewDetail.iNqwMZ().iNqwMZ();
+						string temp = viewDetail.GetCamlQuery().GetCamlQuery();
 
 						try
 						{
@@ -684,7 +684,7 @@ namespace Encryption
 						// The title is taken from a different member here than in AddView.
 						tempDetail.Title = viewDetail.GetObjectId().ToString();
 						tempDetail.ViewFields = fieldsList.ToArray();
-						tempDetail.ViewQuery = viewDetail.iNqwMZ().iNqwMZ();
+						tempDetail.ViewQuery = viewDetail.GetCamlQuery().GetCamlQuery();
 						tempDetail.ViewData = viewDetail.__n761527143db9ab933ea7622c();
 						tempDetail.Scope = viewDetail.GetViewFieldsXml();
 						tempDetail.PersonalView = viewDetail.oEJqi();

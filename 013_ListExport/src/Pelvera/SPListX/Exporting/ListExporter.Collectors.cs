@@ -90,7 +90,7 @@ namespace Pelvera.SPListX.Exporting
                         // second setting are taken as they are.
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mn.SetQueryText(viewInformation.iNqwMZ().iNqwMZ());
+                            mn.SetQueryText(viewInformation.GetCamlQuery().GetCamlQuery());
                             mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
@@ -98,7 +98,7 @@ namespace Pelvera.SPListX.Exporting
                             // Both branches that use a view also copy the view setting through
                             // SetViewFieldsXml; only the query text differs between
                             // them.
-                            mn.SetQueryText(b.ar.uy() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mn.SetQueryText(b.ar.uy() + CAMLMergeClauses(viewInformation.GetCamlQuery().GetCamlQuery(), CAML));
                             mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
@@ -138,12 +138,12 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mn.SetQueryText(viewInformation.iNqwMZ().iNqwMZ());
+                            mn.SetQueryText(viewInformation.GetCamlQuery().GetCamlQuery());
                             mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mn.SetQueryText(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mn.SetQueryText(CAMLMergeClauses(viewInformation.GetCamlQuery().GetCamlQuery(), CAML));
                             mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
@@ -464,12 +464,12 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mv.SetQueryText(viewInformation.iNqwMZ().iNqwMZ());
+                            mv.SetQueryText(viewInformation.GetCamlQuery().GetCamlQuery());
                             mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mv.SetQueryText(b.ar.ª() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mv.SetQueryText(b.ar.ª() + CAMLMergeClauses(viewInformation.GetCamlQuery().GetCamlQuery(), CAML));
                             mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
@@ -506,12 +506,12 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mv.SetQueryText(viewInformation.iNqwMZ().iNqwMZ());
+                            mv.SetQueryText(viewInformation.GetCamlQuery().GetCamlQuery());
                             mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mv.SetQueryText(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mv.SetQueryText(CAMLMergeClauses(viewInformation.GetCamlQuery().GetCamlQuery(), CAML));
                             mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
@@ -929,12 +929,12 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
+                            ni.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
                             ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            ni.SetQueryText(b.ar.uy() + CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
+                            ni.SetQueryText(b.ar.uy() + CAMLMergeClauses(yfvVX.GetCamlQuery().GetCamlQuery(), CAML));
                             ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -971,12 +971,12 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
+                            ni.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
                             ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            ni.SetQueryText(CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
+                            ni.SetQueryText(CAMLMergeClauses(yfvVX.GetCamlQuery().GetCamlQuery(), CAML));
                             ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                         }
                     }

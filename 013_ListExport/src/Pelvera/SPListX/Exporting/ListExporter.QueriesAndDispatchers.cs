@@ -256,7 +256,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // With a view but no custom filter, the view's query is used raw,
                             // without the prefix. Only the merged form gets it.
-                            query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 
                             // The view's field list is applied only in the branches where a view
                             // is set.
@@ -270,7 +270,7 @@ namespace Pelvera.SPListX.Exporting
                                 string.Concat(
                                     bg.abh(),
                                     MergeQuery(
-                                        yfvVX.iNqwMZ().iNqwMZ(),
+                                        yfvVX.GetCamlQuery().GetCamlQuery(),
                                         bIbmf
                                     )
                                 )
@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (string.IsNullOrEmpty(bIbmf))
                         {
-                            query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 
                             query.SetViewFieldsXml(
                                 yfvVX.GetViewFieldsXml()
@@ -333,7 +333,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             query.SetQueryText(
                                 MergeQuery(
-                                    yfvVX.iNqwMZ().iNqwMZ(),
+                                    yfvVX.GetCamlQuery().GetCamlQuery(),
                                     bIbmf
                                 )
                             );

@@ -245,12 +245,12 @@ namespace Pelvera.SPListX.Exporting
                     }
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
-						query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
+						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(bg.abh() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.SetQueryText(bg.abh() + AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), bIbmf));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 				}
@@ -279,12 +279,12 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (string.IsNullOrEmpty(bIbmf))
                     {
-                        query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
+                        query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
                         query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                     }
                     else
                     {
-                        query.SetQueryText(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+                        query.SetQueryText(AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), bIbmf));
                         query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                     }
                 }
@@ -473,12 +473,12 @@ namespace Pelvera.SPListX.Exporting
 					}
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
-						query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
+						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(bg.aec() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.SetQueryText(bg.aec() + AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), bIbmf));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 				}
@@ -505,12 +505,12 @@ namespace Pelvera.SPListX.Exporting
 					}
 					else if (string.IsNullOrEmpty(bIbmf))
 					{
-						query.SetQueryText(yfvVX.iNqwMZ().iNqwMZ());
+						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.SetQueryText(AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), bIbmf));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 
