@@ -549,7 +549,7 @@ namespace ListExport
         partial class FolderExportHandler
         {
             private string QhSTl;
-            private string bIbmf;
+            private string filterText;
             private RemoteSiteModel.ExportContext currentList;
             private string pp;
             private ListExporter pq;
@@ -560,7 +560,7 @@ namespace ListExport
 
         partial class FolderRequestPayload
         {
-            private string bIbmf;
+            private string filterText;
             private RemoteSiteModel.ExportContext currentList;
             private string pj;
             private ListExporter pk;

@@ -358,7 +358,7 @@ namespace ListExport
         {
             public FolderRequestPayload()
             {
-                this.bIbmf = string.Empty;
+                this.filterText = string.Empty;
                 this.pl = 0;
             }
 
@@ -463,7 +463,7 @@ namespace ListExport
 
                 // The filter text is captured once, at prepare time, so later changes to clImz do
                 // not affect this handler.
-                this.bIbmf = this.pk.clImz;
+                this.filterText = this.pk.clImz;
             }
 
             public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
@@ -475,21 +475,21 @@ namespace ListExport
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                             query.SetQueryText(StringTable.ReadText045());
                         else
-                            query.SetQueryText(StringTable.ReadText045() + this.bIbmf);
+                            query.SetQueryText(StringTable.ReadText045() + this.filterText);
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
                             query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.bIbmf));
+                            query.SetQueryText(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.filterText));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -498,7 +498,7 @@ namespace ListExport
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
                             // With no view and no filter, the query depends on which of the two
                             // fields the list has. The first is checked first, and if neither
@@ -511,18 +511,18 @@ namespace ListExport
                                 query.SetQueryText(string.Empty);
                         }
                         else
-                            query.SetQueryText(this.bIbmf);
+                            query.SetQueryText(this.filterText);
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
                             query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.bIbmf));
+                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.filterText));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -636,7 +636,7 @@ namespace ListExport
         {
             public FolderExportHandler()
             {
-                this.bIbmf = string.Empty;
+                this.filterText = string.Empty;
                 this.pr = 0;
             }
             private System.Xml.XmlNode ExtractTransformBody(string inVar)
@@ -728,7 +728,7 @@ namespace ListExport
                     this.viewGuid = view.GetObjectId();
                     this.yfvVX = view;
                 }
-                this.bIbmf = this.pq.clImz;
+                this.filterText = this.pq.clImz;
             }
 
             public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
@@ -737,21 +737,21 @@ namespace ListExport
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                             query.SetQueryText(StringTable.ReadText045());
                         else
-                            query.SetQueryText(StringTable.ReadText046() + this.bIbmf);
+                            query.SetQueryText(StringTable.ReadText046() + this.filterText);
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
                             query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.bIbmf));
+                            query.SetQueryText(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.filterText));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }
@@ -760,7 +760,7 @@ namespace ListExport
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
                             if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
                                 query.SetQueryText(StringTable.ReadText047());
@@ -770,18 +770,18 @@ namespace ListExport
                                 query.SetQueryText(string.Empty);
                         }
                         else
-                            query.SetQueryText(this.bIbmf);
+                            query.SetQueryText(this.filterText);
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
                             query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.bIbmf));
+                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.filterText));
                             query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
                         }
                     }

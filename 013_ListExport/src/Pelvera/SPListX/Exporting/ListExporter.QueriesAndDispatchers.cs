@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
 
                 // The custom filter is copied once here. A later change to the runner's value is
                 // not seen until Prepare runs again.
-                bIbmf = tx.clImz;
+                filterText = tx.clImz;
             }
 
             /// <summary>
@@ -236,7 +236,7 @@ namespace Pelvera.SPListX.Exporting
                     // to the query.
                     if (viewGuid.Equals(System.Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             // With no view and no custom filter, the query is the prefix alone.
                             query.SetQueryText(bg.abh());
@@ -245,14 +245,14 @@ namespace Pelvera.SPListX.Exporting
                         {
                             query.SetQueryText(
                                 string.Concat(
-                                    bg.abh(), bIbmf
+                                    bg.abh(), filterText
                                 )
                             );
                         }
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             // With a view but no custom filter, the view's query is used raw,
                             // without the prefix. Only the merged form gets it.
@@ -271,7 +271,7 @@ namespace Pelvera.SPListX.Exporting
                                     bg.abh(),
                                     MergeQuery(
                                         yfvVX.GetCamlQuery().GetCamlQuery(),
-                                        bIbmf
+                                        filterText
                                     )
                                 )
                             );
@@ -286,7 +286,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     if (viewGuid.Equals(System.Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             // This fallback looks for the field named by bg.abi() first and then
                             // bg.abk(). The first field found decides the default query. If
@@ -316,12 +316,12 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Below version 2, the custom filter is used verbatim, with no prefix
                             // and no view.
-                            query.SetQueryText(bIbmf);
+                            query.SetQueryText(filterText);
                         }
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 
@@ -334,7 +334,7 @@ namespace Pelvera.SPListX.Exporting
                             query.SetQueryText(
                                 MergeQuery(
                                     yfvVX.GetCamlQuery().GetCamlQuery(),
-                                    bIbmf
+                                    filterText
                                 )
                             );
 

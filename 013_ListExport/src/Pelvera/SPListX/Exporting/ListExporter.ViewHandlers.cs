@@ -29,7 +29,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				QhSTl = string.Empty;
 				viewGuid = Guid.Empty;
-				bIbmf = string.Empty;
+				filterText = string.Empty;
 				te = 0;
 			}
 
@@ -236,21 +236,21 @@ namespace Pelvera.SPListX.Exporting
                     if (viewGuid.Equals(Guid.Empty))
                     {
 						query.SetQueryText(bg.abh());
-						if (!string.IsNullOrEmpty(bIbmf)){
+						if (!string.IsNullOrEmpty(filterText)){
 							
 							// With a filter, the earlier call is followed by a second one that
 							// adds the filter after the prefix.
-							query.SetQueryText(bg.abh() + bIbmf);
+							query.SetQueryText(bg.abh() + filterText);
 						}
                     }
-					else if (string.IsNullOrEmpty(bIbmf))
+					else if (string.IsNullOrEmpty(filterText))
 					{
 						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(bg.abh() + AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), bIbmf));
+						query.SetQueryText(bg.abh() + AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), filterText));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 				}
@@ -259,7 +259,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     if (viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             // Without a view or a filter, the field named by abi is preferred over
                             // abk; with neither field the query is empty.
@@ -274,17 +274,17 @@ namespace Pelvera.SPListX.Exporting
                             else
 								query.SetQueryText(String.Empty);
                         }else
-                            query.SetQueryText(bIbmf);
+                            query.SetQueryText(filterText);
 
                     }
-                    else if (string.IsNullOrEmpty(bIbmf))
+                    else if (string.IsNullOrEmpty(filterText))
                     {
                         query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
                         query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                     }
                     else
                     {
-                        query.SetQueryText(AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), bIbmf));
+                        query.SetQueryText(AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), filterText));
                         query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
                     }
                 }
@@ -314,7 +314,7 @@ namespace Pelvera.SPListX.Exporting
 					yfvVX = view;
 					viewGuid = view.GetObjectId();
 				}
-				bIbmf = td.clImz;
+				filterText = td.clImz;
 			}
 
 		}
@@ -330,7 +330,7 @@ namespace Pelvera.SPListX.Exporting
 			/// </summary>
 			public FilesAndFoldersHandler()
 			{
-				bIbmf = string.Empty;
+				filterText = string.Empty;
 				tk = 0;
 			}
 
@@ -451,7 +451,7 @@ namespace Pelvera.SPListX.Exporting
 					viewGuid = view.GetObjectId();
 					yfvVX = view;
 				}
-				bIbmf = tj.clImz;
+				filterText = tj.clImz;
 			}
 
 			public ItemRequestQuery GetQueryString(ref ItemRequestQuery query)
@@ -460,7 +460,7 @@ namespace Pelvera.SPListX.Exporting
 				{
 					if (viewGuid.Equals(Guid.Empty))
 					{
-						if (string.IsNullOrEmpty(bIbmf))
+						if (string.IsNullOrEmpty(filterText))
 						{
 							query.SetQueryText(bg.abh());
 						}
@@ -468,17 +468,17 @@ namespace Pelvera.SPListX.Exporting
 						{
 							// Folder queries use the prefix aec when a filter is present, not abh
 							// as the file handler does.
-							query.SetQueryText(bg.aec() + bIbmf);
+							query.SetQueryText(bg.aec() + filterText);
 						}
 					}
-					else if (string.IsNullOrEmpty(bIbmf))
+					else if (string.IsNullOrEmpty(filterText))
 					{
 						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(bg.aec() + AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), bIbmf));
+						query.SetQueryText(bg.aec() + AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), filterText));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 				}
@@ -488,7 +488,7 @@ namespace Pelvera.SPListX.Exporting
 					if (viewGuid.Equals(Guid.Empty))
 					{
 						
-						if (string.IsNullOrEmpty(bIbmf))
+						if (string.IsNullOrEmpty(filterText))
 						{
 							if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
 							{
@@ -501,16 +501,16 @@ namespace Pelvera.SPListX.Exporting
 							else
 								query.SetQueryText(String.Empty);
 						}else
-							query.SetQueryText(bIbmf);
+							query.SetQueryText(filterText);
 					}
-					else if (string.IsNullOrEmpty(bIbmf))
+					else if (string.IsNullOrEmpty(filterText))
 					{
 						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), bIbmf));
+						query.SetQueryText(AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), filterText));
 						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
 					}
 
