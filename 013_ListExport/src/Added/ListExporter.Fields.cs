@@ -555,7 +555,7 @@ namespace ListExport
             private ListExporter pq;
             private int pr;
             private int ps;
-            private RemoteSiteModel.ListViewInfo yfvVX;
+            private RemoteSiteModel.ListViewInfo listView;
         }
 
         partial class FolderRequestPayload
@@ -565,7 +565,7 @@ namespace ListExport
             private string pj;
             private ListExporter pk;
             private int pl;
-            private RemoteSiteModel.ListViewInfo yfvVX;
+            private RemoteSiteModel.ListViewInfo listView;
         }
 
         partial class ItemExporter

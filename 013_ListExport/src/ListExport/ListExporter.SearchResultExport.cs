@@ -457,7 +457,7 @@ namespace ListExport
 
                 if (view != null)
                 {
-                    this.yfvVX = view;
+                    this.listView = view;
                     this.viewGuid = view.GetObjectId();
                 }
 
@@ -484,13 +484,13 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.filterText))
                         {
-                            query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
-                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
+                            query.SetQueryText(this.listView.GetCamlQuery().GetCamlQuery());
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.filterText));
-                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
+                            query.SetQueryText(StringTable.ReadText045() + this.MergeXmlFragments(this.listView.GetCamlQuery().GetCamlQuery(), this.filterText));
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -517,13 +517,13 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.filterText))
                         {
-                            query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
-                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
+                            query.SetQueryText(this.listView.GetCamlQuery().GetCamlQuery());
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.filterText));
-                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
+                            query.SetQueryText(this.MergeXmlFragments(this.listView.GetCamlQuery().GetCamlQuery(), this.filterText));
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -726,7 +726,7 @@ namespace ListExport
                 if (view != null)
                 {
                     this.viewGuid = view.GetObjectId();
-                    this.yfvVX = view;
+                    this.listView = view;
                 }
                 this.filterText = this.pq.clImz;
             }
@@ -746,13 +746,13 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.filterText))
                         {
-                            query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
-                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
+                            query.SetQueryText(this.listView.GetCamlQuery().GetCamlQuery());
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.filterText));
-                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
+                            query.SetQueryText(StringTable.ReadText046() + this.MergeXmlFragments(this.listView.GetCamlQuery().GetCamlQuery(), this.filterText));
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -776,13 +776,13 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.filterText))
                         {
-                            query.SetQueryText(this.yfvVX.GetCamlQuery().GetCamlQuery());
-                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
+                            query.SetQueryText(this.listView.GetCamlQuery().GetCamlQuery());
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.SetQueryText(this.MergeXmlFragments(this.yfvVX.GetCamlQuery().GetCamlQuery(), this.filterText));
-                            query.SetViewFieldsXml(this.yfvVX.GetViewFieldsXml());
+                            query.SetQueryText(this.MergeXmlFragments(this.listView.GetCamlQuery().GetCamlQuery(), this.filterText));
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -850,7 +850,7 @@ namespace ListExport
 
                             // When ExportListItem returns false, boo is incremented and Lrplb is
                             // run.
-                            if (!this.pq.ExportListItem(itemResult.GetResultListId(), this.pp, this.pq.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, yfvVX, new ListExporter.ExportItemInfo(folderExportBatch)))
+                            if (!this.pq.ExportListItem(itemResult.GetResultListId(), this.pp, this.pq.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, listView, new ListExporter.ExportItemInfo(folderExportBatch)))
                             {
                                 this.pq.boo += 1;
                                 this.pq.Lrplb();

@@ -435,7 +435,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The view object is kept so OnCollect can pass it on to mBsTm.
                     viewGuid = viewInformation.GetObjectId();
-                    yfvVX = viewInformation;
+                    listView = viewInformation;
                 }
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // A false return counts as one more failure on mr.azs and triggers
                             // mr.Lrplb().
-                            if (!mr.mBsTm(collectResult.GetResultListId(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, yfvVX,
+                            if (!mr.mBsTm(collectResult.GetResultListId(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, listView,
                                 new i(message)))
                             {
                                 mr.azs += 1;
@@ -873,7 +873,7 @@ namespace Pelvera.SPListX.Exporting
         {
             #region Internal constructor
             /// <summary>
-            /// Same query building as class j, but the view object is kept in yfvVX and read from
+            /// Same query building as class j, but the view object is kept in listView and read from
             /// there.
             /// </summary>
             internal n(ListExporter collector, string url, string relativeUrl, 
@@ -900,7 +900,7 @@ namespace Pelvera.SPListX.Exporting
                 if (viewInformation != null)
                 {
                     viewGuid = viewInformation.GetObjectId();
-                    yfvVX = viewInformation;
+                    listView = viewInformation;
                 }
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
@@ -929,13 +929,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
-                            ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+                            ni.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+                            ni.SetViewFieldsXml(listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            ni.SetQueryText(b.ar.uy() + CAMLMergeClauses(yfvVX.GetCamlQuery().GetCamlQuery(), CAML));
-                            ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+                            ni.SetQueryText(b.ar.uy() + CAMLMergeClauses(listView.GetCamlQuery().GetCamlQuery(), CAML));
+                            ni.SetViewFieldsXml(listView.GetViewFieldsXml());
                         }
                     }
 
@@ -971,13 +971,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
-                            ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+                            ni.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+                            ni.SetViewFieldsXml(listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            ni.SetQueryText(CAMLMergeClauses(yfvVX.GetCamlQuery().GetCamlQuery(), CAML));
-                            ni.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+                            ni.SetQueryText(CAMLMergeClauses(listView.GetCamlQuery().GetCamlQuery(), CAML));
+                            ni.SetViewFieldsXml(listView.GetViewFieldsXml());
                         }
                     }
                 }

@@ -202,10 +202,10 @@ namespace Pelvera.SPListX.Exporting
                 tw = destinationUrl;
                 _listGuid = sourceList.GetObjectId();
 
-                // When view is null, yfvVX and viewGuid keep whatever they held before this call.
+                // When view is null, listView and viewGuid keep whatever they held before this call.
                 if (view != null)
                 {
-                    yfvVX = view;
+                    listView = view;
                     viewGuid = view.GetObjectId();
                 }
 
@@ -256,12 +256,12 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // With a view but no custom filter, the view's query is used raw,
                             // without the prefix. Only the merged form gets it.
-                            query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
+                            query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
 
                             // The view's field list is applied only in the branches where a view
                             // is set.
                             query.SetViewFieldsXml(
-                                yfvVX.GetViewFieldsXml()
+                                listView.GetViewFieldsXml()
                             );
                         }
                         else
@@ -270,14 +270,14 @@ namespace Pelvera.SPListX.Exporting
                                 string.Concat(
                                     bg.abh(),
                                     MergeQuery(
-                                        yfvVX.GetCamlQuery().GetCamlQuery(),
+                                        listView.GetCamlQuery().GetCamlQuery(),
                                         filterText
                                     )
                                 )
                             );
 
                             query.SetViewFieldsXml(
-                                yfvVX.GetViewFieldsXml()
+                                listView.GetViewFieldsXml()
                             );
                         }
                     }
@@ -323,23 +323,23 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (string.IsNullOrEmpty(filterText))
                         {
-                            query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
+                            query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
 
                             query.SetViewFieldsXml(
-                                yfvVX.GetViewFieldsXml()
+                                listView.GetViewFieldsXml()
                             );
                         }
                         else
                         {
                             query.SetQueryText(
                                 MergeQuery(
-                                    yfvVX.GetCamlQuery().GetCamlQuery(),
+                                    listView.GetCamlQuery().GetCamlQuery(),
                                     filterText
                                 )
                             );
 
                             query.SetViewFieldsXml(
-                                yfvVX.GetViewFieldsXml()
+                                listView.GetViewFieldsXml()
                             );
                         }
                     }

@@ -245,13 +245,13 @@ namespace Pelvera.SPListX.Exporting
                     }
 					else if (string.IsNullOrEmpty(filterText))
 					{
-						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
-						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+						query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(bg.abh() + AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), filterText));
-						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+						query.SetQueryText(bg.abh() + AppendFilter(listView.GetCamlQuery().GetCamlQuery(), filterText));
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 				}
                 //SPListManager without Caml
@@ -279,13 +279,13 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (string.IsNullOrEmpty(filterText))
                     {
-                        query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
-                        query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+                        query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+                        query.SetViewFieldsXml(listView.GetViewFieldsXml());
                     }
                     else
                     {
-                        query.SetQueryText(AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), filterText));
-                        query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+                        query.SetQueryText(AppendFilter(listView.GetCamlQuery().GetCamlQuery(), filterText));
+                        query.SetViewFieldsXml(listView.GetViewFieldsXml());
                     }
                 }
 
@@ -311,7 +311,7 @@ namespace Pelvera.SPListX.Exporting
 
 				if (view != null)
 				{
-					yfvVX = view;
+					listView = view;
 					viewGuid = view.GetObjectId();
 				}
 				filterText = td.clImz;
@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting
 				if (view != null)
 				{
 					viewGuid = view.GetObjectId();
-					yfvVX = view;
+					listView = view;
 				}
 				filterText = tj.clImz;
 			}
@@ -473,13 +473,13 @@ namespace Pelvera.SPListX.Exporting
 					}
 					else if (string.IsNullOrEmpty(filterText))
 					{
-						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
-						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+						query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(bg.aec() + AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), filterText));
-						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+						query.SetQueryText(bg.aec() + AppendFilter(listView.GetCamlQuery().GetCamlQuery(), filterText));
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 				}
 				else
@@ -505,13 +505,13 @@ namespace Pelvera.SPListX.Exporting
 					}
 					else if (string.IsNullOrEmpty(filterText))
 					{
-						query.SetQueryText(yfvVX.GetCamlQuery().GetCamlQuery());
-						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+						query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 					else
 					{
-						query.SetQueryText(AppendFilter(yfvVX.GetCamlQuery().GetCamlQuery(), filterText));
-						query.SetViewFieldsXml(yfvVX.GetViewFieldsXml());
+						query.SetQueryText(AppendFilter(listView.GetCamlQuery().GetCamlQuery(), filterText));
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 
 				}
@@ -572,7 +572,7 @@ namespace Pelvera.SPListX.Exporting
 
 							// When mBsTm returns false, bqp is increased here so the processed
 							// count still moves on.
-							if (!tj.mBsTm(itemResult.GetResultListId(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, yfvVX, new ah(currentENodePath)))
+							if (!tj.mBsTm(itemResult.GetResultListId(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, listView, new ah(currentENodePath)))
 							{
 								tj.bqp++;
 								tj.Lrplb();
