@@ -504,7 +504,7 @@ namespace ListExport
         private int processedItemCount;
         private DateTime processedTime;
         private string proxyServerAddress;
-        private bool qyHdm;
+        private bool hasDatePlaceholders;
         private string referenceManagementId;
         private string sanitizedListName;
         private string searchQuery;

@@ -884,14 +884,14 @@ namespace ListExport
 
 		/// <summary>
 		/// Copies fz into gc and replaces each date placeholder with a bound taken from the record.
-		/// qyHdm is set if any placeholder was found.
+		/// hasDatePlaceholders is set if any placeholder was found.
 		/// </summary>
 		private void ResolveDateTokens(DocumentRecord record)
 		{
 			this.LEjUr = string.Empty;
 			try
 			{
-				this.qyHdm = false;
+				this.hasDatePlaceholders = false;
 				if (this.qFzLeZ != null)
 				{
 					this.qFzLeZ.Delete();
@@ -904,7 +904,7 @@ namespace ListExport
 				this.gc = this.fz.ToString();
 				if (this.gc.Contains(StringTable.ReadText1742()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DateTime value;
 					if (record.ObjectExists())
 					{
@@ -921,7 +921,7 @@ namespace ListExport
 				}
 				if (this.gc.Contains(StringTable.ReadText1662()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DataRow[] array = null;
 					// The record's status is reset before the lookup, even when the record has no
 					// history.
@@ -964,7 +964,7 @@ namespace ListExport
 				}
 				if (this.gc.Contains(StringTable.ReadText1682()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DateTime value;
 					if (record.ObjectExists())
 					{
@@ -978,7 +978,7 @@ namespace ListExport
 				}
 				if (this.gc.Contains(StringTable.ReadText1792()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					string value;
 					if (record.ObjectExists())
 					{
@@ -1018,7 +1018,7 @@ namespace ListExport
 			this.LEjUr = string.Empty;
 			try
 			{
-				this.qyHdm = false;
+				this.hasDatePlaceholders = false;
 				if (this.qFzLeZ != null)
 				{
 					this.qFzLeZ.Delete();
@@ -1031,7 +1031,7 @@ namespace ListExport
 				this.gc = this.fz.ToString();
 				if (this.gc.Contains(StringTable.ReadText1642()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DateTime value;
 					if (item.ObjectExists())
 					{
@@ -1046,7 +1046,7 @@ namespace ListExport
 				if (this.gc.Contains(StringTable.ReadText1662()))
 				{
 					DataRow[] array = null;
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					item.ResetStatus();
 					string value;
 					if (item.ObjectExists())
@@ -1082,7 +1082,7 @@ namespace ListExport
 				}
 				if (this.gc.Contains(StringTable.ReadText1682()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DateTime value;
 					if (item.ObjectExists())
 					{
@@ -1096,7 +1096,7 @@ namespace ListExport
 				}
 				if (this.gc.Contains(StringTable.ReadText1702()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					string value;
 					if (item.ObjectExists())
 					{

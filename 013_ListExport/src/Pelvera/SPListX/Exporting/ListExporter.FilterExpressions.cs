@@ -518,13 +518,13 @@ namespace Pelvera.SPListX.Exporting
 
         /// <summary>
         /// Copies hw into hz, then replaces each date placeholder with a value from the last run.
-        /// qyHdm is set whenever any placeholder is found, which marks the export as incremental.
+        /// hasDatePlaceholders is set whenever any placeholder is found, which marks the export as incremental.
         /// </summary>
         private void PrepareFilter(RemoteSiteModel.__n39ffb7a14bf91d51421f087a e)
         {
             try
             {
-                this.qyHdm = false;
+                this.hasDatePlaceholders = false;
                 if (this.qFzLeZ != null)
                 {
                     this.qFzLeZ.Delete();
@@ -539,7 +539,7 @@ namespace Pelvera.SPListX.Exporting
                 if (this.hz.Contains(b.ar.Ц()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     // Without a previous run, MinValue is used, so the date condition selects
                     // every item.
                     if (e.ObjectExists())
@@ -560,7 +560,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     // Status is reset only when this placeholder is present, before the stored
                     // date is looked up.
                     e.ResetStatus();
@@ -590,7 +590,7 @@ namespace Pelvera.SPListX.Exporting
                 if (this.hz.Contains(b.ar.Ь()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
                         lastRun = e.GetTimeCreated().AddSeconds(1.0);
@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
                         rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
@@ -643,7 +643,7 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                this.qyHdm = false;
+                this.hasDatePlaceholders = false;
                 if (this.qFzLeZ != null)
                 {
                     this.qFzLeZ.Delete();
@@ -657,7 +657,7 @@ namespace Pelvera.SPListX.Exporting
                 if (this.hz.Contains(b.ar.Ц()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
                         lastRun = e.GetTimeModified().AddSeconds(1.0);
@@ -672,7 +672,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     e.ResetStatus();
                     if (e.ObjectExists())
                     {
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
                 if (this.hz.Contains(b.ar.Ь()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
                         lastRun = e.GetTimeCreated().AddSeconds(1.0);
@@ -711,7 +711,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
                         rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
@@ -746,7 +746,7 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                this.qyHdm = false;
+                this.hasDatePlaceholders = false;
                 if (this.qFzLeZ != null)
                 {
                     this.qFzLeZ.Delete();
@@ -760,7 +760,7 @@ namespace Pelvera.SPListX.Exporting
                 if (this.ia.Contains(b.ar.Ц()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
                         lastRun = e.GetTimeModified().AddSeconds(1.0);
@@ -775,7 +775,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     e.ResetStatus();
                     if (e.ObjectExists())
                     {
@@ -799,7 +799,7 @@ namespace Pelvera.SPListX.Exporting
                 if (this.ia.Contains(b.ar.Ь()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
                         lastRun = e.GetTimeCreated().AddSeconds(1.0);
@@ -814,7 +814,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
                         rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));

@@ -522,9 +522,9 @@ namespace Pelvera.SPListX.Exporting
                     if (filter != string.Empty)
                     {
                         DataRow[] rows = null;
-                        // When qyHdm is set, alternateFilter is used instead of filter. Callers
+                        // When hasDatePlaceholders is set, alternateFilter is used instead of filter. Callers
                         // pass the rule's matching alternate (hj, hk) or null.
-                        if (qyHdm)
+                        if (hasDatePlaceholders)
                         {
                             rows = RuleConditionTable.Select(alternateFilter);
                         }

@@ -567,7 +567,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Copies hg into hj and replaces each date placeholder with a condition based on source's
         /// previous export. qFzLeZ and RuleConditionTable are cleared first so no earlier result is mixed with
-        /// the new one. qyHdm is set when any placeholder was present.
+        /// the new one. hasDatePlaceholders is set when any placeholder was present.
         /// </summary>
         private void pXiaR(RemoteSiteModel.__n39ffb7a14bf91d51421f087a source)
         {            
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting
             
             try
             {                
-                qyHdm = false;
+                hasDatePlaceholders = false;
                 if (qFzLeZ != null)
                 {
                     qFzLeZ.Delete();
@@ -588,7 +588,7 @@ namespace Pelvera.SPListX.Exporting
                 hj = hg.ToString();
                 if (hj.Contains(bg.bfv()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime firstCutoff;
                     if (source.ObjectExists())
                     {
@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hj.Contains(bg.bfo()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DataRow[] matchingRows = null;
                     string lastValue;
 
@@ -656,7 +656,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hj.Contains(bg.bfq()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime secondCutoff;
                     if (source.ObjectExists())
                     {
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
                 // This placeholder reads only column 1 and does not call ResetStatus first.
                 if (hj.Contains(bg.bga()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     string lastValue;
                     if (source.ObjectExists())
                     {
@@ -709,7 +709,7 @@ namespace Pelvera.SPListX.Exporting
             LEjUr = string.Empty;
             try
             {
-                qyHdm = false;
+                hasDatePlaceholders = false;
                 if (qFzLeZ != null)
                 {
                     qFzLeZ.Delete();
@@ -722,7 +722,7 @@ namespace Pelvera.SPListX.Exporting
                 hj = hg.ToString();
                 if (hj.Contains(bg.bfm()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime firstCutoff;
                     if (source.ObjectExists())
                     {
@@ -737,7 +737,7 @@ namespace Pelvera.SPListX.Exporting
                 if (hj.Contains(bg.bfo()))
                 {
                     DataRow[] matchingRows = null;
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     string lastValue;
 
                     source.ResetStatus();
@@ -772,7 +772,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hj.Contains(bg.bfq()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime secondCutoff;
                     if (source.ObjectExists())
                     {
@@ -786,7 +786,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hj.Contains(bg.bfs()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
 
                     if (source.ObjectExists())
                     {
@@ -825,7 +825,7 @@ namespace Pelvera.SPListX.Exporting
             
             try
             {
-                qyHdm = false;
+                hasDatePlaceholders = false;
                 if (qFzLeZ != null)
                 {
                     qFzLeZ.Delete();
@@ -838,7 +838,7 @@ namespace Pelvera.SPListX.Exporting
                 hk = hf.ToString();
                 if (hk.Contains(bg.bfm()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime firstCutoff;
                     if (source.ObjectExists())
                     {
@@ -852,7 +852,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hk.Contains(bg.bfo()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DataRow[] matchingRows = null;
                     string lastValue;
 
@@ -880,7 +880,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hk.Contains(bg.bfq()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime secondCutoff;
                     if (source.ObjectExists())
                     {
@@ -894,7 +894,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hk.Contains(bg.bfs()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     if (source.ObjectExists())
                     {
                         DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
