@@ -267,7 +267,7 @@ namespace DocumentImport
 					{
 						if (!list.IsFolderResult())
 						{
-							item = this.resultStream.r0cFN(list.Vr9RTZ(), list.GetResultListId());
+							item = this.resultStream.r0cFN(list.GetResultPath(), list.GetResultListId());
 						
 							if (item.ObjectExists())
 							{
@@ -451,7 +451,7 @@ namespace DocumentImport
 						{
 							if (list.IsFolderResult())
 							{
-								item = resultStream.GetItemAtUrl(list.Vr9RTZ(), list.GetResultListId());
+								item = resultStream.GetItemAtUrl(list.GetResultPath(), list.GetResultListId());
 					
 								if (item.ObjectExists())
 								{

@@ -111,7 +111,7 @@ namespace ExportModel
 
         public bool IsCancelled() { return Cancelled; }
         public string GetItemPath() { return Path; }
-        public string Vr9RTZ() { return Path; }
+        public string GetResultPath() { return Path; }
         public string yOvfbZ() { return Url; }
         public string GetListId() { return ListId; }
         public string GetResultListId() { return ListId; }

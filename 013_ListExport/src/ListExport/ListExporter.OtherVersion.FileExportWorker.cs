@@ -1023,7 +1023,7 @@ namespace ListExport
                                 }
                                 else
                                 {
-                                    exportItem = ExportConfig.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
+                                    exportItem = ExportConfig.r0cFN(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
                                 }
 
 
@@ -1055,7 +1055,7 @@ namespace ListExport
                                     #endregion
                                     this._ItemID = itemResult.zlo9I();
                                     // process item data for export action
-                                    xp.ExportDocument(G5yZ2, itemResult.Vr9RTZ(), itemResult.zlo9I(), UserDefinedFolderPath, 1, exportItem, viewGuid, QhSTl);
+                                    xp.ExportDocument(G5yZ2, itemResult.GetResultPath(), itemResult.zlo9I(), UserDefinedFolderPath, 1, exportItem, viewGuid, QhSTl);
                                 }
                                 else
                                 {

@@ -564,7 +564,7 @@ namespace ListExport
                     if (itemResult.IsFolderResult())
                         return;
 
-                    System.IO.Path.Combine(this.pj, itemResult.Vr9RTZ());
+                    System.IO.Path.Combine(this.pj, itemResult.GetResultPath());
 
                     RemoteSiteModel.ExportItem csomItem = null;
                     try
@@ -578,12 +578,12 @@ namespace ListExport
                         }
                         else
                         {
-                            csomItem = this.pk.currentList.GetResultItem(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
+                            csomItem = this.pk.currentList.GetResultItem(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
                         }
 
                         if (csomItem != null)
                         {
-                            this.pk.ExportItemToFolder(this.pj, itemResult.Vr9RTZ(), 1, csomItem, false, this.viewGuid);
+                            this.pk.ExportItemToFolder(this.pj, itemResult.GetResultPath(), 1, csomItem, false, this.viewGuid);
                         }
                         else
                             LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
@@ -819,7 +819,7 @@ namespace ListExport
                     if (!itemResult.IsFolderResult())
                         return;
 
-                    System.IO.Path.Combine(this.pp, itemResult.Vr9RTZ());
+                    System.IO.Path.Combine(this.pp, itemResult.GetResultPath());
 
                     csomItem = null;
 
@@ -831,7 +831,7 @@ namespace ListExport
                         }
                         else
                         {
-                            csomItem = this.currentList.GetItemAtUrl(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
+                            csomItem = this.currentList.GetItemAtUrl(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
                         }
 
                         // Only items that pass the check are counted in GfrrfZ and exported. Any

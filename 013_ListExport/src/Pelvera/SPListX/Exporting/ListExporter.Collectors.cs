@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting
                         return;
                     }
 
-                    String viewFilesPath = Path.Combine(mi, collectResult.Vr9RTZ());
+                    String viewFilesPath = Path.Combine(mi, collectResult.GetResultPath());
 
                     __n5b65c8d2f999be42dfda165b persistedViews = null;
 
@@ -347,7 +347,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (persistedViews != null)
                         {
-                            mj.ExportItemAndAttachments(mi, collectResult.Vr9RTZ(), 1, persistedViews, false, ViewGuid);                            
+                            mj.ExportItemAndAttachments(mi, collectResult.GetResultPath(), 1, persistedViews, false, ViewGuid);                            
                         }
                         else
                         {
@@ -682,7 +682,7 @@ namespace Pelvera.SPListX.Exporting
                         return;
                     }
 
-                    String viewFilesPath = Path.Combine(mq, collectResult.Vr9RTZ());
+                    String viewFilesPath = Path.Combine(mq, collectResult.GetResultPath());
 
                     persistedViews = null;
                     try
@@ -1136,7 +1136,7 @@ namespace Pelvera.SPListX.Exporting
                         return;
                     }
 
-                    String viewFilesPath = Path.Combine(nd, collectResult.Vr9RTZ());
+                    String viewFilesPath = Path.Combine(nd, collectResult.GetResultPath());
 
                     __n39ffb7a14bf91d51421f087a persistedViews = null;
 
@@ -1148,7 +1148,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (persistedViews != null && persistedViews.ObjectExists())
                         {
-                            ne.jv(nd, collectResult.Vr9RTZ(), 1, persistedViews, ViewGuid);                            
+                            ne.jv(nd, collectResult.GetResultPath(), 1, persistedViews, ViewGuid);                            
                         }
                         else
                         {

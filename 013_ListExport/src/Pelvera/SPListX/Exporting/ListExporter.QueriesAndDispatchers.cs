@@ -407,7 +407,7 @@ namespace Pelvera.SPListX.Exporting
                     string fileName
                         = Path.Combine(
                               tw,
-                              itemResult.Vr9RTZ()
+                              itemResult.GetResultPath()
                           );
 
                     RemoteSiteModel.__n5b65c8d2f999be42dfda165b xmlNode = null;
@@ -438,7 +438,7 @@ namespace Pelvera.SPListX.Exporting
                             xmlNode
                                 = tx.currentList
                                     .GetResultItem(
-                                        itemResult.Vr9RTZ(),
+                                        itemResult.GetResultPath(),
                                         itemResult.GetResultListId(),
                                         itemResult.GetResultItemId(),
                                         (Dictionary<string, object>)itemResult
@@ -457,7 +457,7 @@ namespace Pelvera.SPListX.Exporting
                             // there is none.
                             tx.ExportItemAndAttachments(
                                 tw,
-                                itemResult.Vr9RTZ(),
+                                itemResult.GetResultPath(),
                                 1,
                                 xmlNode,
                                 false,

@@ -182,11 +182,11 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							listItem = currentList.r0cFN(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
+							listItem = currentList.r0cFN(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
 						}
 						if (listItem.ObjectExists())
 						{
-							td.oz(G5yZ2, itemResult.Vr9RTZ(), 1d, listItem, viewGuid, QhSTl);
+							td.oz(G5yZ2, itemResult.GetResultPath(), 1d, listItem, viewGuid, QhSTl);
 						}
 					}
 					catch (Exception caught)
@@ -558,7 +558,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							foldeListItemr = currentList.GetItemAtUrl(itemResult.Vr9RTZ(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
+							foldeListItemr = currentList.GetItemAtUrl(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
 						}
 						if (null != foldeListItemr && foldeListItemr.ObjectExists())
 						{
