@@ -119,7 +119,7 @@ namespace ExportModel
         public string GetResultItemId() { return ItemId; }
         public IDictionary GetFieldValues() { return FieldValues; }
         /// <summary>The item's level in the folder tree.</summary>
-        public string zlo9I() { return Level.ToString(System.Globalization.CultureInfo.InvariantCulture); }
+        public string GetResultLevel() { return Level.ToString(System.Globalization.CultureInfo.InvariantCulture); }
         public int Level { get; set; }
         public IDictionary GetResultFieldValues() { return FieldValues; }
         public XmlElement GetItemElement() { return ItemElement; }

@@ -578,7 +578,7 @@ namespace ListExport
                         }
                         else
                         {
-                            csomItem = this.pk.currentList.GetResultItem(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
+                            csomItem = this.pk.currentList.GetResultItem(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues(), Int32.Parse(itemResult.GetResultLevel(), System.Globalization.CultureInfo.InvariantCulture));
                         }
 
                         if (csomItem != null)

@@ -444,7 +444,7 @@ namespace Pelvera.SPListX.Exporting
                                         (Dictionary<string, object>)itemResult
                                             .GetResultFieldValues(),
                                         int.Parse(
-                                            itemResult.zlo9I(),
+                                            itemResult.GetResultLevel(),
                                             CultureInfo.InvariantCulture
                                         )
                                     );
