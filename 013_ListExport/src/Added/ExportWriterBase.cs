@@ -93,7 +93,7 @@ namespace ListExport
             set { _isSuccess = value; }
         }
 
-        internal bool vf8GbZ
+        internal bool IsSuccessful
         {
             get { return _isSuccess; }
             set { _isSuccess = value; }

@@ -551,7 +551,7 @@ namespace ListExport
             {
                 WriteItemMetadata(list, listID, mdProvider, otherValues, provFolderList);
 
-                if (!metadataWriter.vf8GbZ)
+                if (!metadataWriter.IsSuccessful)
                 {
                     CancelTask();
 
@@ -697,7 +697,7 @@ namespace ListExport
                             metadataWriter.SetValue(fileNameColumn, customValues);
                         }
 
-                        if (metadataWriter.vf8GbZ)
+                        if (metadataWriter.IsSuccessful)
                         {
                             string count = ExportConfig.__n44743630dc4ac83e8f128480().ToString();
 

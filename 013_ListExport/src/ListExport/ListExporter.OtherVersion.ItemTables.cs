@@ -98,8 +98,8 @@ namespace ListExport
                 // its inner pair.
                 metadataWriter.SetValue(trimmedLocationColumn, fileLocation.TrimEnd(';'));
                 // Everything from the excluded columns to the final SaveMetadata call runs only when
-                // vf8GbZ is true. Otherwise only the fixed columns above are written.
-                if (metadataWriter.vf8GbZ ==
+                // IsSuccessful is true. Otherwise only the fixed columns above are written.
+                if (metadataWriter.IsSuccessful ==
                     true)
                 {
                     // Excluded names are removed from FBTW2Z before the loop over FBTW2Z further

@@ -112,7 +112,7 @@ namespace ListExport
                         else
                         {
                             flag = false;
-                            this.vf8GbZ = false;
+                            this.IsSuccessful = false;
                             this.qi.MetadataRemarks = StringTable.ε();
                         }
 
@@ -320,7 +320,7 @@ namespace ListExport
                     }
                     catch (OleDbException ex)
                     {
-                        this.vf8GbZ = false;
+                        this.IsSuccessful = false;
                         this.qi.MetadataRemarks = ex.Message;
                         Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), ex.Message);                      
                         Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), str);
@@ -332,7 +332,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                this.vf8GbZ = false;
+                this.IsSuccessful = false;
                 this.qi.MetadataRemarks = ex.Message;
                 Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), ex.Message);
             }
@@ -500,7 +500,7 @@ namespace ListExport
             }
             catch (OleDbException ex)
             {
-                this.vf8GbZ = false;
+                this.IsSuccessful = false;
                 this.qi.MetadataRemarks = ex.Message;
                 this.connection = null;
                 Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt42998Len16(), ex.Message);
@@ -521,7 +521,7 @@ namespace ListExport
 
                     if (this.dataAdapter == null)
                     {
-                        this.vf8GbZ = false;
+                        this.IsSuccessful = false;
                         this.qi.MetadataRemarks =  StringTable.Ε();
 
                         Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Ζ(), StringTable.Ε());
@@ -546,7 +546,7 @@ namespace ListExport
                 }
                 catch (DataException ex)
                 {
-                    this.vf8GbZ = false;
+                    this.IsSuccessful = false;
                     this.qi.MetadataRemarks = ex.Message;
                     Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt39664Len18(), ex.Message);
                     
@@ -577,7 +577,7 @@ namespace ListExport
                 }
                 catch (OleDbException ex)
                 {
-                    this.vf8GbZ = false;
+                    this.IsSuccessful = false;
                     this.qi.MetadataRemarks = StringTable.Β();
                     Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt36796Len26(), ex.Message);
                 }

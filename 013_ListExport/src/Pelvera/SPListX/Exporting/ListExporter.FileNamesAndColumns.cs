@@ -722,7 +722,7 @@ namespace Pelvera.SPListX.Exporting
 		/// </summary>
 		private void CreateExportColumns(RemoteSiteModel.SiteList item)
 		{
-			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
+			if (MetadataFileWriter != null && MetadataFileWriter.IsSuccessful)
 			{
 				try
 				{

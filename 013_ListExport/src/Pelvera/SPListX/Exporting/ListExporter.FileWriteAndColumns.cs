@@ -416,14 +416,14 @@ namespace Pelvera.SPListX.Exporting
         }
 
         /// <summary>
-        /// Adds the fixed export-sheet columns, and only when the sheet writer is ready (vf8GbZ).
+        /// Adds the fixed export-sheet columns, and only when the sheet writer is ready (IsSuccessful).
         /// For type 1, a physical-path column is added when files are exported. Other types get
         /// extra path and name columns. Permission columns are added only when permissions are
         /// exported and ppyWz allows it.
         /// </summary>
         void CreateMetadataColumns(RemoteSiteModel.SiteList listInfo)
         {
-            if ((MetadataFileWriter != null) && (MetadataFileWriter.vf8GbZ == true))
+            if ((MetadataFileWriter != null) && (MetadataFileWriter.IsSuccessful == true))
             {
                 try
                 {
@@ -794,7 +794,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         string fileReference = GetFileReference(propertyValues);
                         MetadataFileWriter.SetValue(gh, fileReference);
-                        if (MetadataFileWriter.vf8GbZ)
+                        if (MetadataFileWriter.IsSuccessful)
                         {
                             MetadataFileWriter.__na6d1418037554e03621158fd();
                             // ZPW2Q requests a one-off call to kr. The flag is reset right away so

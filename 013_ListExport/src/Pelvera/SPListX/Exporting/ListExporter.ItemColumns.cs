@@ -22,7 +22,7 @@ namespace Pelvera.SPListX.Exporting
 	{
 		private void InitializeColumns(SiteList context)
 		{
-			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
+			if (MetadataFileWriter != null && MetadataFileWriter.IsSuccessful)
 			{
 				try
 				{
@@ -706,7 +706,7 @@ namespace Pelvera.SPListX.Exporting
 							MetadataFileWriter.SetValue(il, text2);
 							MetadataFileWriter.SetValue(im, secondUser);
 						}
-						if (MetadataFileWriter.vf8GbZ)
+						if (MetadataFileWriter.IsSuccessful)
 						{
 							MetadataFileWriter.__na6d1418037554e03621158fd();
 							// The header row is written once, and the flag is cleared so it is not

@@ -84,7 +84,7 @@ namespace Pelvera.SPListX.Exporting
                     // is written as "a.docx".
                     MetadataFileWriter.SetValue(ih, sFileName.TrimEnd(new char[] { ';' }));
 
-                if (MetadataFileWriter.vf8GbZ)
+                if (MetadataFileWriter.IsSuccessful)
                 {
                     // Columns in bqw have already been written as fixed fields above, so they are
                     // dropped from FBTW2Z. This keeps them out of the per-column loop and stops
