@@ -373,7 +373,7 @@ namespace ListExport
         private DataTable xmlGenTable;
         private DataTable xmlWsStructureTable;
         private string ResultRemarks;
-        private bool YkOpB;
+        private bool failureRecorded;
         private string ZLQ3L;
 
         partial class DelegatingExportListener

@@ -752,10 +752,10 @@ namespace ListExport
                     }
 
                     // If the object still cannot be resolved, a row with code -700 is written
-                    // together with its summary and dataset, but only when YkOpB is false.
+                    // together with its summary and dataset, but only when failureRecorded is false.
                     if (objectType == SPD.RequestManagement.RemoteObjectType.Empty)
                     {
-                        if (YkOpB == false)
+                        if (failureRecorded == false)
                         {
                             ResultNumber = -700;
                             OOkLy = 0;

@@ -36,7 +36,7 @@ namespace ListExport
                     this.pv.searchResultUrl = this.pv.UnescapeValue(url);
                     this.pv.QHQfc = this.pv.searchResultUrl;
                     this.pv.ObjectUrl = this.pv.searchResultUrl;
-                    this.pv.YkOpB = false;
+                    this.pv.failureRecorded = false;
                     try
                     {
                         RemoteObjectType objectType = new RemoteObjectType();
@@ -87,7 +87,7 @@ namespace ListExport
                                 this.pv.jt();
                                 this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
                                 this.pv.SaveSummaryRow();
-                                this.pv.YkOpB = true;
+                                this.pv.failureRecorded = true;
                                 this.pv.du = StringTable.ReadText031();
                                 this.pv.SaveDataSetFile();
                                 LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.ObjectUrl });

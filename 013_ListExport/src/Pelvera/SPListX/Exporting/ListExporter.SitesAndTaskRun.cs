@@ -421,10 +421,10 @@ namespace Pelvera.SPListX.Exporting
                     else
                         lk = bg.bak();
                     // The type is still default after lookup, so the URL could not be resolved. It
-                    // is reported unless YkOpB is set.
+                    // is reported unless failureRecorded is set.
                     if (objectType == default(RemoteObjectType))
                     {
-                        if (YkOpB == false)
+                        if (failureRecorded == false)
                         {
                             ResultNumber = -700;
                             OOkLy = 0;

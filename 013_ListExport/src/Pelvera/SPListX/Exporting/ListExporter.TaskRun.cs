@@ -83,11 +83,11 @@ namespace Pelvera.SPListX.Exporting
                         ep = b.ar.ahm();
 
                     // The object type stays at the zero value it was set to above unless the
-                    // lookup changes it. In that case, when YkOpB is false, a failed status row is
+                    // lookup changes it. In that case, when failureRecorded is false, a failed status row is
                     // written and logged.
                     if (objectType == (RemoteObjectType)0)
                     {
-                        if (!YkOpB)
+                        if (!failureRecorded)
                         {
                             ResultNumber = -700;
                             OOkLy = 0;
