@@ -548,7 +548,7 @@ namespace ListExport
 
         partial class FolderExportHandler
         {
-            private string QhSTl;
+            private string parentEntryPath;
             private string filterText;
             private RemoteSiteModel.ExportContext currentList;
             private string pp;

@@ -845,7 +845,7 @@ namespace ListExport
         {
             public FileItemExportHandler()
             {
-                QhSTl = string.Empty;
+                parentEntryPath = string.Empty;
                 viewGuid = System.Guid.Empty;
                 bIbmf = string.Empty;
                 xq = 0;
@@ -1055,7 +1055,7 @@ namespace ListExport
                                     #endregion
                                     this._ItemID = itemResult.zlo9I();
                                     // process item data for export action
-                                    xp.ExportDocument(G5yZ2, itemResult.GetResultPath(), itemResult.zlo9I(), UserDefinedFolderPath, 1, exportItem, viewGuid, QhSTl);
+                                    xp.ExportDocument(G5yZ2, itemResult.GetResultPath(), itemResult.zlo9I(), UserDefinedFolderPath, 1, exportItem, viewGuid, parentEntryPath);
                                 }
                                 else
                                 {

@@ -718,7 +718,7 @@ namespace ListExport
                 this.po = sourceList.__na125081a0ea7a5c88b26f709();
                 this.pp = destinationUrl;
                 this._listGuid = sourceList.GetObjectId();
-                this.QhSTl = parentENodePath;
+                this.parentEntryPath = parentENodePath;
 
                 this.ppyWz = this.pq.ppyWz;
                 this.currentList = this.pq.currentList;
@@ -846,7 +846,7 @@ namespace ListExport
 
                             // The batch label takes the parent path and a per-instance sequence
                             // number, starting at 1.
-                            string folderExportBatch = string.Format(StringTable.ReadText038(), this.QhSTl, ++this.ps);
+                            string folderExportBatch = string.Format(StringTable.ReadText038(), this.parentEntryPath, ++this.ps);
 
                             // When ExportListItem returns false, boo is incremented and Lrplb is
                             // run.

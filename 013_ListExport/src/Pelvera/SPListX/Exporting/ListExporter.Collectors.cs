@@ -423,7 +423,7 @@ namespace Pelvera.SPListX.Exporting
                 mu = remainingFilesCount;
                 slfJ7 = remainingFilesCount;
                 mt = mr.azs;
-                QhSTl = exportlistName;
+                parentEntryPath = exportlistName;
 
                 ppyWz = mr.ppyWz;
                 currentList = mr.currentList;
@@ -692,7 +692,7 @@ namespace Pelvera.SPListX.Exporting
                         if (persistedViews != null && persistedViews.ObjectExists())
                         {
                             // mw is incremented before use, so the first folder message carries 1.
-                            String message = String.Format(b.ar.vi(), QhSTl, ++mw);
+                            String message = String.Format(b.ar.vi(), parentEntryPath, ++mw);
 
                             // A false return counts as one more failure on mr.azs and triggers
                             // mr.Lrplb().

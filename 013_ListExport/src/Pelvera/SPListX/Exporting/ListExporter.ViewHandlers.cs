@@ -27,7 +27,7 @@ namespace Pelvera.SPListX.Exporting
 			/// </summary>
 			public ab()
 			{
-				QhSTl = string.Empty;
+				parentEntryPath = string.Empty;
 				viewGuid = Guid.Empty;
 				filterText = string.Empty;
 				te = 0;
@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						if (listItem.ObjectExists())
 						{
-							td.oz(G5yZ2, itemResult.GetResultPath(), 1d, listItem, viewGuid, QhSTl);
+							td.oz(G5yZ2, itemResult.GetResultPath(), 1d, listItem, viewGuid, parentEntryPath);
 						}
 					}
 					catch (Exception caught)
@@ -307,7 +307,7 @@ namespace Pelvera.SPListX.Exporting
 				currentList = sourceList;
 				ppyWz = currentList.GetWeb();
 				G5yZ2 = destinationUrl;
-				QhSTl = parentENodePath;
+				parentEntryPath = parentENodePath;
 
 				if (view != null)
 				{
@@ -443,7 +443,7 @@ namespace Pelvera.SPListX.Exporting
 				th = sourceList.__na125081a0ea7a5c88b26f709();
 				ti = destinationUrl;
 				_listGuid = sourceList.GetObjectId();
-				QhSTl = parentENodePath;
+				parentEntryPath = parentENodePath;
 				ppyWz = tj.ppyWz;
 				currentList = tj.currentList;
 				if (view != null)
@@ -568,7 +568,7 @@ namespace Pelvera.SPListX.Exporting
 							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
 							// Each folder gets a path from the parent path and a running number;
 							// tl is never reset, so numbers stay unique within this handler.
-							string currentENodePath = string.Format(bg.Ҹ(), QhSTl, tl += 1);
+							string currentENodePath = string.Format(bg.Ҹ(), parentEntryPath, tl += 1);
 
 							// When mBsTm returns false, bqp is increased here so the processed
 							// count still moves on.
