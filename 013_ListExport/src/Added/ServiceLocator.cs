@@ -26,7 +26,7 @@ namespace ExportHostModel
             return Deserialize(path);
         }
 
-        public static T gsv3p(string path)
+        public static T LoadFromFile(string path)
         {
             return Deserialize(path);
         }

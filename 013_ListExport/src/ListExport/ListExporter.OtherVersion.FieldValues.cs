@@ -524,7 +524,7 @@ namespace ListExport
                         if (dataFormat.Contains(ExportStrings.baz()))
                         {
                             System.DirectoryServices.AccountManagement.PrincipalContext principalContext = null;
-                            ADSettings ADAuthSettings = ExportContracts.AdSettingsLoader<ADSettings>.gsv3p(ExportContracts.ExportPaths.GetSettingsFolder() + ExportStrings.buc());
+                            ADSettings ADAuthSettings = ExportContracts.AdSettingsLoader<ADSettings>.LoadFromFile(ExportContracts.ExportPaths.GetSettingsFolder() + ExportStrings.buc());
                             if (ADAuthSettings != null)
                             {
                                 DomainNameFilter domainFilter = new DomainNameFilter();

@@ -118,7 +118,7 @@ namespace ListExport
                 // otherwise the default template set in the constructor stays.
                 if (Directory.Exists(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText291())) && File.Exists(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText292())))
                 {
-                    this.templateManager = ExportHostModel.ServiceLocator<TemplateManager>.gsv3p(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText292()));
+                    this.templateManager = ExportHostModel.ServiceLocator<TemplateManager>.LoadFromFile(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText292()));
                 }
             }
 
