@@ -171,7 +171,7 @@ namespace ListExport
             return ResolveAlternateName(alternateHeaders, columnName);
         }
 
-        internal string NPFtOZ(List<AlternateHeader> alternateHeaders, string columnName)
+        internal string GetAlternateColumnName(List<AlternateHeader> alternateHeaders, string columnName)
         {
             return ResolveAlternateName(alternateHeaders, columnName);
         }

@@ -246,7 +246,7 @@ namespace ListExport
                     {
 
                         column = ((RemoteSiteModel.ColumnDefinition)en.Current);
-                        string metadataColumnName2 = this.NPFtOZ(this.alternateHeaders, column.BYp5WZ());
+                        string metadataColumnName2 = this.GetAlternateColumnName(this.alternateHeaders, column.BYp5WZ());
                                 
                         if (string.IsNullOrEmpty(metadataColumnName2))
                         {
