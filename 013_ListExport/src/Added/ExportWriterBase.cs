@@ -65,7 +65,7 @@ namespace ListExport
         internal Hashtable ValueOverrides { get { return rowValues; } }
         internal Hashtable _tableDataRow { get { return rowValues; } }
         internal Hashtable headersTL { get { return rowValues; } }
-        internal Hashtable MjEBSZ { get { return rowValues; } }
+        internal Hashtable CurrentRowValues { get { return rowValues; } }
 
         /// <summary>Each header name once.</summary>
         internal List<string> ExtraHeaderNames { get { return headerNames; } }

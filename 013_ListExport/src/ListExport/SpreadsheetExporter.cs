@@ -356,7 +356,7 @@ namespace ListExport
                     {
                         // A field with no value becomes an empty string, and WriteText leaves
                         // blank text unwritten, so that cell keeps its default.
-                        obj2 = MjEBSZ[qg[i].Key];
+                        obj2 = CurrentRowValues[qg[i].Key];
                         this.WriteText(((obj2 != null) ? obj2.ToString() : ""));
                     }
                 }
