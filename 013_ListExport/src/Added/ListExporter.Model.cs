@@ -285,7 +285,7 @@ namespace ListExport
         public static string GetLogicalPath(this ExportContext list) { return list.GetServerRelativeUrl(); }
         public static ColumnDefinitions GetColumnDetails(this ExportContext list) { return list.GetListFields(); }
         public static ColumnDefinitions GetExportColumns(this ExportContext list) { return list.GetListFields(); }
-        public static ListNode KsvQaZOf(this ExportContext list) { return list.GetWeb(); }
+        public static ListNode GetListWebNode(this ExportContext list) { return list.GetWeb(); }
         public static SPWeb GetCurrentWeb(this ExportContext list) { return list.GetParentWeb(); }
         public static ExportContext GetList(this ExportContext list) { return list; }
         public static string GetLocation(this ExportContext list) { return list.GetServerRelativeUrl(); }
