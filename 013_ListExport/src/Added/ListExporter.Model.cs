@@ -350,7 +350,7 @@ namespace ListExport
         }
 
         /// <summary>The sub-webs.</summary>
-        public static NodeCollection X9dXm(this ListNode node)
+        public static NodeCollection GetSubWebs(this ListNode node)
         {
             List<ListNode> webs = new List<ListNode>();
             foreach (SPWeb web in node.Web.Webs) webs.Add(new ListNode(web));

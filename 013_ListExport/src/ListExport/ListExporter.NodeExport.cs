@@ -124,7 +124,7 @@ namespace ListExport
                 if (ExportListEntries(d, strrootfolder, ref strSPURL, ref strListname, strErrPath) == ListExporter.ProcessState.Break)
                     return;
 
-                foreach (RemoteSiteModel.ListNode subfolder in (CollectionBase)d.X9dXm())
+                foreach (RemoteSiteModel.ListNode subfolder in (CollectionBase)d.GetSubWebs())
                 {
                     try
                     {

@@ -358,7 +358,7 @@ namespace ListExport
                 {
                     return;
                 }
-                foreach (RemoteSiteModel.SiteNode childSite in site.X9dXm())
+                foreach (RemoteSiteModel.SiteNode childSite in site.GetSubWebs())
                 {
                     try
                     {
