@@ -110,7 +110,7 @@ namespace ExportHostModel
         }
 
         /// <summary>The folder the engine keeps its run tables (items, files, folders) in.</summary>
-        public static string B8dm8()
+        public static string GetRunTablesFolder()
         {
             return GetSettingsPath();
         }

@@ -142,7 +142,7 @@ namespace ListExport
         {
             try
             {
-                string archiveDirectory = ExportHostModel.PathValidator.B8dm8();
+                string archiveDirectory = ExportHostModel.PathValidator.GetRunTablesFolder();
                 this.ADTagExportPath = string.Concat(archiveDirectory, StringTable.π(), this.ADPropertyValue);
                 this.ADTagExportExlPath = string.Concat(this.ADTagExportPath, StringTable.ReadText288());
                 this.metadatainfo = string.Concat(this.ADTagExportPath, StringTable.ReadText289());
