@@ -818,7 +818,7 @@ namespace ListExport
             public void ExportSearchResult(string fileUrl)
             {
                 this.U9QmoZ = fileUrl;
-                new SearchResultExporter(this.pw).ExportSearchResult(fileUrl);
+                new SearchResultExporter(this.trackerExporter).ExportSearchResult(fileUrl);
             }
         }
     }

@@ -543,7 +543,7 @@ namespace ListExport
         partial class ExportStateTracker
         {
             private string U9QmoZ;
-            private ListExporter pw;
+            private ListExporter trackerExporter;
         }
 
         partial class FolderExportHandler

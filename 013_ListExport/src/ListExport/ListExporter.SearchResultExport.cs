@@ -231,7 +231,7 @@ namespace ListExport
             internal ExportStateTracker(ListExporter exporter)
             {
                 this.U9QmoZ = string.Empty;
-                this.pw = exporter;
+                this.trackerExporter = exporter;
             }
         }
 
