@@ -817,7 +817,7 @@ namespace ListExport
             /// <summary>Exports the search hit at this url, keeping it as the last one exported.</summary>
             public void ExportSearchResult(string fileUrl)
             {
-                this.U9QmoZ = fileUrl;
+                this.lastSearchResultUrl = fileUrl;
                 new SearchResultExporter(this.trackerExporter).ExportSearchResult(fileUrl);
             }
         }

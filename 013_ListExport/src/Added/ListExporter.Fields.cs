@@ -542,7 +542,7 @@ namespace ListExport
 
         partial class ExportStateTracker
         {
-            private string U9QmoZ;
+            private string lastSearchResultUrl;
             private ListExporter trackerExporter;
         }
 

@@ -230,7 +230,7 @@ namespace ListExport
 
             internal ExportStateTracker(ListExporter exporter)
             {
-                this.U9QmoZ = string.Empty;
+                this.lastSearchResultUrl = string.Empty;
                 this.trackerExporter = exporter;
             }
         }
