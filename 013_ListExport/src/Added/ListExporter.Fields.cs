@@ -461,7 +461,7 @@ namespace ListExport
         private string fileNameDestOption;
         private DataTable fileTable;
         private string filterQuery;
-        private string fy;
+        private string camlFilterText;
         private string fz;
         private string ge;
         private bool hasBrowserModeSyntax;

@@ -69,14 +69,14 @@ namespace ListExport
 		}
 
 		/// <summary>
-		/// Builds the filter text in fy from the rules, appending each matched condition to its
+		/// Builds the filter text in camlFilterText from the rules, appending each matched condition to its
 		/// rule's text in place. Type mismatches and missing columns are recorded in ge and eg, and
 		/// umLokZ is cleared when either occurs.
 		/// </summary>
 		private void BuildCamlFilter(List<ExportRules> rules)
 		{
 			this.fz = "";
-			this.fy = "";
+			this.camlFilterText = "";
 			int missingCount = 0;
 			string condition = string.Empty;
 			string missingFields = string.Empty;
@@ -386,7 +386,7 @@ namespace ListExport
 						// always holds the rules processed so far, trimmed of the trailing
 						// separator.
 						stringBuilder.Append(rule.InternalRule + StringTable.ж());
-						this.fy = stringBuilder.ToString().Trim();
+						this.camlFilterText = stringBuilder.ToString().Trim();
 					}
 				}
 			}
