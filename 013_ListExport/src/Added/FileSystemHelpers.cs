@@ -140,7 +140,7 @@ namespace FileSystemHelpers
             Directory.CreateDirectory(path);
         }
 
-        internal static void lDpGfZ(string path)
+        internal static void EnsureDirectory(string path)
         {
             Directory.CreateDirectory(path);
         }

@@ -60,7 +60,7 @@ namespace ListExport
                         // the other two texts.
                         if (ExportSettings.FileOptions.ExportPhysicalFile == true && !FileSystemHelpers.DirectoryHelper.wl(strrootfolder))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(strrootfolder);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(strrootfolder);
                             blnIFextend = true;
                         }
                         blnSuccessfulExport = true;
@@ -160,7 +160,7 @@ namespace ListExport
 
                 if (ExportSettings.FileOptions.ExportPhysicalFile == true && !FileSystemHelpers.DirectoryHelper.wl(strrootfolder))
                 {
-                    FileSystemHelpers.DirectoryHelper.lDpGfZ(strrootfolder);
+                    FileSystemHelpers.DirectoryHelper.EnsureDirectory(strrootfolder);
                 }
 
 
@@ -499,7 +499,7 @@ namespace ListExport
 
                         if (!FileSystemHelpers.DirectoryHelper.wl(hh))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(hh);
                         }
 
                         LoggedObjectPath = ObjectUrl;
@@ -578,7 +578,7 @@ namespace ListExport
 
                         if (!FileSystemHelpers.DirectoryHelper.wl(hh))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(hh);
                         }
 
                         LoggedObjectPath = ObjectUrl;
@@ -875,7 +875,7 @@ namespace ListExport
 
                         if (!FileSystemHelpers.DirectoryHelper.wl(hh))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(hh);
                         }
 
                         LoggedObjectPath = ObjectUrl;
@@ -945,7 +945,7 @@ namespace ListExport
 
                         if (!FileSystemHelpers.DirectoryHelper.wl(hh))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(hh);
                         }
 
                         LoggedObjectPath = ObjectUrl;

@@ -86,7 +86,7 @@ namespace ListExport
                             if (!DirectoryHelper.vq(targetFolder))
                             {
                                 // create folder path
-                                DirectoryHelper.lDpGfZ(targetFolder);
+                                DirectoryHelper.EnsureDirectory(targetFolder);
                             }
 
                             // hk is set to the full target file path before any masking. If the
@@ -194,7 +194,7 @@ namespace ListExport
                                 // check if the target path exists
                                 if (!DirectoryHelper.vq(xe.ExportSettings.Metadata.MetadataFileExportPath))
                                 {
-                                    DirectoryHelper.lDpGfZ(xe.ExportSettings.Metadata.MetadataFileExportPath);
+                                    DirectoryHelper.EnsureDirectory(xe.ExportSettings.Metadata.MetadataFileExportPath);
                                 }
 
                                 // initialise support meta data file

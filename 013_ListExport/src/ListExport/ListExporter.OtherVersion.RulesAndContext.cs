@@ -326,7 +326,7 @@ namespace ListExport
                     // means an existing folder is never created twice.
                     if (ExportSettings.CompressionSettings.EnablePackaging && ExportSettings.CompressionSettings.EnableDocumentSetPackaging && !DirectoryHelper.vq(currentFolderPath) && ExportSettings.FileOptions.ExportPhysicalFile)
                     {
-                        DirectoryHelper.lDpGfZ(currentFolderPath);
+                        DirectoryHelper.EnsureDirectory(currentFolderPath);
                         packageFolderCreated = true;
                     }
                     if (ExportSettings.Metadata.CreateMetadataFile)

@@ -283,7 +283,7 @@ namespace ListExport
                         {
                             if (ExportSettings.FileOptions.ExportPhysicalFile && !a.DirectoryHelper.vq(exportPath))
                             {
-                                a.DirectoryHelper.lDpGfZ(exportPath);
+                                a.DirectoryHelper.EnsureDirectory(exportPath);
                                 folderCreated = true;
                             }
                             // pathReady is also true when physical files are not exported; in that
@@ -548,7 +548,7 @@ namespace ListExport
                     // children.
                     if (ExportSettings.FileOptions.ExportPhysicalFile && !a.DirectoryHelper.vq(exportPath))
                     {
-                        a.DirectoryHelper.lDpGfZ(exportPath);
+                        a.DirectoryHelper.EnsureDirectory(exportPath);
                     }
                     if (isTopLevel)
                     {

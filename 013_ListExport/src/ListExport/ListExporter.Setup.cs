@@ -150,7 +150,7 @@ namespace ListExport
                 // load from it.
                 if (!FileSystemHelpers.DirectoryHelper.wl(this.ADTagExportPath))
                 {
-                    FileSystemHelpers.DirectoryHelper.lDpGfZ(this.ADTagExportPath);
+                    FileSystemHelpers.DirectoryHelper.EnsureDirectory(this.ADTagExportPath);
                 }
                 InitFileTable();
                 InitItemTable();
