@@ -460,7 +460,7 @@ namespace ListExport
                                 for (int k = 1; k < rulesCollectionObject.Count; k++)
                                 {
                                     if (string.Equals(CamlRuleBuilder.TrimmedMatch, StringTable.в()))
-                                        compositeRule = CompositeRule.bm(compositeRule, rulesCollectionObject[k]);
+                                        compositeRule = CompositeRule.AndRules(compositeRule, rulesCollectionObject[k]);
                                     else
                                         compositeRule = CompositeRule.bl(compositeRule, rulesCollectionObject[k]);
                                 }
