@@ -30,7 +30,7 @@ namespace App.ExportFilters
         /// <summary>Both rules (And), as the engine ListExporter joins two rule groups.</summary>
         public static CompositeRule AndRules(CompositeRule first, CompositeRule second) { return RuleGroup.JoinAnd(new[] { first, second }); }
         /// <summary>Either rule (Or).</summary>
-        public static CompositeRule bl(CompositeRule first, CompositeRule second) { return RuleGroup.JoinOr(new[] { first, second }); }
+        public static CompositeRule OrRules(CompositeRule first, CompositeRule second) { return RuleGroup.JoinOr(new[] { first, second }); }
 
         public static implicit operator RuleExpression(CompositeRule rule)
         {

@@ -462,7 +462,7 @@ namespace ListExport
                                     if (string.Equals(CamlRuleBuilder.TrimmedMatch, StringTable.в()))
                                         compositeRule = CompositeRule.AndRules(compositeRule, rulesCollectionObject[k]);
                                     else
-                                        compositeRule = CompositeRule.bl(compositeRule, rulesCollectionObject[k]);
+                                        compositeRule = CompositeRule.OrRules(compositeRule, rulesCollectionObject[k]);
                                 }
 
                                 filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.ToCaml() + StringTable.ReadStringAt2600Len16();
