@@ -122,6 +122,6 @@ namespace App.ExportFilters
 
     public partial class CamlRuleBuilder
     {
-        private static RemoteSiteModel.ListNode ppyWz;
+        private static RemoteSiteModel.ListNode currentWeb;
     }
 }

@@ -614,7 +614,7 @@ namespace ListExport
         private string MetadataPath;
         private string searchResultUrl;
         private int pageMaximumLimit;
-        private RemoteSiteModel.ListNode ppyWz;
+        private RemoteSiteModel.ListNode currentWeb;
         private List<App.ExportFilters.CompositeRule> rulesCollectionObject;
         private double totalDocumentSize;
         private int handledItemCount;
@@ -622,13 +622,13 @@ namespace ListExport
         partial class FolderExportHandler
         {
             private Guid viewGuid;
-            private RemoteSiteModel.ListNode ppyWz;
+            private RemoteSiteModel.ListNode currentWeb;
         }
 
         partial class FolderRequestPayload
         {
             private Guid viewGuid;
-            private RemoteSiteModel.ListNode ppyWz;
+            private RemoteSiteModel.ListNode currentWeb;
         }
     }
 }

@@ -975,7 +975,7 @@ namespace ListExport
                     {
                         ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.GetResultListId());
                         // already enough data got collected. delay the overall process to give sometime for printing already generated data
-                        xp.ppyWz.RequestManager.ZYKeJ(requestType);
+                        xp.currentWeb.RequestManager.ZYKeJ(requestType);
                         return;
                     }
                 }
@@ -1005,7 +1005,7 @@ namespace ListExport
                         {
                             ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.GetResultListId());
                             // already enough data got collected
-                            xp.ppyWz.RequestManager.ZYKeJ(requestType);
+                            xp.currentWeb.RequestManager.ZYKeJ(requestType);
                             return;
                         }
                         else

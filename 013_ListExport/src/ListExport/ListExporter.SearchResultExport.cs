@@ -48,7 +48,7 @@ namespace ListExport
                         // A new connection and lookup happen only when no target is remembered
                         // yet, or the new target differs from it (case-insensitive, invariant
                         // culture) and the helper check on the lower-cased values fails. Otherwise
-                        // the currentList and ppyWz left by the previous call are reused as they are.
+                        // the currentList and currentWeb left by the previous call are reused as they are.
                         if (this.pv.lastListUrl == string.Empty || (string.Compare(this.pv.lastListUrl, this.pv.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.StartsWithOrdinal(this.pv.ObjectUrl.ToLower(), this.pv.lastListUrl.ToLower() + StringTable.ReadText026())))
                         {
 
@@ -79,7 +79,7 @@ namespace ListExport
                             if (remoteListObject == null || objectType == RemoteObjectType.None)
                             {
                                 this.pv.currentList = null;
-                                this.pv.ppyWz = null;
+                                this.pv.currentWeb = null;
                                 this.pv.ResultNumber = -700;
                                 this.pv.du = StringTable.ReadText029();
                                 this.pv.ResultRemarks = StringTable.ReadText030();
@@ -94,17 +94,17 @@ namespace ListExport
                             }
                             else
                             {
-                                // For a site, any earlier ppyWz is disposed first, so only one
+                                // For a site, any earlier currentWeb is disposed first, so only one
                                 // instance is held at a time.
                                 if (objectType == RemoteObjectType.Site)
                                 {
-                                    if (this.pv.ppyWz != null)
+                                    if (this.pv.currentWeb != null)
                                     {
-                                        this.pv.ppyWz.Dispose();
-                                        this.pv.ppyWz = null;
+                                        this.pv.currentWeb.Dispose();
+                                        this.pv.currentWeb = null;
                                     }
 
-                                    this.pv.ppyWz = (RemoteSiteModel.ListNode)remoteListObject;
+                                    this.pv.currentWeb = (RemoteSiteModel.ListNode)remoteListObject;
                                     this.pv.currentList = null;
                                 }
                                 else
@@ -112,13 +112,13 @@ namespace ListExport
                                     this.pv.fz = "";
                                     this.pv.eh = StringTable.ReadText017();
 
-                                    // Each branch below sets currentList, ppyWz and ObjectUrl from the
+                                    // Each branch below sets currentList, currentWeb and ObjectUrl from the
                                     // fetched object or from the list that owns it.
                                     if (objectType == RemoteObjectType.List)
                                     {
                                         this.pv.currentList = null;
                                         this.pv.currentList = (RemoteSiteModel.ExportContext)remoteListObject;
-                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
+                                        this.pv.currentWeb = this.pv.currentList.GetWeb();
                                         this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
@@ -126,7 +126,7 @@ namespace ListExport
 
                                         RemoteSiteModel.DocumentRecord folderRecord = (RemoteSiteModel.DocumentRecord)remoteListObject;
                                         this.pv.currentList = folderRecord.GetList();
-                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
+                                        this.pv.currentWeb = this.pv.currentList.GetWeb();
                                         this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                         // This overwrites the value set just above, so ObjectUrl ends
                                         // up as the folder's own value.
@@ -136,14 +136,14 @@ namespace ListExport
                                     {
                                         RemoteSiteModel.ExportItemInfo itemInfo = (RemoteSiteModel.ExportItemInfo)remoteListObject;
                                         this.pv.currentList = itemInfo.GetList();
-                                        this.pv.ppyWz = itemInfo.GetWeb();
+                                        this.pv.currentWeb = itemInfo.GetWeb();
                                         this.pv.ObjectUrl = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         RemoteSiteModel.ExportItem page = (RemoteSiteModel.ExportItem)remoteListObject;
                                         this.pv.currentList = page.GetList();
-                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
+                                        this.pv.currentWeb = this.pv.currentList.GetWeb();
                                         this.pv.ObjectUrl = page.__na125081a0ea7a5c88b26f709();
                                     }
                                 }
@@ -198,9 +198,9 @@ namespace ListExport
                             this.pv.AddExportColumns();
                             this.pv.ExportSearchResults("", objectType, remoteListObject);
                         }
-                        else if (this.pv.ppyWz != null)
+                        else if (this.pv.currentWeb != null)
                         {
-                            RemoteSiteModel.FolderNode folderNode = this.pv.ppyWz.B6Xkh();
+                            RemoteSiteModel.FolderNode folderNode = this.pv.currentWeb.B6Xkh();
 
                             if (folderNode != null && folderNode.gXBce() != Guid.Empty)
                             {
@@ -208,7 +208,7 @@ namespace ListExport
                             }
                             else
                             {
-                                this.pv.ExportListNode(this.pv.ppyWz, this.pv.hh, ref nodeName, ref nodeUrl, fileName);
+                                this.pv.ExportListNode(this.pv.currentWeb, this.pv.hh, ref nodeName, ref nodeUrl, fileName);
                             }
 
                         }
@@ -451,7 +451,7 @@ namespace ListExport
             {
                 this.pk = runnerCore;
                 this.currentList = sourceList;
-                this.ppyWz = this.currentList.GetWeb();
+                this.currentWeb = this.currentList.GetWeb();
                 this.pj = destinationUrl;
                 this._listGuid = sourceList.GetObjectId();
 
@@ -471,7 +471,7 @@ namespace ListExport
                 // The value is checked against 2 to choose between two ways of building the query.
                 // In the branch for values below 2, only the filter text is used, without the view
                 // fields.
-                if (this.ppyWz.GetObjectVersion().GetServerFamily() >=2)
+                if (this.currentWeb.GetObjectVersion().GetServerFamily() >=2)
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
@@ -557,7 +557,7 @@ namespace ListExport
                     // skipped.
                     if (!this.pk.CanExport)
                     {
-                        this.pk.ppyWz.RequestManager.ZYKeJ(RequestType.StopProcess);
+                        this.pk.currentWeb.RequestManager.ZYKeJ(RequestType.StopProcess);
                         return;
                     }
 
@@ -720,7 +720,7 @@ namespace ListExport
                 this._listGuid = sourceList.GetObjectId();
                 this.parentEntryPath = parentENodePath;
 
-                this.ppyWz = this.pq.ppyWz;
+                this.currentWeb = this.pq.currentWeb;
                 this.currentList = this.pq.currentList;
 
                 if (view != null)
@@ -733,7 +733,7 @@ namespace ListExport
 
             public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
             {
-                if (this.ppyWz.GetObjectVersion().GetServerFamily() >= 2)
+                if (this.currentWeb.GetObjectVersion().GetServerFamily() >= 2)
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
@@ -811,7 +811,7 @@ namespace ListExport
 
                     if (!this.pq.CanExport)
                     {
-                        this.pq.ppyWz.RequestManager.ZYKeJ(RequestType.CancelProcess);
+                        this.pq.currentWeb.RequestManager.ZYKeJ(RequestType.CancelProcess);
                         return;
                     }
 

@@ -1180,11 +1180,11 @@ namespace App.ExportFilters {
         {
             get
             {
-                return ppyWz;
+                return currentWeb;
             }
             set
             {
-                ppyWz = value;
+                currentWeb = value;
             }
         }
 

@@ -45,7 +45,7 @@ namespace Pelvera.SPListX.Exporting
                 // Takes the collector's counter as it stands when this object is built.
                 ml = mj.azs;
 
-                ppyWz = mj.ppyWz;
+                currentWeb = mj.currentWeb;
                 currentList = mj.currentList;
                 
                 String CAML = mj.clImz;
@@ -69,7 +69,7 @@ namespace Pelvera.SPListX.Exporting
 
                 // The 2007 family adds the b.ar.uy() prefix to anything it builds from the user's
                 // query.
-                if (ppyWz.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
+                if (currentWeb.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     // An empty view Guid means no view is used, so only the user's query, or the
                     // prefix alone, goes in.
@@ -327,7 +327,7 @@ namespace Pelvera.SPListX.Exporting
                     // request type, and the result is dropped without being saved.
                     if (!mj.azy)
                     {
-                        mj.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
+                        mj.currentWeb.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
                         return;
                     }
                     // Results for which this flag is true are skipped here; class k returns on the
@@ -425,7 +425,7 @@ namespace Pelvera.SPListX.Exporting
                 mt = mr.azs;
                 parentEntryPath = exportlistName;
 
-                ppyWz = mr.ppyWz;
+                currentWeb = mr.currentWeb;
                 currentList = mr.currentList;
                 
                 String CAML = mr.clImz;
@@ -447,7 +447,7 @@ namespace Pelvera.SPListX.Exporting
 
                 mv.p2oXJZ(fieldRefBuilder.ToString());
 
-                if (ppyWz.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
+                if (currentWeb.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     if (viewGuid.Equals(Guid.Empty))
                     {
@@ -674,7 +674,7 @@ namespace Pelvera.SPListX.Exporting
                     // result is dropped.
                     if (!mr.azy)
                     {
-                        mr.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_BINARY);
+                        mr.currentWeb.RequestManager.ZYKeJ(RequestType.NAVISION_GET_BINARY);
                         return;
                     }
                     if (!collectResult.IsFolderResult())
@@ -891,7 +891,7 @@ namespace Pelvera.SPListX.Exporting
                 slfJ7 = remainingFilesCount;
                 ng = ne.azs;
 
-                ppyWz = ne.ppyWz;
+                currentWeb = ne.currentWeb;
                 currentList = ne.currentList;
                 
                 String CAML = ne.clImz;
@@ -912,7 +912,7 @@ namespace Pelvera.SPListX.Exporting
 
                 ni.p2oXJZ(fieldRefBuilder.ToString());
 
-                if (ppyWz.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
+                if (currentWeb.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     if (viewGuid.Equals(Guid.Empty))
                     {                        
@@ -1128,7 +1128,7 @@ namespace Pelvera.SPListX.Exporting
                     
                     if (!ne.azy)
                     {
-                        ne.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
+                        ne.currentWeb.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
                         return;
                     }
                     if (collectResult.IsFolderResult())

@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Permissions are read on a worker thread while versions download.
                                 // Names ending with the ayn value get no permission lookup.
-                                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9() && !file.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9() && !file.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
                                 {
                                     // The result is awaited through .Result only when metadata is
                                     // written. That call blocks until the lookup ends and rethrows
@@ -659,7 +659,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Unlike documents, there is no name check. Permissions start loading at once
                     // so they run alongside the attachment download.
-                    if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                    if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                     {
                         permissionTask = System.Threading.Tasks.Task<string>.Factory.StartNew(() =>
                                                                 {

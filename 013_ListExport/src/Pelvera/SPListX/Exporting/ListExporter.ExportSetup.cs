@@ -49,7 +49,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // Filled in only when permissions are exported. It holds the server's version,
                 // read as a string, for later use.
-                this.ky = ppyWz.GetObjectVersion().GetServerFamily().ToString();
+                this.ky = currentWeb.GetObjectVersion().GetServerFamily().ToString();
             }
             try
             {

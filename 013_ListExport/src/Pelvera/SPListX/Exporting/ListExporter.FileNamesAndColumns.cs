@@ -748,7 +748,7 @@ namespace Pelvera.SPListX.Exporting
 					hk = MetadataFileWriter.AddColumn(be.baa(), be.adm(), false);
 
 					// Create the permission columns.
-					if (hc.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
+					if (hc.PermissionOptions.ExportPermission && currentWeb.__n3bb7b983834f2523ff7a01f9())
 					{
 						hi = MetadataFileWriter.AddColumn(be.ayx(), be.adm(), false);
 
@@ -1123,7 +1123,7 @@ namespace Pelvera.SPListX.Exporting
 				{
 					string error = string.Empty;
 
-					string returnValue = hb.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(),
+					string returnValue = hb.MFcEb().rcq6mZ(currentWeb.__n1953fde343b39b9acb0f4be5(),
 														hb,
 														columnData.tc.ToString(),
 														currentList,

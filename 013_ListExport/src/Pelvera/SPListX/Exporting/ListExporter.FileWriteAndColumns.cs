@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting
         /// Adds the fixed export-sheet columns, and only when the sheet writer is ready (IsSuccessful).
         /// For type 1, a physical-path column is added when files are exported. Other types get
         /// extra path and name columns. Permission columns are added only when permissions are
-        /// exported and ppyWz allows it.
+        /// exported and currentWeb allows it.
         /// </summary>
         void CreateMetadataColumns(RemoteSiteModel.SiteList listInfo)
         {
@@ -444,7 +444,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     gh = MetadataFileWriter.AddColumn(b.ar.acp(), b.ar.vn(), false);
 
-                    if ((fz.PermissionOptions.ExportPermission) && (ppyWz.__n3bb7b983834f2523ff7a01f9()))
+                    if ((fz.PermissionOptions.ExportPermission) && (currentWeb.__n3bb7b983834f2523ff7a01f9()))
                     {
                         gf = MetadataFileWriter.AddColumn(b.ar.acq(), b.ar.vn(), false);
                         if (fz.PermissionOptions.CreateInheritedColumn)
@@ -734,7 +734,7 @@ namespace Pelvera.SPListX.Exporting
             }
             try
             {
-                if ((fz.PermissionOptions.ExportPermission) && (fz.PermissionOptions.ExportItemPermissions) && (ppyWz.__n3bb7b983834f2523ff7a01f9() == true))
+                if ((fz.PermissionOptions.ExportPermission) && (fz.PermissionOptions.ExportItemPermissions) && (currentWeb.__n3bb7b983834f2523ff7a01f9() == true))
                 {
                     MetadataFileWriter.SetValue(gf, gv);
                     if (fz.PermissionOptions.CreateInheritedColumn)

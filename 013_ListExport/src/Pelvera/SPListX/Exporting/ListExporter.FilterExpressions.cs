@@ -341,10 +341,10 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         subRules.Value = subRules.Value.Substring(subRules.Value.IndexOf(b.ar.μ()) + 1);
                                     }
-                                    // ppyWz resolves the value as a login name before it is
+                                    // currentWeb resolves the value as a login name before it is
                                     // quoted. The lookup's result goes into the filter, not the
                                     // user's text.
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(ppyWz.ResolveUserName(subRules.Value, UserNameQueryType.LoginName));
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(currentWeb.ResolveUserName(subRules.Value, UserNameQueryType.LoginName));
                                 }
                                 else if (subRules.Type == b.ar.vo())
                                 {

@@ -460,7 +460,7 @@ namespace Pelvera.SPListX.Exporting {
                         // Permissions are read on a background task so they load while the content
                         // type is being looked up. The task result is only waited on in the
                         // metadata branch.
-                        if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9()) {
+                        if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9()) {
                             System.Threading.Tasks.TaskFactory<string> factory = System.Threading.Tasks.Task<string>.Factory;
                             if (permissionReader == null) {
                                 permissionReader = new System.Func<string>(closure.KZhQ4Z);

@@ -177,7 +177,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 hasItems = true;
                 hasSubFolders = true;
-                if (ppyWz != null && ppyWz.GetObjectVersion().GetServerFamily() == SPVersionFamily.SP2010 && folder != null && folder.GetListItemProperties() != null)
+                if (currentWeb != null && currentWeb.GetObjectVersion().GetServerFamily() == SPVersionFamily.SP2010 && folder != null && folder.GetListItemProperties() != null)
                 {
                     Hashtable properties = folder.GetListItemProperties();
                     int itemCount = 0;
@@ -234,7 +234,7 @@ namespace Pelvera.SPListX.Exporting
             ev = 0;
             et = false;
             MB3y8Z = status.mg;
-            ed = ppyWz.GetObjectVersion().GetServerFamily().ToString();
+            ed = currentWeb.GetObjectVersion().GetServerFamily().ToString();
             try
             {
                 try
@@ -303,7 +303,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (fz.Metadata.ExportMetadataColumns != 0 && !isList)
                             {
-                                if (fz.PermissionOptions.ExportPermission && fz.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                                if (fz.PermissionOptions.ExportPermission && fz.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                                 {
                                     permissionTask = Task<string>.Factory.StartNew(() => GetItemPermissionsXml(folder));
                                 }

@@ -59,7 +59,7 @@ namespace Pelvera.SPListX.Exporting
 						il = MetadataFileWriter.AddColumn(bg.avc(), bg.aoe(), false);
 						im = MetadataFileWriter.AddColumn(bg.avb(), bg.aoe(), false);
 					}
-					if (hw.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
+					if (hw.PermissionOptions.ExportPermission && currentWeb.__n3bb7b983834f2523ff7a01f9())
 					{
 						id = MetadataFileWriter.AddColumn(bg.auv(), bg.з(), false);
 						if (hw.PermissionOptions.CreateInheritedColumn)
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
 				else if (string.Equals(column.fPbqP, bg.avp()))
 				{
 					string error = string.Empty;
-					string text = hv.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(), hv, column.wu.ToString(), currentList, ref error);
+					string text = hv.MFcEb().rcq6mZ(currentWeb.__n1953fde343b39b9acb0f4be5(), hv, column.wu.ToString(), currentList, ref error);
 					if (string.IsNullOrEmpty(error))
 					{
 						MetadataFileWriter.ButXn(text);
@@ -640,7 +640,7 @@ namespace Pelvera.SPListX.Exporting
 			try
 			{
 				errorNotes = new StringBuilder();
-				if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+				if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
 				{
 					MetadataFileWriter.SetValue(id, jh);
 					if (hw.PermissionOptions.CreateInheritedColumn)

@@ -21,9 +21,9 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // Item permissions are written only when both permission options are on and the
-                // check on ppyWz passes; the permission column is then taken out of FBTW2Z so the
+                // check on currentWeb passes; the permission column is then taken out of FBTW2Z so the
                 // generic column loop below does not write it a second time.
-                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                 {
                     MetadataFileWriter.SetValue(id, qb(provider, htItemValues[bg.aac()].ToString()));
                     MetadataFileWriter.FBTW2Z.Remove(bg.auv());

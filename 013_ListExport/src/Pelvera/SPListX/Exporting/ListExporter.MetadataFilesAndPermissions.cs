@@ -26,10 +26,10 @@ namespace Pelvera.SPListX.Exporting
                     {
                         objectType = (Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType)(0);
                         string message = string.Empty;
-                        ppyWz = session.ConnectToWeb(url, ref message, (WizardViews.__nf8556c77ce787ead4d373311)null);
+                        currentWeb = session.ConnectToWeb(url, ref message, (WizardViews.__nf8556c77ce787ead4d373311)null);
                         // This first tries the connection opened for this address. If that yields
                         // nothing, it falls back to the object resolver of the session.
-                        remoteObject = ppyWz.GetObjectAtUrl(url, ref objectType);
+                        remoteObject = currentWeb.GetObjectAtUrl(url, ref objectType);
                         if (remoteObject == null)
                         {
                             remoteObject = session.__n54c1ce1ba6fc50634c15c081().GetObjectAtUrl(url, ref objectType);
@@ -66,12 +66,12 @@ namespace Pelvera.SPListX.Exporting
             finally
             {
                 // The connection opened here is always disposed and cleared, even on failure, so
-                // ppyWz is null once this method returns.
-                if (ppyWz != null)
+                // currentWeb is null once this method returns.
+                if (currentWeb != null)
                 {
                     {
-                        ppyWz.Dispose();
-                        ppyWz = null;
+                        currentWeb.Dispose();
+                        currentWeb = null;
                     }
                 }
             }
@@ -344,7 +344,7 @@ namespace Pelvera.SPListX.Exporting
                                         // applies only when the connection reports true, both
                                         // membership and permission export are enabled, and the
                                         // list ID is not excluded through jn.
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()))
                                         {
                                             {
                                                 Parallel.Invoke
@@ -439,7 +439,7 @@ namespace Pelvera.SPListX.Exporting
                                         // address does not end with the ayn suffix. When the
                                         // connection reports false, only a message is stored in
                                         // kz.
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
                                         {
                                             {
                                                 op(list);
@@ -447,10 +447,10 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
+                                            if (!currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
                                             {
                                                 {
-                                                    kz = bg.azk() + ppyWz.GetObjectVersion().GetServerFamily().ToString() + bg.azl();
+                                                    kz = bg.azk() + currentWeb.GetObjectVersion().GetServerFamily().ToString() + bg.azl();
                                                 }
                                             }
                                         }
@@ -596,7 +596,7 @@ namespace Pelvera.SPListX.Exporting
                                                 metadataFileName = string.Format(bg.azi(), list.BYp5WZ(), list.GetObjectId());
                                             }
                                         }
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()))
                                         {
                                             {
                                                 Parallel.Invoke
@@ -719,7 +719,7 @@ namespace Pelvera.SPListX.Exporting
                                         li = new List<ListViewInformation>();
                                         lu++;
                                         iq = kn;
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
                                         {
                                             {
                                                 op(list);
@@ -727,10 +727,10 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
+                                            if (!currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
                                             {
                                                 {
-                                                    kz = bg.azk() + ppyWz.GetObjectVersion().GetServerFamily().ToString() + bg.azl();
+                                                    kz = bg.azk() + currentWeb.GetObjectVersion().GetServerFamily().ToString() + bg.azl();
                                                 }
                                             }
                                         }

@@ -198,7 +198,7 @@ namespace Pelvera.SPListX.Exporting
                 // either of them.
                 tx = runnerCore;
                 currentList = sourceList;
-                ppyWz = currentList.GetWeb();
+                currentWeb = currentList.GetWeb();
                 tw = destinationUrl;
                 _listGuid = sourceList.GetObjectId();
 
@@ -228,7 +228,7 @@ namespace Pelvera.SPListX.Exporting
                 // This branch depends on the integer value of the version-like property of the
                 // source. At 2 or above, queries built without a view, or merged with one, carry
                 // the bg.abh() prefix. Below 2, no prefix is ever added.
-                if ((int)ppyWz.GetObjectVersion()
+                if ((int)currentWeb.GetObjectVersion()
                         .GetServerFamily()
                     >= 2)
                 {
@@ -392,7 +392,7 @@ namespace Pelvera.SPListX.Exporting
                     // (request type Exporting) and the item is not saved.
                     if (!tx.bqj)
                     {
-                        tx.ppyWz.RequestManager.ZYKeJ(RequestType.Exporting);
+                        tx.currentWeb.RequestManager.ZYKeJ(RequestType.Exporting);
 
                         return;
                     }

@@ -94,7 +94,7 @@ namespace Pelvera.SPListX.Exporting
                                 metadataFileName = string.Format(b.ar.aeu(), metadataFileName, System.DateTime.Now.ToString(b.ar.adx()));
                             }
 
-                            if (this.ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile && this.fz.PermissionOptions.ExportPermission)
+                            if (this.currentWeb.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile && this.fz.PermissionOptions.ExportPermission)
                             {
                                 if (!hb.Contains(p_list.GetObjectId().ToString()))
                                 {
@@ -183,7 +183,7 @@ namespace Pelvera.SPListX.Exporting
                             this.gl = this.ds;
                             // Site and list permission rows are written only when the list key is
                             // not already in hb.
-                            if (this.ppyWz.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
+                            if (this.currentWeb.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
                             {
                                 if (!hb.Contains(p_list.GetObjectId().ToString()))
                                 {
@@ -191,9 +191,9 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
                             }
-                            if (!this.ppyWz.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
+                            if (!this.currentWeb.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
                             {
-                                this.ee = string.Concat(b.ar.ago(), this.ppyWz.GetObjectVersion().GetServerFamily().ToString(), b.ar.agp());
+                                this.ee = string.Concat(b.ar.ago(), this.currentWeb.GetObjectVersion().GetServerFamily().ToString(), b.ar.agp());
                             }
 
                         }
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
                     // Items that ln rejects go to the else branch below and are counted in fh.
                     if (this.ln(t_ItemSPListX, p_itemExportPath, p_fileName, 1d))
                     {
-                        if (this.fz.PermissionOptions.ExportPermission && this.fz.PermissionOptions.ExportItemPermissions && this.ppyWz.__n3bb7b983834f2523ff7a01f9())
+                        if (this.fz.PermissionOptions.ExportPermission && this.fz.PermissionOptions.ExportItemPermissions && this.currentWeb.__n3bb7b983834f2523ff7a01f9())
                         {
                             permTask = System.Threading.Tasks.Task<String>.Factory.StartNew(() => this.FFJ9wf_C());
                         }

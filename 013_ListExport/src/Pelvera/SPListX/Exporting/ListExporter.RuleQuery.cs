@@ -45,7 +45,7 @@ namespace Pelvera.SPListX.Exporting
             MB3y8Z = createFolderStructureAction.nw;
             if (hc.PermissionOptions.ExportPermission)
             {
-                du = ppyWz.GetObjectVersion().GetServerFamily().ToString();
+                du = currentWeb.GetObjectVersion().GetServerFamily().ToString();
             }
             try
             {
@@ -138,7 +138,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (hc.Metadata.ExportMetadataColumns != Model.MetadataOptions.ExportMetadataColumn.NoneColumns && !alreadyExportedVersionFound)
                             {
-                                if (hc.PermissionOptions.ExportPermission && hc.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                                if (hc.PermissionOptions.ExportPermission && hc.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                                 {
                                     // Runs alongside the metadata work. Any exception inside the
                                     // task is swallowed and turns into an empty string, so a

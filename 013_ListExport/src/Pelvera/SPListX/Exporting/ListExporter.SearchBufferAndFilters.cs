@@ -871,13 +871,13 @@ namespace Pelvera.SPListX.Exporting
 
                                         if (remoteObjectType == RemoteObjectType.List)
                                         {
-                                            if (ppyWz != null)
+                                            if (currentWeb != null)
                                             {
-                                                ppyWz.Dispose();
-                                                ppyWz = null;
+                                                currentWeb.Dispose();
+                                                currentWeb = null;
                                             }
 
-                                            ppyWz = (RemoteSiteModel.ConnectedSiteInfo)remoteObject;
+                                            currentWeb = (RemoteSiteModel.ConnectedSiteInfo)remoteObject;
                                         }
                                         else
                                         {
@@ -888,25 +888,25 @@ namespace Pelvera.SPListX.Exporting
                                             if (remoteObjectType == RemoteObjectType.RecycleBin)
                                             {
                                                 currentList = (RemoteSiteModel.SiteList)remoteObject;
-                                                ppyWz = currentList.GetWeb();
+                                                currentWeb = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
                                                 RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
                                                 currentList = folder.GetList();
-                                                ppyWz = currentList.GetWeb();
+                                                currentWeb = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.File)
                                             {
                                                 RemoteSiteModel.LibraryFolder file = (RemoteSiteModel.LibraryFolder)remoteObject;
                                                 currentList = file.GetList();
-                                                ppyWz = currentList.GetWeb();
+                                                currentWeb = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
                                                 RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
                                                 currentList = documentSetVersion.GetList();
-                                                ppyWz = currentList.GetWeb();
+                                                currentWeb = currentList.GetWeb();
                                             }
 
                                             // currentList is null here when the object type is none of
@@ -965,9 +965,9 @@ namespace Pelvera.SPListX.Exporting
                                         break;
                                     }
                                 }
-                                else if (ppyWz != null)
+                                else if (currentWeb != null)
                                 {
-                                    RemoteSiteModel.__na19a8af2e4d59f1f55aa12f5 documentSetProperties = ppyWz.B6Xkh();
+                                    RemoteSiteModel.__na19a8af2e4d59f1f55aa12f5 documentSetProperties = currentWeb.B6Xkh();
 
                                     if (documentSetProperties != null && !Guid.Equals(documentSetProperties.gXBce(), Guid.Empty))
                                     {
@@ -975,7 +975,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        ji(ppyWz, gc, ref url, ref listName, filterParam);
+                                        ji(currentWeb, gc, ref url, ref listName, filterParam);
                                     }
                                 }
                                 else

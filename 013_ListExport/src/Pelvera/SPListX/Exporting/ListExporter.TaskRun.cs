@@ -630,9 +630,9 @@ namespace Pelvera.SPListX.Exporting
                 objectType = (RemoteObjectType)0;
                 string eListManagersTempFileName = string.Empty;
 
-                ppyWz = requestManager.ConnectToWeb(ListUrl, ref eListManagersTempFileName);
+                currentWeb = requestManager.ConnectToWeb(ListUrl, ref eListManagersTempFileName);
 
-                requestObject = ppyWz.GetObjectAtUrl(ListUrl, ref objectType);
+                requestObject = currentWeb.GetObjectAtUrl(ListUrl, ref objectType);
 
                 if (requestObject == null)
                 {
@@ -653,11 +653,11 @@ namespace Pelvera.SPListX.Exporting
             }
             finally
             {
-                // ppyWz is always disposed and set to null here, so it never outlives this call.
-                if ((object)ppyWz != null)
+                // currentWeb is always disposed and set to null here, so it never outlives this call.
+                if ((object)currentWeb != null)
                 {
-                    ppyWz.Dispose();
-                    ppyWz = null;
+                    currentWeb.Dispose();
+                    currentWeb = null;
                 }
             }
             return requestObject;
@@ -779,7 +779,7 @@ namespace Pelvera.SPListX.Exporting
                             if (fz.Metadata.TagTimeStampMetadataFile)
                                 fileScope.metadataFileName = String.Format(b.ar.aeu(), fileScope.metadataFileName, System.DateTime.Now.ToString(b.ar.adx()));
 
-                            if (ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile &&
+                            if (currentWeb.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile &&
                                 fz.PermissionOptions.ExportPermission)
                             {
                                 // hb tracks lists whose permissions were already handled. It is
@@ -854,19 +854,19 @@ namespace Pelvera.SPListX.Exporting
                             // gl is reset to ds once a metadata file has been set up.
                             gl = ds;
 
-                            if (ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
+                            if (currentWeb.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
                             {
                                  if (!hb.Contains(eListManager.GetObjectId().ToString()))
                                 {
                                     jn(eListManager);
                                 }
                             }
-                            // When permission export is requested but ppyWz reports false, ee
-                            // records a notice built from the ppyWz value instead.
-                            if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
+                            // When permission export is requested but currentWeb reports false, ee
+                            // records a notice built from the currentWeb value instead.
+                            if (!currentWeb.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
                             {
                                 ee = b.ar.ago() +
-                                    ppyWz.GetObjectVersion().GetServerFamily().ToString()
+                                    currentWeb.GetObjectVersion().GetServerFamily().ToString()
                                     + b.ar.agp();
                             }
                         }

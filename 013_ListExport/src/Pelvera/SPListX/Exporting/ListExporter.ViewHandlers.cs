@@ -168,7 +168,7 @@ namespace Pelvera.SPListX.Exporting
 					// nothing.
 					if (!td.bqj)
 					{
-						td.ppyWz.RequestManager.ZYKeJ(RequestType.FilesCount);
+						td.currentWeb.RequestManager.ZYKeJ(RequestType.FilesCount);
 						return;
 					}
 					try
@@ -230,7 +230,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// From level 2 up, the query strings start with the prefix abh when no view is
 				// set.
-				if ((int)ppyWz.GetObjectVersion().GetServerFamily() >= 2)
+				if ((int)currentWeb.GetObjectVersion().GetServerFamily() >= 2)
 				{
                     
                     if (viewGuid.Equals(Guid.Empty))
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
 				
 				td = runnerCore;
 				currentList = sourceList;
-				ppyWz = currentList.GetWeb();
+				currentWeb = currentList.GetWeb();
 				G5yZ2 = destinationUrl;
 				parentEntryPath = parentENodePath;
 
@@ -444,7 +444,7 @@ namespace Pelvera.SPListX.Exporting
 				ti = destinationUrl;
 				_listGuid = sourceList.GetObjectId();
 				parentEntryPath = parentENodePath;
-				ppyWz = tj.ppyWz;
+				currentWeb = tj.currentWeb;
 				currentList = tj.currentList;
 				if (view != null)
 				{
@@ -456,7 +456,7 @@ namespace Pelvera.SPListX.Exporting
 
 			public ItemRequestQuery GetQueryString(ref ItemRequestQuery query)
 			{
-				if ((int)ppyWz.GetObjectVersion().GetServerFamily() >= 2)
+				if ((int)currentWeb.GetObjectVersion().GetServerFamily() >= 2)
 				{
 					if (viewGuid.Equals(Guid.Empty))
 					{
@@ -539,7 +539,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 					if (!tj.bqj)
 					{
-						tj.ppyWz.RequestManager.ZYKeJ(RequestType.FoldersCount);
+						tj.currentWeb.RequestManager.ZYKeJ(RequestType.FoldersCount);
 						return;
 					}
 					// Only items that pass this check are folders worth exporting; all others are
