@@ -522,7 +522,7 @@ namespace ListExport
         private TemplateManager templateManager;
         private string tempPathForAttachments;
         private int totalCount;
-        private bool umLokZ;
+        private bool rulesValid;
         private string userDomain;
         private string userToImpersonate;
         private double valueToIncreaseProgressBar;

@@ -71,7 +71,7 @@ namespace ListExport
 		/// <summary>
 		/// Builds the filter text in camlFilterText from the rules, appending each matched condition to its
 		/// rule's text in place. Type mismatches and missing columns are recorded in ge and eg, and
-		/// umLokZ is cleared when either occurs.
+		/// rulesValid is cleared when either occurs.
 		/// </summary>
 		private void BuildCamlFilter(List<ExportRules> rules)
 		{
@@ -106,7 +106,7 @@ namespace ListExport
 				// Set before the loop so that a single failing rule anywhere clears it. Any
 				// exception stops the loop, and the filter text built up to that point stays in
 				// the field.
-				this.umLokZ = true;
+				this.rulesValid = true;
 				using (List<ExportRules>.Enumerator enumerator = expandedRules.GetEnumerator())
 				{
 					while (enumerator.MoveNext())
@@ -345,7 +345,7 @@ namespace ListExport
 									}
 									else
 									{
-										this.umLokZ = false;
+										this.rulesValid = false;
 										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
 										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
@@ -359,13 +359,13 @@ namespace ListExport
 							{
 								found = true;
 							}
-							// umLokZ ends false if any rule names a column that is missing or has
+							// rulesValid ends false if any rule names a column that is missing or has
 							// a mismatched type. ge holds the message built so far: the first
 							// missing field starts it, and later ones rebuild it with the growing
 							// list joined by the separator.
 							if (!found)
 							{
-								this.umLokZ = false;
+								this.rulesValid = false;
 								missingCount++;
 								if (missingCount == 1)
 								{
@@ -425,7 +425,7 @@ namespace ListExport
 					this.he.appendCustomCamlQuery = false;
 				}
 				List<ExportRules> expandedRules = this.ExpandMultiValueRules(rules);
-				this.umLokZ = true;
+				this.rulesValid = true;
 				using (List<ExportRules>.Enumerator enumerator = expandedRules.GetEnumerator())
 				{
 					while (enumerator.MoveNext())
@@ -669,7 +669,7 @@ namespace ListExport
 									}
 									else
 									{
-										this.umLokZ = false;
+										this.rulesValid = false;
 										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
 										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
@@ -682,7 +682,7 @@ namespace ListExport
 							}
 							if (!found)
 							{
-								this.umLokZ = false;
+								this.rulesValid = false;
 								missingCount++;
 								if (missingCount == 1)
 								{

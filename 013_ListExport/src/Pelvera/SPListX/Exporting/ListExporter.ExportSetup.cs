@@ -81,23 +81,23 @@ namespace Pelvera.SPListX.Exporting
                         exportFileOnly = (hw.Metadata.MetadataType == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataType.View) || (hw.FileOptions.ExportPhysicalFile && (!hw.Metadata.CreateMetadataFile) && (hw.ViewOptions.ViewOptionType != Pelvera.SPListX.Exporting.Model.ViewOptions.ExportViewOption.DoNotExportView));
                         isItemMetadata = true;
                     }
-                    // umLokZ is computed only when hl is empty. A non-empty hl forces it to false,
+                    // rulesValid is computed only when hl is empty. A non-empty hl forces it to false,
                     // which sends the flow to the branch that reports a filter failure.
                     if (string.IsNullOrEmpty(hl))
                     {
                         if (isItemMetadata)
                         {
-                            this.umLokZ = nv(itemMetadata);
+                            this.rulesValid = nv(itemMetadata);
                         }
                         else
                         {
-                            this.umLokZ = nw(location, exportPath, 1, parentId);
+                            this.rulesValid = nw(location, exportPath, 1, parentId);
                         }
 
                     }
                     else
                     {
-                        this.umLokZ = false;
+                        this.rulesValid = false;
                     }
                     itemUrl = location.__na125081a0ea7a5c88b26f709(); //location.ItemUrl;
                     listUrl = sourceUrl;
@@ -151,7 +151,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             // 108 marks a document set. Document sets never take this branch; they
                             // go to the else branch, which trims the path and may package them.
-                            if (this.umLokZ && location.GetList().GetListTemplateId() != 108)
+                            if (this.rulesValid && location.GetList().GetListTemplateId() != 108)
                             {
                                 if (this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || (currentList.__n44743630dc4ac83e8f128480() != 1))
                                 {

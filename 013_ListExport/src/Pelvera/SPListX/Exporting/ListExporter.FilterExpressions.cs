@@ -32,7 +32,7 @@ namespace Pelvera.SPListX.Exporting
             string andNotRelation = b.ar.Ϋ();
             try
             {
-                this.umLokZ = true;
+                this.rulesValid = true;
                 foreach (ExportRules rules in e)
                 {
                     if (rules.SubRules != null)
@@ -185,7 +185,7 @@ namespace Pelvera.SPListX.Exporting
                             // This point is reached only when the column was found but its type
                             // did not match. The rule is reported in ib and the log, and no
                             // condition is added.
-                            this.umLokZ = false;
+                            this.rulesValid = false;
                             // ib grows with each mismatched rule. A later missing column
                             // overwrites ib.
                             this.ib = this.ib + b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є();
@@ -196,7 +196,7 @@ namespace Pelvera.SPListX.Exporting
                         // are rebuilt each time, so they describe all the missing names so far.
                         if (!fieldFound)
                         {
-                            this.umLokZ = false;
+                            this.rulesValid = false;
                             missingCount++;
                             if (missingCount == 1)
                             {
@@ -251,7 +251,7 @@ namespace Pelvera.SPListX.Exporting
             string andNotRelation = b.ar.Ϋ();
             try
             {
-                this.umLokZ = true;
+                this.rulesValid = true;
                 foreach (ExportRules rules in e)
                 {
                     if (rules.SubRules != null)
@@ -382,14 +382,14 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 break;
                             }
-                            this.umLokZ = false;
+                            this.rulesValid = false;
                             this.ib = this.ib + b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є();
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
                             break;
                         }
                         if (!fieldFound)
                         {
-                            this.umLokZ = false;
+                            this.rulesValid = false;
                             missingCount++;
                             if (missingCount == 1)
                             {

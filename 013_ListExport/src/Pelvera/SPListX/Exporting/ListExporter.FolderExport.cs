@@ -236,9 +236,9 @@ namespace Pelvera.SPListX.Exporting {
                     folderCreated = packageFolderCreated;
                     try {
                         try {
-                            // The folder is only created when it is missing and umLokZ allows it.
+                            // The folder is only created when it is missing and rulesValid allows it.
                             // Because of this, the counters count only folders made here.
-                            if (!a.l.dt(folderPath) && umLokZ) {
+                            if (!a.l.dt(folderPath) && rulesValid) {
                                 mb++;
                                 lz++;
                                 ma++;
@@ -478,7 +478,7 @@ namespace Pelvera.SPListX.Exporting {
                         } else if (currentList.__n44743630dc4ac83e8f128480() == 0) {
                             exportAsItem = true;
                         }
-                        if (umLokZ) {
+                        if (rulesValid) {
                             if (exportAsItem) {
                                 itemName = pj(closure.folder.__n0e1977c003de40bf4804af25());
                                 ExportItemAndAttachments(folderPath, itemName, 1d, closure.folder.__n0e1977c003de40bf4804af25(), true, listId);
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting {
             }
             // Lists not of type 1 use the ae item request with no location. Type-1 lists take the
             // second branch, which uses the ab request tied to the location.
-            if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ) {
+            if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && currentList.__n44743630dc4ac83e8f128480() != 1 && rulesValid) {
                 ListExporter.ListCollector<ListExporter.ae> itemRequest = null;
                 kr = bg.apj();
                 ks = bg.apk();
@@ -571,7 +571,7 @@ namespace Pelvera.SPListX.Exporting {
                     lr = 0;
                 }
             } else if (!hw.FolderOptions.ImportFolderStructureOnly && bqj) {
-                if (exportItems && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ) {
+                if (exportItems && currentList.__n44743630dc4ac83e8f128480() == 1 && rulesValid) {
                     ListExporter.ListCollector<ListExporter.ab> rootItemRequest = null;
                     kr = bg.apm();
                     ks = bg.brf();
@@ -619,7 +619,7 @@ namespace Pelvera.SPListX.Exporting {
             if (hw.FolderOptions.ImportTopLevelOnly) {
                 return false;
             }
-            if (bqj && umLokZ && exportSubFolders) {
+            if (bqj && rulesValid && exportSubFolders) {
                 ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler> folderRequest = null;
                 kr = bg.apo();
                 ks = bg.app();

@@ -261,12 +261,12 @@ namespace Pelvera.SPListX.Exporting
                     if (string.IsNullOrEmpty(ib))
                     {
                         if (isList)
-                            umLokZ = lo(sourceList);
+                            rulesValid = lo(sourceList);
                         else
-                            umLokZ = lp(folder, destinationPath, 1d);
+                            rulesValid = lp(folder, destinationPath, 1d);
                     }
                     else
-                        umLokZ = false;
+                        rulesValid = false;
 
                     folderTitle = folder.__na125081a0ea7a5c88b26f709();
                     sourceUrl = folderUrl;
@@ -317,7 +317,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (currentList.__n44743630dc4ac83e8f128480() == 0)
                                     exportListDirectly = true;
-                                if (umLokZ)
+                                if (rulesValid)
                                 {
                                     if (exportListDirectly)
                                     {
@@ -345,7 +345,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                             }
 
-                            if (umLokZ && folder.GetList().GetListTemplateId() != 108)
+                            if (rulesValid && folder.GetList().GetListTemplateId() != 108)
                             {
                                 if (createSubFolder && fz.FileOptions.ExportPhysicalFile)
                                 {
@@ -355,7 +355,7 @@ namespace Pelvera.SPListX.Exporting
                                     folderProcessed = true;
                                     try
                                     {
-                                        if (!a.u.pg(targetPath) && umLokZ)
+                                        if (!a.u.pg(targetPath) && rulesValid)
                                         {
                                             fg++;
                                             fe++;
@@ -589,7 +589,7 @@ namespace Pelvera.SPListX.Exporting
                         return false;
                     if (!fz.FolderOptions.ImportFolderStructureOnly && azy)
                     {
-                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ)
+                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() != 1 && rulesValid)
                         {
                             itemRequest = null;
                             dw = b.ar.wj();
@@ -628,7 +628,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     if (!fz.FolderOptions.ImportFolderStructureOnly && azy)
                     {
-                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ)
+                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() == 1 && rulesValid)
                         {
                             alternateItemRequest = null;
                             dw = b.ar.wn();
@@ -673,7 +673,7 @@ namespace Pelvera.SPListX.Exporting
                     if (fz.FolderOptions.ImportTopLevelOnly)
                         return false;
 
-                    if (azy && umLokZ && hasSubFolders)
+                    if (azy && rulesValid && hasSubFolders)
                     {
                         folderRequest = null;
                         dw = b.ar.wr();

@@ -41,9 +41,9 @@ namespace Pelvera.SPListX.Exporting
                     hw.appendCustomCamlQuery = false;
                 }
                 List<ExportRules> whereRules = NIB2R(rules);
-                // umLokZ starts true and is cleared whenever a rule's field is missing or its type
+                // rulesValid starts true and is cleared whenever a rule's field is missing or its type
                 // is incompatible.
-                umLokZ = true;
+                rulesValid = true;
                 foreach (ExportRules rule in whereRules)
                 {
                     if (rule.SubRules != null)
@@ -192,7 +192,7 @@ namespace Pelvera.SPListX.Exporting
                                 // name exists but nq rejects its type. A match on type breaks out
                                 // before this line, so the rule is logged here as having an
                                 // incompatible field type.
-                                umLokZ = false;
+                                rulesValid = false;
                                 hl += bg.bhf() + rule.SubRules.DisplayName + bg.bhg();
                                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
 
@@ -201,7 +201,7 @@ namespace Pelvera.SPListX.Exporting
 
                         }
                         // On a SharePoint 2010 site a rule whose field cannot be found is treated
-                        // as found. No missing-field message is logged and umLokZ is not cleared
+                        // as found. No missing-field message is logged and rulesValid is not cleared
                         // for it.
                         if (!fieldFound && currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
                         {
@@ -209,7 +209,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         if (!fieldFound)
                         {
-                            umLokZ = false;
+                            rulesValid = false;
                             missingCount++;
                             // The first missing field starts the list. Later ones are appended
                             // after the bg.ы() separator, and hl and lj are rebuilt each time so
@@ -239,7 +239,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                umLokZ = false;
+                rulesValid = false;
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), ex.Message);
             }
         }
@@ -269,7 +269,7 @@ namespace Pelvera.SPListX.Exporting
                     hw.appendCustomCamlQuery = false;
                 }
                 List<ExportRules> whereRules = NIB2R(rules);
-                umLokZ = true;
+                rulesValid = true;
                 foreach (ExportRules rule in whereRules)
                 {
                     if (rule.SubRules != null)
@@ -406,7 +406,7 @@ namespace Pelvera.SPListX.Exporting
                                         break;
                                     }
                                 }
-                                umLokZ = false;
+                                rulesValid = false;
                                 hl += bg.bhf() + rule.SubRules.DisplayName + bg.bhg();
                                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
                                 break;
@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         if (!fieldFound)
                         {
-                            umLokZ = false;
+                            rulesValid = false;
                             missingCount++;
                             if (missingCount == 1)
                             {
@@ -444,7 +444,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                umLokZ = false;
+                rulesValid = false;
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), ex.Message);
             }
         }

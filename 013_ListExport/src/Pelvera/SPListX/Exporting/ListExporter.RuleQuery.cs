@@ -79,21 +79,21 @@ namespace Pelvera.SPListX.Exporting
                         createItemFolder = createItemFolder && (previousVersionInfo.__nca6afaa0bee23aa7b51b4e07() > 0 || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                     }
 
-                    // A non-empty gd forces umLokZ to false. That skips the whole export branch
+                    // A non-empty gd forces rulesValid to false. That skips the whole export branch
                     // and leads to the else branch further down, which records the gd message with
                     // status -4.
                     if (string.IsNullOrEmpty(gd))
                     {
                         if (alreadyExportedVersionFound)
                         {
-                            umLokZ = ki(previousVersionInfo);
+                            rulesValid = ki(previousVersionInfo);
                         }
                         else
                         {
-                            umLokZ = kj(listItem, exportDirectory, 1, id);
+                            rulesValid = kj(listItem, exportDirectory, 1, id);
                         }
                     }
-                    else { umLokZ = false; }
+                    else { rulesValid = false; }
 
                     tempList = listItem.__na125081a0ea7a5c88b26f709();
                     listRootFolderPath = folderUrl;
@@ -184,7 +184,7 @@ namespace Pelvera.SPListX.Exporting
                                     status1 = true;
                                 }
 
-                                if (umLokZ)
+                                if (rulesValid)
                                 {
                                     if (status1)
                                     {
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting
                             // Items whose GetList type value is 108 never create a folder here.
                             // They go to the else branch, which calls CZZm0Z with dq temporarily
                             // cut back by one path segment.
-                            if (umLokZ == true && listItem.GetList().GetListTemplateId() != 108)
+                            if (rulesValid == true && listItem.GetList().GetListTemplateId() != 108)
                             {
                                 if (createItemFolder && hc.FileOptions.ExportPhysicalFile)
                                 {
@@ -238,7 +238,7 @@ namespace Pelvera.SPListX.Exporting
                                         // The counters and lDpGfZ run only for a directory that
                                         // does not exist yet. Re-exporting into an existing folder
                                         // adds nothing to ex, ev, ew or G5S1RZ.
-                                        if (!a.aj.wa(saveDirectory) && umLokZ == true)
+                                        if (!a.aj.wa(saveDirectory) && rulesValid == true)
                                         {
                                             ex++;
                                             ev++;
@@ -595,7 +595,7 @@ namespace Pelvera.SPListX.Exporting
                         // Two item-request blocks follow with the same steps. They differ only in
                         // the request type parameter, t here and p below, and in which currentList
                         // value (not 1 versus exactly 1) selects them.
-                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ == true)
+                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() != 1 && rulesValid == true)
                         {
                             ListCollector<t> itemsRequest = null;
                             dm = be.auj();
@@ -664,7 +664,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     if (!hc.FolderOptions.ImportFolderStructureOnly && bnl)
                     {
-                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ == true)
+                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() == 1 && rulesValid == true)
                         {
                             ListCollector<p> userItemsRequest = null;
                             dm = be.aum();
@@ -735,7 +735,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Subfolders are queued only when itemsHavePermissions from ly is still true.
                     // checkFolderPermissions, which gates the item requests, is not used here.
-                    if (bnl && umLokZ == true && itemsHavePermissions)
+                    if (bnl && rulesValid == true && itemsHavePermissions)
                     {
                         ListCollector<FilesAndFoldersHandler> foldersRequest = null;
                         dm = be.aup();

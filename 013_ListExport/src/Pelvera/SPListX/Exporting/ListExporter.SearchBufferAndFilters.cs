@@ -236,7 +236,7 @@ namespace Pelvera.SPListX.Exporting
             clImz = string.Empty;
             ib = b.ar.aab();
             ImportedMetadataTable = new DataTable();
-            umLokZ = true;
+            rulesValid = true;
             // The REST search service is the default; in search mode, items are queried only when
             // searchServiceType is something other than REST. A REST setting is reported with status -900
             // when the site is SharePoint 2010, and with -801 otherwise.
