@@ -54,7 +54,7 @@ namespace ListExporter.Tests
             settings.FileOptions.ExportPhysicalFile = true;
             Directory.CreateDirectory(output);
             ListExport.ListExporter exporter = CreateExporter(settings, library);
-            Set(exporter, "ZLQ3L", ListExport.StringTable.ReadStringAt2820Len8());
+            Set(exporter, "taskMode", ListExport.StringTable.ReadStringAt2820Len8());
             Set(exporter, "ObjectUrl", library.Root.AbsoluteUrl + "/readme.txt");
             Set(exporter, "hh", output);
             exporter.PrepareOutputFolders();
@@ -102,7 +102,7 @@ namespace ListExporter.Tests
             settings.FolderOptions.CreateRootFolder = true;
             Directory.CreateDirectory(output);
             ListExport.ListExporter exporter = CreateExporter(settings, OpenLibrary());
-            Set(exporter, "ZLQ3L", ListExport.StringTable.ReadStringAt2820Len8());
+            Set(exporter, "taskMode", ListExport.StringTable.ReadStringAt2820Len8());
             exporter.PrepareOutputFolders();
             Set(exporter, "isReady", true);
             EvalTypeEnum edition = Product.EvalType;

@@ -135,9 +135,9 @@ namespace ListExport
         /// <summary>Takes the task's source and file and folder name limits into the engine's fields.</summary>
         private void setExportConfigDetails()
         {
-            ZLQ3L = _taskoptions.GetTaskType();
-            exportSourceType = ZLQ3L;
-            _SPList = ZLQ3L;
+            taskMode = _taskoptions.GetTaskType();
+            exportSourceType = taskMode;
+            _SPList = taskMode;
             hh = _taskoptions.Destination;
             destinationPath = hh;
         }

@@ -374,7 +374,7 @@ namespace ListExport
         private DataTable xmlWsStructureTable;
         private string ResultRemarks;
         private bool failureRecorded;
-        private string ZLQ3L;
+        private string taskMode;
 
         partial class DelegatingExportListener
         {

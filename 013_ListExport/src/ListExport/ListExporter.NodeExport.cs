@@ -366,10 +366,10 @@ namespace ListExport
                     jw();
                 }
 
-                // Only three remote modes do any enumeration here; for any other ZLQ3L value the
+                // Only three remote modes do any enumeration here; for any other taskMode value the
                 // branch is skipped and the method goes straight to writing the summary with
                 // whatever fe already holds.
-                if (ZLQ3L != null && (ZLQ3L == StringTable.ReadStringAt2820Len8() || ZLQ3L == StringTable.ReadStringAt2470Len8() || ZLQ3L == StringTable.ReadStringAt758Len8()))
+                if (taskMode != null && (taskMode == StringTable.ReadStringAt2820Len8() || taskMode == StringTable.ReadStringAt2470Len8() || taskMode == StringTable.ReadStringAt758Len8()))
                 {
                     dn = StringTable.ReadText226();
                     dp = StringTable.ReadText227();
@@ -718,7 +718,7 @@ namespace ListExport
 
                 // Search results are handled only in the ReadStringAt758Len8 mode; in any other
                 // mode, the code goes straight to PublishProgress and the summary.
-                if (ZLQ3L != null && ZLQ3L == StringTable.ReadStringAt758Len8())
+                if (taskMode != null && taskMode == StringTable.ReadStringAt758Len8())
                 {
                     dn = StringTable.ReadText226();
                     dp = StringTable.ReadText227();
@@ -1123,15 +1123,15 @@ namespace ListExport
             try
             {
 
-                // The first branch runs whenever Iok3gZ is false or ZLQ3L differs from the
+                // The first branch runs whenever Iok3gZ is false or taskMode differs from the
                 // ReadStringAt2820Len8 mode, so the else-if is reached only when Iok3gZ is true
-                // and ZLQ3L equals that mode; there ZLQ3L cannot equal ReadStringAt758Len8, so its
+                // and taskMode equals that mode; there taskMode cannot equal ReadStringAt758Len8, so its
                 // second test always holds and SearchItems is closed in every such case.
-                if (Iok3gZ == false || (Iok3gZ == true && ZLQ3L != StringTable.ReadStringAt2820Len8()))
+                if (Iok3gZ == false || (Iok3gZ == true && taskMode != StringTable.ReadStringAt2820Len8()))
                 {
                     ExportSettings.ExportItems.CloseConnection();
                 }
-                else if (Iok3gZ == false || ZLQ3L != StringTable.ReadStringAt758Len8() || ExportSettings.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+                else if (Iok3gZ == false || taskMode != StringTable.ReadStringAt758Len8() || ExportSettings.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
                 {
                     ExportSettings.SearchItems.CloseConnection();
                 }

@@ -167,7 +167,7 @@ namespace ListExport
                                 ExportAudit.__n7c6805c69d6f2747d1d935f8();
 
                                 // update save action action for the current item with updated process informations
-                                ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xe.qr, xe.ZLQ3L, FileHelper.vd(sourceFile), 1, xe.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
+                                ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xe.qr, xe.taskMode, FileHelper.vd(sourceFile), 1, xe.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
 
                                 // update save operation status from active operation cache store
                                 ExportAudit.Persist();
@@ -565,10 +565,10 @@ namespace ListExport
                                 xe.MetadataFileWriter = new CsvMetadataWriter(xe);
                                 break;
                             case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XLSX:
-                                // The plain XLSX writer is used only for one specific ZLQ3L value
+                                // The plain XLSX writer is used only for one specific taskMode value
                                 // when search buffering is off. In every other case the buffered
                                 // XLSX writer is used.
-                                if (xe.ZLQ3L == ExportStrings.й() && !xe.ExportSettings.SearchRuleSettings.EnableSearchBuffering)
+                                if (xe.taskMode == ExportStrings.й() && !xe.ExportSettings.SearchRuleSettings.EnableSearchBuffering)
                                 {
                                     xe.MetadataFileWriter = new XlsxMetadataWriter(xe);
                                 }
@@ -592,7 +592,7 @@ namespace ListExport
                         string filePath = string.Format(ExportStrings.л(), xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, xe.ExportSettings.Metadata.MetadataFileFormat);
 
                         // If the file exists and appending is enabled, this first branch always
-                        // applies. It opens with FileMode.Open and passes QjnIy instead of ZLQ3L.
+                        // applies. It opens with FileMode.Open and passes QjnIy instead of taskMode.
                         if (File.Exists(filePath) && xe.ExportSettings.Metadata.AppendMetadataFile)
                         {
                             xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Open, true, xe.QjnIy, false);
@@ -601,16 +601,16 @@ namespace ListExport
                         {
                             if (xe.ExportSettings.Metadata.AppendMetadataFile)
                             {
-                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Append, true, xe.ZLQ3L, false);
+                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Append, true, xe.taskMode, false);
                             }
                             else if (xe.ExportSettings.Metadata.OverwriteMetadataFile)
                             {
-                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.ZLQ3L, false);
+                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.taskMode, false);
                             }
                         }
                         else
                         {
-                            xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.ZLQ3L, false);
+                            xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.taskMode, false);
                         }
 
                         // verify if Metadata file has been successfully initialised and insert the required columns
@@ -762,7 +762,7 @@ namespace ListExport
 
                         // update export status in save operation status store
                         ExportAudit.__n7c6805c69d6f2747d1d935f8();
-                        ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xo.qr, xo.ZLQ3L, FileHelper.vd(xo.hk), 1, xo.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
+                        ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xo.qr, xo.taskMode, FileHelper.vd(xo.hk), 1, xo.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
                         ExportAudit.Persist();
 
                         // The result check order here differs from ExportFile: the retry check

@@ -887,7 +887,7 @@ namespace ListExport
             // The settings are loaded before logging is set up, because the verbose flag comes
             // from them. The schemas are built last, and the rule rows depend on them.
             ExportContextState = new ExportContracts.ExportState();
-            ExportSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.up(qr, ZLQ3L);
+            ExportSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.up(qr, taskMode);
             TaskSettings = ExportSettings;
             Logger.__n8ec7b088b65685efd37b75b6(ExportSettings.VerboseLoggingEnabled);
             ExportAudit.__n7c6805c69d6f2747d1d935f8();

@@ -841,7 +841,7 @@ namespace ListExport
                             this.pq.GfrrfZ++;
 
                             ExportSettingsModel.ProgressTracker.__n7c6805c69d6f2747d1d935f8();
-                            ExportSettingsModel.ProgressTracker.UpdateFolderProcessed(this.pq.cg, this.pq.ZLQ3L, this.pq.he.__n48427b9fcbd9ec5c6fe2d22f());
+                            ExportSettingsModel.ProgressTracker.UpdateFolderProcessed(this.pq.cg, this.pq.taskMode, this.pq.he.__n48427b9fcbd9ec5c6fe2d22f());
                             ExportSettingsModel.ProgressTracker.Persist();
 
                             // The batch label takes the parent path and a per-instance sequence

@@ -603,7 +603,7 @@ namespace Pelvera.SPListX.Exporting
                     
                             __na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.U8RgD(jf);
                             __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, ZLQ3L, jf, 1.0, hw.__n48427b9fcbd9ec5c6fe2d22f());
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, taskMode, jf, 1.0, hw.__n48427b9fcbd9ec5c6fe2d22f());
                             __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
                         }
 
@@ -698,9 +698,9 @@ namespace Pelvera.SPListX.Exporting
                     kv = "";
                     jf = 0;
 
-                    // A list item subfolder is added only when ZLQ3L equals the aex value. In
+                    // A list item subfolder is added only when taskMode equals the aex value. In
                     // other cases ku keeps its earlier value.
-                    if (ZLQ3L == bg.aex())
+                    if (taskMode == bg.aex())
                     {
 
                         string subFolder = og(item, RemoteObjectType.ListItem); 
@@ -1002,7 +1002,7 @@ namespace Pelvera.SPListX.Exporting
                        
                             __na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.U8RgD(jf);
                             __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, ZLQ3L, jf, attachmentCount, hw.__n48427b9fcbd9ec5c6fe2d22f());
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, taskMode, jf, attachmentCount, hw.__n48427b9fcbd9ec5c6fe2d22f());
                             __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
                     }
 

@@ -821,10 +821,10 @@ namespace Pelvera.SPListX.Exporting
             {
 
 
-                // The author file is written only for these three ZLQ3L values. For any other
+                // The author file is written only for these three taskMode values. For any other
                 // value, this method does nothing.
-                if (ZLQ3L != bg.atz() &&
-                    ZLQ3L != bg.aua() && ZLQ3L != bg.aex())
+                if (taskMode != bg.atz() &&
+                    taskMode != bg.aua() && taskMode != bg.aex())
                 {
                     return;
                 }

@@ -295,9 +295,9 @@ namespace Pelvera.SPListX.Exporting
                 else
                     path = hw.Metadata.MetadataFileExportPath;
 
-                // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
+                // When taskMode matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
-                if (ZLQ3L == bg.aex())
+                if (taskMode == bg.aex())
                     _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
                     _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
@@ -598,11 +598,11 @@ namespace Pelvera.SPListX.Exporting
             string tempSite = string.Empty;
             try
             {
-                // The site key comes from currentList when it exists, otherwise from ObjectUrl when ZLQ3L
+                // The site key comes from currentList when it exists, otherwise from ObjectUrl when taskMode
                 // matches bg.aex(), otherwise empty.
                 if (currentList != null)
                     tempSite = currentList.__na125081a0ea7a5c88b26f709();
-                else if (ZLQ3L == bg.aex())
+                else if (taskMode == bg.aex())
                     tempSite = ObjectUrl;
                 else
                     tempSite = "";

@@ -228,10 +228,10 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     {
                                                         // The first XLSX writer is used only for one
-                                                        // particular ZLQ3L mode and only when search
+                                                        // particular taskMode mode and only when search
                                                         // buffering is off. Every other case uses the second
                                                         // writer.
-                                                        if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
+                                                        if (taskMode == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
                                                         {
                                                             {
                                                                 MetadataFileWriter = new XlsxMetadataWriter(this);
@@ -547,7 +547,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.XLSX:
                                                 {
                                                     {
-                                                        if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
+                                                        if (taskMode == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
                                                         {
                                                             {
                                                                 MetadataFileWriter = new XlsxMetadataWriter(this);
@@ -637,7 +637,7 @@ namespace Pelvera.SPListX.Exporting
                                                         if (hw.Metadata.AppendMetadataFile)
                                                         {
                                                             {
-                                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, ZLQ3L);
+                                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, taskMode);
                                                                 ph(list);
                                                             }
                                                         }
@@ -648,7 +648,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 {
                                                                     // CreateNew with the overwrite flag set makes the
                                                                     // writer replace the existing file.
-                                                                    MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
+                                                                    MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, taskMode);
                                                                     ph(list);
                                                                 }
                                                             }
@@ -682,7 +682,7 @@ namespace Pelvera.SPListX.Exporting
                                                 else
                                                 {
                                                     {
-                                                        MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
+                                                        MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, taskMode);
                                                         ph(list);
                                                         var relativePath = null as string;
                                                         lh = MetadataFileWriter.FileName;

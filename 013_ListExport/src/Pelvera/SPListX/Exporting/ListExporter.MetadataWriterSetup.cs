@@ -33,7 +33,7 @@ namespace Pelvera.SPListX.Exporting
 								// from bg.aex() and search buffering is off; a new metadata format
 								// needs its own case here, otherwise MetadataFileWriter keeps whatever it held
 								// before.
-								if ((st.ZLQ3L == bg.aex()) && (!(st.hw.SearchRuleSettings.EnableSearchBuffering)))
+								if ((st.taskMode == bg.aex()) && (!(st.hw.SearchRuleSettings.EnableSearchBuffering)))
 								{
 									st.MetadataFileWriter = new XlsxMetadataWriter((IMetadataTracker)st);
 								}
@@ -61,16 +61,16 @@ namespace Pelvera.SPListX.Exporting
 						{
 							if (st.hw.Metadata.AppendMetadataFile)
 							{
-								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.Append, true, st.ZLQ3L);
+								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.Append, true, st.taskMode);
 							}
 							else if (st.hw.Metadata.OverwriteMetadataFile)
 							{
-								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.ZLQ3L);
+								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.taskMode);
 							}
 						}
 						else
 						{
-							st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.ZLQ3L);
+							st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.taskMode);
 						}
 
 						// The two header columns from afa and, when physical files are exported,

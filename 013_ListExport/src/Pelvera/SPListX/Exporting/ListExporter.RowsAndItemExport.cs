@@ -65,9 +65,9 @@ namespace Pelvera.SPListX.Exporting
                                     this.MetadataFileWriter = new AccessExporter(this);
                                     break;
                                 case Model.MetadataOptions.MetadataFileType.XLSX:
-                                    // XlsxMetadataWriter is used only when ZLQ3L equals b.ar.bam() and search
+                                    // XlsxMetadataWriter is used only when taskMode equals b.ar.bam() and search
                                     // buffering is off. Every other XLSX case uses Mou8UZ.
-                                    if (this.ZLQ3L == b.ar.bam() && !this.fz.SearchRuleSettings.EnableSearchBuffering)
+                                    if (this.taskMode == b.ar.bam() && !this.fz.SearchRuleSettings.EnableSearchBuffering)
                                     {
                                         this.MetadataFileWriter = new XlsxMetadataWriter(this);
                                     }
@@ -108,7 +108,7 @@ namespace Pelvera.SPListX.Exporting
                             // The && keeps jo from running unless the file exists. jo must run
                             // before Open because it fills fv, QjnIy and resumeRowNumber from the saved row.
                             // The writer is then reopened under the stored name fv rather than
-                            // metadataFileName, and with QjnIy in place of ZLQ3L.
+                            // metadataFileName, and with QjnIy in place of taskMode.
                             if (File.Exists(metadataFilePath) && this.jo(p_list, Guid.Empty, metadataFilePath))
                             {
                                 // Unlike the two branches below, this branch does not set em, call
@@ -121,12 +121,12 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 if (this.fz.Metadata.AppendMetadataFile)
                                 {
-                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.Append, true, this.ZLQ3L);
+                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.Append, true, this.taskMode);
                                     this.ke(p_list);
                                 }
                                 else if (this.fz.Metadata.OverwriteMetadataFile)
                                 {
-                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.ZLQ3L);
+                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.taskMode);
                                     this.ke(p_list);
                                 }
                                 // sourceName keeps the part of NAS0d after the first b.ar.м() and
@@ -155,7 +155,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.ZLQ3L);
+                                this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.taskMode);
                                 this.ke(p_list);
                                 String newSourceName = null;
                                 this.em = this.MetadataFileWriter.FileName;

@@ -36,7 +36,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     stringFieldValue = currentList.__na125081a0ea7a5c88b26f709();
                 }
-                else if (ZLQ3L == b.ar.bam())
+                else if (taskMode == b.ar.bam())
                 {
                     stringFieldValue = ObjectUrl;
                 }
@@ -282,9 +282,9 @@ namespace Pelvera.SPListX.Exporting
             // Because && binds tighter than ||, this branch runs whenever a batch sheet name is
             // set, whatever the export type. The first part applies only when the type is the aaq
             // value and a batch file name is set.
-            if (ZLQ3L == b.ar.aaq() && fz.BatchOptions.BatchFileName != b.ar.aab() || fz.BatchOptions.BatchSheetName != b.ar.aab())
+            if (taskMode == b.ar.aaq() && fz.BatchOptions.BatchFileName != b.ar.aab() || fz.BatchOptions.BatchSheetName != b.ar.aab())
             {
-                if (ZLQ3L == b.ar.aaq())
+                if (taskMode == b.ar.aaq())
                 {
                     M6LcrZ();
                 }
@@ -293,7 +293,7 @@ namespace Pelvera.SPListX.Exporting
                     gk = b.ar.І();
                 }
             }
-            else if (ZLQ3L == b.ar.bam() && fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.KeywordMode)
+            else if (taskMode == b.ar.bam() && fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.KeywordMode)
             {
                 M6LcrZ();
             }
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
 
                         try
                         {
-                            if (ZLQ3L == b.ar.bam())
+                            if (taskMode == b.ar.bam())
                             {
                                 // Search mode applies the search rules to the item path, then runs
                                 // the query only when the search service is not REST and ig holds

@@ -86,7 +86,7 @@ namespace Pelvera.SPListX.Exporting
 							__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.U8RgD((double)a.k.df(tc.ku));
 
 							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(tc.gc, tc.ZLQ3L, (double)a.k.df(tc.ku), 1d, tc.hw.__n48427b9fcbd9ec5c6fe2d22f());
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(tc.gc, tc.taskMode, (double)a.k.df(tc.ku), 1d, tc.hw.__n48427b9fcbd9ec5c6fe2d22f());
 							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
 							// Order matters: a stopped run outranks cancellation, which outranks
 							// an exhausted evaluation limit.

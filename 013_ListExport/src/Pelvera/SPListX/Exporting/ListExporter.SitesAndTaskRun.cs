@@ -149,7 +149,7 @@ namespace Pelvera.SPListX.Exporting
                 // site's URL.
                 if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
                     re();
-                if (ZLQ3L == bg.atz() || ZLQ3L == bg.aua() || ZLQ3L == bg.aex())
+                if (taskMode == bg.atz() || taskMode == bg.aua() || taskMode == bg.aex())
                 {
                     kr = bg.bai();
                     ks = bg.baj();
@@ -395,7 +395,7 @@ namespace Pelvera.SPListX.Exporting
                 lm = true;
                 if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
                     re();
-                if (ZLQ3L != null && ZLQ3L == bg.aex())
+                if (taskMode != null && taskMode == bg.aex())
                 {
                     kr = bg.bai();
                     ks = bg.baj();
@@ -698,9 +698,9 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // The two connections are alternatives. At most one of them is closed per call.
-                if (Iok3gZ == false || ZLQ3L != bg.atz())
+                if (Iok3gZ == false || taskMode != bg.atz())
                     hw.ExportItems.CloseConnection();
-                else if (Iok3gZ == false || ZLQ3L != bg.aex() || hw.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+                else if (Iok3gZ == false || taskMode != bg.aex() || hw.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
                     hw.SearchItems.CloseConnection();
             }
             catch (Exception ex)
@@ -730,7 +730,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     a.l.lDpGfZ(gd);
                 }
-                hw = Pelvera.SPListX.Exporting.Model.TaskSettings.fq(gc, ZLQ3L);
+                hw = Pelvera.SPListX.Exporting.Model.TaskSettings.fq(gc, taskMode);
                 // Stored credentials are loaded only for scheduled runs that saved them.
                 // Interactive runs keep the values gf and gg already hold.
                 if (isScheduledRun == true && hw.SourceSite.SaveCredentials == true)

@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting
                     iw();
                 }
 
-                if (ZLQ3L == b.ar.bam())
+                if (taskMode == b.ar.bam())
                 {
                     dw = b.ar.ahj();
                     dx = b.ar.ahk();
@@ -399,12 +399,12 @@ namespace Pelvera.SPListX.Exporting
             #region Close connections to Sources
             try
             {
-                // The else branch is reached only when Iok3gZ is true and ZLQ3L equals aap. There
-                // it reduces to closing the search connection when ZLQ3L differs from bam or the
+                // The else branch is reached only when Iok3gZ is true and taskMode equals aap. There
+                // it reduces to closing the search connection when taskMode differs from bam or the
                 // search is not in browse mode.
-                if (!Iok3gZ || ZLQ3L != b.ar.aap())
+                if (!Iok3gZ || taskMode != b.ar.aap())
                     fz.ExportItems.CloseConnection();
-                else if (!Iok3gZ || ZLQ3L != b.ar.bam() ||
+                else if (!Iok3gZ || taskMode != b.ar.bam() ||
                                                 fz.SearchOptions.SearchBy != SearchOptions.SearchOptionsType.BrowseMode)
                     fz.SearchItems.CloseConnection();
             }
@@ -436,7 +436,7 @@ namespace Pelvera.SPListX.Exporting
                 // The temp directory is created only when it is missing.
                 if (!a.u.pg(cx)) a.u.lDpGfZ(cx);
 
-                fz = TaskSettings.oa(cw, ZLQ3L);
+                fz = TaskSettings.oa(cw, taskMode);
 
                 // Stored credentials are read only for scheduled runs whose source site has
                 // credential saving enabled. Interactive runs keep the existing values.
@@ -763,7 +763,7 @@ namespace Pelvera.SPListX.Exporting
                                 case MetadataOptions.MetadataFileType.MDB: MetadataFileWriter = new AccessExporter((IMetadataTracker)this); break;
                                 // The XLSX writer XlsxMetadataWriter is used only in the bam mode with search
                                 // buffering off. Every other XLSX case uses Mou8UZ.
-                                case MetadataOptions.MetadataFileType.XLSX: if (ZLQ3L == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
+                                case MetadataOptions.MetadataFileType.XLSX: if (taskMode == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
                                         MetadataFileWriter = new XlsxMetadataWriter((IMetadataTracker)this); else MetadataFileWriter = new Mou8UZ(this); break;
                                 case MetadataOptions.MetadataFileType.XML: MetadataFileWriter = new NaK7n((IMetadataTracker)this); break;
                             }

@@ -564,7 +564,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							tj.GfrrfZ++;
 							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.UpdateFolderProcessed(tj.gc, tj.ZLQ3L, tj.hw.__n48427b9fcbd9ec5c6fe2d22f());
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.UpdateFolderProcessed(tj.gc, tj.taskMode, tj.hw.__n48427b9fcbd9ec5c6fe2d22f());
 							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
 							// Each folder gets a path from the parent path and a running number;
 							// tl is never reset, so numbers stay unique within this handler.
