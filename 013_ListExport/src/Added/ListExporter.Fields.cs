@@ -409,7 +409,7 @@ namespace ListExport
     }
 }
 
-// Members the engine reads through this, an owner or a runner reference (owner.StatusCode, this.pv.gc, ...).
+// Members the engine reads through this, an owner or a runner reference (owner.StatusCode, this.ownerExporter.gc, ...).
 namespace ListExport
 {
     public partial class ListExporter
@@ -576,7 +576,7 @@ namespace ListExport
 
         partial class SearchResultExporter
         {
-            private ListExporter pv;
+            private ListExporter ownerExporter;
         }
     }
 }

@@ -13,7 +13,7 @@ namespace ListExport
         {
             internal SearchResultExporter(ListExporter exporter)
             {
-                this.pv = exporter;
+                this.ownerExporter = exporter;
             }
             /// <summary>
             /// Exports one search hit given by its address. A null or empty url does nothing.
@@ -33,64 +33,64 @@ namespace ListExport
                     if (url.Contains(StringTable.ReadText025()))
                         url = url.Substring(0, url.LastIndexOf(StringTable.ReadText025()));
 
-                    this.pv.searchResultUrl = this.pv.UnescapeValue(url);
-                    this.pv.QHQfc = this.pv.searchResultUrl;
-                    this.pv.ObjectUrl = this.pv.searchResultUrl;
-                    this.pv.failureRecorded = false;
+                    this.ownerExporter.searchResultUrl = this.ownerExporter.UnescapeValue(url);
+                    this.ownerExporter.QHQfc = this.ownerExporter.searchResultUrl;
+                    this.ownerExporter.ObjectUrl = this.ownerExporter.searchResultUrl;
+                    this.ownerExporter.failureRecorded = false;
                     try
                     {
                         RemoteObjectType objectType = new RemoteObjectType();
                         object remoteListObject = null;
                         // Saved here so the finally block can put hh back even if the export below
                         // changes it or throws.
-                        savedDestination = this.pv.hh;
-                        fileName = this.pv.FormatFileName(null);
+                        savedDestination = this.ownerExporter.hh;
+                        fileName = this.ownerExporter.FormatFileName(null);
                         // A new connection and lookup happen only when no target is remembered
                         // yet, or the new target differs from it (case-insensitive, invariant
                         // culture) and the helper check on the lower-cased values fails. Otherwise
                         // the currentList and currentWeb left by the previous call are reused as they are.
-                        if (this.pv.lastListUrl == string.Empty || (string.Compare(this.pv.lastListUrl, this.pv.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.StartsWithOrdinal(this.pv.ObjectUrl.ToLower(), this.pv.lastListUrl.ToLower() + StringTable.ReadText026())))
+                        if (this.ownerExporter.lastListUrl == string.Empty || (string.Compare(this.ownerExporter.lastListUrl, this.ownerExporter.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.StartsWithOrdinal(this.ownerExporter.ObjectUrl.ToLower(), this.ownerExporter.lastListUrl.ToLower() + StringTable.ReadText026())))
                         {
 
-                            this.pv.TaskRunnerEventSource.ShowServerBusy(true);
+                            this.ownerExporter.TaskRunnerEventSource.ShowServerBusy(true);
 
-                            this.pv.dn = StringTable.ReadText027();
-                            this.pv.dp = StringTable.ReadText028();
-                            this.pv.LoggedObjectPath = this.pv.ObjectUrl;
-                            this.pv.dq = this.pv.ObjectUrl;
-                            this.pv.ec = "";
-                            this.pv.OOkLy = 1;
-                            this.pv.dr = this.pv.hh;
-                            this.pv.dz = StringTable.ң();
-                            this.pv.ea = StringTable.ң();
+                            this.ownerExporter.dn = StringTable.ReadText027();
+                            this.ownerExporter.dp = StringTable.ReadText028();
+                            this.ownerExporter.LoggedObjectPath = this.ownerExporter.ObjectUrl;
+                            this.ownerExporter.dq = this.ownerExporter.ObjectUrl;
+                            this.ownerExporter.ec = "";
+                            this.ownerExporter.OOkLy = 1;
+                            this.ownerExporter.dr = this.ownerExporter.hh;
+                            this.ownerExporter.dz = StringTable.ң();
+                            this.ownerExporter.ea = StringTable.ң();
 
                             // Runs after the fields above are set, so it sees this job's values.
-                            this.pv.Lrplb();
+                            this.ownerExporter.Lrplb();
 
-                            this.pv.hd = new ExportModel.RemoteClientFactory(this.pv.ck, this.pv.cn(), this.pv.cm, this.pv.he.SourceSite.Provider, this.pv.OVau3Z);
+                            this.ownerExporter.hd = new ExportModel.RemoteClientFactory(this.ownerExporter.ck, this.ownerExporter.cn(), this.ownerExporter.cm, this.ownerExporter.he.SourceSite.Provider, this.ownerExporter.OVau3Z);
                             // The factory must be configured before FetchRemoteObject uses it.
-                            this.pv.hd.SetConnectionType(ConnectionType.ADO);
+                            this.ownerExporter.hd.SetConnectionType(ConnectionType.ADO);
 
-                            remoteListObject = this.pv.FetchRemoteObject(this.pv.searchResultUrl, this.pv.hd, ref objectType);
+                            remoteListObject = this.ownerExporter.FetchRemoteObject(this.ownerExporter.searchResultUrl, this.ownerExporter.hd, ref objectType);
 
                             // Lookup failure: records status -700, writes the item row, the
                             // summary row and the data set file, and then logs the object type and
                             // the target. Nothing is exported afterwards.
                             if (remoteListObject == null || objectType == RemoteObjectType.None)
                             {
-                                this.pv.currentList = null;
-                                this.pv.currentWeb = null;
-                                this.pv.ResultNumber = -700;
-                                this.pv.du = StringTable.ReadText029();
-                                this.pv.ResultRemarks = StringTable.ReadText030();
-                                this.pv.OOkLy = 0;
-                                this.pv.jt();
-                                this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
-                                this.pv.SaveSummaryRow();
-                                this.pv.failureRecorded = true;
-                                this.pv.du = StringTable.ReadText031();
-                                this.pv.SaveDataSetFile();
-                                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.ObjectUrl });
+                                this.ownerExporter.currentList = null;
+                                this.ownerExporter.currentWeb = null;
+                                this.ownerExporter.ResultNumber = -700;
+                                this.ownerExporter.du = StringTable.ReadText029();
+                                this.ownerExporter.ResultRemarks = StringTable.ReadText030();
+                                this.ownerExporter.OOkLy = 0;
+                                this.ownerExporter.jt();
+                                this.ownerExporter.AddOrUpdateItemRow(this.ownerExporter.LoggedObjectPath, this.ownerExporter.dr, 0.0, 0.0, 0.0, 0.0);
+                                this.ownerExporter.SaveSummaryRow();
+                                this.ownerExporter.failureRecorded = true;
+                                this.ownerExporter.du = StringTable.ReadText031();
+                                this.ownerExporter.SaveDataSetFile();
+                                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.ownerExporter.ObjectUrl });
                             }
                             else
                             {
@@ -98,94 +98,94 @@ namespace ListExport
                                 // instance is held at a time.
                                 if (objectType == RemoteObjectType.Site)
                                 {
-                                    if (this.pv.currentWeb != null)
+                                    if (this.ownerExporter.currentWeb != null)
                                     {
-                                        this.pv.currentWeb.Dispose();
-                                        this.pv.currentWeb = null;
+                                        this.ownerExporter.currentWeb.Dispose();
+                                        this.ownerExporter.currentWeb = null;
                                     }
 
-                                    this.pv.currentWeb = (RemoteSiteModel.ListNode)remoteListObject;
-                                    this.pv.currentList = null;
+                                    this.ownerExporter.currentWeb = (RemoteSiteModel.ListNode)remoteListObject;
+                                    this.ownerExporter.currentList = null;
                                 }
                                 else
                                 {
-                                    this.pv.fz = "";
-                                    this.pv.eh = StringTable.ReadText017();
+                                    this.ownerExporter.fz = "";
+                                    this.ownerExporter.eh = StringTable.ReadText017();
 
                                     // Each branch below sets currentList, currentWeb and ObjectUrl from the
                                     // fetched object or from the list that owns it.
                                     if (objectType == RemoteObjectType.List)
                                     {
-                                        this.pv.currentList = null;
-                                        this.pv.currentList = (RemoteSiteModel.ExportContext)remoteListObject;
-                                        this.pv.currentWeb = this.pv.currentList.GetWeb();
-                                        this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.currentList = null;
+                                        this.ownerExporter.currentList = (RemoteSiteModel.ExportContext)remoteListObject;
+                                        this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
+                                        this.ownerExporter.ObjectUrl = this.ownerExporter.currentList.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
                                     {
 
                                         RemoteSiteModel.DocumentRecord folderRecord = (RemoteSiteModel.DocumentRecord)remoteListObject;
-                                        this.pv.currentList = folderRecord.GetList();
-                                        this.pv.currentWeb = this.pv.currentList.GetWeb();
-                                        this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.currentList = folderRecord.GetList();
+                                        this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
+                                        this.ownerExporter.ObjectUrl = this.ownerExporter.currentList.__na125081a0ea7a5c88b26f709();
                                         // This overwrites the value set just above, so ObjectUrl ends
                                         // up as the folder's own value.
-                                        this.pv.ObjectUrl = folderRecord.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.ObjectUrl = folderRecord.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Item)
                                     {
                                         RemoteSiteModel.ExportItemInfo itemInfo = (RemoteSiteModel.ExportItemInfo)remoteListObject;
-                                        this.pv.currentList = itemInfo.GetList();
-                                        this.pv.currentWeb = itemInfo.GetWeb();
-                                        this.pv.ObjectUrl = itemInfo.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.currentList = itemInfo.GetList();
+                                        this.ownerExporter.currentWeb = itemInfo.GetWeb();
+                                        this.ownerExporter.ObjectUrl = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         RemoteSiteModel.ExportItem page = (RemoteSiteModel.ExportItem)remoteListObject;
-                                        this.pv.currentList = page.GetList();
-                                        this.pv.currentWeb = this.pv.currentList.GetWeb();
-                                        this.pv.ObjectUrl = page.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.currentList = page.GetList();
+                                        this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
+                                        this.ownerExporter.ObjectUrl = page.__na125081a0ea7a5c88b26f709();
                                     }
                                 }
 
-                                if (this.pv.currentList != null)
+                                if (this.ownerExporter.currentList != null)
                                 {
-                                    this.pv.InitializeExport(this.pv.currentList, ref this.pv.ColumnSet, true);
+                                    this.ownerExporter.InitializeExport(this.ownerExporter.currentList, ref this.ownerExporter.ColumnSet, true);
 
                                     // Remembered so that a later call for the same target skips
                                     // the reconnect check above.
-                                    this.pv.lastListUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                    this.ownerExporter.lastListUrl = this.ownerExporter.currentList.__na125081a0ea7a5c88b26f709();
 
                                     // The filter is rebuilt only when at least one of the list,
                                     // folder or item rules applies a condition. ge is cleared
                                     // first so no text from an earlier job carries over.
-                                    if (this.pv.he.ListRuleSettings.ApplyExportCondition || this.pv.he.FolderRuleSettings.ApplyExportCondition || this.pv.he.ItemRuleSettings.ApplyExportCondition)
+                                    if (this.ownerExporter.he.ListRuleSettings.ApplyExportCondition || this.ownerExporter.he.FolderRuleSettings.ApplyExportCondition || this.ownerExporter.he.ItemRuleSettings.ApplyExportCondition)
                                     {
-                                        this.pv.ge = "";
-                                        this.pv.BuildCamlFilter(this.pv.he.FolderMetadataRules);
-                                        this.pv.BuildCamlFilterDisplay(this.pv.he.ItemMetadataRules);
+                                        this.ownerExporter.ge = "";
+                                        this.ownerExporter.BuildCamlFilter(this.ownerExporter.he.FolderMetadataRules);
+                                        this.ownerExporter.BuildCamlFilterDisplay(this.ownerExporter.he.ItemMetadataRules);
                                     }
 
-                                    if (this.pv.he.Metadata.LateMetadateFileCreation)
-                                        this.pv.ExportMetadata(this.pv.currentList, "");
+                                    if (this.ownerExporter.he.Metadata.LateMetadateFileCreation)
+                                        this.ownerExporter.ExportMetadata(this.ownerExporter.currentList, "");
                                 }
                                 else
                                 {
                                     if (suppressError == false)
                                     {
-                                        this.pv.lastListUrl = string.Empty;
-                                        this.pv.ResultNumber = -700;
-                                        this.pv.du = StringTable.ReadText033();
-                                        this.pv.jt();
-                                        this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
-                                        this.pv.SaveSummaryRow();
-                                        this.pv.du = StringTable.ReadText034();
-                                        this.pv.eg = StringTable.ReadText035();
+                                        this.ownerExporter.lastListUrl = string.Empty;
+                                        this.ownerExporter.ResultNumber = -700;
+                                        this.ownerExporter.du = StringTable.ReadText033();
+                                        this.ownerExporter.jt();
+                                        this.ownerExporter.AddOrUpdateItemRow(this.ownerExporter.LoggedObjectPath, this.ownerExporter.dr, 0.0, 0.0, 0.0, 0.0);
+                                        this.ownerExporter.SaveSummaryRow();
+                                        this.ownerExporter.du = StringTable.ReadText034();
+                                        this.ownerExporter.eg = StringTable.ReadText035();
 
-                                        this.pv.SaveDataSetFile();
+                                        this.ownerExporter.SaveDataSetFile();
                                     }
                                     else
-                                        this.pv.lastListUrl = string.Empty;
+                                        this.ownerExporter.lastListUrl = string.Empty;
                                 }
                             }
                         }
@@ -193,22 +193,22 @@ namespace ListExport
                         // With a resolved list, the search results are exported. With only a site,
                         // a folder node with a non-empty Guid is exported as a folder, and
                         // otherwise the whole list node is exported.
-                        if (this.pv.currentList != null)
+                        if (this.ownerExporter.currentList != null)
                         {
-                            this.pv.AddExportColumns();
-                            this.pv.ExportSearchResults("", objectType, remoteListObject);
+                            this.ownerExporter.AddExportColumns();
+                            this.ownerExporter.ExportSearchResults("", objectType, remoteListObject);
                         }
-                        else if (this.pv.currentWeb != null)
+                        else if (this.ownerExporter.currentWeb != null)
                         {
-                            RemoteSiteModel.FolderNode folderNode = this.pv.currentWeb.B6Xkh();
+                            RemoteSiteModel.FolderNode folderNode = this.ownerExporter.currentWeb.B6Xkh();
 
                             if (folderNode != null && folderNode.gXBce() != Guid.Empty)
                             {
-                                this.pv.ExportFolderNode(folderNode, this.pv.hh, ref nodeName, ref nodeUrl, fileName);
+                                this.ownerExporter.ExportFolderNode(folderNode, this.ownerExporter.hh, ref nodeName, ref nodeUrl, fileName);
                             }
                             else
                             {
-                                this.pv.ExportListNode(this.pv.currentWeb, this.pv.hh, ref nodeName, ref nodeUrl, fileName);
+                                this.ownerExporter.ExportListNode(this.ownerExporter.currentWeb, this.ownerExporter.hh, ref nodeName, ref nodeUrl, fileName);
                             }
 
                         }
@@ -219,7 +219,7 @@ namespace ListExport
                     }
                     finally
                     {
-                        this.pv.hh = savedDestination;
+                        this.ownerExporter.hh = savedDestination;
                     }
                 }
             }
