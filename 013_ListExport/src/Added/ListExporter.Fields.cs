@@ -563,7 +563,7 @@ namespace ListExport
             private string filterText;
             private RemoteSiteModel.ExportContext currentList;
             private string pj;
-            private ListExporter pk;
+            private ListExporter requestExporter;
             private int pl;
             private RemoteSiteModel.ListViewInfo listView;
         }

@@ -449,7 +449,7 @@ namespace ListExport
             /// </summary>
             public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath)
             {
-                this.pk = runnerCore;
+                this.requestExporter = runnerCore;
                 this.currentList = sourceList;
                 this.currentWeb = this.currentList.GetWeb();
                 this.pj = destinationUrl;
@@ -463,7 +463,7 @@ namespace ListExport
 
                 // The filter text is captured once, at prepare time, so later changes to clImz do
                 // not affect this handler.
-                this.filterText = this.pk.clImz;
+                this.filterText = this.requestExporter.clImz;
             }
 
             public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
@@ -548,16 +548,16 @@ namespace ListExport
                     // is 0.
                     if (this.pl == 0)
                     {
-                        this.pk.boo = 0;
-                        this.pk.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
-                        this.pk.boo = this.pl++;
+                        this.requestExporter.boo = 0;
+                        this.requestExporter.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
+                        this.requestExporter.boo = this.pl++;
                     }
 
                     // Once exporting is no longer allowed, a stop request is sent and the item is
                     // skipped.
-                    if (!this.pk.CanExport)
+                    if (!this.requestExporter.CanExport)
                     {
-                        this.pk.currentWeb.RequestManager.ZYKeJ(RequestType.StopProcess);
+                        this.requestExporter.currentWeb.RequestManager.ZYKeJ(RequestType.StopProcess);
                         return;
                     }
 
@@ -578,12 +578,12 @@ namespace ListExport
                         }
                         else
                         {
-                            csomItem = this.pk.currentList.GetResultItem(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues(), Int32.Parse(itemResult.GetResultLevel(), System.Globalization.CultureInfo.InvariantCulture));
+                            csomItem = this.requestExporter.currentList.GetResultItem(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues(), Int32.Parse(itemResult.GetResultLevel(), System.Globalization.CultureInfo.InvariantCulture));
                         }
 
                         if (csomItem != null)
                         {
-                            this.pk.ExportItemToFolder(this.pj, itemResult.GetResultPath(), 1, csomItem, false, this.viewGuid);
+                            this.requestExporter.ExportItemToFolder(this.pj, itemResult.GetResultPath(), 1, csomItem, false, this.viewGuid);
                         }
                         else
                             LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
@@ -591,9 +591,9 @@ namespace ListExport
                     catch (Exception ex)
                     {
                         succeeded = false;
-                        this.pk.ResultNumber = -11;
-                        this.pk.du = StringTable.ReadText058();
-                        this.pk.ResultRemarks = ex.Message;
+                        this.requestExporter.ResultNumber = -11;
+                        this.requestExporter.du = StringTable.ReadText058();
+                        this.requestExporter.ResultRemarks = ex.Message;
                         LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), ex.Message);
                     }
                     finally
@@ -607,12 +607,12 @@ namespace ListExport
                         }
 
                         if (!succeeded)
-                            this.pk.jt();
+                            this.requestExporter.jt();
                     }
 
                     // Progress is logged once every 100 counts.
-                    if (this.pk.handledItemCount % 100 == 0)
-                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.handledItemCount);
+                    if (this.requestExporter.handledItemCount % 100 == 0)
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.requestExporter.handledItemCount);
 
                 }
                 catch (Exception ex)
