@@ -552,7 +552,7 @@ namespace ListExport
             private string filterText;
             private RemoteSiteModel.ExportContext currentList;
             private string pp;
-            private ListExporter pq;
+            private ListExporter handlerExporter;
             private int pr;
             private int ps;
             private RemoteSiteModel.ListViewInfo listView;

@@ -714,21 +714,21 @@ namespace ListExport
             /// </summary>
             public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath)
             {
-                this.pq = runnerCore;
+                this.handlerExporter = runnerCore;
                 this.po = sourceList.__na125081a0ea7a5c88b26f709();
                 this.pp = destinationUrl;
                 this._listGuid = sourceList.GetObjectId();
                 this.parentEntryPath = parentENodePath;
 
-                this.currentWeb = this.pq.currentWeb;
-                this.currentList = this.pq.currentList;
+                this.currentWeb = this.handlerExporter.currentWeb;
+                this.currentList = this.handlerExporter.currentList;
 
                 if (view != null)
                 {
                     this.viewGuid = view.GetObjectId();
                     this.listView = view;
                 }
-                this.filterText = this.pq.clImz;
+                this.filterText = this.handlerExporter.clImz;
             }
 
             public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
@@ -804,14 +804,14 @@ namespace ListExport
 
                     if (this.pr == 0)
                     {
-                        this.pq.boo = 0;
-                        this.pq.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
-                        this.pq.boo = this.pr++;
+                        this.handlerExporter.boo = 0;
+                        this.handlerExporter.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
+                        this.handlerExporter.boo = this.pr++;
                     }
 
-                    if (!this.pq.CanExport)
+                    if (!this.handlerExporter.CanExport)
                     {
-                        this.pq.currentWeb.RequestManager.ZYKeJ(RequestType.CancelProcess);
+                        this.handlerExporter.currentWeb.RequestManager.ZYKeJ(RequestType.CancelProcess);
                         return;
                     }
 
@@ -838,10 +838,10 @@ namespace ListExport
                         // other result is logged.
                         if (csomItem != null && csomItem.ObjectExists())
                         {
-                            this.pq.GfrrfZ++;
+                            this.handlerExporter.GfrrfZ++;
 
                             ExportSettingsModel.ProgressTracker.__n7c6805c69d6f2747d1d935f8();
-                            ExportSettingsModel.ProgressTracker.UpdateFolderProcessed(this.pq.cg, this.pq.taskMode, this.pq.he.__n48427b9fcbd9ec5c6fe2d22f());
+                            ExportSettingsModel.ProgressTracker.UpdateFolderProcessed(this.handlerExporter.cg, this.handlerExporter.taskMode, this.handlerExporter.he.__n48427b9fcbd9ec5c6fe2d22f());
                             ExportSettingsModel.ProgressTracker.Persist();
 
                             // The batch label takes the parent path and a per-instance sequence
@@ -850,10 +850,10 @@ namespace ListExport
 
                             // When ExportListItem returns false, boo is incremented and Lrplb is
                             // run.
-                            if (!this.pq.ExportListItem(itemResult.GetResultListId(), this.pp, this.pq.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, listView, new ListExporter.ExportItemInfo(folderExportBatch)))
+                            if (!this.handlerExporter.ExportListItem(itemResult.GetResultListId(), this.pp, this.handlerExporter.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, listView, new ListExporter.ExportItemInfo(folderExportBatch)))
                             {
-                                this.pq.boo += 1;
-                                this.pq.Lrplb();
+                                this.handlerExporter.boo += 1;
+                                this.handlerExporter.Lrplb();
                             }
                         }
                         else
@@ -862,9 +862,9 @@ namespace ListExport
                     catch (Exception ex)
                     {
                         succeeded = false;
-                        this.pq.ResultNumber = -11;
-                        this.pq.du = StringTable.ReadText042();
-                        this.pq.ResultRemarks = ex.Message;
+                        this.handlerExporter.ResultNumber = -11;
+                        this.handlerExporter.du = StringTable.ReadText042();
+                        this.handlerExporter.ResultRemarks = ex.Message;
                         LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), ex.Message);
                     }
                     finally
@@ -876,7 +876,7 @@ namespace ListExport
                         }
 
                         if (!succeeded)
-                            this.pq.jt();
+                            this.handlerExporter.jt();
                     }
                 }
                 catch (Exception ex)
