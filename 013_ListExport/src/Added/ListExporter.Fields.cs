@@ -562,7 +562,7 @@ namespace ListExport
         {
             private string filterText;
             private RemoteSiteModel.ExportContext currentList;
-            private string pj;
+            private string requestDestination;
             private ListExporter requestExporter;
             private int pl;
             private RemoteSiteModel.ListViewInfo listView;

@@ -452,7 +452,7 @@ namespace ListExport
                 this.requestExporter = runnerCore;
                 this.currentList = sourceList;
                 this.currentWeb = this.currentList.GetWeb();
-                this.pj = destinationUrl;
+                this.requestDestination = destinationUrl;
                 this._listGuid = sourceList.GetObjectId();
 
                 if (view != null)
@@ -564,7 +564,7 @@ namespace ListExport
                     if (itemResult.IsFolderResult())
                         return;
 
-                    System.IO.Path.Combine(this.pj, itemResult.GetResultPath());
+                    System.IO.Path.Combine(this.requestDestination, itemResult.GetResultPath());
 
                     RemoteSiteModel.ExportItem csomItem = null;
                     try
@@ -583,7 +583,7 @@ namespace ListExport
 
                         if (csomItem != null)
                         {
-                            this.requestExporter.ExportItemToFolder(this.pj, itemResult.GetResultPath(), 1, csomItem, false, this.viewGuid);
+                            this.requestExporter.ExportItemToFolder(this.requestDestination, itemResult.GetResultPath(), 1, csomItem, false, this.viewGuid);
                         }
                         else
                             LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
