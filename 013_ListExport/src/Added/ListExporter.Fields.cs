@@ -551,7 +551,7 @@ namespace ListExport
             private string parentEntryPath;
             private string filterText;
             private RemoteSiteModel.ExportContext currentList;
-            private string pp;
+            private string handlerDestination;
             private ListExporter handlerExporter;
             private int pr;
             private int ps;

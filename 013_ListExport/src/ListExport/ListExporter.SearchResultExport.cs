@@ -716,7 +716,7 @@ namespace ListExport
             {
                 this.handlerExporter = runnerCore;
                 this.po = sourceList.__na125081a0ea7a5c88b26f709();
-                this.pp = destinationUrl;
+                this.handlerDestination = destinationUrl;
                 this._listGuid = sourceList.GetObjectId();
                 this.parentEntryPath = parentENodePath;
 
@@ -819,7 +819,7 @@ namespace ListExport
                     if (!itemResult.IsFolderResult())
                         return;
 
-                    System.IO.Path.Combine(this.pp, itemResult.GetResultPath());
+                    System.IO.Path.Combine(this.handlerDestination, itemResult.GetResultPath());
 
                     csomItem = null;
 
@@ -850,7 +850,7 @@ namespace ListExport
 
                             // When ExportListItem returns false, boo is incremented and Lrplb is
                             // run.
-                            if (!this.handlerExporter.ExportListItem(itemResult.GetResultListId(), this.pp, this.handlerExporter.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, listView, new ListExporter.ExportItemInfo(folderExportBatch)))
+                            if (!this.handlerExporter.ExportListItem(itemResult.GetResultListId(), this.handlerDestination, this.handlerExporter.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, listView, new ListExporter.ExportItemInfo(folderExportBatch)))
                             {
                                 this.handlerExporter.boo += 1;
                                 this.handlerExporter.Lrplb();
