@@ -564,7 +564,7 @@ namespace ListExport
             private RemoteSiteModel.ExportContext currentList;
             private string requestDestination;
             private ListExporter requestExporter;
-            private int pl;
+            private int requestResultCount;
             private RemoteSiteModel.ListViewInfo listView;
         }
 

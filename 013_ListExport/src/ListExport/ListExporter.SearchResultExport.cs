@@ -359,7 +359,7 @@ namespace ListExport
             public FolderRequestPayload()
             {
                 this.filterText = string.Empty;
-                this.pl = 0;
+                this.requestResultCount = 0;
             }
 
             /// <summary>
@@ -543,14 +543,14 @@ namespace ListExport
                 {
                     succeeded = true;
 
-                    // Runs only for the first item this instance handles, because pl is
-                    // incremented here. boo is given the value of pl before the increment, which
+                    // Runs only for the first item this instance handles, because requestResultCount is
+                    // incremented here. boo is given the value of requestResultCount before the increment, which
                     // is 0.
-                    if (this.pl == 0)
+                    if (this.requestResultCount == 0)
                     {
                         this.requestExporter.boo = 0;
                         this.requestExporter.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
-                        this.requestExporter.boo = this.pl++;
+                        this.requestExporter.boo = this.requestResultCount++;
                     }
 
                     // Once exporting is no longer allowed, a stop request is sent and the item is
