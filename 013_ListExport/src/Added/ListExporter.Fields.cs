@@ -553,7 +553,7 @@ namespace ListExport
             private RemoteSiteModel.ExportContext currentList;
             private string handlerDestination;
             private ListExporter handlerExporter;
-            private int pr;
+            private int handlerResultCount;
             private int ps;
             private RemoteSiteModel.ListViewInfo listView;
         }

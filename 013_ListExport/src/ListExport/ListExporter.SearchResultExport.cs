@@ -637,7 +637,7 @@ namespace ListExport
             public FolderExportHandler()
             {
                 this.filterText = string.Empty;
-                this.pr = 0;
+                this.handlerResultCount = 0;
             }
             private System.Xml.XmlNode ExtractTransformBody(string inVar)
             {
@@ -802,11 +802,11 @@ namespace ListExport
                 {
                     succeeded = true;
 
-                    if (this.pr == 0)
+                    if (this.handlerResultCount == 0)
                     {
                         this.handlerExporter.boo = 0;
                         this.handlerExporter.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
-                        this.handlerExporter.boo = this.pr++;
+                        this.handlerExporter.boo = this.handlerResultCount++;
                     }
 
                     if (!this.handlerExporter.CanExport)
