@@ -554,7 +554,7 @@ namespace ListExport
             private string handlerDestination;
             private ListExporter handlerExporter;
             private int handlerResultCount;
-            private int ps;
+            private int folderBatchNumber;
             private RemoteSiteModel.ListViewInfo listView;
         }
 

@@ -846,7 +846,7 @@ namespace ListExport
 
                             // The batch label takes the parent path and a per-instance sequence
                             // number, starting at 1.
-                            string folderExportBatch = string.Format(StringTable.ReadText038(), this.parentEntryPath, ++this.ps);
+                            string folderExportBatch = string.Format(StringTable.ReadText038(), this.parentEntryPath, ++this.folderBatchNumber);
 
                             // When ExportListItem returns false, boo is incremented and Lrplb is
                             // run.
