@@ -462,7 +462,7 @@ namespace ListExport
         private DataTable fileTable;
         private string filterQuery;
         private string camlFilterText;
-        private string fz;
+        private string camlFilterDisplay;
         private string ge;
         private bool hasBrowserModeSyntax;
         private string IFolderListItemName;
