@@ -409,7 +409,7 @@ namespace ListExport
     }
 }
 
-// Members the engine reads through this, an owner or a runner reference (owner.StatusCode, this.ownerExporter.gc, ...).
+// Members the engine reads through this, an owner or a runner reference (owner.StatusCode, this.ownerExporter.resolvedCamlFilter, ...).
 namespace ListExport
 {
     public partial class ListExporter
@@ -592,7 +592,7 @@ namespace ListExport
         private string clImz { get { return filterQuery; } set { filterQuery = value; } }
         private int fileCollection;
         private RemoteSiteModel.ColumnDefinitions filterProperties;
-        private string gc;
+        private string resolvedCamlFilter;
         private int GfrrfZ;
         private ExportModel.RemoteClientFactory hd;
         private RemoteSiteModel.ColumnDefinitions listColumns;

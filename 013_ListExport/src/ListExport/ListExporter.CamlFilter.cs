@@ -883,7 +883,7 @@ namespace ListExport
 		}
 
 		/// <summary>
-		/// Copies camlFilterDisplay into gc and replaces each date placeholder with a bound taken from the record.
+		/// Copies camlFilterDisplay into resolvedCamlFilter and replaces each date placeholder with a bound taken from the record.
 		/// hasDatePlaceholders is set if any placeholder was found.
 		/// </summary>
 		private void ResolveDateTokens(DocumentRecord record)
@@ -901,8 +901,8 @@ namespace ListExport
 				{
 					this.RuleConditionTable.Rows.Clear();
 				}
-				this.gc = this.camlFilterDisplay.ToString();
-				if (this.gc.Contains(StringTable.ReadText1742()))
+				this.resolvedCamlFilter = this.camlFilterDisplay.ToString();
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1742()))
 				{
 					this.hasDatePlaceholders = true;
 					DateTime value;
@@ -917,9 +917,9 @@ namespace ListExport
 					{
 						value = DateTime.MinValue;
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1742(), StringTable.ReadText1752() + value.ToString(StringTable.Җ()) + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1742(), StringTable.ReadText1752() + value.ToString(StringTable.Җ()) + StringTable.Ф());
 				}
-				if (this.gc.Contains(StringTable.ReadText1662()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1662()))
 				{
 					this.hasDatePlaceholders = true;
 					DataRow[] array = null;
@@ -955,14 +955,14 @@ namespace ListExport
 					// token, so the placeholder expands into a wider clause.
 					if (!string.IsNullOrEmpty(this.LEjUr))
 					{
-						this.gc = this.gc.Replace(StringTable.ReadText1662(), StringTable.ReadText1762() + value + StringTable.ReadText1722() + this.LEjUr + StringTable.ά());
+						this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1662(), StringTable.ReadText1762() + value + StringTable.ReadText1722() + this.LEjUr + StringTable.ά());
 					}
 					else
 					{
-						this.gc = this.gc.Replace(StringTable.ReadText1662(), StringTable.ReadText1762() + value + StringTable.ReadText1772());
+						this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1662(), StringTable.ReadText1762() + value + StringTable.ReadText1772());
 					}
 				}
-				if (this.gc.Contains(StringTable.ReadText1682()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1682()))
 				{
 					this.hasDatePlaceholders = true;
 					DateTime value;
@@ -974,9 +974,9 @@ namespace ListExport
 					{
 						value = DateTime.MinValue;
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1682(), StringTable.ReadText1782() + value.ToString(StringTable.Җ()) + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1682(), StringTable.ReadText1782() + value.ToString(StringTable.Җ()) + StringTable.Ф());
 				}
-				if (this.gc.Contains(StringTable.ReadText1792()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1792()))
 				{
 					this.hasDatePlaceholders = true;
 					string value;
@@ -999,12 +999,12 @@ namespace ListExport
 						DateTime minValue4 = DateTime.MinValue;
 						value = minValue4.ToString();
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1792(), StringTable.ReadText1802() + value + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1792(), StringTable.ReadText1802() + value + StringTable.Ф());
 				}
 			}
 			catch (Exception ex)
 			{
-				// Errors are only logged, so gc may hold partly replaced placeholders.
+				// Errors are only logged, so resolvedCamlFilter may hold partly replaced placeholders.
 				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1812(), ex.Message);
 			}
 		}
@@ -1028,8 +1028,8 @@ namespace ListExport
 				{
 					this.RuleConditionTable.Rows.Clear();
 				}
-				this.gc = this.camlFilterDisplay.ToString();
-				if (this.gc.Contains(StringTable.ReadText1642()))
+				this.resolvedCamlFilter = this.camlFilterDisplay.ToString();
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1642()))
 				{
 					this.hasDatePlaceholders = true;
 					DateTime value;
@@ -1041,9 +1041,9 @@ namespace ListExport
 					{
 						value = DateTime.MinValue;
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1642(), StringTable.ReadText1652() + value.ToString(StringTable.Җ()) + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1642(), StringTable.ReadText1652() + value.ToString(StringTable.Җ()) + StringTable.Ф());
 				}
-				if (this.gc.Contains(StringTable.ReadText1662()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1662()))
 				{
 					DataRow[] array = null;
 					this.hasDatePlaceholders = true;
@@ -1073,14 +1073,14 @@ namespace ListExport
 					{
 						// Unlike the record version, no closing token is appended after the extra
 						// value here.
-						this.gc = this.gc.Replace(StringTable.ReadText1662(), StringTable.ReadText1652() + value + StringTable.ReadText1722() + this.LEjUr);
+						this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1662(), StringTable.ReadText1652() + value + StringTable.ReadText1722() + this.LEjUr);
 					}
 					else
 					{
-						this.gc = this.gc.Replace(StringTable.ReadText1662(), StringTable.ReadText1652() + value + StringTable.Ф());
+						this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1662(), StringTable.ReadText1652() + value + StringTable.Ф());
 					}
 				}
-				if (this.gc.Contains(StringTable.ReadText1682()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1682()))
 				{
 					this.hasDatePlaceholders = true;
 					DateTime value;
@@ -1092,9 +1092,9 @@ namespace ListExport
 					{
 						value = DateTime.MinValue;
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1682(), StringTable.ReadText1692() + value.ToString(StringTable.Җ()) + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1682(), StringTable.ReadText1692() + value.ToString(StringTable.Җ()) + StringTable.Ф());
 				}
-				if (this.gc.Contains(StringTable.ReadText1702()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1702()))
 				{
 					this.hasDatePlaceholders = true;
 					string value;
@@ -1117,7 +1117,7 @@ namespace ListExport
 						DateTime minValue4 = DateTime.MinValue;
 						value = minValue4.ToString();
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1702(), StringTable.ReadText1692() + value + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1702(), StringTable.ReadText1692() + value + StringTable.Ф());
 				}
 			}
 			catch (Exception ex)
