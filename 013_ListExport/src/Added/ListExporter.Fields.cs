@@ -463,7 +463,7 @@ namespace ListExport
         private string filterQuery;
         private string camlFilterText;
         private string camlFilterDisplay;
-        private string ge;
+        private string ruleErrorMessage;
         private bool hasBrowserModeSyntax;
         private string IFolderListItemName;
         private bool isExportConditionSatisfied;

@@ -70,7 +70,7 @@ namespace ListExport
 
 		/// <summary>
 		/// Builds the filter text in camlFilterText from the rules, appending each matched condition to its
-		/// rule's text in place. Type mismatches and missing columns are recorded in ge and eg, and
+		/// rule's text in place. Type mismatches and missing columns are recorded in ruleErrorMessage and eg, and
 		/// rulesValid is cleared when either occurs.
 		/// </summary>
 		private void BuildCamlFilter(List<ExportRules> rules)
@@ -346,7 +346,7 @@ namespace ListExport
 									else
 									{
 										this.rulesValid = false;
-										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
+										this.ruleErrorMessage = this.ruleErrorMessage + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
 										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
 									}
@@ -360,7 +360,7 @@ namespace ListExport
 								found = true;
 							}
 							// rulesValid ends false if any rule names a column that is missing or has
-							// a mismatched type. ge holds the message built so far: the first
+							// a mismatched type. ruleErrorMessage holds the message built so far: the first
 							// missing field starts it, and later ones rebuild it with the growing
 							// list joined by the separator.
 							if (!found)
@@ -370,16 +370,16 @@ namespace ListExport
 								if (missingCount == 1)
 								{
 									missingFields = rule.SubRules.DisplayName;
-									this.ge = StringTable.ReadText2062() + missingFields + StringTable.ReadText2032();
+									this.ruleErrorMessage = StringTable.ReadText2062() + missingFields + StringTable.ReadText2032();
 									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
 								else
 								{
 									missingFields = missingFields + StringTable.Ч() + rule.SubRules.DisplayName;
-									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2072();
+									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2072();
 									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
-								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ge);
+								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ruleErrorMessage);
 							}
 						}
 						// The filter is rebuilt from all rules after every rule, so the field
@@ -670,7 +670,7 @@ namespace ListExport
 									else
 									{
 										this.rulesValid = false;
-										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
+										this.ruleErrorMessage = this.ruleErrorMessage + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
 										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
 									}
@@ -687,16 +687,16 @@ namespace ListExport
 								if (missingCount == 1)
 								{
 									missingFields = rule.SubRules.DisplayName;
-									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
+									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
 									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
 								else
 								{
 									missingFields = missingFields + StringTable.Ч() + rule.SubRules.DisplayName;
-									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
+									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
 									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
-								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ge);
+								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ruleErrorMessage);
 							}
 						}
 						stringBuilder.Append(rule.InternalRule + StringTable.ж());

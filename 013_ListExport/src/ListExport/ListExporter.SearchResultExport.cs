@@ -157,11 +157,11 @@ namespace ListExport
                                     this.ownerExporter.lastListUrl = this.ownerExporter.currentList.__na125081a0ea7a5c88b26f709();
 
                                     // The filter is rebuilt only when at least one of the list,
-                                    // folder or item rules applies a condition. ge is cleared
+                                    // folder or item rules applies a condition. ruleErrorMessage is cleared
                                     // first so no text from an earlier job carries over.
                                     if (this.ownerExporter.he.ListRuleSettings.ApplyExportCondition || this.ownerExporter.he.FolderRuleSettings.ApplyExportCondition || this.ownerExporter.he.ItemRuleSettings.ApplyExportCondition)
                                     {
-                                        this.ownerExporter.ge = "";
+                                        this.ownerExporter.ruleErrorMessage = "";
                                         this.ownerExporter.BuildCamlFilter(this.ownerExporter.he.FolderMetadataRules);
                                         this.ownerExporter.BuildCamlFilterDisplay(this.ownerExporter.he.ItemMetadataRules);
                                     }
