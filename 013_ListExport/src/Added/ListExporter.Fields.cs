@@ -244,7 +244,7 @@ namespace ListExport
         private string hh;
         private string hv;
         private FieldSpec inheritedPermissionColumn;
-        private bool Iok3gZ;
+        private bool useItemLevelSecurity;
         private bool isDocumentSetItem;
         private bool isEnabled;
         private bool isReady;

@@ -1123,15 +1123,15 @@ namespace ListExport
             try
             {
 
-                // The first branch runs whenever Iok3gZ is false or taskMode differs from the
-                // ReadStringAt2820Len8 mode, so the else-if is reached only when Iok3gZ is true
+                // The first branch runs whenever useItemLevelSecurity is false or taskMode differs from the
+                // ReadStringAt2820Len8 mode, so the else-if is reached only when useItemLevelSecurity is true
                 // and taskMode equals that mode; there taskMode cannot equal ReadStringAt758Len8, so its
                 // second test always holds and SearchItems is closed in every such case.
-                if (Iok3gZ == false || (Iok3gZ == true && taskMode != StringTable.ReadStringAt2820Len8()))
+                if (useItemLevelSecurity == false || (useItemLevelSecurity == true && taskMode != StringTable.ReadStringAt2820Len8()))
                 {
                     ExportSettings.ExportItems.CloseConnection();
                 }
-                else if (Iok3gZ == false || taskMode != StringTable.ReadStringAt758Len8() || ExportSettings.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+                else if (useItemLevelSecurity == false || taskMode != StringTable.ReadStringAt758Len8() || ExportSettings.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
                 {
                     ExportSettings.SearchItems.CloseConnection();
                 }

@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
             // searchServiceType is something other than REST. A REST setting is reported with status -900
             // when the site is SharePoint 2010, and with -801 otherwise.
             searchServiceType = SearchServiceType.RestSearchService;
-            Iok3gZ = implementItemLevelSecurity;
+            useItemLevelSecurity = implementItemLevelSecurity;
             bOaGt = exportCurrentAndPreviousDocumentSetVersions;
             // This overwrites the default given to u8iPj a few lines above, so the caller's folder
             // URL wins.

@@ -698,9 +698,9 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // The two connections are alternatives. At most one of them is closed per call.
-                if (Iok3gZ == false || taskMode != bg.atz())
+                if (useItemLevelSecurity == false || taskMode != bg.atz())
                     hw.ExportItems.CloseConnection();
-                else if (Iok3gZ == false || taskMode != bg.aex() || hw.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+                else if (useItemLevelSecurity == false || taskMode != bg.aex() || hw.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
                     hw.SearchItems.CloseConnection();
             }
             catch (Exception ex)

@@ -399,12 +399,12 @@ namespace Pelvera.SPListX.Exporting
             #region Close connections to Sources
             try
             {
-                // The else branch is reached only when Iok3gZ is true and taskMode equals aap. There
+                // The else branch is reached only when useItemLevelSecurity is true and taskMode equals aap. There
                 // it reduces to closing the search connection when taskMode differs from bam or the
                 // search is not in browse mode.
-                if (!Iok3gZ || taskMode != b.ar.aap())
+                if (!useItemLevelSecurity || taskMode != b.ar.aap())
                     fz.ExportItems.CloseConnection();
-                else if (!Iok3gZ || taskMode != b.ar.bam() ||
+                else if (!useItemLevelSecurity || taskMode != b.ar.bam() ||
                                                 fz.SearchOptions.SearchBy != SearchOptions.SearchOptionsType.BrowseMode)
                     fz.SearchItems.CloseConnection();
             }
