@@ -642,7 +642,7 @@ namespace ListExport
         private ExportWriterBase MetadataFileWriter { get { return _exportedFile; } set { _exportedFile = value; } }
         private ExportWriterBase ExcelAccessStreamer;
         private DataTable gw;
-        private TaskSettings he { get { return _taskoptions; } set { _taskoptions = value; } }
+        private TaskSettings taskSettings { get { return _taskoptions; } set { _taskoptions = value; } }
         private DataTable hf;
         private string QHQfc;
         private DataTable searchResultTable;

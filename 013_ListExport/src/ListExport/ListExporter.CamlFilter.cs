@@ -24,7 +24,7 @@ namespace ListExport
 			{
 				if (RuleConditionTable != null)
 				{
-					foreach (FieldNameCollection field in this.he.FieldNameCollection)
+					foreach (FieldNameCollection field in this.taskSettings.FieldNameCollection)
 					{
 						// Title-like export field names are renamed to the list's real title
 						// display name first, so the column match below finds them.
@@ -95,10 +95,10 @@ namespace ListExport
 			{
 				// Default metadata rules are added once per flag set. The flag is cleared right
 				// away so the next build does not add them again.
-				if (this.he.appendCustomCamlQuery)
+				if (this.taskSettings.appendCustomCamlQuery)
 				{
 					this.AddDefaultMetadataRules();
-					this.he.appendCustomCamlQuery = false;
+					this.taskSettings.appendCustomCamlQuery = false;
 				}
 				// Multi-value rules are expanded before matching, so every entry in the loop holds
 				// at most one sub-rule.
@@ -419,10 +419,10 @@ namespace ListExport
 			string titleName = string.Empty;
 			try
 			{
-				if (this.he.appendCustomCamlQuery)
+				if (this.taskSettings.appendCustomCamlQuery)
 				{
 					this.AddDefaultMetadataRules();
-					this.he.appendCustomCamlQuery = false;
+					this.taskSettings.appendCustomCamlQuery = false;
 				}
 				List<ExportRules> expandedRules = this.ExpandMultiValueRules(rules);
 				this.rulesValid = true;

@@ -67,7 +67,7 @@ namespace ListExport
                             // Runs after the fields above are set, so it sees this job's values.
                             this.ownerExporter.Lrplb();
 
-                            this.ownerExporter.hd = new ExportModel.RemoteClientFactory(this.ownerExporter.ck, this.ownerExporter.cn(), this.ownerExporter.cm, this.ownerExporter.he.SourceSite.Provider, this.ownerExporter.OVau3Z);
+                            this.ownerExporter.hd = new ExportModel.RemoteClientFactory(this.ownerExporter.ck, this.ownerExporter.cn(), this.ownerExporter.cm, this.ownerExporter.taskSettings.SourceSite.Provider, this.ownerExporter.OVau3Z);
                             // The factory must be configured before FetchRemoteObject uses it.
                             this.ownerExporter.hd.SetConnectionType(ConnectionType.ADO);
 
@@ -159,14 +159,14 @@ namespace ListExport
                                     // The filter is rebuilt only when at least one of the list,
                                     // folder or item rules applies a condition. ruleErrorMessage is cleared
                                     // first so no text from an earlier job carries over.
-                                    if (this.ownerExporter.he.ListRuleSettings.ApplyExportCondition || this.ownerExporter.he.FolderRuleSettings.ApplyExportCondition || this.ownerExporter.he.ItemRuleSettings.ApplyExportCondition)
+                                    if (this.ownerExporter.taskSettings.ListRuleSettings.ApplyExportCondition || this.ownerExporter.taskSettings.FolderRuleSettings.ApplyExportCondition || this.ownerExporter.taskSettings.ItemRuleSettings.ApplyExportCondition)
                                     {
                                         this.ownerExporter.ruleErrorMessage = "";
-                                        this.ownerExporter.BuildCamlFilter(this.ownerExporter.he.FolderMetadataRules);
-                                        this.ownerExporter.BuildCamlFilterDisplay(this.ownerExporter.he.ItemMetadataRules);
+                                        this.ownerExporter.BuildCamlFilter(this.ownerExporter.taskSettings.FolderMetadataRules);
+                                        this.ownerExporter.BuildCamlFilterDisplay(this.ownerExporter.taskSettings.ItemMetadataRules);
                                     }
 
-                                    if (this.ownerExporter.he.Metadata.LateMetadateFileCreation)
+                                    if (this.ownerExporter.taskSettings.Metadata.LateMetadateFileCreation)
                                         this.ownerExporter.ExportMetadata(this.ownerExporter.currentList, "");
                                 }
                                 else
@@ -249,12 +249,12 @@ namespace ListExport
 
                 try
                 {
-                    if (!string.IsNullOrEmpty(owner.he.FileOptions.AlternateFileName))
+                    if (!string.IsNullOrEmpty(owner.taskSettings.FileOptions.AlternateFileName))
                     {
-                        tagName = owner.he.FileOptions.AlternateFileName;
+                        tagName = owner.taskSettings.FileOptions.AlternateFileName;
                         tagName = tagName.Replace(StringTable.ReadText063(), sourceFileInstance.GetList().BYp5WZ());
                         tagName = tagName.Replace(StringTable.ReadStringAt2212Len22(), System.DateTime.Now.ToString(StringTable.ReadStringAt14974Len30()));
-                        tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.he.PF7lmZ());
+                        tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.taskSettings.PF7lmZ());
                         tagName = tagName.Replace(StringTable.ReadStringAt11708Len26(), sourceFileInstance.GetTimeCreated().ToString(StringTable.ReadStringAt14974Len30()));
                         tagName = tagName.Replace(StringTable.ReadStringAt6Len28(), sourceFileInstance.GetTimeModified().ToString(StringTable.ReadStringAt14974Len30()));
                         tagName = tagName.Replace(StringTable.ReadStringAt6276Len12(), Guid.NewGuid().ToString(StringTable.қ()));
@@ -841,7 +841,7 @@ namespace ListExport
                             this.handlerExporter.GfrrfZ++;
 
                             ExportSettingsModel.ProgressTracker.__n7c6805c69d6f2747d1d935f8();
-                            ExportSettingsModel.ProgressTracker.UpdateFolderProcessed(this.handlerExporter.cg, this.handlerExporter.taskMode, this.handlerExporter.he.__n48427b9fcbd9ec5c6fe2d22f());
+                            ExportSettingsModel.ProgressTracker.UpdateFolderProcessed(this.handlerExporter.cg, this.handlerExporter.taskMode, this.handlerExporter.taskSettings.__n48427b9fcbd9ec5c6fe2d22f());
                             ExportSettingsModel.ProgressTracker.Persist();
 
                             // The batch label takes the parent path and a per-instance sequence
@@ -850,7 +850,7 @@ namespace ListExport
 
                             // When ExportListItem returns false, boo is incremented and Lrplb is
                             // run.
-                            if (!this.handlerExporter.ExportListItem(itemResult.GetResultListId(), this.handlerDestination, this.handlerExporter.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, listView, new ListExporter.ExportItemInfo(folderExportBatch)))
+                            if (!this.handlerExporter.ExportListItem(itemResult.GetResultListId(), this.handlerDestination, this.handlerExporter.taskSettings.FolderOptions.ImportWithFolderStructure, 1, csomItem, listView, new ListExporter.ExportItemInfo(folderExportBatch)))
                             {
                                 this.handlerExporter.boo += 1;
                                 this.handlerExporter.Lrplb();
