@@ -6,7 +6,7 @@ namespace RemoteSiteModel
     public partial class SiteList
     {
         /// <summary>The list's URL, as the importer's activity entries name the library.</summary>
-        public string __na125081a0ea7a5c88b26f709()
+        public string GetFullUrl()
         {
             return _list.AbsoluteUrl;
         }

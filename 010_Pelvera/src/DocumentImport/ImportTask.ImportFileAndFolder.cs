@@ -76,7 +76,7 @@ namespace DocumentImport
                             // A retry writes no new entry for a folder that already exists, so it
                             // is not listed twice.
                             if (!isRetry) {
-                                ScanFolderWithDepth(itemId,parentSet.__na125081a0ea7a5c88b26f709(),"","","");
+                                ScanFolderWithDepth(itemId,parentSet.GetFullUrl(),"","","");
                                 record.dmq = Resources.Messages.bpz();
                                 // The status is set to 20 and then overwritten with 8 because
                                 // IncludeHeaders is already known to be true here.
@@ -91,7 +91,7 @@ namespace DocumentImport
                         }
                         else {
                             record.IivpQ = 1;
-                            RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
+                            RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                             WriteMainEntry(record);
                         }
                         ReportProgress(Resources.Messages.bpx(), itemId, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
@@ -300,7 +300,7 @@ namespace DocumentImport
                             }
                             if (success) {
                                 // The folder count is recorded only after a successful create.
-                                RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
+                                RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                                 folderCreated = true;
                                 // Usage statistics failures are logged only, so they never mark
                                 // the import as failed.
@@ -317,7 +317,7 @@ namespace DocumentImport
                             // cCiCT is true when the folder was created or a content type was
                             // assigned.
                             cCiCT = folderCreated == true ? true : assigned;
-                            UpsertRecord(targetSource.__na125081a0ea7a5c88b26f709(), sourcePath,StartTime, ExportFolder);
+                            UpsertRecord(targetSource.GetFullUrl(), sourcePath,StartTime, ExportFolder);
                             ReportProgress(Resources.Messages.bpy(),0,updateState);
                         }
                         else {
@@ -356,11 +356,11 @@ namespace DocumentImport
                                     targetSource.SaveMetadata();
                                     xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
-                                    RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
-                                    UpsertRecord(targetSource.__na125081a0ea7a5c88b26f709(),sourcePath, StartTime, ExportFolder);
+                                    RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
+                                    UpsertRecord(targetSource.GetFullUrl(),sourcePath, StartTime, ExportFolder);
                                 }
                                 else if (!isRetry) {
-                                    ScanFolderWithDepth(itemId, parentSet.__na125081a0ea7a5c88b26f709(), "", "", "");
+                                    ScanFolderWithDepth(itemId, parentSet.GetFullUrl(), "", "", "");
                                 }
                             }
                             catch (Exception existingEx) {
@@ -435,10 +435,10 @@ namespace DocumentImport
                             record.dmp = CombinePath(errorText, FilterExpression);
                         }
                         if (isRetry) {
-                            ScanFolderWithFilter(itemId, ResultStream.__na125081a0ea7a5c88b26f709(),"","","");
+                            ScanFolderWithFilter(itemId, ResultStream.GetFullUrl(),"","","");
                         }
                         else {
-                            ScanFolderWithFilter(itemId, ResultStream.__na125081a0ea7a5c88b26f709(),sourcePath, targetSource.__na125081a0ea7a5c88b26f709(), errorText);
+                            ScanFolderWithFilter(itemId, ResultStream.GetFullUrl(),sourcePath, targetSource.GetFullUrl(), errorText);
                         }
                     }
                     // A successful retry writes a record only when something changed; failures and
@@ -558,7 +558,7 @@ namespace DocumentImport
                     else
                     {
                         WriteMainEntry(outcome.dmw);
-                        RecordItemWithSize(itemId, parentSet.__na125081a0ea7a5c88b26f709(),e.FileSizeKb); 
+                        RecordItemWithSize(itemId, parentSet.GetFullUrl(),e.FileSizeKb); 
                     }
                 }
             }
@@ -583,7 +583,7 @@ namespace DocumentImport
                 WriteMainEntry(record);
                 // parentSet is null if the failure happened before it was assigned; this call then
                 // throws out of the catch block.
-                RecordFileWithSize(itemId, parentSet.__na125081a0ea7a5c88b26f709(),fileSize);
+                RecordFileWithSize(itemId, parentSet.GetFullUrl(),fileSize);
             }
             if(IncludeHeaders)
             {
@@ -655,9 +655,9 @@ namespace DocumentImport
                             {
                                 record.dmq = Resources.Messages.bpp();
                             }
-                            UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.__na125081a0ea7a5c88b26f709(), InputPath);
+                            UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.GetFullUrl(), InputPath);
                             WriteMainEntry(record);
-                            ScanFolderWithFilter(e.dnx, resultSet.__na125081a0ea7a5c88b26f709(), "", folderSource.__na125081a0ea7a5c88b26f709(), "");
+                            ScanFolderWithFilter(e.dnx, resultSet.GetFullUrl(), "", folderSource.GetFullUrl(), "");
                             return;
                         }
                         ImportFolderItems(folderSource, request.dnx, properties, quoteValue, request.dob);  
@@ -717,7 +717,7 @@ namespace DocumentImport
                         if (outcome.LV1Y6 == true && IndexFile(fileItem,string.Empty, "", itemId)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.dmw);
-                                RecordItemWithSize(itemId, fileItem.GetList().__na125081a0ea7a5c88b26f709(), 0);
+                                RecordItemWithSize(itemId, fileItem.GetList().GetFullUrl(), 0);
                             }
                             else {
                                 ApplyQuotedValue(ref fileItem,quoteValue);
@@ -731,7 +731,7 @@ namespace DocumentImport
                         if (outcome.LV1Y6 == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.dmw);
-                                RecordMissingItem(itemId, folderSource.GetList().__na125081a0ea7a5c88b26f709(), false);
+                                RecordMissingItem(itemId, folderSource.GetList().GetFullUrl(), false);
                             }
                             else {
                                 ProcessImportItem(outcome);

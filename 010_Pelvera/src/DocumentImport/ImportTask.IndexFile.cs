@@ -32,7 +32,7 @@ namespace DocumentImport
                 item = fileItem;
                 record = new ActivityRecord();
                 record.dmi = filePath;
-                record.dmk = item.__na125081a0ea7a5c88b26f709();
+                record.dmk = item.GetFullUrl();
                 record.dmn = id;
                 // The change-window filter runs only when IncludeAdded is on and the task type is
                 // neither bfo nor bfw. If it selects anything other than exactly one row, the file
@@ -125,7 +125,7 @@ namespace DocumentImport
                             {
                                 changedSince = System.DateTime.UtcNow;
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bwr(), Resources.Messages.bws(),
-                                    item.__na125081a0ea7a5c88b26f709());
+                                    item.GetFullUrl());
                             }
 
                             // One second is added so that a file whose timestamp equals the stored
@@ -151,7 +151,7 @@ namespace DocumentImport
                             // Reporter is looked up by a composite key made of the item value and
                             // the path. When no row is found, modifiedText falls back to MinValue.
                             var foundRow = Reporter.Rows.Find(new[]
-                                {item.__na125081a0ea7a5c88b26f709(), path});
+                                {item.GetFullUrl(), path});
                             if (foundRow != null)
                             {
                                 modifiedText = foundRow[1].ToString();
@@ -325,7 +325,7 @@ namespace DocumentImport
                                     }
 
                                     record.dmp = Resources.Messages.bxv();
-                                    RecordFileWithSize(id, ResultStream.__na125081a0ea7a5c88b26f709(), sizeKb);
+                                    RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                     WriteMainEntry(record);
                                     return false;
                                 }
@@ -360,7 +360,7 @@ namespace DocumentImport
                                         }
 
                                         record.dmp = Resources.Messages.bxx();
-                                        RecordFileWithSize(id, ResultStream.__na125081a0ea7a5c88b26f709(), sizeKb);
+                                        RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                         WriteMainEntry(record);
                                         return false;
                                     }
@@ -396,7 +396,7 @@ namespace DocumentImport
                                     }
 
                                     record.dmp = Resources.Messages.bxz();
-                                    RecordFileWithSize(id, ResultStream.__na125081a0ea7a5c88b26f709(), sizeKb);
+                                    RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                     WriteMainEntry(record);
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bto(), Resources.Messages.btr(),
                                         Resources.Messages.bya());
@@ -439,14 +439,14 @@ namespace DocumentImport
 
                         record.dmo = System.DateTime.Now;
                         WriteMainEntry(record);
-                        RecordFolderWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFolderWithSize(id, item.GetList().GetFullUrl(), sizeKb);
                         return false;
                     }
 
                     // The name checks are given the same request manager flag, and the length
                     // check also uses it to pick its message.
                     if ((false ==
-                         IsValidFileName(item.__na125081a0ea7a5c88b26f709(),
+                         IsValidFileName(item.GetFullUrl(),
                              item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
@@ -475,12 +475,12 @@ namespace DocumentImport
                         }
 
                         WriteMainEntry(record);
-                        RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFileWithSize(id, item.GetList().GetFullUrl(), sizeKb);
                         return false;
                     }
 
                     if ((false ==
-                         IsWithinLengthLimits(item.__na125081a0ea7a5c88b26f709(),
+                         IsWithinLengthLimits(item.GetFullUrl(),
                              item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
@@ -510,7 +510,7 @@ namespace DocumentImport
                         }
 
                         WriteMainEntry(record);
-                        RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFileWithSize(id, item.GetList().GetFullUrl(), sizeKb);
                         return false;
                     }
 
@@ -622,7 +622,7 @@ namespace DocumentImport
                                 record.dmp = ruleMessage;
                                 record.dmo = System.DateTime.Now;
 
-                                RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
+                                RecordFileWithSize(id, item.GetList().GetFullUrl(), sizeKb);
                             }
                             else
                             {
@@ -650,7 +650,7 @@ namespace DocumentImport
                                     }
                                 }
 
-                                RecordFolderWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
+                                RecordFolderWithSize(id, item.GetList().GetFullUrl(), sizeKb);
                             }
 
                             WriteMainEntry(record);

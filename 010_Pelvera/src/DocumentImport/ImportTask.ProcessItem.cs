@@ -135,7 +135,7 @@ namespace DocumentImport
                                 record.dmq = Messages.bpw();
                             }
                             record.dmp = rejectReason;
-                            RecordFileWithSize(jobIndex, ResultStream.__na125081a0ea7a5c88b26f709(), fileSizeKb);
+                            RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
                             WriteMainEntry(record);
                             return;
                         }
@@ -195,7 +195,7 @@ namespace DocumentImport
                                             {
                                                 record.dmq = Messages.bpw();
                                             }
-                                            RecordFileWithSize(jobIndex, ResultStream.__na125081a0ea7a5c88b26f709(), fileSizeKb);
+                                            RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
                                             WriteMainEntry(record);
                                             return;
                                         }
@@ -408,7 +408,7 @@ namespace DocumentImport
                                             {
                                                 record.dmq = Messages.bud();
                                             }
-                                            ScanFolderWithFilter(jobIndex, ResultStream.__na125081a0ea7a5c88b26f709(), itemPath, segmentSource.__na125081a0ea7a5c88b26f709(), "");
+                                            ScanFolderWithFilter(jobIndex, ResultStream.GetFullUrl(), itemPath, segmentSource.GetFullUrl(), "");
                                             WriteMainEntry(record);
                                             return;
                                         }

@@ -484,7 +484,7 @@ namespace DocumentImport
                         {
                             curDt = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
-                            , Messages.cbx(), new object[] { Messages.bws(), fileItem.__na125081a0ea7a5c88b26f709() });
+                            , Messages.cbx(), new object[] { Messages.bws(), fileItem.GetFullUrl() });
                         }
                         // One second is added to the parsed time before it is formatted, so the
                         // substituted bound is one second after the stored value.
@@ -507,7 +507,7 @@ namespace DocumentImport
                         // The lookup uses the table's primary key, which must be exactly (item
                         // key, objectGUID); otherwise Find throws. Column 1 of the found row holds
                         // the date.
-                        DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.__na125081a0ea7a5c88b26f709(), currentObject });
+                        DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.GetFullUrl(), currentObject });
                         if (metadataRow != null)
                         {
                             // A null or DBNull value falls back to DateTime.MinValue.
@@ -544,7 +544,7 @@ namespace DocumentImport
                         {
                             dtVal = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
-                            , Messages.cbx(), new object[] { Messages.cca(), fileItem.__na125081a0ea7a5c88b26f709() });
+                            , Messages.cbx(), new object[] { Messages.cca(), fileItem.GetFullUrl() });
                         }
                         dtVal = dtVal.AddSeconds(1);
                     }
@@ -562,7 +562,7 @@ namespace DocumentImport
                     hasTokens = true;
                     if (fileItem.ObjectExists() == true)
                     {
-                        DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.__na125081a0ea7a5c88b26f709(), currentObject });
+                        DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.GetFullUrl(), currentObject });
                         if (metadataRow != null)
                         {
                             if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)
@@ -620,7 +620,7 @@ namespace DocumentImport
                         {
                             curDt = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
-                            , Messages.cbx(), new object[] { Messages.bws(), source.__na125081a0ea7a5c88b26f709() });
+                            , Messages.cbx(), new object[] { Messages.bws(), source.GetFullUrl() });
                         }
                         curDt = curDt.AddSeconds(1);
                     }
@@ -638,7 +638,7 @@ namespace DocumentImport
                     DataRow metadataRow = null;
                     if (source.ObjectExists() == true)
                     {
-                        metadataRow = Reporter.Rows.Find(new object[] { source.__na125081a0ea7a5c88b26f709(), currentObject });
+                        metadataRow = Reporter.Rows.Find(new object[] { source.GetFullUrl(), currentObject });
                         if (metadataRow != null)
                         {
                             if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)
@@ -672,7 +672,7 @@ namespace DocumentImport
                         {
                             dtVal = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
-                            , Messages.cbx(), new object[] { Messages.cca(), source.__na125081a0ea7a5c88b26f709() });
+                            , Messages.cbx(), new object[] { Messages.cca(), source.GetFullUrl() });
                         }
                         dtVal = dtVal.AddSeconds(1);
                     }
@@ -689,7 +689,7 @@ namespace DocumentImport
                     DataRow metadataRow = null;
                     if (source.ObjectExists() == true)
                     {
-                        metadataRow = Reporter.Rows.Find(new object[] { source.__na125081a0ea7a5c88b26f709(), currentObject });
+                        metadataRow = Reporter.Rows.Find(new object[] { source.GetFullUrl(), currentObject });
                         if (metadataRow != null)
                         {
                             if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)

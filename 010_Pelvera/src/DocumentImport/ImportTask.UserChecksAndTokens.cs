@@ -45,12 +45,12 @@ namespace DocumentImport
             catch (System.Web.Services.Protocols.SoapException e)
             {
                 success_message = e.Detail.InnerText;
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.ckb(), new object[] { Resources.Messages.ckc(), fileItem.__na125081a0ea7a5c88b26f709(), success_message });
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.ckb(), new object[] { Resources.Messages.ckc(), fileItem.GetFullUrl(), success_message });
             }
             catch (Exception ex)
             {
                 success_message = ex.Message;
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.ckb(), new object[] { Resources.Messages.ckd(), fileItem.__na125081a0ea7a5c88b26f709(), success_message });
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.ckb(), new object[] { Resources.Messages.ckd(), fileItem.GetFullUrl(), success_message });
             }
             // This covers both the rejected-name branch and the two exception branches. In each
             // case the earlier text is discarded and replaced with the same standard message.
@@ -235,7 +235,7 @@ namespace DocumentImport
             {
                 try
                 {
-                    returnValue = xw.avi(fileItem.__na125081a0ea7a5c88b26f709(), convertedPassword, ref strMessage);
+                    returnValue = xw.avi(fileItem.GetFullUrl(), convertedPassword, ref strMessage);
                 }
                 catch (Exception ex)
                 {
@@ -454,7 +454,7 @@ namespace DocumentImport
                         }
                         updateDetails.CreatedBy = createdBy;
                         updateDetails.ModifiedBy = modifiedBy;
-                        xw.uc8pi(fileItem.__na125081a0ea7a5c88b26f709(), updateDetails, xw.doo);
+                        xw.uc8pi(fileItem.GetFullUrl(), updateDetails, xw.doo);
                     }
                 }
             }

@@ -219,7 +219,7 @@ namespace ListExport
         /// <summary>Marks a new list as the one being exported.</summary>
         private void jw()
         {
-            TBRI1Z = currentList.__na125081a0ea7a5c88b26f709();
+            TBRI1Z = currentList.GetFullUrl();
             _statis_listsCount++;
         }
 
@@ -644,7 +644,7 @@ namespace ListExport
         /// <summary>Records the item's row before its files are exported.</summary>
         private void ExportItemDetails(RemoteSiteModel.ExportItemInfo item, string destPath, string fileName, Guid webId)
         {
-            AddOrUpdateItemRow(item.__na125081a0ea7a5c88b26f709(), destPath, 0, 0, 0, 0);
+            AddOrUpdateItemRow(item.GetFullUrl(), destPath, 0, 0, 0, 0);
         }
 
         /// <summary>Creates the item's folder under the destination.</summary>
@@ -674,7 +674,7 @@ namespace ListExport
         {
             try
             {
-                AddOrUpdateItemRow(item.__na125081a0ea7a5c88b26f709(), destPath, 1, 1, 0, fileSize);
+                AddOrUpdateItemRow(item.GetFullUrl(), destPath, 1, 1, 0, fileSize);
                 return true;
             }
             catch (Exception ex)

@@ -59,7 +59,7 @@ namespace RemoteSiteModel
 
     public partial class DocumentRecord
     {
-        public string __na125081a0ea7a5c88b26f709() { return _file.AbsoluteUrl; }
+        public string GetFullUrl() { return _file.AbsoluteUrl; }
         public string RpBinZ() { return _file.Name; }
         public Hashtable GetListItemProperties() { return _file.ListItemProperties; }
         public DateTime GetTimeCreated() { return _file.TimeCreated; }
@@ -117,7 +117,7 @@ namespace RemoteSiteModel
 
     public partial class ExportItem
     {
-        public string __na125081a0ea7a5c88b26f709() { return _item.AbsoluteUrl; }
+        public string GetFullUrl() { return _item.AbsoluteUrl; }
         public DateTime GetTimeCreated() { return _item.TimeCreated; }
         public DateTime GetTimeModified() { return _item.TimeModified; }
         public bool ObjectExists() { return _item.ID > 0; }
@@ -164,7 +164,7 @@ namespace RemoteSiteModel
         public ExportContext GetParentList() { return GetContext(); }
         public string Url { get { return _folder.AbsoluteUrl; } }
         public string FullPath { get { return _folder.FolderUrl; } }
-        public string __na125081a0ea7a5c88b26f709() { return _folder.AbsoluteUrl; }
+        public string GetFullUrl() { return _folder.AbsoluteUrl; }
         public string BYp5WZ() { return _folder.Name; }
         public DateTime GetTimeCreated() { return _folder.TimeCreated; }
         public DateTime GetTimeModified() { return _folder.TimeModified; }
@@ -265,7 +265,7 @@ namespace ListExport
     public static class EngineModelExtensions
     {
         // ---- ExportContext: the list being exported ----
-        public static string __na125081a0ea7a5c88b26f709(this ExportContext list) { return RemoteSiteModel.RemoteObjectResolver.ListUrl(list.GetParentWeb(), list.List); }
+        public static string GetFullUrl(this ExportContext list) { return RemoteSiteModel.RemoteObjectResolver.ListUrl(list.GetParentWeb(), list.List); }
         public static string BYp5WZ(this ExportContext list) { return list.GetTitle(); }
         public static Guid GetObjectId(this ExportContext list) { return list.GetId(); }
         public static int GetListTemplateId(this ExportContext list) { return list.GetBaseTemplate(); }

@@ -371,13 +371,13 @@ namespace ListExport
 								{
 									missingFields = rule.SubRules.DisplayName;
 									this.ruleErrorMessage = StringTable.ReadText2062() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.eg = StringTable.ReadText2042() + this.currentList.GetFullUrl() + StringTable.ю();
 								}
 								else
 								{
 									missingFields = missingFields + StringTable.Ч() + rule.SubRules.DisplayName;
 									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2072();
-									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.eg = StringTable.ReadText2042() + this.currentList.GetFullUrl() + StringTable.ю();
 								}
 								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ruleErrorMessage);
 							}
@@ -688,13 +688,13 @@ namespace ListExport
 								{
 									missingFields = rule.SubRules.DisplayName;
 									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.eg = StringTable.ReadText2042() + this.currentList.GetFullUrl() + StringTable.ю();
 								}
 								else
 								{
 									missingFields = missingFields + StringTable.Ч() + rule.SubRules.DisplayName;
 									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.eg = StringTable.ReadText2042() + this.currentList.GetFullUrl() + StringTable.ю();
 								}
 								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ruleErrorMessage);
 							}
@@ -932,7 +932,7 @@ namespace ListExport
 						// Exactly one matching row in gw is required. Column 1 holds the date and
 						// column 3 an extra value. Zero rows or several rows fall back to
 						// DateTime.MinValue.
-						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.__na125081a0ea7a5c88b26f709()));
+						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.GetFullUrl()));
 						if (array != null && array.Length == 1)
 						{
 							object[] itemArray = array[0].ItemArray;
@@ -982,7 +982,7 @@ namespace ListExport
 					string value;
 					if (record.ObjectExists())
 					{
-						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.__na125081a0ea7a5c88b26f709()));
+						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.GetFullUrl()));
 						if (array2 != null && array2.Length == 1)
 						{
 							object[] itemArray2 = array2[0].ItemArray;
@@ -1051,7 +1051,7 @@ namespace ListExport
 					string value;
 					if (item.ObjectExists())
 					{
-						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.__na125081a0ea7a5c88b26f709()));
+						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.GetFullUrl()));
 						if (array != null && array.Length == 1)
 						{
 							object[] itemArray = array[0].ItemArray;
@@ -1100,7 +1100,7 @@ namespace ListExport
 					string value;
 					if (item.ObjectExists())
 					{
-						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.__na125081a0ea7a5c88b26f709()));
+						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.GetFullUrl()));
 						if (array2 != null && array2.Length == 1)
 						{
 							object[] itemArray2 = array2[0].ItemArray;

@@ -106,7 +106,7 @@ namespace ListExport
                 #endregion
 
                 //To Create Path
-                fileName = spItem.__na125081a0ea7a5c88b26f709();
+                fileName = spItem.GetFullUrl();
                 parentfolderPath = siteUrl;
                 #region If ends with the separator, remove it
 
@@ -141,7 +141,7 @@ namespace ListExport
 
                 this.itemModifiedBy = StringTable.ReadText310();
                 this.itemCreatedBy = StringTable.ReadText311();
-                this.itemCreatedById = spItem.__na125081a0ea7a5c88b26f709();
+                this.itemCreatedById = spItem.GetFullUrl();
                 this.itemPathNewName = string.Concat(fileName, StringTable.ReadStringAt784Len2());
                 this.itemAppendedPath = destPath;
                 this.itemId = spItem.BYp5WZ();
@@ -228,7 +228,7 @@ namespace ListExport
                                 // removal is keyed on the parent folder, and it is restored just
                                 // after.
                                 this.itemAppendedPath = sPPageFolderPath.Substring(0, sPPageFolderPath.LastIndexOf(StringTable.π()));
-                                RemoveItemRow(spItem.GetList().__na125081a0ea7a5c88b26f709());
+                                RemoveItemRow(spItem.GetList().GetFullUrl());
                                 this.itemAppendedPath = sPPageFolderPath;
                             }
 
@@ -243,7 +243,7 @@ namespace ListExport
                                 this.itemExportStatus = StringTable.ReadText314();
                                 this.itemStatusDetail = JoinPath(StringTable.ReadText315(), this.searchQuery);
                                 this.itemStatusCode = -4;
-                                this.assetFile = string.Concat(StringTable.ReadText316(), spItem.GetList().__na125081a0ea7a5c88b26f709(), StringTable.ReadText317());
+                                this.assetFile = string.Concat(StringTable.ReadText316(), spItem.GetList().GetFullUrl(), StringTable.ReadText317());
                                 this.assetFileCount = 0;
                             }
                             // An empty status here means neither the search branch nor any step
@@ -260,7 +260,7 @@ namespace ListExport
                                     fileCollection = 0;
                                     this.itemExportStatus = StringTable.ReadText018();
 
-                                    AddOrUpdateItemRow(spItem.__na125081a0ea7a5c88b26f709(), this.itemAppendedPath, 0, 0, 0, 0);
+                                    AddOrUpdateItemRow(spItem.GetFullUrl(), this.itemAppendedPath, 0, 0, 0, 0);
                                 }
 
                                 #endregion

@@ -279,9 +279,9 @@ namespace ListExport
                                 hv = "";
                                 AddExportColumns();
                                 InitializeExport(currentList, ref ColumnSet, true);
-                                ObjectUrl = currentList.__na125081a0ea7a5c88b26f709();
-                                strListname = currentList.__na125081a0ea7a5c88b26f709();
-                                LoggedObjectPath = currentList.__na125081a0ea7a5c88b26f709();
+                                ObjectUrl = currentList.GetFullUrl();
+                                strListname = currentList.GetFullUrl();
+                                LoggedObjectPath = currentList.GetFullUrl();
                                 listColumns = currentList.GetListFields();
                                 App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = currentList.b3xyB();
                                 App.ExportFilters.CamlRuleBuilder.VersionMode = currentList.__n44743630dc4ac83e8f128480();
@@ -361,7 +361,7 @@ namespace ListExport
                 SaveXmlFile();
                 ej = true;
 
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                 {
                     jw();
                 }
@@ -387,7 +387,7 @@ namespace ListExport
                         bon = 1;
                         boo = 0;
                         oSite = (RemoteSiteModel.ExportContext)objSearchResults;
-                        ObjectUrl = oSite.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = oSite.GetFullUrl();
                         ds = StringTable.ReadStringAt786Len8();
                         ed = true;
                         XewKZ = 0;
@@ -401,7 +401,7 @@ namespace ListExport
                         }
                         else
                         {
-                            dq = currentList.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.GetFullUrl();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -435,7 +435,7 @@ namespace ListExport
                         bon = 1;
                         boo = 0;
                         oList = (RemoteSiteModel.ExportItemInfo)objSearchResults;
-                        ObjectUrl = oList.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = oList.GetFullUrl();
                         ds = StringTable.ReadText232();
                         ed = true;
                         XewKZ = 0;
@@ -455,7 +455,7 @@ namespace ListExport
                         }
                         else
                         {
-                            dq = currentList.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.GetFullUrl();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -484,7 +484,7 @@ namespace ListExport
                     else if (objType == SPD.RequestManagement.RemoteObjectType.ListItem)
                     {
                         olistitem = (RemoteSiteModel.DocumentRecord)objSearchResults;
-                        ObjectUrl = olistitem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = olistitem.GetFullUrl();
                         ed = true;
                         el = true;
 
@@ -503,7 +503,7 @@ namespace ListExport
                         }
 
                         LoggedObjectPath = ObjectUrl;
-                        dq = currentList.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.GetFullUrl();
                         dr = strMainPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -560,7 +560,7 @@ namespace ListExport
                     else if (objType == SPD.RequestManagement.RemoteObjectType.DocumentLibraryItem)
                     {
                         olistDocumentLibraryItem = (RemoteSiteModel.ExportItem)objSearchResults;
-                        ObjectUrl = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = olistDocumentLibraryItem.GetFullUrl();
                         el = true;
 
 
@@ -582,7 +582,7 @@ namespace ListExport
                         }
 
                         LoggedObjectPath = ObjectUrl;
-                        dq = currentList.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.GetFullUrl();
                         dr = strMainPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -711,7 +711,7 @@ namespace ListExport
                 SaveXmlFile();
                 ej = true;
 
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                 {
                     jw();
                 }
@@ -776,7 +776,7 @@ namespace ListExport
                         boo = 0;
 
                         oSite = (RemoteSiteModel.ExportContext)objectResult;
-                        ObjectUrl = oSite.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = oSite.GetFullUrl();
 
 
                         if (ShouldExportList(currentList))
@@ -785,7 +785,7 @@ namespace ListExport
                         }
                         else
                         {
-                            dq = currentList.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.GetFullUrl();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -816,7 +816,7 @@ namespace ListExport
                         bon = 1;
                         boo = 0;
                         oList = (RemoteSiteModel.ExportItemInfo)objectResult;
-                        ObjectUrl = oList.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = oList.GetFullUrl();
 
                         if (ExportSettings.FolderMetadataRules.Count == 1)
                         {
@@ -829,7 +829,7 @@ namespace ListExport
                         }
                         else
                         {
-                            dq = currentList.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.GetFullUrl();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -859,7 +859,7 @@ namespace ListExport
                         eh = StringTable.ReadText017();
 
                         olistitem = (RemoteSiteModel.DocumentRecord)objectResult;
-                        ObjectUrl = olistitem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = olistitem.GetFullUrl();
                         el = true;
 
                         strFileName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
@@ -879,7 +879,7 @@ namespace ListExport
                         }
 
                         LoggedObjectPath = ObjectUrl;
-                        dq = currentList.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.GetFullUrl();
                         dr = strMainPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -928,7 +928,7 @@ namespace ListExport
                         eh = StringTable.ReadText017();
 
                         olistDocumentLibraryItem = (RemoteSiteModel.ExportItem)objectResult;
-                        ObjectUrl = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = olistDocumentLibraryItem.GetFullUrl();
                         el = true;
 
                         strFileName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
@@ -949,7 +949,7 @@ namespace ListExport
                         }
 
                         LoggedObjectPath = ObjectUrl;
-                        dq = currentList.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.GetFullUrl();
                         dr = strMainPath;
                         ResultNumber = 0;
                         ResultRemarks = "";

@@ -650,10 +650,10 @@ namespace ListExport {
         void AddListRow(RemoteSiteModel.DocumentEntry exportListContent) {
             try {
                 // The row is found by the primary key set in BuildSchema.
-                DataRow drExists = listDoc.Rows.Find(exportListContent.__na125081a0ea7a5c88b26f709());
+                DataRow drExists = listDoc.Rows.Find(exportListContent.GetFullUrl());
                 if (drExists == null) {
                     listDoc.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     exportListContent.__n9adad7cd7c18e76640cc5020(),
                                                     exportListContent.__ne8c9393ff2519c6b3e0ef511(),
                                                     exportListContent.rlHaW(),
@@ -674,13 +674,13 @@ namespace ListExport {
                                 // it was not resolved.
                                 if (myColumn == null) {
                                     listRepresentation.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     fieldName,
                                                     ExportStrings.ati(),
                                                     false});
                                 } else {
                                     listRepresentation.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     myColumn.BYp5WZ(),
                                                     myColumn.GetFieldTypeName(),
                                                     true});
@@ -689,7 +689,7 @@ namespace ListExport {
                         } else {
                             foreach (RemoteSiteModel.FieldMapping cm in columnSelection.bwq) {
                                 listRepresentation.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     cm.BYp5WZ(),
                                                     cm.GetFieldTypeName(),
                                                     true});
@@ -703,7 +703,7 @@ namespace ListExport {
                         ExportStrings.atk());
                     foreach (RemoteSiteModel.FieldMapping clmn in (CollectionBase)exportListContent.GetListFields()) {
                         folderPriority.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     clmn.GetDisplayName(),
                                                     clmn.GetFieldTypeName()});
                     }
@@ -725,7 +725,7 @@ namespace ListExport {
 
                             if (!typeFound) {
                                 listViewWrapper.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     eachField.DisplayName,
                                                     eachField.FieldType,
                                                     ExportStrings.atm()});
@@ -746,7 +746,7 @@ namespace ListExport {
                     // The array has seven values, so only the first seven columns are replaced and
                     // the last two keep their values. Child rows are not rebuilt.
                     drExists.ItemArray = new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     exportListContent.__n9adad7cd7c18e76640cc5020(),
                                                     exportListContent.__ne8c9393ff2519c6b3e0ef511(),
                                                     exportListContent.rlHaW(),

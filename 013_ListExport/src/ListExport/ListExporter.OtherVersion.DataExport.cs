@@ -707,7 +707,7 @@ namespace ListExport
                             // single update.
                             if (metadataWriter.ZPW2Q)
                             {
-                                UpdateStatus(ExportConfig.__na125081a0ea7a5c88b26f709(), metadataWriter.bwt);
+                                UpdateStatus(ExportConfig.GetFullUrl(), metadataWriter.bwt);
 
                                 metadataWriter.ZPW2Q = false;
                             }

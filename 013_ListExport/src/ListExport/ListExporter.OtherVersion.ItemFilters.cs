@@ -58,7 +58,7 @@ namespace ListExport
                     modifiedDate = item.GetTimeModified();
                     isViewExport = false;
                     ReadSearchOptions(item, ref canCheckin, ref canDelete);
-                    sourceConvertedUrl = item.__na125081a0ea7a5c88b26f709();
+                    sourceConvertedUrl = item.GetFullUrl();
 
                     // The GUID is wrapped in braces and the braces are then trimmed, so the
                     // directory name is the bare GUID text. The directory is created before the
@@ -93,7 +93,7 @@ namespace ListExport
                     // created, and some view export is selected.
                     isViewExport = ExportSettings.Metadata.MetadataType == MetadataOptions.ExportMetadataType.View || (ExportSettings.FileOptions.ExportPhysicalFile && !ExportSettings.Metadata.CreateMetadataFile && ExportSettings.ViewOptions.ViewOptionType != ViewOptions.ExportViewType.NoExport);
                     isPhysicalFile = true;
-                    sourceConvertedUrl = physicalFile.__na125081a0ea7a5c88b26f709();
+                    sourceConvertedUrl = physicalFile.GetFullUrl();
 
                     string library = System.IO.Path.Combine(qs, $"{{{physicalFile.GetObjectId()}}}".TrimStart('{').TrimEnd('}'));
 
@@ -159,7 +159,7 @@ namespace ListExport
                 target = itemPath;
                 hh = a.ExportStrings.azc();
                 searchStatus = a.ExportStrings.azd();
-                hj = item.__na125081a0ea7a5c88b26f709();
+                hj = item.GetFullUrl();
                 ListRootUrl = sourceConvertedUrl + a.ExportStrings.ј();
                 hk = itemPath;
                 hv = item.BYp5WZ();
@@ -236,7 +236,7 @@ namespace ListExport
                                 // because later status writes read hk.
                                 var previousLocation = hk;
                                 hk = hk.Substring(0, hk.LastIndexOf(a.ExportStrings.ι()));
-                                RemoveItemRow(item.GetList().__na125081a0ea7a5c88b26f709());
+                                RemoveItemRow(item.GetList().GetFullUrl());
                                 hk = previousLocation;
                             }
 
@@ -250,7 +250,7 @@ namespace ListExport
                                 lastResponse = a.ExportStrings.azg();
                                 ResultRemarks = AppendPathSegment(a.ExportStrings.azh(), ConditionText);
                                 ResultNumber = -4;
-                                hz = a.ExportStrings.azi() + item.GetList().__na125081a0ea7a5c88b26f709() + a.ExportStrings.azj();
+                                hz = a.ExportStrings.azi() + item.GetList().GetFullUrl() + a.ExportStrings.azj();
                                 io = 0;
                             }
 
@@ -265,7 +265,7 @@ namespace ListExport
                                 {
                                     OOkLy = 0;
                                     lastResponse = a.ExportStrings.ω();
-                                    AddOrUpdateItem(item.__na125081a0ea7a5c88b26f709(), hk, 0, 0, 0, 0);
+                                    AddOrUpdateItem(item.GetFullUrl(), hk, 0, 0, 0, 0);
                                 }
                                 #endregion
                                 else

@@ -634,7 +634,7 @@ namespace ListExport
                 // The parent's path length is cut off the front to get the path relative to the
                 // list. The depth is counted from that value before RelativePath is overwritten
                 // two lines below.
-                RelativePath = folderProperty.__na125081a0ea7a5c88b26f709().Remove(0, folderProperty.GetList().__na125081a0ea7a5c88b26f709().Length);
+                RelativePath = folderProperty.GetFullUrl().Remove(0, folderProperty.GetList().GetFullUrl().Length);
                 FolderUrl = folderProperty.RelativeUrl;
                 ItemUrl = folderProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                 ParentItemId = folderProperty.GetList().BYp5WZ();
@@ -779,7 +779,7 @@ namespace ListExport
                             }
                             dictFolderProps.Add(objMetaHeader.GetDisplayName(), xElement.InnerText);
                         }
-                        WriteItemExport(folderProperty.GetList(), folderProperty.GetListItemProperties(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
+                        WriteItemExport(folderProperty.GetList(), folderProperty.GetListItemProperties(), folderProperty.GetFullUrl(), GenFolderXMLFilePath, listId, dictFolderProps);
                         dictFolderProps.Clear();
                     }
                     if (ExportSettings.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)

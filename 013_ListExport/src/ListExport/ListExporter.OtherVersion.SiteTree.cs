@@ -648,9 +648,9 @@ namespace ListExport
                                 Prefix = "";
                                 EnsureDataColumns();
                                 LoadColumnSource(currentList, ref ColumnSet, true);
-                                ObjectUrl = currentList.__na125081a0ea7a5c88b26f709();
-                                listUrl = currentList.__na125081a0ea7a5c88b26f709();
-                                ListRootUrl = currentList.__na125081a0ea7a5c88b26f709();
+                                ObjectUrl = currentList.GetFullUrl();
+                                listUrl = currentList.GetFullUrl();
+                                ListRootUrl = currentList.GetFullUrl();
                                 listColumns = currentList.GetListFields();
                                 // These static fields on NameNormalizer are overwritten for each
                                 // list, so they always refer to the list currently being exported.

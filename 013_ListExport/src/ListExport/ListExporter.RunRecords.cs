@@ -22,7 +22,7 @@ namespace ListExport
                 // Rows.Find needs a primary key on the item table, and this call is its key value.
                 // Every later insert in this block uses the same value, so all child rows can be
                 // joined back to the item row.
-                DataRow dr = _ItemTable.Rows.Find(pObj.__na125081a0ea7a5c88b26f709());
+                DataRow dr = _ItemTable.Rows.Find(pObj.GetFullUrl());
 
                 // The metadata, version, permission and attribute rows are written only the first
                 // time an item is seen. A second save for the same key touches only the item row,
@@ -31,7 +31,7 @@ namespace ListExport
                 {
                     // Add Item In DataTable
                     _ItemTable.Rows.Add(new object[]{
-                        pObj.__na125081a0ea7a5c88b26f709(),
+                        pObj.GetFullUrl(),
                         pObj.__n9adad7cd7c18e76640cc5020(),
                         pObj.__ne8c9393ff2519c6b3e0ef511(),
                         pObj.rlHaW(), // Add Status
@@ -57,7 +57,7 @@ namespace ListExport
                                 if (objMetadataUnit == null)
                                 {
                                     _MetaDataTable.Rows.Add(new object[]{
-                                        pObj.__na125081a0ea7a5c88b26f709(), 
+                                        pObj.GetFullUrl(), 
                                         strName, 
                                         StringTable.ReadText2532(), 
                                         false
@@ -66,7 +66,7 @@ namespace ListExport
                                 else
                                 {
                                     _MetaDataTable.Rows.Add(new object[]{
-                                        pObj.__na125081a0ea7a5c88b26f709(), 
+                                        pObj.GetFullUrl(), 
                                         objMetadataUnit.BYp5WZ(), 
                                         objMetadataUnit.GetFieldTypeName(), 
                                         true
@@ -81,7 +81,7 @@ namespace ListExport
                             foreach (ColumnDefinition objMetadataUnit1 in ColumnList.bpb)
                             {
                                 _MetaDataTable.Rows.Add(new object[]{
-                                    pObj.__na125081a0ea7a5c88b26f709(), 
+                                    pObj.GetFullUrl(), 
                                     objMetadataUnit1.BYp5WZ(), 
                                     objMetadataUnit1.GetFieldTypeName(), 
                                     true
@@ -97,7 +97,7 @@ namespace ListExport
                     foreach (RemoteSiteModel.ContentTypeInfo versionHistoryUnit in pObj.GetContentTypes())
                     {
                         _VerHistoryTable.Rows.Add(new object[]{
-                                    pObj.__na125081a0ea7a5c88b26f709(), 
+                                    pObj.GetFullUrl(), 
                                     versionHistoryUnit.__ne4a280d20f0fb19bff4121a7, 
                                     isLastVersion
                         });
@@ -109,7 +109,7 @@ namespace ListExport
                     foreach (ColumnDefinition objPermissionUnit in pObj.GetListFields())
                     {
                         _PermissionTable.Rows.Add(new object[]{
-                                    pObj.__na125081a0ea7a5c88b26f709(), 
+                                    pObj.GetFullUrl(), 
                                     objPermissionUnit.GetDisplayName(), 
                                     objPermissionUnit.GetFieldTypeName()
                         });
@@ -132,7 +132,7 @@ namespace ListExport
                             if (!isPresent)
                             {
                                 _AttrListTable.Rows.Add(new object[]{
-                                pObj.__na125081a0ea7a5c88b26f709(), 
+                                pObj.GetFullUrl(), 
                                 fDisplayName.DisplayName,
                                 fDisplayName.FieldType,
                                 StringTable.ReadText2542()
@@ -154,7 +154,7 @@ namespace ListExport
                 {
                     // Modify Item In DataTable
                     dr.ItemArray = new object[]{
-                        pObj.__na125081a0ea7a5c88b26f709(),
+                        pObj.GetFullUrl(),
                         pObj.__n9adad7cd7c18e76640cc5020(),
                         pObj.__ne8c9393ff2519c6b3e0ef511(),
                         pObj.rlHaW(), // Update Status
@@ -300,7 +300,7 @@ namespace ListExport
                 // consecutive empty locations share one history row.
                 if (_CurrentItem != null)
                 {
-                    _strComLocation = _CurrentItem.__na125081a0ea7a5c88b26f709();
+                    _strComLocation = _CurrentItem.GetFullUrl();
                 }
                 else if (_ProgressBarArg == StringTable.ReadStringAt758Len8())
                 {

@@ -119,7 +119,7 @@ namespace ListExport
                                         this.ownerExporter.currentList = null;
                                         this.ownerExporter.currentList = (RemoteSiteModel.ExportContext)remoteListObject;
                                         this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
-                                        this.ownerExporter.ObjectUrl = this.ownerExporter.currentList.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.ObjectUrl = this.ownerExporter.currentList.GetFullUrl();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
                                     {
@@ -127,24 +127,24 @@ namespace ListExport
                                         RemoteSiteModel.DocumentRecord folderRecord = (RemoteSiteModel.DocumentRecord)remoteListObject;
                                         this.ownerExporter.currentList = folderRecord.GetList();
                                         this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
-                                        this.ownerExporter.ObjectUrl = this.ownerExporter.currentList.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.ObjectUrl = this.ownerExporter.currentList.GetFullUrl();
                                         // This overwrites the value set just above, so ObjectUrl ends
                                         // up as the folder's own value.
-                                        this.ownerExporter.ObjectUrl = folderRecord.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.ObjectUrl = folderRecord.GetFullUrl();
                                     }
                                     else if (objectType == RemoteObjectType.Item)
                                     {
                                         RemoteSiteModel.ExportItemInfo itemInfo = (RemoteSiteModel.ExportItemInfo)remoteListObject;
                                         this.ownerExporter.currentList = itemInfo.GetList();
                                         this.ownerExporter.currentWeb = itemInfo.GetWeb();
-                                        this.ownerExporter.ObjectUrl = itemInfo.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.ObjectUrl = itemInfo.GetFullUrl();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         RemoteSiteModel.ExportItem page = (RemoteSiteModel.ExportItem)remoteListObject;
                                         this.ownerExporter.currentList = page.GetList();
                                         this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
-                                        this.ownerExporter.ObjectUrl = page.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.ObjectUrl = page.GetFullUrl();
                                     }
                                 }
 
@@ -154,7 +154,7 @@ namespace ListExport
 
                                     // Remembered so that a later call for the same target skips
                                     // the reconnect check above.
-                                    this.ownerExporter.lastListUrl = this.ownerExporter.currentList.__na125081a0ea7a5c88b26f709();
+                                    this.ownerExporter.lastListUrl = this.ownerExporter.currentList.GetFullUrl();
 
                                     // The filter is rebuilt only when at least one of the list,
                                     // folder or item rules applies a condition. ruleErrorMessage is cleared
@@ -277,7 +277,7 @@ namespace ListExport
                         // The folder token becomes the last segment of the file's directory path.
                         if (tagName.Contains(StringTable.ReadText068()))
                         {
-                            folderPath = System.IO.Path.GetDirectoryName(sourceFileInstance.__na125081a0ea7a5c88b26f709());
+                            folderPath = System.IO.Path.GetDirectoryName(sourceFileInstance.GetFullUrl());
                             tagName = tagName.Replace(StringTable.ReadText068(), folderPath.Substring(folderPath.LastIndexOf(StringTable.π()) + 1));
                         }
 
@@ -715,7 +715,7 @@ namespace ListExport
             public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath)
             {
                 this.handlerExporter = runnerCore;
-                this.po = sourceList.__na125081a0ea7a5c88b26f709();
+                this.po = sourceList.GetFullUrl();
                 this.handlerDestination = destinationUrl;
                 this._listGuid = sourceList.GetObjectId();
                 this.parentEntryPath = parentENodePath;

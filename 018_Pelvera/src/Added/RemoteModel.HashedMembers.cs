@@ -2,7 +2,7 @@
 // 032's SPList/SPField; 032's SPContentType, SPFolder, SPFile, SPListItem, SPWeb, SPVersion) under the hashed names the
 // content-type update partial (TaskRunnerCore.ContentTypeAndApproval) reads them by: missing from the first commit. Each is named for
 // what its callers do with it and hands on to the 032 member that does it (RemoteObjectModel already gives the same
-// hashed names to its field's names, e.g. GetInternalName, and to the list's URL, __na125081a0ea7a5c88b26f709). Also the field's
+// hashed names to its field's names, e.g. GetInternalName, and to the list's URL, GetFullUrl). Also the field's
 // key, log name and destination type as TaskRunnerCore.Export and .MetadataRuleRows read them, and its value forms for .CreateSiteAndFolders and .SpecificValues.
 using System;
 using System.Collections.Generic;
@@ -77,7 +77,7 @@ namespace Pelvera.XPlica.Exporting
 
         // The folder.
         /// <summary>The folder's URL.</summary>
-        public static string __na125081a0ea7a5c88b26f709(this SPFolder folder) => folder.AbsoluteUrl;
+        public static string GetFullUrl(this SPFolder folder) => folder.AbsoluteUrl;
         /// <summary>The folder's list (whose URL is the report row's base URL).</summary>
         public static IXPlicaList __nd8854e557838932bfe799d76(this SPFolder folder) => new IXPlicaList(folder.ContainingList);
         /// <summary>The folder's item id.</summary>

@@ -802,7 +802,7 @@ namespace Encryption
 
 					atl.SPMetadataUpdaterHeaderValue = spHeader;
 
-					atl.UpdateListItemSystemMetadata(item.__na125081a0ea7a5c88b26f709(), systemMetadataUpdateDetails);
+					atl.UpdateListItemSystemMetadata(item.GetFullUrl(), systemMetadataUpdateDetails);
 				}
 				catch (Exception ex)
 				{
@@ -904,7 +904,7 @@ namespace Encryption
 					{
 						// An empty string is passed here where TryAddOrUpdateListItem passes the
 						// item's own reference.
-						string result = atl.AddOrUpdateListItem(item.GetList().__na125081a0ea7a5c88b26f709(), item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(), string.Empty, updateVersion, item.Lysq0Z(string.Empty), updateDetails);
+						string result = atl.AddOrUpdateListItem(item.GetList().GetFullUrl(), item.__nd8854e557838932bfe799d76().GetFullUrl(), string.Empty, updateVersion, item.Lysq0Z(string.Empty), updateDetails);
 
 						// A non-empty result is the server's id. It is stored on the item with a
 						// prefix, and an empty result is only logged.
@@ -947,7 +947,7 @@ namespace Encryption
 					atl.SPMetadataUpdaterHeaderValue = spHeader;
 					try
 					{
-						atl.UpdateListItem(item.__na125081a0ea7a5c88b26f709(), updateVersion, item.q132Z(string.Empty));
+						atl.UpdateListItem(item.GetFullUrl(), updateVersion, item.q132Z(string.Empty));
 					}
 					catch (Exception ex)
 					{
@@ -983,7 +983,7 @@ namespace Encryption
 					{
 						// The returned id is discarded, and only the absence of an exception
 						// counts as success.
-						atl.AddOrUpdateListItem(item.GetList().__na125081a0ea7a5c88b26f709(), item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(), item.__na125081a0ea7a5c88b26f709(), updateVersion, item.q132Z(string.Empty), updateDetails);
+						atl.AddOrUpdateListItem(item.GetList().GetFullUrl(), item.__nd8854e557838932bfe799d76().GetFullUrl(), item.GetFullUrl(), updateVersion, item.q132Z(string.Empty), updateDetails);
 						result = true;
 					}
 					catch (Exception ex)
@@ -1020,7 +1020,7 @@ namespace Encryption
 					try
 					{
 						// Targets the item by its id instead of by its reference.
-						atl.UpdateListItemByID(item.GetList().__na125081a0ea7a5c88b26f709(), item.GetObjectId(), updateVersion, item.q132Z(string.Empty));
+						atl.UpdateListItemByID(item.GetList().GetFullUrl(), item.GetObjectId(), updateVersion, item.q132Z(string.Empty));
 					}
 					catch (Exception ex)
 					{
@@ -1058,7 +1058,7 @@ namespace Encryption
 					atl.SPMetadataUpdaterHeaderValue = spHeader;
 					try
 					{
-						atl.AddAttachment(item.__na125081a0ea7a5c88b26f709(), attachmentFileName, attachmentContent);
+						atl.AddAttachment(item.GetFullUrl(), attachmentFileName, attachmentContent);
 					}
 					catch (Exception ex)
 					{
@@ -1094,7 +1094,7 @@ namespace Encryption
 					atl.SPMetadataUpdaterHeaderValue = spHeader;
 					try
 					{
-						atl.RemoveAttachment(item.__na125081a0ea7a5c88b26f709(), attachmentFileName);
+						atl.RemoveAttachment(item.GetFullUrl(), attachmentFileName);
 					}
 					catch (Exception ex)
 					{

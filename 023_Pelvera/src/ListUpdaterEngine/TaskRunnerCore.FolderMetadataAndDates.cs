@@ -22,7 +22,7 @@ namespace ListUpdaterEngine
 			DataRow[] array = null;
 			// Only the first matching row is used from here on; any other matches for the same
 			// item are ignored.
-			array = AfjeB(e.__na125081a0ea7a5c88b26f709());
+			array = AfjeB(e.GetFullUrl());
 			// Both branches pick the row the same way; only this branch also passes the row to
 			// CopySourceRow before kp runs.
 			if (ZLQ3L == b.y.aec())

@@ -122,7 +122,7 @@ namespace ListUpdaterEngine
                 // costs no request.
                 if (spUpdateDetails.UpdateType != SPMetadataUpdateType.UpdateNone) 
                 {
-                    this.gt.qRNq2Z(exportSource.__na125081a0ea7a5c88b26f709(), spUpdateDetails);
+                    this.gt.qRNq2Z(exportSource.GetFullUrl(), spUpdateDetails);
                 }
             }
             else
@@ -1051,7 +1051,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            jo = _exportFile.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
+                            jo = _exportFile.__nd8854e557838932bfe799d76().GetFullUrl(); 
                             // A non-empty gy names a property whose value is used as the export
                             // URL; an empty result falls back to RpBinZ. gy must not be null,
                             // because Trim is called on it.
@@ -1068,7 +1068,7 @@ namespace ListUpdaterEngine
                     else if(typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
                     {
                         _exportFolder = exportObject as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
-                        jo = _exportFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
+                        jo = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
                         if (string.IsNullOrEmpty(gy.Trim()) == false)
                         {
                             jp = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;

@@ -399,7 +399,7 @@ namespace ListUpdaterEngine
                         }
                         catch(System.Exception ex)
                         {
-                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.anp(), value.BYp5WZ(), gr.__na125081a0ea7a5c88b26f709(), ex.Message);
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.anp(), value.BYp5WZ(), gr.GetFullUrl(), ex.Message);
                         }
                     }
 

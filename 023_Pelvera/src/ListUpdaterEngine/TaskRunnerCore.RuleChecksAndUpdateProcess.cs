@@ -769,8 +769,8 @@ namespace ListUpdaterEngine
 
                                 CwoPMZ();
 
-                                parentListItemFolderPath = gr.__na125081a0ea7a5c88b26f709();
-                                jo = gr.__na125081a0ea7a5c88b26f709();
+                                parentListItemFolderPath = gr.GetFullUrl();
+                                jo = gr.GetFullUrl();
                                 FgEbh(gr);
                                 jk = gk;
                                 jn = b.y.aiv();
@@ -844,8 +844,8 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                gr.__na125081a0ea7a5c88b26f709();
-                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + gk.Substring(gr.__na125081a0ea7a5c88b26f709().Length);
+                                gr.GetFullUrl();
+                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + gk.Substring(gr.GetFullUrl().Length);
                             }
                             // A trailing separator is cut off at its last occurrence, so a path
                             // ending in µ loses only that final separator.

@@ -921,7 +921,7 @@ namespace ListUpdaterEngine
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(),
                            b.y.asn(),
-                           liveRow.__na125081a0ea7a5c88b26f709(),
+                           liveRow.GetFullUrl(),
                            b.y.aso());
                         }
                     }
@@ -930,7 +930,7 @@ namespace ListUpdaterEngine
                 {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(),
                             b.y.asn(),
-                            liveRow.__na125081a0ea7a5c88b26f709() + b.y.aam() +
+                            liveRow.GetFullUrl() + b.y.aam() +
                             er.Message);
                 }
             }

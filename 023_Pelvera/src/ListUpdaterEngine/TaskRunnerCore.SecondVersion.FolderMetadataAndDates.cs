@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         {
             System.Data.DataRow[] matchingRows = null;
             // Only the first matching row is used later; extra rows with the same key are ignored.
-            matchingRows = AfjeB(e.__na125081a0ea7a5c88b26f709());
+            matchingRows = AfjeB(e.GetFullUrl());
             // Both branches record the match the same way; only this branch also passes the row to
             // CopySourceRow before hq runs.
             if (ZLQ3L == a.y.um())

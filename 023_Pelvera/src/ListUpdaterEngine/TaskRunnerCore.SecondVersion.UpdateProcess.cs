@@ -546,8 +546,8 @@ namespace ListUpdaterEngine
                                         CwoPMZ();
                                         // The site's own URL is remembered here, not the row path.
                                         // Later rows are compared against this URL.
-                                        previousSiteUrl = gp.__na125081a0ea7a5c88b26f709(); // To Remember Url
-                                        fi = gp.__na125081a0ea7a5c88b26f709();
+                                        previousSiteUrl = gp.GetFullUrl(); // To Remember Url
+                                        fi = gp.GetFullUrl();
                                         FgEbh(gp);
                                         fe = gi;
                                         fh = a.y.adh();
@@ -622,7 +622,7 @@ namespace ListUpdaterEngine
                                 }
                                 else
                                 {
-                                    folderUrl =  gp.__nd6920f26fbc576f9aa67dc63() + gi.Substring(gp.__na125081a0ea7a5c88b26f709().Length);
+                                    folderUrl =  gp.__nd6920f26fbc576f9aa67dc63() + gi.Substring(gp.GetFullUrl().Length);
                                 }
                                 // One trailing slash is removed so the folder lookup gets a URL
                                 // with no empty last segment.
@@ -780,7 +780,7 @@ namespace ListUpdaterEngine
                 // and its kind are returned without any call to the server.
                 if ((gb == string.Empty || string.Compare(gb,targetPath,true, CultureInfo.InvariantCulture) != 0))
                 {
-                    if ((string.Equals(gp.__na125081a0ea7a5c88b26f709().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
+                    if ((string.Equals(gp.GetFullUrl().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
                     {
                         remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList;
                         gb = targetPath;
@@ -884,18 +884,18 @@ namespace ListUpdaterEngine
 					{            
 						RemoteSiteModel.SiteList list = targetResult as RemoteSiteModel.SiteList;	
 						folder = list.RootFolder();         
-                        fi = folder.__na125081a0ea7a5c88b26f709();
+                        fi = folder.GetFullUrl();
 					}
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder )
 					{            
 						folder = targetResult as RemoteSiteModel.LibraryFolder;	
-						fi = folder.__na125081a0ea7a5c88b26f709();
+						fi = folder.GetFullUrl();
 					}	
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
 						RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;	
 						folder = item.GetList().RootFolder();					
-					    fi = folder.__na125081a0ea7a5c88b26f709();
+					    fi = folder.GetFullUrl();
             }
 
 					if (folder == null)

@@ -63,10 +63,10 @@ namespace ListUpdaterEngine {
         {
             bool success = true;
             string errorMessage;
-            string itemUrl = item.__na125081a0ea7a5c88b26f709();
+            string itemUrl = item.GetFullUrl();
             RemoteSiteModel.__n5b65c8d2f999be42dfda165b file = null;
             this.gy = u.aiy();
-            this.gz = item.__na125081a0ea7a5c88b26f709();
+            this.gz = item.GetFullUrl();
             this.ResultNumber = 0;
             this.ResultRemarks = "";
             this.ha = "";
@@ -76,7 +76,7 @@ namespace ListUpdaterEngine {
             // The update block is skipped for delete actions and when the item's value from this
             // method equals fq's. Deletion is handled further down instead.
             if (((this.gc != ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
-                        && (this.fq.__na125081a0ea7a5c88b26f709() != item.__na125081a0ea7a5c88b26f709())))
+                        && (this.fq.GetFullUrl() != item.GetFullUrl())))
             {
                 this.ls(item);
                 // jc decides whether this item takes part at all. Items it rejects get no status,
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                     if (((item.Equals(this.VfFML) == false) 
                                     && (this.fl.FolderOptions.TraverseFolderForDeleteAction == 0)))
                     {
-                        if (this.jc(item, item.__na125081a0ea7a5c88b26f709(), isLibrary))
+                        if (this.jc(item, item.GetFullUrl(), isLibrary))
                         {
                             return this.jk(item);
                         }
@@ -302,7 +302,7 @@ namespace ListUpdaterEngine {
             if (((this.fl.FolderOptions.ProcessWithFolderStructure == true) 
                         && ((this.gc == ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
                         && ((item.Equals(this.VfFML) == false) 
-                        && this.jc(item, item.__na125081a0ea7a5c88b26f709(), isLibrary)))))
+                        && this.jc(item, item.GetFullUrl(), isLibrary)))))
             {
                 if ((this.hu(item, progressStep) == false))
                 {

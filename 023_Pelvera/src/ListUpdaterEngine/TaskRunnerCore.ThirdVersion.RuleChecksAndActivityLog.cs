@@ -133,7 +133,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), e.__na125081a0ea7a5c88b26f709(), u.xx());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), e.GetFullUrl(), u.xx());
                         }
                     }
                 }
@@ -142,7 +142,7 @@ namespace ListUpdaterEngine
                     // Any failure, such as a missing column or a null value, stops the copy at
                     // that field. Columns filled earlier keep this item's values and the rest keep
                     // the previous item's.
-                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), (e.__na125081a0ea7a5c88b26f709() + u.vz() + ex.Message));
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), (e.GetFullUrl() + u.vz() + ex.Message));
                 }
             }
         }
@@ -777,7 +777,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            he = sitem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            he = sitem.__nd8854e557838932bfe799d76().GetFullUrl();
 
                             // gb names the field used as the display name. When it is empty or
                             // yields no text, RpBinZ() is used. A null gb makes Trim throw, which
@@ -797,7 +797,7 @@ namespace ListUpdaterEngine
                     {
                         RemoteSiteModel.__n39ffb7a14bf91d51421f087a ditem = e as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
 
-                        he = ditem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                        he = ditem.__nd8854e557838932bfe799d76().GetFullUrl();
 
                         if (!string.IsNullOrEmpty(gb.Trim()))
                         {
@@ -814,7 +814,7 @@ namespace ListUpdaterEngine
                     {
                         RemoteSiteModel.__n5b65c8d2f999be42dfda165b oitem = e as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
 
-                        he = oitem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                        he = oitem.__nd8854e557838932bfe799d76().GetFullUrl();
 
                         if (!string.IsNullOrEmpty(gb.Trim()))
                         {
@@ -1003,11 +1003,11 @@ namespace ListUpdaterEngine
             {
                 // The lookup goes by primary key, the library name, so each library is added only
                 // once.
-                librowItem = libraryTable.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
+                librowItem = libraryTable.Rows.Find(new object[] { e.GetFullUrl() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
 
                 if (librowItem == null)
                 {
-                    librowItem = libraryTable.AddLibraryRow(e.__na125081a0ea7a5c88b26f709(), e.__n9adad7cd7c18e76640cc5020(),
+                    librowItem = libraryTable.AddLibraryRow(e.GetFullUrl(), e.__n9adad7cd7c18e76640cc5020(),
                         e.__ne8c9393ff2519c6b3e0ef511(), e.rlHaW(), e.__n1c5b1d8e326d96069b1abf1a(), e.__n44743630dc4ac83e8f128480().ToString(), e.gZyGOZ(), awl);
 
                     bool isfirstItem = true;
@@ -1031,7 +1031,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), e.__na125081a0ea7a5c88b26f709(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), e.GetFullUrl(), ex.Message);
             }
             finally
             {
@@ -1052,12 +1052,12 @@ namespace ListUpdaterEngine
             Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow exLibRow = null;
             try
             {
-                exLibRow = gt.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow;
+                exLibRow = gt.Rows.Find(new object[] { e.GetFullUrl() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow;
                 if (exLibRow == null)
                 {
                     // The current remark is stored at creation. It is overwritten below after the
                     // mapping loop.
-                    exLibRow = gt.AddExportLibraryPairRow(e.__na125081a0ea7a5c88b26f709(), ha);
+                    exLibRow = gt.AddExportLibraryPairRow(e.GetFullUrl(), ha);
 
                     // The library row is added only together with a new pair.
                     lu(e);
@@ -1085,7 +1085,7 @@ namespace ListUpdaterEngine
 
                                     // This logs a failed rule item and overwrites ResultNumber, gz, hd,
                                     // ha and ResultRemarks for the current item.
-                                    A0qkz(e.__na125081a0ea7a5c88b26f709(), item.ColumnName, "");
+                                    A0qkz(e.GetFullUrl(), item.ColumnName, "");
                                     _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);
                                 }
 

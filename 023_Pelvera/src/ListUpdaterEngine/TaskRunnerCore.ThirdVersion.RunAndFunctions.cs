@@ -403,7 +403,7 @@ namespace ListUpdaterEngine
                             ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                u.ut(),
                                u.acq(),
-                               item.BYp5WZ(), fq.__na125081a0ea7a5c88b26f709(), ex.Message);
+                               item.BYp5WZ(), fq.GetFullUrl(), ex.Message);
                         }
                     // After all items are handled, the collected results are passed to the
                     // processor, but only when _referenceField reports it has any.

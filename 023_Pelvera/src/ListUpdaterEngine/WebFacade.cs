@@ -30,7 +30,7 @@ namespace ListUpdaterEngine
             DataRow[] rowItem = null;
             // When no row matches, rowItem is null or empty; the item is then treated as a list
             // item, not a file item, and CurrentItem keeps whatever value it held before.
-            rowItem = GetItemWhere(Item.__na125081a0ea7a5c88b26f709());
+            rowItem = GetItemWhere(Item.GetFullUrl());
             if (_TemplateVersion == __nec19bca42bf7c655acf012e7.RootWeb)
             {
                 if (rowItem != null && rowItem.Length != 0)
@@ -548,13 +548,13 @@ namespace ListUpdaterEngine
         private bool SharepointMetadataInitializeUpdateItem(RemoteSiteModel.LibraryFolder Item, string strFilePath, bool isFolder)
         {
             // The return value is discarded; only the call itself takes place.
-            Item.__na125081a0ea7a5c88b26f709();
+            Item.GetFullUrl();
             ResetParameters();
             UpdateColumnNames(Item);
             AssignColMapTypeToLocal(Item, isFolder);
 
             _status = "Initializing list item metadata update";
-            _UpdatedItemPath = Item.__na125081a0ea7a5c88b26f709();
+            _UpdatedItemPath = Item.GetFullUrl();
             _resultCode = 0;
             _exceptionMessage = "";
             _resultMessage = "";
@@ -880,7 +880,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Excluding metadata updating and checked-out list item";
-                _UpdatedItemPath = colItem.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = colItem.GetFullUrl();
 
                 colItem.ResetStatus();
                 _retValue = colItem.JDuol();
@@ -933,7 +933,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Updating System properties";
-                _UpdatedItemPath = colItem.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = colItem.GetFullUrl();
                 UpdateColumnNames(colItem);
 
                 // A failure to load the form is only logged; _formLoaded stays false, so no revert
@@ -1027,7 +1027,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Updating file properties";
-                _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = File.GetFullUrl();
                 UpdateColumnNames(File);
 
                 if (_dockitListManagement.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2013)
@@ -1155,7 +1155,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Accessing log file";
-                _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = File.GetFullUrl();
 
                 if (!string.IsNullOrEmpty(_versionHistoryMessageTitle))
                 {
@@ -1259,10 +1259,10 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Updating System properties";
-                _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = File.GetFullUrl();
 
                 File.ResetStatus();
-                _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = File.GetFullUrl();
                 UpdateColumnNames(File);
                 _retValue = File.JDuol();
             }
@@ -1306,7 +1306,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Updating list item properties";
-                _UpdatedItemPath = Item.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = Item.GetFullUrl();
                 UpdateColumnNames(Item);
 
                 Item.ResetStatus();

@@ -300,7 +300,7 @@ Public Class FileBrowserForm
     Private Sub RemoteTree_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles RemoteTree.AfterExpand
     End Sub
     Private Sub RemoteTree_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles RemoteTree.AfterSelect
-        NameTextBox.Text = CType(e.Node, DestinationTrees.RemoteTreeNode).__na125081a0ea7a5c88b26f709
+        NameTextBox.Text = CType(e.Node, DestinationTrees.RemoteTreeNode).GetFullUrl
     End Sub
     Private Sub OkButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
         RunTask(Nothing, Strings2.czg)
@@ -434,7 +434,7 @@ Public Class FileBrowserForm
             MessageBox.Show(Strings2.dck, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         ElseIf remoteNode Is Nothing Then
             MessageBox.Show(Strings2.dcl, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-        ElseIf String.Compare(remoteNode.__na125081a0ea7a5c88b26f709.Trim, NameTextBox.Text.Trim, True, CultureInfo.InvariantCulture) = 0 AndAlso Not (CInt( _
+        ElseIf String.Compare(remoteNode.GetFullUrl.Trim, NameTextBox.Text.Trim, True, CultureInfo.InvariantCulture) = 0 AndAlso Not (CInt( _
                     remoteNode.NodeType) = 256 Or CInt(remoteNode.NodeType) = 128) Then
             MessageBox.Show(Strings2.dcl, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Else
@@ -1279,7 +1279,7 @@ Public Class FileBrowserForm
                 url = HttpUtility.UrlDecode(url)
                 Dim selectedUrl As String = String.Empty
                 If RemoteTree.SelectedNode IsNot Nothing Then _
-                    selectedUrl = CType(RemoteTree.SelectedNode, DestinationTrees.RemoteTreeNode).__na125081a0ea7a5c88b26f709
+                    selectedUrl = CType(RemoteTree.SelectedNode, DestinationTrees.RemoteTreeNode).GetFullUrl
                 ' A url equal to the selected remote node's value is accepted without a lookup.
                 If String.Compare(url, selectedUrl, True, CultureInfo.InvariantCulture) = 0 Then
                     Return True

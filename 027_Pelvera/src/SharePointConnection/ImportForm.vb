@@ -197,7 +197,7 @@ Public Class ImportForm
     Private Sub DestinationTreeView_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles DestinationTreeView.AfterSelect
         ' Add_Button_Click compares the URL box with this value to tell whether the user has typed
         ' a different URL.
-        DestinationURLTextBox.Text = DirectCast(e.Node, DestinationTrees.DestinationTreeNode).__na125081a0ea7a5c88b26f709()
+        DestinationURLTextBox.Text = DirectCast(e.Node, DestinationTrees.DestinationTreeNode).GetFullUrl()
     End Sub
 
     ''' <summary>
@@ -359,7 +359,7 @@ Public Class ImportForm
             MessageBox.Show(UiText.dic(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         ElseIf destinationNode Is Nothing Then
             MessageBox.Show(UiText.did(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        ElseIf (String.Compare(destinationNode.__na125081a0ea7a5c88b26f709().Trim(), DestinationURLTextBox.Text.Trim(), True, CultureInfo.InvariantCulture) = 0) AndAlso Not ((destinationNode.NodeType = SPTreeNodeType.Library) Or (destinationNode.NodeType = SPTreeNodeType.Folder)) Then
+        ElseIf (String.Compare(destinationNode.GetFullUrl().Trim(), DestinationURLTextBox.Text.Trim(), True, CultureInfo.InvariantCulture) = 0) AndAlso Not ((destinationNode.NodeType = SPTreeNodeType.Library) Or (destinationNode.NodeType = SPTreeNodeType.Folder)) Then
             MessageBox.Show(UiText.did(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ExecuteProgressDialogBoxThread(Nothing, UiText.dfd())
@@ -1292,7 +1292,7 @@ Public Class ImportForm
                 strsourcepath = System.Web.HttpUtility.UrlDecode(strsourcepath)
                 existingPath = String.Empty
                 If DestinationTreeView.SelectedNode IsNot Nothing Then
-                    existingPath = DirectCast(DestinationTreeView.SelectedNode, DestinationTrees.DestinationTreeNode).__na125081a0ea7a5c88b26f709()
+                    existingPath = DirectCast(DestinationTreeView.SelectedNode, DestinationTrees.DestinationTreeNode).GetFullUrl()
                 End If
 
                 If String.Compare(strsourcepath, existingPath, True, CultureInfo.InvariantCulture) = 0 Then

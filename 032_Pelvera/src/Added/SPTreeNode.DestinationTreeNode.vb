@@ -5,7 +5,7 @@ Namespace DestinationTrees
 
     Public Interface DestinationTreeNode
         ReadOnly Property NodeType As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType
-        Function __na125081a0ea7a5c88b26f709() As String
+        Function GetFullUrl() As String
         Sub Expand()
     End Interface
 
@@ -22,7 +22,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
             End Get
         End Property
 
-        Private Function DestinationNodeUrl() As String Implements DestinationTrees.DestinationTreeNode.__na125081a0ea7a5c88b26f709
+        Private Function DestinationNodeUrl() As String Implements DestinationTrees.DestinationTreeNode.GetFullUrl
             Return AbsoluteUrl
         End Function
 

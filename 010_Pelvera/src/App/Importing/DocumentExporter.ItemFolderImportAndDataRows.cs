@@ -74,7 +74,7 @@ namespace App.Importing
 						{
 							if (!isCompleted)
 							{
-								ProcessFileItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), "", "", "");
+								ProcessFileItem(folderLibIDAsFlId, spIdentity.GetFullUrl(), "", "", "");
 								logInfo.Tag = Export.Data.ImportMessages.cya();
 								logInfo.Priority = 20;
 								WriteEntryLine(logInfo);
@@ -83,7 +83,7 @@ namespace App.Importing
 						else
 						{
 							logInfo.Priority = 1;
-							CountFailedItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), isCompleted);
+							CountFailedItem(folderLibIDAsFlId, spIdentity.GetFullUrl(), isCompleted);
 							WriteEntryLine(logInfo);
 						}
 						ReportProgress(Export.Data.ImportMessages.bpa(), folderLibIDAsFlId, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
@@ -217,7 +217,7 @@ namespace App.Importing
 							}
 							if (isImported)
 							{
-								CountFailedItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), isCompleted);
+								CountFailedItem(folderLibIDAsFlId, spIdentity.GetFullUrl(), isCompleted);
 								isProcessed = true;
 								try
 								{
@@ -236,7 +236,7 @@ namespace App.Importing
 							// cCiCT becomes true if either flag is set. It is written before the
 							// call to le and the progress report that follow.
 							cCiCT = isProcessed ? true : isUnderLimitLevel;
-							le(spTargetItem.__na125081a0ea7a5c88b26f709(), parentPath, fv, fu);
+							le(spTargetItem.GetFullUrl(), parentPath, fv, fu);
 							ReportProgress(Export.Data.ImportMessages.bpb(), 0L, updateStateAtStart);
 						}
 						else
@@ -244,7 +244,7 @@ namespace App.Importing
 							isImported = true;
 							if (!isCompleted)
 							{
-								ProcessFileItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), "", "", "");
+								ProcessFileItem(folderLibIDAsFlId, spIdentity.GetFullUrl(), "", "", "");
 							}
 							ReportProgress(Export.Data.ImportMessages.bpb(), 0L, updateStateAtStart);
 						}
@@ -326,11 +326,11 @@ namespace App.Importing
 						}
 						if (isCompleted)
 						{
-							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.__na125081a0ea7a5c88b26f709(), "", "", "");
+							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.GetFullUrl(), "", "", "");
 						}
 						else
 						{
-							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.__na125081a0ea7a5c88b26f709(), parentPath, spTargetItem.__na125081a0ea7a5c88b26f709(), errorText);
+							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.GetFullUrl(), parentPath, spTargetItem.GetFullUrl(), errorText);
 						}
 					}
 					// For complete responses, a successful import is logged only when it was
@@ -467,7 +467,7 @@ namespace App.Importing
 					else
 					{
 						WriteEntryLine(retCtxObject.Result);
-						CountMigratedItem(folderLibIDAsFlId, identity.__na125081a0ea7a5c88b26f709(), context.Weight);
+						CountMigratedItem(folderLibIDAsFlId, identity.GetFullUrl(), context.Weight);
 					}
 				}
 			}
@@ -491,7 +491,7 @@ namespace App.Importing
 				WriteEntryLine(errorLog);
 				// identity can still be null here if the failure happened before it was assigned.
 				// In that case the file item is counted without a name.
-				CountFileItem(folderLibIDAsFlId, identity != null ? identity.__na125081a0ea7a5c88b26f709() : null, timeUsed);
+				CountFileItem(folderLibIDAsFlId, identity != null ? identity.GetFullUrl() : null, timeUsed);
 			}
 			if (Iok3gZ)
 			{
@@ -553,9 +553,9 @@ namespace App.Importing
 							errorLog.Category = "";
 							errorLog.Priority = 0;
 							errorLog.Tag = Export.Data.ImportMessages.boq();
-							UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.__na125081a0ea7a5c88b26f709(), ex);
+							UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.GetFullUrl(), ex);
 							WriteEntryLine(errorLog);
-							ProcessFolderItem(query.MaxItems, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
+							ProcessFolderItem(query.MaxItems, identity.GetFullUrl(), "", lstObj.GetFullUrl(), "");
 							return;
 						}
 						ProcessEntry(lstObj, llCtxObj.MaxItems, llItemProps, impResult, llCtxObj.FolderMode);
@@ -627,7 +627,7 @@ namespace App.Importing
 							if (Iok3gZ)
 							{
 								WriteEntryLine(retObj.Result);
-								CountMigratedItem(itemId, webObj.GetList().__na125081a0ea7a5c88b26f709(), 0);
+								CountMigratedItem(itemId, webObj.GetList().GetFullUrl(), 0);
 							}
 							else
 							{
@@ -645,7 +645,7 @@ namespace App.Importing
 							if (Iok3gZ)
 							{
 								WriteEntryLine(retObj.Result);
-								CountFailedItem(itemId, lstObj.GetList().__na125081a0ea7a5c88b26f709(), false);
+								CountFailedItem(itemId, lstObj.GetList().GetFullUrl(), false);
 							}
 							else
 							{
@@ -742,7 +742,7 @@ namespace App.Importing
 					}
 					catch (Exception checkOutError)
 					{
-						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bem(), Export.Data.ImportMessages.boh(), webObj.__na125081a0ea7a5c88b26f709(), checkOutError.Message);
+						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bem(), Export.Data.ImportMessages.boh(), webObj.GetFullUrl(), checkOutError.Message);
 					}
 					// In this step, priority 11 marks success and -11 marks a failed update. The
 					// metadata pass below then runs again whatever the result here.
@@ -771,14 +771,14 @@ namespace App.Importing
 						jg(identity, webObj, fbrTblRow);
 						itemPriority = 11;
 						reportMsg = Export.Data.ImportMessages.boi();
-						CountMigratedItem(count, identity.__na125081a0ea7a5c88b26f709(), 0);
+						CountMigratedItem(count, identity.GetFullUrl(), 0);
 					}
 					catch (Exception updateError)
 					{
 						itemPriority = -11;
 						reportMsg = Export.Data.ImportMessages.boj();
 						startProStat = updateError.Message;
-						CountFileItem(count, identity.__na125081a0ea7a5c88b26f709(), 0);
+						CountFileItem(count, identity.GetFullUrl(), 0);
 					}
 					try
 					{
@@ -798,7 +798,7 @@ namespace App.Importing
 					}
 					catch (Exception metadataError)
 					{
-						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bem(), Export.Data.ImportMessages.bok(), webObj.__na125081a0ea7a5c88b26f709(), metadataError.Message);
+						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bem(), Export.Data.ImportMessages.bok(), webObj.GetFullUrl(), metadataError.Message);
 					}
 					startProStat += clearMsg;
 					webObj.ResetStatus();
@@ -822,9 +822,9 @@ namespace App.Importing
 						errorLog.Priority = -702;
 						errorLog.Category = Export.Data.ImportMessages.bom();
 						errorLog.Tag = Export.Data.ImportMessages.bon();
-						UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.__na125081a0ea7a5c88b26f709(), ex);
+						UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.GetFullUrl(), ex);
 						WriteEntryLine(errorLog);
-						ProcessFolderItem(count, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
+						ProcessFolderItem(count, identity.GetFullUrl(), "", lstObj.GetFullUrl(), "");
 						lstObj.Dispose();
 						lstObj = null;
 						return;
@@ -837,7 +837,7 @@ namespace App.Importing
 						if (lstObj.SaveMetadata(ref clearMsg))
 						{
 							jg(identity, lstObj, fbrTblRow);
-							CountFailedItem(count, identity.__na125081a0ea7a5c88b26f709(), false);
+							CountFailedItem(count, identity.GetFullUrl(), false);
 							errorLog.Priority = 7;
 							errorLog.Tag = Export.Data.ImportMessages.boi();
 						}
@@ -846,7 +846,7 @@ namespace App.Importing
 							errorLog.Priority = -7;
 							errorLog.Category = clearMsg;
 							errorLog.Tag = Export.Data.ImportMessages.boo();
-							ProcessFolderItem(count, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
+							ProcessFolderItem(count, identity.GetFullUrl(), "", lstObj.GetFullUrl(), "");
 						}
 					}
 					catch (Exception folderError)
@@ -854,7 +854,7 @@ namespace App.Importing
 						errorLog.Priority = -23;
 						errorLog.Tag = Export.Data.ImportMessages.boo();
 						errorLog.Category = folderError.Message;
-						ProcessFolderItem(count, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
+						ProcessFolderItem(count, identity.GetFullUrl(), "", lstObj.GetFullUrl(), "");
 					}
 				}
 			}

@@ -160,7 +160,7 @@ namespace App.Importing
 					ContentModel.ContentFile file = currentItem as ContentModel.ContentFile;
 					try
 					{
-						itemName = file.__na125081a0ea7a5c88b26f709();
+						itemName = file.GetFullUrl();
 						if (currentField.GetFieldTypeName() == ImportMessages.cyg())
 						{
 							result = ApplyResolvedValue(file, currentField, currentValue, out message);
@@ -219,7 +219,7 @@ namespace App.Importing
 					ContentModel.ContentItem contentItem = currentItem as ContentModel.ContentItem;
 					try
 					{
-						itemName = contentItem.__na125081a0ea7a5c88b26f709();
+						itemName = contentItem.GetFullUrl();
 						if (currentField.GetFieldTypeName() == ImportMessages.cyg())
 						{
 							result = ApplyResolvedValue(contentItem, currentField, currentValue, out message);

@@ -335,7 +335,7 @@ namespace App.Importing
                       fileRecordSize = this.BytesToKilobytes(new FileInfo(folderName).Length);
                       if (this.IsSystemFile(folderName))
                       {
-                          this.CountFolderItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                          this.CountFolderItem(num3, this.libraryIdentity.GetFullUrl(), fileRecordSize);
                           ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.bsa(), new object[] { num3, folderName, ImportMessages.bsb() });
                           return;
                       }
@@ -375,7 +375,7 @@ namespace App.Importing
                               entry.Tag = ImportMessages.boz();
                           }
                           entry.Category = msg;
-                          this.CountFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                          this.CountFileItem(num3, this.libraryIdentity.GetFullUrl(), fileRecordSize);
                           this.WriteEntryLine(entry);
                           return;
                       }
@@ -429,7 +429,7 @@ namespace App.Importing
                                       {
                                           entry.Tag = ImportMessages.boz();
                                       }
-                                      this.CountFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                                      this.CountFileItem(num3, this.libraryIdentity.GetFullUrl(), fileRecordSize);
                                       this.WriteEntryLine(entry);
                                       return;
                                   }
@@ -522,7 +522,7 @@ namespace App.Importing
                       // already recorded in dy is walked even if it is a system folder.
                       if (flag2 && this.IsSystemDirectory(folderName))
                       {
-                          this.ProcessFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), folderName, string.Empty, string.Empty);
+                          this.ProcessFileItem(num3, this.libraryIdentity.GetFullUrl(), folderName, string.Empty, string.Empty);
                           ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.bsa(), new object[] { num3, folderName, ImportMessages.bsk() });
                           return;
                       }
@@ -577,7 +577,7 @@ namespace App.Importing
                                       {
                                           entry.Tag = ImportMessages.bso();
                                       }
-                                      this.ProcessFolderItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), folderName, functionMM.__na125081a0ea7a5c88b26f709(), string.Empty);
+                                      this.ProcessFolderItem(num3, this.libraryIdentity.GetFullUrl(), folderName, functionMM.GetFullUrl(), string.Empty);
                                       this.WriteEntryLine(entry);
                                       return;
                                   }

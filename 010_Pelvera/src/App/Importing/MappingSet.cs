@@ -311,7 +311,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -347,7 +347,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -485,7 +485,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -518,7 +518,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -604,7 +604,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -637,7 +637,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -737,7 +737,7 @@ namespace App.Importing
                                             (
                                                 Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                 identity
-                                                    .__na125081a0ea7a5c88b26f709(),
+                                                    .GetFullUrl(),
                                                 ImportMessages
                                                     .awl()
                                             );
@@ -770,7 +770,7 @@ namespace App.Importing
                                             (
                                                 Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                 identity
-                                                    .__na125081a0ea7a5c88b26f709(),
+                                                    .GetFullUrl(),
                                                 ImportMessages
                                                     .awn()
                                             );
@@ -1136,7 +1136,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -1169,7 +1169,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -1463,7 +1463,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -1496,7 +1496,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -1562,7 +1562,7 @@ namespace App.Importing
                                 (
                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead,
                                     identity
-                                        .__na125081a0ea7a5c88b26f709(),
+                                        .GetFullUrl(),
                                     ImportMessages
                                         .awl()
                                 );
@@ -1571,9 +1571,9 @@ namespace App.Importing
                 }
                 else
                 {
-                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.GetFullUrl(), ImportMessages.awn());
 
-                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.GetFullUrl(), ImportMessages.awn());
                 }
             }
             catch (Exception ex)
@@ -1584,9 +1584,9 @@ namespace App.Importing
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.aun(), ex.Message);
 
 
-                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.GetFullUrl(), ImportMessages.awn());
 
-                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.GetFullUrl(), ImportMessages.awn());
 
 
                 throw;

@@ -25,10 +25,10 @@ namespace App.Migration
                     // request. Because they are shared, two transfers on the same instance must
                     // not run at the same time.
                     dw = Strings.chb();
-                    XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
-                    ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
+                    XPmaEZ = source.GetFullUrl();
+                    dy = source.GetList().GetFullUrl();
+                    ea = target.GetFullUrl();
+                    eb = target.GetList().GetFullUrl();
 
                     
                     // Runs after the fields above are set, since it may read them.
@@ -75,11 +75,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     finally
                     {
@@ -97,10 +97,10 @@ namespace App.Migration
                 MigrationRequest<FolderExportHandler> request = null;
                     
                     dw = Strings.cgz();
-                    XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
-                    ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
+                    XPmaEZ = source.GetFullUrl();
+                    dy = source.GetList().GetFullUrl();
+                    ea = target.GetFullUrl();
+                    eb = target.GetList().GetFullUrl();
 
                     eaBt();
 
@@ -140,11 +140,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     finally
                     {
@@ -162,10 +162,10 @@ namespace App.Migration
                 MigrationRequest<ItemExportHandler> request = null;
                     
                     dw = Strings.cgx();
-                    XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
-                    ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
+                    XPmaEZ = source.GetFullUrl();
+                    dy = source.GetList().GetFullUrl();
+                    ea = target.GetFullUrl();
+                    eb = target.GetList().GetFullUrl();
 
                     eaBt();
 
@@ -201,11 +201,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     finally
                     {

@@ -43,9 +43,9 @@ namespace App.Migration
                         documentFile = source as RemoteSiteModel.DocumentFile;
                         // For a document the existing-version label is looked up from the item's
                         // own URL. For a list item it comes from the parent file's URL instead.
-                        existingVersionLabel = sn(documentFile.__na125081a0ea7a5c88b26f709());
+                        existingVersionLabel = sn(documentFile.GetFullUrl());
                         fileName = documentFile.RpBinZ();
-                        sourceUrl = documentFile.__na125081a0ea7a5c88b26f709();
+                        sourceUrl = documentFile.GetFullUrl();
                         dw = Strings.cmb();
                         eh = documentFile.GetObjectVersion().ToString();
                         // A minor part of zero marks a major version, for example 3.0. The flag
@@ -94,7 +94,7 @@ namespace App.Migration
                     {
                         listItem = source as RemoteSiteModel.SourceListItem;
                         fileName = listItem.zer9I().RpBinZ();
-                        sourceUrl = listItem.zer9I().__na125081a0ea7a5c88b26f709();
+                        sourceUrl = listItem.zer9I().GetFullUrl();
                         existingVersionLabel = sn(sourceUrl);
                         dw = Strings.cmd() + listItem.GetObjectId().ToString() + Strings.cil();
                         eh = listItem.GetObjectId().ToString();
@@ -354,19 +354,19 @@ namespace App.Migration
                             {
                                 ed = Strings.cmk();
                                 ResultNumber = 1;
-                                ea = targetFile.__na125081a0ea7a5c88b26f709();
+                                ea = targetFile.GetFullUrl();
                                 targetName = targetFile.RpBinZ();
-                                eb = SiteSettings.__na125081a0ea7a5c88b26f709();
+                                eb = SiteSettings.GetFullUrl();
                                 if (typeof(RemoteSiteModel.SourceListItem).Equals(source.GetType()))
                                 {
-                                    XPmaEZ = listItem.zer9I().__na125081a0ea7a5c88b26f709();
-                                    dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
+                                    XPmaEZ = listItem.zer9I().GetFullUrl();
+                                    dy = FieldMappingSource.GetFullUrl();
                                     objectName = listItem.zer9I().RpBinZ();
                                 }
                                 else
                                 {
-                                    XPmaEZ = documentFile.__na125081a0ea7a5c88b26f709();
-                                    dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
+                                    XPmaEZ = documentFile.GetFullUrl();
+                                    dy = FieldMappingSource.GetFullUrl();
                                     objectName = documentFile.RpBinZ();
                                 }
 
@@ -376,19 +376,19 @@ namespace App.Migration
                             {
                                 ResultNumber = 1;
                                 ed = Strings.cml();
-                                ea = targetFile.__na125081a0ea7a5c88b26f709();
+                                ea = targetFile.GetFullUrl();
                                 targetName = targetFile.RpBinZ();
-                                eb = SiteSettings.__na125081a0ea7a5c88b26f709();
+                                eb = SiteSettings.GetFullUrl();
                                 if (typeof(RemoteSiteModel.SourceListItem).Equals(source.GetType()))
                                 {
-                                    XPmaEZ = listItem.zer9I().__na125081a0ea7a5c88b26f709();
-                                    dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
+                                    XPmaEZ = listItem.zer9I().GetFullUrl();
+                                    dy = FieldMappingSource.GetFullUrl();
                                     objectName = listItem.zer9I().RpBinZ();
                                 }
                                 else
                                 {
-                                    XPmaEZ = documentFile.__na125081a0ea7a5c88b26f709();
-                                    dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
+                                    XPmaEZ = documentFile.GetFullUrl();
+                                    dy = FieldMappingSource.GetFullUrl();
                                     objectName = documentFile.RpBinZ();
                                 }
 
@@ -433,7 +433,7 @@ namespace App.Migration
                 if (succeeded && gn && targetFile.ObjectExists())
                 {
                     if (SiteSettings.GetListTemplateId() == 117 && targetFile.RpBinZ().EndsWith(Strings.cmn(), System.StringComparison.InvariantCultureIgnoreCase))
-                        SiteSettings.GetWeb().VnG6EZ(targetFile.__na125081a0ea7a5c88b26f709());
+                        SiteSettings.GetWeb().VnG6EZ(targetFile.GetFullUrl());
 
                     // The ContainsKey guards let several versions of one item register alert and
                     // workflow mappings once, and the first registration is kept.
@@ -475,7 +475,7 @@ namespace App.Migration
 
                     if ((object)documentFile != null)
                         v93rl(FieldMappingSource.GetWeb(), SiteSettings.GetWeb(),
-                            documentFile.__na125081a0ea7a5c88b26f709(), targetFile.__na125081a0ea7a5c88b26f709());
+                            documentFile.GetFullUrl(), targetFile.GetFullUrl());
 
                     if (ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                     {
@@ -494,8 +494,8 @@ namespace App.Migration
                                         System.Linq.Enumerable.Cast<MigrationGroup>(ng6c6);
                                     System.Collections.Generic.IEnumerable<MigrationGroup> matches =
                                         System.Linq.Enumerable.Where<MigrationGroup>(groups,
-                                            group => string.Equals(group.dwj.__na125081a0ea7a5c88b26f709(), FieldMappingSource.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)
-                                                && string.Equals(group.dwi.__na125081a0ea7a5c88b26f709(), SiteSettings.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)
+                                            group => string.Equals(group.dwj.GetFullUrl(), FieldMappingSource.GetFullUrl(), System.StringComparison.InvariantCultureIgnoreCase)
+                                                && string.Equals(group.dwi.GetFullUrl(), SiteSettings.GetFullUrl(), System.StringComparison.InvariantCultureIgnoreCase)
                                         );
 
                                     MigrationRecord record = new MigrationRecord();
@@ -590,7 +590,7 @@ namespace App.Migration
                                     if (localPath != null && localPath != string.Empty)
                                         try
                                         {
-                                            ViewUpdater.auy(localPath, targetFile.__na125081a0ea7a5c88b26f709());
+                                            ViewUpdater.auy(localPath, targetFile.GetFullUrl());
                                         }
                                         catch (System.Exception ex)
                                         {
@@ -631,7 +631,7 @@ namespace App.Migration
 
                     if (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
                         && FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
-                        MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.GetObjectUrl(), targetFile.__na125081a0ea7a5c88b26f709(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
+                        MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.GetObjectUrl(), targetFile.GetFullUrl(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
 
 
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
@@ -733,7 +733,7 @@ namespace App.Migration
                 ResultNumber = -1;
                 ed = Strings.cmw();
                 ResultRemarks = ex.Message;
-                ea = exportItem.__na125081a0ea7a5c88b26f709();
+                ea = exportItem.GetFullUrl();
             }
             finally
             {

@@ -64,9 +64,9 @@ namespace Pelvera.SPListX.Exporting
                     // "/sites/a/Docs" gives "/f/x.docx". Remove throws if the list path is longer
                     // than the document path, and the catch block then logs it.
                     relativePath =
-                        listMetadataDocument.__na125081a0ea7a5c88b26f709().Remove(0,
+                        listMetadataDocument.GetFullUrl().Remove(0,
                                                              listMetadataDocument.GetList().
-                                                                 __na125081a0ea7a5c88b26f709().
+                                                                 GetFullUrl().
                                                                  Length);
                     parentRelativeUrl = listMetadataDocument.__nd8854e557838932bfe799d76().RelativeUrl;
 
@@ -132,7 +132,7 @@ namespace Pelvera.SPListX.Exporting
                     listTitle = listMetadataDocument.GetList().BYp5WZ();
                     listTemplateId = listMetadataDocument.GetList().GetListTemplateId().ToString();
                     listBaseType = listMetadataDocument.GetList().__n44743630dc4ac83e8f128480().ToString();
-                    relativePath = listMetadataDocument.__na125081a0ea7a5c88b26f709().Remove(0, listMetadataDocument.GetList().__na125081a0ea7a5c88b26f709().Length);
+                    relativePath = listMetadataDocument.GetFullUrl().Remove(0, listMetadataDocument.GetList().GetFullUrl().Length);
                     parentRelativeUrl = listMetadataDocument.__nd8854e557838932bfe799d76().RelativeUrl;
 
                         if (listMetadataDocument.nQbPw().Contains(b.ar.μ()))
@@ -206,8 +206,8 @@ namespace Pelvera.SPListX.Exporting
                 siteModifiedByName = sites.__n4c7869d08b6753c8fb8f4e0c();
                 // This is the site path with the parent path prefix removed. The depth is computed
                 // from this relative path, not from the full URL.
-                siteRelativePath = sites.__na125081a0ea7a5c88b26f709().Remove(0,
-                                                           sites.GetList().__na125081a0ea7a5c88b26f709()
+                siteRelativePath = sites.GetFullUrl().Remove(0,
+                                                           sites.GetList().GetFullUrl()
                                                                 .Length);
                 siteRelativeUrl = sites.RelativeUrl;
                 relativePath = sites.__nd8854e557838932bfe799d76().RelativeUrl;

@@ -245,7 +245,7 @@ namespace Pelvera.SPListX.Exporting {
 
                         if (result.Contains("$ParentFolderName"))
                         {
-                            string parent = System.IO.Path.GetDirectoryName(sourceFileInstance.__na125081a0ea7a5c88b26f709());
+                            string parent = System.IO.Path.GetDirectoryName(sourceFileInstance.GetFullUrl());
                             // If the path holds no backslash, LastIndexOf gives -1 and the whole
                             // directory name is kept.
                             result = result.Replace("$ParentFolderName", parent.Substring(parent.LastIndexOf(@"\") + 1));
@@ -871,7 +871,7 @@ namespace Pelvera.SPListX.Exporting {
 
                         if (tagToReplace.Contains("$ParentFolderName"))
                         {
-                            string parent = System.IO.Path.GetDirectoryName(sourceFileInstance.__na125081a0ea7a5c88b26f709());
+                            string parent = System.IO.Path.GetDirectoryName(sourceFileInstance.GetFullUrl());
                             tagToReplace = tagToReplace.Replace("$ParentFolderName", parent.Substring(parent.LastIndexOf(@"\") + 1));
                         }
 

@@ -96,8 +96,8 @@ namespace Pelvera.SPListX.Exporting
                             // Whether a physical file is exported decides which label is stored in
                             // ks for the result row.
                             ks = hw.FileOptions.ExportPhysicalFile ? bg.ayl() : bg.ayc();
-                            LoggedObjectPath = file.__na125081a0ea7a5c88b26f709();
-                            kt = file.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            LoggedObjectPath = file.GetFullUrl();
+                            kt = file.__nd8854e557838932bfe799d76().GetFullUrl();
                             ku = System.IO.Path.Combine(folderPath, fileName);
                             
                             lf = file.BYp5WZ();
@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Permissions are read on a worker thread while versions download.
                                 // Names ending with the ayn value get no permission lookup.
-                                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9() && !file.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9() && !file.GetFullUrl().EndsWith(bg.ayn()))
                                 {
                                     // The result is awaited through .Result only when metadata is
                                     // written. That call blocks until the lookup ends and rethrows
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 jh = permissionTask.Result;
 
                                                             jf += pl(version.zer9I().GetList(), version.zer9I().GetListItemProperties(),
-                                                                    version.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(),
+                                                                    version.__n90d944290d5a871ef9c998ce(), file.GetFullUrl(),
                                                                     versionPath, jobId, false, null);
                                                         }
                                                     }
@@ -351,7 +351,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (jg)
                                                 {
                                                     rb();
-                                                    pq(file.__na125081a0ea7a5c88b26f709() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
+                                                    pq(file.GetFullUrl() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
                                                 }
 
                                             }
@@ -474,7 +474,7 @@ namespace Pelvera.SPListX.Exporting
                                                         jh = permissionTask.Result;
 
                                                 jf+= pl(file.GetList(), file.GetListItemProperties(),
-                                                            file.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(), latestPath, jobId, true, null);
+                                                            file.__n90d944290d5a871ef9c998ce(), file.GetFullUrl(), latestPath, jobId, true, null);
 
                                                       if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                                                       {
@@ -488,7 +488,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // point, which depends on what the writers set.
                                                 if (ResultNumber == 1)
                                                 {
-                                                    po(file.__na125081a0ea7a5c88b26f709(), la, kb, file.GetObjectVersion().ToString());
+                                                    po(file.GetFullUrl(), la, kb, file.GetObjectVersion().ToString());
                                                 }
 
 
@@ -671,8 +671,8 @@ namespace Pelvera.SPListX.Exporting
 
 
                     ks = bg.apk();
-                    LoggedObjectPath = item.__na125081a0ea7a5c88b26f709();
-                    kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    LoggedObjectPath = item.GetFullUrl();
+                    kt = item.__nd8854e557838932bfe799d76().GetFullUrl();
                     lf = pj(item);
 
                     
@@ -737,8 +737,8 @@ namespace Pelvera.SPListX.Exporting
                                             }
 
                                             ks = bg.axy();
-                                            LoggedObjectPath = version.GetByInternalNameOrTitle().__na125081a0ea7a5c88b26f709();
-                                            kt = version.GetByInternalNameOrTitle().__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                            LoggedObjectPath = version.GetByInternalNameOrTitle().GetFullUrl();
+                                            kt = version.GetByInternalNameOrTitle().__nd8854e557838932bfe799d76().GetFullUrl();
                                             lf = pj(item);
                                             OOkLy = 0;
                                             ResultNumber = 0;
@@ -779,7 +779,7 @@ namespace Pelvera.SPListX.Exporting
                                                     jh = permissionTask.Result;
 
                                                 jf += pl(version.GetByInternalNameOrTitle().GetList(), version.__n90d944290d5a871ef9c998ce(),
-                                                        version.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(),
+                                                        version.__n90d944290d5a871ef9c998ce(), item.GetFullUrl(),
                                                         "", jobId, false, null);
                                             }
 
@@ -881,8 +881,8 @@ namespace Pelvera.SPListX.Exporting
 
                                 lc = "";
                                 ld = pi(item);
-                                LoggedObjectPath = item.__na125081a0ea7a5c88b26f709();
-                                kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = item.GetFullUrl();
+                                kt = item.__nd8854e557838932bfe799d76().GetFullUrl();
                                 la = System.DateTime.Now;
                               
                                 if (hw.Metadata.CreateMetadataFile)
@@ -895,7 +895,7 @@ namespace Pelvera.SPListX.Exporting
 
 
                                     jf += pl(item.GetList(), item.GetListItemProperties(),
-                                            item.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(), exportedPath, jobId, true, item);
+                                            item.__n90d944290d5a871ef9c998ce(), item.GetFullUrl(), exportedPath, jobId, true, item);
 
                                     if (MetadataFileWriter != null)
                                         ku = MetadataFileWriter.FileName;
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
 
-                                po(item.__na125081a0ea7a5c88b26f709(), la, kb, item.GetObjectVersion().ToString());
+                                po(item.GetFullUrl(), la, kb, item.GetObjectVersion().ToString());
 
 
                                 lr += 1;
@@ -1105,7 +1105,7 @@ namespace Pelvera.SPListX.Exporting
                             {
 
                                 attachment = item.GetAttachmentList().QmDoL(attachmentName);
-                                LoggedObjectPath = attachment.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = attachment.GetFullUrl();
                                 jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
                                 lc = jc.ToString();
 

@@ -99,7 +99,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         this.rulesValid = false;
                     }
-                    itemUrl = location.__na125081a0ea7a5c88b26f709(); //location.ItemUrl;
+                    itemUrl = location.GetFullUrl(); //location.ItemUrl;
                     listUrl = sourceUrl;
                     // A trailing separator is removed first. Otherwise LastIndexOf would find the
                     // final character and folderName would come out empty.
@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
                     if (createListFolder && (folderName.Length > 0)) folderPath = System.IO.Path.Combine(folderPath, folderName);
                     this.kr = bg.aov();
                     this.ks = bg.aow();
-                    this.kt = location.__na125081a0ea7a5c88b26f709(); //location.ItemUrl;
+                    this.kt = location.GetFullUrl(); //location.ItemUrl;
                     this.LoggedObjectPath = itemUrl + bg.җ();
 
                     this.ku = folderPath;
@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
                                     string currentPath = ku;
                                     ku = currentPath.Substring(0, currentPath.LastIndexOf(bg.acq()));
                                     //Set Export Directory
-                                    CZZm0Z(location.GetList().__na125081a0ea7a5c88b26f709());
+                                    CZZm0Z(location.GetList().GetFullUrl());
                                     ku = currentPath;
                                 }
                                 // A non-empty hl means the filter could not be applied. The
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting
                                     ResultNumber = -4;
                                     kx = bg.aoz();
                                     ResultRemarks = ou(bg.apa(), hl);
-                                    this.lj = string.Concat(bg.apb(), location.GetList().__na125081a0ea7a5c88b26f709(), bg.apc());
+                                    this.lj = string.Concat(bg.apb(), location.GetList().GetFullUrl(), bg.apc());
                                     lw = 0;
                                 }
 
@@ -214,7 +214,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         OOkLy = 0;
                                         kx = bg.adg();
-                                        pq(location.__na125081a0ea7a5c88b26f709(), ku, 0, 0, 0, 0);
+                                        pq(location.GetFullUrl(), ku, 0, 0, 0, 0);
                                     }
                                     else
                                     {

@@ -302,7 +302,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						streamExport = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)version;
 
-						fileURL = streamExport.__na125081a0ea7a5c88b26f709();
+						fileURL = streamExport.GetFullUrl();
 						dq = fileName;
 						dz = (string)streamExport.__n90d944290d5a871ef9c998ce()[be.adk()];
 						ge = mq(Convert.ToInt64(streamExport.__n90d944290d5a871ef9c998ce()[be.adb()]));

@@ -32,7 +32,7 @@ namespace Pelvera.SPListX.Exporting
                     if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(sourceFile.GetType()))
                     {
                         fileItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)sourceFile;
-                        sourceUrl = fileItem.__na125081a0ea7a5c88b26f709();
+                        sourceUrl = fileItem.GetFullUrl();
                         dz = targetPath;
                         ei = (string)fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
                         gr = jq(System.Convert.ToInt64(fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acu()]));
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                             // kr runs once per request.
                             if (MetadataFileWriter.ZPW2Q)
                             {
-                                kr(currentList.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.azn);
+                                kr(currentList.GetFullUrl(), MetadataFileWriter.azn);
                                 MetadataFileWriter.ZPW2Q = false;
                             }
                             PopulateFieldValues(listInfo, useItemValues, itemValues, propertyValues);

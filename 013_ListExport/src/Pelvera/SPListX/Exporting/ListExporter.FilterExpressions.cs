@@ -204,13 +204,13 @@ namespace Pelvera.SPListX.Exporting
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
                                 // eo names the list given by currentList. It is the same text for the
                                 // first missing column and for later ones.
-                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.GetFullUrl() + b.ar.љ();
                             }
                             else
                             {
                                 missingFields = missingFields + b.ar.њ() + rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.GetFullUrl() + b.ar.љ();
                             }
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
                         }
@@ -395,13 +395,13 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 missingFields = rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.GetFullUrl() + b.ar.љ();
                             }
                             else
                             {
                                 missingFields = missingFields + b.ar.њ() + rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.GetFullUrl() + b.ar.љ();
                             }
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
                         }
@@ -568,7 +568,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Looks up this list's row in fr by the value from e. Only a single match
                         // is used; none or several fall back to MinValue.
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -610,7 +610,7 @@ namespace Pelvera.SPListX.Exporting
                     this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -676,7 +676,7 @@ namespace Pelvera.SPListX.Exporting
                     e.ResetStatus();
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -714,7 +714,7 @@ namespace Pelvera.SPListX.Exporting
                     this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -779,7 +779,7 @@ namespace Pelvera.SPListX.Exporting
                     e.ResetStatus();
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -817,7 +817,7 @@ namespace Pelvera.SPListX.Exporting
                     this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;

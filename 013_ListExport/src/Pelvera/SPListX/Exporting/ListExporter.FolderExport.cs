@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting {
                     // parentFolders ends up ordered from the nearest parent outwards, and the root
                     // is left out.
                     while (parentFolder != null) {
-                        if (string.Equals(listItem.GetList().__na125081a0ea7a5c88b26f709(), parentFolder.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                        if (string.Equals(listItem.GetList().GetFullUrl(), parentFolder.GetFullUrl(), System.StringComparison.InvariantCultureIgnoreCase)) {
                             break;
                         }
                         parentFolders.Add(currentFolder);
@@ -153,7 +153,7 @@ namespace Pelvera.SPListX.Exporting {
                             // to the next one. When that happens the failed path is not added to
                             // jq, so a later item can try it again.
                             ExportFolder(entry.Value, false, true, entry.Key, entry.Key.Substring(entry.Key.LastIndexOf(bg.acq()) + 1), new ListExporter.ah(targetUrl), ref folderCreated);
-                            ExportFolderItem(entry.Value, entry.Key, entry.Value.__na125081a0ea7a5c88b26f709(), listId);
+                            ExportFolderItem(entry.Value, entry.Key, entry.Value.GetFullUrl(), listId);
                             jq.Add(entry.Key);
                         } catch (System.Exception error) {
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), error.Message);
@@ -163,7 +163,7 @@ namespace Pelvera.SPListX.Exporting {
                     pendingParent = listItem.__nd8854e557838932bfe799d76();
                     pendingFolder = pendingParent;
                     while (pendingParent != null) {
-                        if (string.Equals(listItem.GetList().__na125081a0ea7a5c88b26f709(), pendingParent.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                        if (string.Equals(listItem.GetList().GetFullUrl(), pendingParent.GetFullUrl(), System.StringComparison.InvariantCultureIgnoreCase)) {
                             break;
                         }
                         parentFolders.Add(pendingFolder);
@@ -205,7 +205,7 @@ namespace Pelvera.SPListX.Exporting {
                                 ob(pendingEntry.Value, listId, pendingEntry.Key);
                             }
                             ExportFolder(pendingEntry.Value, false, true, pendingEntry.Key, pendingEntry.Key.Substring(pendingEntry.Key.LastIndexOf(bg.acq()) + 1), new ListExporter.ah(pendingTargetUrl), ref pendingCreated);
-                            ExportFolderItem(pendingEntry.Value, pendingEntry.Key, pendingEntry.Value.__na125081a0ea7a5c88b26f709(), listId);
+                            ExportFolderItem(pendingEntry.Value, pendingEntry.Key, pendingEntry.Value.GetFullUrl(), listId);
                             jq.Add(pendingEntry.Key);
                         } catch (System.Exception pendingError) {
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), pendingError.Message);
@@ -246,7 +246,7 @@ namespace Pelvera.SPListX.Exporting {
                                 a.l.lDpGfZ(folderPath, folderName);
                                 folderCreated = true;
                                 pendingReport = true;
-                                po(folder.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
+                                po(folder.GetFullUrl(), la, kb, bg.aps());
                                 succeeded = true;
                             }
                         } catch (System.Exception ex) {
@@ -294,7 +294,7 @@ namespace Pelvera.SPListX.Exporting {
                                 rb();
                                 jj = false;
                                 MB3y8Z = location.ug;
-                                ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                                ps(folder.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                                 mb = 0;
                                 G5S1RZ = 0;
                                 lt = 0d;
@@ -306,7 +306,7 @@ namespace Pelvera.SPListX.Exporting {
                                 }
                                 pendingReport = false;
                                 MB3y8Z = location.ug;
-                                ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                                ps(folder.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                                 mb = 0;
                                 G5S1RZ = 0;
                                 lt = 0d;
@@ -320,7 +320,7 @@ namespace Pelvera.SPListX.Exporting {
                 } else if (!hw.FolderOptions.CreateRootFolder) {
                     MB3y8Z = location.ug;
                     kx = bg.aqa();
-                    ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                    ps(folder.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                     mb = 0;
                     G5S1RZ = 0;
                     lt = 0d;
@@ -353,8 +353,8 @@ namespace Pelvera.SPListX.Exporting {
                             errorMessage = string.Empty;
                             kr = bg.aov();
                             ks = bg.apt();
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
-                            LoggedObjectPath = string.Concat(currentList.__na125081a0ea7a5c88b26f709(), bg.җ());
+                            kt = currentList.GetFullUrl();
+                            LoggedObjectPath = string.Concat(currentList.GetFullUrl(), bg.җ());
                             ku = folderPath;
                             lf = list.BYp5WZ();
                             OOkLy = 1;
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting {
                         ma++;
                         G5S1RZ++;
                         MB3y8Z = location.g1ReX();
-                        ps(currentList.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                        ps(currentList.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                         mb = 0;
                         G5S1RZ = 0;
                         lt = 0d;
@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting {
                         folderRequested = false;
                         rb();
                         MB3y8Z = location.g1ReX();
-                        ps(currentList.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                        ps(currentList.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                         mb = 0;
                         G5S1RZ = 0;
                         lt = 0d;
@@ -467,7 +467,7 @@ namespace Pelvera.SPListX.Exporting {
                             }
                             permissionTask = factory.StartNew(permissionReader);
                         }
-                        kt = closure.folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                        kt = closure.folder.__nd8854e557838932bfe799d76().GetFullUrl();
                         contentType = currentList.GetContentTypes().GetByInternalNameOrTitle(closure.folder.__na9ab47c819acd40444456dc7());
                         // For lists of type 0, every folder is exported as an item. For type 1,
                         // exportAsItem stays false in both outcomes of the inner check.
@@ -494,9 +494,9 @@ namespace Pelvera.SPListX.Exporting {
                                     jh = permissionTask.Result;
                                 }
                                 if (hw.Metadata.CreateMetadataFile) {
-                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.__n90d944290d5a871ef9c998ce(), closure.folder.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (RemoteConnection.__n9d3725be7786878e408922eb)null);
+                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.__n90d944290d5a871ef9c998ce(), closure.folder.GetFullUrl(), folderPath, listId, true, (RemoteConnection.__n9d3725be7786878e408922eb)null);
                                 }
-                                po(closure.folder.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
+                                po(closure.folder.GetFullUrl(), la, kb, bg.aps());
                             }
                         }
                     }
@@ -566,7 +566,7 @@ namespace Pelvera.SPListX.Exporting {
                     clImz = string.Empty;
                     lg = false;
                     hi = false;
-                    pp(folder.__na125081a0ea7a5c88b26f709(), folderPath, lq, lr, lt, ls);
+                    pp(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
                     lq = 0;
                     lr = 0;
                 }
@@ -608,7 +608,7 @@ namespace Pelvera.SPListX.Exporting {
                         clImz = string.Empty;
                         lg = false;
                         hi = false;
-                        pp(folder.__na125081a0ea7a5c88b26f709(), folderPath, lq, lr, lt, ls);
+                        pp(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
                         lq = 0;
                         lr = 0;
                     }

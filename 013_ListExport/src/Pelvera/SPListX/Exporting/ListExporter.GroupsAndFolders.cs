@@ -192,7 +192,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     hasSubFolders = folderCount > 0;
                     hasItems = itemCount > 0;
-                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.__na125081a0ea7a5c88b26f709(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.GetFullUrl(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
                     properties = null;
                 }
             }
@@ -268,7 +268,7 @@ namespace Pelvera.SPListX.Exporting
                     else
                         rulesValid = false;
 
-                    folderTitle = folder.__na125081a0ea7a5c88b26f709();
+                    folderTitle = folder.GetFullUrl();
                     sourceUrl = folderUrl;
                     if (sourceUrl.EndsWith(b.ar.vp()))
                         sourceUrl = sourceUrl.Substring(0, sourceUrl.LastIndexOf(b.ar.vp()));
@@ -280,7 +280,7 @@ namespace Pelvera.SPListX.Exporting
 
                     dw = b.ar.vq();
                     dx = b.ar.vr();
-                    dy = folder.__na125081a0ea7a5c88b26f709();
+                    dy = folder.GetFullUrl();
                     LoggedObjectPath = folderTitle + b.ar.vp();
                     dz = targetPath;
                     ek = folder.BYp5WZ();
@@ -308,7 +308,7 @@ namespace Pelvera.SPListX.Exporting
                                     permissionTask = Task<string>.Factory.StartNew(() => GetItemPermissionsXml(folder));
                                 }
                                 folderProcessed = true;
-                                dy = folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                dy = folder.__nd8854e557838932bfe799d76().GetFullUrl();
                                 listSettings = currentList.GetContentTypes().GetByInternalNameOrTitle(folder.__na9ab47c819acd40444456dc7());
                                 if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
@@ -338,9 +338,9 @@ namespace Pelvera.SPListX.Exporting
                                         if (fz.Metadata.CreateMetadataFile)
                                         {
                                             if (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
-                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
+                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.GetFullUrl(), targetPath, itemId, true);
                                         }
-                                        kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
+                                        kj(folder.GetFullUrl(), ef, df);
                                     }
                                 }
                             }
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting
                                             a.u.lDpGfZ(targetPath, folderName);
                                             folderCreated = true;
                                             folderProcessed = true;
-                                            kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
+                                            kj(folder.GetFullUrl(), ef, df);
                                             success = true;
                                         }
                                     }
@@ -406,7 +406,7 @@ namespace Pelvera.SPListX.Exporting
                                                 it();
                                                 gx = false;
                                                 MB3y8Z = status.mg;
-                                                kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                                kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                                 fg = 0;
                                                 G5S1RZ = 0;
                                                 ey = 0d;
@@ -421,7 +421,7 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                                 folderProcessed = false;
                                                 MB3y8Z = status.mg;
-                                                kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                                kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                                 fg = 0;
                                                 G5S1RZ = 0;
                                                 ey = 0d;
@@ -434,7 +434,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     MB3y8Z = status.mg;
                                     ec = b.ar.vy();
-                                    kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                    kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                     fg = 0;
                                     G5S1RZ = 0;
                                     ey = 0d;
@@ -457,7 +457,7 @@ namespace Pelvera.SPListX.Exporting
                                             errorMessage = string.Empty;
                                             dw = b.ar.vq();
                                             dx = b.ar.wc();
-                                            dy = folder.__na125081a0ea7a5c88b26f709();
+                                            dy = folder.GetFullUrl();
                                             LoggedObjectPath = folderTitle + b.ar.vp();
                                             dz = targetPath;
                                             ek = listItem.BYp5WZ();
@@ -524,7 +524,7 @@ namespace Pelvera.SPListX.Exporting
                                             ff++;
                                             G5S1RZ++;
                                             MB3y8Z = status.g1ReX();
-                                            kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                            kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                             fg = 0;
                                             G5S1RZ = 0;
                                             ey = 0d;
@@ -535,7 +535,7 @@ namespace Pelvera.SPListX.Exporting
                                             folderProcessed = false;
                                             it();
                                             MB3y8Z = status.g1ReX();
-                                            kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                            kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                             fg = 0;
                                             G5S1RZ = 0;
                                             ey = 0d;
@@ -561,7 +561,7 @@ namespace Pelvera.SPListX.Exporting
                                     ec = b.ar.we();
                                     ResultRemarks = jr(b.ar.wf(), ib);
                                     ResultNumber = -4;
-                                    eo = b.ar.wg() + folder.GetList().__na125081a0ea7a5c88b26f709() + b.ar.wh();
+                                    eo = b.ar.wg() + folder.GetList().GetFullUrl() + b.ar.wh();
                                     fb = 0;
                                 }
                                 if (string.IsNullOrEmpty(ec))
@@ -620,7 +620,7 @@ namespace Pelvera.SPListX.Exporting
                                 itemRequest = null;
                                 clImz = string.Empty;
                                 el = false;
-                                kk(folder.__na125081a0ea7a5c88b26f709(), targetPath, ev, ew, ey, ex);
+                                kk(folder.GetFullUrl(), targetPath, ev, ew, ey, ex);
                                 ev = 0;
                                 ew = 0;
                             }
@@ -663,7 +663,7 @@ namespace Pelvera.SPListX.Exporting
                                 alternateItemRequest = null;
                                 clImz = string.Empty;
                                 el = false;
-                                kk(folder.__na125081a0ea7a5c88b26f709(), targetPath, ev, ew, ey, ex);
+                                kk(folder.GetFullUrl(), targetPath, ev, ew, ey, ex);
                                 ev = 0;
                                 ew = 0;
                             }

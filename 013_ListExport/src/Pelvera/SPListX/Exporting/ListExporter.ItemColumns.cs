@@ -713,7 +713,7 @@ namespace Pelvera.SPListX.Exporting
 							// repeated.
 							if (MetadataFileWriter.ZPW2Q)
 							{
-								pw(currentList.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.bqx);
+								pw(currentList.GetFullUrl(), MetadataFileWriter.bqx);
 								MetadataFileWriter.ZPW2Q = false;
 							}
 							FillColumnValues(context, useFieldValues, fieldValues, properties);

@@ -399,13 +399,13 @@ namespace Pelvera.SPListX.Exporting
             // the parent row's values.
             try
             {
-                DataRow listRow = libraryTable.Rows.Find(listViewFormatted.__na125081a0ea7a5c88b26f709());
+                DataRow listRow = libraryTable.Rows.Find(listViewFormatted.GetFullUrl());
                 if (listRow == null)
                 {
 
                     // The values are positional and must match the column order of libraryTable defined
                     // in CreateLogDataSet.
-                    libraryTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
+                    libraryTable.Rows.Add(listViewFormatted.GetFullUrl(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
                     if (!hw.Metadata.ExportMetadataColumns.Equals(ExportMetadataColumnsOptions.DontExport))
                     {
                         RemoteSiteModel.RemoteListField format = null;
@@ -417,9 +417,9 @@ namespace Pelvera.SPListX.Exporting
                                 // A selected column with no format is still recorded, under its
                                 // own name with a fixed type text and a false flag.
                                 if (format == null)
-                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), columnName, bg.aiw(), false);
+                                    logColumnTable.Rows.Add(listViewFormatted.GetFullUrl(), columnName, bg.aiw(), false);
                                 else
-                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.GetFieldTypeName(), true);
+                                    logColumnTable.Rows.Add(listViewFormatted.GetFullUrl(), format.BYp5WZ(), format.GetFieldTypeName(), true);
                             }
 
                         }
@@ -429,7 +429,7 @@ namespace Pelvera.SPListX.Exporting
                             // columns are exported.
                             foreach (RemoteSiteModel.RemoteListField metadataFormat in ColumnSet.bqy)
                             {
-                                logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.GetFieldTypeName(), true);
+                                logColumnTable.Rows.Add(listViewFormatted.GetFullUrl(), metadataFormat.BYp5WZ(), metadataFormat.GetFieldTypeName(), true);
                             }
                         }
 
@@ -438,7 +438,7 @@ namespace Pelvera.SPListX.Exporting
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
                     foreach (RemoteSiteModel.RemoteListField documentLibraryColumnInformation in listViewFormatted.GetListFields())
                     {
-                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.GetFieldTypeName());
+                        kj.Rows.Add(listViewFormatted.GetFullUrl(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.GetFieldTypeName());
                     }
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
 
@@ -458,7 +458,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             if (found == false)
                             {
-                                kk.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), collection.DisplayName, collection.FieldType, bg.aja());
+                                kk.Rows.Add(listViewFormatted.GetFullUrl(), collection.DisplayName, collection.FieldType, bg.aja());
                             }
                         }
 
@@ -475,7 +475,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The array has seven values, so only the first seven columns are overwritten
                     // and the remaining columns keep their values.
-                    listRow.ItemArray = new object[] { listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq };
+                    listRow.ItemArray = new object[] { listViewFormatted.GetFullUrl(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq };
                     libraryTable.AcceptChanges();
                     listRow = null;
                 }
@@ -601,7 +601,7 @@ namespace Pelvera.SPListX.Exporting
                 // The site key comes from currentList when it exists, otherwise from ObjectUrl when taskMode
                 // matches bg.aex(), otherwise empty.
                 if (currentList != null)
-                    tempSite = currentList.__na125081a0ea7a5c88b26f709();
+                    tempSite = currentList.GetFullUrl();
                 else if (taskMode == bg.aex())
                     tempSite = ObjectUrl;
                 else

@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
                                                         }
                                                     }
                                                 }
-                                                oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
+                                                oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
                                                     {
@@ -439,7 +439,7 @@ namespace Pelvera.SPListX.Exporting
                                         // address does not end with the ayn suffix. When the
                                         // connection reports false, only a message is stored in
                                         // kz.
-                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.GetFullUrl().EndsWith(bg.ayn()))
                                         {
                                             {
                                                 op(list);
@@ -615,7 +615,7 @@ namespace Pelvera.SPListX.Exporting
                                         // A file that exists and is known to oq is resumed. It is
                                         // opened under the stored name hu with the stored mode
                                         // QjnIy, and row numbering continues from resumeRowNumber.
-                                        if (System.IO.File.Exists(metadataFilePath) && oq(list.__na125081a0ea7a5c88b26f709(), System.Guid.Empty, metadataFilePath))
+                                        if (System.IO.File.Exists(metadataFilePath) && oq(list.GetFullUrl(), System.Guid.Empty, metadataFilePath))
                                         {
                                             {
                                                 MetadataFileWriter.bqx = resumeRowNumber;
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
@@ -699,7 +699,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
@@ -719,7 +719,7 @@ namespace Pelvera.SPListX.Exporting
                                         li = new List<ListViewInformation>();
                                         lu++;
                                         iq = kn;
-                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.GetFullUrl().EndsWith(bg.ayn()))
                                         {
                                             {
                                                 op(list);
@@ -811,7 +811,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.PermissionOptions.ExportListPermissions)
                     {
                         {
-                            MetadataFileWriter.SetValue(ic, list.__na125081a0ea7a5c88b26f709());
+                            MetadataFileWriter.SetValue(ic, list.GetFullUrl());
                             MetadataFileWriter.SetValue(ie, ia);
                             MetadataFileWriter.SetValue(id, qa(false, true, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)
@@ -1019,11 +1019,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 lf = list.BYp5WZ();
                                 OOkLy = 1;
-                                kt = list.__na125081a0ea7a5c88b26f709();
-                                LoggedObjectPath = list.__na125081a0ea7a5c88b26f709();
+                                kt = list.GetFullUrl();
+                                LoggedObjectPath = list.GetFullUrl();
                                 ResultNumber = 1;
                                 ResultRemarks = le;
-                                lj = string.Concat(bg.azd(), list.__na125081a0ea7a5c88b26f709(), bg.ο());
+                                lj = string.Concat(bg.azd(), list.GetFullUrl(), bg.ο());
                                 rb();
                                 ResultRemarks = le;
                                 pq(LoggedObjectPath, ku, 0.0, 0.0, 0.0, 0.0);

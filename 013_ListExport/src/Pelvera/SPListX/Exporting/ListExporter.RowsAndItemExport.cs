@@ -145,7 +145,7 @@ namespace Pelvera.SPListX.Exporting
                                         sourceName = sourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
+                                this.oENLoZ(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
@@ -168,7 +168,7 @@ namespace Pelvera.SPListX.Exporting
                                         newSourceName = newSourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
+                                this.oENLoZ(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                }
                if (this.fz.PermissionOptions.ExportListPermissions)
                {
-                   this.MetadataFileWriter.SetValue(this.ge, p_list.__na125081a0ea7a5c88b26f709());
+                   this.MetadataFileWriter.SetValue(this.ge, p_list.GetFullUrl());
                    this.MetadataFileWriter.SetValue(this.gg, this.gc);
                    this.MetadataFileWriter.SetValue(this.gf, this.kv(false, true, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
@@ -286,7 +286,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 if (this.zTROh.Rows.Count > 0 )
                 {
-                    DataRow dr = this.zTROh.Rows.Find(new object[] { p_list.__na125081a0ea7a5c88b26f709(), p_guid, p_filePath });
+                    DataRow dr = this.zTROh.Rows.Find(new object[] { p_list.GetFullUrl(), p_guid, p_filePath });
                     if (dr != null) 
                     {
                         this.fv = dr[b.ar.zl()].ToString();
@@ -396,11 +396,11 @@ namespace Pelvera.SPListX.Exporting
                    {
                        this.ek = p_list.BYp5WZ();
                         this.OOkLy = 1;
-                       this.dy = p_list.__na125081a0ea7a5c88b26f709();
-                       this.LoggedObjectPath = p_list.__na125081a0ea7a5c88b26f709();
+                       this.dy = p_list.GetFullUrl();
+                       this.LoggedObjectPath = p_list.GetFullUrl();
                        this.ResultNumber = 1;
                       this.ResultRemarks = this.ej;
-                       this.eo = string.Concat(b.ar.agh(), p_list.__na125081a0ea7a5c88b26f709(), b.ar.љ());
+                       this.eo = string.Concat(b.ar.agh(), p_list.GetFullUrl(), b.ar.љ());
                        this.it();
                        // ResultRemarks is set again after it() so kl is given ej whatever it() left in the
                        // field.
@@ -565,8 +565,8 @@ namespace Pelvera.SPListX.Exporting
                     this.ev++;
                     this.dw = b.ar.afp();
                     this.dx = (this.fz.FileOptions.ExportPhysicalFile) ? b.ar.afq() : b.ar.aff();
-                    this.LoggedObjectPath = t_ItemSPListX.__na125081a0ea7a5c88b26f709();
-                    this.dy = t_ItemSPListX.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    this.LoggedObjectPath = t_ItemSPListX.GetFullUrl();
+                    this.dy = t_ItemSPListX.__nd8854e557838932bfe799d76().GetFullUrl();
                     // exportedFileName is still empty here, and Path.Combine with an empty second
                     // part returns the first, so dz is the item folder itself.
                     this.dz = Path.Combine(p_itemExportPath, exportedFileName);
@@ -673,7 +673,7 @@ namespace Pelvera.SPListX.Exporting
                                                     {
                                                         String fileNameWithListColumnOptions = string.Empty;
                                                         String fileExtension;
-                                                        fileExtension = Path.GetExtension(t_ItemSPListX.__na125081a0ea7a5c88b26f709());
+                                                        fileExtension = Path.GetExtension(t_ItemSPListX.GetFullUrl());
                                                         fileNameWithListColumnOptions = jz(t_ItemSPListX, t_versionItemSPListX);
                                                         exportedFileName = fileNameWithListColumnOptions + fileExtension;
                                                         versionFilePath = Path.Combine(versionExportPath, exportedFileName);
@@ -683,7 +683,7 @@ namespace Pelvera.SPListX.Exporting
                                                     if (a.t.pb(versionFilePath) && this.fz.FileOptions.FileMaskingOption)
                                                     {
                                                         String maskedFileName = "";
-                                                        String maskedExtension = Path.GetExtension(t_ItemSPListX.__na125081a0ea7a5c88b26f709());
+                                                        String maskedExtension = Path.GetExtension(t_ItemSPListX.GetFullUrl());
                                                         maskedFileName = cep2nZ(t_ItemSPListX, t_versionItemSPListX, versionFilePath);
                                                         exportedFileName = maskedFileName + maskedExtension;
                                                         versionFilePath = Path.Combine(versionExportPath, exportedFileName);
@@ -710,7 +710,7 @@ namespace Pelvera.SPListX.Exporting
                                                         // gv holds its value before kh writes the row.
                                                         this.gv = permTask.Result;
                                                     }
-                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), versionFilePath, p_uniqueId, false);
+                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.GetFullUrl(), versionFilePath, p_uniqueId, false);
                                                 }
                                             }
                                         }
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (this.gu)
                                         {
                                             this.it();
-                                            this.kl(string.Concat(t_ItemSPListX.__na125081a0ea7a5c88b26f709(), b.ar.vp(), this.ei, b.ar.afd()), this.dz, 1d, 1d, 0d, 0d);
+                                            this.kl(string.Concat(t_ItemSPListX.GetFullUrl(), b.ar.vp(), this.ei, b.ar.afd()), this.dz, 1d, 1d, 0d, 0d);
                                         }
                                     }
 
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                                             //File name from filter
                                             String fileNameWithListColumnOptions = string.Empty;
                                             String fileExtension;
-                                            fileExtension = Path.GetExtension(t_ItemSPListX.__na125081a0ea7a5c88b26f709());
+                                            fileExtension = Path.GetExtension(t_ItemSPListX.GetFullUrl());
                                             fileNameWithListColumnOptions = jz(t_ItemSPListX, null);
                                             exportedFileName = fileNameWithListColumnOptions + fileExtension;
                                             latestFilePath = Path.Combine(latestExportFolder, exportedFileName);
@@ -817,7 +817,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (this.fz.FileOptions.ExportPhysicalFile && a.t.pb(latestFilePath) && this.fz.FileOptions.FileMaskingOption)
                                         {
                                             String maskedFileName = "";
-                                            String maskedExtension = Path.GetExtension(t_ItemSPListX.__na125081a0ea7a5c88b26f709());
+                                            String maskedExtension = Path.GetExtension(t_ItemSPListX.GetFullUrl());
                                             maskedFileName = cep2nZ(t_ItemSPListX, null, latestFilePath);
                                             exportedFileName = maskedFileName + maskedExtension;
                                             latestFilePath = Path.Combine(latestExportFolder, exportedFileName);
@@ -825,10 +825,10 @@ namespace Pelvera.SPListX.Exporting
                                         // The path given to kh mirrors the one jw builds below. A
                                         // change to a folder or naming rule in one place needs the
                                         // same change in the other.
-                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), latestFilePath, p_uniqueId, true);
+                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.GetFullUrl(), latestFilePath, p_uniqueId, true);
                                         // kj runs only when kh leaves ResultNumber at 1.
                                         if (this.ResultNumber == 1)
-                                            this.kj(t_ItemSPListX.__na125081a0ea7a5c88b26f709(), this.ef, this.df);
+                                            this.kj(t_ItemSPListX.GetFullUrl(), this.ef, this.df);
                                         this.ew += 1;
                                     }
                                     if (this.fz.FileOptions.CreateLatestVersionFolder && !this.fz.FileOptions.VersionFileOption)
@@ -971,7 +971,7 @@ namespace Pelvera.SPListX.Exporting
                         //File name from filter
                         String fileNameWithListColumnOptions = string.Empty;
                         String fileExtension;
-                        fileExtension = Path.GetExtension(p_listItem.__na125081a0ea7a5c88b26f709());
+                        fileExtension = Path.GetExtension(p_listItem.GetFullUrl());
                         fileNameWithListColumnOptions = jz(p_listItem, null);
                         fileName = fileNameWithListColumnOptions + fileExtension;
                         filePath = Path.Combine(p_folderPath, fileName);
@@ -979,7 +979,7 @@ namespace Pelvera.SPListX.Exporting
                    if (a.t.pb(filePath) && this.fz.FileOptions.FileMaskingOption)
                    {
                        String maskedFileName = "";
-                       String maskedExtension = Path.GetExtension(p_listItem.__na125081a0ea7a5c88b26f709());
+                       String maskedExtension = Path.GetExtension(p_listItem.GetFullUrl());
                        maskedFileName = cep2nZ(p_listItem, null, filePath);
                        fileName = maskedFileName + maskedExtension;
                        filePath = Path.Combine(p_folderPath, fileName);

@@ -218,13 +218,13 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 missingFields = rule.SubRules.DisplayName;
                                 hl = bg.bhm() + missingFields + bg.bhj();
-                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.GetFullUrl() + bg.ο();
                             }
                             else
                             {
                                 missingFields += bg.ы() + rule.SubRules.DisplayName;
                                 hl = bg.bhi() + missingFields + bg.bhn();
-                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.GetFullUrl() + bg.ο();
                             }
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), hl);
                         }
@@ -425,13 +425,13 @@ namespace Pelvera.SPListX.Exporting
                                 missingFields = rule.SubRules.DisplayName;
                                 
                                 hl = bg.bhi()  + missingFields + bg.bhj();
-                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.GetFullUrl() + bg.ο();
                             }
                             else
                             {
                                 missingFields += bg.ы() + rule.SubRules.DisplayName; 
                                 hl = bg.bhi() +  missingFields + bg.bhj();
-                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.GetFullUrl() + bg.ο();
                             }
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), hl);
                         }
@@ -616,7 +616,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         // The previous export is used only when exactly one row matches this
                         // list's name. Zero rows or several rows fall back to DateTime.MinValue.
                         if (matchingRows != null && matchingRows.Length == 1)
@@ -675,7 +675,7 @@ namespace Pelvera.SPListX.Exporting
                     string lastValue;
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -743,7 +743,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -790,7 +790,7 @@ namespace Pelvera.SPListX.Exporting
 
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -860,7 +860,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -897,7 +897,7 @@ namespace Pelvera.SPListX.Exporting
                     hasDatePlaceholders = true;
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.__na125081a0ea7a5c88b26f709()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;

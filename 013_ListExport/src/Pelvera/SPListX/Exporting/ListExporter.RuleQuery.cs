@@ -95,7 +95,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else { rulesValid = false; }
 
-                    tempList = listItem.__na125081a0ea7a5c88b26f709();
+                    tempList = listItem.GetFullUrl();
                     listRootFolderPath = folderUrl;
                     // A trailing separator is trimmed so the last path segment is never empty.
                     // When the path holds no separator, LastIndexOf gives -1 and the start index 0
@@ -112,7 +112,7 @@ namespace Pelvera.SPListX.Exporting
 
                     dm = be.ats();
                     dn = be.att();
-                    dp = listItem.__na125081a0ea7a5c88b26f709();
+                    dp = listItem.GetFullUrl();
                     LoggedObjectPath = tempList + be.afq();
                     dq = saveDirectory;
                     eb = listItem.BYp5WZ();
@@ -166,7 +166,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
                                 fileCreationReponse = true;
-                                dp = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                dp = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                 RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.GetContentTypes().GetByInternalNameOrTitle(listItem.__na9ab47c819acd40444456dc7());
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
@@ -208,11 +208,11 @@ namespace Pelvera.SPListX.Exporting
                                         {
                                             if (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                             {
-                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, id, true);
+                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.GetFullUrl(), saveDirectory, id, true);
                                             }
                                         }
 
-                                        lh(listItem.__na125081a0ea7a5c88b26f709(), dw, cw, be.ћ());
+                                        lh(listItem.GetFullUrl(), dw, cw, be.ћ());
                                     }
                                 }
                             }
@@ -247,7 +247,7 @@ namespace Pelvera.SPListX.Exporting
                                             a.aj.lDpGfZ(saveDirectory, folderNameExportItem);
                                             isFileExceptionOccurred = true;
                                             fileCreationReponse = true;
-                                            lh(listItem.__na125081a0ea7a5c88b26f709(), dw, cw, be.ћ());
+                                            lh(listItem.GetFullUrl(), dw, cw, be.ћ());
                                             status = true;
                                         }
                                     }
@@ -331,7 +331,7 @@ namespace Pelvera.SPListX.Exporting
                                                 jn();
                                                 gl = false;
                                                 MB3y8Z = createFolderStructureAction.nw;
-                                                ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                                ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                                 ex = 0;
                                                 G5S1RZ = 0;
                                                 ep = 0;
@@ -347,7 +347,7 @@ namespace Pelvera.SPListX.Exporting
 
                                                 fileCreationReponse = false;
                                                 MB3y8Z = createFolderStructureAction.nw;
-                                                ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                                ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                                 ex = 0;
                                                 G5S1RZ = 0;
                                                 ep = 0;
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     MB3y8Z = createFolderStructureAction.nw;
                                     dt = be.aua();
-                                    ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                    ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                     ex = 0;
                                     G5S1RZ = 0;
                                     ep = 0;
@@ -402,7 +402,7 @@ namespace Pelvera.SPListX.Exporting
                                             exceptionMessage = string.Empty;
                                             dm = be.ats();
                                             dn = be.aud();
-                                            dp = listItem.__na125081a0ea7a5c88b26f709();
+                                            dp = listItem.GetFullUrl();
                                             LoggedObjectPath = tempList + be.afq();
                                             dq = saveDirectory;
                                             eb = listItemHasFolderStructureInformationFlag.BYp5WZ();
@@ -481,7 +481,7 @@ namespace Pelvera.SPListX.Exporting
                                             // while the item-folder block above uses nw. The two
                                             // sets of progress rows are told apart this way.
                                             MB3y8Z = createFolderStructureAction.g1ReX();
-                                            ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                            ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                             ex = 0;
                                             G5S1RZ = 0;
                                             ep = 0;
@@ -492,7 +492,7 @@ namespace Pelvera.SPListX.Exporting
                                             fileCreationReponse = false;
                                             jn();
                                             MB3y8Z = createFolderStructureAction.g1ReX();
-                                            ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                            ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                             ex = 0;
                                             G5S1RZ = 0;
                                             ep = 0;
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
                                     // content checks below still run. dq is restored after CZZm0Z
                                     // so later code sees the full path.
                                     dq = listRootFolder.Substring(0, listRootFolder.LastIndexOf(be.ζ()));
-                                    CZZm0Z(listItem.GetList().__na125081a0ea7a5c88b26f709());
+                                    CZZm0Z(listItem.GetList().GetFullUrl());
                                     dq = listRootFolder;
                                 }
 
@@ -535,7 +535,7 @@ namespace Pelvera.SPListX.Exporting
                                     // -4 marks an item skipped because of gd. es is cleared along
                                     // with it.
                                     ResultNumber = -4;
-                                    ef = be.aug() + listItem.GetList().__na125081a0ea7a5c88b26f709() + be.auh();
+                                    ef = be.aug() + listItem.GetList().GetFullUrl() + be.auh();
                                     es = 0;
                                 }
 
@@ -549,7 +549,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         OOkLy = 0;
                                         dt = be.aii();
-                                        lj(listItem.__na125081a0ea7a5c88b26f709(), dq, 0, 0, 0, 0);
+                                        lj(listItem.GetFullUrl(), dq, 0, 0, 0, 0);
                                     }
                                     else
                                     {
@@ -656,7 +656,7 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = string.Empty;
                                 ec = false;
                                 ga = false;
-                                li(listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, em, en, ep, eo);
+                                li(listItem.GetFullUrl(), saveDirectory, em, en, ep, eo);
                                 em = 0;
                                 en = 0;
                             }
@@ -719,7 +719,7 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = string.Empty;
                                 ec = false;
                                 ga = false;
-                                li(listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, em, en, ep, eo);
+                                li(listItem.GetFullUrl(), saveDirectory, em, en, ep, eo);
                                 em = 0;
                                 en = 0;
                             }

@@ -34,7 +34,7 @@ namespace Pelvera.SPListX.Exporting
                 // otherwise.
                 if (currentList != null)
                 {
-                    stringFieldValue = currentList.__na125081a0ea7a5c88b26f709();
+                    stringFieldValue = currentList.GetFullUrl();
                 }
                 else if (taskMode == b.ar.bam())
                 {
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting
                                     // the last loaded list.
                                     if (remoteObject == null || remoteObjectType == RemoteObjectType.Web)
                                     {
-                                        listName = currentList == null ? string.Empty : currentList.GetRootFolder().__na125081a0ea7a5c88b26f709();
+                                        listName = currentList == null ? string.Empty : currentList.GetRootFolder().GetFullUrl();
                                         url = ResultRemarks == b.ar.aab() ? b.ar.bao() : ResultRemarks;
                                         eo = b.ar.acw();
                                         ResultNumber = -700;
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
                                             if (currentList != null)
                                             {
                                                 CwoPMZ(currentList, ref ColumnSet, true);
-                                                listName = currentList.__na125081a0ea7a5c88b26f709();
+                                                listName = currentList.GetFullUrl();
 
                                                 if (fz.ListRuleSettings.ApplyExportCondition ||
                                                     fz.FolderRuleSettings.ApplyExportCondition ||

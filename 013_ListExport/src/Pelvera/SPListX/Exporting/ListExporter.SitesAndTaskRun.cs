@@ -83,9 +83,9 @@ namespace Pelvera.SPListX.Exporting
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
                                 CwoPMZ(listInfo, ref ColumnSet, true);
-                                ObjectUrl = listInfo.__na125081a0ea7a5c88b26f709();
-                                currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
-                                LoggedObjectPath = listInfo.__na125081a0ea7a5c88b26f709();
+                                ObjectUrl = listInfo.GetFullUrl();
+                                currentUrl = listInfo.GetFullUrl();
+                                LoggedObjectPath = listInfo.GetFullUrl();
                                 listColumns = listInfo.GetListFields();
                                 b.f.jYmgP = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
@@ -147,7 +147,7 @@ namespace Pelvera.SPListX.Exporting
                 lm = true;
                 // re() runs only when no URL is stored yet or the stored one differs from this
                 // site's URL.
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                     re();
                 if (taskMode == bg.atz() || taskMode == bg.aua() || taskMode == bg.aex())
                 {
@@ -165,7 +165,7 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         RemoteSiteModel.SiteList web = (RemoteSiteModel.SiteList)remoteObject;
-                        ObjectUrl = web.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = web.GetFullUrl();
                         kv = bg.ψ();
                         lg = true;
                         XewKZ = 0;
@@ -178,7 +178,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.GetFullUrl();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -203,7 +203,7 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         RemoteSiteModel.LibraryFolder list = (RemoteSiteModel.LibraryFolder)remoteObject;
-                        ObjectUrl = list.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = list.GetFullUrl();
                         kv = bg.ban();
                         lg = true;
                         XewKZ = 0;
@@ -215,7 +215,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.GetFullUrl();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -235,7 +235,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Processing Folder
                         RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
-                        ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folder.GetFullUrl();
                         lg = true;
                         lo = true;
                         // LastIndexOf returns -1 when the separator is absent. Adding one then
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         LoggedObjectPath = ObjectUrl;
-                        kt = currentList.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.GetFullUrl();
                         ku = folderPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -291,7 +291,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Establish Item for Processing
                         RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
-                        ObjectUrl = item.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = item.GetFullUrl();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         itemName = TruncateFileName(itemName);
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         LoggedObjectPath = ObjectUrl;
-                        kt = currentList.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.GetFullUrl();
                         ku = itemPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -393,7 +393,7 @@ namespace Pelvera.SPListX.Exporting
                 rg(currentList);
                 XqWYD();
                 lm = true;
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                     re();
                 if (taskMode != null && taskMode == bg.aex())
                 {
@@ -442,14 +442,14 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         RemoteSiteModel.SiteList web = (RemoteSiteModel.SiteList)remoteObject;
-                        ObjectUrl = web.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = web.GetFullUrl();
                         if (nv(currentList))
                         {
                             sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.GetFullUrl();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -470,7 +470,7 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         RemoteSiteModel.LibraryFolder list = (RemoteSiteModel.LibraryFolder)remoteObject;
-                        ObjectUrl = list.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = list.GetFullUrl();
                         if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
@@ -479,7 +479,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.GetFullUrl();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -498,7 +498,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         lk = bg.afv();
                         RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
-                        ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folder.GetFullUrl();
                         lo = true;
                         string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         folderName = TruncateFileName(folderName);
@@ -512,7 +512,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         LoggedObjectPath = ObjectUrl;
-                        kt = currentList.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.GetFullUrl();
                         ku = folderPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -548,7 +548,7 @@ namespace Pelvera.SPListX.Exporting
                         lk = bg.afv();
                         // Establish Item for Processing
                         RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
-                        ObjectUrl = item.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = item.GetFullUrl();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         itemName = TruncateFileName(itemName);
@@ -562,7 +562,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         LoggedObjectPath = ObjectUrl;
-                        kt = currentList.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.GetFullUrl();
                         ku = itemPath;
                         ResultNumber = 0;
                         ResultRemarks = "";

@@ -51,7 +51,7 @@ namespace Pelvera.SPListX.Exporting
                 er = true;
                 // iw is re-run when TBRI1Z was never set or no longer matches currentList's current
                 // value, so cached state follows the active connection.
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                 {
                     iw();
                 }
@@ -107,7 +107,7 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         var eListManager = (RemoteSiteModel.SiteList)requestObject;
-                        ObjectUrl = eListManager.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = eListManager.GetFullUrl();
 
                         if (lo(currentList))
                         {
@@ -121,7 +121,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            dy = currentList.__na125081a0ea7a5c88b26f709();
+                            dy = currentList.GetFullUrl();
                             dz = "";
                             er = false;
                             ec = b.ar.wi();
@@ -147,7 +147,7 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         var eListViewManager = (RemoteSiteModel.LibraryFolder)requestObject;
-                        ObjectUrl = eListViewManager.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = eListViewManager.GetFullUrl();
 
                         if (lo(currentList))
                         {
@@ -157,7 +157,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            dy = currentList.__na125081a0ea7a5c88b26f709();
+                            dy = currentList.GetFullUrl();
                             dz = "";
                             er = false;
                             ec = b.ar.wi();
@@ -177,7 +177,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ep = b.ar.ahl();
                         var folderListItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)requestObject;
-                        ObjectUrl = folderListItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folderListItem.GetFullUrl();
 
                         et = true;
                         // When the separator is missing, LastIndexOf returns -1 and the +1 makes
@@ -190,7 +190,7 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         LoggedObjectPath = ObjectUrl;
-                        dy = currentList.__na125081a0ea7a5c88b26f709();
+                        dy = currentList.GetFullUrl();
                         dz = rootFolder;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -229,7 +229,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ep = b.ar.ahl();
                         var fileListItem = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)requestObject;
-                        ObjectUrl = fileListItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = fileListItem.GetFullUrl();
 
                         et = true;
                         // As with folders, a path with no separator gives index 0, and the whole
@@ -242,7 +242,7 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         LoggedObjectPath = ObjectUrl;
-                        dy = currentList.__na125081a0ea7a5c88b26f709();
+                        dy = currentList.GetFullUrl();
                         dz = rootFolder;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -829,7 +829,7 @@ namespace Pelvera.SPListX.Exporting
                                         metadataFileTitle = metadataFileTitle.Remove(indexOfExtension);
                                     }
                                 }
-                                oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, fileScope.metadataFileName, ViewId, metadataFileTitle);
+                                oENLoZ(eListManager.GetFullUrl(), MetadataFileWriter.FileName, fileScope.metadataFileName, ViewId, metadataFileTitle);
                                 if (fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);

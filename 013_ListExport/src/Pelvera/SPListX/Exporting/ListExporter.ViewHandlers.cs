@@ -440,7 +440,7 @@ namespace Pelvera.SPListX.Exporting
 				tj = runnerCore;
 				// Unlike the file handler, the list and its manager are taken from the runner
 				// core, not from sourceList.
-				th = sourceList.__na125081a0ea7a5c88b26f709();
+				th = sourceList.GetFullUrl();
 				ti = destinationUrl;
 				_listGuid = sourceList.GetObjectId();
 				parentEntryPath = parentENodePath;

@@ -76,10 +76,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		{
 			bool isUpdated = true;
 			_actionName = ResourceStrings.bkl();
-			_actionSource = sourceFolder.__na125081a0ea7a5c88b26f709();
-			_actionSourceBaseURL = sourceFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-			_actionDestination = targetFolder.__na125081a0ea7a5c88b26f709();
-			_actionDestinationBaseURL = targetFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+			_actionSource = sourceFolder.GetFullUrl();
+			_actionSourceBaseURL = sourceFolder.__nd8854e557838932bfe799d76().GetFullUrl();
+			_actionDestination = targetFolder.GetFullUrl();
+			_actionDestinationBaseURL = targetFolder.__nd8854e557838932bfe799d76().GetFullUrl();
 			_actionSorceItemID = sourceFolder.GetObjectId().ToString();
 			_actionResult = 0;
 			_actionRemarks = "";
@@ -347,8 +347,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								if (associationErrors != null && associationErrors.Count() > 0)
 								{
 									_actionResult = -1;
-									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
-									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
+									_actionSourceBaseURL = _sourceList.GetFullUrl();
+									_actionDestinationBaseURL = _destinationList.GetFullUrl();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
 									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();
@@ -450,8 +450,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								if (associationErrors != null && associationErrors.Count() > 0)
 								{
 									_actionResult = -1;
-									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
-									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
+									_actionSourceBaseURL = _sourceList.GetFullUrl();
+									_actionDestinationBaseURL = _destinationList.GetFullUrl();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
 									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();
@@ -558,8 +558,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								if (associationErrors != null && associationErrors.Count() > 0)
 								{
 									_actionResult = -1;
-									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
-									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
+									_actionSourceBaseURL = _sourceList.GetFullUrl();
+									_actionDestinationBaseURL = _destinationList.GetFullUrl();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
 									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();

@@ -49,7 +49,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         ResultRemarks = "";
                                         cn = s8MOg.p.afh();
-                                        cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                        cl = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                         ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
@@ -65,7 +65,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         {
                                             cn = s8MOg.p.afp();
                                         }
-                                        cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                        cl = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                         ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
@@ -190,7 +190,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         ResultRemarks = "";
                                         cn = s8MOg.p.afh();
-                                        cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                        cl = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                         ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
@@ -206,7 +206,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         }
 
                                         cn = s8MOg.p.afi();
-                                        cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                        cl = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                         ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
@@ -490,7 +490,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 co = System.DateTime.Now;
                 ci = s8MOg.p.afa();
-                ck = listItem.__na125081a0ea7a5c88b26f709();
+                ck = listItem.GetFullUrl();
 
                 if (dv.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
                 {
@@ -632,7 +632,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 co = System.DateTime.Now;
                 ci = s8MOg.p.afa();
-                ck = listItem.__na125081a0ea7a5c88b26f709();
+                ck = listItem.GetFullUrl();
 
                 if (IsRomWSAccessible)
                 {

@@ -28,11 +28,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 InitializeItem(s_list);
                 if (iscurrent) {
                     sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.yvCvqZ;
-                    sSourcePath = s_source.__na125081a0ea7a5c88b26f709();
-                    sFDL = s_source.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    sSourcePath = s_source.GetFullUrl();
+                    sFDL = s_source.__nd8854e557838932bfe799d76().GetFullUrl();
                     sSourceName = s_source.BYp5WZ();
-                    sSLCL = s_out_dest.__na125081a0ea7a5c88b26f709();
-                    sSLFDL = s_out_dest.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    sSLCL = s_out_dest.GetFullUrl();
+                    sSLFDL = s_out_dest.__nd8854e557838932bfe799d76().GetFullUrl();
                     sSLFP = s_out_dest.BYp5WZ();
                     sStatus = 0;
                     sErrorMessage = "";
@@ -55,11 +55,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             s_list.RpBinZ();
                             totalitemscount++;
                             sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.yvCvqZ;
-                            sSourcePath = s_list.__na125081a0ea7a5c88b26f709();
-                            sFDL = s_list.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            sSourcePath = s_list.GetFullUrl();
+                            sFDL = s_list.__nd8854e557838932bfe799d76().GetFullUrl();
                             sSourceName = FindParentItem(s_list);
-                            sSLCL = s_root_dest.__na125081a0ea7a5c88b26f709();
-                            sSLFDL = s_root_dest.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            sSLCL = s_root_dest.GetFullUrl();
+                            sSLFDL = s_root_dest.__nd8854e557838932bfe799d76().GetFullUrl();
                             sStatus = 0;
                             sErrorMessage = "";
                             sDescription = "";
@@ -207,7 +207,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 // finished, even if that copy returned false.
                 if (!is_folder_import_error) {
                     __neb8e40d572004dcfc5f37f2a.__nb572e6d50f507556cf64d7e2.__n7de03e01a18803236d03966f();
-                    AddImportedItems(s_list.__na125081a0ea7a5c88b26f709(), sLogTime, sImportedItemsList);
+                    AddImportedItems(s_list.GetFullUrl(), sLogTime, sImportedItemsList);
                 }
                 if (is_error) {
                     errortraced();
@@ -216,7 +216,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 // error text and version of this item.
                 update_log_header();
                 if (forcesuspendreqqueted) {
-                    ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyYdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwcdZ, s_list.__na125081a0ea7a5c88b26f709(), __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.wt);
+                    ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyYdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwcdZ, s_list.GetFullUrl(), __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.wt);
                 }
                 // sTargetItem is a field that ProceedCopyingItem fills. It is disposed and cleared
                 // here so that the next item never sees this item's target.
@@ -492,7 +492,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     // Single quotes are doubled because a DataTable.Select filter ends a string
                     // literal at a lone quote. A path containing an apostrophe would otherwise
                     // break the filter.
-                    sQuery = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwhbZ + (sSourceList.__na125081a0ea7a5c88b26f709() ?? string.Empty).Replace("'", "''") + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
+                    sQuery = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwhbZ + (sSourceList.GetFullUrl() ?? string.Empty).Replace("'", "''") + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
                     if (sxRefTable != null) {
                         drIPathMatch = sxRefTable.Select(sQuery);
                         // Only the first matching row is used when the reference table holds
@@ -504,8 +504,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         }
                     }
                     if (string.IsNullOrEmpty(sSourceColumnName)) {
-                        sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjbZ + sSourceList.__na125081a0ea7a5c88b26f709() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
-                        ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwmaZ, sSourceList.__na125081a0ea7a5c88b26f709(), sSourceList.GetListTemplateId().ToString());
+                        sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjbZ + sSourceList.GetFullUrl() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
+                        ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwmaZ, sSourceList.GetFullUrl(), sSourceList.GetListTemplateId().ToString());
                     }
                 }
             } catch (Exception e) {
@@ -679,7 +679,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     if (typeof(r61hVZ.__n39ffb7a14bf91d51421f087a).Equals(spitemad.GetType())) {
                         spfile = spitemad as r61hVZ.__n39ffb7a14bf91d51421f087a;
                         item_Name = spfile.RpBinZ();
-                        item_Path = spfile.__na125081a0ea7a5c88b26f709();
+                        item_Path = spfile.GetFullUrl();
                         sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwxbZ;
                         sVersion = spfile.GetObjectVersion().ToString();
                         sIsMajorVersion = spfile.GetObjectVersion().Minor == 0;
@@ -703,7 +703,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     } else if (typeof(r61hVZ.__n756cad307ad31af100b55407).Equals(spitemad.GetType())) {
                         spversion_f = spitemad as r61hVZ.__n756cad307ad31af100b55407;
                         item_Name = spversion_f.zer9I().RpBinZ();
-                        item_Path = spversion_f.zer9I().__na125081a0ea7a5c88b26f709();
+                        item_Path = spversion_f.zer9I().GetFullUrl();
                         sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ + spversion_f.GetObjectId().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxabZ;
                         sVersion = spversion_f.GetObjectId().ToString();
                         // A version counts as major when its minor part is 0. For example, 3.0 is
@@ -793,7 +793,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 spfilead = sTargetList.r0cFN(s_designated_path, nonascii_char_path);
                 if (sTargetList.__n7fdda53cd8d6e63ad811fd09()) {
-                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.GetWeb().GetObjectUrl(), spfilead.__na125081a0ea7a5c88b26f709());
+                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.GetWeb().GetObjectUrl(), spfilead.GetFullUrl());
                     if (!string.IsNullOrEmpty(ssite_url)) {
                         // The site URL plus one character is cut off to make the folder relative.
                         // Example: with a 20-character site URL, the relative part starts at index
