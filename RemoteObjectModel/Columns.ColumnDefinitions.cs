@@ -4,10 +4,10 @@
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A column of a remote list as the exporter's filters read it.</summary>
-    public class ColumnDefinition : __nd840af5e531319a76129f339
+    public class ColumnDefinition : RemoteListField
     {
         public ColumnDefinition(SPField field) : base(field)
         {
@@ -37,20 +37,20 @@ namespace __n9571a7e38acef1757c493517
         public System.Xml.XmlNode GetColumnNode() { return Field.FieldNode; }
 
         /// <summary>True for a column the list hides from its forms.</summary>
-        public bool __n0d854899206c6f0fc274e1f1() { return Field.Hidden; }
+        public bool IsColumnHidden() { return Field.Hidden; }
         /// <summary>True for a column of the list's base type (not added by a user).</summary>
-        public bool __n9b0c9453e3f0e04cee73e708() { return Field.FromBaseType; }
+        public bool IsFromBaseType() { return Field.FromBaseType; }
     }
 
     /// <summary>The column definitions of a list.</summary>
-    public class __n456d25e4a4fa10c95adecd8b : List<ColumnDefinition>
+    public class ColumnDefinitions : List<ColumnDefinition>
     {
-        public __n456d25e4a4fa10c95adecd8b()
+        public ColumnDefinitions()
         {
         }
 
         /// <summary>The columns as the non-generic collection 013's engine walks them in.</summary>
-        public static explicit operator System.Collections.CollectionBase(__n456d25e4a4fa10c95adecd8b columns)
+        public static explicit operator System.Collections.CollectionBase(ColumnDefinitions columns)
         {
             return new ColumnItems(columns);
         }
@@ -63,7 +63,7 @@ namespace __n9571a7e38acef1757c493517
             }
         }
 
-        public __n456d25e4a4fa10c95adecd8b(SPFieldCollection fields)
+        public ColumnDefinitions(SPFieldCollection fields)
         {
             foreach (SPField field in fields)
             {
@@ -72,7 +72,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>This list's column with the internal name of the given one; the given column where the list has none.</summary>
-        public ColumnDefinition FohdxZ(ColumnDefinition column)
+        public ColumnDefinition GetMatchingColumn(ColumnDefinition column)
         {
             foreach (ColumnDefinition own in this)
             {
@@ -82,7 +82,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>The column with this internal name, else the one with this title; null when none.</summary>
-        public ColumnDefinition __ne4c57ab5376b93f4b1464415(string name)
+        public ColumnDefinition GetByInternalNameOrTitle(string name)
         {
             foreach (ColumnDefinition column in this)
             {
@@ -100,7 +100,7 @@ namespace __n9571a7e38acef1757c493517
     public class ExportContext
     {
         private readonly SPList _list;
-        private __n456d25e4a4fa10c95adecd8b _columns;
+        private ColumnDefinitions _columns;
 
         public ExportContext(SPList list)
         {
@@ -114,9 +114,9 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>The list's columns, read once from the server.</summary>
-        public __n456d25e4a4fa10c95adecd8b __nec6e1c77fb34b500939e1aa0()
+        public ColumnDefinitions GetListFields()
         {
-            if (_columns == null) _columns = new __n456d25e4a4fa10c95adecd8b(_list.Fields);
+            if (_columns == null) _columns = new ColumnDefinitions(_list.Fields);
             return _columns;
         }
 
@@ -167,7 +167,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>Resolves a user's name in the form asked for, through the node's web.</summary>
-        public string __nbfa4b85de1e7b8aef1963cc1(string user, Pelvera.SharePoint.Remoting.RequestManagement.UserNameQueryType queryType)
+        public string ResolveUserName(string user, Pelvera.SharePoint.Remoting.RequestManagement.UserNameQueryType queryType)
         {
             return _web.QueryUserName(user, queryType);
         }

@@ -1,23 +1,23 @@
 // The remote list and field under two more names that the other version's importer (part 010: App.Importing's
 // MappingSet) reads them by, missing from the first commit: whether a field must hold a value, and the internal name
 // of a list's field found by its name.
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
-    public partial class __n91f896a55e0fb7e0201555a4
+    public partial class SiteList
     {
         /// <summary>The internal name of the list's field of that (display or internal) name; the name itself when the
         /// list has no such field.</summary>
-        public string __nf5bb058c85b013f27350c177(string name)
+        public string GetFieldInternalName(string name)
         {
-            __nd840af5e531319a76129f339 field = __nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(name);
+            RemoteListField field = GetListFields().GetByInternalNameOrTitle(name);
             return field != null ? field.GetInternalName() : name;
         }
     }
 
-    public partial class __nd840af5e531319a76129f339
+    public partial class RemoteListField
     {
         /// <summary>True when the field must hold a value (023's updater reads it as isRequired).</summary>
-        public bool __nebf296fcac8fda7c76028b0c()
+        public bool IsValueRequired()
         {
             return IsRequired();
         }

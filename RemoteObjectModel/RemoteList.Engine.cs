@@ -36,9 +36,9 @@ namespace Pelvera.DocKIT.AllList.Updating
     }
 }
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
-    public partial class __nd840af5e531319a76129f339
+    public partial class RemoteListField
     {
         public string GetTitle()
         {

@@ -1,12 +1,12 @@
 // The remote list and its fields under the names the other version's importer (part 010: App.Importing's MappingSet
 // and the DocumentExporter halves) reads them by, where 032's list and field hold the value. Missing from the first
 // commit.
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
-    public partial class __n91f896a55e0fb7e0201555a4
+    public partial class SiteList
     {
         /// <summary>The list's URL, as the importer's activity entries name the library.</summary>
-        public string __na125081a0ea7a5c88b26f709()
+        public string GetFullUrl()
         {
             return _list.AbsoluteUrl;
         }
@@ -18,7 +18,7 @@ namespace __n9571a7e38acef1757c493517
         }
     }
 
-    public partial class __nd840af5e531319a76129f339
+    public partial class RemoteListField
     {
         public string GetDisplayName()
         {

@@ -8,15 +8,15 @@ using System.Collections.Generic;
 using System.Collections.Specialized;
 using Pelvera.SharePoint.Remoting;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A SharePoint list as the engines see it.</summary>
-    public partial class __n91f896a55e0fb7e0201555a4 : IDisposable
+    public partial class SiteList : IDisposable
     {
         private SPList _list;
         private RemoteFieldCollection _fields;
 
-        public __n91f896a55e0fb7e0201555a4(SPList list)
+        public SiteList(SPList list)
         {
             _list = list;
         }
@@ -90,7 +90,7 @@ namespace __n9571a7e38acef1757c493517
         public string ListPath => (_list.ServerRelativeUrl ?? string.Empty).TrimStart('/');
 
         /// <summary>The list's fields, read once from the server.</summary>
-        public RemoteFieldCollection __nec6e1c77fb34b500939e1aa0()
+        public RemoteFieldCollection GetListFields()
         {
             if (_fields == null && _list != null && _list.Fields != null)
             {
@@ -111,15 +111,15 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>The fields of a remote list.</summary>
-    public class RemoteFieldCollection : IEnumerable<__nd840af5e531319a76129f339>
+    public class RemoteFieldCollection : IEnumerable<RemoteListField>
     {
-        private readonly List<__nd840af5e531319a76129f339> _fields = new List<__nd840af5e531319a76129f339>();
+        private readonly List<RemoteListField> _fields = new List<RemoteListField>();
 
         public RemoteFieldCollection(SPFieldCollection fields)
         {
             foreach (SPField field in fields)
             {
-                _fields.Add(new __nd840af5e531319a76129f339(field));
+                _fields.Add(new RemoteListField(field));
             }
         }
 
@@ -129,16 +129,16 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>The field with this internal name, else the one with this title; null when none.</summary>
-        public __nd840af5e531319a76129f339 __ne4c57ab5376b93f4b1464415(string name)
+        public RemoteListField GetByInternalNameOrTitle(string name)
         {
-            foreach (__nd840af5e531319a76129f339 field in _fields)
+            foreach (RemoteListField field in _fields)
             {
                 if (string.Equals(field.GetInternalName(), name, StringComparison.Ordinal))
                 {
                     return field;
                 }
             }
-            foreach (__nd840af5e531319a76129f339 field in _fields)
+            foreach (RemoteListField field in _fields)
             {
                 if (string.Equals(field.GetDisplayName(), name, StringComparison.OrdinalIgnoreCase))
                 {
@@ -148,7 +148,7 @@ namespace __n9571a7e38acef1757c493517
             return null;
         }
 
-        public IEnumerator<__nd840af5e531319a76129f339> GetEnumerator()
+        public IEnumerator<RemoteListField> GetEnumerator()
         {
             return _fields.GetEnumerator();
         }
@@ -160,11 +160,11 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>A field (column) of a remote list.</summary>
-    public partial class __nd840af5e531319a76129f339
+    public partial class RemoteListField
     {
         private readonly SPField _field;
 
-        public __nd840af5e531319a76129f339(SPField field)
+        public RemoteListField(SPField field)
         {
             _field = field;
         }
@@ -187,26 +187,26 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>Field type name (Text, Choice, MultiChoice, Lookup, …).</summary>
-        public string __nb0abfb095c5eae6afe17cf63()
+        public string GetFieldTypeName()
         {
             return _field.Type;
         }
 
         /// <summary>The choice values of a choice field.</summary>
-        public StringCollection __nc7f9c0771b0438e0da885fae()
+        public StringCollection GetChoices()
         {
             return _field.Choices ?? new StringCollection();
         }
 
         /// <summary>True for a lookup field, whose values depend on another list.</summary>
-        public bool __n2be1950d2dd4266c5f2a8466()
+        public bool IsLookup()
         {
             string type = _field.Type ?? string.Empty;
             return type.Equals("Lookup", StringComparison.OrdinalIgnoreCase) || type.Equals("LookupMulti", StringComparison.OrdinalIgnoreCase);
         }
 
         /// <summary>For a dependent lookup field: the internal name of the lookup field it belongs to.</summary>
-        public string __n33dd9be01c7f2c7e64f0c2fe()
+        public string GetFieldRef()
         {
             return _field.FieldRef;
         }

@@ -7,7 +7,7 @@ using System.Collections.Generic;
 using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.Taxonomy;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class ResolverSession
     {
@@ -33,7 +33,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>The term at the path (its labels from the top of the term set down), or null when a level is missing.</summary>
-        public TermServiceClient.TermRecord SM2ZYZ(string termPath)
+        public TermServiceClient.TermRecord GetTermAtPath(string termPath)
         {
             if (termSet == null)
             {
@@ -55,7 +55,7 @@ namespace __n9571a7e38acef1757c493517
 
         /// <summary>Creates the levels of the path below the term parentId (the term set itself for an empty id) and
         /// returns the last one created.</summary>
-        public TermServiceClient.TermRecord __n6ab846e0b7b8c96c90bff851(string parentId, string remainingPath)
+        public TermServiceClient.TermRecord CreateMissingTerms(string parentId, string remainingPath)
         {
             Guid parentGuid = new Guid(parentId);
             TermSetItem parent = parentGuid == Guid.Empty ? (TermSetItem)termSet : termSet.GetTerm(parentGuid);
@@ -71,14 +71,14 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>True for a lookup session, which resolves a lookup column's values itself.</summary>
-        public bool __n2be1950d2dd4266c5f2a8466()
+        public bool IsLookup()
         {
             return lookupList != null;
         }
 
         /// <summary>Sets itemId to the id of the first lookup item whose lookup field equals value; returns the error
         /// text, empty when the query ran (itemId stays as it was when nothing matches).</summary>
-        public string __nd4c2f137635db0e967dbe7bf(string value, ref string itemId)
+        public string FindLookupItemId(string value, ref string itemId)
         {
             try
             {
@@ -135,13 +135,13 @@ namespace __n9571a7e38acef1757c493517
                 }
 
                 /// <summary>The term's label.</summary>
-                public string GBuv3
+                public string RecordLabel
                 {
                     get { return label; }
                 }
 
                 /// <summary>The term's id.</summary>
-                public string __na5a7f92bde307a501b3db89f
+                public string RecordId
                 {
                     get { return id; }
                 }

@@ -70,7 +70,7 @@ Public Class ImportConnectionDialogsTests
     Private Sub RunBehindConnection(ByVal form As Form, ByVal runnerName As String, ByVal processName As String)
         Dim runner As WizardViews.BackgroundTask = CType(form.GetType().GetProperty(runnerName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), WizardViews.BackgroundTask)
         Dim context As New ConnectionTypes.SiteContext(SiteUrl, _credentials)
-        runner.__n8ac99317c1eaf9a81127e756(form, processName, New Object() {context})
+        runner.RunProcess(form, processName, New Object() {context})
     End Sub
 
     ''' <summary>032's connection once its request-parity check has let it through: its plain constructor, the
@@ -149,12 +149,12 @@ Public Class ImportConnectionDialogsTests
 
         Using dialog As New Dialogs.FileBrowserForm()
             dialog.SetWizardContext(New SourceModels.WizardContext(task))
-            dialog.SetDataService(__ncc4788e0565f8959b622c539.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
+            dialog.SetDataService(DataConnections.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
             dialog.Show()
             ' The tree's own connection (Shown) is refused; it is connected and its root expanded as LoadRemoteTree does.
             dialog.RemoteTree.SetConnection(manager)
             dialog.RemoteTree.SetRootUrl(SiteUrl)
-            dialog.RemoteTree.JCBgP()
+            dialog.RemoteTree.LoadTree()
             WaitFor(Function() dialog.RemoteTree.Nodes.Count > 0)
             dialog.RemoteTree.Nodes(0).Expand()
             WaitFor(Function() dialog.RemoteTree.Nodes(0).Nodes.Cast(Of TreeNode)().Any(Function(node) node.Text = "Shared Documents"))
@@ -195,7 +195,7 @@ Public Class ImportConnectionDialogsTests
 
         Using dialog As New Dialogs.FileBrowserForm()
             dialog.SetWizardContext(New SourceModels.WizardContext(task))
-            dialog.SetDataService(__ncc4788e0565f8959b622c539.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
+            dialog.SetDataService(DataConnections.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
             dialog.Show()
             dialog.LocationTextBox.Text = source
             dialog.BrowseLocationButton.PerformClick()

@@ -59,10 +59,10 @@ Friend Class UninstallCleanupView
 
     Public Overrides Sub Save()
         Try
-            CleanupTaskInfo.J9m6TZ = Me.ScheduleTaskOption.Checked
-            CleanupTaskInfo.ap = Me.WorkerFilesOption.Checked
-            CleanupTaskInfo.ao = Me.StoredProfileOption.Checked
-            CleanupTaskInfo.aq = Me.UninstallOption.Checked
+            CleanupTaskInfo.CleanupScheduledTasks = Me.ScheduleTaskOption.Checked
+            CleanupTaskInfo.CleanupWorkerFiles = Me.WorkerFilesOption.Checked
+            CleanupTaskInfo.CleanupStoredProfiles = Me.StoredProfileOption.Checked
+            CleanupTaskInfo.UninstallProduct = Me.UninstallOption.Checked
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.Ό(), StringTable.Ύ(), ex.Message)
         Finally

@@ -350,13 +350,13 @@ Partial Public Class ActivityLogViewerForm
 
                     'Load the SilentMode setting between different runs of the program.
                     If UnlockCheckBox.Enabled = True Then
-                        UnlockCheckBox.Checked = session.WZZEx()
+                        UnlockCheckBox.Checked = session.GetSilentMode()
                     End If
                 Catch ex As Exception
                     Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.Ў(), Resources2.afa(), ex.Message)
                 Finally
                     If Not session Is Nothing Then
-                        session.GUYpNZ().Dispose()
+                        session.SessionConnection().Dispose()
                         session = Nothing
                     End If
                 End Try
@@ -395,16 +395,16 @@ Partial Public Class ActivityLogViewerForm
             session = New AppSession
             'Remember the SilentMode state between different runs.
             If UnlockCheckBox.Enabled = True Then
-                session.__n3fcb1812c51c0027b475cedc(UnlockCheckBox.Checked)
+                session.SetSilentMode(UnlockCheckBox.Checked)
             Else
-                session.__n3fcb1812c51c0027b475cedc(True)
+                session.SetSilentMode(True)
             End If
-            session.__nae8954d00b42c4f72eb3491d()
+            session.Persist()
         Catch ex As Exception
             Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.Ў(), Resources2.afa(), ex.Message)
         Finally
             If Not session Is Nothing Then
-                session.GUYpNZ().Dispose()
+                session.SessionConnection().Dispose()
                 session = Nothing
             End If
         End Try
@@ -449,7 +449,7 @@ Partial Public Class ActivityLogViewerForm
             fromDate = Date.Today.AddDays(daysToShow * -1)
 
             session = New AppSession
-            table = session.Mr5LDZ()
+            table = session.ReadImportHistory()
             rows = table.Select(Resources2.alo() + Pelvera.Windows.Application.Text.StringFormat.Quotes(FormatDate(fromDate)), Resources2.agw())
 
             count = rows.Length
@@ -478,7 +478,7 @@ Partial Public Class ActivityLogViewerForm
                 gridRow.CreateCells(LogGrid, taskNameValue, taskTypeValue, startedAt, finishedAt, IIf(elapsed.Days = 0, String.Format(Resources2.ahc(), elapsed.Hours, elapsed.Minutes, elapsed.Seconds), String.Format(Resources2.ahd(), elapsed.Days, elapsed.Hours, elapsed.Minutes, elapsed.Seconds)), statusText, logRow("SilentMode"))
                 ' Every row gets a Tag. UpdateRowDetails turns it into ActivityLogPath and fails
                 ' on a row without one.
-                gridRow.Tag = System.IO.Path.Combine(AppSession.__n9115f93dbfa2218ae505377e(), logRow(Resources2.ags()).ToString)
+                gridRow.Tag = System.IO.Path.Combine(AppSession.GetActivityLogFolder(), logRow(Resources2.ags()).ToString)
 
                 processedLogCount += 1
                 statusUpdater.OnProcessStatusUpdate(Resources2.agv(), CInt((processedLogCount / totalLogCount) * 100))
@@ -497,7 +497,7 @@ Partial Public Class ActivityLogViewerForm
         Finally
             ' The session and table are released even when loading fails.
             If Not session Is Nothing Then
-                session.GUYpNZ().Dispose()
+                session.SessionConnection().Dispose()
                 session = Nothing
             End If
             If Not table Is Nothing Then
@@ -529,7 +529,7 @@ Partial Public Class ActivityLogViewerForm
             fromDate = Date.Today.AddDays(daysToShow * -1)
 
             session = New AppSession
-            table = session.Mr5LDZ()
+            table = session.ReadImportHistory()
             filter = Resources2.all() + Pelvera.Windows.Application.Text.StringFormat.Quotes(FormatDate(fromDate))
             rows = table.Select(filter, Resources2.agw())
 
@@ -545,8 +545,8 @@ Partial Public Class ActivityLogViewerForm
 
                 ' The second call runs only when the first returns True for the entry's log path;
                 ' other entries remain.
-                If AppSession.__n4b99718d62842849ef262dba(System.IO.Path.Combine(AppSession.__n9115f93dbfa2218ae505377e(), CStr(logRow(Resources2.ags()))), False) Then
-                    AppSession.__nb832d44a7fb1dd0b07d8c728(taskNameValue, startedAt, table, logRow)
+                If AppSession.DeleteActivityLog(System.IO.Path.Combine(AppSession.GetActivityLogFolder(), CStr(logRow(Resources2.ags()))), False) Then
+                    AppSession.RemoveHistoryEntry(taskNameValue, startedAt, table, logRow)
                 End If
 
                 processed += 1
@@ -572,7 +572,7 @@ Partial Public Class ActivityLogViewerForm
                 table = Nothing
             End If
             If Not session Is Nothing Then
-                session.GUYpNZ().Dispose()
+                session.SessionConnection().Dispose()
                 session = Nothing
             End If
             _isDataLoaded = True
@@ -659,18 +659,18 @@ Partial Public Class ActivityLogViewerForm
         LogGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         LogGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
 
-        GridUpdateHelper.__n7a91232eaadbc23fdccf0215(LogGrid)
+        GridUpdateHelper.FitGridColumns(LogGrid)
     End Sub
 
     Private Sub UpdateStatus()
         ' Invoke waits until the update finishes on the UI thread, and the Return keeps the update
         ' from running twice.
         If (Me.InvokeRequired = True) Then
-            Me.Invoke(New InvokeCallback(AddressOf DZK9n))
+            Me.Invoke(New InvokeCallback(AddressOf UpdateCommandsAndCount))
             Return
         End If
 
-        DZK9n()
+        UpdateCommandsAndCount()
     End Sub
 
     Private Function ValidateDays() As Boolean

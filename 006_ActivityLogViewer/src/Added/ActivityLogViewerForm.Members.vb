@@ -15,34 +15,34 @@ Namespace Core
         End Function
 
         ''' <summary>The stored SilentMode setting (True when none is stored).</summary>
-        Public Function WZZEx() As Boolean
+        Public Function GetSilentMode() As Boolean
             Dim text As String = If(File.Exists(SilentModeFile()), File.ReadAllText(SilentModeFile()).Trim(), "")
             If Not Boolean.TryParse(text, _silentMode) Then _silentMode = True
             Return _silentMode
         End Function
 
-        ''' <summary>Sets the SilentMode setting; __nae8954d00b42c4f72eb3491d stores it.</summary>
-        Public Sub __n3fcb1812c51c0027b475cedc(ByVal silentMode As Boolean)
+        ''' <summary>Sets the SilentMode setting; Persist stores it.</summary>
+        Public Sub SetSilentMode(ByVal silentMode As Boolean)
             _silentMode = silentMode
         End Sub
 
-        Public Sub __nae8954d00b42c4f72eb3491d()
+        Public Sub Persist()
             Directory.CreateDirectory(GetAppDataFolder())
             File.WriteAllText(SilentModeFile(), _silentMode.ToString())
         End Sub
 
         ''' <summary>The session's connection (GetConnection).</summary>
-        Public Function GUYpNZ() As IDisposable
+        Public Function SessionConnection() As IDisposable
             Return GetConnection()
         End Function
 
         ''' <summary>The import history (GetImportHistory).</summary>
-        Public Function Mr5LDZ() As DataTable
+        Public Function ReadImportHistory() As DataTable
             Return GetImportHistory()
         End Function
 
         ''' <summary>The folder that holds the runs' activity logs (GetTaskDataFolder).</summary>
-        Public Shared Function __n9115f93dbfa2218ae505377e() As String
+        Public Shared Function GetActivityLogFolder() As String
             Return GetTaskDataFolder()
         End Function
 
@@ -50,7 +50,7 @@ Namespace Core
         ''' Removes a run's activity log (a file or a folder). True when it is gone afterwards; a failure
         ''' returns False, or is thrown when throwOnError is True.
         ''' </summary>
-        Public Shared Function __n4b99718d62842849ef262dba(ByVal logPath As String, ByVal throwOnError As Boolean) As Boolean
+        Public Shared Function DeleteActivityLog(ByVal logPath As String, ByVal throwOnError As Boolean) As Boolean
             Try
                 If Directory.Exists(logPath) Then Directory.Delete(logPath, True)
                 If File.Exists(logPath) Then File.Delete(logPath)
@@ -62,7 +62,7 @@ Namespace Core
         End Function
 
         ''' <summary>Removes the run's entry from the import history and writes the history back.</summary>
-        Public Shared Sub __nb832d44a7fb1dd0b07d8c728(ByVal taskName As String, ByVal startedAt As Date, ByVal table As DataTable, ByVal row As DataRow)
+        Public Shared Sub RemoveHistoryEntry(ByVal taskName As String, ByVal startedAt As Date, ByVal table As DataTable, ByVal row As DataRow)
             row.Delete()
             table.AcceptChanges()
             If table.DataSet IsNot Nothing Then
@@ -91,7 +91,7 @@ Namespace Core
             DocumentTools.DataGridHelper.AppendRow(grid, New Object() {text})
         End Sub
 
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As DataGridView)
+        Public Shared Sub FitGridColumns(ByVal grid As DataGridView)
             DocumentTools.DataGridHelper.EnsureMinimumColumnWidth(grid)
         End Sub
 
@@ -144,15 +144,15 @@ Namespace ActivityLogViewer
             Dim session As New AppSession
             Dim table As DataTable = Nothing
             Try
-                table = session.Mr5LDZ()
+                table = session.ReadImportHistory()
                 For Each gridRow As DataGridViewRow In gridRows
                     If gridRow.Tag Is Nothing Then Continue For
                     Dim taskNameValue As String = CStr(gridRow.Cells("TaskNameColumn").Value)
                     Dim startedAt As Date = CDate(gridRow.Cells("StartTimeColumn").Value)
-                    If AppSession.__n4b99718d62842849ef262dba(gridRow.Tag.ToString(), False) Then
+                    If AppSession.DeleteActivityLog(gridRow.Tag.ToString(), False) Then
                         For Each logRow As DataRow In table.Select()
                             If CStr(logRow(Resources2.alm())) = taskNameValue AndAlso CDate(logRow(Resources2.agx())) = startedAt Then
-                                AppSession.__nb832d44a7fb1dd0b07d8c728(taskNameValue, startedAt, table, logRow)
+                                AppSession.RemoveHistoryEntry(taskNameValue, startedAt, table, logRow)
                             End If
                         Next
                         If LogGrid.InvokeRequired Then
@@ -166,13 +166,13 @@ Namespace ActivityLogViewer
             Catch ex As Exception
                 Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ActivityLogViewerForm", Resources2.aap(), ex.Message)
             Finally
-                session.GUYpNZ().Dispose()
+                session.SessionConnection().Dispose()
                 If table IsNot Nothing Then table.Dispose()
             End Try
         End Sub
 
         ''' <summary>Enables the commands for the rows listed and selected, and shows the count in the status line.</summary>
-        Private Sub DZK9n()
+        Private Sub UpdateCommandsAndCount()
             Dim hasRows As Boolean = LogGrid.Rows.Count > 0 AndAlso LogGrid.Rows(0).Tag IsNot Nothing
             Dim hasSelection As Boolean = hasRows AndAlso LogGrid.SelectedRows.Count > 0
             SearchButton.Enabled = DaysTextBox.Text.Trim() <> ""

@@ -312,7 +312,7 @@ Namespace Forms
         ''' </summary>
         Private Shared Function FormatByteSize(ByVal myStorageSpace As String) As String
             Dim myMetric As Double = 0.0
-            Dim myMS As String = String.Empty
+            Dim sizeText As String = String.Empty
             Dim convertValue As String = String.Empty
             If (Double.TryParse(myStorageSpace, myMetric)) Then
 
@@ -334,8 +334,8 @@ Namespace Forms
             End If
             ' Math.Round rounds half to even by default, and ToString uses the current culture's
             ' decimal separator.
-            myMS = [String].Concat(Math.Round(myMetric, 1).ToString(), StringTable.ByteSizeSeparator(), convertValue)
-            Return myMS
+            sizeText = [String].Concat(Math.Round(myMetric, 1).ToString(), StringTable.ByteSizeSeparator(), convertValue)
+            Return sizeText
 
         End Function
 
@@ -398,20 +398,20 @@ Namespace Forms
 
         Private Sub OpenProxySettings(ByVal sender As Object, ByVal e As EventArgs)
 
-            Dim oHPS As ProxySettingsDialog = New ProxySettingsDialog()
+            Dim proxyDialog As ProxySettingsDialog = New ProxySettingsDialog()
 
             ' The default dialog is used when the proxy file is missing or reads as Nothing.
             If (File.Exists(AppEnvironment.ApplicationResourcesPath() & StringTable.ProxySettingsFileName())) Then
                 Dim proxySettings As HttpProxySettings = New HttpProxySettings()
                 proxySettings = XmlFileReader(Of HttpProxySettings).Read(AppEnvironment.ApplicationResourcesPath() & StringTable.ProxySettingsFileName())
                 If Not proxySettings Is Nothing Then
-                    oHPS.Dispose()
-                    oHPS = New ProxySettingsDialog(proxySettings)
+                    proxyDialog.Dispose()
+                    proxyDialog = New ProxySettingsDialog(proxySettings)
                 End If
             End If
 
-            oHPS.ShowDialog(Me)
-            oHPS.Dispose()
+            proxyDialog.ShowDialog(Me)
+            proxyDialog.Dispose()
 
         End Sub
 

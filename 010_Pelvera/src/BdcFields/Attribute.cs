@@ -54,9 +54,9 @@ namespace BdcFields {
                     // The library-wide append setting overrides the per-column attribute. The
                     // attribute is read only when neither forced mode applies. An unparsable value
                     // means no appending.
-                    if (context.dew == LibraryInfo.FillInFieldAppendType.JustAddNewValues) {
+                    if (context.FillInAppendType == LibraryInfo.FillInFieldAppendType.JustAddNewValues) {
                         appendsNewValues = false;
-                    } else if (context.dew == LibraryInfo.FillInFieldAppendType.AlwaysAddNewValues) {
+                    } else if (context.FillInAppendType == LibraryInfo.FillInFieldAppendType.AlwaysAddNewValues) {
                         appendsNewValues = true;
                     } else if (element.HasAttribute(ResourceStrings.boi())) {
                         if (!bool.TryParse(element.Attributes[ResourceStrings.boi()].Value, out appendsNewValues)) {
@@ -84,7 +84,7 @@ namespace BdcFields {
                         // A placeholder field name is replaced with the library-level name from
                         // the context.
                         if (String.Equals(fieldName, ResourceStrings.boo(), StringComparison.InvariantCultureIgnoreCase)) {
-                            fieldName = context.deo;
+                            fieldName = context.ListId;
                         }
                         if (attributeElement.HasAttribute(ResourceStrings.bop())) {
                             fieldTypeName = attributeElement.Attributes[ResourceStrings.bop()].Value;
@@ -111,7 +111,7 @@ namespace BdcFields {
                     SourceDefinition sourceDefinition = null;
                     try {
                         if (context != null && context.Site != null) {
-                            sourceDefinition = context.Site.czk;
+                            sourceDefinition = context.Site.SiteInfo;
                         }
 
                         if (element.HasAttribute(ResourceStrings.bos())) {
@@ -136,7 +136,7 @@ namespace BdcFields {
 
                                 // The source definition value 12 picks the plain colon-list
                                 // format; any other value uses the length-prefixed packed format.
-                                if (sourceDefinition.jgp27 == 12) {
+                                if (sourceDefinition.VersionMajor == 12) {
                                     MoveCharactorGeter(mmsMoveCharnsSrc, mmsMoveCharntChange);
                                 } else {
                                     CharactorMoveGeter(mmsMoveCharnsSrc, mmsMoveCharntChange);
@@ -179,9 +179,9 @@ namespace BdcFields {
                     }
                     // As with fill-in values, the library-wide append mode overrides the per-field
                     // setting.
-                    if (context.dew == LibraryInfo.FillInFieldAppendType.JustAddNewValues) {
+                    if (context.FillInAppendType == LibraryInfo.FillInFieldAppendType.JustAddNewValues) {
                         allowsAppend = false;
-                    } else if (context.dew == LibraryInfo.FillInFieldAppendType.AlwaysAddNewValues) {
+                    } else if (context.FillInAppendType == LibraryInfo.FillInFieldAppendType.AlwaysAddNewValues) {
                         allowsAppend = true;
                     }
 
@@ -684,7 +684,7 @@ namespace BdcFields {
                 RetValue = OldValue.Trim();
                 try {
                     if (!(RetValue.StartsWith(ResourceStrings.bnw(), StringComparison.InvariantCultureIgnoreCase))) {
-                        RetValue = ResourceStrings.bnx() + ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(OldValue.Trim()) + ResourceStrings.bny();
+                        RetValue = ResourceStrings.bnx() + ListValueSplitter.CsvFormatter.Quotes(OldValue.Trim()) + ResourceStrings.bny();
                     }
                 } catch (Exception ex) {
                     LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bnz(), OldValue, ex.Message);
@@ -709,7 +709,7 @@ namespace BdcFields {
                         if (!lastSegment.EndsWith(ResourceStrings.Ρ()) && lastSegment.LastIndexOf(ResourceStrings.Ρ()) > -1) {
                             lastSegment = lastSegment.Substring(lastSegment.LastIndexOf(ResourceStrings.Ρ()) + 1);
                         }
-                        RetValue = ResourceStrings.bnt() + ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(value.Trim()) + ResourceStrings.bnu() + lastSegment + ResourceStrings.bns();
+                        RetValue = ResourceStrings.bnt() + ListValueSplitter.CsvFormatter.Quotes(value.Trim()) + ResourceStrings.bnu() + lastSegment + ResourceStrings.bns();
                     }
                 } catch (Exception ex) {
                     LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bnv(), value, ex.Message);
@@ -788,7 +788,7 @@ namespace BdcFields {
 
             try {
                 if (value != null && value.Trim() != string.Empty) {
-                    if (Context.Eqk0U != null && Context.Eqk0U.dbn) {
+                    if (Context.SiteColumnMapper != null && Context.SiteColumnMapper.dbn) {
 
                         if (TrySplitQualifiedName(value, out InstanceId, out valueName)) {
                             // A cache hit skips the remote query entirely and only logs.
@@ -799,14 +799,14 @@ namespace BdcFields {
                                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bne(), ResourceStrings.bnf(), value);
                             } else {
                                 // Make a Call to Query the List
-                                MMSQuery = Context.Eqk0U.qLDL2Z(Context.Site.czh, Context.deo, Name, InstanceId, valueName, out RetValue);
+                                MMSQuery = Context.SiteColumnMapper.GetPropertyID(Context.Site.SiteUrl, Context.ListId, Name, InstanceId, valueName, out RetValue);
 
                                 // A result is accepted and cached only when all three parts are
                                 // present; otherwise RetValue carries the error text built around
                                 // the service's message.
-                                if (MMSQuery != null && MMSQuery.aal != null && MMSQuery.Wum8w != null && MMSQuery.aam != null ) {
+                                if (MMSQuery != null && MMSQuery.PropertyFieldName != null && MMSQuery.PropertyFieldKey != null && MMSQuery.EncodedPropertyFieldKey != null ) {
 
-                                     CTermGUID=MMSQuery.aam;
+                                     CTermGUID=MMSQuery.EncodedPropertyFieldKey;
 
                                     if (resolveCache == null) {
                                         resolveCache = new Dictionary<string, ResolveCacheEntry>();
@@ -840,8 +840,8 @@ namespace BdcFields {
         internal string LookupSourceValue(string value) {
             string RetString = string.Empty;
             try {
-                if (fieldContext.Eqk0U != null && fieldContext.Eqk0U.dbn) {
-                    RetString = fieldContext.Eqk0U.aae(value);
+                if (fieldContext.SiteColumnMapper != null && fieldContext.SiteColumnMapper.dbn) {
+                    RetString = fieldContext.SiteColumnMapper.GetEncodedPropertyID(value);
                 }
             } catch (Exception ex) {
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bgc(), ResourceStrings.bnd(), ex.Message);
@@ -861,9 +861,9 @@ namespace BdcFields {
             string resolvedId = string.Empty;
             try {
                 resolver = new BDCFieldsResolver();
-                resolver.Url = Context.Site.czh + ResourceStrings.bna();
-                resolver.Credentials = Context.Site.Kvmqi;
-                Context.Site.Authenticator.ant(resolver);
+                resolver.Url = Context.Site.SiteUrl + ResourceStrings.bna();
+                resolver.Credentials = Context.Site.Credentials;
+                Context.Site.Authenticator.ApplyAuthToSoapClient(resolver);
                 result = resolver.Resolve(BdcName, BdcEntity, Attrid, Value);
                 if (result.Status == ResolveStatus.UniqueMatch || result.Status == ResolveStatus.MultipleMatch) {
                     resolvedId = result.Identifier.Value;

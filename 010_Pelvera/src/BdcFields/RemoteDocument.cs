@@ -8,10 +8,10 @@ using System.Web.Services.Protocols;
 using System.Net.Sockets;
 using System.Xml.Schema;
 using System.Threading;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Logging;
 using Resources;
-using TermRecord = __n9571a7e38acef1757c493517.ResolverSession.TermServiceClient.TermRecord;
+using TermRecord = RemoteSiteModel.ResolverSession.TermServiceClient.TermRecord;
 
 namespace BdcFields
 {
@@ -96,7 +96,7 @@ namespace BdcFields
         {
             get
             {
-                return (site.czh + ResourceStrings.Ρ() + path);
+                return (site.SiteUrl + ResourceStrings.Ρ() + path);
             }
         }
 
@@ -174,7 +174,7 @@ namespace BdcFields
 
         public bool UploadFile(System.IO.Stream content, bool overwrite, out string errorMessage, string comment, bool keepVersions)
         {
-            return site.Authenticator.ang(path, metadata, content, overwrite, out errorMessage, comment, keepVersions);
+            return site.Authenticator.PostFormWithResult(path, metadata, content, overwrite, out errorMessage, comment, keepVersions);
         }
 
         /// <summary>
@@ -183,12 +183,12 @@ namespace BdcFields
         /// </summary>
         public bool UploadFileUpdatingMetadata(System.IO.Stream content, bool overwrite, out string errorMessage, string comment, bool keepVersions)
         {
-            return site.Authenticator.anh(path, ref metadata, content, overwrite, out errorMessage, comment, keepVersions);
+            return site.Authenticator.PostFormWithRefParams(path, ref metadata, content, overwrite, out errorMessage, comment, keepVersions);
         }
 
         public bool GetVersionInfo(out string version, out string errorMessage)
         {
-            return site.Authenticator.PfXV6Z(path, metadata, out version, out errorMessage);
+            return site.Authenticator.SendAndReadPair(path, metadata, out version, out errorMessage);
         }
 
         /// <summary>
@@ -198,19 +198,19 @@ namespace BdcFields
         public bool CheckIn(string comment, bool directCheckIn)
         {
             if (directCheckIn == true)
-                return site.Authenticator.anc(path, comment);
+                return site.Authenticator.SendTwoParamRequest(path, comment);
             else
-                return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MinorCheckin);
+                return site.CheckIn(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MinorCheckin);
         }
 
         public bool CheckInOverwrite(string comment)
         {
-            return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.OverwriteCheckin);
+            return site.CheckIn(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.OverwriteCheckin);
         }
 
         public bool Delete()
         {
-            return site.Authenticator.anb(path);
+            return site.Authenticator.SendDeleteRequest(path);
         }
 
         /// <summary>
@@ -220,7 +220,7 @@ namespace BdcFields
         public bool Rename(string newName)
         {
             string newPath = path.Substring(0, path.LastIndexOf(ResourceStrings.Ρ()) + 1) + newName;
-            if (site.Authenticator.anf(path, newPath) == true)
+            if (site.Authenticator.SendCredentialsRequest(path, newPath) == true)
                 path = newPath;
             else
                 return false;
@@ -229,12 +229,12 @@ namespace BdcFields
 
         public bool CheckInMajor(string comment)
         {
-            return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MajorCheckin);
+            return site.CheckIn(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MajorCheckin);
         }
 
         public bool UndoCheckOut()
         {
-            return site.Authenticator.ane(path);
+            return site.Authenticator.SendOneParamRequest(path);
         }
 
         internal void SetMetadata(string key, string value)
@@ -277,7 +277,7 @@ namespace BdcFields
             else if (String.Compare(ResourceStrings.asl(), fieldKey, true, CultureInfo.InvariantCulture) == 0)
                 fieldKey = ResourceStrings.asm();
 
-            fieldKey = ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(fieldKey);
+            fieldKey = ListValueSplitter.FieldNameEncoder.EncodeFieldName(fieldKey);
             // Hidden fields are tagged 'R' and all other fields 'W'. The tag becomes the second
             // letter of the formatted entry.
             accessMode = (field.IsHidden == true) ? 'R' : 'W';
@@ -525,7 +525,7 @@ namespace BdcFields
                     {
                         if (error != String.Empty && error.EndsWith(ResourceStrings.ϋ()) == false)
                             error = error + ResourceStrings.ϋ();
-                        error = error + ResourceStrings.auc() + ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(value) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
+                        error = error + ResourceStrings.auc() + ListValueSplitter.CsvFormatter.Quotes(value) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
                     }
                 }
 
@@ -559,7 +559,7 @@ namespace BdcFields
                             if (itemId != ResourceStrings.Щ())
                                 itemIds += ResourceStrings.arw() + itemId + ResourceStrings.arw();
                             else
-                                error = error + ResourceStrings.auc() + ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(lookupValue) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
+                                error = error + ResourceStrings.auc() + ListValueSplitter.CsvFormatter.Quotes(lookupValue) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
                         }
                     }
                 }
@@ -648,7 +648,7 @@ namespace BdcFields
             {
                 valueType = 'S';
                 // The site call fills displayValue, and the stored value is set to that result.
-                error = site.sy(value, out displayValue);
+                error = site.ResolveAudiences(value, out displayValue);
                 value = displayValue;
                 if (String.IsNullOrEmpty(error) == false)
                     error = error + ResourceStrings.bpt();
@@ -715,16 +715,16 @@ namespace BdcFields
                     {
                         value = ResourceStrings.asb() + displayValue;
 
-                        string parameterKey = ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.BdcParameter);
+                        string parameterKey = ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.BdcParameter);
                         metadata.Set(parameterKey, value);
                         // value is set to null here so that, unless some entry matches the field's
                         // default value, the final write is skipped. Only the parameter entry then
                         // remains.
                         value = null;
 
-                        foreach (d.ColumnMapper.LookupEntry entry in resolution.aan)
+                        foreach (d.ColumnMapper.LookupEntry entry in resolution.SecondaryBdcValues)
                         {
-                            if (string.Equals(entry.aao, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(entry.SecondaryFieldName, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 displayValue = entry.SecondaryFieldValue;
                                 value = displayValue;
@@ -732,14 +732,14 @@ namespace BdcFields
 
                             // FilterMap keys are URL-encoded names, so the entry name is encoded
                             // with the same scheme before the lookup.
-                            string encodedName = HttpUtility.UrlEncode(entry.aao);
+                            string encodedName = HttpUtility.UrlEncode(entry.SecondaryFieldName);
                             if (field.FilterMap.ContainsKey(encodedName) == true)
                             {
                                 string relatedDisplayValue = string.Empty;
                                 string relatedFieldName = string.Empty;
 
                                 relatedFieldName = field.FilterMap[encodedName];
-                                foreach (BdcField relatedField in field.Context.dep)
+                                foreach (BdcField relatedField in field.Context.ListColumns)
                                 {
                                     try
                                     {
@@ -789,10 +789,10 @@ namespace BdcFields
                             error = ResourceStrings.aun() + field.Title + ResourceStrings.atn();
                         else
                         {
-                            // Two resolution paths exist: the Eqk0U service when its dbn flag is
+                            // Two resolution paths exist: the SiteColumnMapper service when its dbn flag is
                             // set, and the field's ResolverState otherwise. If neither is
                             // available, the value is reported as unsupported.
-                            if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn == true)
+                            if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn == true)
                             {
                                 Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails termDetails;
 
@@ -858,8 +858,8 @@ namespace BdcFields
                                         // and its ResolvedValue name, each with the asb prefix.
                                         // The generic write at the end of the method then also
                                         // stores value under fieldKey.
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), resolvedEntry);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.ResolvedValue), resolvedEntry);
                                     }
                                     catch (Exception ex)
                                     {
@@ -872,7 +872,7 @@ namespace BdcFields
                                 TermRecord termRecord;
 
                                 termRecord = null;
-                                termRecord = field.ResolverState.SM2ZYZ(termText);
+                                termRecord = field.ResolverState.GetTermAtPath(termText);
                                 if (termRecord == null && field.AllowsAppend)
                                 {
                                     try
@@ -893,7 +893,7 @@ namespace BdcFields
 
                                 if (termRecord != null)
                                 {
-                                    displayValue = termRecord.GBuv3 + ResourceStrings.ь() + termRecord.__na5a7f92bde307a501b3db89f;
+                                    displayValue = termRecord.RecordLabel + ResourceStrings.ь() + termRecord.RecordId;
                                     // On this path termId is never set, so the id part is always
                                     // -1. The field is therefore always recorded in
                                     // unresolvedFields.
@@ -923,8 +923,8 @@ namespace BdcFields
                                         if (termId == -1 && !unresolvedFields.Contains(field))
                                             unresolvedFields.Add(field);
 
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), resolvedEntry);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.ResolvedValue), resolvedEntry);
                                     }
                                     catch (Exception ex)
                                     {
@@ -969,7 +969,7 @@ namespace BdcFields
                         }
                         else
                         {
-                            if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn == true)
+                            if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn == true)
                             {
                                 string[] terms;
 
@@ -1040,8 +1040,8 @@ namespace BdcFields
                                         // unresolved.
                                         if (termId == -1 && !unresolvedFields.Contains(field))
                                             unresolvedFields.Add(field);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), resolvedEntries);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.ResolvedValue), resolvedEntries);
                                     }
                                     catch (Exception ex)
                                     {
@@ -1074,7 +1074,7 @@ namespace BdcFields
                                         TermRecord termRecord;
 
                                         termRecord = null;
-                                        termRecord = field.ResolverState.SM2ZYZ(term);
+                                        termRecord = field.ResolverState.GetTermAtPath(term);
                                         if (termRecord == null && field.AllowsAppend)
                                         {
                                             try
@@ -1095,8 +1095,8 @@ namespace BdcFields
 
                                         if (termRecord != null)
                                         {
-                                            displayValue += termRecord.GBuv3 + ResourceStrings.ь() + termRecord.__na5a7f92bde307a501b3db89f + ResourceStrings.λ();
-                                            termValue = termValue + termId + ResourceStrings.arw() + termRecord.GBuv3 + ResourceStrings.ь() + termRecord.__na5a7f92bde307a501b3db89f + ResourceStrings.arw();
+                                            displayValue += termRecord.RecordLabel + ResourceStrings.ь() + termRecord.RecordId + ResourceStrings.λ();
+                                            termValue = termValue + termId + ResourceStrings.arw() + termRecord.RecordLabel + ResourceStrings.ь() + termRecord.RecordId + ResourceStrings.arw();
                                             if (String.IsNullOrEmpty(termValue))
                                                 value = termsText;
                                             else
@@ -1120,8 +1120,8 @@ namespace BdcFields
 
                                         if (termId == -1 && !unresolvedFields.Contains(field))
                                             unresolvedFields.Add(field);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), resolvedEntries);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.ResolvedValue), resolvedEntries);
                                     }
                                     catch (Exception ex)
                                     {
@@ -1200,7 +1200,7 @@ namespace BdcFields
         }
 
         /// <summary>
-        /// Looks a term up by path through the Eqk0U service. With no ь separator, the first
+        /// Looks a term up by path through the SiteColumnMapper service. With no ь separator, the first
         /// candidate found by label is returned. With a separator, a candidate is returned only
         /// when its parent path, with λ turned into ь and KeyField prefixed when the input was,
         /// matches case-insensitively. Any failure returns null.
@@ -1216,7 +1216,7 @@ namespace BdcFields
 
             try
             {
-                if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn == true)
+                if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn == true)
                 {
                     trimmedPath = termPath.Trim();
                     termName = trimmedPath;
@@ -1233,7 +1233,7 @@ namespace BdcFields
 
                     // The lookup key is the last path segment only. Parent matching is done
                     // client-side on the candidates returned, up to limit.
-                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.Eqk0U.zz(new Guid(field.Context.deo), field.Name, termName, limit);
+                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.SiteColumnMapper.GetTermsByLabel(new Guid(field.Context.ListId), field.Name, termName, limit);
 
                     if (candidates != null && candidates.Length > 0)
                     {
@@ -1377,7 +1377,7 @@ namespace BdcFields
                         // parentId must parse as a GUID. If KeyField is not a GUID at the top
                         // level, the constructor throws, and the error is rethrown as
                         // ApplicationException.
-                        result = field.Context.Eqk0U.rjzlR(new Guid(field.Context.deo), field.Name, new Guid(parentId), remainingPath, out errorMessage);
+                        result = field.Context.SiteColumnMapper.AddTerms(new Guid(field.Context.ListId), field.Name, new Guid(parentId), remainingPath, out errorMessage);
                     }
                 }
                 catch (Exception ex)
@@ -1448,13 +1448,13 @@ namespace BdcFields
 
                         currentPath = ResourceStrings.ь() + String.Join(ResourceStrings.ь(), parts, 0, level + 1);
 
-                        TermRecord existing = field.ResolverState.SM2ZYZ(currentPath);
+                        TermRecord existing = field.ResolverState.GetTermAtPath(currentPath);
                         if (existing == null)
                         {
                             remainingPath = String.Join(ResourceStrings.ь(), parts, level, parts.Length - level);
                             break;
                         }
-                        parentId = existing.__na5a7f92bde307a501b3db89f;
+                        parentId = existing.RecordId;
                         result = existing;
                     }
                     catch (Exception ex)
@@ -1470,7 +1470,7 @@ namespace BdcFields
                 {
                     if (canCreate == true && !String.IsNullOrEmpty(remainingPath))
                     {
-                        result = field.ResolverState.__n6ab846e0b7b8c96c90bff851(parentId, remainingPath);
+                        result = field.ResolverState.CreateMissingTerms(parentId, remainingPath);
                     }
                 }
                 catch (Exception ex)
@@ -1517,7 +1517,7 @@ namespace BdcFields
         /// </summary>
         public bool Remove()
         {
-            if (site.Authenticator.JDuol(path) == true)
+            if (site.Authenticator.SendUrlCommand(path) == true)
             {
                 status = Pelvera.Dockit.Importing.Remoting.Status.NotFound;
                 return true;
@@ -1545,9 +1545,9 @@ namespace BdcFields
             Pelvera.Dockit.Importing.ListManagement.Lists listService;
 
             listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
-            listService.Url = site.czh + ResourceStrings.arm();
-            listService.Credentials = site.Kvmqi;
-            site.Authenticator.ant(listService);
+            listService.Url = site.SiteUrl + ResourceStrings.arm();
+            listService.Credentials = site.Credentials;
+            site.Authenticator.ApplyAuthToSoapClient(listService);
 
             XmlDocument requestDocument = new XmlDocument();
             XmlDocument responseDocument = new XmlDocument();
@@ -1650,7 +1650,7 @@ namespace BdcFields
             status = Pelvera.Dockit.Importing.Remoting.Status.NotVerified;
             try
             {
-                site.Authenticator.pJdFkZ(path, out properties);
+                site.Authenticator.RequestParameters(path, out properties);
             }
             catch (Exception ex)
             {
@@ -1726,9 +1726,9 @@ namespace BdcFields
             {
                 if (String.IsNullOrEmpty(field.FieldName) || String.IsNullOrEmpty(field.FieldTypeName))
                     error = ResourceStrings.ј() + field.Title + ResourceStrings.љ();
-                else if (field.ResolverState != null && field.ResolverState.__n2be1950d2dd4266c5f2a8466() == true)
+                else if (field.ResolverState != null && field.ResolverState.IsLookup() == true)
                 {
-                    error = field.ResolverState.__nd4c2f137635db0e967dbe7bf(value, ref itemId);
+                    error = field.ResolverState.FindLookupItemId(value, ref itemId);
                 }
                 else
                 {
@@ -1746,9 +1746,9 @@ namespace BdcFields
                     queryOptions.InnerXml = ResourceStrings.Ғ();
 
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
-                    listService.Url = site.czh + ResourceStrings.ғ();
-                    listService.Credentials = site.Kvmqi;
-                    site.Authenticator.ant(listService);
+                    listService.Url = site.SiteUrl + ResourceStrings.ғ();
+                    listService.Credentials = site.Credentials;
+                    site.Authenticator.ApplyAuthToSoapClient(listService);
 
                     result = listService.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
                     responseDocument.LoadXml(ResourceStrings.җ() + result.OuterXml);
@@ -1804,15 +1804,15 @@ namespace BdcFields
             principalId = ResourceStrings.Щ();
             try
             {
-                error = site.sw(value, out principalId);
+                error = site.ResolveUser(value, out principalId);
                 if (principalId == ResourceStrings.Щ())
-                    error = site.QneZzZ(value, out principalId);
+                    error = site.ResolveGroup(value, out principalId);
                 if (principalId == ResourceStrings.Щ())
                 {
                     userGroupService = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
-                    userGroupService.Url = site.czh + ResourceStrings.ё();
-                    userGroupService.Credentials = site.Kvmqi;
-                    site.Authenticator.ant(userGroupService);
+                    userGroupService.Url = site.SiteUrl + ResourceStrings.ё();
+                    userGroupService.Credentials = site.Credentials;
+                    site.Authenticator.ApplyAuthToSoapClient(userGroupService);
                     error = "";
                     // This is the last resort; the error text from earlier attempts is cleared
                     // before it. If the group does not exist, the service faults and the catch

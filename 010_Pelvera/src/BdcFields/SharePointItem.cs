@@ -17,8 +17,8 @@ using FieldNameEncoder = ListValueSplitter.FieldNameEncoder;
 using CsvFormatter = ListValueSplitter.CsvFormatter;
 using FieldResolution = d.ColumnMapper.FieldResolution;
 using LookupEntry = d.ColumnMapper.LookupEntry;
-using InvalidTermPathException = __n9571a7e38acef1757c493517.InvalidTermPathException;
-using TermRecord = __n9571a7e38acef1757c493517.ResolverSession.TermServiceClient.TermRecord;
+using InvalidTermPathException = RemoteSiteModel.InvalidTermPathException;
+using TermRecord = RemoteSiteModel.ResolverSession.TermServiceClient.TermRecord;
 
 namespace BdcFields
 {
@@ -134,7 +134,7 @@ namespace BdcFields
         {
             get
             {
-                return string.Format(ResourceStrings.avq(), context.czh, serverUrl);
+                return string.Format(ResourceStrings.avq(), context.SiteUrl, serverUrl);
             }
         }
 
@@ -144,7 +144,7 @@ namespace BdcFields
         public ReadOnlyCollection<SharePointItem> ChildItems
         {
             // ChildItems and FolderInfo share folderInfo. Whichever loads first decides what was
-            // filled, since LoadChildItems fills only adp and neither property reloads while
+            // filled, since LoadChildItems fills only folders and neither property reloads while
             // folderInfo is set.
             get
             {
@@ -152,7 +152,7 @@ namespace BdcFields
                 {
                     LoadChildItems();
                 }
-                return folderInfo.dci;
+                return folderInfo.SubFolders;
             }
         }
 
@@ -213,7 +213,7 @@ namespace BdcFields
         /// <returns>true if it exists</returns>
         public bool ExistsOnServer()
         {
-            return context.Authenticator.amz(serverUrl);
+            return context.Authenticator.SendEncodedRequest(serverUrl);
         }
 
         /// <summary>
@@ -252,11 +252,11 @@ namespace BdcFields
                 batch.InnerXml = ResourceStrings.avj() + HttpUtility.HtmlEncode(fileName) + ResourceStrings.avk();
 
                 lists = new Lists();
-                lists.Url = context.czh + ResourceStrings.ғ();
-                lists.Credentials = context.Kvmqi;
-                context.Authenticator.ant(lists);
+                lists.Url = context.SiteUrl + ResourceStrings.ғ();
+                lists.Credentials = context.Credentials;
+                context.Authenticator.ApplyAuthToSoapClient(lists);
 
-                result = lists.UpdateListItems(library.deo, batch);
+                result = lists.UpdateListItems(library.ListId, batch);
                 if (result != null)
                 {
                     XmlNode resultNode = null, codeNode = null, messageNode = null, lastNode = null;
@@ -304,7 +304,7 @@ namespace BdcFields
             {
                 // The message names the library and the item so a failed batch can be traced to
                 // its file.
-                errorMessage = ex.Message + ResourceStrings.Ҝ() + library.deu + ResourceStrings.є() + serverUrl + ResourceStrings.ѕ();
+                errorMessage = ex.Message + ResourceStrings.Ҝ() + library.ListTitle + ResourceStrings.є() + serverUrl + ResourceStrings.ѕ();
 
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.ш(), ResourceStrings.avm(), errorMessage);
             }
@@ -370,7 +370,7 @@ namespace BdcFields
                 propertyName = ResourceStrings.asm();
             }
 
-            propertyName = FieldNameEncoder.__nf642d4821b67aa20eb580cb8(propertyName);
+            propertyName = FieldNameEncoder.EncodeFieldName(propertyName);
 
             // Hidden fields are stored with the read flag 'R' and all others with 'W'. This flag
             // is the only place a field's visibility affects the saved property.
@@ -643,7 +643,7 @@ namespace BdcFields
                         {
                             error = error + ResourceStrings.ϋ();
                         }
-                        error = error + ResourceStrings.auc() + CsvFormatter.__n96f397fa6b31703baea07a75(value) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
+                        error = error + ResourceStrings.auc() + CsvFormatter.Quotes(value) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
                     }
                 }
                 // displayValue is set only when resolving changed the text. An unchanged value
@@ -691,7 +691,7 @@ namespace BdcFields
                             }
                             else
                             {
-                                error = error + ResourceStrings.auc() + CsvFormatter.__n96f397fa6b31703baea07a75(lookup) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
+                                error = error + ResourceStrings.auc() + CsvFormatter.Quotes(lookup) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
                             }
                         }
                     }
@@ -806,9 +806,9 @@ namespace BdcFields
             else if (kind == ResourceStrings.asy())
             {
                 valueType = 'S';
-                // context.sy both converts the value and produces displayValue, which then becomes
+                // context.ResolveAudiences both converts the value and produces displayValue, which then becomes
                 // the stored value.
-                error = context.sy(value, out displayValue);
+                error = context.ResolveAudiences(value, out displayValue);
                 value = displayValue;
                 if (!string.IsNullOrEmpty(error))
                 {
@@ -874,7 +874,7 @@ namespace BdcFields
                     {
                         value = ResourceStrings.asb() + displayValue;
 
-                        string parameterKey = FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.BdcParameter);
+                        string parameterKey = FieldNameEncoder.EncodeFieldName(field.BdcParameter);
 
                         properties.Set(parameterKey, value);
                         // The resolved value now lives under the parameter key. Clearing value
@@ -883,15 +883,15 @@ namespace BdcFields
                         // this kind.
                         value = null;
 
-                        foreach (LookupEntry entry in resolution.aan)
+                        foreach (LookupEntry entry in resolution.SecondaryBdcValues)
                         {
-                            if (string.Equals(entry.aao, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(entry.SecondaryFieldName, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 displayValue = entry.SecondaryFieldValue;
                                 value = displayValue;
                             }
 
-                            string encodedName = HttpUtility.UrlEncode(entry.aao);
+                            string encodedName = HttpUtility.UrlEncode(entry.SecondaryFieldName);
                             if (field.FilterMap.ContainsKey(encodedName))
                             {
                                 string relatedDisplayValue = string.Empty;
@@ -901,7 +901,7 @@ namespace BdcFields
                                 // calling this method again. Self is excluded so the call cannot
                                 // recurse on the same field, and only the first field whose name
                                 // matches is set.
-                                foreach (BdcField related in field.Context.dep)
+                                foreach (BdcField related in field.Context.ListColumns)
                                 {
                                     try
                                     {
@@ -950,7 +950,7 @@ namespace BdcFields
                         {
                             error = ResourceStrings.aun() + field.Title + ResourceStrings.atn();
                         }
-                        else if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn)
+                        else if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn)
                         {
                             // The local term store lookup is tried first. The remote resolver runs
                             // only when nothing was found and the field allows new values, so a
@@ -1010,8 +1010,8 @@ namespace BdcFields
                                     {
                                         unresolvedFields.Add(field);
                                     }
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), labelValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.ResolvedValue), labelValue);
                                 }
                                 catch (Exception setError)
                                 {
@@ -1022,7 +1022,7 @@ namespace BdcFields
                         else if (field.ResolverState != null)
                         {
                             TermRecord record = null;
-                            record = field.ResolverState.SM2ZYZ(termText);
+                            record = field.ResolverState.GetTermAtPath(termText);
                             if (record == null && field.AllowsAppend)
                             {
                                 try
@@ -1043,7 +1043,7 @@ namespace BdcFields
 
                             if (record != null)
                             {
-                                displayValue = string.Concat(record.GBuv3, ResourceStrings.ь(), record.__na5a7f92bde307a501b3db89f);
+                                displayValue = string.Concat(record.RecordLabel, ResourceStrings.ь(), record.RecordId);
                                 // termWssId is never assigned in this branch, so it is always -1
                                 // here. A term found through ResolverState therefore always adds
                                 // its field to UnresolvedFields.
@@ -1073,8 +1073,8 @@ namespace BdcFields
                                     {
                                         unresolvedFields.Add(field);
                                     }
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), labelValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.ResolvedValue), labelValue);
                                 }
                                 catch (Exception setError)
                                 {
@@ -1117,7 +1117,7 @@ namespace BdcFields
                         {
                             properties.Set(ResourceStrings.aux(), ResourceStrings.asb() + termsText);
                         }
-                        else if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn)
+                        else if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn)
                         {
                             // Empty segments are dropped, so "a;;b" yields two labels. Each label
                             // is resolved on its own and failures are collected, not stopped at.
@@ -1185,8 +1185,8 @@ namespace BdcFields
                                     {
                                         unresolvedFields.Add(field);
                                     }
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), labelValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.ResolvedValue), labelValue);
                                 }
                                 catch (Exception setError)
                                 {
@@ -1214,7 +1214,7 @@ namespace BdcFields
                                 foreach (string label in labels)
                                 {
                                     TermRecord record = null;
-                                    record = field.ResolverState.SM2ZYZ(label);
+                                    record = field.ResolverState.GetTermAtPath(label);
                                     if (record == null && field.AllowsAppend)
                                     {
                                         try
@@ -1235,10 +1235,10 @@ namespace BdcFields
 
                                     if (record != null)
                                     {
-                                        displayValue += record.GBuv3 + ResourceStrings.ь() + record.__na5a7f92bde307a501b3db89f + ResourceStrings.λ();
+                                        displayValue += record.RecordLabel + ResourceStrings.ь() + record.RecordId + ResourceStrings.λ();
                                         // termsWssId is not parsed in this branch, so every entry
                                         // is written with the -1 id left from its declaration.
-                                        termValue = termValue + termsWssId + ResourceStrings.arw() + record.GBuv3 + ResourceStrings.ь() + record.__na5a7f92bde307a501b3db89f + ResourceStrings.arw();
+                                        termValue = termValue + termsWssId + ResourceStrings.arw() + record.RecordLabel + ResourceStrings.ь() + record.RecordId + ResourceStrings.arw();
 
                                         if (string.IsNullOrEmpty(termValue))
                                         {
@@ -1265,8 +1265,8 @@ namespace BdcFields
                                     {
                                         unresolvedFields.Add(field);
                                     }
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), labelValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.ResolvedValue), labelValue);
                                 }
                                 catch (Exception setError)
                                 {
@@ -1373,7 +1373,7 @@ namespace BdcFields
         {
             string resultCode = "";
             string resultMessage = "";
-            return context.Authenticator.PfXV6Z(serverUrl, properties, out resultCode, out resultMessage);
+            return context.Authenticator.SendAndReadPair(serverUrl, properties, out resultCode, out resultMessage);
         }
 
         /// <summary>
@@ -1387,9 +1387,9 @@ namespace BdcFields
             string primaryValue, secondaryValue, lookupValue;
 
             Lists lists = new Lists();
-            lists.Url = context.czh + ResourceStrings.arm();
-            lists.Credentials = context.Kvmqi;
-            context.Authenticator.ant(lists);
+            lists.Url = context.SiteUrl + ResourceStrings.arm();
+            lists.Credentials = context.Credentials;
+            context.Authenticator.ApplyAuthToSoapClient(lists);
 
             XmlDocument document = new XmlDocument();
             XmlDocument resultDocument = new XmlDocument();
@@ -1463,7 +1463,7 @@ namespace BdcFields
             // serverUrl changes only when the server call succeeds, and FileName keeps the old
             // name.
             string newPath = serverUrl.Substring(0, serverUrl.LastIndexOf(ResourceStrings.Ρ()) + 1) + newName;
-            if (context.Authenticator.anf(serverUrl, newPath))
+            if (context.Authenticator.SendCredentialsRequest(serverUrl, newPath))
             {
                 serverUrl = newPath;
             }
@@ -1514,7 +1514,7 @@ namespace BdcFields
             status = Status.NotVerified;
             try
             {
-                if (!context.Authenticator.pJdFkZ(serverUrl, out result))
+                if (!context.Authenticator.RequestParameters(serverUrl, out result))
                 {
                     status = Status.NotFound;
                     return;
@@ -1535,13 +1535,13 @@ namespace BdcFields
         private void LoadFolders()
         {
             folderInfo = new FolderData();
-            context.Authenticator.ana(this, out folderInfo.adp, out folderInfo.files);
+            context.Authenticator.ParseChildItemsWithRefs(this, out folderInfo.folders, out folderInfo.files);
         }
 
         private void LoadChildItems()
         {
             folderInfo = new FolderData();
-            context.Authenticator.ana(this, out folderInfo.adp);
+            context.Authenticator.ParseChildItems(this, out folderInfo.folders);
         }
 
         /// <summary>
@@ -1597,9 +1597,9 @@ namespace BdcFields
 
                     lists = new Lists();
 
-                    lists.Url = context.czh + ResourceStrings.ғ();
-                    lists.Credentials = context.Kvmqi;
-                    context.Authenticator.ant(lists);
+                    lists.Url = context.SiteUrl + ResourceStrings.ғ();
+                    lists.Credentials = context.Credentials;
+                    context.Authenticator.ApplyAuthToSoapClient(lists);
                     result = lists.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
 
                     resultDocument.LoadXml(ResourceStrings.җ() + result.OuterXml);
@@ -1646,7 +1646,7 @@ namespace BdcFields
 
         /// <summary>
         /// Tries up to three sources in order, moving on only while userId is still the Щ marker:
-        /// context.sw, then context.QneZzZ, then the group service.
+        /// context.ResolveUser, then context.ResolveGroup, then the group service.
         /// </summary>
         private string ResolveUserId(BdcField field, string value, out string userId)
         {
@@ -1657,18 +1657,18 @@ namespace BdcFields
 
             try
             {
-                error = context.sw(value, out userId);
+                error = context.ResolveUser(value, out userId);
                 if (userId == ResourceStrings.Щ())
                 {
-                    error = context.QneZzZ(value, out userId);
+                    error = context.ResolveGroup(value, out userId);
                 }
 
                 if (userId == ResourceStrings.Щ())
                 {
                     userGroup = new UserGroup();
-                    userGroup.Url = context.czh + ResourceStrings.ё();
-                    userGroup.Credentials = context.Kvmqi;
-                    context.Authenticator.ant(userGroup);
+                    userGroup.Url = context.SiteUrl + ResourceStrings.ё();
+                    userGroup.Credentials = context.Credentials;
+                    context.Authenticator.ApplyAuthToSoapClient(userGroup);
                     // The group lookup starts with an empty error, so messages from the two
                     // earlier attempts are dropped once it is reached.
                     error = "";
@@ -1709,7 +1709,7 @@ namespace BdcFields
             string termParent = string.Empty;
             try
             {
-                if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn)
+                if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn)
                 {
                     trimmed = value.Trim();
                     label = trimmed;
@@ -1723,7 +1723,7 @@ namespace BdcFields
                     }
                     // The id of the list in field.Context must parse as a Guid; otherwise the
                     // catch returns null.
-                    TermDetails[] candidates = field.Context.Eqk0U.zz(new Guid(field.Context.deo), field.Name, label, termOption);
+                    TermDetails[] candidates = field.Context.SiteColumnMapper.GetTermsByLabel(new Guid(field.Context.ListId), field.Name, label, termOption);
                     if (candidates != null && candidates.Length > 0)
                     {
                         if (hasPath)

@@ -103,9 +103,9 @@ namespace BdcFields
             // Initialize groups table
             InitGroupTable();
 
-            // Only contexts built from a url call st() here. Contexts built from an XmlElement
+            // Only contexts built from a url call OpenSession() here. Contexts built from an XmlElement
             // call it on the first read of Settings.
-            st();
+            OpenSession();
         }
 
         /// <summary>
@@ -187,7 +187,7 @@ namespace BdcFields
         }
 
         /// <summary>
-        /// Defaults to true. Read only by ResolveAudiences, and only when jgp27 equals 14.
+        /// Defaults to true. Read only by ResolveAudiences, and only when VersionMajor equals 14.
         /// </summary>
         public bool PreferRawNames
         {
@@ -235,7 +235,7 @@ namespace BdcFields
             get
             {
                 if (authSession == null)
-                    st();
+                    OpenSession();
 
                 return authSession;
             }
@@ -808,7 +808,7 @@ namespace BdcFields
                 try
                 {
                     // Search in the metadata gathered
-                    rows = userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.__n96f397fa6b31703baea07a75(string.Concat(ResourceStrings.blg(), ListValueSplitter.__n70f0193ce42cd4a4ec9aaf16.__ndfb3d05dbb3e022bf5dc94d8(name))), ResourceStrings.blh(), CsvFormatter.__n96f397fa6b31703baea07a75(name), ResourceStrings.bli(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                    rows = userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.Quotes(string.Concat(ResourceStrings.blg(), ListValueSplitter.SqlText.EscapeWildcardUnquoted(name))), ResourceStrings.blh(), CsvFormatter.Quotes(name), ResourceStrings.bli(), CsvFormatter.Quotes(name)));
 
                     if (rows != null)
                     {
@@ -822,7 +822,7 @@ namespace BdcFields
                             rows = null;
 
                             // Search by login name
-                            rows = this.userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.__n96f397fa6b31703baea07a75(string.Concat(ResourceStrings.blg(), ListValueSplitter.__n70f0193ce42cd4a4ec9aaf16.__ndfb3d05dbb3e022bf5dc94d8(name)))));
+                            rows = this.userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.Quotes(string.Concat(ResourceStrings.blg(), ListValueSplitter.SqlText.EscapeWildcardUnquoted(name)))));
 
                             // DataTable.Select returns an empty array rather than null when
                             // nothing matches. Each next filter (login name, then blj(), blk(),
@@ -833,19 +833,19 @@ namespace BdcFields
                             {
                                 rows = null;
 
-                                rows = this.userTable.Select(string.Concat(ResourceStrings.blj(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                                rows = this.userTable.Select(string.Concat(ResourceStrings.blj(), CsvFormatter.Quotes(name)));
 
                                 if ((rows != null) && (rows.Length <= 0))
                                 {
                                     rows = null;
 
-                                    rows = this.userTable.Select(string.Concat(ResourceStrings.blk(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                                    rows = this.userTable.Select(string.Concat(ResourceStrings.blk(), CsvFormatter.Quotes(name)));
 
                                     if ((rows != null) && (rows.Length <= 0))
                                     {
                                         rows = null;
 
-                                        rows = this.userTable.Select(string.Concat(ResourceStrings.blc(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                                        rows = this.userTable.Select(string.Concat(ResourceStrings.blc(), CsvFormatter.Quotes(name)));
                                     }
                                 }
                             }
@@ -926,7 +926,7 @@ namespace BdcFields
             try
             {
                 // Search in the groups gathered
-                rows = this.groupTable.Select(string.Concat(ResourceStrings.blc(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                rows = this.groupTable.Select(string.Concat(ResourceStrings.blc(), CsvFormatter.Quotes(name)));
 
                 if ((rows != null) && (rows.Length > 0))
                 {
@@ -974,7 +974,7 @@ namespace BdcFields
 
                 try
                 {
-                    foreach (Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience item in columnMapper.zy())
+                    foreach (Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience item in columnMapper.LoadGlobalAudience())
                     {
                         // Keys are lower-cased with the invariant culture to match the lookup in
                         // ResolveAudiences. Two names that differ only by case make Add throw;
@@ -1153,7 +1153,7 @@ namespace BdcFields
 
                         if (candidate.Trim() != string.Empty)
                         {
-                            remoteId = columnMapper.pgQ0jZ(candidate.Trim());
+                            remoteId = columnMapper.GetADsPath(candidate.Trim());
 
                             if (!string.IsNullOrEmpty(remoteId))
                             {
@@ -1168,12 +1168,12 @@ namespace BdcFields
 
                                 try
                                 {
-                                    // When jgp27 equals 14 and raw names are not preferred, the
+                                    // When VersionMajor equals 14 and raw names are not preferred, the
                                     // candidate's own trimmed text is stored instead of the id the
                                     // service returned. If sourceDefinition is null, as after
                                     // Dispose, the exception is logged below and the service id is
                                     // kept.
-                                    if (sourceDefinition.jgp27 == 14)
+                                    if (sourceDefinition.VersionMajor == 14)
                                     {
                                         // Keep the name as given when raw names are not preferred
                                         if (!this.preferRawNames)

@@ -27,7 +27,7 @@ namespace DocumentImport
 			{
 				// The separator comes from the import options. An empty value falls back to the
 				// resource default, and the same rule holds in every log writer below.
-				string separator = OvKoI.__n7ad174279e48c03a8958ff8e();
+				string separator = OvKoI.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -70,7 +70,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.__n7ad174279e48c03a8958ff8e();
+				string separator = OvKoI.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -91,7 +91,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.__n7ad174279e48c03a8958ff8e();
+				string separator = OvKoI.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -112,7 +112,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.__n7ad174279e48c03a8958ff8e();
+				string separator = OvKoI.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -257,9 +257,9 @@ namespace DocumentImport
 				if (ColumnRegistry.dbw.Count > 0)
 				{
 					listsService = new Lists();
-					listsService.Url = ColumnRegistry.GxUdFZ.Site.czh + Resources.ResourceStrings.ғ();
+					listsService.Url = ColumnRegistry.GxUdFZ.Site.SiteUrl + Resources.ResourceStrings.ғ();
 					listsService.Credentials = bo;
-					ColumnRegistry.GxUdFZ.Site.Authenticator.ant(listsService);
+					ColumnRegistry.GxUdFZ.Site.Authenticator.ApplyAuthToSoapClient(listsService);
 					document = new XmlDocument();
 					updatesNode = document.CreateNode(XmlNodeType.Element, Resources.ResourceStrings.avv(), "");                     
 					StringBuilder builder = new StringBuilder();
@@ -281,7 +281,7 @@ namespace DocumentImport
 							{
 								// Attribute values are escaped before they are placed inside
 								// quotes so they cannot break the generated markup.
-								builder.Append(String.Concat(attribute.Name, Resources.ResourceStrings.Є(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(attribute.Value), Resources.ResourceStrings.Ө()));
+								builder.Append(String.Concat(attribute.Name, Resources.ResourceStrings.Є(), ListValueSplitter.CsvFormatter.Quotes(attribute.Value), Resources.ResourceStrings.Ө()));
 							}
 
 							builder.Append(Resources.ResourceStrings.bnu());
@@ -341,10 +341,10 @@ namespace DocumentImport
 			{
 				// A library that is already in the table is skipped whole, so repeated calls for
 				// the same library add no duplicate rows.
-				DataRow existingRow = libraryTable.Rows.Find(library.deu);
+				DataRow existingRow = libraryTable.Rows.Find(library.ListTitle);
                 if (existingRow == null)
                 {
-                    libraryTable.Rows.Add(library.deu, library.Fs2nrZ, library.qCZj4Z, library.des, library.mocWeZ, ColumnRegistry.dby, ColumnRegistry.dbz);
+                    libraryTable.Rows.Add(library.ListTitle, library.Fs2nrZ, library.qCZj4Z, library.des, library.mocWeZ, ColumnRegistry.dby, ColumnRegistry.dbz);
 
                     foreach (DataColumn column in ColumnRegistry.dbv.Keys)
                     {
@@ -356,14 +356,14 @@ namespace DocumentImport
                             {
                                 // A failure on one column is caught inside the loop so the
                                 // remaining columns are still recorded.
-                                logColumnTable.Rows.Add(library.deu, column.ColumnName, field.Kind, true, field.IsEnabled);
+                                logColumnTable.Rows.Add(library.ListTitle, column.ColumnName, field.Kind, true, field.IsEnabled);
                             }
                             else
                             {
                                 // A column with no mapped field is still recorded, with an empty
                                 // kind and both flags false, and the mismatch is logged.
-                                logColumnTable.Rows.Add(library.deu, column.ColumnName, "", false, false);
-                                LogLibraryActivity(TaskLibraryActivityType.LibraryColumnUnMatch, library.deu, column.ColumnName);
+                                logColumnTable.Rows.Add(library.ListTitle, column.ColumnName, "", false, false);
+                                LogLibraryActivity(TaskLibraryActivityType.LibraryColumnUnMatch, library.ListTitle, column.ColumnName);
                             }
                         }
                         catch (Exception ex)
@@ -377,7 +377,7 @@ namespace DocumentImport
 
                     foreach (FieldOption option in library.cGsf7Z)
                     {
-                        lOsF0Z.Rows.Add(library.deu, option.Name, isFirst);
+                        lOsF0Z.Rows.Add(library.ListTitle, option.Name, isFirst);
                         isFirst = false;
                     }
 

@@ -72,11 +72,11 @@ namespace DocumentImport
                     // In header mode no folder is created or changed; only the record and the
                     // progress count are written, and the method returns true early.
                     if (IncludeHeaders) {
-                        if (targetSource.__ncaf97de34d89f8a7e0b0c006()) {
+                        if (targetSource.ObjectExists()) {
                             // A retry writes no new entry for a folder that already exists, so it
                             // is not listed twice.
                             if (!isRetry) {
-                                ScanFolderWithDepth(itemId,parentSet.__na125081a0ea7a5c88b26f709(),"","","");
+                                ScanFolderWithDepth(itemId,parentSet.GetFullUrl(),"","","");
                                 record.dmq = Resources.Messages.bpz();
                                 // The status is set to 20 and then overwritten with 8 because
                                 // IncludeHeaders is already known to be true here.
@@ -91,7 +91,7 @@ namespace DocumentImport
                         }
                         else {
                             record.IivpQ = 1;
-                            RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
+                            RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                             WriteMainEntry(record);
                         }
                         ReportProgress(Resources.Messages.bpx(), itemId, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
@@ -157,7 +157,7 @@ namespace DocumentImport
                             }
                             else {
                                 string createdUserId = string.Empty;
-                                string createdUserName = parentSet.GetWeb().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
+                                string createdUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
                                 targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqc(), createdUserName);
                             }
                             if (xl != null && xl.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
@@ -165,7 +165,7 @@ namespace DocumentImport
                             }
                             else {
                                 string modifiedUserId = string.Empty;
-                                string modifiedUserName = parentSet.GetWeb().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
+                                string modifiedUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
                                 targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqd(), modifiedUserName);
                             }
                         }
@@ -178,17 +178,17 @@ namespace DocumentImport
                         vx = contentType;
                         // The folder does not exist yet, so it is created here. The else branch
                         // handles a folder that already exists.
-                        if (!targetSource.__ncaf97de34d89f8a7e0b0c006()) {
+                        if (!targetSource.ObjectExists()) {
                             // Template path: the content type starts with the bqf prefix, xw
                             // allows templates (dos), and the request asks for one.
                             if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
                                 try {
                                     // On SP2010 with dor set, the content type is applied through
                                     // xw and the folder is then updated; success reflects only the
-                                    // final D9k1V call.
-                                    if (xw != null && xw.dor && QuotaController.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
+                                    // final SaveMetadata call.
+                                    if (xw != null && xw.dor && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
                                         success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
-                                        success = targetSource.D9k1V();
+                                        success = targetSource.SaveMetadata();
                                     }
                                     else {
                                         success = targetSource.__n7bf6b133ee96f69c07841dbc(contentType.Id);
@@ -300,7 +300,7 @@ namespace DocumentImport
                             }
                             if (success) {
                                 // The folder count is recorded only after a successful create.
-                                RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
+                                RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                                 folderCreated = true;
                                 // Usage statistics failures are logged only, so they never mark
                                 // the import as failed.
@@ -317,7 +317,7 @@ namespace DocumentImport
                             // cCiCT is true when the folder was created or a content type was
                             // assigned.
                             cCiCT = folderCreated == true ? true : assigned;
-                            UpsertRecord(targetSource.__na125081a0ea7a5c88b26f709(), sourcePath,StartTime, ExportFolder);
+                            UpsertRecord(targetSource.GetFullUrl(), sourcePath,StartTime, ExportFolder);
                             ReportProgress(Resources.Messages.bpy(),0,updateState);
                         }
                         else {
@@ -347,20 +347,20 @@ namespace DocumentImport
                                         }
                                     }
                                     // auy is called before the update only while ErrorMessage is
-                                    // empty. It is always called again after D9k1V, and
+                                    // empty. It is always called again after SaveMetadata, and
                                     // ErrorMessage then holds the URL, so the earlier call is
                                     // skipped for later items.
                                     if (string.IsNullOrEmpty(ErrorMessage)) {
-                                        xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
+                                        xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     }
-                                    targetSource.D9k1V();
-                                    xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
+                                    targetSource.SaveMetadata();
+                                    xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
-                                    RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
-                                    UpsertRecord(targetSource.__na125081a0ea7a5c88b26f709(),sourcePath, StartTime, ExportFolder);
+                                    RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
+                                    UpsertRecord(targetSource.GetFullUrl(),sourcePath, StartTime, ExportFolder);
                                 }
                                 else if (!isRetry) {
-                                    ScanFolderWithDepth(itemId, parentSet.__na125081a0ea7a5c88b26f709(), "", "", "");
+                                    ScanFolderWithDepth(itemId, parentSet.GetFullUrl(), "", "", "");
                                 }
                             }
                             catch (Exception existingEx) {
@@ -401,7 +401,7 @@ namespace DocumentImport
                         }
                         // Permissions are mapped from NTFS only on server versions above 1. A
                         // retry skips it so permissions are not applied twice.
-                        if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1) {
+                        if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.GetWeb().GetObjectVersion().GetServerFamily() > 1) {
                             if (wa) {
                                 if (!isRetry) {
                                     if(e.dnn){
@@ -422,7 +422,7 @@ namespace DocumentImport
                         // Content approval is applied for the two named task types, on SharePoint
                         // Online, or whenever folder approval is set to something other than
                         // DoNotChange.
-                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
+                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().GetObjectVersion().GetServerFamily()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
                             adc(parentSet, targetSource, outcome.dmv);
                         }
                     }
@@ -435,10 +435,10 @@ namespace DocumentImport
                             record.dmp = CombinePath(errorText, FilterExpression);
                         }
                         if (isRetry) {
-                            ScanFolderWithFilter(itemId, ResultStream.__na125081a0ea7a5c88b26f709(),"","","");
+                            ScanFolderWithFilter(itemId, ResultStream.GetFullUrl(),"","","");
                         }
                         else {
-                            ScanFolderWithFilter(itemId, ResultStream.__na125081a0ea7a5c88b26f709(),sourcePath, targetSource.__na125081a0ea7a5c88b26f709(), errorText);
+                            ScanFolderWithFilter(itemId, ResultStream.GetFullUrl(),sourcePath, targetSource.GetFullUrl(), errorText);
                         }
                     }
                     // A successful retry writes a record only when something changed; failures and
@@ -509,7 +509,7 @@ namespace DocumentImport
                     // throws.
                     fileName = filePath.Substring(filePath.LastIndexOf(Resources.Messages.Й()) + 1);
                     folderPath = filePath.Substring(0, filePath.LastIndexOf(Resources.Messages.Й()));
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006())
+                    if (fileItem.ObjectExists())
                     {
                         string baseName = fileName;
                         int counter = 0;
@@ -541,7 +541,7 @@ namespace DocumentImport
                             fileName = fileName.Trim() + extension;
                             newPath = folderPath + Resources.Messages.Й() + fileName;
                             fileItem = parentSet.r0cFN(fileName, newPath);
-                        } while (fileItem.__ncaf97de34d89f8a7e0b0c006());
+                        } while (fileItem.ObjectExists());
                     }
                 }
                 // The context points at the renamed item so the check-in and the upload target the
@@ -558,7 +558,7 @@ namespace DocumentImport
                     else
                     {
                         WriteMainEntry(outcome.dmw);
-                        RecordItemWithSize(itemId, parentSet.__na125081a0ea7a5c88b26f709(),e.FileSizeKb); 
+                        RecordItemWithSize(itemId, parentSet.GetFullUrl(),e.FileSizeKb); 
                     }
                 }
             }
@@ -583,7 +583,7 @@ namespace DocumentImport
                 WriteMainEntry(record);
                 // parentSet is null if the failure happened before it was assigned; this call then
                 // throws out of the catch block.
-                RecordFileWithSize(itemId, parentSet.__na125081a0ea7a5c88b26f709(),fileSize);
+                RecordFileWithSize(itemId, parentSet.GetFullUrl(),fileSize);
             }
             if(IncludeHeaders)
             {
@@ -631,7 +631,7 @@ namespace DocumentImport
                 existingItem = resultSet.FFk8VZ(relativePath);
                 // A folder is created when the lookup finds nothing; an existing one is updated in
                 // place.
-                if (!existingItem.__ncaf97de34d89f8a7e0b0c006()) {
+                if (!existingItem.ObjectExists()) {
                     try {
                         folderSource = resultSet.Ifpm9(relativePath);
                         // With UpdateTopFolderOnly, a target that resolves to the library root
@@ -655,9 +655,9 @@ namespace DocumentImport
                             {
                                 record.dmq = Resources.Messages.bpp();
                             }
-                            UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.__na125081a0ea7a5c88b26f709(), InputPath);
+                            UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.GetFullUrl(), InputPath);
                             WriteMainEntry(record);
-                            ScanFolderWithFilter(e.dnx, resultSet.__na125081a0ea7a5c88b26f709(), "", folderSource.__na125081a0ea7a5c88b26f709(), "");
+                            ScanFolderWithFilter(e.dnx, resultSet.GetFullUrl(), "", folderSource.GetFullUrl(), "");
                             return;
                         }
                         ImportFolderItems(folderSource, request.dnx, properties, quoteValue, request.dob);  
@@ -717,7 +717,7 @@ namespace DocumentImport
                         if (outcome.LV1Y6 == true && IndexFile(fileItem,string.Empty, "", itemId)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.dmw);
-                                RecordItemWithSize(itemId, fileItem.GetList().__na125081a0ea7a5c88b26f709(), 0);
+                                RecordItemWithSize(itemId, fileItem.GetList().GetFullUrl(), 0);
                             }
                             else {
                                 ApplyQuotedValue(ref fileItem,quoteValue);
@@ -731,7 +731,7 @@ namespace DocumentImport
                         if (outcome.LV1Y6 == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.dmw);
-                                RecordMissingItem(itemId, folderSource.GetList().__na125081a0ea7a5c88b26f709(), false);
+                                RecordMissingItem(itemId, folderSource.GetList().GetFullUrl(), false);
                             }
                             else {
                                 ProcessImportItem(outcome);

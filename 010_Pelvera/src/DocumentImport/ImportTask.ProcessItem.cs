@@ -1,6 +1,6 @@
 using App.IO;
 using Resources;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -135,7 +135,7 @@ namespace DocumentImport
                                 record.dmq = Messages.bpw();
                             }
                             record.dmp = rejectReason;
-                            RecordFileWithSize(jobIndex, ResultStream.__na125081a0ea7a5c88b26f709(), fileSizeKb);
+                            RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
                             WriteMainEntry(record);
                             return;
                         }
@@ -169,7 +169,7 @@ namespace DocumentImport
                                         }
                                         string segmentName = BuildFolderName(itemPath, segment, string.Empty, true, null, ref isValidName, ref rejectReason, true);
                                         string segmentPath = targetUrl + Messages.Й() + segmentName;
-                                        DocumentSource segmentSource = ResultStream.__n605f9407d1c0af6311c4b237(segmentName, segmentPath);
+                                        DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
                                         segmentRequest.dnk = itemPath;
                                         segmentRequest.dnl = sourceRoot;
@@ -195,7 +195,7 @@ namespace DocumentImport
                                             {
                                                 record.dmq = Messages.bpw();
                                             }
-                                            RecordFileWithSize(jobIndex, ResultStream.__na125081a0ea7a5c88b26f709(), fileSizeKb);
+                                            RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
                                             WriteMainEntry(record);
                                             return;
                                         }
@@ -218,8 +218,8 @@ namespace DocumentImport
                             // These lengths include the server-side root prefix, because the
                             // limits apply to the whole stored path and not just the
                             // library-relative part.
-                            string fullPath = ResultStream.GetWeb().__n35486bd99d56c30be7b46863() + Messages.Й() + targetFilePath;
-                            string parentFullPath = ResultStream.GetWeb().__n35486bd99d56c30be7b46863() + Messages.Й() + targetUrl;
+                            string fullPath = ResultStream.GetWeb().GetObjectUrl() + Messages.Й() + targetFilePath;
+                            string parentFullPath = ResultStream.GetWeb().GetObjectUrl() + Messages.Й() + targetUrl;
                             string extension = string.Empty;
                             string baseName = targetFileName;
                             string shortName = targetFileName;
@@ -305,7 +305,7 @@ namespace DocumentImport
                                 {
                                     keepPermissions = false;
                                 }
-                                ExclusionRules.auy(vy.GetList(), vy.GetList().__n75d6f53eed260574c386292f(), vy.RelativeUrl, keepPermissions, "");
+                                ExclusionRules.auy(vy.GetList(), vy.GetList().GetObjectId(), vy.RelativeUrl, keepPermissions, "");
                                 ErrorMessage = vy.RelativeUrl;
                             }
                         }
@@ -383,7 +383,7 @@ namespace DocumentImport
                                     {
                                         string segmentName = BuildFolderName(itemPath, segment, string.Empty, true, null, ref isValidName, ref rejectReason, true);
                                         targetFolderPath = targetUrl + Messages.Й() + segmentName;
-                                        DocumentSource segmentSource = ResultStream.__n605f9407d1c0af6311c4b237(segmentName, targetFolderPath);
+                                        DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, targetFolderPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
                                         segmentRequest.dnk = itemPath;
                                         segmentRequest.dnl = sourceRoot;
@@ -408,7 +408,7 @@ namespace DocumentImport
                                             {
                                                 record.dmq = Messages.bud();
                                             }
-                                            ScanFolderWithFilter(jobIndex, ResultStream.__na125081a0ea7a5c88b26f709(), itemPath, segmentSource.__na125081a0ea7a5c88b26f709(), "");
+                                            ScanFolderWithFilter(jobIndex, ResultStream.GetFullUrl(), itemPath, segmentSource.GetFullUrl(), "");
                                             WriteMainEntry(record);
                                             return;
                                         }
@@ -431,7 +431,7 @@ namespace DocumentImport
                     try
                     {
                         targetFolderPath = targetUrl + Messages.Й() + targetFolderName;
-                        folderSource = ResultStream.__n605f9407d1c0af6311c4b237(targetFolderName, targetFolderPath);
+                        folderSource = ResultStream.GetItemAtUrl(targetFolderName, targetFolderPath);
                     }
                     catch (System.Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.bue(), itemPath, ex.Message); }
                     try
@@ -460,7 +460,7 @@ namespace DocumentImport
                                         // When the value reported by this remote object is above
                                         // 2, the folder inherits dni from the request. At 2 or
                                         // below, dni is always set to true.
-                                        if ((int)folderSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
+                                        if ((int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                         {
                                             folderRequest.dni = request.dnu;
                                         }
@@ -666,7 +666,7 @@ namespace DocumentImport
                                                     // under a bqf-prefixed target still go inside the
                                                     // new folder. In that case inheritFlag is cleared,
                                                     // so subfolders get dnu = false.
-                                                    if (folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
+                                                    if (folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                         inheritFlag = false;
@@ -728,7 +728,7 @@ namespace DocumentImport
                                 {
                                     if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        ExclusionRules.auy(folderSource.GetList(), folderSource.GetList().__n75d6f53eed260574c386292f(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
+                                        ExclusionRules.auy(folderSource.GetList(), folderSource.GetList().GetObjectId(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
                                         ErrorMessage = folderSource.RelativeUrl;
                                     }
                                 }
@@ -765,7 +765,7 @@ namespace DocumentImport
                                     }
                                     string segmentName = BuildFolderName(itemPath, segment, string.Empty, true, null, ref isValidName, ref rejectReason, true);
                                     string segmentPath = targetUrl + Messages.Й() + segmentName;
-                                    DocumentSource segmentSource = ResultStream.__n605f9407d1c0af6311c4b237(segmentName, segmentPath);
+                                    DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                     fields = FindRecordFields(itemPath, sourceRoot, jobIndex, true);
                                     FileImportRequest segmentRequest = new FileImportRequest();
                                     segmentRequest.dnk = itemPath;

@@ -455,11 +455,11 @@ namespace DocumentImport
         /// present. OutputPath must already be set, or ToString throws, which is then caught and
         /// logged.
         /// </summary>
-        private void ReplaceDateTokens(__n9571a7e38acef1757c493517.FileItem item, string objectGUID)
+        private void ReplaceDateTokens(RemoteSiteModel.FileItem item, string objectGUID)
         {
             DateTime dtVal = System.DateTime.Now;
             DateTime curDt = System.DateTime.Now;
-            __n9571a7e38acef1757c493517.FileItem fileItem = item;
+            RemoteSiteModel.FileItem fileItem = item;
             string currentObject = objectGUID;
             try
             {
@@ -476,15 +476,15 @@ namespace DocumentImport
                     hasTokens = true;
                     // When the item's check is false, every placeholder resolves to
                     // DateTime.MinValue instead of a real date.
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (fileItem.ObjectExists() == true)
                     {
                         // The value is parsed as invariant-culture UTC. If parsing fails, the
                         // current UTC time is used and the item is logged, so the import goes on.
-                        if (!DateTime.TryParse(fileItem.__nd0fc033fe0615cbd05cb88c8().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
+                        if (!DateTime.TryParse(fileItem.GetTimeModified().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
                         {
                             curDt = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
-                            , Messages.cbx(), new object[] { Messages.bws(), fileItem.__na125081a0ea7a5c88b26f709() });
+                            , Messages.cbx(), new object[] { Messages.bws(), fileItem.GetFullUrl() });
                         }
                         // One second is added to the parsed time before it is formatted, so the
                         // substituted bound is one second after the stored value.
@@ -502,12 +502,12 @@ namespace DocumentImport
                 {
                     hasTokens = true;
                     fileItem.ResetStatus();
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (fileItem.ObjectExists() == true)
                     {
                         // The lookup uses the table's primary key, which must be exactly (item
                         // key, objectGUID); otherwise Find throws. Column 1 of the found row holds
                         // the date.
-                        DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.__na125081a0ea7a5c88b26f709(), currentObject });
+                        DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.GetFullUrl(), currentObject });
                         if (metadataRow != null)
                         {
                             // A null or DBNull value falls back to DateTime.MinValue.
@@ -538,13 +538,13 @@ namespace DocumentImport
                 if (TargetSchema.Contains(Messages.cbz()) == true)
                 {
                     hasTokens = true;
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (fileItem.ObjectExists() == true)
                     {
-                        if (!DateTime.TryParse(fileItem.__n0fc594b1c5bd7c30c6eac959().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
+                        if (!DateTime.TryParse(fileItem.GetTimeCreated().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
                         {
                             dtVal = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
-                            , Messages.cbx(), new object[] { Messages.cca(), fileItem.__na125081a0ea7a5c88b26f709() });
+                            , Messages.cbx(), new object[] { Messages.cca(), fileItem.GetFullUrl() });
                         }
                         dtVal = dtVal.AddSeconds(1);
                     }
@@ -560,9 +560,9 @@ namespace DocumentImport
                 if (TargetSchema.Contains(Messages.ccc()) == true)
                 {
                     hasTokens = true;
-                    if (fileItem.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (fileItem.ObjectExists() == true)
                     {
-                        DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.__na125081a0ea7a5c88b26f709(), currentObject });
+                        DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.GetFullUrl(), currentObject });
                         if (metadataRow != null)
                         {
                             if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)
@@ -597,11 +597,11 @@ namespace DocumentImport
         /// An overload for DocumentSource that works like the FileItem version but targets altTable
         /// and starts from ArchivePath.
         /// </summary>
-        private void ReplaceDateTokens(__n9571a7e38acef1757c493517.DocumentSource item, string objectGUID)
+        private void ReplaceDateTokens(RemoteSiteModel.DocumentSource item, string objectGUID)
         {
             DateTime dtVal = System.DateTime.Now;
             DateTime curDt = System.DateTime.Now;
-            __n9571a7e38acef1757c493517.DocumentSource source = item;
+            RemoteSiteModel.DocumentSource source = item;
             string currentObject = objectGUID;
             try
             {
@@ -614,13 +614,13 @@ namespace DocumentImport
                 if (TargetSchema.Contains(Messages.cbw()) == true)
                 {
                     hasTokens = true;
-                    if (source.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (source.ObjectExists() == true)
                     {
-                        if (!DateTime.TryParse(source.__nd0fc033fe0615cbd05cb88c8().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
+                        if (!DateTime.TryParse(source.GetTimeModified().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out curDt))
                         {
                             curDt = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
-                            , Messages.cbx(), new object[] { Messages.bws(), source.__na125081a0ea7a5c88b26f709() });
+                            , Messages.cbx(), new object[] { Messages.bws(), source.GetFullUrl() });
                         }
                         curDt = curDt.AddSeconds(1);
                     }
@@ -636,9 +636,9 @@ namespace DocumentImport
                 {
                     hasTokens = true;
                     DataRow metadataRow = null;
-                    if (source.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (source.ObjectExists() == true)
                     {
-                        metadataRow = Reporter.Rows.Find(new object[] { source.__na125081a0ea7a5c88b26f709(), currentObject });
+                        metadataRow = Reporter.Rows.Find(new object[] { source.GetFullUrl(), currentObject });
                         if (metadataRow != null)
                         {
                             if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)
@@ -666,13 +666,13 @@ namespace DocumentImport
                 if (TargetSchema.Contains(Messages.cbz()) == true)
                 {
                     hasTokens = true;
-                    if (source.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (source.ObjectExists() == true)
                     {
-                        if (!DateTime.TryParse(source.__n0fc594b1c5bd7c30c6eac959().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
+                        if (!DateTime.TryParse(source.GetTimeCreated().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dtVal))
                         {
                             dtVal = System.DateTime.UtcNow;
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben()
-                            , Messages.cbx(), new object[] { Messages.cca(), source.__na125081a0ea7a5c88b26f709() });
+                            , Messages.cbx(), new object[] { Messages.cca(), source.GetFullUrl() });
                         }
                         dtVal = dtVal.AddSeconds(1);
                     }
@@ -687,9 +687,9 @@ namespace DocumentImport
                 {
                     hasTokens = true;
                     DataRow metadataRow = null;
-                    if (source.__ncaf97de34d89f8a7e0b0c006() == true)
+                    if (source.ObjectExists() == true)
                     {
-                        metadataRow = Reporter.Rows.Find(new object[] { source.__na125081a0ea7a5c88b26f709(), currentObject });
+                        metadataRow = Reporter.Rows.Find(new object[] { source.GetFullUrl(), currentObject });
                         if (metadataRow != null)
                         {
                             if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)

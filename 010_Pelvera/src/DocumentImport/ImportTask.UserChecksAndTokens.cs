@@ -7,7 +7,7 @@ using App.IO;
 using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using sl = Pelvera.Dockit.Importing.DocKITListManagement12;
 
 namespace DocumentImport
@@ -45,12 +45,12 @@ namespace DocumentImport
             catch (System.Web.Services.Protocols.SoapException e)
             {
                 success_message = e.Detail.InnerText;
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.ckb(), new object[] { Resources.Messages.ckc(), fileItem.__na125081a0ea7a5c88b26f709(), success_message });
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.ckb(), new object[] { Resources.Messages.ckc(), fileItem.GetFullUrl(), success_message });
             }
             catch (Exception ex)
             {
                 success_message = ex.Message;
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.ckb(), new object[] { Resources.Messages.ckd(), fileItem.__na125081a0ea7a5c88b26f709(), success_message });
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.ckb(), new object[] { Resources.Messages.ckd(), fileItem.GetFullUrl(), success_message });
             }
             // This covers both the rejected-name branch and the two exception branches. In each
             // case the earlier text is discarded and replaced with the same standard message.
@@ -235,7 +235,7 @@ namespace DocumentImport
             {
                 try
                 {
-                    returnValue = xw.avi(fileItem.__na125081a0ea7a5c88b26f709(), convertedPassword, ref strMessage);
+                    returnValue = xw.avi(fileItem.GetFullUrl(), convertedPassword, ref strMessage);
                 }
                 catch (Exception ex)
                 {
@@ -454,7 +454,7 @@ namespace DocumentImport
                         }
                         updateDetails.CreatedBy = createdBy;
                         updateDetails.ModifiedBy = modifiedBy;
-                        xw.uc8pi(fileItem.__na125081a0ea7a5c88b26f709(), updateDetails, xw.doo);
+                        xw.uc8pi(fileItem.GetFullUrl(), updateDetails, xw.doo);
                     }
                 }
             }
@@ -547,7 +547,7 @@ namespace DocumentImport
         private string ResolveUserId(FieldSet fieldSet, string loginName, ref string errorMessage)
         {
             string strUserInformation = Resources.Messages.doy();
-            strUserInformation = fieldSet.GetWeb().__nd32e3d5cfe2500e731783c59(loginName, UserIDQueryType.LoginName, ref errorMessage);
+            strUserInformation = fieldSet.GetWeb().FindUserId(loginName, UserIDQueryType.LoginName, ref errorMessage);
             return strUserInformation;
         }
 
@@ -791,7 +791,7 @@ namespace DocumentImport
                     // A match always ends the loop, whether or not the lookup succeeds.
                     if (string.Equals(userMapping.Source, userName, StringComparison.InvariantCultureIgnoreCase))
                     {
-                        strUserInformation = fieldSet.GetWeb().__nd32e3d5cfe2500e731783c59(userMapping.Destination, UserIDQueryType.LoginName, ref lookupError);
+                        strUserInformation = fieldSet.GetWeb().FindUserId(userMapping.Destination, UserIDQueryType.LoginName, ref lookupError);
                         if (strUserInformation == Resources.Messages.doy())
                         {
                             mappingMessage = Resources.Messages.chm() + userMapping.Destination + Resources.Messages.cdt();
@@ -811,7 +811,7 @@ namespace DocumentImport
                     if (userMapping.Source.Contains(Resources.Messages.chq()) && userMapping.Source.Contains(Resources.Messages.bgh()))
                     {
                         string mappedName = SplitAndBuildName(userName, userMapping.Source, userMapping.Destination);
-                        strUserInformation = fieldSet.GetWeb().__nd32e3d5cfe2500e731783c59(mappedName, UserIDQueryType.LoginName, ref lookupError);
+                        strUserInformation = fieldSet.GetWeb().FindUserId(mappedName, UserIDQueryType.LoginName, ref lookupError);
                         if (strUserInformation == Resources.Messages.doy())
                         {
                             mappingMessage = Resources.Messages.chm() + userMapping.Destination + Resources.Messages.cdt();
@@ -856,7 +856,7 @@ namespace DocumentImport
                                 {
                                     domainUser = domainMapping.Destination + Resources.Messages.bfd() + accountName;
                                 }
-                                strUserInformation = fieldSet.GetWeb().__nd32e3d5cfe2500e731783c59(domainUser, UserIDQueryType.LoginName, ref lookupError);
+                                strUserInformation = fieldSet.GetWeb().FindUserId(domainUser, UserIDQueryType.LoginName, ref lookupError);
                                 if (strUserInformation == Resources.Messages.doy())
                                 {
                                     mappingMessage = Resources.Messages.chr() + domainUser + Resources.Messages.cdt();

@@ -159,7 +159,7 @@ namespace DocumentImport
 		{
 			internal FolderUploadRequest(
 				ImportTask task,
-				__n9571a7e38acef1757c493517.DocumentSource info,
+				RemoteSiteModel.DocumentSource info,
 				double absoluteIndex,
 				Dictionary<string, object> builtInColumnValues,
 				FolderOption option)
@@ -168,8 +168,8 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.webUrl = info.GetWeb().__n35486bd99d56c30be7b46863();
-				this._listGuid = info.GetList().__n75d6f53eed260574c386292f();
+				this.webUrl = info.GetWeb().GetObjectUrl();
+				this._listGuid = info.GetList().GetObjectId();
 				this.index = absoluteIndex;
 				// Records CompletedSize when the request is built, before OnCollect can reset it
 				// to 0 at the start of a block.
@@ -179,17 +179,17 @@ namespace DocumentImport
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
-				this.viewQuery = new __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950();
+				this.viewQuery = new RemoteSiteModel.ItemRequestQuery();
 				// The query text depends on the server's version family. SPVO365 servers get the
 				// same query here and in FolderDownloadRequest; other servers get a different
 				// query for each request type.
-				if (this.web.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
+				if (this.web.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPVO365)
 				{
-					this.viewQuery.iNo03Z(Messages.ber());
+					this.viewQuery.SetQueryText(Messages.ber());
 				}
 				else
 				{
-					this.viewQuery.iNo03Z(Messages.bew());
+					this.viewQuery.SetQueryText(Messages.bew());
 				}
 			}
 		
@@ -224,7 +224,7 @@ namespace DocumentImport
 				get { return System.Guid.Empty; }
 			}
 		
-			public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 ViewQuery
+			public RemoteSiteModel.ItemRequestQuery ViewQuery
 			{
 				get { return viewQuery; }
 			}
@@ -243,7 +243,7 @@ namespace DocumentImport
 			{
 				var list = (TaskModels.__nd9172e51a80f0712c934a77b)serverResult;
 				bool recoverCounter = true;
-				__n9571a7e38acef1757c493517.FileItem item = null;
+				RemoteSiteModel.FileItem item = null;
 				try
 				{
 					recoverCounter = true;
@@ -265,11 +265,11 @@ namespace DocumentImport
 					
 					try
 					{
-						if (!list.__n51b0e44f0f36780eba9f2d55())
+						if (!list.IsFolderResult())
 						{
-							item = this.resultStream.r0cFN(list.Vr9RTZ(), list.__n8de5f258ea26856270be522a());
+							item = this.resultStream.r0cFN(list.GetResultPath(), list.GetResultListId());
 						
-							if (item.__ncaf97de34d89f8a7e0b0c006())
+							if (item.ObjectExists())
 							{
 								task.ImportFolderItems(item, (int)this.index, this.builtInColumnValues, "", option);
 							}
@@ -339,7 +339,7 @@ namespace DocumentImport
 		{
 			internal FolderDownloadRequest(
 				ImportTask task,
-				__n9571a7e38acef1757c493517.DocumentSource info,
+				RemoteSiteModel.DocumentSource info,
 				int index,
 				Dictionary<string, object> builtInColumnValues,
 				FolderOption option)
@@ -348,8 +348,8 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.webUrl = info.GetWeb().__n35486bd99d56c30be7b46863();
-				this._listGuid = info.GetList().__n75d6f53eed260574c386292f();
+				this.webUrl = info.GetWeb().GetObjectUrl();
+				this._listGuid = info.GetList().GetObjectId();
 				this.subItemIndex = index;
 				this.blockStartIndex = this.task.CompletedSize;
 				
@@ -357,14 +357,14 @@ namespace DocumentImport
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
-				this.viewQuery = new __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950();
-				if (this.web.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
+				this.viewQuery = new RemoteSiteModel.ItemRequestQuery();
+				if (this.web.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPVO365)
 				{
-					this.viewQuery.iNo03Z(Messages.ber());
+					this.viewQuery.SetQueryText(Messages.ber());
 				}
 				else
 				{
-					this.viewQuery.iNo03Z(Messages.bes());
+					this.viewQuery.SetQueryText(Messages.bes());
 				}
 			}
 		
@@ -397,7 +397,7 @@ namespace DocumentImport
 				get { return System.Guid.Empty; }
 			}
 		
-			public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 ViewQuery
+			public RemoteSiteModel.ItemRequestQuery ViewQuery
 			{
 				get { return viewQuery; }
 			}
@@ -424,13 +424,13 @@ namespace DocumentImport
 
 				// Proceeds only when this check is true. FolderUploadRequest.OnCollect proceeds
 				// only when it is false.
-				if (list.__n51b0e44f0f36780eba9f2d55())
+				if (list.IsFolderResult())
 				{
 					try
 					{
 						recoverCounter = true;
 						
-						__n9571a7e38acef1757c493517.DocumentSource item;
+						RemoteSiteModel.DocumentSource item;
 						if(blockCollectedCount == 0)
 						{
 							task.CompletedSize = 0;
@@ -449,11 +449,11 @@ namespace DocumentImport
 						item = null;
 						try
 						{
-							if (list.__n51b0e44f0f36780eba9f2d55())
+							if (list.IsFolderResult())
 							{
-								item = resultStream.__n605f9407d1c0af6311c4b237(list.Vr9RTZ(), list.__n8de5f258ea26856270be522a());
+								item = resultStream.GetItemAtUrl(list.GetResultPath(), list.GetResultListId());
 					
-								if (item.__ncaf97de34d89f8a7e0b0c006())
+								if (item.ObjectExists())
 								{
 									// Progress is advanced and reported here only when
 									// ImportFolderItems returns false.
@@ -528,7 +528,7 @@ namespace DocumentImport
 			/// A null FieldSet leaves all three flags false. If a read throws, the flags read
 			/// before the failure keep their values and the error is only logged.
 			/// </summary>
-			public ListVersioningState(__n9571a7e38acef1757c493517.FieldSet iri)
+			public ListVersioningState(RemoteSiteModel.FieldSet iri)
 			{
 				try
 				{
@@ -581,7 +581,7 @@ namespace DocumentImport
 			{
 			}
 			
-			public bool MatchesName(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
+			public bool MatchesName(RemoteSiteModel.NamedField field)
 			{
 				// Ordinal, case-sensitive comparison, unlike the title and name filters below.
 				return string.Equals(field.__ne4a280d20f0fb19bff4121a7, Column.GetDisplayName());
@@ -594,7 +594,7 @@ namespace DocumentImport
 			{
 			}
 			
-			public bool MatchesTitle(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
+			public bool MatchesTitle(RemoteSiteModel.NamedField field)
 			{
 				// Invariant culture and case-insensitive, so a title differing only in case still
 				// matches.
@@ -608,17 +608,17 @@ namespace DocumentImport
 			{
 			}
 			
-			public bool MatchesFirstValue(__n9571a7e38acef1757c493517.ColumnMapping columnMapping)
+			public bool MatchesFirstValue(RemoteSiteModel.ColumnMapping columnMapping)
 			{
 				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}
 			
-			public bool MatchesSecondValue(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
+			public bool MatchesSecondValue(RemoteSiteModel.NamedField field)
 			{
 				return string.Equals(field.V5SPPZ, name, StringComparison.InvariantCultureIgnoreCase);
 			}
 			
-			public bool MatchesThirdValue(__n9571a7e38acef1757c493517.ColumnMapping columnMapping)
+			public bool MatchesThirdValue(RemoteSiteModel.ColumnMapping columnMapping)
 			{
 				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}
@@ -649,7 +649,7 @@ namespace DocumentImport
 			public bool MatchesType(ActivityLogEntry entry)
 			{
 				// Ordinal and case-sensitive. Two null values compare equal.
-				return string.Equals(entry.dof, entryType);
+				return string.Equals(entry.EntryType, entryType);
 			}
 		}
 		
@@ -661,7 +661,7 @@ namespace DocumentImport
 			
 			public bool MatchesScope(ActivityLogEntry entry)
 			{
-				return string.Equals(entry.dof, scope);
+				return string.Equals(entry.EntryType, scope);
 			}
 		}
 		

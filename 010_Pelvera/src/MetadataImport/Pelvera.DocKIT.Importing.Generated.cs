@@ -12,7 +12,7 @@ namespace MetadataImport
 	/// Import source that keeps the project's settings tables, loads the metadata sheet over OLE
 	/// DB, checks its path and destination columns, and writes exporter and log outputs on Save.
 	/// </summary>
-	public partial class ExportJob : Evaluation.__n41d8c464ee4d97ccfcd2343d, IImportSource
+	public partial class ExportJob : Evaluation.ImportProjectBase, IImportSource
 	{
 		private DataTableSchema m_objMainTable;
 		private Pelvera.DocKIT.Controls.ColumnMapping m_objColumnMapping;
@@ -193,12 +193,12 @@ namespace MetadataImport
 			m_objOutputWriter	= null;
 			m_objArchive		= null;			
 
-			if(PF7lmZ() != "")
+			if(GetSavedSettingsFile() != "")
 			{
 				Read();
 				// Accepting changes right after Read marks the loaded rows as unchanged, so they
 				// don't count as pending edits.
-				GUYpNZ().AcceptChanges();
+				GetSettingsDataSet().AcceptChanges();
 				ReadTaskDetails();
 			}
 
@@ -206,13 +206,13 @@ namespace MetadataImport
 			{
 				Settings.IsEnabled = false;
 			}
-			if(!OptionsTable.czt)
+			if(!OptionsTable.IsPathRequired)
 			{
-				OptionsTable.czt = false;
+				OptionsTable.IsPathRequired = false;
 			}
-			if(OptionsTable.czu == 30720)
+			if(OptionsTable.AttachmentPathFormat == 30720)
 			{
-				OptionsTable.czu = 30720;
+				OptionsTable.AttachmentPathFormat = 30720;
 			}
 			if(!Profile.S3WTtZ)
 			{
@@ -228,10 +228,10 @@ namespace MetadataImport
 
 			SetCustomFilePath(p_fileName);
 
-			if(PF7lmZ() != "")
+			if(GetSavedSettingsFile() != "")
 			{
 				Read();
-				GUYpNZ().AcceptChanges();
+				GetSettingsDataSet().AcceptChanges();
 				ReadTaskDetails();
 			}
 
@@ -239,13 +239,13 @@ namespace MetadataImport
 			{
 				Settings.IsEnabled = false;
 			}
-			if(!OptionsTable.czt)
+			if(!OptionsTable.IsPathRequired)
 			{
-				OptionsTable.czt = false;
+				OptionsTable.IsPathRequired = false;
 			}
-			if(OptionsTable.czu == 30720)
+			if(OptionsTable.AttachmentPathFormat == 30720)
 			{
-				OptionsTable.czu = 30720;
+				OptionsTable.AttachmentPathFormat = 30720;
 			}
 			if(!Profile.S3WTtZ)
 			{
@@ -270,7 +270,7 @@ namespace MetadataImport
 			{
 				strError			= ResourceStrings.azz();
 				blnHasErrorOccured	= true;
-				DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
+				DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
 			}
 			else
 			{
@@ -295,11 +295,11 @@ namespace MetadataImport
 					// checks below only need the columns, and the row count comes from the
 					// separate scalar query further down.
 					objAdapter.Fill(1, 1, m_objMetadataTable);
-					if(__n092b58ae8835945738faf618() != ResourceStrings.ª() && m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) == -1)
+					if(GetTaskType() != ResourceStrings.ª() && m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) == -1)
 					{
-						if(__n092b58ae8835945738faf618() == ResourceStrings.azn())
+						if(GetTaskType() == ResourceStrings.azn())
 						{
-							if(agr)
+							if(checkDestinationPath)
 							{
 								strError			= ResourceStrings.baa();
 								blnHasErrorOccured	= true;
@@ -319,8 +319,8 @@ namespace MetadataImport
 					}
 					else
 					{
-						DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,ResourceStrings.azp());
-						string strSourceType = __n092b58ae8835945738faf618();
+						DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,ResourceStrings.azp());
+						string strSourceType = GetTaskType();
 						if(strSourceType == ResourceStrings.ayu())
 						{
 							if(m_objMetadataTable.Columns.Count == 1)
@@ -336,17 +336,17 @@ namespace MetadataImport
 								strError			= ResourceStrings.bac();
 								blnHasErrorOccured	= true;
 							}
-							if(agb == ResourceStrings.bai())
+							if(importMode == ResourceStrings.bai())
 							{
 									if(m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqj()) == -1)
 									{
 										strError			= ResourceStrings.baj();
 										blnHasErrorOccured	= true;
-										DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.baf());
+										DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.baf());
 									}
 									else
 									{
-										DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
+										DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
 									}
 							}
 						}
@@ -356,11 +356,11 @@ namespace MetadataImport
 								{
 									strError			= ResourceStrings.bag();
 									blnHasErrorOccured	= true;
-									DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.bah());
+									DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.bah());
 								}
 								else
 								{
-									DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
+									DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
 								}
 						}
 						LogMetadataChecks();
@@ -431,7 +431,7 @@ namespace MetadataImport
 			{
 				strError			= ResourceStrings.azz();
 				blnHasErrorOccured	= true;
-				DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
+				DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
 			}
 			else
 			{
@@ -444,11 +444,11 @@ namespace MetadataImport
 					m_objMetadataTable				= new System.Data.DataTable();
 					objAdapter.Fill(m_objMetadataTable);
 					
-					if(__n092b58ae8835945738faf618() != ResourceStrings.ª() && m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) == -1)
+					if(GetTaskType() != ResourceStrings.ª() && m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) == -1)
 					{
-						if(__n092b58ae8835945738faf618() == ResourceStrings.azn())
+						if(GetTaskType() == ResourceStrings.azn())
 						{
-							if(agr)
+							if(checkDestinationPath)
 							{
 								strError			= ResourceStrings.baa();
 								blnHasErrorOccured	= true;
@@ -468,7 +468,7 @@ namespace MetadataImport
 					}
 					else
 					{
-						string strSourceType = __n092b58ae8835945738faf618();
+						string strSourceType = GetTaskType();
 						if(strSourceType == ResourceStrings.ayu())
 						{
 								if(m_objMetadataTable.Columns.Count == 1)
@@ -484,17 +484,17 @@ namespace MetadataImport
 									strError			= ResourceStrings.bad();
 									blnHasErrorOccured	= true;
 								}
-								if(agr)
+								if(checkDestinationPath)
 								{
 									if(m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqj()) == -1)
 									{
 										strError			= ResourceStrings.bae();
 										blnHasErrorOccured	= true;
-										DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.baf());
+										DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.baf());
 									}
 									else
 									{
-										DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
+										DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
 									}									
 								}
 						}
@@ -504,7 +504,7 @@ namespace MetadataImport
 								{
 									strError			= ResourceStrings.bag();
 									blnHasErrorOccured	= true;
-									DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.bah());
+									DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.bah());
 								}
 						}
 						LogMetadataChecks(); 
@@ -557,58 +557,58 @@ namespace MetadataImport
 			m_objFields				= new FlagRecord();
 			m_objMoveRules			= new MoveRuleTable();
 			m_objProfile			= new a.ProfileSchema();
-			this.GUYpNZ().Tables.Add(m_objMainTable.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objConnectionTable.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objOptionsTable.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objProfile.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objPathSettings.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objSettings.SchemaTable);
-			this.GUYpNZ().Tables.Add(m_objMappings.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objMappings.KAttG.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objFields.Table);
-			this.GUYpNZ().Tables.Add(m_objMoveRules.Schema);
+			this.GetSettingsDataSet().Tables.Add(m_objMainTable.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objConnectionTable.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objOptionsTable.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objProfile.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objPathSettings.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objSettings.SchemaTable);
+			this.GetSettingsDataSet().Tables.Add(m_objMappings.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objMappings.Details.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objFields.Table);
+			this.GetSettingsDataSet().Tables.Add(m_objMoveRules.Schema);
 		}
 		public override bool Save()
 		{
 			// Called before base.Save() with true when files are to be copied or there are edits.
 			// If base.Save() fails, the exporter, writers and copies below are all skipped.
-			pYnjl(CopyFilesOnSave || HasChanges);
+			SetSaveRequested(CopyFilesOnSave || HasChanges);
 			if (!base.Save()) 
 			{
 				return false;
 			}
-			if(__n092b58ae8835945738faf618() == ResourceStrings.ayu())
+			if(GetTaskType() == ResourceStrings.ayu())
 			{
-				this.Exporter.dej		= __n935c461d61014fb1406ceab9();
-				this.Exporter.aip();
+				this.Exporter.SourcePath		= GetTaskName();
+				this.Exporter.Save();
 			}
 			if(HasChanges)
 			{
-				// dcc and dfq are set here because CreateFileWriter and CreateDataWriter leave
+				// DestinationSite and SourceSitePhysicalPath are set here because CreateFileWriter and CreateDataWriter leave
 				// them unset when CopyFilesOnSave is on.
-				OutputWriter.dcc		= GetTaskSettingsCSVFile(); 
-				OutputWriter.adk();
+				OutputWriter.DestinationSite		= GetTaskSettingsCSVFile(); 
+				OutputWriter.SetDescription();
 
-				Archive.dfq	= __n24a8e812a644296a5c4b74e5();
-				Archive.apj();
+				Archive.SourceSitePhysicalPath	= GetTaskSettingsProcessedItemsFile();
+				Archive.SetDescription();
 
 				if(CopyFilesOnSave)
 				{
-					if(System.IO.File.Exists(OutputWriter.dce))
+					if(System.IO.File.Exists(OutputWriter.ConfirmReportPath))
 					{
 						// The third argument overwrites files that are already next to the
 						// project.
-						System.IO.File.Copy(OutputWriter.dce,__ne2ec5b4b2793b45b589e2862() + ResourceStrings.azx(),true);
+						System.IO.File.Copy(OutputWriter.ConfirmReportPath,GetTaskFolderPath() + ResourceStrings.azx(),true);
 					}
-					// mil4K is preferred over dcf. Both go to the same target name, so only one of
+					// ReportPathForManualUse is preferred over ErrorPath. Both go to the same target name, so only one of
 					// them is copied.
-					if(System.IO.File.Exists(OutputWriter.mil4K))
+					if(System.IO.File.Exists(OutputWriter.ReportPathForManualUse))
 					{
-						System.IO.File.Copy(OutputWriter.mil4K,__ne2ec5b4b2793b45b589e2862() + ResourceStrings.azy(),true);
+						System.IO.File.Copy(OutputWriter.ReportPathForManualUse,GetTaskFolderPath() + ResourceStrings.azy(),true);
 					}
-					else if(System.IO.File.Exists(OutputWriter.dcf))
+					else if(System.IO.File.Exists(OutputWriter.ErrorPath))
 					{
-						System.IO.File.Copy(OutputWriter.dcf,__ne2ec5b4b2793b45b589e2862() + ResourceStrings.azy(),true);
+						System.IO.File.Copy(OutputWriter.ErrorPath,GetTaskFolderPath() + ResourceStrings.azy(),true);
 					}	
 				}
 			}
@@ -629,7 +629,7 @@ namespace MetadataImport
 			// apply to azn and ª, and a missing destination column is reported only for ª.
 			if(m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) != -1)
 			{
-				if(__n092b58ae8835945738faf618() == ResourceStrings.ayu() || __n092b58ae8835945738faf618() == ResourceStrings.azn())
+				if(GetTaskType() == ResourceStrings.ayu() || GetTaskType() == ResourceStrings.azn())
 				{
 					strPath1Exists		= ResourceStrings.azp();
 					
@@ -643,7 +643,7 @@ namespace MetadataImport
 			}
 			else
 			{
-				if(__n092b58ae8835945738faf618() == ResourceStrings.ayu() || __n092b58ae8835945738faf618() == ResourceStrings.azn())
+				if(GetTaskType() == ResourceStrings.ayu() || GetTaskType() == ResourceStrings.azn())
 				{
 					strPath1Exists		= ResourceStrings.azr();						
 					strPath1Validate	= strPath1Validate + ResourceStrings.Ө();
@@ -651,7 +651,7 @@ namespace MetadataImport
 			}
 			if(m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqj()) != -1)
 			{
-				if(__n092b58ae8835945738faf618() == ResourceStrings.azn() || __n092b58ae8835945738faf618() == ResourceStrings.ª())
+				if(GetTaskType() == ResourceStrings.azn() || GetTaskType() == ResourceStrings.ª())
 				{
 					strDestinationPath1Exists				= strDestinationPath1Exists + (strDestinationPath1Exists.Trim() != "" ? ResourceStrings.ϋ() : "");
 					strDestinationPath1Exists		= strDestinationPath1Exists	+ ResourceStrings.azs();
@@ -664,7 +664,7 @@ namespace MetadataImport
 			}
 			else
 			{
-				if(__n092b58ae8835945738faf618() == ResourceStrings.ª())
+				if(GetTaskType() == ResourceStrings.ª())
 				{
 					strDestinationPath1Exists				= strDestinationPath1Exists + (strDestinationPath1Exists.Trim() != "" ? ResourceStrings.ϋ() : "");
 					strDestinationPath1Exists		= strDestinationPath1Exists	+ ResourceStrings.azu();						
@@ -673,47 +673,47 @@ namespace MetadataImport
 			}
 			
 			/* Log Metadata source file path-related activities. */
-			DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,strPath1Exists);
+			DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,strPath1Exists);
 			// An empty validation text is replaced with azv so this log entry is never blank.
-			DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldValidate,strPath1Validate == ""?ResourceStrings.azv() : strPath1Validate); 
+			DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldValidate,strPath1Validate == ""?ResourceStrings.azv() : strPath1Validate); 
 
 			/* Log Destination path-related activities. */
-			DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,strDestinationPath1Exists); 
-			DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldValidate,strDestinationPath1Validate == ""?ResourceStrings.azv() : strDestinationPath1Validate); 
+			DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,strDestinationPath1Exists); 
+			DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldValidate,strDestinationPath1Validate == ""?ResourceStrings.azv() : strDestinationPath1Validate); 
 			
 			/* Field existence check. */
 			if(m_objMetadataTable.Columns.Count == 1)
 			{
 				// Column count is 1 which means only Path is available in metadata source file.
-				DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields,ResourceStrings.azw());
+				DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields,ResourceStrings.azw());
 			}
 			else
 			{
-				DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields,ResourceStrings.azv());
+				DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields,ResourceStrings.azv());
 			}
 		}
 		public void CreateExporter()
 		{
-			// Each branch returns early when its key value is empty, which leaves dej unset and
-			// skips JBM4O.
-			m_objExporter		= new JobExporter(__n092b58ae8835945738faf618());
+			// Each branch returns early when its key value is empty, which leaves SourcePath unset and
+			// skips LoadFromFile.
+			m_objExporter		= new JobExporter(GetTaskType());
 
-			string strSourceType = __n092b58ae8835945738faf618();
+			string strSourceType = GetTaskType();
 			if(strSourceType == ResourceStrings.ayu())
 			{
-					if(PF7lmZ() == "")
+					if(GetSavedSettingsFile() == "")
 						return;
 
-					m_objExporter.dej			= __n935c461d61014fb1406ceab9();
+					m_objExporter.SourcePath			= GetTaskName();
 			}
 			else if(strSourceType == ResourceStrings.azn())
 			{
 					if(m_objPathSettings.z86OZ == "")
 						return;
 
-					m_objExporter.dej		= m_objPathSettings.z86OZ;
-					m_objExporter.dek		= m_objPathSettings.dae;
-					// Reset here so JBM4O below always runs for this source type, even after
+					m_objExporter.SourcePath		= m_objPathSettings.z86OZ;
+					m_objExporter.SourceTitle		= m_objPathSettings.dae;
+					// Reset here so LoadFromFile below always runs for this source type, even after
 					// FillFromDatabase has set the flag.
 					IsDataLoaded				= false;
 			}
@@ -724,44 +724,44 @@ namespace MetadataImport
 					if(m_objSettings.ElementName == "")
 						return;
 
-					m_objExporter.dej		= m_objSettings.ElementName;
-					m_objExporter.dek		= m_objSettings.ElementText;
+					m_objExporter.SourcePath		= m_objSettings.ElementName;
+					m_objExporter.SourceTitle		= m_objSettings.ElementText;
 			}
 			if(!IsDataLoaded)
-				m_objExporter.JBM4O();
+				m_objExporter.LoadFromFile();
 		}
 		public void CreateLocator()
 		{
 			m_objLocator	= new a.FileLocator();
-			if(!string.IsNullOrEmpty(PF7lmZ()))
+			if(!string.IsNullOrEmpty(GetSavedSettingsFile()))
 			{
-				m_objLocator.daf	= __ne2ec5b4b2793b45b589e2862();
+				m_objLocator.daf	= GetTaskFolderPath();
 			}
 		}
 		public void CreateFileWriter()
 		{
-			m_objOutputWriter = new ExportFileHandler(__n092b58ae8835945738faf618());
+			m_objOutputWriter = new ExportFileHandler(GetTaskType());
 
-			// With CopyFilesOnSave on, dcc stays unset and JBM4O is not called. Save sets dcc
-			// itself before calling adk.
+			// With CopyFilesOnSave on, DestinationSite stays unset and LoadFromFile is not called. Save sets DestinationSite
+			// itself before calling SetDescription.
 			if(!CopyFilesOnSave)
 			{
-				m_objOutputWriter.dcc = GetTaskSettingsCSVFile();
+				m_objOutputWriter.DestinationSite = GetTaskSettingsCSVFile();
 				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azm(),GetTaskSettingsCSVFile());
-				m_objOutputWriter.JBM4O();
+				m_objOutputWriter.LoadFromFile();
 			}
 		}
 		public void CreateDataWriter()
 		{
-			m_objArchive = new DataWriter(__n092b58ae8835945738faf618());
+			m_objArchive = new DataWriter(GetTaskType());
 
-			// With CopyFilesOnSave on, dfq stays unset and JBM4O is not called. Save sets dfq
-			// itself before calling apj.
+			// With CopyFilesOnSave on, SourceSitePhysicalPath stays unset and LoadFromFile is not called. Save sets it
+			// itself before calling SetDescription.
 			if(!CopyFilesOnSave)
 			{
-				m_objArchive.dfq	= __n24a8e812a644296a5c4b74e5();
-				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azl(),__n24a8e812a644296a5c4b74e5());
-				m_objArchive.JBM4O();
+				m_objArchive.SourceSitePhysicalPath	= GetTaskSettingsProcessedItemsFile();
+				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azl(),GetTaskSettingsProcessedItemsFile());
+				m_objArchive.LoadFromFile();
 			}
 		}
 		public string MetadataFilePath
@@ -790,7 +790,7 @@ namespace MetadataImport
 		{
 			string		strError				= "";
 			bool		blnHasErrorOccured		= false;
-			// Set before loading, so CreateExporter skips JBM4O for every source type except the
+			// Set before loading, so CreateExporter skips LoadFromFile for every source type except the
 			// azn branch, which resets the flag.
 			IsDataLoaded						= true;
 			
@@ -800,7 +800,7 @@ namespace MetadataImport
 				{
 					strError			= string.Format(ResourceStrings.ayn(),MetadataFilePath);
 					blnHasErrorOccured	= true;
-					DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
+					DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
 				}
 				else
 				{
@@ -904,23 +904,23 @@ namespace MetadataImport
 	public partial class MoveRuleTable : Evaluation.RecordBase
 	{
 		/// <summary>
-		/// Each property below reads its column through QcuuO, which is set right before each
+		/// Each property below reads its column through CurrentColumn, which is set right before each
 		/// lookup, so the assignment and the lookup must stay together.
 		/// </summary>
 		internal MoveRuleTable()		
 		{			
-			__nfe022c77cf1889b12ae4fc92 = new	DataTable(ResourceStrings.azj());			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.azi(), typeof(string), "", MappingType.Attribute));			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.azh(), typeof(MoveRuleTable.MoveOptions), "", MappingType.Attribute));			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.azg(), typeof(bool), "", MappingType.Attribute));			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.azf(), typeof(bool), "", MappingType.Attribute));			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.aze(), typeof(bool), "", MappingType.Attribute));			
+			SettingsTable = new	DataTable(ResourceStrings.azj());			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.azi(), typeof(string), "", MappingType.Attribute));			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.azh(), typeof(MoveRuleTable.MoveOptions), "", MappingType.Attribute));			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.azg(), typeof(bool), "", MappingType.Attribute));			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.azf(), typeof(bool), "", MappingType.Attribute));			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.aze(), typeof(bool), "", MappingType.Attribute));			
 		}		
 		public DataTable Schema			
 		{			
 			get			
 			{				
-				return __nfe022c77cf1889b12ae4fc92;			
+				return SettingsTable;			
 			}		
 		}		
 		
@@ -930,111 +930,111 @@ namespace MetadataImport
 			{				
 				// With no current row, every getter returns its default instead of reading a
 				// column: the FileInspector value, DoNotMove, or true.
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return "";				
-				QcuuO = ResourceStrings.azi();				
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
-					return Evaluation.FileInspector.__nd5cd44803e992bab0b06305a();
-				return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();			
+				CurrentColumn = ResourceStrings.azi();				
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
+					return Evaluation.FileInspector.GetMoveRuleDefault();
+				return Row[CurrentColumn].ToString();			
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
-				QcuuO = ResourceStrings.azi();				
+				EnsureRow();				
+				CurrentColumn = ResourceStrings.azi();				
 				// An empty name is stored as DBNull, which reads back as the FileInspector value
 				// rather than as an empty string.
 				if(value == "")					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;				
+					Row[CurrentColumn] = System.DBNull.Value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}		
 		public MoveRuleTable.MoveOptions MoveOption		
 		{			
 			get			
 			{				
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return MoveRuleTable.MoveOptions.DoNotMove;				
-				QcuuO = ResourceStrings.azh();				
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				CurrentColumn = ResourceStrings.azh();				
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return MoveRuleTable.MoveOptions.DoNotMove;				
-				return (MoveRuleTable.MoveOptions) __nbfcebf0c7665626a77e0be88[QcuuO];			
+				return (MoveRuleTable.MoveOptions) Row[CurrentColumn];			
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
-				QcuuO = ResourceStrings.azh();				
+				EnsureRow();				
+				CurrentColumn = ResourceStrings.azh();				
 				// DoNotMove is stored as DBNull, which the getter maps back to DoNotMove, so the
 				// value round-trips.
 				if(value == MoveOptions.DoNotMove)					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;				
+					Row[CurrentColumn] = System.DBNull.Value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}		
 		public bool IncludeSubfolders		
 		{			
 			get			
 			{				
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return true;								
-				QcuuO = ResourceStrings.azg();				
+				CurrentColumn = ResourceStrings.azg();				
 				// A DBNull column and a missing row both read as true.
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return true;				
-				return (bool) __nbfcebf0c7665626a77e0be88[QcuuO];			
+				return (bool) Row[CurrentColumn];			
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
-				QcuuO = ResourceStrings.azg();				
+				EnsureRow();				
+				CurrentColumn = ResourceStrings.azg();				
 				// False is stored as a value and not as DBNull, because DBNull reads back as true.
 				if(value == false)					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;				
+					Row[CurrentColumn] = value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}		
 		public bool SkipEmpty		
 		{			
 			get			
 			{				
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return true;								
-				QcuuO = ResourceStrings.azf();				
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				CurrentColumn = ResourceStrings.azf();				
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return true;				
-				return (bool) __nbfcebf0c7665626a77e0be88[QcuuO];			
+				return (bool) Row[CurrentColumn];			
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
-				QcuuO = ResourceStrings.azf();				
+				EnsureRow();				
+				CurrentColumn = ResourceStrings.azf();				
 				if(value == false)					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;				
+					Row[CurrentColumn] = value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}		
 		public bool EnableRule		
 		{			
 			get			
 			{				
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return true;								
-				QcuuO = ResourceStrings.aze();				
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				CurrentColumn = ResourceStrings.aze();				
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return true;				
-				return (bool) __nbfcebf0c7665626a77e0be88[QcuuO];			
+				return (bool) Row[CurrentColumn];			
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
-				QcuuO = ResourceStrings.aze();				
+				EnsureRow();				
+				CurrentColumn = ResourceStrings.aze();				
 				if(value == false)					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;				
+					Row[CurrentColumn] = value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}
 	}

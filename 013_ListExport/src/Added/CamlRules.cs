@@ -28,9 +28,9 @@ namespace App.ExportFilters
         }
 
         /// <summary>Both rules (And), as the engine ListExporter joins two rule groups.</summary>
-        public static CompositeRule bm(CompositeRule first, CompositeRule second) { return RuleGroup.bz(new[] { first, second }); }
+        public static CompositeRule AndRules(CompositeRule first, CompositeRule second) { return RuleGroup.JoinAnd(new[] { first, second }); }
         /// <summary>Either rule (Or).</summary>
-        public static CompositeRule bl(CompositeRule first, CompositeRule second) { return RuleGroup.xTt9XZ(new[] { first, second }); }
+        public static CompositeRule OrRules(CompositeRule first, CompositeRule second) { return RuleGroup.JoinOr(new[] { first, second }); }
 
         public static implicit operator RuleExpression(CompositeRule rule)
         {
@@ -115,13 +115,13 @@ namespace App.ExportFilters
         }
 
         /// <summary>And.</summary>
-        public static CompositeRule bz(CompositeRule[] rules) { return Join("And", rules); }
+        public static CompositeRule JoinAnd(CompositeRule[] rules) { return Join("And", rules); }
         /// <summary>Or.</summary>
-        public static CompositeRule xTt9XZ(CompositeRule[] rules) { return Join("Or", rules); }
+        public static CompositeRule JoinOr(CompositeRule[] rules) { return Join("Or", rules); }
     }
 
     public partial class CamlRuleBuilder
     {
-        private static __n9571a7e38acef1757c493517.ListNode ppyWz;
+        private static RemoteSiteModel.ListNode currentWeb;
     }
 }

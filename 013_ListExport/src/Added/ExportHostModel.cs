@@ -9,19 +9,19 @@ namespace ExportHostModel
     public class ExportClient
     {
         /// <summary>The column separator of delimited files: the list separator of the current culture.</summary>
-        public string __n7ad174279e48c03a8958ff8e()
+        public string GetListDelimiter()
         {
             return CultureInfo.CurrentCulture.TextInfo.ListSeparator;
         }
 
         public string GetListSeparator()
         {
-            return __n7ad174279e48c03a8958ff8e();
+            return GetListDelimiter();
         }
 
         public string GetFieldSeparator()
         {
-            return __n7ad174279e48c03a8958ff8e();
+            return GetListDelimiter();
         }
     }
 
@@ -52,7 +52,7 @@ namespace CryptoHelper
     public static class FilterFormatter
     {
         /// <summary>The value as a quoted literal.</summary>
-        public static string __n96f397fa6b31703baea07a75(string value)
+        public static string Quotes(string value)
         {
             return "'" + Escape(value) + "'";
         }
@@ -86,7 +86,7 @@ namespace CryptoHelper
         }
 
         /// <summary>True where the value starts with the prefix (a url that lies under another).</summary>
-        public static bool __n23ba5b2611ecc51b6cc8f592(string value, string prefix)
+        public static bool StartsWithOrdinal(string value, string prefix)
         {
             return (value ?? string.Empty).StartsWith(prefix ?? string.Empty, System.StringComparison.Ordinal);
         }
@@ -104,13 +104,13 @@ namespace ExportHostModel
             return Path.GetDirectoryName(Pelvera.SPListX.TaskBase.TasksRoot) + Path.DirectorySeparatorChar;
         }
 
-        public static string __n7e8286fcb9486e9e54fdd690()
+        public static string GetSettingsFolder()
         {
             return GetSettingsPath();
         }
 
         /// <summary>The folder the engine keeps its run tables (items, files, folders) in.</summary>
-        public static string B8dm8()
+        public static string GetRunTablesFolder()
         {
             return GetSettingsPath();
         }

@@ -4,7 +4,7 @@
 // state under different names; each name here is the one a writer uses. Their four row steps, which each writer named
 // its own way, carry the XML writer's names (the other writers' overrides were renamed to them). The exporter fills
 // the headers, sets a row's values and writes the row.
-global using ColumnDefinition = __n9571a7e38acef1757c493517.ColumnDefinition;
+global using ColumnDefinition = RemoteSiteModel.ColumnDefinition;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -65,7 +65,7 @@ namespace ListExport
         internal Hashtable ValueOverrides { get { return rowValues; } }
         internal Hashtable _tableDataRow { get { return rowValues; } }
         internal Hashtable headersTL { get { return rowValues; } }
-        internal Hashtable MjEBSZ { get { return rowValues; } }
+        internal Hashtable CurrentRowValues { get { return rowValues; } }
 
         /// <summary>Each header name once.</summary>
         internal List<string> ExtraHeaderNames { get { return headerNames; } }
@@ -93,7 +93,7 @@ namespace ListExport
             set { _isSuccess = value; }
         }
 
-        internal bool vf8GbZ
+        internal bool IsSuccessful
         {
             get { return _isSuccess; }
             set { _isSuccess = value; }
@@ -171,7 +171,7 @@ namespace ListExport
             return ResolveAlternateName(alternateHeaders, columnName);
         }
 
-        internal string NPFtOZ(List<AlternateHeader> alternateHeaders, string columnName)
+        internal string GetAlternateColumnName(List<AlternateHeader> alternateHeaders, string columnName)
         {
             return ResolveAlternateName(alternateHeaders, columnName);
         }

@@ -1,6 +1,6 @@
 // Fields of the engine ListExporter (ExportJobBase half) and its nested handlers that the class reads and writes and no
 // file declares; each typed from its uses (several are the same value under the names the halves read it by).
-global using ExportEnvironment = __n9571a7e38acef1757c493517.ExportContext;
+global using ExportEnvironment = RemoteSiteModel.ExportContext;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -244,7 +244,7 @@ namespace ListExport
         private string hh;
         private string hv;
         private FieldSpec inheritedPermissionColumn;
-        private bool Iok3gZ;
+        private bool useItemLevelSecurity;
         private bool isDocumentSetItem;
         private bool isEnabled;
         private bool isReady;
@@ -373,8 +373,8 @@ namespace ListExport
         private DataTable xmlGenTable;
         private DataTable xmlWsStructureTable;
         private string ResultRemarks;
-        private bool YkOpB;
-        private string ZLQ3L;
+        private bool failureRecorded;
+        private string taskMode;
 
         partial class DelegatingExportListener
         {
@@ -409,7 +409,7 @@ namespace ListExport
     }
 }
 
-// Members the engine reads through this, an owner or a runner reference (owner.StatusCode, this.pv.gc, ...).
+// Members the engine reads through this, an owner or a runner reference (owner.StatusCode, this.ownerExporter.resolvedCamlFilter, ...).
 namespace ListExport
 {
     public partial class ListExporter
@@ -443,7 +443,7 @@ namespace ListExport
         private string DestinationPath;
         private string displayText;
         private string docSetCurrentItemInSubItemLoopCount;
-        private __n9571a7e38acef1757c493517.ExportContext currentList;
+        private RemoteSiteModel.ExportContext currentList;
         private string effectiveServerType;
         private string ErrorDetail;
         private string ErrorMessage;
@@ -461,9 +461,9 @@ namespace ListExport
         private string fileNameDestOption;
         private DataTable fileTable;
         private string filterQuery;
-        private string fy;
-        private string fz;
-        private string ge;
+        private string camlFilterText;
+        private string camlFilterDisplay;
+        private string ruleErrorMessage;
         private bool hasBrowserModeSyntax;
         private string IFolderListItemName;
         private bool isExportConditionSatisfied;
@@ -504,7 +504,7 @@ namespace ListExport
         private int processedItemCount;
         private DateTime processedTime;
         private string proxyServerAddress;
-        private bool qyHdm;
+        private bool hasDatePlaceholders;
         private string referenceManagementId;
         private string sanitizedListName;
         private string searchQuery;
@@ -515,14 +515,14 @@ namespace ListExport
         private int SkippedCount;
         private int skippedItemCount;
         private string skipReason;
-        private __n9571a7e38acef1757c493517.ExportContext sourceList;
+        private RemoteSiteModel.ExportContext sourceList;
         private int StatusCode;
         private string statusMessage;
         private string StatusText;
         private TemplateManager templateManager;
         private string tempPathForAttachments;
         private int totalCount;
-        private bool umLokZ;
+        private bool rulesValid;
         private string userDomain;
         private string userToImpersonate;
         private double valueToIncreaseProgressBar;
@@ -542,41 +542,41 @@ namespace ListExport
 
         partial class ExportStateTracker
         {
-            private string U9QmoZ;
-            private ListExporter pw;
+            private string lastSearchResultUrl;
+            private ListExporter trackerExporter;
         }
 
         partial class FolderExportHandler
         {
-            private string QhSTl;
-            private string bIbmf;
-            private __n9571a7e38acef1757c493517.ExportContext currentList;
-            private string pp;
-            private ListExporter pq;
-            private int pr;
-            private int ps;
-            private __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 yfvVX;
+            private string parentEntryPath;
+            private string filterText;
+            private RemoteSiteModel.ExportContext currentList;
+            private string handlerDestination;
+            private ListExporter handlerExporter;
+            private int handlerResultCount;
+            private int folderBatchNumber;
+            private RemoteSiteModel.ListViewInfo listView;
         }
 
         partial class FolderRequestPayload
         {
-            private string bIbmf;
-            private __n9571a7e38acef1757c493517.ExportContext currentList;
-            private string pj;
-            private ListExporter pk;
-            private int pl;
-            private __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 yfvVX;
+            private string filterText;
+            private RemoteSiteModel.ExportContext currentList;
+            private string requestDestination;
+            private ListExporter requestExporter;
+            private int requestResultCount;
+            private RemoteSiteModel.ListViewInfo listView;
         }
 
         partial class ItemExporter
         {
-            private __n9571a7e38acef1757c493517.ExportContext sourceList;
-            private __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view;
+            private RemoteSiteModel.ExportContext sourceList;
+            private RemoteSiteModel.ListViewInfo view;
         }
 
         partial class SearchResultExporter
         {
-            private ListExporter pv;
+            private ListExporter ownerExporter;
         }
     }
 }
@@ -591,11 +591,11 @@ namespace ListExport
         /// <summary>The item/folder CAML filter (filterQuery, built by ApplyFilterRules) under the name the item handlers read it by.</summary>
         private string clImz { get { return filterQuery; } set { filterQuery = value; } }
         private int fileCollection;
-        private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b filterProperties;
-        private string gc;
+        private RemoteSiteModel.ColumnDefinitions filterProperties;
+        private string resolvedCamlFilter;
         private int GfrrfZ;
         private ExportModel.RemoteClientFactory hd;
-        private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b listColumns;
+        private RemoteSiteModel.ColumnDefinitions listColumns;
         private bool isAccountExportExceeded;
         private bool isItemSkipped;
         private string itemAppendedPath;
@@ -614,7 +614,7 @@ namespace ListExport
         private string MetadataPath;
         private string searchResultUrl;
         private int pageMaximumLimit;
-        private __n9571a7e38acef1757c493517.ListNode ppyWz;
+        private RemoteSiteModel.ListNode currentWeb;
         private List<App.ExportFilters.CompositeRule> rulesCollectionObject;
         private double totalDocumentSize;
         private int handledItemCount;
@@ -622,13 +622,13 @@ namespace ListExport
         partial class FolderExportHandler
         {
             private Guid viewGuid;
-            private __n9571a7e38acef1757c493517.ListNode ppyWz;
+            private RemoteSiteModel.ListNode currentWeb;
         }
 
         partial class FolderRequestPayload
         {
             private Guid viewGuid;
-            private __n9571a7e38acef1757c493517.ListNode ppyWz;
+            private RemoteSiteModel.ListNode currentWeb;
         }
     }
 }
@@ -642,7 +642,7 @@ namespace ListExport
         private ExportWriterBase MetadataFileWriter { get { return _exportedFile; } set { _exportedFile = value; } }
         private ExportWriterBase ExcelAccessStreamer;
         private DataTable gw;
-        private TaskSettings he { get { return _taskoptions; } set { _taskoptions = value; } }
+        private TaskSettings taskSettings { get { return _taskoptions; } set { _taskoptions = value; } }
         private DataTable hf;
         private string QHQfc;
         private DataTable searchResultTable;

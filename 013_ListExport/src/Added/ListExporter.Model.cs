@@ -8,9 +8,9 @@ using System.Collections.Generic;
 using System.Xml;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A collection the engine walks as a CollectionBase (lists of a web, sub-webs, sub-folders).</summary>
     public class NodeCollection : CollectionBase
@@ -46,9 +46,9 @@ namespace __n9571a7e38acef1757c493517
         /// <summary>The folder's name.</summary>
         public string GetName() { return _folder == null ? string.Empty : _folder.Name; }
         /// <summary>The web node the folder is in.</summary>
-        public ListNode __na9c51d66dec2fd0f9b7d6684() { return new ListNode(_web); }
+        public ListNode GetWebNode() { return new ListNode(_web); }
         /// <summary>The sub-folders.</summary>
-        public NodeCollection __n28273976d8f756900d80353c()
+        public NodeCollection GetSubFolderNodes()
         {
             List<FolderNode> nodes = new List<FolderNode>();
             if (_folder != null)
@@ -59,19 +59,19 @@ namespace __n9571a7e38acef1757c493517
 
     public partial class DocumentRecord
     {
-        public string __na125081a0ea7a5c88b26f709() { return _file.AbsoluteUrl; }
+        public string GetFullUrl() { return _file.AbsoluteUrl; }
         public string RpBinZ() { return _file.Name; }
         public Hashtable GetListItemProperties() { return _file.ListItemProperties; }
-        public DateTime __n0fc594b1c5bd7c30c6eac959() { return _file.TimeCreated; }
-        public DateTime __nd0fc033fe0615cbd05cb88c8() { return _file.TimeModified; }
+        public DateTime GetTimeCreated() { return _file.TimeCreated; }
+        public DateTime GetTimeModified() { return _file.TimeModified; }
         public string nQbPw() { return _file.Author; }
-        public string __n8656618e6938e81df7f94dcc() { return _file.ModifiedBy; }
-        public int __n75d6f53eed260574c386292f() { return _file.ID; }
+        public string GetLastModifiedBy() { return _file.ModifiedBy; }
+        public int GetObjectId() { return _file.ID; }
         public string __n4c7869d08b6753c8fb8f4e0c() { return UniqueIds.From(_file.ListItemProperties).ToString(); }
         public string GetId() { return UniqueIds.From(_file.ListItemProperties).ToString(); }
-        public System.Version __nb51a80b70327edd44be69cbd() { return _file.Version; }
+        public System.Version GetObjectVersion() { return _file.Version; }
         /// <summary>True where the document exists on the server (it has its dates).</summary>
-        public bool __ncaf97de34d89f8a7e0b0c006() { return _file.Exists; }
+        public bool ObjectExists() { return _file.Exists; }
         public bool IsExportable() { return _file.Exists; }
         public ExportContext GetList() { return GetParentList(); }
         public RemoteObjectType GetChangeType() { return RemoteObjectType.File; }
@@ -100,7 +100,7 @@ namespace __n9571a7e38acef1757c493517
     public partial class ExportFileVersion
     {
         public string GetId() { return _version.ID.ToString(); }
-        public string __n75d6f53eed260574c386292f() { return _version.ID.ToString(); }
+        public string GetObjectId() { return _version.ID.ToString(); }
         public DocumentRecord zer9I() { return GetFile(); }
         public DocumentRecord GetVersionProperties() { return GetFile(); }
 
@@ -117,10 +117,10 @@ namespace __n9571a7e38acef1757c493517
 
     public partial class ExportItem
     {
-        public string __na125081a0ea7a5c88b26f709() { return _item.AbsoluteUrl; }
-        public DateTime __n0fc594b1c5bd7c30c6eac959() { return _item.TimeCreated; }
-        public DateTime __nd0fc033fe0615cbd05cb88c8() { return _item.TimeModified; }
-        public bool __ncaf97de34d89f8a7e0b0c006() { return _item.ID > 0; }
+        public string GetFullUrl() { return _item.AbsoluteUrl; }
+        public DateTime GetTimeCreated() { return _item.TimeCreated; }
+        public DateTime GetTimeModified() { return _item.TimeModified; }
+        public bool ObjectExists() { return _item.ID > 0; }
         public ExportContext GetList() { return GetParentList(); }
         public SPWeb GetParentWeb() { return _item.ParentWeb; }
         public RemoteObjectType GetChangeType() { return _item.ObjectType; }
@@ -164,11 +164,11 @@ namespace __n9571a7e38acef1757c493517
         public ExportContext GetParentList() { return GetContext(); }
         public string Url { get { return _folder.AbsoluteUrl; } }
         public string FullPath { get { return _folder.FolderUrl; } }
-        public string __na125081a0ea7a5c88b26f709() { return _folder.AbsoluteUrl; }
+        public string GetFullUrl() { return _folder.AbsoluteUrl; }
         public string BYp5WZ() { return _folder.Name; }
-        public DateTime __n0fc594b1c5bd7c30c6eac959() { return _folder.TimeCreated; }
-        public DateTime __nd0fc033fe0615cbd05cb88c8() { return _folder.TimeModified; }
-        public bool __ncaf97de34d89f8a7e0b0c006() { return _folder.Exists; }
+        public DateTime GetTimeCreated() { return _folder.TimeCreated; }
+        public DateTime GetTimeModified() { return _folder.TimeModified; }
+        public bool ObjectExists() { return _folder.Exists; }
         public ExportContext GetList() { return GetContext(); }
         public ListNode GetWeb() { return new ListNode(_folder.ParentWeb); }
         public ExportItemInfo GetFolder() { return this; }
@@ -265,10 +265,10 @@ namespace ListExport
     public static class EngineModelExtensions
     {
         // ---- ExportContext: the list being exported ----
-        public static string __na125081a0ea7a5c88b26f709(this ExportContext list) { return __n9571a7e38acef1757c493517.RemoteObjectResolver.ListUrl(list.GetParentWeb(), list.List); }
+        public static string GetFullUrl(this ExportContext list) { return RemoteSiteModel.RemoteObjectResolver.ListUrl(list.GetParentWeb(), list.List); }
         public static string BYp5WZ(this ExportContext list) { return list.GetTitle(); }
-        public static Guid __n75d6f53eed260574c386292f(this ExportContext list) { return list.GetId(); }
-        public static int __nc70b9b68fafe49b265fd7b7b(this ExportContext list) { return list.GetBaseTemplate(); }
+        public static Guid GetObjectId(this ExportContext list) { return list.GetId(); }
+        public static int GetListTemplateId(this ExportContext list) { return list.GetBaseTemplate(); }
         /// <summary>The web's time zone bias in minutes.</summary>
         public static int b3xyB(this ExportContext list) { return list.GetTimeZoneBias(); }
         public static int GetTimeZoneBias(this ExportContext list) { return (int)TimeZone.CurrentTimeZone.GetUtcOffset(DateTime.Now).TotalMinutes * -1; }
@@ -283,9 +283,9 @@ namespace ListExport
         public static string FolderToSaveOutput(this ExportContext list) { return list.GetServerRelativeUrl(); }
         public static string GetFileName(this ExportContext list) { return list.GetTitle(); }
         public static string GetLogicalPath(this ExportContext list) { return list.GetServerRelativeUrl(); }
-        public static __n456d25e4a4fa10c95adecd8b GetColumnDetails(this ExportContext list) { return list.__nec6e1c77fb34b500939e1aa0(); }
-        public static __n456d25e4a4fa10c95adecd8b GetExportColumns(this ExportContext list) { return list.__nec6e1c77fb34b500939e1aa0(); }
-        public static ListNode KsvQaZOf(this ExportContext list) { return list.GetWeb(); }
+        public static ColumnDefinitions GetColumnDetails(this ExportContext list) { return list.GetListFields(); }
+        public static ColumnDefinitions GetExportColumns(this ExportContext list) { return list.GetListFields(); }
+        public static ListNode GetListWebNode(this ExportContext list) { return list.GetWeb(); }
         public static SPWeb GetCurrentWeb(this ExportContext list) { return list.GetParentWeb(); }
         public static ExportContext GetList(this ExportContext list) { return list; }
         public static string GetLocation(this ExportContext list) { return list.GetServerRelativeUrl(); }
@@ -307,12 +307,12 @@ namespace ListExport
         }
 
         /// <summary>An item of the list by its url.</summary>
-        public static ExportItem __nb6187859d86067ddf0365e9c(this ExportContext list, string url)
+        public static ExportItem GetItemByUrl(this ExportContext list, string url)
         {
             return new ExportItem(list.List.GetItem(url));
         }
 
-        public static ExportItem __nfa66ca5b2f4facc246ff30ee(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields, int level)
+        public static ExportItem GetResultItem(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields, int level)
         {
             return new ExportItem(list.List.GetItem(url));
         }
@@ -323,15 +323,15 @@ namespace ListExport
             return new ExportItemInfo(list.List.GetFolder(url));
         }
 
-        public static ExportItemInfo __n605f9407d1c0af6311c4b237(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields)
+        public static ExportItemInfo GetItemAtUrl(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields)
         {
             return new ExportItemInfo(list.List.GetFolder(url));
         }
 
         // ---- ListNode: a web ----
-        public static string __n35486bd99d56c30be7b46863(this ListNode node) { return node.Web.Url; }
+        public static string GetObjectUrl(this ListNode node) { return node.Web.Url; }
         public static string BYp5WZ(this ListNode node) { return node.Web.Title; }
-        public static SPVersion __nb51a80b70327edd44be69cbd(this ListNode node) { return node.Web.Version; }
+        public static SPVersion GetObjectVersion(this ListNode node) { return node.Web.Version; }
 
         /// <summary>The lists of the web.</summary>
         public static WebListCollection GetLists(this ListNode node)
@@ -342,7 +342,7 @@ namespace ListExport
         }
 
         /// <summary>The lists of the web that the CAML query selects (all of them where it selects none).</summary>
-        public static WebListCollection __n8a6a254d3c7a65a15dbc8b2c(this ListNode node, string query)
+        public static WebListCollection QueryLists(this ListNode node, string query)
         {
             List<ExportContext> lists = new List<ExportContext>();
             foreach (SPList list in node.Web.Lists) lists.Add(new ExportContext(list));
@@ -350,7 +350,7 @@ namespace ListExport
         }
 
         /// <summary>The sub-webs.</summary>
-        public static NodeCollection X9dXm(this ListNode node)
+        public static NodeCollection GetSubWebs(this ListNode node)
         {
             List<ListNode> webs = new List<ListNode>();
             foreach (SPWeb web in node.Web.Webs) webs.Add(new ListNode(web));
@@ -361,9 +361,9 @@ namespace ListExport
         public static FolderNode B6Xkh(this ListNode node) { return new FolderNode(node.Web, null); }
 
         /// <summary>The list, folder, item or document a url of the web points at, and its kind.</summary>
-        public static object __n86160922911807d518cf89cb(this ListNode node, string url, ref RemoteObjectType objectType)
+        public static object GetObjectAtUrl(this ListNode node, string url, ref RemoteObjectType objectType)
         {
-            return __n9571a7e38acef1757c493517.RemoteObjectResolver.ResolveInWeb(node.Web, url, ref objectType);
+            return RemoteSiteModel.RemoteObjectResolver.ResolveInWeb(node.Web, url, ref objectType);
         }
 
         public static void Dispose(this ListNode node)
@@ -371,12 +371,12 @@ namespace ListExport
         }
 
         // ---- SPVersion ----
-        public static __n9571a7e38acef1757c493517.ServerFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) { return new __n9571a7e38acef1757c493517.ServerFamily(version.Family); }
+        public static RemoteSiteModel.ServerFamily GetServerFamily(this SPVersion version) { return new RemoteSiteModel.ServerFamily(version.Family); }
     }
 
 }
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class DocumentRecord
     {
@@ -423,7 +423,7 @@ namespace ListExport
             this.version = version;
         }
 
-        public __n9571a7e38acef1757c493517.ExportItem GetItem() { return new __n9571a7e38acef1757c493517.ExportItem(version.Item); }
+        public RemoteSiteModel.ExportItem GetItem() { return new RemoteSiteModel.ExportItem(version.Item); }
         public DateTime GetModified() { return version.Created; }
         public System.Version GetVersionNumber() { return version.ID; }
         public Hashtable GetProperties() { return version.Item.ListItemProperties; }
@@ -463,13 +463,13 @@ namespace ListExport
         }
 
         /// <summary>The attachment of this name as a document of the item's list.</summary>
-        internal __n9571a7e38acef1757c493517.DocumentRecord Find(string name)
+        internal RemoteSiteModel.DocumentRecord Find(string name)
         {
             foreach (object url in attachments)
             {
                 string text = Convert.ToString(url);
                 if (string.Equals(System.IO.Path.GetFileName(text), name, StringComparison.OrdinalIgnoreCase))
-                    return new __n9571a7e38acef1757c493517.DocumentRecord(attachments.Item.ContainingList.GetFile(text));
+                    return new RemoteSiteModel.DocumentRecord(attachments.Item.ContainingList.GetFile(text));
             }
             return null;
         }
@@ -537,15 +537,15 @@ namespace ListExport
     public static partial class EngineModelExtensions2
     {
         // ---- ExportContext: the site connection of the list ----
-        public static SiteConnection GetConnection(this __n9571a7e38acef1757c493517.ExportContext list) { return new SiteConnection(list.GetParentWeb()); }
-        public static SiteConnection GetContext(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetConnection(); }
-        public static SiteConnection GetSiteContext(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetConnection(); }
+        public static SiteConnection GetConnection(this RemoteSiteModel.ExportContext list) { return new SiteConnection(list.GetParentWeb()); }
+        public static SiteConnection GetContext(this RemoteSiteModel.ExportContext list) { return list.GetConnection(); }
+        public static SiteConnection GetSiteContext(this RemoteSiteModel.ExportContext list) { return list.GetConnection(); }
 
         /// <summary>The list's views.</summary>
-        public static ListViews GetViews(this __n9571a7e38acef1757c493517.ExportContext list) { return new ListViews(list.List); }
+        public static ListViews GetViews(this RemoteSiteModel.ExportContext list) { return new ListViews(list.List); }
 
         /// <summary>The columns of the list by their id.</summary>
-        public static ColumnMappings GetColumnMappings(this __n9571a7e38acef1757c493517.ExportContext list) { return new ColumnMappings(list.__nec6e1c77fb34b500939e1aa0()); }
+        public static ColumnMappings GetColumnMappings(this RemoteSiteModel.ExportContext list) { return new ColumnMappings(list.GetListFields()); }
 
         // ---- SPWeb ----
         public static string GetName(this SPWeb web) { return web.Title; }
@@ -555,7 +555,7 @@ namespace ListExport
 
         // ---- TaskSettings ----
         /// <summary>The kind of source the task exports (list, search, batch sheet).</summary>
-        public static string __n092b58ae8835945738faf618(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
+        public static string GetTaskType(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
         public static string GetListType(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
         public static string GetProfileName(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetTaskName(); }
         public static string PF7lmZ(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetTaskName(); }
@@ -565,39 +565,39 @@ namespace ListExport
     }
 
     /// <summary>The views of a list.</summary>
-    public class ListViews : IEnumerable<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62>
+    public class ListViews : IEnumerable<RemoteSiteModel.ListViewInfo>
     {
-        private readonly List<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62> views = new List<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62>();
-        private readonly __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 defaultView;
+        private readonly List<RemoteSiteModel.ListViewInfo> views = new List<RemoteSiteModel.ListViewInfo>();
+        private readonly RemoteSiteModel.ListViewInfo defaultView;
 
         public ListViews(SPList list)
         {
             foreach (SPView view in list.Views)
             {
-                var wrapped = new __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62(view);
+                var wrapped = new RemoteSiteModel.ListViewInfo(view);
                 views.Add(wrapped);
                 if (view.IsDefaultView) defaultView = wrapped;
             }
         }
 
-        public __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 GetDefaultView() { return defaultView; }
-        public IEnumerator<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62> GetEnumerator() { return views.GetEnumerator(); }
+        public RemoteSiteModel.ListViewInfo GetDefaultView() { return defaultView; }
+        public IEnumerator<RemoteSiteModel.ListViewInfo> GetEnumerator() { return views.GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return views.GetEnumerator(); }
     }
 
     /// <summary>The columns of a list by their id.</summary>
     public class ColumnMappings
     {
-        private readonly __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns;
+        private readonly RemoteSiteModel.ColumnDefinitions columns;
 
-        public ColumnMappings(__n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns)
+        public ColumnMappings(RemoteSiteModel.ColumnDefinitions columns)
         {
             this.columns = columns;
         }
 
-        public __n9571a7e38acef1757c493517.ColumnDefinition FindColumn(Guid id)
+        public RemoteSiteModel.ColumnDefinition FindColumn(Guid id)
         {
-            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in columns)
+            foreach (RemoteSiteModel.ColumnDefinition column in columns)
             {
                 if (column.Field.ID == id) return column;
             }
@@ -615,7 +615,7 @@ namespace ListExport
     /// <summary>An attachment by its name (a document of the item's attachment folder).</summary>
     public static class AttachmentLookup
     {
-        public static __n9571a7e38acef1757c493517.DocumentRecord GetAttachment(this AttachmentNames attachments, string name)
+        public static RemoteSiteModel.DocumentRecord GetAttachment(this AttachmentNames attachments, string name)
         {
             return attachments.Find(name);
         }
@@ -626,7 +626,7 @@ namespace ListExport
     {
         public string DisplayRule;
 
-        public bool IsMatch(__n9571a7e38acef1757c493517.ColumnDefinition column)
+        public bool IsMatch(RemoteSiteModel.ColumnDefinition column)
         {
             return string.Equals(column.GetInternalName(), DisplayRule, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(column.GetDisplayName(), DisplayRule, StringComparison.OrdinalIgnoreCase);
@@ -675,7 +675,7 @@ namespace ListExport
         }
 
         /// <summary>Shows (true) or hides the busy marquee while the server is called.</summary>
-        public static void __n41967ed5386bbc900e9d3e90(this App.Core.EventPublisher publisher, bool busy)
+        public static void ShowServerBusy(this App.Core.EventPublisher publisher, bool busy)
         {
             publisher.RaiseLoadedChanged(busy);
         }
@@ -695,18 +695,18 @@ namespace ListExport
     /// <summary>The column members the engine's value formatting calls.</summary>
     public static class ColumnDefinitionCalls
     {
-        public static string GetStaticName(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetInternalName(); }
-        public static string GetMetadataColumn(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetInternalName(); }
-        public static string GetColumnRef(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetInternalName(); }
-        public static string GetDestinationKey(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetInternalName(); }
-        public static string GetFriendlyType(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetTypeName(); }
-        public static bool ShowAsPercentage(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.Field.Percentage; }
-        public static System.Xml.XmlNode Vkdgi(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetColumnNode(); }
+        public static string GetStaticName(this RemoteSiteModel.ColumnDefinition column) { return column.GetInternalName(); }
+        public static string GetMetadataColumn(this RemoteSiteModel.ColumnDefinition column) { return column.GetInternalName(); }
+        public static string GetColumnRef(this RemoteSiteModel.ColumnDefinition column) { return column.GetInternalName(); }
+        public static string GetDestinationKey(this RemoteSiteModel.ColumnDefinition column) { return column.GetInternalName(); }
+        public static string GetFriendlyType(this RemoteSiteModel.ColumnDefinition column) { return column.GetTypeName(); }
+        public static bool ShowAsPercentage(this RemoteSiteModel.ColumnDefinition column) { return column.Field.Percentage; }
+        public static System.Xml.XmlNode Vkdgi(this RemoteSiteModel.ColumnDefinition column) { return column.GetColumnNode(); }
         /// <summary>The choices of a choice column (the values a lookup position is counted in).</summary>
-        public static System.Collections.Specialized.StringCollection GetLookupFieldValues(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.Field.Choices; }
+        public static System.Collections.Specialized.StringCollection GetLookupFieldValues(this RemoteSiteModel.ColumnDefinition column) { return column.Field.Choices; }
 
         /// <summary>The lookup value's id part ("id;#value"); an error text where the value has none.</summary>
-        public static string GetLookupIdvalueDetails(this __n9571a7e38acef1757c493517.ColumnDefinition column, string value, ref string error)
+        public static string GetLookupIdvalueDetails(this RemoteSiteModel.ColumnDefinition column, string value, ref string error)
         {
             int hash = (value ?? string.Empty).IndexOf(";#", StringComparison.Ordinal);
             if (hash < 0)
@@ -718,14 +718,14 @@ namespace ListExport
         }
 
         /// <summary>The managed metadata term a value maps to: its label and id ("label|id").</summary>
-        public static TermMapping FindMapping(this __n9571a7e38acef1757c493517.ColumnDefinition column, string value)
+        public static TermMapping FindMapping(this RemoteSiteModel.ColumnDefinition column, string value)
         {
             int bar = (value ?? string.Empty).IndexOf('|');
             return bar < 0 ? null : new TermMapping(value.Substring(0, bar), value.Substring(bar + 1));
         }
 
         /// <summary>A mapped term's value: the mapping's target (the label takes it too).</summary>
-        public static string ResolveValue(this __n9571a7e38acef1757c493517.ColumnDefinition column, string target, string value, ref string label)
+        public static string ResolveValue(this RemoteSiteModel.ColumnDefinition column, string target, string value, ref string label)
         {
             label = target;
             return target;
@@ -756,12 +756,12 @@ namespace ListExport
     }
 }
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A version label ("2.1") as a version.</summary>
     public static class VersionLabelValue
     {
-        public static System.Version __n22fe675f5c16046c8ba132da(string label)
+        public static System.Version ParseLabel(string label)
         {
             System.Version version;
             if (string.IsNullOrEmpty(label)) return new System.Version(0, 0);
@@ -803,14 +803,14 @@ namespace ListExport
     {
         private readonly Dictionary<Guid, ViewColumnSet> views = new Dictionary<Guid, ViewColumnSet>();
 
-        public ViewColumns(__n9571a7e38acef1757c493517.ExportContext list)
+        public ViewColumns(RemoteSiteModel.ExportContext list)
         {
-            __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns = list.__nec6e1c77fb34b500939e1aa0();
+            RemoteSiteModel.ColumnDefinitions columns = list.GetListFields();
             foreach (SPView view in list.List.Views)
             {
-                List<__n9571a7e38acef1757c493517.ColumnDefinition> viewColumns = new List<__n9571a7e38acef1757c493517.ColumnDefinition>();
-                string fields = new __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62(view).__n7833a596e91f83b1fc5ecb62();
-                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in columns)
+                List<RemoteSiteModel.ColumnDefinition> viewColumns = new List<RemoteSiteModel.ColumnDefinition>();
+                string fields = new RemoteSiteModel.ListViewInfo(view).GetViewFieldsXml();
+                foreach (RemoteSiteModel.ColumnDefinition column in columns)
                 {
                     if (fields.IndexOf("\"" + column.GetInternalName() + "\"", StringComparison.Ordinal) >= 0) viewColumns.Add(column);
                 }
@@ -825,37 +825,37 @@ namespace ListExport
     public class ViewColumnSet
     {
         private readonly string name;
-        private readonly List<__n9571a7e38acef1757c493517.ColumnDefinition> columns;
+        private readonly List<RemoteSiteModel.ColumnDefinition> columns;
 
-        public ViewColumnSet(string name, List<__n9571a7e38acef1757c493517.ColumnDefinition> columns)
+        public ViewColumnSet(string name, List<RemoteSiteModel.ColumnDefinition> columns)
         {
             this.name = name;
             this.columns = columns;
         }
 
         public string GetViewName() { return name; }
-        public List<__n9571a7e38acef1757c493517.ColumnDefinition> GetMetaColumns() { return columns; }
+        public List<RemoteSiteModel.ColumnDefinition> GetMetaColumns() { return columns; }
     }
 
     public static partial class EngineModelExtensions3
     {
-        public static ViewColumns GetViewMetadataColumns(this __n9571a7e38acef1757c493517.ExportContext list) { return new ViewColumns(list); }
+        public static ViewColumns GetViewMetadataColumns(this RemoteSiteModel.ExportContext list) { return new ViewColumns(list); }
 
         // The list as the engine's run tables record it (ListExporter.RunRecords): its url, title, web, status, error,
         // versioning and step.
-        public static string __n9adad7cd7c18e76640cc5020(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetTitle(); }
-        public static string __ne8c9393ff2519c6b3e0ef511(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetWebUrl(); }
+        public static string __n9adad7cd7c18e76640cc5020(this RemoteSiteModel.ExportContext list) { return list.GetTitle(); }
+        public static string __ne8c9393ff2519c6b3e0ef511(this RemoteSiteModel.ExportContext list) { return list.GetWebUrl(); }
         /// <summary>The list's read status: 1 once its items were read.</summary>
-        public static int rlHaW(this __n9571a7e38acef1757c493517.ExportContext list) { return list.List.ItemCount >= 0 ? 1 : 0; }
+        public static int rlHaW(this RemoteSiteModel.ExportContext list) { return list.List.ItemCount >= 0 ? 1 : 0; }
         /// <summary>The error the list was read with (none once it was read).</summary>
-        public static string __n1c5b1d8e326d96069b1abf1a(this __n9571a7e38acef1757c493517.ExportContext list) { return string.Empty; }
-        public static int gZyGOZ(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetObjectType(); }
+        public static string __n1c5b1d8e326d96069b1abf1a(this RemoteSiteModel.ExportContext list) { return string.Empty; }
+        public static int gZyGOZ(this RemoteSiteModel.ExportContext list) { return list.GetObjectType(); }
         /// <summary>The content types of the list (one version-history row each).</summary>
-        public static List<__n9571a7e38acef1757c493517.ContentTypeInfo> __nbdad10256f4eaa36bf307de3(this __n9571a7e38acef1757c493517.ExportContext list)
+        public static List<RemoteSiteModel.ContentTypeInfo> GetContentTypes(this RemoteSiteModel.ExportContext list)
         {
-            List<__n9571a7e38acef1757c493517.ContentTypeInfo> types = new List<__n9571a7e38acef1757c493517.ContentTypeInfo>();
+            List<RemoteSiteModel.ContentTypeInfo> types = new List<RemoteSiteModel.ContentTypeInfo>();
             foreach (SPContentType contentType in list.List.ContentTypes)
-                types.Add(new __n9571a7e38acef1757c493517.ContentTypeInfo { __ne4a280d20f0fb19bff4121a7 = contentType.Name });
+                types.Add(new RemoteSiteModel.ContentTypeInfo { __ne4a280d20f0fb19bff4121a7 = contentType.Name });
             return types;
         }
     }

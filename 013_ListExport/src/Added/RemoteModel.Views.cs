@@ -8,14 +8,14 @@ using System.Collections.Generic;
 using System.Xml;
 using Pelvera.SharePoint.Remoting;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A view of a list.</summary>
-    public class __nbe7a1d185e6dabc5b06fcc62
+    public class ListViewInfo
     {
         private readonly SPView _view;
 
-        public __nbe7a1d185e6dabc5b06fcc62(SPView view)
+        public ListViewInfo(SPView view)
         {
             _view = view;
         }
@@ -30,21 +30,21 @@ namespace __n9571a7e38acef1757c493517
         public string BYp5WZ() { return _view.Title; }
         public bool IsHidden() { return _view.Hidden; }
         public Guid GetId() { return _view.ID; }
-        public Guid __n75d6f53eed260574c386292f() { return _view.ID; }
+        public Guid GetObjectId() { return _view.ID; }
 
-        public __n0d77f28bb91e25be3b67b950 GetQuery() { return iNqwMZ(); }
-        public string GetViewFields() { return __n7833a596e91f83b1fc5ecb62(); }
+        public ItemRequestQuery GetQuery() { return GetCamlQuery(); }
+        public string GetViewFields() { return GetViewFieldsXml(); }
 
         /// <summary>The view's query.</summary>
-        public __n0d77f28bb91e25be3b67b950 iNqwMZ()
+        public ItemRequestQuery GetCamlQuery()
         {
-            __n0d77f28bb91e25be3b67b950 query = new __n0d77f28bb91e25be3b67b950();
-            query.iNo03Z(_view.Query == null ? string.Empty : _view.Query.Query);
+            ItemRequestQuery query = new ItemRequestQuery();
+            query.SetQueryText(_view.Query == null ? string.Empty : _view.Query.Query);
             return query;
         }
 
         /// <summary>The view's fields as a ViewFields fragment.</summary>
-        public string __n7833a596e91f83b1fc5ecb62()
+        public string GetViewFieldsXml()
         {
             XmlElement node = _view.xml;
             if (node == null) return string.Empty;
@@ -57,13 +57,13 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>The CAML query, view fields and query options an item request is made with.</summary>
-    public class __n0d77f28bb91e25be3b67b950
+    public class ItemRequestQuery
     {
         public string QueryText { get; private set; }
         public string ViewFields { get; private set; }
         public string QueryOptions { get; private set; }
 
-        public __n0d77f28bb91e25be3b67b950()
+        public ItemRequestQuery()
         {
             QueryText = string.Empty;
             ViewFields = string.Empty;
@@ -71,14 +71,14 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>Sets the CAML query (its Where/OrderBy part).</summary>
-        public void iNo03Z(string query) { QueryText = query ?? string.Empty; }
-        public void SetQuery(string query) { iNo03Z(query); }
+        public void SetQueryText(string query) { QueryText = query ?? string.Empty; }
+        public void SetQuery(string query) { SetQueryText(query); }
         /// <summary>The CAML query.</summary>
-        public string iNqwMZ() { return QueryText; }
+        public string GetCamlQuery() { return QueryText; }
         public string GetText() { return QueryText; }
         /// <summary>Sets the view fields.</summary>
-        public void __nd0dc69db8dcfebf47986b5ae(string viewFields) { ViewFields = viewFields ?? string.Empty; }
-        public void SetViewFields(string viewFields) { __nd0dc69db8dcfebf47986b5ae(viewFields); }
+        public void SetViewFieldsXml(string viewFields) { ViewFields = viewFields ?? string.Empty; }
+        public void SetViewFields(string viewFields) { SetViewFieldsXml(viewFields); }
         public void SetQueryOptions(string options) { QueryOptions = options ?? string.Empty; }
     }
 }
@@ -111,20 +111,20 @@ namespace ExportModel
 
         public bool IsCancelled() { return Cancelled; }
         public string GetItemPath() { return Path; }
-        public string Vr9RTZ() { return Path; }
+        public string GetResultPath() { return Path; }
         public string yOvfbZ() { return Url; }
         public string GetListId() { return ListId; }
-        public string __n8de5f258ea26856270be522a() { return ListId; }
+        public string GetResultListId() { return ListId; }
         public string GetItemId() { return ItemId; }
-        public string __nf457fafc7f1021add2ce0ef8() { return ItemId; }
+        public string GetResultItemId() { return ItemId; }
         public IDictionary GetFieldValues() { return FieldValues; }
         /// <summary>The item's level in the folder tree.</summary>
-        public string zlo9I() { return Level.ToString(System.Globalization.CultureInfo.InvariantCulture); }
+        public string GetResultLevel() { return Level.ToString(System.Globalization.CultureInfo.InvariantCulture); }
         public int Level { get; set; }
-        public IDictionary __n314288376d006b03f9e8c2b5() { return FieldValues; }
+        public IDictionary GetResultFieldValues() { return FieldValues; }
         public XmlElement GetItemElement() { return ItemElement; }
         public object GetRawData() { return ItemElement; }
-        public bool __n51b0e44f0f36780eba9f2d55() { return IsFolder; }
+        public bool IsFolderResult() { return IsFolder; }
     }
 
     /// <summary>The first result of a request: it carries the number of items the request will collect.</summary>

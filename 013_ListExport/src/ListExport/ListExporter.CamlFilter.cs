@@ -6,7 +6,7 @@ using System.Text;
 using Pelvera.SPListX.Exporting.Model;
 using Pelvera.SharePoint.Remoting;
 using Diagnostics;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace ListExport
 {
@@ -24,31 +24,31 @@ namespace ListExport
 			{
 				if (RuleConditionTable != null)
 				{
-					foreach (FieldNameCollection field in this.he.FieldNameCollection)
+					foreach (FieldNameCollection field in this.taskSettings.FieldNameCollection)
 					{
 						// Title-like export field names are renamed to the list's real title
 						// display name first, so the column match below finds them.
 						if (string.Equals(field.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2082(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2092(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2102(), StringComparison.InvariantCultureIgnoreCase))
 						{
-							if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+							if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
 							{
-								field.DisplayName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+								field.DisplayName = this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 							}
 						}
-						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
+						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.GetListFields()))
 						{
 							ColumnDefinition column = (ColumnDefinition)obj;
 							if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.RuleConditionTable.Columns.Contains(column.GetInternalName()))
 							{
-								if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.Ү())
+								if (column.GetFieldTypeName() == StringTable.Ү())
 								{
 									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(DateTime)));
 								}
-								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ҳ())
+								else if (column.GetFieldTypeName() == StringTable.ҳ())
 								{
 									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
-								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ReadText0382())
+								else if (column.GetFieldTypeName() == StringTable.ReadText0382())
 								{
 									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
@@ -69,14 +69,14 @@ namespace ListExport
 		}
 
 		/// <summary>
-		/// Builds the filter text in fy from the rules, appending each matched condition to its
-		/// rule's text in place. Type mismatches and missing columns are recorded in ge and eg, and
-		/// umLokZ is cleared when either occurs.
+		/// Builds the filter text in camlFilterText from the rules, appending each matched condition to its
+		/// rule's text in place. Type mismatches and missing columns are recorded in ruleErrorMessage and eg, and
+		/// rulesValid is cleared when either occurs.
 		/// </summary>
 		private void BuildCamlFilter(List<ExportRules> rules)
 		{
-			this.fz = "";
-			this.fy = "";
+			this.camlFilterDisplay = "";
+			this.camlFilterText = "";
 			int missingCount = 0;
 			string condition = string.Empty;
 			string missingFields = string.Empty;
@@ -95,10 +95,10 @@ namespace ListExport
 			{
 				// Default metadata rules are added once per flag set. The flag is cleared right
 				// away so the next build does not add them again.
-				if (this.he.appendCustomCamlQuery)
+				if (this.taskSettings.appendCustomCamlQuery)
 				{
 					this.AddDefaultMetadataRules();
-					this.he.appendCustomCamlQuery = false;
+					this.taskSettings.appendCustomCamlQuery = false;
 				}
 				// Multi-value rules are expanded before matching, so every entry in the loop holds
 				// at most one sub-rule.
@@ -106,7 +106,7 @@ namespace ListExport
 				// Set before the loop so that a single failing rule anywhere clears it. Any
 				// exception stops the loop, and the filter text built up to that point stays in
 				// the field.
-				this.umLokZ = true;
+				this.rulesValid = true;
 				using (List<ExportRules>.Enumerator enumerator = expandedRules.GetEnumerator())
 				{
 					while (enumerator.MoveNext())
@@ -120,9 +120,9 @@ namespace ListExport
 							// empty, which then matches no column.
 							if (string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.InternalName, StringTable.ReadStringAt16732Len18(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+								if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+									titleName = this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
@@ -130,7 +130,7 @@ namespace ListExport
 							// Columns are matched by display name, ignoring case. The first match
 							// wins, because every branch of the match breaks out of the column
 							// loop.
-							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
+							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.GetListFields()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
 								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -139,7 +139,7 @@ namespace ListExport
 									// On a type match the sub-rule takes the column's exact
 									// display name and internal name, so the built condition uses
 									// the name the server expects.
-									if (this.IsTypeCompatible(column.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+									if (this.IsTypeCompatible(column.GetFieldTypeName(), rule.SubRules.Type))
 									{
 										subRules = rule.SubRules;
 										subRules.DisplayName = column.GetDisplayName();
@@ -174,7 +174,7 @@ namespace ListExport
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value + StringTable.ұ())
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value + StringTable.ұ())
 											});
 										}
 										else if (subRules.Operator == StringTable.ReadText1902())
@@ -185,7 +185,7 @@ namespace ListExport
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + subRules.Value)
 											});
 										}
 										else if (subRules.Operator == StringTable.ё())
@@ -214,7 +214,7 @@ namespace ListExport
 																StringTable.о(),
 																subRules.InternalName,
 																StringTable.ReadText1892(),
-																CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + part + StringTable.ұ()),
+																CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + part + StringTable.ұ()),
 																StringTable.г()
 															});
 														}
@@ -241,7 +241,7 @@ namespace ListExport
 													StringTable.о(),
 													subRules.InternalName,
 													StringTable.ReadText1892(),
-													CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + subRules.Value + StringTable.ұ())
+													CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + subRules.Value + StringTable.ұ())
 												});
 											}
 										}
@@ -253,7 +253,7 @@ namespace ListExport
 												StringTable.ReadText1922(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ReadText1932() + subRules.Value + StringTable.ReadText1942())
+												CryptoHelper.FilterFormatter.Quotes(StringTable.ReadText1932() + subRules.Value + StringTable.ReadText1942())
 											});
 										}
 										else if (subRules.Type == StringTable.Ү())
@@ -307,7 +307,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										else
@@ -320,7 +320,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										// The rule text is scanned for the condition just built,
@@ -345,8 +345,8 @@ namespace ListExport
 									}
 									else
 									{
-										this.umLokZ = false;
-										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
+										this.rulesValid = false;
+										this.ruleErrorMessage = this.ruleErrorMessage + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
 										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
 									}
@@ -355,38 +355,38 @@ namespace ListExport
 							// On the SP2010 family an unmatched display name is not reported as
 							// missing. The rule keeps its existing text, and no condition is built
 							// for it.
-							if (!found && this.currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+							if (!found && this.currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
 							{
 								found = true;
 							}
-							// umLokZ ends false if any rule names a column that is missing or has
-							// a mismatched type. ge holds the message built so far: the first
+							// rulesValid ends false if any rule names a column that is missing or has
+							// a mismatched type. ruleErrorMessage holds the message built so far: the first
 							// missing field starts it, and later ones rebuild it with the growing
 							// list joined by the separator.
 							if (!found)
 							{
-								this.umLokZ = false;
+								this.rulesValid = false;
 								missingCount++;
 								if (missingCount == 1)
 								{
 									missingFields = rule.SubRules.DisplayName;
-									this.ge = StringTable.ReadText2062() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.ruleErrorMessage = StringTable.ReadText2062() + missingFields + StringTable.ReadText2032();
+									this.eg = StringTable.ReadText2042() + this.currentList.GetFullUrl() + StringTable.ю();
 								}
 								else
 								{
 									missingFields = missingFields + StringTable.Ч() + rule.SubRules.DisplayName;
-									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2072();
-									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2072();
+									this.eg = StringTable.ReadText2042() + this.currentList.GetFullUrl() + StringTable.ю();
 								}
-								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ge);
+								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ruleErrorMessage);
 							}
 						}
 						// The filter is rebuilt from all rules after every rule, so the field
 						// always holds the rules processed so far, trimmed of the trailing
 						// separator.
 						stringBuilder.Append(rule.InternalRule + StringTable.ж());
-						this.fy = stringBuilder.ToString().Trim();
+						this.camlFilterText = stringBuilder.ToString().Trim();
 					}
 				}
 			}
@@ -397,12 +397,12 @@ namespace ListExport
 		}
 
 		/// <summary>
-		/// Builds the display form of the filter into fz. The flow is the same as BuildCamlFilter,
+		/// Builds the display form of the filter into camlFilterDisplay. The flow is the same as BuildCamlFilter,
 		/// with extra handling for some column types.
 		/// </summary>
 		private void BuildCamlFilterDisplay(List<ExportRules> rules)
 		{
-			this.fz = "";
+			this.camlFilterDisplay = "";
 			int missingCount = 0;
 			string missingFields = string.Empty;
 			MetadataSubRules subRules = null;
@@ -419,13 +419,13 @@ namespace ListExport
 			string titleName = string.Empty;
 			try
 			{
-				if (this.he.appendCustomCamlQuery)
+				if (this.taskSettings.appendCustomCamlQuery)
 				{
 					this.AddDefaultMetadataRules();
-					this.he.appendCustomCamlQuery = false;
+					this.taskSettings.appendCustomCamlQuery = false;
 				}
 				List<ExportRules> expandedRules = this.ExpandMultiValueRules(rules);
-				this.umLokZ = true;
+				this.rulesValid = true;
 				using (List<ExportRules>.Enumerator enumerator = expandedRules.GetEnumerator())
 				{
 					while (enumerator.MoveNext())
@@ -435,20 +435,20 @@ namespace ListExport
 						{
 							if (string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.InternalName, StringTable.ReadStringAt16732Len18(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+								if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+									titleName = this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
 							found = false;
-							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
+							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.GetListFields()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
 								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
 								{
 									found = true;
-									if (this.IsTypeCompatible(column.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+									if (this.IsTypeCompatible(column.GetFieldTypeName(), rule.SubRules.Type))
 									{
 										subRules = rule.SubRules;
 										subRules.DisplayName = column.GetDisplayName();
@@ -479,7 +479,7 @@ namespace ListExport
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value + StringTable.ұ())
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value + StringTable.ұ())
 											});
 										}
 										else if (subRules.Operator == StringTable.ReadText1902())
@@ -490,7 +490,7 @@ namespace ListExport
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + subRules.Value)
 											});
 										}
 										else if (subRules.Operator == StringTable.ё())
@@ -514,7 +514,7 @@ namespace ListExport
 																StringTable.о(),
 																subRules.InternalName,
 																StringTable.ReadText1892(),
-																CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + part + StringTable.ұ()),
+																CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + part + StringTable.ұ()),
 																StringTable.г()
 															});
 														}
@@ -536,7 +536,7 @@ namespace ListExport
 													StringTable.о(),
 													subRules.InternalName,
 													StringTable.ReadText1892(),
-													CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + subRules.Value + StringTable.ұ())
+													CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + subRules.Value + StringTable.ұ())
 												});
 											}
 										}
@@ -548,11 +548,11 @@ namespace ListExport
 												StringTable.ReadText1922(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ReadText1932() + subRules.Value + StringTable.ReadText1942()),
+												CryptoHelper.FilterFormatter.Quotes(StringTable.ReadText1932() + subRules.Value + StringTable.ReadText1942()),
 												StringTable.ReadText1952(),
 												subRules.InternalName,
 												StringTable.ReadText1962(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value),
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value),
 												StringTable.ά()
 											});
 										}
@@ -603,7 +603,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										else if (subRules.Type == StringTable.ү())
@@ -620,7 +620,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(flagValue)
+												CryptoHelper.FilterFormatter.Quotes(flagValue)
 											});
 										}
 										else if (subRules.DisplayName.ToLower() == StringTable.ReadText0272() && subRules.Type == StringTable.ReadStringAt9142Len8())
@@ -638,7 +638,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										else
@@ -651,7 +651,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										if (rule.InternalRule.Contains(condition))
@@ -669,38 +669,38 @@ namespace ListExport
 									}
 									else
 									{
-										this.umLokZ = false;
-										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
+										this.rulesValid = false;
+										this.ruleErrorMessage = this.ruleErrorMessage + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
 										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
 									}
 								}
 							}
-							if (!found && this.currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+							if (!found && this.currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
 							{
 								found = true;
 							}
 							if (!found)
 							{
-								this.umLokZ = false;
+								this.rulesValid = false;
 								missingCount++;
 								if (missingCount == 1)
 								{
 									missingFields = rule.SubRules.DisplayName;
-									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
+									this.eg = StringTable.ReadText2042() + this.currentList.GetFullUrl() + StringTable.ю();
 								}
 								else
 								{
 									missingFields = missingFields + StringTable.Ч() + rule.SubRules.DisplayName;
-									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.ruleErrorMessage = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
+									this.eg = StringTable.ReadText2042() + this.currentList.GetFullUrl() + StringTable.ю();
 								}
-								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ge);
+								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ruleErrorMessage);
 							}
 						}
 						stringBuilder.Append(rule.InternalRule + StringTable.ж());
-						this.fz = stringBuilder.ToString().Trim();
+						this.camlFilterDisplay = stringBuilder.ToString().Trim();
 					}
 				}
 			}
@@ -883,15 +883,15 @@ namespace ListExport
 		}
 
 		/// <summary>
-		/// Copies fz into gc and replaces each date placeholder with a bound taken from the record.
-		/// qyHdm is set if any placeholder was found.
+		/// Copies camlFilterDisplay into resolvedCamlFilter and replaces each date placeholder with a bound taken from the record.
+		/// hasDatePlaceholders is set if any placeholder was found.
 		/// </summary>
 		private void ResolveDateTokens(DocumentRecord record)
 		{
 			this.LEjUr = string.Empty;
 			try
 			{
-				this.qyHdm = false;
+				this.hasDatePlaceholders = false;
 				if (this.qFzLeZ != null)
 				{
 					this.qFzLeZ.Delete();
@@ -901,38 +901,38 @@ namespace ListExport
 				{
 					this.RuleConditionTable.Rows.Clear();
 				}
-				this.gc = this.fz.ToString();
-				if (this.gc.Contains(StringTable.ReadText1742()))
+				this.resolvedCamlFilter = this.camlFilterDisplay.ToString();
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1742()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DateTime value;
-					if (record.__ncaf97de34d89f8a7e0b0c006())
+					if (record.ObjectExists())
 					{
 						// One second is added to the stored time so items changed at exactly the
 						// last run's time are not fetched again. A record without history uses
 						// DateTime.MinValue.
-						value = record.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+						value = record.GetTimeModified().AddSeconds(1.0);
 					}
 					else
 					{
 						value = DateTime.MinValue;
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1742(), StringTable.ReadText1752() + value.ToString(StringTable.Җ()) + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1742(), StringTable.ReadText1752() + value.ToString(StringTable.Җ()) + StringTable.Ф());
 				}
-				if (this.gc.Contains(StringTable.ReadText1662()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1662()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DataRow[] array = null;
 					// The record's status is reset before the lookup, even when the record has no
 					// history.
 					record.ResetStatus();
 					string value;
-					if (record.__ncaf97de34d89f8a7e0b0c006())
+					if (record.ObjectExists())
 					{
 						// Exactly one matching row in gw is required. Column 1 holds the date and
 						// column 3 an extra value. Zero rows or several rows fall back to
 						// DateTime.MinValue.
-						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(record.__na125081a0ea7a5c88b26f709()));
+						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.GetFullUrl()));
 						if (array != null && array.Length == 1)
 						{
 							object[] itemArray = array[0].ItemArray;
@@ -955,34 +955,34 @@ namespace ListExport
 					// token, so the placeholder expands into a wider clause.
 					if (!string.IsNullOrEmpty(this.LEjUr))
 					{
-						this.gc = this.gc.Replace(StringTable.ReadText1662(), StringTable.ReadText1762() + value + StringTable.ReadText1722() + this.LEjUr + StringTable.ά());
+						this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1662(), StringTable.ReadText1762() + value + StringTable.ReadText1722() + this.LEjUr + StringTable.ά());
 					}
 					else
 					{
-						this.gc = this.gc.Replace(StringTable.ReadText1662(), StringTable.ReadText1762() + value + StringTable.ReadText1772());
+						this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1662(), StringTable.ReadText1762() + value + StringTable.ReadText1772());
 					}
 				}
-				if (this.gc.Contains(StringTable.ReadText1682()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1682()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DateTime value;
-					if (record.__ncaf97de34d89f8a7e0b0c006())
+					if (record.ObjectExists())
 					{
-						value = record.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+						value = record.GetTimeCreated().AddSeconds(1.0);
 					}
 					else
 					{
 						value = DateTime.MinValue;
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1682(), StringTable.ReadText1782() + value.ToString(StringTable.Җ()) + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1682(), StringTable.ReadText1782() + value.ToString(StringTable.Җ()) + StringTable.Ф());
 				}
-				if (this.gc.Contains(StringTable.ReadText1792()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1792()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					string value;
-					if (record.__ncaf97de34d89f8a7e0b0c006())
+					if (record.ObjectExists())
 					{
-						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(record.__na125081a0ea7a5c88b26f709()));
+						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.GetFullUrl()));
 						if (array2 != null && array2.Length == 1)
 						{
 							object[] itemArray2 = array2[0].ItemArray;
@@ -999,12 +999,12 @@ namespace ListExport
 						DateTime minValue4 = DateTime.MinValue;
 						value = minValue4.ToString();
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1792(), StringTable.ReadText1802() + value + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1792(), StringTable.ReadText1802() + value + StringTable.Ф());
 				}
 			}
 			catch (Exception ex)
 			{
-				// Errors are only logged, so gc may hold partly replaced placeholders.
+				// Errors are only logged, so resolvedCamlFilter may hold partly replaced placeholders.
 				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1812(), ex.Message);
 			}
 		}
@@ -1018,7 +1018,7 @@ namespace ListExport
 			this.LEjUr = string.Empty;
 			try
 			{
-				this.qyHdm = false;
+				this.hasDatePlaceholders = false;
 				if (this.qFzLeZ != null)
 				{
 					this.qFzLeZ.Delete();
@@ -1028,30 +1028,30 @@ namespace ListExport
 				{
 					this.RuleConditionTable.Rows.Clear();
 				}
-				this.gc = this.fz.ToString();
-				if (this.gc.Contains(StringTable.ReadText1642()))
+				this.resolvedCamlFilter = this.camlFilterDisplay.ToString();
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1642()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DateTime value;
-					if (item.__ncaf97de34d89f8a7e0b0c006())
+					if (item.ObjectExists())
 					{
-						value = item.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+						value = item.GetTimeModified().AddSeconds(1.0);
 					}
 					else
 					{
 						value = DateTime.MinValue;
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1642(), StringTable.ReadText1652() + value.ToString(StringTable.Җ()) + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1642(), StringTable.ReadText1652() + value.ToString(StringTable.Җ()) + StringTable.Ф());
 				}
-				if (this.gc.Contains(StringTable.ReadText1662()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1662()))
 				{
 					DataRow[] array = null;
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					item.ResetStatus();
 					string value;
-					if (item.__ncaf97de34d89f8a7e0b0c006())
+					if (item.ObjectExists())
 					{
-						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(item.__na125081a0ea7a5c88b26f709()));
+						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.GetFullUrl()));
 						if (array != null && array.Length == 1)
 						{
 							object[] itemArray = array[0].ItemArray;
@@ -1073,34 +1073,34 @@ namespace ListExport
 					{
 						// Unlike the record version, no closing token is appended after the extra
 						// value here.
-						this.gc = this.gc.Replace(StringTable.ReadText1662(), StringTable.ReadText1652() + value + StringTable.ReadText1722() + this.LEjUr);
+						this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1662(), StringTable.ReadText1652() + value + StringTable.ReadText1722() + this.LEjUr);
 					}
 					else
 					{
-						this.gc = this.gc.Replace(StringTable.ReadText1662(), StringTable.ReadText1652() + value + StringTable.Ф());
+						this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1662(), StringTable.ReadText1652() + value + StringTable.Ф());
 					}
 				}
-				if (this.gc.Contains(StringTable.ReadText1682()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1682()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					DateTime value;
-					if (item.__ncaf97de34d89f8a7e0b0c006())
+					if (item.ObjectExists())
 					{
-						value = item.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+						value = item.GetTimeCreated().AddSeconds(1.0);
 					}
 					else
 					{
 						value = DateTime.MinValue;
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1682(), StringTable.ReadText1692() + value.ToString(StringTable.Җ()) + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1682(), StringTable.ReadText1692() + value.ToString(StringTable.Җ()) + StringTable.Ф());
 				}
-				if (this.gc.Contains(StringTable.ReadText1702()))
+				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1702()))
 				{
-					this.qyHdm = true;
+					this.hasDatePlaceholders = true;
 					string value;
-					if (item.__ncaf97de34d89f8a7e0b0c006())
+					if (item.ObjectExists())
 					{
-						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(item.__na125081a0ea7a5c88b26f709()));
+						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.GetFullUrl()));
 						if (array2 != null && array2.Length == 1)
 						{
 							object[] itemArray2 = array2[0].ItemArray;
@@ -1117,7 +1117,7 @@ namespace ListExport
 						DateTime minValue4 = DateTime.MinValue;
 						value = minValue4.ToString();
 					}
-					this.gc = this.gc.Replace(StringTable.ReadText1702(), StringTable.ReadText1692() + value + StringTable.Ф());
+					this.resolvedCamlFilter = this.resolvedCamlFilter.Replace(StringTable.ReadText1702(), StringTable.ReadText1692() + value + StringTable.Ф());
 				}
 			}
 			catch (Exception ex)

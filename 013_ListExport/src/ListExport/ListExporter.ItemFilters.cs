@@ -5,7 +5,7 @@ using System.Xml;
 using System.Globalization;
 using App.ExportFilters;
 using Pelvera.SPListX.Exporting.Model;
-using SharePointObjects = __n9571a7e38acef1757c493517;
+using SharePointObjects = RemoteSiteModel;
 
 namespace ListExport
 {
@@ -23,14 +23,14 @@ namespace ListExport
         /// <param name="spWeb">Web object</param>
         /// <param name="itemInfo">Export item details</param>
         /// <returns>bool</returns>
-        private bool ExportListItem(string siteUrl, string destinationPath, bool isTopLevelFolderCreationRequired, double fileSize, object objEntity, SharePointObjects.__nbe7a1d185e6dabc5b06fcc62 spWeb, ExportItemInfo itemInfo)
+        private bool ExportListItem(string siteUrl, string destinationPath, bool isTopLevelFolderCreationRequired, double fileSize, object objEntity, SharePointObjects.ListViewInfo spWeb, ExportItemInfo itemInfo)
         {
 
             // Both timestamps start at the current time, so a folder, or an entity of neither
             // handled type, keeps "now" as its created and modified date when those dates are
             // applied in the finally block.
             bool result = false;
-            bool isToApplyFolderExportTime = false; Guid gWebId = ((spWeb != null) ? spWeb.__n75d6f53eed260574c386292f() : Guid.Empty);
+            bool isToApplyFolderExportTime = false; Guid gWebId = ((spWeb != null) ? spWeb.GetObjectId() : Guid.Empty);
             SharePointObjects.ExportItemInfo spItem = null;
             DateTime createdDateTime = DateTime.Now; DateTime modifiedDateTime = DateTime.Now;
             string parentFolderName; string destPath = destinationPath; string parentfolderPath = siteUrl; string fileName = siteUrl;
@@ -41,7 +41,7 @@ namespace ListExport
 
             if (_exportSettings.PermissionOptions.ExportPermission)
             {
-                this.userDomain = CurrentFieldInfo.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString();
+                this.userDomain = CurrentFieldInfo.GetObjectVersion().GetServerFamily().ToString();
             }
 
             try
@@ -54,7 +54,7 @@ namespace ListExport
                     spItem = (SharePointObjects.ExportItemInfo)objEntity;
                     // Only list items carry real created and modified dates; they are captured now
                     // because the finally block applies them after the export steps.
-                    createdDateTime = spItem.__n0fc594b1c5bd7c30c6eac959(); modifiedDateTime = spItem.__nd0fc033fe0615cbd05cb88c8();
+                    createdDateTime = spItem.GetTimeCreated(); modifiedDateTime = spItem.GetTimeModified();
                     isFolder = false;
                     this.ReadItemExportFlags(spItem, ref isToCreateParentFolder, ref isSPPageExport);
                 }
@@ -106,7 +106,7 @@ namespace ListExport
                 #endregion
 
                 //To Create Path
-                fileName = spItem.__na125081a0ea7a5c88b26f709();
+                fileName = spItem.GetFullUrl();
                 parentfolderPath = siteUrl;
                 #region If ends with the separator, remove it
 
@@ -141,7 +141,7 @@ namespace ListExport
 
                 this.itemModifiedBy = StringTable.ReadText310();
                 this.itemCreatedBy = StringTable.ReadText311();
-                this.itemCreatedById = spItem.__na125081a0ea7a5c88b26f709();
+                this.itemCreatedById = spItem.GetFullUrl();
                 this.itemPathNewName = string.Concat(fileName, StringTable.ReadStringAt784Len2());
                 this.itemAppendedPath = destPath;
                 this.itemId = spItem.BYp5WZ();
@@ -188,7 +188,7 @@ namespace ListExport
                         #region Creating Item Folders
                         // Items whose GetList() code is 108 never take the export path here; the
                         // else branch handles them as pages.
-                        if (isExportConditionSatisfied && spItem.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                        if (isExportConditionSatisfied && spItem.GetList().GetListTemplateId() != 108)
                         {
                             if (_exportSettings.FolderOptions.CreateTopLevelFolderForEmptyListItems || ExportEnvironment.__n44743630dc4ac83e8f128480() != 1)
                             {
@@ -221,14 +221,14 @@ namespace ListExport
                         else
                         {
                             #region Community Page export
-                            if (spItem.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                            if (spItem.GetList().GetListTemplateId() == 108)
                             {
                                 string sPPageFolderPath = this.itemAppendedPath;
                                 // The appended path is briefly cut back to its parent so the row
                                 // removal is keyed on the parent folder, and it is restored just
                                 // after.
                                 this.itemAppendedPath = sPPageFolderPath.Substring(0, sPPageFolderPath.LastIndexOf(StringTable.π()));
-                                RemoveItemRow(spItem.GetList().__na125081a0ea7a5c88b26f709());
+                                RemoveItemRow(spItem.GetList().GetFullUrl());
                                 this.itemAppendedPath = sPPageFolderPath;
                             }
 
@@ -243,7 +243,7 @@ namespace ListExport
                                 this.itemExportStatus = StringTable.ReadText314();
                                 this.itemStatusDetail = JoinPath(StringTable.ReadText315(), this.searchQuery);
                                 this.itemStatusCode = -4;
-                                this.assetFile = string.Concat(StringTable.ReadText316(), spItem.GetList().__na125081a0ea7a5c88b26f709(), StringTable.ReadText317());
+                                this.assetFile = string.Concat(StringTable.ReadText316(), spItem.GetList().GetFullUrl(), StringTable.ReadText317());
                                 this.assetFileCount = 0;
                             }
                             // An empty status here means neither the search branch nor any step
@@ -260,7 +260,7 @@ namespace ListExport
                                     fileCollection = 0;
                                     this.itemExportStatus = StringTable.ReadText018();
 
-                                    AddOrUpdateItemRow(spItem.__na125081a0ea7a5c88b26f709(), this.itemAppendedPath, 0, 0, 0, 0);
+                                    AddOrUpdateItemRow(spItem.GetFullUrl(), this.itemAppendedPath, 0, 0, 0, 0);
                                 }
 
                                 #endregion
@@ -315,7 +315,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText321(), new object[] { ex.Message, ExportEnvironment.GetWeb().__n35486bd99d56c30be7b46863(), parentfolderPath, destPath });
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText321(), new object[] { ex.Message, ExportEnvironment.GetWeb().GetObjectUrl(), parentfolderPath, destPath });
             }
             finally
             {
@@ -353,7 +353,7 @@ namespace ListExport
                 }
                 catch (Exception ex)
                 {
-                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText322(), new object[] { ex.Message, ExportEnvironment.GetWeb().__n35486bd99d56c30be7b46863(), parentfolderPath, destPath });
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText322(), new object[] { ex.Message, ExportEnvironment.GetWeb().GetObjectUrl(), parentfolderPath, destPath });
                 }
 
                 #endregion
@@ -460,9 +460,9 @@ namespace ListExport
                                 for (int k = 1; k < rulesCollectionObject.Count; k++)
                                 {
                                     if (string.Equals(CamlRuleBuilder.TrimmedMatch, StringTable.в()))
-                                        compositeRule = CompositeRule.bm(compositeRule, rulesCollectionObject[k]);
+                                        compositeRule = CompositeRule.AndRules(compositeRule, rulesCollectionObject[k]);
                                     else
-                                        compositeRule = CompositeRule.bl(compositeRule, rulesCollectionObject[k]);
+                                        compositeRule = CompositeRule.OrRules(compositeRule, rulesCollectionObject[k]);
                                 }
 
                                 filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.ToCaml() + StringTable.ReadStringAt2600Len16();
@@ -475,9 +475,9 @@ namespace ListExport
                                 // With one group, that group is joined to the last single rule
                                 // expression, and both builders are then cleared.
                                 if (string.Equals(CamlRuleBuilder.TrimmedMatch, StringTable.в()))
-                                    compositeRule = RuleGroup.bz(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
+                                    compositeRule = RuleGroup.JoinAnd(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
                                 else
-                                    compositeRule = RuleGroup.xTt9XZ(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
+                                    compositeRule = RuleGroup.JoinOr(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
                                 filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.ToCaml() + StringTable.ReadStringAt2600Len16();
                                 compositeRule = null;
                                 ruleExpression = null;
@@ -677,7 +677,7 @@ namespace ListExport
             else if (isItemEligibleForExport && this._exportSettings.FileOptions.VersionType == FileOptions.ExportVersionType.SpecificVersions)
             {
                 // The range bounds are inclusive at both ends.
-                return (itemVersion >= SharePointObjects.VersionLabelValue.__n22fe675f5c16046c8ba132da(this._exportSettings.FileOptions.VersionStartRange.ToString()) && itemVersion <= SharePointObjects.VersionLabelValue.__n22fe675f5c16046c8ba132da(this._exportSettings.FileOptions.VersionEndRange.ToString()));
+                return (itemVersion >= SharePointObjects.VersionLabelValue.ParseLabel(this._exportSettings.FileOptions.VersionStartRange.ToString()) && itemVersion <= SharePointObjects.VersionLabelValue.ParseLabel(this._exportSettings.FileOptions.VersionEndRange.ToString()));
             }
             else if (isItemEligibleForExport && this._exportSettings.FileOptions.VersionType == FileOptions.ExportVersionType.SpecificDateVersions)
             {

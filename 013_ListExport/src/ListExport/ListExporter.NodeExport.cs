@@ -19,14 +19,14 @@ namespace ListExport
         /// Exports one list node and then, depth first, its subfolders. Every exception is logged
         /// and swallowed, so a caller never sees a failure from a node.
         /// </summary>
-        private void ExportListNode(__n9571a7e38acef1757c493517.ListNode d, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
+        private void ExportListNode(RemoteSiteModel.ListNode d, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
         {
             try
             {
 
                 if (ExportSettings.FolderOptions.CreateRootFolder == true)
                 {
-                    strrootfolder = mp(strrootfolder, d.__n35486bd99d56c30be7b46863());
+                    strrootfolder = mp(strrootfolder, d.GetObjectUrl());
                 }
                 bool blnSuccessfulExport = false;
                 bool blnIFextend = false;
@@ -37,7 +37,7 @@ namespace ListExport
                 if (ExportSettings.ItemRuleSettings.ItemFilterQuery == string.Empty && ExportSettings.ItemMetadataRules.Count > 0 ||
                   ExportSettings.FolderRuleSettings.FolderFilterQuery == string.Empty && ExportSettings.FolderMetadataRules.Count > 0)
                 {
-                    if (d.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPD.SPVersionFamily.SP2010ODB)
+                    if (d.GetObjectVersion().GetServerFamily() == SPD.SPVersionFamily.SP2010ODB)
                     {
                         ExportSettings.appendCustomCamlQuery = false;
                     }
@@ -60,7 +60,7 @@ namespace ListExport
                         // the other two texts.
                         if (ExportSettings.FileOptions.ExportPhysicalFile == true && !FileSystemHelpers.DirectoryHelper.wl(strrootfolder))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(strrootfolder);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(strrootfolder);
                             blnIFextend = true;
                         }
                         blnSuccessfulExport = true;
@@ -81,8 +81,8 @@ namespace ListExport
                     if (blnSuccessfulExport == true)
                     {
 
-                        dq = d.__n35486bd99d56c30be7b46863();
-                        LoggedObjectPath = d.__n35486bd99d56c30be7b46863();
+                        dq = d.GetObjectUrl();
+                        LoggedObjectPath = d.GetObjectUrl();
                         dr = strrootfolder;
                         ec = d.BYp5WZ(); ;
                         ResultNumber = 1;
@@ -124,7 +124,7 @@ namespace ListExport
                 if (ExportListEntries(d, strrootfolder, ref strSPURL, ref strListname, strErrPath) == ListExporter.ProcessState.Break)
                     return;
 
-                foreach (__n9571a7e38acef1757c493517.ListNode subfolder in (CollectionBase)d.X9dXm())
+                foreach (RemoteSiteModel.ListNode subfolder in (CollectionBase)d.GetSubWebs())
                 {
                     try
                     {
@@ -150,7 +150,7 @@ namespace ListExport
         #endregion
 
         #region WEBFOLDERFILE
-        private void ExportFolderNode(__n9571a7e38acef1757c493517.FolderNode d, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
+        private void ExportFolderNode(RemoteSiteModel.FolderNode d, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
         {
             try
             {
@@ -160,15 +160,15 @@ namespace ListExport
 
                 if (ExportSettings.FileOptions.ExportPhysicalFile == true && !FileSystemHelpers.DirectoryHelper.wl(strrootfolder))
                 {
-                    FileSystemHelpers.DirectoryHelper.lDpGfZ(strrootfolder);
+                    FileSystemHelpers.DirectoryHelper.EnsureDirectory(strrootfolder);
                 }
 
 
-                if (ExportListEntries(d.__na9c51d66dec2fd0f9b7d6684(), strrootfolder, ref strSPURL, ref strListname, strErrPath) == ListExporter.ProcessState.Break)
+                if (ExportListEntries(d.GetWebNode(), strrootfolder, ref strSPURL, ref strListname, strErrPath) == ListExporter.ProcessState.Break)
                     return;
 
 
-                foreach (__n9571a7e38acef1757c493517.FolderNode subfiles in (CollectionBase)d.__n28273976d8f756900d80353c())
+                foreach (RemoteSiteModel.FolderNode subfiles in (CollectionBase)d.GetSubFolderNodes())
                 {
                     try
                     {
@@ -199,7 +199,7 @@ namespace ListExport
         #region For Exporting items from SharePoint list
 
         #region SPD.RemoteObjectType=LIST
-        private ListExporter.ProcessState ExportListEntries(__n9571a7e38acef1757c493517.ListNode oWebinformation, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
+        private ListExporter.ProcessState ExportListEntries(RemoteSiteModel.ListNode oWebinformation, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
         {
             string strFeatures = string.Empty;
 
@@ -209,7 +209,7 @@ namespace ListExport
             {
                 ResetCounters();
 
-                __n9571a7e38acef1757c493517.WebListCollection oLists = null;
+                RemoteSiteModel.WebListCollection oLists = null;
 
                 #region if (ExportSettings.ListRuleSettings.ApplyExportCondition == true)
                 // When a list rule applies, oLists is narrowed by the built query; an empty query
@@ -221,7 +221,7 @@ namespace ListExport
                     if (!string.IsNullOrEmpty(strQuery))
                     {
 
-                        oLists = oWebinformation.__n8a6a254d3c7a65a15dbc8b2c(strQuery);
+                        oLists = oWebinformation.QueryLists(strQuery);
                     }
                     else
                     {
@@ -242,7 +242,7 @@ namespace ListExport
                     // paths.
                     hh = strrootfolder;
 
-                    foreach (__n9571a7e38acef1757c493517.ExportContext olistinformation in (CollectionBase)oLists)
+                    foreach (RemoteSiteModel.ExportContext olistinformation in (CollectionBase)oLists)
                     {
                         try
                         {
@@ -263,12 +263,12 @@ namespace ListExport
                                     // Type 101 turns appending on after the rebuild, so later
                                     // lists skip this block; any other type rebuilds on each list
                                     // while appending stays off.
-                                    if (ExportSettings.appendCustomCamlQuery == false && currentList.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    if (ExportSettings.appendCustomCamlQuery == false && currentList.GetListTemplateId() == 101)
                                     {
                                         mm();
                                         ExportSettings.appendCustomCamlQuery = true;
                                     }
-                                    else if (ExportSettings.appendCustomCamlQuery == false && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                    else if (ExportSettings.appendCustomCamlQuery == false && currentList.GetListTemplateId() != 101)
                                     {
                                         mm();
                                     }
@@ -279,10 +279,10 @@ namespace ListExport
                                 hv = "";
                                 AddExportColumns();
                                 InitializeExport(currentList, ref ColumnSet, true);
-                                ObjectUrl = currentList.__na125081a0ea7a5c88b26f709();
-                                strListname = currentList.__na125081a0ea7a5c88b26f709();
-                                LoggedObjectPath = currentList.__na125081a0ea7a5c88b26f709();
-                                listColumns = currentList.__nec6e1c77fb34b500939e1aa0();
+                                ObjectUrl = currentList.GetFullUrl();
+                                strListname = currentList.GetFullUrl();
+                                LoggedObjectPath = currentList.GetFullUrl();
+                                listColumns = currentList.GetListFields();
                                 App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = currentList.b3xyB();
                                 App.ExportFilters.CamlRuleBuilder.VersionMode = currentList.__n44743630dc4ac83e8f128480();
                                 // CreateRootFolder is forced to true while this list is exported;
@@ -349,11 +349,11 @@ namespace ListExport
         {
             SPD.RequestManagement.RemoteObjectType objType;
             object objSearchResults;
-            __n9571a7e38acef1757c493517.ExportContext oSite;
-            __n9571a7e38acef1757c493517.ExportItemInfo oList;
-            __n9571a7e38acef1757c493517.DocumentRecord olistitem;
+            RemoteSiteModel.ExportContext oSite;
+            RemoteSiteModel.ExportItemInfo oList;
+            RemoteSiteModel.DocumentRecord olistitem;
             string strFileName, strMainPath;
-            __n9571a7e38acef1757c493517.ExportItem olistDocumentLibraryItem;
+            RemoteSiteModel.ExportItem olistDocumentLibraryItem;
             try
             {
 
@@ -361,15 +361,15 @@ namespace ListExport
                 SaveXmlFile();
                 ej = true;
 
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                 {
                     jw();
                 }
 
-                // Only three remote modes do any enumeration here; for any other ZLQ3L value the
+                // Only three remote modes do any enumeration here; for any other taskMode value the
                 // branch is skipped and the method goes straight to writing the summary with
                 // whatever fe already holds.
-                if (ZLQ3L != null && (ZLQ3L == StringTable.ReadStringAt2820Len8() || ZLQ3L == StringTable.ReadStringAt2470Len8() || ZLQ3L == StringTable.ReadStringAt758Len8()))
+                if (taskMode != null && (taskMode == StringTable.ReadStringAt2820Len8() || taskMode == StringTable.ReadStringAt2470Len8() || taskMode == StringTable.ReadStringAt758Len8()))
                 {
                     dn = StringTable.ReadText226();
                     dp = StringTable.ReadText227();
@@ -379,15 +379,15 @@ namespace ListExport
                     // objType is passed by reference with Empty as its start value, and the
                     // returned object is cast below according to the type that comes back, so the
                     // cast and the type must always match.
-                    objSearchResults = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objType);
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    objSearchResults = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objType);
+                    TaskRunnerEventSource.ShowServerBusy(false);
                     Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
                     if (objType == SPD.RequestManagement.RemoteObjectType.Web)
                     {
                         bon = 1;
                         boo = 0;
-                        oSite = (__n9571a7e38acef1757c493517.ExportContext)objSearchResults;
-                        ObjectUrl = oSite.__na125081a0ea7a5c88b26f709();
+                        oSite = (RemoteSiteModel.ExportContext)objSearchResults;
+                        ObjectUrl = oSite.GetFullUrl();
                         ds = StringTable.ReadStringAt786Len8();
                         ed = true;
                         XewKZ = 0;
@@ -397,11 +397,11 @@ namespace ListExport
                             // The relative path drops the web URL plus one separator character;
                             // for a web URL of 20 characters, the substring starts at index 21.
                             // When ObjectUrl is no longer than the web URL, the relative path is empty.
-                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
                         }
                         else
                         {
-                            dq = currentList.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.GetFullUrl();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -434,8 +434,8 @@ namespace ListExport
                     {
                         bon = 1;
                         boo = 0;
-                        oList = (__n9571a7e38acef1757c493517.ExportItemInfo)objSearchResults;
-                        ObjectUrl = oList.__na125081a0ea7a5c88b26f709();
+                        oList = (RemoteSiteModel.ExportItemInfo)objSearchResults;
+                        ObjectUrl = oList.GetFullUrl();
                         ds = StringTable.ReadText232();
                         ed = true;
                         XewKZ = 0;
@@ -450,12 +450,12 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
 
                         }
                         else
                         {
-                            dq = currentList.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.GetFullUrl();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -483,8 +483,8 @@ namespace ListExport
                     }
                     else if (objType == SPD.RequestManagement.RemoteObjectType.ListItem)
                     {
-                        olistitem = (__n9571a7e38acef1757c493517.DocumentRecord)objSearchResults;
-                        ObjectUrl = olistitem.__na125081a0ea7a5c88b26f709();
+                        olistitem = (RemoteSiteModel.DocumentRecord)objSearchResults;
+                        ObjectUrl = olistitem.GetFullUrl();
                         ed = true;
                         el = true;
 
@@ -499,11 +499,11 @@ namespace ListExport
 
                         if (!FileSystemHelpers.DirectoryHelper.wl(hh))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(hh);
                         }
 
                         LoggedObjectPath = ObjectUrl;
-                        dq = currentList.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.GetFullUrl();
                         dr = strMainPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -559,8 +559,8 @@ namespace ListExport
                     }
                     else if (objType == SPD.RequestManagement.RemoteObjectType.DocumentLibraryItem)
                     {
-                        olistDocumentLibraryItem = (__n9571a7e38acef1757c493517.ExportItem)objSearchResults;
-                        ObjectUrl = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
+                        olistDocumentLibraryItem = (RemoteSiteModel.ExportItem)objSearchResults;
+                        ObjectUrl = olistDocumentLibraryItem.GetFullUrl();
                         el = true;
 
 
@@ -578,11 +578,11 @@ namespace ListExport
 
                         if (!FileSystemHelpers.DirectoryHelper.wl(hh))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(hh);
                         }
 
                         LoggedObjectPath = ObjectUrl;
-                        dq = currentList.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.GetFullUrl();
                         dr = strMainPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -629,7 +629,7 @@ namespace ListExport
                     {
                         // An unrecognised object type is recorded as an item row with code -3,
                         // except in the ReadStringAt758Len8 mode, where no row is written.
-                        if (ExportSettings.__n092b58ae8835945738faf618() != StringTable.ReadStringAt758Len8())
+                        if (ExportSettings.GetTaskType() != StringTable.ReadStringAt758Len8())
                         {
                             ResultNumber = -3;
                             du = StringTable.ReadText233();
@@ -639,7 +639,7 @@ namespace ListExport
                         }
                     }
                 }
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
                 // A default ExportResult is treated like Complete, which covers object types that
                 // set no branch result, for example the unrecognised type handled just above.
                 if (fe == ExportResult.Complete || fe == default(ExportResult))
@@ -699,11 +699,11 @@ namespace ListExport
         /// </summary>
         internal ListExporter.ProcessState ExportSearchResults(string strBatchID, SPD.RequestManagement.RemoteObjectType objectType, object objectResult)
         {
-            __n9571a7e38acef1757c493517.ExportContext oSite;
-            __n9571a7e38acef1757c493517.ExportItemInfo oList;
-            __n9571a7e38acef1757c493517.DocumentRecord olistitem;
+            RemoteSiteModel.ExportContext oSite;
+            RemoteSiteModel.ExportItemInfo oList;
+            RemoteSiteModel.DocumentRecord olistitem;
             string strFileName, strMainPath;
-            __n9571a7e38acef1757c493517.ExportItem olistDocumentLibraryItem;
+            RemoteSiteModel.ExportItem olistDocumentLibraryItem;
 
             try
             {
@@ -711,14 +711,14 @@ namespace ListExport
                 SaveXmlFile();
                 ej = true;
 
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                 {
                     jw();
                 }
 
                 // Search results are handled only in the ReadStringAt758Len8 mode; in any other
                 // mode, the code goes straight to PublishProgress and the summary.
-                if (ZLQ3L != null && ZLQ3L == StringTable.ReadStringAt758Len8())
+                if (taskMode != null && taskMode == StringTable.ReadStringAt758Len8())
                 {
                     dn = StringTable.ReadText226();
                     dp = StringTable.ReadText227();
@@ -735,10 +735,10 @@ namespace ListExport
                     // type, it must also pass the matching object.
                     if (objectType == SPD.RequestManagement.RemoteObjectType.Empty)
                     {
-                        objectResult = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
+                        objectResult = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objectType);
                     }
 
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    TaskRunnerEventSource.ShowServerBusy(false);
 
                     // Webs and folders are fully enumerated only when SearchEnumeration is All;
                     // otherwise they fall through with no row added and no result set.
@@ -752,10 +752,10 @@ namespace ListExport
                     }
 
                     // If the object still cannot be resolved, a row with code -700 is written
-                    // together with its summary and dataset, but only when YkOpB is false.
+                    // together with its summary and dataset, but only when failureRecorded is false.
                     if (objectType == SPD.RequestManagement.RemoteObjectType.Empty)
                     {
-                        if (YkOpB == false)
+                        if (failureRecorded == false)
                         {
                             ResultNumber = -700;
                             OOkLy = 0;
@@ -775,17 +775,17 @@ namespace ListExport
                         bon = 1;
                         boo = 0;
 
-                        oSite = (__n9571a7e38acef1757c493517.ExportContext)objectResult;
-                        ObjectUrl = oSite.__na125081a0ea7a5c88b26f709();
+                        oSite = (RemoteSiteModel.ExportContext)objectResult;
+                        ObjectUrl = oSite.GetFullUrl();
 
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
-                            dq = currentList.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.GetFullUrl();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -815,8 +815,8 @@ namespace ListExport
                     {
                         bon = 1;
                         boo = 0;
-                        oList = (__n9571a7e38acef1757c493517.ExportItemInfo)objectResult;
-                        ObjectUrl = oList.__na125081a0ea7a5c88b26f709();
+                        oList = (RemoteSiteModel.ExportItemInfo)objectResult;
+                        ObjectUrl = oList.GetFullUrl();
 
                         if (ExportSettings.FolderMetadataRules.Count == 1)
                         {
@@ -825,11 +825,11 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
-                            dq = currentList.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.GetFullUrl();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -858,8 +858,8 @@ namespace ListExport
                     {
                         eh = StringTable.ReadText017();
 
-                        olistitem = (__n9571a7e38acef1757c493517.DocumentRecord)objectResult;
-                        ObjectUrl = olistitem.__na125081a0ea7a5c88b26f709();
+                        olistitem = (RemoteSiteModel.DocumentRecord)objectResult;
+                        ObjectUrl = olistitem.GetFullUrl();
                         el = true;
 
                         strFileName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
@@ -875,11 +875,11 @@ namespace ListExport
 
                         if (!FileSystemHelpers.DirectoryHelper.wl(hh))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(hh);
                         }
 
                         LoggedObjectPath = ObjectUrl;
-                        dq = currentList.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.GetFullUrl();
                         dr = strMainPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -927,8 +927,8 @@ namespace ListExport
                     {
                         eh = StringTable.ReadText017();
 
-                        olistDocumentLibraryItem = (__n9571a7e38acef1757c493517.ExportItem)objectResult;
-                        ObjectUrl = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
+                        olistDocumentLibraryItem = (RemoteSiteModel.ExportItem)objectResult;
+                        ObjectUrl = olistDocumentLibraryItem.GetFullUrl();
                         el = true;
 
                         strFileName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
@@ -945,11 +945,11 @@ namespace ListExport
 
                         if (!FileSystemHelpers.DirectoryHelper.wl(hh))
                         {
-                            FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
+                            FileSystemHelpers.DirectoryHelper.EnsureDirectory(hh);
                         }
 
                         LoggedObjectPath = ObjectUrl;
-                        dq = currentList.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.GetFullUrl();
                         dr = strMainPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -996,7 +996,7 @@ namespace ListExport
                 // PublishProgress runs before the summary is written, and only on the search path.
                 PublishProgress();
 
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
 
                 if (fe == ExportResult.Complete || fe == default(ExportResult))
                 {
@@ -1051,7 +1051,7 @@ namespace ListExport
         ///<summary>
         /// Closes the writers and connections used in the export process.
         ///</summary>
-        internal override void __n62b29913badc1e235d352426()
+        internal override void CloseExport()
         {
             try
             {
@@ -1123,15 +1123,15 @@ namespace ListExport
             try
             {
 
-                // The first branch runs whenever Iok3gZ is false or ZLQ3L differs from the
-                // ReadStringAt2820Len8 mode, so the else-if is reached only when Iok3gZ is true
-                // and ZLQ3L equals that mode; there ZLQ3L cannot equal ReadStringAt758Len8, so its
+                // The first branch runs whenever useItemLevelSecurity is false or taskMode differs from the
+                // ReadStringAt2820Len8 mode, so the else-if is reached only when useItemLevelSecurity is true
+                // and taskMode equals that mode; there taskMode cannot equal ReadStringAt758Len8, so its
                 // second test always holds and SearchItems is closed in every such case.
-                if (Iok3gZ == false || (Iok3gZ == true && ZLQ3L != StringTable.ReadStringAt2820Len8()))
+                if (useItemLevelSecurity == false || (useItemLevelSecurity == true && taskMode != StringTable.ReadStringAt2820Len8()))
                 {
                     ExportSettings.ExportItems.CloseConnection();
                 }
-                else if (Iok3gZ == false || ZLQ3L != StringTable.ReadStringAt758Len8() || ExportSettings.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+                else if (useItemLevelSecurity == false || taskMode != StringTable.ReadStringAt758Len8() || ExportSettings.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
                 {
                     ExportSettings.SearchItems.CloseConnection();
                 }

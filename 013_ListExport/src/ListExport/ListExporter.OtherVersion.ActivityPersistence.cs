@@ -33,7 +33,7 @@ namespace ListExport {
 
                 // An empty delimiter from the settings falls back to the default, so columns never
                 // run together. Every writer below repeats this same fallback.
-                string tokenizer = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizer = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
                 if (tokenizer == String.Empty) {
                     tokenizer = ExportStrings.aee();
                 }
@@ -282,7 +282,7 @@ namespace ListExport {
         /// </summary>
         void WriteCompletedItem() {
             try {
-                string tokenizerToken = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizerToken = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
 
                 if (tokenizerToken == String.Empty) {
                     tokenizerToken = ExportStrings.aee();
@@ -341,7 +341,7 @@ namespace ListExport {
 
         void WriteItemSummary() {
             try {
-                string tokenizerToken = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizerToken = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
 
                 if (tokenizerToken == String.Empty) {
                     tokenizerToken = ExportStrings.aee();
@@ -375,7 +375,7 @@ namespace ListExport {
         /// </summary>
         void WriteRowToCsv(DataRow metaData, string flNm) {
             try {
-                string tokenizerToken = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizerToken = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
 
                 if (tokenizerToken == String.Empty) {
                     tokenizerToken = ExportStrings.aee();
@@ -412,7 +412,7 @@ namespace ListExport {
 
         void WriteFieldActivity() {
             try {
-                string tokenizerToken = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizerToken = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
 
                 if (tokenizerToken == String.Empty) {
                     tokenizerToken = ExportStrings.aee();
@@ -647,13 +647,13 @@ namespace ListExport {
         /// Adds a list and its child rows on the first call. Later calls for the same key update
         /// only the list row.
         /// </summary>
-        void AddListRow(__n9571a7e38acef1757c493517.DocumentEntry exportListContent) {
+        void AddListRow(RemoteSiteModel.DocumentEntry exportListContent) {
             try {
                 // The row is found by the primary key set in BuildSchema.
-                DataRow drExists = listDoc.Rows.Find(exportListContent.__na125081a0ea7a5c88b26f709());
+                DataRow drExists = listDoc.Rows.Find(exportListContent.GetFullUrl());
                 if (drExists == null) {
                     listDoc.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     exportListContent.__n9adad7cd7c18e76640cc5020(),
                                                     exportListContent.__ne8c9393ff2519c6b3e0ef511(),
                                                     exportListContent.rlHaW(),
@@ -665,7 +665,7 @@ namespace ListExport {
 
                     // No column rows are written when the option is left at its default.
                     if (ExportSettings.Metadata.ExportMetadataColumns != default(MetadataOptions.ExportMetadataColumnsOptions)) {
-                        __n9571a7e38acef1757c493517.FieldMapping myColumn = null;
+                        RemoteSiteModel.FieldMapping myColumn = null;
                         if (ExportSettings.Metadata.ExportMetadataColumns == MetadataOptions.ExportMetadataColumnsOptions.ExportSelected) {
                             foreach (string fieldName in columnSelection.bwr.Keys) {
                                 myColumn = columnSelection.bwr[fieldName];
@@ -674,24 +674,24 @@ namespace ListExport {
                                 // it was not resolved.
                                 if (myColumn == null) {
                                     listRepresentation.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     fieldName,
                                                     ExportStrings.ati(),
                                                     false});
                                 } else {
                                     listRepresentation.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     myColumn.BYp5WZ(),
-                                                    myColumn.__nb0abfb095c5eae6afe17cf63(),
+                                                    myColumn.GetFieldTypeName(),
                                                     true});
                                 }
                             }
                         } else {
-                            foreach (__n9571a7e38acef1757c493517.FieldMapping cm in columnSelection.bwq) {
+                            foreach (RemoteSiteModel.FieldMapping cm in columnSelection.bwq) {
                                 listRepresentation.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     cm.BYp5WZ(),
-                                                    cm.__nb0abfb095c5eae6afe17cf63(),
+                                                    cm.GetFieldTypeName(),
                                                     true});
                             }
                         }
@@ -701,11 +701,11 @@ namespace ListExport {
                         ExportStrings.abp(),
                         ExportStrings.atj(),
                         ExportStrings.atk());
-                    foreach (__n9571a7e38acef1757c493517.FieldMapping clmn in (CollectionBase)exportListContent.__nec6e1c77fb34b500939e1aa0()) {
+                    foreach (RemoteSiteModel.FieldMapping clmn in (CollectionBase)exportListContent.GetListFields()) {
                         folderPriority.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     clmn.GetDisplayName(),
-                                                    clmn.__nb0abfb095c5eae6afe17cf63()});
+                                                    clmn.GetFieldTypeName()});
                     }
                     ExportLogger.GetLogger().WriteToLog(
                         ExportStrings.abp(),
@@ -717,15 +717,15 @@ namespace ListExport {
                             bool typeFound = false;
                             // A condition field is recorded only when no configured column matches
                             // its display name, ignoring case.
-                            foreach (object eachObject in (CollectionBase)ExportConfig.__nec6e1c77fb34b500939e1aa0()) {
-                                if (string.Equals(((__n9571a7e38acef1757c493517.FieldMapping)eachObject).GetDisplayName(), eachField.DisplayName, StringComparison.InvariantCultureIgnoreCase)) {
+                            foreach (object eachObject in (CollectionBase)ExportConfig.GetListFields()) {
+                                if (string.Equals(((RemoteSiteModel.FieldMapping)eachObject).GetDisplayName(), eachField.DisplayName, StringComparison.InvariantCultureIgnoreCase)) {
                                     typeFound = true;
                                 }
                             }
 
                             if (!typeFound) {
                                 listViewWrapper.Rows.Add(new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     eachField.DisplayName,
                                                     eachField.FieldType,
                                                     ExportStrings.atm()});
@@ -746,7 +746,7 @@ namespace ListExport {
                     // The array has seven values, so only the first seven columns are replaced and
                     // the last two keep their values. Child rows are not rebuilt.
                     drExists.ItemArray = new object[] {
-                                                    exportListContent.__na125081a0ea7a5c88b26f709(),
+                                                    exportListContent.GetFullUrl(),
                                                     exportListContent.__n9adad7cd7c18e76640cc5020(),
                                                     exportListContent.__ne8c9393ff2519c6b3e0ef511(),
                                                     exportListContent.rlHaW(),

@@ -27,7 +27,7 @@ namespace ListExport
         /// normalizing date values. Every mapped field gets its entry written back, even when no
         /// value is found, so stale values from the previous item are replaced.
         /// </summary>
-        private void ApplyDisplayFormats(__n9571a7e38acef1757c493517.DocumentEntry list, bool isHtmTags, Hashtable fieldList, Hashtable options)
+        private void ApplyDisplayFormats(RemoteSiteModel.DocumentEntry list, bool isHtmTags, Hashtable fieldList, Hashtable options)
         {
             object value = null;
             string internalFieldName = string.Empty;
@@ -41,7 +41,7 @@ namespace ListExport
                 // The list's culture drives every date parse and print below. An unknown culture
                 // name throws here and aborts the whole loop through the outer catch.
                 culture = new CultureInfo(list.__n1d5807abc8184973b577bed1(), false);
-                foreach (__n9571a7e38acef1757c493517.FieldMapping field in columnMappings.bwq)
+                foreach (RemoteSiteModel.FieldMapping field in columnMappings.bwq)
                 {
                     // ColumnEntry is assigned by value from the table, so every change must be
                     // stored back with settingsTable[internalFieldName] before the next field.
@@ -96,7 +96,7 @@ namespace ListExport
                                         // Date-only output is applied only for online sites on
                                         // list type 1. Elsewhere a flagged date keeps its raw text
                                         // unchanged.
-                                        if (list.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPOnline 
+                                        if (list.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SPOnline 
                                             && list.__n44743630dc4ac83e8f128480() == 1 
                                             && DateTime.TryParse(fieldSetting.pu.ToString(), culture, DateTimeStyles.None, out result))
                                         {
@@ -128,9 +128,9 @@ namespace ListExport
 
                     // The options lookup key is the normalized column name, not the internal name,
                     // so both the ContainsKey and the read must use the same normalization.
-                    if (options != null && options.ContainsKey(FieldNameResolver.FieldNameNormalizer.__nf642d4821b67aa20eb580cb8(fieldSetting.e3qLTZ)))
+                    if (options != null && options.ContainsKey(FieldNameResolver.FieldNameNormalizer.EncodeFieldName(fieldSetting.e3qLTZ)))
                     {
-                        value = options[FieldNameResolver.FieldNameNormalizer.__nf642d4821b67aa20eb580cb8(fieldSetting.e3qLTZ)];
+                        value = options[FieldNameResolver.FieldNameNormalizer.EncodeFieldName(fieldSetting.e3qLTZ)];
 
                         // The raw option value is stored first, so if any formatting below fails
                         // the unformatted value is still exported.
@@ -197,7 +197,7 @@ namespace ListExport
                                     {
                                         if (value.ToString().Contains(ExportStrings.FormatId))
                                         {
-                                            string pattern = __n9571a7e38acef1757c493517.AttachmentItem.C5vhlZ(value.ToString());
+                                            string pattern = RemoteSiteModel.AttachmentItem.C5vhlZ(value.ToString());
 
                                             fieldSetting.pu = ExportConfig.GetWeb().ResolveUserName(pattern, UserNameQueryType.Online);
                                         }
@@ -258,7 +258,7 @@ namespace ListExport
         /// Writes one cell for a field, choosing the formatter by the column type. Any exception is
         /// logged and an empty cell is written in its place, so later cells keep their columns.
         /// </summary>
-        private void WriteCellValue(ColumnEntry fieldSetting, __n9571a7e38acef1757c493517.FieldMapping field, ExportRequests.ListItem2 rawItem)
+        private void WriteCellValue(ColumnEntry fieldSetting, RemoteSiteModel.FieldMapping field, ExportRequests.ListItem2 rawItem)
         {
             try
             {
@@ -277,7 +277,7 @@ namespace ListExport
                 // used.
                 if (ExportSettings.Metadata.MetadataCustomFormats.Count > 0)
                 {
-                    matchingFormat = FindCustomFormat(field.__nb0abfb095c5eae6afe17cf63(), field.BYp5WZ());
+                    matchingFormat = FindCustomFormat(field.GetFieldTypeName(), field.BYp5WZ());
                 }
                 else
                 {
@@ -352,7 +352,7 @@ namespace ListExport
                 {
                     // Number output uses the culture of the field's parent list, not the thread
                     // culture.
-                    CultureInfo culture = new CultureInfo(field.__ne076367b87d8001260849ec1().__n1d5807abc8184973b577bed1(), false);
+                    CultureInfo culture = new CultureInfo(field.GetOwnerList().__n1d5807abc8184973b577bed1(), false);
 
                     // Percentage fields store fractions. Example: 0.25 becomes 25 before
                     // formatting. Integer text is tried first, so 1 gives 100.
@@ -451,7 +451,7 @@ namespace ListExport
 
                             Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.ProvisioningStatusColumn, ExportStrings.ReadingLatestVersion, field.GetDisplayName());
 
-                            data = field.rQfWqZ(rawItem as __n9571a7e38acef1757c493517.ExportJob);
+                            data = field.rQfWqZ(rawItem as RemoteSiteModel.ExportJob);
 
                             // List output gets entity-decoded text, while other targets keep it
                             // encoded.
@@ -538,7 +538,7 @@ namespace ListExport
         /// or 0 if the writer cannot start. Fixed columns are written first, then the mapped fields
         /// in columnMappings order, then the row is committed.
         /// </summary>
-        private double ExportData(__n9571a7e38acef1757c493517.DocumentEntry list, Hashtable fieldList, Hashtable options,
+        private double ExportData(RemoteSiteModel.DocumentEntry list, Hashtable fieldList, Hashtable options,
             string providerKeyValue, string customValues, string mdProvider, string otherValues, Guid listID, bool includeHtmTags, ExportRequests.ListItem2 rawItem, Dictionary<string, string> versionInfo)
         {
             double counts = 0;
@@ -551,7 +551,7 @@ namespace ListExport
             {
                 WriteItemMetadata(list, listID, mdProvider, otherValues, provFolderList);
 
-                if (!metadataWriter.vf8GbZ)
+                if (!metadataWriter.IsSuccessful)
                 {
                     CancelTask();
 
@@ -697,7 +697,7 @@ namespace ListExport
                             metadataWriter.SetValue(fileNameColumn, customValues);
                         }
 
-                        if (metadataWriter.vf8GbZ)
+                        if (metadataWriter.IsSuccessful)
                         {
                             string count = ExportConfig.__n44743630dc4ac83e8f128480().ToString();
 
@@ -707,7 +707,7 @@ namespace ListExport
                             // single update.
                             if (metadataWriter.ZPW2Q)
                             {
-                                UpdateStatus(ExportConfig.__na125081a0ea7a5c88b26f709(), metadataWriter.bwt);
+                                UpdateStatus(ExportConfig.GetFullUrl(), metadataWriter.bwt);
 
                                 metadataWriter.ZPW2Q = false;
                             }
@@ -718,7 +718,7 @@ namespace ListExport
 
                             #region fields
 
-                            foreach (__n9571a7e38acef1757c493517.FieldMapping field in columnMappings.bwq)
+                            foreach (RemoteSiteModel.FieldMapping field in columnMappings.bwq)
                             {
                                 try
                                 {
@@ -790,7 +790,7 @@ namespace ListExport
                             currentField = string.Empty;
 
                             // Commits the row; counters and status are updated only after this.
-                            metadataWriter.D9k1V();
+                            metadataWriter.SaveMetadata();
 
                             resultIndex = 1;
 

@@ -17,7 +17,7 @@ namespace ListExport
         /// <param name="mapping">Holds metadata settings information</param>
         /// <param name="format">Holds metadata column information</param>
         /// <param name="listItem">Holds the list item being exported</param>
-        private void WriteFieldValue(string fieldType, string fieldValue, __n9571a7e38acef1757c493517.FieldMapping mapping, 
+        private void WriteFieldValue(string fieldType, string fieldValue, RemoteSiteModel.FieldMapping mapping, 
             Pelvera.SPListX.Exporting.Model.MetadataFormats format, 
             ExportRequests.ListItem2 listItem)
         {
@@ -37,7 +37,7 @@ namespace ListExport
                         {
                             string itemValue = string.Empty;
                             Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bha(), mapping.GetDisplayName());
-                            itemValue = mapping.rQfWqZ((ExportRequests.ListItem2)((object)listItem as __n9571a7e38acef1757c493517.ExportJob));
+                            itemValue = mapping.rQfWqZ((ExportRequests.ListItem2)((object)listItem as RemoteSiteModel.ExportJob));
                             if (MetadataFileWriter.IsList)
                             {
                                 itemValue = System.Web.HttpUtility.HtmlDecode(itemValue);
@@ -98,7 +98,7 @@ namespace ListExport
                 }
                 else if (fieldType == ExportStrings.aca())
                 {
-                    var lookUpValues = mapping.__nc7f9c0771b0438e0da885fae();
+                    var lookUpValues = mapping.GetChoices();
                     formatValue = fieldValue.Replace(ExportStrings.bhk(), ExportStrings.ayo()).TrimEnd(new char[] { ';' });
                     int position = 1;
                     foreach (var lookUpValue in lookUpValues)
@@ -113,7 +113,7 @@ namespace ListExport
                 }
                 else if (fieldType == ExportStrings.ayk())
                 {
-                    var lookUpValues = mapping.__nc7f9c0771b0438e0da885fae();
+                    var lookUpValues = mapping.GetChoices();
                     string lookupText = fieldValue.Replace(ExportStrings.bhk(), ExportStrings.ayo()).TrimStart(new char[] { ';' });
                     string[] lookupEntries = lookupText.Split(new char[] { ';' });
                     lookupText = string.Empty;
@@ -189,7 +189,7 @@ namespace ListExport
                 }
                 else if (fieldType == ExportStrings.abw() || fieldType == ExportStrings.btt())
                 {
-                    var lookUpValues = mapping.__nc7f9c0771b0438e0da885fae();
+                    var lookUpValues = mapping.GetChoices();
                     formatValue = fieldValue.Replace(ExportStrings.bhk(), ExportStrings.ayo()).TrimEnd(new char[] { ';' });
                     int position = 1;
                     foreach (var lookUpValue in lookUpValues)
@@ -401,13 +401,13 @@ namespace ListExport
         /// <param name="metadataTemplate">object - Holds metadata settings information</param>
         /// <param name="position">string - Holds postion variable based on the caller</param>
         /// <returns>Returns framed lookup metadata column value</returns>
-        private string ReplaceFormatTokens(string perColumn, string dataFormat, __n9571a7e38acef1757c493517.FieldMapping metadataTemplate, string position)
+        private string ReplaceFormatTokens(string perColumn, string dataFormat, RemoteSiteModel.FieldMapping metadataTemplate, string position)
         {
             string displayValue = position;
             string errorMessage = string.Empty;
             try
             {
-                if (metadataTemplate.__nb0abfb095c5eae6afe17cf63().Equals(ExportStrings.abz()) || metadataTemplate.__nb0abfb095c5eae6afe17cf63().Equals(ExportStrings.aym()))
+                if (metadataTemplate.GetFieldTypeName().Equals(ExportStrings.abz()) || metadataTemplate.GetFieldTypeName().Equals(ExportStrings.aym()))
                 {
                     errorMessage = metadataTemplate.__nf1d9f52aade849cfc0eae3a0(perColumn, ref displayValue);
                 }
@@ -524,7 +524,7 @@ namespace ListExport
                         if (dataFormat.Contains(ExportStrings.baz()))
                         {
                             System.DirectoryServices.AccountManagement.PrincipalContext principalContext = null;
-                            ADSettings ADAuthSettings = ExportContracts.AdSettingsLoader<ADSettings>.gsv3p(ExportContracts.ExportPaths.__n7e8286fcb9486e9e54fdd690() + ExportStrings.buc());
+                            ADSettings ADAuthSettings = ExportContracts.AdSettingsLoader<ADSettings>.LoadFromFile(ExportContracts.ExportPaths.GetSettingsFolder() + ExportStrings.buc());
                             if (ADAuthSettings != null)
                             {
                                 DomainNameFilter domainFilter = new DomainNameFilter();
@@ -535,7 +535,7 @@ namespace ListExport
                                 if (activeDirectories.Count > 0)
                                 {
                                     // Get Username And Password From AD Credentials
-                                    System.Net.NetworkCredential newtworkCrendetial = (System.Net.NetworkCredential)ExportContracts.CredentialResolver.__n09be94e686474b4080022170(activeDirectories[0].ProfileName);
+                                    System.Net.NetworkCredential newtworkCrendetial = (System.Net.NetworkCredential)ExportContracts.CredentialResolver.GetProfileCredential(activeDirectories[0].ProfileName);
 
                                     foreach (ADCredentialsInformaitons ADCredential in activeDirectories)
                                     {

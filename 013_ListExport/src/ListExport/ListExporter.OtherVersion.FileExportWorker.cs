@@ -13,7 +13,7 @@ namespace ListExport
     using ExportRequests;
     using Logging;
     using __na4e095aa78f13ad9dfa25156;
-    using __n9571a7e38acef1757c493517;
+    using RemoteSiteModel;
     using Pelvera.SharePoint.Remoting.RequestManagement;
     using Pelvera.SharePoint.Remoting.sharepoint.soap;
     using Pelvera.SharePoint.Remoting.sharepoint;
@@ -86,7 +86,7 @@ namespace ListExport
                             if (!DirectoryHelper.vq(targetFolder))
                             {
                                 // create folder path
-                                DirectoryHelper.lDpGfZ(targetFolder);
+                                DirectoryHelper.EnsureDirectory(targetFolder);
                             }
 
                             // hk is set to the full target file path before any masking. If the
@@ -167,10 +167,10 @@ namespace ListExport
                                 ExportAudit.__n7c6805c69d6f2747d1d935f8();
 
                                 // update save action action for the current item with updated process informations
-                                ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xe.qr, xe.ZLQ3L, FileHelper.vd(sourceFile), 1, xe.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
+                                ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xe.qr, xe.taskMode, FileHelper.vd(sourceFile), 1, xe.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
 
                                 // update save operation status from active operation cache store
-                                ExportAudit.__nae8954d00b42c4f72eb3491d();
+                                ExportAudit.Persist();
                             }
                             else
                             {
@@ -194,7 +194,7 @@ namespace ListExport
                                 // check if the target path exists
                                 if (!DirectoryHelper.vq(xe.ExportSettings.Metadata.MetadataFileExportPath))
                                 {
-                                    DirectoryHelper.lDpGfZ(xe.ExportSettings.Metadata.MetadataFileExportPath);
+                                    DirectoryHelper.EnsureDirectory(xe.ExportSettings.Metadata.MetadataFileExportPath);
                                 }
 
                                 // initialise support meta data file
@@ -408,7 +408,7 @@ namespace ListExport
 
                     // define target file to save mapped path credentials
                     string assemblyName = string.Format(ExportStrings.bxe(), ExportPaths.sgjZ0Z());
-                    string filePath = Path.Combine(ExportPaths.__n7e8286fcb9486e9e54fdd690(), assemblyName);
+                    string filePath = Path.Combine(ExportPaths.GetSettingsFolder(), assemblyName);
                     DataSet pathEnumerator = new DataSet();
 
                     // U9QmoZ keeps the path root, which is shared with MatchesRootRow. It is
@@ -444,7 +444,7 @@ namespace ListExport
                             // active operation is processing cloud/network path
                             if (mappedCredentialInfo != null)
                             {
-                                NetworkCredential remoteAccessCredentials = (NetworkCredential)CredentialResolver.__n09be94e686474b4080022170(mappedCredentialInfo[ExportStrings.ч()].ToString());
+                                NetworkCredential remoteAccessCredentials = (NetworkCredential)CredentialResolver.GetProfileCredential(mappedCredentialInfo[ExportStrings.ч()].ToString());
                                 // The account is passed as the domain and user name joined by a
                                 // separator string, together with the stored password.
                                 flag = NetworkLogon.LogonProvider.__n55a84a323be204bb26f1a2af(U9QmoZ, remoteAccessCredentials.Domain + ExportStrings.ι() + remoteAccessCredentials.UserName, remoteAccessCredentials.Password, ref connectionName, false);
@@ -565,10 +565,10 @@ namespace ListExport
                                 xe.MetadataFileWriter = new CsvMetadataWriter(xe);
                                 break;
                             case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XLSX:
-                                // The plain XLSX writer is used only for one specific ZLQ3L value
+                                // The plain XLSX writer is used only for one specific taskMode value
                                 // when search buffering is off. In every other case the buffered
                                 // XLSX writer is used.
-                                if (xe.ZLQ3L == ExportStrings.й() && !xe.ExportSettings.SearchRuleSettings.EnableSearchBuffering)
+                                if (xe.taskMode == ExportStrings.й() && !xe.ExportSettings.SearchRuleSettings.EnableSearchBuffering)
                                 {
                                     xe.MetadataFileWriter = new XlsxMetadataWriter(xe);
                                 }
@@ -592,7 +592,7 @@ namespace ListExport
                         string filePath = string.Format(ExportStrings.л(), xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, xe.ExportSettings.Metadata.MetadataFileFormat);
 
                         // If the file exists and appending is enabled, this first branch always
-                        // applies. It opens with FileMode.Open and passes QjnIy instead of ZLQ3L.
+                        // applies. It opens with FileMode.Open and passes QjnIy instead of taskMode.
                         if (File.Exists(filePath) && xe.ExportSettings.Metadata.AppendMetadataFile)
                         {
                             xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Open, true, xe.QjnIy, false);
@@ -601,16 +601,16 @@ namespace ListExport
                         {
                             if (xe.ExportSettings.Metadata.AppendMetadataFile)
                             {
-                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Append, true, xe.ZLQ3L, false);
+                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Append, true, xe.taskMode, false);
                             }
                             else if (xe.ExportSettings.Metadata.OverwriteMetadataFile)
                             {
-                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.ZLQ3L, false);
+                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.taskMode, false);
                             }
                         }
                         else
                         {
-                            xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.ZLQ3L, false);
+                            xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.taskMode, false);
                         }
 
                         // verify if Metadata file has been successfully initialised and insert the required columns
@@ -664,7 +664,7 @@ namespace ListExport
                     xe.MetadataFileWriter.ButXn(modifiedDate, false);
 
                     // commit Metadata for the active row
-                    xe.MetadataFileWriter.D9k1V();
+                    xe.MetadataFileWriter.SaveMetadata();
 
                     // One specific status message is replaced by another once the metadata row has
                     // been written. Any other message is kept.
@@ -717,7 +717,7 @@ namespace ListExport
                     xo.hk = Path.Combine(xo.eg, Path.GetFileName(fileUrl));
                     xo.ExportToFile();
                     xo.ia = "";
-                    xo.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    xo.TaskRunnerEventSource.ShowServerBusy(false);
 
                     // A URL whose file name has no extension is not saved and is not counted, but
                     // the finally block still writes the summary.
@@ -762,8 +762,8 @@ namespace ListExport
 
                         // update export status in save operation status store
                         ExportAudit.__n7c6805c69d6f2747d1d935f8();
-                        ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xo.qr, xo.ZLQ3L, FileHelper.vd(xo.hk), 1, xo.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
-                        ExportAudit.__nae8954d00b42c4f72eb3491d();
+                        ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xo.qr, xo.taskMode, FileHelper.vd(xo.hk), 1, xo.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
+                        ExportAudit.Persist();
 
                         // The result check order here differs from ExportFile: the retry check
                         // comes first, then cancellation, then the usage check.
@@ -845,7 +845,7 @@ namespace ListExport
         {
             public FileItemExportHandler()
             {
-                QhSTl = string.Empty;
+                parentEntryPath = string.Empty;
                 viewGuid = System.Guid.Empty;
                 bIbmf = string.Empty;
                 xq = 0;
@@ -947,7 +947,7 @@ namespace ListExport
             public void Export(IItemResult itemResult)
             {
                 // verify if it is the end-of-file marker. nothing needs to be done..
-                if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                if (itemResult.IsFolderResult())
                 {
                     return;
                 }
@@ -957,15 +957,15 @@ namespace ListExport
                 // The request type follows the traverser setting. It is what is used to throttle
                 // the request manager when buffering is off.
                 RequestType requestType = this.xp.ExportSettings.UseCacheBasedTraverser ? RequestType.CacheBasedItems : RequestType.AddPresetFields;
-                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.М(), itemResult.__n8de5f258ea26856270be522a());
+                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.М(), itemResult.GetResultListId());
                 // A result flagged this way is recorded as an error item and gets no file export.
                 // The run carries on unless buffering is off, in which case the requests are
                 // throttled and the method returns.
                 if (itemResult.__n83be6f4b1570971df1679649())
                 {
-                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Н(), itemResult.__n8de5f258ea26856270be522a());
-                    xp.ListRootUrl = itemResult.__n8de5f258ea26856270be522a();
-                    xp.hj = itemResult.__n8de5f258ea26856270be522a();
+                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Н(), itemResult.GetResultListId());
+                    xp.ListRootUrl = itemResult.GetResultListId();
+                    xp.hj = itemResult.GetResultListId();
                     xp.hv = string.Empty;
                     xp.yNelrZ = itemResult.zlo9I();
                     xp.hn = ExportStrings.Ί();       // metadata column mapped file error...
@@ -973,15 +973,15 @@ namespace ListExport
                     xp.WriteItemSummary();
                     if (!xp.IsBufferingEnabled)
                     {
-                        ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.__n8de5f258ea26856270be522a());
+                        ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.GetResultListId());
                         // already enough data got collected. delay the overall process to give sometime for printing already generated data
-                        xp.ppyWz.RequestManager.ZYKeJ(requestType);
+                        xp.currentWeb.RequestManager.ZYKeJ(requestType);
                         return;
                     }
                 }
                 else
                 {
-                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.П(), itemResult.__n8de5f258ea26856270be522a());
+                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.П(), itemResult.GetResultListId());
                     try
                     {
                         succeeded = true;
@@ -989,7 +989,7 @@ namespace ListExport
                         // CompletedWeight to 0 and xq to 1, so the block never runs again.
                         if (xq == 0)
                         {
-                            ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Р(), itemResult.__n8de5f258ea26856270be522a());
+                            ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Р(), itemResult.GetResultListId());
                             // update progress value
                             xp.CompletedWeight = 0;
 
@@ -1003,9 +1003,9 @@ namespace ListExport
                         // verify if enough data collection requirements has been achieved
                         if (!xp.IsBufferingEnabled)
                         {
-                            ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.__n8de5f258ea26856270be522a());
+                            ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.О(), itemResult.GetResultListId());
                             // already enough data got collected
-                            xp.ppyWz.RequestManager.ZYKeJ(requestType);
+                            xp.currentWeb.RequestManager.ZYKeJ(requestType);
                             return;
                         }
                         else
@@ -1013,26 +1013,26 @@ namespace ListExport
                             // export raw item content data ..
                             try
                             {
-                                xp.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
-                                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.С(), itemResult.__n8de5f258ea26856270be522a());
+                                xp.TaskRunnerEventSource.ShowServerBusy(false);
+                                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.С(), itemResult.GetResultListId());
                                 // Servers older than 2010 deliver the item as an XmlNode. Newer
                                 // servers deliver separate fields and a property dictionary.
-                                if ((int)ExportConfig.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < (int)ServerVersion.SPServerVersion2010)
+                                if ((int)ExportConfig.GetWeb().GetObjectVersion().GetServerFamily() < (int)ServerVersion.SPServerVersion2010)
                                 {
                                     exportItem = ExportConfig.FFk8VZ((XmlNode)itemResult.yOvfbZ());
                                 }
                                 else
                                 {
-                                    exportItem = ExportConfig.r0cFN(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
+                                    exportItem = ExportConfig.r0cFN(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
                                 }
 
 
-                                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Т(), itemResult.__n8de5f258ea26856270be522a());
+                                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Т(), itemResult.GetResultListId());
                                 // Only items that pass this check are exported; the others are
                                 // just logged.
-                                if (exportItem.__ncaf97de34d89f8a7e0b0c006())
+                                if (exportItem.ObjectExists())
                                 {
-                                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.У(), itemResult.__n8de5f258ea26856270be522a());
+                                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.У(), itemResult.GetResultListId());
 
                                     // _isFileEntry is set from _isFolderEntry for this item.
                                     if (xp._isFolderEntry)
@@ -1048,19 +1048,19 @@ namespace ListExport
                                     string UserDefinedFolderPath = string.Empty;
                                     // The user-defined folder is optional. It stays empty when the
                                     // field dictionary has no matching key.
-                                    if (itemResult.__nf457fafc7f1021add2ce0ef8().ContainsKey(ExportStrings.Ф()))
+                                    if (itemResult.GetResultItemId().ContainsKey(ExportStrings.Ф()))
                                     {
-                                        UserDefinedFolderPath = itemResult.__nf457fafc7f1021add2ce0ef8()[ExportStrings.Ф()].ToString();
+                                        UserDefinedFolderPath = itemResult.GetResultItemId()[ExportStrings.Ф()].ToString();
                                     }
                                     #endregion
                                     this._ItemID = itemResult.zlo9I();
                                     // process item data for export action
-                                    xp.ExportDocument(G5yZ2, itemResult.Vr9RTZ(), itemResult.zlo9I(), UserDefinedFolderPath, 1, exportItem, viewGuid, QhSTl);
+                                    xp.ExportDocument(G5yZ2, itemResult.GetResultPath(), itemResult.zlo9I(), UserDefinedFolderPath, 1, exportItem, viewGuid, parentEntryPath);
                                 }
                                 else
                                 {
                                     // no data to export to file system
-                                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Ч(), itemResult.__n8de5f258ea26856270be522a());
+                                    ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Ч(), itemResult.GetResultListId());
                                 }
                             }
                             catch (Exception ex)
@@ -1102,7 +1102,7 @@ namespace ListExport
                         ExportLogger.GetLogger().WriteToLog(ExportStrings.bxd(), ExportStrings.Ш(), ex.Message);
                     }
                 }
-                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Щ(), itemResult.__n8de5f258ea26856270be522a());
+                ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.Щ(), itemResult.GetResultListId());
             }
         }
     }

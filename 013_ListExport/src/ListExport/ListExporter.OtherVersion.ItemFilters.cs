@@ -7,7 +7,7 @@ using System.Linq;
 using System.Text;
 using System.Threading.Tasks;
 using System.Xml;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Pelvera.SPListX.Exporting.Model;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.Search;
@@ -28,11 +28,11 @@ namespace ListExport
         /// retained dates even on those early returns.
         /// </summary>
         private bool ExportItem(string itemUrl, string folderPath, bool createFolder, double depth, object entry,
-           __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 parentFolder, ListExporter.ExportState state)
+           RemoteSiteModel.ListViewInfo parentFolder, ListExporter.ExportState state)
         {
             bool hasError = false;
             bool folderCreated = false, isViewExport = false;
-            Guid parentId = parentFolder != null ? parentFolder.__n75d6f53eed260574c386292f() : Guid.Empty;
+            Guid parentId = parentFolder != null ? parentFolder.GetObjectId() : Guid.Empty;
             ExportBatch item = null;
             DateTime createdDate = DateTime.Now, modifiedDate = DateTime.Now;
             string target = folderPath;
@@ -42,7 +42,7 @@ namespace ListExport
             ListUrl = string.Empty; ii = 0; ih = 0; ie = false;
             ViewName = state.text;
             if ((ExportSettings.PermissionOptions.ExportPermission))
-                Culture = ExportLicense.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString();
+                Culture = ExportLicense.GetObjectVersion().GetServerFamily().ToString();
             try
             {
                 Task<string> tktask;
@@ -54,16 +54,16 @@ namespace ListExport
                 if (typeof(ExportBatch).Equals(entry.GetType()))
                 {
                     item = (ExportBatch)entry;
-                    createdDate = item.__n0fc594b1c5bd7c30c6eac959();
-                    modifiedDate = item.__nd0fc033fe0615cbd05cb88c8();
+                    createdDate = item.GetTimeCreated();
+                    modifiedDate = item.GetTimeModified();
                     isViewExport = false;
                     ReadSearchOptions(item, ref canCheckin, ref canDelete);
-                    sourceConvertedUrl = item.__na125081a0ea7a5c88b26f709();
+                    sourceConvertedUrl = item.GetFullUrl();
 
                     // The GUID is wrapped in braces and the braces are then trimmed, so the
                     // directory name is the bare GUID text. The directory is created before the
                     // two RequestManager calls, which receive paths inside it.
-                    string module = System.IO.Path.Combine(qs, $"{{{item.GetList().__n75d6f53eed260574c386292f()}}}".TrimStart('{').TrimEnd('}'));
+                    string module = System.IO.Path.Combine(qs, $"{{{item.GetList().GetObjectId()}}}".TrimStart('{').TrimEnd('}'));
 
                     if (!Directory.Exists(module))
                     {
@@ -72,7 +72,7 @@ namespace ListExport
 
                     // Each batch item gets its own subdirectory under the module directory, named
                     // by its GUID.
-                    string item_dir = System.IO.Path.Combine(module, item.__n75d6f53eed260574c386292f().ToString());
+                    string item_dir = System.IO.Path.Combine(module, item.GetObjectId().ToString());
 
                     if (!Directory.Exists(item_dir))
                     {
@@ -93,9 +93,9 @@ namespace ListExport
                     // created, and some view export is selected.
                     isViewExport = ExportSettings.Metadata.MetadataType == MetadataOptions.ExportMetadataType.View || (ExportSettings.FileOptions.ExportPhysicalFile && !ExportSettings.Metadata.CreateMetadataFile && ExportSettings.ViewOptions.ViewOptionType != ViewOptions.ExportViewType.NoExport);
                     isPhysicalFile = true;
-                    sourceConvertedUrl = physicalFile.__na125081a0ea7a5c88b26f709();
+                    sourceConvertedUrl = physicalFile.GetFullUrl();
 
-                    string library = System.IO.Path.Combine(qs, $"{{{physicalFile.__n75d6f53eed260574c386292f()}}}".TrimStart('{').TrimEnd('}'));
+                    string library = System.IO.Path.Combine(qs, $"{{{physicalFile.GetObjectId()}}}".TrimStart('{').TrimEnd('}'));
 
                     if (!Directory.Exists(library))
                     {
@@ -159,11 +159,11 @@ namespace ListExport
                 target = itemPath;
                 hh = a.ExportStrings.azc();
                 searchStatus = a.ExportStrings.azd();
-                hj = item.__na125081a0ea7a5c88b26f709();
+                hj = item.GetFullUrl();
                 ListRootUrl = sourceConvertedUrl + a.ExportStrings.ј();
                 hk = itemPath;
                 hv = item.BYp5WZ();
-                yNelrZ = item.__n75d6f53eed260574c386292f().ToString();
+                yNelrZ = item.GetObjectId().ToString();
                 // These per-item status fields are reset here so that ExportToFile and everything
                 // after it see values from this item only, not from the previous call.
                 OOkLy = 1;
@@ -203,7 +203,7 @@ namespace ListExport
 
                         // Entries whose GetList type code is 108 always take the else branch, even
                         // when UseDefaults is true.
-                        if (UseDefaults && item.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                        if (UseDefaults && item.GetList().GetListTemplateId() != 108)
                         {
                             if (ExportSettings.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                             {
@@ -220,7 +220,7 @@ namespace ListExport
                             // At this point the item has already been exported. The early return
                             // skips EnsureFolder and queuing, but the outer finally still applies
                             // the folder dates.
-                            if (parentFolder != null && parentFolder.__n7833a596e91f83b1fc5ecb62() && !isViewExport)
+                            if (parentFolder != null && parentFolder.GetViewFieldsXml() && !isViewExport)
                             {
                                 Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.aze(), a.ExportStrings.acg(), string.Format(a.ExportStrings.azf(), parentFolder.BYp5WZ()));
                                 return false;
@@ -229,14 +229,14 @@ namespace ListExport
                         }
                         else
                         {
-                            if (item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                            if (item.GetList().GetListTemplateId() == 108)
                             {
                                 // hk is shortened to its parent path only for the RemoveItemRow
                                 // call and is then restored. The restore must stay after the call,
                                 // because later status writes read hk.
                                 var previousLocation = hk;
                                 hk = hk.Substring(0, hk.LastIndexOf(a.ExportStrings.ι()));
-                                RemoveItemRow(item.GetList().__na125081a0ea7a5c88b26f709());
+                                RemoveItemRow(item.GetList().GetFullUrl());
                                 hk = previousLocation;
                             }
 
@@ -250,7 +250,7 @@ namespace ListExport
                                 lastResponse = a.ExportStrings.azg();
                                 ResultRemarks = AppendPathSegment(a.ExportStrings.azh(), ConditionText);
                                 ResultNumber = -4;
-                                hz = a.ExportStrings.azi() + item.GetList().__na125081a0ea7a5c88b26f709() + a.ExportStrings.azj();
+                                hz = a.ExportStrings.azi() + item.GetList().GetFullUrl() + a.ExportStrings.azj();
                                 io = 0;
                             }
 
@@ -265,7 +265,7 @@ namespace ListExport
                                 {
                                     OOkLy = 0;
                                     lastResponse = a.ExportStrings.ω();
-                                    AddOrUpdateItem(item.__na125081a0ea7a5c88b26f709(), hk, 0, 0, 0, 0);
+                                    AddOrUpdateItem(item.GetFullUrl(), hk, 0, 0, 0, 0);
                                 }
                                 #endregion
                                 else
@@ -306,7 +306,7 @@ namespace ListExport
             }
             catch (System.Exception ex)
             {
-                Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azo(), ex.Message, ExportConfig.GetWeb().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
+                Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azo(), ex.Message, ExportConfig.GetWeb().GetObjectUrl(), destConvertedUrl, target);
             }
             finally
             {
@@ -354,7 +354,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azp(), ex.Message, ExportConfig.GetWeb().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
+                    Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azp(), ex.Message, ExportConfig.GetWeb().GetObjectUrl(), destConvertedUrl, target);
                 }
             }
             return true;
@@ -700,7 +700,7 @@ namespace ListExport
             else if (include && ExportSettings.FileOptions.VersionType == FileOptions.ExportVersionType.SpecificVersions)
             {
                 // Both range ends are inclusive.
-                return (version >= VersionLabelValue.__n22fe675f5c16046c8ba132da(ExportSettings.FileOptions.VersionStartRange.ToString()) && version <= VersionLabelValue.__n22fe675f5c16046c8ba132da(ExportSettings.FileOptions.VersionEndRange.ToString()));
+                return (version >= VersionLabelValue.ParseLabel(ExportSettings.FileOptions.VersionStartRange.ToString()) && version <= VersionLabelValue.ParseLabel(ExportSettings.FileOptions.VersionEndRange.ToString()));
             }
             else if (include && ExportSettings.FileOptions.VersionType == FileOptions.ExportVersionType.SpecificDateVersions)
             {
@@ -817,13 +817,13 @@ namespace ListExport
                     rb(), qw, ExportSettings.SourceSite.Provider, OVau3Z);
                 requestManager.SetConnectionType(ConnectionType.REMOTING);
                 var mes = string.Empty;
-                searchClient = requestManager.__nf0aee4889e3db025d72c081c(siteUrl,
+                searchClient = requestManager.ConnectToWeb(siteUrl,
                     ref mes);
 
 
                 if (searchClient != null)
                 {
-                    if (searchClient.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP_2007)
+                    if (searchClient.GetObjectVersion().GetServerFamily() >= SPVersionFamily.SP_2007)
                     {
                         clientContext = searchClient.GetSearchService();
                         if ((clientContext != null))
@@ -870,7 +870,7 @@ namespace ListExport
                             }
                         }
                     }
-                    else if (searchClient.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.NONE)
+                    else if (searchClient.GetObjectVersion().GetServerFamily() == SPVersionFamily.NONE)
                     {
                         ResultNumber = -900;
                         lastResponse = a.ExportStrings.ayc();
@@ -899,13 +899,13 @@ namespace ListExport
                 // leaving queryBuilder empty. Versions up to SP_2010 use the builder for their
                 // service type with the client's web URL. Newer versions always use one builder
                 // with siteUrl.
-                if (searchClient.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() <= SPVersionFamily.SP_2010)
+                if (searchClient.GetObjectVersion().GetServerFamily() <= SPVersionFamily.SP_2010)
                 {
-                    rules.WebUrl = searchClient.__n35486bd99d56c30be7b46863();
+                    rules.WebUrl = searchClient.GetObjectUrl();
 
                     if (searchType == SearchServiceType.Query)
                     {
-                        queryBuilder.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n03907e2e682faa1a98fe681b(rules,
+                        queryBuilder.Append(DestinationTrees.UFHjgZ.__n03907e2e682faa1a98fe681b(rules,
                        ruleItems, scopeItems, ref responseText, ExportSettings.SearchRuleSettings.PropertyCollection));
                     }
                     else if (searchType == SearchServiceType.Search)
@@ -914,14 +914,14 @@ namespace ListExport
                     }
                     else if (searchType == SearchServiceType.Keyword)
                     {
-                        queryBuilder.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.JGBmp(rules,
+                        queryBuilder.Append(DestinationTrees.UFHjgZ.JGBmp(rules,
                         ruleItems, scopeItems, ref responseText, ref sortExpression, ExportSettings.SearchRuleSettings.PropertyCollection));
                     }
                 }
                 else
                 {
                     rules.WebUrl = siteUrl;
-                    queryBuilder.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n618e39e3415f0a516f85d333(rules,
+                    queryBuilder.Append(DestinationTrees.UFHjgZ.__n618e39e3415f0a516f85d333(rules,
                         ruleItems, scopeItems, ref responseText, ref sortExpression, ExportSettings.SearchRuleSettings.PropertyCollection));
                 }
             }

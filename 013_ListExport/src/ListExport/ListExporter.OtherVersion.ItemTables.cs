@@ -13,7 +13,7 @@ namespace ListExport
         /// only its message, so an exception part way through leaves the row with only the columns
         /// written before the throw, and the export goes on with the next item.
         /// </summary>
-        private void WriteItemExport(__n9571a7e38acef1757c493517.DocumentEntry entry,
+        private void WriteItemExport(RemoteSiteModel.DocumentEntry entry,
             System.Collections.Hashtable properties, string itemUrl, string fileLocation, Guid listId,
             System.Collections.Generic.Dictionary<string, string> values)
         {
@@ -97,9 +97,9 @@ namespace ListExport
                 // Only trailing semicolons are removed, so "a;b;;" becomes "a;b" and "a;;b" keeps
                 // its inner pair.
                 metadataWriter.SetValue(trimmedLocationColumn, fileLocation.TrimEnd(';'));
-                // Everything from the excluded columns to the final D9k1V call runs only when
-                // vf8GbZ is true. Otherwise only the fixed columns above are written.
-                if (metadataWriter.vf8GbZ ==
+                // Everything from the excluded columns to the final SaveMetadata call runs only when
+                // IsSuccessful is true. Otherwise only the fixed columns above are written.
+                if (metadataWriter.IsSuccessful ==
                     true)
                 {
                     // Excluded names are removed from FBTW2Z before the loop over FBTW2Z further
@@ -364,7 +364,7 @@ namespace ListExport
                     }
 
                     // Called once per item, after every column value has been written.
-                    metadataWriter.D9k1V();
+                    metadataWriter.SaveMetadata();
                 }
             }
             catch (Exception ex)
@@ -965,7 +965,7 @@ namespace ListExport
 
                 new ExportContracts.ExportState();
                 // An empty configured separator falls back to a fixed default.
-                string separator = ExportContracts.__nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string separator = ExportContracts.__nf776f51e76bf0b3817de4de5.GetListDelimiter();
                 if (separator == string.Empty)
                 {
                     separator = a.ExportStrings.aee();
@@ -1021,7 +1021,7 @@ namespace ListExport
                 }
 
                 new ExportContracts.ExportState();
-                string separator = ExportContracts.__nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string separator = ExportContracts.__nf776f51e76bf0b3817de4de5.GetListDelimiter();
                 if (separator == string.Empty)
                 {
                     separator = a.ExportStrings.aee();

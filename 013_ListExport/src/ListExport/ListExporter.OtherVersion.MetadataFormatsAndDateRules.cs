@@ -1,4 +1,4 @@
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using ExportContracts;
 using Logging;
 using System;
@@ -95,13 +95,13 @@ namespace ListExport
 					{
 						h = h.Replace(':', '|');
 					}
-					var propertyMapping = s.SM2ZYZ(h);
+					var propertyMapping = s.GetTermAtPath(h);
 					if (propertyMapping != null)
 					{
 						// Po2RZZ may set result through the ref argument. A non-empty result makes
 						// the method log it and return h below, dropping the replacement made
 						// here.
-						e = e.Replace(a.ExportStrings.btl(), s.Po2RZZ(propertyMapping.__na5a7f92bde307a501b3db89f, h, ref result));
+						e = e.Replace(a.ExportStrings.btl(), s.Po2RZZ(propertyMapping.RecordId, h, ref result));
 					}
 					else
 					{
@@ -124,10 +124,10 @@ namespace ListExport
 				}
 				if (e.Contains(a.ExportStrings.bto()))
 				{
-					var propertyMapping2 = s.SM2ZYZ(h);
+					var propertyMapping2 = s.GetTermAtPath(h);
 					if (propertyMapping2 != null)
 					{
-						e = e.Replace(a.ExportStrings.bto(), propertyMapping2.__na5a7f92bde307a501b3db89f);
+						e = e.Replace(a.ExportStrings.bto(), propertyMapping2.RecordId);
 					}
 					else
 					{
@@ -149,10 +149,10 @@ namespace ListExport
 				}
 				if (e.Contains(a.ExportStrings.btq()))
 				{
-					var propertyMapping3 = s.SM2ZYZ(h);
+					var propertyMapping3 = s.GetTermAtPath(h);
 					if (propertyMapping3 != null)
 					{
-						e = e.Replace(a.ExportStrings.btq(), propertyMapping3.GBuv3);
+						e = e.Replace(a.ExportStrings.btq(), propertyMapping3.RecordLabel);
 					}
 					else
 					{

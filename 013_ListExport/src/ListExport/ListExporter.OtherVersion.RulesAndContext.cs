@@ -107,7 +107,7 @@ namespace ListExport
                         // The row has to be filled before the field values are added and before
                         // the rule runs, because EvaluateRule tests the row as it stands at that
                         // moment.
-                        FillExportRow(ItemCreatedDate, ItemModifiedDate, ItemNumber, FileName2, Author, FileExtension, FileNameWithoutExtension, ModifiedBy, ItemDescription, ItemPath, WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, lstProperty.__nb51a80b70327edd44be69cbd().ToString());
+                        FillExportRow(ItemCreatedDate, ItemModifiedDate, ItemNumber, FileName2, Author, FileExtension, FileNameWithoutExtension, ModifiedBy, ItemDescription, ItemPath, WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, lstProperty.GetObjectVersion().ToString());
 
                         string propValue2 = string.Empty;
                         this.FillFieldValues(lstProperty);
@@ -179,7 +179,7 @@ namespace ListExport
                         ReplaceTokens(lstProperty);
                         string painAway = string.Empty;
 
-                        FillExportRow(ItemCreatedDate, ItemModifiedDate, ItemNumber, FileName2, Author, FileExtension, FileNameWithoutExtension, ModifiedBy, ItemDescription, ItemPath, WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, lstProperty.__nb51a80b70327edd44be69cbd().ToString());
+                        FillExportRow(ItemCreatedDate, ItemModifiedDate, ItemNumber, FileName2, Author, FileExtension, FileNameWithoutExtension, ModifiedBy, ItemDescription, ItemPath, WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, lstProperty.GetObjectVersion().ToString());
                         this.FillJobFieldValues(lstProperty);
 
                         MetadataRuleValidationResult metadataRuleValidationResult = EvaluateRule(out painAway, ItemFilter, ItemAltFilter);
@@ -231,7 +231,7 @@ namespace ListExport
                     ClearOutput();
                     // A list has no real dates or item number, so it gets the current time for
                     // both dates and 1 as its number.
-                    FillExportRow(DateTime.Now, DateTime.Now, 1.0, lstProperty.BYp5WZ(), lstProperty.RootFolder().__na9ab47c819acd40444456dc7(), FileExtension, FileNameWithoutExtension, ModifiedBy, lstProperty.RootFolder().__n8656618e6938e81df7f94dcc(), lstProperty.RootFolder().__n8656618e6938e81df7f94dcc(), WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, ExportStrings.ahy());
+                    FillExportRow(DateTime.Now, DateTime.Now, 1.0, lstProperty.BYp5WZ(), lstProperty.RootFolder().__na9ab47c819acd40444456dc7(), FileExtension, FileNameWithoutExtension, ModifiedBy, lstProperty.RootFolder().GetLastModifiedBy(), lstProperty.RootFolder().GetLastModifiedBy(), WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, ExportStrings.ahy());
                     string painAway = string.Empty;
 
                     MetadataRuleValidationResult metadataRuleValidationResult = EvaluateRule(out painAway, this.ListFilter, null);
@@ -326,7 +326,7 @@ namespace ListExport
                     // means an existing folder is never created twice.
                     if (ExportSettings.CompressionSettings.EnablePackaging && ExportSettings.CompressionSettings.EnableDocumentSetPackaging && !DirectoryHelper.vq(currentFolderPath) && ExportSettings.FileOptions.ExportPhysicalFile)
                     {
-                        DirectoryHelper.lDpGfZ(currentFolderPath);
+                        DirectoryHelper.EnsureDirectory(currentFolderPath);
                         packageFolderCreated = true;
                     }
                     if (ExportSettings.Metadata.CreateMetadataFile)
@@ -549,7 +549,7 @@ namespace ListExport
             {
                 if (lstProperty != null)
                 {
-                    ListId = lstProperty.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    ListId = lstProperty.GetListTemplateId().ToString();
                     WebId = lstProperty.__n44743630dc4ac83e8f128480().ToString();
                     RelativeUrl2 = lstProperty.RootFolder().RelativeUrl;
                     ParentItemId = lstProperty.BYp5WZ();
@@ -581,10 +581,10 @@ namespace ListExport
             ModifiedBy = string.Empty;
             try
             {
-                if (lstProperty.__ncaf97de34d89f8a7e0b0c006())
+                if (lstProperty.ObjectExists())
                 {
-                    ItemCreatedDate = lstProperty.__n0fc594b1c5bd7c30c6eac959();
-                    ItemModifiedDate = lstProperty.__nd0fc033fe0615cbd05cb88c8();
+                    ItemCreatedDate = lstProperty.GetTimeCreated();
+                    ItemModifiedDate = lstProperty.GetTimeModified();
                     FileName2 = lstProperty.RpBinZ();
                     // The extension is whatever follows the last dot; a name with no dot keeps an
                     // empty extension. For example, "a.b.docx" gives "docx" and "a.b".
@@ -596,11 +596,11 @@ namespace ListExport
                     }
                     Author = lstProperty.__na9ab47c819acd40444456dc7();
                     ModifiedBy = lstProperty.__n4c7869d08b6753c8fb8f4e0c();
-                    ItemNumber = lstProperty.__naca6d4e37debfe7d592652fd();
+                    ItemNumber = lstProperty.GetObjectSize();
                     ParentItemId = lstProperty.GetList().BYp5WZ();
-                    ListId = lstProperty.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    ListId = lstProperty.GetList().GetListTemplateId().ToString();
                     WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();
-                    ItemUrl = lstProperty.__n35486bd99d56c30be7b46863();
+                    ItemUrl = lstProperty.GetObjectUrl();
                     RelativeUrl2 = lstProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                     ItemPath = lstProperty.wnHs5Z();
                     ItemDescription = lstProperty.__nfbb4381c5839b645d20d1643();
@@ -627,18 +627,18 @@ namespace ListExport
             try
             {
                 FolderName = folderProperty.RpBinZ();
-                FolderCreatedDate = folderProperty.__n0fc594b1c5bd7c30c6eac959();
-                FolderModifiedDate = folderProperty.__nd0fc033fe0615cbd05cb88c8();
+                FolderCreatedDate = folderProperty.GetTimeCreated();
+                FolderModifiedDate = folderProperty.GetTimeModified();
                 FolderAuthor = folderProperty.__na9ab47c819acd40444456dc7();
                 FolderEditor = folderProperty.__n4c7869d08b6753c8fb8f4e0c();
                 // The parent's path length is cut off the front to get the path relative to the
                 // list. The depth is counted from that value before RelativePath is overwritten
                 // two lines below.
-                RelativePath = folderProperty.__na125081a0ea7a5c88b26f709().Remove(0, folderProperty.GetList().__na125081a0ea7a5c88b26f709().Length);
+                RelativePath = folderProperty.GetFullUrl().Remove(0, folderProperty.GetList().GetFullUrl().Length);
                 FolderUrl = folderProperty.RelativeUrl;
                 ItemUrl = folderProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                 ParentItemId = folderProperty.GetList().BYp5WZ();
-                RelativeUrl2 = folderProperty.GetList().__n3a21fcf66279c01ec0056d00();
+                RelativeUrl2 = folderProperty.GetList().GetServerRelativePath();
                 FolderDepth = CountPathDepth(RelativePath);
                 RelativePath = folderProperty.__n67ac09b0dd1dbc46bcbe3dee();
                 FolderContentType = folderProperty.wnHs5Z();
@@ -681,10 +681,10 @@ namespace ListExport
             ModifiedBy = string.Empty;
             try
             {
-                if (lstProperty.__ncaf97de34d89f8a7e0b0c006())
+                if (lstProperty.ObjectExists())
                 {
-                    ItemCreatedDate = lstProperty.__n0fc594b1c5bd7c30c6eac959();
-                    ItemModifiedDate = lstProperty.__nd0fc033fe0615cbd05cb88c8();
+                    ItemCreatedDate = lstProperty.GetTimeCreated();
+                    ItemModifiedDate = lstProperty.GetTimeModified();
                     FileName2 = GetSourceUrl(lstProperty);
                     int num = FileName2.LastIndexOf('.');
                     if (num > -1)
@@ -694,9 +694,9 @@ namespace ListExport
                     Author = lstProperty.__na9ab47c819acd40444456dc7();
                     ModifiedBy = lstProperty.__n4c7869d08b6753c8fb8f4e0c();
                     ParentItemId = lstProperty.GetList().BYp5WZ();
-                    ListId = lstProperty.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    ListId = lstProperty.GetList().GetListTemplateId().ToString();
                     WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();
-                    ItemUrl = lstProperty.__n35486bd99d56c30be7b46863();
+                    ItemUrl = lstProperty.GetObjectUrl();
                     RelativeUrl2 = lstProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                     ItemPath = lstProperty.wnHs5Z();
                     ItemDescription = lstProperty.__nfbb4381c5839b645d20d1643();
@@ -760,7 +760,7 @@ namespace ListExport
                         {
                             XmlAttribute xtTypeAttr = xElement.GetAttributeNode(ExportStrings.aek());
 
-                            FieldMapping objMetaHeader = ExportConfig.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(new Guid(xtTypeAttr.Value));
+                            FieldMapping objMetaHeader = ExportConfig.GetListFields().GetByInternalNameOrTitle(new Guid(xtTypeAttr.Value));
                             if (xElement.InnerText.Contains(ExportStrings.bhk()))
                             {
                                 xElement.InnerText = xElement.InnerText.Replace(ExportStrings.bhk(), ExportStrings.agf());
@@ -779,7 +779,7 @@ namespace ListExport
                             }
                             dictFolderProps.Add(objMetaHeader.GetDisplayName(), xElement.InnerText);
                         }
-                        WriteItemExport(folderProperty.GetList(), folderProperty.GetListItemProperties(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
+                        WriteItemExport(folderProperty.GetList(), folderProperty.GetListItemProperties(), folderProperty.GetFullUrl(), GenFolderXMLFilePath, listId, dictFolderProps);
                         dictFolderProps.Clear();
                     }
                     if (ExportSettings.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
@@ -887,7 +887,7 @@ namespace ListExport
             // The settings are loaded before logging is set up, because the verbose flag comes
             // from them. The schemas are built last, and the rule rows depend on them.
             ExportContextState = new ExportContracts.ExportState();
-            ExportSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.up(qr, ZLQ3L);
+            ExportSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.up(qr, taskMode);
             TaskSettings = ExportSettings;
             Logger.__n8ec7b088b65685efd37b75b6(ExportSettings.VerboseLoggingEnabled);
             ExportAudit.__n7c6805c69d6f2747d1d935f8();

@@ -53,7 +53,7 @@ namespace ListExport
         /// finally on every path, including the early returns, so a caller must not use it after
         /// this call.
         /// </summary>
-        private void ExportSiteTree(__n9571a7e38acef1757c493517.SiteNode site, string exportPath, ref string sourceUrl, ref string listUrl, string fileName, bool isTopLevel)
+        private void ExportSiteTree(RemoteSiteModel.SiteNode site, string exportPath, ref string sourceUrl, ref string listUrl, string fileName, bool isTopLevel)
         {
             try
             {
@@ -66,8 +66,8 @@ namespace ListExport
                 {
                     // The folder name is the part of the site value after the last separator. If
                     // the separator is absent, LastIndexOf gives -1 and the whole value is used.
-                    string siteName = site.__n35486bd99d56c30be7b46863().Substring(
-                        site.__n35486bd99d56c30be7b46863().LastIndexOf(a.ExportStrings.ј()) + 1).Trim();
+                    string siteName = site.GetObjectUrl().Substring(
+                        site.GetObjectUrl().LastIndexOf(a.ExportStrings.ј()) + 1).Trim();
                     siteName = SanitizeFileName(siteName);
                     string siteFolder = System.IO.Path.Combine(qs, siteName);
                     if (!System.IO.Directory.Exists(siteFolder))
@@ -95,7 +95,7 @@ namespace ListExport
                 // family is known; this flag is read again for each list in ExportSiteLists.
                 if (ExportSettings.ItemRuleSettings.ItemFilterQuery == string.Empty && ExportSettings.ItemMetadataRules.Count > 0 || ExportSettings.FolderRuleSettings.FolderFilterQuery == string.Empty && ExportSettings.FolderMetadataRules.Count > 0)
                 {
-                    if (site.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
+                    if (site.GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
                     {
                         ExportSettings.appendCustomCamlQuery = false;
                     }
@@ -136,7 +136,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (!string.Equals(site.__n35486bd99d56c30be7b46863().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(site.GetObjectUrl().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -154,7 +154,7 @@ namespace ListExport
                                         {
                                             continue;
                                         }
-                                        if (!string.Equals(site.__n35486bd99d56c30be7b46863().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(site.GetObjectUrl().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -169,7 +169,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (string.Equals(site.__n35486bd99d56c30be7b46863().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(site.GetObjectUrl().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -184,7 +184,7 @@ namespace ListExport
                                     // an OR.
                                     if (!ruleMatched)
                                     {
-                                        if (string.Equals(site.__n35486bd99d56c30be7b46863().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(site.GetObjectUrl().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -283,7 +283,7 @@ namespace ListExport
                         {
                             if (ExportSettings.FileOptions.ExportPhysicalFile && !a.DirectoryHelper.vq(exportPath))
                             {
-                                a.DirectoryHelper.lDpGfZ(exportPath);
+                                a.DirectoryHelper.EnsureDirectory(exportPath);
                                 folderCreated = true;
                             }
                             // pathReady is also true when physical files are not exported; in that
@@ -304,8 +304,8 @@ namespace ListExport
                     {
                         if (pathReady)
                         {
-                            hj = site.__n35486bd99d56c30be7b46863();
-                            ListRootUrl = site.__n35486bd99d56c30be7b46863();
+                            hj = site.GetObjectUrl();
+                            ListRootUrl = site.GetObjectUrl();
                             hk = exportPath;
                             hv = site.BYp5WZ();
                             ResultNumber = 1;
@@ -358,7 +358,7 @@ namespace ListExport
                 {
                     return;
                 }
-                foreach (__n9571a7e38acef1757c493517.SiteNode childSite in site.X9dXm())
+                foreach (RemoteSiteModel.SiteNode childSite in site.GetSubWebs())
                 {
                     try
                     {
@@ -387,7 +387,7 @@ namespace ListExport
         /// Same rule logic as ExportSiteTree, but for web nodes. Here the web is not disposed, and
         /// no folder-creation report row is written.
         /// </summary>
-        private void ExportWebTree(__n9571a7e38acef1757c493517.WebNode web, string exportPath, ref string sourceUrl, ref string listUrl, string fileName, bool isTopLevel)
+        private void ExportWebTree(RemoteSiteModel.WebNode web, string exportPath, ref string sourceUrl, ref string listUrl, string fileName, bool isTopLevel)
         {
             try
             {
@@ -414,7 +414,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().__n35486bd99d56c30be7b46863().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(web.GetWebNode().GetObjectUrl().Replace(web.GetWebNode().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -429,7 +429,7 @@ namespace ListExport
                                         {
                                             continue;
                                         }
-                                        if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().__n35486bd99d56c30be7b46863().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(web.GetWebNode().GetObjectUrl().Replace(web.GetWebNode().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -444,7 +444,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().__n35486bd99d56c30be7b46863().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(web.GetWebNode().GetObjectUrl().Replace(web.GetWebNode().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -456,7 +456,7 @@ namespace ListExport
                                     }
                                     if (!ruleMatched)
                                     {
-                                        if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().__n35486bd99d56c30be7b46863().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(web.GetWebNode().GetObjectUrl().Replace(web.GetWebNode().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -474,7 +474,7 @@ namespace ListExport
                         {
                             if (string.Equals(ruleOperator, a.ExportStrings.Ι(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                             {
-                                if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                if (!string.Equals(web.GetWebNode().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     ruleMatched = true;
                                     continue;
@@ -488,7 +488,7 @@ namespace ListExport
                                 {
                                     continue;
                                 }
-                                if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                if (!string.Equals(web.GetWebNode().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     ruleMatched = true;
                                     continue;
@@ -499,7 +499,7 @@ namespace ListExport
                         }
                         if (string.Equals(ruleOperator, a.ExportStrings.Ι(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                         {
-                            if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(web.GetWebNode().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                             {
                                 ruleMatched = true;
                                 continue;
@@ -513,7 +513,7 @@ namespace ListExport
                             {
                                 continue;
                             }
-                            if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(web.GetWebNode().BYp5WZ(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                             {
                                 ruleMatched = true;
                                 continue;
@@ -548,16 +548,16 @@ namespace ListExport
                     // children.
                     if (ExportSettings.FileOptions.ExportPhysicalFile && !a.DirectoryHelper.vq(exportPath))
                     {
-                        a.DirectoryHelper.lDpGfZ(exportPath);
+                        a.DirectoryHelper.EnsureDirectory(exportPath);
                     }
                     if (isTopLevel)
                     {
-                        if (ExportSettings.SiteTraversalOptions.ExportSiteoption != Pelvera.SPListX.Exporting.Model.SiteOptions.ExportSiteOption.ExportAllSubsites && ExportSiteLists(web.__na9c51d66dec2fd0f9b7d6684(), exportPath, ref sourceUrl, ref listUrl, fileName) == ListExporter.ProcessState.Break)
+                        if (ExportSettings.SiteTraversalOptions.ExportSiteoption != Pelvera.SPListX.Exporting.Model.SiteOptions.ExportSiteOption.ExportAllSubsites && ExportSiteLists(web.GetWebNode(), exportPath, ref sourceUrl, ref listUrl, fileName) == ListExporter.ProcessState.Break)
                         {
                             return;
                         }
                     }
-                    else if (ExportSiteLists(web.__na9c51d66dec2fd0f9b7d6684(), exportPath, ref sourceUrl, ref listUrl, fileName) == ListExporter.ProcessState.Break)
+                    else if (ExportSiteLists(web.GetWebNode(), exportPath, ref sourceUrl, ref listUrl, fileName) == ListExporter.ProcessState.Break)
                     {
                         return;
                     }
@@ -566,7 +566,7 @@ namespace ListExport
                 {
                     return;
                 }
-                foreach (__n9571a7e38acef1757c493517.WebNode childWeb in web.__n28273976d8f756900d80353c())
+                foreach (RemoteSiteModel.WebNode childWeb in web.GetSubFolderNodes())
                 {
                     try
                     {
@@ -588,13 +588,13 @@ namespace ListExport
         /// Exports every list of the site that passes the list rules. It returns Break as soon as
         /// an item export asks to stop; any other outcome, including errors, returns None.
         /// </summary>
-        private ListExporter.ProcessState ExportSiteLists(__n9571a7e38acef1757c493517.SiteNode site, string exportPath, ref string sourceUrl, ref string listUrl, string fileName)
+        private ListExporter.ProcessState ExportSiteLists(RemoteSiteModel.SiteNode site, string exportPath, ref string sourceUrl, ref string listUrl, string fileName)
         {
             string itemFileName = string.Empty;
             try
             {
                 ResetCounters();
-                __n9571a7e38acef1757c493517.ListCollection lists = null;
+                RemoteSiteModel.ListCollection lists = null;
                 if (ExportSettings.ListRuleSettings.ApplyExportCondition)
                 {
                     // An empty query from the list rules falls back to reading all lists, so rules
@@ -602,7 +602,7 @@ namespace ListExport
                     string listQuery = c.u.tb(ExportSettings.MetadataRules, ExportSettings.ListRuleSettings.ExportIfRuleSatisfied);
                     if (!string.IsNullOrEmpty(listQuery))
                     {
-                        lists = site.__n8a6a254d3c7a65a15dbc8b2c(listQuery);
+                        lists = site.QueryLists(listQuery);
                     }
                     else
                     {
@@ -617,7 +617,7 @@ namespace ListExport
                 if (lists.Count > 0)
                 {
                     eg = exportPath;
-                    foreach (__n9571a7e38acef1757c493517.DocumentEntry list in lists)
+                    foreach (RemoteSiteModel.DocumentEntry list in lists)
                     {
                         try
                         {
@@ -633,12 +633,12 @@ namespace ListExport
                                 // template 101 sets it, later lists skip both branches.
                                 if (ExportSettings.ItemRuleSettings.ItemFilterQuery == string.Empty && ExportSettings.ItemMetadataRules.Count > 0 || ExportSettings.FolderRuleSettings.FolderFilterQuery == string.Empty && ExportSettings.FolderMetadataRules.Count > 0)
                                 {
-                                    if (!ExportSettings.appendCustomCamlQuery && currentList.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    if (!ExportSettings.appendCustomCamlQuery && currentList.GetListTemplateId() == 101)
                                     {
                                         RemoveDefaultRules();
                                         ExportSettings.appendCustomCamlQuery = true;
                                     }
-                                    else if (!ExportSettings.appendCustomCamlQuery && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                    else if (!ExportSettings.appendCustomCamlQuery && currentList.GetListTemplateId() != 101)
                                     {
                                         RemoveDefaultRules();
                                     }
@@ -648,10 +648,10 @@ namespace ListExport
                                 Prefix = "";
                                 EnsureDataColumns();
                                 LoadColumnSource(currentList, ref ColumnSet, true);
-                                ObjectUrl = currentList.__na125081a0ea7a5c88b26f709();
-                                listUrl = currentList.__na125081a0ea7a5c88b26f709();
-                                ListRootUrl = currentList.__na125081a0ea7a5c88b26f709();
-                                listColumns = currentList.__nec6e1c77fb34b500939e1aa0();
+                                ObjectUrl = currentList.GetFullUrl();
+                                listUrl = currentList.GetFullUrl();
+                                ListRootUrl = currentList.GetFullUrl();
+                                listColumns = currentList.GetListFields();
                                 // These static fields on NameNormalizer are overwritten for each
                                 // list, so they always refer to the list currently being exported.
                                 c.NameNormalizer.jYmgP = currentList.b3xyB();
@@ -733,7 +733,7 @@ namespace ListExport
                             string itemUrl = dt.GetAttribute(a.ExportStrings.μ());
                             string itemType = dt.GetAttribute(a.ExportStrings.ato());
                             string listName = dt.GetAttribute(a.ExportStrings.abl());
-                            string userName = ExportContracts.__nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                            string userName = ExportContracts.__nf776f51e76bf0b3817de4de5.GetListDelimiter();
                             // An empty user name is replaced with a fixed label, so the user
                             // column in the report is never blank.
                             if (userName == string.Empty)

@@ -15,14 +15,14 @@ namespace ListExport
 		//<summary> 
         //To track the completed and failed source object 
         //</summary> 
-        private void SaveListRecord(__n9571a7e38acef1757c493517.ExportContext pObj)
+        private void SaveListRecord(RemoteSiteModel.ExportContext pObj)
         {
             try
             {
                 // Rows.Find needs a primary key on the item table, and this call is its key value.
                 // Every later insert in this block uses the same value, so all child rows can be
                 // joined back to the item row.
-                DataRow dr = _ItemTable.Rows.Find(pObj.__na125081a0ea7a5c88b26f709());
+                DataRow dr = _ItemTable.Rows.Find(pObj.GetFullUrl());
 
                 // The metadata, version, permission and attribute rows are written only the first
                 // time an item is seen. A second save for the same key touches only the item row,
@@ -31,7 +31,7 @@ namespace ListExport
                 {
                     // Add Item In DataTable
                     _ItemTable.Rows.Add(new object[]{
-                        pObj.__na125081a0ea7a5c88b26f709(),
+                        pObj.GetFullUrl(),
                         pObj.__n9adad7cd7c18e76640cc5020(),
                         pObj.__ne8c9393ff2519c6b3e0ef511(),
                         pObj.rlHaW(), // Add Status
@@ -57,7 +57,7 @@ namespace ListExport
                                 if (objMetadataUnit == null)
                                 {
                                     _MetaDataTable.Rows.Add(new object[]{
-                                        pObj.__na125081a0ea7a5c88b26f709(), 
+                                        pObj.GetFullUrl(), 
                                         strName, 
                                         StringTable.ReadText2532(), 
                                         false
@@ -66,9 +66,9 @@ namespace ListExport
                                 else
                                 {
                                     _MetaDataTable.Rows.Add(new object[]{
-                                        pObj.__na125081a0ea7a5c88b26f709(), 
+                                        pObj.GetFullUrl(), 
                                         objMetadataUnit.BYp5WZ(), 
-                                        objMetadataUnit.__nb0abfb095c5eae6afe17cf63(), 
+                                        objMetadataUnit.GetFieldTypeName(), 
                                         true
                                     }); 
                                 }
@@ -81,9 +81,9 @@ namespace ListExport
                             foreach (ColumnDefinition objMetadataUnit1 in ColumnList.bpb)
                             {
                                 _MetaDataTable.Rows.Add(new object[]{
-                                    pObj.__na125081a0ea7a5c88b26f709(), 
+                                    pObj.GetFullUrl(), 
                                     objMetadataUnit1.BYp5WZ(), 
-                                    objMetadataUnit1.__nb0abfb095c5eae6afe17cf63(), 
+                                    objMetadataUnit1.GetFieldTypeName(), 
                                     true
                                 });
                             }
@@ -94,10 +94,10 @@ namespace ListExport
                     // The first version in the sequence is flagged true and every later one false,
                     // so the flag depends on the order this sequence returns. Reordering it would
                     // mark a different version.
-                    foreach (__n9571a7e38acef1757c493517.ContentTypeInfo versionHistoryUnit in pObj.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.ContentTypeInfo versionHistoryUnit in pObj.GetContentTypes())
                     {
                         _VerHistoryTable.Rows.Add(new object[]{
-                                    pObj.__na125081a0ea7a5c88b26f709(), 
+                                    pObj.GetFullUrl(), 
                                     versionHistoryUnit.__ne4a280d20f0fb19bff4121a7, 
                                     isLastVersion
                         });
@@ -106,12 +106,12 @@ namespace ListExport
                         isLastVersion = false;
                     }
                     //To Track Permissions
-                    foreach (ColumnDefinition objPermissionUnit in pObj.__nec6e1c77fb34b500939e1aa0())
+                    foreach (ColumnDefinition objPermissionUnit in pObj.GetListFields())
                     {
                         _PermissionTable.Rows.Add(new object[]{
-                                    pObj.__na125081a0ea7a5c88b26f709(), 
+                                    pObj.GetFullUrl(), 
                                     objPermissionUnit.GetDisplayName(), 
-                                    objPermissionUnit.__nb0abfb095c5eae6afe17cf63()
+                                    objPermissionUnit.GetFieldTypeName()
                         });
                     }
                     if (ExportSettings.ListRuleSettings.ApplyExportCondition)
@@ -122,7 +122,7 @@ namespace ListExport
                             // Each configured field counts as present when any unit's name matches
                             // its display name, ignoring case and culture. The scan runs over the
                             // current item's units, not those of the record being saved.
-                            foreach (ColumnDefinition objPermissionUnit in _CurrentItem.__nec6e1c77fb34b500939e1aa0())
+                            foreach (ColumnDefinition objPermissionUnit in _CurrentItem.GetListFields())
                             {
                                 if (string.Equals(objPermissionUnit.GetDisplayName(), fDisplayName.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                     isPresent = true;
@@ -132,7 +132,7 @@ namespace ListExport
                             if (!isPresent)
                             {
                                 _AttrListTable.Rows.Add(new object[]{
-                                pObj.__na125081a0ea7a5c88b26f709(), 
+                                pObj.GetFullUrl(), 
                                 fDisplayName.DisplayName,
                                 fDisplayName.FieldType,
                                 StringTable.ReadText2542()
@@ -154,7 +154,7 @@ namespace ListExport
                 {
                     // Modify Item In DataTable
                     dr.ItemArray = new object[]{
-                        pObj.__na125081a0ea7a5c88b26f709(),
+                        pObj.GetFullUrl(),
                         pObj.__n9adad7cd7c18e76640cc5020(),
                         pObj.__ne8c9393ff2519c6b3e0ef511(),
                         pObj.rlHaW(), // Update Status
@@ -300,7 +300,7 @@ namespace ListExport
                 // consecutive empty locations share one history row.
                 if (_CurrentItem != null)
                 {
-                    _strComLocation = _CurrentItem.__na125081a0ea7a5c88b26f709();
+                    _strComLocation = _CurrentItem.GetFullUrl();
                 }
                 else if (_ProgressBarArg == StringTable.ReadStringAt758Len8())
                 {

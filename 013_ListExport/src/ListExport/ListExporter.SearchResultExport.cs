@@ -13,7 +13,7 @@ namespace ListExport
         {
             internal SearchResultExporter(ListExporter exporter)
             {
-                this.pv = exporter;
+                this.ownerExporter = exporter;
             }
             /// <summary>
             /// Exports one search hit given by its address. A null or empty url does nothing.
@@ -33,159 +33,159 @@ namespace ListExport
                     if (url.Contains(StringTable.ReadText025()))
                         url = url.Substring(0, url.LastIndexOf(StringTable.ReadText025()));
 
-                    this.pv.searchResultUrl = this.pv.UnescapeValue(url);
-                    this.pv.QHQfc = this.pv.searchResultUrl;
-                    this.pv.ObjectUrl = this.pv.searchResultUrl;
-                    this.pv.YkOpB = false;
+                    this.ownerExporter.searchResultUrl = this.ownerExporter.UnescapeValue(url);
+                    this.ownerExporter.QHQfc = this.ownerExporter.searchResultUrl;
+                    this.ownerExporter.ObjectUrl = this.ownerExporter.searchResultUrl;
+                    this.ownerExporter.failureRecorded = false;
                     try
                     {
                         RemoteObjectType objectType = new RemoteObjectType();
                         object remoteListObject = null;
                         // Saved here so the finally block can put hh back even if the export below
                         // changes it or throws.
-                        savedDestination = this.pv.hh;
-                        fileName = this.pv.FormatFileName(null);
+                        savedDestination = this.ownerExporter.hh;
+                        fileName = this.ownerExporter.FormatFileName(null);
                         // A new connection and lookup happen only when no target is remembered
                         // yet, or the new target differs from it (case-insensitive, invariant
                         // culture) and the helper check on the lower-cased values fails. Otherwise
-                        // the currentList and ppyWz left by the previous call are reused as they are.
-                        if (this.pv.lastListUrl == string.Empty || (string.Compare(this.pv.lastListUrl, this.pv.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.ObjectUrl.ToLower(), this.pv.lastListUrl.ToLower() + StringTable.ReadText026())))
+                        // the currentList and currentWeb left by the previous call are reused as they are.
+                        if (this.ownerExporter.lastListUrl == string.Empty || (string.Compare(this.ownerExporter.lastListUrl, this.ownerExporter.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.StartsWithOrdinal(this.ownerExporter.ObjectUrl.ToLower(), this.ownerExporter.lastListUrl.ToLower() + StringTable.ReadText026())))
                         {
 
-                            this.pv.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                            this.ownerExporter.TaskRunnerEventSource.ShowServerBusy(true);
 
-                            this.pv.dn = StringTable.ReadText027();
-                            this.pv.dp = StringTable.ReadText028();
-                            this.pv.LoggedObjectPath = this.pv.ObjectUrl;
-                            this.pv.dq = this.pv.ObjectUrl;
-                            this.pv.ec = "";
-                            this.pv.OOkLy = 1;
-                            this.pv.dr = this.pv.hh;
-                            this.pv.dz = StringTable.ң();
-                            this.pv.ea = StringTable.ң();
+                            this.ownerExporter.dn = StringTable.ReadText027();
+                            this.ownerExporter.dp = StringTable.ReadText028();
+                            this.ownerExporter.LoggedObjectPath = this.ownerExporter.ObjectUrl;
+                            this.ownerExporter.dq = this.ownerExporter.ObjectUrl;
+                            this.ownerExporter.ec = "";
+                            this.ownerExporter.OOkLy = 1;
+                            this.ownerExporter.dr = this.ownerExporter.hh;
+                            this.ownerExporter.dz = StringTable.ң();
+                            this.ownerExporter.ea = StringTable.ң();
 
                             // Runs after the fields above are set, so it sees this job's values.
-                            this.pv.Lrplb();
+                            this.ownerExporter.Lrplb();
 
-                            this.pv.hd = new ExportModel.RemoteClientFactory(this.pv.ck, this.pv.cn(), this.pv.cm, this.pv.he.SourceSite.Provider, this.pv.OVau3Z);
+                            this.ownerExporter.hd = new ExportModel.RemoteClientFactory(this.ownerExporter.ck, this.ownerExporter.cn(), this.ownerExporter.cm, this.ownerExporter.taskSettings.SourceSite.Provider, this.ownerExporter.OVau3Z);
                             // The factory must be configured before FetchRemoteObject uses it.
-                            this.pv.hd.SetConnectionType(ConnectionType.ADO);
+                            this.ownerExporter.hd.SetConnectionType(ConnectionType.ADO);
 
-                            remoteListObject = this.pv.FetchRemoteObject(this.pv.searchResultUrl, this.pv.hd, ref objectType);
+                            remoteListObject = this.ownerExporter.FetchRemoteObject(this.ownerExporter.searchResultUrl, this.ownerExporter.hd, ref objectType);
 
                             // Lookup failure: records status -700, writes the item row, the
                             // summary row and the data set file, and then logs the object type and
                             // the target. Nothing is exported afterwards.
                             if (remoteListObject == null || objectType == RemoteObjectType.None)
                             {
-                                this.pv.currentList = null;
-                                this.pv.ppyWz = null;
-                                this.pv.ResultNumber = -700;
-                                this.pv.du = StringTable.ReadText029();
-                                this.pv.ResultRemarks = StringTable.ReadText030();
-                                this.pv.OOkLy = 0;
-                                this.pv.jt();
-                                this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
-                                this.pv.SaveSummaryRow();
-                                this.pv.YkOpB = true;
-                                this.pv.du = StringTable.ReadText031();
-                                this.pv.SaveDataSetFile();
-                                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.ObjectUrl });
+                                this.ownerExporter.currentList = null;
+                                this.ownerExporter.currentWeb = null;
+                                this.ownerExporter.ResultNumber = -700;
+                                this.ownerExporter.du = StringTable.ReadText029();
+                                this.ownerExporter.ResultRemarks = StringTable.ReadText030();
+                                this.ownerExporter.OOkLy = 0;
+                                this.ownerExporter.jt();
+                                this.ownerExporter.AddOrUpdateItemRow(this.ownerExporter.LoggedObjectPath, this.ownerExporter.dr, 0.0, 0.0, 0.0, 0.0);
+                                this.ownerExporter.SaveSummaryRow();
+                                this.ownerExporter.failureRecorded = true;
+                                this.ownerExporter.du = StringTable.ReadText031();
+                                this.ownerExporter.SaveDataSetFile();
+                                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.ownerExporter.ObjectUrl });
                             }
                             else
                             {
-                                // For a site, any earlier ppyWz is disposed first, so only one
+                                // For a site, any earlier currentWeb is disposed first, so only one
                                 // instance is held at a time.
                                 if (objectType == RemoteObjectType.Site)
                                 {
-                                    if (this.pv.ppyWz != null)
+                                    if (this.ownerExporter.currentWeb != null)
                                     {
-                                        this.pv.ppyWz.Dispose();
-                                        this.pv.ppyWz = null;
+                                        this.ownerExporter.currentWeb.Dispose();
+                                        this.ownerExporter.currentWeb = null;
                                     }
 
-                                    this.pv.ppyWz = (__n9571a7e38acef1757c493517.ListNode)remoteListObject;
-                                    this.pv.currentList = null;
+                                    this.ownerExporter.currentWeb = (RemoteSiteModel.ListNode)remoteListObject;
+                                    this.ownerExporter.currentList = null;
                                 }
                                 else
                                 {
-                                    this.pv.fz = "";
-                                    this.pv.eh = StringTable.ReadText017();
+                                    this.ownerExporter.camlFilterDisplay = "";
+                                    this.ownerExporter.eh = StringTable.ReadText017();
 
-                                    // Each branch below sets currentList, ppyWz and ObjectUrl from the
+                                    // Each branch below sets currentList, currentWeb and ObjectUrl from the
                                     // fetched object or from the list that owns it.
                                     if (objectType == RemoteObjectType.List)
                                     {
-                                        this.pv.currentList = null;
-                                        this.pv.currentList = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
-                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
-                                        this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.currentList = null;
+                                        this.ownerExporter.currentList = (RemoteSiteModel.ExportContext)remoteListObject;
+                                        this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
+                                        this.ownerExporter.ObjectUrl = this.ownerExporter.currentList.GetFullUrl();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
                                     {
 
-                                        __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
-                                        this.pv.currentList = folderRecord.GetList();
-                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
-                                        this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                        RemoteSiteModel.DocumentRecord folderRecord = (RemoteSiteModel.DocumentRecord)remoteListObject;
+                                        this.ownerExporter.currentList = folderRecord.GetList();
+                                        this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
+                                        this.ownerExporter.ObjectUrl = this.ownerExporter.currentList.GetFullUrl();
                                         // This overwrites the value set just above, so ObjectUrl ends
                                         // up as the folder's own value.
-                                        this.pv.ObjectUrl = folderRecord.__na125081a0ea7a5c88b26f709();
+                                        this.ownerExporter.ObjectUrl = folderRecord.GetFullUrl();
                                     }
                                     else if (objectType == RemoteObjectType.Item)
                                     {
-                                        __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
-                                        this.pv.currentList = itemInfo.GetList();
-                                        this.pv.ppyWz = itemInfo.GetWeb();
-                                        this.pv.ObjectUrl = itemInfo.__na125081a0ea7a5c88b26f709();
+                                        RemoteSiteModel.ExportItemInfo itemInfo = (RemoteSiteModel.ExportItemInfo)remoteListObject;
+                                        this.ownerExporter.currentList = itemInfo.GetList();
+                                        this.ownerExporter.currentWeb = itemInfo.GetWeb();
+                                        this.ownerExporter.ObjectUrl = itemInfo.GetFullUrl();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
-                                        __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
-                                        this.pv.currentList = page.GetList();
-                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
-                                        this.pv.ObjectUrl = page.__na125081a0ea7a5c88b26f709();
+                                        RemoteSiteModel.ExportItem page = (RemoteSiteModel.ExportItem)remoteListObject;
+                                        this.ownerExporter.currentList = page.GetList();
+                                        this.ownerExporter.currentWeb = this.ownerExporter.currentList.GetWeb();
+                                        this.ownerExporter.ObjectUrl = page.GetFullUrl();
                                     }
                                 }
 
-                                if (this.pv.currentList != null)
+                                if (this.ownerExporter.currentList != null)
                                 {
-                                    this.pv.InitializeExport(this.pv.currentList, ref this.pv.ColumnSet, true);
+                                    this.ownerExporter.InitializeExport(this.ownerExporter.currentList, ref this.ownerExporter.ColumnSet, true);
 
                                     // Remembered so that a later call for the same target skips
                                     // the reconnect check above.
-                                    this.pv.lastListUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                    this.ownerExporter.lastListUrl = this.ownerExporter.currentList.GetFullUrl();
 
                                     // The filter is rebuilt only when at least one of the list,
-                                    // folder or item rules applies a condition. ge is cleared
+                                    // folder or item rules applies a condition. ruleErrorMessage is cleared
                                     // first so no text from an earlier job carries over.
-                                    if (this.pv.he.ListRuleSettings.ApplyExportCondition || this.pv.he.FolderRuleSettings.ApplyExportCondition || this.pv.he.ItemRuleSettings.ApplyExportCondition)
+                                    if (this.ownerExporter.taskSettings.ListRuleSettings.ApplyExportCondition || this.ownerExporter.taskSettings.FolderRuleSettings.ApplyExportCondition || this.ownerExporter.taskSettings.ItemRuleSettings.ApplyExportCondition)
                                     {
-                                        this.pv.ge = "";
-                                        this.pv.BuildCamlFilter(this.pv.he.FolderMetadataRules);
-                                        this.pv.BuildCamlFilterDisplay(this.pv.he.ItemMetadataRules);
+                                        this.ownerExporter.ruleErrorMessage = "";
+                                        this.ownerExporter.BuildCamlFilter(this.ownerExporter.taskSettings.FolderMetadataRules);
+                                        this.ownerExporter.BuildCamlFilterDisplay(this.ownerExporter.taskSettings.ItemMetadataRules);
                                     }
 
-                                    if (this.pv.he.Metadata.LateMetadateFileCreation)
-                                        this.pv.ExportMetadata(this.pv.currentList, "");
+                                    if (this.ownerExporter.taskSettings.Metadata.LateMetadateFileCreation)
+                                        this.ownerExporter.ExportMetadata(this.ownerExporter.currentList, "");
                                 }
                                 else
                                 {
                                     if (suppressError == false)
                                     {
-                                        this.pv.lastListUrl = string.Empty;
-                                        this.pv.ResultNumber = -700;
-                                        this.pv.du = StringTable.ReadText033();
-                                        this.pv.jt();
-                                        this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
-                                        this.pv.SaveSummaryRow();
-                                        this.pv.du = StringTable.ReadText034();
-                                        this.pv.eg = StringTable.ReadText035();
+                                        this.ownerExporter.lastListUrl = string.Empty;
+                                        this.ownerExporter.ResultNumber = -700;
+                                        this.ownerExporter.du = StringTable.ReadText033();
+                                        this.ownerExporter.jt();
+                                        this.ownerExporter.AddOrUpdateItemRow(this.ownerExporter.LoggedObjectPath, this.ownerExporter.dr, 0.0, 0.0, 0.0, 0.0);
+                                        this.ownerExporter.SaveSummaryRow();
+                                        this.ownerExporter.du = StringTable.ReadText034();
+                                        this.ownerExporter.eg = StringTable.ReadText035();
 
-                                        this.pv.SaveDataSetFile();
+                                        this.ownerExporter.SaveDataSetFile();
                                     }
                                     else
-                                        this.pv.lastListUrl = string.Empty;
+                                        this.ownerExporter.lastListUrl = string.Empty;
                                 }
                             }
                         }
@@ -193,22 +193,22 @@ namespace ListExport
                         // With a resolved list, the search results are exported. With only a site,
                         // a folder node with a non-empty Guid is exported as a folder, and
                         // otherwise the whole list node is exported.
-                        if (this.pv.currentList != null)
+                        if (this.ownerExporter.currentList != null)
                         {
-                            this.pv.AddExportColumns();
-                            this.pv.ExportSearchResults("", objectType, remoteListObject);
+                            this.ownerExporter.AddExportColumns();
+                            this.ownerExporter.ExportSearchResults("", objectType, remoteListObject);
                         }
-                        else if (this.pv.ppyWz != null)
+                        else if (this.ownerExporter.currentWeb != null)
                         {
-                            __n9571a7e38acef1757c493517.FolderNode folderNode = this.pv.ppyWz.B6Xkh();
+                            RemoteSiteModel.FolderNode folderNode = this.ownerExporter.currentWeb.B6Xkh();
 
                             if (folderNode != null && folderNode.gXBce() != Guid.Empty)
                             {
-                                this.pv.ExportFolderNode(folderNode, this.pv.hh, ref nodeName, ref nodeUrl, fileName);
+                                this.ownerExporter.ExportFolderNode(folderNode, this.ownerExporter.hh, ref nodeName, ref nodeUrl, fileName);
                             }
                             else
                             {
-                                this.pv.ExportListNode(this.pv.ppyWz, this.pv.hh, ref nodeName, ref nodeUrl, fileName);
+                                this.ownerExporter.ExportListNode(this.ownerExporter.currentWeb, this.ownerExporter.hh, ref nodeName, ref nodeUrl, fileName);
                             }
 
                         }
@@ -219,7 +219,7 @@ namespace ListExport
                     }
                     finally
                     {
-                        this.pv.hh = savedDestination;
+                        this.ownerExporter.hh = savedDestination;
                     }
                 }
             }
@@ -230,8 +230,8 @@ namespace ListExport
 
             internal ExportStateTracker(ListExporter exporter)
             {
-                this.U9QmoZ = string.Empty;
-                this.pw = exporter;
+                this.lastSearchResultUrl = string.Empty;
+                this.trackerExporter = exporter;
             }
         }
 
@@ -243,41 +243,41 @@ namespace ListExport
             /// no template is set, and whatever had been built so far if an exception is thrown,
             /// which is logged.
             /// </summary>
-            public string GetTagName(__n9571a7e38acef1757c493517.DocumentRecord sourceFileInstance, __n9571a7e38acef1757c493517.ExportFileVersion fileVersion, string fileName, string versionFolderName)
+            public string GetTagName(RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion fileVersion, string fileName, string versionFolderName)
             {
                 string tagName = string.Empty;
 
                 try
                 {
-                    if (!string.IsNullOrEmpty(owner.he.FileOptions.AlternateFileName))
+                    if (!string.IsNullOrEmpty(owner.taskSettings.FileOptions.AlternateFileName))
                     {
-                        tagName = owner.he.FileOptions.AlternateFileName;
+                        tagName = owner.taskSettings.FileOptions.AlternateFileName;
                         tagName = tagName.Replace(StringTable.ReadText063(), sourceFileInstance.GetList().BYp5WZ());
                         tagName = tagName.Replace(StringTable.ReadStringAt2212Len22(), System.DateTime.Now.ToString(StringTable.ReadStringAt14974Len30()));
-                        tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.he.PF7lmZ());
-                        tagName = tagName.Replace(StringTable.ReadStringAt11708Len26(), sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString(StringTable.ReadStringAt14974Len30()));
-                        tagName = tagName.Replace(StringTable.ReadStringAt6Len28(), sourceFileInstance.__nd0fc033fe0615cbd05cb88c8().ToString(StringTable.ReadStringAt14974Len30()));
+                        tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.taskSettings.PF7lmZ());
+                        tagName = tagName.Replace(StringTable.ReadStringAt11708Len26(), sourceFileInstance.GetTimeCreated().ToString(StringTable.ReadStringAt14974Len30()));
+                        tagName = tagName.Replace(StringTable.ReadStringAt6Len28(), sourceFileInstance.GetTimeModified().ToString(StringTable.ReadStringAt14974Len30()));
                         tagName = tagName.Replace(StringTable.ReadStringAt6276Len12(), Guid.NewGuid().ToString(StringTable.қ()));
 
                         tagName = tagName.Replace(StringTable.ReadText064(), owner.FormatOwnerName(sourceFileInstance.nQbPw()));
-                        tagName = tagName.Replace(StringTable.ReadText065(), owner.FormatOwnerName(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
+                        tagName = tagName.Replace(StringTable.ReadText065(), owner.FormatOwnerName(sourceFileInstance.GetLastModifiedBy()));
 
-                        tagName = tagName.Replace(StringTable.ReadText066(), sourceFileInstance.__n75d6f53eed260574c386292f().ToString());
+                        tagName = tagName.Replace(StringTable.ReadText066(), sourceFileInstance.GetObjectId().ToString());
                         tagName = tagName.Replace(StringTable.ReadText067(), sourceFileInstance.__n4c7869d08b6753c8fb8f4e0c().ToString());
                         tagName = tagName.Replace(StringTable.ReadStringAt10778Len20(), System.IO.Path.GetFileNameWithoutExtension(fileName));
 
                         // The version token comes from fileVersion when one is given, and from the
                         // source file otherwise.
                         if (fileVersion == null)
-                            tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), sourceFileInstance.GetObjectVersion().ToString());
                         else
-                            tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), fileVersion.__n75d6f53eed260574c386292f().ToString());
+                            tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), fileVersion.GetObjectId().ToString());
 
                         string folderPath;
                         // The folder token becomes the last segment of the file's directory path.
                         if (tagName.Contains(StringTable.ReadText068()))
                         {
-                            folderPath = System.IO.Path.GetDirectoryName(sourceFileInstance.__na125081a0ea7a5c88b26f709());
+                            folderPath = System.IO.Path.GetDirectoryName(sourceFileInstance.GetFullUrl());
                             tagName = tagName.Replace(StringTable.ReadText068(), folderPath.Substring(folderPath.LastIndexOf(StringTable.π()) + 1));
                         }
 
@@ -358,8 +358,8 @@ namespace ListExport
         {
             public FolderRequestPayload()
             {
-                this.bIbmf = string.Empty;
-                this.pl = 0;
+                this.filterText = string.Empty;
+                this.requestResultCount = 0;
             }
 
             /// <summary>
@@ -447,50 +447,50 @@ namespace ListExport
             /// <summary>
             /// type:Item
             /// </summary>
-            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath)
             {
-                this.pk = runnerCore;
+                this.requestExporter = runnerCore;
                 this.currentList = sourceList;
-                this.ppyWz = this.currentList.GetWeb();
-                this.pj = destinationUrl;
-                this._listGuid = sourceList.__n75d6f53eed260574c386292f();
+                this.currentWeb = this.currentList.GetWeb();
+                this.requestDestination = destinationUrl;
+                this._listGuid = sourceList.GetObjectId();
 
                 if (view != null)
                 {
-                    this.yfvVX = view;
-                    this.viewGuid = view.__n75d6f53eed260574c386292f();
+                    this.listView = view;
+                    this.viewGuid = view.GetObjectId();
                 }
 
                 // The filter text is captured once, at prepare time, so later changes to clImz do
                 // not affect this handler.
-                this.bIbmf = this.pk.clImz;
+                this.filterText = this.requestExporter.clImz;
             }
 
-            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query)
+            public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
             {
                 // The value is checked against 2 to choose between two ways of building the query.
                 // In the branch for values below 2, only the filter text is used, without the view
                 // fields.
-                if (this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >=2)
+                if (this.currentWeb.GetObjectVersion().GetServerFamily() >=2)
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
-                            query.iNo03Z(StringTable.ReadText045());
+                        if (string.IsNullOrEmpty(this.filterText))
+                            query.SetQueryText(StringTable.ReadText045());
                         else
-                            query.iNo03Z(StringTable.ReadText045() + this.bIbmf);
+                            query.SetQueryText(StringTable.ReadText045() + this.filterText);
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
-                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            query.SetQueryText(this.listView.GetCamlQuery().GetCamlQuery());
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.iNo03Z(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            query.SetQueryText(StringTable.ReadText045() + this.MergeXmlFragments(this.listView.GetCamlQuery().GetCamlQuery(), this.filterText));
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -498,32 +498,32 @@ namespace ListExport
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
                             // With no view and no filter, the query depends on which of the two
                             // fields the list has. The first is checked first, and if neither
                             // exists the query is empty.
-                            if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
-                                query.iNo03Z(StringTable.ReadText061());
-                            else if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
-                                query.iNo03Z(StringTable.ReadText048());
+                            if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
+                                query.SetQueryText(StringTable.ReadText061());
+                            else if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt2556Len14()) != null)
+                                query.SetQueryText(StringTable.ReadText048());
                             else
-                                query.iNo03Z(string.Empty);
+                                query.SetQueryText(string.Empty);
                         }
                         else
-                            query.iNo03Z(this.bIbmf);
+                            query.SetQueryText(this.filterText);
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
-                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            query.SetQueryText(this.listView.GetCamlQuery().GetCamlQuery());
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.iNo03Z(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            query.SetQueryText(this.MergeXmlFragments(this.listView.GetCamlQuery().GetCamlQuery(), this.filterText));
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -536,54 +536,54 @@ namespace ListExport
             /// </summary>
             public void Export(ExportModel.ExportItemResult itemResult)
             {
-                if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                if (itemResult.IsFolderResult())
                     return;
                 bool succeeded = true;
                 try
                 {
                     succeeded = true;
 
-                    // Runs only for the first item this instance handles, because pl is
-                    // incremented here. boo is given the value of pl before the increment, which
+                    // Runs only for the first item this instance handles, because requestResultCount is
+                    // incremented here. boo is given the value of requestResultCount before the increment, which
                     // is 0.
-                    if (this.pl == 0)
+                    if (this.requestResultCount == 0)
                     {
-                        this.pk.boo = 0;
-                        this.pk.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
-                        this.pk.boo = this.pl++;
+                        this.requestExporter.boo = 0;
+                        this.requestExporter.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
+                        this.requestExporter.boo = this.requestResultCount++;
                     }
 
                     // Once exporting is no longer allowed, a stop request is sent and the item is
                     // skipped.
-                    if (!this.pk.CanExport)
+                    if (!this.requestExporter.CanExport)
                     {
-                        this.pk.ppyWz.RequestManager.ZYKeJ(RequestType.StopProcess);
+                        this.requestExporter.currentWeb.RequestManager.ZYKeJ(RequestType.StopProcess);
                         return;
                     }
 
-                    if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                    if (itemResult.IsFolderResult())
                         return;
 
-                    System.IO.Path.Combine(this.pj, itemResult.Vr9RTZ());
+                    System.IO.Path.Combine(this.requestDestination, itemResult.GetResultPath());
 
-                    __n9571a7e38acef1757c493517.ExportItem csomItem = null;
+                    RemoteSiteModel.ExportItem csomItem = null;
                     try
                     {
                         // For values below 2 the item is looked up by one value. Otherwise it is
                         // built from the fields of the result. Int32.Parse throws on text that is
                         // not a number, and that failure is recorded as status -11.
-                        if (this.currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
                         {
-                            csomItem = this.currentList.__nb6187859d86067ddf0365e9c(itemResult.yOvfbZ());
+                            csomItem = this.currentList.GetItemByUrl(itemResult.yOvfbZ());
                         }
                         else
                         {
-                            csomItem = this.pk.currentList.__nfa66ca5b2f4facc246ff30ee(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
+                            csomItem = this.requestExporter.currentList.GetResultItem(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues(), Int32.Parse(itemResult.GetResultLevel(), System.Globalization.CultureInfo.InvariantCulture));
                         }
 
                         if (csomItem != null)
                         {
-                            this.pk.ExportItemToFolder(this.pj, itemResult.Vr9RTZ(), 1, csomItem, false, this.viewGuid);
+                            this.requestExporter.ExportItemToFolder(this.requestDestination, itemResult.GetResultPath(), 1, csomItem, false, this.viewGuid);
                         }
                         else
                             LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
@@ -591,9 +591,9 @@ namespace ListExport
                     catch (Exception ex)
                     {
                         succeeded = false;
-                        this.pk.ResultNumber = -11;
-                        this.pk.du = StringTable.ReadText058();
-                        this.pk.ResultRemarks = ex.Message;
+                        this.requestExporter.ResultNumber = -11;
+                        this.requestExporter.du = StringTable.ReadText058();
+                        this.requestExporter.ResultRemarks = ex.Message;
                         LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), ex.Message);
                     }
                     finally
@@ -607,12 +607,12 @@ namespace ListExport
                         }
 
                         if (!succeeded)
-                            this.pk.jt();
+                            this.requestExporter.jt();
                     }
 
                     // Progress is logged once every 100 counts.
-                    if (this.pk.handledItemCount % 100 == 0)
-                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.handledItemCount);
+                    if (this.requestExporter.handledItemCount % 100 == 0)
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.requestExporter.handledItemCount);
 
                 }
                 catch (Exception ex)
@@ -636,8 +636,8 @@ namespace ListExport
         {
             public FolderExportHandler()
             {
-                this.bIbmf = string.Empty;
-                this.pr = 0;
+                this.filterText = string.Empty;
+                this.handlerResultCount = 0;
             }
             private System.Xml.XmlNode ExtractTransformBody(string inVar)
             {
@@ -712,47 +712,47 @@ namespace ListExport
             /// <summary>
             /// type:Folder
             /// </summary>
-            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.ListViewInfo view, string destinationUrl, string parentENodePath)
             {
-                this.pq = runnerCore;
-                this.po = sourceList.__na125081a0ea7a5c88b26f709();
-                this.pp = destinationUrl;
-                this._listGuid = sourceList.__n75d6f53eed260574c386292f();
-                this.QhSTl = parentENodePath;
+                this.handlerExporter = runnerCore;
+                this.po = sourceList.GetFullUrl();
+                this.handlerDestination = destinationUrl;
+                this._listGuid = sourceList.GetObjectId();
+                this.parentEntryPath = parentENodePath;
 
-                this.ppyWz = this.pq.ppyWz;
-                this.currentList = this.pq.currentList;
+                this.currentWeb = this.handlerExporter.currentWeb;
+                this.currentList = this.handlerExporter.currentList;
 
                 if (view != null)
                 {
-                    this.viewGuid = view.__n75d6f53eed260574c386292f();
-                    this.yfvVX = view;
+                    this.viewGuid = view.GetObjectId();
+                    this.listView = view;
                 }
-                this.bIbmf = this.pq.clImz;
+                this.filterText = this.handlerExporter.clImz;
             }
 
-            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query)
+            public RemoteSiteModel.ItemRequestQuery GetQueryString(ref RemoteSiteModel.ItemRequestQuery query)
             {
-                if (this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
+                if (this.currentWeb.GetObjectVersion().GetServerFamily() >= 2)
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
-                            query.iNo03Z(StringTable.ReadText045());
+                        if (string.IsNullOrEmpty(this.filterText))
+                            query.SetQueryText(StringTable.ReadText045());
                         else
-                            query.iNo03Z(StringTable.ReadText046() + this.bIbmf);
+                            query.SetQueryText(StringTable.ReadText046() + this.filterText);
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
-                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            query.SetQueryText(this.listView.GetCamlQuery().GetCamlQuery());
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.iNo03Z(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            query.SetQueryText(StringTable.ReadText046() + this.MergeXmlFragments(this.listView.GetCamlQuery().GetCamlQuery(), this.filterText));
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -760,29 +760,29 @@ namespace ListExport
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
-                            if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
-                                query.iNo03Z(StringTable.ReadText047());
-                            else if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
-                                query.iNo03Z(StringTable.ReadText048());
+                            if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt16732Len18()) != null)
+                                query.SetQueryText(StringTable.ReadText047());
+                            else if (this.currentList.GetListFields().GetByInternalNameOrTitle(StringTable.ReadStringAt2556Len14()) != null)
+                                query.SetQueryText(StringTable.ReadText048());
                             else
-                                query.iNo03Z(string.Empty);
+                                query.SetQueryText(string.Empty);
                         }
                         else
-                            query.iNo03Z(this.bIbmf);
+                            query.SetQueryText(this.filterText);
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(this.bIbmf))
+                        if (string.IsNullOrEmpty(this.filterText))
                         {
-                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            query.SetQueryText(this.listView.GetCamlQuery().GetCamlQuery());
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            query.iNo03Z(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
-                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            query.SetQueryText(this.MergeXmlFragments(this.listView.GetCamlQuery().GetCamlQuery(), this.filterText));
+                            query.SetViewFieldsXml(this.listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -797,63 +797,63 @@ namespace ListExport
             public void Export(ExportModel.ExportItemResult itemResult)
             {
                 bool succeeded = true;
-                __n9571a7e38acef1757c493517.ExportItemInfo csomItem = null;
+                RemoteSiteModel.ExportItemInfo csomItem = null;
                 try
                 {
                     succeeded = true;
 
-                    if (this.pr == 0)
+                    if (this.handlerResultCount == 0)
                     {
-                        this.pq.boo = 0;
-                        this.pq.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
-                        this.pq.boo = this.pr++;
+                        this.handlerExporter.boo = 0;
+                        this.handlerExporter.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
+                        this.handlerExporter.boo = this.handlerResultCount++;
                     }
 
-                    if (!this.pq.CanExport)
+                    if (!this.handlerExporter.CanExport)
                     {
-                        this.pq.ppyWz.RequestManager.ZYKeJ(RequestType.CancelProcess);
+                        this.handlerExporter.currentWeb.RequestManager.ZYKeJ(RequestType.CancelProcess);
                         return;
                     }
 
 
-                    if (!itemResult.__n51b0e44f0f36780eba9f2d55())
+                    if (!itemResult.IsFolderResult())
                         return;
 
-                    System.IO.Path.Combine(this.pp, itemResult.Vr9RTZ());
+                    System.IO.Path.Combine(this.handlerDestination, itemResult.GetResultPath());
 
                     csomItem = null;
 
                     try
                     {
-                        if (this.currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
                         {
                             csomItem = this.currentList.Ifpm9(itemResult.yOvfbZ());
                         }
                         else
                         {
-                            csomItem = this.currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
+                            csomItem = this.currentList.GetItemAtUrl(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), (Dictionary<string, object>)itemResult.GetResultFieldValues());
                         }
 
                         // Only items that pass the check are counted in GfrrfZ and exported. Any
                         // other result is logged.
-                        if (csomItem != null && csomItem.__ncaf97de34d89f8a7e0b0c006())
+                        if (csomItem != null && csomItem.ObjectExists())
                         {
-                            this.pq.GfrrfZ++;
+                            this.handlerExporter.GfrrfZ++;
 
                             ExportSettingsModel.ProgressTracker.__n7c6805c69d6f2747d1d935f8();
-                            ExportSettingsModel.ProgressTracker.__n65f00f7251479e7f22027be3(this.pq.cg, this.pq.ZLQ3L, this.pq.he.__n48427b9fcbd9ec5c6fe2d22f());
-                            ExportSettingsModel.ProgressTracker.__nae8954d00b42c4f72eb3491d();
+                            ExportSettingsModel.ProgressTracker.UpdateFolderProcessed(this.handlerExporter.cg, this.handlerExporter.taskMode, this.handlerExporter.taskSettings.__n48427b9fcbd9ec5c6fe2d22f());
+                            ExportSettingsModel.ProgressTracker.Persist();
 
                             // The batch label takes the parent path and a per-instance sequence
                             // number, starting at 1.
-                            string folderExportBatch = string.Format(StringTable.ReadText038(), this.QhSTl, ++this.ps);
+                            string folderExportBatch = string.Format(StringTable.ReadText038(), this.parentEntryPath, ++this.folderBatchNumber);
 
                             // When ExportListItem returns false, boo is incremented and Lrplb is
                             // run.
-                            if (!this.pq.ExportListItem(itemResult.__n8de5f258ea26856270be522a(), this.pp, this.pq.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, yfvVX, new ListExporter.ExportItemInfo(folderExportBatch)))
+                            if (!this.handlerExporter.ExportListItem(itemResult.GetResultListId(), this.handlerDestination, this.handlerExporter.taskSettings.FolderOptions.ImportWithFolderStructure, 1, csomItem, listView, new ListExporter.ExportItemInfo(folderExportBatch)))
                             {
-                                this.pq.boo += 1;
-                                this.pq.Lrplb();
+                                this.handlerExporter.boo += 1;
+                                this.handlerExporter.Lrplb();
                             }
                         }
                         else
@@ -862,9 +862,9 @@ namespace ListExport
                     catch (Exception ex)
                     {
                         succeeded = false;
-                        this.pq.ResultNumber = -11;
-                        this.pq.du = StringTable.ReadText042();
-                        this.pq.ResultRemarks = ex.Message;
+                        this.handlerExporter.ResultNumber = -11;
+                        this.handlerExporter.du = StringTable.ReadText042();
+                        this.handlerExporter.ResultRemarks = ex.Message;
                         LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), ex.Message);
                     }
                     finally
@@ -876,7 +876,7 @@ namespace ListExport
                         }
 
                         if (!succeeded)
-                            this.pq.jt();
+                            this.handlerExporter.jt();
                     }
                 }
                 catch (Exception ex)

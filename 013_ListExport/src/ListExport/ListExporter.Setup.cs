@@ -108,7 +108,7 @@ namespace ListExport
             this.SaveDataSetFile();
             // A total of -1 means the count is not yet known.
             this.totalCount = -1;
-            if (_exportSettings.__n092b58ae8835945738faf618() == StringTable.ReadStringAt758Len8() && _exportSettings.SearchOptions.SearchBy == Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+            if (_exportSettings.GetTaskType() == StringTable.ReadStringAt758Len8() && _exportSettings.SearchOptions.SearchBy == Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
                 this.totalSelectedItems = _exportSettings.SearchItems.GetTotalRowCount();
             else
                 this.totalSelectedItems = _exportSettings.ExportItems.GetTotalRowCount();
@@ -116,9 +116,9 @@ namespace ListExport
             {
                 // The stored template is loaded only when both its folder and its file exist;
                 // otherwise the default template set in the constructor stays.
-                if (Directory.Exists(string.Concat(ExportHostModel.PathValidator.__n7e8286fcb9486e9e54fdd690(), StringTable.ReadText291())) && File.Exists(string.Concat(ExportHostModel.PathValidator.__n7e8286fcb9486e9e54fdd690(), StringTable.ReadText292())))
+                if (Directory.Exists(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText291())) && File.Exists(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText292())))
                 {
-                    this.templateManager = ExportHostModel.ServiceLocator<TemplateManager>.gsv3p(string.Concat(ExportHostModel.PathValidator.__n7e8286fcb9486e9e54fdd690(), StringTable.ReadText292()));
+                    this.templateManager = ExportHostModel.ServiceLocator<TemplateManager>.LoadFromFile(string.Concat(ExportHostModel.PathValidator.GetSettingsFolder(), StringTable.ReadText292()));
                 }
             }
 
@@ -142,7 +142,7 @@ namespace ListExport
         {
             try
             {
-                string archiveDirectory = ExportHostModel.PathValidator.B8dm8();
+                string archiveDirectory = ExportHostModel.PathValidator.GetRunTablesFolder();
                 this.ADTagExportPath = string.Concat(archiveDirectory, StringTable.π(), this.ADPropertyValue);
                 this.ADTagExportExlPath = string.Concat(this.ADTagExportPath, StringTable.ReadText288());
                 this.metadatainfo = string.Concat(this.ADTagExportPath, StringTable.ReadText289());
@@ -150,7 +150,7 @@ namespace ListExport
                 // load from it.
                 if (!FileSystemHelpers.DirectoryHelper.wl(this.ADTagExportPath))
                 {
-                    FileSystemHelpers.DirectoryHelper.lDpGfZ(this.ADTagExportPath);
+                    FileSystemHelpers.DirectoryHelper.EnsureDirectory(this.ADTagExportPath);
                 }
                 InitFileTable();
                 InitItemTable();

@@ -112,7 +112,7 @@ namespace ListExport
                         else
                         {
                             flag = false;
-                            this.vf8GbZ = false;
+                            this.IsSuccessful = false;
                             this.qi.MetadataRemarks = StringTable.ε();
                         }
 
@@ -174,7 +174,7 @@ namespace ListExport
         {
             FieldSpec fieldSpec = null;
 
-            __n9571a7e38acef1757c493517.ColumnDefinition column = null;
+            RemoteSiteModel.ColumnDefinition column = null;
             OleDbCommand dbCommand = null;
             string str = null;
             bool flag = false;
@@ -245,15 +245,15 @@ namespace ListExport
                     while (en.MoveNext())
                     {
 
-                        column = ((__n9571a7e38acef1757c493517.ColumnDefinition)en.Current);
-                        string metadataColumnName2 = this.NPFtOZ(this.alternateHeaders, column.BYp5WZ());
+                        column = ((RemoteSiteModel.ColumnDefinition)en.Current);
+                        string metadataColumnName2 = this.GetAlternateColumnName(this.alternateHeaders, column.BYp5WZ());
                                 
                         if (string.IsNullOrEmpty(metadataColumnName2))
                         {
                              metadataColumnName2 = StringTable.Ο();
                         }
 
-                        fieldSpec = this.qw(new FieldSpec(metadataColumnName2, column.__nb0abfb095c5eae6afe17cf63()));
+                        fieldSpec = this.qw(new FieldSpec(metadataColumnName2, column.GetFieldTypeName()));
                         builder.AppendFormat(StringTable.Π(), fieldSpec.Key,  this.GetColumnType(fieldSpec.Value));
                         builder2.AppendFormat(StringTable.Ρ(), fieldSpec.Key);
                         builder3.AppendFormat(StringTable.Σ(), new object[0]);
@@ -320,7 +320,7 @@ namespace ListExport
                     }
                     catch (OleDbException ex)
                     {
-                        this.vf8GbZ = false;
+                        this.IsSuccessful = false;
                         this.qi.MetadataRemarks = ex.Message;
                         Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), ex.Message);                      
                         Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), str);
@@ -332,7 +332,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                this.vf8GbZ = false;
+                this.IsSuccessful = false;
                 this.qi.MetadataRemarks = ex.Message;
                 Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), ex.Message);
             }
@@ -356,7 +356,7 @@ namespace ListExport
                     {
                         // A field with no value becomes an empty string, and WriteText leaves
                         // blank text unwritten, so that cell keeps its default.
-                        obj2 = MjEBSZ[qg[i].Key];
+                        obj2 = CurrentRowValues[qg[i].Key];
                         this.WriteText(((obj2 != null) ? obj2.ToString() : ""));
                     }
                 }
@@ -490,7 +490,7 @@ namespace ListExport
             {
                 // The file path is run through a formatter before it goes into the provider
                 // connection string.
-                string str2 = CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(FileSystemHelpers.FileHelper.vx(outputFilePath));
+                string str2 = CryptoHelper.FilterFormatter.Quotes(FileSystemHelpers.FileHelper.vx(outputFilePath));
 
                 string connectionString = StringTable.ReadStringAt13148Len92() + str2 + StringTable.ReadStringAt44818Len90();
 
@@ -500,7 +500,7 @@ namespace ListExport
             }
             catch (OleDbException ex)
             {
-                this.vf8GbZ = false;
+                this.IsSuccessful = false;
                 this.qi.MetadataRemarks = ex.Message;
                 this.connection = null;
                 Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt42998Len16(), ex.Message);
@@ -521,7 +521,7 @@ namespace ListExport
 
                     if (this.dataAdapter == null)
                     {
-                        this.vf8GbZ = false;
+                        this.IsSuccessful = false;
                         this.qi.MetadataRemarks =  StringTable.Ε();
 
                         Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Ζ(), StringTable.Ε());
@@ -546,7 +546,7 @@ namespace ListExport
                 }
                 catch (DataException ex)
                 {
-                    this.vf8GbZ = false;
+                    this.IsSuccessful = false;
                     this.qi.MetadataRemarks = ex.Message;
                     Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt39664Len18(), ex.Message);
                     
@@ -577,7 +577,7 @@ namespace ListExport
                 }
                 catch (OleDbException ex)
                 {
-                    this.vf8GbZ = false;
+                    this.IsSuccessful = false;
                     this.qi.MetadataRemarks = StringTable.Β();
                     Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt36796Len26(), ex.Message);
                 }

@@ -2,29 +2,29 @@
 // callers in 014; members are added as the files that call them come into the build.
 namespace Converters
 {
-    internal static class __n80dd726806ceb6238feabd1c
+    internal static class TextConverter
     {
         /// <summary>A CSV cell: the same quoting as the action logs (FormatHelper.StringMatcher).</summary>
-        internal static string __nfeb47176d90926c05dadeb5c(string value) => FormatHelper.StringMatcher.Escape(value);
+        internal static string EscapeCsvCell(string value) => FormatHelper.StringMatcher.Escape(value);
 
         /// <summary>A column value without the lists web service's "id;#" tag (ValueConverter.Normalize).</summary>
-        internal static string __n980cb59d964d9ae4a815a331(string value) => ValueConverter.Normalize(value);
+        internal static string StripIdPrefix(string value) => ValueConverter.Normalize(value);
 
         internal static string BuildKey(string url) => UrlHelper.BuildKey(url);
 
         internal static string BuildKey(System.Uri webUri, string url) => UrlHelper.BuildKey(webUri, url);
 
-        internal static string __n19ceaad96a94e71dafd50010(string text) => UrlHelper.Encode(text);
+        internal static string EscapeQueryLiteral(string text) => UrlHelper.Encode(text);
     }
 
     /// <summary>A yes/no column's value as the metadata file shows it.</summary>
-    internal static class __neb6fdc09494c331b65b0012f
+    internal static class BooleanConverter
     {
-        internal static string __n1d9ef99b305da053e3201733(bool value) => value ? "Yes" : "No";
+        internal static string ToYesNo(bool value) => value ? "Yes" : "No";
     }
 
     /// <summary>A date as the version columns are matched by it: to the whole second.</summary>
-    internal static class __nac7c2d90d8c24fd08414354e
+    internal static class VersionDateConverter
     {
         internal static System.DateTime TruncateToSeconds(System.DateTime value) => new System.DateTime(value.Year, value.Month, value.Day, value.Hour, value.Minute, value.Second, value.Kind);
     }

@@ -12,11 +12,11 @@ namespace Diagnostics2
         public static PelveraLogging::Logging.ILogWriter GetWriter() => LogHost.GetLogger();
         public static PelveraLogging::Logging.ILogWriter GetOperationLogger() => LogHost.GetLogger();
         public static PelveraLogging::Logging.ILogWriter GetLogService() => LogHost.GetLogger();
-        public static PelveraLogging::Logging.ILogWriter __n11f437edcd80159c3002a383() => LogHost.GetLogger();
+        public static PelveraLogging::Logging.ILogWriter GetActiveLogWriter() => LogHost.GetLogger();
 
         /// <summary>Runs a logging action only while tracing is on.</summary>
         public static void Post(Action action) => LogHost.Trace(action);
         public static void Enqueue(Action action) => LogHost.Trace(action);
-        public static void __n280f089b980c4d8c15c495e0(Action action) => LogHost.Trace(action);
+        public static void Trace(Action action) => LogHost.Trace(action);
     }
 }

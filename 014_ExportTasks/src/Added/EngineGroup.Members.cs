@@ -1,13 +1,13 @@
 // Members of the engine group (ExportTasks.SharePointListExporter and the workers, walkers and jobs around it) that
 // their files use and none declares (missing from the first commit). The files name the engine's queues and
 // tables under the names of their own versions; each name here hands on to the one the engine builds:
-//   cru, MetadataRunner          -> the metadata handler (MetadataExporter jobs)
-//   cry, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
+//   MetadataHandler, MetadataRunner          -> the metadata handler (MetadataExporter jobs)
+//   TargetResolver, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
-//   crx, SecondaryQueue          -> the record processor (resolved targets that are only counted)
-//   csa/csb/csc/csd/shqTH/cse    -> the metadata data set and its list, column, flag, view and extra tables
-//   csf/slvhnZ/PMp4rZ            -> the result data set and its summary and list tables
-//   unHF7Z                       -> the activity folder; csg -> CanContinue; crq -> the run's account
+//   RecordQueue, SecondaryQueue          -> the record processor (resolved targets that are only counted)
+//   MetadataSet/ListTable/ColumnTable/FlagTable/ViewTable/ExtraTable    -> the metadata data set and its list, column, flag, view and extra tables
+//   ResultSet/SummaryTable/ListResultRows            -> the result data set and its summary and list tables
+//   ActivityFolderPath                       -> the activity folder; csg -> CanContinue; AccountDomain -> the run's account
 using System;
 using System.Collections.Concurrent;
 using System.Data;
@@ -18,43 +18,43 @@ namespace ExportTasks
     {
         internal int BufferCapacity => workerCount;
 
-        internal BufferedExportHandler cru => exportHandler;
+        internal BufferedExportHandler MetadataHandler => exportHandler;
 
         internal BufferedExportHandler MetadataRunner => exportHandler;
 
-        internal ServiceDataWorker cry => serviceWorker;
+        internal ServiceDataWorker TargetResolver => serviceWorker;
 
         internal ServiceDataWorker ExportRunner => serviceWorker;
 
         internal BufferedExportWorker PrimaryQueue => exportWorker;
 
-        internal RecordBufferProcessor crx => recordProcessor;
+        internal RecordBufferProcessor RecordQueue => recordProcessor;
 
         internal RecordBufferProcessor SecondaryQueue => recordProcessor;
 
-        internal DataSet csa => metadataDataSet;
+        internal DataSet MetadataSet => metadataDataSet;
 
-        internal DataTable csb => listMetadataTable;
+        internal DataTable ListTable => listMetadataTable;
 
-        internal DataTable csc => columnMetadataTable;
+        internal DataTable ColumnTable => columnMetadataTable;
 
-        internal DataTable csd => flagMetadataTable;
+        internal DataTable FlagTable => flagMetadataTable;
 
-        internal DataTable shqTH => viewMetadataTable;
+        internal DataTable ViewTable => viewMetadataTable;
 
-        internal DataTable cse => extraMetadataTable;
+        internal DataTable ExtraTable => extraMetadataTable;
 
-        internal DataSet csf => resultDataSet;
+        internal DataSet ResultSet => resultDataSet;
 
-        internal DataTable slvhnZ => resultSummaryTable;
+        internal DataTable SummaryTable => resultSummaryTable;
 
-        internal DataTable PMp4rZ => resultListTable;
+        internal DataTable ListResultRows => resultListTable;
 
-        internal string crq => sourceDomain;
+        internal string AccountDomain => sourceDomain;
 
         internal bool csg => CanContinue;
 
-        internal static string unHF7Z => ActivityFolder;
+        internal static string ActivityFolderPath => ActivityFolder;
 
         // The names ItemExporter6 uses: the per-row caches, the open metadata files by list and their final paths,
         // whether the run goes on, the statistics log, the per-site recorder, and the folder of files in progress.
@@ -76,17 +76,17 @@ namespace ExportTasks
 
         // The names the site exporter (ItemExporter4) uses: whether the run may go on, whether it was cancelled,
         // the outcome, the per-row caches and the statistics log.
-        internal bool csh => CanProceed;
+        internal bool NotHalted => CanProceed;
 
-        internal bool csi => IsCancelled;
+        internal bool WasCancelled => IsCancelled;
 
-        internal ExportResult ack
+        internal ExportResult RunResult
         {
             get { return Result; }
             set { Result = value; }
         }
 
-        internal ConcurrentDictionary<int, ResolutionCaches> t9ouSZ => pageCaches;
+        internal ConcurrentDictionary<int, ResolutionCaches> ResolutionCachesByPage => pageCaches;
 
         internal ExtendedActionLogWriter ExtendedLog => extendedLog;
 
@@ -117,7 +117,7 @@ namespace ExportTasks
     {
         internal void Write(App.Sharepoint.Export.ExportStatistics entry) => WriteAction(entry);
 
-        internal void ph(App.Sharepoint.Export.ExportStatistics entry) => WriteAction(entry);
+        internal void WriteEntry(App.Sharepoint.Export.ExportStatistics entry) => WriteAction(entry);
     }
 
     internal partial class ViewExporter
@@ -139,7 +139,7 @@ namespace ExportTasks
 
     internal partial class ExportJob
     {
-        private readonly SharePointListExporter xb;
+        private readonly SharePointListExporter owningExporter;
     }
 
     internal partial class ExportContext
@@ -154,7 +154,7 @@ namespace ExportTasks
 
     internal partial class MetadataExporter
     {
-        private readonly SharePointListExporter yd;
+        private readonly SharePointListExporter parentExporter;
 
         private readonly ExportApi.ExportOptions currentList;
     }
@@ -164,7 +164,7 @@ namespace App.Sharepoint.Export
 {
     internal partial class SharePointListExporter
     {
-        private readonly ExportTasks.SharePointListExporter ahx;
+        private readonly ExportTasks.SharePointListExporter listEngine;
 
         private readonly ExportApi.ExportOptions currentList;
     }

@@ -24,16 +24,16 @@ namespace ExportApi
         }
 
         /// <summary>The attachment's server-relative address.</summary>
-        public string __n35486bd99d56c30be7b46863() => Target.Url;
+        public string GetObjectUrl() => Target.Url;
 
-        public string RpBinZ() => Target.Name;
+        public string GetItemName() => Target.Name;
 
-        public Task<long> __naca6d4e37debfe7d592652fd() => Target.Size;
+        public Task<long> GetObjectSize() => Target.Size;
 
-        public bool JITfJ(FeatureSupported feature) => Target.HasSupport((SPAttachmentCache.FeatureSupported)feature);
+        public bool SupportsFeature(FeatureSupported feature) => Target.HasSupport((SPAttachmentCache.FeatureSupported)feature);
 
         /// <summary>Copies the attachment's content to the stream; false when the handler can't.</summary>
-        public Task<bool> Ro0rW(Stream stream) => Target.CopyToAsync(stream);
+        public Task<bool> CopyContentToAsync(Stream stream) => Target.CopyToAsync(stream);
     }
 
     public class ExportVersion : ModelHandle<SPItemVersionCache>
@@ -49,23 +49,23 @@ namespace ExportApi
         }
 
         /// <summary>The file the version belongs to.</summary>
-        public ExportFile __n222cb78d8666b2386efba87b() => new ExportFile(Target.ContainingItem);
+        public ExportFile GetContainingFile() => new ExportFile(Target.ContainingItem);
 
-        public long __naca6d4e37debfe7d592652fd() => Target.Size;
+        public long GetObjectSize() => Target.Size;
 
         /// <summary>The version's address.</summary>
-        public string x4GjlZ() => Target.VersionUrl;
+        public string GetVersionUrl() => Target.VersionUrl;
 
         /// <summary>The version's id (512 per major version).</summary>
-        public double __n75d6f53eed260574c386292f() => Target.ID;
+        public double GetObjectId() => Target.ID;
 
-        public string xWEF7() => Target.VersionString;
+        public string GetVersionLabel() => Target.VersionString;
 
         public string GetCreated() => Target.Created;
 
-        public bool JITfJ(FeatureSupported feature) => Target.HasSupport((SPItemVersionCache.FeatureSupported)feature);
+        public bool SupportsFeature(FeatureSupported feature) => Target.HasSupport((SPItemVersionCache.FeatureSupported)feature);
 
-        public Task<bool> Ro0rW(Stream stream) => Target.CopyToAsync(stream);
+        public Task<bool> CopyContentToAsync(Stream stream) => Target.CopyToAsync(stream);
     }
 }
 
@@ -82,34 +82,34 @@ namespace ExportApi
         // The names the file tasks (FileExporter, ExportWorker, AttachmentDownloader) read the item by: its title,
         // name, size, unique id, version label and id, versions, attachments, author and editor, and whether it
         // has attachments.
-        public string BYp5WZ() => Target.Title;
+        public string ReadTitle() => Target.Title;
 
         /// <summary>The signed-in context the item is read through.</summary>
         public ExportHooks GetHooks() => new ExportHooks(Target.Context);
 
-        public Task<string> RpBinZ() => Target.Name;
+        public Task<string> GetItemName() => Target.Name;
 
-        public Task<long> __naca6d4e37debfe7d592652fd() => Target.Size;
+        public Task<long> GetObjectSize() => Target.Size;
 
-        public Task<Guid> __nc5bca4f5df17723aecacc474() => Target.UniqueId;
+        public Task<Guid> GetUniqueIdAsync() => Target.UniqueId;
 
-        public string __n75d6f53eed260574c386292f() => Target.ID;
+        public string GetObjectId() => Target.ID;
 
-        public string tiEAWZ() => Target.UIVersionString;
+        public string GetUIVersionString() => Target.UIVersionString;
 
         public Task<IList<ExportVersion>> SLiTX() => GetVersionsAsync();
 
-        public Task<IList<ExportAttachment>> __nfc0d25438ea2676ecba47270() => GetAttachmentsAsync();
+        public Task<IList<ExportAttachment>> GetAttachmentList() => GetAttachmentsAsync();
 
         public bool HasAttachments() => Target.HasAttachments;
 
-        public async Task<ItemDetails> nQbPw()
+        public async Task<ItemDetails> GetAuthorDetailsAsync()
         {
             SPPrincipalCache author = await Target.Author;
             return author == null ? null : new ItemDetails(author);
         }
 
-        public async Task<ItemDetails> __n854c2fbd479c8e17f780c9db()
+        public async Task<ItemDetails> GetEditorDetailsAsync()
         {
             SPPrincipalCache editor = await Target.Editor;
             return editor == null ? null : new ItemDetails(editor);
@@ -143,9 +143,9 @@ namespace ExportApi
         /// <summary>The version id the export database records for the file (as the other file tasks write it).</summary>
         public string GetAuthor() => ParseVersion(Target.UIVersionString).ToString();
 
-        public Task<ItemDetails> GetFileDetailsAsync() => nQbPw();
+        public Task<ItemDetails> GetFileDetailsAsync() => GetAuthorDetailsAsync();
 
-        public Task<ItemDetails> GetExtensionDetailsAsync() => __n854c2fbd479c8e17f780c9db();
+        public Task<ItemDetails> GetExtensionDetailsAsync() => GetEditorDetailsAsync();
 
         public string GetServerRelativeUrl() => Target.ItemUrl;
 
@@ -168,7 +168,7 @@ namespace ExportApi
         public Task<ExportFile> GetExportItemAsync() => Task.FromResult(this);
 
         /// <summary>A version label as a version id (ParseVersion).</summary>
-        public static double __nefbfe295abb4f21f3c1d6fc4(string label) => ParseVersion(label);
+        public static double ParseVersionLabel(string label) => ParseVersion(label);
     }
 
     public partial class ExportItem
@@ -177,7 +177,7 @@ namespace ExportApi
 
         public string GetServerRelativeUrl() => GetUrl();
 
-        public string __n3a21fcf66279c01ec0056d00() => GetUrl();
+        public string GetServerRelativePath() => GetUrl();
     }
 
     public partial class ExportHooks
@@ -187,12 +187,12 @@ namespace ExportApi
 
         public static void CheckState() => SPClaimsContext.WaitIfThrottled();
 
-        public SPVersionFamily __nb51a80b70327edd44be69cbd() => GetVersionFamily();
+        public SPVersionFamily GetObjectVersion() => GetVersionFamily();
 
         /// <summary>A GET of the address with the signed-in context (the response is the caller's).</summary>
         public Task<System.Net.Http.HttpResponseMessage> GetAsync(string url, System.Net.Http.HttpCompletionOption completionOption, System.Threading.CancellationToken token) => Context.GetAsyncWithRetry(url, completionOption, token);
 
-        public Task<System.Net.Http.HttpResponseMessage> mJyn2(string url, System.Net.Http.HttpCompletionOption completionOption, System.Threading.CancellationToken token) => GetAsync(url, completionOption, token);
+        public Task<System.Net.Http.HttpResponseMessage> SendGetAsync(string url, System.Net.Http.HttpCompletionOption completionOption, System.Threading.CancellationToken token) => GetAsync(url, completionOption, token);
 
         /// <summary>
         /// Downloads a file of the web (its address relative to the web) into the stream; false when the server
@@ -211,7 +211,7 @@ namespace ExportApi
             }
         }
 
-        public bool __n9afca96bf8fef3caf44db30a(string webUrl, string fileUrl, bool binary, string version, Stream stream) => DownloadFile(webUrl, fileUrl, binary, version, stream);
+        public bool DownloadWebFile(string webUrl, string fileUrl, bool binary, string version, Stream stream) => DownloadFile(webUrl, fileUrl, binary, version, stream);
     }
 
     public partial class ExportContext
@@ -228,7 +228,7 @@ namespace ExportApi
         public Guid ActionId => List.ID;
 
         // The names the file tasks read the list by: its server-relative address and base type.
-        public Task<string> __n3a21fcf66279c01ec0056d00() => Task.FromResult(List.ServerRelativeUrl);
+        public Task<string> GetServerRelativePath() => Task.FromResult(List.ServerRelativeUrl);
 
         public SPBaseType __n44743630dc4ac83e8f128480() => List.BaseType;
 
@@ -254,23 +254,23 @@ namespace ExportApi
         internal ExportOptions OwnerList;
 
         /// <summary>The column's list, as the metadata resolvers read it.</summary>
-        public ExportOptions __ne076367b87d8001260849ec1() => OwnerList;
+        public ExportOptions GetOwnerList() => OwnerList;
 
         public ExportHooks GetHooks() => OwnerList?.GetHooks();
 
         /// <summary>Whether a number column shows as a percentage; 011's column model keeps no such flag.</summary>
-        public bool hXm86() => false;
+        public bool IsPercentage() => false;
     }
 
     public partial class ExportOptions
     {
         /// <summary>The locale id (LCID) of the list's web.</summary>
-        public Task<int> __n1485d117d4eabeb90db4d9f5() => GetWeb().GetLocaleIdAsync();
+        public Task<int> GetWebLocaleIdAsync() => GetWeb().GetLocaleIdAsync();
     }
 
     public partial class ExportContext
     {
-        public Task<int> __ncae9a6ca594206e1d7cf8452() => GetLocaleIdAsync();
+        public Task<int> GetLcidAsync() => GetLocaleIdAsync();
     }
 }
 
@@ -288,9 +288,9 @@ namespace ExportApi
             this.name = name;
         }
 
-        public string __n75d6f53eed260574c386292f() => id;
+        public string GetObjectId() => id;
 
-        public string RpBinZ() => name;
+        public string GetItemName() => name;
 
         public string GetId() => id;
 
@@ -301,10 +301,10 @@ namespace ExportApi
 
     public partial class ExportOptions
     {
-        public string BYp5WZ() => List.Title;
+        public string ReadTitle() => List.Title;
 
         /// <summary>The list's content types, read.</summary>
-        public async Task<IList<ContentItem>> __nbdad10256f4eaa36bf307de3()
+        public async Task<IList<ContentItem>> GetContentTypes()
         {
             using (Microsoft.SharePoint.Client.ClientContext context = List.ParentWeb.Context.CreateClientContext(List.ParentWeb.Url))
             {
@@ -319,7 +319,7 @@ namespace ExportApi
     public partial class ExportContext
     {
         /// <summary>The web's time zone as a system zone; 011 maps no SharePoint zone ids, so callers match by name.</summary>
-        public Task<TimeZoneInfo> b3xyB() => Task.FromResult<TimeZoneInfo>(null);
+        public Task<TimeZoneInfo> GetTimeZoneAsync() => Task.FromResult<TimeZoneInfo>(null);
 
         /// <summary>The name of the web's time zone (its regional settings).</summary>
         public async Task<string> GetTimeZoneName()
@@ -334,13 +334,13 @@ namespace ExportApi
         public ExportContext GetWeb() => GetList().GetWeb();
 
         /// <summary>Whether the item breaks permission inheritance.</summary>
-        public Task<bool> __n4fa81ef9ed39e17295426489() => Target.IsUnique;
+        public Task<bool> HasUniquePermissionsAsync() => Target.IsUnique;
 
         /// <summary>The item's sharing links (by kind), read through the client object model.</summary>
         public Dictionary<string, string> GetSharingLinks() => Target.GetSharingLinks();
 
         /// <summary>The values of the given columns of the item.</summary>
-        public async Task<Dictionary<ExportContext2, FieldCellValue>> __nb96cb649dcce06cb98d193f3(List<ExportContext2> columns)
+        public async Task<Dictionary<ExportContext2, FieldCellValue>> ReadFieldValuesAsync(List<ExportContext2> columns)
         {
             Dictionary<ExportContext2, FieldCellValue> values = await GetFieldValuesAsync();
             if (columns == null || columns.Count == 0)
@@ -382,18 +382,18 @@ namespace ExportApi
             }
         }
 
-        public bool __n7b5f7f6f439c2f30bd56cdbf() => Settings.EnableVersioning;
+        public bool IsVersioningEnabled() => Settings.EnableVersioning;
 
         public bool __ne8c9393ff2519c6b3e0ef511() => Settings.EnableMinorVersions;
 
-        public bool rlHaW() => Settings.EnableModeration;
+        public bool IsModerated() => Settings.EnableModeration;
 
-        public bool __n33654eb28ecc9a8592229a7c() => Settings.ForceCheckout;
+        public bool RequiresCheckout() => Settings.ForceCheckout;
 
-        public bool gZyGOZ() => Settings.Hidden;
+        public bool IsListHidden() => Settings.Hidden;
 
         /// <summary>The list's columns (GetFieldsAsync).</summary>
-        public Task<IList<ExportContext2>> __nec6e1c77fb34b500939e1aa0() => GetFieldsAsync();
+        public Task<IList<ExportContext2>> GetListFields() => GetFieldsAsync();
     }
 }
 
@@ -439,7 +439,7 @@ namespace ExportApi
 {
     public partial class ExportOptions
     {
-        public Task<IList<ContentItem>> GetContentTypesAsync() => __nbdad10256f4eaa36bf307de3();
+        public Task<IList<ContentItem>> GetContentTypesAsync() => GetContentTypes();
     }
 
     public partial class ExportContext
@@ -463,9 +463,9 @@ namespace ExportApi
     {
         public ExportContext GetSite() => GetWeb();
 
-        public Task<ItemDetails> GetAuthorAsync() => nQbPw();
+        public Task<ItemDetails> GetAuthorAsync() => GetAuthorDetailsAsync();
 
-        public Task<ItemDetails> GetEditorAsync() => __n854c2fbd479c8e17f780c9db();
+        public Task<ItemDetails> GetEditorAsync() => GetEditorDetailsAsync();
 
         /// <summary>The id of the item's author (its owner, as the rules match it among the site's users).</summary>
         public string GetOwnerId() => Target.AuthorId;
@@ -568,7 +568,7 @@ namespace ExportApi
     public partial class ExportFile
     {
         /// <summary>The item's Related Items value (the items it points at, by web, list and id).</summary>
-        public string mZ7ug() => Target.RelatedItems;
+        public string GetRelatedItems() => Target.RelatedItems;
     }
 
     public partial class ExportOptions
@@ -585,7 +585,7 @@ namespace ExportApi
         public string GetServerUrl() => Web.Url;
 
         /// <summary>The web's lists.</summary>
-        public Task<IList<ExportOptions>> GetTermsAsync() => __nd4324ff953f15c297ee8d603();
+        public Task<IList<ExportOptions>> GetTermsAsync() => GetWebListsAsync();
 
         /// <summary>The web's sub-webs.</summary>
         public Task<IList<ExportContext>> GetChildrenAsync() => GetSubwebsAsync();

@@ -69,7 +69,7 @@ namespace ExportApi
         /// batch.</summary>
         public static void BeforeExecution() => SPClaimsContext.WaitIfThrottled();
 
-        public static void Wziv9Z() => BeforeExecution();
+        public static void AwaitThrottling() => BeforeExecution();
 
         /// <summary>A finished task, for the steps that have nothing to wait for.</summary>
         public static Task CompletedTask => Task.CompletedTask;
@@ -129,13 +129,13 @@ namespace ExportApi
 
         public Task<string> WebServerRelativeURL => Task.FromResult(Web.ServerRelativeUrl);
 
-        public string __n35486bd99d56c30be7b46863() => Web.Url;
+        public string GetObjectUrl() => Web.Url;
 
-        public Guid __n75d6f53eed260574c386292f() => Web.ID;
+        public Guid GetObjectId() => Web.ID;
 
-        public string BYp5WZ() => Web.Title;
+        public string ReadTitle() => Web.Title;
 
-        public string __n3a21fcf66279c01ec0056d00() => Web.ServerRelativeUrl;
+        public string GetServerRelativePath() => Web.ServerRelativeUrl;
 
         public ExportHooks GetHooks() => new ExportHooks(Web.Context);
 
@@ -204,9 +204,9 @@ namespace ExportApi
         public string GetName() => List.Title;
 
         // The names the site exporter logs a list by: its id and title.
-        public Guid __n75d6f53eed260574c386292f() => List.ID;
+        public Guid GetObjectId() => List.ID;
 
-        public string __nb04be62f1fc5d5795a5df543() => List.Title;
+        public string GetListTitle() => List.Title;
 
         public int GetItemCount() => List.ItemCount;
 
@@ -253,19 +253,19 @@ namespace ExportApi
         // The names the metadata writers, resolvers and rules of the other versions read a column by (the same
         // names as on the 013 remote model's columns): type name, type kind, hidden, from the base type,
         // choices, currency locale.
-        public string __n78998f793778bde12540f073() => Field.FieldType;
+        public string GetFieldTypeName() => Field.FieldType;
 
-        public FieldType vSjSN() => (FieldType)Field.FieldTypeKind;
+        public FieldType GetTypeKind() => (FieldType)Field.FieldTypeKind;
 
-        public bool __nfe2e98b9a7ccf398a5cfc5b0() => Field.Hidden;
+        public bool IsFieldHidden() => Field.Hidden;
 
-        public bool __n0d854899206c6f0fc274e1f1() => Field.Hidden;
+        public bool IsColumnHidden() => Field.Hidden;
 
-        public bool __n9b0c9453e3f0e04cee73e708() => Field.FromBaseType;
+        public bool IsFromBaseType() => Field.FromBaseType;
 
-        public List<string> __nc7f9c0771b0438e0da885fae() => Field.Choices;
+        public List<string> GetChoices() => Field.Choices;
 
-        public int __n58320fcc81fdd357b1469791() => Field.CurrencyLocaleId;
+        public int GetCurrencyLocaleId() => Field.CurrencyLocaleId;
 
         public bool IsHidden() => Field.Hidden;
 

@@ -1,7 +1,7 @@
 // The metadata file writer base MetadataFileWriters.ExportSession (missing from the first commit), written from its callers in
 // 014. The CSV, XML and spreadsheet writers each override the create, append, header and close steps under the
 // names of their own version (CreateFile/BeginDocument/BeginWorkbook, ...); the callers call the steps under the
-// names of theirs (Create/xSuCzZ, OpenForAppend/__nd565..., Initialize/__n3490..., WriteColumnHeaders/__n90dd...,
+// names of theirs (Create/CreateDocument, OpenForAppend/__nd565..., Initialize/__n3490..., WriteColumnHeaders/__n90dd...,
 // CloseWriter/__n2372...). Each step here runs every writer-side name, of which a writer overrides one.
 // ItemExporter6 calls the same class FileMetadataWriter (its workbook MetadataStream = SpreadsheetWriter2).
 using System.Collections.Generic;
@@ -14,29 +14,29 @@ namespace MetadataFileWriters
     internal abstract class ExportSession
     {
         /// <summary>The list's name: the XML root element.</summary>
-        internal readonly string lm;
+        internal readonly string RootName;
 
         /// <summary>The file being written.</summary>
-        internal readonly string lo;
+        internal readonly string OutputPath;
 
         /// <summary>The file extension of this format.</summary>
-        internal readonly string cpy;
+        internal readonly string FileExtension;
 
         protected readonly ExportApi.ExportOptions List;
 
         protected ExportSession(string name, string path, string extension, ExportApi.ExportOptions list)
         {
-            lm = name;
-            lo = path;
-            cpy = extension;
+            RootName = name;
+            OutputPath = path;
+            FileExtension = extension;
             List = list;
         }
 
-        internal string cpx => lo;
+        internal string WriterPath => OutputPath;
 
-        internal string FilePath => lo;
+        internal string FilePath => OutputPath;
 
-        internal string Extension => cpy;
+        internal string Extension => FileExtension;
 
         /// <summary>The list's columns, for the writers that type their cells.</summary>
         protected IList<ExportApi.ExportContext2> ColumnTypes => List?.GetFields();
@@ -55,7 +55,7 @@ namespace MetadataFileWriters
             }
         }
 
-        internal static ExportSession lq(string path, MetadataOptions.MetadataFileType format, SpreadsheetWriter2 workbook, string name, ExportApi.ExportOptions list) => Open(path, format, workbook, name, list);
+        internal static ExportSession OpenWriter(string path, MetadataOptions.MetadataFileType format, SpreadsheetWriter2 workbook, string name, ExportApi.ExportOptions list) => Open(path, format, workbook, name, list);
 
         internal void Create()
         {
@@ -64,16 +64,16 @@ namespace MetadataFileWriters
             BeginWorkbook();
         }
 
-        internal void xSuCzZ() => Create();
+        internal void CreateDocument() => Create();
 
         /// <summary>Reopens the copied file to add rows; the spreadsheet writer does it in EndWorkbook.</summary>
         internal virtual void OpenForAppend() => EndWorkbook();
 
-        internal void __nd56588bb5b20796472cad59c() => OpenForAppend();
+        internal void ReopenForAppend() => OpenForAppend();
 
         internal void Initialize() => BeginSheet();
 
-        internal void __n3490c1a347ba8d77934dddb4() => Initialize();
+        internal void StartSheet() => Initialize();
 
         internal void WriteColumnHeaders(List<string> columns)
         {
@@ -81,7 +81,7 @@ namespace MetadataFileWriters
             SetColumnNames(columns);
         }
 
-        internal void __n90dd891502a5d92ad12ab0c9(List<string> columns) => WriteColumnHeaders(columns);
+        internal void WriteHeaderRow(List<string> columns) => WriteColumnHeaders(columns);
 
         internal abstract void WriteRows(Dictionary<string, Dictionary<string, string>> rows, List<string> columns);
 
@@ -98,7 +98,7 @@ namespace MetadataFileWriters
             EndDocument();
         }
 
-        internal void __n2372af2a9ce85e1406a08986() => CloseWriter();
+        internal void FinishWriting() => CloseWriter();
 
         /// <summary>The writers write through at once; nothing is held back.</summary>
         internal Task FlushAsync() => Task.CompletedTask;

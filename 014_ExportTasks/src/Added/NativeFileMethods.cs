@@ -12,17 +12,17 @@ namespace d
     {
         /// <summary>MAX_PATH: from this length a file path takes the long-path form.</summary>
         internal const int MinLengthToUseLongPath = 260;
-        internal const int lb = MinLengthToUseLongPath;
+        internal const int LongPathLength = MinLengthToUseLongPath;
 
         /// <summary>MAX_PATH less room for an 8.3 file name: the longest ordinary directory path.</summary>
         internal const int SafeLengthForMaxFileNameLength = 248;
-        internal const int la = SafeLengthForMaxFileNameLength;
+        internal const int MaxDirectoryLength = SafeLengthForMaxFileNameLength;
 
         internal const uint InvalidFileAttributes = 0xFFFFFFFF;
-        internal const uint kz = InvalidFileAttributes;
+        internal const uint NoFileAttributes = InvalidFileAttributes;
 
         internal static readonly char[] PathSeparators = { '\\' };
-        internal static readonly char[] le = PathSeparators;
+        internal static readonly char[] SeparatorChars = PathSeparators;
 
         [Flags]
         internal enum FileAccess : uint
@@ -58,7 +58,7 @@ namespace d
             BackupSemantics = 0x02000000
         }
 
-        /// <summary>WIN32_FIND_DATA; akb and akc are the high and low halves of the file size.</summary>
+        /// <summary>WIN32_FIND_DATA; nFileSizeHigh and nFileSizeLow are the high and low halves of the file size.</summary>
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Unicode)]
         internal struct WIN32_FIND_DATA
         {
@@ -66,8 +66,8 @@ namespace d
             public System.Runtime.InteropServices.ComTypes.FILETIME ftCreationTime;
             public System.Runtime.InteropServices.ComTypes.FILETIME ftLastAccessTime;
             public System.Runtime.InteropServices.ComTypes.FILETIME ftLastWriteTime;
-            public uint akb;
-            public uint akc;
+            public uint nFileSizeHigh;
+            public uint nFileSizeLow;
             public uint dwReserved0;
             public uint dwReserved1;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
@@ -100,7 +100,7 @@ namespace d
         internal static extern uint GetShortPathNameW(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
 
         [DllImport("kernel32.dll", EntryPoint = "GetShortPathNameW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern uint lh(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
+        internal static extern uint GetShortPathName(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
 
         [DllImport("kernel32.dll", SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
@@ -112,25 +112,25 @@ namespace d
 
         /// <summary>SetFilePointer.</summary>
         [DllImport("kernel32.dll", EntryPoint = "SetFilePointer", SetLastError = true)]
-        internal static extern uint ll(SafeFileHandle hFile, int lDistanceToMove, IntPtr lpDistanceToMoveHigh, uint dwMoveMethod);
+        internal static extern uint SetFilePointer(SafeFileHandle hFile, int lDistanceToMove, IntPtr lpDistanceToMoveHigh, uint dwMoveMethod);
 
         /// <summary>FindFirstFileW: the file's find data (its size among them).</summary>
         [DllImport("kernel32.dll", EntryPoint = "FindFirstFileW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern SafeFileHandle EENMA(string lpFileName, out WIN32_FIND_DATA lpFindFileData);
+        internal static extern SafeFileHandle FindFirstFile(string lpFileName, out WIN32_FIND_DATA lpFindFileData);
 
         /// <summary>CopyFileW.</summary>
         [DllImport("kernel32.dll", EntryPoint = "CopyFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool lf(string lpExistingFileName, string lpNewFileName, [MarshalAs(UnmanagedType.Bool)] bool bFailIfExists);
+        internal static extern bool CopyFileW(string lpExistingFileName, string lpNewFileName, [MarshalAs(UnmanagedType.Bool)] bool bFailIfExists);
 
         /// <summary>MoveFileW.</summary>
         [DllImport("kernel32.dll", EntryPoint = "MoveFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool lg(string lpExistingFileName, string lpNewFileName);
+        internal static extern bool MoveFileW(string lpExistingFileName, string lpNewFileName);
 
         /// <summary>DeleteFileW.</summary>
         [DllImport("kernel32.dll", EntryPoint = "DeleteFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool lj(string lpFileName);
+        internal static extern bool DeleteFileW(string lpFileName);
     }
 }

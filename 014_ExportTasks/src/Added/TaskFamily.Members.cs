@@ -2,7 +2,7 @@
 // ExportWorker, ItemExporter, AttachmentDownloader; missing from the first commit) and of what they read. The family
 // names the engine, the item and its statistics under the names of its versions; each name here hands on to the one
 // the engine and its model hold. Counters that are raised with Interlocked are renamed in the callers to the fields of
-// TransferStatistics (the fullest counters class): the engine keeps one for what was done (crz, Statistics) and one
+// TransferStatistics (the fullest counters class): the engine keeps one for what was done (TransferTally, Statistics) and one
 // for what is expected (ExpectedStatistics, Progress); per list they go to the list's record (ExportContext2: ItemTotal seen,
 // RowCount exported, FolderCount folders, SkippedCount skipped, and the sizes).
 using System.Collections.Concurrent;
@@ -29,11 +29,11 @@ namespace ExportTasks
 
     internal sealed partial class FileExporter
     {
-        private ExportApi.ExportFile tf => ExportItem;
+        private ExportApi.ExportFile ExportedFile => ExportItem;
 
-        private SharePointListExporter ti => ExportSession;
+        private SharePointListExporter ListEngine => ExportSession;
 
-        private SharePointListExporter.FileType y0wycZ { get => ExportFileType; set => ExportFileType = value; }
+        private SharePointListExporter.FileType ContentFileType { get => ExportFileType; set => ExportFileType = value; }
     }
 
     internal sealed partial class ItemExporter3
@@ -75,21 +75,21 @@ namespace ExportTasks
     /// <summary>The file name rules under the names the file tasks call them by.</summary>
     internal partial class FileNameBuilder
     {
-        internal string abg(string fileName, string fileUrl, string createdBy, string modifiedBy, string versionLabel) => BuildAlternateFileName(fileName, fileUrl, createdBy, modifiedBy, versionLabel);
+        internal string MaskFileName(string fileName, string fileUrl, string createdBy, string modifiedBy, string versionLabel) => BuildAlternateFileName(fileName, fileUrl, createdBy, modifiedBy, versionLabel);
 
         internal string GetMaskedFileName(string fileName, string fileUrl, string createdBy, string modifiedBy, string versionLabel) => BuildAlternateFileName(fileName, fileUrl, createdBy, modifiedBy, versionLabel);
 
-        internal string mNqkH(string filePath, string folderPath, string fileTitle) => GetUniqueFilePath(filePath, folderPath, fileTitle);
+        internal string BuildUniqueFilePath(string filePath, string folderPath, string fileTitle) => GetUniqueFilePath(filePath, folderPath, fileTitle);
 
         internal string GetMaskedFilePath(string filePath, string folderPath, string fileTitle) => GetUniqueFilePath(filePath, folderPath, fileTitle);
 
         internal string GetMaskedEntryName(System.Collections.Generic.List<string> existingNames, string fileUrl, string createdBy, string modifiedBy, string versionLabel, string fileName) => BuildUniqueAlternateName(existingNames, fileUrl, createdBy, modifiedBy, versionLabel, fileName);
 
-        internal bool DBoPj(string filePath) => ReleaseReservedPath(filePath);
+        internal bool ReleasePath(string filePath) => ReleaseReservedPath(filePath);
 
         internal bool MatchesFileMask(string filePath) => ReleaseReservedPath(filePath);
 
-        internal string abh(string fileName) => BuildMetadataFileName(fileName);
+        internal string MetadataFileNameOf(string fileName) => BuildMetadataFileName(fileName);
 
         internal string GetVersionFolder(string versionLabel) => GetVersionFolderName(versionLabel);
 
@@ -101,10 +101,10 @@ namespace ExportTasks
     internal partial class ExportWorker
     {
         /// <summary>The version being exported.</summary>
-        private readonly ExportApi.ExportVersion zp;
+        private readonly ExportApi.ExportVersion currentVersion;
 
         /// <summary>The file it belongs to.</summary>
-        private readonly ExportApi.ExportFile zo;
+        private readonly ExportApi.ExportFile versionFile;
     }
 
     internal partial class ItemExporter
@@ -148,24 +148,24 @@ namespace ExportTasks
     internal partial class AttachmentDownloader
     {
         /// <summary>The attachment.</summary>
-        private readonly ExportApi.ExportAttachment qx;
+        private readonly ExportApi.ExportAttachment _Attachment;
 
         /// <summary>The item it is attached to.</summary>
-        private readonly ExportApi.ExportFile qy;
+        private readonly ExportApi.ExportFile _ParentItem;
 
         /// <summary>The signed-in context it is downloaded through.</summary>
-        private readonly ExportApi.ExportHooks qz;
+        private readonly ExportApi.ExportHooks _Hooks;
     }
 
     internal partial class ItemExporter6
     {
-        internal App.Sharepoint.Export.ExportTarget nDxSL => CurrentItem;
+        internal App.Sharepoint.Export.ExportTarget TargetItem => CurrentItem;
 
-        internal ExportContext2 OF86hZ => ItemDataRecord;
+        internal ExportContext2 RecordField => ItemDataRecord;
 
-        internal MetadataRuleExporter2 nmo3w => RuleExporterProperty;
+        internal MetadataRuleExporter2 RuleExporter => RuleExporterProperty;
 
-        internal System.Threading.Tasks.Task<ZipArchiveWriter> wf(string path) => GetOrLoadSite(path);
+        internal System.Threading.Tasks.Task<ZipArchiveWriter> GetZipWriterAsync(string path) => GetOrLoadSite(path);
     }
 
     internal abstract partial class ItemExporter2
@@ -193,7 +193,7 @@ namespace ExportTasks
         internal static string DatabasePath => string.Format(App.Resources.StringTable.DatabasePathFormat(), string.Concat(AppFolders.GetDataFolder(), App.Resources.StringTable.PathSeparatorText(), ((Pelvera.SPListX.TaskBase)TaskSettings).GetTaskName()), App.Resources.StringTable.DatabaseKey());
 
         /// <summary>What the tasks did.</summary>
-        internal TransferStatistics crz => transferStatistics;
+        internal TransferStatistics TransferTally => transferStatistics;
 
         internal TransferStatistics Statistics => transferStatistics;
 
@@ -203,7 +203,7 @@ namespace ExportTasks
         internal TransferStatistics Progress => expectedStatistics;
 
         /// <summary>The final paths of the metadata files, by the key of their writer.</summary>
-        internal ConcurrentDictionary<string, string> crr => sourceSiteUrlToProxySiteUrl;
+        internal ConcurrentDictionary<string, string> FinalMetadataFolders => sourceSiteUrlToProxySiteUrl;
 
         /// <summary>The task-wide item database under the names the rules read it by.</summary>
         internal SqliteWriter DBService => itemDatabase;
@@ -230,7 +230,7 @@ namespace App.Sharepoint.Export
 
         internal string Action { get => Path; set => Path = value; }
 
-        internal string ahe { get => Path; set => Path = value; }
+        internal string ActionText { get => Path; set => Path = value; }
 
         internal string Detail { get => Title; set => Title = value; }
 
@@ -249,21 +249,21 @@ namespace App.Sharepoint.Export
         /// and nothing calls that.</summary>
         internal string LocalPath = string.Empty;
 
-        internal Pelvera.SPListX.Exporting.Model.FolderOptions agr => FolderSettings;
+        internal Pelvera.SPListX.Exporting.Model.FolderOptions FolderExportOptions => FolderSettings;
 
         internal Pelvera.SPListX.Exporting.Model.FolderOptions Options => FolderSettings;
 
-        internal ExportTasks.SharePointListExporter.ItemType HwngGZ => ItemKind;
+        internal ExportTasks.SharePointListExporter.ItemType TargetKind => ItemKind;
 
         internal ExportTasks.SharePointListExporter.ItemType Type => ItemKind;
 
-        internal int XewKZ => Index;
+        internal int TargetIndex => Index;
 
         internal int ListId => Index;
 
         internal ExportApi.ExportItem Folder => FolderItem;
 
-        internal ExportApi.ExportItem SWwCbZ => FolderItem;
+        internal ExportApi.ExportItem StartFolder => FolderItem;
 
         internal string AbsoluteUrl => SiteUrl;
 
@@ -275,7 +275,7 @@ namespace App.Sharepoint.Export
         /// <summary>The column whose value names the folder an item goes to; no source row sets it.</summary>
         internal string DynamicFolder = string.Empty;
 
-        internal string ags => DynamicFolder;
+        internal string DynamicFolderColumn => DynamicFolder;
 
         /// <summary>The server-relative address of the folder the target starts from.</summary>
         internal string ServerRelativeUrl => FolderItem?.GetUrl() ?? string.Empty;
@@ -287,14 +287,14 @@ namespace App.Resources
     public abstract partial class MetadataResolver
     {
         /// <summary>The signed-in context of the column's list.</summary>
-        internal readonly ExportApi.ExportHooks ajg;
+        internal readonly ExportApi.ExportHooks ListHooks;
 
-        protected ExportApi.ExportHooks Context => ajg;
+        protected ExportApi.ExportHooks Context => ListHooks;
     }
 
     public partial class PageTitleMetadata
     {
-        internal static string SiswNZ(string name, string value, string pattern, System.Collections.Concurrent.ConcurrentDictionary<int, ExportApi.ItemDetails> users) => GetSingleUserMetadata(name, value, pattern, users);
+        internal static string FormatSingleUser(string name, string value, string pattern, System.Collections.Concurrent.ConcurrentDictionary<int, ExportApi.ItemDetails> users) => GetSingleUserMetadata(name, value, pattern, users);
     }
 }
 

@@ -31,19 +31,19 @@ namespace ExcelExport
             {
                 // An existing file is deleted so a new export never mixes with rows from an
                 // earlier run.
-                if (File.Exists(lo))
+                if (File.Exists(OutputPath))
                 {
-                    File.Delete(lo);
+                    File.Delete(OutputPath);
                 }
                 // FileShare.Read lets other readers open the file while it is being written.
                 // Because the old file was just deleted, OpenOrCreate always starts from an empty
                 // file.
-                this.fileStream = new FileStream(lo, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read);
+                this.fileStream = new FileStream(OutputPath, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read);
                 this.writer = new StreamWriter(this.fileStream);
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt4228Len28(), new string[] { exception.Message.ToString() });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt4228Len28(), new string[] { exception.Message.ToString() });
             }
         }
 
@@ -55,13 +55,13 @@ namespace ExcelExport
                 // opens the file in append mode.
                 if ((this.writer == null) || (this.fileStream == null))
                 {
-                    this.fileStream = new FileStream(lo, FileMode.Append, FileAccess.Write);
+                    this.fileStream = new FileStream(OutputPath, FileMode.Append, FileAccess.Write);
                     this.writer = new StreamWriter(this.fileStream);
                 }
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt30602Len36(), new string[] { exception.Message.ToString() });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt30602Len36(), new string[] { exception.Message.ToString() });
             }
         }
 
@@ -73,7 +73,7 @@ namespace ExcelExport
                 {
                     // FileMode.Open has no Append flag, so the stream starts at position 0. If the
                     // file already has content, this header overwrites it.
-                    this.fileStream = new FileStream(lo, FileMode.Open);
+                    this.fileStream = new FileStream(OutputPath, FileMode.Open);
                     this.writer = new StreamWriter(this.fileStream);
                 }
                 int num = headers.Count;
@@ -118,7 +118,7 @@ namespace ExcelExport
                     str2 = XmlConvert.DecodeName(text);
                     if (str2 != "")
                     {
-                        this.writer.Write(__n80dd726806ceb6238feabd1c.__nfeb47176d90926c05dadeb5c(str2.Trim()) + StringTable.Θ());
+                        this.writer.Write(TextConverter.EscapeCsvCell(str2.Trim()) + StringTable.Θ());
                     }
                 }
                 writer.WriteLine();
@@ -126,7 +126,7 @@ namespace ExcelExport
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt1164Len52(), new string[] { exception.Message.ToString() });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt1164Len52(), new string[] { exception.Message.ToString() });
             }
         }
 
@@ -136,7 +136,7 @@ namespace ExcelExport
             {
                 if ((this.fileStream == null) || (this.writer == null))
                 {
-                    this.fileStream = new FileStream(lo, FileMode.Open);
+                    this.fileStream = new FileStream(OutputPath, FileMode.Open);
                     this.writer = new StreamWriter(this.fileStream);
                 }
                 int count = headers.Count;
@@ -165,11 +165,11 @@ namespace ExcelExport
                                     {
                                         value = "";
                                     }
-                                    this.writer.Write(__n80dd726806ceb6238feabd1c.__nfeb47176d90926c05dadeb5c(value.Trim()) + StringTable.Θ());
+                                    this.writer.Write(TextConverter.EscapeCsvCell(value.Trim()) + StringTable.Θ());
                                 }
                                 catch (Exception exception)
                                 {
-                                    DiagnosticLogger.__n11f437edcd80159c3002a383()
+                                    DiagnosticLogger.GetActiveLogWriter()
                                         .WriteError(Guid.NewGuid(), StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { exception.Message.ToString() });
                                 }
                             }
@@ -182,14 +182,14 @@ namespace ExcelExport
                     }
                     catch (Exception exception2)
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.NewGuid(), StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), exception2.Message.ToString() });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.NewGuid(), StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), exception2.Message.ToString() });
                     }
                 }
                 this.writer.Flush();
             }
             catch (Exception exception3)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { exception3.Message.ToString() });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { exception3.Message.ToString() });
             }
         }
 

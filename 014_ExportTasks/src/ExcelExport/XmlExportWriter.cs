@@ -10,7 +10,7 @@ using Diagnostics2;
 namespace ExcelExport
 {
     /// <summary>
-    /// Writes rows as XML elements under a root element named from lm. A later run can reopen the
+    /// Writes rows as XML elements under a root element named from RootName. A later run can reopen the
     /// file and add rows in front of the root's closing tag.
     /// </summary>
     internal class XmlExportWriter : MetadataFileWriters.ExportSession
@@ -33,9 +33,9 @@ namespace ExcelExport
                 writer.WriteStartDocument();
                 // EncodeName escapes characters that are not legal in XML names, so a list name
                 // with spaces still gives a valid root element.
-                writer.WriteStartElement(XmlConvert.EncodeName(lm));
+                writer.WriteStartElement(XmlConvert.EncodeName(RootName));
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt4228Len28(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt4228Len28(), new string[] { ex.Message }); }
         }
 
         StreamWriter OpenWriter(bool append)
@@ -43,9 +43,9 @@ namespace ExcelExport
             StreamWriter streamWriter = null;
             try
             {
-                streamWriter = FileSystem.LongPathFile.OpenStreamWriter(lo, append, System.Text.Encoding.UTF8);
+                streamWriter = FileSystem.LongPathFile.OpenStreamWriter(OutputPath, append, System.Text.Encoding.UTF8);
             }
-            catch (Exception ex) { streamWriter = null; DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt8798Len36(), new string[] { ex.Message }); }
+            catch (Exception ex) { streamWriter = null; DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt8798Len36(), new string[] { ex.Message }); }
             return (streamWriter);
         }
 
@@ -56,15 +56,15 @@ namespace ExcelExport
                 // Appending depends on the file ending exactly in the closing-tag bytes built
                 // here, with no trailing newline. Otherwise the seek lands mid-tag and the XML
                 // comes out broken.
-                closingTag = System.Text.Encoding.UTF8.GetBytes(string.Format(StringTable.DecodeAt13790Len12(), XmlConvert.EncodeName(lm)));
-                var stream = System.IO.File.OpenWrite(lo);
+                closingTag = System.Text.Encoding.UTF8.GetBytes(string.Format(StringTable.DecodeAt13790Len12(), XmlConvert.EncodeName(RootName)));
+                var stream = System.IO.File.OpenWrite(OutputPath);
                 // This steps back over the closing tag so new rows overwrite it. EndDocument
                 // writes it back once the rows are done.
                 stream.Seek(-closingTag.Length, SeekOrigin.End);
                 writer = new XmlTextWriter(stream, System.Text.Encoding.UTF8);
                 writer.Formatting = Formatting.Indented;
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt22734Len64(), StringTable.DecodeAt30602Len36(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt22734Len64(), StringTable.DecodeAt30602Len36(), new string[] { ex.Message }); }
         }
 
         internal override void SetColumnNames(List<string> names)
@@ -132,16 +132,16 @@ namespace ExcelExport
                                     // written.
                                     writer.WriteElementString(XmlConvert.EncodeLocalName(header), value);
                                 }
-                                catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt30262Len34(), lm, ex.Message }); }
+                                catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt30262Len34(), RootName, ex.Message }); }
                             }
                         }
                     }
 
-                    catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), lm, ex.Message, ex.StackTrace }); }
+                    catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), RootName, ex.Message, ex.StackTrace }); }
                     writer.WriteEndElement();
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { ex.Message }); }
         }
 
         internal override void EndDocument()

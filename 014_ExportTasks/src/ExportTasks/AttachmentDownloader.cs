@@ -55,11 +55,11 @@ namespace ExportTasks
         /// <param name="localLibraryPath">The local destination folder.</param>
         internal AttachmentDownloader(ExportApi.ExportAttachment file, ExportApi.ExportFile libraryItem, ExportTaskBase subTask, string localLibraryPath)
         {
-            qx = file;
-            qy = libraryItem;
+            _Attachment = file;
+            _ParentItem = libraryItem;
             _DestinationFolder = localLibraryPath;
             _SubTask = subTask;
-            qz = libraryItem.GetHooks();
+            _Hooks = libraryItem.GetHooks();
         }
         #endregion
 
@@ -75,16 +75,16 @@ namespace ExportTasks
             {
                 // Server-relative path of the attachment, reused by the masking rename and the
                 // fallback download.
-                string serverRelativePath = qx.__n35486bd99d56c30be7b46863();
-                string fileName = qx.RpBinZ();
-                string libraryPath = qy.GetList().GetWeb().__n35486bd99d56c30be7b46863();
+                string serverRelativePath = _Attachment.GetObjectUrl();
+                string fileName = _Attachment.GetItemName();
+                string libraryPath = _ParentItem.GetList().GetWeb().GetObjectUrl();
                 string localFilePath = Path.Combine(_DestinationFolder, fileName);
                 bool isActionRequired = true;
 
                 // Builds the address the HTTP route requests from the library path and the
                 // server-relative path.
-                _FilePath = Converters.__n80dd726806ceb6238feabd1c.BuildKey(new Uri(libraryPath), serverRelativePath);
-                _FileSize = await qx.__naca6d4e37debfe7d592652fd();
+                _FilePath = Converters.TextConverter.BuildKey(new Uri(libraryPath), serverRelativePath);
+                _FileSize = await _Attachment.GetObjectSize();
 
                 _HyperActionRow.ByteCount = _FileSize;
                 _TotalFileSize = _HyperActionRow.ByteCount;
@@ -100,7 +100,7 @@ namespace ExportTasks
                 if (SharePointListExporter.TaskSettings.CompressionSettings.EnablePackaging && SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging)
                 {
                     localFilePath = Path.Combine(_DestinationFolder, _SubTask.SessionId.ToString(), fileName);
-                    _ZipFilePath = Path.Combine(_DestinationFolder, string.Concat(qy.__n75d6f53eed260574c386292f(), StringTable.ReadText271()));
+                    _ZipFilePath = Path.Combine(_DestinationFolder, string.Concat(_ParentItem.GetObjectId(), StringTable.ReadText271()));
                     // Reassigned after localFilePath is built, so WriteFileAsync and the later zip
                     // setup see the session subfolder.
                     _DestinationFolder = Path.Combine(_DestinationFolder, _SubTask.SessionId.ToString());
@@ -159,15 +159,15 @@ namespace ExportTasks
                 {
                     // Masking renames only when a same-named file already exists; site and list
                     // titles feed the new name and default to empty when unavailable.
-                    var currentUserInfo = await qy.nQbPw();
+                    var currentUserInfo = await _ParentItem.GetAuthorDetailsAsync();
 
                     string siteName = currentUserInfo?.Title ?? string.Empty;
-                    var currentUserProperties = await qy.__n854c2fbd479c8e17f780c9db();
+                    var currentUserProperties = await _ParentItem.GetEditorDetailsAsync();
 
                     string libraryTitle = currentUserProperties?.Title ?? string.Empty;
 
-                    string maskedFilePath = _SubTask.Context.abg(localFilePath, serverRelativePath, siteName, libraryTitle, qy.tiEAWZ());
-                    localFilePath = _SubTask.Context.mNqkH(localFilePath, _DestinationFolder, maskedFilePath);
+                    string maskedFilePath = _SubTask.Context.MaskFileName(localFilePath, serverRelativePath, siteName, libraryTitle, _ParentItem.GetUIVersionString());
+                    localFilePath = _SubTask.Context.BuildUniqueFilePath(localFilePath, _DestinationFolder, maskedFilePath);
 
                     currentUserInfo = null;
                 }
@@ -194,7 +194,7 @@ namespace ExportTasks
             }
             catch (Exception Exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText277(), new string[] { Exception.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText277(), new string[] { Exception.Message });
             }
         }
         #endregion
@@ -214,20 +214,20 @@ namespace ExportTasks
                 // Name is the text after the last slash; with no slash the whole path is used.
                 logEntry.ActionItemName = _FilePath.Substring(_FilePath.LastIndexOf('/') + 1);
                 logEntry.ActionDestination = _LocalFilePath;
-                logEntry.ActionFileVersion = qy.tiEAWZ();
+                logEntry.ActionFileVersion = _ParentItem.GetUIVersionString();
                 logEntry.ActionFileSize = _FileSize.ToString();
                 logEntry.ActionResult = _HyperActionRow.Revision;
                 logEntry.ActionRemarks = _HyperActionRow.Owner;
                 logEntry.ActionResolutionTip = _HyperActionRow.Title;
                 logEntry.ActionStatus = _HyperActionRow.Path;
                 logEntry.ActionItemType = _HyperActionRow.ItemCount;
-                logEntry.ActionID = qy.__n75d6f53eed260574c386292f();
+                logEntry.ActionID = _ParentItem.GetObjectId();
                 _SubTask.Session.LogItemRecord(logEntry);
             }
             catch (Exception ex)
             {
                 // The error log itself blocks on an async call through .Result.
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { qy.__n75d6f53eed260574c386292f(), qy.GetList().__n3a21fcf66279c01ec0056d00().Result, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { _ParentItem.GetObjectId(), _ParentItem.GetList().GetServerRelativePath().Result, ex.Message });
             }
         }
  
@@ -240,15 +240,15 @@ namespace ExportTasks
             {
                 // If the lookup fails, _ResolutionCache stays null and the next line throws into
                 // the catch below.
-                _SubTask.Session.t9ouSZ.TryGetValue(_SubTask.ExportSettings.nDxSL.XewKZ, out _ResolutionCache);
-                ReferrerResolver resolver = new ReferrerResolver(_ResolutionCache.UrlNameMap, qy);
+                _SubTask.Session.ResolutionCachesByPage.TryGetValue(_SubTask.ExportSettings.TargetItem.TargetIndex, out _ResolutionCache);
+                ReferrerResolver resolver = new ReferrerResolver(_ResolutionCache.UrlNameMap, _ParentItem);
                 string loginName = string.Empty;
                 _FileUpdateRow.ContentType = resolver.ResolveFromQuery(ref loginName);
                 _FileUpdateRow.Tag = loginName;
                 _FileUpdateRow.SiteTitle = _LocalFilePath;
                 _FileUpdateRow.OutputFolder = _FileSize.ToString();
-                _FileUpdateRow.SiteUrl = qy.tiEAWZ();
-                _FileUpdateRow.Status = qy.__n75d6f53eed260574c386292f();
+                _FileUpdateRow.SiteUrl = _ParentItem.GetUIVersionString();
+                _FileUpdateRow.Status = _ParentItem.GetObjectId();
                 _FileUpdateRow.ListUrl = _SubTask.ItemName;
                 _FileUpdateRow.ListDescription = _HyperActionRow.Path;
                 _FileUpdateRow.Level = 0;
@@ -269,11 +269,11 @@ namespace ExportTasks
                     _FileUpdateRow.ExportedBytes = _FileSize;
                 }
 
-                _SubTask.Session.ExtendedLog.ph(_FileUpdateRow);
+                _SubTask.Session.ExtendedLog.WriteEntry(_FileUpdateRow);
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt23390Len54(), new string[] { qy.__n75d6f53eed260574c386292f(), ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt23390Len54(), new string[] { _ParentItem.GetObjectId(), ex.Message });
             }
         }
 
@@ -292,7 +292,7 @@ namespace ExportTasks
                 {
                     // With masking on, an existing file the context check refuses is not written;
                     // the item is failed before any stream is opened.
-                    if (SharePointListExporter.TaskSettings.FileOptions.FileMaskingOption && !_SubTask.Context.DBoPj(_LocalFilePath))
+                    if (SharePointListExporter.TaskSettings.FileOptions.FileMaskingOption && !_SubTask.Context.ReleasePath(_LocalFilePath))
                     {
                         _HyperActionRow.Revision = -1;
                         _SubTask.ItemResult.Revision = -1;
@@ -316,9 +316,9 @@ namespace ExportTasks
                 {
                     // Attempt counters rise once per opened stream, whether or not the download
                     // then succeeds.
-                    Interlocked.Increment(ref _SubTask.Session.crz.AttemptTally);
+                    Interlocked.Increment(ref _SubTask.Session.TransferTally.AttemptTally);
                     Interlocked.Increment(ref _SubTask.ExportSettings.ItemDataRecord.RowCount);
-                    Interlocked.Add(ref _SubTask.Session.crz.TotalByteCount, _FileSize);
+                    Interlocked.Add(ref _SubTask.Session.TransferTally.TotalByteCount, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.ExportedSize, _TotalFileSize);
 
                     try
@@ -326,9 +326,9 @@ namespace ExportTasks
                         // The routes are tried in order: the file's own stream copy when
                         // supported, the legacy route when preferred or when the path matches an
                         // excluded suffix, otherwise HTTP GET streamed from the headers.
-                        if (qx.JITfJ(default(ExportApi.ExportAttachment.FeatureSupported)))
+                        if (_Attachment.SupportsFeature(default(ExportApi.ExportAttachment.FeatureSupported)))
                         {
-                            if (!await qx.Ro0rW(fileStream))
+                            if (!await _Attachment.CopyContentToAsync(fileStream))
                             {
                                 DownloadUsingFallback(fileStream);
                             }
@@ -341,7 +341,7 @@ namespace ExportTasks
                         {
                             // ResponseHeadersRead keeps the body unbuffered, so large attachments
                             // are copied straight to disk.
-                            using (HttpResponseMessage response = await qz.mJyn2(_FilePath, HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                            using (HttpResponseMessage response = await _Hooks.SendGetAsync(_FilePath, HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                             {
                                 if (response != null && response.IsSuccessStatusCode)
                                 {
@@ -359,7 +359,7 @@ namespace ExportTasks
                     catch (Exception ex)
                     {
                         MarkDownloadFailed();
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { _LocalFilePath, ex.Message });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { _LocalFilePath, ex.Message });
                     }
                 }
 
@@ -376,12 +376,12 @@ namespace ExportTasks
 
                 // The byte totals receive the on-disk size a second time only when this value is 2
                 // or lower.
-                if ((int)qz.__nb51a80b70327edd44be69cbd() <= 2)
+                if ((int)_Hooks.GetObjectVersion() <= 2)
                 {
                     Interlocked.Add(ref _SubTask.Session.ExpectedStatistics.TotalByteCount, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.ExportedSize, _FileSize);
-                    Interlocked.Add(ref _SubTask.Session.crz.TotalByteCount, _FileSize);
+                    Interlocked.Add(ref _SubTask.Session.TransferTally.TotalByteCount, _FileSize);
                 }
 
                 // The zip writer is created lazily by the first attachment that completes, and
@@ -390,7 +390,7 @@ namespace ExportTasks
                 {
                     #region assignDirectoryForAttachmentCompress
                     _SubTask.ZipPath = _DestinationFolder;
-                    _SubTask.ZipWriter = await _SubTask.ExportSettings.wf(_ZipFilePath);
+                    _SubTask.ZipWriter = await _SubTask.ExportSettings.GetZipWriterAsync(_ZipFilePath);
                     #endregion
                 }
 
@@ -405,7 +405,7 @@ namespace ExportTasks
                 _FileUpdateRow.Revision = -1;
                 _HyperActionRow.Path = StringTable.ReadText272();
                 _HyperActionRow.Owner = StringTable.ReadText273();
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { StringTable.DecodeAt988Len54(), _LocalFilePath, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { StringTable.DecodeAt988Len54(), _LocalFilePath, ex.Message });
             }
             catch (IOException ex)
             {
@@ -413,7 +413,7 @@ namespace ExportTasks
                 _FileUpdateRow.Revision = -1;
                 _HyperActionRow.Path = StringTable.ReadText272();
                 _HyperActionRow.Owner = StringTable.DecodeAt1896Len76();
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { _LocalFilePath, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { _LocalFilePath, ex.Message });
             }
             catch (Exception ex)
             {
@@ -421,7 +421,7 @@ namespace ExportTasks
                 _FileUpdateRow.Revision = -1;
                 _HyperActionRow.Path = StringTable.ReadText272();
                 _HyperActionRow.Owner = "";
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { _LocalFilePath, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { _LocalFilePath, ex.Message });
             }
         }
 
@@ -434,7 +434,7 @@ namespace ExportTasks
             // caller's logs.
             if (TryDownloadFile(fileStream))
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { StringTable.ReadText267(), qx.__n35486bd99d56c30be7b46863() });
+                DiagnosticLogger.GetActiveLogWriter().WriteLine(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { StringTable.ReadText267(), _Attachment.GetObjectUrl() });
             }
             else
             {
@@ -468,22 +468,22 @@ namespace ExportTasks
             try
             {
                 string method = StringTable.н();
-                string siteUrl = qy.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                fileUrl = new Uri(new Uri(siteUrl), qx.__n35486bd99d56c30be7b46863()).OriginalString;
+                string siteUrl = _ParentItem.GetList().GetWeb().GetObjectUrl();
+                fileUrl = new Uri(new Uri(siteUrl), _Attachment.GetObjectUrl()).OriginalString;
                 // Decoding before taking the substring means the relative path handed to the
                 // legacy call holds unescaped characters.
                 fileUrl = Uri.UnescapeDataString(fileUrl);
                 // Assumes fileUrl starts with siteUrl; a shorter result throws and is reported as
                 // a failed download.
                 relativeUrl = fileUrl.Substring(siteUrl.Length).TrimStart('/');
-                isDownloaded = qz.__n9afca96bf8fef3caf44db30a(siteUrl, relativeUrl, true, method, fileStream);
+                isDownloaded = _Hooks.DownloadWebFile(siteUrl, relativeUrl, true, method, fileStream);
             }
             catch (Exception ex)
             {
                 // Any exception counts as not downloaded, so the caller marks the item failed
                 // instead of propagating.
                 isDownloaded = false;
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt21682Length52(), new string[] { fileUrl, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt21682Length52(), new string[] { fileUrl, ex.Message });
             }
 
             return isDownloaded;

@@ -10,7 +10,7 @@ namespace ExportTasks
 		internal ExportContext2 State;
 		internal ExportJob(SharePointListExporter exporter)
 		{
-			xb = exporter;
+			owningExporter = exporter;
 		}
 		/// <summary>
 		/// The order matters. The settings row is written first and awaited, then the list row, and
@@ -37,7 +37,7 @@ namespace ExportTasks
 					// that same row instead of adding another one.
 					if (State.SettingsRow == null)
 					{
-						State.SettingsRow = xb.slvhnZ.Rows.Add(State.SessionId, State.IsIncluded, xb.crq, StringTable.Χ(), State.Owner);
+						State.SettingsRow = owningExporter.SummaryTable.Rows.Add(State.SessionId, State.IsIncluded, owningExporter.AccountDomain, StringTable.Χ(), State.Owner);
 					}
 					else
 					{
@@ -47,16 +47,16 @@ namespace ExportTasks
 						{
 							State.SessionId,
 							State.IsIncluded,
-							xb.crq,
+							owningExporter.AccountDomain,
 							StringTable.Χ(),
 							State.Owner
 						};
 					}
-					xb.slvhnZ.AcceptChanges();
+					owningExporter.SummaryTable.AcceptChanges();
 				}
 				catch (Exception ex)
 				{
-					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.ReadTextAt9674Length46(), ex.Message);
+					DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.ReadTextAt9674Length46(), ex.Message);
 				}
 			});
 		}
@@ -71,7 +71,7 @@ namespace ExportTasks
 				{
 					// The URL is stored lower-cased, so URLs that differ only by letter case
 					// produce the same value.
-					State.ListRow = xb.PMp4rZ.Rows.Add(State.ListIndex, State.ListUrl.ToLower(), State.ListTitle, State.ListName, State.ListType, State.ListViews, State.CreatedTicks, State.EndedTicks, State.ViewCount, State.FieldCount, State.RowCount, State.ItemTotal, State.PageCount, State.ErrorCount, State.SkippedCount, State.ColumnCount, State.FolderCount, State.DepthLevel, State.Revision, State.ExportOrder, State.Summary, State.Notes, State.Result, State.Comment);
+					State.ListRow = owningExporter.ListResultRows.Rows.Add(State.ListIndex, State.ListUrl.ToLower(), State.ListTitle, State.ListName, State.ListType, State.ListViews, State.CreatedTicks, State.EndedTicks, State.ViewCount, State.FieldCount, State.RowCount, State.ItemTotal, State.PageCount, State.ErrorCount, State.SkippedCount, State.ColumnCount, State.FolderCount, State.DepthLevel, State.Revision, State.ExportOrder, State.Summary, State.Notes, State.Result, State.Comment);
 					// SavedListName and OutputName are set only when the row is first created,
 					// never on later updates.
 					State.SavedListName = State.ListName;
@@ -108,30 +108,30 @@ namespace ExportTasks
 						State.Comment
 					};
 				}
-				xb.PMp4rZ.AcceptChanges();
-				// csf is accepted as well because WriteDataSetToFile serialises csf.
-				xb.csf.AcceptChanges();
+				owningExporter.ListResultRows.AcceptChanges();
+				// ResultSet is accepted as well because WriteDataSetToFile serialises ResultSet.
+				owningExporter.ResultSet.AcceptChanges();
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.ReadTextAt12034Length50(), State.ListName, ex.Message, ex.StackTrace);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.ReadTextAt12034Length50(), State.ListName, ex.Message, ex.StackTrace);
 			}
 		}
 		internal void WriteDataSetToFile()
 		{
 			try
 			{
-				string path = SharePointListExporter.unHF7Z + StringTable.DecodeAt10786Len50();
+				string path = SharePointListExporter.ActivityFolderPath + StringTable.DecodeAt10786Len50();
 				// Truncate is used when the file exists and Create otherwise, so the whole
 				// previous content is replaced.
 				using (FileStream fileStream = new FileStream(path, File.Exists(path) ? FileMode.Truncate : FileMode.Create, FileAccess.Write))
 				{
-					xb.csf.WriteXml(fileStream);
+					owningExporter.ResultSet.WriteXml(fileStream);
 				}
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.DecodeAt232Len10(), State.SourceUrl, ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.DecodeAt232Len10(), State.SourceUrl, ex.Message);
 			}
 		}
 	}

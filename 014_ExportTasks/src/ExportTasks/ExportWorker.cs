@@ -36,9 +36,9 @@ namespace ExportTasks
         /// </summary>
         internal ExportWorker(ExportVersion item, ExportTaskBase exportTask)
         {
-            zp = item;
+            currentVersion = item;
             task = exportTask;
-            zo = zp.__n222cb78d8666b2386efba87b();
+            versionFile = currentVersion.GetContainingFile();
             statistics = task.Statistics;
         }
 
@@ -51,13 +51,13 @@ namespace ExportTasks
                     // Byte and item totals are added before any version filter runs, so they count
                     // every version looked at, including ones skipped later. Interlocked is used
                     // because these counters live on shared task and session objects.
-                    fileStatistics.ByteCount = zp.__naca6d4e37debfe7d592652fd();
+                    fileStatistics.ByteCount = currentVersion.GetObjectSize();
                     Interlocked.Add(ref task.ExportSettings.ItemDataRecord.TotalSize, fileStatistics.ByteCount);
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
                     Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
-                    sourceUrl = zp.x4GjlZ();
-                    string webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                    string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
+                    sourceUrl = currentVersion.GetVersionUrl();
+                    string webUrl = versionFile.GetList().GetWeb().GetObjectUrl();
+                    string itemPath = await versionFile.GetServerRelativePath();
                     // Without an item path the version is marked failed and the method returns
                     // before the SQLite record, the action log and the statistics are written, so
                     // nothing is recorded for it.
@@ -65,10 +65,10 @@ namespace ExportTasks
                     {
                         fileStatistics.Revision = -1;
                         exportStatistics.Revision = -1;
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { StringTable.ReadText278() });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { StringTable.ReadText278() });
                         return;
                     }
-                    itemUrl = Converters.__n80dd726806ceb6238feabd1c.BuildKey(new Uri(webUrl), itemPath);
+                    itemUrl = Converters.TextConverter.BuildKey(new Uri(webUrl), itemPath);
                     // If itemUrl has no '/', LastIndexOf returns -1 and Substring throws. The
                     // outer catch handles that and the version is not recorded.
                     fileStatistics.Path = itemUrl?.Substring(0, itemUrl.LastIndexOf('/')) ?? string.Empty;
@@ -77,10 +77,10 @@ namespace ExportTasks
                     // sets. For non-library lists it stays empty.
                     if (IsVersionSelected())
                     {
-                        task.VersionMap.Add(zp.__n75d6f53eed260574c386292f().ToString(), zp.xWEF7());
+                        task.VersionMap.Add(currentVersion.GetObjectId().ToString(), currentVersion.GetVersionLabel());
                         if (SharePointListExporter.TaskSettings.FileOptions.ExportPhysicalFile)
                         {
-                            if (zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
+                            if (versionFile.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
                             {
                                 await ResolveTargetPathAsync();
                             }
@@ -92,11 +92,11 @@ namespace ExportTasks
                         }
                         else
                         {
-                            if (zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
+                            if (versionFile.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
                             {
                                 // When physical files are not exported, library versions still
                                 // count toward the session tally even though nothing is written.
-                                Interlocked.Increment(ref task.Session.crz.AttemptTally);
+                                Interlocked.Increment(ref task.Session.TransferTally.AttemptTally);
                             }
                             fileStatistics.Tag = StringTable.ReadText279();
                             task.HasVersions = true;
@@ -113,7 +113,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { ex.Message });
             }
         }
 
@@ -124,10 +124,10 @@ namespace ExportTasks
                 // In incremental mode only versions newer than the one recorded for this item and
                 // source are exported. A recorded version that fails to parse counts as 0, so
                 // every version above 0 passes.
-                if (task.ExportSettings.nmo3w.KlmznZ.Contains(StringTable.ReadTextAt32220Length100()) || task.ExportSettings.nmo3w.KlmznZ.Contains(StringTable.ReadTextAt18902Length90()))
+                if (task.ExportSettings.RuleExporter.ItemRuleText.Contains(StringTable.ReadTextAt32220Length100()) || task.ExportSettings.RuleExporter.ItemRuleText.Contains(StringTable.ReadTextAt18902Length90()))
                 {
                     string lastVersion = string.Empty;
-                    lastVersion = statistics.Items.Where((ItemVersionRecord i) => i.SourceUrl == task.SourceUrl && i.ItemId == zo.__n75d6f53eed260574c386292f()).Select((ItemVersionRecord i) => i.Version).FirstOrDefault();
+                    lastVersion = statistics.Items.Where((ItemVersionRecord i) => i.SourceUrl == task.SourceUrl && i.ItemId == versionFile.GetObjectId()).Select((ItemVersionRecord i) => i.Version).FirstOrDefault();
                     if (!string.IsNullOrEmpty(lastVersion))
                     {
                         double result = 0.0;
@@ -137,11 +137,11 @@ namespace ExportTasks
                         }
                         // Equal and lower versions are both rejected, so a version already
                         // exported is never exported again.
-                        if (zp.__n75d6f53eed260574c386292f() < result)
+                        if (currentVersion.GetObjectId() < result)
                         {
                             return false;
                         }
-                        if (zp.__n75d6f53eed260574c386292f() == result)
+                        if (currentVersion.GetObjectId() == result)
                         {
                             return false;
                         }
@@ -152,7 +152,7 @@ namespace ExportTasks
                     return true;
                 else if (SharePointListExporter.TaskSettings.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.RangeBasedOnMajorVersion)
                 {
-                    double version = Convert.ToDouble(zp.__n75d6f53eed260574c386292f());
+                    double version = Convert.ToDouble(currentVersion.GetObjectId());
                     double startValue = 0.0;
                     double endValue = 0.0;
                     // Both bounds must be non-blank to take effect. If either is blank, the range
@@ -178,7 +178,7 @@ namespace ExportTasks
                 }
                 else if (SharePointListExporter.TaskSettings.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.RangeBasedOnModifiedDate)
                 {
-                    bool inRange = task.IsWithinDateRange(SharePointListExporter.TaskSettings.FileOptions.VersionStartDate, SharePointListExporter.TaskSettings.FileOptions.VersionEndDate, zp.GetCreated());
+                    bool inRange = task.IsWithinDateRange(SharePointListExporter.TaskSettings.FileOptions.VersionStartDate, SharePointListExporter.TaskSettings.FileOptions.VersionEndDate, currentVersion.GetCreated());
                     if (!inRange)
                     {
                         fileStatistics.Name = StringTable.ReadTextAt33792Length84();
@@ -189,7 +189,7 @@ namespace ExportTasks
                 {
                     // Only versions that are exact multiples of 512 pass. For example, 1024 passes
                     // and 1025 does not.
-                    if (zp.__n75d6f53eed260574c386292f() % 512.0 == 0.0)
+                    if (currentVersion.GetObjectId() % 512.0 == 0.0)
                     {
                         return true;
                     }
@@ -201,7 +201,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt574Length14(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt574Length14(), new string[1] { ex.Message });
             }
             // Reached when a range check rejects, when the version type matches no branch, or
             // after an exception, so any of these skips the version.
@@ -212,20 +212,20 @@ namespace ExportTasks
         {
             try
             {
-                string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
-                string versionFolder = task.Context.GetVersionFolderName(zp.xWEF7());
+                string itemPath = await versionFile.GetServerRelativePath();
+                string versionFolder = task.Context.GetVersionFolderName(currentVersion.GetVersionLabel());
                 bool useVersionFileName = false;
                 string versionFileName = string.Empty;
                 if (SharePointListExporter.TaskSettings.FileOptions.VersionFileOption)
                 {
-                    versionFileName = task.Context.GetCustomVersionFileName(task.ItemName, zp.xWEF7());
+                    versionFileName = task.Context.GetCustomVersionFileName(task.ItemName, currentVersion.GetVersionLabel());
                     useVersionFileName = true;
                 }
                 string destinationFolder = string.Empty;
                 // This assumes itemPath starts with the list's root path. The rest after it,
                 // without leading or trailing '/', is the path inside the list. .Result blocks
                 // until the root path is available.
-                string relativePath = itemPath.Substring(zo.GetList().__n3a21fcf66279c01ec0056d00().Result.Length).Trim(new char[1] { '/' });
+                string relativePath = itemPath.Substring(versionFile.GetList().GetServerRelativePath().Result.Length).Trim(new char[1] { '/' });
                 string subFolder = string.Empty;
                 // subFolder keeps only the part before the last separator, which drops the file
                 // name. A path with no separator yields no subfolder.
@@ -240,12 +240,12 @@ namespace ExportTasks
                 // In folder mode the path starts at the last '/' of the selected folder, so that
                 // folder's own name is kept as the top level. Without a selected folder it starts
                 // at index 0.
-                if (task.ExportSettings.nDxSL.HwngGZ == SharePointListExporter.ItemType.Folder)
+                if (task.ExportSettings.TargetItem.TargetKind == SharePointListExporter.ItemType.Folder)
                 {
                     int startIndex = 0;
-                    if (task.ExportSettings.nDxSL.SWwCbZ != null)
+                    if (task.ExportSettings.TargetItem.StartFolder != null)
                     {
-                        startIndex = task.ExportSettings.nDxSL.SWwCbZ.__n3a21fcf66279c01ec0056d00().LastIndexOf('/');
+                        startIndex = task.ExportSettings.TargetItem.StartFolder.GetServerRelativePath().LastIndexOf('/');
                     }
                     subFolder = itemPath.Substring(startIndex);
                     // If the trimmed path has no separator, LastIndexOf returns -1 and Substring
@@ -261,7 +261,7 @@ namespace ExportTasks
                     }
                 }
                 // Item mode always writes flat into the job folder.
-                if (task.ExportSettings.nDxSL.HwngGZ == SharePointListExporter.ItemType.Item)
+                if (task.ExportSettings.TargetItem.TargetKind == SharePointListExporter.ItemType.Item)
                 {
                     subFolder = string.Empty;
                 }
@@ -270,9 +270,9 @@ namespace ExportTasks
                 // A configured field overrides the computed subfolder, but only when none of the
                 // four import restrictions is set. The subfolder then comes from that field's
                 // value for this item.
-                if (!task.ExportSettings.nDxSL.agr.ImportTopLevelOnly && !task.ExportSettings.nDxSL.agr.ImportWithFolderStructure && !task.ExportSettings.nDxSL.agr.ImportFolderStructureOnly && !task.ExportSettings.nDxSL.agr.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.nDxSL.ags))
+                if (!task.ExportSettings.TargetItem.FolderExportOptions.ImportTopLevelOnly && !task.ExportSettings.TargetItem.FolderExportOptions.ImportWithFolderStructure && !task.ExportSettings.TargetItem.FolderExportOptions.ImportFolderStructureOnly && !task.ExportSettings.TargetItem.FolderExportOptions.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.TargetItem.DynamicFolderColumn))
                 {
-                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.nDxSL.ags.Trim(), Convert.ToInt64(zo.__n75d6f53eed260574c386292f()));
+                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.TargetItem.DynamicFolderColumn.Trim(), Convert.ToInt64(versionFile.GetObjectId()));
                     if (FileExporter.IsUnsafeRelativePath(subFolder.TrimStart(new char[1] { '\\' })))
                     {
                         throw new InvalidOperationException();
@@ -353,7 +353,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText276(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText276(), new string[1] { ex.Message });
             }
         }
 
@@ -370,7 +370,7 @@ namespace ExportTasks
                 if (canWrite)
                 {
                     LongPathFile2.CreateDirectory(folder);
-                    ExportHooks.Wziv9Z();
+                    ExportHooks.AwaitThrottling();
                     if (LongPathFile.FileExists(targetPath))
                     {
                         // With masking on, an existing file may only be replaced if its reserved
@@ -397,10 +397,10 @@ namespace ExportTasks
                     {
                         try
                         {
-                            Interlocked.Increment(ref task.Session.crz.AttemptTally);
+                            Interlocked.Increment(ref task.Session.TransferTally.AttemptTally);
                             Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.RowCount);
-                            Interlocked.Add(ref task.ExportSettings.ItemDataRecord.ExportedSize, zp.__naca6d4e37debfe7d592652fd());
-                            Interlocked.Add(ref task.Session.crz.TotalByteCount, zp.__naca6d4e37debfe7d592652fd());
+                            Interlocked.Add(ref task.ExportSettings.ItemDataRecord.ExportedSize, currentVersion.GetObjectSize());
+                            Interlocked.Add(ref task.Session.TransferTally.TotalByteCount, currentVersion.GetObjectSize());
                             fileStatistics.Author = targetPath;
                             task.HasVersions = true;
                             if (!task.Session.csg)
@@ -410,13 +410,13 @@ namespace ExportTasks
                             // When the item supports the direct copy, that is tried first. The RPC
                             // write through WriteContentAsync is the fallback when it returns
                             // false.
-                            if (zp.JITfJ(ExportVersion.FeatureSupported.Set))
+                            if (currentVersion.SupportsFeature(ExportVersion.FeatureSupported.Set))
                             {
-                                if (!await zp.Ro0rW(stream))
+                                if (!await currentVersion.CopyContentToAsync(stream))
                                 {
                                     if (await WriteContentAsync(stream))
                                     {
-                                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), currentVersion.GetVersionUrl() });
                                     }
                                     else
                                     {
@@ -430,7 +430,7 @@ namespace ExportTasks
                             {
                                 if (await WriteContentAsync(stream))
                                 {
-                                    DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                    DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), currentVersion.GetVersionUrl() });
                                 }
                                 else
                                 {
@@ -444,13 +444,13 @@ namespace ExportTasks
                                 // ResponseHeadersRead lets the body stream to disk without being
                                 // buffered in memory. A null or unsuccessful response falls back
                                 // to RPC.
-                                using (HttpResponseMessage httpResponseMessage = await zo.GetHooks().mJyn2(zp.x4GjlZ(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                                using (HttpResponseMessage httpResponseMessage = await versionFile.GetHooks().SendGetAsync(currentVersion.GetVersionUrl(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                                 {
                                     if (httpResponseMessage == null)
                                     {
                                         if (await WriteContentAsync(stream))
                                         {
-                                            DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                            DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), currentVersion.GetVersionUrl() });
                                         }
                                         else
                                         {
@@ -465,7 +465,7 @@ namespace ExportTasks
                                     }
                                     else if (await WriteContentAsync(stream))
                                     {
-                                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), currentVersion.GetVersionUrl() });
                                     }
                                     else
                                     {
@@ -479,9 +479,9 @@ namespace ExportTasks
                         }
                         catch (Exception ex)
                         {
-                            DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText269(), new string[3]
+                            DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText269(), new string[3]
                             {
-                                zp.x4GjlZ(),
+                                currentVersion.GetVersionUrl(),
                                 StringTable.ReadText270(),
                                 ex.Message
                             });
@@ -509,11 +509,11 @@ namespace ExportTasks
                             if (task.ZipWriter == null)
                             {
                                 task.ZipPath = targetFolder + StringTable.д() + task.SessionId;
-                                task.ZipWriter = await task.ExportSettings.wf(targetPath);
+                                task.ZipWriter = await task.ExportSettings.GetZipWriterAsync(targetPath);
                             }
                         }
                         // The same timestamp is passed for both date arguments.
-                        ItemExporter3.RetainFileDates(targetPath, task.LocaleId, zp.GetCreated(), zp.GetCreated(), task.LogId);
+                        ItemExporter3.RetainFileDates(targetPath, task.LocaleId, currentVersion.GetCreated(), currentVersion.GetCreated(), task.LogId);
                     }
                 }
             }
@@ -523,7 +523,7 @@ namespace ExportTasks
                 exportStatistics.Revision = -1;
                 fileStatistics.Tag = StringTable.ReadText272();
                 fileStatistics.Owner = StringTable.ReadText273();
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText274(), new string[1] { ex2.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText274(), new string[1] { ex2.Message });
             }
             catch (IOException ex3)
             {
@@ -531,7 +531,7 @@ namespace ExportTasks
                 exportStatistics.Revision = -1;
                 fileStatistics.Tag = StringTable.ReadText272();
                 fileStatistics.Owner = StringTable.ReadText275();
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText274(), new string[1] { ex3.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText274(), new string[1] { ex3.Message });
             }
             catch (Exception ex4)
             {
@@ -539,7 +539,7 @@ namespace ExportTasks
                 exportStatistics.Revision = -1;
                 fileStatistics.Tag = StringTable.ReadText272();
                 fileStatistics.Owner = string.Empty;
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { ex4.Message, ex4.StackTrace });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { ex4.Message, ex4.StackTrace });
             }
         }
 
@@ -550,15 +550,15 @@ namespace ExportTasks
             string itemPath = string.Empty;
             try
             {
-                webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                itemPath = await zo.__n3a21fcf66279c01ec0056d00();
-                string version = zp.xWEF7();
+                webUrl = versionFile.GetList().GetWeb().GetObjectUrl();
+                itemPath = await versionFile.GetServerRelativePath();
+                string version = currentVersion.GetVersionLabel();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
-                written = zo.GetHooks().__n9afca96bf8fef3caf44db30a(webUrl, relativeUrl, true, version, stream);
+                written = versionFile.GetHooks().DownloadWebFile(webUrl, relativeUrl, true, version, stream);
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText263(), new string[2] { ex.Message, itemPath });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText263(), new string[2] { ex.Message, itemPath });
             }
             // Returns false on any exception, so the callers treat it as a failed write.
             return written;
@@ -610,7 +610,7 @@ namespace ExportTasks
                         fileStatistics.Revision = 0;
                         exportStatistics.ListDescription = StringTable.ReadText259();
                         Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.SkippedCount);
-                        Interlocked.Increment(ref task.Session.crz.SkippedTally);
+                        Interlocked.Increment(ref task.Session.TransferTally.SkippedTally);
                     }
                 }
                 else if (SharePointListExporter.TaskSettings.FileOptions.FileOverWriteOption)
@@ -633,7 +633,7 @@ namespace ExportTasks
                     }
                     else
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteWarning(task.LogId, StringTable.ReadText256(), StringTable.ReadText261(), new string[3]
+                        DiagnosticLogger.GetActiveLogWriter().WriteWarning(task.LogId, StringTable.ReadText256(), StringTable.ReadText261(), new string[3]
                         {
                             StringTable.ReadText262(),
                             entryName,
@@ -645,29 +645,29 @@ namespace ExportTasks
                 {
                     // Masking keeps the existing file and writes this version under an alternate
                     // name built from the list and folder titles and the version.
-                    ItemDetails listDetails = await zo.nQbPw();
-                    ItemDetails folderDetails = await zo.__n854c2fbd479c8e17f780c9db();
+                    ItemDetails listDetails = await versionFile.GetAuthorDetailsAsync();
+                    ItemDetails folderDetails = await versionFile.GetEditorDetailsAsync();
                     string fileName = string.Empty;
                     if (isZipped)
                     {
                         List<string> writtenEntries = task.ZipWriter.WrittenEntries;
-                        string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
-                        fileName = task.Context.BuildUniqueAlternateName(writtenEntries, itemPath, listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.xWEF7(), ZipArchiveWriter.NormalizeEntryName(entryName));
+                        string itemPath = await versionFile.GetServerRelativePath();
+                        fileName = task.Context.BuildUniqueAlternateName(writtenEntries, itemPath, listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, currentVersion.GetVersionLabel(), ZipArchiveWriter.NormalizeEntryName(entryName));
                         fileName = fileName.Trim();
                         // The zipped alternate name takes its extension from the server file name,
                         // not from entryName.
-                        targetPath = Path.Combine(folder, fileName + Path.GetExtension(await zo.RpBinZ()));
+                        targetPath = Path.Combine(folder, fileName + Path.GetExtension(await versionFile.GetItemName()));
                     }
                     else
                     {
-                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await zo.__n3a21fcf66279c01ec0056d00(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.xWEF7());
+                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await versionFile.GetServerRelativePath(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, currentVersion.GetVersionLabel());
                         targetPath = task.Context.GetUniqueFilePath(targetPath, folder, alternateName);
                     }
                 }
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText261(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText261(), new string[1] { ex.Message });
             }
         }
 
@@ -679,7 +679,7 @@ namespace ExportTasks
                 // The row lookup uses the item id and the escaped source URL. Zero matches inserts
                 // a new row; otherwise the row is updated. Both commands bind the same six
                 // parameters.
-                string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.__n80dd726806ceb6238feabd1c.__n19ceaad96a94e71dafd50010(StringTable.ReadText249() + zp.x4GjlZ() + StringTable.ReadText249()));
+                string query = string.Format(StringTable.ReadText247() + versionFile.GetObjectId() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + currentVersion.GetVersionUrl() + StringTable.ReadText249()));
                 int count = 0;
                 int matches = await task.Session.Database.ReadEntities<ItemVersionRecord>(new SQLiteCommand(query), delegate
                 {
@@ -689,14 +689,14 @@ namespace ExportTasks
                 {
                     string cmdText = string.Format(StringTable.ReadText250(), StringTable.з());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.x4GjlZ());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), versionFile.GetObjectId());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), currentVersion.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
                     // The version is stored as its ToString form. IsVersionSelected parses it back
                     // with double.TryParse.
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), zp.__n75d6f53eed260574c386292f().ToString());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), currentVersion.GetObjectId().ToString());
                     await task.Session.Database.SubmitCommandAsync(sQLiteCommand);
                     await task.Session.Database.EnqueueWriteAsync(sQLiteCommand);
                 }
@@ -704,19 +704,19 @@ namespace ExportTasks
                 {
                     string cmdText = string.Format(StringTable.ReadText255());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.x4GjlZ());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), versionFile.GetObjectId());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), currentVersion.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), zp.__n75d6f53eed260574c386292f().ToString());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), currentVersion.GetObjectId().ToString());
                     await task.Session.Database.SubmitCommandAsync(sQLiteCommand);
                     await task.Session.Database.EnqueueWriteAsync(sQLiteCommand);
                 }
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText257(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText257(), new string[1] { ex.Message });
             }
         }
 
@@ -730,29 +730,29 @@ namespace ExportTasks
             {
                 ExportedFileInfo folderEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.xWEF7(),
+                    LocalPath = currentVersion.GetVersionLabel(),
                     ServerUrl = StringTable.ReadText352(),
                     FolderName = HttpUtility.UrlDecode(itemUrl.Substring(0, itemUrl.LastIndexOf('/')))
                 };
                 task.ActionItems.Add(folderEntry);
                 ExportedFileInfo urlEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.xWEF7(),
+                    LocalPath = currentVersion.GetVersionLabel(),
                     ServerUrl = StringTable.Π(),
                     FolderName = HttpUtility.UrlDecode(itemUrl)
                 };
                 task.ActionItems.Add(urlEntry);
                 ExportedFileInfo pathEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.xWEF7(),
+                    LocalPath = currentVersion.GetVersionLabel(),
                     ServerUrl = StringTable.Σ(),
-                    FolderName = ((zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary) ? targetPath : string.Empty)
+                    FolderName = ((versionFile.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary) ? targetPath : string.Empty)
                 };
                 task.ActionItems.Add(pathEntry);
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt28848Length32(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt28848Length32(), new string[1] { ex.Message });
             }
         }
 
@@ -767,20 +767,20 @@ namespace ExportTasks
                     ActionSourceBaseURL = fileStatistics.Path,
                     ActionItemName = task.ItemName,
                     ActionDestination = targetPath,
-                    ActionFileVersion = zp.xWEF7(),
+                    ActionFileVersion = currentVersion.GetVersionLabel(),
                     ActionFileSize = fileStatistics.ByteCount.ToString(),
                     ActionResult = fileStatistics.Revision,
                     ActionRemarks = fileStatistics.Owner,
                     ActionResolutionTip = fileStatistics.Label,
                     ActionStatus = fileStatistics.Tag,
                     ActionItemType = fileStatistics.ItemCount,
-                    ActionID = zo.__n75d6f53eed260574c386292f()
+                    ActionID = versionFile.GetObjectId()
                 };
                 task.Session.LogItemRecord(entry);
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt28236Length42(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt28236Length42(), new string[1] { ex.Message });
             }
         }
 
@@ -790,12 +790,12 @@ namespace ExportTasks
             {
                 // When no cache exists for this key, a new one is used for this call only. It is
                 // not stored in the session dictionary.
-                task.Session.t9ouSZ.TryGetValue(task.ExportSettings.nDxSL.XewKZ, out resolutionCaches);
+                task.Session.ResolutionCachesByPage.TryGetValue(task.ExportSettings.TargetItem.TargetIndex, out resolutionCaches);
                 if (resolutionCaches == null)
                 {
                     resolutionCaches = new ResolutionCaches();
                 }
-                ReferrerResolver resolver = new ReferrerResolver(resolutionCaches.UrlNameMap, zo);
+                ReferrerResolver resolver = new ReferrerResolver(resolutionCaches.UrlNameMap, versionFile);
                 string id = string.Empty;
                 string key = new Uri(sourceUrl).AbsolutePath;
                 key = HttpUtility.UrlDecode(key);
@@ -808,8 +808,8 @@ namespace ExportTasks
                 exportStatistics.ListDescription = fileStatistics.Tag;
                 exportStatistics.SiteTitle = targetPath;
                 exportStatistics.OutputFolder = fileStatistics.ByteCount.ToString();
-                exportStatistics.SiteUrl = zp.xWEF7();
-                exportStatistics.Status = zo.__n75d6f53eed260574c386292f();
+                exportStatistics.SiteUrl = currentVersion.GetVersionLabel();
+                exportStatistics.Status = versionFile.GetObjectId();
                 exportStatistics.ListUrl = task.ItemName;
                 exportStatistics.Level = 0;
                 exportStatistics.Owner = "";
@@ -829,11 +829,11 @@ namespace ExportTasks
                 {
                     exportStatistics.ExportedBytes = fileStatistics.ByteCount;
                 }
-                task.Session.ExtendedLog.ph(exportStatistics);
+                task.Session.ExtendedLog.WriteEntry(exportStatistics);
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.DecodeAt23390Len54(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.DecodeAt23390Len54(), new string[1] { ex.Message });
             }
         }
     }

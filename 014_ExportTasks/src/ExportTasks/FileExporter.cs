@@ -24,15 +24,15 @@ namespace ExportTasks
         {
             // csg set to false disables this task. Every step then returns early without touching
             // status or counters.
-            if(!this.ti.csg)
+            if(!this.ListEngine.csg)
             {
                 return;
             }
 
             try
             {
-                this.CurrentItemName = this.tf.BYp5WZ();
-                System.Guid folderWebId = await this.tf.__nc5bca4f5df17723aecacc474();
+                this.CurrentItemName = this.ExportedFile.ReadTitle();
+                System.Guid folderWebId = await this.ExportedFile.GetUniqueIdAsync();
                 this.LogGuid = folderWebId;
             
                 // A missing name is normalised to empty and logged as a warning; it does not stop
@@ -40,12 +40,12 @@ namespace ExportTasks
                 if(string.IsNullOrEmpty(this.CurrentItemName))
                 {
                     this.CurrentItemName = string.Empty;
-                    Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteWarning
+                    Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteWarning
                     (
                         this.LogGuid, 
                         App.Resources.StringTable.ReadText312(), 
                         App.Resources.StringTable.ReadText332(), 
-                        new string[] { App.Resources.StringTable.ReadText333(), this.tf.__n75d6f53eed260574c386292f(), await this.tf.__n3a21fcf66279c01ec0056d00() }
+                        new string[] { App.Resources.StringTable.ReadText333(), this.ExportedFile.GetObjectId(), await this.ExportedFile.GetServerRelativePath() }
                     );
                 }
                 
@@ -53,21 +53,21 @@ namespace ExportTasks
                 // derived from the folder URL.
                 this.ResultInfo.ResultNumber = 1;
                 this.Destination = this.SourceKey;
-                string folderId = await this.tf.__n3a21fcf66279c01ec0056d00();
-                this.FileKey = Converters.__n80dd726806ceb6238feabd1c.BuildKey(folderId);
+                string folderId = await this.ExportedFile.GetServerRelativePath();
+                this.FileKey = Converters.TextConverter.BuildKey(folderId);
                 // An empty key is recorded as a failure and counted in failedCount, but initialisation
                 // continues and the remaining fields are still filled.
                 if(string.IsNullOrEmpty(this.FileKey))
                 {
                     this.ResultInfo.ResultNumber = -1;
                     this.RecordData.ResultNumber = -1;
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.ErrorCount);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.ErrorCount);
                 }
                 
-                System.Uri siteUri = new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863());
-                string folderUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
-                this.SourceAddress = Converters.__n80dd726806ceb6238feabd1c.BuildKey(siteUri, folderUrl);
-                this.Author = ExportApi.ExportFile.__nefbfe295abb4f21f3c1d6fc4(this.tf.tiEAWZ()).ToString();
+                System.Uri siteUri = new System.Uri(this.ExportedFile.GetList().GetWeb().GetObjectUrl());
+                string folderUrl = await this.ExportedFile.GetServerRelativePath();
+                this.SourceAddress = Converters.TextConverter.BuildKey(siteUri, folderUrl);
+                this.Author = ExportApi.ExportFile.ParseVersionLabel(this.ExportedFile.GetUIVersionString()).ToString();
                 System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.ItemCount);
                 System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ItemTotal);
             }
@@ -75,22 +75,22 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText332(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText332(), new string[] { exception.Message });
             }
         }
         
         protected override async System.Threading.Tasks.Task<bool> CanExportAsync()
         {
-            if(!this.ti.csg)
+            if(!this.ListEngine.csg)
             {
                 return false;
             }
 
             // A missing URL marks the item as failed but does not stop the checks. The rules below
             // still run, and true can still be returned.
-            if(string.IsNullOrEmpty(await this.tf.__n3a21fcf66279c01ec0056d00()))
+            if(string.IsNullOrEmpty(await this.ExportedFile.GetServerRelativePath()))
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
@@ -102,34 +102,34 @@ namespace ExportTasks
             {
                 // In folder-structure-only mode no file content is exported. The item is counted
                 // as skipped in both counters.
-                if(this.Settings.CurrentItem.agr.ImportFolderStructureOnly)
+                if(this.Settings.CurrentItem.FolderExportOptions.ImportFolderStructureOnly)
                 {
                     this.ResultInfo.ResultNumber = 0;
-                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                    this.ResultInfo.ActionText = App.Resources.StringTable.ReadText329();
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                     System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                     return false;
                 }
-                else if(this.Settings.CurrentItem.agr.ImportTopLevelOnly)
+                else if(this.Settings.CurrentItem.FolderExportOptions.ImportTopLevelOnly)
                 {
                     // Removing the last segment (the item name) and any trailing '/' leaves the
                     // parent's path. Its comparison form depends on the item type below: folders
                     // compare a decoded absolute URL against ObjectUrl, other items compare against
                     // the parent's own path.
-                    string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                    string relativeWebUrl = await this.ExportedFile.GetServerRelativePath();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
-                    if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
+                    if (this.Settings.CurrentItem.TargetKind == ExportTasks.SharePointListExporter.ItemType.Folder)
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
                         // that escaped characters match the stored ObjectUrl value.
-                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
+                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.ExportedFile.GetList().GetWeb().GetObjectUrl()), relativeWebUrl).AbsoluteUri);
                         // Only the one selected top-level folder passes. Any other folder is
                         // counted as skipped and is not exported.
                         if (this.Settings.CurrentItem.ObjectUrl != relativeWebUrl)
                         {
                             this.ResultInfo.ResultNumber = 0;
-                            this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                            System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                            this.ResultInfo.ActionText = App.Resources.StringTable.ReadText329();
+                            System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                             
                             // Unlike the other skip branches, this one does not increment
                             // ItemDataRecord.SkippedCount.
@@ -138,11 +138,11 @@ namespace ExportTasks
                     }
                     else
                     {
-                        if((await this.tf.GetList().__n3a21fcf66279c01ec0056d00()) != relativeWebUrl)
+                        if((await this.ExportedFile.GetList().GetServerRelativePath()) != relativeWebUrl)
                         {
                             this.ResultInfo.ResultNumber = 0;
-                            this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                            System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                            this.ResultInfo.ActionText = App.Resources.StringTable.ReadText329();
+                            System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                             System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                             return false;
                         }
@@ -151,7 +151,7 @@ namespace ExportTasks
 
                 if (ExportTasks.SharePointListExporter.TaskSettings.FolderMetadataRules.Count > 0)
                 {
-                    string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                    string relativeWebUrl = await this.ExportedFile.GetServerRelativePath();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     // An item whose relative URL appears in ExtraColumnsList is excluded without
                     // any status or counter change.
@@ -165,10 +165,10 @@ namespace ExportTasks
                 {
                     ItemMetadataRule itemRule = new ItemMetadataRule
                     (
-                        this.tf, 
+                        this.ExportedFile, 
                         this.StatisticsData, 
-                        this.ti, 
-                        this.Settings.RuleExporterProperty.KlmznZ
+                        this.ListEngine, 
+                        this.Settings.RuleExporterProperty.ItemRuleText
                     );
                     
                     // The result is decided only when the rule matches. A matching item is
@@ -181,10 +181,10 @@ namespace ExportTasks
                             return true;
                         }
                         this.ResultInfo.ResultNumber = 0;
-                        this.ResultInfo.ahe = App.Resources.StringTable.ReadText330();
+                        this.ResultInfo.ActionText = App.Resources.StringTable.ReadText330();
                         this.RecordData.ResultNumber = 0;
                         
-                        System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                        System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                         System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                         
                         return false;
@@ -195,9 +195,9 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
                 canExport = false;
             }
             return canExport;
@@ -207,19 +207,19 @@ namespace ExportTasks
         {
             try
             {
-                ExportApi.ExportHooks.Wziv9Z();
+                ExportApi.ExportHooks.AwaitThrottling();
                 
-                System.Collections.Generic.IList<ExportApi.ExportVersion> versions = await this.tf.SLiTX();
+                System.Collections.Generic.IList<ExportApi.ExportVersion> versions = await this.ExportedFile.SLiTX();
                 // The file type is Binary when any versions exist and Ascii when there are none.
                 // HasChanges is then derived from this type.
-                this.y0wycZ = versions.Count > 0 ? SharePointListExporter.FileType.Binary : SharePointListExporter.FileType.Ascii;
+                this.ContentFileType = versions.Count > 0 ? SharePointListExporter.FileType.Binary : SharePointListExporter.FileType.Ascii;
                 
                 // When the version check declines, the item is only marked as not a first export;
                 // nothing is prepared or counted.
                 if(this.ShouldExportVersion())
                 {
                     this.UpdateVersionCache();
-                    this.HasChanges = (this.y0wycZ == SharePointListExporter.FileType.Ascii);
+                    this.HasChanges = (this.ContentFileType == SharePointListExporter.FileType.Ascii);
                     // Folders and attachments are prepared only when Content is included in the
                     // export type.
                     if (this.Settings.ExportType.HasFlag(ItemExporter6.ItemExportType.Content))
@@ -227,9 +227,9 @@ namespace ExportTasks
                         await PrepareAsync();
                     }
                     
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.CompletedTally);
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.ProcessedTally);
-                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText279();
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.CompletedTally);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.ProcessedTally);
+                    this.ResultInfo.ActionText = App.Resources.StringTable.ReadText279();
                 }
                 else
                 {
@@ -240,16 +240,16 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText328(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText328(), new string[] { exception.Message });
             }
         }
         
         protected override async System.Threading.Tasks.Task PrepareAsync()
         {
-            if(!this.ti.csg)
+            if(!this.ListEngine.csg)
             {
                 return;
             }
@@ -258,9 +258,9 @@ namespace ExportTasks
             {
                 // The verbose log lines are wrapped in lambdas, so their strings are only built if
                 // the logger chooses to run them.
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -269,8 +269,8 @@ namespace ExportTasks
                     )
                 );
 
-                string rootWeb = await this.tf.__n3a21fcf66279c01ec0056d00();
-                string parentWeb = await this.tf.GetList().__n3a21fcf66279c01ec0056d00();
+                string rootWeb = await this.ExportedFile.GetServerRelativePath();
+                string parentWeb = await this.ExportedFile.GetList().GetServerRelativePath();
                 
                 // Both URLs are required because the folder path is derived from their difference.
                 // A blank one fails the item before any directory is created.
@@ -278,10 +278,10 @@ namespace ExportTasks
                 {
                     this.ResultInfo.ResultNumber = -1;
                     this.RecordData.ResultNumber = -1;
-                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                    this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                     this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText316();
                     
-                    Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError
+                    Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError
                     (
                         this.LogGuid, 
                         App.Resources.StringTable.ReadText312(), 
@@ -291,9 +291,9 @@ namespace ExportTasks
                     return;
                 }
             
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -311,9 +311,9 @@ namespace ExportTasks
                 // shorter rootWeb makes Substring throw, which lands in the general catch below.
                 string relativeFolderUrl = rootWeb.Substring(parentWeb.Length).Trim(new char[] { '/' });
                 
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -336,10 +336,10 @@ namespace ExportTasks
                         // fallback below supplies a path.
                         if
                         (
-                            !this.Settings.CurrentItem.agr.ImportTopLevelOnly && 
-                            !this.Settings.CurrentItem.agr.ImportWithFolderStructure && 
-                            !this.Settings.CurrentItem.agr.ImportFolderStructureOnly &&
-                            !this.Settings.CurrentItem.agr.DoNotImportAnyContent
+                            !this.Settings.CurrentItem.FolderExportOptions.ImportTopLevelOnly && 
+                            !this.Settings.CurrentItem.FolderExportOptions.ImportWithFolderStructure && 
+                            !this.Settings.CurrentItem.FolderExportOptions.ImportFolderStructureOnly &&
+                            !this.Settings.CurrentItem.FolderExportOptions.DoNotImportAnyContent
                         )
                         {
                             webDirectory = string.Empty;
@@ -347,18 +347,18 @@ namespace ExportTasks
                     }
                 }
                 
-                // The folder path falls back to the value of the column named in ags, but only
+                // The folder path falls back to the value of the column named in DynamicFolderColumn, but only
                 // when no folder path was derived from the URL. The name is trimmed before the
                 // lookup.
-                if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.ags))
+                if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.DynamicFolderColumn))
                 {
-                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), System.Convert.ToInt64(this.tf.__n75d6f53eed260574c386292f()));
+                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.DynamicFolderColumn.Trim(), System.Convert.ToInt64(this.ExportedFile.GetObjectId()));
                     columnDirectory = webDirectory;
                 }
 
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -370,7 +370,7 @@ namespace ExportTasks
                 // For a folder item with root-folder creation turned off, the path is rebuilt from
                 // the item's parent URL (rootWeb up to its last '/'), replacing whatever was
                 // chosen above.
-                if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
+                if (this.Settings.CurrentItem.TargetKind == ExportTasks.SharePointListExporter.ItemType.Folder)
                 {
                     if (!ExportTasks.SharePointListExporter.TaskSettings.FolderOptions.CreateRootFolder)
                     {
@@ -381,7 +381,7 @@ namespace ExportTasks
                 
                 // Plain items always go straight into the base folder, overriding every earlier
                 // choice of webDirectory.
-                if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Item)
+                if (this.Settings.CurrentItem.TargetKind == ExportTasks.SharePointListExporter.ItemType.Item)
                 {
                     webDirectory = string.Empty;
                 }
@@ -398,9 +398,9 @@ namespace ExportTasks
                     ? baseFolder
                     : System.IO.Path.Combine(baseFolder, webDirectory);
                 
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -412,7 +412,7 @@ namespace ExportTasks
                 // The folders are created only when HasAttachments() is true. The item folder must exist
                 // before the attachment subfolder is created under it. Destination is cleared
                 // otherwise so no stale path is reported.
-                if (this.tf.HasAttachments())
+                if (this.ExportedFile.HasAttachments())
                 {
                     FileSystem.LongPathFile2.CreateDirectory(this.exportFolder);
                     this.Settings.HasPendingWork = true;
@@ -433,19 +433,19 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText317(), new string[] { accessException.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText317(), new string[] { accessException.Message });
             }
             catch(System.Exception exception)
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText002(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText002(), new string[] { exception.Message });
             }
         }
         
@@ -469,7 +469,7 @@ namespace ExportTasks
         {
             try
             {
-                if(!this.ti.csg)
+                if(!this.ListEngine.csg)
                 {
                     return;
                 }
@@ -481,18 +481,18 @@ namespace ExportTasks
                     FileSystem.LongPathFile2.CreateDirectory(System.IO.Path.Combine(this.exportFolder, this.SessionGuid.ToString()));
                 }
                 
-                System.Collections.Generic.IList<ExportApi.ExportAttachment> attachments = await this.tf.__nfc0d25438ea2676ecba47270();
+                System.Collections.Generic.IList<ExportApi.ExportAttachment> attachments = await this.ExportedFile.GetAttachmentList();
 
                 // The expected-download counter is raised by the whole batch up front, before any
                 // download starts.
-                System.Threading.Interlocked.Add(ref this.ti.ExpectedStatistics.QueuedTally, attachments.Count);
+                System.Threading.Interlocked.Add(ref this.ListEngine.ExpectedStatistics.QueuedTally, attachments.Count);
                 
                 // Downloads run one after another. An exception in any one ends the loop, so the
                 // remaining attachments are not downloaded, and the item is marked failed.
                 foreach(ExportApi.ExportAttachment attachment in attachments)
                 {
                     this.HasVersions = true;
-                    AttachmentDownloader downloader = new AttachmentDownloader(attachment, this.tf, this, this.exportFolder);
+                    AttachmentDownloader downloader = new AttachmentDownloader(attachment, this.ExportedFile, this, this.exportFolder);
                     await downloader.DownloadAsync();
                 }
             }
@@ -500,19 +500,19 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText272();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText272();
                 this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText313(), new string[] { accessException.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText313(), new string[] { accessException.Message });
             }
             catch(System.Exception exception)
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText315(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText315(), new string[] { exception.Message });
             }
         }
     }

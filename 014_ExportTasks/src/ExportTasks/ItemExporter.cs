@@ -110,7 +110,7 @@ namespace ExportTasks
 				// The time zone is loaded only once per exporter, even when both entry points run.
 				if (this.timeZoneId == -1)
 				{
-					this.timeZoneId = await this.session.GetWeb().__ncae9a6ca594206e1d7cf8452();
+					this.timeZoneId = await this.session.GetWeb().GetLcidAsync();
 				}
 
 				if(settings.csg)
@@ -121,7 +121,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.Е(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.Е(),
 					ex.Message);
 			}
 		}
@@ -134,10 +134,10 @@ namespace ExportTasks
 		{
 			if (this.timeZoneId == -1)
 			{
-				this.timeZoneId = await this.session.GetWeb().__ncae9a6ca594206e1d7cf8452();
+				this.timeZoneId = await this.session.GetWeb().GetLcidAsync();
 			}
 
-			ExportBatch batch = await GetVersionsAsync(session.__n75d6f53eed260574c386292f());
+			ExportBatch batch = await GetVersionsAsync(session.GetObjectId());
 			await BuildItemRecordsAsync(batch);
 		}
 
@@ -178,7 +178,7 @@ namespace ExportTasks
 
 							fields.Add(StringTable.ReadText358(), string.Empty);
 
-							if (this.version.__nb51a80b70327edd44be69cbd() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
+							if (this.version.GetObjectVersion() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
 							{
 								// Fetched once and reused for every later version of the item.
 								if(siteProperties == null)
@@ -210,9 +210,9 @@ namespace ExportTasks
 
 									// For versions up to and including WSS2013 the inherited
 									// column is still written, but always empty.
-									if (this.version.__nb51a80b70327edd44be69cbd() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
+									if (this.version.GetObjectVersion() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
 									{
-										inheritedValue = (await this.session.__n4fa81ef9ed39e17295426489()) ? StringTable.Τ() : StringTable.Υ();
+										inheritedValue = (await this.session.HasUniquePermissionsAsync()) ? StringTable.Τ() : StringTable.Υ();
 									}
 
 									fields.Add(StringTable.Φ(), inheritedValue);
@@ -233,12 +233,12 @@ namespace ExportTasks
 											// entry in the format list decides the output.
 											foreach (var customFormat in SharePointListExporter.TaskSettings.Metadata.MetadataCustomFormats)
 											{
-												formattedValue = customFormat.customFormat == StringTable.DecodeAt30326Len20() ? parsedValue.ToString() : Converters.__neb6fdc09494c331b65b0012f.__n1d9ef99b305da053e3201733(parsedValue);
+												formattedValue = customFormat.customFormat == StringTable.DecodeAt30326Len20() ? parsedValue.ToString() : Converters.BooleanConverter.ToYesNo(parsedValue);
 											}
 										}
 										else
 										{
-											formattedValue = Converters.__neb6fdc09494c331b65b0012f.__n1d9ef99b305da053e3201733(parsedValue);
+											formattedValue = Converters.BooleanConverter.ToYesNo(parsedValue);
 										}
 									}
 									else
@@ -252,8 +252,8 @@ namespace ExportTasks
 								}
 								catch (Exception ex)
 								{
-									DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len64(),
-										session.__n75d6f53eed260574c386292f(), ex.Message);
+									DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len64(),
+										session.GetObjectId(), ex.Message);
 								}
 							}
 							
@@ -269,8 +269,8 @@ namespace ExportTasks
 						}
 						catch (Exception ex)
 						{
-							DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len38(),
-								session.__n75d6f53eed260574c386292f(), ex.Message, ex.StackTrace);
+							DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len38(),
+								session.GetObjectId(), ex.Message, ex.StackTrace);
 						}
 					}
 				}
@@ -288,7 +288,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), session.__n75d6f53eed260574c386292f(), StringTable.DecodeAt12160Len38(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), session.GetObjectId(), StringTable.DecodeAt12160Len38(),
 					ex.Message);
 			}
 		}
@@ -321,7 +321,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31600Length64(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31600Length64(), ex.Message);
 			}
 		}
 
@@ -339,18 +339,18 @@ namespace ExportTasks
 
 				this.OpenMetadataFile();
 
-				this.metadataWriter.__n3490c1a347ba8d77934dddb4();
+				this.metadataWriter.StartSheet();
 
-				this.metadataWriter.__n90dd891502a5d92ad12ab0c9(this.exporter.ColumnInternalNamesList);
+				this.metadataWriter.WriteHeaderRow(this.exporter.ColumnInternalNamesList);
 
 				// Maps the temporary file to its final folder; FinalizeExport reads this entry to
 				// create the folder before the move. TryAdd keeps the first mapping if the key is
 				// already there.
-				this.settings.crr.TryAdd(metadataWriter.cpx, this.metadataPath);
+				this.settings.FinalMetadataFolders.TryAdd(metadataWriter.WriterPath, this.metadataPath);
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8308Len50(), session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8308Len50(), session.GetObjectId(), ex.Message);
 			}
 		}
 
@@ -363,8 +363,8 @@ namespace ExportTasks
 			string folder = string.Empty;
 			try
 			{
-				string itemUrl = (await session.__n3a21fcf66279c01ec0056d00());
-				string listUrl = (await session.GetList().__n3a21fcf66279c01ec0056d00());
+				string itemUrl = (await session.GetServerRelativePath());
+				string listUrl = (await session.GetList().GetServerRelativePath());
 				// Strips the list URL so only the path inside the list remains.
 				string relativePath = itemUrl.Replace(listUrl, "").Trim('/');
 
@@ -384,8 +384,8 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8974Len74(),
-					session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8974Len74(),
+					session.GetObjectId(), ex.Message);
 			}
 
 			return folder;
@@ -403,12 +403,12 @@ namespace ExportTasks
 			{
 				using (var lists = new Pelvera.SharePoint.Core.ListManagement.Lists(version))
 				{
-					lists.Url = string.Concat(session.GetList().GetWeb().__n35486bd99d56c30be7b46863(), StringTable.ReadText404());
+					lists.Url = string.Concat(session.GetList().GetWeb().GetObjectUrl(), StringTable.ReadText404());
 
 					#region "-- Get File Version From Server --"
 					if(session.GetList() != null)
 					{
-						XmlNode versionNodes = await Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().__n75d6f53eed260574c386292f().ToString(), listUrl, StringTable.ReadText006());
+						XmlNode versionNodes = await Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().GetObjectId().ToString(), listUrl, StringTable.ReadText006());
 
 						foreach (XmlElement versionElement in versionNodes.ChildNodes)
 						{
@@ -422,8 +422,8 @@ namespace ExportTasks
 							await AddDateFieldAsync(versionElement, batch);
 						}
 
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.GetList().BYp5WZ(), StringTable.DecodeAt2422Len46());
+						DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadText009(),
+							StringTable.ReadText010(), session.GetList().ReadTitle(), StringTable.DecodeAt2422Len46());
 
 						// Columns are fetched in parallel, up to twice the processor count, each
 						// with its own server call.
@@ -437,8 +437,8 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+					StringTable.ReadText012() + session.GetList().GetObjectId().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
 			}
 
 			return batch;
@@ -464,7 +464,7 @@ namespace ExportTasks
 					fieldAttribute = StringTable.ReadText005();
 				}
 
-				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().__n75d6f53eed260574c386292f().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
+				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().GetObjectId().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
 				if (fieldVersions == null)
 				{
 					return;
@@ -484,8 +484,8 @@ namespace ExportTasks
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.GetList().BYp5WZ(), column.GetDisplayName(), ex.Message);
+						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+							StringTable.ReadText010(), session.GetList().ReadTitle(), column.GetDisplayName(), ex.Message);
 					}
 
 					// Advanced for every file version; AddVersionFieldAsync decrements it when the
@@ -497,20 +497,20 @@ namespace ExportTasks
 			}
 			catch (SoapException ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().GetObjectId().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(ex.Detail != null ? ex.Detail.OuterXml : string.Empty), ex.Message);
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().GetObjectId().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
 
 				if (ex.InnerException != null)
 				{
 					var innerException = ex.InnerException;
-					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
+					DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().GetObjectId().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(innerException?.Message ?? StringTable.ReadText014()));
 				}
 			}
@@ -532,7 +532,7 @@ namespace ExportTasks
 				}
 
 				#region "-- Conversion FileModified Time To UTC Time --"
-				TimeZoneInfo timeZone = await session.GetList().GetWeb().b3xyB();
+				TimeZoneInfo timeZone = await session.GetList().GetWeb().GetTimeZoneAsync();
 
 				// Falls back to a system zone whose display name equals the site's zone name,
 				// ignoring case. With no match the date is written unconverted.
@@ -587,8 +587,8 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt6500Len64(),
-					session.__n75d6f53eed260574c386292f(), ex.Message, ex.StackTrace);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt6500Len64(),
+					session.GetObjectId(), ex.Message, ex.StackTrace);
 			}
 		}
 
@@ -630,11 +630,11 @@ namespace ExportTasks
 							{
 								// Both dates are normalized by the same converter before
 								// comparing, so only the part it keeps decides a match.
-								if (DateTime.Equals(Converters.__nac7c2d90d8c24fd08414354e.TruncateToSeconds(fieldDate), Converters.__nac7c2d90d8c24fd08414354e.TruncateToSeconds(recordDate)))
+								if (DateTime.Equals(Converters.VersionDateConverter.TruncateToSeconds(fieldDate), Converters.VersionDateConverter.TruncateToSeconds(recordDate)))
 								{
 									if (fieldVersion.Attributes[fieldAttribute] != null)
 									{
-										var timeZone = await session.GetList().GetWeb().b3xyB();
+										var timeZone = await session.GetList().GetWeb().GetTimeZoneAsync();
 
 										#region "-- Conversion FileModified Time To UTC Time --"
 										var timeZoneName = await session.GetList().GetWeb().GetTimeZoneName();
@@ -670,8 +670,8 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText008(),
-					session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText008(),
+					session.GetObjectId(), ex.Message);
 			}
 
 			return versionIndex;
@@ -689,13 +689,13 @@ namespace ExportTasks
 
 				this.spreadsheetWriter = new SpreadsheetWriter2(metadataFile);
 
-				this.metadataWriter = ExportSession.lq(metadataFile, SharePointListExporter.TaskSettings.Metadata.MetadataFileFormat, spreadsheetWriter, exportTask.ItemName,
+				this.metadataWriter = ExportSession.OpenWriter(metadataFile, SharePointListExporter.TaskSettings.Metadata.MetadataFileFormat, spreadsheetWriter, exportTask.ItemName,
 					exportTask.Item.GetList());
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt34624Length64(),
-					this.session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt34624Length64(),
+					this.session.GetObjectId(), ex.Message);
 			}
 		}
 
@@ -707,24 +707,24 @@ namespace ExportTasks
 		{
 			try
 			{
-				string itemName = this.exportTask.Context.abh(this.exportTask.ItemName);
-				this.metadataFilePath = System.IO.Path.Combine(this.metadataPath, SharePointListExporter.SanitizeFileName(itemName)) + metadataWriter.cpy;
+				string itemName = this.exportTask.Context.MetadataFileNameOf(this.exportTask.ItemName);
+				this.metadataFilePath = System.IO.Path.Combine(this.metadataPath, SharePointListExporter.SanitizeFileName(itemName)) + metadataWriter.FileExtension;
 
 				if (SharePointListExporter.TaskSettings.Metadata.AppendMetadataFile && LongPathFile.FileExists(this.metadataFilePath))
 				{
-					if (LongPathFile.CopyFile(this.metadataFilePath, metadataWriter.cpx))
+					if (LongPathFile.CopyFile(this.metadataFilePath, metadataWriter.WriterPath))
 					{
-						metadataWriter.__nd56588bb5b20796472cad59c();
+						metadataWriter.ReopenForAppend();
 					}
 				}
 				else
 				{
-					metadataWriter.xSuCzZ();
+					metadataWriter.CreateDocument();
 				}
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt36050Length44(), this.session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt36050Length44(), this.session.GetObjectId(), ex.Message);
 			}
 		}
 
@@ -742,15 +742,15 @@ namespace ExportTasks
 			{
 				if (SharePointListExporter.TaskSettings.Metadata.MetadataCustomFormats.Count > 0)
 				{
-					if (field.__n78998f793778bde12540f073() == StringTable.α())
+					if (field.GetFieldTypeName() == StringTable.α())
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats titleFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats titleFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (titleFormat != null && !string.IsNullOrEmpty(titleFormat.customFormat))
 						{
 							// An unmatched title gives a default entry, which is passed on as it
 							// stands.
 							var titleEntry = exporter.IdByTitle.FirstOrDefault(entry => entry.Key.Equals(valueText, StringComparison.InvariantCultureIgnoreCase));
-							result = PageTitleMetadata.SiswNZ(titleEntry.Key, titleEntry.Value.ToString(), titleFormat.customFormat, exporter.ItemsById);
+							result = PageTitleMetadata.FormatSingleUser(titleEntry.Key, titleEntry.Value.ToString(), titleFormat.customFormat, exporter.ItemsById);
 						}
 						else
 						{
@@ -759,9 +759,9 @@ namespace ExportTasks
 					}
 					else if (string.Equals(field.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase)
 						|| string.Equals(field.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
-						|| field.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime)
+						|| field.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.DateTime)
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (dateFormat != null && !string.IsNullOrEmpty(dateFormat.customFormat))
 						{
 							DateTime dateValue = DateTime.MinValue;
@@ -778,11 +778,11 @@ namespace ExportTasks
 							result = valueText;
 						}
 					}
-					else if (field.__n78998f793778bde12540f073() == StringTable.DecodeAt88Len18())
+					else if (field.GetFieldTypeName() == StringTable.DecodeAt88Len18())
 					{
 						try
 						{
-							Pelvera.SPListX.Exporting.Model.MetadataFormats lookupFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+							Pelvera.SPListX.Exporting.Model.MetadataFormats lookupFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 							if (lookupFormat != null && !string.IsNullOrEmpty(lookupFormat.customFormat))
 							{
 								string[] values = MetadataResolver.SplitValues(valueText);
@@ -791,7 +791,7 @@ namespace ExportTasks
 								foreach (string value in values)
 								{
 									var titleEntry = exporter.IdByTitle.FirstOrDefault(entry => entry.Key.Equals(value, StringComparison.InvariantCultureIgnoreCase));
-									formattedValue = PageTitleMetadata.SiswNZ(titleEntry.Key, titleEntry.Value.ToString(), lookupFormat.customFormat, exporter.ItemsById);
+									formattedValue = PageTitleMetadata.FormatSingleUser(titleEntry.Key, titleEntry.Value.ToString(), lookupFormat.customFormat, exporter.ItemsById);
 									combinedValue = string.Concat(combinedValue, formattedValue, StringTable.DecodeAt8610Len2());
 								}
 								// Removes the separator left after the last value.
@@ -804,21 +804,21 @@ namespace ExportTasks
 						}
 						catch (Exception ex)
 						{
-							DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31680Length48(),
-								session.__n75d6f53eed260574c386292f(), ex.Message);
+							DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31680Length48(),
+								session.GetObjectId(), ex.Message);
 						}
 					}
-					else if (field.__n78998f793778bde12540f073() == StringTable.DecodeAt19694Len24())
+					else if (field.GetFieldTypeName() == StringTable.DecodeAt19694Len24())
 					{
 						// The term value comes from the item itself, not from the cell value
 						// passed in.
-						result = session.mZ7ug();
+						result = session.GetRelatedItems();
 						TermPathMetadata termPath = new TermPathMetadata(field, result, exportTask.LogId);
 						result = termPath.Resolve();
 					}
-					else if (field.vSjSN() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
+					else if (field.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (choiceFormat != null && !string.IsNullOrEmpty(choiceFormat.customFormat))
 						{
 							string[] choices = valueText.Split(',');
@@ -830,7 +830,7 @@ namespace ExportTasks
 									string trimmedChoice = choice.Trim();
 									// IndexOf returns -1 for a choice not in the field's list, so
 									// the token index becomes 0; known choices count from 1.
-									int choiceIndex = field.__nc7f9c0771b0438e0da885fae().IndexOf(trimmedChoice) + 1;
+									int choiceIndex = field.GetChoices().IndexOf(trimmedChoice) + 1;
 									// Each new choice goes in front of the previous result, so the
 									// output lists choices in reverse order.
 									result = string.Concat(IndexMetadata.ReplaceTokens(trimmedChoice, choiceIndex.ToString(), choiceFormat.customFormat), StringTable.DecodeAt8610Len2(), result, StringTable.DecodeAt8610Len2());
@@ -850,7 +850,7 @@ namespace ExportTasks
 					else
 					{
 						MetadataResolver resolver = MetadataResolver.Create(field, result, timeZoneId, null, string.Empty, null, null, exportTask.LogId);
-						Pelvera.SPListX.Exporting.Model.MetadataFormats customFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats customFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (customFormat != null && !string.IsNullOrEmpty(customFormat.customFormat))
 						{
 							result = resolver.ResolveWithFormat(customFormat);
@@ -868,8 +868,8 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt30064Length28(),
-					session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt30064Length28(),
+					session.GetObjectId(), ex.Message);
 			}
 
 			return result;
@@ -889,8 +889,8 @@ namespace ExportTasks
 				
 				// The target folder must exist before the move; this throws if the temporary file
 				// was never registered in InitializeExportAsync or ProcessFieldMapAsync.
-				LongPathFile2.CreateDirectory(settings.crr[metadataWriter.cpx]);
-				this.metadataWriter?.__n2372af2a9ce85e1406a08986();
+				LongPathFile2.CreateDirectory(settings.FinalMetadataFolders[metadataWriter.WriterPath]);
+				this.metadataWriter?.FinishWriting();
 				this.spreadsheetWriter?.Save2();
 
 				if (LongPathFile.FileExists(this.metadataFilePath))
@@ -900,24 +900,24 @@ namespace ExportTasks
 
 				if (string.IsNullOrWhiteSpace(moveError))
 				{
-					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
-						StringTable.ReadTextAt28074Length40(), this.metadataWriter.cpx, this.metadataFilePath);
+					DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
+						StringTable.ReadTextAt28074Length40(), this.metadataWriter.WriterPath, this.metadataFilePath);
 
-					if (LongPathFile.TryMoveFile(this.metadataWriter.cpx.Trim(), this.metadataFilePath.Trim(), out moveError) == true)
+					if (LongPathFile.TryMoveFile(this.metadataWriter.WriterPath.Trim(), this.metadataFilePath.Trim(), out moveError) == true)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
-							StringTable.ReadTextAt28074Length40(), this.metadataWriter.cpx, this.metadataFilePath, StringTable.р());
+						DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
+							StringTable.ReadTextAt28074Length40(), this.metadataWriter.WriterPath, this.metadataFilePath, StringTable.р());
 					}
 				}
 				#endregion
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.GetObjectId(), ex.Message);
 			}
 
 			if (!string.IsNullOrWhiteSpace(moveError))
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.__n75d6f53eed260574c386292f(), moveError);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.GetObjectId(), moveError);
 
 		}
 
@@ -928,11 +928,11 @@ namespace ExportTasks
 		{
 			try
 			{
-				return await session.__nb96cb649dcce06cb98d193f3(exporter.MetadataColumnItems);
+				return await session.ReadFieldValuesAsync(exporter.MetadataColumnItems);
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34344Len36(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34344Len36(),
 					ex.Message);
 			}
 
@@ -968,7 +968,7 @@ namespace ExportTasks
 				fields.Add(StringTable.Σ(), this.destination);
 				fields.Add(StringTable.ReadText358(), this.destination);
 
-				if (this.version.__nb51a80b70327edd44be69cbd() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
+				if (this.version.GetObjectVersion() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
 				{
 					siteProperties = this.session.GetSharingLinks();
 					fields.Add(StringTable.ReadText353(), (this.siteProperties.ContainsKey(StringTable.DecodeAt20972Len12()) ? this.siteProperties[StringTable.DecodeAt20972Len12()] : ""));
@@ -995,9 +995,9 @@ namespace ExportTasks
 						{
 							string inheritedProperty = string.Empty;
 
-							if (this.version.__nb51a80b70327edd44be69cbd() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
+							if (this.version.GetObjectVersion() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
 							{
-								inheritedProperty = (await this.session.__n4fa81ef9ed39e17295426489()) ? StringTable.Τ() : StringTable.Υ();
+								inheritedProperty = (await this.session.HasUniquePermissionsAsync()) ? StringTable.Τ() : StringTable.Υ();
 							}
 							
 							fields.Add(StringTable.Φ(), inheritedProperty);
@@ -1029,12 +1029,12 @@ namespace ExportTasks
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().BYp5WZ(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
+						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().ReadTitle(), fieldEntry.Key.GetInternalName(), session.GetObjectId(),
 							ex.Message);
 					}
 				}
 
-				var contentItems = await session.GetList().__nbdad10256f4eaa36bf307de3();
+				var contentItems = await session.GetList().GetContentTypes();
 
 				if (!string.IsNullOrEmpty(permissionName))
 				{
@@ -1042,7 +1042,7 @@ namespace ExportTasks
 				}
 
 				if (!string.IsNullOrEmpty(permissionName))
-					fields[StringTable.DecodeAt5230Len22()] = contentItems.Where(contentItem => contentItem.__n75d6f53eed260574c386292f().Equals(permissionName, StringComparison.InvariantCultureIgnoreCase)).Select(contentItem => contentItem.RpBinZ()).FirstOrDefault();
+					fields[StringTable.DecodeAt5230Len22()] = contentItems.Where(contentItem => contentItem.GetObjectId().Equals(permissionName, StringComparison.InvariantCultureIgnoreCase)).Select(contentItem => contentItem.GetItemName()).FirstOrDefault();
 
 				records.Add(StringTable.Χ(), fields);
 
@@ -1056,11 +1056,11 @@ namespace ExportTasks
 
 					this.OpenMetadataFile();
 
-					this.metadataWriter.__n3490c1a347ba8d77934dddb4();
+					this.metadataWriter.StartSheet();
 
-					this.metadataWriter.__n90dd891502a5d92ad12ab0c9(this.exporter.ColumnInternalNamesList);
+					this.metadataWriter.WriteHeaderRow(this.exporter.ColumnInternalNamesList);
 
-					this.settings.crr.TryAdd(metadataWriter.cpx, this.metadataPath);
+					this.settings.FinalMetadataFolders.TryAdd(metadataWriter.WriterPath, this.metadataPath);
 				}
 
 
@@ -1075,7 +1075,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), this.session.__n75d6f53eed260574c386292f(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), this.session.GetObjectId(),
 					ex.Message);
 			}
 		}

@@ -12,7 +12,7 @@ namespace ExportTasks
     /// <summary>
     /// Runs one export target: fills the per-target resolution cache, records statistics and an
     /// action log entry, then checks each item against the metadata rules and queues the matches.
-    /// The outcome is always written to exporter.ack, whatever path the run takes.
+    /// The outcome is always written to exporter.RunResult, whatever path the run takes.
     /// </summary>
     internal class ItemExporter4
     {
@@ -48,8 +48,8 @@ namespace ExportTasks
                     {
                         return;
                     }
-                    ExportHooks.Wziv9Z();
-                    var items = await source.__nd4324ff953f15c297ee8d603();
+                    ExportHooks.AwaitThrottling();
+                    var items = await source.GetWebListsAsync();
                     foreach (var item in items)
                     {
                         if (!exporter.csg)
@@ -67,10 +67,10 @@ namespace ExportTasks
                                 // The metadata export is queued before the item export, so each
                                 // matching item gets both in that order. A break at the check
                                 // below can leave the metadata queued without its item.
-                                await exporter.cru.ow(new MetadataExporter(exporter, item)).ConfigureAwait(false);
+                                await exporter.MetadataHandler.PostItemAsync(new MetadataExporter(exporter, item)).ConfigureAwait(false);
                                 ExportContext itemContext = new ExportContext()
                                 {
-                                    qs = item,
+                                    TargetList = item,
                                     title = peopleCopyDestination,
                                     info = null,
                                     definition = target
@@ -79,7 +79,7 @@ namespace ExportTasks
                                 {
                                     break;
                                 }
-                                await exporter.cry.ow(itemContext).ConfigureAwait(false);
+                                await exporter.TargetResolver.PostItemAsync(itemContext).ConfigureAwait(false);
                             }
                         }
                         catch (Exception ex)
@@ -87,37 +87,37 @@ namespace ExportTasks
                             // The stack trace, the item's identifier and its second value are
                             // logged along with the message, so a failed item can be traced
                             // without stopping the run.
-                            DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(),
-                                StringTable.ReadText283(), new string[] { ex.StackTrace, item.__n75d6f53eed260574c386292f().ToString(),
-                                    item.__nb04be62f1fc5d5795a5df543(), ex.Message });
+                            DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(),
+                                StringTable.ReadText283(), new string[] { ex.StackTrace, item.GetObjectId().ToString(),
+                                    item.GetListTitle(), ex.Message });
                         }
                     }
                 }
                 catch (Exception ex)
                 {
-                    DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadText284(), new string[] { ex.Message });
+                    DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(), StringTable.ReadText284(), new string[] { ex.Message });
                 }
             }
             finally
             {
                 // The checks run in a fixed order, and the first one that matches decides the
-                // result. When csh is false the run counts as unable to continue, even if a cancel
+                // result. When NotHalted is false the run counts as unable to continue, even if a cancel
                 // was also flagged. A cancel is reported ahead of the evaluation limit.
-                if (!exporter.csh)
+                if (!exporter.NotHalted)
                 {
-                    exporter.ack = SharePointListExporter.ExportResult.CouldntContinue;
+                    exporter.RunResult = SharePointListExporter.ExportResult.CouldntContinue;
                 }
-                else if (exporter.csi)
+                else if (exporter.WasCancelled)
                 {
-                    exporter.ack = SharePointListExporter.ExportResult.InCompleteByCancellation;
+                    exporter.RunResult = SharePointListExporter.ExportResult.InCompleteByCancellation;
                 }
                 else if (!EvalLimitGuard.xc3OUZ())
                 {
-                    exporter.ack = SharePointListExporter.ExportResult.InCompleteByEvalLimit;
+                    exporter.RunResult = SharePointListExporter.ExportResult.InCompleteByEvalLimit;
                 }
                 else
                 {
-                    exporter.ack = SharePointListExporter.ExportResult.Complete;
+                    exporter.RunResult = SharePointListExporter.ExportResult.Complete;
                 }
             }
         }
@@ -131,8 +131,8 @@ namespace ExportTasks
             try
             {
                 // TryGetValue leaves combining null when the key is missing, and the next check
-                // replaces it with an empty cache. The new cache is not stored back into t9ouSZ.
-                this.exporter.t9ouSZ.TryGetValue(this.target.Index, out this.combining);
+                // replaces it with an empty cache. The new cache is not stored back into ResolutionCachesByPage.
+                this.exporter.ResolutionCachesByPage.TryGetValue(this.target.Index, out this.combining);
                 if (this.combining == null)
                 {
                     this.combining = new ResolutionCaches();
@@ -142,7 +142,7 @@ namespace ExportTasks
                 string hostName = referrerResolver.ResolveFromReferrer(ref location);
                 // TryAdd keeps the first name recorded for this context key, so a later resolution
                 // does not overwrite it. The statistics still take the newly resolved hostName.
-                this.combining.UrlNameMap.TryAdd(this.context.__n3a21fcf66279c01ec0056d00(), hostName);
+                this.combining.UrlNameMap.TryAdd(this.context.GetServerRelativePath(), hostName);
                 statistics.ContentType = hostName;
                 statistics.Tag = location;
                 // The action log entry is written before the statistics. The two calls have
@@ -152,7 +152,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadTextAt35400Length40(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(), StringTable.ReadTextAt35400Length40(), new string[] { ex.Message });
             }
         }
         private void _peopleMetadata()
@@ -163,14 +163,14 @@ namespace ExportTasks
                 this.statistics.OutputFolder = StringTable.ReadText365();
                 this.statistics.SiteUrl = StringTable.ReadText365();
                 this.statistics.Status = String.Empty;
-                this.statistics.ListUrl = this.context.BYp5WZ();
+                this.statistics.ListUrl = this.context.ReadTitle();
                 this.statistics.Level = 1;
                 this.statistics.Owner = String.Empty;
                 this.statistics.Author = String.Empty;
                 this.statistics.Revision = 1;
                 // The list title is URL-decoded here. The action log entry stores the same context
                 // value without decoding.
-                this.statistics.ListTitle = HttpUtility.UrlDecode(this.context.__n35486bd99d56c30be7b46863());
+                this.statistics.ListTitle = HttpUtility.UrlDecode(this.context.GetObjectUrl());
                 this.statistics.ListDescription = StringTable.ReadTextAt3138Length46();
                 this.statistics.ExitCode = 0;
                 this.statistics.Category = StringTable.ReadTextAt1324Length8();
@@ -178,11 +178,11 @@ namespace ExportTasks
                 this.statistics.Notes = String.Empty;
                 this.statistics.ExportedBytes = 0L;
                 this.statistics.TotalBytes = 0L;
-                this.exporter.ExtendedLog.ph(this.statistics);
+                this.exporter.ExtendedLog.WriteEntry(this.statistics);
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.DecodeAt23390Len54(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(), StringTable.DecodeAt23390Len54(), new string[] { ex.Message });
             }
         }
         private void _peopleplanMetadata()
@@ -191,9 +191,9 @@ namespace ExportTasks
             {
                 ActionLogEntry exportingAction = new ActionLogEntry();
                 exportingAction.SourceIndex = 0;
-                exportingAction.ActionSourceAbsoluteURL = this.context.__n35486bd99d56c30be7b46863();
-                exportingAction.ActionSourceBaseURL = this.context.__n35486bd99d56c30be7b46863();
-                exportingAction.ActionItemName = this.context.BYp5WZ();
+                exportingAction.ActionSourceAbsoluteURL = this.context.GetObjectUrl();
+                exportingAction.ActionSourceBaseURL = this.context.GetObjectUrl();
+                exportingAction.ActionItemName = this.context.ReadTitle();
                 exportingAction.ActionDestination = this.peopleCopyDestination;
                 exportingAction.ActionFileVersion = StringTable.ReadText365();
                 exportingAction.ActionFileSize = StringTable.ReadText365();
@@ -207,7 +207,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadTextAt1314Length34(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(), StringTable.ReadTextAt1314Length34(), new string[] { ex.Message });
             }
         }
     }

@@ -17,7 +17,7 @@ namespace ExportTasks
 	{
 		internal MetadataExporter(SharePointListExporter exporter, ExportApi.ExportOptions options)
 		{
-			yd = exporter;
+			parentExporter = exporter;
 			currentList = options;
 		}
 		/// <summary>
@@ -32,20 +32,20 @@ namespace ExportTasks
 		{
 			try
 			{
-				string str = await currentList.__n3a21fcf66279c01ec0056d00();
-				Uri baseUri = new Uri(currentList.GetWeb().__n35486bd99d56c30be7b46863());
+				string str = await currentList.GetServerRelativePath();
+				Uri baseUri = new Uri(currentList.GetWeb().GetObjectUrl());
 				Uri uri = new Uri(baseUri, str);
 				// The decoded URL is the key for Rows.Find, so the encoded and decoded forms of
 				// one URL map to the same row.
 				string text3 = HttpUtility.UrlDecode(uri.AbsoluteUri);
-				IList<ExportApi.ExportContext2> list = await currentList.__nec6e1c77fb34b500939e1aa0();
-				DataRow dataRow = yd.csb.Rows.Find(text3);
+				IList<ExportApi.ExportContext2> list = await currentList.GetListFields();
+				DataRow dataRow = parentExporter.ListTable.Rows.Find(text3);
 				// Column, field and missing-field rows are added only the first time a URL is
-				// seen. Later runs refresh only the csb row, so detail rows are never duplicated.
+				// seen. Later runs refresh only the ListTable row, so detail rows are never duplicated.
 				if (dataRow == null)
 				{
-					yd.csb.Rows.Add(text3, currentList.__n7b5f7f6f439c2f30bd56cdbf(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.__n33654eb28ecc9a8592229a7c(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
-					// With None, no csc rows are added, but shqTH still gets a row for every
+					parentExporter.ListTable.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.IsModerated(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.IsListHidden());
+					// With None, no ColumnTable rows are added, but ViewTable still gets a row for every
 					// field.
 					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
 					{
@@ -56,23 +56,23 @@ namespace ExportTasks
 						default:
 							foreach (ExportApi.ExportContext2 item5 in list)
 							{
-								yd.csc.Rows.Add(text3, item5.GetDisplayName(), item5.__n78998f793778bde12540f073(), true);
+								parentExporter.ColumnTable.Rows.Add(text3, item5.GetDisplayName(), item5.GetFieldTypeName(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.SelectedColumns:
 							// A field is kept if it is a selected name and passes the visibility
 							// check, or if its internal name equals ReadText299.
 							foreach (ExportApi.ExportContext2 item6 in from x in list
-							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.GetDisplayName()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
+							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.GetDisplayName()) && !x.IsFieldHidden() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
 								if (item6 is null)
 								{
-									yd.csc.Rows.Add(text3, item6.GetInternalName(), StringTable.ReadText289(), false);
+									parentExporter.ColumnTable.Rows.Add(text3, item6.GetInternalName(), StringTable.ReadText289(), false);
 								}
 								else
 								{
-									yd.csc.Rows.Add(text3, item6.GetDisplayName(), item6.__n78998f793778bde12540f073(), true);
+									parentExporter.ColumnTable.Rows.Add(text3, item6.GetDisplayName(), item6.GetFieldTypeName(), true);
 								}
 							}
 							break;
@@ -80,22 +80,22 @@ namespace ExportTasks
 							// The visibility filter is applied, but the field matching ReadText299
 							// is always kept.
 							foreach (ExportApi.ExportContext2 item7 in from x in list
-							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
+							where !x.IsFieldHidden() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
-								yd.csc.Rows.Add(text3, item7.GetDisplayName(), item7.__n78998f793778bde12540f073(), true);
+								parentExporter.ColumnTable.Rows.Add(text3, item7.GetDisplayName(), item7.GetFieldTypeName(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.CustomColumns:
 							foreach (ExportApi.ExportContext2 item8 in list)
 							{
-								if (!item8.__n0d854899206c6f0fc274e1f1() && (!(item8.__n78998f793778bde12540f073() != StringTable.ReadText290()) || !item8.__n9b0c9453e3f0e04cee73e708()))
+								if (!item8.IsColumnHidden() && (!(item8.GetFieldTypeName() != StringTable.ReadText290()) || !item8.IsFromBaseType()))
 								{
-									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.__n78998f793778bde12540f073(), true);
+									parentExporter.ColumnTable.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
 								else if (string.Equals(item8.GetInternalName(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.__n78998f793778bde12540f073(), true);
+									parentExporter.ColumnTable.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
 							}
 							break;
@@ -103,10 +103,10 @@ namespace ExportTasks
 					}
 					foreach (ExportApi.ExportContext2 item9 in list)
 					{
-						yd.shqTH.Rows.Add(text3, item9.GetDisplayName(), item9.__n78998f793778bde12540f073());
+						parentExporter.ViewTable.Rows.Add(text3, item9.GetDisplayName(), item9.GetFieldTypeName());
 					}
 					// Each configured filter field with no list field of the same display name
-					// (ignoring case) is recorded in cse.
+					// (ignoring case) is recorded in ExtraTable.
 					if (SharePointListExporter.TaskSettings.ListRuleSettings.ApplyExportCondition)
 					{
 						foreach (FieldNameCollection current2 in SharePointListExporter.TaskSettings.FieldNameCollection)
@@ -121,15 +121,15 @@ namespace ExportTasks
 							}
 							if (!flag)
 							{
-								yd.cse.Rows.Add(text3, current2.DisplayName, current2.FieldType, StringTable.ReadText297());
+								parentExporter.ExtraTable.Rows.Add(text3, current2.DisplayName, current2.FieldType, StringTable.ReadText297());
 							}
 						}
 					}
-					yd.csb.AcceptChanges();
-					yd.csc.AcceptChanges();
-					yd.csd.AcceptChanges();
-					yd.shqTH.AcceptChanges();
-					yd.cse.AcceptChanges();
+					parentExporter.ListTable.AcceptChanges();
+					parentExporter.ColumnTable.AcceptChanges();
+					parentExporter.FlagTable.AcceptChanges();
+					parentExporter.ViewTable.AcceptChanges();
+					parentExporter.ExtraTable.AcceptChanges();
 				}
 				else
 				{
@@ -138,26 +138,26 @@ namespace ExportTasks
 					dataRow.ItemArray = new object[7]
 					{
 						text3,
-						currentList.__n7b5f7f6f439c2f30bd56cdbf(),
+						currentList.IsVersioningEnabled(),
 						currentList.__ne8c9393ff2519c6b3e0ef511(),
-						currentList.rlHaW(),
-						currentList.__n33654eb28ecc9a8592229a7c(),
+						currentList.IsModerated(),
+						currentList.RequiresCheckout(),
 						true,
 						string.Empty
 					};
-					yd.csb.AcceptChanges();
+					parentExporter.ListTable.AcceptChanges();
 				}
 			}
 			catch (Exception ex)
 			{
 				// Errors are logged and not rethrown, so WriteXmlAsync still runs afterwards.
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText298(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText298(), ex.Message);
 			}
 		}
 		private async Task WriteXmlAsync()
 		{
-			await currentList.__n3a21fcf66279c01ec0056d00();
-			string path = SharePointListExporter.unHF7Z + StringTable.ReadText286();
+			await currentList.GetServerRelativePath();
+			string path = SharePointListExporter.ActivityFolderPath + StringTable.ReadText286();
 			try
 			{
 				// The file is truncated or created, so earlier content never remains.
@@ -165,12 +165,12 @@ namespace ExportTasks
 				{
 					// The XML is written in UTF-16 (Encoding.Unicode).
 					XmlWriter w = new XmlTextWriter(stream, Encoding.Unicode);
-					yd.csa.WriteXml(w);
+					parentExporter.MetadataSet.WriteXml(w);
 				}
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText288(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText288(), ex.Message);
 			}
 		}
 	}
@@ -199,7 +199,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText285(), StringTable.ReadText246(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadText285(), StringTable.ReadText246(), ex.Message);
 			}
 		}
 	}

@@ -24,7 +24,7 @@ namespace FileSystem
         {
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     if (!FileExists(filepath))
                     {
@@ -46,7 +46,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length24(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length24(),
                     new string[] { ex.Message });
             }
             // Also reached after a logged exception on the long path, which retries with the
@@ -64,7 +64,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.Empty;
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt224Length8(), StringTable.ReadTextAt432Length20(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt224Length8(), StringTable.ReadTextAt432Length20(),
                     new string[] { ex.Message });
                 // Unlike the other helpers, this method rethrows after logging.
                 throw;
@@ -85,7 +85,7 @@ namespace FileSystem
                 // Trimming happens before the length check, so surrounding whitespace never pushes
                 // a path into the long-path branch.
                 filepath = filepath.Trim();
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     NativeFileMethods.FileAccess fileaccess;
                     if (filemode == System.IO.FileMode.Append)
@@ -108,7 +108,7 @@ namespace FileSystem
                     if (FileHandle.IsInvalid)
                     {
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33976Length20(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33976Length20(),
                             new string[] { new System.ComponentModel.Win32Exception(lastError).Message });
                         return fStream;
                     }
@@ -117,7 +117,7 @@ namespace FileSystem
                     // the existing content.
                     if (filemode == System.IO.FileMode.Append && !FileHandle.IsInvalid)
                     {
-                        NativeFileMethods.ll(FileHandle, 0, IntPtr.Zero, FILE_END);
+                        NativeFileMethods.SetFilePointer(FileHandle, 0, IntPtr.Zero, FILE_END);
                     }
                     return fStream;
                 }
@@ -125,7 +125,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length12(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length12(),
                     new string[] { ex.Message });
             }
             fStream = new FileStream(filepath, filemode);
@@ -142,7 +142,7 @@ namespace FileSystem
             FileStream fStream = null;
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     var ofileaccess = (NativeFileMethods.FileAccess)fileaccess;
                     var ofilemode = (NativeFileMethods.CreationDisposition)filemode;
@@ -166,14 +166,14 @@ namespace FileSystem
                     if (FileHandle.IsInvalid)
                     {
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33976Length20(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33976Length20(),
                             new string[] { new System.ComponentModel.Win32Exception(lastError).Message });
                         return fStream;
                     }
                     fStream = new FileStream(FileHandle, System.IO.FileAccess.ReadWrite);
                     if (filemode == System.IO.FileMode.Append && !FileHandle.IsInvalid)
                     {
-                        NativeFileMethods.ll(FileHandle, 0, IntPtr.Zero, FILE_END);
+                        NativeFileMethods.SetFilePointer(FileHandle, 0, IntPtr.Zero, FILE_END);
                     }
                     return fStream;
                 }
@@ -181,7 +181,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length12(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length12(),
                     new string[] { ex.Message });
             }
             fStream = new FileStream(filepath, filemode);
@@ -199,7 +199,7 @@ namespace FileSystem
             {
                 // Short paths come back unchanged. For long paths the directory is expanded
                 // natively and the file name is appended again.
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     string strFPath = string.Empty;
                     string strDname = string.Empty;
@@ -221,11 +221,11 @@ namespace FileSystem
 
                     // The first call, with a null buffer, only asks for the needed length. A
                     // result of 0 means failure, which is logged before the input is returned.
-                    uint LenValue = NativeFileMethods.lh(strFPath, null, 0);
+                    uint LenValue = NativeFileMethods.GetShortPathName(strFPath, null, 0);
                     if (LenValue > 0)
                     {
                         char[] outName = new char[(int)LenValue];
-                        NativeFileMethods.lh(strFPath, outName, outName.Length);
+                        NativeFileMethods.GetShortPathName(strFPath, outName, outName.Length);
                         strFPath = new string(outName);
                         // The buffer length includes the terminator, so it is cut off at the last
                         // null character.
@@ -249,7 +249,7 @@ namespace FileSystem
 
                     int lastError = Marshal.GetLastWin32Error();
                     Guid opId = Guid.NewGuid();
-                    Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33770Length22(),
+                    Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33770Length22(),
                         new string[] { new System.ComponentModel.Win32Exception(lastError).Message });
                 }
                 else
@@ -258,7 +258,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32904Length32(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32904Length32(),
                     new string[] { ex.Message });
             }
             return filepath;
@@ -274,22 +274,22 @@ namespace FileSystem
             var fileSize = 0L;
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     NativeFileMethods.WIN32_FIND_DATA ofilesize;
-                    fileHandle = NativeFileMethods.EENMA(ToExtendedPath(filepath), out ofilesize);
+                    fileHandle = NativeFileMethods.FindFirstFile(ToExtendedPath(filepath), out ofilesize);
 
                     int lastError = Marshal.GetLastWin32Error();
 
                     if (fileHandle.IsInvalid)
                     {
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32582Length26(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32582Length26(),
                             new string[] { StringTable.ReadTextAt31970Length38(), new System.ComponentModel.Win32Exception(lastError).Message });
                         return 0;
                     }
-                    var hi = (uint)ofilesize.akb;
-                    var lo = (uint)ofilesize.akc;
+                    var hi = (uint)ofilesize.nFileSizeHigh;
+                    var lo = (uint)ofilesize.nFileSizeLow;
                     // Joins the two 32-bit halves. For example, hi 1 and lo 5 give 4294967301.
                     return fileSize = ((long)hi << 32) + lo;
                 }
@@ -302,7 +302,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32582Length26(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32582Length26(),
                     new string[] { ex.Message });
             }
             finally
@@ -338,38 +338,38 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29894Length32(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29894Length32(),
                     new string[] { ex.Message });
             }
             return path;
         }
 
         /// <summary>
-        /// UNC paths lose their leading characters from NativeFileMethods.le and get the UNC
+        /// UNC paths lose their leading characters from NativeFileMethods.SeparatorChars and get the UNC
         /// extended prefix. Every other path, including one Uri cannot parse, gets the plain
         /// prefix.
         /// </summary>
-        private static string ToExtendedPath(string uio)
+        private static string ToExtendedPath(string longPath)
         {
             try
             {
-                bool yes = new Uri(uio).IsUnc;
+                bool yes = new Uri(longPath).IsUnc;
                 if (yes)
                 {
-                    uio = uio.TrimStart(NativeFileMethods.le);
-                    return StringTable.ReadTextAt29958Length16() + uio;
+                    longPath = longPath.TrimStart(NativeFileMethods.SeparatorChars);
+                    return StringTable.ReadTextAt29958Length16() + longPath;
                 }
             }
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
             }
-            return StringTable.ReadTextAt29070Length8() + uio;
+            return StringTable.ReadTextAt29070Length8() + longPath;
         }
 
         /// <summary>
-        /// The uncpath argument is ignored and used only as a local. Only the first la characters
+        /// The uncpath argument is ignored and used only as a local. Only the first MaxDirectoryLength characters
         /// are expanded natively, and the rest is appended unchanged.
         /// </summary>
         private static string ResolveUncPath(string longdir, string uncpath)
@@ -379,10 +379,10 @@ namespace FileSystem
             uncpath = string.Empty;
             try
             {
-                if (longdir.Length >= NativeFileMethods.la)
+                if (longdir.Length >= NativeFileMethods.MaxDirectoryLength)
                 {
-                    sInt = longdir.Substring(0, NativeFileMethods.la);
-                    uncpath = longdir.Substring(NativeFileMethods.la);
+                    sInt = longdir.Substring(0, NativeFileMethods.MaxDirectoryLength);
+                    uncpath = longdir.Substring(NativeFileMethods.MaxDirectoryLength);
                 }
                 else
                 {
@@ -394,9 +394,9 @@ namespace FileSystem
                 fInt = sInt.Substring(0, len);
                 uncpath = sInt.Substring(len) + uncpath;
 
-                uint LenValue = NativeFileMethods.lh(fInt, null, 0);
+                uint LenValue = NativeFileMethods.GetShortPathName(fInt, null, 0);
                 char[] outName = new char[(int)LenValue];
-                NativeFileMethods.lh(fInt, outName, outName.Length);
+                NativeFileMethods.GetShortPathName(fInt, outName, outName.Length);
                 fInt = new string(outName);
                 int Occurence = fInt.LastIndexOf('\0');
                 if (Occurence > -1)
@@ -409,7 +409,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
             }
             return longdir;
         }
@@ -419,7 +419,7 @@ namespace FileSystem
             try
             {
                 // Any exception, such as a null path, makes this return true.
-                if (filepath.Length < NativeFileMethods.lb)
+                if (filepath.Length < NativeFileMethods.LongPathLength)
                 {
                     return false;
                 }
@@ -427,7 +427,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29894Length32(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29894Length32(),
                     new string[] { ex.Message });
             }
             return true;
@@ -453,13 +453,13 @@ namespace FileSystem
             if (sHadle.IsInvalid)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29206Length34(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29206Length34(),
                     new string[] { new System.ComponentModel.Win32Exception(lastError).Message });
             }
         }
 
         /// <summary>
-        /// Uses the la threshold rather than lb. The other two times passed to the native call come
+        /// Uses the MaxDirectoryLength threshold rather than LongPathLength. The other two times passed to the native call come
         /// from shared static fields, which hold the values last set by any call or the class load
         /// time, so those stamps can be overwritten too.
         /// </summary>
@@ -472,7 +472,7 @@ namespace FileSystem
                 creationTime = (dt).ToFileTimeUtc();
                 SafeFileHandle sHandle = null;
 
-                if (filepath.Length >= NativeFileMethods.la)
+                if (filepath.Length >= NativeFileMethods.MaxDirectoryLength)
                 {
                     OpenExistingHandle(filepath, ref sHandle);
 
@@ -480,7 +480,7 @@ namespace FileSystem
                     {
                         int LastError = Marshal.GetLastWin32Error();
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt28640Length36(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt28640Length36(),
                             new string[] { new System.ComponentModel.Win32Exception(LastError).Message });
                     }
                     CloseHandle(ref sHandle);
@@ -493,7 +493,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26350Length30(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26350Length30(),
                     new string[] { ex.Message });
             }
         }
@@ -509,7 +509,7 @@ namespace FileSystem
                 lastWriteTime = (dt).ToFileTimeUtc();
                 SafeFileHandle sHandle = null;
 
-                if (filepath.Length >= NativeFileMethods.la)
+                if (filepath.Length >= NativeFileMethods.MaxDirectoryLength)
                 {
                     OpenExistingHandle(filepath, ref sHandle);
 
@@ -517,7 +517,7 @@ namespace FileSystem
                     {
                         int LastError = Marshal.GetLastWin32Error();
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(),
                             new string[] { new System.ComponentModel.Win32Exception(LastError).Message });
                     }
                     CloseHandle(ref sHandle);
@@ -530,7 +530,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(),
                     new string[] { ex.Message });
             }
         }
@@ -544,12 +544,12 @@ namespace FileSystem
             {
                 // Paths are passed as given, without the extended prefix. The false argument is
                 // passed through to the native copy call.
-                return NativeFileMethods.lf(srcfilepath, destfilepath, false);
+                return NativeFileMethods.CopyFileW(srcfilepath, destfilepath, false);
             }
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                     StringTable.ReadTextAt26686Length16(), new string[] { ex.Message });
             }
             return false;
@@ -562,20 +562,20 @@ namespace FileSystem
             {
                 // Only the destination gets the extended prefix. On failure, lpError carries the
                 // system message.
-                if (NativeFileMethods.lg(srcfilepath, ToExtendedPath(destfilepath)))
+                if (NativeFileMethods.MoveFileW(srcfilepath, ToExtendedPath(destfilepath)))
                 {
                     return true;
                 }
                 int LError = Marshal.GetLastWin32Error();
                 lpError = new Win32Exception(LError).Message;
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                     StringTable.ReadTextAt26168Length16(), new string[] { LError.ToString(), lpError, srcfilepath, destfilepath });
             }
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                     StringTable.ReadTextAt26168Length16(), new string[] { ex.Message, srcfilepath, destfilepath });
             }
             return false;
@@ -595,15 +595,15 @@ namespace FileSystem
             lpError = string.Empty;
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
-                    if (!NativeFileMethods.lj(ToExtendedPath(filepath)))
+                    if (!NativeFileMethods.DeleteFileW(ToExtendedPath(filepath)))
                     {
                         int ErrCode = Marshal.GetLastWin32Error();
                         Guid opId;
                         lpError = new Win32Exception(ErrCode).Message;
                         opId = Guid.Empty;
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                             StringTable.ReadTextAt8880Length12(), new string[] { lpError });
                     }
                 }
@@ -616,7 +616,7 @@ namespace FileSystem
             {
                 lpError = ex.Message;
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                     StringTable.ReadTextAt8880Length12(), new string[] { ex.Message });
             }
         }
@@ -629,18 +629,18 @@ namespace FileSystem
             bool ret = false;
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     var file = ToExtendedPath(filepath);
                     // A file exists when the attribute query does not return the sentinel value
-                    // kz.
-                    return ret = NativeFileMethods.GetFileAttributes(file) != NativeFileMethods.kz;
+                    // NoFileAttributes.
+                    return ret = NativeFileMethods.GetFileAttributes(file) != NativeFileMethods.NoFileAttributes;
                 }
             }
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt25736Length12(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt25736Length12(),
                         new string[] { ex.Message });
             }
             // Also reached after an exception on the long path, which then checks again through
@@ -670,14 +670,14 @@ namespace FileSystem
         {
             try
             {
-                // Paths at or above la are returned as given, without normalization.
-                if (filepath.Length >= NativeFileMethods.la)
+                // Paths at or above MaxDirectoryLength are returned as given, without normalization.
+                if (filepath.Length >= NativeFileMethods.MaxDirectoryLength)
                     return filepath;
             }
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt25384Length22(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt25384Length22(),
                         new string[] { ex.Message });
             }
             return System.IO.Path.GetFullPath(filepath);

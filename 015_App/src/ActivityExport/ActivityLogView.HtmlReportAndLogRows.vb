@@ -17,14 +17,14 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Case StringResources.cqe()
                 ' CType throws InvalidCastException if the payload is not this type. This handler
                 ' has no Catch, so the exception leaves the event.
-                StartExport(CType(e.nDYHUZ(), __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f))
+                StartExport(CType(e.nDYHUZ(), TreeGridControls.__n6dba1da4e26fd197616d7f1f))
             Case StringResources.cqf()
-                processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
-                processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cqd(), 100)
+                processStatusUpdater1.SetMarqueeStyle(True)
+                processStatusUpdater1.ShowStatusText(StringResources.cqd(), 100)
         End Select
     End Sub
 
-    Private Sub StartExport(ByVal _solution As __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f)
+    Private Sub StartExport(ByVal _solution As TreeGridControls.__n6dba1da4e26fd197616d7f1f)
         ' The five-argument overload stores only the sourceTree target, so this writer routes root
         ' rows only.
         Dim pageProcessor = New GridRowWriter(Me, _solution, StringResources.cqd(), True, True)
@@ -168,7 +168,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
 #Region "Data Reading Methods"
     ''' <summary>
     ''' Reads two counts and the log rows from the Access file at ActivityLogPath, then renders the
-    ''' settings summary into euMNK.
+    ''' settings summary into reportBrowser.
     ''' </summary>
     Private Sub LoadActivityLog()
         Dim activityInfocDBConnection As OleDbConnection = Nothing
@@ -205,7 +205,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             If noSplitterColumnsCount > 0 Then
                 WriteLogRows(dataReader, noSplitterColumnsCount, totalCount)
             Else
-                euMNK.DocumentText = StringResources.con()
+                reportBrowser.DocumentText = StringResources.con()
             End If
 
         Catch ex As Exception
@@ -300,7 +300,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             WriteDocumentEnd()
 
             If Not activityFileHtml Is Nothing Then
-                euMNK.DocumentText = activityFileHtml.ToString
+                reportBrowser.DocumentText = activityFileHtml.ToString
             End If
         Catch ex As Exception
             Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.coe(), StringResources.cog(), ex.Message)
@@ -394,7 +394,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Me.mProcessText = _processText
         End Sub
 
-        Public Sub New(ByVal _solution As ActivityLogView, ByVal processTreeGrid As __nb1e8df41c34b78e0da4c03e7.__ne74484febcf386fcc59cd9a1, ByVal _processText As String, ByVal isTreeView As Boolean)
+        Public Sub New(ByVal _solution As ActivityLogView, ByVal processTreeGrid As TreeGridControls.__ne74484febcf386fcc59cd9a1, ByVal _processText As String, ByVal isTreeView As Boolean)
             Me.solution = _solution
             Me.gridTree = processTreeGrid
             ' With autosizing off, the grid does not re-measure row heights as rows are added.
@@ -406,7 +406,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         ''' This overload sets only solution, sourceTree and the process text; grid and gridTree
         ''' stay Nothing. AddRow and AddTreeRootRow need an instance built by another constructor.
         ''' </summary>
-        Public Sub New(ByVal _solution As ActivityLogView, ByVal treeGridSolution As __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f, ByVal _processText As String, ByVal isTree As Boolean, ByVal istree1 As Boolean)
+        Public Sub New(ByVal _solution As ActivityLogView, ByVal treeGridSolution As TreeGridControls.__n6dba1da4e26fd197616d7f1f, ByVal _processText As String, ByVal isTree As Boolean, ByVal istree1 As Boolean)
             Me.solution = _solution
             Me.sourceTree = treeGridSolution
             Me.mProcessText = _processText
@@ -418,10 +418,10 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         Private grid As DataGridView = Nothing
 
         'Export treeview
-        Private gridTree As __nb1e8df41c34b78e0da4c03e7.__ne74484febcf386fcc59cd9a1 = Nothing
+        Private gridTree As TreeGridControls.__ne74484febcf386fcc59cd9a1 = Nothing
 
         'Treegrid variable
-        Private sourceTree As __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f = Nothing
+        Private sourceTree As TreeGridControls.__n6dba1da4e26fd197616d7f1f = Nothing
 
         Private rowCount As Long
 #End Region
@@ -475,7 +475,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnBeginPage()
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(False)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(False)
         End Sub
 
         Public Sub OnEnd()
@@ -483,8 +483,8 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnEndPage()
-            Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cmm(), 100)
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+            Me.solution.processStatusUpdater1.ShowStatusText(StringResources.cmm(), 100)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' Update accepts the rows it writes, so a row is not inserted again at a later page
             ' end.
             Me.dataAdapterProcessor.Update(Me.dataSetProcessor, StringResources.cny())
@@ -614,7 +614,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnBeginPage()
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(False)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(False)
         End Sub
 
         Public Sub OnEnd()
@@ -622,8 +622,8 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnEndPage()
-            Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cme(), 100)
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+            Me.solution.processStatusUpdater1.ShowStatusText(StringResources.cme(), 100)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' The table must hold only added rows, because Update has only an insert command to
             ' run.
             Me.dataAdapter.Update(Me.dtstProcessor, StringResources.clw())
@@ -757,7 +757,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 Me.NumberOfRowsPerPage = 0
             End If
 
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
 
             ' The sequence number is read before it is incremented, so the first page uses the
             ' bare name from cnm and later pages append 1, 2 and so on.
@@ -794,7 +794,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Me.dataAdapter.InsertCommand.Parameters.Add(StringResources.cns(), OleDbType.VarChar, 1024).SourceColumn = StringResources.cnt()
             Me.dataAdapter.InsertCommand.Parameters.Add(StringResources.cna(), OleDbType.Date).SourceColumn = StringResources.cnb()
 
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(False)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(False)
         End Sub
 
         Public Sub OnEnd()
@@ -802,8 +802,8 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnEndPage()
-            Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cmm(), 100)
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+            Me.solution.processStatusUpdater1.ShowStatusText(StringResources.cmm(), 100)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' Update runs only InsertCommand, so the table must hold only added rows; a modified
             ' or deleted row makes Update throw because no update or delete command is set. Update
             ' accepts the rows it writes. The connection is then closed, so the next OnBeginPage

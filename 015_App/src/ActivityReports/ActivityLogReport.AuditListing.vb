@@ -156,13 +156,13 @@ Namespace ActivityReports
                 dbc.CommandText = ReportStrings.cyq
                 totalLogRecords = Convert.ToInt64(dbc.ExecuteScalar())
 
-                atu.Text = totalRecords & ReportStrings.cxp
+                TotalRecordsLabel.Text = totalRecords & ReportStrings.cxp
 
-                G3fgMZ.Text = LibraryRecords & ReportStrings.cyc
+                LibraryRecordsLabel.Text = LibraryRecords & ReportStrings.cyc
 
-                u4BFy.Text = ListRecords & ReportStrings.cxq
+                ListRecordsLabel.Text = ListRecords & ReportStrings.cxq
 
-                atv.Text = totalLogRecords & ReportStrings.cyd
+                TotalLogRecordsLabel.Text = totalLogRecords & ReportStrings.cyd
             Catch ex As Exception
                 Logging.LogManager.Instance.WriteToLog(ReportStrings.csc, ReportStrings.cyi, ReportStrings.cyy, ReportStrings.cwx, ex.Message)
             Finally
@@ -176,7 +176,7 @@ Namespace ActivityReports
                 xmlDocument = New System.Xml.XmlDocument()
                 xmlDocument.Load(ActivityLogPath & ReportStrings.cwh)
                 If Dlrqs.Checked = True Then
-                    euMNK.Visible = True
+                    reportBrowser.Visible = True
                     BuildReportFromDatabase()
                 End If
                 If ExportOptions.FileOptions.ExportPhysicalFile = False And dr1 IsNot Nothing Then
@@ -243,17 +243,17 @@ Namespace ActivityReports
                                     End If
 
                                     itemCountLog = itemCountLog + 1
-                                    ProgressHelper.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
+                                    ProgressHelper.ShowStatusText(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
 
                                     ' Stops the current page as soon as this returns True; the
                                     ' outer loop then ends after this page.
-                                    If (ProgressHelper.__n63503696df3665f66c9c53e2()) Then isReaderOpen = False : Exit While
+                                    If (ProgressHelper.CancelRequested()) Then isReaderOpen = False : Exit While
                                 End While
 
                             Catch ex As Exception
                                 isReaderOpen = False
                                 Logging.LogManager.Instance.WriteToLog(ReportStrings.csc, ReportStrings.cyi, ReportStrings.cwz, ex.Message)
-                                System.Windows.Forms.MessageBox.Show(ProgressHelper.__n225c919d3a5af953c53f6bef, ex.Message, writer.ProcessText, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                                System.Windows.Forms.MessageBox.Show(ProgressHelper.StatusWindow, ex.Message, writer.ProcessText, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                             Finally
                                 writer.OnEndPage()
                             End Try
@@ -339,9 +339,9 @@ Namespace ActivityReports
                             End If
 
                             itemCountLog = itemCountLog + 1
-                            ProgressHelper.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
+                            ProgressHelper.ShowStatusText(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
 
-                            If (ProgressHelper.__n63503696df3665f66c9c53e2()) Then Exit While
+                            If (ProgressHelper.CancelRequested()) Then Exit While
                         End While
 
                     End If
@@ -357,7 +357,7 @@ Namespace ActivityReports
                     End If
                 End If
 
-                ProgressHelper.__na8681e1addc28b345904a4d2(ReportStrings.cwg, 100)
+                ProgressHelper.ShowStatusText(ReportStrings.cwg, 100)
             Catch ex As Exception
                 Logging.LogManager.Instance.WriteToLog(ReportStrings.csc, ReportStrings.cyi, ReportStrings.cwz, ex.Message)
             Finally

@@ -32,11 +32,11 @@ Namespace ActivityReports
 
         Dim taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 
-        Private summaryPage As __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b
+        Private summaryPage As ReportPages.BannerGridPage
         Private summaryGrid As System.Windows.Forms.DataGridView
-        Private settingsPage As __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b
+        Private settingsPage As ReportPages.BannerGridPage
         Private contentGrid As System.Windows.Forms.DataGridView
-        Private activityLogPage As __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a
+        Private activityLogPage As ReportPages.FilterGridPage
         Private activityLogTree As ExportControls.ContentTree
         Private activityTipBrowser As System.Windows.Forms.WebBrowser
         Private activityTipButton As System.Windows.Forms.ToolStripButton
@@ -47,14 +47,14 @@ Namespace ActivityReports
         Private activitySuccessButton As System.Windows.Forms.ToolStripButton
         Private activityGroupByLabel As System.Windows.Forms.ToolStripLabel
 
-        Private errorSummaryPage As __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b
-        Private exportPage As __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a
+        Private errorSummaryPage As ReportPages.BannerGridPage
+        Private exportPage As ReportPages.FilterGridPage
         Private exportStatusStrip As System.Windows.Forms.ToolStrip
         Private exportTipBrowser As System.Windows.Forms.WebBrowser
         Private exportTipButton As System.Windows.Forms.ToolStripButton
 
-        Private fileSummaryPage As __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b
-        Private catalogPage As __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a
+        Private fileSummaryPage As ReportPages.BannerGridPage
+        Private catalogPage As ReportPages.FilterGridPage
         Private catalogTipBrowser As System.Windows.Forms.WebBrowser
         Private catalogTipButton As System.Windows.Forms.ToolStripButton
         Private catalogGroupByLabel As System.Windows.Forms.ToolStripLabel
@@ -64,8 +64,8 @@ Namespace ActivityReports
         Private catalogSuccessButton As System.Windows.Forms.ToolStripButton
         Private catalogIgnoredButton As System.Windows.Forms.ToolStripButton
 
-        Dim reportPage As __na3baa5369d1786105fedee4c.BrowserPage
-        Dim finishPage As __na3baa5369d1786105fedee4c.BrowserPage
+        Dim reportPage As ReportPages.BrowserPage
+        Dim finishPage As ReportPages.BrowserPage
 
         Public Sub New(ByVal newTaskName As String, ByVal newTaskType As String, ByVal logPath As String)
             TaskName = newTaskName
@@ -76,16 +76,16 @@ Namespace ActivityReports
             ' come back as Nothing.
             taskSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & ReportStrings.cur())
 
-            __n2f3b1440e35d6d6775d29dee = New System.Collections.Generic.List(Of __na3baa5369d1786105fedee4c.ContentTreeForm)()
+            viewerPages = New System.Collections.Generic.List(Of ReportPages.ContentTreeForm)()
 
-            summaryPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.crx())
+            summaryPage = New ReportPages.BannerGridPage(ReportStrings.crx())
             summaryPage.Description = ReportStrings.dfb()
             summaryPage.BannerText = ReportStrings.dfc()
             summaryGrid = CType(summaryPage.ContentView, System.Windows.Forms.DataGridView)
             AddHandler summaryGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
             AddHandler summaryGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
-            settingsPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.crv())
+            settingsPage = New ReportPages.BannerGridPage(ReportStrings.crv())
             settingsPage.Description = ReportStrings.dfd()
             settingsPage.BannerText = ReportStrings.dfe()
             settingsPage.FooterText = ReportStrings.dff()
@@ -93,7 +93,7 @@ Namespace ActivityReports
             AddHandler contentGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
             AddHandler contentGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
-            activityLogPage = New __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a(ReportStrings.crt())
+            activityLogPage = New ReportPages.FilterGridPage(ReportStrings.crt())
             activityLogPage.Description = ReportStrings.dfg()
             activityLogPage.BannerText = ReportStrings.dfh()
             ' contentGrid is reassigned here, so it no longer refers to the settings grid. The
@@ -103,9 +103,9 @@ Namespace ActivityReports
             AddHandler contentGrid.CellContentClick, New System.Windows.Forms.DataGridViewCellEventHandler(AddressOf Me.OpenLinkCellOnClick)
             AddHandler contentGrid.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OpenLinkOnEnterKey)
             activityLogTree = CType(activityLogPage.ContentTreeView, ExportControls.ContentTree)
-            activityLogTree.__nc1d088199a635254ca8b19b4(New ExportControls.__n0d2899dba67b451eb72eea80(AddressOf Me.StartReportOnBandChange))
-            activityLogTree.gcZYf(New ExportControls.aAyyu(AddressOf Me.IgnoreExportEvent))
-            activityLogTree.__n08451c71e8e99132c5c749bc(New ExportControls.__nb342c0b3baaec8fc22541b21(AddressOf Me.ResetCursorOnFinish))
+            activityLogTree.SetExpandingHandler(New ExportControls.BandExpandingHandler(AddressOf Me.StartReportOnBandChange))
+            activityLogTree.SetExportHandler(New ExportControls.ExportHookHandler(AddressOf Me.IgnoreExportEvent))
+            activityLogTree.SetFinishedHandler(New ExportControls.TreeFinishedHandler(AddressOf Me.ResetCursorOnFinish))
             ' The tree is cast to DataGridView to reach CellContentClick, so ContentTree has to
             ' derive from DataGridView.
             AddHandler CType(activityLogTree, DataGridView).CellContentClick, New System.Windows.Forms.DataGridViewCellEventHandler(AddressOf Me.OpenLinkCellFromReportGrid)
@@ -132,23 +132,23 @@ Namespace ActivityReports
             AddHandler activitySuccessButton.CheckedChanged, New System.EventHandler(AddressOf Me.ExportCurrentView)
             activityGroupByLabel = activityLogPage.GroupByControl
 
-            errorSummaryPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.crh())
+            errorSummaryPage = New ReportPages.BannerGridPage(ReportStrings.crh())
             errorSummaryPage.Description = ReportStrings.dfi()
             errorSummaryPage.BannerText = ReportStrings.dfj()
 
-            exportPage = New __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a(ReportStrings.cum())
+            exportPage = New ReportPages.FilterGridPage(ReportStrings.cum())
             exportPage.Description = ReportStrings.dfk()
             exportPage.BannerText = ReportStrings.dfl()
             exportStatusStrip = exportPage.StatusControl
             exportTipBrowser = exportPage.ResolutionTipBrowserControl
             exportTipButton = exportPage.ShowResolutionTipControl
 
-            fileSummaryPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.cul())
+            fileSummaryPage = New ReportPages.BannerGridPage(ReportStrings.cul())
             fileSummaryPage.Description = ReportStrings.dfm()
             fileSummaryPage.BannerText = ReportStrings.dfn()
             fileSummaryPage.FooterText = ReportStrings.dff()
 
-            catalogPage = New __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a(ReportStrings.crr())
+            catalogPage = New ReportPages.FilterGridPage(ReportStrings.crr())
             catalogPage.Description = ReportStrings.dfo()
             catalogPage.BannerText = ReportStrings.dfp()
             catalogTipBrowser = catalogPage.ResolutionTipBrowserControl
@@ -169,18 +169,18 @@ Namespace ActivityReports
             catalogIgnoredButton = catalogPage.IgnoredControl
             AddHandler catalogIgnoredButton.CheckedChanged, New System.EventHandler(AddressOf Me.StartGridExport)
 
-            reportPage = New __na3baa5369d1786105fedee4c.BrowserPage(ReportStrings.cup())
+            reportPage = New ReportPages.BrowserPage(ReportStrings.cup())
             reportPage.Description = ReportStrings.dfq()
             ' Every navigation in the report browser raises this handler before it happens.
             AddHandler CType(reportPage.ContentView, System.Windows.Forms.WebBrowser).Navigating, New System.Windows.Forms.WebBrowserNavigatingEventHandler(AddressOf Me.ReportBrowser_Navigating)
 
-            finishPage = New __na3baa5369d1786105fedee4c.BrowserPage(ReportStrings.cun())
+            finishPage = New ReportPages.BrowserPage(ReportStrings.cun())
             ' The finish page has no description text.
             finishPage.Description = ""
 
-            __n2f3b1440e35d6d6775d29dee.Add(summaryPage)
-            __n2f3b1440e35d6d6775d29dee.Add(settingsPage)
-            __n2f3b1440e35d6d6775d29dee.Add(exportPage)
+            viewerPages.Add(summaryPage)
+            viewerPages.Add(settingsPage)
+            viewerPages.Add(exportPage)
 
             ' A failed settings load is tolerated here: the file summary page is simply left out.
             If taskSettings IsNot Nothing Then
@@ -188,18 +188,18 @@ Namespace ActivityReports
                     ' The file summary page is listed only when physical files are exported, or
                     ' not at all when the settings failed to load. Every page added after the
                     ' export page therefore sits one position later when this page is present.
-                    __n2f3b1440e35d6d6775d29dee.Add(fileSummaryPage)
+                    viewerPages.Add(fileSummaryPage)
                 End If
             End If
 
-            __n2f3b1440e35d6d6775d29dee.Add(catalogPage)
-            __n2f3b1440e35d6d6775d29dee.Add(activityLogPage)
-            __n2f3b1440e35d6d6775d29dee.Add(errorSummaryPage)
-            __n2f3b1440e35d6d6775d29dee.Add(reportPage)
-            __n2f3b1440e35d6d6775d29dee.Add(finishPage)
+            viewerPages.Add(catalogPage)
+            viewerPages.Add(activityLogPage)
+            viewerPages.Add(errorSummaryPage)
+            viewerPages.Add(reportPage)
+            viewerPages.Add(finishPage)
 
-            __nc61e5f238f318db99886c974(True)
-            __n8097b0987646645d30f73520(True)
+            EnableSave(True)
+            EnableLogFolder(True)
         End Sub
 
         ''' <summary>
@@ -227,7 +227,7 @@ Namespace ActivityReports
                     ' resize the columns and the user can still drag them.
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
-                    AppEnvironment.NativeHandles.__n7a91232eaadbc23fdccf0215(grid)
+                    AppEnvironment.NativeHandles.FitGridColumns(grid)
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
                     AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
@@ -244,7 +244,7 @@ Namespace ActivityReports
                     grid.Columns(ReportStrings.Ο()).SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
-                    AppEnvironment.NativeHandles.__n7a91232eaadbc23fdccf0215(grid)
+                    AppEnvironment.NativeHandles.FitGridColumns(grid)
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
                     ' This pairs with the call that takes the grid handle at the start of this
                     ' case, and runs after the rebuild is complete.
@@ -259,10 +259,10 @@ Namespace ActivityReports
                     ' Without physical export the catalog grid has neither the cwm nor the cwn
                     ' column, so no visibility switch is needed.
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                        avr(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
-                        avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                        avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
-                        avr(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
 
                         ' Both the cwm and cwn columns exist and share the header crl, and only
                         ' one is shown. Index 0 shows cwn and any other index shows cwm. The
@@ -275,13 +275,13 @@ Namespace ActivityReports
                             grid.Columns.Item(ReportStrings.cwn()).Visible = False
                         End If
                     Else
-                        avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                        avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
                     End If
-                    avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-                    avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-                    avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-                    avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+                    AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
                     ' The catalog page has no resolution tips, so both the browser and its toggle
                     ' are hidden.
                     catalogTipBrowser.Visible = False
@@ -296,14 +296,14 @@ Namespace ActivityReports
                     AppEnvironment.NativeHandles.Sz1ySZ(treeGrid)
                     ' Tree rows are cleared before the columns so no row is left pointing at a
                     ' removed column.
-                    treeGrid.nbFto().Clear()
+                    treeGrid.GetTreeRows().Clear()
                     treeGrid.Columns.Clear()
 
                     ' With physical export the first column keeps the name cwo but shows des as
                     ' its header, and a link column cwn is added. Without it the header is just
                     ' cwo.
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                        Dim nameColumn As New ExportControls.__nf1ebf0eb3d154d7457e488a6()
+                        Dim nameColumn As New ExportControls.TreeColumn()
                         nameColumn.Name = ReportStrings.cwo()
                         nameColumn.HeaderText = ReportStrings.des()
                         nameColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
@@ -322,7 +322,7 @@ Namespace ActivityReports
 
                         treeGrid.Columns.Add(ReportStrings.dex(), ReportStrings.dex())
                     Else
-                        Dim nameColumn As New ExportControls.__nf1ebf0eb3d154d7457e488a6()
+                        Dim nameColumn As New ExportControls.TreeColumn()
                         nameColumn.Name = ReportStrings.cwo()
                         nameColumn.HeaderText = ReportStrings.cwo()
                         nameColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
@@ -339,9 +339,9 @@ Namespace ActivityReports
 
                     ' These three columns are added after all the standard columns, so they always
                     ' come last.
-                    xjJyE(treeGrid, ReportStrings.Ώ(), ReportStrings.Ώ(), GetType(String), False)
-                    xjJyE(treeGrid, ReportStrings.dey(), ReportStrings.dey(), GetType(String), False)
-                    xjJyE(treeGrid, ReportStrings.dez(), ReportStrings.dez(), GetType(String), False)
+                    AddTreeGridColumn(treeGrid, ReportStrings.Ώ(), ReportStrings.Ώ(), GetType(String), False)
+                    AddTreeGridColumn(treeGrid, ReportStrings.dey(), ReportStrings.dey(), GetType(String), False)
+                    AddTreeGridColumn(treeGrid, ReportStrings.dez(), ReportStrings.dez(), GetType(String), False)
 
                     'Showing resolution
                     activityTipBrowser.Visible = activityTipButton.Checked
@@ -360,18 +360,18 @@ Namespace ActivityReports
                     grid.Rows.Clear()
                     grid.Columns.Clear()
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                        avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                        avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
-                        avs(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                        AddLinkGridColumn(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
                     Else
-                        avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                        avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
                     End If
-                    avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-                    avr(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
-                    avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-                    avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-                    avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+                    AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
 
                     activityTipBrowser.Visible = activityTipButton.Checked
                     activityTipBrowser.DocumentText = Nothing
@@ -389,14 +389,14 @@ Namespace ActivityReports
                     grid.Rows.Clear()
                     grid.Columns.Clear()
 
-                    avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                    avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
-                    avr(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
-                    avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-                    avr(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
-                    avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-                    avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-                    avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+                    AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
 
                     AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
@@ -413,7 +413,7 @@ Namespace ActivityReports
                     grid.Columns(ReportStrings.Ο()).SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
-                    AppEnvironment.NativeHandles.__n7a91232eaadbc23fdccf0215(grid)
+                    AppEnvironment.NativeHandles.FitGridColumns(grid)
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
                     AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
@@ -423,19 +423,19 @@ Namespace ActivityReports
                     AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
-                    avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                    avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
 
                     ' The Λ column exists only when physical files were exported, so column
                     ' positions after it shift by one between the two layouts.
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                        avr(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
                     End If
 
-                    avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-                    avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-                    avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-                    avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+                    AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
 
                     ' The export page hides its status strip and resolution tips entirely.
                     exportStatusStrip.Visible = False
@@ -462,10 +462,10 @@ Namespace ActivityReports
             grid.Rows.Clear()
             grid.Columns.Clear()
             If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                avs(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
-                avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
-                avs(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
+                AddLinkGridColumn(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
+                AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                AddLinkGridColumn(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
 
                 activityFilterCombo.Visible = True
                 activityGroupByLabel.Visible = True
@@ -485,15 +485,15 @@ Namespace ActivityReports
                 ' group label are hidden.
                 activityFilterCombo.Visible = False
                 activityGroupByLabel.Visible = False
-                avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
             End If
 
-            avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-            avr(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
-            avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-            avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-            avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+            AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+            AddPlainColumn(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
+            AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+            AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+            AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
             'Showing resolution
             activityTipBrowser.Visible = activityTipButton.Checked
             activityTipBrowser.DocumentText = Nothing

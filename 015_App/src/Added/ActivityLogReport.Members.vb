@@ -38,21 +38,21 @@ Namespace ActivityReports
         End Property
 
         ''' <summary>The report's browser page.</summary>
-        Private ReadOnly Property HostView As __na3baa5369d1786105fedee4c.BrowserPage
+        Private ReadOnly Property HostView As ReportPages.BrowserPage
             Get
                 Return reportPage
             End Get
         End Property
 
-        Private Sub avr(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
+        Private Sub AddPlainColumn(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
             AddGridColumn(dataGrid, columnName, columnHeader, type)
         End Sub
 
-        Private Sub avs(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
+        Private Sub AddLinkGridColumn(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
             AddLinkColumn(dataGrid, columnName, columnHeader, type)
         End Sub
 
-        Private Sub xjJyE(ByVal dataView As ExportControls.ContentTree, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type, Optional ByVal visibility As Boolean = True)
+        Private Sub AddTreeGridColumn(ByVal dataView As ExportControls.ContentTree, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type, Optional ByVal visibility As Boolean = True)
             AddTreeColumn(dataView, columnName, columnHeader, type, visibility)
         End Sub
 
@@ -136,17 +136,17 @@ Namespace AppEnvironment
         End Sub
 
         ''' <summary>Releases the lock and redraws the grid with its new columns.</summary>
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As Control)
+        Public Shared Sub FitGridColumns(ByVal grid As Control)
             SetActiveHandle(IntPtr.Zero)
             grid.Refresh()
         End Sub
 
         Public Shared Sub ResizeColumns(ByVal grid As Control)
-            __n7a91232eaadbc23fdccf0215(grid)
+            FitGridColumns(grid)
         End Sub
 
         Public Shared Sub PFlbh(ByVal grid As Control)
-            __n7a91232eaadbc23fdccf0215(grid)
+            FitGridColumns(grid)
         End Sub
     End Class
 End Namespace
@@ -167,37 +167,37 @@ Namespace ActivityReports
 
     Partial Public Class ActivityLogReport
         ' The pages under the names of the other version's Load (ActivityLogReport.ViewLoading.vb:26-58).
-        Private ReadOnly Property activityView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property activityView As ReportPages.ContentTreeForm
             Get
                 Return summaryPage
             End Get
         End Property
-        Private ReadOnly Property userView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property userView As ReportPages.ContentTreeForm
             Get
                 Return settingsPage
             End Get
         End Property
-        Private ReadOnly Property folderView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property folderView As ReportPages.ContentTreeForm
             Get
                 Return activityLogPage
             End Get
         End Property
-        Private ReadOnly Property groupView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property groupView As ReportPages.ContentTreeForm
             Get
                 Return catalogPage
             End Get
         End Property
-        Private ReadOnly Property siteView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property siteView As ReportPages.ContentTreeForm
             Get
                 Return fileSummaryPage
             End Get
         End Property
-        Private ReadOnly Property contentTypeView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property contentTypeView As ReportPages.ContentTreeForm
             Get
                 Return errorSummaryPage
             End Get
         End Property
-        Private ReadOnly Property listView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property listView As ReportPages.ContentTreeForm
             Get
                 Return exportPage
             End Get
@@ -224,22 +224,22 @@ Namespace ActivityReports
         ' Other versions' names for the pages and their controls (each is read where the page's own control is
         ' wired: the filter combo's handler reads mailBox1/summarySortComboBox, the catalog combo's handler
         ' spTreeView1/detailSortComboBox, the resolution tip button's handler the check box and panel it shows).
-        Private ReadOnly Property mailBox1 As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property mailBox1 As ReportPages.ContentTreeForm
             Get
                 Return activityLogPage
             End Get
         End Property
-        Private ReadOnly Property spTreeView1 As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property spTreeView1 As ReportPages.ContentTreeForm
             Get
                 Return catalogPage
             End Get
         End Property
-        Private ReadOnly Property ContentTreeHost As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property ContentTreeHost As ReportPages.ContentTreeForm
             Get
                 Return activityLogPage
             End Get
         End Property
-        Private ReadOnly Property ReportConfig As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property ReportConfig As ReportPages.ContentTreeForm
             Get
                 Return activityLogPage
             End Get
@@ -270,7 +270,7 @@ Namespace ActivityReports
                 Return CType(reportPage.ContentView, WebBrowser)
             End Get
         End Property
-        Private ReadOnly Property euMNK As Control
+        Private ReadOnly Property reportBrowser As Control
             Get
                 Return wbActivityDetails
             End Get
@@ -318,10 +318,10 @@ Namespace ActivityReports
         Private ReadOnly LblListoperationnew As New Label()
         Private ReadOnly LblListoperationother As New Label()
         Private ReadOnly LblSiteoperationold As New Label()
-        Private ReadOnly atu As New Label()
-        Private ReadOnly atv As New Label()
-        Private ReadOnly u4BFy As New Label()
-        Private ReadOnly G3fgMZ As New Label()
+        Private ReadOnly TotalRecordsLabel As New Label()
+        Private ReadOnly TotalLogRecordsLabel As New Label()
+        Private ReadOnly ListRecordsLabel As New Label()
+        Private ReadOnly LibraryRecordsLabel As New Label()
 
         ' The writers' running state.
         Private IntCount As Integer
@@ -530,15 +530,15 @@ Namespace WizardViews
             SetBusy(busy)
         End Sub
 
-        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String, ByVal percent As Integer)
+        Public Sub ShowStatusText(ByVal statusText As String, ByVal percent As Integer)
             UpdateProgress(statusText, percent)
         End Sub
 
-        Public Function __n63503696df3665f66c9c53e2() As Boolean
+        Public Function CancelRequested() As Boolean
             Return IsCancelled()
         End Function
 
-        Public ReadOnly Property __n225c919d3a5af953c53f6bef As IWin32Window
+        Public ReadOnly Property StatusWindow As IWin32Window
             Get
                 Return OwnerWindow()
             End Get

@@ -11,7 +11,7 @@ Namespace AppEnvironment
         Implements App.Core.IActivityLogViewer, ItemImport.IProcessStatusHost
 
         ''' <summary>The report's pages (the viewer's TaskActivityPages).</summary>
-        Protected __n2f3b1440e35d6d6775d29dee As List(Of __na3baa5369d1786105fedee4c.ContentTreeForm)
+        Protected viewerPages As List(Of ReportPages.ContentTreeForm)
 
         Public Property TaskName As String Implements App.Core.IActivityLogViewer.TaskName
         Public Property TaskType As String Implements App.Core.IActivityLogViewer.TaskType
@@ -21,11 +21,11 @@ Namespace AppEnvironment
 
         Public Property TaskActivityPages As List(Of App.Grid.IPageView) Implements App.Core.IActivityLogViewer.TaskActivityPages
             Get
-                If __n2f3b1440e35d6d6775d29dee Is Nothing Then Return New List(Of App.Grid.IPageView)()
-                Return __n2f3b1440e35d6d6775d29dee.Cast(Of App.Grid.IPageView)().ToList()
+                If viewerPages Is Nothing Then Return New List(Of App.Grid.IPageView)()
+                Return viewerPages.Cast(Of App.Grid.IPageView)().ToList()
             End Get
             Set(ByVal value As List(Of App.Grid.IPageView))
-                __n2f3b1440e35d6d6775d29dee = value.Cast(Of __na3baa5369d1786105fedee4c.ContentTreeForm)().ToList()
+                viewerPages = value.Cast(Of ReportPages.ContentTreeForm)().ToList()
             End Set
         End Property
 
@@ -47,11 +47,11 @@ Namespace AppEnvironment
         Private exportEnabled As Boolean
         Private logFolderShown As Boolean
 
-        Protected Sub __nc61e5f238f318db99886c974(ByVal enabled As Boolean)
+        Protected Sub EnableSave(ByVal enabled As Boolean)
             exportEnabled = enabled
         End Sub
 
-        Protected Sub __n8097b0987646645d30f73520(ByVal shown As Boolean)
+        Protected Sub EnableLogFolder(ByVal shown As Boolean)
             logFolderShown = shown
         End Sub
 
@@ -93,7 +93,7 @@ Namespace AppEnvironment
 
 End Namespace
 
-Namespace __na3baa5369d1786105fedee4c
+Namespace ReportPages
 
     ''' <summary>A page of the report (012's IPageView).</summary>
     Public Interface ContentTreeForm
@@ -101,7 +101,7 @@ Namespace __na3baa5369d1786105fedee4c
     End Interface
 
     ''' <summary>A grid page with a banner and a footer (012's IPageFrame shape).</summary>
-    Public Class __neca58f4f5e79f521473f012b
+    Public Class BannerGridPage
         Inherits UserControl
         Implements ContentTreeForm, App.Grid.IPageFrame
 
@@ -164,8 +164,8 @@ Namespace __na3baa5369d1786105fedee4c
     End Class
 
     ''' <summary>A page with the grid, the tree grid and the filter strip (012's IViewControls shape).</summary>
-    Public Class __n271d0838e750648650d2934a
-        Inherits __neca58f4f5e79f521473f012b
+    Public Class FilterGridPage
+        Inherits BannerGridPage
 
         Public ReadOnly Property FilterControl As New ToolStripComboBox()
         Public ReadOnly Property ErrorControl As New ToolStripButton() With {.CheckOnClick = True, .Checked = True}
@@ -190,7 +190,7 @@ Namespace __na3baa5369d1786105fedee4c
 
     ''' <summary>A browser page.</summary>
     Public Class BrowserPage
-        Inherits __neca58f4f5e79f521473f012b
+        Inherits BannerGridPage
 
         Private ReadOnly browser As New WebBrowser() With {.Dock = DockStyle.Fill}
 
@@ -237,12 +237,12 @@ Namespace ExportControls
         Inherits EventArgs
     End Class
 
-    Public Delegate Sub __n0d2899dba67b451eb72eea80(ByVal sender As Object, ByVal e As BandEventArgs)
-    Public Delegate Sub aAyyu(ByVal sender As Object, ByVal e As ExportEventArgs)
-    Public Delegate Sub __nb342c0b3baaec8fc22541b21(ByVal sender As Object, ByVal e As __nb1e8df41c34b78e0da4c03e7.__nd52bcce7f493f4b76010beba)
+    Public Delegate Sub BandExpandingHandler(ByVal sender As Object, ByVal e As BandEventArgs)
+    Public Delegate Sub ExportHookHandler(ByVal sender As Object, ByVal e As ExportEventArgs)
+    Public Delegate Sub TreeFinishedHandler(ByVal sender As Object, ByVal e As TreeGridControls.TreeFinishedEventArgs)
 
     ''' <summary>The tree column.</summary>
-    Public Class __nf1ebf0eb3d154d7457e488a6
+    Public Class TreeColumn
         Inherits Pelvera.DMS.Controls.TreeGridColumn
     End Class
 
@@ -250,23 +250,23 @@ Namespace ExportControls
     Public Class ContentTree
         Inherits Pelvera.DMS.Controls.TreeGridView
 
-        Private expanding As __n0d2899dba67b451eb72eea80
-        Private exporting As aAyyu
-        Private finished As __nb342c0b3baaec8fc22541b21
+        Private expanding As BandExpandingHandler
+        Private exporting As ExportHookHandler
+        Private finished As TreeFinishedHandler
 
-        Public Sub __nc1d088199a635254ca8b19b4(ByVal handler As __n0d2899dba67b451eb72eea80)
+        Public Sub SetExpandingHandler(ByVal handler As BandExpandingHandler)
             expanding = handler
         End Sub
 
-        Public Sub gcZYf(ByVal handler As aAyyu)
+        Public Sub SetExportHandler(ByVal handler As ExportHookHandler)
             exporting = handler
         End Sub
 
-        Public Sub __n08451c71e8e99132c5c749bc(ByVal handler As __nb342c0b3baaec8fc22541b21)
+        Public Sub SetFinishedHandler(ByVal handler As TreeFinishedHandler)
             finished = handler
         End Sub
 
-        Public Function nbFto() As Pelvera.DMS.Controls.TreeRowCollection
+        Public Function GetTreeRows() As Pelvera.DMS.Controls.TreeRowCollection
             Return ChildRows()
         End Function
 
@@ -284,8 +284,8 @@ Namespace ExportControls
 
 End Namespace
 
-Namespace __nb1e8df41c34b78e0da4c03e7
-    Public Class __nd52bcce7f493f4b76010beba
+Namespace TreeGridControls
+    Public Class TreeFinishedEventArgs
         Inherits EventArgs
     End Class
 End Namespace

@@ -292,7 +292,7 @@ Friend Module ItemImportFormNames
     End Function
 
     ' The older batch page's names for the task's items and their reader.
-    <Extension()> Public Function lqsFS(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+    <Extension()> Public Function BatchItems(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
 
@@ -436,7 +436,7 @@ Public NotInheritable Class AppConfiguration
 
 End Class
 
-Namespace __nb8ba5f829a2381c1265c2bf9
+Namespace PathHelpers
 
     ''' <summary>A folder path in its full form without a trailing separator (the items editor compares a typed path with it).</summary>
     Public NotInheritable Class UrlHelper

@@ -8,8 +8,8 @@ using System.Collections.Specialized;
 using System.Data;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.XPlica.Exporting.Model;
-using IContentTypeField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
-using ISourceList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using IContentTypeField = RemoteSiteModel.RemoteListField;
+using ISourceList = RemoteSiteModel.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -74,11 +74,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             try
             {
-                string type = field.__nb0abfb095c5eae6afe17cf63();
+                string type = field.GetFieldTypeName();
                 if (!_destinationListChoiceUpdateFields.ContainsKey(field) && (type == "Choice" || type == "MultiChoice"))
                 {
                     StringCollection choices = new StringCollection();
-                    foreach (string choice in field.__nc7f9c0771b0438e0da885fae())
+                    foreach (string choice in field.GetChoices())
                     {
                         choices.Add(choice);
                     }

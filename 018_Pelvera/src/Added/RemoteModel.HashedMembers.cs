@@ -2,12 +2,12 @@
 // 032's SPList/SPField; 032's SPContentType, SPFolder, SPFile, SPListItem, SPWeb, SPVersion) under the hashed names the
 // content-type update partial (TaskRunnerCore.ContentTypeAndApproval) reads them by: missing from the first commit. Each is named for
 // what its callers do with it and hands on to the 032 member that does it (RemoteObjectModel already gives the same
-// hashed names to its field's names, e.g. GetInternalName, and to the list's URL, __na125081a0ea7a5c88b26f709). Also the field's
+// hashed names to its field's names, e.g. GetInternalName, and to the list's URL, GetFullUrl). Also the field's
 // key, log name and destination type as TaskRunnerCore.Export and .MetadataRuleRows read them, and its value forms for .CreateSiteAndFolders and .SpecificValues.
 using System;
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
-using ListField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using ListField = RemoteSiteModel.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting
 {
@@ -21,13 +21,13 @@ namespace Pelvera.XPlica.Exporting
 
         // The list.
         /// <summary>The list's content type of that name (null when the list has none).</summary>
-        public static SPContentType __n1d8bd7d07fbeb69987a04b90(this IXPlicaList list, string name) => list.List.ContentTypes[name];
+        public static SPContentType FindContentType(this IXPlicaList list, string name) => list.List.ContentTypes[name];
 
         /// <summary>
         /// Associates the (source) content type with the list, under its name; returns the server's error text, empty
         /// when it was associated.
         /// </summary>
-        public static string __n21273521aa95c44c159546a3(this IXPlicaList list, SPContentType contentType, ref string associatedName)
+        public static string AssociateListContentType(this IXPlicaList list, SPContentType contentType, ref string associatedName)
         {
             if (contentType == null)
                 return string.Empty;
@@ -36,13 +36,13 @@ namespace Pelvera.XPlica.Exporting
         }
 
         /// <summary>Drops the list's content types read so far, so the next lookup reads the newly associated ones.</summary>
-        public static void __n0bbd361442aae25a93022d76(this IXPlicaList list) => list.List.ResetContentTypes();
+        public static void ClearCachedContentTypes(this IXPlicaList list) => list.List.ResetContentTypes();
 
         /// <summary>The list's name, as the server-service client's content type association names the list.</summary>
-        public static string BYp5WZ(this IXPlicaList list) => list.List.Title;
+        public static string GetServiceListName(this IXPlicaList list) => list.List.Title;
 
         /// <summary>The list's id (the source item id of the report row).</summary>
-        public static Guid __n75d6f53eed260574c386292f(this IXPlicaList list) => list.List.ID;
+        public static Guid GetObjectId(this IXPlicaList list) => list.List.ID;
 
         /// <summary>Whether the list keeps drafts (minor versions): a new file then starts as a draft rather than pending.</summary>
         public static bool __n1c5b1d8e326d96069b1abf1a(this IXPlicaList list) => list.List.EnableMinorVersion;
@@ -77,26 +77,26 @@ namespace Pelvera.XPlica.Exporting
 
         // The folder.
         /// <summary>The folder's URL.</summary>
-        public static string __na125081a0ea7a5c88b26f709(this SPFolder folder) => folder.AbsoluteUrl;
+        public static string GetFullUrl(this SPFolder folder) => folder.AbsoluteUrl;
         /// <summary>The folder's list (whose URL is the report row's base URL).</summary>
         public static IXPlicaList __nd8854e557838932bfe799d76(this SPFolder folder) => new IXPlicaList(folder.ContainingList);
         /// <summary>The folder's item id.</summary>
-        public static int __n75d6f53eed260574c386292f(this SPFolder folder) => folder.ID;
+        public static int GetObjectId(this SPFolder folder) => folder.ID;
 
         /// <summary>Saves the folder's metadata set so far; false when the server refused it.</summary>
-        public static bool D9k1V(this SPFolder folder)
+        public static bool SaveMetadata(this SPFolder folder)
         {
             string errorMessage = string.Empty;
             return folder.UpdateMetadata(ref errorMessage);
         }
 
         // A metadata value set on the object before it is saved (032's SetMetadataValue); returns the warning text.
-        public static string __n0dbb4f2970696647f5a04bd4(this SPFolder folder, string internalName, string value) => folder.SetMetadataValue(internalName, value);
-        public static string __n0dbb4f2970696647f5a04bd4(this SPFile file, string internalName, string value) => file.SetMetadataValue(internalName, value);
-        public static string __n0dbb4f2970696647f5a04bd4(this SPListItem item, string internalName, string value) => item.SetMetadataValue(internalName, value);
+        public static string StageMetadataValue(this SPFolder folder, string internalName, string value) => folder.SetMetadataValue(internalName, value);
+        public static string StageMetadataValue(this SPFile file, string internalName, string value) => file.SetMetadataValue(internalName, value);
+        public static string StageMetadataValue(this SPListItem item, string internalName, string value) => item.SetMetadataValue(internalName, value);
 
         // The web's server version, and its family (.ContentTypeAndApproval compares it as a number: above 1 is 2010 or later).
-        public static SPVersion __nb51a80b70327edd44be69cbd(this SPWeb web) => web.Version;
-        public static SPVersionFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) => version.Family;
+        public static SPVersion GetObjectVersion(this SPWeb web) => web.Version;
+        public static SPVersionFamily GetServerFamily(this SPVersion version) => version.Family;
     }
 }

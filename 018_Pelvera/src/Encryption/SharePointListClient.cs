@@ -11,7 +11,7 @@ using System.Xml;
 using App.Migration;
 using AuthModels;
 using Logging;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 
 using XPlicaListManagement14 = Pelvera.XPlica.Exporting.XPlicaListManagement14;
@@ -562,7 +562,7 @@ namespace Encryption
 		/// <param name="viewDetail">Specifies the detail of the view that need to be added</param>
 		/// <param name="viewResult">Exception Message when failed</param>
 		/// <returns>Guid of the added view</returns>
-		public string AddView(string listGuidOrName, __nbe7a1d185e6dabc5b06fcc62 viewDetail, ref string viewResult)
+		public string AddView(string listGuidOrName, ListViewInfo viewDetail, ref string viewResult)
 		{
 			List<string> fieldsList = null;
 			string guidView = string.Empty;
@@ -599,7 +599,7 @@ namespace Encryption
 						tempDetail.Title = viewDetail.BYp5WZ();
 						tempDetail.ViewFields = fieldsList.ToArray();
 
-						string temp = viewDetail.iNqwMZ().iNqwMZ();
+						string temp = viewDetail.GetCamlQuery().GetCamlQuery();
 
 						try
 						{
@@ -615,12 +615,12 @@ namespace Encryption
 						}
 
 						tempDetail.ViewData = viewDetail.__n761527143db9ab933ea7622c();
-						tempDetail.Scope = viewDetail.__n7833a596e91f83b1fc5ecb62();
+						tempDetail.Scope = viewDetail.GetViewFieldsXml();
 						tempDetail.PersonalView = viewDetail.oEJqi();
 						tempDetail.MobileDefaultView = viewDetail.elNZW();
 						tempDetail.DefaultView = viewDetail.nEBhLZ();
 						tempDetail.MobileView = viewDetail.__n16d00c5ae40080cdd8159aa2();
-						tempDetail.ViewType = viewDetail.__nb0abfb095c5eae6afe17cf63();
+						tempDetail.ViewType = viewDetail.GetFieldTypeName();
 						tempDetail.Paged = viewDetail.__ncabe920fe0be094f0b27a684();
 						tempDetail.ContentTypeID = viewDetail.rqRAP();
 						// The row limit is cast without a check, so a negative limit wraps around.
@@ -655,7 +655,7 @@ namespace Encryption
 		/// <param name="listGuidOrName">GUID or the Name of the list where the view detail will be updated</param>
 		/// <param name="viewDetail">Specifies the detail of the view that need to be updated</param>
 		/// <param name="viewResult">Exception Message when failed</param>
-		public void UpdateView(string listGuidOrName, __nbe7a1d185e6dabc5b06fcc62 viewDetail, ref string viewResult)
+		public void UpdateView(string listGuidOrName, ListViewInfo viewDetail, ref string viewResult)
 		{
 			List<string> fieldsList = null;
 			if (atl != null)
@@ -682,16 +682,16 @@ namespace Encryption
 						ViewDetails tempDetail = new ViewDetails();
 
 						// The title is taken from a different member here than in AddView.
-						tempDetail.Title = viewDetail.__n75d6f53eed260574c386292f().ToString();
+						tempDetail.Title = viewDetail.GetObjectId().ToString();
 						tempDetail.ViewFields = fieldsList.ToArray();
-						tempDetail.ViewQuery = viewDetail.iNqwMZ().iNqwMZ();
+						tempDetail.ViewQuery = viewDetail.GetCamlQuery().GetCamlQuery();
 						tempDetail.ViewData = viewDetail.__n761527143db9ab933ea7622c();
-						tempDetail.Scope = viewDetail.__n7833a596e91f83b1fc5ecb62();
+						tempDetail.Scope = viewDetail.GetViewFieldsXml();
 						tempDetail.PersonalView = viewDetail.oEJqi();
 						tempDetail.MobileDefaultView = viewDetail.elNZW();
 						tempDetail.DefaultView = viewDetail.nEBhLZ();
 						tempDetail.MobileView = viewDetail.__n16d00c5ae40080cdd8159aa2();
-						tempDetail.ViewType = viewDetail.__nb0abfb095c5eae6afe17cf63();
+						tempDetail.ViewType = viewDetail.GetFieldTypeName();
 						tempDetail.Paged = viewDetail.__ncabe920fe0be094f0b27a684();
 						tempDetail.ContentTypeID = viewDetail.rqRAP();
 						tempDetail.RowLimit = (uint)viewDetail.UKZ5Z();
@@ -802,7 +802,7 @@ namespace Encryption
 
 					atl.SPMetadataUpdaterHeaderValue = spHeader;
 
-					atl.UpdateListItemSystemMetadata(item.__na125081a0ea7a5c88b26f709(), systemMetadataUpdateDetails);
+					atl.UpdateListItemSystemMetadata(item.GetFullUrl(), systemMetadataUpdateDetails);
 				}
 				catch (Exception ex)
 				{
@@ -904,7 +904,7 @@ namespace Encryption
 					{
 						// An empty string is passed here where TryAddOrUpdateListItem passes the
 						// item's own reference.
-						string result = atl.AddOrUpdateListItem(item.GetList().__na125081a0ea7a5c88b26f709(), item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(), string.Empty, updateVersion, item.Lysq0Z(string.Empty), updateDetails);
+						string result = atl.AddOrUpdateListItem(item.GetList().GetFullUrl(), item.__nd8854e557838932bfe799d76().GetFullUrl(), string.Empty, updateVersion, item.Lysq0Z(string.Empty), updateDetails);
 
 						// A non-empty result is the server's id. It is stored on the item with a
 						// prefix, and an empty result is only logged.
@@ -947,7 +947,7 @@ namespace Encryption
 					atl.SPMetadataUpdaterHeaderValue = spHeader;
 					try
 					{
-						atl.UpdateListItem(item.__na125081a0ea7a5c88b26f709(), updateVersion, item.q132Z(string.Empty));
+						atl.UpdateListItem(item.GetFullUrl(), updateVersion, item.q132Z(string.Empty));
 					}
 					catch (Exception ex)
 					{
@@ -983,7 +983,7 @@ namespace Encryption
 					{
 						// The returned id is discarded, and only the absence of an exception
 						// counts as success.
-						atl.AddOrUpdateListItem(item.GetList().__na125081a0ea7a5c88b26f709(), item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(), item.__na125081a0ea7a5c88b26f709(), updateVersion, item.q132Z(string.Empty), updateDetails);
+						atl.AddOrUpdateListItem(item.GetList().GetFullUrl(), item.__nd8854e557838932bfe799d76().GetFullUrl(), item.GetFullUrl(), updateVersion, item.q132Z(string.Empty), updateDetails);
 						result = true;
 					}
 					catch (Exception ex)
@@ -1020,7 +1020,7 @@ namespace Encryption
 					try
 					{
 						// Targets the item by its id instead of by its reference.
-						atl.UpdateListItemByID(item.GetList().__na125081a0ea7a5c88b26f709(), item.__n75d6f53eed260574c386292f(), updateVersion, item.q132Z(string.Empty));
+						atl.UpdateListItemByID(item.GetList().GetFullUrl(), item.GetObjectId(), updateVersion, item.q132Z(string.Empty));
 					}
 					catch (Exception ex)
 					{
@@ -1058,7 +1058,7 @@ namespace Encryption
 					atl.SPMetadataUpdaterHeaderValue = spHeader;
 					try
 					{
-						atl.AddAttachment(item.__na125081a0ea7a5c88b26f709(), attachmentFileName, attachmentContent);
+						atl.AddAttachment(item.GetFullUrl(), attachmentFileName, attachmentContent);
 					}
 					catch (Exception ex)
 					{
@@ -1094,7 +1094,7 @@ namespace Encryption
 					atl.SPMetadataUpdaterHeaderValue = spHeader;
 					try
 					{
-						atl.RemoveAttachment(item.__na125081a0ea7a5c88b26f709(), attachmentFileName);
+						atl.RemoveAttachment(item.GetFullUrl(), attachmentFileName);
 					}
 					catch (Exception ex)
 					{

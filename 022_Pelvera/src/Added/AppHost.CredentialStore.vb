@@ -93,7 +93,7 @@ Namespace AppHost
 
         ' Under the names that the publish wizard's accounts page calls.
         ''' <summary>True when an account name was given.</summary>
-        Public Shared Function __ne53a97dc645d50aa04606784(ByVal userName As String) As Boolean
+        Public Shared Function HasUserName(ByVal userName As String) As Boolean
             Return Not String.IsNullOrEmpty(userName)
         End Function
 
@@ -108,11 +108,11 @@ Namespace AppHost
         End Function
 
         ' Under the names that the export wizard's credential pages (hashed names) calls.
-        Public Shared Function __n64860a891997523dc3945f89(ByVal profileName As String) As Boolean
+        Public Shared Function ProfileExists(ByVal profileName As String) As Boolean
             Return ProfileManagerBase.IsProfileExists(profileName)
         End Function
 
-        Public Shared Function __n0b651af0cda3c043356d4578(ByVal profileName As String, ByVal password As String) As Boolean
+        Public Shared Function UpdateProfilePassword(ByVal profileName As String, ByVal password As String) As Boolean
             Return UpdateCredentialInternal(profileName, password)
         End Function
 
@@ -120,11 +120,11 @@ Namespace AppHost
             Return ProfileManagerBase.AddProfile(profileName, password)
         End Function
 
-        Public Shared Function rUPwU(ByVal profileName As String, ByVal password As String) As Boolean
+        Public Shared Function AddStoredProfile(ByVal profileName As String, ByVal password As String) As Boolean
             Return ProfileManagerBase.AddProfile(profileName, password)
         End Function
 
-        Public Shared Function __n9326507cb5b36068b7c4efee(ByVal sortAsListed As Boolean) As String()
+        Public Shared Function GetStoredProfileNames(ByVal sortAsListed As Boolean) As String()
             Return ProfileManagerBase.GetProfiles(sortAsListed)
         End Function
 

@@ -4,22 +4,22 @@
 ' - its base AppHost.__nc3601d0239e189703d00cf4d = the viewers' base Pelvera.DMS.Controls.TaskActivityViewerBase, and
 '   SharedControls.X04Xc = its page contract IActivityPageView (both renamed in the page); the base's members under the names
 '   the page calls (its page list, the save and log-folder switches, the cancel flag and the host's progress window);
-' - the page types: __neca58f4f5e79f521473f012b, FilterableGridSection and WebSection = 020's AdvancedActivityPageView,
+' - the page types: BannerGridPage, FilterableGridSection and WebSection = 020's AdvancedActivityPageView,
 '   FilterableActivityPageView and ActivityPageBrowserView with their banner and footer texts in reach; (project imports)
-'   __nbec8abae0917a0e0aa42811c = IFilterableActivityPageView, TaskReportPage = the built settings report TaskSummaryViewer;
-' - in the namespace the page imports (__n5cfafea905d0f6f37deb5ea0): the grid callbacks (the built viewer's
+'   IFilterablePage = IFilterableActivityPageView, TaskReportPage = the built settings report TaskSummaryViewer;
+' - in the namespace the page imports (ResultGridSupport): the grid callbacks (the built viewer's
 '   AddGridViewRowCallBack, InsertGridViewRowCallBack, ClearGridCallBack, a column add), SheetReader.GenerateConnectionString = 027's
 '   Contracts.ConnectionStringBuilder (an activity log's OLE DB connection string) and SourceType (the content type and
 '   column kinds of the library settings: 0 reused, 2 partly reused, as the built viewer reads them);
 ' - ValueFormatter (project import) = 027's TextUtilities.FilterQuoter, a row filter's quoted value;
-' - c.LookupDialog: the built data file viewer DataFileViewerDialog (dtw = DataFilePageReader, dtx =
-'   PrepareRowCountByItself, sACVt = UpdateItemsMode, xphEZZ = IsUpdateMode, as the built viewer sets them);
-' - ExportTaskViews.ay: the row writers' contract (the built viewer's private IActivityHandler, other member names), and
+' - PageDialogs.LookupDialog: the built data file viewer DataFileViewerDialog (FilePageReader = DataFilePageReader, CountsRowsItself =
+'   PrepareRowCountByItself, UpdatesItems = UpdateItemsMode, InUpdateMode = IsUpdateMode, as the built viewer sets them);
+' - ExportTaskViews.IRowWriter: the row writers' contract (the built viewer's private IActivityHandler, other member names), and
 '   the grid writer's Open (= the built GridViewLoadHandler.OnPrepare: lock painting, clear rows, size columns);
 ' - ListUpdaterEngine.TaskRunnerCore: the runner whose data sets the loaders read (023's ListUpdaterEngine/TaskRunnerCore*.cs, out of the build, is
 '   an obfuscated version of TaskRunnerCore: this class joins the names the page calls to the engine TaskRunnerCore);
 ' - the progress window's members under the names the page calls (027's WizardViews.BackgroundTask has the same names);
-' - AppHost.WindowRedrawLock.__n7a91232eaadbc23fdccf0215 = 027's Contracts.GridHelper (the column widths);
+' - AppHost.WindowRedrawLock.FitGridColumns = 027's Contracts.GridHelper (the column widths);
 ' - the string table MessageText's members: placeholders (their own names); bxo and bxq, which the page calls with
 '   parentheses, are functions in ScheduleTaskUi.DestinationSite.vb (its designer reads them without).
 Imports System.Runtime.CompilerServices
@@ -30,7 +30,7 @@ Namespace ExportTaskViews
     Partial Public Class ExportTaskPage
 
         ''' <summary>The viewer's pages, in the order they are shown (the base's page list).</summary>
-        Private Property __n2f3b1440e35d6d6775d29dee As List(Of IActivityPageView)
+        Private Property viewerPages As List(Of IActivityPageView)
             Get
                 Return _taskActivityPages
             End Get
@@ -40,7 +40,7 @@ Namespace ExportTaskViews
         End Property
 
         ''' <summary>Set by CancelLoad; the loaders stop at their next row.</summary>
-        Private Property __n285fac1686870b5c02baa995 As Boolean
+        Private Property LoadCancelled As Boolean
             Get
                 Return _cancelLoad
             End Get
@@ -50,26 +50,26 @@ Namespace ExportTaskViews
         End Property
 
         ''' <summary>The host's progress window.</summary>
-        Private ReadOnly Property __nc85635f5759c4e625c611b73 As ProcessStatusUpdater
+        Private ReadOnly Property ProgressWindow As ProcessStatusUpdater
             Get
                 Return processStatusUpdater
             End Get
         End Property
 
         ''' <summary>Lets the host save the pages to a workbook.</summary>
-        Private Sub __nc61e5f238f318db99886c974(ByVal enabled As Boolean)
+        Private Sub EnableSave(ByVal enabled As Boolean)
             CanSerialize = enabled
         End Sub
 
         ''' <summary>Lets the host open the run's log folder.</summary>
-        Private Sub __n8097b0987646645d30f73520(ByVal enabled As Boolean)
+        Private Sub EnableLogFolder(ByVal enabled As Boolean)
             CanOpenLogFolder = enabled
         End Sub
 
         Partial Private Class GridRowWriter
 
             ''' <summary>Locks the grid's painting, clears its rows and sizes its columns before the first row; EndLoad unlocks.</summary>
-            Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+            Public Sub Open() Implements IRowWriter.OnStart
                 AppHost.WindowRedrawLock.LockWindowPainting(grid.Handle)
                 owner.ClearGridRows(grid)
                 grid.Invoke(New Action(Of DataGridView)(AddressOf owner.FitColumns), New Object() {grid})
@@ -83,22 +83,22 @@ Namespace ExportTaskViews
     ''' A loader's target: Open runs once, BeginBatch/AddRow/CommitBatch for each batch, EndLoad last; Caption is the
     ''' progress text, ProcessedCount the rows still to read and TotalCount those of the current batch.
     ''' </summary>
-    Friend Interface ay
-        Sub __n18006a0de48f6706eee95a87()
-        Sub __n4f173e83f6172e836223fe00()
+    Friend Interface IRowWriter
+        Sub OnStart()
+        Sub OnBeginPage()
         Sub AppendRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)
-        Sub __nac672c9be6d279a621678234()
-        Sub __n901ca62d59c7baf772328630()
-        ReadOnly Property ebb As String
-        ReadOnly Property ebc As Long
-        Property ebd As Long
+        Sub OnEndPage()
+        Sub OnEnd()
+        ReadOnly Property ProcessText As String
+        ReadOnly Property PageRowCount As Long
+        Property TotalRowCount As Long
     End Interface
 
     ''' <summary>The progress window's members under the names the page calls.</summary>
     Friend Module ProgressWindowNames
 
         <Extension()>
-        Public Sub __na8681e1addc28b345904a4d2(ByVal updater As ProcessStatusUpdater, ByVal statusText As String, ByVal percentageCompleted As Integer)
+        Public Sub ShowStatusText(ByVal updater As ProcessStatusUpdater, ByVal statusText As String, ByVal percentageCompleted As Integer)
             updater.OnProcessStatusUpdate(statusText, percentageCompleted)
         End Sub
 
@@ -108,17 +108,17 @@ Namespace ExportTaskViews
         End Sub
 
         <Extension()>
-        Public Sub __n31a2719482419b0b956ec4ca(ByVal updater As ProcessStatusUpdater, ByVal running As Boolean)
+        Public Sub SetMarqueeStyle(ByVal updater As ProcessStatusUpdater, ByVal running As Boolean)
             updater.MarqueeStyle = running
         End Sub
 
         <Extension()>
-        Public Function __n63503696df3665f66c9c53e2(ByVal updater As ProcessStatusUpdater) As Boolean
+        Public Function CancelRequested(ByVal updater As ProcessStatusUpdater) As Boolean
             Return updater.IsCancelRequested
         End Function
 
         <Extension()>
-        Public Function __n225c919d3a5af953c53f6bef(ByVal updater As ProcessStatusUpdater) As Object
+        Public Function StatusWindow(ByVal updater As ProcessStatusUpdater) As Object
             Return updater.UpdaterUI
         End Function
 
@@ -129,7 +129,7 @@ End Namespace
 Namespace ExportTaskViews
 
     ''' <summary>020's statistics page with its banner and footer.</summary>
-    Public Class __neca58f4f5e79f521473f012b
+    Public Class BannerGridPage
         Inherits ActivityViews.ActivityPageView2
 
         Public Sub New(ByVal viewName As String)
@@ -193,12 +193,12 @@ Namespace ExportTaskViews
 
 End Namespace
 
-Namespace __n5cfafea905d0f6f37deb5ea0
+Namespace ResultGridSupport
 
     Friend Delegate Function AddRowDelegate(ByVal row As DataGridViewRow) As Integer
-    Friend Delegate Sub at(ByVal rowIndex As Integer, ByVal row As DataGridViewRow)
-    Friend Delegate Sub au()
-    Friend Delegate Function ax(ByVal columnName As String, ByVal headerText As String) As Integer
+    Friend Delegate Sub InsertRowDelegate(ByVal rowIndex As Integer, ByVal row As DataGridViewRow)
+    Friend Delegate Sub ClearRowsDelegate()
+    Friend Delegate Function AddColumnDelegate(ByVal columnName As String, ByVal headerText As String) As Integer
 
     ''' <summary>The OLE DB connection string of an activity-log file (the table to read comes back in the second argument).</summary>
     Friend NotInheritable Class SheetReader
@@ -219,13 +219,13 @@ Namespace __n5cfafea905d0f6f37deb5ea0
 
 End Namespace
 
-Namespace c
+Namespace PageDialogs
 
     ''' <summary>The data file viewer, under the names the results page sets.</summary>
     Public Class LookupDialog
         Inherits Pelvera.Dockit.AllList.UIManagement.Dialogs.DataFileViewerDialog
 
-        Public Property dtw As Object
+        Public Property FilePageReader As Object
             Get
                 Return DataFilePageReader
             End Get
@@ -234,7 +234,7 @@ Namespace c
             End Set
         End Property
 
-        Public Property dtx As Boolean
+        Public Property CountsRowsItself As Boolean
             Get
                 Return PrepareRowCountByItself
             End Get
@@ -243,7 +243,7 @@ Namespace c
             End Set
         End Property
 
-        Public Property sACVt As Boolean
+        Public Property UpdatesItems As Boolean
             Get
                 Return UpdateItemsMode
             End Get
@@ -252,7 +252,7 @@ Namespace c
             End Set
         End Property
 
-        Public Property xphEZZ As Boolean
+        Public Property InUpdateMode As Boolean
             Get
                 Return IsUpdateMode
             End Get
@@ -274,11 +274,11 @@ Namespace ListUpdaterEngine
             MyBase.New(taskName, taskType, credentials, Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.Claims, Nothing)
         End Sub
 
-        Public Function __nbc1a773b0e78cf16b97ba48a() As Pelvera.DocKIT.AllList.Updating.Schema.ExportProcessResult
+        Public Function GetExportProcessResult() As Pelvera.DocKIT.AllList.Updating.Schema.ExportProcessResult
             Return ListItemProcessCountSet
         End Function
 
-        Public Function BWhso() As Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings
+        Public Function GetTaskLibrarySettings() As Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings
             Return LibrarySettingsSet
         End Function
     End Class
@@ -289,8 +289,8 @@ Namespace AppHost
 
     Partial Class WindowRedrawLock
 
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As DataGridView)
-            Contracts.GridHelper.__n7a91232eaadbc23fdccf0215(grid)
+        Public Shared Sub FitGridColumns(ByVal grid As DataGridView)
+            Contracts.GridHelper.FitGridColumns(grid)
         End Sub
 
     End Class

@@ -2,42 +2,42 @@
 ' first commit holds, written from its calls or joined to the built classes that do the same under other names:
 ' - WizardViews.BackgroundTaskRunner / TaskEventArgs: 027's WizardViews.BackgroundTask (017's ProcessStatusUpdater) and its
 '   ProgressEventArgs, with the start event under the name the page handles;
-' - __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94: 027's ConnectionTypes.ClientConnection (032's
-'   HttpRequestManager), whose connect hands out the connected web as __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
+' - RemoteConnection.WebConnection: 027's ConnectionTypes.ClientConnection (032's
+'   HttpRequestManager), whose connect hands out the connected web as RemoteSiteModel.ConnectedSiteInfo
 '   (027's ConnectionTypes.SiteItemInfo: its URL, Dispose) with the object found at a URL and the server's version;
-'   a site that can't be opened is __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4;
+'   a site that can't be opened is RemoteSiteModel.SiteOpenException;
 ' - ListUpdaterEngine.__nc9da59e6f92725ceed51187c: whether a site opens through a connection;
 ' - ExportTaskViews.TaskWizardState: the export-task wizard's navigator holding the task, site and lists its pages
 '   share (the wizard whose views it orders stands in no file: MustInherit);
 ' - ExportTaskViews.RuleEditorDialog = UpdateConditionsDialog, ExportTaskViews.MetadataDetailsDialog =
 '   MetadataOptionsDialog (BdcRecordLookup's RuleEditorForm/MetadataUpdateForm are the same dialogs again), on the
 '   032 list and web that the page's remote list wraps;
-' - c.BrowseDialog: the site browser (a plain form: the connected web's lists, the chosen list's fields; OK sets the
-'   task's target library); c.CredentialsDialog: 032's CredentialDialog with the save-password choice;
+' - PageDialogs.BrowseDialog: the site browser (a plain form: the connected web's lists, the chosen list's fields; OK sets the
+'   task's target library); PageDialogs.CredentialsDialog: 032's CredentialDialog with the save-password choice;
 ' - AppHost.WindowRedrawLock = 027's Contracts.GridHelper; Logging.LogHost.GetErrorLogWriter = the error log writer;
 ' - string tables ExportTaskViews.ap and MessageText's members: placeholders (their own names).
 Imports System.Net
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
-Imports RemoteSite = __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
-Imports RemoteListItem = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4
+Imports RemoteSite = RemoteSiteModel.ConnectedSiteInfo
+Imports RemoteListItem = RemoteSiteModel.SiteList
 Imports UpdatingTaskSettings = Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
 
 Namespace WizardViews
 
-    ''' <summary>027's BackgroundTask: the named process runs in the handler of __n4d67b17de1577b660ee133bb.</summary>
+    ''' <summary>027's BackgroundTask: the named process runs in the handler of WorkStarted.</summary>
     Public Class BackgroundTaskRunner
         Inherits BackgroundTask
 
-        Public Event __n4d67b17de1577b660ee133bb(ByVal sender As Object, ByVal e As TaskEventArgs)
+        Public Event WorkStarted(ByVal sender As Object, ByVal e As TaskEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
         End Sub
 
         Private Sub OnUpdateStatus(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles MyBase.UpdateStatus
-            RaiseEvent __n4d67b17de1577b660ee133bb(sender, New TaskEventArgs(e.ProcessName, e.ProcessStartInfo))
+            RaiseEvent WorkStarted(sender, New TaskEventArgs(e.ProcessName, e.ProcessStartInfo))
         End Sub
     End Class
 
@@ -51,10 +51,10 @@ Namespace WizardViews
 
 End Namespace
 
-Namespace __n8831e52a606fea458d2c00e5
+Namespace RemoteConnection
 
     ''' <summary>The site connection (027's ClientConnection) handing out the connected web as the page holds it.</summary>
-    Public Class __n5c33da6c697bf53fb91bfc94
+    Public Class WebConnection
         Inherits ConnectionTypes.ClientConnection
 
         Public Sub New(ByVal credentials As ICredentials, ByVal requestParity As String, ByVal provider As StsProvider, ByVal parentWindow As System.Windows.Forms.Form)
@@ -62,29 +62,29 @@ Namespace __n8831e52a606fea458d2c00e5
         End Sub
 
         ''' <summary>Whether the site is read through the client object model (the task's UseCsomApi).</summary>
-        Public Sub __nbe77dc7caabf86a53b982f21(ByVal useCsomApi As Boolean)
+        Public Sub UseClientObjectModel(ByVal useCsomApi As Boolean)
             Me.UseCsomApi = useCsomApi
         End Sub
 
         ''' <summary>Connects to the web at a URL; a web that can't be opened throws, with the cause inside.</summary>
-        Public Shadows Function __nf0aee4889e3db025d72c081c(ByVal url As String, Optional ByRef fileUrl As String = "") As RemoteSite
+        Public Shadows Function ConnectToWeb(ByVal url As String, Optional ByRef fileUrl As String = "") As RemoteSite
             Dim web As SPWeb
             Try
                 web = Connect(url, fileUrl)
             Catch ex As Exception
-                Throw New __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4(ex.Message, ex)
+                Throw New RemoteSiteModel.SiteOpenException(ex.Message, ex)
             End Try
-            If web Is Nothing Then Throw New __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4(url, Nothing)
+            If web Is Nothing Then Throw New RemoteSiteModel.SiteOpenException(url, Nothing)
             Return New RemoteSite(web, Me)
         End Function
     End Class
 
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     ''' <summary>A connected web (027's SiteItemInfo): the objects at its URLs and its server's version.</summary>
-    Public Class __na657a6fa8c5435c9bef2a193
+    Public Class ConnectedSiteInfo
         Inherits ConnectionTypes.SiteItemInfo
 
         Private ReadOnly _web As SPWeb
@@ -103,7 +103,7 @@ Namespace __n9571a7e38acef1757c493517
 
         ''' <summary>The object at a URL of this web (the web itself, a list, a folder or a file) and its kind; Nothing and
         ''' Unknown when nothing is there.</summary>
-        Public Function __n86160922911807d518cf89cb(ByVal url As String, ByRef objectType As RemoteObjectType) As Object
+        Public Function GetObjectAtUrl(ByVal url As String, ByRef objectType As RemoteObjectType) As Object
             objectType = RemoteObjectType.Unknown
             If String.IsNullOrEmpty(url) Then Return Nothing
             Dim target As String = url.Trim().TrimEnd("/"c)
@@ -137,7 +137,7 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>The version of the web's server.</summary>
-        Public Function __nb51a80b70327edd44be69cbd() As ServerVersion
+        Public Function GetObjectVersion() As ServerVersion
             Return New ServerVersion(_web.Version)
         End Function
 
@@ -149,7 +149,7 @@ Namespace __n9571a7e38acef1757c493517
             End Sub
 
             ''' <summary>The server's version family (SharePoint 2003 is 0).</summary>
-            Public Function __n1c94c7bc37d47bde89cffede() As SPVersionFamily
+            Public Function GetServerFamily() As SPVersionFamily
                 If _version Is Nothing Then Return SPVersionFamily.Unknown
                 Return _version.Family
             End Function
@@ -157,7 +157,7 @@ Namespace __n9571a7e38acef1757c493517
     End Class
 
     ''' <summary>A site that can't be opened: the cause is the inner exception (a SOAP fault, a web error…).</summary>
-    Public Class __nfd0fc1dbe09b77a9de7690e4
+    Public Class SiteOpenException
         Inherits Exception
 
         Public Sub New(ByVal message As String, ByVal innerException As Exception)
@@ -174,7 +174,7 @@ Namespace ListUpdaterEngine
         End Sub
 
         ''' <summary>Whether the web at a URL opens through the connection.</summary>
-        Public Shared Function __n68aed4600cc9c8d162cf71fc(ByVal url As String, ByVal connection As HttpRequestManager) As Boolean
+        Public Shared Function CanConnect(ByVal url As String, ByVal connection As HttpRequestManager) As Boolean
             Try
                 Return connection.Connect(url) IsNot Nothing
             Catch ex As Exception
@@ -193,15 +193,15 @@ Namespace ExportTaskViews
     Public MustInherit Class TaskWizardState
         Inherits Pelvera.Windows.Application.UI.NavigatorBase
 
-        Public dwW4sZH0tA0ZYijfsZ As UpdatingTaskSettings
-        Public dwW4sZH0tA0Z1gC35OZ As RemoteSite
-        Public dwW4sZH0tA0Z1GbP7A As RemoteListItem
-        Public dwW4sZH0tA0Z1ky573 As RemoteListItem
-        Public dwW4sZH0tA0ZCLLP2 As Boolean
+        Public CurrentSettings As UpdatingTaskSettings
+        Public DestinationWeb As RemoteSite
+        Public DestinationList As RemoteListItem
+        Public ChosenList As RemoteListItem
+        Public IsSiteSupported As Boolean
 
         Protected Sub New(ByVal containerPanel As Panel, ByVal settings As UpdatingTaskSettings)
             MyBase.New(containerPanel)
-            dwW4sZH0tA0ZYijfsZ = settings
+            CurrentSettings = settings
         End Sub
     End Class
 
@@ -236,42 +236,42 @@ Namespace ExportTaskViews
 
 End Namespace
 
-Namespace c
+Namespace PageDialogs
 
     ''' <summary>
-    ''' The destination page's site browser: the connected web (dyp) and its lists in a tree, the chosen list's fields
-    ''' beside it, the tab of the page to return to (dyt: the metadata tab). OK sets the task's target library to the
-    ''' chosen list (or the web) and marks the site as connected (dyr).
+    ''' The destination page's site browser: the connected web (ConnectedSite) and its lists in a tree, the chosen list's fields
+    ''' beside it, the tab of the page to return to (ShowMetadataTab: the metadata tab). OK sets the task's target library to the
+    ''' chosen list (or the web) and marks the site as connected (ConnectedUrl).
     ''' </summary>
     Public Class BrowseDialog
         Inherits System.Windows.Forms.Form
 
         Public ReadOnly SiteTree As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
-        Public ReadOnly dwz As New ListView With {.Dock = DockStyle.Fill, .View = View.List}
-        Public ReadOnly dxz As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 20}
-        Public ReadOnly dxe As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
+        Public ReadOnly FieldList As New ListView With {.Dock = DockStyle.Fill, .View = View.List}
+        Public ReadOnly SiteLabel As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 20}
+        Public ReadOnly PageTabs As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
 
-        Public dyr As String = String.Empty
-        Public dyt As Boolean
-        Public dyv As RemoteObjectType
-        Public SPBD7 As Object
+        Public ConnectedUrl As String = String.Empty
+        Public ShowMetadataTab As Boolean
+        Public FoundObjectType As RemoteObjectType
+        Public FoundObject As Object
         Public TaskSettings As UpdatingTaskSettings
-        Public dyp As RemoteSite
-        Public dyq As ICredentials
-        Public s3WBlZ As Boolean
+        Public ConnectedSite As RemoteSite
+        Public SiteCredentials As ICredentials
+        Public ReloadTree As Boolean
 
         Public Sub New()
             Dim split As New SplitContainer With {.Dock = DockStyle.Fill}
             split.Panel1.Controls.Add(SiteTree)
-            split.Panel2.Controls.Add(dwz)
-            AddHandler SiteTree.AfterSelect, AddressOf TIggeZ_AfterSelect
-            dxe.TabPages.Add(New TabPage(MessageText.bvy))
-            dxe.TabPages.Add(New TabPage(MessageText.bwa))
+            split.Panel2.Controls.Add(FieldList)
+            AddHandler SiteTree.AfterSelect, AddressOf SiteTree_AfterSelect
+            PageTabs.TabPages.Add(New TabPage(MessageText.bvy))
+            PageTabs.TabPages.Add(New TabPage(MessageText.bwa))
             Dim okButton As New Button With {.Text = NameOf(DialogResult.OK), .DialogResult = DialogResult.OK}
             Dim cancelButton As New Button With {.Text = NameOf(DialogResult.Cancel), .DialogResult = DialogResult.Cancel}
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 32, .FlowDirection = FlowDirection.RightToLeft}
             buttons.Controls.AddRange(New Control() {cancelButton, okButton})
-            Controls.AddRange(New Control() {split, dxe, dxz, buttons})
+            Controls.AddRange(New Control() {split, PageTabs, SiteLabel, buttons})
             AcceptButton = okButton
             CancelButton = cancelButton
             Size = New Drawing.Size(560, 420)
@@ -280,52 +280,52 @@ Namespace c
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
-            dxe.SelectedIndex = If(dyt, 0, 1)
-            If s3WBlZ Then SiteTree.Nodes.Clear()
-            If SiteTree.Nodes.Count = 0 AndAlso dyp IsNot Nothing Then
-                Dim root As TreeNode = SiteTree.Nodes.Add(dyp.SiteWeb.Url)
-                root.Tag = dyp.SiteWeb.Url
-                For Each list As SPList In dyp.SiteWeb.Lists
+            PageTabs.SelectedIndex = If(ShowMetadataTab, 0, 1)
+            If ReloadTree Then SiteTree.Nodes.Clear()
+            If SiteTree.Nodes.Count = 0 AndAlso ConnectedSite IsNot Nothing Then
+                Dim root As TreeNode = SiteTree.Nodes.Add(ConnectedSite.SiteWeb.Url)
+                root.Tag = ConnectedSite.SiteWeb.Url
+                For Each list As SPList In ConnectedSite.SiteWeb.Lists
                     If list.Hidden Then Continue For
-                    root.Nodes.Add(New TreeNode(list.Title) With {.Tag = dyp.ListUrl(list)})
+                    root.Nodes.Add(New TreeNode(list.Title) With {.Tag = ConnectedSite.ListUrl(list)})
                 Next
                 root.Expand()
             End If
-            dxz.Text = If(dyp Is Nothing, String.Empty, dyp.SiteWeb.Url)
+            SiteLabel.Text = If(ConnectedSite Is Nothing, String.Empty, ConnectedSite.SiteWeb.Url)
             ' The object the page found at its address is chosen again.
-            If dyv = RemoteObjectType.List AndAlso TypeOf SPBD7 Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
-                Dim listUrl As String = dyp.ListUrl(DirectCast(SPBD7, RemoteListItem).List)
+            If FoundObjectType = RemoteObjectType.List AndAlso TypeOf FoundObject Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
+                Dim listUrl As String = ConnectedSite.ListUrl(DirectCast(FoundObject, RemoteListItem).List)
                 For Each node As TreeNode In SiteTree.Nodes(0).Nodes
                     If String.Equals(CStr(node.Tag), listUrl, StringComparison.OrdinalIgnoreCase) Then SiteTree.SelectedNode = node
                 Next
             End If
         End Sub
 
-        Private Sub TIggeZ_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs)
-            dwz.Items.Clear()
-            If e.Node.Parent Is Nothing OrElse dyp Is Nothing Then Return
-            Dim list As SPList = dyp.SiteWeb.GetList(CStr(e.Node.Tag))
+        Private Sub SiteTree_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs)
+            FieldList.Items.Clear()
+            If e.Node.Parent Is Nothing OrElse ConnectedSite Is Nothing Then Return
+            Dim list As SPList = ConnectedSite.SiteWeb.GetList(CStr(e.Node.Tag))
             If list Is Nothing Then Return
             For Each field As SPField In list.Fields
-                If Not field.Hidden Then dwz.Items.Add(field.Title)
+                If Not field.Hidden Then FieldList.Items.Add(field.Title)
             Next
         End Sub
 
         Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
             If DialogResult = DialogResult.OK Then
-                If SiteTree.SelectedNode Is Nothing OrElse dyp Is Nothing Then
+                If SiteTree.SelectedNode Is Nothing OrElse ConnectedSite Is Nothing Then
                     e.Cancel = True
                 Else
                     TaskSettings.DestinationSite.TargetLibraryUrl = CStr(SiteTree.SelectedNode.Tag)
-                    dyr = dyp.__n35486bd99d56c30be7b46863()
+                    ConnectedUrl = ConnectedSite.GetObjectUrl()
                 End If
             End If
             MyBase.OnFormClosing(e)
         End Sub
     End Class
 
-    ''' <summary>032's login dialog as the destination page fills and reads it: current user (dth), account (dti),
-    ''' save the password (s8rylZ), and s3WBlZ = 1 when the account differs from the one it was opened with.</summary>
+    ''' <summary>032's login dialog as the destination page fills and reads it: current user (UseCurrentUser), account (AccountName),
+    ''' save the password (s8rylZ), and AccountChanged = 1 when the account differs from the one it was opened with.</summary>
     Public Class CredentialsDialog
         Inherits Pelvera.SharePoint.Remoting.UI.Utilities.CredentialDialog
 
@@ -337,7 +337,7 @@ Namespace c
             Controls.Add(savePasswordBox)
         End Sub
 
-        Public Property dth As Boolean
+        Public Property UseCurrentUser As Boolean
             Get
                 Return UseCurrentUserContext
             End Get
@@ -346,7 +346,7 @@ Namespace c
             End Set
         End Property
 
-        Public Property dti As String
+        Public Property AccountName As String
             Get
                 Return UserName
             End Get
@@ -364,15 +364,15 @@ Namespace c
             End Set
         End Property
 
-        Public ReadOnly Property s3WBlZ As Integer
+        Public ReadOnly Property AccountChanged As Integer
             Get
-                Return If(dth <> openedWithCurrentUser OrElse Not String.Equals(dti, openedWithAccount, StringComparison.OrdinalIgnoreCase), 1, 0)
+                Return If(UseCurrentUser <> openedWithCurrentUser OrElse Not String.Equals(AccountName, openedWithAccount, StringComparison.OrdinalIgnoreCase), 1, 0)
             End Get
         End Property
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-            openedWithCurrentUser = dth
-            openedWithAccount = dti
+            openedWithCurrentUser = UseCurrentUser
+            openedWithAccount = AccountName
             MyBase.OnLoad(e)
         End Sub
     End Class

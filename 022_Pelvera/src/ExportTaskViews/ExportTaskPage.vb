@@ -1,4 +1,4 @@
-Imports __n5cfafea905d0f6f37deb5ea0
+Imports ResultGridSupport
 Imports App.MetadataPages
 Imports AppHost
 Imports Formatting
@@ -11,8 +11,8 @@ Namespace ExportTaskViews
 Partial Public Class ExportTaskPage
     Inherits Pelvera.DMS.Controls.TaskActivityViewerBase
 
-    Private statisticsSection As __neca58f4f5e79f521473f012b
-    Private detailsSection As __neca58f4f5e79f521473f012b
+    Private statisticsSection As BannerGridPage
+    Private detailsSection As BannerGridPage
     Private detailsGrid As DataGridView
 
     Private activitySection As FilterableGridSection
@@ -22,7 +22,7 @@ Partial Public Class ExportTaskPage
     Private activitySuccessButton As ToolStripButton
     Private activityIgnoredButton As ToolStripButton
 
-    Private settingsSection As __neca58f4f5e79f521473f012b
+    Private settingsSection As BannerGridPage
 
     Private sourceSection As FilterableGridSection
     Private sourceFilter As ToolStripComboBox
@@ -50,13 +50,13 @@ Partial Public Class ExportTaskPage
         TaskName = newTaskName
         TaskType = newTaskType
 
-        __n2f3b1440e35d6d6775d29dee = New List(Of IActivityPageView)
+        viewerPages = New List(Of IActivityPageView)
 
-        statisticsSection = New __neca58f4f5e79f521473f012b(MessageText.cqo())
+        statisticsSection = New BannerGridPage(MessageText.cqo())
         CType(statisticsSection, IActivityPageView).Description = MessageText.cra()
         statisticsSection.BannerText = MessageText.crb()
 
-        detailsSection = New __neca58f4f5e79f521473f012b(MessageText.cqq())
+        detailsSection = New BannerGridPage(MessageText.cqq())
         CType(detailsSection, IActivityPageView).Description = MessageText.crc()
         detailsSection.BannerText = MessageText.crd()
         detailsSection.FooterText = MessageText.cre()
@@ -70,25 +70,25 @@ Partial Public Class ExportTaskPage
         CType(activitySection, IActivityPageView).Description = MessageText.crf()
         activitySection.BannerText = MessageText.crg()
 
-        activityFilter = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
+        activityFilter = CType(CType(activitySection, IFilterablePage).FilterControl, ToolStripComboBox)
         AddHandler activityFilter.SelectedIndexChanged, AddressOf OnActivityFilterChanged
         ' Setting SelectedIndex after AddHandler can call the handler during construction, before
         ' any columns exist.
         activityFilter.SelectedIndex = 0
 
-        activityErrorButton = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).ErrorControl, ToolStripButton)
+        activityErrorButton = CType(CType(activitySection, IFilterablePage).ErrorControl, ToolStripButton)
         AddHandler activityErrorButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
-        activityWarningButton = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).WarningControl, ToolStripButton)
+        activityWarningButton = CType(CType(activitySection, IFilterablePage).WarningControl, ToolStripButton)
         AddHandler activityWarningButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
-        activitySuccessButton = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).SuccessControl, ToolStripButton)
+        activitySuccessButton = CType(CType(activitySection, IFilterablePage).SuccessControl, ToolStripButton)
         AddHandler activitySuccessButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
-        activityIgnoredButton = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).IgnoredControl, ToolStripButton)
+        activityIgnoredButton = CType(CType(activitySection, IFilterablePage).IgnoredControl, ToolStripButton)
         AddHandler activityIgnoredButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
-        settingsSection = New __neca58f4f5e79f521473f012b(MessageText.cqt())
+        settingsSection = New BannerGridPage(MessageText.cqt())
         CType(settingsSection, IActivityPageView).Description = MessageText.crh()
         settingsSection.BannerText = MessageText.cri()
 
@@ -96,40 +96,40 @@ Partial Public Class ExportTaskPage
         CType(sourceSection, IActivityPageView).Description = MessageText.crj()
         sourceSection.BannerText = MessageText.crk()
 
-        sourceFilter = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
+        sourceFilter = CType(CType(sourceSection, IFilterablePage).FilterControl, ToolStripComboBox)
         AddHandler sourceFilter.SelectedIndexChanged, AddressOf OnActivityFilterChanged
         sourceFilter.SelectedIndex = 0
 
-        sourceErrorButton = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).ErrorControl, ToolStripButton)
+        sourceErrorButton = CType(CType(sourceSection, IFilterablePage).ErrorControl, ToolStripButton)
         AddHandler sourceErrorButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        sourceWarningButton = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).WarningControl, ToolStripButton)
+        sourceWarningButton = CType(CType(sourceSection, IFilterablePage).WarningControl, ToolStripButton)
         AddHandler sourceWarningButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        sourceIgnoredButton = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).IgnoredControl, ToolStripButton)
+        sourceIgnoredButton = CType(CType(sourceSection, IFilterablePage).IgnoredControl, ToolStripButton)
         AddHandler sourceIgnoredButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        sourceSuccessButton = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).SuccessControl, ToolStripButton)
+        sourceSuccessButton = CType(CType(sourceSection, IFilterablePage).SuccessControl, ToolStripButton)
         AddHandler sourceSuccessButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
         metadataSection = New FilterableGridSection(MessageText.cji())
         CType(metadataSection, IActivityPageView).Description = MessageText.crl()
         metadataSection.BannerText = MessageText.crm()
 
-        metadataFilter = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
+        metadataFilter = CType(CType(metadataSection, IFilterablePage).FilterControl, ToolStripComboBox)
         AddHandler metadataFilter.SelectedIndexChanged, AddressOf OnMetadataFilterChanged
         metadataFilter.SelectedIndex = 0
 
-        metadataErrorButton = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).ErrorControl, ToolStripButton)
+        metadataErrorButton = CType(CType(metadataSection, IFilterablePage).ErrorControl, ToolStripButton)
         AddHandler metadataErrorButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        metadataWarningButton = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).WarningControl, ToolStripButton)
+        metadataWarningButton = CType(CType(metadataSection, IFilterablePage).WarningControl, ToolStripButton)
         AddHandler metadataWarningButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        metadataIgnoredButton = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).IgnoredControl, ToolStripButton)
+        metadataIgnoredButton = CType(CType(metadataSection, IFilterablePage).IgnoredControl, ToolStripButton)
         AddHandler metadataIgnoredButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        metadataSuccessButton = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).SuccessControl, ToolStripButton)
+        metadataSuccessButton = CType(CType(metadataSection, IFilterablePage).SuccessControl, ToolStripButton)
         AddHandler metadataSuccessButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
         reportSection = New WebSection(MessageText.cae())
@@ -142,21 +142,21 @@ Partial Public Class ExportTaskPage
         CType(helpSection, IActivityPageView).Description = ""
         helpSection.BannerText = MessageText.crp()
 
-        __n2f3b1440e35d6d6775d29dee.Add(CType(statisticsSection, IActivityPageView))
+        viewerPages.Add(CType(statisticsSection, IActivityPageView))
         ' The details section is added only for the blj() task type. The same check gates the
         ' details sheet in ExportToWorkbook and the summary block in LoadStatistics.
         If newTaskType = MessageText.blj() Then
-            __n2f3b1440e35d6d6775d29dee.Add(CType(detailsSection, IActivityPageView))
+            viewerPages.Add(CType(detailsSection, IActivityPageView))
         End If
-        __n2f3b1440e35d6d6775d29dee.Add(CType(sourceSection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(metadataSection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(activitySection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(settingsSection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(reportSection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(helpSection, IActivityPageView))
+        viewerPages.Add(CType(sourceSection, IActivityPageView))
+        viewerPages.Add(CType(metadataSection, IActivityPageView))
+        viewerPages.Add(CType(activitySection, IActivityPageView))
+        viewerPages.Add(CType(settingsSection, IActivityPageView))
+        viewerPages.Add(CType(reportSection, IActivityPageView))
+        viewerPages.Add(CType(helpSection, IActivityPageView))
 
-        __nc61e5f238f318db99886c974(True)
-        __n8097b0987646645d30f73520(True)
+        EnableSave(True)
+        EnableLogFolder(True)
 
     End Sub
 
@@ -180,7 +180,7 @@ Partial Public Class ExportTaskPage
                 ' those widths, so later rows do not resize them.
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-                WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
+                WindowRedrawLock.FitGridColumns(grid)
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
 
             Case MessageText.cqq()
@@ -196,7 +196,7 @@ Partial Public Class ExportTaskPage
                 grid.Columns(MessageText.cjd()).SortMode = DataGridViewColumnSortMode.NotSortable
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-                WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
+                WindowRedrawLock.FitGridColumns(grid)
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
                 WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
@@ -265,7 +265,7 @@ Partial Public Class ExportTaskPage
                 grid.Columns(MessageText.cjd()).SortMode = DataGridViewColumnSortMode.NotSortable
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-                WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
+                WindowRedrawLock.FitGridColumns(grid)
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
                 WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
@@ -302,7 +302,7 @@ Partial Public Class ExportTaskPage
     ''' </summary>
     Public Overrides Sub Load(ByVal pageViewName As String)
 
-        __n285fac1686870b5c02baa995 = False
+        LoadCancelled = False
 
         Select Case pageViewName
             Case MessageText.cqo()
@@ -365,12 +365,12 @@ Partial Public Class ExportTaskPage
     Private Sub LoadReport()
 
         ' Progress is reported at 0 and 100 around the report load, with no steps in between.
-        __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cqn(), 0)
+        ProgressWindow.ShowStatusText(MessageText.cqn(), 0)
 
         Dim report As New TaskReportPage(TaskName, TaskType, CType(CType(reportSection, IActivityPageView).ContentView, WebBrowser), ActivityLogPath & MessageText.cku())
         report.Load()
 
-        __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cqn(), 100)
+        ProgressWindow.ShowStatusText(MessageText.cqn(), 100)
 
     End Sub
 
@@ -407,25 +407,25 @@ Partial Public Class ExportTaskPage
     ''' and the cls() library settings file. Without the result file only the cmy() row is written.
     ''' LoadExportDetails and LoadLibrarySettings start with the same read sequence.
     ''' </summary>
-    Private Sub LoadStatistics(ByVal writer As ay)
+    Private Sub LoadStatistics(ByVal writer As IRowWriter)
         Dim hasResult As Boolean = False
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
 
             Try
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
-                    taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
+                    taskData.GetExportProcessResult().ReadXml(resultFile)
                     ' hasResult depends only on the result file. A missing settings file is
                     ' skipped without any message.
                     hasResult = True
                 End If
                 Dim settingsFile As String = ActivityLogPath & MessageText.cls()
                 If IO.File.Exists(settingsFile) Then
-                    taskData.BWhso().ReadXml(settingsFile)
+                    taskData.GetTaskLibrarySettings().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
                 LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
@@ -435,8 +435,8 @@ Partial Public Class ExportTaskPage
             End Try
 
             If hasResult Then
-                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().ListProcessStatistics
-                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().TaskProcessDetails
+                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.GetExportProcessResult().ListProcessStatistics
+                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.GetExportProcessResult().TaskProcessDetails
 
                 Dim detailsRow As ExportProcessResult.TaskProcessDetailsRow = Nothing
                 Dim remainingLibraries As Int32 = 0
@@ -466,8 +466,8 @@ Partial Public Class ExportTaskPage
                     End If
                 End If
 
-                If Not (taskData.BWhso() Is Nothing) Then
-                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.BWhso().Library
+                If Not (taskData.GetTaskLibrarySettings() Is Nothing) Then
+                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.GetTaskLibrarySettings().Library
                     Dim libraryIndex As Int32 = 0
 
                     Dim libraryCount As Int32 = libraries.Rows.Count
@@ -477,7 +477,7 @@ Partial Public Class ExportTaskPage
 
                         ' The library name passes through ValueFormatter before being joined to
                         ' the clu() filter expression.
-                        Dim libraryRows() As DataRow = statistics.Select(MessageText.clu() & ValueFormatter.__n96f397fa6b31703baea07a75(library.Name))
+                        Dim libraryRows() As DataRow = statistics.Select(MessageText.clu() & ValueFormatter.Quotes(library.Name))
 
                         Dim folders As Int32 = 0
                         Dim files As Int32 = 0
@@ -568,7 +568,7 @@ Partial Public Class ExportTaskPage
                     ' progress.
                     For Each library As LibrarySettings.LibraryRow In libraries.Rows
 
-                        Dim libraryRows() As DataRow = statistics.Select(MessageText.clu() & ValueFormatter.__n96f397fa6b31703baea07a75(library.Name))
+                        Dim libraryRows() As DataRow = statistics.Select(MessageText.clu() & ValueFormatter.Quotes(library.Name))
 
                         Dim shownRows As Int32 = 0
                         Dim folders As Int32 = 0
@@ -626,7 +626,7 @@ Partial Public Class ExportTaskPage
                             libraryIndex += 1
                             ' Progress is the share of libraries done, so the 3rd of 4 reports 75.
                             ' libraryCount is at least 1 inside this loop.
-                            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
+                            ProgressWindow.ShowStatusText(writer.ProcessText, CInt(libraryIndex / libraryCount * 100))
                         Else
 
                             If libraryRows.Length > 0 Then
@@ -645,7 +645,7 @@ Partial Public Class ExportTaskPage
                                 writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
                             End If
                             libraryIndex += 1
-                            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
+                            ProgressWindow.ShowStatusText(writer.ProcessText, CInt(libraryIndex / libraryCount * 100))
                         End If
                     Next
                 End If
@@ -656,15 +656,15 @@ Partial Public Class ExportTaskPage
 
             ' CommitBatch hands over the collected rows; for the table writers this is the adapter
             ' update into the sheet.
-            writer.__nac672c9be6d279a621678234()
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            writer.OnEndPage()
+            ProgressWindow.ShowStatusText(writer.ProcessText, 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
         Finally
             taskData = Nothing
             ' EndLoad runs even after a failure.
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
         End Try
 
     End Sub
@@ -673,23 +673,23 @@ Partial Public Class ExportTaskPage
     ''' Writes the task detail rows first, then one block per export pair with its content types and
     ''' associated fields. Read errors follow the same path as in LoadStatistics.
     ''' </summary>
-    Private Sub LoadExportDetails(ByVal writer As ay)
+    Private Sub LoadExportDetails(ByVal writer As IRowWriter)
         Dim hasResult As Boolean = False
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
 
             Try
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
-                    taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
+                    taskData.GetExportProcessResult().ReadXml(resultFile)
                     hasResult = True
                 End If
                 Dim settingsFile As String = ActivityLogPath & MessageText.cls()
                 If IO.File.Exists(settingsFile) Then
-                    taskData.BWhso().ReadXml(settingsFile)
+                    taskData.GetTaskLibrarySettings().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
                 LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
@@ -697,8 +697,8 @@ Partial Public Class ExportTaskPage
             End Try
 
             If hasResult Then
-                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().ListProcessStatistics
-                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().TaskProcessDetails
+                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.GetExportProcessResult().ListProcessStatistics
+                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.GetExportProcessResult().TaskProcessDetails
 
                 Dim detailsRow As ExportProcessResult.TaskProcessDetailsRow = Nothing
 
@@ -747,15 +747,15 @@ Partial Public Class ExportTaskPage
                     End If
                 End If
 
-                If Not (taskData.BWhso() Is Nothing) Then
-                    Dim pairs As LibrarySettings.ExportLibraryPairDataTable = taskData.BWhso().ExportLibraryPair
+                If Not (taskData.GetTaskLibrarySettings() Is Nothing) Then
+                    Dim pairs As LibrarySettings.ExportLibraryPairDataTable = taskData.GetTaskLibrarySettings().ExportLibraryPair
                     Dim pairIndex As Int32 = 0
                     Dim pairCount As Int32 = pairs.Rows.Count
-                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.BWhso().Library
-                    Dim contentTypes As LibrarySettings.ContentTypeDataTable = taskData.BWhso().ContentType
-                    Dim libraryColumns As LibrarySettings.LibraryColumnDataTable = taskData.BWhso().LibraryColumn
-                    Dim associatedFields As LibrarySettings.AssociatedFieldDataTable = taskData.BWhso().AssociatedField
-                    Dim externalTypes As LibrarySettings.ExternalContentTypeDataTable = taskData.BWhso().ExternalContentType
+                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.GetTaskLibrarySettings().Library
+                    Dim contentTypes As LibrarySettings.ContentTypeDataTable = taskData.GetTaskLibrarySettings().ContentType
+                    Dim libraryColumns As LibrarySettings.LibraryColumnDataTable = taskData.GetTaskLibrarySettings().LibraryColumn
+                    Dim associatedFields As LibrarySettings.AssociatedFieldDataTable = taskData.GetTaskLibrarySettings().AssociatedField
+                    Dim externalTypes As LibrarySettings.ExternalContentTypeDataTable = taskData.GetTaskLibrarySettings().ExternalContentType
                     Dim pairNumber As Int32 = 1
                     ' The pairs header is written only when at least one pair exists.
                     If pairCount > 0 Then
@@ -774,9 +774,9 @@ Partial Public Class ExportTaskPage
                             writer.AppendRow(New Object() {pairNumber & MessageText.cpa(), destinationName, pair.Remarks}, True)
                             ' External types and associated fields belong to a pair by export
                             ' index; content types belong to the library by name.
-                            Dim externalRows As DataRow() = externalTypes.Select(MessageText.cpb() & ValueFormatter.__n96f397fa6b31703baea07a75(exportIndex), MessageText.clv())
+                            Dim externalRows As DataRow() = externalTypes.Select(MessageText.cpb() & ValueFormatter.Quotes(exportIndex), MessageText.clv())
 
-                            Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.__n96f397fa6b31703baea07a75(library.Name), MessageText.clv())
+                            Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.Quotes(library.Name), MessageText.clv())
 
                             If externalRows.Length > 0 Then
                                 Dim separator As String = MessageText.bef()
@@ -811,7 +811,7 @@ Partial Public Class ExportTaskPage
 
                             End If
 
-                            Dim fieldRows As DataRow() = associatedFields.Select(MessageText.cpb() & ValueFormatter.__n96f397fa6b31703baea07a75(exportIndex), MessageText.cph())
+                            Dim fieldRows As DataRow() = associatedFields.Select(MessageText.cpb() & ValueFormatter.Quotes(exportIndex), MessageText.cph())
                             Dim hasFields As Boolean = False
                             If fieldRows.Length > 0 Then
                                 writer.AppendRow(New Object() {MessageText.cpi(), MessageText.cpj()}, True)
@@ -851,13 +851,13 @@ Partial Public Class ExportTaskPage
                 writer.AppendRow(New Object() {MessageText.cmy()}, True)
             End If
 
-            writer.__nac672c9be6d279a621678234()
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            writer.OnEndPage()
+            ProgressWindow.ShowStatusText(writer.ProcessText, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
         Finally
             taskData = Nothing
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
         End Try
     End Sub
 
@@ -866,7 +866,7 @@ Partial Public Class ExportTaskPage
     ''' counts rows and opens the reader, and the second block streams rows into the writer. The
     ''' parameter order is errors, warnings, ignored, success, unlike LoadMetadataLog.
     ''' </summary>
-    Private Sub LoadActivityLog(ByVal writer As ay, Optional ByVal showErrors As Boolean = True, Optional ByVal showWarnings As Boolean = True, Optional ByVal showIgnored As Boolean = True, Optional ByVal showSuccess As Boolean = True)
+    Private Sub LoadActivityLog(ByVal writer As IRowWriter, Optional ByVal showErrors As Boolean = True, Optional ByVal showWarnings As Boolean = True, Optional ByVal showIgnored As Boolean = True, Optional ByVal showSuccess As Boolean = True)
 
         Dim connection As OleDb.OleDbConnection = Nothing
         Dim reader As OleDb.OleDbDataReader = Nothing
@@ -979,9 +979,9 @@ Partial Public Class ExportTaskPage
 
             ' Must be set before the first BeginBatch, which takes its batch size from this count.
             ' For a GridRowWriter this value also becomes the size of its single pass.
-            writer.ebd = totalCount
-            writer.__n18006a0de48f6706eee95a87()
-            __nc85635f5759c4e625c611b73.__nf0af8cc65dc0498c2851cd99(True)
+            writer.TotalRowCount = totalCount
+            writer.OnStart()
+            ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
                 Dim severity As Int32 = 0
@@ -990,11 +990,11 @@ Partial Public Class ExportTaskPage
                 ' the single pass below, which reads at most totalCount rows.
                 If TypeOf writer Is PagedTableWriter Then
 
-                    While writer.ebd > 0 And isReady
+                    While writer.TotalRowCount > 0 And isReady
                         Try
-                            writer.__n4f173e83f6172e836223fe00()
+                            writer.OnBeginPage()
                             processed = 0
-                            batchSize = writer.ebc
+                            batchSize = writer.PageRowCount
                             While processed < batchSize AndAlso reader.Read()
                                 Dim firstValue As Double = 0.0
                                 Dim secondValue As Double = 0.0
@@ -1003,22 +1003,22 @@ Partial Public Class ExportTaskPage
                                 processed += 1
                                 ' The "/" operator divides as Double, so 2 of 3 rows gives 66.67,
                                 ' which CInt turns into 67.
-                                __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                                ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
                                 ' This exits only the inner loop. The Finally still commits the
                                 ' partial batch, and the check after the Try then ends the outer
                                 ' loop.
-                                If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                                If ProgressWindow.CancelRequested() Then Exit While
                             End While
                         Catch ex As Exception
                             ' A failing batch stops every later batch. The Finally below still
                             ' commits the rows added before the failure.
                             isReady = False
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cok(), ex.Message})
-                            MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
-                            writer.__nac672c9be6d279a621678234()
+                            writer.OnEndPage()
                         End Try
-                        If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                        If ProgressWindow.CancelRequested() Then Exit While
                     End While
 
                 Else
@@ -1038,8 +1038,8 @@ Partial Public Class ExportTaskPage
                         ' sheet column order instead.
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, (severity = -5))
                         processed += 1
-                        __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
-                        If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                        ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
+                        If ProgressWindow.CancelRequested() Then Exit While
                     End While
                 End If
 
@@ -1047,8 +1047,8 @@ Partial Public Class ExportTaskPage
                 writer.AppendRow(New Object() {String.Empty, MessageText.com()}, False)
             End If
 
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
-            writer.__n901ca62d59c7baf772328630()
+            ProgressWindow.ShowStatusText(writer.ProcessText, 100)
+            writer.OnEnd()
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.con(), MessageText.cnh(), ex.Message})
@@ -1073,7 +1073,7 @@ Partial Public Class ExportTaskPage
     ''' only the warning and error categories. The parameters take warnings first and errors second,
     ''' and every caller passes the buttons in that order.
     ''' </summary>
-    Private Sub LoadMetadataLog(ByVal writer As ay, Optional ByVal showWarnings As Boolean = True, Optional ByVal showErrors As Boolean = True)
+    Private Sub LoadMetadataLog(ByVal writer As IRowWriter, Optional ByVal showWarnings As Boolean = True, Optional ByVal showErrors As Boolean = True)
 
         Dim connection As OleDb.OleDbConnection = Nothing
         Dim reader As OleDb.OleDbDataReader = Nothing
@@ -1141,9 +1141,9 @@ Partial Public Class ExportTaskPage
         Dim batchSize As Int64 = totalCount
         Try
 
-            writer.ebd = totalCount
-            writer.__n18006a0de48f6706eee95a87()
-            __nc85635f5759c4e625c611b73.__nf0af8cc65dc0498c2851cd99(True)
+            writer.TotalRowCount = totalCount
+            writer.OnStart()
+            ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
 
@@ -1151,25 +1151,25 @@ Partial Public Class ExportTaskPage
                 ' everything in one pass below.
                 If TypeOf writer Is ChunkedTableWriter Then
 
-                    While writer.ebd > 0 And isReady
+                    While writer.TotalRowCount > 0 And isReady
                         Try
-                            writer.__n4f173e83f6172e836223fe00()
+                            writer.OnBeginPage()
                             processed = 0
-                            batchSize = writer.ebc
+                            batchSize = writer.PageRowCount
                             While processed < batchSize AndAlso reader.Read()
                                 Dim firstValue As Double = 0.0
                                 Dim secondValue As Double = 0.0
                                 writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                                 processed += 1
-                                __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
-                                If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                                ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
+                                If ProgressWindow.CancelRequested() Then Exit While
                             End While
                         Catch ex As Exception
                             isReady = False
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
-                            MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
-                            writer.__nac672c9be6d279a621678234()
+                            writer.OnEndPage()
                         End Try
                     End While
 
@@ -1179,8 +1179,8 @@ Partial Public Class ExportTaskPage
                         Dim secondValue As Double = 0.0
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                         processed += 1
-                        __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
-                        If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                        ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
+                        If ProgressWindow.CancelRequested() Then Exit While
                     End While
                 End If
 
@@ -1190,13 +1190,13 @@ Partial Public Class ExportTaskPage
 
             ' Completion is reported under clk(), the caption the metadata GridRowWriter is
             ' created with.
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.clk(), 100)
+            ProgressWindow.ShowStatusText(MessageText.clk(), 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
         Finally
             ' EndLoad runs before the reader is closed, even when loading failed.
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
             If Not (reader Is Nothing) Then
                 If Not (reader.IsClosed) Then reader.Close()
                 reader = Nothing
@@ -1215,7 +1215,7 @@ Partial Public Class ExportTaskPage
     ''' runs the batch loop, and a GridRowWriter limits that loop to one pass by resetting its count
     ''' in CommitBatch.
     ''' </summary>
-    Private Sub LoadSourceLog(ByVal writer As ay)
+    Private Sub LoadSourceLog(ByVal writer As IRowWriter)
 
         Dim connection As OleDb.OleDbConnection = Nothing
         Dim reader As OleDb.OleDbDataReader = Nothing
@@ -1264,16 +1264,16 @@ Partial Public Class ExportTaskPage
         Dim batchSize As Int64 = totalCount
         Try
 
-            writer.ebd = totalCount
-            writer.__n18006a0de48f6706eee95a87()
-            __nc85635f5759c4e625c611b73.__nf0af8cc65dc0498c2851cd99(True)
+            writer.TotalRowCount = totalCount
+            writer.OnStart()
+            ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
-                While writer.ebd > 0 And isReady
+                While writer.TotalRowCount > 0 And isReady
                     Try
-                        writer.__n4f173e83f6172e836223fe00()
+                        writer.OnBeginPage()
                         processed = 0
-                        batchSize = writer.ebc
+                        batchSize = writer.PageRowCount
                         While processed < batchSize AndAlso reader.Read()
                             Dim firstValue As Double = 0.0
                             ' Six values in the order of the source grid columns set in
@@ -1281,26 +1281,26 @@ Partial Public Class ExportTaskPage
                             ' sheet table.
                             writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                             processed += 1
-                            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
-                            If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                            ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
+                            If ProgressWindow.CancelRequested() Then Exit While
                         End While
                     Catch ex As Exception
                         isReady = False
                         LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
-                        MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
-                        writer.__nac672c9be6d279a621678234()
+                        writer.OnEndPage()
                     End Try
                 End While
             Else
                 writer.AppendRow(New Object() {MessageText.cni()}, False)
             End If
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cnj(), 100)
+            ProgressWindow.ShowStatusText(MessageText.cnj(), 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
         Finally
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
             If Not (reader Is Nothing) Then
                 If Not (reader.IsClosed) Then reader.Close()
                 reader = Nothing
@@ -1317,23 +1317,23 @@ Partial Public Class ExportTaskPage
     ''' Writes one block per library: a title row numbered from 1 with the status, then the flags,
     ''' content types and columns, then a blank row.
     ''' </summary>
-    Private Sub LoadLibrarySettings(ByVal writer As ay)
+    Private Sub LoadLibrarySettings(ByVal writer As IRowWriter)
         Dim hasResult As Boolean = False
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
 
             Try
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
-                    taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
+                    taskData.GetExportProcessResult().ReadXml(resultFile)
                     hasResult = True
                 End If
                 Dim settingsFile As String = ActivityLogPath & MessageText.cls()
                 If IO.File.Exists(settingsFile) Then
-                    taskData.BWhso().ReadXml(settingsFile)
+                    taskData.GetTaskLibrarySettings().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
                 LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.clt(), ex.Message)
@@ -1341,8 +1341,8 @@ Partial Public Class ExportTaskPage
             End Try
 
             If hasResult Then
-                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().ListProcessStatistics
-                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().TaskProcessDetails
+                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.GetExportProcessResult().ListProcessStatistics
+                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.GetExportProcessResult().TaskProcessDetails
 
                 Dim detailsRow As ExportProcessResult.TaskProcessDetailsRow = Nothing
 
@@ -1356,20 +1356,20 @@ Partial Public Class ExportTaskPage
                     End If
                 End If
 
-                If Not (taskData.BWhso() Is Nothing) Then
+                If Not (taskData.GetTaskLibrarySettings() Is Nothing) Then
 
                     Dim libraryIndex As Int32 = 0
-                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.BWhso().Library
-                    Dim contentTypes As LibrarySettings.ContentTypeDataTable = taskData.BWhso().ContentType
-                    Dim libraryColumns As LibrarySettings.LibraryColumnDataTable = taskData.BWhso().LibraryColumn
-                    Dim associatedFields As LibrarySettings.AssociatedFieldDataTable = taskData.BWhso().AssociatedField
-                    Dim externalTypes As LibrarySettings.ExternalContentTypeDataTable = taskData.BWhso().ExternalContentType
+                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.GetTaskLibrarySettings().Library
+                    Dim contentTypes As LibrarySettings.ContentTypeDataTable = taskData.GetTaskLibrarySettings().ContentType
+                    Dim libraryColumns As LibrarySettings.LibraryColumnDataTable = taskData.GetTaskLibrarySettings().LibraryColumn
+                    Dim associatedFields As LibrarySettings.AssociatedFieldDataTable = taskData.GetTaskLibrarySettings().AssociatedField
+                    Dim externalTypes As LibrarySettings.ExternalContentTypeDataTable = taskData.GetTaskLibrarySettings().ExternalContentType
 
                     Dim libraryCount As Int32 = libraries.Rows.Count
                     Dim libraryNumber As Int32 = 1
                     For Each library As DataRow In libraries.Rows
 
-                        Dim libraryRows As DataRow() = statistics.Select(MessageText.clu() & ValueFormatter.__n96f397fa6b31703baea07a75(library(MessageText.clv())), MessageText.clw())
+                        Dim libraryRows As DataRow() = statistics.Select(MessageText.clu() & ValueFormatter.Quotes(library(MessageText.clv())), MessageText.clw())
 
                         Dim libraryStatus As String = String.Empty
                         Dim libraryKind As Int32 = 0
@@ -1407,7 +1407,7 @@ Partial Public Class ExportTaskPage
                         End If
                         writer.AppendRow(New Object() {String.Empty, MessageText.cmn(), YesNoText(CBool(library(MessageText.cmo())))}, False)
 
-                        Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.__n96f397fa6b31703baea07a75(library(MessageText.clv())))
+                        Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.Quotes(library(MessageText.clv())))
 
                         If contentTypeRows.Length > 0 Then
                             writer.AppendRow(New Object() {MessageText.cmq(), MessageText.bfz()}, True)
@@ -1422,7 +1422,7 @@ Partial Public Class ExportTaskPage
                             Next
                         End If
 
-                        Dim columnRows As DataRow() = libraryColumns.Select(MessageText.cmp() & ValueFormatter.__n96f397fa6b31703baea07a75(library(MessageText.clv())))
+                        Dim columnRows As DataRow() = libraryColumns.Select(MessageText.cmp() & ValueFormatter.Quotes(library(MessageText.clv())))
 
                         If columnRows.Length > 0 Then
 
@@ -1451,13 +1451,13 @@ Partial Public Class ExportTaskPage
                 writer.AppendRow(New Object() {MessageText.cmy()}, True)
             End If
 
-            writer.__nac672c9be6d279a621678234()
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            writer.OnEndPage()
+            ProgressWindow.ShowStatusText(writer.ProcessText, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cmz(), ex.Message)
         Finally
             taskData = Nothing
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
         End Try
     End Sub
 
@@ -1608,7 +1608,7 @@ Partial Public Class ExportTaskPage
 
         ' An index at or past the row count appends the row instead.
         If index < grid.Rows.Count Then
-            grid.Invoke(New at(AddressOf grid.Rows.Insert), New Object() {index, row})
+            grid.Invoke(New InsertRowDelegate(AddressOf grid.Rows.Insert), New Object() {index, row})
 
         Else
             grid.Invoke(New AddRowDelegate(AddressOf grid.Rows.Add), New Object() {row})
@@ -1622,7 +1622,7 @@ Partial Public Class ExportTaskPage
     ''' <param name="grid">Contains grid view to clear data.</param>
     ''' <remarks></remarks>
     Private Sub ClearGridRows(ByVal grid As DataGridView)
-        grid.Invoke(New au(AddressOf grid.Rows.Clear))
+        grid.Invoke(New ClearRowsDelegate(AddressOf grid.Rows.Clear))
     End Sub
 
     ''' <summary>
@@ -1634,7 +1634,7 @@ Partial Public Class ExportTaskPage
 
         grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-        WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
+        WindowRedrawLock.FitGridColumns(grid)
     End Sub
 
     ''' <summary>
@@ -1649,7 +1649,7 @@ Partial Public Class ExportTaskPage
 
         ' Columns.Add runs through Invoke and returns the new column's index, which is then used
         ' to set the value type.
-        Dim columnIndex As Integer = CInt(grid.Invoke(New ax(AddressOf grid.Columns.Add), New Object() {columnName, caption}))
+        Dim columnIndex As Integer = CInt(grid.Invoke(New AddColumnDelegate(AddressOf grid.Columns.Add), New Object() {columnName, caption}))
         grid.Columns.Item(columnIndex).ValueType = valueType
 
     End Sub
@@ -1672,39 +1672,39 @@ Partial Public Class ExportTaskPage
             If e.Url.AbsolutePath = MessageText.cks() OrElse e.Url.AbsolutePath = MessageText.ckt() Then
 
                 e.Cancel = True
-                Dim dialog As New c.LookupDialog
+                Dim dialog As New PageDialogs.LookupDialog
                 ' Settings are loaded from ActivityLogPath & cku(), the same file LoadReport hands
                 ' to TaskReportPage.
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
                 settings.SetPaginate(True)
-                settings.__n83d33623089bb70891c175df().FilterString = MessageText.ckv()
-                settings.__n83d33623089bb70891c175df().Fields = MessageText.ckw()
-                dialog.dtw = settings.__n83d33623089bb70891c175df()
-                dialog.dtx = True
-                dialog.sACVt = True
-                dialog.xphEZZ = True
+                settings.GetUpdateItems().FilterString = MessageText.ckv()
+                settings.GetUpdateItems().Fields = MessageText.ckw()
+                dialog.FilePageReader = settings.GetUpdateItems()
+                dialog.CountsRowsItself = True
+                dialog.UpdatesItems = True
+                dialog.InUpdateMode = True
                 ' The owner window comes from a late-bound CallByName that reads the member named
                 ' ckx() on the section's View.
                 dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
 
             ElseIf e.Url.AbsolutePath = MessageText.cky() OrElse e.Url.AbsolutePath = MessageText.ckz() Then
                 e.Cancel = True
-                Dim dialog As New c.LookupDialog
+                Dim dialog As New PageDialogs.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
                 settings.SetPaginate(True)
-                settings.__n83d33623089bb70891c175df().FilterString = MessageText.cla()
-                settings.__n83d33623089bb70891c175df().Fields = MessageText.ckw()
-                dialog.dtw = settings.__n83d33623089bb70891c175df()
-                dialog.dtx = True
-                dialog.sACVt = True
-                dialog.xphEZZ = False
+                settings.GetUpdateItems().FilterString = MessageText.cla()
+                settings.GetUpdateItems().Fields = MessageText.ckw()
+                dialog.FilePageReader = settings.GetUpdateItems()
+                dialog.CountsRowsItself = True
+                dialog.UpdatesItems = True
+                dialog.InUpdateMode = False
                 dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
 
             ElseIf e.Url.AbsolutePath = MessageText.clb() OrElse e.Url.AbsolutePath = MessageText.clc() Then
                 e.Cancel = True
-                Dim dialog As New c.LookupDialog
+                Dim dialog As New PageDialogs.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
                 settings.SetPaginate(True)
@@ -1713,27 +1713,27 @@ Partial Public Class ExportTaskPage
                 If IO.File.Exists(settings.Lookup.MetadataFile) Then
                     settings.Lookup.FileName = settings.Lookup.MetadataFile
                     settings.Lookup.SheetName = settings.Lookup.MetadataSheet
-                    dialog.dtw = settings.Lookup
-                    dialog.dtx = True
-                    dialog.sACVt = False
-                    dialog.xphEZZ = True
+                    dialog.FilePageReader = settings.Lookup
+                    dialog.CountsRowsItself = True
+                    dialog.UpdatesItems = False
+                    dialog.InUpdateMode = True
                     dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
                 Else
                     MessageBox.Show(String.Format(MessageText.cld(), settings.Lookup.MetadataFile), MessageText.cle(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             ElseIf e.Url.AbsolutePath = MessageText.clf() OrElse e.Url.AbsolutePath = MessageText.clg() Then
                 e.Cancel = True
-                Dim dialog As New c.LookupDialog
+                Dim dialog As New PageDialogs.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
                 settings.SetPaginate(True)
                 ' Same as above for the batch file, with its own warning caption.
                 If IO.File.Exists(settings.BatchOptions.BatchFileName) Then
                     settings.Lookup.FileName = settings.BatchOptions.BatchFileName
                     settings.Lookup.SheetName = settings.BatchOptions.BatchSheetName
-                    dialog.dtw = settings.Lookup
-                    dialog.dtx = True
-                    dialog.sACVt = False
-                    dialog.xphEZZ = True
+                    dialog.FilePageReader = settings.Lookup
+                    dialog.CountsRowsItself = True
+                    dialog.UpdatesItems = False
+                    dialog.InUpdateMode = True
                     dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
                 Else
                     MessageBox.Show(String.Format(MessageText.cld(), settings.BatchOptions.BatchFileName), MessageText.clh(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1755,7 +1755,7 @@ Partial Public Class ExportTaskPage
         Dim command As OleDb.OleDbCommand = Nothing
         Dim connection As OleDb.OleDbConnection = Nothing
         Try
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.ckh(), 0)
+            ProgressWindow.ShowStatusText(MessageText.ckh(), 0)
 
             ' A workbook already at fileName is deleted first, so no sheets from an earlier save
             ' end up in the new file.
@@ -1817,14 +1817,14 @@ Partial Public Class ExportTaskPage
             LoadLibrarySettings(settingsWriter)
             settingsWriter.Dispose()
 
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.ckh(), 100)
+            ProgressWindow.ShowStatusText(MessageText.ckh(), 100)
 
 
         Catch ex As Exception
             ' A failure skips every sheet after it; the error is logged and shown in a message
             ' box.
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.ckp(), New Object() {MessageText.ckq(), ex.Message})
-            MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckr(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, MessageText.ckr(), MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If Not (command Is Nothing) Then
                 command.Dispose()
@@ -1857,7 +1857,7 @@ Partial Public Class ExportTaskPage
 
         Try
 
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cke(), 0)
+            ProgressWindow.ShowStatusText(MessageText.cke(), 0)
 
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
@@ -1877,7 +1877,7 @@ Partial Public Class ExportTaskPage
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.ckf(), New Object() {sqlCommand, ex.Message})
-            MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckg(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, MessageText.ckg(), MessageBoxButtons.OK, MessageBoxIcon.Error)
             succeeded = False
         Finally
             If Not (command Is Nothing) Then
@@ -1977,7 +1977,7 @@ Partial Public Class ExportTaskPage
 #Region " Row Writers "
 
     Partial Private Class GridRowWriter
-        Implements ay
+        Implements IRowWriter
 
         ''' <summary>
         ''' Writes loader rows straight into a grid, so BeginBatch and CommitBatch have no storage
@@ -1994,7 +1994,7 @@ Partial Public Class ExportTaskPage
             title = text
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If link Then
                 owner.AddLinkRow(grid, values, True, 2)
             Else
@@ -2002,24 +2002,24 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
         End Sub
 
         ''' <summary>
         ''' Calls LockWindowPainting with IntPtr.Zero, the same call that ends each rebuild in Initialize.
         ''' </summary>
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
             WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
         End Sub
 
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
             ' Resetting to 0 is what ends the batch loop in LoadSourceLog and the paged loops
             ' after one pass. A grid never gets a second batch, so the first inner loop must read
             ' every row.
             rowCount = 0
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return title
             End Get
@@ -2030,7 +2030,7 @@ Partial Public Class ExportTaskPage
         ''' set it to the total before the first batch, and CommitBatch resets it to 0. Their "While
         ''' ProcessedCount &gt; 0" loops therefore run exactly one pass when the target is a grid.
         ''' </summary>
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return rowCount
             End Get
@@ -2039,7 +2039,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return rowCount
             End Get
@@ -2047,7 +2047,7 @@ Partial Public Class ExportTaskPage
     End Class
 
     Private Class StatisticsTableWriter
-        Implements ay, IDisposable
+        Implements IRowWriter, IDisposable
 
         ''' <summary>
         ''' Buffers the statistics rows in a DataTable filled from the cjv() query. Nothing reaches
@@ -2068,22 +2068,22 @@ Partial Public Class ExportTaskPage
             connectionString = connectionText
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(False)
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
+            owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
         End Sub
 
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
-            owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
+            owner.ProgressWindow.ShowStatusText(MessageText.cir(), 100)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjw())
         End Sub
 
@@ -2091,7 +2091,7 @@ Partial Public Class ExportTaskPage
         ''' Fill reads the sheet's current columns into table. AddRow later fills those columns by
         ''' position, so the loader's value order has to follow the sheet's column order.
         ''' </summary>
-        Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+        Public Sub Open() Implements IRowWriter.OnStart
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
             adapter = New OleDb.OleDbDataAdapter(MessageText.cjv(), connection)
@@ -2106,7 +2106,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjy(), OleDb.OleDbType.VarChar, 1024, MessageText.cjz()).IsNullable = True
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return MessageText.cju()
             End Get
@@ -2146,7 +2146,7 @@ Partial Public Class ExportTaskPage
             GC.SuppressFinalize(Me)
         End Sub
 
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return 0
             End Get
@@ -2154,7 +2154,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return 0
             End Get
@@ -2162,7 +2162,7 @@ Partial Public Class ExportTaskPage
     End Class
 
     Private Class DetailsTableWriter
-        Implements ay, IDisposable
+        Implements IRowWriter, IDisposable
 
         ''' <summary>
         ''' Same buffering as StatisticsTableWriter, with three columns: cjq(), bxq() and cjd().
@@ -2194,26 +2194,26 @@ Partial Public Class ExportTaskPage
             sheetName = name
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(False)
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
+            owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
         End Sub
 
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
-            owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cjs(), 100)
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
+            owner.ProgressWindow.ShowStatusText(MessageText.cjs(), 100)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjn())
         End Sub
 
-        Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+        Public Sub Open() Implements IRowWriter.OnStart
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
             adapter = New OleDb.OleDbDataAdapter(MessageText.cit() & sheetName & MessageText.ciu(), connection)
@@ -2226,7 +2226,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024, MessageText.cjd()).IsNullable = True
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return MessageText.cjm()
             End Get
@@ -2264,7 +2264,7 @@ Partial Public Class ExportTaskPage
             GC.SuppressFinalize(Me)
         End Sub
 
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return 0
             End Get
@@ -2272,7 +2272,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return 0
             End Get
@@ -2280,7 +2280,7 @@ Partial Public Class ExportTaskPage
     End Class
 
     Private Class PagedTableWriter
-        Implements ay, IDisposable
+        Implements IRowWriter, IDisposable
 
         ''' <summary>
         ''' Same batching as ChunkedTableWriter, but sheet names are built from cjj() and Caption is
@@ -2308,13 +2308,13 @@ Partial Public Class ExportTaskPage
             connectionString = connectionText
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
             ' Each batch takes at most 65535 rows from the remaining count and gets a sheet of its
             ' own. For 150000 rows the batches are 65535, 65535 and 18930, written to three sheets
             ' with indexes 0, 1 and 2.
@@ -2325,7 +2325,7 @@ Partial Public Class ExportTaskPage
                 batchSize = CInt(remaining)
                 remaining = 0
             End If
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             sheetName = CreateSheet(connectionString, sheetIndex)
             sheetIndex += 1
             connection = New OleDb.OleDbConnection(connectionString)
@@ -2341,10 +2341,10 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjd()
             adapter.InsertCommand.Parameters.Add(MessageText.cje(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjf()
             adapter.InsertCommand.Parameters.Add(MessageText.cjg(), OleDb.OleDbType.Date).SourceColumn = MessageText.cjh()
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(False)
+            owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
         End Sub
 
         ''' <summary>
@@ -2352,9 +2352,9 @@ Partial Public Class ExportTaskPage
         ''' connection. The next BeginBatch creates the next sheet and opens a fresh connection for
         ''' it.
         ''' </summary>
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
-            owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
+            owner.ProgressWindow.ShowStatusText(MessageText.cir(), 100)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjl())
             If connection IsNot Nothing Then
                 If connection.State <> ConnectionState.Closed Then connection.Close()
@@ -2363,10 +2363,10 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+        Public Sub Open() Implements IRowWriter.OnStart
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return Nothing
             End Get
@@ -2435,7 +2435,7 @@ Partial Public Class ExportTaskPage
         ''' Holds the rows still to be handed out to later batches, not the rows already done. The
         ''' loaders keep calling BeginBatch while it is above 0.
         ''' </summary>
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return remaining
             End Get
@@ -2448,7 +2448,7 @@ Partial Public Class ExportTaskPage
         ''' Size of the current batch. The loaders read it right after BeginBatch and use it as the
         ''' row limit of the inner read loop.
         ''' </summary>
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return batchSize
             End Get
@@ -2456,7 +2456,7 @@ Partial Public Class ExportTaskPage
     End Class
 
     Private Class ChunkedTableWriter
-        Implements ay, IDisposable
+        Implements IRowWriter, IDisposable
 
         ''' <summary>
         ''' Writes log rows into a series of sheets named from baseName, with at most 65535 rows per
@@ -2487,7 +2487,7 @@ Partial Public Class ExportTaskPage
             baseName = name
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
@@ -2497,7 +2497,7 @@ Partial Public Class ExportTaskPage
         ''' Same per-sheet batching as PagedTableWriter; the connection opened here is closed in
         ''' CommitBatch.
         ''' </summary>
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
             If remaining >= 65535 Then
                 batchSize = 65535
                 remaining = remaining - 65535
@@ -2505,7 +2505,7 @@ Partial Public Class ExportTaskPage
                 batchSize = CInt(remaining)
                 remaining = 0
             End If
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             sheetName = CreateSheet(connectionString, sheetIndex)
             sheetIndex += 1
             connection = New OleDb.OleDbConnection(connectionString)
@@ -2521,15 +2521,15 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjd()
             adapter.InsertCommand.Parameters.Add(MessageText.cje(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjf()
             adapter.InsertCommand.Parameters.Add(MessageText.cjg(), OleDb.OleDbType.Date).SourceColumn = MessageText.cjh()
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(False)
+            owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
         End Sub
 
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
-            owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
+            owner.ProgressWindow.ShowStatusText(MessageText.cir(), 100)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cis())
             If connection IsNot Nothing Then
                 If connection.State <> ConnectionState.Closed Then connection.Close()
@@ -2538,22 +2538,22 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+        Public Sub Open() Implements IRowWriter.OnStart
         End Sub
 
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return batchSize
             End Get
         End Property
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return MessageText.ciq()
             End Get
         End Property
 
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return remaining
             End Get

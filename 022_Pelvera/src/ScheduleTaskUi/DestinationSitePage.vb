@@ -4,16 +4,16 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Namespace ScheduleTaskUi
 Public Class DestinationSitePage
     Inherits WizardViews.WizardPageBase
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
 #Region " Variable Declaration "
 
     Dim settings As Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
-    Dim remoteSite As __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
-    Dim loadedSite As __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
+    Dim remoteSite As RemoteSiteModel.ConnectedSiteInfo
+    Dim loadedSite As RemoteSiteModel.ConnectedSiteInfo
     Dim siteUrl As String
-    Dim targetList As __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4
-    Dim browseDialog As New c.BrowseDialog
+    Dim targetList As RemoteSiteModel.SiteList
+    Dim browseDialog As New PageDialogs.BrowseDialog
     Dim userName As String
     Dim listNameValue As String
     Private WithEvents taskRunner As New WizardViews.BackgroundTaskRunner(False)
@@ -24,7 +24,7 @@ Public Class DestinationSitePage
     ''' </summary>
     Dim retryConnect As Integer = 0
     Dim siteSupported As Boolean = False
-    Dim connection As __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94
+    Dim connection As RemoteConnection.WebConnection
 #End Region
 
 #Region "Constructor"
@@ -48,7 +48,7 @@ Public Class DestinationSitePage
 #Region "Static Variables"
     Dim objectType As RemoteObjectType = Nothing
     Dim remoteObject As Object = Nothing
-    Dim selectedList As __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 = Nothing
+    Dim selectedList As RemoteSiteModel.SiteList = Nothing
     Dim libraryUrlBuffer As New System.Text.StringBuilder
     Dim isConnected As Boolean = False
     Dim metadataView As DataView = Nothing
@@ -82,7 +82,7 @@ Public Class DestinationSitePage
         End Get
     End Property
 
-    Public ReadOnly Property SiteClient() As __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
+    Public ReadOnly Property SiteClient() As RemoteSiteModel.ConnectedSiteInfo
         Get
             Return Me.remoteSite
         End Get
@@ -162,15 +162,15 @@ Public Class DestinationSitePage
                 Dim wizardState As ExportTaskViews.TaskWizardState = DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState)
                 ' From here on the page works on the settings held by the wizard state, not on the
                 ' object passed to the constructor.
-                Me.settings = wizardState.dwW4sZH0tA0ZYijfsZ
-                Me.loadedSite = wizardState.dwW4sZH0tA0Z1gC35OZ
-                Me.targetList = wizardState.dwW4sZH0tA0Z1GbP7A
-                Me.browseDialog.s3WBlZ = True
+                Me.settings = wizardState.CurrentSettings
+                Me.loadedSite = wizardState.DestinationWeb
+                Me.targetList = wizardState.DestinationList
+                Me.browseDialog.ReloadTree = True
                 ' Both views filter the same ContentTable, so metadata rules and delete rules are
                 ' one table split by row filter.
-                Me.metadataView = New DataView(Me.settings.__n83d33623089bb70891c175df().ContentTable)
+                Me.metadataView = New DataView(Me.settings.GetUpdateItems().ContentTable)
                 Me.metadataView.RowFilter = MessageText.bwv
-                Me.deleteView = New DataView(Me.settings.__n83d33623089bb70891c175df().ContentTable)
+                Me.deleteView = New DataView(Me.settings.GetUpdateItems().ContentTable)
                 Me.deleteView.RowFilter = MessageText.bww
                 Cursor.Current = Cursors.WaitCursor
                 ' Turned off before binding so that only the designer columns, bound through
@@ -274,7 +274,7 @@ Public Class DestinationSitePage
             ' A blank or whitespace address stops here with a message, before any setting is
             ' changed.
             If Trim(Me.UrlTextBox.Text) = "" Then
-                Me.__n74a2824bde629e3a1bc280b5(Me.UrlTextBox, MessageText.bwk, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Me.ShowFieldError(Me.UrlTextBox, MessageText.bwk, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
             Cursor.Current = Cursors.WaitCursor
@@ -308,15 +308,15 @@ Public Class DestinationSitePage
             End If
             Me.Refresh()
             Me.browseDialog.SiteTree.Nodes.Clear()
-            Me.browseDialog.dwz.Items.Clear()
-            Me.browseDialog.dxz.Text = MessageText.bwe
+            Me.browseDialog.FieldList.Items.Clear()
+            Me.browseDialog.SiteLabel.Text = MessageText.bwe
             ' This reads connectError and remoteSite right after StartTask, so it relies on the
             ' work having finished by the time StartTask returns.
             If Me.connectError = String.Empty Then
-                Me.UrlTextBox.Tag = Me.remoteSite.__n35486bd99d56c30be7b46863
+                Me.UrlTextBox.Tag = Me.remoteSite.GetObjectUrl
             Else
                 Me.UrlTextBox.Tag = ""
-                Me.__n74a2824bde629e3a1bc280b5(Me.UrlTextBox, Me.connectError, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Me.ShowFieldError(Me.UrlTextBox, Me.connectError, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bwl, MessageText.bwm, New Object() {Me.UrlTextBox.Text, Me.connectError})
             End If
             Cursor.Current = Cursors.Default
@@ -334,10 +334,10 @@ Public Class DestinationSitePage
     End Function
 
     Public Overrides Sub Save()
-        DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0Z1gC35OZ = Me.remoteSite
-        DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZCLLP2 = Me.siteSupported
+        DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).DestinationWeb = Me.remoteSite
+        DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).IsSiteSupported = Me.siteSupported
         ' With no selection, the list already held by the wizard state stays in place.
-        If Not Me.selectedList Is Nothing Then DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0Z1ky573 = Me.selectedList
+        If Not Me.selectedList Is Nothing Then DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).ChosenList = Me.selectedList
         Me.StatusLabel.Text = MessageText.bwj
         Me.Navigator.IsDirty = True
         MyBase.Save()
@@ -355,7 +355,7 @@ Public Class DestinationSitePage
 #End Region
 
 #Region "Method - Target Connection Setup - Preparation"
-    Private Sub TaskRunner_Work(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.__n4d67b17de1577b660ee133bb
+    Private Sub TaskRunner_Work(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.WorkStarted
 
         Dim taskName As String
 
@@ -363,10 +363,10 @@ Public Class DestinationSitePage
             taskName = e.jpY74()
             If taskName = MessageText.bwg Then
                 ' Both tasks set this True on entry, and the Finally always resets it to False.
-                taskRunner.__n31a2719482419b0b956ec4ca(True)
+                taskRunner.SetMarqueeStyle(True)
                 connectError = String.Empty
                 appError = String.Empty
-                Me.taskRunner.__na8681e1addc28b345904a4d2(MessageText.bwh)
+                Me.taskRunner.ShowStatusText(MessageText.bwh)
                 If Not Me.remoteSite Is Nothing Then
                     ' The previous client is disposed before a new connection is built, so only
                     ' one site client is held at a time.
@@ -374,23 +374,23 @@ Public Class DestinationSitePage
                     Me.remoteSite = Nothing
                 End If
 
-                connection = New __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(Me.credentials, ExportTaskViews.ap.acp, Me.settings.DestinationSite.Provider, Nothing)
-                connection.__nbe77dc7caabf86a53b982f21(Me.settings.DestinationSite.UseCsomApi)
-                Me.remoteSite = connection.__nf0aee4889e3db025d72c081c(siteUrl, "")
+                connection = New RemoteConnection.WebConnection(Me.credentials, ExportTaskViews.ap.acp, Me.settings.DestinationSite.Provider, Nothing)
+                connection.UseClientObjectModel(Me.settings.DestinationSite.UseCsomApi)
+                Me.remoteSite = connection.ConnectToWeb(siteUrl, "")
                 ' The URL reported by the server replaces the stored URL. ConnectToSite also puts
                 ' this value in the Tag as the connected marker.
-                Me.settings.DestinationSite.URL = Me.remoteSite.__n35486bd99d56c30be7b46863
-                taskRunner.__na8681e1addc28b345904a4d2(MessageText.bwi + remoteSite.__n35486bd99d56c30be7b46863 + MessageText.ekh)
+                Me.settings.DestinationSite.URL = Me.remoteSite.GetObjectUrl
+                taskRunner.ShowStatusText(MessageText.bwi + remoteSite.GetObjectUrl + MessageText.ekh)
                 ' Without PF7lmZ the object is resolved from the entered address; otherwise it is
                 ' resolved from the saved target library URL.
                 If String.IsNullOrEmpty(Me.settings.PF7lmZ) Then
-                    Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.siteUrl, Me.objectType)
+                    Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.siteUrl, Me.objectType)
                 Else
-                    Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
+                    Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
                 End If
                 If Not Me.browseDialog Is Nothing Then
-                    Me.browseDialog.dyv = Me.objectType
-                    Me.browseDialog.SPBD7 = Me.remoteObject
+                    Me.browseDialog.FoundObjectType = Me.objectType
+                    Me.browseDialog.FoundObject = Me.remoteObject
                 End If
                 ' selectedList changes only when the resolved object is a list.
                 If Me.objectType = RemoteObjectType.List Then
@@ -398,18 +398,18 @@ Public Class DestinationSitePage
                 End If
                 ' siteSupported is recomputed only when this value is nonzero. Otherwise the
                 ' previous value stays and is saved.
-                If Not Me.remoteSite.__nb51a80b70327edd44be69cbd.__n1c94c7bc37d47bde89cffede = 0 Then
-                    Me.siteSupported = ListUpdaterEngine.__nc9da59e6f92725ceed51187c.__n68aed4600cc9c8d162cf71fc(remoteSite.__n35486bd99d56c30be7b46863, Me.connection)
-                    DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZCLLP2 = Me.siteSupported
+                If Not Me.remoteSite.GetObjectVersion.GetServerFamily = 0 Then
+                    Me.siteSupported = ListUpdaterEngine.__nc9da59e6f92725ceed51187c.CanConnect(remoteSite.GetObjectUrl, Me.connection)
+                    DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).IsSiteSupported = Me.siteSupported
                 End If
             ElseIf taskName = MessageText.bvn Then
-                taskRunner.__n31a2719482419b0b956ec4ca(True)
-                Me.taskRunner.__na8681e1addc28b345904a4d2(MessageText.bwh)
+                taskRunner.SetMarqueeStyle(True)
+                Me.taskRunner.ShowStatusText(MessageText.bwh)
                 RefreshTargetObject()
 
             End If
 
-        Catch ex As __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4
+        Catch ex As RemoteSiteModel.SiteOpenException
             If ex.InnerException IsNot Nothing Then
                 ' A SOAP fault reports its detail text; other wrapped errors report the inner
                 ' message.
@@ -427,7 +427,7 @@ Public Class DestinationSitePage
         Catch extmem As Exception
             connectError = extmem.Message
         Finally
-            taskRunner.__n31a2719482419b0b956ec4ca(False)
+            taskRunner.SetMarqueeStyle(False)
         End Try
 
     End Sub
@@ -436,7 +436,7 @@ Public Class DestinationSitePage
         ' Handles clause. Setting the field to Nothing afterwards detaches it again.
         taskRunner = New WizardViews.BackgroundTaskRunner(False)
         Me.Refresh()
-        taskRunner.__n8ac99317c1eaf9a81127e756(Me, str, selAllListLib)
+        taskRunner.RunProcess(Me, str, selAllListLib)
         taskRunner = Nothing
     End Sub
 
@@ -449,13 +449,13 @@ Public Class DestinationSitePage
 
         If Not Me.remoteSite Is Nothing Then
             If String.IsNullOrEmpty(Me.settings.PF7lmZ) Then
-                Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.siteUrl, Me.objectType)
+                Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.siteUrl, Me.objectType)
             Else
-                Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
+                Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
             End If
             If Not Me.browseDialog Is Nothing Then
-                Me.browseDialog.dyv = Me.objectType
-                Me.browseDialog.SPBD7 = Me.remoteObject
+                Me.browseDialog.FoundObjectType = Me.objectType
+                Me.browseDialog.FoundObject = Me.remoteObject
             End If
             If Me.objectType = RemoteObjectType.List Then
                 Me.selectedList = Me.remoteObject
@@ -483,12 +483,12 @@ Public Class DestinationSitePage
             ' after browsing, and an earlier connection and selection exist, the Tag is restored.
             ' ConnectToSite then returns at once instead of reconnecting.
             If String.Equals(url, Me.settings.DestinationSite.DestinationUrl, StringComparison.InvariantCultureIgnoreCase) Then
-                If (Not String.IsNullOrEmpty(Me.siteUrl)) AndAlso (Not String.IsNullOrEmpty(Me.browseDialog.dyr)) Then
+                If (Not String.IsNullOrEmpty(Me.siteUrl)) AndAlso (Not String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl)) Then
                     Me.UrlTextBox.Tag = Me.siteUrl
                 End If
             ElseIf String.Equals(url, libraryUrlBuffer.ToString, StringComparison.InvariantCultureIgnoreCase) Then
                 If Not String.IsNullOrEmpty(Me.siteUrl) Then
-                    If Not String.IsNullOrEmpty(Me.browseDialog.dyr) Then
+                    If Not String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl) Then
                         Me.UrlTextBox.Tag = Me.siteUrl
                     End If
                 End If
@@ -497,13 +497,13 @@ Public Class DestinationSitePage
                 If Not (Me.UrlTextBox.Tag = "") Then
                     StartTask(Nothing, MessageText.bvn)
                 End If
-                ' This button sets dyt True; ConnectButton sets it False before opening the same
+                ' This button sets ShowMetadataTab True; ConnectButton sets it False before opening the same
                 ' dialog.
-                Me.browseDialog.dyt = True
+                Me.browseDialog.ShowMetadataTab = True
                 ShowBrowseDialog()
             End If
         Else
-            Me.browseDialog.dyt = True
+            Me.browseDialog.ShowMetadataTab = True
             ShowBrowseDialog()
         End If
 
@@ -520,23 +520,23 @@ Public Class DestinationSitePage
 
         Try
             Me.browseDialog.TaskSettings = Me.settings
-            Me.browseDialog.dyp = Me.remoteSite
-            Me.browseDialog.dyq = Me.credentials
-            Me.browseDialog.s3WBlZ = Me.IsDirty
-            Me.browseDialog.dyr = Me.UrlTextBox.Tag
+            Me.browseDialog.ConnectedSite = Me.remoteSite
+            Me.browseDialog.SiteCredentials = Me.credentials
+            Me.browseDialog.ReloadTree = Me.IsDirty
+            Me.browseDialog.ConnectedUrl = Me.UrlTextBox.Tag
             If Me.browseDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
-                If Not Me.settings.__n83d33623089bb70891c175df().ContentTable Is Nothing Then
+                If Not Me.settings.GetUpdateItems().ContentTable Is Nothing Then
                     ' Once the content table holds any rows the address becomes read-only, and
                     ' autocomplete is switched off with it.
-                    Me.UrlTextBox.ReadOnly = (Me.settings.__n83d33623089bb70891c175df().ContentTable.Rows.Count > 0)
+                    Me.UrlTextBox.ReadOnly = (Me.settings.GetUpdateItems().ContentTable.Rows.Count > 0)
                     If Me.UrlTextBox.ReadOnly = True Then
                         Me.UrlTextBox.AutoCompleteMode = AutoCompleteMode.None
                     Else
                         Me.UrlTextBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
                     End If
                 End If
-                Me.UrlTextBox.Tag = Me.browseDialog.dyr
-                Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
+                Me.UrlTextBox.Tag = Me.browseDialog.ConnectedUrl
+                Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
                 ' The buffer is emptied on every OK and refilled only when the box is rewritten
                 ' with the library URL. It therefore holds either the last URL written here or
                 ' nothing.
@@ -545,7 +545,7 @@ Public Class DestinationSitePage
                 If Me.objectType = RemoteObjectType.List Then
 
                     Me.selectedList = Me.remoteObject
-                    DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0Z1ky573 = Me.selectedList
+                    DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).ChosenList = Me.selectedList
                     If Not String.IsNullOrEmpty(Me.settings.DestinationSite.TargetLibraryUrl) Then
                         If Not String.Equals(Me.UrlTextBox.Text, Me.settings.DestinationSite.TargetLibraryUrl, StringComparison.InvariantCultureIgnoreCase) Then
                             ' TextChanged is detached while the library URL is written back.
@@ -560,10 +560,10 @@ Public Class DestinationSitePage
                     End If
                 End If
 
-                Me.browseDialog.dyv = Me.objectType
-                Me.browseDialog.SPBD7 = Me.remoteObject
+                Me.browseDialog.FoundObjectType = Me.objectType
+                Me.browseDialog.FoundObject = Me.remoteObject
                 'Opting for authority selected in target
-                Me.credentials = Me.browseDialog.dyq
+                Me.credentials = Me.browseDialog.SiteCredentials
                 If Me.settings.DestinationSite.UserContextType = 0 Then
                     Me.CredentialsButton.Text = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
                 Else
@@ -571,15 +571,15 @@ Public Class DestinationSitePage
                 End If
                 ' The page switches to the tab matching the one selected in the dialog, which is
                 ' identified by its title.
-                If Me.browseDialog.dxe.SelectedTab.Text = MessageText.bvy Then
+                If Me.browseDialog.PageTabs.SelectedTab.Text = MessageText.bvy Then
                     Me.ContentTabs.SelectedTab = Me.MetadataTab
                 Else
                     Me.ContentTabs.SelectedTab = Me.DeleteRulesTab
                 End If
                 Me.UpdateTabTitles()
             Else
-                If Not Me.settings.__n83d33623089bb70891c175df().ContentTable Is Nothing Then
-                    Me.UrlTextBox.ReadOnly = (Me.settings.__n83d33623089bb70891c175df().ContentTable.Rows.Count > 0)
+                If Not Me.settings.GetUpdateItems().ContentTable Is Nothing Then
+                    Me.UrlTextBox.ReadOnly = (Me.settings.GetUpdateItems().ContentTable.Rows.Count > 0)
                     If Me.UrlTextBox.ReadOnly = True Then
                         Me.UrlTextBox.AutoCompleteMode = AutoCompleteMode.None
                     Else
@@ -608,8 +608,8 @@ Public Class DestinationSitePage
                 Me.NormalizeUrl(urlEdit)
                 '
                 Me.browseDialog.SiteTree.Nodes.Clear()
-                Me.browseDialog.dwz.Items.Clear()
-                Me.browseDialog.dxz.Text = MessageText.bwe
+                Me.browseDialog.FieldList.Items.Clear()
+                Me.browseDialog.SiteLabel.Text = MessageText.bwe
             End If
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bwf, ex.Message)
@@ -668,7 +668,7 @@ Public Class DestinationSitePage
         ' Clearing the Tag and the dialog selection makes the next action reconnect. Setting
         ' credentialsChanged True lets it connect without a prompt.
         Me.UrlTextBox.Tag = ""
-        Me.browseDialog.dyr = String.Empty
+        Me.browseDialog.ConnectedUrl = String.Empty
         Me.settings.DestinationSite.SaveCredential = False
         Me.settings.DestinationSite.UserContextType = 0
         Me.settings.DestinationSite.UserContextName = String.Empty
@@ -686,7 +686,7 @@ Public Class DestinationSitePage
         If accepted = True Then
             ' Only accepted credentials drop the current connection; cancelling keeps it.
             Me.UrlTextBox.Tag = ""
-            Me.browseDialog.dyr = String.Empty
+            Me.browseDialog.ConnectedUrl = String.Empty
             If Me.settings.DestinationSite.UserContextType = 0 Then
                 Me.CredentialsButton.Text = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
             Else
@@ -704,8 +704,8 @@ Public Class DestinationSitePage
         Try
             wizardState = DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState)
             ' The list stored in the wizard state takes precedence over this page's own selection.
-            If Not wizardState.dwW4sZH0tA0Z1ky573 Is Nothing Then
-                ruleEditor = New ExportTaskViews.RuleEditorDialog(Me.settings, wizardState.dwW4sZH0tA0Z1ky573, action, Me.credentials)
+            If Not wizardState.ChosenList Is Nothing Then
+                ruleEditor = New ExportTaskViews.RuleEditorDialog(Me.settings, wizardState.ChosenList, action, Me.credentials)
             Else
                 ruleEditor = New ExportTaskViews.RuleEditorDialog(Me.settings, Me.selectedList, action, Me.credentials)
             End If
@@ -730,8 +730,8 @@ Public Class DestinationSitePage
                 ' Details are shown only for lists and document libraries; for other types nothing
                 ' opens.
                 If Me.objectType = RemoteObjectType.List Or Me.objectType = RemoteObjectType.DocumentLibrary Then
-                    If Not wizardState.dwW4sZH0tA0Z1ky573 Is Nothing Then
-                        detailsDialog = New ExportTaskViews.MetadataDetailsDialog(wizardState.dwW4sZH0tA0Z1ky573.GetWeb(), wizardState.dwW4sZH0tA0Z1ky573, Me.settings, Me.Navigator, Me.credentials)
+                    If Not wizardState.ChosenList Is Nothing Then
+                        detailsDialog = New ExportTaskViews.MetadataDetailsDialog(wizardState.ChosenList.GetWeb(), wizardState.ChosenList, Me.settings, Me.Navigator, Me.credentials)
                     Else
                         detailsDialog = New ExportTaskViews.MetadataDetailsDialog(Me.selectedList.GetWeb(), Me.selectedList, Me.settings, Me.Navigator, Me.credentials)
                     End If
@@ -759,17 +759,17 @@ Public Class DestinationSitePage
 
     Private Function PromptCredentials() As Boolean
         Dim result As Boolean = False
-        Dim credentialsDialog As c.CredentialsDialog
+        Dim credentialsDialog As PageDialogs.CredentialsDialog
         Try
-            credentialsDialog = New c.CredentialsDialog
+            credentialsDialog = New PageDialogs.CredentialsDialog
             ' The dialog is prefilled with the Windows user in current-user mode, or with the
             ' saved name and save-password choice otherwise.
             If Me.settings.DestinationSite.UserContextType = 0 Then
-                credentialsDialog.dth = True
-                credentialsDialog.dti = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
+                credentialsDialog.UseCurrentUser = True
+                credentialsDialog.AccountName = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
             Else
-                credentialsDialog.dth = False
-                credentialsDialog.dti = Me.settings.DestinationSite.UserContextName
+                credentialsDialog.UseCurrentUser = False
+                credentialsDialog.AccountName = Me.settings.DestinationSite.UserContextName
                 credentialsDialog.s8rylZ = Me.settings.DestinationSite.SaveCredential
             End If
 
@@ -777,20 +777,20 @@ Public Class DestinationSitePage
 
                 Me.credentials = credentialsDialog.Kvmqi
 
-                If credentialsDialog.dth = True Then
+                If credentialsDialog.UseCurrentUser = True Then
                     Me.settings.DestinationSite.UserContextType = Pelvera.DocKIT.AllList.Updating.Model.SiteCredentialType.CurrentUser
                     Me.settings.DestinationSite.UserContextName = String.Empty
                     Me.settings.DestinationSite.SaveCredential = False
                 Else
                     Me.settings.DestinationSite.UserContextType = Pelvera.DocKIT.AllList.Updating.Model.SiteCredentialType.Specific
-                    Me.settings.DestinationSite.UserContextName = credentialsDialog.dti
+                    Me.settings.DestinationSite.UserContextName = credentialsDialog.AccountName
                     Me.settings.DestinationSite.SaveCredential = credentialsDialog.s8rylZ
                 End If
                 Me.credentialsChanged = True 'Setting Username changing flag
                 ' On OK the credentials and settings are updated even when this returns False.
-                ' True needs s3WBlZ = 1 or a pending retry from ConnectToSite, and the retry flag
+                ' True needs AccountChanged = 1 or a pending retry from ConnectToSite, and the retry flag
                 ' is used up here.
-                If credentialsDialog.s3WBlZ = 1 Or Me.retryConnect = 1 Then
+                If credentialsDialog.AccountChanged = 1 Or Me.retryConnect = 1 Then
                     result = True
                     If Me.retryConnect = 1 Then Me.retryConnect = 0
                 Else
@@ -811,7 +811,7 @@ Public Class DestinationSitePage
     Private Sub AddButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
         ' Rules need a live connection and a selection in the browse dialog. If either is missing,
         ' the page connects first and opens the editor only on success.
-        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.dyr) Then
+        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl) Then
             If Me.ConnectToSite() = True Then
                 ShowRuleEditor(MessageText.bvp)
             End If
@@ -820,7 +820,7 @@ Public Class DestinationSitePage
         End If
     End Sub
     Private Sub EditButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditButton.Click
-        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.dyr) Then
+        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl) Then
             If Me.ConnectToSite() = True Then
                 ShowMetadataDetails()
             End If
@@ -830,7 +830,7 @@ Public Class DestinationSitePage
     End Sub
 
     Private Sub RemoveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveButton.Click
-        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.dyr) Then
+        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl) Then
             If Me.ConnectToSite() = True Then
                 ShowRuleEditor(MessageText.bvo)
             End If
@@ -850,7 +850,7 @@ Public Class DestinationSitePage
             Me.NormalizeUrl(url)
             Me.UrlTextBox.Text = url
             If String.Equals(url, Me.settings.DestinationSite.DestinationUrl, StringComparison.InvariantCultureIgnoreCase) Then
-                If (Not String.IsNullOrEmpty(Me.siteUrl)) AndAlso (Not String.IsNullOrEmpty(Me.browseDialog.dyr)) Then
+                If (Not String.IsNullOrEmpty(Me.siteUrl)) AndAlso (Not String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl)) Then
                     Me.UrlTextBox.Tag = Me.siteUrl
                 End If
             End If
@@ -858,12 +858,12 @@ Public Class DestinationSitePage
                 If Not (Me.UrlTextBox.Tag = "") Then
                     StartTask(Nothing, MessageText.bvn)
                 End If
-                Me.browseDialog.dyt = False
+                Me.browseDialog.ShowMetadataTab = False
                 Me.ShowBrowseDialog()
             End If
         Else
 
-            Me.browseDialog.dyt = False
+            Me.browseDialog.ShowMetadataTab = False
             ShowBrowseDialog()
         End If
 

@@ -10,11 +10,11 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 
 namespace ListUpdaterEngine
 {
-    using FolderItem = __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
-    using FieldDefinition = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
-    using DocumentItem = __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
-    using ContentItem = __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
-    using ContentTypeDefinition = __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2;
+    using FolderItem = RemoteSiteModel.LibraryFolder;
+    using FieldDefinition = RemoteSiteModel.RemoteListField;
+    using DocumentItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+    using ContentItem = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+    using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
     using LoginNameParser = __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca;
     using JobExecutorAllList = d;
     using IJobExecution = __nd696e69bc17857f94b8e2375.C0mct;
@@ -62,14 +62,14 @@ namespace ListUpdaterEngine
                             break;
                         case SystemUserUpdateOptions.Specific:
                             this.fa = this.fl.Metadata.FolderCreatedBy;
-                            this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.fa, UserIDQueryType.LoginName);
+                            this.ey = this.fq.GetWeb().FindUserId(this.fa, UserIDQueryType.LoginName);
                             // Convert.ToInt32 throws on text that is not a number. No catch
                             // surrounds this method, so such a value stops the whole folder
                             // update.
                             userID = Convert.ToInt32(this.ey);
                             if (userID <= 0)
                             {
-                                errorMessage = u.ajv() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.fa);
+                                errorMessage = u.ajv() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.fa);
                                 break;
                             }
                             break;
@@ -87,11 +87,11 @@ namespace ListUpdaterEngine
                                 {
                                     errorMessage = u.aaq() + this.fl.Metadata.FolderCreatedBy + u.aar();
                                 }
-                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.fa, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().FindUserId(this.fa, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                                 if (userID <= 0)
                                 {
-                                    errorMessage = u.ajv() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.fa);
+                                    errorMessage = u.ajv() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.fa);
                                     break;
                                 }
                                 break;
@@ -113,11 +113,11 @@ namespace ListUpdaterEngine
                         // non-empty, and eg stays false, so the mapping fallbacks below still run.
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderCreatedBy, UserIDQueryType.LoginName);
+                            this.ey = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFolderCreatedBy, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ey);
                             if (userID <= 0)
                             {
-                                alternateUserError = u.ajy() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.dv.MetadataSettings.AlternateFolderCreatedBy);
+                                alternateUserError = u.ajy() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.dv.MetadataSettings.AlternateFolderCreatedBy);
                             }
                             // When the alternate account resolves, eg is set so the user and
                             // domain mappings are skipped. The original error text is kept, with
@@ -157,7 +157,7 @@ namespace ListUpdaterEngine
                             {
                                 // A matched mapping triggers a lookup of destinationAccount.
                                 // Whatever that returns becomes userID.
-                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().FindUserId(destinationAccount, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                             }
                             // If nothing matched, userID is whatever remained from the last
@@ -203,7 +203,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(destinationUser))
                             {
-                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUser, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().FindUserId(destinationUser, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                             }
                             if (userID <= 0)
@@ -219,7 +219,7 @@ namespace ListUpdaterEngine
                     this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        FieldDefinition createdByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.έ());
+                        FieldDefinition createdByField = this.fq.GetListFields().GetByInternalNameOrTitle(u.έ());
                         // Both halves of this condition reduce to userID >= 0, so errorMessage has
                         // no effect here. A failed lookup whose ID is 0 or less than zero still
                         // writes when it is 0.
@@ -227,7 +227,7 @@ namespace ListUpdaterEngine
                         {
                             // The value written is er, not ey or userID. The resolved ID is used
                             // only to decide whether to write.
-                            folder.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(createdByField, this.er);
+                            folder.__n0e1977c003de40bf4804af25().StageMetadataValue(createdByField, this.er);
                         }
                     }
                 }
@@ -247,11 +247,11 @@ namespace ListUpdaterEngine
                             break;
                         case SystemUserUpdateOptions.Specific:
                             this.modifiedByAccount = this.fl.Metadata.FolderModifiedBy;
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
+                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -266,23 +266,23 @@ namespace ListUpdaterEngine
                                 {
                                     errorMessage = u.aaq() + this.fl.Metadata.FolderModifiedBy + u.aar();
                                 }
-                                this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
+                                this.ez = this.fq.GetWeb().FindUserId(this.modifiedByAccount, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ez);
                                 if (userID <= 0)
                                 {
-                                    errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
+                                    errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
                                     break;
                                 }
                                 break;
                             }
                             break;
                         case SystemUserUpdateOptions.IncludeRunasAccount:
-                            this.modifiedByAccount = folder.__n8656618e6938e81df7f94dcc();
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
+                            this.modifiedByAccount = folder.GetLastModifiedBy();
+                            this.ez = this.fq.GetWeb().FindUserId(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
+                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -295,11 +295,11 @@ namespace ListUpdaterEngine
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderModifiedBy, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFolderModifiedBy, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                alternateUserError = u.ake() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.dv.MetadataSettings.AlternateFolderModifiedBy);
+                                alternateUserError = u.ake() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.dv.MetadataSettings.AlternateFolderModifiedBy);
                             }
                             if (string.IsNullOrEmpty(alternateUserError))
                             {
@@ -331,7 +331,7 @@ namespace ListUpdaterEngine
                             // Unlike Created By, this lookup always runs. When no user mapping
                             // matched, it looks up an empty string, and that result replaces
                             // userID.
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(destinationAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -364,7 +364,7 @@ namespace ListUpdaterEngine
                             }
                             // This lookup runs even when no domain matched, so destinationUser may
                             // be empty. The result replaces userID.
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUser, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(destinationUser, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -376,12 +376,12 @@ namespace ListUpdaterEngine
                     this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        FieldDefinition modifiedByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.ΰ());
+                        FieldDefinition modifiedByField = this.fq.GetListFields().GetByInternalNameOrTitle(u.ΰ());
                         if ((string.IsNullOrEmpty(errorMessage) && userID >= 0) || userID >= 0)
                         {
                             // Writes es, then returns. This is the last step, so the return only
                             // skips the end of the method.
-                            folder.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(modifiedByField, this.es);
+                            folder.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedByField, this.es);
                             return;
                         }
                     }
@@ -421,14 +421,14 @@ namespace ListUpdaterEngine
                 // For choice-type fields already tracked in fp.awe, each new non-blank value from
                 // choiceValues is added, trimmed, to the known list. This change lasts beyond the
                 // call.
-                if (field.__nb0abfb095c5eae6afe17cf63() == u.za() || field.__nb0abfb095c5eae6afe17cf63() == u.zb())
+                if (field.GetFieldTypeName() == u.za() || field.GetFieldTypeName() == u.zb())
                 {
                     if (this.fp.awe.ContainsKey(field))
                     {
                         StringCollection knownValues = this.fp.awe[field];
                         foreach (string value in TextUtilities.__n66bd94bb5555c071efd6c080.disuv(choiceValues))
                         {
-                            if (!(string.IsNullOrEmpty(value.Trim()) || this.HNcDK(knownValues, value)))
+                            if (!(string.IsNullOrEmpty(value.Trim()) || this.ContainsIgnoringCase(knownValues, value)))
                             {
                                 knownValues.Add(value.Trim());
                             }
@@ -436,7 +436,7 @@ namespace ListUpdaterEngine
                         // A choice value counts as empty after removing every u.ajs() and
                         // trimming. It counts as missing only when the field has no default
                         // (GetDefaultValue empty).
-                        if (isContentTypeField && (((this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true) && ((field.GetDefaultValue() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
+                        if (isContentTypeField && (((this.fw == null) ? field.IsValueRequired() : true) && ((field.GetDefaultValue() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
                         {
                             requiredValueMissing = true;
                             messages.AppendLine(u.zh() + field.GetDisplayName() + u.ajt());
@@ -448,12 +448,12 @@ namespace ListUpdaterEngine
                 // fieldValue to be exactly empty, with no trimming.
                 if (!choiceValuesHandled)
                 {
-                    string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+                    string fieldType = field.GetFieldTypeName();
                     if (fieldType != u.xt() && fieldType != u.υ())
                     {
                         if (isContentTypeField)
                         {
-                            bool isRequired = (this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
+                            bool isRequired = (this.fw == null) ? field.IsValueRequired() : true;
                             if ((isRequired && (field.GetDefaultValue() == string.Empty)) && (fieldValue == string.Empty))
                             {
                                 requiredValueMissing = true;
@@ -467,7 +467,7 @@ namespace ListUpdaterEngine
             {
                 // Errors are logged but not thrown, so a failed check reports nothing missing for
                 // this field.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aju(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aju(), exception.Message);
             }
             finally
             {
@@ -501,9 +501,9 @@ namespace ListUpdaterEngine
                     switch (this.fl.Metadata.FileContentTypeOption)
                     {
                         case ContentTypeOptions.Default:
-                            if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                contentType = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                contentType = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -525,9 +525,9 @@ namespace ListUpdaterEngine
                                 string contentTypeName = lookupRow[this.fl.Metadata.FileContentType].ToString();
                                 contentType = this.FindContentType(contentTypeName);
                             }
-                            else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            else if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                contentType = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                contentType = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             else
                             {
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
                 {
                     result = false;
                     contentType = null;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajq(), exception.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ajq(), exception.Message);
                 }
                 finally
                 {
@@ -564,7 +564,7 @@ namespace ListUpdaterEngine
                 result = null;
                 if (contentTypeName != null)
                 {
-                    foreach (ContentTypeDefinition contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                    foreach (ContentTypeDefinition contentType in this.fq.GetContentTypes())
                     {
                         if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, CultureInfo.InvariantCulture) == 0)
                         {
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             catch (Exception exception)
             {
                 result = null;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.ajp(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.ajp(), exception.Message);
             }
             return result;
         }
@@ -593,9 +593,9 @@ namespace ListUpdaterEngine
                 switch (this.fl.Metadata.FileContentTypeOption)
                 {
                     case ContentTypeOptions.Default:
-                        if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                        if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                         {
-                            this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                            this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                         }
                         break;
 
@@ -629,9 +629,9 @@ namespace ListUpdaterEngine
                                 this.fd = u.aaq() + this.fl.Metadata.FileContentType + u.aar();
                             }
                         }
-                        else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                        else if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                         {
-                            this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                            this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                         }
                         else
                         {
@@ -668,7 +668,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajo(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ajo(), exception.Message);
             }
             // fd must not be null here. null != string.Empty would count as an error.
             this.ec = this.fd != string.Empty;
@@ -688,9 +688,9 @@ namespace ListUpdaterEngine
                     switch (this.fl.Metadata.FolderContentTypeOption)
                     {
                         case ContentTypeOptions.Default:
-                            if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -759,9 +759,9 @@ namespace ListUpdaterEngine
                     switch (this.fl.Metadata.FileContentTypeOption)
                     {
                         case ContentTypeOptions.Default:
-                            if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
 
@@ -782,9 +782,9 @@ namespace ListUpdaterEngine
                                 string lookupContentType = this.fe[this.fl.Metadata.FileContentType].ToString();
                                 this.fd = this.ApplyContentType(item, lookupContentType, isFolder);
                             }
-                            else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
+                            else if (((this.fq.GetContentTypes() != null) && (this.fq.GetContentTypes().Count > 0)))
                             {
-                                this.fw = this.fq.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.fw = this.fq.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             else
                             {
@@ -815,7 +815,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajn(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ajn(), exception.Message);
             }
             this.ec = this.fd != string.Empty;
         }
@@ -891,7 +891,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajm(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ajm(), exception.Message);
             }
             this.ec = this.fd != string.Empty;
         }

@@ -17,12 +17,12 @@ namespace ListUpdaterEngine
 		/// columns of two further types. Each step appends its errors to MetadataValidationMessage and raises ubryP,
 		/// so errors from earlier steps are kept rather than replaced.
 		/// </summary>
-		private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		private void ApplyFolderMetadata(RemoteSiteModel.LibraryFolder e)
 		{
 			DataRow[] array = null;
 			// Only the first matching row is used from here on; any other matches for the same
 			// item are ignored.
-			array = AfjeB(e.__na125081a0ea7a5c88b26f709());
+			array = AfjeB(e.GetFullUrl());
 			// Both branches pick the row the same way; only this branch also passes the row to
 			// CopySourceRow before kp runs.
 			if (ZLQ3L == b.y.aec())
@@ -59,7 +59,7 @@ namespace ListUpdaterEngine
 			// run.
 			if (gz != ItemActionOptions.Delete)
 			{
-				if (gn.__n092b58ae8835945738faf618() == b.y.Ћ())
+				if (gn.GetTaskType() == b.y.Ћ())
 				{
 					Hd6Am(e);
 				}
@@ -230,7 +230,7 @@ namespace ListUpdaterEngine
 					});
 				}
 				// Each of the two passes below runs only when at least one mapped column in hd has
-				// the matching type name; tgfWZ and Y3zlt then append any errors to the same
+				// the matching type name; PreProcessData and Y3zlt then append any errors to the same
 				// MetadataValidationMessage.
 				bool flag = false;
 				if (hd != null)
@@ -247,7 +247,7 @@ namespace ListUpdaterEngine
 				if (flag)
 				{
 					string value2 = string.Empty;
-					value2 = tgfWZ(e, it, out hh);
+					value2 = PreProcessData(e, it, out hh);
 					MetadataValidationMessage = lf(MetadataValidationMessage, value2);
 					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
@@ -274,7 +274,7 @@ namespace ListUpdaterEngine
 			array = null;
 		}
 
-		private void CheckRequiredAttributes(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		private void CheckRequiredAttributes(RemoteSiteModel.LibraryFolder e)
 		{
 			// Ends the accumulated error text with a separator before adding required-column
 			// errors.
@@ -286,7 +286,7 @@ namespace ListUpdaterEngine
 			{
 				if (gu != null)
 				{
-					foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 value in (CollectionBase)gr.__nec6e1c77fb34b500939e1aa0())
+					foreach (RemoteSiteModel.RemoteListField value in (CollectionBase)gr.GetListFields())
 					{
 						// An attribute counts as missing only if it is required, belongs to gu's
 						// set, has no default, is not already mapped in gs.bbn and its value on
@@ -319,7 +319,7 @@ namespace ListUpdaterEngine
 		/// Returns true when the attribute value is null, empty, or cannot be read; a failed lookup
 		/// counts as empty so the column is reported as missing.
 		/// </summary>
-		private bool IsAttributeValueEmpty(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, string h)
+		private bool IsAttributeValueEmpty(RemoteSiteModel.LibraryFolder e, string h)
 		{
 			bool result = true;
 			try
@@ -339,7 +339,7 @@ namespace ListUpdaterEngine
 		/// set by ApplyFolderMetadata. Returns false when the item should be skipped because a rule
 		/// failed, an error occurred, or a required value is missing.
 		/// </summary>
-		private bool mt(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		private bool mt(RemoteSiteModel.LibraryFolder e)
 		{
 			mr();
 			ng(e);
@@ -461,9 +461,9 @@ namespace ListUpdaterEngine
 				ResultRemarks = ResultRemarks + b.y.agl() + MetadataValidationMessage;
 				ne(it, MetadataValidationMessage);
 			}
-			if (!hf || yVWHu)
+			if (!hf || HasBlockingWarnings)
 			{
-				ZmeCY();
+				WriteItemResult();
 				eaBt();
 				return false;
 			}
@@ -476,29 +476,29 @@ namespace ListUpdaterEngine
 				jl = b.y.agm();
 				ResultRemarks = b.y.agn();
 				errorDetails = string.Empty;
-				ZmeCY();
+				WriteItemResult();
 				eaBt();
 				return false;
 			}
 			return true;
 		}
 
-		private string mm(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 h, string @as, out string by)
+		private string mm(RemoteSiteModel.LibraryFolder e, RemoteSiteModel.RemoteListField h, string @as, out string by)
 		{
 			string text = string.Empty;
 			string result = string.Empty;
 			by = string.Empty;
 			try
 			{
-				if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afw())
+				if (h.GetFieldTypeName() == b.y.afw())
 				{
 					result = uBzz8Z(e, h, @as, out by);
 				}
-				else if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afx() || h.__nb0abfb095c5eae6afe17cf63() == b.y.afy())
+				else if (h.GetFieldTypeName() == b.y.afx() || h.GetFieldTypeName() == b.y.afy())
 				{
 					result = ly(e, h, @as, out by);
 				}
-				else if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afz())
+				else if (h.GetFieldTypeName() == b.y.afz())
 				{
 					result = lt(@as, out by);
 					if (!string.IsNullOrEmpty(result))
@@ -510,7 +510,7 @@ namespace ListUpdaterEngine
 				}
 				else
 				{
-					string arg = h.__nb0abfb095c5eae6afe17cf63();
+					string arg = h.GetFieldTypeName();
 					if (arg != null)
 					{
 						// For the listed types the date kind is marked Local before conversion.
@@ -524,7 +524,7 @@ namespace ListUpdaterEngine
 						}
 					}
 					result = h.GetCompiledValue(@as, ref by, ref text, false);
-					e.__n0dbb4f2970696647f5a04bd4(h.GetInternalName(), by);
+					e.StageMetadataValue(h.GetInternalName(), by);
 				}
 			}
 			catch (Exception ex)
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
 		/// If the preliminary check CheckServiceStatusForSystemDate returns text, it is reported as a warning and the option
 		/// switch is skipped.
 		/// </summary>
-		private void ApplyFolderDateMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		private void ApplyFolderDateMetadata(RemoteSiteModel.LibraryFolder e)
 		{
 			if (gn.Metadata.ImportFolderCreatedDate)
 			{
@@ -630,7 +630,7 @@ namespace ListUpdaterEngine
 						string text4 = "";
 						try
 						{
-							hr = e.__n0fc594b1c5bd7c30c6eac959();
+							hr = e.GetTimeCreated();
 						}
 						catch (Exception ex3)
 						{
@@ -708,18 +708,18 @@ namespace ListUpdaterEngine
 					// as Unspecified and a rule date as Utc; gr is always left in Utc.
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 attribute = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
+						RemoteSiteModel.RemoteListField attribute = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute, qPBhn.ToString(b.y.afs()));
+							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
 						}
 						else
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute, hr.ToString(b.y.afs()));
+							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
 						}
 					}
@@ -812,7 +812,7 @@ namespace ListUpdaterEngine
 						string text8 = "";
 						try
 						{
-							ht = e.__nd0fc033fe0615cbd05cb88c8();
+							ht = e.GetTimeModified();
 						}
 						catch (Exception ex7)
 						{
@@ -886,11 +886,11 @@ namespace ListUpdaterEngine
 					}
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 attribute2 = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.Р());
+						RemoteSiteModel.RemoteListField attribute2 = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute2, hs.ToString(b.y.afs()));
+							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
 							// Returning here ends the method after the modified date, which is the
@@ -898,7 +898,7 @@ namespace ListUpdaterEngine
 							return;
 						}
 						gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-						e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute2, ht.ToString(b.y.afs()));
+						e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
 						e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
 						return;
 					}

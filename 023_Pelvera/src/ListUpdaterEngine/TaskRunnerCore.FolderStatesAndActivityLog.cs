@@ -33,7 +33,7 @@ namespace ListUpdaterEngine
         /// </summary>
         /// <param name="exportSource">The export file/folder properties</param>
         /// <returns>A boolean value indicating whether to proceed with the update or not.</returns>
-        private bool UpdateExportedFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a exportSource)
+        private bool UpdateExportedFolderMetadata(RemoteSiteModel.LibraryFolder exportSource)
         {
             // The return value is always true on every path here; callers treat it as "proceed
             // with the default update".
@@ -122,7 +122,7 @@ namespace ListUpdaterEngine
                 // costs no request.
                 if (spUpdateDetails.UpdateType != SPMetadataUpdateType.UpdateNone) 
                 {
-                    this.gt.qRNq2Z(exportSource.__na125081a0ea7a5c88b26f709(), spUpdateDetails);
+                    this.gt.qRNq2Z(exportSource.GetFullUrl(), spUpdateDetails);
                 }
             }
             else
@@ -284,13 +284,13 @@ namespace ListUpdaterEngine
         /// <param name="bExportSuccessful">bExportSuccessful</param>
         /// <param name="exportSource">exportSource</param>
         /// <returns></returns>
-        private string GetContentApprovalState(bool bExportSuccessful, __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 exportSource)
+        private string GetContentApprovalState(bool bExportSuccessful, RemoteSiteModel.SiteList exportSource)
         {
             // Returns "Approved" or "Rejected" when approval status import applies, an empty
             // string when it does not, and "Failed" if an exception occurs.
             string _sResult = string.Empty;
             bool _bExportSuccessful = false;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 _exportFile = null;
+            RemoteSiteModel.SiteList _exportFile = null;
             try
             {
                 _exportFile = exportSource;
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
         /// This method is used to update the meta data for the given File/Folder item.
         /// </summary>
         /// <param name="exportSource">The export file/folder properties</param>
-        private void UpdateFolderItemMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a exportSource)
+        private void UpdateFolderItemMetadata(RemoteSiteModel.LibraryFolder exportSource)
         {
             try
             {
@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
                     {
                         // A separate client context is built for the folder's site, so the loads
                         // and the ExecuteQuery below go to that site.
-                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.GetWeb().__n35486bd99d56c30be7b46863());
+                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.GetWeb().GetObjectUrl());
                         string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
                         // The folder is reached through GetFolderByServerRelativeUrl and its
                         // ListItemAllFields, using the server URL from the export source.
@@ -1023,7 +1023,7 @@ namespace ListUpdaterEngine
         /// This method is used to get the document url
         /// </summary>
         /// <param name="exportObject">exportObject</param>
-        private void GetDocUrl(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb exportObject)
+        private void GetDocUrl(RemoteConnection.__n9d3725be7786878e408922eb exportObject)
         {
             if(exportObject != null)
             {
@@ -1033,25 +1033,25 @@ namespace ListUpdaterEngine
                     // previous item.
                     jo = string.Empty;  // reset server file url
                     jp = string.Empty;  // reset export URL
-                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a _exportFile;
-                    __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b _exportFolder;
+                    RemoteSiteModel.LibraryFolder _exportFile;
+                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b _exportFolder;
 
                     // The exact type is compared, so a subclass of either type matches neither
                     // branch and both URLs stay empty.
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(exportObject.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(exportObject.GetType()))
                     {
-                        _exportFile = exportObject as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                        _exportFile = exportObject as RemoteSiteModel.LibraryFolder;
                         // When the file equals gr's own item, the values come from gr, and jn is
                         // set only in this branch.
                         if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
                         {
-                            jo = this.gr.GetWeb().__n35486bd99d56c30be7b46863();
+                            jo = this.gr.GetWeb().GetObjectUrl();
                             jp = this.gr.BYp5WZ();
-                            jn = this.gr.__nb51a80b70327edd44be69cbd().ToString();
+                            jn = this.gr.GetObjectVersion().ToString();
                         }
                         else
                         {
-                            jo = _exportFile.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
+                            jo = _exportFile.__nd8854e557838932bfe799d76().GetFullUrl(); 
                             // A non-empty gy names a property whose value is used as the export
                             // URL; an empty result falls back to RpBinZ. gy must not be null,
                             // because Trim is called on it.
@@ -1065,10 +1065,10 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    else if(typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
+                    else if(typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
                     {
-                        _exportFolder = exportObject as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
-                        jo = _exportFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
+                        _exportFolder = exportObject as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                        jo = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
                         if (string.IsNullOrEmpty(gy.Trim()) == false)
                         {
                             jp = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;

@@ -7,15 +7,15 @@ using System.Text;
 using Pelvera.DocKIT.Controls;
 using Pelvera.Windows.Application.Text;
 using AccountNameParser = __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26;
-using ContentTypeDefinition = __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2;
+using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
 using ContentTypeSource = Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource;
 using DocKITListManagement12 = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
-using DocumentItemData = __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+using DocumentItemData = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
 using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
-using FieldDefinition = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
-using ItemDataBase = __n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb;
-using ItemReference = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
-using ListItemData = __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+using FieldDefinition = RemoteSiteModel.RemoteListField;
+using ItemDataBase = RemoteConnection.__n9d3725be7786878e408922eb;
+using ItemReference = RemoteSiteModel.SiteList;
+using ListItemData = RemoteSiteModel.LibraryFolder;
 using SPContentApprovalStatusType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType;
 using SPMetadataUpdateDetails = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPMetadataUpdateDetails;
 using SPMetadataUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPMetadataUpdateType;
@@ -26,7 +26,7 @@ namespace ListUpdaterEngine
 {
 	public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
 	{
-		private string tgfWZ(ListItemData item, DataRow row, out bool hasMissingRequired)
+		private string PreProcessData(ListItemData item, DataRow row, out bool hasMissingRequired)
 		{
 			StringBuilder messages = new StringBuilder();
 			hasMissingRequired = false;
@@ -49,7 +49,7 @@ namespace ListUpdaterEngine
 						// system names, when already handled for this item, or when mn reports
 						// them as excluded; processedFields keeps a field that several columns map
 						// to from being validated twice.
-						field = gs.lzLcFZ[column];
+						field = gs.FieldsByColumn[column];
 						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
@@ -86,7 +86,7 @@ namespace ListUpdaterEngine
 
 						errorMessage = mm(item, field, sourceValue, out convertedValue);
 
-						yIXDe(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
+						CheckRequiredValue(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
 					}
 					catch (Exception ex)
 					{
@@ -135,9 +135,9 @@ namespace ListUpdaterEngine
 					try
 					{
 						field = null;
-						field = gs.lzLcFZ[column];
+						field = gs.FieldsByColumn[column];
 
-						// Same skip rules as tgfWZ, except that a column must always be listed in
+						// Same skip rules as PreProcessData, except that a column must always be listed in
 						// HCi25 to be processed here.
 						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
@@ -281,7 +281,7 @@ namespace ListUpdaterEngine
 
 						// convertedValue and errorMessage come from the last lookup that was
 						// tried, even when none of them succeeded.
-						yIXDe(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
+						CheckRequiredValue(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
 					}
 					catch (Exception ex)
 					{
@@ -317,13 +317,13 @@ namespace ListUpdaterEngine
 
 			try
 			{
-				// gu is cleared first, so an unknown or null content type leaves it null; yIXDe
+				// gu is cleared first, so an unknown or null content type leaves it null; CheckRequiredValue
 				// then treats every field as part of the content type.
 				gu = null;
 
 				if (contentTypeName != null)
 				{
-					foreach (ContentTypeDefinition contentType in gr.__nbdad10256f4eaa36bf307de3())
+					foreach (ContentTypeDefinition contentType in gr.GetContentTypes())
 					{
 						if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, CultureInfo.InvariantCulture) == 0)
 						{
@@ -335,11 +335,11 @@ namespace ListUpdaterEngine
 							{
 								gs.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
-								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.GetInternalName(), fieldValue);
+								item.StageMetadataValue(gs.bbi.GetInternalName(), fieldValue);
 
 								gs.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldValue, ref fieldText, false);
 
-								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.GetInternalName(), fieldValue);
+								item.StageMetadataValue(gs.BtwH3Z.GetInternalName(), fieldValue);
 								break;
 							}
 							else
@@ -377,7 +377,7 @@ namespace ListUpdaterEngine
 			{
 				if (reference != null)
 				{
-					listTemplateId = reference.__nc70b9b68fafe49b265fd7b7b().ToString();
+					listTemplateId = reference.GetListTemplateId().ToString();
 					listBaseType = reference.__n44743630dc4ac83e8f128480().ToString();
 				}
 			}
@@ -416,7 +416,7 @@ namespace ListUpdaterEngine
 			}
 		}
 
-		private void yIXDe(FieldDefinition field, string sourceValue, string convertedValue, string errorMessage, StringBuilder messages, ref bool hasMissingRequired)
+		private void CheckRequiredValue(FieldDefinition field, string sourceValue, string convertedValue, string errorMessage, StringBuilder messages, ref bool hasMissingRequired)
 		{
 			bool isContentTypeField = false;
 
@@ -436,7 +436,7 @@ namespace ListUpdaterEngine
 				// For these two field types, the values are split as multi-values and merged into
 				// gs.bbm without duplicates, trimmed and compared case-insensitively; the empty
 				// check first removes the separator text from the converted value.
-				if ((field.__nb0abfb095c5eae6afe17cf63() == b.y.Є() || field.__nb0abfb095c5eae6afe17cf63() == b.y.Ѕ()) && gs.bbm.ContainsKey(field))
+				if ((field.GetFieldTypeName() == b.y.Є() || field.GetFieldTypeName() == b.y.Ѕ()) && gs.bbm.ContainsKey(field))
 				{
 					StringCollection existingValues = gs.bbm[field];
 
@@ -444,7 +444,7 @@ namespace ListUpdaterEngine
 
 					foreach (string value in values)
 					{
-						if (!string.IsNullOrEmpty(value.Trim()) && !HNcDK(existingValues, value))
+						if (!string.IsNullOrEmpty(value.Trim()) && !ContainsIgnoringCase(existingValues, value))
 						{
 							existingValues.Add(value.Trim());
 						}
@@ -452,7 +452,7 @@ namespace ListUpdaterEngine
 
 					if (isContentTypeField)
 					{
-						bool isRequired = (gu == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
+						bool isRequired = (gu == null) ? field.IsValueRequired() : true;
 
 						// A field with a non-empty GetDefaultValue value is never reported as missing.
 						if (isRequired && field.GetDefaultValue() == string.Empty && convertedValue.Replace(b.y.adj(), "").Trim() == string.Empty)
@@ -464,14 +464,14 @@ namespace ListUpdaterEngine
 				}
 				else
 				{
-					string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+					string fieldType = field.GetFieldTypeName();
 
 					// Fields of these two types are never checked for missing values.
 					if (fieldType != b.y.adm() && fieldType != b.y.л())
 					{
 						if (isContentTypeField)
 						{
-							bool isRequired = (gu == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
+							bool isRequired = (gu == null) ? field.IsValueRequired() : true;
 
 							if (isRequired && field.GetDefaultValue() == string.Empty && convertedValue == string.Empty)
 							{
@@ -510,7 +510,7 @@ namespace ListUpdaterEngine
 			}
 		}
 
-		private bool HNcDK(StringCollection values, string value)
+		private bool ContainsIgnoringCase(StringCollection values, string value)
 		{
 			bool found = false;
 			value = value.Trim();
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
 			return message;
 		}
 
-		private bool yVWHu
+		private bool HasBlockingWarnings
 		{
 			get
 			{

@@ -13,15 +13,15 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Builds the combined field value text for item from the mapped columns, choosing bbk or
         /// bbj by useSecondaryColumns. It returns an empty string when nothing was produced or when
-        /// the whole pass failed, and hasErrors reports field errors collected by yIXDe.
+        /// the whole pass failed, and hasErrors reports field errors collected by CheckRequiredValue.
         /// </summary>
-        private string BuildFieldValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             StringBuilder values = new StringBuilder();
 
             hasErrors = false;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            RemoteSiteModel.RemoteListField field = null;
+            List<RemoteSiteModel.RemoteListField> processedFields = new List<RemoteSiteModel.RemoteListField>();
 
             try
             {
@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                     // columns are still processed.
                     try
                     {
-                        field = gs.lzLcFZ[column];
+                        field = gs.FieldsByColumn[column];
                         if (field == null)
                         {
                             continue;
@@ -99,7 +99,7 @@ namespace ListUpdaterEngine
                         string fieldError = string.Empty;
                         string fieldValue = string.Empty;
                         fieldValue = mm(item, field, sourceValue, out fieldError);
-                        yIXDe(field, sourceValue, fieldError, fieldValue, values, ref hasErrors);
+                        CheckRequiredValue(field, sourceValue, fieldError, fieldValue, values, ref hasErrors);
                     }
                     catch (Exception ex)
                     {
@@ -139,12 +139,12 @@ namespace ListUpdaterEngine
         /// ';'-separated name through the user template and then, when the lookup fails, through
         /// the domain template.
         /// </summary>
-        private string BuildUserFieldValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildUserFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             StringBuilder values = new StringBuilder();
             hasErrors = false;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            RemoteSiteModel.RemoteListField field = null;
+            List<RemoteSiteModel.RemoteListField> processedFields = new List<RemoteSiteModel.RemoteListField>();
             try
             {
                 // Same Local setting as in BuildFieldValues. Here no finally block restores Utc.
@@ -164,7 +164,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = gs.lzLcFZ[column];
+                        field = gs.FieldsByColumn[column];
                         if (field == null)
                         {
                             continue;
@@ -221,7 +221,7 @@ namespace ListUpdaterEngine
 
                         if (!string.IsNullOrEmpty(fieldValue))
                         {
-                            if ((field.__nb0abfb095c5eae6afe17cf63() == b.y.aee()) || (field.__nb0abfb095c5eae6afe17cf63() == b.y.aef()))
+                            if ((field.GetFieldTypeName() == b.y.aee()) || (field.GetFieldTypeName() == b.y.aef()))
                             {
                                 he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.UserTemplateName, true, false);
                                 // User and domain mapping only run for fields of type aee or aef,
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine
                                                 }
                                             }
                                         }
-                                        lookupResult = gr.GetWeb().__nd32e3d5cfe2500e731783c59(mappedName, UserIDQueryType.UserName, ref userId);
+                                        lookupResult = gr.GetWeb().FindUserId(mappedName, UserIDQueryType.UserName, ref userId);
                                         // The domain fallback runs when the lookup still returns
                                         // the initial acc value or returns aeg. Otherwise the
                                         // user-mapped or raw name is kept.
@@ -312,7 +312,7 @@ namespace ListUpdaterEngine
                             }
                         }
 
-                        yIXDe(field, sourceValue, fieldError, fieldValue, values, ref hasErrors);
+                        CheckRequiredValue(field, sourceValue, fieldError, fieldValue, values, ref hasErrors);
                     }
                     catch (Exception ex)
                     {
@@ -343,7 +343,7 @@ namespace ListUpdaterEngine
         /// Errors and fallback notes go to RHTEP/hk for created and ir/hl for modified. hn is
         /// cleared before each part.
         /// </summary>
-        private void UpdateSystemDates(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+        private void UpdateSystemDates(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
             if (gn.Metadata.ImportFileCreatedDate)
             {
@@ -438,7 +438,7 @@ namespace ListUpdaterEngine
                                     // Only the two Original options read the date from the item.
                                     // If the read fails, createdDateUtc goes back to MinValue, so the
                                     // computed-date branch is taken when writing.
-                                    createdDateUtc = item.__n0fc594b1c5bd7c30c6eac959();
+                                    createdDateUtc = item.GetTimeCreated();
                                 }
                                 catch (Exception ex)
                                 {
@@ -511,7 +511,7 @@ namespace ListUpdaterEngine
                     // and flags set above are recorded either way.
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
+                        RemoteSiteModel.RemoteListField createdField = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
                         // Equality with DateTime.MinValue is what picks the branch. When createdDateUtc
                         // still holds the value derived from baseDate, the computed createdDate is
                         // written with Unspecified kind. When it holds the item's own value from
@@ -522,14 +522,14 @@ namespace ListUpdaterEngine
                             // Utc right after. Later writes through gr therefore keep assuming
                             // UTC.
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDate.ToString(b.y.afs()));
+                            item.StageMetadataValue(createdField, createdDate.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else
                         {
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDateUtc.ToString(b.y.afs()));
+                            item.StageMetadataValue(createdField, createdDateUtc.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
                         }
                     }
@@ -616,7 +616,7 @@ namespace ListUpdaterEngine
                                 {
                                     // Only these options read the modified date from the item into
                                     // hq. The other options leave hq as it was.
-                                    hq = item.__nd0fc033fe0615cbd05cb88c8();
+                                    hq = item.GetTimeModified();
                                 }
                                 catch (Exception ex)
                                 {
@@ -677,20 +677,20 @@ namespace ListUpdaterEngine
 
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.Р());
+                        RemoteSiteModel.RemoteListField modifiedField = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
                         // hq equal to MinValue writes the computed hp with Unspecified kind.
                         // Otherwise the item's own modified date is written as UTC.
                         if (hq.CompareTo(DateTime.MinValue) == 0)
                         {
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(modifiedField, hp.ToString(b.y.afs()));
+                            item.StageMetadataValue(modifiedField, hp.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else
                         {
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(modifiedField, hq.ToString(b.y.afs()));
+                            item.StageMetadataValue(modifiedField, hq.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
                         }
                     }

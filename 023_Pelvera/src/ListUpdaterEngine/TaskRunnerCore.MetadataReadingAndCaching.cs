@@ -225,14 +225,14 @@ namespace ListUpdaterEngine
 
         private bool bav { get { return false; } }
 
-        private __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 wcqjtZ(string fileName, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 connection, ref string errormessage)
+        private RemoteSiteModel.SiteList wcqjtZ(string fileName, RemoteConnection.WebConnection connection, ref string errormessage)
         {
-            __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193 reader = null;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 document = null;
+            RemoteSiteModel.ConnectedSiteInfo reader = null;
+            RemoteSiteModel.SiteList document = null;
             string error = "";
             try
             {
-                reader = connection.__nf0aee4889e3db025d72c081c(fileName, ref error, null);
+                reader = connection.ConnectToWeb(fileName, ref error, null);
                 reader.xv51Z(gn.Metadata.AllowFillInSettings);
 
                 document = reader.wcqjtZ(fileName);
@@ -251,7 +251,7 @@ namespace ListUpdaterEngine
                     }
                     catch (System.Exception Ex)
                     {
-                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.ή(), b.y.anq(), fileName, reader.__n35486bd99d56c30be7b46863(), Ex.Message);
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.ή(), b.y.anq(), fileName, reader.GetObjectUrl(), Ex.Message);
                         document.SetDefaultTaxonomyFetchCount(100);
                         bay = true;
                     }
@@ -264,12 +264,12 @@ namespace ListUpdaterEngine
                             gt.Dispose();
                             gt = null;
                         }
-                        gt = new b.rEaQf(reader.__n35486bd99d56c30be7b46863(), connection);
+                        gt = new b.rEaQf(reader.GetObjectUrl(), connection);
                     }
                     catch (System.Exception t)
                     {
                         gt = null;
-                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anr(), fileName, reader.__n35486bd99d56c30be7b46863(), t.Message);
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anr(), fileName, reader.GetObjectUrl(), t.Message);
                     }
                     finally
                     {
@@ -385,7 +385,7 @@ namespace ListUpdaterEngine
                 {
                     // A failure on one value is logged and skipped, so the remaining values are
                     // still processed.
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 value in gs.bbo)
+                    foreach (RemoteSiteModel.RemoteListField value in gs.bbo)
                     {
                         try
                         {
@@ -399,7 +399,7 @@ namespace ListUpdaterEngine
                         }
                         catch(System.Exception ex)
                         {
-                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.anp(), value.BYp5WZ(), gr.__na125081a0ea7a5c88b26f709(), ex.Message);
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.anp(), value.BYp5WZ(), gr.GetFullUrl(), ex.Message);
                         }
                     }
 

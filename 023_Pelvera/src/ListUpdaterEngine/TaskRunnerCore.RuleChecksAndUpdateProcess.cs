@@ -65,9 +65,9 @@ namespace ListUpdaterEngine
                                 }
                             }
                         }
-                        else if (gz == ItemActionOptions.Delete && NcQwL != string.Empty)
+                        else if (gz == ItemActionOptions.Delete && deleteRuleFilter != string.Empty)
                         {
-                            DataRow[] rows = RuleConditionTable.Select(NcQwL);
+                            DataRow[] rows = RuleConditionTable.Select(deleteRuleFilter);
                             if ((rows != null) && (rows.Length == 1))
                             {
                                 result = MetadataRuleValidationResult.Satisfied;
@@ -115,7 +115,7 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Delete-only form of kr. Outside the ZLQ3L == Ћ mode, or when NcQwL is empty, it returns
+        /// Delete-only form of kr. Outside the ZLQ3L == Ћ mode, or when deleteRuleFilter is empty, it returns
         /// ErrorOccurred.
         /// </summary>
         private MetadataRuleValidationResult ks(out string message)
@@ -135,9 +135,9 @@ namespace ListUpdaterEngine
 
                     if (ZLQ3L == b.y.Ћ())
                     {
-                        if (NcQwL != string.Empty)
+                        if (deleteRuleFilter != string.Empty)
                         {
-                            DataRow[] rows = RuleConditionTable.Select(NcQwL);
+                            DataRow[] rows = RuleConditionTable.Select(deleteRuleFilter);
                             if ((rows != null) && (rows.Length == 1))
                             {
                                 result = MetadataRuleValidationResult.Satisfied;
@@ -166,7 +166,7 @@ namespace ListUpdaterEngine
         public TaskRunnerCore(string UserName, string Password, ICredentials Credentials, SPAuthenticationMode AuthenticationMode) : base(UserName, Password, Credentials, AuthenticationMode)
         {
             ga = string.Empty;
-            NcQwL = string.Empty;
+            deleteRuleFilter = string.Empty;
             gb = string.Empty;
             gc = string.Empty;
             dateRules = new List<DateRule>();
@@ -196,7 +196,7 @@ namespace ListUpdaterEngine
             ha = FolderDeleteOption.None;
             yHLRAZ = true;
             B7msN = string.Empty;
-            rRgYy = string.Empty;
+            fileLocation = string.Empty;
             umLokZ = true;
             createdDate = DateTime.Now;
             createdDateUtc = DateTime.MinValue;
@@ -391,7 +391,7 @@ namespace ListUpdaterEngine
                     kg = false;
                     ji = rowIndex;
 
-                    rRgYy = string.Empty;
+                    fileLocation = string.Empty;
                     B7msN = string.Empty;
 
                     if (ZLQ3L == b.y.aec())
@@ -409,7 +409,7 @@ namespace ListUpdaterEngine
                             }
                             if (dr.Table.Columns.IndexOf(b.y.Ј()) != -1)
                             {
-                                rRgYy = (DBNull.Value.Equals(dr[b.y.Ј()]) ? "" : dr[b.y.Ј()].ToString());
+                                fileLocation = (DBNull.Value.Equals(dr[b.y.Ј()]) ? "" : dr[b.y.Ј()].ToString());
                             }
 
                             if (gn.Metadata.ReferenceOption)
@@ -689,11 +689,11 @@ namespace ListUpdaterEngine
                             // Paired with the false call after the try block. Every failure path
                             // in between leaves by continue, so that false call never runs for
                             // them.
-                            TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                            TaskRunnerEventSource.ShowServerBusy(true);
                             eaBt();
 
-                            gm = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
-                            gm.__nbe77dc7caabf86a53b982f21(gn.DestinationSite.UseCsomApi);
+                            gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
+                            gm.UseClientObjectModel(gn.DestinationSite.UseCsomApi);
                             gr = wcqjtZ(gk, gm, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb
                             // picks a different field name when it is 1, so the same value changes
@@ -762,15 +762,15 @@ namespace ListUpdaterEngine
                                     ResultRemarks = "";
                                     jl = b.y.ark();
                                     ju++;
-                                    ZmeCY();
+                                    WriteItemResult();
                                     nk();
                                     continue;
                                 }
 
                                 CwoPMZ();
 
-                                parentListItemFolderPath = gr.__na125081a0ea7a5c88b26f709();
-                                jo = gr.__na125081a0ea7a5c88b26f709();
+                                parentListItemFolderPath = gr.GetFullUrl();
+                                jo = gr.GetFullUrl();
                                 FgEbh(gr);
                                 jk = gk;
                                 jn = b.y.aiv();
@@ -792,7 +792,7 @@ namespace ListUpdaterEngine
                                 jl = b.y.arm();
                                 ju++;
                                 nk();
-                                ZmeCY();
+                                WriteItemResult();
                                 continue;
                             }
                         }
@@ -807,10 +807,10 @@ namespace ListUpdaterEngine
                             jl = b.y.arm();
                             ju++;
                             nk();
-                            ZmeCY();
+                            WriteItemResult();
                             continue;
                         }
-                        TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                        TaskRunnerEventSource.ShowServerBusy(false);
                     }
 
                     // ku locates the target for gk within the open list gr and sets js to its
@@ -828,7 +828,7 @@ namespace ListUpdaterEngine
                             ResultRemarks = b.y.aro();
                             jl = b.y.arp();
                             ju++;
-                            ZmeCY();
+                            WriteItemResult();
                             continue;
                         }
                         else if (gz == ItemActionOptions.CreateNew || gz == ItemActionOptions.UpdateOrCreate || gz == ItemActionOptions.OverwriteItem || bax)
@@ -838,14 +838,14 @@ namespace ListUpdaterEngine
                             // is taken by cutting off the root prefix from gk. Otherwise it is
                             // built from the list's own base plus the rest of gk after the cached
                             // folder path.
-                            if (string.Equals(gr.__n3a21fcf66279c01ec0056d00(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(gr.GetServerRelativePath(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                tmpFileDirectory = gk.Substring(gr.GetWeb().__n35486bd99d56c30be7b46863().Length);
+                                tmpFileDirectory = gk.Substring(gr.GetWeb().GetObjectUrl().Length);
                             }
                             else
                             {
-                                gr.__na125081a0ea7a5c88b26f709();
-                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + gk.Substring(gr.__na125081a0ea7a5c88b26f709().Length);
+                                gr.GetFullUrl();
+                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + gk.Substring(gr.GetFullUrl().Length);
                             }
                             // A trailing separator is cut off at its last occurrence, so a path
                             // ending in µ loses only that final separator.
@@ -854,18 +854,18 @@ namespace ListUpdaterEngine
                                 tmpFileDirectory = tmpFileDirectory.Substring(0, tmpFileDirectory.LastIndexOf(b.y.µ()));
                             }
 
-                            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a newList = gr.Ifpm9(tmpFileDirectory);
+                            RemoteSiteModel.LibraryFolder newList = gr.Ifpm9(tmpFileDirectory);
                             // A missing folder is only created when the CreateUnavailableFolders
                             // option is on. If ky cannot create it, the row gets -2 and the handle
                             // is disposed before the loop moves on.
-                            if (!newList.__ncaf97de34d89f8a7e0b0c006() && gn.FolderOptions.CreateUnavailableFolders)
+                            if (!newList.ObjectExists() && gn.FolderOptions.CreateUnavailableFolders)
                             {
                                 if (!ky(ref newList))
                                 {
                                     ResultNumber = -2;
                                     ResultRemarks = b.y.arq();
                                     jl = b.y.aqa();
-                                    ZmeCY();
+                                    WriteItemResult();
                                     newList.Dispose();
                                     newList = null;
                                     continue;
@@ -887,7 +887,7 @@ namespace ListUpdaterEngine
                         ResultNumber = -2;
                         ResultRemarks = b.y.aro();
                         jl = b.y.arr();
-                        ZmeCY();
+                        WriteItemResult();
                         continue;
                     }
 
@@ -957,14 +957,14 @@ namespace ListUpdaterEngine
                 _referenceField = null;
                 if (gr.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.adw());
+                    _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.adw());
                 }
                 else
                 {
-                    _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.К());
+                    _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.К());
                     if (_referenceField == null)
                     {
-                        _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.aqd());
+                        _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.aqd());
                     }
                 }
             }
@@ -979,14 +979,14 @@ namespace ListUpdaterEngine
         /// comparison does not trim fieldName. Returns the first match, or null when none matches
         /// or the lookup throws.
         /// </summary>
-        private __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 kt(string fieldName)
+        private RemoteSiteModel.RemoteListField kt(string fieldName)
         {
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 foundField = null;
+            RemoteSiteModel.RemoteListField foundField = null;
             try
             {
                 if (gr != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in gr.__nec6e1c77fb34b500939e1aa0())
+                    foreach (RemoteSiteModel.RemoteListField field in gr.GetListFields())
                     {
                         try
                         {

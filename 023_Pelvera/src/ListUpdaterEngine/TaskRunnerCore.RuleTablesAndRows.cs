@@ -180,7 +180,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Same as kl but for delete rules, with one difference: the rule text is appended before
-        /// the empty check, so an empty rule still adds a separator. Its result goes to NcQwL.
+        /// the empty check, so an empty rule still adds a separator. Its result goes to deleteRuleFilter.
         /// </summary>
         private void km(List<DeleteRules> deleteRules)
         {
@@ -208,7 +208,7 @@ namespace ListUpdaterEngine
                         }
                     }
                     fz = fz && (gn.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
-                    NcQwL = sb.ToString().Trim();
+                    deleteRuleFilter = sb.ToString().Trim();
                 }
             }
             catch (Exception er)
@@ -230,11 +230,11 @@ namespace ListUpdaterEngine
             {
                 if (RuleConditionTable != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
+                    foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
                     {
                         if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                         {
-                            if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
+                            if (code.GetFieldTypeName() == b.y.agc())
                             {
                                 #region  Date
 
@@ -247,7 +247,7 @@ namespace ListUpdaterEngine
 
                                 #endregion  Date
                             }
-                            else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
+                            else if (code.GetFieldTypeName() == b.y.asl())
                             {
                                 #region Number
 
@@ -262,7 +262,7 @@ namespace ListUpdaterEngine
 
                                 #endregion Number
                             }
-                            else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
+                            else if (code.GetFieldTypeName() == b.y.asm())
                             {
                                 #region Decimal
 
@@ -321,7 +321,7 @@ namespace ListUpdaterEngine
                     {
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
+                            foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
                             {
                                 // Rules are matched to columns by display name. The built text
                                 // points at the suffixed internal name, which is the column PrepareCustomMetadataRuleTableStructure
@@ -331,7 +331,7 @@ namespace ListUpdaterEngine
                                     columnavail = true;
                                     // If the types do not fit under kn, no filter text is built
                                     // and the mismatch is reported at line 341.
-                                    if (kn(code.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                    if (kn(code.GetFieldTypeName(), rule.SubRules.Type))
                                     {
                                         // sr_temp is the same object as rule.SubRules, so changing
                                         // its names also changes the rule's stored sub-rule.
@@ -389,7 +389,7 @@ namespace ListUpdaterEngine
                                         // The date is read in the invariant culture and treated as
                                         // UTC, so the text in the filter does not depend on the
                                         // machine's locale.
-                                        if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc() && DateTime.TryParse(sr_temp.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out result))
+                                        if (code.GetFieldTypeName() == b.y.agc() && DateTime.TryParse(sr_temp.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out result))
                                         {
                                             rule.InternalRule += sr_temp.Relation + b.y.adk() + sr_temp.InternalName + b.y.atq() +
                                                     sr_temp.Operator + b.y.atz() + result.ToString(b.y.afs()) + b.y.Ў();
@@ -732,7 +732,7 @@ namespace ListUpdaterEngine
         /// Fills the suffixed import columns from the source record, converting each value to its
         /// column type. FillRuleRow is the same logic for a live row, with an added null check.
         /// </summary>
-        private void kq(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a sqlColumn)
+        private void kq(RemoteSiteModel.LibraryFolder sqlColumn)
         {
             DateTime dtVal = DateTime.MinValue;
 
@@ -749,11 +749,11 @@ namespace ListUpdaterEngine
                         }
 
                         #region
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
+                        foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
                         {
                             if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                             {
-                                if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
+                                if (code.GetFieldTypeName() == b.y.agc())
                                 {
                                     #region
                                     // Unparseable or empty dates are stored as DateTime.MinValue,
@@ -767,7 +767,7 @@ namespace ListUpdaterEngine
                                         qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                     #endregion
                                 }
-                                else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
+                                else if (code.GetFieldTypeName() == b.y.asl())
                                 {
                                     #region
                                     if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -780,7 +780,7 @@ namespace ListUpdaterEngine
                                         qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
                                     #endregion
                                 }
-                                else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
+                                else if (code.GetFieldTypeName() == b.y.asm())
                                 {
                                     #region
                                     if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -793,7 +793,7 @@ namespace ListUpdaterEngine
                                         qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
                                     #endregion
                                 }
-                                else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.adm())
+                                else if (code.GetFieldTypeName() == b.y.adm())
                                 {
                                     #region
                                     if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -832,7 +832,7 @@ namespace ListUpdaterEngine
             #endregion Fill Row
         }
 
-        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b liveRow)
+        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b liveRow)
         {
             DateTime dtVal = DateTime.MinValue;
 
@@ -854,11 +854,11 @@ namespace ListUpdaterEngine
                         if (liveRow.GetListItemProperties() != null)
                         {
                             #region
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
+                            foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
                             {
                                 if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                                 {
-                                    if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
+                                    if (code.GetFieldTypeName() == b.y.agc())
                                     {
                                         #region
                                         if (DateTime.TryParse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
@@ -869,7 +869,7 @@ namespace ListUpdaterEngine
                                             qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                         #endregion
                                     }
-                                    else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
+                                    else if (code.GetFieldTypeName() == b.y.asl())
                                     {
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -882,7 +882,7 @@ namespace ListUpdaterEngine
                                             qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
                                         #endregion
                                     }
-                                    else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
+                                    else if (code.GetFieldTypeName() == b.y.asm())
                                     {
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -893,7 +893,7 @@ namespace ListUpdaterEngine
                                             qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
                                         #endregion
                                     }
-                                    else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.adm())
+                                    else if (code.GetFieldTypeName() == b.y.adm())
                                     {
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -921,7 +921,7 @@ namespace ListUpdaterEngine
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(),
                            b.y.asn(),
-                           liveRow.__na125081a0ea7a5c88b26f709(),
+                           liveRow.GetFullUrl(),
                            b.y.aso());
                         }
                     }
@@ -930,7 +930,7 @@ namespace ListUpdaterEngine
                 {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(),
                             b.y.asn(),
-                            liveRow.__na125081a0ea7a5c88b26f709() + b.y.aam() +
+                            liveRow.GetFullUrl() + b.y.aam() +
                             er.Message);
                 }
             }

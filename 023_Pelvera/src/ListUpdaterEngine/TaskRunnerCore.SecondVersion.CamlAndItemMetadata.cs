@@ -21,7 +21,7 @@ namespace ListUpdaterEngine
     public partial class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {
 
-		private string BuildWhereClause(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, ref a.qrUBcZ condition, ref a.c combined)
+		private string BuildWhereClause(RemoteSiteModel.RemoteListField field, string value, ref a.qrUBcZ condition, ref a.c combined)
 		{
 			string fieldName = field.GetInternalName();
 			// BuildWhereClause keeps a running filter across calls through its ref parameters: the
@@ -29,7 +29,7 @@ namespace ListUpdaterEngine
 			// later calls extend the combined one. Any exception yields an empty clause, so
 			// callers must treat an empty string as "no filter".
 			string fieldValue = value;
-			string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+			string fieldType = field.GetFieldTypeName();
 			// The join and compare operators are fixed values read here, not taken from the field,
 			// so every clause built by this method uses the same join and comparison.
 			string joinOperator = a.y.ant();
@@ -407,7 +407,7 @@ namespace ListUpdaterEngine
 			this.MetadataValidationMessage = "";
 			this.el = "";
 			this.en = null;
-			this.go = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+			this.go = new List<RemoteSiteModel.RemoteListField>();
 			// The default approval status is Pending, or Draft when the gp check passes.
 			// ApplyItemMetadata can later override this.
 			this.eo = SPContentApprovalStatusType.Pending;
@@ -425,7 +425,7 @@ namespace ListUpdaterEngine
 		/// fails the check below, or an exception part way through, still leaves defined values
 		/// (for example, dates set to now and empty strings).
 		/// </summary>
-		private void LoadFileProperties(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private void LoadFileProperties(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			this.y0wycZ = string.Empty;
 			this.dk = 0.0;
@@ -438,11 +438,11 @@ namespace ListUpdaterEngine
 			this.ea = string.Empty;
 			try
 			{
-				if (item.__ncaf97de34d89f8a7e0b0c006())
+				if (item.ObjectExists())
 				{
 					this.dk = 0.0;
-					this.createdDate = item.__n0fc594b1c5bd7c30c6eac959();
-					this.dl = item.__nd0fc033fe0615cbd05cb88c8();
+					this.createdDate = item.GetTimeCreated();
+					this.dl = item.GetTimeModified();
 					this.ec = item.BYp5WZ();
 					// The text after the last '.' in ec is used as the extension. With
 					// "report.final.docx" the result is "docx". If there is no '.', LastIndexOf
@@ -451,7 +451,7 @@ namespace ListUpdaterEngine
 					this.ed = item.__na9ab47c819acd40444456dc7();
 					this.ea = item.__n4c7869d08b6753c8fb8f4e0c();
 					this.BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.nQbPw());
-					this.PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.__n8656618e6938e81df7f94dcc());
+					this.PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.GetLastModifiedBy());
 				}
 			}
 			catch (Exception ex)
@@ -497,14 +497,14 @@ namespace ListUpdaterEngine
 		/// Messages from each step are appended to MetadataValidationMessage, and ubryP latches true once any message
 		/// exists.
 		/// </summary>
-		private void ApplyItemMetadata(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, string itemKey)
+		private void ApplyItemMetadata(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string itemKey)
 		{
 			DataRow[] rows = null;
 			string extraColumnsResult = string.Empty;
 			string mappedColumnsResult = string.Empty;
 			string metadataResult = string.Empty;
 			rows = this.GetMetadataRows(itemKey);
-			if (item.__ncaf97de34d89f8a7e0b0c006())
+			if (item.ObjectExists())
 			{
 				item.__nbcc0a91c7bd58cc4d081c7cc();
 			}
@@ -535,7 +535,7 @@ namespace ListUpdaterEngine
 			// apply to them.
 			if (this.gx != TaskRunnerCore.ItemActionOptions.Delete && this.gx != TaskRunnerCore.ItemActionOptions.DeleteAll)
 			{
-				if (this.gl.__n092b58ae8835945738faf618() == a.y.ώ())
+				if (this.gl.GetTaskType() == a.y.ώ())
 				{
 					this.Hd6Am(item, false);
 				}
@@ -601,7 +601,7 @@ namespace ListUpdaterEngine
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
 				// or when the list's version family is RealTime and cz is set. When approvalStatusError is
 				// empty on entry, cz may be null.
-				if (this.approvalStatusError == "" || item.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
+				if (this.approvalStatusError == "" || item.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.RealTime && this.cz != null)
 				{
 					switch (this.gl.Metadata.FileContentApprovalStatus)
 					{
@@ -704,8 +704,8 @@ namespace ListUpdaterEngine
 					// passes the GetWeb check and a status option is selected.
 					if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
 					{
-						item.__n0dbb4f2970696647f5a04bd4(a.y.Υ(), this.eo.ToString());
-						item.__n0dbb4f2970696647f5a04bd4(a.y.Λ(), this.ep);
+						item.StageMetadataValue(a.y.Υ(), this.eo.ToString());
+						item.StageMetadataValue(a.y.Λ(), this.ep);
 					}
 				}
 				else
@@ -762,7 +762,7 @@ namespace ListUpdaterEngine
 		/// field to MetadataValidationMessage and setting dd. Fields are skipped when they fail q4CKF, when their name
 		/// is not in gs's set, when GetDefaultValue is non-empty, or when they are already mapped in gq.ayi.
 		/// </summary>
-		private void CheckRequiredFields(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private void CheckRequiredFields(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			// The existing message is terminated with aag before any required-field messages are
 			// appended after it.
@@ -774,7 +774,7 @@ namespace ListUpdaterEngine
 			{
 				try
 				{
-					foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in this.gp.__nec6e1c77fb34b500939e1aa0())
+					foreach (RemoteSiteModel.RemoteListField field in this.gp.GetListFields())
 					{
 						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{
@@ -805,7 +805,7 @@ namespace ListUpdaterEngine
 		/// Treats null, an empty string, and any failure to read the value as empty. A read error
 		/// therefore makes the field count as missing instead of aborting the check.
 		/// </summary>
-		private bool IsFieldValueEmpty(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, string fieldName)
+		private bool IsFieldValueEmpty(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string fieldName)
 		{
 			bool isEmpty = true;
 			try

@@ -11,11 +11,11 @@ namespace ListUpdaterEngine
         /// dates, authors, approval status and mapped columns in that order. Nothing past the row
         /// lookup runs when the pending action is Delete.
         /// </summary>
-        private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        private void ApplyFolderMetadata(RemoteSiteModel.LibraryFolder e)
         {
             System.Data.DataRow[] matchingRows = null;
             // Only the first matching row is used later; extra rows with the same key are ignored.
-            matchingRows = AfjeB(e.__na125081a0ea7a5c88b26f709());
+            matchingRows = AfjeB(e.GetFullUrl());
             // Both branches record the match the same way; only this branch also passes the row to
             // CopySourceRow before hq runs.
             if (ZLQ3L == a.y.um())
@@ -63,7 +63,7 @@ namespace ListUpdaterEngine
             {
                 // In the other mode the content type settings are first copied from cz into gl,
                 // and nothing is applied when cz is null.
-                if ((this.gl.__n092b58ae8835945738faf618() == a.y.ώ()))
+                if ((this.gl.GetTaskType() == a.y.ώ()))
                 {
                     this.Hd6Am(e);
                 }
@@ -267,7 +267,7 @@ namespace ListUpdaterEngine
                     System.Boolean firstColumnTypeFound = false;
                     if ((null != this.cz))
                     {
-                        // tgfWZ runs only if at least one mapped column has the first type. The
+                        // PreProcessData runs only if at least one mapped column has the first type. The
                         // loop stops at the first match.
                         foreach (Pelvera.DocKIT.Controls.MappingColumns mappedColumn in this.cz.ColumnMapping.Columns)
                         {
@@ -281,7 +281,7 @@ namespace ListUpdaterEngine
                     if ((firstColumnTypeFound == true))
                     {
                         // This is called even when en is null, when no source row matched.
-                        firstColumnMessage = tgfWZ(e, this.en, out this.dd);
+                        firstColumnMessage = PreProcessData(e, this.en, out this.dd);
                         this.MetadataValidationMessage = jv(this.MetadataValidationMessage, firstColumnMessage);
                         this.ubryP = ((this.ubryP 
                                     || (this.MetadataValidationMessage != string.Empty)));
@@ -314,7 +314,7 @@ namespace ListUpdaterEngine
         /// Adds a message for each required mapped column that has no value on the item, and sets
         /// dd so the caller can reject the item.
         /// </summary>
-        private void ValidateRequiredColumns(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        private void ValidateRequiredColumns(RemoteSiteModel.LibraryFolder e)
         {
             // Terminates any earlier message before more text is added, so each entry stays
             // separate.
@@ -327,7 +327,7 @@ namespace ListUpdaterEngine
             {
                 if ((this.gs != null))
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 mappedColumn in this.gp.__nec6e1c77fb34b500939e1aa0())
+                    foreach (RemoteSiteModel.RemoteListField mappedColumn in this.gp.GetListFields())
                     {
                         // A column is checked only if it is non-null, q4CKF() is true, it is
                         // listed in gs, GetDefaultValue() is empty, and it is not already a value in
@@ -371,7 +371,7 @@ namespace ListUpdaterEngine
         /// Returns true when the field is missing, null, or converts to an empty string. It also
         /// returns true when reading the field throws, so an unreadable field counts as empty.
         /// </summary>
-        private System.Boolean IsFieldValueEmpty(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, System.String fieldName)
+        private System.Boolean IsFieldValueEmpty(RemoteSiteModel.LibraryFolder e, System.String fieldName)
         {
             System.Boolean isEmpty = true;
             try
@@ -390,9 +390,9 @@ namespace ListUpdaterEngine
         
         /// <summary>
         /// Runs the whole preparation for one folder item. Returns false when the item must be
-        /// skipped; the skip paths call ZmeCY and eaBt before returning.
+        /// skipped; the skip paths call WriteItemResult and eaBt before returning.
         /// </summary>
-        private System.Boolean PrepareFolderItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        private System.Boolean PrepareFolderItem(RemoteSiteModel.LibraryFolder e)
         {
             this.io();
             this.je(e);
@@ -533,10 +533,10 @@ namespace ListUpdaterEngine
                 this.ResultRemarks = (this.ResultRemarks + (a.y.alh() + this.MetadataValidationMessage));
                 jc(this.en, this.MetadataValidationMessage);
             }
-            // yVWHu forces a skip even when the rules allow import.
+            // HasBlockingWarnings forces a skip even when the rules allow import.
             if (((this.db == false) 
-                        || (this.yVWHu == true))) {
-                this.ZmeCY();
+                        || (this.HasBlockingWarnings == true))) {
+                this.WriteItemResult();
                 this.eaBt();
                 return false;
             }
@@ -550,7 +550,7 @@ namespace ListUpdaterEngine
                     this.ff = a.y.ack();
                     this.ResultRemarks = a.y.ali();
                     this.errorDetails = string.Empty;
-                    this.ZmeCY();
+                    this.WriteItemResult();
                     this.eaBt();
                     return false;
                 }
@@ -562,27 +562,27 @@ namespace ListUpdaterEngine
         /// Converts value for the column by its type. If anything throws, the exception message is
         /// returned as the result, so callers cannot tell an error from a real value.
         /// </summary>
-        private System.String ConvertColumnValue(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column, System.String value, out System.String importedColumnType)
+        private System.String ConvertColumnValue(RemoteSiteModel.LibraryFolder e, RemoteSiteModel.RemoteListField column, System.String value, out System.String importedColumnType)
         {
             System.String columnTypeText = string.Empty;
             System.String result = string.Empty;
             importedColumnType = string.Empty;
             try
             {
-                if ((column.__nb0abfb095c5eae6afe17cf63() == a.y.aku()))
+                if ((column.GetFieldTypeName() == a.y.aku()))
                 {
                     result = this.uBzz8Z(e, column, value, out importedColumnType);
                 }
                 else
                 {
-                    if ((((column.__nb0abfb095c5eae6afe17cf63() == a.y.akv()) 
-                                || (column.__nb0abfb095c5eae6afe17cf63() == a.y.akw()))))
+                    if ((((column.GetFieldTypeName() == a.y.akv()) 
+                                || (column.GetFieldTypeName() == a.y.akw()))))
                     {
                         result = this.hk(e, column, value, out importedColumnType);
                     }
                     else
                     {
-                        if ((column.__nb0abfb095c5eae6afe17cf63() == a.y.akx()))
+                        if ((column.GetFieldTypeName() == a.y.akx()))
                         {
                             result = this.hf(value, out importedColumnType);
                             if ((System.String.IsNullOrEmpty(result) == false))
@@ -596,7 +596,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            System.String columnType = column.__nb0abfb095c5eae6afe17cf63();
+                            System.String columnType = column.GetFieldTypeName();
                             if ((columnType != null))
                             {
                                 // Columns of these three types are marked Local before conversion,
@@ -609,7 +609,7 @@ namespace ListUpdaterEngine
                                 }
                             }
                             result = column.GetCompiledValue(value, ref importedColumnType, ref columnTypeText, false);
-                            e.__n0dbb4f2970696647f5a04bd4(column.GetInternalName(), importedColumnType);
+                            e.StageMetadataValue(column.GetInternalName(), importedColumnType);
                         }
                     }
                 }
@@ -627,7 +627,7 @@ namespace ListUpdaterEngine
         /// option: now, a manual value, a row column, or a field on e. Each error is stored as a
         /// message with its own flag.
         /// </summary>
-        private void SetFolderDates(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        private void SetFolderDates(RemoteSiteModel.LibraryFolder e)
         {
             if ((this.gl.Metadata.ImportFolderCreatedDate == true))
             {
@@ -717,7 +717,7 @@ namespace ListUpdaterEngine
                             System.String createdFieldText = "";
                             try
                             {
-                                this.dn = e.__n0fc594b1c5bd7c30c6eac959();
+                                this.dn = e.GetTimeCreated();
                             }
                             catch (System.Exception ex)
                             {
@@ -786,17 +786,17 @@ namespace ListUpdaterEngine
                     // is then reset to Utc. A field value is written as Utc.
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
+                        RemoteSiteModel.RemoteListField createdColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
-                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(createdColumn, this.qPBhn.ToString(a.y.akq()));
+                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.qPBhn.ToString(a.y.akq()));
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
                         }
                         else
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
-                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(createdColumn, this.dn.ToString(a.y.akq()));
+                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.dn.ToString(a.y.akq()));
                         }
                     }
                 }
@@ -883,7 +883,7 @@ namespace ListUpdaterEngine
                             System.String modifiedFieldText = "";
                             try
                             {
-                                this.dq = e.__nd0fc033fe0615cbd05cb88c8();
+                                this.dq = e.GetTimeModified();
                             }
                             catch (System.Exception ex)
                             {
@@ -947,17 +947,17 @@ namespace ListUpdaterEngine
                     }
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ua());
+                        RemoteSiteModel.RemoteListField modifiedColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
-                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(modifiedColumn, this.dp.ToString(a.y.akq()));
+                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dp.ToString(a.y.akq()));
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
                         }
                         else
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
-                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(modifiedColumn, this.dq.ToString(a.y.akq()));
+                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dq.ToString(a.y.akq()));
                         }
                     }
                 }

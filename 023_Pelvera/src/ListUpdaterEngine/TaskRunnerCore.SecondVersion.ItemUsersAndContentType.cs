@@ -10,7 +10,7 @@ namespace ListUpdaterEngine
         /// user mapping, then a domain mapping. Each later step runs only while an error is still
         /// pending and no fallback has been accepted.
         /// </summary>
-        private void UpdateSystemUsers(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b itemUpdate)
+        private void UpdateSystemUsers(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate)
         {
             // The creator and modifier blocks are independent. Either can run without the other,
             // and each resets its own flags and messages before it starts.
@@ -38,7 +38,7 @@ namespace ListUpdaterEngine
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
                             this.eKgRG = this.gl.Metadata.FileCreatedBy;
-                            this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             // The resolver's result is converted to an integer, and any value of
                             // zero or less counts as "user not found".
                             createdById = System.Convert.ToInt32(this.dv);
@@ -65,7 +65,7 @@ namespace ListUpdaterEngine
                                 }
                                 if (string.IsNullOrEmpty(createdByError))
                                 {
-                                    this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                    this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                     createdById = System.Convert.ToInt32(this.dv);
                                     if (createdById <= 0)
                                     {
@@ -90,7 +90,7 @@ namespace ListUpdaterEngine
                         // steps are skipped.
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileCreatedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this.gp.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             createdById = System.Convert.ToInt32(this.dv);
                             if (createdById <= 0)
                             {
@@ -132,7 +132,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this.gp.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -180,7 +180,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this.gp.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -208,12 +208,12 @@ namespace ListUpdaterEngine
                     // positive.
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 authorField = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ί());
+                        RemoteSiteModel.RemoteListField authorField = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.Ί());
                         // The first clause adds nothing to the second. The write depends only on
                         // createdById > 0, as in the editor block below.
                         if ((string.IsNullOrEmpty(createdByError) && createdById > 0) || createdById > 0)
                         {
-                            itemUpdate.__n0dbb4f2970696647f5a04bd4(authorField, this.dv);
+                            itemUpdate.StageMetadataValue(authorField, this.dv);
                         }
                     }
                 }
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
                             this.dx = this.gl.Metadata.FileModifiedBy;
-                            this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -263,7 +263,7 @@ namespace ListUpdaterEngine
                                 }
                                 if (string.IsNullOrEmpty(modifiedByError))
                                 {
-                                    this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                    this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                     modifiedById = System.Convert.ToInt32(this.dw);
                                     if (modifiedById <= 0)
                                     {
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileModifiedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this.gp.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -330,7 +330,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this.gp.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -369,7 +369,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this.gp.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -392,12 +392,12 @@ namespace ListUpdaterEngine
                     }
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 editorField = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ώ());
+                        RemoteSiteModel.RemoteListField editorField = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.Ώ());
                         // As for the author field, the editor is written only for a strictly
                         // positive id.
                         if ((string.IsNullOrEmpty(modifiedByError) && modifiedById > 0) || modifiedById > 0)
                         {
-                            itemUpdate.__n0dbb4f2970696647f5a04bd4(editorField, this.dw);
+                            itemUpdate.StageMetadataValue(editorField, this.dw);
                         }
                     }
                 }
@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
         /// and df marks a failure. Exceptions are logged and swallowed, which leaves el as it
         /// stood.
         /// </summary>
-        private void UpdateContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b itemUpdate, bool isFolder)
+        private void UpdateContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate, bool isFolder)
         {
             string contentTypeName = "";
             this.dj = false;
@@ -427,11 +427,11 @@ namespace ListUpdaterEngine
                     switch (this.gl.Metadata.FolderContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
-                            if (this.gp.__nbdad10256f4eaa36bf307de3() != null && this.gp.__nbdad10256f4eaa36bf307de3().Count > 0)
+                            if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
                             {
                                 // The Default option sets gs to the list's first content type and
                                 // writes nothing to the item.
-                                this.gs = this.gp.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
@@ -507,9 +507,9 @@ namespace ListUpdaterEngine
                     switch (this.gl.Metadata.FileContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
-                            if (this.gp.__nbdad10256f4eaa36bf307de3() != null && this.gp.__nbdad10256f4eaa36bf307de3().Count > 0)
+                            if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
                             {
-                                this.gs = this.gp.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
@@ -529,9 +529,9 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                if (this.gp.__nbdad10256f4eaa36bf307de3() != null && this.gp.__nbdad10256f4eaa36bf307de3().Count > 0)
+                                if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
                                 {
-                                    this.gs = this.gp.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                    this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
                                 }
                                 else
                                 {
@@ -558,7 +558,7 @@ namespace ListUpdaterEngine
                             this.dj = true;
                             // This assumes the list has at least one content type. An empty
                             // collection throws here and is logged by the catch.
-                            this.el = a.y.ajn() + this.gp.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
+                            this.el = a.y.ajn() + this.gp.GetContentTypes().GetByInternalNameOrTitle(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
                         }
                     }
                     if (!string.IsNullOrEmpty(this.el) && !this.dj)
@@ -578,7 +578,7 @@ namespace ListUpdaterEngine
         /// writes its identifying values to the item. Returns an error message, or an empty string
         /// on success, when the name is null, or after an exception.
         /// </summary>
-        private string ApplyContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b itemUpdate, string contentTypeName, bool isFolder)
+        private string ApplyContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate, string contentTypeName, bool isFolder)
         {
             string error = "";
             string firstValue = "";
@@ -591,7 +591,7 @@ namespace ListUpdaterEngine
                 {
                     if (isFolder)
                     {
-                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in gp.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
@@ -605,9 +605,9 @@ namespace ListUpdaterEngine
                                     gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     // Folders write secondValue from each GetCompiledValue split, while
                                     // files write firstValue.
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.GetInternalName(), secondValue);
+                                    itemUpdate.StageMetadataValue(gq.ayd.GetInternalName(), secondValue);
                                     gq.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.GetInternalName(), secondValue);
+                                    itemUpdate.StageMetadataValue(gq.BtwH3Z.GetInternalName(), secondValue);
                                     break;
                                 }
                                 else
@@ -620,7 +620,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in gp.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
@@ -628,9 +628,9 @@ namespace ListUpdaterEngine
                                 if (!this.gs.Id.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.GetInternalName(), firstValue);
+                                    itemUpdate.StageMetadataValue(gq.ayd.GetInternalName(), firstValue);
                                     gq.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.GetInternalName(), firstValue);
+                                    itemUpdate.StageMetadataValue(gq.BtwH3Z.GetInternalName(), firstValue);
                                     break;
                                 }
                                 else
@@ -660,7 +660,7 @@ namespace ListUpdaterEngine
         /// Renames the item. A name that contains the forbidden text is rejected and only logged,
         /// and it still returns true. An empty or null name is also a successful no-op.
         /// </summary>
-        private bool ApplyItemName(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a listItem, string name)
+        private bool ApplyItemName(RemoteSiteModel.LibraryFolder listItem, string name)
         {
             bool succeeded = true;
             string errorDetail = string.Empty;
@@ -736,7 +736,7 @@ namespace ListUpdaterEngine
             this.MetadataValidationMessage = "";
             this.el = "";
             this.en = null;
-            this.go = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            this.go = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             eo = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
             ep = "";
             approvalStatusError = "";
@@ -745,7 +745,7 @@ namespace ListUpdaterEngine
         /// Reads dates, paths and the two user names from a list item. The defaults set first
         /// remain when the item check fails or an exception is logged.
         /// </summary>
-        private void ReadItemProperties(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a listItem)
+        private void ReadItemProperties(RemoteSiteModel.LibraryFolder listItem)
         {
             this.itemCreatedDate = System.DateTime.Now;
             this.dr = System.DateTime.MinValue;
@@ -756,17 +756,17 @@ namespace ListUpdaterEngine
             this.du = string.Empty;
             try
             {
-                if (listItem.__ncaf97de34d89f8a7e0b0c006())
+                if (listItem.ObjectExists())
                 {
-                    this.itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
-                    this.dr = listItem.__nd0fc033fe0615cbd05cb88c8();
+                    this.itemCreatedDate = listItem.GetTimeCreated();
+                    this.dr = listItem.GetTimeModified();
                     this.ds = listItem.RpBinZ();
                     Rvpqe = listItem.__na9ab47c819acd40444456dc7();
                     this.du = listItem.__n4c7869d08b6753c8fb8f4e0c();
                     // Only the part returned by umsqI is kept from each raw user value, not the
                     // full string.
                     itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
-                    this.dt = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
+                    this.dt = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.GetLastModifiedBy());
                 }
             }
             catch (System.Exception ex)

@@ -15,12 +15,12 @@ namespace ListUpdaterEngine
         /// messages, or an empty string when there are none or the whole pass fails. The row
         /// argument is not read here; each value comes from the mapping's source name passed to ii.
         /// </summary>
-        private string BuildMappedValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string BuildMappedValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            RemoteSiteModel.RemoteListField field = null;
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             System.Collections.Generic.List<DataColumn> columns;
             string sourceColumn;
             string source;
@@ -47,7 +47,7 @@ namespace ListUpdaterEngine
                         // A column is skipped when it has no field, when the field matches one of
                         // the listed names, when the field was already handled, when ij rejects
                         // it, or, in the um mode, when the column is not in gn.
-                        field = gq.lzLcFZ[column];
+                        field = gq.FieldsByColumn[column];
                         if (field == null ||
                             string.Compare(a.y.aek(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.Σ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
@@ -79,9 +79,9 @@ namespace ListUpdaterEngine
                         fieldInfo = string.Empty;
                         fieldValue = string.Empty;
                         fieldValue = ii(item, field, sourceColumn, out fieldInfo);
-                        // yIXDe appends to messages and may set updated. Both are shared across
+                        // CheckRequiredValue appends to messages and may set updated. Both are shared across
                         // the whole column loop.
-                        yIXDe(field, sourceColumn, fieldInfo, fieldValue, messages, ref updated);
+                        CheckRequiredValue(field, sourceColumn, fieldInfo, fieldValue, messages, ref updated);
                     }
                     catch (Exception ex)
                     {
@@ -113,12 +113,12 @@ namespace ListUpdaterEngine
         /// Variant of the field pass that reads values from the row through jy and maps user-type
         /// fields to site accounts. Only columns listed in HCi25 are processed.
         /// </summary>
-        private string ik(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string ik(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            RemoteSiteModel.RemoteListField field = null;
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             MappingColumns defaultMapping = null;
             System.Collections.Generic.List<DataColumn> columns;
             string sourceValue;
@@ -150,7 +150,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = gq.lzLcFZ[column];
+                        field = gq.FieldsByColumn[column];
                         // The same skip rules as the plain pass, except the column must be in
                         // HCi25 in every mode.
                         if (field == null ||
@@ -203,7 +203,7 @@ namespace ListUpdaterEngine
                         // when the user template has at least one user mapping.
                         if (!string.IsNullOrEmpty(fieldValue))
                         {
-                            if (field.__nb0abfb095c5eae6afe17cf63() == a.y.tg() || field.__nb0abfb095c5eae6afe17cf63() == a.y.ajg())
+                            if (field.GetFieldTypeName() == a.y.tg() || field.GetFieldTypeName() == a.y.ajg())
                             {
                                 da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gl.Lookup.UserTemplateName, true, false);
                                 if (da != null && da.PermissionsMapping.UsersList.Count > 0)
@@ -234,7 +234,7 @@ namespace ListUpdaterEngine
                                         // The resolved name is checked against the site. The afd
                                         // and ajh results lead to a retry through the domain
                                         // mapping.
-                                        lookupResult = gp.GetWeb().__nd32e3d5cfe2500e731783c59(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
+                                        lookupResult = gp.GetWeb().FindUserId(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
                                         if (lookupResult == a.y.afd() || lookupResult == a.y.ajh())
                                         {
                                             // This overwrites da with the domain template. Later
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                                 }
                             }
                         }
-                        yIXDe(field, sourceValue, fieldInfo, fieldValue, messages, ref updated);
+                        CheckRequiredValue(field, sourceValue, fieldInfo, fieldValue, messages, ref updated);
                     }
                     catch (Exception ex)
                     {
@@ -326,19 +326,19 @@ namespace ListUpdaterEngine
         /// check with CheckServiceStatusForSystemDate, pick a value by option, fall back to an alternate on error, record
         /// the error, then write it when the item's check passes.
         /// </summary>
-        private void il(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+        private void il(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
             string createdText;
             string createdError;
             DateTime minDate;
             string createdFormat;
             string createdSource;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdField;
+            RemoteSiteModel.RemoteListField createdField;
             string modifiedText;
             string modifiedError;
             string modifiedFormat;
             string modifiedSource;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedField;
+            RemoteSiteModel.RemoteListField modifiedField;
             if (gl.Metadata.ImportFileCreatedDate)
             {
                 createdText = "";
@@ -438,7 +438,7 @@ namespace ListUpdaterEngine
                             {
                                 // Only createdDateUtc is set from the source document. createdDate keeps its
                                 // earlier value, and the non-MinValue branch below writes createdDateUtc.
-                                createdDateUtc = item.__n0fc594b1c5bd7c30c6eac959();
+                                createdDateUtc = item.GetTimeCreated();
                             }
                             catch (Exception ex)
                             {
@@ -511,20 +511,20 @@ namespace ListUpdaterEngine
                     }
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        createdField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
+                        createdField = gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
                         // A MinValue createdDateUtc means no source date was read. createdDate is written with
                         // the Unspecified kind so it is not shifted, and the kind is then set back
                         // to Utc.
                         if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDate.ToString(a.y.akq()));
+                            item.StageMetadataValue(createdField, createdDate.ToString(a.y.akq()));
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDateUtc.ToString(a.y.akq()));
+                            item.StageMetadataValue(createdField, createdDateUtc.ToString(a.y.akq()));
                         }
                     }
                 }
@@ -615,7 +615,7 @@ namespace ListUpdaterEngine
                             {
                                 // Only dm is filled from the source document. The write step below
                                 // checks dm, not dl.
-                                dm = item.__nd0fc033fe0615cbd05cb88c8();
+                                dm = item.GetTimeModified();
                             }
                             catch (Exception ex)
                             {
@@ -683,20 +683,20 @@ namespace ListUpdaterEngine
                     }
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        modifiedField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ua());
+                        modifiedField = gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
                         // Unlike createdDateUtc, dm is never reset at the start of this method. A value
                         // from an earlier item can still hold, and it makes this branch write that
                         // stale date.
                         if (dm.CompareTo(DateTime.MinValue) == 0)
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(modifiedField, dl.ToString(a.y.akq()));
+                            item.StageMetadataValue(modifiedField, dl.ToString(a.y.akq()));
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(modifiedField, dm.ToString(a.y.akq()));
+                            item.StageMetadataValue(modifiedField, dm.ToString(a.y.akq()));
                         }
                     }
                 }

@@ -102,7 +102,7 @@ namespace ListUpdaterEngine
                         // Records which row is being worked, for the progress and status calls
                         // further down.
                         fc = rowIndex;
-                        rRgYy = string.Empty;
+                        fileLocation = string.Empty;
                         B7msN = string.Empty;
                         
                         if ((ZLQ3L == a.y.um())) 
@@ -121,7 +121,7 @@ namespace ListUpdaterEngine
                                     }
                                     if (row.Table.Columns.IndexOf("FileLoc") != -1)
                                     {
-                                        rRgYy = (DBNull.Value.Equals(row["FileLoc"])) ? "" : row["FileLoc"].ToString();
+                                        fileLocation = (DBNull.Value.Equals(row["FileLoc"])) ? "" : row["FileLoc"].ToString();
                                     }
 
                                     // The reference value is read only when the reference option
@@ -456,16 +456,16 @@ namespace ListUpdaterEngine
                                     gp.Dispose();
                                     gp = null;
                                 }
-                                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                                TaskRunnerEventSource.ShowServerBusy(true);
                                 eaBt();
                                 // A new request context is built for each site change. It is told
                                 // whether to use the client object model API before the site is
                                 // opened.
-                                gk = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(
+                                gk = new RemoteConnection.WebConnection(
                                     cq
                                     , cr(), IpjYiZ 
                                     , gl.DestinationSite.Provider, null);
-                                    gk.__nbe77dc7caabf86a53b982f21(gl.DestinationSite.UseCsomApi);
+                                    gk.UseClientObjectModel(gl.DestinationSite.UseCsomApi);
                                     
                                     // wcqjtZ opens the site for the path. On failure it returns
                                     // null and may put a reason into siteError.
@@ -538,7 +538,7 @@ namespace ListUpdaterEngine
                                             ResultRemarks = "";
                                             ff = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
                                             fo++;
-                                            ZmeCY();
+                                            WriteItemResult();
                                             ji();
                                             continue;
                                         }
@@ -546,8 +546,8 @@ namespace ListUpdaterEngine
                                         CwoPMZ();
                                         // The site's own URL is remembered here, not the row path.
                                         // Later rows are compared against this URL.
-                                        previousSiteUrl = gp.__na125081a0ea7a5c88b26f709(); // To Remember Url
-                                        fi = gp.__na125081a0ea7a5c88b26f709();
+                                        previousSiteUrl = gp.GetFullUrl(); // To Remember Url
+                                        fi = gp.GetFullUrl();
                                         FgEbh(gp);
                                         fe = gi;
                                         fh = a.y.adh();
@@ -568,7 +568,7 @@ namespace ListUpdaterEngine
                                         ff = "Site or Folder not Found";
                                         fo++;
                                         ji();
-                                        ZmeCY();
+                                        WriteItemResult();
                                         continue;
                                     }
                             }
@@ -587,12 +587,12 @@ namespace ListUpdaterEngine
                                 ff = "Site or Folder not Found";                                
                                 fo++;
                                 ji();
-                                ZmeCY();
+                                WriteItemResult();
                                 continue;
                             }
                             // This call runs only on the path that succeeded. Every failure path
                             // leaves the loop with continue before it is reached.
-                            TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                            TaskRunnerEventSource.ShowServerBusy(false);
                         }
                         // GetTargetObject returns null when the path does not resolve on the open
                         // site. fm receives the kind of object that was found.
@@ -606,7 +606,7 @@ namespace ListUpdaterEngine
                                 ResultNumber = -700;
                                 ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
                                 ff = "Target Folder does not Exist For Deletion";
-                                ZmeCY();
+                                WriteItemResult();
                                 continue;
                             }
                             else if ((gx == ItemActionOptions.CreateNew || gx == ItemActionOptions.UpdateOrCreate  || gx == ItemActionOptions.OverwriteItem || axc) )
@@ -616,13 +616,13 @@ namespace ListUpdaterEngine
                                 // path with the root prefix removed. Otherwise the site's relative
                                 // URL is put in front of the rest of the path beyond the site URL.
                                 // This assumes the path starts with that prefix.
-                                if (string.Equals(gp.__n3a21fcf66279c01ec0056d00(), "/", StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(gp.GetServerRelativePath(), "/", StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    folderUrl = gi.Substring(gp.GetWeb().__n35486bd99d56c30be7b46863().Length);
+                                    folderUrl = gi.Substring(gp.GetWeb().GetObjectUrl().Length);
                                 }
                                 else
                                 {
-                                    folderUrl =  gp.__nd6920f26fbc576f9aa67dc63() + gi.Substring(gp.__na125081a0ea7a5c88b26f709().Length);
+                                    folderUrl =  gp.__nd6920f26fbc576f9aa67dc63() + gi.Substring(gp.GetFullUrl().Length);
                                 }
                                 // One trailing slash is removed so the folder lookup gets a URL
                                 // with no empty last segment.
@@ -630,8 +630,8 @@ namespace ListUpdaterEngine
                                 {
                                     folderUrl = folderUrl.Substring(0,folderUrl.LastIndexOf("/"));
                                 }
-                                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = gp.Ifpm9(folderUrl);
-                                if (!folder.__ncaf97de34d89f8a7e0b0c006()) // if not avail then create
+                                RemoteSiteModel.LibraryFolder folder = gp.Ifpm9(folderUrl);
+                                if (!folder.ObjectExists()) // if not avail then create
                                 {
                                     // When folder creation is off, fl stays null and the row goes
                                     // on to processing with a null target.
@@ -642,7 +642,7 @@ namespace ListUpdaterEngine
                                             ResultNumber = -2;
                                             ResultRemarks = "Unable to Create Folders along the Specified Path";
                                             ff = "Folders not Available in Path";
-                                            ZmeCY();                                           
+                                            WriteItemResult();                                           
                                             folder.Dispose();
                                             folder = null;
                                             continue;
@@ -666,7 +666,7 @@ namespace ListUpdaterEngine
                             ResultNumber = -2;
                             ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
                             ff = "Target Folder does not Exist For Deletion";
-                            ZmeCY();
+                            WriteItemResult();
                         }
                         else if (ProcessTargetObject(fl,fm))
                         {
@@ -741,14 +741,14 @@ namespace ListUpdaterEngine
                 _referenceField = null;
                 if (gp.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415("Reference"); 
+                    _referenceField = gp.GetListFields().GetByInternalNameOrTitle("Reference"); 
                 }
                 else
                 {
-                    _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.tv());
+                    _referenceField = gp.GetListFields().GetByInternalNameOrTitle(a.y.tv());
                     if ((_referenceField == null))
                     {
-                        _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.adf());
+                        _referenceField = gp.GetListFields().GetByInternalNameOrTitle(a.y.adf());
                     }
                 }
             }
@@ -780,7 +780,7 @@ namespace ListUpdaterEngine
                 // and its kind are returned without any call to the server.
                 if ((gb == string.Empty || string.Compare(gb,targetPath,true, CultureInfo.InvariantCulture) != 0))
                 {
-                    if ((string.Equals(gp.__na125081a0ea7a5c88b26f709().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
+                    if ((string.Equals(gp.GetFullUrl().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
                     {
                         remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList;
                         gb = targetPath;
@@ -791,7 +791,7 @@ namespace ListUpdaterEngine
                     else
                     {
                         gb = targetPath;
-                        result = gp.__n86160922911807d518cf89cb(targetPath,ref remoteObjectType);  
+                        result = gp.GetObjectAtUrl(targetPath,ref remoteObjectType);  
                         cachedTargetObjectType = remoteObjectType;
                         gc = result;
                     }
@@ -844,11 +844,11 @@ namespace ListUpdaterEngine
         /// Otherwise returnValue and the kind are left unchanged. It always returns true, even
         /// after an exception.
         /// </summary>
-        private bool ResolveFolderItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, ref object returnValue, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType targetObjectType)
+        private bool ResolveFolderItem(RemoteSiteModel.LibraryFolder folder, ref object returnValue, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType targetObjectType)
         {
             try
             {
-                if ((folder != null && folder.__ncaf97de34d89f8a7e0b0c006()))
+                if ((folder != null && folder.ObjectExists()))
                 {
                     returnValue = folder.__ndf5894248ff3adc33abd630f();                   
                     targetObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem;
@@ -875,27 +875,27 @@ namespace ListUpdaterEngine
         {
             Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType = remoteObjectType;
             object result = null;
-		  	__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = null;
+		  	RemoteSiteModel.LibraryFolder folder = null;
 
             fj = gv;
 					// A target of any other kind leaves folder null, and the row is then reported
 					// as a missing folder.
 					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
 					{            
-						__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list = targetResult as __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;	
+						RemoteSiteModel.SiteList list = targetResult as RemoteSiteModel.SiteList;	
 						folder = list.RootFolder();         
-                        fi = folder.__na125081a0ea7a5c88b26f709();
+                        fi = folder.GetFullUrl();
 					}
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder )
 					{            
-						folder = targetResult as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;	
-						fi = folder.__na125081a0ea7a5c88b26f709();
+						folder = targetResult as RemoteSiteModel.LibraryFolder;	
+						fi = folder.GetFullUrl();
 					}	
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
-						__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;	
+						RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;	
 						folder = item.GetList().RootFolder();					
-					    fi = folder.__na125081a0ea7a5c88b26f709();
+					    fi = folder.GetFullUrl();
             }
 
 					if (folder == null)
@@ -907,20 +907,20 @@ namespace ListUpdaterEngine
 					// FileLoc is relative to the resolved folder and is joined on with "/". A
 					// missing subfolder is always created here, without checking
 					// CreateUnavailableFolders.
-					if (!string.IsNullOrEmpty(rRgYy))
+					if (!string.IsNullOrEmpty(fileLocation))
 					{
 						String subFolderUrl = string.Empty;
 
-						subFolderUrl = string.Concat(folder.RelativeUrl, "/", rRgYy);                               
+						subFolderUrl = string.Concat(folder.RelativeUrl, "/", fileLocation);                               
 						folder = gp.Ifpm9(subFolderUrl);
-						if ((!folder.__ncaf97de34d89f8a7e0b0c006()))
+						if ((!folder.ObjectExists()))
 						{
 							if ((!jo(ref folder)))
 							{
 								ResultNumber = -2;
 								ResultRemarks = a.y.acz();
 								ff = "Folders not Available in Path";
-								ZmeCY();                        
+								WriteItemResult();                        
 								folder.Dispose();
 								folder = null;
 								return false;
@@ -981,7 +981,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void ApplyUpdateProcess(Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType, object targetResult)
         {
-			__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = null;
+			RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = null;
 		
             try
             {
@@ -989,7 +989,7 @@ namespace ListUpdaterEngine
                 {
                     // For a list, the handler works on the list's root folder from the open site,
                     // not on the object that was passed in.
-                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.RootFolder() : (targetResult as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a );
+                    RemoteSiteModel.LibraryFolder folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.RootFolder() : (targetResult as RemoteSiteModel.LibraryFolder );
                     jp( gx,folder,true,true);                        
                     if (folder != null && !object.ReferenceEquals(folder, gc))
                     {
@@ -999,7 +999,7 @@ namespace ListUpdaterEngine
                 }
                 else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem) 
                 {
-                    item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                    item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
                     SLnl6Z(gx,item,gi);                                              
                     
                     if (item != null)
@@ -1013,7 +1013,7 @@ namespace ListUpdaterEngine
                     ResultNumber = -702;
                     ResultRemarks = "Target Folder Not Found on Destination. Use Options To Specify Unavailable Folders to be Created";
                     ff = "Folder not Available on Destination";
-                    ZmeCY();
+                    WriteItemResult();
                     eaBt();
                 }
             }

@@ -20,7 +20,7 @@ namespace ListUpdaterEngine
 		/// handler.
 		/// </summary>
 		internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails
-			CreateMissingTermPath(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
+			CreateMissingTermPath(RemoteSiteModel.RemoteListField spWeb, string lookuColumnValue)
 		{
 			Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails termDetails = null;
 			string errorMessage = string.Empty;
@@ -64,7 +64,7 @@ namespace ListUpdaterEngine
 					{
 						// Callers get this specific exception, not the ApplicationException below,
 						// so they can report the offending value by itself.
-						throw new __n9571a7e38acef1757c493517.QqkTi(lookuColumnValue);
+						throw new RemoteSiteModel.QqkTi(lookuColumnValue);
 
 					}
 					// This walks ever longer prefixes to find the deepest existing term. For parts
@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
 							{
 								// new Guid throws FormatException if termGuid is not in GUID form.
 								// That message is then rethrown below as an ApplicationException.
-								termDetails = gt.rjzlR(spWeb.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
+								termDetails = gt.rjzlR(spWeb.GetOwnerList().GetObjectId(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
 							}
 						}
 					}
@@ -137,9 +137,9 @@ namespace ListUpdaterEngine
 		/// Same prefix walk as CreateMissingTermPath, but it works through spWeb. It also carries the parent of
 		/// the last existing term, because the creation call needs both ids.
 		/// </summary>
-		internal static __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 lz(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
+		internal static RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 lz(RemoteSiteModel.RemoteListField spWeb, string lookuColumnValue)
 		{
-			__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
+			RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
 			string errorMessage = string.Empty;
 			if (spWeb != null)
 			{
@@ -174,7 +174,7 @@ namespace ListUpdaterEngine
 					}
 					if (hasInvalidChars == true)
 					{
-						throw new __n9571a7e38acef1757c493517.QqkTi(lookuColumnValue);
+						throw new RemoteSiteModel.QqkTi(lookuColumnValue);
 
 					}
 					for (int i = 0; i < pathParts.LongLength; i++)
@@ -188,7 +188,7 @@ namespace ListUpdaterEngine
 							// This prefix starts with the separator and has no root, unlike
 							// CreateMissingTermPath.
 							currentPath = b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
-							__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.SM2ZYZ(currentPath);
+							RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.GetTermAtPath(currentPath);
 							if (existingTerm == null)
 							{
 								remainingPath = string.Join(b.y.ajn(), pathParts, i, pathParts.Length - i);
@@ -196,10 +196,10 @@ namespace ListUpdaterEngine
 							}
 							else
 							{
-								termGuid = existingTerm.__na5a7f92bde307a501b3db89f;
+								termGuid = existingTerm.RecordId;
 								// The parent is updated together with termGuid, so the two always
 								// describe the same existing term.
-								parentTermGuid = existingTerm.GBuv3;
+								parentTermGuid = existingTerm.RecordLabel;
 							}
 						}
 						catch (Exception ex)
@@ -215,7 +215,7 @@ namespace ListUpdaterEngine
 						{
 							if (String.IsNullOrEmpty(remainingPath) == false)
 							{
-								termDetails = spWeb.__n6ab846e0b7b8c96c90bff851(termGuid, parentTermGuid, remainingPath);
+								termDetails = spWeb.CreateMissingTerms(termGuid, parentTermGuid, remainingPath);
 							}
 						}
 					}
@@ -238,7 +238,7 @@ namespace ListUpdaterEngine
 		/// string on any failure.
 		/// </summary>
 		private string
-			ma(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string termValue)
+			ma(RemoteSiteModel.RemoteListField spWeb, string termValue)
 		{
 			a.qrUBcZ condition = null;
 			a.d combinedCondition = null;
@@ -272,11 +272,11 @@ namespace ListUpdaterEngine
 		/// refs are updated so a caller can chain further values.
 		/// </summary>
 		private string
-			mb(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
+			mb(RemoteSiteModel.RemoteListField spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
 		{
 			string webUrl = spWeb.GetInternalName();
 			string value = termValue;
-			string managedMetadataId = spWeb.__nb0abfb095c5eae6afe17cf63();
+			string managedMetadataId = spWeb.GetFieldTypeName();
 			string direction = b.y.ajh();
 			string sourceType = b.y.aal();
 			string query = string.Empty;
@@ -656,7 +656,7 @@ namespace ListUpdaterEngine
 
 			iq = "";
 			it = null;
-			gq = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+			gq = new List<RemoteSiteModel.RemoteListField>();
 			// Approval defaults to Pending and becomes Draft only when gr's check is true.
 			iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 
@@ -673,7 +673,7 @@ namespace ListUpdaterEngine
 		/// Loads dates, names and authors from the stored file. If the file check fails or reading
 		/// throws, the dates stay at DateTime.Now and the text fields stay empty.
 		/// </summary>
-		private void ZOFov(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b spFile)
+		private void ZOFov(RemoteSiteModel.__n5b65c8d2f999be42dfda165b spFile)
 		{
 			y0wycZ = string.Empty;
 			ho = 0;
@@ -685,11 +685,11 @@ namespace ListUpdaterEngine
 
 			try
 			{
-				if (spFile.__ncaf97de34d89f8a7e0b0c006())
+				if (spFile.ObjectExists())
 				{
 					ho = 0;
-					createdDate = spFile.__n0fc594b1c5bd7c30c6eac959();
-					hp = spFile.__nd0fc033fe0615cbd05cb88c8();
+					createdDate = spFile.GetTimeCreated();
+					hp = spFile.GetTimeModified();
 					ig = spFile.BYp5WZ();
 					// This is the text after the last dot: "report.final.docx" gives "docx". A
 					// name with no dot gives the whole name, because LastIndexOf returns -1.
@@ -697,7 +697,7 @@ namespace ListUpdaterEngine
 					ih = spFile.__na9ab47c819acd40444456dc7();
 					id = spFile.__n4c7869d08b6753c8fb8f4e0c();
 					BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(spFile.nQbPw());
-					PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(spFile.__n8656618e6938e81df7f94dcc());
+					PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(spFile.GetLastModifiedBy());
 				}
 			}
 			catch (Exception ex)
@@ -744,7 +744,7 @@ namespace ListUpdaterEngine
 		/// authors, approval, managed metadata, then dependent lists. Each result is merged into
 		/// MetadataValidationMessage, and ubryP records whether any step reported something.
 		/// </summary>
-		private void mg(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b spFile, string filePath)
+		private void mg(RemoteSiteModel.__n5b65c8d2f999be42dfda165b spFile, string filePath)
 		{
 			DataRow[] rows = null;
 			string dependentListResult = string.Empty;
@@ -752,7 +752,7 @@ namespace ListUpdaterEngine
 			string lookupResult = string.Empty;
 			rows = mf(filePath);
 
-			if (spFile.__ncaf97de34d89f8a7e0b0c006())
+			if (spFile.ObjectExists())
 			{
 				spFile.__nbcc0a91c7bd58cc4d081c7cc();
 			}
@@ -785,7 +785,7 @@ namespace ListUpdaterEngine
 			// above.
 			if (gz != ItemActionOptions.Delete && gz != ItemActionOptions.DeleteAll)
 			{
-				if (gn.__n092b58ae8835945738faf618() == b.y.Ћ())
+				if (gn.GetTaskType() == b.y.Ћ())
 				{
 					Hd6Am(spFile, false);
 				}
@@ -867,7 +867,7 @@ namespace ListUpdaterEngine
 
 				// The status is resolved here when na returned nothing. On SharePoint Online with
 				// a mapping it is always resolved here, even when na returned text.
-				if (approvalStatusError == "" || (spFile.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
+				if (approvalStatusError == "" || (spFile.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
 				{
 					switch (gn.Metadata.FileContentApprovalStatus)
 					{
@@ -971,8 +971,8 @@ namespace ListUpdaterEngine
 					// and the status is not Draft.
 					if (spFile.GetWeb().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
 					{
-						spFile.__n0dbb4f2970696647f5a04bd4(b.y.к(), iu.ToString());
-						spFile.__n0dbb4f2970696647f5a04bd4(b.y.в(), iv);
+						spFile.StageMetadataValue(b.y.к(), iu.ToString());
+						spFile.StageMetadataValue(b.y.в(), iv);
 					}
 
 				}

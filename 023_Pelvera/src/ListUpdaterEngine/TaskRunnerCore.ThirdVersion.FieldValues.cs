@@ -10,13 +10,13 @@ namespace ListUpdaterEngine
     /// </summary>
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
-        private string BuildFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
 
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            var processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
+            RemoteSiteModel.RemoteListField field;
             string value;
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
             string resultValue = string.Empty;
@@ -31,7 +31,7 @@ namespace ListUpdaterEngine
                     field = null;
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         // A column is skipped when it has no field, when the field matches one of
                         // the fixed names checked here, when its field was already filled by an
                         // earlier column, or when jl excludes it. With several columns bound to
@@ -179,15 +179,15 @@ namespace ListUpdaterEngine
                                 error = this.ApplyFieldValue(item, field, mappedAccount, out resultValue);
                             }
                         }
-                        // yIXDe gets the last value tried, its converted result and the final
+                        // CheckRequiredValue gets the last value tried, its converted result and the final
                         // error. It appends to messages and may set hasErrors.
-                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                        this.CheckRequiredValue(field, value, resultValue, error, messages, ref hasErrors);
                     }
                     catch (System.Exception ex)
                     {
                         // A failure in one column is logged and the loop moves to the next column.
                         // That column adds nothing to messages.
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 // The empty string means no messages were collected for this item.
@@ -205,7 +205,7 @@ namespace ListUpdaterEngine
             {
                 // On an outer failure the method also returns the empty string. hasErrors keeps
                 // whatever value it had by then.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -220,12 +220,12 @@ namespace ListUpdaterEngine
         /// Writes each mapped field using the mapping's Source text itself as the value, not a cell
         /// from the row. There is no default, user or domain fallback here.
         /// </summary>
-        private string BuildFieldValuesFromMappingSource(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildFieldValuesFromMappingSource(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            var processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
+            RemoteSiteModel.RemoteListField field;
             string value, sourceValue, resultValue, error;
             try
             {
@@ -236,7 +236,7 @@ namespace ListUpdaterEngine
                     field = null;
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         // Same skip rules as the other builders, except that with ZLQ3L equal to
                         // u.ua() the column name must be listed in fn.
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fn.Contains(column.ColumnName))
@@ -262,11 +262,11 @@ namespace ListUpdaterEngine
                         resultValue = string.Empty;
                         error = string.Empty;
                         error = this.ApplyFieldValue(item, field, value, out resultValue);
-                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                        this.CheckRequiredValue(field, value, resultValue, error, messages, ref hasErrors);
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -281,7 +281,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -294,12 +294,12 @@ namespace ListUpdaterEngine
         /// Handles only the columns named in HCi25, taking each value from ku. The default, user
         /// and domain fallbacks then run as in BuildFieldValues.
         /// </summary>
-        private string BuildModifiedFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildModifiedFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            var processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
+            RemoteSiteModel.RemoteListField field;
             Pelvera.DocKIT.Controls.MappingColumns mapping;
             string value, resultValue, error = string.Empty;
             try
@@ -312,7 +312,7 @@ namespace ListUpdaterEngine
                     mapping = null;
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || !HCi25.Contains(column.ColumnName))
                         {
                             continue;
@@ -402,11 +402,11 @@ namespace ListUpdaterEngine
                                 error = this.ApplyFieldValue(item, field, mappedAccount, out resultValue);
                             }
                         }
-                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                        this.CheckRequiredValue(field, value, resultValue, error, messages, ref hasErrors);
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -434,39 +434,39 @@ namespace ListUpdaterEngine
         /// Dispatches on the exact runtime type. GetType equality does not match derived types. An
         /// item of any other type is left unchanged, and outputValue stays null.
         /// </summary>
-        private void SetFieldValue(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        private void SetFieldValue(RemoteConnection.__n9d3725be7786878e408922eb item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             outputValue = null;
             try
             {
-                if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
+                if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
                 {
-                    __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a typedItem = null;
-                    typedItem = item as __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
+                    RemoteSiteModel.__n39ffb7a14bf91d51421f087a typedItem = null;
+                    typedItem = item as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
                     // The error string returned by ApplyFieldValue is not passed back to the
                     // caller. Only outputValue reaches the caller, and failures inside the call
                     // are logged only.
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
-                else if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(item.GetType()))
+                else if (typeof(RemoteSiteModel.LibraryFolder).Equals(item.GetType()))
                 {
-                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a typedItem = null;
-                    typedItem = item as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                    RemoteSiteModel.LibraryFolder typedItem = null;
+                    typedItem = item as RemoteSiteModel.LibraryFolder;
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
-                else if (typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
+                else if (typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
                 {
-                    __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b typedItem = null;
-                    typedItem = item as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b typedItem = null;
+                    typedItem = item as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.alh(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.alh(), ex.Message);
             }
         }
         /// <summary>
@@ -474,7 +474,7 @@ namespace ListUpdaterEngine
         /// conversion error, or the exception message if writing throws. The empty string means
         /// success.
         /// </summary>
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -484,17 +484,17 @@ namespace ListUpdaterEngine
             {
                 // The kinds u.akw(), u.akx() and u.aky() are converted and written by their own
                 // handlers. The code below only covers the other kinds.
-                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                if (field.GetFieldTypeName() == u.akw())
                 {
                     error = this.uBzz8Z(item, field, value, out outputValue);
                 }
-                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                else if (field.GetFieldTypeName() == u.akx() || field.GetFieldTypeName() == u.aky())
                 {
                     error = this.ie(item, field, value, out outputValue);
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    if (field.GetFieldTypeName() == u.akz())
                     {
                         // For u.akz(), hz produces the output, and the stored value is u.alb()
                         // followed by that output. It is written even when hz reports an error,
@@ -515,7 +515,7 @@ namespace ListUpdaterEngine
                     }
                     // The value is stored under the field's GetInternalName name, so that name must be the
                     // one the item expects.
-                    item.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), fieldValue);
+                    item.StageMetadataValue(field.GetInternalName(), fieldValue);
 
                 }
 
@@ -523,12 +523,12 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.alg(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.alg(), ex.Message);
             }
             return error;
         }
 
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.LibraryFolder item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -536,19 +536,19 @@ namespace ListUpdaterEngine
 
             try
             {
-                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                if (field.GetFieldTypeName() == u.akw())
                 {
                     error = this.uBzz8Z(item, field, value, out outputValue);
 
                 }
-                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                else if (field.GetFieldTypeName() == u.akx() || field.GetFieldTypeName() == u.aky())
                 {
                     error = this.ie(item, field, value, out outputValue);
 
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    if (field.GetFieldTypeName() == u.akz())
                     {
                         error = this.hz(value, out outputValue);
                         if (!string.IsNullOrEmpty(error))
@@ -564,7 +564,7 @@ namespace ListUpdaterEngine
                         error = field.GetCompiledValue(value, ref outputValue, ref fieldValue);
 
                     }
-                    item.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), fieldValue);
+                    item.StageMetadataValue(field.GetInternalName(), fieldValue);
                 }
 
 
@@ -572,12 +572,12 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.ale(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.ale(), ex.Message);
             }
             return error;
         }
 
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -585,7 +585,7 @@ namespace ListUpdaterEngine
 
             try
             {
-                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                if (field.GetFieldTypeName() == u.akw())
                 {
                     // UUlxKZ is raised whenever a u.akw() field is handled for this kind of item.
                     // BuildFieldValues clears it before each row.
@@ -593,14 +593,14 @@ namespace ListUpdaterEngine
                     error = this.uBzz8Z(item, field, value, out outputValue);
 
                 }
-                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                else if (field.GetFieldTypeName() == u.akx() || field.GetFieldTypeName() == u.aky())
                 {
                     error = this.ie(item, field, value, out outputValue);
 
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    if (field.GetFieldTypeName() == u.akz())
                     {
                         error = this.hz(value, out outputValue);
                         if (!string.IsNullOrEmpty(error))
@@ -617,7 +617,7 @@ namespace ListUpdaterEngine
 
                     // This overload passes the field object and outputValue, not fieldValue as the
                     // other two overloads do.
-                    item.__n0dbb4f2970696647f5a04bd4(field, outputValue);
+                    item.StageMetadataValue(field, outputValue);
 
                 }
 
@@ -626,7 +626,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.ald(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.ald(), ex.Message);
             }
             return error;
         }
@@ -636,7 +636,7 @@ namespace ListUpdaterEngine
         /// Returns true only for the reference column, and only when the current action says it
         /// must not be written. Every other field returns false and is processed.
         /// </summary>
-        private bool jl(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        private bool jl(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, RemoteSiteModel.RemoteListField field)
         {
             try
             {
@@ -653,7 +653,7 @@ namespace ListUpdaterEngine
                                 return false;
 
                             case TaskRunnerCore.ItemActionOptions.UpdateOrCreate:
-                                return item.__ncaf97de34d89f8a7e0b0c006();
+                                return item.ObjectExists();
 
                             case TaskRunnerCore.ItemActionOptions.OverwriteItem:
                                 return false;
@@ -667,7 +667,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 // If the check throws, the field is treated as writable.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
             }
 
             return false;
@@ -677,13 +677,13 @@ namespace ListUpdaterEngine
         /// Same flow as the BuildFieldValues above, for this item type. useSecondaryColumns selects
         /// fp.awc instead of fp.awb.
         /// </summary>
-        private string BuildFieldValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
 
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            RemoteSiteModel.RemoteListField field = null;
+            var processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
             string error = string.Empty;
             try
@@ -708,7 +708,7 @@ namespace ListUpdaterEngine
                     mapping = null;
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         // field is not reset per column. If the lookup throws, the catch below
                         // logs the exception with no further effect.
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fm.Contains(column))
@@ -830,11 +830,11 @@ namespace ListUpdaterEngine
 
                         // Messages are collected per field in column order. The caller receives
                         // them joined as one string.
-                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                        this.CheckRequiredValue(field, value, resultValue, error, messages, ref hasErrors);
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -849,7 +849,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {

@@ -4,8 +4,8 @@ using Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
 using Pelvera.DocKIT.AllList.Updating.Model.FileOptions;
 using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting;
-using __n9571a7e38acef1757c493517;
-using __na20a411797ef57c2117596ae;
+using RemoteSiteModel;
+using LogAccess;
 
 namespace ListUpdaterEngine
 {
@@ -24,7 +24,7 @@ namespace ListUpdaterEngine
 
             // ee is set by HandleExistingFile once the existing-file decision has been made. So
             // this reset runs only when that decision has not run yet for this file.
-            if (file.__ncaf97de34d89f8a7e0b0c006() && !ee)
+            if (file.ObjectExists() && !ee)
             {
                 // The reset applies only when the user chose to overwrite, either for existing
                 // files or for files checked out by others. With any other option the current
@@ -69,7 +69,7 @@ namespace ListUpdaterEngine
 
             // In this mode the settings already in fl are used as they stand. In other modes dv's
             // settings are first copied into fl, and the step is skipped when dv is null.
-            if (fl.__n092b58ae8835945738faf618() == u.º())
+            if (fl.GetTaskType() == u.º())
             {
                 Hd6Am(file);
             }
@@ -274,7 +274,7 @@ namespace ListUpdaterEngine
 
             // For list items, the reset runs whenever the existing-item decision has not yet run.
             // No overwrite option is checked here.
-            if (item.__ncaf97de34d89f8a7e0b0c006() && !ee)
+            if (item.ObjectExists() && !ee)
             {
                 item.__nbcc0a91c7bd58cc4d081c7cc();
             }
@@ -306,7 +306,7 @@ namespace ListUpdaterEngine
                 return;
             }
 
-            if (fl.__n092b58ae8835945738faf618() == u.º())
+            if (fl.GetTaskType() == u.º())
             {
                 Hd6Am(item, false);
             }
@@ -374,7 +374,7 @@ namespace ListUpdaterEngine
 
             // The chain reads the item's site version family. On SharePoint Online with a dv, the
             // status is resolved again even when jw already reported an error.
-            bool isOnline = item.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
+            bool isOnline = item.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePointOnline;
             if (approvalStatusError == "" || (isOnline && dv != null))
             {
                 switch (fl.Metadata.FileContentApprovalStatus)
@@ -429,8 +429,8 @@ namespace ListUpdaterEngine
                 // untouched.
                 if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
-                    item.__n0dbb4f2970696647f5a04bd4(u.τ(), ff.ToString());
-                    item.__n0dbb4f2970696647f5a04bd4(u.μ(), fg);
+                    item.StageMetadataValue(u.τ(), ff.ToString());
+                    item.StageMetadataValue(u.μ(), fg);
                 }
             }
 
@@ -500,7 +500,7 @@ namespace ListUpdaterEngine
 
             try
             {
-                foreach (__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in fq.GetListFields())
                 {
                     // A field counts only if it passes q4CKF, is in fw's set, has an empty GetDefaultValue
                     // value, is not already mapped in fp.awf, and is empty on the item. All of
@@ -526,7 +526,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                PSEsA logger = __n0f2a9dcd9667be9004505617.GetErrorLogWriter();
+                PSEsA logger = ErrorLogAccess.GetErrorLogWriter();
                 logger.WriteToLog(u.ui(), u.aoy(), new object[] { u.amv(), ex.Message });
             }
         }
@@ -546,7 +546,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 isEmpty = true;
-                __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.aho(), u.ams(), ex.Message);
+                ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.aho(), u.ams(), ex.Message);
             }
             return isEmpty;
         }
@@ -562,15 +562,15 @@ namespace ListUpdaterEngine
             // start fresh.
             hb = DateTime.Now;
             ih();
-            gz = file.__na125081a0ea7a5c88b26f709();
+            gz = file.GetFullUrl();
             ls(file);
             MtVniZ(file);
             // ed records whether the file already exists before metadata is applied. hd is set
             // only in that case.
-            ed = file.__ncaf97de34d89f8a7e0b0c006();
+            ed = file.ObjectExists();
             if (ed)
             {
-                hd = file.__nb51a80b70327edd44be69cbd().ToString();
+                hd = file.GetObjectVersion().ToString();
             }
             pXiaR();
             ApplyMetadata(file, key);
@@ -739,7 +739,7 @@ namespace ListUpdaterEngine
                 // Progress is added only on this path and in HandleExistingFile. The empty-table
                 // return below does not add it.
                 awv += progress;
-                ZmeCY();
+                WriteItemResult();
                 eaBt();
                 return false;
             }
@@ -752,7 +752,7 @@ namespace ListUpdaterEngine
                 ResultNumber = 20;
                 ha = u.adx();
                 ha += u.aou();
-                ZmeCY();
+                WriteItemResult();
                 eaBt();
                 return false;
             }
@@ -768,13 +768,13 @@ namespace ListUpdaterEngine
         {
             hb = DateTime.Now;
             ih();
-            gz = item.__na125081a0ea7a5c88b26f709();
+            gz = item.GetFullUrl();
             ls(item);
             ZOFov(item);
-            ed = item.__ncaf97de34d89f8a7e0b0c006();
+            ed = item.ObjectExists();
             if (ed)
             {
-                hd = item.__nb51a80b70327edd44be69cbd().ToString();
+                hd = item.GetObjectVersion().ToString();
             }
             pXiaR();
             ApplyMetadata(item, key);
@@ -920,7 +920,7 @@ namespace ListUpdaterEngine
                     ResultRemarks = kp(ResultRemarks, string.Concat(u.aeb(), approvalStatusError));
                 }
                 awv += progress;
-                ZmeCY();
+                WriteItemResult();
                 eaBt();
                 return false;
             }
@@ -931,7 +931,7 @@ namespace ListUpdaterEngine
                 ResultNumber = 20;
                 ha = u.adx();
                 ha += u.aou();
-                ZmeCY();
+                WriteItemResult();
                 eaBt();
                 return false;
             }
@@ -957,7 +957,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private bool HandleExistingFile(__n39ffb7a14bf91d51421f087a file, double progress)
         {
-            if (!file.__ncaf97de34d89f8a7e0b0c006())
+            if (!file.ObjectExists())
             {
                 ee = true;
                 ResultNumber = 1;
@@ -975,7 +975,7 @@ namespace ListUpdaterEngine
                     case ExistingFileSettingsOptions.DontOverwrite:
                         // DontOverwrite returns true with status 2 and adds the progress share.
                         // The caller has to use ResultNumber to avoid writing the file.
-                        if (file.__ncaf97de34d89f8a7e0b0c006())
+                        if (file.ObjectExists())
                         {
                             ResultNumber = 2;
                             awv += progress;
@@ -1001,7 +1001,7 @@ namespace ListUpdaterEngine
                                 {
                                     ResultRemarks = string.Concat(checkedOutMessage, u.aco(), ResultRemarks);
                                 }
-                                ZmeCY();
+                                WriteItemResult();
                                 awv += progress;
                                 eaBt();
                                 ef = true;
@@ -1024,12 +1024,12 @@ namespace ListUpdaterEngine
                                 case CheckedOutUserOptions.LeaveAsIs:
                                     // LeaveAsIs skips the file and counts it in hl. This branch
                                     // returns false, unlike DontOverwrite.
-                                    if (file.__ncaf97de34d89f8a7e0b0c006())
+                                    if (file.ObjectExists())
                                     {
                                         ResultNumber = 2;
                                         ha = u.aop();
                                         hl++;
-                                        ZmeCY();
+                                        WriteItemResult();
                                         awv += progress;
                                         eaBt();
                                         return false;
@@ -1044,7 +1044,7 @@ namespace ListUpdaterEngine
                                     {
                                         ResultNumber = -4;
                                         ha = u.aor();
-                                        ZmeCY();
+                                        WriteItemResult();
                                         awv += progress;
                                         eaBt();
                                         ef = true;
@@ -1067,7 +1067,7 @@ namespace ListUpdaterEngine
                 {
                     ResultNumber = -4;
                     ha = u.aor();
-                    ZmeCY();
+                    WriteItemResult();
                     awv += progress;
                     eaBt();
                     ef = true;
@@ -1086,7 +1086,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private bool HandleExistingListItem(__n5b65c8d2f999be42dfda165b item, double progress)
         {
-            if (!item.__ncaf97de34d89f8a7e0b0c006())
+            if (!item.ObjectExists())
             {
                 ee = true;
                 ResultNumber = 1;

@@ -14,7 +14,7 @@ namespace ListUpdaterEngine {
         /// lacks the named column. Errors are only logged, so ev may keep the previous item's
         /// comment.
         /// </summary>
-        private void SetCheckInComment(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a document)
+        private void SetCheckInComment(RemoteSiteModel.__n39ffb7a14bf91d51421f087a document)
         {
             try
             {
@@ -36,7 +36,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aje(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aje(), ex.Message);
             }
         }
         
@@ -59,14 +59,14 @@ namespace ListUpdaterEngine {
         /// counts every call and hk counts only successful updates. Returns false to stop the
         /// caller when a delete or folder option says this item ends the run.
         /// </summary>
-        private bool ProcessItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string itemName, bool updateItem, double progressStep, bool isLibrary)
+        private bool ProcessItem(RemoteSiteModel.LibraryFolder item, string itemName, bool updateItem, double progressStep, bool isLibrary)
         {
             bool success = true;
             string errorMessage;
-            string itemUrl = item.__na125081a0ea7a5c88b26f709();
-            __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file = null;
+            string itemUrl = item.GetFullUrl();
+            RemoteSiteModel.__n5b65c8d2f999be42dfda165b file = null;
             this.gy = u.aiy();
-            this.gz = item.__na125081a0ea7a5c88b26f709();
+            this.gz = item.GetFullUrl();
             this.ResultNumber = 0;
             this.ResultRemarks = "";
             this.ha = "";
@@ -76,11 +76,11 @@ namespace ListUpdaterEngine {
             // The update block is skipped for delete actions and when the item's value from this
             // method equals fq's. Deletion is handled further down instead.
             if (((this.gc != ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
-                        && (this.fq.__na125081a0ea7a5c88b26f709() != item.__na125081a0ea7a5c88b26f709())))
+                        && (this.fq.GetFullUrl() != item.GetFullUrl())))
             {
                 this.ls(item);
                 // jc decides whether this item takes part at all. Items it rejects get no status,
-                // no counters beyond hj and no ZmeCY call.
+                // no counters beyond hj and no WriteItemResult call.
                 if (this.jc(item, itemName, isLibrary))
                 {
                     // 1 means processed. The failure paths below overwrite it with -800, so a
@@ -99,10 +99,10 @@ namespace ListUpdaterEngine {
                                 if (isLibrary)
                                 {
                                     file = item.__n0e1977c003de40bf4804af25();
-                                    // With VersionSuppressRequired, qu is called instead of D9k1V,
+                                    // With VersionSuppressRequired, qu is called instead of SaveMetadata,
                                     // so success stays true and the later steps still run. Without
-                                    // it but with UUlxKZ, D9k1V runs first and qu is called
-                                    // afterwards with true, even if D9k1V failed.
+                                    // it but with UUlxKZ, SaveMetadata runs first and qu is called
+                                    // afterwards with true, even if SaveMetadata failed.
                                     if (this.fl.FileOptions.VersionSuppressRequired == true)
                                     {
                                         this.fs.qu(file, this.fl.FileOptions.VersionSuppressRequired);
@@ -111,12 +111,12 @@ namespace ListUpdaterEngine {
                                     {
                                         if (this.UUlxKZ == true)
                                         {
-                                            success = file.D9k1V();
+                                            success = file.SaveMetadata();
                                             this.fs.qu(file, true);
                                         }
                                         else
                                         {
-                                            success = file.D9k1V();
+                                            success = file.SaveMetadata();
                                         }
                                     }
                                     // When ix reports a change, the file is fetched again so that
@@ -134,10 +134,10 @@ namespace ListUpdaterEngine {
                                 }
                                 else
                                 {
-                                    // List items follow the same order of D9k1V then ix, but ix's
-                                    // result is ignored here. jt runs whether or not D9k1V
+                                    // List items follow the same order of SaveMetadata then ix, but ix's
+                                    // result is ignored here. jt runs whether or not SaveMetadata
                                     // succeeded.
-                                    success = item.D9k1V();
+                                    success = item.SaveMetadata();
                                     if (success == true)
                                     {
                                         this.ix(item, this.B7msN);
@@ -156,13 +156,13 @@ namespace ListUpdaterEngine {
                         {
                             success = false;
                             errorMessage = ex.Message;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiz(), itemUrl, errorMessage);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiz(), itemUrl, errorMessage);
                         }
                         finally
                         {
                             // The counters are settled in finally so they run on both the normal
                             // and the exception path. An empty message is not appended to ResultRemarks,
-                            // so a plain false from D9k1V leaves ResultRemarks unchanged.
+                            // so a plain false from SaveMetadata leaves ResultRemarks unchanged.
                             if (success == true)
                             {
                                 this.hk++;
@@ -213,11 +213,11 @@ namespace ListUpdaterEngine {
                         }
                         this.ResultRemarks = (this.ResultRemarks + (u.aea() + this.fd));
                     }
-                    // ZmeCY is called only for real updates, so the updateItem false case produces
+                    // WriteItemResult is called only for real updates, so the updateItem false case produces
                     // no entry from this point.
                     if ((updateItem == true))
                     {
-                        this.ZmeCY();
+                        this.WriteItemResult();
                     }
                 }
             }
@@ -239,7 +239,7 @@ namespace ListUpdaterEngine {
                             this.ResultNumber = -800;
                             this.ha = u.ajc();
                             this.ResultRemarks = u.ajd();
-                            this.ZmeCY();
+                            this.WriteItemResult();
                         }
                     }
                     // With ReferenceOption set, processing stops after the first item in this
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                     if (((item.Equals(this.VfFML) == false) 
                                     && (this.fl.FolderOptions.TraverseFolderForDeleteAction == 0)))
                     {
-                        if (this.jc(item, item.__na125081a0ea7a5c88b26f709(), isLibrary))
+                        if (this.jc(item, item.GetFullUrl(), isLibrary))
                         {
                             return this.jk(item);
                         }
@@ -302,7 +302,7 @@ namespace ListUpdaterEngine {
             if (((this.fl.FolderOptions.ProcessWithFolderStructure == true) 
                         && ((this.gc == ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
                         && ((item.Equals(this.VfFML) == false) 
-                        && this.jc(item, item.__na125081a0ea7a5c88b26f709(), isLibrary)))))
+                        && this.jc(item, item.GetFullUrl(), isLibrary)))))
             {
                 if ((this.hu(item, progressStep) == false))
                 {
@@ -313,7 +313,7 @@ namespace ListUpdaterEngine {
                     this.ResultNumber = -800;
                     this.ha = u.ajc();
                     this.ResultRemarks = u.ajd();
-                    this.ZmeCY();
+                    this.WriteItemResult();
                 }
             }
             // The item is disposed here. Callers must not use it after this method returns true.
@@ -334,7 +334,7 @@ namespace ListUpdaterEngine {
         /// UpdateOrCreate asks the item, and every other action skips it. Null fields, other
         /// columns and exceptions all give false, so the column is then written.
         /// </summary>
-        private bool IsReferenceColumnSkipped(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        private bool IsReferenceColumnSkipped(RemoteSiteModel.LibraryFolder item, RemoteSiteModel.RemoteListField field)
         {
             try
             {
@@ -349,7 +349,7 @@ namespace ListUpdaterEngine {
                             case ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.CreateNew:
                                 return false;
                             case ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.UpdateOrCreate:
-                                return item.__ncaf97de34d89f8a7e0b0c006();
+                                return item.ObjectExists();
                             default:
                                 return true;
                         }
@@ -358,22 +358,22 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
             }
             return false;
         }
         
         /// <summary>
         /// Fills the item's fields from one source row and returns the collected messages, or an
-        /// empty string. changed is set by yIXDe when any field is written.
+        /// empty string. changed is set by CheckRequiredValue when any field is written.
         /// </summary>
-        private string UpdateMetadataFromRow(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromRow(RemoteSiteModel.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            RemoteSiteModel.RemoteListField field;
             string value;
             string fieldValue;
             string error;
@@ -397,7 +397,7 @@ namespace ListUpdaterEngine {
                     try
                     {
                         field = null;
-                        field = this.fp.lzLcFZ[column];
+                        field = this.fp.FieldsByColumn[column];
                         // Columns are skipped when they have no field, match either of the two
                         // excluded internal names, or have one of the excluded field types. They
                         // are also skipped when their field was already handled or
@@ -473,7 +473,7 @@ namespace ListUpdaterEngine {
                         error = this.jn(item, field, value, out fieldValue);
                         // When conversion fails and the mapping matches this column, the mapping's
                         // default is tried instead. A default equal to aiv means the field is
-                        // skipped outright, with no message and no yIXDe call.
+                        // skipped outright, with no message and no CheckRequiredValue call.
                         if (((string.IsNullOrEmpty(error) == false) 
                                     && (mapping != null)))
                         {
@@ -553,13 +553,13 @@ namespace ListUpdaterEngine {
                                 error = this.jn(item, field, mappedDomain, out fieldValue);
                             }
                         }
-                        // yIXDe gets the value that was last tried and the last error, so a mapped
+                        // CheckRequiredValue gets the value that was last tried and the last error, so a mapped
                         // user or domain is reported in place of the raw value.
-                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                        this.CheckRequiredValue(field, value, fieldValue, error, messages, ref changed);
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
                     }
                 }
                 // An empty builder gives string.Empty, which callers can test to see that there
@@ -572,7 +572,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
             }
             finally
             {
@@ -586,12 +586,12 @@ namespace ListUpdaterEngine {
         /// Outside ua mode every eligible column is handled. In ua mode only columns listed in fn
         /// are handled.
         /// </summary>
-        private string UpdateMetadataFromMapping(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromMapping(RemoteSiteModel.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
+            RemoteSiteModel.RemoteListField field;
             string value;
             string sourceValue;
             string fieldValue;
@@ -604,7 +604,7 @@ namespace ListUpdaterEngine {
                     try
                     {
                         field = null;
-                        field = this.fp.lzLcFZ[column];
+                        field = this.fp.FieldsByColumn[column];
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -640,11 +640,11 @@ namespace ListUpdaterEngine {
                         fieldValue = string.Empty;
                         error = string.Empty;
                         error = this.jn(item, field, value, out fieldValue);
-                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                        this.CheckRequiredValue(field, value, fieldValue, error, messages, ref changed);
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
                     }
                 }
                 if ((messages.Length == 0))
@@ -655,7 +655,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
             }
             finally
             {
@@ -668,13 +668,13 @@ namespace ListUpdaterEngine {
         /// Fills fields from lookups. Only columns listed in HCi25 are handled, and values come
         /// from ku instead of the raw row cell.
         /// </summary>
-        private string UpdateMetadataFromLookup(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromLookup(RemoteSiteModel.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            RemoteSiteModel.RemoteListField field;
             string value;
             string fieldValue;
             string error;
@@ -693,7 +693,7 @@ namespace ListUpdaterEngine {
                     try
                     {
                         field = null;
-                        field = this.fp.lzLcFZ[column];
+                        field = this.fp.FieldsByColumn[column];
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -804,11 +804,11 @@ namespace ListUpdaterEngine {
                                 error = this.jn(item, field, mappedDomain, out fieldValue);
                             }
                         }
-                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                        this.CheckRequiredValue(field, value, fieldValue, error, messages, ref changed);
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
                     }
                 }
                 if ((messages.Length == 0))
@@ -819,7 +819,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
             }
             finally
             {
@@ -922,7 +922,7 @@ namespace ListUpdaterEngine {
         /// Returns an empty string on success or when the name is null, and a formatted message
         /// otherwise. Exceptions are logged and also return an empty string.
         /// </summary>
-        private string SetContentType(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a document, string contentTypeName)
+        private string SetContentType(RemoteSiteModel.__n39ffb7a14bf91d51421f087a document, string contentTypeName)
         {
             string message = "";
             string fieldName = "";
@@ -934,7 +934,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
@@ -944,9 +944,9 @@ namespace ListUpdaterEngine {
                             if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                             {
                                 this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                document.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
                                 this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                document.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aiq(), contentTypeName);
@@ -963,7 +963,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.air(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.air(), ex.Message);
                 return "";
             }
         }
@@ -972,7 +972,7 @@ namespace ListUpdaterEngine {
         /// For folders, only content types whose Id starts with aij are applied. For files,
         /// only those that do not start with it. A name match of the other kind gives ain or aio.
         /// </summary>
-        private string SetContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
+        private string SetContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
         {
             string message = "";
             string fieldName = "";
@@ -984,7 +984,7 @@ namespace ListUpdaterEngine {
                 {
                     if ((isFolder == true))
                     {
-                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
@@ -992,9 +992,9 @@ namespace ListUpdaterEngine {
                                 if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
                                     this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                    file.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
                                     this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                    file.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.ain(), contentTypeName);
@@ -1004,7 +1004,7 @@ namespace ListUpdaterEngine {
                     }
                     else
                     {
-                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
@@ -1012,9 +1012,9 @@ namespace ListUpdaterEngine {
                                 if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
                                     this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                    file.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
                                     this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                    file.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.aio(), contentTypeName);
@@ -1031,7 +1031,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.axv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.axv(), ex.Message);
                 return "";
             }
         }
@@ -1040,7 +1040,7 @@ namespace ListUpdaterEngine {
         /// For list items, only content types whose Id starts with aij are applied. Other
         /// matches give aik, and an unknown name gives ail.
         /// </summary>
-        private string SetContentType(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string contentTypeName)
+        private string SetContentType(RemoteSiteModel.LibraryFolder item, string contentTypeName)
         {
             string message = "";
             string fieldName = "";
@@ -1050,7 +1050,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
@@ -1058,9 +1058,9 @@ namespace ListUpdaterEngine {
                             if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                             {
                                 this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                item.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
                                 this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                item.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aik(), contentTypeName);
@@ -1076,7 +1076,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aim(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aim(), ex.Message);
                 return "";
             }
         }

@@ -15,12 +15,12 @@ namespace ListUpdaterEngine
         /// than from the row, and returns the collected messages, or an empty string when there are
         /// none. Errors per column are logged and skipped, so one bad column never stops the rest.
         /// </summary>
-        private string BuildMappedValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string BuildMappedValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            RemoteSiteModel.RemoteListField field = null;
+            List<RemoteSiteModel.RemoteListField> processedFields = new List<RemoteSiteModel.RemoteListField>();
             
             try
             {
@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         
                         // Columns are skipped when they have no mapped field, when the field
                         // matches one of the listed internal names or types, when the field was
@@ -89,13 +89,13 @@ namespace ListUpdaterEngine
                         string errorMessage = string.Empty;
                         errorMessage = jn(target, field, mappedValue, out resolvedValue);
                         
-                        // The result of jn, whether a value or an error, goes to yIXDe, which
+                        // The result of jn, whether a value or an error, goes to CheckRequiredValue, which
                         // appends to messages and may set hasError.
-                        yIXDe(field, mappedValue, resolvedValue, errorMessage, messages, ref hasError);
+                        CheckRequiredValue(field, mappedValue, resolvedValue, errorMessage, messages, ref hasError);
                     }
                     catch(Exception columnException)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), columnException.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), columnException.Message);
                     }
                 }
                 
@@ -105,7 +105,7 @@ namespace ListUpdaterEngine
             }
             catch(Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -121,12 +121,12 @@ namespace ListUpdaterEngine
         /// value is retried first through the user mapping template and then through the domain
         /// mapping template. Only columns named in HCi25 are processed.
         /// </summary>
-        private string jm(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string jm(RemoteSiteModel.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            RemoteSiteModel.RemoteListField field = null;
+            List<RemoteSiteModel.RemoteListField> processedFields = new List<RemoteSiteModel.RemoteListField>();
             
             try
             {
@@ -147,7 +147,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         
                         if(field == null ||
                             string.Compare(u.vp(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
@@ -253,16 +253,16 @@ namespace ListUpdaterEngine
                                     }
                                 }
                                 // With no matching domain, mappedAccount is empty and jn runs on
-                                // an empty string. Only this last error is passed on to yIXDe.
+                                // an empty string. Only this last error is passed on to CheckRequiredValue.
                                 errorMessage = jn(target, field, mappedAccount, out resolvedValue);
                             }
                         }
                         
-                        yIXDe(field, mappedValue, resolvedValue, errorMessage, messages, ref hasError);
+                        CheckRequiredValue(field, mappedValue, resolvedValue, errorMessage, messages, ref hasError);
                     }
                     catch(Exception columnException)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), columnException.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), columnException.Message);
                     }
                 }
                 
@@ -271,7 +271,7 @@ namespace ListUpdaterEngine
             }
             catch(Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
         /// field has no allowed-value list, or the builder never grows beyond one character, the
         /// input is returned unchanged.
         /// </summary>
-        private void jo(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string result)
+        private void jo(RemoteSiteModel.RemoteListField field, string value, out string result)
         {
             StringBuilder builder = new StringBuilder();
             bool isMatched = false;
@@ -356,7 +356,7 @@ namespace ListUpdaterEngine
             {
                 isMatched = false;
                 result = value;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aku(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aku(), ex.Message);
             }
         }
         
@@ -364,7 +364,7 @@ namespace ListUpdaterEngine
         /// Single-value form of jo. It returns the allowed spelling for a match that differs only
         /// by case, and otherwise the trimmed input. An empty input stays empty.
         /// </summary>
-        private void lV7Qv(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string result)
+        private void lV7Qv(RemoteSiteModel.RemoteListField field, string value, out string result)
         {
             bool isMatched = false;
             
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
             {
                 isMatched = false;
                 result = value.Trim();
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aks(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aks(), ex.Message);
             }
         }
         
@@ -411,7 +411,7 @@ namespace ListUpdaterEngine
         /// options. Problems go into MetadataValidationMessage through kp, and ubryP is set when any error text has
         /// built up.
         /// </summary>
-        private void jp(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a sourceFile)
+        private void jp(RemoteSiteModel.__n39ffb7a14bf91d51421f087a sourceFile)
         {
             string validationError = "";
             // Validation runs first. Dates are worked out only when it returns an empty string.
@@ -488,7 +488,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(createdDateValue);
+                                    createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(createdDateValue);
                                     createdDate = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
@@ -506,7 +506,7 @@ namespace ListUpdaterEngine
                             {
                                 // For this option the created date is read from the source file
                                 // into createdDateUtc, not into createdDate.
-                                createdDateUtc = sourceFile.__n0fc594b1c5bd7c30c6eac959();
+                                createdDateUtc = sourceFile.GetTimeCreated();
                             }
                             catch(Exception ex)
                             {
@@ -608,7 +608,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(modifiedDateValue);
+                                    modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(modifiedDateValue);
                                     ei = DateTime.MinValue;
                                     
                                     MetadataValidationMessage = kp(MetadataValidationMessage, modifiedDateError);
@@ -623,7 +623,7 @@ namespace ListUpdaterEngine
                             {
                                 // For this option the modified date is read from the source file
                                 // into ej.
-                                ej = sourceFile.__nd0fc033fe0615cbd05cb88c8();
+                                ej = sourceFile.GetTimeModified();
                             }
                             catch(Exception ex)
                             {

@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Copies the field values of the item into the row used for rule evaluation
         /// </summary>
-        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e)
+        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e)
         {
             // Parsed date value; it stays DateTime.MinValue until a date field parses.
             DateTime tempDate = DateTime.MinValue;
@@ -43,14 +43,14 @@ namespace ListUpdaterEngine
                         // is logged instead.
                         if (e.GetListItemProperties() != null)
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 f in fq.__nec6e1c77fb34b500939e1aa0())
+                            foreach (RemoteSiteModel.RemoteListField f in fq.GetListFields())
                             {
                                 if (f.q4CKF())
                                 {
                                     // Fields whose name equals u.xn() are never copied.
                                     if (f.GetInternalName() != u.xn())
                                     {
-                                        if (f.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                        if (f.GetFieldTypeName() == u.xo())
                                         {
                                             // The text is read as UTC with the invariant culture.
                                             // It is then moved back by fq.b3xyB() minutes and cut
@@ -71,7 +71,7 @@ namespace ListUpdaterEngine
                                                 qFzLeZ[f.GetInternalName() + u.xp()] = DateTime.MinValue;
                                             }
                                         }
-                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                        else if (f.GetFieldTypeName() == u.xq())
                                         {
                                             if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
@@ -86,7 +86,7 @@ namespace ListUpdaterEngine
                                                 qFzLeZ[f.GetInternalName() + u.xp()] = 0;
                                             }
                                         }
-                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                        else if (f.GetFieldTypeName() == u.xr())
                                         {
                                             if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
@@ -99,7 +99,7 @@ namespace ListUpdaterEngine
                                                 qFzLeZ[f.GetInternalName() + u.xp()] = 0d;
                                             }
                                         }
-                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                        else if (f.GetFieldTypeName() == u.xt())
                                         {
                                             if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
@@ -133,7 +133,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), e.__na125081a0ea7a5c88b26f709(), u.xx());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), e.GetFullUrl(), u.xx());
                         }
                     }
                 }
@@ -142,7 +142,7 @@ namespace ListUpdaterEngine
                     // Any failure, such as a missing column or a null value, stops the copy at
                     // that field. Columns filled earlier keep this item's values and the rest keep
                     // the previous item's.
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), (e.__na125081a0ea7a5c88b26f709() + u.vz() + ex.Message));
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), (e.GetFullUrl() + u.vz() + ex.Message));
                 }
             }
         }
@@ -192,9 +192,9 @@ namespace ListUpdaterEngine
                         }
                         else if (gc == ItemActionOptions.Delete)
                         {
-                            if (NcQwL != string.Empty)
+                            if (deleteRuleFilter != string.Empty)
                             {
-                                DataRow[] drs = RuleConditionTable.Select(NcQwL);
+                                DataRow[] drs = RuleConditionTable.Select(deleteRuleFilter);
 
                                 if (drs != null && drs.Length == 1)
                                 {
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                     // ErrorOccurred, with its message returned to the caller.
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     message = (u.xk() + ex.Message);
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xm(), ex.Message, gg);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xm(), ex.Message, gg);
                 }
             }
             return result;
@@ -271,9 +271,9 @@ namespace ListUpdaterEngine
                     // returns ErrorOccurred.
                     if (ZLQ3L == u.º())
                     {
-                        if (NcQwL != string.Empty)
+                        if (deleteRuleFilter != string.Empty)
                         {
-                            DataRow[] drs = RuleConditionTable.Select(NcQwL);
+                            DataRow[] drs = RuleConditionTable.Select(deleteRuleFilter);
 
                             if (drs != null && drs.Length == 1)
                             {
@@ -292,7 +292,7 @@ namespace ListUpdaterEngine
                 {
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     message = (u.xk() + ex.Message);
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xl(), ex.Message, gg);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xl(), ex.Message, gg);
                 }
             }
             return result;
@@ -301,15 +301,15 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Finds the library field that matches the given destination field name
         /// </summary>
-        private __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 lj(string destinationField)
+        private RemoteSiteModel.RemoteListField lj(string destinationField)
         {
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 cabField = null;
+            RemoteSiteModel.RemoteListField cabField = null;
 
             try
             {
                 if (fq != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 item in fq.__nec6e1c77fb34b500939e1aa0())
+                    foreach (RemoteSiteModel.RemoteListField item in fq.GetListFields())
                     {
                         try
                         {
@@ -329,7 +329,7 @@ namespace ListUpdaterEngine
                             // A failure on one field is logged and the search goes on with the
                             // next field.
                             cabField = null;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), u.xj(), exx.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), u.xj(), exx.Message);
                         }
                     }
                 }
@@ -337,7 +337,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 cabField = null;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), ex.Message);
             }
             return cabField;
         }
@@ -383,7 +383,7 @@ namespace ListUpdaterEngine
                     Directory.CreateDirectory(taskLogFolder);
                 }
 
-                string delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                string delimiter = __nd696e69bc17857f94b8e2375.MVAtg.GetListDelimiter();
                 // An empty configured delimiter falls back to u.Β(). The same fallback is repeated
                 // wherever a line is written.
                 if (delimiter == string.Empty)
@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                 }
 
                 // The file is overwritten, not appended, and written as UTF-16. The header has
-                // eight columns, in the same order as the values written in ZmeCY and WriteFailureFileRow.
+                // eight columns, in the same order as the values written in WriteItemResult and WriteFailureFileRow.
                 gj = new StreamWriter(taskLogFolder + u.wx(), false, Encoding.Unicode);
                 gj.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
                             + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
@@ -415,7 +415,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 result = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.xf(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.xf(), ex.Message);
             }
             return result;
         }
@@ -513,7 +513,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wu(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wu(), ex.Message);
             }
         }
 
@@ -577,11 +577,11 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Writes the result of the current item to the progress file and records it as failed when it did not succeed.
         /// </summary>
-        private void ZmeCY()
+        private void WriteItemResult()
         {
             try
             {
-                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.GetListDelimiter();
                 if (Delimiter == string.Empty)
                 {
                     Delimiter = u.Β();
@@ -622,7 +622,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wt(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wt(), ex.Message);
             }
         }
 
@@ -633,7 +633,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.GetListDelimiter();
                 if (Delimiter == string.Empty)
                 {
                     Delimiter = u.Β();
@@ -649,7 +649,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wr(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wr(), ex.Message);
             }
         }
 
@@ -662,7 +662,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.GetListDelimiter();
                 if (Delimiter == string.Empty)
                 {
                     Delimiter = u.Β();
@@ -696,7 +696,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wp(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wp(), ex.Message);
             }
         }
 
@@ -746,14 +746,14 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wo(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wo(), ex.Message);
             }
         }
 
         /// <summary>
         /// Sets the location and the name of the given item for use in columns and rule evaluation. 
         /// </summary>
-        private void ls(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb e)
+        private void ls(RemoteConnection.__n9d3725be7786878e408922eb e)
         {
             if (e != null)
             {
@@ -764,20 +764,20 @@ namespace ListUpdaterEngine
 
                     // The check uses the exact runtime type, so derived types fall through all
                     // branches and leave the location and name empty.
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(e.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(e.GetType()))
                     {
-                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a sitem = e as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                        RemoteSiteModel.LibraryFolder sitem = e as RemoteSiteModel.LibraryFolder;
                         // The library's own root item takes its location, name and hd from fq
                         // instead of from item values.
-                        if (sitem.Equals(fq.__n146b601a6eddf6b8feebfbba()))
+                        if (sitem.Equals(fq.GetRootFolder()))
                         {
-                            he = fq.GetWeb().__n35486bd99d56c30be7b46863();
+                            he = fq.GetWeb().GetObjectUrl();
                             hf = fq.BYp5WZ();
-                            hd = fq.__nb51a80b70327edd44be69cbd().ToString();
+                            hd = fq.GetObjectVersion().ToString();
                         }
                         else
                         {
-                            he = sitem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            he = sitem.__nd8854e557838932bfe799d76().GetFullUrl();
 
                             // gb names the field used as the display name. When it is empty or
                             // yields no text, RpBinZ() is used. A null gb makes Trim throw, which
@@ -793,11 +793,11 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(e.GetType()))
+                    else if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(e.GetType()))
                     {
-                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a ditem = e as __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
+                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a ditem = e as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
 
-                        he = ditem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                        he = ditem.__nd8854e557838932bfe799d76().GetFullUrl();
 
                         if (!string.IsNullOrEmpty(gb.Trim()))
                         {
@@ -810,11 +810,11 @@ namespace ListUpdaterEngine
                         }
 
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(e.GetType()))
+                    else if (typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(e.GetType()))
                     {
-                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b oitem = e as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b oitem = e as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
 
-                        he = oitem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                        he = oitem.__nd8854e557838932bfe799d76().GetFullUrl();
 
                         if (!string.IsNullOrEmpty(gb.Trim()))
                         {
@@ -829,12 +829,12 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), ex.Message, gb);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), ex.Message, gb);
                 }
             }
             else
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), u.wm());
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), u.wm());
                 he = string.Empty;
                 hf = string.Empty;
             }
@@ -877,7 +877,7 @@ namespace ListUpdaterEngine
                 if ((e != null) && (e.awe.Keys.Count > 0))
                 {
                     listWebService = new Pelvera.DocKIT.AllList.Updating.ListManagement.Lists();
-                    listWebService.Url = e.avz.GetWeb().__n35486bd99d56c30be7b46863() + u.vt();
+                    listWebService.Url = e.avz.GetWeb().GetObjectUrl() + u.vt();
                     listWebService.Credentials = cred;
 
                     xDoc = new System.Xml.XmlDocument();
@@ -887,7 +887,7 @@ namespace ListUpdaterEngine
                     // Method IDs in the batch start at 1 and increase only for fields that pass
                     // the check below.
                     int id = 1;
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 fieldItem in e.awe.Keys)
+                    foreach (RemoteSiteModel.RemoteListField fieldItem in e.awe.Keys)
                     {
                         if (fieldItem.__needd011ebe1309f823169751())
                         {
@@ -903,7 +903,7 @@ namespace ListUpdaterEngine
                                 // escaped, so the update keeps the current definition and only
                                 // changes the listed values.
                                 batch.Append((attribute.Name + u.vy()
-                                    + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(attribute.Value) + u.vz()));
+                                    + TextUtilities.__nf9f807550aebec68990221df.Quotes(attribute.Value) + u.vz()));
                             }
 
                             batch.Append(u.wa());
@@ -933,7 +933,7 @@ namespace ListUpdaterEngine
                     {
 
                         updates.InnerXml = batch.ToString();
-                        listWebService.UpdateList(e.avz.__n75d6f53eed260574c386292f().ToString(), null, null, updates, null, e.avz.__nb51a80b70327edd44be69cbd().ToString());
+                        listWebService.UpdateList(e.avz.GetObjectId().ToString(), null, null, updates, null, e.avz.GetObjectVersion().ToString());
                     }
                 }
             }
@@ -941,11 +941,11 @@ namespace ListUpdaterEngine
             {
                 // For SOAP faults the server's detail text is logged when present, because it
                 // carries the actual reason.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message);
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), ex.Message);
             }
             finally
             {
@@ -968,7 +968,7 @@ namespace ListUpdaterEngine
         /// <param name="rulefailedString"></param>
         private void A0qkz(string sourceString, string col, string rulefailedString)
         {
-            // The value -5 is negative, so ZmeCY always treats this as a failure and writes it to
+            // The value -5 is negative, so WriteItemResult always treats this as a failure and writes it to
             // the failure file.
             ResultNumber = -5;
             hb = DateTime.Now;
@@ -989,13 +989,13 @@ namespace ListUpdaterEngine
                 ha = rulefailedString;
             }
 
-            ZmeCY();
+            WriteItemResult();
         }
 
         /// <summary>
         /// Adds the library to the library settings if it is not available
         /// </summary>
-        private void lu(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 e)
+        private void lu(RemoteSiteModel.SiteList e)
         {
 
             Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow librowItem = null;
@@ -1003,35 +1003,35 @@ namespace ListUpdaterEngine
             {
                 // The lookup goes by primary key, the library name, so each library is added only
                 // once.
-                librowItem = libraryTable.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
+                librowItem = libraryTable.Rows.Find(new object[] { e.GetFullUrl() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
 
                 if (librowItem == null)
                 {
-                    librowItem = libraryTable.AddLibraryRow(e.__na125081a0ea7a5c88b26f709(), e.__n9adad7cd7c18e76640cc5020(),
+                    librowItem = libraryTable.AddLibraryRow(e.GetFullUrl(), e.__n9adad7cd7c18e76640cc5020(),
                         e.__ne8c9393ff2519c6b3e0ef511(), e.rlHaW(), e.__n1c5b1d8e326d96069b1abf1a(), e.__n44743630dc4ac83e8f128480().ToString(), e.gZyGOZ(), awl);
 
                     bool isfirstItem = true;
-                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 rc in e.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 rc in e.GetContentTypes())
                     {
                         // Only the first content type in the library's order is passed true.
                         lOsF0Z.AddContentTypeRow(librowItem, rc.__ne4a280d20f0fb19bff4121a7, isfirstItem);
                         isfirstItem = false;
                     }
 
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in e.__nec6e1c77fb34b500939e1aa0())
+                    foreach (RemoteSiteModel.RemoteListField field in e.GetListFields())
                     {
                         // Only fields that pass q4CKF() are recorded as library columns, which is
                         // the same filter FillRuleRow uses.
                         if (field.q4CKF())
                         {
-                            gu.AddLibraryColumnRow(librowItem, field.GetDisplayName(), field.__nb0abfb095c5eae6afe17cf63(), true, field.__nebf296fcac8fda7c76028b0c());
+                            gu.AddLibraryColumnRow(librowItem, field.GetDisplayName(), field.GetFieldTypeName(), true, field.IsValueRequired());
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), e.__na125081a0ea7a5c88b26f709(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), e.GetFullUrl(), ex.Message);
             }
             finally
             {
@@ -1046,33 +1046,33 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Adds the export library pair with its associated fields and external content types if it is not available.
         /// </summary>
-        private void FgEbh(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 e)
+        private void FgEbh(RemoteSiteModel.SiteList e)
         {
 
             Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow exLibRow = null;
             try
             {
-                exLibRow = gt.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow;
+                exLibRow = gt.Rows.Find(new object[] { e.GetFullUrl() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow;
                 if (exLibRow == null)
                 {
                     // The current remark is stored at creation. It is overwritten below after the
                     // mapping loop.
-                    exLibRow = gt.AddExportLibraryPairRow(e.__na125081a0ea7a5c88b26f709(), ha);
+                    exLibRow = gt.AddExportLibraryPairRow(e.GetFullUrl(), ha);
 
                     // The library row is added only together with a new pair.
                     lu(e);
 
                     if (fp != null)
                     {
-                        foreach (DataColumn item in fp.lzLcFZ.Keys)
+                        foreach (DataColumn item in fp.FieldsByColumn.Keys)
                         {
-                            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 cabitem = null;
+                            RemoteSiteModel.RemoteListField cabitem = null;
                             try
                             {
-                                cabitem = fp.lzLcFZ[item];
+                                cabitem = fp.FieldsByColumn[item];
                                 if (cabitem != null)
                                 {
-                                    _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
+                                    _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.GetFieldTypeName(), true, cabitem.IsValueRequired(), 1);
                                 }
                                 else
                                 {
@@ -1085,14 +1085,14 @@ namespace ListUpdaterEngine
 
                                     // This logs a failed rule item and overwrites ResultNumber, gz, hd,
                                     // ha and ResultRemarks for the current item.
-                                    A0qkz(e.__na125081a0ea7a5c88b26f709(), item.ColumnName, "");
+                                    A0qkz(e.GetFullUrl(), item.ColumnName, "");
                                     _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);
                                 }
 
                             }
                             catch (Exception exx)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), exx.Message);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), exx.Message);
                             }
                             finally
                             {
@@ -1108,7 +1108,7 @@ namespace ListUpdaterEngine
                 if (exLibRow != null)
                 {
                     // The remark is set from ha, which after the loop holds the last failure text
-                    // or the text ZmeCY left.
+                    // or the text WriteItemResult left.
                     exLibRow.Remarks = ha;
                     exLibRow.AcceptChanges();
 
@@ -1127,7 +1127,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), ex.Message);
             }
             finally
             {

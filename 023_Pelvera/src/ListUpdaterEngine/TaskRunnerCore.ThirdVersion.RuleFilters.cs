@@ -79,13 +79,13 @@ namespace ListUpdaterEngine
                     {
                         // Errors in building the filters are logged here so that the table set up
                         // above is kept.
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aak(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aak(), ex.Message);
                     }
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aal(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aal(), ex.Message);
             }
         }
 
@@ -133,7 +133,7 @@ namespace ListUpdaterEngine
                         }
                         // The built expression is written back onto the rule object, so later
                         // passes see a filled InternalRule and take the first branch instead.
-                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
                         filter.Append(updateRules.InternalRule + u.vz());
                     }
 
@@ -148,7 +148,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aai(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aai(), ex.Message);
             }
         }
 
@@ -178,14 +178,14 @@ namespace ListUpdaterEngine
                         }
                     }
                     this.gf = this.gf && fl.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
-                    // The delete expression is kept in NcQwL, apart from the update expression in
+                    // The delete expression is kept in deleteRuleFilter, apart from the update expression in
                     // gg.
-                    this.NcQwL = filter.ToString().Trim();
+                    this.deleteRuleFilter = filter.ToString().Trim();
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aag(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aag(), ex.Message);
             }
         }
 
@@ -199,17 +199,17 @@ namespace ListUpdaterEngine
             {
                 if (this.RuleConditionTable != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                    foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
                     {
                         if (field.q4CKF() && field.GetInternalName() != u.xn() && !this.RuleConditionTable.Columns.Contains(field.GetInternalName() + u.xp()))
                         {
                             // The column type follows the field type: DateTime, Number (double),
                             // Currency (double), and string for all other types.
-                            if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                            if (field.GetFieldTypeName() == u.xo())
                                 this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(DateTime)));
-                            else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                            else if (field.GetFieldTypeName() == u.xq())
                                 this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
-                            else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                            else if (field.GetFieldTypeName() == u.xr())
                                 this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
                             else
                                 this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(string)));
@@ -219,7 +219,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aae(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aae(), ex.Message);
             }
         }
 
@@ -240,14 +240,14 @@ namespace ListUpdaterEngine
                         // already carry an expression are appended to the filter unchanged.
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                            foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
                             {
                                 // Matching is by display name. The first field that matches is
                                 // used, and the break below ends the search.
                                 if (field.GetDisplayName() == rule.SubRules.DisplayName)
                                 {
                                     isFound = true;
-                                    if (this.IsTypeCompatible(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                    if (this.IsTypeCompatible(field.GetFieldTypeName(), rule.SubRules.Type))
                                     {
                                         MetadataSubRules subRules = rule.SubRules;
                                         // Both names are switched to the suffixed forms, so the
@@ -265,24 +265,24 @@ namespace ListUpdaterEngine
                                             // the start, or at both ends, depending on the
                                             // operator. All three use the same comparison text,
                                             // u.zk().
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value + u.to());
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value + u.to());
                                         }
                                         else if (subRules.Operator == u.zl())
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value);
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value);
                                         }
                                         else if (subRules.Operator == u.zm())
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to());
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value + u.to());
                                         }
                                         else if (subRules.Operator == u.zn())
                                         {
                                             // This builds three alternatives in one group, each
                                             // testing the same column against a differently
                                             // wrapped value.
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to()) + u.zt();
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value + u.to()) + u.zt();
                                         }
-                                        else if (field.__nb0abfb095c5eae6afe17cf63() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
+                                        else if (field.GetFieldTypeName() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
                                         {
                                             rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.zu() + dateTime.ToString(u.yd()) + u.xh();
                                         }
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                                         }
                                         else
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
                                         }
                                     }
                                     else
@@ -304,7 +304,7 @@ namespace ListUpdaterEngine
                                         // together.
                                         this.umLokZ = false;
                                         this.fy = this.fy + u.zv() + rule.SubRules.DisplayName + u.zw();
-                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zv() + rule.SubRules.DisplayName + u.zw());
+                                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zv() + rule.SubRules.DisplayName + u.zw());
                                     }
                                     // The break skips the reset below, so isFound stays true only
                                     // for the field that matched.
@@ -328,14 +328,14 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zz());
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zz());
                             }
                         }
                         if (!isFound)
                         {
                             this.umLokZ = false;
                             this.fy = this.fy + u.aaa() + rule.SubRules.DisplayName + u.aab();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.DisplayName + u.aab());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.DisplayName + u.aab());
                         }
                         // flag is assigned only in the reference branch, so its last value also
                         // applies to the rules that come after it.
@@ -343,7 +343,7 @@ namespace ListUpdaterEngine
                         {
                             this.umLokZ = false;
                             this.fy = this.fy + u.aaa() + rule.SubRules.Value + u.aac();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.Value + u.aad());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.Value + u.aad());
                         }
                     }
                     filter.Append(rule.InternalRule + u.vz());
@@ -353,7 +353,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), ex.Message);
             }
         }
 
@@ -471,7 +471,7 @@ namespace ListUpdaterEngine
             {
                 // Any exception counts as incompatible, so the rule is reported and not built.
                 result = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ze(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ze(), ex.Message);
             }
             return result;
         }
@@ -502,7 +502,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.yw(), ex.Message);
             }
         }
 
@@ -523,7 +523,7 @@ namespace ListUpdaterEngine
                     {
                         if (dateRule.nq)
                         {
-                            string createdToken = u.yr() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateRule.np);
+                            string createdToken = u.yr() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateRule.np);
                             if (expression.Contains(createdToken))
                             {
                                 DateTime CreatedDate = DateTime.Now;
@@ -543,7 +543,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            string modifiedToken = u.yt() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateRule.np);
+                            string modifiedToken = u.yt() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateRule.np);
                             if (expression.Contains(modifiedToken))
                             {
                                 DateTime ModifiedDate = DateTime.Now;
@@ -558,14 +558,14 @@ namespace ListUpdaterEngine
                     }
                     catch (Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
                     }
                 }
                 this.rowFilter = expression;
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
             }
         }
 
@@ -593,7 +593,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.yq(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.yq(), ex.Message);
                 }
             }
         }
@@ -660,7 +660,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.yp(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.yp(), ex.Message);
                 }
             }
         }
@@ -670,7 +670,7 @@ namespace ListUpdaterEngine
         /// column types chosen in AddCustomFieldColumns. This overload and the one below hold the
         /// same logic for two item types.
         /// </summary>
-        private void SetFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        private void SetFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
         {
             DateTime dateTime = DateTime.MinValue;
 
@@ -685,11 +685,11 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                        foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
-                                if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                if (field.GetFieldTypeName() == u.xo())
                                 {
                                     if (DateTime.TryParse(item.GetListItemProperties()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
@@ -704,7 +704,7 @@ namespace ListUpdaterEngine
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                else if (field.GetFieldTypeName() == u.xq())
                                 {
                                     // The value is parsed as double, so a fractional part is
                                     // kept. An empty value stores 0.
@@ -713,7 +713,7 @@ namespace ListUpdaterEngine
                                     else
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                else if (field.GetFieldTypeName() == u.xr())
                                 {
                                     // double.Parse uses the current culture. An empty value stores
                                     // 0.0.
@@ -722,7 +722,7 @@ namespace ListUpdaterEngine
                                     else
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                else if (field.GetFieldTypeName() == u.xt())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
                                     {
@@ -744,7 +744,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xz(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xz(), ex.Message);
                 }
             }
         }
@@ -753,7 +753,7 @@ namespace ListUpdaterEngine
         /// This overload matches the one above. Change both together so the row values stay the
         /// same for either item type.
         /// </summary>
-        private void SetFieldValues(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item)
+        private void SetFieldValues(RemoteSiteModel.LibraryFolder item)
         {
             DateTime dateTime = DateTime.MinValue;
 
@@ -768,11 +768,11 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                        foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
-                                if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                if (field.GetFieldTypeName() == u.xo())
                                 {
                                     if (DateTime.TryParse(item.GetListItemProperties()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
@@ -784,7 +784,7 @@ namespace ListUpdaterEngine
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                else if (field.GetFieldTypeName() == u.xq())
                                 {
                                     // Same rule: the value is parsed as double.
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
@@ -792,14 +792,14 @@ namespace ListUpdaterEngine
                                     else
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                else if (field.GetFieldTypeName() == u.xr())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                else if (field.GetFieldTypeName() == u.xt())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
                                     {
@@ -819,7 +819,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xy(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xy(), ex.Message);
                 }
             }
         }

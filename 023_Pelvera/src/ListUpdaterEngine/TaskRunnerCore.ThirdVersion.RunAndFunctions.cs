@@ -79,7 +79,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                    u.ui(),
                    u.adb(),
                    ex.Message);
@@ -106,7 +106,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     fu = u.acw();
-                    ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                    ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                          u.ut(),
                          u.acx(),
                          u.acy());
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 taskErrorCount++;
-                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                   u.ut(),
                   u.acz(),
                   ex.Message);
@@ -153,21 +153,21 @@ namespace ListUpdaterEngine
         /// it also sets the list's batch size and builds the list reader. Returns null on any
         /// failure, with the SOAP detail or message kept in ResultRemarks.
         /// </summary>
-        private __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 GetListObject(string listUrl, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 processor, SharePointEnvironment environment)
+        private RemoteSiteModel.SiteList GetListObject(string listUrl, RemoteConnection.WebConnection processor, SharePointEnvironment environment)
         {
-            __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193 site = null;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listObject = null;
+            RemoteSiteModel.ConnectedSiteInfo site = null;
+            RemoteSiteModel.SiteList listObject = null;
             string errorMessage = ""; 
             try
             {
-                site = processor.__nf0aee4889e3db025d72c081c(listUrl, ref errorMessage);
+                site = processor.ConnectToWeb(listUrl, ref errorMessage);
                 site.xv51Z(fl.Metadata.AllowFillInSettings);
                 listObject = site.wcqjtZ(listUrl);
 
                 if (listObject != null)
                 {
 
-                    if (site.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() != Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007 && environment == SharePointEnvironment.SPOnline)
+                    if (site.GetObjectVersion().GetServerFamily() != Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007 && environment == SharePointEnvironment.SPOnline)
                     {
                         try
                         {
@@ -178,10 +178,10 @@ namespace ListUpdaterEngine
                         }
                         catch (System.Exception ex)
                         {
-                            ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                            ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                u.ui(),
                                u.ҝ(),
-                               u.act(), listUrl, site.__n35486bd99d56c30be7b46863(), ex.Message);
+                               u.act(), listUrl, site.GetObjectUrl(), ex.Message);
                             // If the batch setting cannot be applied, the list falls back to 100
                             // and awk is forced to true, so processing can continue.
                             listObject.SetDefaultTaxonomyFetchCount(100);
@@ -199,16 +199,16 @@ namespace ListUpdaterEngine
                                 fs = null;
                             }
 
-                            fs = new b.rEaQf(site.__n35486bd99d56c30be7b46863(), processor);
+                            fs = new b.rEaQf(site.GetObjectUrl(), processor);
 
                         }
                         catch (System.Exception ex)
                         {
                             fs = null;
-                            ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                            ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                  u.ui(),
                                  u.acu(),
-                                 listUrl, site.__n35486bd99d56c30be7b46863(), ex.Message);
+                                 listUrl, site.GetObjectUrl(), ex.Message);
 
                         }
                         finally
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                 // SOAP faults carry the server message in Detail, which is more specific than the
                 // exception message.
                 ResultRemarks = exSoap.Detail != null ? exSoap.Detail.InnerText : exSoap.Message;
-                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     u.acv(),
                     u.ҝ(),
                     listUrl, ResultRemarks, exSoap.Message);
@@ -252,7 +252,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 ResultRemarks = ex.Message;
-                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     u.acv(),
                     u.ҝ(),
                     listUrl, ex.Message);
@@ -388,7 +388,7 @@ namespace ListUpdaterEngine
 
                     // Each item has its own try block, so one failing item is logged and the rest
                     // still run.
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 item in fp.awg)
+                    foreach (RemoteSiteModel.RemoteListField item in fp.awg)
                         try
                         {
                             gy = u.acp();
@@ -400,10 +400,10 @@ namespace ListUpdaterEngine
 
                         catch (System.Exception ex)
                         {
-                            ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                            ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                u.ut(),
                                u.acq(),
-                               item.BYp5WZ(), fq.__na125081a0ea7a5c88b26f709(), ex.Message);
+                               item.BYp5WZ(), fq.GetFullUrl(), ex.Message);
                         }
                     // After all items are handled, the collected results are passed to the
                     // processor, but only when _referenceField reports it has any.
@@ -419,7 +419,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
 
-                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     u.ut(),
                     u.acq(),
                     ex.Message);
@@ -541,14 +541,14 @@ namespace ListUpdaterEngine
                             }
                             catch (System.Exception ex)
                             {
-                                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                    u.ui(),
                                    u.aci(),
                                    u.acj() + GX4LWZ + u.vz() + ex.Message);
 
                                 IivfM = "";
                                 this.F0Iah.Rows.Add(GX4LWZ, IivfM, ex.Message);
-                                iWaWp = this.AppendMessage(u.ack(), ex.Message);
+                                rowErrors = this.AppendMessage(u.ack(), ex.Message);
                             }
 
                         }
@@ -563,24 +563,24 @@ namespace ListUpdaterEngine
 
 
                     }
-                    // iWaWp collects per-row errors from GetLookupValue or a failed function. It
+                    // rowErrors collects per-row errors from GetLookupValue or a failed function. It
                     // is cleared after each row is recorded, so one row's error never spills into
                     // the next row's status.
-                    if (string.IsNullOrEmpty(iWaWp))
+                    if (string.IsNullOrEmpty(rowErrors))
                     {
 
                         this.F0Iah.Rows.Add(GX4LWZ, IivfM, u.acl());
-                        iWaWp = "";
+                        rowErrors = "";
                     }
                     else
                     {
-                        this.F0Iah.Rows.Add(GX4LWZ, IivfM, iWaWp);
-                        ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                        this.F0Iah.Rows.Add(GX4LWZ, IivfM, rowErrors);
+                        ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                             u.ui(),
                             u.aci(),
-                            u.acj() + GX4LWZ + u.vz() + iWaWp
+                            u.acj() + GX4LWZ + u.vz() + rowErrors
                             );
-                        iWaWp = "";
+                        rowErrors = "";
                     }
 
 
@@ -598,10 +598,10 @@ namespace ListUpdaterEngine
 
 
 
-            // iWaWp was cleared at the end of the last row, so this only carries errors raised
+            // rowErrors was cleared at the end of the last row, so this only carries errors raised
             // after that point.
-            errorMessage = iWaWp;
-            iWaWp = string.Empty;
+            errorMessage = rowErrors;
+            rowErrors = string.Empty;
             return result.ToString();
         }
 
@@ -1101,13 +1101,13 @@ namespace ListUpdaterEngine
         private string GetLookupValue(string columnName, string suffix, System.Data.DataRow sourceRow)
         {
             // Returns an empty string when the row is null or the column is missing. In those
-            // cases iWaWp is set, so the caller records the error for this row.
+            // cases rowErrors is set, so the caller records the error for this row.
             string value = string.Empty;
             try
             {
                 if (sourceRow == null)
                 {
-                    iWaWp = u.aao();
+                    rowErrors = u.aao();
                 }
                 else
                 {
@@ -1116,11 +1116,11 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                    u.ut(),
                    u.aap(),
                    ex.Message);
-                iWaWp = u.aaq() + columnName + u.aar();
+                rowErrors = u.aaq() + columnName + u.aar();
 
             }
             return value;
@@ -1140,7 +1140,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                   u.ut(),
                   u.aan(),
                   value, ex.Message);
@@ -1191,7 +1191,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                    u.ut(),
                    u.aam(),
                    ex.Message);

@@ -17,7 +17,7 @@ namespace ListUpdaterEngine {
         /// nothing to the item and does not log the created-by or modified-by error text. The
         /// overload below is the one that sets the fields.
         /// </summary>
-        private void UpdateSystemUsers(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a e) {
+        private void UpdateSystemUsers(RemoteSiteModel.__n39ffb7a14bf91d51421f087a e) {
             string preCheckMessage = "";
             // Any text from jv(true) means the pre-check failed. In that case no user is resolved,
             // and the message is logged in the else branch instead.
@@ -39,10 +39,10 @@ namespace ListUpdaterEngine {
                             // A lookup result equal to u.ahc() counts as "user not found" in this
                             // overload. The overload below treats any result of zero or less as
                             // not found.
-                            this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.er == u.ahc())) {
                                 createdByError = (u.ajv() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.eKgRG));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
@@ -59,10 +59,10 @@ namespace ListUpdaterEngine {
                                     createdByError = (u.aaq() 
                                                 + (this.fl.Metadata.FileCreatedBy + u.aar()));
                                 }
-                                this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.eKgRG));
+                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
                                 }
                             }
                             break;
@@ -83,10 +83,10 @@ namespace ListUpdaterEngine {
                         // alternate is configured. The alternate lookup is skipped and u.ajl() is
                         // appended instead.
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.er == u.ahc())) {
                                 createdByError = (u.ajy() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.dv.MetadataSettings.AlternateFileCreatedBy));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
                             }
                             // When the alternate user resolves, the error becomes an informational
                             // note naming that user. Setting eg to true keeps both mappings from
@@ -117,10 +117,10 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(destinationUserName));
+                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(destinationUserName));
                                 }
                                 else {
                                     createdByError = "";
@@ -163,10 +163,10 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(DestinationDomain));
+                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(DestinationDomain));
                                 }
                             }
                         }
@@ -185,10 +185,10 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
                             this.et = this.fl.Metadata.FileModifiedBy;
-                            this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.et));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
@@ -200,21 +200,21 @@ namespace ListUpdaterEngine {
                                     modifiedByError = (u.aaq() 
                                                 + (this.fl.Metadata.FileModifiedBy + u.aar()));
                                 }
-                                this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.es == u.ahc())) {
                                     modifiedByError = (u.akc() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.et));
+                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
                                 }
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.MigrationUser:
                             // MigrationUser takes the name from e, the migration account. This
                             // option exists only for modified by.
-                            this.et = e.__n8656618e6938e81df7f94dcc();
-                            this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.et = e.GetLastModifiedBy();
+                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.et));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
                             }
                             break;
                         default:
@@ -227,10 +227,10 @@ namespace ListUpdaterEngine {
                     // mapping, then domain mapping.
                     if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.dv.MetadataSettings.AlternateFileModifiedBy));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
                             }
                             if ((this.es != u.ahc())) {
                                 modifiedByError = (modifiedByError 
@@ -253,7 +253,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.es != u.ahc())) {
                                     modifiedByError = "";
                                 }
@@ -262,7 +262,7 @@ namespace ListUpdaterEngine {
                             // still holds the result of the previous lookup.
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(destinationUserName));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(destinationUserName));
                             }
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
@@ -288,11 +288,11 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             }
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(DestinationDomain));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(DestinationDomain));
                                 // Returning here ends the method. It is the last step of this
                                 // overload, so nothing after it is skipped.
                                 return;
@@ -319,7 +319,7 @@ namespace ListUpdaterEngine {
         /// greater than zero. It logs each error and writes the resolved user onto the item's
         /// field.
         /// </summary>
-        private void UpdateSystemUsers(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e) {
+        private void UpdateSystemUsers(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e) {
             string preCheckMessage = "";
             preCheckMessage = jv(true);
             if ((preCheckMessage == "")) {
@@ -338,12 +338,12 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
                             this.eKgRG = this.fl.Metadata.FileCreatedBy;
-                            this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             // A result that converts to zero or less means the user was not found.
                             createdByUserId = Convert.ToInt32(this.er);
                             if ((createdByUserId <= 0)) {
                                 createdByError = (u.ajv() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.eKgRG));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
@@ -355,11 +355,11 @@ namespace ListUpdaterEngine {
                                     createdByError = (u.aaq() 
                                                 + (this.fl.Metadata.FileCreatedBy + u.aar()));
                                 }
-                                this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                                 if ((createdByUserId <= 0)) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.eKgRG));
+                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
                                 }
                             }
                             break;
@@ -373,14 +373,14 @@ namespace ListUpdaterEngine {
                     // equals u.ua().
                     if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             createdByUserId = Convert.ToInt32(this.er);
                             // A failure of the alternate user is collected separately in
                             // alternateError. That keeps a failed lookup from being taken as a
                             // success on the next line.
                             if ((createdByUserId <= 0)) {
                                 alternateError = (u.akh() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.dv.MetadataSettings.AlternateFileCreatedBy));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
                             }
                             // On success, the note naming the alternate user is appended to the
                             // existing error. Setting eg to true stops the mapping fallbacks.
@@ -418,7 +418,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                                 if ((createdByUserId > 0)) {
                                     createdByError = "";
@@ -463,7 +463,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.er = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                             }
                             // If no domain entry matched, the ID from the earlier steps is checked
@@ -481,14 +481,14 @@ namespace ListUpdaterEngine {
                     // The field is written only when the check on e passes. Otherwise the user is
                     // resolved and logged but never stored.
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 SharePointUser = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.έ());
+                        RemoteSiteModel.RemoteListField SharePointUser = this.fq.GetListFields().GetByInternalNameOrTitle(u.έ());
                         // Both halves require an ID above zero, so any resolved ID is written,
                         // including when a note about the alternate user is present.
                         if (((string.IsNullOrEmpty(createdByError) && (createdByUserId > 0)) 
                                     || (createdByUserId > 0))) {
                             // er carries the lookup result of whichever step last resolved the
                             // user.
-                            e.__n0dbb4f2970696647f5a04bd4(SharePointUser, this.er);
+                            e.StageMetadataValue(SharePointUser, this.er);
                         }
                     }
                 }
@@ -509,11 +509,11 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
                             this.et = this.fl.Metadata.FileModifiedBy;
-                            this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.et));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
@@ -525,25 +525,25 @@ namespace ListUpdaterEngine {
                                     modifiedByError = (u.aaq() 
                                                 + (this.fl.Metadata.FileModifiedBy + u.aar()));
                                 }
-                                this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 // A result of zero or less counts as not found, just as for
                                 // created by.
                                 modifiedByUserId = Convert.ToInt32(this.es);
                                 if ((modifiedByUserId <= 0)) {
                                     modifiedByError = (u.akc() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.et));
+                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
                                 }
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.MigrationUser:
                             // MigrationUser resolves to the account running the migration, taken
                             // from e.
-                            this.et = e.__n8656618e6938e81df7f94dcc();
-                            this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.et = e.GetLastModifiedBy();
+                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.et));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
                             }
                             break;
                         default:
@@ -554,13 +554,13 @@ namespace ListUpdaterEngine {
                     modifiedByUser = this.et;
                     if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             // A failed alternate leads to the message replacement below, and the
                             // mappings are still tried.
                             if ((modifiedByUserId <= 0)) {
                                 alternateModifiedError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.dv.MetadataSettings.AlternateFileModifiedBy));
+                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
                             }
                             // A resolved alternate sets eg and skips both mappings, leaving only
                             // an informational note.
@@ -595,7 +595,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 modifiedByUserId = Convert.ToInt32(this.es);
                                 if ((modifiedByUserId > 0)) {
                                     modifiedByError = "";
@@ -637,7 +637,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.es = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 modifiedByUserId = Convert.ToInt32(this.es);
                             }
                             // If no domain entry matched, the earlier ID still applies.
@@ -652,14 +652,14 @@ namespace ListUpdaterEngine {
                     this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, modifiedByError);
                     this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.ΰ());
+                        RemoteSiteModel.RemoteListField modifiedByField = this.fq.GetListFields().GetByInternalNameOrTitle(u.ΰ());
                         // The condition reduces to modifiedByUserId > 0. Any positive ID is
                         // written, whether or not a note was logged.
                         if (((string.IsNullOrEmpty(modifiedByError) && (modifiedByUserId > 0)) 
                                     || (modifiedByUserId > 0))) {
                             // es holds the lookup result from the last step that resolved the
                             // user.
-                            e.__n0dbb4f2970696647f5a04bd4(modifiedByField, this.es);
+                            e.StageMetadataValue(modifiedByField, this.es);
                         }
                     }
                 }

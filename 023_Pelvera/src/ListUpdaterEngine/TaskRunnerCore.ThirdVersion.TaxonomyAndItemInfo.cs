@@ -1,6 +1,6 @@
 namespace ListUpdaterEngine {
     public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct {
-        internal string ie(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb listItem, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string termValue) {
+        internal string ie(RemoteConnection.__n9d3725be7786878e408922eb listItem, RemoteSiteModel.RemoteListField field, string value, out string termValue) {
             // This value is only a placeholder. Both taxonomy branches overwrite it from the field
             // before any lookup.
             int lcid = 100;
@@ -9,7 +9,7 @@ namespace ListUpdaterEngine {
             termValue = string.Empty;
             string notFound = string.Empty;
             string invalid = string.Empty;
-            string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+            string fieldType = field.GetFieldTypeName();
             // An unknown field type yields an empty error, so the caller sees success and nothing
             // is written.
             if (fieldType == null) {
@@ -21,7 +21,7 @@ namespace ListUpdaterEngine {
                 }
                 int wssId = -1;
                 try {
-                    lcid = field.__ne076367b87d8001260849ec1().__nc42249396cb3145d78cca72c();
+                    lcid = field.GetOwnerList().__nc42249396cb3145d78cca72c();
                     string trimmed = value.Trim();
                     // Only a ';' after the first character counts as a second value here. A
                     // single-value field then rejects the input with an error and writes nothing.
@@ -33,7 +33,7 @@ namespace ListUpdaterEngine {
                         if (term == null && field.AllowsFillIn()) {
                             try {
                                 term = CreateMissingTermPath(field, trimmed);
-                            } catch (__n9571a7e38acef1757c493517.QqkTi) {
+                            } catch (RemoteSiteModel.QqkTi) {
                                 term = null;
                                 error = string.Concat(u.apn(), trimmed, u.apo());
                             } catch (System.Exception ex) {
@@ -67,17 +67,17 @@ namespace ListUpdaterEngine {
                                 // the second field name. If the first write throws, the second is
                                 // skipped and the failure is only logged, not returned.
                                 id(listItem, field.GetInternalName(), lookupValue);
-                                id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
+                                id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
                         }
                     } else if ((object)field != null) {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(trimmed);
+                        RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(trimmed);
                         if ((object)term == null && field.AllowsFillIn()) {
                             try {
                                 term = ig(field, trimmed);
-                            } catch (__n9571a7e38acef1757c493517.QqkTi) {
+                            } catch (RemoteSiteModel.QqkTi) {
                                 term = null;
                                 error = string.Concat(u.apn(), trimmed, u.apo());
                             } catch (System.Exception ex) {
@@ -86,7 +86,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                         if ((object)term != null) {
-                            termValue = string.Concat(term.GBuv3, u.apc(), term.__na5a7f92bde307a501b3db89f);
+                            termValue = string.Concat(term.RecordLabel, u.apc(), term.RecordId);
                             lookupValue = string.Concat(wssId, u.ajs(), termValue);
                         } else if (string.IsNullOrEmpty(error)) {
                             notFound = trimmed;
@@ -100,16 +100,16 @@ namespace ListUpdaterEngine {
                                     fo.Add(field);
                                 }
                                 id(listItem, field.GetInternalName(), lookupValue);
-                                id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
+                                id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
                         }
                     } else {
                         error = string.Concat(u.apu(), field.GetDisplayName(), u.ajk());
                     }
                 } catch (System.Exception ex) {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), ex.Message);
                 }
             } else if (fieldType == u.aky()) {
                 if (string.IsNullOrEmpty(value)) {
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine {
                 }
                 int wssId = -1;
                 try {
-                    lcid = field.__ne076367b87d8001260849ec1().__nc42249396cb3145d78cca72c();
+                    lcid = field.GetOwnerList().__nc42249396cb3145d78cca72c();
                     string trimmed = value.Trim();
                     // For this one field name, the value is written to a different column with a
                     // fixed prefix. No term lookup happens.
@@ -133,7 +133,7 @@ namespace ListUpdaterEngine {
                             if (term == null && field.AllowsFillIn()) {
                                 try {
                                     term = CreateMissingTermPath(field, label);
-                                } catch (__n9571a7e38acef1757c493517.QqkTi) {
+                                } catch (RemoteSiteModel.QqkTi) {
                                     term = null;
                                     invalid = string.Concat(invalid, label, u.akt());
                                 } catch (System.Exception ex) {
@@ -167,9 +167,9 @@ namespace ListUpdaterEngine {
                                     fo.Add(field);
                                 }
                                 id(listItem, field.GetInternalName(), lookupValue);
-                                id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
+                                id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
                         }
                         // This runs after the write attempt and overwrites error.
@@ -183,11 +183,11 @@ namespace ListUpdaterEngine {
                     } else if ((object)field != null) {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
-                            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(label);
+                            RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(label);
                             if ((object)term == null && field.AllowsFillIn()) {
                                 try {
                                     term = ig(field, label);
-                                } catch (__n9571a7e38acef1757c493517.QqkTi) {
+                                } catch (RemoteSiteModel.QqkTi) {
                                     term = null;
                                     invalid = string.Concat(invalid, label, u.akt());
                                 } catch (System.Exception ex) {
@@ -199,8 +199,8 @@ namespace ListUpdaterEngine {
                                 // The separator is placed before every term except the first. That
                                 // way termValue carries no trailing separator, unlike the other
                                 // multi-value branch.
-                                termValue = string.Concat(termValue, string.Format(u.aqb(), (object)(string.IsNullOrWhiteSpace(termValue) ? "" : u.akt()), (object)term.GBuv3, (object)term.__na5a7f92bde307a501b3db89f));
-                                lookupValue = string.Concat(lookupValue, string.Format(u.aqc(), new object[] { string.IsNullOrWhiteSpace(lookupValue) ? "" : u.ajs(), wssId, term.GBuv3, term.__na5a7f92bde307a501b3db89f }));
+                                termValue = string.Concat(termValue, string.Format(u.aqb(), (object)(string.IsNullOrWhiteSpace(termValue) ? "" : u.akt()), (object)term.RecordLabel, (object)term.RecordId));
+                                lookupValue = string.Concat(lookupValue, string.Format(u.aqc(), new object[] { string.IsNullOrWhiteSpace(lookupValue) ? "" : u.ajs(), wssId, term.RecordLabel, term.RecordId }));
                             } else if (string.IsNullOrEmpty(error)) {
                                 notFound = string.Concat(notFound, label, u.akt());
                             }
@@ -211,9 +211,9 @@ namespace ListUpdaterEngine {
                                     fo.Add(field);
                                 }
                                 id(listItem, field.GetInternalName(), lookupValue);
-                                id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
+                                id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
                         }
                         if (!string.IsNullOrEmpty(invalid)) {
@@ -225,7 +225,7 @@ namespace ListUpdaterEngine {
                         error = string.Concat(u.apu(), field.GetDisplayName(), u.ajk());
                     }
                 } catch (System.Exception ex) {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), ex.Message);
                 }
             }
             return error;
@@ -235,7 +235,7 @@ namespace ListUpdaterEngine {
         /// when nothing matches or when any lookup step throws. With several same-named terms and
         /// no path, the first one returned wins.
         /// </summary>
-        private Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails FindTerm(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termText, int lcid) {
+        private Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails FindTerm(RemoteSiteModel.RemoteListField field, string termText, int lcid) {
             string text = string.Empty;
             bool hasPath = false;
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails match = null;
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                             parentPath = text.Substring(0, separatorIndex).Trim();
                         }
                     }
-                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.GetInternalName(), label, lcid);
+                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.GetOwnerList().GetObjectId(), field.GetInternalName(), label, lcid);
                     if (terms != null && terms.Length > 0) {
                         if (hasPath) {
                             foreach (Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term in terms) {
@@ -290,7 +290,7 @@ namespace ListUpdaterEngine {
                                         break;
                                     }
                                 } catch (System.Exception ex) {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apk(), new object[] { u.apl(), termText, ex.Message });
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apj(), u.apk(), new object[] { u.apl(), termText, ex.Message });
                                 }
                             }
                         } else {
@@ -300,7 +300,7 @@ namespace ListUpdaterEngine {
                 }
             } catch (System.Exception ex) {
                 match = null;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apk(), new object[] { termText, ex.Message });
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apj(), u.apk(), new object[] { termText, ex.Message });
             }
             return match;
         }
@@ -310,7 +310,7 @@ namespace ListUpdaterEngine {
         /// when every level already exists. Throws QqkTi for forbidden characters, and
         /// ApplicationException when a lookup or the create fails.
         /// </summary>
-        internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails CreateMissingTermPath(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
+        internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails CreateMissingTermPath(RemoteSiteModel.RemoteListField field, string termPath) {
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails created = null;
             string failure = string.Empty;
             if ((object)field != null && field.AllowsFillIn()) {
@@ -332,10 +332,10 @@ namespace ListUpdaterEngine {
                     }
                 } catch (System.Exception ex) {
                     canCreate = false;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.apf(), ex.Message });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.apf(), ex.Message });
                 }
                 if (hasInvalidChars) {
-                    throw new __n9571a7e38acef1757c493517.QqkTi(termPath);
+                    throw new RemoteSiteModel.QqkTi(termPath);
                 }
                 for (int index = 0; index < parts.Length; index++) {
                     try {
@@ -358,16 +358,16 @@ namespace ListUpdaterEngine {
                     } catch (System.Exception ex) {
                         canCreate = false;
                         failure = u.apg();
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.aph(), ex.Message });
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.aph(), ex.Message });
                     }
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = fs.rjzlR(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.GetInternalName(), new System.Guid(parentId), missingPath);
+                        created = fs.rjzlR(field.GetOwnerList().GetObjectId(), field.GetInternalName(), new System.Guid(parentId), missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), ex.Message);
                 }
             }
             if (!string.IsNullOrWhiteSpace(failure)) {
@@ -379,8 +379,8 @@ namespace ListUpdaterEngine {
         /// Same walk as CreateMissingTermPath, but using the field's own lookup and create calls. The parent
         /// starts at Guid.Empty, so a fully missing path is created under that empty id.
         /// </summary>
-        internal static __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 ig(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
+        internal static RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 ig(RemoteSiteModel.RemoteListField field, string termPath) {
+            RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
             string failure = string.Empty;
             if ((object)field != null && field.AllowsFillIn()) {
                 string[] parts = termPath.Split(new string[] { u.apc() }, System.StringSplitOptions.RemoveEmptyEntries);
@@ -398,10 +398,10 @@ namespace ListUpdaterEngine {
                     }
                 } catch (System.Exception ex) {
                     canCreate = false;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.apf(), ex.Message });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.apf(), ex.Message });
                 }
                 if (hasInvalidChars) {
-                    throw new __n9571a7e38acef1757c493517.QqkTi(termPath);
+                    throw new RemoteSiteModel.QqkTi(termPath);
                 }
                 for (int index = 0; index < parts.Length; index++) {
                     try {
@@ -411,25 +411,25 @@ namespace ListUpdaterEngine {
                         // Prefixes here start with a bare separator rather than the field's root
                         // value.
                         string partialPath = string.Concat(u.apc(), string.Join(u.apc(), parts, 0, index + 1));
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.SM2ZYZ(partialPath);
+                        RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.GetTermAtPath(partialPath);
                         if ((object)existing == null) {
                             missingPath = string.Join(u.apc(), parts, index, parts.Length - index);
                             break;
                         }
-                        parentId = existing.__na5a7f92bde307a501b3db89f;
+                        parentId = existing.RecordId;
                     } catch (System.Exception ex) {
                         canCreate = false;
                         failure = u.apg();
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.aph(), ex.Message });
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.aph(), ex.Message });
                     }
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = field.__n6ab846e0b7b8c96c90bff851(parentId, missingPath);
+                        created = field.CreateMissingTerms(parentId, missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), ex.Message);
                 }
             }
             if (!string.IsNullOrWhiteSpace(failure)) {
@@ -457,7 +457,7 @@ namespace ListUpdaterEngine {
             fd = "";
             fe = null;
             // A fresh list per item. The ie methods add each field to it at most once.
-            fo = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            fo = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
             if (fq.__n1c5b1d8e326d96069b1abf1a()) {
                 ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
@@ -466,23 +466,23 @@ namespace ListUpdaterEngine {
             approvalStatusError = "";
             hd = u.vr();
         }
-        private void ii(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 source) {
+        private void ii(RemoteSiteModel.SiteList source) {
             listTemplateId = string.Empty;
             listBaseType = string.Empty;
             try {
                 if ((object)source != null) {
-                    listTemplateId = source.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listTemplateId = source.GetListTemplateId().ToString();
                     listBaseType = source.__n44743630dc4ac83e8f128480().ToString();
                 }
             } catch (System.Exception ex) {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.apb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.apb(), ex.Message);
             }
         }
         /// <summary>
         /// Defaults keep the log fields usable when the file is not loaded: size 0, both times set
         /// to now, and empty strings.
         /// </summary>
-        private void MtVniZ(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a file) {
+        private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a file) {
             y0wycZ = "";
             eh = 0d;
             createdDate = System.DateTime.Now;
@@ -493,10 +493,10 @@ namespace ListUpdaterEngine {
             ex = string.Empty;
             eu = string.Empty;
             try {
-                if (file.__ncaf97de34d89f8a7e0b0c006()) {
-                    eh = file.__naca6d4e37debfe7d592652fd();
-                    createdDate = file.__n0fc594b1c5bd7c30c6eac959();
-                    ei = file.__nd0fc033fe0615cbd05cb88c8();
+                if (file.ObjectExists()) {
+                    eh = file.GetObjectSize();
+                    createdDate = file.GetTimeCreated();
+                    ei = file.GetTimeModified();
                     ew = file.RpBinZ();
                     // The text after the last '.' is used: "report.docx" gives "docx". With no
                     // dot, LastIndexOf returns -1, so the whole name is used: "README" gives
@@ -505,17 +505,17 @@ namespace ListUpdaterEngine {
                     ex = file.__na9ab47c819acd40444456dc7();
                     eu = file.__n4c7869d08b6753c8fb8f4e0c();
                     BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(file.nQbPw());
-                    PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(file.__n8656618e6938e81df7f94dcc());
+                    PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(file.GetLastModifiedBy());
                 }
             } catch (System.Exception error) {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
             }
         }
         /// <summary>
         /// Same as MtVniZ, but for a list item. The size is always 0 here because it is never read
         /// from the item.
         /// </summary>
-        private void ZOFov(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item) {
+        private void ZOFov(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item) {
             y0wycZ = "";
             eh = 0d;
             createdDate = System.DateTime.Now;
@@ -526,20 +526,20 @@ namespace ListUpdaterEngine {
             ex = string.Empty;
             eu = string.Empty;
             try {
-                if (item.__ncaf97de34d89f8a7e0b0c006()) {
+                if (item.ObjectExists()) {
                     // The size stays 0 for list items.
                     eh = 0d;
-                    createdDate = item.__n0fc594b1c5bd7c30c6eac959();
-                    ei = item.__nd0fc033fe0615cbd05cb88c8();
+                    createdDate = item.GetTimeCreated();
+                    ei = item.GetTimeModified();
                     ew = item.BYp5WZ();
                     y0wycZ = ew.Substring(ew.LastIndexOf('.') + 1, ew.Length - (ew.LastIndexOf('.') + 1));
                     ex = item.__na9ab47c819acd40444456dc7();
                     eu = item.__n4c7869d08b6753c8fb8f4e0c();
                     BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.nQbPw());
-                    PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.__n8656618e6938e81df7f94dcc());
+                    PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.GetLastModifiedBy());
                 }
             } catch (System.Exception error) {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.apa(), error.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.apa(), error.Message);
             }
         }
         /// <summary>
@@ -547,7 +547,7 @@ namespace ListUpdaterEngine {
         /// from the source itself. The second time defaults to MinValue, not now, so an unloaded
         /// value can be told apart.
         /// </summary>
-        private void ij(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a source, bool useListItem) {
+        private void ij(RemoteSiteModel.LibraryFolder source, bool useListItem) {
             itemCreatedDate = System.DateTime.Now;
             en = System.DateTime.MinValue;
             itemAuthor = string.Empty;
@@ -555,32 +555,32 @@ namespace ListUpdaterEngine {
             eo = string.Empty;
             Rvpqe = string.Empty;
             eq = string.Empty;
-            __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b listItem = null;
+            RemoteSiteModel.__n5b65c8d2f999be42dfda165b listItem = null;
             try {
                 if (useListItem) {
                     listItem = source.__n0e1977c003de40bf4804af25();
                     // A null list item throws into the catch below, and the defaults set above
                     // stay in place.
-                    if (listItem.__ncaf97de34d89f8a7e0b0c006()) {
-                        itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
-                        en = listItem.__nd0fc033fe0615cbd05cb88c8();
+                    if (listItem.ObjectExists()) {
+                        itemCreatedDate = listItem.GetTimeCreated();
+                        en = listItem.GetTimeModified();
                         eo = listItem.BYp5WZ();
                         Rvpqe = listItem.__na9ab47c819acd40444456dc7();
                         eq = listItem.__n4c7869d08b6753c8fb8f4e0c();
                         itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
-                        ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
+                        ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.GetLastModifiedBy());
                     }
-                } else if (source.__ncaf97de34d89f8a7e0b0c006()) {
-                    itemCreatedDate = source.__n0fc594b1c5bd7c30c6eac959();
-                    en = source.__nd0fc033fe0615cbd05cb88c8();
+                } else if (source.ObjectExists()) {
+                    itemCreatedDate = source.GetTimeCreated();
+                    en = source.GetTimeModified();
                     eo = source.RpBinZ();
                     Rvpqe = source.__na9ab47c819acd40444456dc7();
                     eq = source.__n4c7869d08b6753c8fb8f4e0c();
                     itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.nQbPw());
-                    ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.__n8656618e6938e81df7f94dcc());
+                    ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.GetLastModifiedBy());
                 }
             } catch (System.Exception error) {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
             }
         }
         /// <summary>
@@ -600,7 +600,7 @@ namespace ListUpdaterEngine {
                     rows = new System.Data.DataRow[] { _fileMetadataTable.Rows[0] };
                 }
             } catch (System.Exception error) {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ud(), new object[] { error.Message, key });
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ud(), new object[] { error.Message, key });
             }
             return rows;
         }

@@ -25,12 +25,12 @@ namespace ListUpdaterEngine
         /// taken from Item. The version, date, user, approval and reset steps all run only when the
         /// action is not Delete.
         /// </summary>
-        private void UpdateColumnsTable(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item, bool isFolder)
+        private void UpdateColumnsTable(RemoteSiteModel.LibraryFolder Item, bool isFolder)
         {
             DataRow[] rowItem = null;
             // When no row matches, rowItem is null or empty; the item is then treated as a list
             // item, not a file item, and CurrentItem keeps whatever value it held before.
-            rowItem = GetItemWhere(Item.__na125081a0ea7a5c88b26f709());
+            rowItem = GetItemWhere(Item.GetFullUrl());
             if (_TemplateVersion == __nec19bca42bf7c655acf012e7.RootWeb)
             {
                 if (rowItem != null && rowItem.Length != 0)
@@ -96,7 +96,7 @@ namespace ListUpdaterEngine
                 // Under the 2013 template the version table is built straight away; under any
                 // other template it is built only when a remote event supplies the folder
                 // content-type settings.
-                if (_MdRule.__n092b58ae8835945738faf618() == TemplateVersionSettings.SharePoint2013)
+                if (_MdRule.GetTaskType() == TemplateVersionSettings.SharePoint2013)
                 {
                     if (isFolder)
                     {
@@ -292,8 +292,8 @@ namespace ListUpdaterEngine
                         {
                             if (isFolder)
                             {
-                                Item.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4("OverrideApprovalStatus", _ApprovalStatus.ToString());
-                                Item.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4("OverrideApprovalComments", _ApproverComments);
+                                Item.__n0e1977c003de40bf4804af25().StageMetadataValue("OverrideApprovalStatus", _ApprovalStatus.ToString());
+                                Item.__n0e1977c003de40bf4804af25().StageMetadataValue("OverrideApprovalComments", _ApproverComments);
                             }
                         }
                     }
@@ -301,7 +301,7 @@ namespace ListUpdaterEngine
                 catch (Exception einsp)
                 {
                     // A failure here is logged and the remaining reset steps still run.
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - UpdateColumnsTable(OverrideApprovalStatusComments).", "Metadata Update", "Override approval status and comments failed.", einsp.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - UpdateColumnsTable(OverrideApprovalStatusComments).", "Metadata Update", "Override approval status and comments failed.", einsp.Message);
                 }
 
                 // Check for Metadata - Column Mapping - (Content Approval Status From) having ResetToApprove
@@ -383,7 +383,7 @@ namespace ListUpdaterEngine
         /// Adds a "+ name" line to _UpdateStatus for each rule column that is in the metadata list,
         /// has an empty GetDefaultValue value, is not a mapped value, and is empty on the item.
         /// </summary>
-        private void ConflictingColumnsList(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item)
+        private void ConflictingColumnsList(RemoteSiteModel.LibraryFolder Item)
         {
             // The status is ended with a newline first so that the conflict lines start on their
             // own line.
@@ -396,7 +396,7 @@ namespace ListUpdaterEngine
                 // _metadataColumnsList is loaded.
                 if (_metadataColumnsList != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metaData in (System.Collections.CollectionBase)_dockitListManagement.__nec6e1c77fb34b500939e1aa0())
+                    foreach (RemoteSiteModel.RemoteListField metaData in (System.Collections.CollectionBase)_dockitListManagement.GetListFields())
                     {
                         if (metaData != null)
                         {
@@ -437,7 +437,7 @@ namespace ListUpdaterEngine
             catch (Exception _ex)
             {
                 // Any failure stops the scan; the lines and flags already set are kept.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - ConflictingColumnsList.", "Metadata Update", "Conflicting columns check failed.", _ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - ConflictingColumnsList.", "Metadata Update", "Conflicting columns check failed.", _ex.Message);
             }
         }
 
@@ -445,7 +445,7 @@ namespace ListUpdaterEngine
         /// Returns true when the named column is null or empty on the item; if reading the column
         /// throws, it also returns true, so the column is counted as conflicting.
         /// </summary>
-        private bool UsedByOtherConColumn(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item, string strOtherColName)
+        private bool UsedByOtherConColumn(RemoteSiteModel.LibraryFolder Item, string strOtherColName)
         {
             bool boolVal = true;
             try
@@ -455,7 +455,7 @@ namespace ListUpdaterEngine
             catch (Exception ex1)
             {
                 boolVal = true;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKit - UsedByOtherConColumn().", "DocKit Analysis", ex1.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKit - UsedByOtherConColumn().", "DocKit Analysis", ex1.Message);
             }
 
             return boolVal;
@@ -493,7 +493,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception einsp)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - GetRowListWhere()", "OriginalItemName Column", einsp.Message, filePath);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - GetRowListWhere()", "OriginalItemName Column", einsp.Message, filePath);
             }
             finally
             {
@@ -529,7 +529,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception einsp)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - GetRowListWhere1()", "OriginalItemName Column", einsp.Message, filePath);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - GetRowListWhere1()", "OriginalItemName Column", einsp.Message, filePath);
             }
             finally
             {
@@ -545,16 +545,16 @@ namespace ListUpdaterEngine
         /// goes ahead. It returns false, after writing the item result, when the update is skipped
         /// or invalid; it returns true when the sync should continue.
         /// </summary>
-        private bool SharepointMetadataInitializeUpdateItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item, string strFilePath, bool isFolder)
+        private bool SharepointMetadataInitializeUpdateItem(RemoteSiteModel.LibraryFolder Item, string strFilePath, bool isFolder)
         {
             // The return value is discarded; only the call itself takes place.
-            Item.__na125081a0ea7a5c88b26f709();
+            Item.GetFullUrl();
             ResetParameters();
             UpdateColumnNames(Item);
             AssignColMapTypeToLocal(Item, isFolder);
 
             _status = "Initializing list item metadata update";
-            _UpdatedItemPath = Item.__na125081a0ea7a5c88b26f709();
+            _UpdatedItemPath = Item.GetFullUrl();
             _resultCode = 0;
             _exceptionMessage = "";
             _resultMessage = "";
@@ -706,7 +706,7 @@ namespace ListUpdaterEngine
         /// Loads the item form through the call on colItem; on failure or an exception it returns
         /// false and sets _exceptionMessage, adding the error text when there is any.
         /// </summary>
-        private bool SharepointMetadataInitializeUpdateFile(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SharepointMetadataInitializeUpdateFile(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -739,7 +739,7 @@ namespace ListUpdaterEngine
         /// Undoes a loaded form. For a SOAP fault, the detail text is used instead of the exception
         /// message.
         /// </summary>
-        private bool SharepointMetadataRevertUpdateFile(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SharepointMetadataRevertUpdateFile(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -778,7 +778,7 @@ namespace ListUpdaterEngine
         /// with false and tries once more; the first error text is kept only when the retry fails
         /// too.
         /// </summary>
-        private bool SetUpdatedMetadata(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SetUpdatedMetadata(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -828,7 +828,7 @@ namespace ListUpdaterEngine
         /// A single attempt with the false-flag XML; a failure is both logged and stored in
         /// _exceptionMessage.
         /// </summary>
-        private bool SetUpdatedMetadataProperties(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SetUpdatedMetadataProperties(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -846,7 +846,7 @@ namespace ListUpdaterEngine
             {
                 _strErrMsg = ex.Message;
                 boolVal = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - SetUpdatedMetadata.", "Metadata Update", ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - SetUpdatedMetadata.", "Metadata Update", ex.Message);
             }
             finally
             {
@@ -871,7 +871,7 @@ namespace ListUpdaterEngine
         /// Resets the item status and runs JDuol; success adds to _successRecords, while failure
         /// sets a no-permission message with the error text.
         /// </summary>
-        private bool PrepareUpdateItem(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool PrepareUpdateItem(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -880,7 +880,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Excluding metadata updating and checked-out list item";
-                _UpdatedItemPath = colItem.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = colItem.GetFullUrl();
 
                 colItem.ResetStatus();
                 _retValue = colItem.JDuol();
@@ -920,7 +920,7 @@ namespace ListUpdaterEngine
         /// was loaded is reverted if the update fails, or gets its user info written if it
         /// succeeds.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem, out string _UpdateSuccessMsg, out string _exceptionMsg)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem, out string _UpdateSuccessMsg, out string _exceptionMsg)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -933,7 +933,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Updating System properties";
-                _UpdatedItemPath = colItem.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = colItem.GetFullUrl();
                 UpdateColumnNames(colItem);
 
                 // A failure to load the form is only logged; _formLoaded stays false, so no revert
@@ -951,12 +951,12 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception einsp)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", "Loading list item form failed.", einsp.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", "Loading list item form failed.", einsp.Message);
                 }
 
-                _retValue = colItem.D9k1V();
-                _UpdateSuccessMsg = colItem.__nb51a80b70327edd44be69cbd().ToString();
-                _exceptionMsg = colItem.__naca6d4e37debfe7d592652fd().ToString();
+                _retValue = colItem.SaveMetadata();
+                _UpdateSuccessMsg = colItem.GetObjectVersion().ToString();
+                _exceptionMsg = colItem.GetObjectSize().ToString();
             }
             catch (Exception _ex)
             {
@@ -977,7 +977,7 @@ namespace ListUpdaterEngine
                     }
                     catch (Exception einsp)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy - rollback failed. ", "Metadata Update", "Rollback failed.", einsp.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy - rollback failed. ", "Metadata Update", "Rollback failed.", einsp.Message);
                     }
 
                     _resultCode = -800;
@@ -998,7 +998,7 @@ namespace ListUpdaterEngine
                     }
                     catch (Exception einsp)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy - rollback failed. ", "Metadata Update", "Updating user info failed.", einsp.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy - rollback failed. ", "Metadata Update", "Updating user info failed.", einsp.Message);
                     }
 
                     _exceptionMessage = "";
@@ -1014,7 +1014,7 @@ namespace ListUpdaterEngine
         /// manager when it was updated recently and _supportSPO is set; older sites take the qu
         /// path for recent updates and also write a version log.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b File, out string _UpdateSuccessMsg, out string _exceptionMsg)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File, out string _UpdateSuccessMsg, out string _exceptionMsg)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1027,20 +1027,20 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Updating file properties";
-                _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = File.GetFullUrl();
                 UpdateColumnNames(File);
 
-                if (_dockitListManagement.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2013)
+                if (_dockitListManagement.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2013)
                 {
                     libraryItem = GetMetadataUpdateDetails(File);
 
                     // Nothing is routed when no suppression, no forced version and no update type
-                    // are needed; the plain D9k1V save runs instead.
+                    // are needed; the plain SaveMetadata save runs instead.
                     if (_MdRule.FileOptions.VersionSuppressRequired || _forceVersionUpdate || libraryItem.UpdateType != Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPMetadataUpdateType.UpdateNone)
                     {
                         if (_UpdatedRecently && _supportSPO)
                         {
-                            if (File.__ncaf97de34d89f8a7e0b0c006())
+                            if (File.ObjectExists())
                             {
                                 // In the qu and qt branches _retValue stays true, because the call
                                 // results are not checked.
@@ -1056,28 +1056,28 @@ namespace ListUpdaterEngine
                         else
                         {
                             File.__na2bc2485fffbcc9eb8b7db2d(_MdRule.FileOptions.VersionSuppressRequired);
-                            _retValue = File.D9k1V();
+                            _retValue = File.SaveMetadata();
                             File.JKN0x();
                         }
                     }
                     else
                     {
-                        _retValue = File.D9k1V();
+                        _retValue = File.SaveMetadata();
                     }
                 }
                 else if (_UpdatedRecently)
                 {
-                    if (File.__ncaf97de34d89f8a7e0b0c006() && _MdRule.FileOptions.VersionSuppressRequired)
+                    if (File.ObjectExists() && _MdRule.FileOptions.VersionSuppressRequired)
                     {
                         _listManager.qu(File, true);
                     }
                     else if (_forceVersionUpdate)
                     {
-                        // Records the check result before D9k1V so that the status is reset only
+                        // Records the check result before SaveMetadata so that the status is reset only
                         // when the check was false before the save.
-                        bool errorMessages = !File.__ncaf97de34d89f8a7e0b0c006();
+                        bool errorMessages = !File.ObjectExists();
 
-                        _retValue = File.D9k1V();
+                        _retValue = File.SaveMetadata();
 
                         if (errorMessages)
                         {
@@ -1088,11 +1088,11 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        _retValue = File.D9k1V();
+                        _retValue = File.SaveMetadata();
                     }
 
                     File.ResetStatus();
-                    _UpdateSuccessMsg = File.__nb51a80b70327edd44be69cbd().ToString();
+                    _UpdateSuccessMsg = File.GetObjectVersion().ToString();
 
                     // A failed version log does not fail the update; it is only added to the
                     // exception message.
@@ -1103,13 +1103,13 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    _retValue = File.D9k1V();
+                    _retValue = File.SaveMetadata();
                 }
 
                 // The status is reset and the success text is read again on every path, which
                 // overwrites the value set in the recently-updated branch.
                 File.ResetStatus();
-                _UpdateSuccessMsg = File.__nb51a80b70327edd44be69cbd().ToString();
+                _UpdateSuccessMsg = File.GetObjectVersion().ToString();
             }
             catch (Exception _ex)
             {
@@ -1145,7 +1145,7 @@ namespace ListUpdaterEngine
         /// titles, or from all version fields when none are given. Any lines produced are appended
         /// to _exceptionMessage.
         /// </summary>
-        private void WriteLogMessage(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b File)
+        private void WriteLogMessage(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File)
         {
             string _retLogMsg = string.Empty;
             StringBuilder _sbLog = new StringBuilder();
@@ -1155,7 +1155,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Accessing log file";
-                _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = File.GetFullUrl();
 
                 if (!string.IsNullOrEmpty(_versionHistoryMessageTitle))
                 {
@@ -1178,7 +1178,7 @@ namespace ListUpdaterEngine
                                 }
                                 else
                                 {
-                                    _retLogMsg = File.__nfc0d25438ea2676ecba47270().JDuol(_value.Trim());
+                                    _retLogMsg = File.GetAttachmentList().JDuol(_value.Trim());
                                     if (!string.IsNullOrEmpty(_retLogMsg))
                                     {
                                         _sbLog.AppendLine(@"<li>" + _value + @" : " + _retLogMsg + @"</li>");
@@ -1189,7 +1189,7 @@ namespace ListUpdaterEngine
                         catch (Exception _ex)
                         {
                             // A bad title is logged and the loop moves on to the next one.
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", "Exception - Invalid version enabled column title - ", _ex.Message
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", "Exception - Invalid version enabled column title - ", _ex.Message
                             , _versionHistoryMessageTitle);
                         }
                     }
@@ -1197,7 +1197,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     // No explicit version settings given, so add all version fields to User defined log message
-                    _colItem = File.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f();
+                    _colItem = File.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f();
                     // This branch always reads the fields through the file, even when
                     // _UpdatedRecently is set.
                     foreach (string _val in _colItem)
@@ -1206,7 +1206,7 @@ namespace ListUpdaterEngine
                         {
                             if (!string.IsNullOrEmpty(_val))
                             {
-                                _retLogMsg = File.__nfc0d25438ea2676ecba47270().JDuol(_val.Trim());
+                                _retLogMsg = File.GetAttachmentList().JDuol(_val.Trim());
                                 if (!string.IsNullOrEmpty(_retLogMsg))
                                 {
                                     _sbLog.AppendLine(@"<li>" + _val + @" : " + _retLogMsg + @"</li>");
@@ -1215,7 +1215,7 @@ namespace ListUpdaterEngine
                         }
                         catch (Exception _ex)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", "Exception - Invalid version enabled column title - All visible version enabled fields included", _ex.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", "Exception - Invalid version enabled column title - All visible version enabled fields included", _ex.Message);
                         }
                     }
                 }
@@ -1226,7 +1226,7 @@ namespace ListUpdaterEngine
                 // "Version history message added."
                 _sbLog.AppendLine(_ex.Message + Environment.NewLine);
 
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", _ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", _ex.Message);
             }
             finally
             {
@@ -1250,7 +1250,7 @@ namespace ListUpdaterEngine
         /// Resets the status and saves system properties; success adds to _successRecords and
         /// clears the messages.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b File)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1259,10 +1259,10 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Updating System properties";
-                _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = File.GetFullUrl();
 
                 File.ResetStatus();
-                _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = File.GetFullUrl();
                 UpdateColumnNames(File);
                 _retValue = File.JDuol();
             }
@@ -1270,7 +1270,7 @@ namespace ListUpdaterEngine
             {
                 _strErrMsg = _ex.Message;
                 _retValue = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", _ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", _ex.Message);
             }
             finally
             {
@@ -1297,7 +1297,7 @@ namespace ListUpdaterEngine
         /// Saves list item properties and always writes the item result, whether the save succeeds
         /// or fails.
         /// </summary>
-        private bool PrepareUpdateListItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item)
+        private bool PrepareUpdateListItem(RemoteSiteModel.LibraryFolder Item)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1306,7 +1306,7 @@ namespace ListUpdaterEngine
             {
                 _transactionTime = DateTime.Now;
                 _status = "Updating list item properties";
-                _UpdatedItemPath = Item.__na125081a0ea7a5c88b26f709();
+                _UpdatedItemPath = Item.GetFullUrl();
                 UpdateColumnNames(Item);
 
                 Item.ResetStatus();
@@ -1332,7 +1332,7 @@ namespace ListUpdaterEngine
                     _exceptionMessage = "";
                     // The root folder gets its own message; any other item counts the same and
                     // gets the generic one.
-                    if (Item.Equals(_dockitListManagement.__n146b601a6eddf6b8feebfbba()))
+                    if (Item.Equals(_dockitListManagement.GetRootFolder()))
                     {
                         _resultMessage = "Root folder updated.";
                     }
@@ -1358,7 +1358,7 @@ namespace ListUpdaterEngine
         /// and any other action gives true. A null column, a different name or an exception gives
         /// false.
         /// </summary>
-        private bool ValidateMetadataRule(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 _MappingColumn)
+        private bool ValidateMetadataRule(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem, RemoteSiteModel.RemoteListField _MappingColumn)
         {
             try
             {
@@ -1371,7 +1371,7 @@ namespace ListUpdaterEngine
                             case ItemActionOptions.CreateNew:
                                 return false;
                             case ItemActionOptions.UpdateOrCreate:
-                                return colItem.__ncaf97de34d89f8a7e0b0c006();
+                                return colItem.ObjectExists();
                             case ItemActionOptions.UpdateAll:
                             default: return true;
                         }
@@ -1380,7 +1380,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex1)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - ValidateMetadataRule.", "Metadata validation", ex1.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - ValidateMetadataRule.", "Metadata validation", ex1.Message);
             }
             return false;
         }

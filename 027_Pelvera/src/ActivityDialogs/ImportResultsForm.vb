@@ -220,7 +220,7 @@ Partial Public Class ImportResultsForm
     End Function
 
     ''' <summary>
-    ''' s comes from FileUtilities.EnumerateFiles, total from DirectoryCounter.IL1sN, and dcfileCount holds
+    ''' s comes from FileUtilities.EnumerateFiles, total from DirectoryCounter.ListDirectories, and dcfileCount holds
     ''' the byte count. Which of them are filled depends on the key from Getquery. All three are
     ''' reset to 0 first and again on any exception, so an unreadable path shows zeros instead of
     ''' ending the summary. Every walk recurses except for Ρ, which stays at the top level.
@@ -232,15 +232,15 @@ Partial Public Class ImportResultsForm
             dcfileCount = 0
             Select Case selectQuery
                 Case ResourceStrings.Θ()
-                    If FileUtilities.__n83b6b06d24f382813d6cd25f(Filter) Then
-                        dcfileCount = FileUtilities.__n60376d5b105393ac95f9cda1(Filter)
+                    If FileUtilities.IsFile(Filter) Then
+                        dcfileCount = FileUtilities.GetFileLength(Filter)
                     Else
                         s = FileUtilities.EnumerateFiles(Filter, SearchOption.AllDirectories, dcfileCount).Count
-                        total = DirectoryCounter.IL1sN(Filter, SearchOption.AllDirectories).Count
+                        total = DirectoryCounter.ListDirectories(Filter, SearchOption.AllDirectories).Count
                     End If
 
                 Case ResourceStrings.Ϋ()
-                    dcfileCount = FileUtilities.__n60376d5b105393ac95f9cda1(Filter)
+                    dcfileCount = FileUtilities.GetFileLength(Filter)
                     s = 1
                     total = 0
 
@@ -252,7 +252,7 @@ Partial Public Class ImportResultsForm
 
                     dcfileCount = 0
                     s = 0
-                    total = DirectoryCounter.IL1sN(Filter, SearchOption.AllDirectories).Count
+                    total = DirectoryCounter.ListDirectories(Filter, SearchOption.AllDirectories).Count
 
                 Case ResourceStrings.Ρ()
 
@@ -288,7 +288,7 @@ Partial Public Class ImportResultsForm
         Else
             Dim samplesize As Long
             samplesize = Long.Parse(If(String.IsNullOrEmpty(dcSize) Or dcSize = ResourceStrings.drm(), ResourceStrings.drm(), dcSize))
-            dcfilesize = FileUtilities.__nf5bff13e1e5e662d62f4595e(samplesize)
+            dcfilesize = FileUtilities.FormatBytes(samplesize)
         End If
         If detailsPageCount = 0 And errorPageCount = 1 Then
             totalpages = String.Format(ResourceStrings.eib(), errorPageCount)
@@ -1256,10 +1256,10 @@ Partial Public Class ImportResultsForm
                         Dim t As Integer = 0
                         Dim dcfileCount As Long = 0
                         myClickcount(Filterpath, querystring, c, t, dcfileCount)
-                        ' When FileUtilities.__n83b6b06d24f382813d6cd25f accepts the path, only
+                        ' When FileUtilities.IsFile accepts the path, only
                         ' the size is shown. Otherwise the counts and size share the egm format
                         ' that GetTotalPageCount also uses.
-                        If (FileUtilities.__n83b6b06d24f382813d6cd25f(Filterpath)) Then
+                        If (FileUtilities.IsFile(Filterpath)) Then
                             rowData(2) = GetByteSize(dcfileCount)
                         Else
                             rowData(2) = String.Format(ResourceStrings.egm(), c, t, GetByteSize(dcfileCount))
@@ -1307,7 +1307,7 @@ Partial Public Class ImportResultsForm
             Else
                 Dim samplesize As Long
                 samplesize = dcSize
-                dcfilesize = FileUtilities.__nf5bff13e1e5e662d62f4595e(samplesize)
+                dcfilesize = FileUtilities.FormatBytes(samplesize)
             End If
         Catch ex As Exception
             dcfilesize = ResourceStrings.Η()
@@ -1443,7 +1443,7 @@ Partial Public Class ImportResultsForm
     Private Sub ResizeSummaryView(ByVal grid As System.Windows.Forms.DataGridView)
         grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-        GridHelper.__n7a91232eaadbc23fdccf0215(grid)
+        GridHelper.FitGridColumns(grid)
 
     End Sub
 #End Region

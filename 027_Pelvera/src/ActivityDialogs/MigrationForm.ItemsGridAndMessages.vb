@@ -340,13 +340,13 @@ Partial Public Class MigrationForm
 
                 Case Else
 
-                    Dim dableX As Double
-                    Dim dableY As Double
+                    Dim numberX As Double
+                    Dim numberY As Double
 
-                    If (Double.TryParse(x_val, NumberStyles.Any, CultureInfo.CurrentCulture, dableX) And
-                        Double.TryParse(y_val, NumberStyles.Any, CultureInfo.CurrentCulture, dableY)) Then
+                    If (Double.TryParse(x_val, NumberStyles.Any, CultureInfo.CurrentCulture, numberX) And
+                        Double.TryParse(y_val, NumberStyles.Any, CultureInfo.CurrentCulture, numberY)) Then
 
-                        return_value = Math.Sign(Math.Round(dableX - dableY))
+                        return_value = Math.Sign(Math.Round(numberX - numberY))
                     Else
 
                         ' If either value is not numeric, both are compared as text.

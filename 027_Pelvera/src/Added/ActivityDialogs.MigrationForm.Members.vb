@@ -281,7 +281,7 @@ Namespace FileSystemUtilities
         End Function
 
         Public Shared Function FormatSize(ByVal size As Long) As String
-            Return __nf5bff13e1e5e662d62f4595e(size)
+            Return FormatBytes(size)
         End Function
 
         Public Shared Function GetDisplayName(ByVal path As String, ByVal withExtension As Boolean) As String
@@ -316,7 +316,7 @@ Namespace FileSystemUtilities
         End Function
 
         Public Shared Function GetSize(ByVal path As String) As Long
-            Return __n60376d5b105393ac95f9cda1(path)
+            Return GetFileLength(path)
         End Function
     End Class
 
@@ -327,7 +327,7 @@ Namespace FileSystemUtilities
         End Function
 
         Public Shared Function EnumerateDirectories(ByVal path As String, ByVal searchOption As SearchOption) As List(Of String)
-            Return IL1sN(path, searchOption)
+            Return ListDirectories(path, searchOption)
         End Function
 
         Public Shared Function IsHidden(ByVal path As String) As Boolean

@@ -7,33 +7,33 @@
 '   writes: location = URL, default account = UseCurrentlyLoggedOnUser, profile = DomainUserName, protected (password
 '   kept in the profile store) = SaveCredentials; the page's half that sets settings (UpdateView) is in no file:
 '   written here, with the profile list and the site's values shown;
-' - __ndb357d044f04aac42e76b9f8() = GetWizard(); the base's __n7bd23336528e190ce2b46b27 = SetDirty (as
+' - GetWizardHost() = GetWizard(); the base's MarkChanged = SetDirty (as
 '   App/Scheduling/CheckInOptionsPanel's); ClearValidationMark = the validation mark cleared; ChosenCredentials = the chosen account's
 '   credentials (the default account's, or the profile's name and password), handed to the form as the twin hands
 '   TaskWizardForm.Credential (App.Wizard.WizardForm.ChosenCredential = TaskWizardForm's Credential); LastConnectionMessage = the last connection
 '   run's message (its error, else its warning);
-' - ProfileStore: __n64860a891997523dc3945f89 = ContainsUser, __n0b651af0cda3c043356d4578 = UpdatePassword, StoreProfile =
-'   AddUser, __n9326507cb5b36068b7c4efee = GetUserNames (016's profile store);
-' - __ncc4788e0565f8959b622c539.DatabaseConnection: __nf0aee4889e3db025d72c081c(source, credentials) creates it,
-'   __n68aed4600cc9c8d162cf71fc opens it: a source location that is no folder or file is refused (ApplicationException,
-'   the page's warning); Pelvera.DocKIT.Importing.FRXSASpaTOH = the source (its location). The page never sets its
+' - ProfileStore: ProfileExists = ContainsUser, UpdateProfilePassword = UpdatePassword, StoreProfile =
+'   AddUser, GetStoredProfileNames = GetUserNames (016's profile store);
+' - DataConnections.DatabaseConnection: Create(source, credentials) creates it,
+'   Open opens it: a source location that is no folder or file is refused (ApplicationException,
+'   the page's warning); Pelvera.DocKIT.Importing.SourceLocation = the source (its location). The page never sets its
 '   source (its half that would is in no file), so a run is refused with that warning.
 Imports System.Runtime.CompilerServices
 
-Namespace __ncc4788e0565f8959b622c539
+Namespace DataConnections
 
     Partial Public Class DatabaseConnection
         Implements IDisposable
 
-        Private _source As Pelvera.DocKIT.Importing.FRXSASpaTOH
+        Private _source As Pelvera.DocKIT.Importing.SourceLocation
         Private _credentials As Net.ICredentials
 
-        Public Shared Function __nf0aee4889e3db025d72c081c(ByVal source As Pelvera.DocKIT.Importing.FRXSASpaTOH, ByVal credentials As Net.ICredentials) As DatabaseConnection
+        Public Shared Function Create(ByVal source As Pelvera.DocKIT.Importing.SourceLocation, ByVal credentials As Net.ICredentials) As DatabaseConnection
             Return New DatabaseConnection With {._source = source, ._credentials = credentials}
         End Function
 
         ''' <summary>Opens the connection: its source must be a folder or file that is there.</summary>
-        Public Sub __n68aed4600cc9c8d162cf71fc()
+        Public Sub Open()
             Dim location As String = If(_source Is Nothing, String.Empty, _source.Location)
             If Not (System.IO.Directory.Exists(location) OrElse System.IO.File.Exists(location)) Then
                 Throw New ApplicationException(location)
@@ -57,7 +57,7 @@ End Namespace
 Namespace Pelvera.Dockit.Importing
 
     ''' <summary>An import's source location.</summary>
-    Public Class FRXSASpaTOH
+    Public Class SourceLocation
         Public Property Location As String = String.Empty
     End Class
 
@@ -94,7 +94,7 @@ Namespace ReportData
     Partial Public Class WizardPageBase
 
         ''' <summary>Marks the page changed or unchanged (SetDirty).</summary>
-        Protected Sub __n7bd23336528e190ce2b46b27(ByVal value As Boolean)
+        Protected Sub MarkChanged(ByVal value As Boolean)
             SetDirty(value)
         End Sub
 
@@ -106,11 +106,11 @@ Namespace ApplicationHost
 
     Partial Public Class ProfileStore
 
-        Public Shared Function __n64860a891997523dc3945f89(ByVal userName As String) As Boolean
+        Public Shared Function ProfileExists(ByVal userName As String) As Boolean
             Return ContainsUser(userName)
         End Function
 
-        Public Shared Function __n0b651af0cda3c043356d4578(ByVal userName As String, ByVal password As String) As Boolean
+        Public Shared Function UpdateProfilePassword(ByVal userName As String, ByVal password As String) As Boolean
             Return UpdatePassword(userName, password)
         End Function
 
@@ -118,7 +118,7 @@ Namespace ApplicationHost
             Return AddUser(userName, password)
         End Function
 
-        Public Shared Function __n9326507cb5b36068b7c4efee() As String()
+        Public Shared Function GetStoredProfileNames() As String()
             Return GetUserNames()
         End Function
 
@@ -137,7 +137,7 @@ Namespace App.Credentials
         End Function
 
         <Extension()>
-        Friend Sub __n05a32c7c0e3001047d17dadf(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal location As String)
+        Friend Sub SetUrl(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal location As String)
             site.URL = location
         End Sub
 
@@ -147,12 +147,12 @@ Namespace App.Credentials
         End Sub
 
         <Extension()>
-        Friend Sub __n719686ca45beaa95579293fc(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal profileName As String)
+        Friend Sub SetDomainUserName(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal profileName As String)
             site.DomainUserName = profileName
         End Sub
 
         <Extension()>
-        Friend Sub __na82d5fee241cf9494a939147(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal isProtected As Boolean)
+        Friend Sub SetSaveCredentials(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal isProtected As Boolean)
             site.SaveCredentials = isProtected
         End Sub
 
@@ -163,7 +163,7 @@ Namespace App.Credentials
         ''' <summary>The page set's site values: the default account or a profile, and the location.</summary>
         Public Overrides Sub UpdateView()
             MyBase.UpdateView()
-            settings = CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings)
+            settings = CType(GetWizardHost(), ActivityExport.ProjectSettings)
             LoadProfiles()
             Dim site As Pelvera.Dockit.Importing.Model.SiteDetails = settings.GetSite()
             useDefaultRadioButton.Checked = site.UseCurrentlyLoggedOnUser
@@ -173,7 +173,7 @@ Namespace App.Credentials
             locationTextBox.Text = site.URL
         End Sub
 
-        Private Function __ndb357d044f04aac42e76b9f8() As SourceModels.WizardHost
+        Private Function GetWizardHost() As SourceModels.WizardHost
             Return GetWizard()
         End Function
 

@@ -14,7 +14,7 @@ Namespace AppEnvironmentHost
         End Function
 
         ''' <summary>The names of the stored profiles (CredentialsForm's list).</summary>
-        Public Shared Function __n9326507cb5b36068b7c4efee(ByVal sortAsListed As Boolean) As String()
+        Public Shared Function GetStoredProfileNames(ByVal sortAsListed As Boolean) As String()
             Return GetProfiles(sortAsListed)
         End Function
 
@@ -24,12 +24,12 @@ Namespace AppEnvironmentHost
         End Function
 
         ''' <summary>The network credential of a stored profile.</summary>
-        Public Shared Function __n09be94e686474b4080022170(ByVal profileName As String) As ICredentials
+        Public Shared Function GetProfileCredential(ByVal profileName As String) As ICredentials
             Return GetNetworkCredential(profileName)
         End Function
 
         ''' <summary>True when a profile of that name is stored.</summary>
-        Public Shared Function __n64860a891997523dc3945f89(ByVal profileName As String) As Boolean
+        Public Shared Function ProfileExists(ByVal profileName As String) As Boolean
             Return IsProfileExists(profileName)
         End Function
 

@@ -50,22 +50,22 @@ Namespace ApplicationHost
         Inherits DocumentTools.FileRightsReader
 
         ''' <summary>The server of a UNC path (this machine for a local path).</summary>
-        Public Function __n5e33e90739f22b671128e395(ByVal path As String) As String
+        Public Function ResolveServerName(ByVal path As String) As String
             Return GetServerName(path)
         End Function
 
         ''' <summary>True when the path is shared on the server; the share's status text comes back in output.</summary>
-        Public Function __nb0ef3b94f829c555e5a62b5f(ByVal path As String, ByVal share As String, ByVal credential As NetworkCredential, ByRef output As String) As Boolean
+        Public Function IsPathShared(ByVal path As String, ByVal share As String, ByVal credential As NetworkCredential, ByRef output As String) As Boolean
             Return IsShared(path, share, credential, output)
         End Function
 
         ''' <summary>The access rules of a file or folder, explicit and inherited, by SID.</summary>
-        Public Function __nc1c4b7f7b342dc42cb45d03a(ByVal path As String) As System.Security.AccessControl.AuthorizationRuleCollection
+        Public Function GetAccessRules(ByVal path As String) As System.Security.AccessControl.AuthorizationRuleCollection
             Return GetAccessRuleCollection(path)
         End Function
 
         ''' <summary>The account name of a SID on a machine.</summary>
-        Public Function __nb3c103adbcd9c3d157c6ac0f(ByVal machineName As String, ByVal sid As System.Security.Principal.SecurityIdentifier) As String
+        Public Function ResolveAccountName(ByVal machineName As String, ByVal sid As System.Security.Principal.SecurityIdentifier) As String
             Return GetAccountName(machineName, sid)
         End Function
 

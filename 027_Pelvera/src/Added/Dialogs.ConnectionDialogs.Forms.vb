@@ -1,12 +1,12 @@
 ' The connection dialogs' own members that no file holds (Dialogs/SharePointConnectForm, Dialogs/FileBrowserForm) and
-' the permission dialog FileBrowserForm opens from its grid (ActivityExport.aa), written from their calls:
+' the permission dialog FileBrowserForm opens from its grid (ActivityExport.ItemPermissionForm), written from their calls:
 ' - SharePointConnectForm: its connection field and the handler of its runner's summaries (dot, dou);
 ' - FileBrowserForm: the connection it holds as ActivityExport.ProjectSettings (its site), the delegates its loaders invoke on the trees, the shell's file information (SHFILEINFO/
-'   SHGetFileInfo/DestroyIcon as ane/anf, without the shell: Mono has none – as ImportForm's), the Go work (aol: the
+'   SHGetFileInfo/DestroyIcon as ane/anf, without the shell: Mono has none – as ImportForm's), the Go work (AddImportingFolderstoGrid: the
 '   local selection added to the task's items with the remote node's address as destination, as ImportForm adds its
 '   selection), the task's site under the names it reads (provider, URL);
-' - ActivityExport.aa: an item's permission (five levels, gkb none … gkf, and whether it inherits its parent's), the
-'   chosen level and inherit values back (gki, InheritValue).
+' - ActivityExport.ItemPermissionForm: an item's permission (five levels, gkb none … gkf, and whether it inherits its parent's), the
+'   chosen level and inherit values back (ChosenLevel, InheritValue).
 Imports System.Runtime.CompilerServices
 Imports System.Windows.Forms
 Imports App.Wizard
@@ -34,12 +34,12 @@ Namespace Dialogs
     Friend Module FileBrowserFormNames
 
         <Extension()>
-        Public Function __ne90779729c086af126f91273(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As Pelvera.SharePoint.Remoting.RequestManagement.StsProvider
+        Public Function GetProvider(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As Pelvera.SharePoint.Remoting.RequestManagement.StsProvider
             Return site.Provider
         End Function
 
         <Extension()>
-        Public Function __n9ebc962ef89a3d498e5b5697(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As String
+        Public Function GetUrl(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As String
             Return site.URL
         End Function
 
@@ -48,11 +48,11 @@ Namespace Dialogs
     Partial Class FileBrowserForm
 
         ''' <summary>The connection the form holds (ActivityExport.ProjectSettings, as the page sets hold theirs): its site.</summary>
-        Public Property Pending As __ncc4788e0565f8959b622c539.DatabaseConnection Implements ActivityExport.ProjectSettings.Pending
+        Public Property Pending As DataConnections.DatabaseConnection Implements ActivityExport.ProjectSettings.Pending
             Get
                 Return shareDirectory
             End Get
-            Set(value As __ncc4788e0565f8959b622c539.DatabaseConnection)
+            Set(value As DataConnections.DatabaseConnection)
                 shareDirectory = value
             End Set
         End Property
@@ -67,8 +67,8 @@ Namespace Dialogs
             Public hIcon As IntPtr
             Public iIcon As Integer
             Public dwAttributes As UInteger
-            Public aoy As String
-            Public aoz As String
+            Public szDisplayName As String
+            Public szTypeName As String
         End Structure
 
         ''' <summary>The shell's file information without the shell: the icon of the file's type (&amp;H100 asked), else
@@ -77,7 +77,7 @@ Namespace Dialogs
             If (flags And &H100) <> 0 Then
                 info.hIcon = ShellFileTypes.TypeIcon(path).Handle
             End If
-            info.aoz = ShellFileTypes.TypeName(path)
+            info.szTypeName = ShellFileTypes.TypeName(path)
             Return 1
         End Function
 
@@ -88,11 +88,11 @@ Namespace Dialogs
 
         ''' <summary>Go: the local selection (the list's selected items, else the tree's selected folder) is added to the
         ''' task's items with the remote node's address as destination, in the library that holds it.</summary>
-        Private Sub aol()
+        Private Sub AddImportingFolderstoGrid()
             Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() NameTextBox.Text.Trim())))
             Dim valid As Boolean = CBool(Me.Invoke(New ResultDelegate(Of Boolean)(Function() ValidateRemoteUrl(destinationPath))))
             If Not valid Then Return
-            Dim library As __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a = shareDirectory.Ifpm9(destinationPath)
+            Dim library As DataConnections.LibraryFolder = shareDirectory.Ifpm9(destinationPath)
             Dim listID As String = If(library Is Nothing, String.Empty, library.Library.GetID().ToString())
             Dim listTitle As String = If(library Is Nothing, String.Empty, library.Library.GetTitle())
             Dim sources As List(Of String) = CType(Me.Invoke(New ResultDelegate(Of List(Of String))(AddressOf SelectedSources)), List(Of String))
@@ -153,7 +153,7 @@ End Namespace
 Namespace ActivityExport
 
     ''' <summary>An item's permission: one of five levels and whether the item inherits its parent's permissions.</summary>
-    Public Class aa
+    Public Class ItemPermissionForm
         Inherits Form
 
         Friend ReadOnly gkb As New RadioButton()
@@ -161,8 +161,8 @@ Namespace ActivityExport
         Friend ReadOnly gkd As New RadioButton()
         Friend ReadOnly gke As New RadioButton()
         Friend ReadOnly gkf As New RadioButton()
-        Friend ReadOnly gkh As New RadioButton()
-        Friend ReadOnly pL3gs As New RadioButton()
+        Friend ReadOnly InheritButton As New RadioButton()
+        Friend ReadOnly NoInheritButton As New RadioButton()
         Private ReadOnly _levelPanel As New FlowLayoutPanel()
         Private ReadOnly _inheritPanel As New FlowLayoutPanel()
 
@@ -188,12 +188,12 @@ Namespace ActivityExport
             gkb.Checked = True
             _inheritPanel.FlowDirection = FlowDirection.TopDown
             _inheritPanel.AutoSize = True
-            gkh.Text = Strings2.cyp()
-            gkh.AutoSize = True
-            pL3gs.Text = Strings2.cqc()
-            pL3gs.AutoSize = True
-            _inheritPanel.Controls.Add(gkh)
-            _inheritPanel.Controls.Add(pL3gs)
+            InheritButton.Text = Strings2.cyp()
+            InheritButton.AutoSize = True
+            NoInheritButton.Text = Strings2.cqc()
+            NoInheritButton.AutoSize = True
+            _inheritPanel.Controls.Add(InheritButton)
+            _inheritPanel.Controls.Add(NoInheritButton)
             Dim okButton As New Button() With {.Text = "OK", .DialogResult = DialogResult.OK}
             Dim cancel As New Button() With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
             Dim buttons As New FlowLayoutPanel() With {.AutoSize = True}
@@ -209,7 +209,7 @@ Namespace ActivityExport
         End Sub
 
         ''' <summary>The chosen level (the value FileBrowserForm compares its grid's permission cell with).</summary>
-        Public ReadOnly Property gki As String
+        Public ReadOnly Property ChosenLevel As String
             Get
                 If gkc.Checked Then Return Strings2.cyq()
                 If gkd.Checked Then Return Strings2.cys()
@@ -222,7 +222,7 @@ Namespace ActivityExport
         ''' <summary>The inherit value: cyp when the item inherits its parent's permissions, else empty.</summary>
         Public ReadOnly Property InheritValue As String
             Get
-                Return If(gkh.Checked, Strings2.cyp(), String.Empty)
+                Return If(InheritButton.Checked, Strings2.cyp(), String.Empty)
             End Get
         End Property
     End Class

@@ -12,9 +12,9 @@
 ' - ReportData.ReportTableReader: a list of a site read into a table (one column per field);
 ' - SourceModels.WizardContext(name, address): the permission dialog's target list (the name shown, the list's address
 '   <web URL>/<list name>); its items (a task context's items to import, FileBrowserForm's grid) and its task's site;
-' - FileBrowserForm's remote tree (__n4048d5bc801d08858d6bc65e.RemoteTreeView, the destination tree of ImportForm,
+' - FileBrowserForm's remote tree (DestinationTrees.RemoteTreeView, the destination tree of ImportForm,
 '   DestinationTreeControl, over the dialog's connection) and its site (DatabaseConnection – Partial, DatabaseSettingsPage's
-'   connection – of a connected web: its libraries, a library by URL), SourceModels.__nfeef056d8539f510519c45c4 (the
+'   connection – of a connected web: its libraries, a library by URL), SourceModels.ITaskSettingsForm (the
 '   form's marker contract: the form implements no member of it).
 Imports System.Net
 Imports System.Runtime.CompilerServices
@@ -44,7 +44,7 @@ Namespace ConnectionTypes
         End Sub
 
         ''' <summary>Connect: the site's web, Nothing when the site can't be reached.</summary>
-        Public Function __nf0aee4889e3db025d72c081c(ByVal url As String, Optional ByRef fileUrl As String = "") As SiteItemInfo
+        Public Function ConnectToWeb(ByVal url As String, Optional ByRef fileUrl As String = "") As SiteItemInfo
             Dim web As SPWeb = Connect(url, fileUrl)
             If web Is Nothing Then Return Nothing
             _connectedUrl = web.Url
@@ -70,7 +70,7 @@ Namespace ConnectionTypes
         End Sub
 
         ''' <summary>The web's URL.</summary>
-        Public Function __n35486bd99d56c30be7b46863() As String
+        Public Function GetObjectUrl() As String
             Return _web.Url
         End Function
 
@@ -92,7 +92,7 @@ Friend NotInheritable Class SiteContentReader
 
     ''' <summary>The site's visible lists (2) and what they hold: folders (0) and files (1) of libraries, items (3) of
     ''' other lists; the reason comes back in errorDescription when the site can't be read.</summary>
-    Public Shared Function __na9f1ad0e20beaf42fa4d0e87(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+    Public Shared Function ReadSiteContent(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
         Dim result As New Dictionary(Of String, Integer)
         Try
             For Each list As List In SiteLists(context)
@@ -112,7 +112,7 @@ Friend NotInheritable Class SiteContentReader
     End Function
 
     ''' <summary>The folders (0) and files (1) of the site's visible libraries.</summary>
-    Public Shared Function __n59a020b73c32bad37074e848(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+    Public Shared Function ReadLibraryContent(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
         Dim result As New Dictionary(Of String, Integer)
         Try
             For Each list As List In SiteLists(context)
@@ -164,7 +164,7 @@ Namespace ApplicationHost
 
         ''' <summary>The site's role assignments as principal -> level: 0 a user given rights directly, else the group's
         ''' highest role: 1 read, 2 contribute or edit, 3 design or full control.</summary>
-        Public Function __na9f1ad0e20beaf42fa4d0e87(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+        Public Function ReadRoleAssignments(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
             Dim result As New Dictionary(Of String, Integer)
             Try
                 Dim assignments As RoleAssignmentCollection = context.Web.RoleAssignments
@@ -194,7 +194,7 @@ Namespace ApplicationHost
         End Function
 
         ''' <summary>The site's users (0) and groups (1).</summary>
-        Public Function __n59a020b73c32bad37074e848(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+        Public Function ReadPrincipals(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
             Dim result As New Dictionary(Of String, Integer)
             Try
                 Dim users As UserCollection = context.Web.SiteUsers
@@ -225,7 +225,7 @@ Namespace ReportData
         Private _table As New DataTable()
 
         ''' <summary>Reads the list; False when it can't be read. withFolders: folder items are rows too.</summary>
-        Public Function __n2f38affb71f54931d61dea9e(ByVal siteUrl As String, ByVal listName As String, ByVal withFolders As Boolean) As Boolean
+        Public Function ReadList(ByVal siteUrl As String, ByVal listName As String, ByVal withFolders As Boolean) As Boolean
             Try
                 Using context As New ClientContext(siteUrl)
                     Dim list As List = context.Web.Lists.GetByTitle(listName)
@@ -248,7 +248,7 @@ Namespace ReportData
         End Function
 
         ''' <summary>The rows read.</summary>
-        Public Function __n7a2156450da1193e2069e826() As DataTable
+        Public Function GetTable() As DataTable
             Return _table
         End Function
 
@@ -264,7 +264,7 @@ End Namespace
 Namespace SourceModels
 
     ''' <summary>FileBrowserForm's contract (the form implements none of its members).</summary>
-    Public Interface __nfeef056d8539f510519c45c4
+    Public Interface ITaskSettingsForm
     End Interface
 
     Partial Public Class WizardContext
@@ -280,12 +280,12 @@ Namespace SourceModels
         End Sub
 
         ''' <summary>The context's items: the task's items to import (a task's context), the name of a target.</summary>
-        Public Function __n3ade963cfeb01a2079936e1c() As ContextItems
+        Public Function GetImportItems() As ContextItems
             Return New ContextItems(Me)
         End Function
 
         ''' <summary>The target list's place: its web and its name.</summary>
-        Public Function __n37dc7b5b11110b0ea2442205() As ContextLocation
+        Public Function GetLocation() As ContextLocation
             Return New ContextLocation(_targetAddress)
         End Function
 
@@ -310,17 +310,17 @@ Namespace SourceModels
         End Sub
 
         ''' <summary>The target's name (a site's address where the target is a site).</summary>
-        Public Function JVNoH() As String
+        Public Function GetTargetName() As String
             Return _context.TargetName
         End Function
 
         ''' <summary>The task's items to import (source, destination, sort order …).</summary>
-        Public Function __n56cc21f2fc2ccf96ed248524() As DataTable
+        Public Function GetContentTable() As DataTable
             Return _context.Task.ItemsToImport.ContentTable
         End Function
 
         ''' <summary>Removes an item (its source and destination) from the task's items.</summary>
-        Public Sub XiTT(ByVal sourcePath As String, ByVal destinationPath As String)
+        Public Sub RemoveItem(ByVal sourcePath As String, ByVal destinationPath As String)
             _context.Task.ItemsToImport.Remove(sourcePath, destinationPath)
         End Sub
     End Class
@@ -343,7 +343,7 @@ Namespace SourceModels
             Return _webUrl
         End Function
 
-        Public Function RbGxkZ() As String
+        Public Function GetListName() As String
             Return _listName
         End Function
     End Class
@@ -364,47 +364,40 @@ Namespace ActivityExport
 
 End Namespace
 
-Namespace __ncc4788e0565f8959b622c539
+Namespace DataConnections
 
     ''' <summary>The connection as FileBrowserForm holds it (its site): a connected destination web (ImportForm's
     ''' SiteDataResult) with the credentials the form connects its remote tree with.</summary>
     Partial Public Class DatabaseConnection
-        Private _web As __n9571a7e38acef1757c493517.SiteDataResult
+        Private _web As RemoteSiteModel.SiteDataResult
 
         ''' <summary>The connection of a connected web.</summary>
         Public Shared Function ForWeb(ByVal web As SPWeb, ByVal credentials As ICredentials) As DatabaseConnection
-            Return New DatabaseConnection With {._web = New __n9571a7e38acef1757c493517.SiteDataResult(web), ._credentials = credentials}
+            Return New DatabaseConnection With {._web = New RemoteSiteModel.SiteDataResult(web), ._credentials = credentials}
         End Function
 
-        ''' <summary>The credentials of the site's connection.</summary>
-        Public ReadOnly Property hSw5eZ As ICredentials
-            Get
-                Return _credentials
-            End Get
-        End Property
-
         ''' <summary>Nothing is held: the web's lists are read again on each call.</summary>
-        Public Sub xvePU()
+        Public Sub ResetCache()
         End Sub
 
         ''' <summary>The web's lists.</summary>
-        Public Function GetLists() As List(Of __n91f896a55e0fb7e0201555a4)
-            Return _web.GetLists().Select(Function(list) New __n91f896a55e0fb7e0201555a4(list)).ToList()
+        Public Function GetLists() As List(Of SiteList)
+            Return _web.GetLists().Select(Function(list) New SiteList(list)).ToList()
         End Function
 
         ''' <summary>The library that holds a URL of the web, or Nothing.</summary>
-        Public Function Ifpm9(ByVal url As String) As __na01460f4534938b7c36e111a
-            Dim library As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a = _web.Ifpm9(url)
+        Public Function Ifpm9(ByVal url As String) As LibraryFolder
+            Dim library As RemoteSiteModel.LibraryFolder = _web.Ifpm9(url)
             If library Is Nothing Then Return Nothing
-            Return New __na01460f4534938b7c36e111a(library.Library)
+            Return New LibraryFolder(library.Library)
         End Function
     End Class
 
     ''' <summary>A list of the web.</summary>
-    Public Class __n91f896a55e0fb7e0201555a4
-        Private ReadOnly _list As __n9571a7e38acef1757c493517.SharedItem
+    Public Class SiteList
+        Private ReadOnly _list As RemoteSiteModel.SharedItem
 
-        Public Sub New(ByVal list As __n9571a7e38acef1757c493517.SharedItem)
+        Public Sub New(ByVal list As RemoteSiteModel.SharedItem)
             _list = list
         End Sub
 
@@ -422,25 +415,25 @@ Namespace __ncc4788e0565f8959b622c539
         End Function
 
         ''' <summary>The list as a folder of the tree.</summary>
-        Public Function __n146b601a6eddf6b8feebfbba() As __na01460f4534938b7c36e111a
-            Return New __na01460f4534938b7c36e111a(_list.RootFolder().Library)
+        Public Function GetRootFolder() As LibraryFolder
+            Return New LibraryFolder(_list.RootFolder().Library)
         End Function
     End Class
 
     ''' <summary>A library (or folder) of the web.</summary>
-    Public Class __na01460f4534938b7c36e111a
+    Public Class LibraryFolder
         Private ReadOnly _library As Pelvera.Dockit.RemoteList
 
         Public Sub New(ByVal library As Pelvera.Dockit.RemoteList)
             _library = library
         End Sub
 
-        Public Sub xvePU()
+        Public Sub ResetCache()
         End Sub
 
         ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>
-        Public Function __n599eb73049ecc196fe421b37() As System.Collections.ObjectModel.ReadOnlyCollection(Of __na01460f4534938b7c36e111a)
-            Return New System.Collections.ObjectModel.ReadOnlyCollection(Of __na01460f4534938b7c36e111a)(New List(Of __na01460f4534938b7c36e111a))
+        Public Function GetSubFolders() As System.Collections.ObjectModel.ReadOnlyCollection(Of LibraryFolder)
+            Return New System.Collections.ObjectModel.ReadOnlyCollection(Of LibraryFolder)(New List(Of LibraryFolder))
         End Function
 
         Public Function RpBinZ() As String
@@ -448,7 +441,7 @@ Namespace __ncc4788e0565f8959b622c539
         End Function
 
         ''' <summary>Whether the library stands on the web.</summary>
-        Public Function __ncaf97de34d89f8a7e0b0c006() As Boolean
+        Public Function ObjectExists() As Boolean
             Return _library IsNot Nothing AndAlso _library.GetID() <> Guid.Empty
         End Function
 
@@ -461,7 +454,7 @@ Namespace __ncc4788e0565f8959b622c539
 
 End Namespace
 
-Namespace __n4048d5bc801d08858d6bc65e
+Namespace DestinationTrees
 
     ''' <summary>FileBrowserForm's destination tree: ImportForm's (032's SPTreeView), connected through the form's
     ''' ClientConnection.</summary>
@@ -473,7 +466,7 @@ Namespace __n4048d5bc801d08858d6bc65e
         End Sub
 
         ''' <summary>The enumeration level by the other version's number (its designer's 256: a library).</summary>
-        Public Shadows Sub __n28037c1f7176de1941f676c2(ByVal value As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType)
+        Public Shadows Sub SetEnumerationLevel(ByVal value As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType)
             EnumerationLevel = RemoteTreeNodeTypes.FromNumber(CInt(value))
         End Sub
     End Class
@@ -484,10 +477,10 @@ Namespace WizardViews
 
     Partial Public Class BackgroundTask
         ''' <summary>The named process starts (FileBrowserForm's name for it).</summary>
-        Public Event gIIbA(ByVal sender As Object, ByVal e As ProgressEventArgs)
+        Public Event ProcessStarted(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         Private Sub OnBrowserProcessStart(ByVal sender As Object, ByVal e As Pelvera.Windows.Application.UI.ProcessStartEventArgs) Handles MyBase.ProcessStart
-            RaiseEvent gIIbA(sender, New ProgressEventArgs(e.ProcessName, e.ProcessStartInfo))
+            RaiseEvent ProcessStarted(sender, New ProgressEventArgs(e.ProcessName, e.ProcessStartInfo))
         End Sub
     End Class
 

@@ -12,12 +12,12 @@ Namespace FileSystemUtilities
         End Sub
 
         ''' <summary>True when the path names a file (not a folder).</summary>
-        Public Shared Function __n83b6b06d24f382813d6cd25f(ByVal path As String) As Boolean
+        Public Shared Function IsFile(ByVal path As String) As Boolean
             Return File.Exists(path)
         End Function
 
         ''' <summary>The size of a file in bytes.</summary>
-        Public Shared Function __n60376d5b105393ac95f9cda1(ByVal path As String) As Long
+        Public Shared Function GetFileLength(ByVal path As String) As Long
             Return New FileInfo(path).Length
         End Function
 
@@ -31,7 +31,7 @@ Namespace FileSystemUtilities
         End Function
 
         ''' <summary>A size in bytes as text (B, KB, MB, GB, TB).</summary>
-        Public Shared Function __nf5bff13e1e5e662d62f4595e(ByVal size As Long) As String
+        Public Shared Function FormatBytes(ByVal size As Long) As String
             Return Pelvera.Windows.Application.Usage.ProductStatisticsManager.ConvertSize(size.ToString(Globalization.CultureInfo.InvariantCulture))
         End Function
     End Class
@@ -42,7 +42,7 @@ Namespace FileSystemUtilities
         Private Sub New()
         End Sub
 
-        Public Shared Function IL1sN(ByVal path As String, ByVal searchOption As SearchOption) As List(Of String)
+        Public Shared Function ListDirectories(ByVal path As String, ByVal searchOption As SearchOption) As List(Of String)
             Return New List(Of String)(Directory.EnumerateDirectories(path, "*", searchOption))
         End Function
     End Class

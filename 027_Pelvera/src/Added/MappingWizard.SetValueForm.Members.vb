@@ -6,22 +6,8 @@ Namespace Controls2
     Public Class MappingComboBox
         Inherits Pelvera.DocKIT.Controls.GroupingCombobox
 
-        Public Sub MQZQi(ByVal mode As DrawMode)
+        Public Sub SetDrawMode(ByVal mode As DrawMode)
             Me.DrawMode = mode
-        End Sub
-
-        Public Sub XVFYK(ByVal index As Integer)
-            Me.HighlightIndex = index
-        End Sub
-
-        ''' <summary>The item property that names an item's group.</summary>
-        Public Sub __nddc3de60da903d9d691de45c(ByVal groupMember As String)
-            Me.GroupMember = groupMember
-        End Sub
-
-        ''' <summary>The list's items.</summary>
-        Public Sub Io5fw(ByVal source As Object)
-            Me.DataSource = source
         End Sub
     End Class
 

@@ -8,7 +8,7 @@ Imports Pelvera.SharePoint.Remoting.UI
 Namespace ImportModel
 
     ''' <summary>The holder of a task's settings, as ImportForm implements it (its opener sets the task).</summary>
-    Public Interface __nfeef056d8539f510519c45c4
+    Public Interface ITaskSettingsForm
         Inherits ITaskSettingsOwner
     End Interface
 
@@ -18,12 +18,12 @@ Namespace ActivityExport
 
     ''' <summary>A holder of the connected destination web (ImportForm; the task wizard's pages hand it on).</summary>
     Public Interface IImportView
-        Property Web As __n9571a7e38acef1757c493517.SiteDataResult
+        Property Web As RemoteSiteModel.SiteDataResult
     End Interface
 
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     ''' <summary>The connected destination web (032's SPWeb through Pelvera.Dockit.Web) under the names ImportForm calls.</summary>
     Public Class SiteDataResult
@@ -43,10 +43,10 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>The library that holds a destination path of this web, or Nothing.</summary>
-        Public Function Ifpm9(ByVal destinationPath As String) As __na01460f4534938b7c36e111a
+        Public Function Ifpm9(ByVal destinationPath As String) As LibraryFolder
             Dim path As Pelvera.Dockit.RemoteWeb = EnsureWeb(destinationPath)
             If Not path.TryGetList() Then Return Nothing
-            Return New __na01460f4534938b7c36e111a(path.GetList())
+            Return New LibraryFolder(path.GetList())
         End Function
 
         ''' <summary>Nothing is held beyond the connected web, whose lists are read again on each call.</summary>
@@ -79,13 +79,13 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>The list as a folder of the tree (its node's tag).</summary>
-        Public Function RootFolder() As __na01460f4534938b7c36e111a
-            Return New __na01460f4534938b7c36e111a(_library)
+        Public Function RootFolder() As LibraryFolder
+            Return New LibraryFolder(_library)
         End Function
     End Class
 
     ''' <summary>A library (or folder) of the destination web.</summary>
-    Public Class __na01460f4534938b7c36e111a
+    Public Class LibraryFolder
         Implements IDisposable
 
         Public Sub New(ByVal library As Pelvera.Dockit.RemoteList)
@@ -95,7 +95,7 @@ Namespace __n9571a7e38acef1757c493517
         Public ReadOnly Property Library As Pelvera.Dockit.RemoteList
 
         ''' <summary>Whether the library stands on the web.</summary>
-        Public Function __ncaf97de34d89f8a7e0b0c006() As Boolean
+        Public Function ObjectExists() As Boolean
             Return Library IsNot Nothing AndAlso Library.GetID() <> Guid.Empty
         End Function
 
@@ -104,8 +104,8 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>
-        Public Function __n599eb73049ecc196fe421b37() As __nd5b5de99d2c183148bb68d4d
-            Return New __nd5b5de99d2c183148bb68d4d()
+        Public Function GetSubFolders() As SubFolderList
+            Return New SubFolderList()
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -113,20 +113,20 @@ Namespace __n9571a7e38acef1757c493517
     End Class
 
     ''' <summary>A folder's sub-folders.</summary>
-    Public Class __nd5b5de99d2c183148bb68d4d
-        Inherits List(Of __na01460f4534938b7c36e111a)
+    Public Class SubFolderList
+        Inherits List(Of LibraryFolder)
     End Class
 
 End Namespace
 
-Namespace __n4048d5bc801d08858d6bc65e
+Namespace DestinationTrees
 
     ''' <summary>
     ''' The destination tree of ImportForm: 032's SPTreeView under the other version's hashed names. The setters its
     ''' designer calls feed SPTreeView's properties (in the designer's order: EnableFolderCaching, EnumerationLevel,
     ''' LoadLibrariesOnly, RequestManager, RootUrl, SearchQuery, SearchServiceType, ShowByTitle, SubView,
     ''' UsePortalAreaHierarchy, ViewID, ViewQuery); the load call is its Load. Its nodes are SPTreeNode
-    ''' (032 Added/SPTreeNode.For027.vb).
+    ''' (032 Added/SPTreeNode.DestinationTreeNode.vb).
     ''' </summary>
     Public Class DestinationTreeControl
         Inherits Pelvera.SharePoint.Remoting.UI.SPTreeView
@@ -140,38 +140,38 @@ Namespace __n4048d5bc801d08858d6bc65e
             RootUrl = siteUrl
         End Sub
 
-        Public Sub JCBgP()
+        Public Sub LoadTree()
             Load()
         End Sub
 
-        Public Sub __n5b3bc4ff08242e682b03ace2(ByVal value As Boolean)
+        Public Sub SetEnableFolderCaching(ByVal value As Boolean)
             EnableFolderCaching = value
         End Sub
-        Public Sub __n28037c1f7176de1941f676c2(ByVal value As SPTreeNodeType)
+        Public Sub SetEnumerationLevel(ByVal value As SPTreeNodeType)
             EnumerationLevel = value
         End Sub
-        Public Sub FzLDM(ByVal value As Boolean)
+        Public Sub SetLoadLibrariesOnly(ByVal value As Boolean)
             LoadLibrariesOnly = value
         End Sub
-        Public Sub RtmUD(ByVal value As Pelvera.SharePoint.Remoting.Search.Query)
+        Public Sub SetSearchQuery(ByVal value As Pelvera.SharePoint.Remoting.Search.Query)
             SearchQuery = value
         End Sub
-        Public Sub __n27e03bbd2377fa512d8f760a(ByVal value As Pelvera.SharePoint.Remoting.Search.SearchServiceType)
+        Public Sub SetSearchServiceType(ByVal value As Pelvera.SharePoint.Remoting.Search.SearchServiceType)
             SearchServiceType = value
         End Sub
-        Public Sub __n7ab579353be6d561b54de78a(ByVal value As Boolean)
+        Public Sub SetShowByTitle(ByVal value As Boolean)
             ShowByTitle = value
         End Sub
-        Public Sub __n8c7fdb8f4a50d07b6c9a31e4(ByVal value As SPListView)
+        Public Sub SetSubView(ByVal value As SPListView)
             SubView = value
         End Sub
         Public Sub SetUsePortalAreaHierarchy(ByVal value As Boolean)
             UsePortalAreaHierarchy = value
         End Sub
-        Public Sub wEZHe(ByVal value As Guid)
+        Public Sub SetViewId(ByVal value As Guid)
             ViewID = value
         End Sub
-        Public Sub __n92d17b2c42917ee9d4c95b4a(ByVal value As Pelvera.SharePoint.Remoting.SPQuery)
+        Public Sub SetViewQuery(ByVal value As Pelvera.SharePoint.Remoting.SPQuery)
             ViewQuery = value
         End Sub
     End Class
@@ -195,17 +195,17 @@ Namespace SharePointConnection
     Friend Module ImportFormNames
 
         <Extension()>
-        Public Function __n3ade963cfeb01a2079936e1c(ByVal task As ImportModel.ContentSource) As Pelvera.Dockit.Importing.Model.ItemsToImport
+        Public Function GetImportItems(ByVal task As ImportModel.ContentSource) As Pelvera.Dockit.Importing.Model.ItemsToImport
             Return task.ItemsToImport
         End Function
 
         <Extension()>
-        Public Function gdxfbZ(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport) As DataTable
+        Public Function GetContentTable(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport) As DataTable
             Return items.ContentTable
         End Function
 
         <Extension()>
-        Public Sub XiTT(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport, ByVal sourcePath As String, ByVal destinationPath As String)
+        Public Sub RemoveItem(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport, ByVal sourcePath As String, ByVal destinationPath As String)
             items.Remove(sourcePath, destinationPath)
         End Sub
 
@@ -215,7 +215,7 @@ Namespace SharePointConnection
         End Function
 
         <Extension()>
-        Public Function __n9ebc962ef89a3d498e5b5697(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As String
+        Public Function GetUrl(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As String
             Return site.URL
         End Function
 
@@ -264,7 +264,7 @@ Namespace SharePointConnection
             Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() DestinationURLTextBox.Text.Trim())))
             If Not ValidateSourcePath(destinationPath) Then Return
             Dim library As Pelvera.Dockit.RemoteList = Nothing
-            Dim typed As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a = _web.Ifpm9(destinationPath)
+            Dim typed As RemoteSiteModel.LibraryFolder = _web.Ifpm9(destinationPath)
             If typed IsNot Nothing Then library = typed.Library
             Dim listID As String = If(library Is Nothing, String.Empty, library.GetID().ToString())
             Dim listTitle As String = If(library Is Nothing, String.Empty, library.GetTitle())

@@ -45,12 +45,12 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>Shows a status line in the progress window.</summary>
-        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String)
+        Public Sub ShowStatusText(ByVal statusText As String)
             OnProcessStatusUpdate(statusText)
         End Sub
 
         ''' <summary>Shows a status line and the percentage done.</summary>
-        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String, ByVal percentageCompleted As Integer)
+        Public Sub ShowStatusText(ByVal statusText As String, ByVal percentageCompleted As Integer)
             OnProcessStatusUpdate(statusText, percentageCompleted)
         End Sub
 
@@ -60,17 +60,17 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>Shows the progress window and runs the named process.</summary>
-        Public Sub __n8ac99317c1eaf9a81127e756(ByVal parent As Object, ByVal processName As String, ByVal processStartInfo As Object)
+        Public Sub RunProcess(ByVal parent As Object, ByVal processName As String, ByVal processStartInfo As Object)
             StartProcess(parent, processName, processStartInfo)
         End Sub
 
         ''' <summary>A running bar (True) while a step of unknown length goes on; False before a counted loop.</summary>
-        Public Sub __n31a2719482419b0b956ec4ca(ByVal running As Boolean)
+        Public Sub SetMarqueeStyle(ByVal running As Boolean)
             MarqueeStyle = running
         End Sub
 
         ''' <summary>True once the user has asked the progress window to cancel.</summary>
-        Public Function __n63503696df3665f66c9c53e2() As Boolean
+        Public Function CancelRequested() As Boolean
             Return IsCancelRequested
         End Function
     End Class

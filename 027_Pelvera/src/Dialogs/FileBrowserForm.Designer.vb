@@ -71,7 +71,7 @@ Partial Class FileBrowserForm
         Me.ModifiedColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.SizeColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.PermissionButtonColumn = New System.Windows.Forms.DataGridViewButtonColumn()
-        Me.RemoteTree = New __n4048d5bc801d08858d6bc65e.RemoteTreeView()
+        Me.RemoteTree = New DestinationTrees.RemoteTreeView()
         Me.MainPanel = New System.Windows.Forms.Panel()
         Me.LegacySortKeyColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.LegacyNameColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -567,27 +567,27 @@ Partial Class FileBrowserForm
         'RemoteTree
         '
         Me.RemoteTree.Dock = System.Windows.Forms.DockStyle.Left
-        Me.RemoteTree.__n5b3bc4ff08242e682b03ace2(False)
-        Me.RemoteTree.__n28037c1f7176de1941f676c2(CType(256, Pelvera.SharePoint.Remoting.UI.SPTreeNodeType))
+        Me.RemoteTree.SetEnableFolderCaching(False)
+        Me.RemoteTree.SetEnumerationLevel(CType(256, Pelvera.SharePoint.Remoting.UI.SPTreeNodeType))
         Me.RemoteTree.HideSelection = False
         Me.RemoteTree.ImageIndex = 0
-        Me.RemoteTree.FzLDM(True)
+        Me.RemoteTree.SetLoadLibrariesOnly(True)
         Me.RemoteTree.Location = New System.Drawing.Point(0, 0)
         Me.RemoteTree.Name = Strings2.hlu()
         Me.RemoteTree.SetConnection(Nothing)
         Me.RemoteTree.SetRootUrl(Nothing)
-        Me.RemoteTree.RtmUD(Nothing)
-        Me.RemoteTree.__n27e03bbd2377fa512d8f760a(CType(0, Pelvera.SharePoint.Remoting.Search.SearchServiceType))
+        Me.RemoteTree.SetSearchQuery(Nothing)
+        Me.RemoteTree.SetSearchServiceType(CType(0, Pelvera.SharePoint.Remoting.Search.SearchServiceType))
         Me.RemoteTree.SelectedImageIndex = 0
-        Me.RemoteTree.__n7ab579353be6d561b54de78a(True)
+        Me.RemoteTree.SetShowByTitle(True)
         Me.RemoteTree.ShowLines = False
         Me.RemoteTree.Size = New System.Drawing.Size(254, 269)
         Me.RemoteTree.Sorted = True
-        Me.RemoteTree.__n8c7fdb8f4a50d07b6c9a31e4(Nothing)
+        Me.RemoteTree.SetSubView(Nothing)
         Me.RemoteTree.TabIndex = 1
         Me.RemoteTree.SetUsePortalAreaHierarchy(True)
-        Me.RemoteTree.wEZHe(New System.Guid(Strings2.dek()))
-        Me.RemoteTree.__n92d17b2c42917ee9d4c95b4a(Nothing)
+        Me.RemoteTree.SetViewId(New System.Guid(Strings2.dek()))
+        Me.RemoteTree.SetViewQuery(Nothing)
         '
         'MainPanel
         '
@@ -713,7 +713,7 @@ Partial Class FileBrowserForm
     Friend WithEvents LocationPanel As System.Windows.Forms.Panel
     Friend WithEvents LocationTextBox As System.Windows.Forms.TextBox
     Friend WithEvents LocationLabel As System.Windows.Forms.Label
-    Friend WithEvents RemoteTree As __n4048d5bc801d08858d6bc65e.RemoteTreeView
+    Friend WithEvents RemoteTree As DestinationTrees.RemoteTreeView
     Friend WithEvents CountLabel As System.Windows.Forms.Label
     Friend WithEvents SelectAllCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents LegacySortKeyColumn As System.Windows.Forms.DataGridViewTextBoxColumn

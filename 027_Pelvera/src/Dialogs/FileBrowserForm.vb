@@ -5,7 +5,7 @@ Imports App.Wizard
 
 Namespace Dialogs
 Public Class FileBrowserForm
-    Implements SourceModels.__nfeef056d8539f510519c45c4
+    Implements SourceModels.ITaskSettingsForm
     Implements ActivityExport.ProjectSettings
 
 #Region " Declarations "
@@ -130,7 +130,7 @@ Public Class FileBrowserForm
     Private selectAllUpdating As Boolean = False
 
     Private WithEvents taskRunner As WizardViews.BackgroundTask
-    Private shareDirectory As __ncc4788e0565f8959b622c539.DatabaseConnection
+    Private shareDirectory As DataConnections.DatabaseConnection
     Private dataService As SourceModels.WizardContext
 
     ''' <summary>
@@ -162,14 +162,14 @@ Public Class FileBrowserForm
         dataService = value
     End Sub
 
-    Public Function GetDataService2() As __ncc4788e0565f8959b622c539.DatabaseConnection
+    Public Function GetDataService2() As DataConnections.DatabaseConnection
         Return shareDirectory
     End Function
 
     ''' <summary>
     ''' Must be set before the form is shown, because LoadRemoteTree reads it.
     ''' </summary>
-    Public Sub SetDataService(ByVal value As __ncc4788e0565f8959b622c539.DatabaseConnection)
+    Public Sub SetDataService(ByVal value As DataConnections.DatabaseConnection)
         shareDirectory = value
     End Sub
 
@@ -212,7 +212,7 @@ Public Class FileBrowserForm
         ItemGrid.AutoGenerateColumns = False
         ' AutoGenerateColumns is off, so only the columns from InitializeComponent appear, matched
         ' to the table by DataPropertyName.
-        ItemGrid.DataSource = dataService.__n3ade963cfeb01a2079936e1c.__n56cc21f2fc2ccf96ed248524()
+        ItemGrid.DataSource = dataService.GetImportItems.GetContentTable()
         ' Rows are always shown in sort-key order; the move buttons work only by changing that
         ' hidden column.
         ItemGrid.Sort(ItemGrid.Columns(Strings2.cts), System.ComponentModel.ListSortDirection.Ascending)
@@ -300,7 +300,7 @@ Public Class FileBrowserForm
     Private Sub RemoteTree_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles RemoteTree.AfterExpand
     End Sub
     Private Sub RemoteTree_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles RemoteTree.AfterSelect
-        NameTextBox.Text = CType(e.Node, __n4048d5bc801d08858d6bc65e.RemoteTreeNode).__na125081a0ea7a5c88b26f709
+        NameTextBox.Text = CType(e.Node, DestinationTrees.RemoteTreeNode).GetFullUrl
     End Sub
     Private Sub OkButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
         RunTask(Nothing, Strings2.czg)
@@ -323,7 +323,7 @@ Public Class FileBrowserForm
             ' Cells 2 and 3 are read by position: NameColumn and CommentColumn, in the order
             ' InitializeComponent adds the grid columns. Reordering the columns changes what is
             ' passed.
-            dataService.__n3ade963cfeb01a2079936e1c.XiTT(CStr(checkedRow.Cells.Item(2).Value), CStr(checkedRow.Cells.Item(3).Value))
+            dataService.GetImportItems.RemoveItem(CStr(checkedRow.Cells.Item(2).Value), CStr(checkedRow.Cells.Item(3).Value))
 
         Next
         UpdateSelectAllCheckBox()
@@ -333,7 +333,7 @@ Public Class FileBrowserForm
         Me.Refresh()
         Cursor.Current = Cursors.WaitCursor
         ItemGrid.AutoGenerateColumns = False
-        ItemGrid.DataSource = dataService.__n3ade963cfeb01a2079936e1c.__n56cc21f2fc2ccf96ed248524()
+        ItemGrid.DataSource = dataService.GetImportItems.GetContentTable()
         ItemGrid.Sort(ItemGrid.Columns(Strings2.cts), System.ComponentModel.ListSortDirection.Ascending)
         UpdateButtons()
         Cursor.Current = Cursors.Default
@@ -420,9 +420,9 @@ Public Class FileBrowserForm
         End Try
     End Sub
     Private Sub GoButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GoButton.Click
-        Dim remoteNode As __n4048d5bc801d08858d6bc65e.RemoteTreeNode = Nothing
+        Dim remoteNode As DestinationTrees.RemoteTreeNode = Nothing
         If RemoteTree.SelectedNode IsNot Nothing Then
-            remoteNode = CType(RemoteTree.SelectedNode, __n4048d5bc801d08858d6bc65e.RemoteTreeNode)
+            remoteNode = CType(RemoteTree.SelectedNode, DestinationTrees.RemoteTreeNode)
         End If
 
         ' Roots, domain nodes and server nodes all carry an empty Tag. A focused tree selection
@@ -434,15 +434,15 @@ Public Class FileBrowserForm
             MessageBox.Show(Strings2.dck, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         ElseIf remoteNode Is Nothing Then
             MessageBox.Show(Strings2.dcl, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-        ElseIf String.Compare(remoteNode.__na125081a0ea7a5c88b26f709.Trim, NameTextBox.Text.Trim, True, CultureInfo.InvariantCulture) = 0 AndAlso Not (CInt( _
-                    remoteNode.__nf709115adf08c2bcdd76ebee) = 256 Or CInt(remoteNode.__nf709115adf08c2bcdd76ebee) = 128) Then
+        ElseIf String.Compare(remoteNode.GetFullUrl.Trim, NameTextBox.Text.Trim, True, CultureInfo.InvariantCulture) = 0 AndAlso Not (CInt( _
+                    remoteNode.NodeType) = 256 Or CInt(remoteNode.NodeType) = 128) Then
             MessageBox.Show(Strings2.dcl, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Else
             RunTask(Nothing, Strings2.cze)
             Me.Refresh()
             Cursor.Current = Cursors.WaitCursor
             ItemGrid.AutoGenerateColumns = False
-            ItemGrid.DataSource = dataService.__n3ade963cfeb01a2079936e1c.__n56cc21f2fc2ccf96ed248524()
+            ItemGrid.DataSource = dataService.GetImportItems.GetContentTable()
             ItemGrid.Sort(ItemGrid.Columns(Strings2.cts), System.ComponentModel.ListSortDirection.Ascending)
             UpdateButtons()
             Cursor.Current = Cursors.Default
@@ -547,7 +547,7 @@ Public Class FileBrowserForm
         imageKey = ""
         driveName = ""
 
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbv)
+        taskRunner.ShowStatusText(Strings2.dbv)
 
         ' Child nodes are added only when the node has none, so selecting a loaded node again
         ' refreshes the list without duplicating tree nodes. SelectNode has already removed the
@@ -649,7 +649,7 @@ Public Class FileBrowserForm
         Dim result As Long = 0
         addedCount = 0
         domainCount = 0
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbq)
+        taskRunner.ShowStatusText(Strings2.dbq)
         If parentNode.GetNodeCount(False) = 0 Then
             isEmpty = True
         End If
@@ -680,7 +680,7 @@ Public Class FileBrowserForm
                             addedCount += 1
 
                             ' Progress is added over total: the 3rd of 12 domains reports 25.
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(domainName) & Strings2.csv, CInt((addedCount / domainCount) * 100))
+                            taskRunner.ShowStatusText(Strings2.dbs & TextUtilities.FilterQuoter.Quotes(domainName) & Strings2.csv, CInt((addedCount / domainCount) * 100))
 
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), domainNode)
                         End If
@@ -716,7 +716,7 @@ Public Class FileBrowserForm
         Dim servers() As String = New String() {}
         addedCount = 0
         serverCount = 0
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbl)
+        taskRunner.ShowStatusText(Strings2.dbl)
 
         If parentNode.GetNodeCount(False) = 0 Then
             isEmpty = True
@@ -750,7 +750,7 @@ Public Class FileBrowserForm
                             serverNode.Nodes.Add(Nothing, Strings2.dbd, Strings2.cyy, Strings2.cyy)
 
                             addedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(serverName) & Strings2.csv, CInt((addedCount / serverCount) * 100))
+                            taskRunner.ShowStatusText(Strings2.dbn & TextUtilities.FilterQuoter.Quotes(serverName) & Strings2.csv, CInt((addedCount / serverCount) * 100))
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), serverNode)
                         End If
                         If Not IsNothing(targetList) Then
@@ -783,7 +783,7 @@ Public Class FileBrowserForm
         Dim shares() As String = New String() {}
         addedCount = 0
         shareCount = 0
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbd)
+        taskRunner.ShowStatusText(Strings2.dbd)
         If parentNode.GetNodeCount(False) = 0 Then
             isEmpty = True
         End If
@@ -817,7 +817,7 @@ Public Class FileBrowserForm
 
 
                             addedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(shareName) & Strings2.csv, CInt((addedCount / shareCount) * 100))
+                            taskRunner.ShowStatusText(Strings2.dbh & TextUtilities.FilterQuoter.Quotes(shareName) & Strings2.csv, CInt((addedCount / shareCount) * 100))
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), shareNode)
                         End If
                         If Not IsNothing(targetList) Then
@@ -907,7 +907,7 @@ Public Class FileBrowserForm
                                 ' Percentage of all entries at this level. With 30 folders and 70
                                 ' files, 25 processed reports 25. totalCount is at least 1
                                 ' whenever this runs.
-                                taskRunner.__na8681e1addc28b345904a4d2(Strings2.dam, CInt((processedCount / totalCount) * 100))
+                                taskRunner.ShowStatusText(Strings2.dam, CInt((processedCount / totalCount) * 100))
 
                                 LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), folderNode)
                             End If
@@ -924,7 +924,7 @@ Public Class FileBrowserForm
                     End Try
                     ' Cancellation is checked after each entry, so a cancelled load leaves a
                     ' partial list and tree.
-                    If taskRunner.__n63503696df3665f66c9c53e2() Then Exit For
+                    If taskRunner.CancelRequested() Then Exit For
                 Next
             Catch ex As Exception
                 LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
@@ -957,7 +957,7 @@ Public Class FileBrowserForm
                                 AddFileIcon(extension, GetFileIcon(fileInfo.FullName))
                             End If
                             processedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dba, CInt((processedCount / totalCount) * 100))
+                            taskRunner.ShowStatusText(Strings2.dba, CInt((processedCount / totalCount) * 100))
 
                             item = targetList.Items.Add(fileInfo.Name, extension)
                             item.Tag = fileInfo.FullName
@@ -973,7 +973,7 @@ Public Class FileBrowserForm
                         fileInfo = Nothing
                     End Try
 
-                    If taskRunner.__n63503696df3665f66c9c53e2() Then Exit For
+                    If taskRunner.CancelRequested() Then Exit For
                 Next
             Catch ex As Exception
                 LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
@@ -991,12 +991,12 @@ Public Class FileBrowserForm
         ' Any failure here is only logged, leaving the remote tree unloaded.
         Try
             Dim connection As ConnectionTypes.ClientConnection = New ConnectionTypes.ClientConnection( _
-                    shareDirectory.hSw5eZ, ActivityExport.bs.ble, dataService.GetSite.__ne90779729c086af126f91273, Nothing)
+                    shareDirectory.Credentials, ActivityExport.bs.ble, dataService.GetSite.GetProvider, Nothing)
 
 
             RemoteTree.SetConnection(connection)
-            RemoteTree.SetRootUrl(dataService.GetSite.__n9ebc962ef89a3d498e5b5697.Trim)
-            RemoteTree.JCBgP()
+            RemoteTree.SetRootUrl(dataService.GetSite.GetUrl.Trim)
+            RemoteTree.LoadTree()
             RemoteTree.Select()
             ExpandRemoteRoot(RemoteTree)
         Catch ex As Exception
@@ -1005,12 +1005,12 @@ Public Class FileBrowserForm
         End Try
     End Sub
 
-    Private Sub ExpandRemoteRoot(ByVal treeView As __n4048d5bc801d08858d6bc65e.RemoteTreeView)
+    Private Sub ExpandRemoteRoot(ByVal treeView As DestinationTrees.RemoteTreeView)
         If treeView IsNot Nothing Then
-            Dim rootNode As __n4048d5bc801d08858d6bc65e.RemoteTreeNode = Nothing
+            Dim rootNode As DestinationTrees.RemoteTreeNode = Nothing
             Try
                 ' An empty tree makes Item(0) throw; that is logged and nothing expands.
-                rootNode = CType(treeView.Nodes.Item(0), __n4048d5bc801d08858d6bc65e.RemoteTreeNode)
+                rootNode = CType(treeView.Nodes.Item(0), DestinationTrees.RemoteTreeNode)
                 If rootNode IsNot Nothing Then rootNode.Expand()
             Catch ex As Exception
                 LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
@@ -1022,12 +1022,12 @@ Public Class FileBrowserForm
     End Sub
     Private Sub LoadRemoteSites(ByVal parentNode As TreeNode)
         Dim found As Boolean = False
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.daq)
+        taskRunner.ShowStatusText(Strings2.daq)
         ' Children are cleared first, so a reload does not duplicate sites.
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
-            shareDirectory.xvePU()
-            For Each site As __ncc4788e0565f8959b622c539.__n91f896a55e0fb7e0201555a4 In shareDirectory.GetLists
+            shareDirectory.ResetCache()
+            For Each site As DataConnections.SiteList In shareDirectory.GetLists
                 Try
                     If site.__n44743630dc4ac83e8f128480 = 1 AndAlso Not site.IsHidden Then
 
@@ -1035,7 +1035,7 @@ Public Class FileBrowserForm
                         Dim siteNode As New TreeNode(site.GetDisplayName)
                         siteNode.ImageKey = Strings2.dar
                         siteNode.SelectedImageKey = Strings2.dar
-                        siteNode.Tag = site.__n146b601a6eddf6b8feebfbba
+                        siteNode.Tag = site.GetRootFolder
                         siteNode.Nodes.Add(Nothing, Strings2.dam, Strings2.cyy, Strings2.cyy)
 
                         RemoteTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), siteNode)
@@ -1050,17 +1050,17 @@ Public Class FileBrowserForm
                 Strings2.cyk, Strings2.dat, ex.Message)
         End Try
     End Sub
-    Private Sub LoadRemoteFolders(ByVal parentNode As TreeNode, ByVal folder As __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a)
+    Private Sub LoadRemoteFolders(ByVal parentNode As TreeNode, ByVal folder As DataConnections.LibraryFolder)
         Dim found As Boolean = False
 
         taskRunner.__nf0af8cc65dc0498c2851cd99(True)
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dam)
+        taskRunner.ShowStatusText(Strings2.dam)
 
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
-            folder.xvePU()
-            Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a) = folder.__n599eb73049ecc196fe421b37
-            For Each subFolder As __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a In folder.__n599eb73049ecc196fe421b37
+            folder.ResetCache()
+            Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of DataConnections.LibraryFolder) = folder.GetSubFolders
+            For Each subFolder As DataConnections.LibraryFolder In folder.GetSubFolders
                 Try
 
                     Dim folderNode As New TreeNode(subFolder.RpBinZ)
@@ -1073,7 +1073,7 @@ Public Class FileBrowserForm
                     RemoteTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), folderNode)
                     ' A cancel stops after the current node; the Finally block still resets the
                     ' runner's flag.
-                    If taskRunner.__n63503696df3665f66c9c53e2() Then
+                    If taskRunner.CancelRequested() Then
                         Return
                     End If
                 Catch ex As Exception
@@ -1120,12 +1120,12 @@ Public Class FileBrowserForm
         Dim info As FileIconInfo = Nothing
         Dim typeName As String = Strings2.czt
         Try
-            ' The string fields are sized before the call; the type name comes back in aoz.
-            info.aoy = New String(ChrW(0), 260)
-            info.aoz = New String(ChrW(0), 80)
+            ' The string fields are sized before the call; the type name comes back in szTypeName.
+            info.szDisplayName = New String(ChrW(0), 260)
+            info.szTypeName = New String(ChrW(0), 80)
 
             result = ane(filePath, 128, info, Len(info), 17424)
-            typeName = info.aoz.ToString
+            typeName = info.szTypeName.ToString
         Catch ex As Exception
             typeName = Strings2.czt
             LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
@@ -1267,7 +1267,7 @@ Public Class FileBrowserForm
     End Sub
     Private Function ValidateRemoteUrl(ByRef url As String) As Boolean
         Dim isValid As Boolean = False
-        Dim folder As __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a = Nothing
+        Dim folder As DataConnections.LibraryFolder = Nothing
 
         Try
             If Not String.IsNullOrEmpty(url) Then
@@ -1279,21 +1279,21 @@ Public Class FileBrowserForm
                 url = HttpUtility.UrlDecode(url)
                 Dim selectedUrl As String = String.Empty
                 If RemoteTree.SelectedNode IsNot Nothing Then _
-                    selectedUrl = CType(RemoteTree.SelectedNode, __n4048d5bc801d08858d6bc65e.RemoteTreeNode).__na125081a0ea7a5c88b26f709
+                    selectedUrl = CType(RemoteTree.SelectedNode, DestinationTrees.RemoteTreeNode).GetFullUrl
                 ' A url equal to the selected remote node's value is accepted without a lookup.
                 If String.Compare(url, selectedUrl, True, CultureInfo.InvariantCulture) = 0 Then
                     Return True
                 End If
                 Try
                     folder = shareDirectory.Ifpm9(url)
-                    If folder IsNot Nothing AndAlso folder.__ncaf97de34d89f8a7e0b0c006 Then
+                    If folder IsNot Nothing AndAlso folder.ObjectExists Then
                         isValid = True
                     Else
                         isValid = False
                         MessageBox.Show(Strings2.czm, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 Catch ex As Exception
-                    MessageBox.Show(taskRunner.__n225c919d3a5af953c53f6bef(), Strings2.czn & ex.Message, Me.Text, _
+                    MessageBox.Show(taskRunner.StatusWindow(), Strings2.czn & ex.Message, Me.Text, _
                                     MessageBoxButtons.OK, MessageBoxIcon.Information)
                     isValid = False
                 End Try
@@ -1317,8 +1317,8 @@ Public Class FileBrowserForm
         Dim index As Integer = 0
 
         Try
-            taskRunner.__n31a2719482419b0b956ec4ca(True)
-            table = dataService.__n3ade963cfeb01a2079936e1c.__n56cc21f2fc2ccf96ed248524()
+            taskRunner.SetMarqueeStyle(True)
+            table = dataService.GetImportItems.GetContentTable()
             rows = table.Rows
             rowCount = rows.Count
             rowTotal = rowCount
@@ -1349,17 +1349,17 @@ Public Class FileBrowserForm
                 Strings2.cyk, Strings2.czk, ex.Message)
         Finally
             ApplicationHost.GridPaintSuspender.LockWindowPainting(IntPtr.Zero)
-            taskRunner.__n31a2719482419b0b956ec4ca(False)
+            taskRunner.SetMarqueeStyle(False)
             table = Nothing
 
         End Try
     End Sub
 
     ''' <summary>
-    ''' The task name passed to RunTask picks the work: Ф loads a local node, cze runs aol, czf
+    ''' The task name passed to RunTask picks the work: Ф loads a local node, cze runs AddImportingFolderstoGrid, czf
     ''' clears the grid, czg accepts and czi rejects the pending changes in the bound table.
     ''' </summary>
-    Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles taskRunner.gIIbA
+    Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles taskRunner.ProcessStarted
         Dim taskName As String = e.jpY74
 
         Select Case taskName
@@ -1368,29 +1368,29 @@ Public Class FileBrowserForm
             Case Strings2.љ
                 LoadRemoteNode(e.nDYHUZ)
             Case Strings2.cze
-                aol()
+                AddImportingFolderstoGrid()
             Case Strings2.czf
                 ClearGridRows()
             Case Strings2.czg
-                taskRunner.__na8681e1addc28b345904a4d2(Strings2.czh)
+                taskRunner.ShowStatusText(Strings2.czh)
                 ' AcceptChanges makes every pending add, edit and delete in the table permanent.
-                dataService.__n3ade963cfeb01a2079936e1c.__n56cc21f2fc2ccf96ed248524().AcceptChanges()
+                dataService.GetImportItems.GetContentTable().AcceptChanges()
             Case Strings2.czi
-                taskRunner.__na8681e1addc28b345904a4d2(Strings2.czj)
+                taskRunner.ShowStatusText(Strings2.czj)
                 ' RejectChanges undoes every change since the last accept, including rows deleted
                 ' by ClearGridRows.
-                dataService.__n3ade963cfeb01a2079936e1c.__n56cc21f2fc2ccf96ed248524().RejectChanges()
+                dataService.GetImportItems.GetContentTable().RejectChanges()
         End Select
 
     End Sub
 
     Private Sub RunTask(ByVal node As TreeNode, ByVal taskName As String)
         ' Each task gets a new runner. Assigning the WithEvents field moves the Handles
-        ' taskRunner.gIIbA subscription to the new instance, so TaskRunner_Completed fires for it.
+        ' taskRunner.ProcessStarted subscription to the new instance, so TaskRunner_Completed fires for it.
         taskRunner = New WizardViews.BackgroundTask(True, CType(1, Pelvera.Windows.Application.UI.ProcessStartThreadUsage))
         Refresh()
         ' Refresh first, so the form repaints before the task starts.
-        taskRunner.__n8ac99317c1eaf9a81127e756(Me, taskName, node)
+        taskRunner.RunProcess(Me, taskName, node)
     End Sub
 
     Private Sub SelectNode(ByVal node As System.Windows.Forms.TreeNode)
@@ -1511,7 +1511,7 @@ Public Class FileBrowserForm
     End Sub
     Private Sub EditPermissions()
         Try
-            Dim permissionDialog As ActivityExport.aa
+            Dim permissionDialog As ActivityExport.ItemPermissionForm
             Dim inheritValue, permissionValue As String
             Dim row As System.Windows.Forms.DataGridViewRow
             permissionValue = Strings2.cqc
@@ -1524,15 +1524,15 @@ Public Class FileBrowserForm
             End If
 
             If String.Equals(permissionValue, Strings2.cyo, System.StringComparison.InvariantCultureIgnoreCase) Then
-                permissionDialog = New ActivityExport.aa(False)
-                permissionDialog.gkh.Checked = False
+                permissionDialog = New ActivityExport.ItemPermissionForm(False)
+                permissionDialog.InheritButton.Checked = False
 
             Else
-                permissionDialog = New ActivityExport.aa
+                permissionDialog = New ActivityExport.ItemPermissionForm
                 If String.Equals(inheritValue, Strings2.cyp, System.StringComparison.InvariantCultureIgnoreCase) Then
-                    permissionDialog.gkh.Checked = True
+                    permissionDialog.InheritButton.Checked = True
                 Else
-                    permissionDialog.pL3gs.Checked = True
+                    permissionDialog.NoInheritButton.Checked = True
                 End If
             End If
 
@@ -1551,12 +1551,12 @@ Public Class FileBrowserForm
                 Case Else
                     permissionDialog.gkb.Checked = True
             End Select
-            ' This overrides the gkh state set above. Even for the cyo value, the box ends up
+            ' This overrides the InheritButton state set above. Even for the cyo value, the box ends up
             ' checked when inheritValue equals cyp.
             If String.Equals(inheritValue, Strings2.cyp, System.StringComparison.InvariantCultureIgnoreCase) Then
-                permissionDialog.gkh.Checked = True
+                permissionDialog.InheritButton.Checked = True
             Else
-                permissionDialog.gkh.Checked = False
+                permissionDialog.InheritButton.Checked = False
             End If
 
             If permissionDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
@@ -1566,7 +1566,7 @@ Public Class FileBrowserForm
                     If row.Cells(0).Value = True And Not _
                         String.Equals(CStr(row.Cells(Strings2.cym).Value), Strings2.cyo, _
                                       System.StringComparison.InvariantCultureIgnoreCase) Then
-                        row.Cells(Strings2.cym).Value = permissionDialog.gki
+                        row.Cells(Strings2.cym).Value = permissionDialog.ChosenLevel
                         row.Cells(Strings2.cyn).Value = permissionDialog.InheritValue
 
 

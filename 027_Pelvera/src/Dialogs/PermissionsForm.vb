@@ -11,7 +11,7 @@ Imports ConnectionTypes
 Imports LoggerProvider
 Imports ApplicationHost
 Imports WizardViews
-Imports __n9571a7e38acef1757c493517
+Imports RemoteSiteModel
 Namespace Dialogs
 ''' <summary>
 ''' This collects principals and rights for the chosen task list into the public lists. It reads
@@ -196,10 +196,10 @@ Public Class PermissionsForm
                     ' The stored value selects which accessor pair supplies the name and path. The
                     ' first branch leaves the path empty.
                     If SPOProcessInfo = Strings2.dno() Then
-                        SPOFolderName = spobjectinfo.__n3ade963cfeb01a2079936e1c().JVNoH()
+                        SPOFolderName = spobjectinfo.GetImportItems().GetTargetName()
                     Else
-                        SPOFolderName = spobjectinfo.__n37dc7b5b11110b0ea2442205().GetWebUrl()
-                        SPOFolderPath = spobjectinfo.__n37dc7b5b11110b0ea2442205().RbGxkZ()
+                        SPOFolderName = spobjectinfo.GetLocation().GetWebUrl()
+                        SPOFolderPath = spobjectinfo.GetLocation().GetListName()
                     End If
                     ' Folder and library requests read report rows and fan out per row. List and
                     ' item requests go through SharePoint.
@@ -277,38 +277,38 @@ Public Class PermissionsForm
                     LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dbc(), ex.Message)
                 End Try
             Case Strings2.dng()
-                _TaskListAssignObj.__n31a2719482419b0b956ec4ca(True)
-                _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.crq())
+                _TaskListAssignObj.SetMarqueeStyle(True)
+                _TaskListAssignObj.ShowStatusText(Strings2.crq())
                 Dim SiteURL = e.nDYHUZ()(0).ToString()
                 Dim ListName = e.nDYHUZ()(1).ToString()
                 Try
                     Dim TargetList As New ReportTableReader
-                    If TargetList.__n2f38affb71f54931d61dea9e(SiteURL, ListName, False) Then
+                    If TargetList.ReadList(SiteURL, ListName, False) Then
                         ' When the column is present, each row's value is resolved through a
                         ' client connection. Otherwise the first column of each row is taken as a
                         ' principal name as is.
-                        If TargetList.__n7a2156450da1193e2069e826().Columns.Contains(Strings2.cxh()) Then
+                        If TargetList.GetTable().Columns.Contains(Strings2.cxh()) Then
                             Dim listItem As SiteItemInfo = Nothing
                             _StatusStrip = New ClientConnection(_SiteCredential, ActivityExport.bs.ble(), StsProvider.Office365, Nothing)
-                            For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
+                            For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 ' The previous item is disposed before the next lookup, so at most
                                 ' one item is held across iterations.
                                 If listItem IsNot Nothing Then
                                     listItem.Dispose()
                                     listItem = Nothing
                                 End If
-                                listItem = _StatusStrip.__nf0aee4889e3db025d72c081c(TaskListRow(Strings2.cxh()).ToString(), "")
+                                listItem = _StatusStrip.ConnectToWeb(TaskListRow(Strings2.cxh()).ToString(), "")
                                 ' Rows that do not resolve to an item are skipped.
                                 If listItem IsNot Nothing Then
-                                    Dim listContext As SiteContext = _AclReader.GetSiteContext(listItem.__n35486bd99d56c30be7b46863(), _SiteCredential)
+                                    Dim listContext As SiteContext = _AclReader.GetSiteContext(listItem.GetObjectUrl(), _SiteCredential)
                                     If _AssignListPermission Then
                                         ' This routes the list context back into this handler's
                                         ' dnc case (site permissions) or dnd case (extra
                                         ' principals). If neither flag is set, the context is read
                                         ' but not used.
-                                        _TaskListAssignObj.__n8ac99317c1eaf9a81127e756(Me, Strings2.dnc(), New Object() {listContext})
+                                        _TaskListAssignObj.RunProcess(Me, Strings2.dnc(), New Object() {listContext})
                                     ElseIf _AssignItemPermission Then
-                                        _TaskListAssignObj.__n8ac99317c1eaf9a81127e756(Me, Strings2.dnd(), New Object() {listContext})
+                                        _TaskListAssignObj.RunProcess(Me, Strings2.dnd(), New Object() {listContext})
                                     End If
                                 End If
                             Next
@@ -317,7 +317,7 @@ Public Class PermissionsForm
                                 listItem = Nothing
                             End If
                         Else
-                            For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
+                            For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 If _AssignListPermission Then
                                     ' No duplicate check is made here, unlike LoadExtraPrincipals.
                                     _DirectUsers.Add(TaskListRow(0).ToString())
@@ -331,15 +331,15 @@ Public Class PermissionsForm
                     LogManager.GetErrorLogWriter().WriteToLog(Strings2.dnh(), Strings2.dni(), ex.Message)
                 End Try
             Case Strings2.dnj()
-                _TaskListAssignObj.__n31a2719482419b0b956ec4ca(True)
-                _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.crq())
+                _TaskListAssignObj.SetMarqueeStyle(True)
+                _TaskListAssignObj.ShowStatusText(Strings2.crq())
                 Dim SiteURL = e.nDYHUZ()(0).ToString()
                 Dim LibName = e.nDYHUZ()(1).ToString()
                 Try
                     Dim TargetList As New ReportTableReader
-                    If TargetList.__n2f38affb71f54931d61dea9e(SiteURL, LibName, False) Then
-                        If TargetList.__n7a2156450da1193e2069e826().Columns.Contains(Strings2.cxl()) Then
-                            For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
+                    If TargetList.ReadList(SiteURL, LibName, False) Then
+                        If TargetList.GetTable().Columns.Contains(Strings2.cxl()) Then
+                            For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 If _AssignFolderPermission Then
                                     ' Strings2.dnk() becomes element 1, which the dne case parses
                                     ' as the type code.
@@ -349,7 +349,7 @@ Public Class PermissionsForm
                                 End If
                             Next
                         Else
-                            For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
+                            For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 If _AssignFolderPermission Then
                                     _Users.Add(TaskListRow(0).ToString())
                                 Else
@@ -366,10 +366,10 @@ Public Class PermissionsForm
     End Sub
     Private Sub LoadSitePermissions(ByVal sourceContext As SiteContext, Optional ByVal SiteUrl As String = "", Optional ByVal _credential As System.Net.ICredentials = Nothing)
         Try
-            _TaskListAssignObj.__n31a2719482419b0b956ec4ca(False)
+            _TaskListAssignObj.SetMarqueeStyle(False)
 
             Dim Tasklistassign As String = String.Empty
-            Dim TListDictionary = _AclReader.__na9f1ad0e20beaf42fa4d0e87(sourceContext, Tasklistassign)
+            Dim TListDictionary = _AclReader.ReadRoleAssignments(sourceContext, Tasklistassign)
             ' The call reports failure through Tasklistassign. Only empty text lets results be
             ' collected; any text is logged with the site URL instead.
             If String.IsNullOrEmpty(Tasklistassign) Then
@@ -395,9 +395,9 @@ Public Class PermissionsForm
                     Else
                         _Owners.Add(TaskListKeyValue.Key)
                     End If
-                    _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dna(), ((_index / _PercentageComplete) * 100))
+                    _TaskListAssignObj.ShowStatusText(Strings2.dna(), ((_index / _PercentageComplete) * 100))
                     ' On cancellation the loop stops, and the lists keep what was added so far.
-                    If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
+                    If _TaskListAssignObj.CancelRequested() Then
                         Exit For
                     End If
                 Next
@@ -411,9 +411,9 @@ Public Class PermissionsForm
 
     Private Sub LoadExtraPrincipals(ByVal sourceContext As SiteContext, Optional ByVal SiteUrl As String = "", Optional ByVal _credential As System.Net.ICredentials = Nothing)
         Try
-            _TaskListAssignObj.__n31a2719482419b0b956ec4ca(False)
+            _TaskListAssignObj.SetMarqueeStyle(False)
             Dim Tasklistassign As String = String.Empty
-            Dim TListDictionary = _AclReader.__n59a020b73c32bad37074e848(sourceContext, Tasklistassign)
+            Dim TListDictionary = _AclReader.ReadPrincipals(sourceContext, Tasklistassign)
 
             If String.IsNullOrEmpty(Tasklistassign) Then
                 _index = 0
@@ -433,8 +433,8 @@ Public Class PermissionsForm
                             _ExtraGroups.Add(TaskListKeyValue.Key)
                         End If
                     End If
-                    _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dmx(), ((_index / _PercentageComplete) * 100))
-                    If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
+                    _TaskListAssignObj.ShowStatusText(Strings2.dmx(), ((_index / _PercentageComplete) * 100))
+                    If _TaskListAssignObj.CancelRequested() Then
                         Exit For
                     End If
                 Next
@@ -519,7 +519,7 @@ Public Class PermissionsForm
                             ' counted as processed. So 4 entries with 1 system entry top out at 75
                             ' percent. The counter is shared with the file pass, so 2 folders then
                             ' 3 files report 20, 40, 60, 80, 100.
-                            _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dmv(), CInt((processedItemCount / totalItemCount) * 100))
+                            _TaskListAssignObj.ShowStatusText(Strings2.dmv(), CInt((processedItemCount / totalItemCount) * 100))
                         End If
                         subfolder = Nothing
                     Catch ex As Exception
@@ -527,7 +527,7 @@ Public Class PermissionsForm
                     End Try
                     ' Cancellation is checked after every entry, including ones that threw and
                     ' were logged.
-                    If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
+                    If _TaskListAssignObj.CancelRequested() Then
                         Exit For
                     End If
                 Next
@@ -549,14 +549,14 @@ Public Class PermissionsForm
                             TaskListAssignFolderListItems(filePath)
                         End If
                         processedItemCount += 1
-                        _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dmw(), CInt((processedItemCount / totalItemCount) * 100))
+                        _TaskListAssignObj.ShowStatusText(Strings2.dmw(), CInt((processedItemCount / totalItemCount) * 100))
                     End If
                 Catch ex As Exception
                     LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dbc(), ex.Message)
                 Finally
                     targetfile = Nothing
                 End Try
-                If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
+                If _TaskListAssignObj.CancelRequested() Then
                     Exit For
                 End If
             Next
@@ -576,9 +576,9 @@ Public Class PermissionsForm
             If _Typecode = 1 Then
                 ' Each rule's IdentityReference is cast to SecurityIdentifier. A rule with any
                 ' other identity type throws here and ends this folder's scan with a message box.
-                For Each folderUser As FileSystemAccessRule In _AclReader.__nc1c4b7f7b342dc42cb45d03a(_folderPath)
+                For Each folderUser As FileSystemAccessRule In _AclReader.GetAccessRules(_folderPath)
                     'Collect all the users
-                    Dim UserName As String = _AclReader.__nb3c103adbcd9c3d157c6ac0f(successInfo, CType(folderUser.IdentityReference, SecurityIdentifier))
+                    Dim UserName As String = _AclReader.ResolveAccountName(successInfo, CType(folderUser.IdentityReference, SecurityIdentifier))
                     ' _Users stays unique across every folder and file visited.
                     If Not _Users.Contains(UserName) Then
                         _Users.Add(UserName)
@@ -594,8 +594,8 @@ Public Class PermissionsForm
                     Return
                 End If
             ElseIf _Typecode = 2 Then
-                For Each foldergrouplist As FileSystemAccessRule In _AclReader.__nc1c4b7f7b342dc42cb45d03a(_folderPath)
-                    Dim folderUserName = _AclReader.__nb3c103adbcd9c3d157c6ac0f(successInfo, CType(foldergrouplist.IdentityReference, SecurityIdentifier))
+                For Each foldergrouplist As FileSystemAccessRule In _AclReader.GetAccessRules(_folderPath)
+                    Dim folderUserName = _AclReader.ResolveAccountName(successInfo, CType(foldergrouplist.IdentityReference, SecurityIdentifier))
                     If Not _Users.Contains(folderUserName) Then
                         _Users.Add(folderUserName)
                     End If
@@ -619,7 +619,7 @@ Public Class PermissionsForm
         Dim folderrights As System.Security.AccessControl.FileSystemRights
 
         ' There is no Try here, so errors go to the caller, which logs them per entry.
-        For Each folderUser As FileSystemAccessRule In _AclReader.__nc1c4b7f7b342dc42cb45d03a(_folderPath)
+        For Each folderUser As FileSystemAccessRule In _AclReader.GetAccessRules(_folderPath)
             ' FileSystemRights formats as a comma-separated flag list, such as "ReadAndExecute,
             ' Synchronize". _Roles therefore holds distinct combinations, not single rights.
             folderrights = _AclReader.ReadEffectiveRights(_folderPath, "", folderUser.IdentityReference.Value.ToString)
@@ -659,7 +659,7 @@ Public Class PermissionsForm
         _TaskListAssignObj = New BackgroundTask(True, ProcessStartThreadUsage.NewThread)
         ' Repaints the form before the request starts.
         Me.Refresh()
-        _TaskListAssignObj.__n8ac99317c1eaf9a81127e756(Me, requestType, requestObject)
+        _TaskListAssignObj.RunProcess(Me, requestType, requestObject)
     End Sub
 End Class
 End Namespace

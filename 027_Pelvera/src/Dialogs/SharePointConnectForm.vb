@@ -124,14 +124,14 @@ Public Class SharePointConnectForm
                 MessageBox.Show(Strings2.dov(), Strings2.dow(), Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
             Else
                 aby = New ConnectionTypes.ClientConnection(spCredentials, ActivityExport.bs.ble(), StsProvider.None, Nothing)
-                Dim clientContext As ConnectionTypes.SiteContext = aby.__nf0aee4889e3db025d72c081c(SiteUrlBox.Text.Trim(), String.Empty).GetConnection().GetSiteContext()
+                Dim clientContext As ConnectionTypes.SiteContext = aby.ConnectToWeb(SiteUrlBox.Text.Trim(), String.Empty).GetConnection().GetSiteContext()
                 ' The chosen credentials are set on the context as well as on the connection.
                 clientContext.Credentials = spCredentials
                 If isMigrationActivity Then
                     ' The context goes to the task as the only element of its argument array.
-                    SummaryTask.__n8ac99317c1eaf9a81127e756(Me, Strings2.dot(), New Object() {clientContext})
+                    SummaryTask.RunProcess(Me, Strings2.dot(), New Object() {clientContext})
                 Else
-                    SummaryTask.__n8ac99317c1eaf9a81127e756(Me, Strings2.dou(), New Object() {clientContext})
+                    SummaryTask.RunProcess(Me, Strings2.dou(), New Object() {clientContext})
                 End If
             End If
         Catch ex As Exception
@@ -144,7 +144,7 @@ Public Class SharePointConnectForm
 
     Private Function SelectOutputFile() As Boolean
 
-        SummaryTask.__n8ac99317c1eaf9a81127e756(Me, Strings2.dor(), Nothing)
+        SummaryTask.RunProcess(Me, Strings2.dor(), Nothing)
         ' Returns True only when resultPath is still empty after the task call.
         If String.IsNullOrEmpty(resultPath) Then
             Return True
@@ -159,7 +159,7 @@ Public Class SharePointConnectForm
         Dim errorDescription As String = String.Empty
         Try
 
-            Dim GetListItemResults As Dictionary(Of String, Integer) = SiteContentReader.__na9f1ad0e20beaf42fa4d0e87(clientContext, errorDescription)
+            Dim GetListItemResults As Dictionary(Of String, Integer) = SiteContentReader.ReadSiteContent(clientContext, errorDescription)
 
             If String.IsNullOrEmpty(errorDescription) Then
 
@@ -190,10 +190,10 @@ Public Class SharePointConnectForm
                         _otherNames.Add(entry.Key)
                     End If
 
-                    SummaryTask.__na8681e1addc28b345904a4d2(Strings2.dna(), CInt((processedCount / totalCount) * 100))
+                    SummaryTask.ShowStatusText(Strings2.dna(), CInt((processedCount / totalCount) * 100))
                     ' Cancellation is checked after the entry is stored and reported, so the entry
                     ' that sees the cancel is kept.
-                    If SummaryTask.__n63503696df3665f66c9c53e2() Then
+                    If SummaryTask.CancelRequested() Then
                         Exit For
                     End If
                 Next entry
@@ -216,7 +216,7 @@ Public Class SharePointConnectForm
         Dim errorDescription As String = String.Empty
         Try
 
-            Dim getfolderResultsummary As Dictionary(Of String, Integer) = SiteContentReader.__n59a020b73c32bad37074e848(clientContext, errorDescription)
+            Dim getfolderResultsummary As Dictionary(Of String, Integer) = SiteContentReader.ReadLibraryContent(clientContext, errorDescription)
             If String.IsNullOrEmpty(errorDescription) Then
 
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -233,8 +233,8 @@ Public Class SharePointConnectForm
                     Else
                         _siteFileNames.Add(entry.Key)
                     End If
-                    SummaryTask.__na8681e1addc28b345904a4d2(Strings2.dmx(), CInt((processedCount / totalCount) * 100))
-                    If SummaryTask.__n63503696df3665f66c9c53e2() Then
+                    SummaryTask.ShowStatusText(Strings2.dmx(), CInt((processedCount / totalCount) * 100))
+                    If SummaryTask.CancelRequested() Then
                         Exit For
                     End If
                 Next entry

@@ -167,9 +167,9 @@ Public Class ShareSelectionForm
                 Finally
                 End Try
             Case Strings2.dpe
-                Me.ScanTask.__n31a2719482419b0b956ec4ca(True)
+                Me.ScanTask.SetMarqueeStyle(True)
                 selectedPaths = Me.GetCheckedPaths(SourceTreeView.Nodes)
-                Me.ScanTask.__n31a2719482419b0b956ec4ca(False)
+                Me.ScanTask.SetMarqueeStyle(False)
         End Select
     End Sub
     ''' <summary>
@@ -215,14 +215,14 @@ Public Class ShareSelectionForm
                             Me.ScanPath(folderPath, idunnoGod)
 
                             allItemToMigrate += 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dmv, (allItemToMigrate / totalItemToMigrate * 100))
+                            Me.ScanTask.ShowStatusText(Strings2.dmv, (allItemToMigrate / totalItemToMigrate * 100))
                         End If
                         childDirInfo = Nothing
                     Catch ex As Exception
                         LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dax, ex.Message)
                     End Try
 
-                    If Me.ScanTask.__n63503696df3665f66c9c53e2() Then
+                    If Me.ScanTask.CancelRequested() Then
                         Exit For
                     End If
                 Next
@@ -245,7 +245,7 @@ Public Class ShareSelectionForm
                         End If
 
                         allItemToMigrate += 1
-                        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dmw, (allItemToMigrate / totalItemToMigrate * 100))
+                        Me.ScanTask.ShowStatusText(Strings2.dmw, (allItemToMigrate / totalItemToMigrate * 100))
                     End If
 
                 Catch ex As Exception
@@ -253,7 +253,7 @@ Public Class ShareSelectionForm
                 Finally
                     newinfo = Nothing
                 End Try
-                If Me.ScanTask.__n63503696df3665f66c9c53e2() Then
+                If Me.ScanTask.CancelRequested() Then
                     Exit For
                 End If
             Next
@@ -269,21 +269,21 @@ Public Class ShareSelectionForm
     Private Sub ReadItemPermissions(ByVal filepath As String, ByVal IsShared As Integer)
         Dim itemUsername As String = String.Empty
         Dim realsharepath As String = String.Empty
-        itemUsername = permissionReader.__n5e33e90739f22b671128e395(filepath)
-        Dim issucess As Boolean = permissionReader.__nb0ef3b94f829c555e5a62b5f(filepath, itemUsername, Me.credential, realsharepath)
+        itemUsername = permissionReader.ResolveServerName(filepath)
+        Dim issucess As Boolean = permissionReader.IsPathShared(filepath, itemUsername, Me.credential, realsharepath)
         Try
             If IsShared = 1 Then
-                For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.__nc1c4b7f7b342dc42cb45d03a(filepath)
+                For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.GetAccessRules(filepath)
                     Dim NTFSUsername As String
-                    ' The cast requires every rule from __nc1c4b7f7b342dc42cb45d03a to carry a
+                    ' The cast requires every rule from GetAccessRules to carry a
                     ' SecurityIdentifier. An NTAccount reference throws InvalidCastException,
                     ' which the Catch below turns into a message box.
-                    NTFSUsername = permissionReader.__nb3c103adbcd9c3d157c6ac0f(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
+                    NTFSUsername = permissionReader.ResolveAccountName(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
                     If Not Me.Owners.Contains(NTFSUsername) Then
                         Me.Owners.Add(NTFSUsername)
                     End If
                 Next
-                ' Share names are read only when __nb0ef3b94f829c555e5a62b5f returned True.
+                ' Share names are read only when IsPathShared returned True.
                 ' Otherwise mode 1 yields NTFS owners alone.
                 If issucess Then
                     Dim shareUsername As String = String.Empty
@@ -294,9 +294,9 @@ Public Class ShareSelectionForm
                     Next
                 End If
             ElseIf IsShared = 2 Then
-                For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.__nc1c4b7f7b342dc42cb45d03a(filepath)
+                For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.GetAccessRules(filepath)
                     Dim NTFSUsername As String
-                    NTFSUsername = permissionReader.__nb3c103adbcd9c3d157c6ac0f(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
+                    NTFSUsername = permissionReader.ResolveAccountName(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
                     If Not Me.ownerList.Contains(NTFSUsername) Then
                         Me.ownerList.Add(NTFSUsername)
                     End If
@@ -319,7 +319,7 @@ Public Class ShareSelectionForm
     End Sub
 
     Private Sub ReadLocalPermissions(ByVal localpath As String)
-        For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.__nc1c4b7f7b342dc42cb45d03a(localpath)
+        For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.GetAccessRules(localpath)
             ' Rights are collected as FileSystemRights.ToString flag names and deduplicated across
             ' all identities. Permissions therefore records which rights occur, not who holds
             ' them.
@@ -479,7 +479,7 @@ Public Class ShareSelectionForm
         Dim allDrives() As System.IO.DriveInfo
         Dim sFullPath As String = ""
         Dim sDriveType As String = ""
-        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbv)
+        Me.ScanTask.ShowStatusText(Strings2.dbv)
         ' blnLoad is True only for a node with no children yet. Together with bCancelLoading it
         ' stops a second expand or select from adding the same drives again.
         If node.GetNodeCount(False) = 0 Then
@@ -542,7 +542,7 @@ Public Class ShareSelectionForm
         Dim itemCount As Integer = 0
         Dim totalItemCount As Integer = 0
         Dim cNode As TreeNode
-        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbq)
+        Me.ScanTask.ShowStatusText(Strings2.dbq)
         If node.GetNodeCount(False) = 0 Then
             blnLoad = True
         End If
@@ -566,7 +566,7 @@ Public Class ShareSelectionForm
                             cNode.Nodes.Add(Nothing, Strings2.dbl, Strings2.cyy, Strings2.cyy)
                             itemCount += 1
                             ' "/" is floating division here, so the 3rd of 4 domains reports 75.
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(domainName) & Strings2.csv, (itemCount / totalItemCount * 100))
+                            Me.ScanTask.ShowStatusText(Strings2.dbs & TextUtilities.FilterQuoter.Quotes(domainName) & Strings2.csv, (itemCount / totalItemCount * 100))
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
 
                         End If
@@ -593,7 +593,7 @@ Public Class ShareSelectionForm
         Dim intTotalItems As Integer = 0
         Dim cNode As TreeNode
 
-        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbl)
+        Me.ScanTask.ShowStatusText(Strings2.dbl)
         If node.GetNodeCount(False) = 0 Then
             blnLoad = True
         End If
@@ -619,7 +619,7 @@ Public Class ShareSelectionForm
                             cNode.Tag = ""
                             cNode.Nodes.Add(Nothing, Strings2.dbd, Strings2.cyy, Strings2.cyy)
                             intTotalItems = intTotalItems + 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(servername) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
+                            Me.ScanTask.ShowStatusText(Strings2.dbn & TextUtilities.FilterQuoter.Quotes(servername) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                         End If
                     Catch ex As Exception
@@ -645,7 +645,7 @@ Public Class ShareSelectionForm
         Dim intTotalItems As Integer = 0
         Dim cNode As TreeNode
 
-        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbd)
+        Me.ScanTask.ShowStatusText(Strings2.dbd)
         If node.GetNodeCount(False) = 0 Then
             blnLoad = True
         End If
@@ -671,7 +671,7 @@ Public Class ShareSelectionForm
                             cNode.Tag = String.Format(Strings2.dbf, node.Text, Sharename)
                             cNode.Nodes.Add(Nothing, Strings2.dbg, Strings2.cyy, Strings2.cyy)
                             intTotalItems = intTotalItems + 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(Sharename) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
+                            Me.ScanTask.ShowStatusText(Strings2.dbh & TextUtilities.FilterQuoter.Quotes(Sharename) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                         End If
                     Catch ex As Exception
@@ -744,7 +744,7 @@ Public Class ShareSelectionForm
                             ' expanded lazily.
                             cNode.Nodes.Add(childDirInfo.FullName, Strings2.day, Strings2.cyy, Strings2.cyy)
                             allItemtoMigrate += 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dam, (allItemtoMigrate / totalItemToMigrate * 100))
+                            Me.ScanTask.ShowStatusText(Strings2.dam, (allItemtoMigrate / totalItemToMigrate * 100))
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
 
                         End If
@@ -755,7 +755,7 @@ Public Class ShareSelectionForm
                         LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
                     End Try
 
-                    If Me.ScanTask.__n63503696df3665f66c9c53e2() Then
+                    If Me.ScanTask.CancelRequested() Then
                         Exit For
                     End If
 
@@ -908,7 +908,7 @@ Public Class ShareSelectionForm
     Private Sub RunTask(ByVal defaultValue As Object, ByVal culture As String)
         Me.ScanTask = New WizardViews.BackgroundTask(True, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.SingleThreadUsage)
         Me.Refresh()
-        Me.ScanTask.__n8ac99317c1eaf9a81127e756(Me, culture, defaultValue)
+        Me.ScanTask.RunProcess(Me, culture, defaultValue)
         Me.ScanTask = Nothing
     End Sub
     ''' <summary>

@@ -120,10 +120,10 @@ Partial Class SetValueForm
         '
         'GCBSource
         '
-        Me.GCBSource.MQZQi(System.Windows.Forms.DrawMode.OwnerDrawVariable)
+        Me.GCBSource.SetDrawMode(System.Windows.Forms.DrawMode.OwnerDrawVariable)
         Me.GCBSource.FormattingEnabled = True
-        Me.GCBSource.__nddc3de60da903d9d691de45c("")
-        Me.GCBSource.XVFYK(0)
+        Me.GCBSource.SetGroupMember("")
+        Me.GCBSource.SetIndex(0)
         Me.GCBSource.Location = New System.Drawing.Point(115, 16)
         Me.GCBSource.Name = Global.TaskWizard.ResourceStrings.emd()
         Me.GCBSource.Size = New System.Drawing.Size(197, 22)

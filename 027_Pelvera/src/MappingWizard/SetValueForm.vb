@@ -197,8 +197,8 @@ Partial Public Class SetValueForm
             ' time so the combo picks up the rebuilt collection.
             GCBSource.ValueMember = ResourceStrings.eju()
             GCBSource.DisplayMember = ResourceStrings.ebj()
-            GCBSource.__nddc3de60da903d9d691de45c(ResourceStrings.ejv())
-            GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
+            GCBSource.SetGroupMember(ResourceStrings.ejv())
+            GCBSource.SetDataSource(New BindingSource(Me._measureCollection, String.Empty))
 
             If viewConfig IsNot Nothing Then
                 Me._fileMetaData = DirectCast(Me.viewConfig, MetadataMappingContracts.IColumnMappingHost).Source
@@ -290,7 +290,7 @@ Partial Public Class SetValueForm
                 End If
 
 
-                cltColumnManagerSettings.__nae8954d00b42c4f72eb3491d()
+                cltColumnManagerSettings.Persist()
                 ' The lists are reloaded from the updated settings so the new source appears in
                 ' the combo straight away.
                 Me.listOfUserDefined.Clear()
@@ -307,8 +307,8 @@ Partial Public Class SetValueForm
 
                 GCBSource.ValueMember = ResourceStrings.eju()
                 GCBSource.DisplayMember = ResourceStrings.ebj()
-                GCBSource.__nddc3de60da903d9d691de45c(ResourceStrings.ejv())
-                GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
+                GCBSource.SetGroupMember(ResourceStrings.ejv())
+                GCBSource.SetDataSource(New BindingSource(Me._measureCollection, String.Empty))
 
                 Dim ds As ItemDescriptor = Me._measureCollection.Where(Function(x) x.Group = If(selectedGroup = ResourceStrings.ekh(), ResourceStrings.ejs(), selectedGroup) And x.Display = selectedDisplay) _
                                                         .Select(Function(y) y).FirstOrDefault
@@ -443,20 +443,20 @@ Partial Public Class SetValueForm
 
                         Me.GCBSource.ValueMember = ResourceStrings.eju()
                         Me.GCBSource.DisplayMember = ResourceStrings.ebj()
-                        Me.GCBSource.__nddc3de60da903d9d691de45c(ResourceStrings.ejv())
-                        Me.GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
+                        Me.GCBSource.SetGroupMember(ResourceStrings.ejv())
+                        Me.GCBSource.SetDataSource(New BindingSource(Me._measureCollection, String.Empty))
 
                         ' The handler is detached while the selection is set from code, so the
                         ' dialog does not reopen recursively.
                         RemoveHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                         GCBSource.SelectedItem = sModel
-                        GCBSource.XVFYK(GCBSource.Items.IndexOf(sModel))
+                        GCBSource.SetIndex(GCBSource.Items.IndexOf(sModel))
                         AddHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                     Else
                         RemoveHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                         If Not String.IsNullOrEmpty(selectedItem.Display) And Not String.Equals(selectedItem.Display, ResourceStrings.ejt(), StringComparison.InvariantCultureIgnoreCase) Then
                             GCBSource.SelectedItem = selectedItem
-                            GCBSource.XVFYK(GCBSource.Items.IndexOf(selectedItem))
+                            GCBSource.SetIndex(GCBSource.Items.IndexOf(selectedItem))
                         Else
                             GCBSource.SelectedItem = _measureCollection.Where(Function(z) z.Display = "" And z.Group = "").Select(Function(z) z).FirstOrDefault
                         End If
@@ -475,7 +475,7 @@ Partial Public Class SetValueForm
 
     Private Sub GCBSource_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As EventArgs) Handles GCBSource.SelectionChangeCommitted
         Dim cltCombo As Controls2.MappingComboBox = DirectCast(sender, Controls2.MappingComboBox)
-        cltCombo.XVFYK(cltCombo.SelectedIndex)
+        cltCombo.SetIndex(cltCombo.SelectedIndex)
     End Sub
 
     ''' <summary>
@@ -483,7 +483,7 @@ Partial Public Class SetValueForm
     ''' </summary>
     Private Sub GCBSource_TextChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles GCBSource.TextChanged
         Dim cltCombo As Controls2.MappingComboBox = DirectCast(sender, Controls2.MappingComboBox)
-        cltCombo.XVFYK(0)
+        cltCombo.SetIndex(0)
     End Sub
 
     Private Sub txtDestination_Click(ByVal sender As Object, ByVal e As EventArgs) Handles txtDestination.TextChanged

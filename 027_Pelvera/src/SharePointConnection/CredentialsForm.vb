@@ -35,7 +35,7 @@ Public Class CredentialsForm
             ' A matching Tag means the password box holds only the placeholder, so the stored
             ' profile supplies the credentials and the typed text is ignored.
             If String.Compare(CStr(txtPassword.Tag), UiText.cxa(), StringComparison.InvariantCultureIgnoreCase) = 0 Then
-                Return AppEnvironmentHost.ProfileHelper.__n09be94e686474b4080022170(ProfileList.Text)
+                Return AppEnvironmentHost.ProfileHelper.GetProfileCredential(ProfileList.Text)
             Else
                 ' Otherwise the profile name is resolved to an account and domain and paired with
                 ' the typed password; if that lookup fails, execution falls through to the logged
@@ -109,7 +109,7 @@ Public Class CredentialsForm
                 ' Checking this option raises CheckedChanged, which enables txtPassword; the Focus
                 ' call below would have no effect on a disabled box.
                 optUseUserContext.Checked = True
-                If AppEnvironmentHost.ProfileHelper.__n64860a891997523dc3945f89(profileName) Then
+                If AppEnvironmentHost.ProfileHelper.ProfileExists(profileName) Then
                     SetSelectedProfile(ProfileList, profileName)
                     ' Text must be set before Tag, because the TextChanged handler clears Tag and
                     ' would undo the marker.
@@ -125,7 +125,7 @@ Public Class CredentialsForm
 
     Private Sub PopulateCredentials()
         ProfileList.Items.Clear()
-        ProfileList.Items.AddRange(AppEnvironmentHost.ProfileHelper.__n9326507cb5b36068b7c4efee(False))
+        ProfileList.Items.AddRange(AppEnvironmentHost.ProfileHelper.GetStoredProfileNames(False))
     End Sub
 
     Private Sub SetSelectedProfile(ByVal cmb As ComboBox, ByVal ProfileName As String)

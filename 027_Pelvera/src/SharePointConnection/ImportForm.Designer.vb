@@ -68,7 +68,7 @@ Partial Class ImportForm
         Me.CreateRootFolder = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.FolderTraversalDataGridViewColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.Traversal = New System.Windows.Forms.DataGridViewButtonColumn()
-        Me.DestinationTreeView = New __n4048d5bc801d08858d6bc65e.DestinationTreeControl()
+        Me.DestinationTreeView = New DestinationTrees.DestinationTreeControl()
         Me.BackGroundPanel = New System.Windows.Forms.Panel()
         Me.DataGridViewTextBoxColumn1 = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.DataGridViewTextBoxColumn2 = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -552,27 +552,27 @@ Partial Class ImportForm
         'DestinationTreeView
         '
         Me.DestinationTreeView.Dock = System.Windows.Forms.DockStyle.Left
-        Me.DestinationTreeView.__n5b3bc4ff08242e682b03ace2(False)
-        Me.DestinationTreeView.__n28037c1f7176de1941f676c2(Pelvera.SharePoint.Remoting.UI.SPTreeNodeType.Library)
+        Me.DestinationTreeView.SetEnableFolderCaching(False)
+        Me.DestinationTreeView.SetEnumerationLevel(Pelvera.SharePoint.Remoting.UI.SPTreeNodeType.Library)
         Me.DestinationTreeView.HideSelection = False
         Me.DestinationTreeView.ImageIndex = 0
-        Me.DestinationTreeView.FzLDM(True)
+        Me.DestinationTreeView.SetLoadLibrariesOnly(True)
         Me.DestinationTreeView.Location = New System.Drawing.Point(0, 0)
         Me.DestinationTreeView.Name = TaskWizard.UiText.dkd()
         Me.DestinationTreeView.SetConnection(Nothing)
         Me.DestinationTreeView.SetRootUrl(Nothing)
-        Me.DestinationTreeView.RtmUD(Nothing)
-        Me.DestinationTreeView.__n27e03bbd2377fa512d8f760a(Pelvera.SharePoint.Remoting.Search.SearchServiceType.MOSS)
+        Me.DestinationTreeView.SetSearchQuery(Nothing)
+        Me.DestinationTreeView.SetSearchServiceType(Pelvera.SharePoint.Remoting.Search.SearchServiceType.MOSS)
         Me.DestinationTreeView.SelectedImageIndex = 0
-        Me.DestinationTreeView.__n7ab579353be6d561b54de78a(True)
+        Me.DestinationTreeView.SetShowByTitle(True)
         Me.DestinationTreeView.ShowLines = False
         Me.DestinationTreeView.Size = New System.Drawing.Size(254, 269)
         Me.DestinationTreeView.Sorted = True
-        Me.DestinationTreeView.__n8c7fdb8f4a50d07b6c9a31e4(Nothing)
+        Me.DestinationTreeView.SetSubView(Nothing)
         Me.DestinationTreeView.TabIndex = 1
         Me.DestinationTreeView.SetUsePortalAreaHierarchy(True)
-        Me.DestinationTreeView.wEZHe(New System.Guid(TaskWizard.UiText.gpc()))
-        Me.DestinationTreeView.__n92d17b2c42917ee9d4c95b4a(Nothing)
+        Me.DestinationTreeView.SetViewId(New System.Guid(TaskWizard.UiText.gpc()))
+        Me.DestinationTreeView.SetViewQuery(Nothing)
         '
         'BackGroundPanel
         '
@@ -696,7 +696,7 @@ Partial Class ImportForm
     Friend WithEvents SourceTitlePanel As System.Windows.Forms.Panel
     Friend WithEvents SourcePathTextBox As System.Windows.Forms.TextBox
     Friend WithEvents SourceTitleLabel As System.Windows.Forms.Label
-    Friend WithEvents DestinationTreeView As __n4048d5bc801d08858d6bc65e.DestinationTreeControl
+    Friend WithEvents DestinationTreeView As DestinationTrees.DestinationTreeControl
     Friend WithEvents SourceListItemCountLabel As System.Windows.Forms.Label
     Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn

@@ -10,11 +10,11 @@ Imports TaskWizard
 
 Namespace SharePointConnection
 Public Class ImportForm
-    Implements ImportModel.__nfeef056d8539f510519c45c4, ActivityExport.IImportView
+    Implements ImportModel.ITaskSettingsForm, ActivityExport.IImportView
 #Region " Variables & Properties"
 
     Private _taskSettings As ImportModel.ContentSource
-    Private _web As __n9571a7e38acef1757c493517.SiteDataResult
+    Private _web As RemoteSiteModel.SiteDataResult
     ''' <summary>
     ''' RefreshSourceTreeView does nothing while this is False, so selection and expansion events
     ''' raised before Shown start no load.
@@ -84,10 +84,10 @@ Public Class ImportForm
         End If
         Cursor.Current = Cursors.WaitCursor
         ItemsToImportGrid.AutoGenerateColumns = False
-        ItemsToImportGrid.DataSource = _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ()
+        ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().GetContentTable()
         ' The table is accepted when the dialog opens, so Cancel's RejectChanges rolls back to
         ' this state and not to an older one.
-        _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ().AcceptChanges()
+        _taskSettings.GetImportItems().GetContentTable().AcceptChanges()
         ' Rows are shown in ascending order of the order column (UiText.cyt()). The move buttons
         ' take the row above or below in this display order as the neighbour.
         ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
@@ -197,7 +197,7 @@ Public Class ImportForm
     Private Sub DestinationTreeView_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles DestinationTreeView.AfterSelect
         ' Add_Button_Click compares the URL box with this value to tell whether the user has typed
         ' a different URL.
-        DestinationURLTextBox.Text = DirectCast(e.Node, __n4048d5bc801d08858d6bc65e.DestinationTreeNode).__na125081a0ea7a5c88b26f709()
+        DestinationURLTextBox.Text = DirectCast(e.Node, DestinationTrees.DestinationTreeNode).GetFullUrl()
     End Sub
 
     ''' <summary>
@@ -225,7 +225,7 @@ Public Class ImportForm
         ' the designer's column order, so reordering the grid's columns changes what is passed.
         ' The item is identified by its source and destination pair. MultiSelect is off, so there
         ' is at most one selected row.
-        _taskSettings.__n3ade963cfeb01a2079936e1c().XiTT(CType(ItemsToImportGrid.SelectedRows(0).Cells(2).Value, String), CType(ItemsToImportGrid.SelectedRows(0).Cells(3).Value, String))
+        _taskSettings.GetImportItems().RemoveItem(CType(ItemsToImportGrid.SelectedRows(0).Cells(2).Value, String), CType(ItemsToImportGrid.SelectedRows(0).Cells(3).Value, String))
     End Sub
 
     ''' <summary>
@@ -237,7 +237,7 @@ Public Class ImportForm
         ' The clear task unbinds the grid, so the table is bound and sorted again here.
         Cursor.Current = Cursors.WaitCursor
         ItemsToImportGrid.AutoGenerateColumns = False
-        ItemsToImportGrid.DataSource = _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ()
+        ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().GetContentTable()
         ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
         RefreshControlStates()
         Cursor.Current = Cursors.Default
@@ -346,10 +346,10 @@ Public Class ImportForm
     ''' </summary>
     Private Sub Add_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Add_Button.Click
 
-        Dim destinationNode As __n4048d5bc801d08858d6bc65e.DestinationTreeNode = Nothing
+        Dim destinationNode As DestinationTrees.DestinationTreeNode = Nothing
 
         If DestinationTreeView.SelectedNode IsNot Nothing Then
-            destinationNode = DirectCast(DestinationTreeView.SelectedNode, __n4048d5bc801d08858d6bc65e.DestinationTreeNode)
+            destinationNode = DirectCast(DestinationTreeView.SelectedNode, DestinationTrees.DestinationTreeNode)
         End If
         ' With the tree focused, nodes whose Tag is "" cannot be added. That covers the three
         ' top-level nodes, domains and servers, none of which carry a path.
@@ -359,7 +359,7 @@ Public Class ImportForm
             MessageBox.Show(UiText.dic(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         ElseIf destinationNode Is Nothing Then
             MessageBox.Show(UiText.did(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        ElseIf (String.Compare(destinationNode.__na125081a0ea7a5c88b26f709().Trim(), DestinationURLTextBox.Text.Trim(), True, CultureInfo.InvariantCulture) = 0) AndAlso Not ((destinationNode.__nf709115adf08c2bcdd76ebee = SPTreeNodeType.Library) Or (destinationNode.__nf709115adf08c2bcdd76ebee = SPTreeNodeType.Folder)) Then
+        ElseIf (String.Compare(destinationNode.GetFullUrl().Trim(), DestinationURLTextBox.Text.Trim(), True, CultureInfo.InvariantCulture) = 0) AndAlso Not ((destinationNode.NodeType = SPTreeNodeType.Library) Or (destinationNode.NodeType = SPTreeNodeType.Folder)) Then
             MessageBox.Show(UiText.did(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ExecuteProgressDialogBoxThread(Nothing, UiText.dfd())
@@ -368,7 +368,7 @@ Public Class ImportForm
             ItemsToImportGrid.AutoGenerateColumns = False
             ' The add task changes the import table, so the grid is rebound and re-sorted by the
             ' order column afterwards.
-            ItemsToImportGrid.DataSource = _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ()
+            ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().GetContentTable()
             ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
             RefreshControlStates()
             Cursor.Current = Cursors.Default
@@ -963,8 +963,8 @@ Public Class ImportForm
         Try
             DestinationTreeView.SetConnection(_web.RequestManager)
             ' TrimEnd removes every trailing slash, so ".../site//" becomes ".../site".
-            DestinationTreeView.SetRootUrl(_taskSettings.GetSite().__n9ebc962ef89a3d498e5b5697().Trim().TrimEnd("/"c))
-            DestinationTreeView.JCBgP()
+            DestinationTreeView.SetRootUrl(_taskSettings.GetSite().GetUrl().Trim().TrimEnd("/"c))
+            DestinationTreeView.LoadTree()
             DestinationTreeView.Select()
             Expand_Top_Node(DestinationTreeView)
         Catch ex As Exception
@@ -976,14 +976,14 @@ Public Class ImportForm
     ''' <summary>
     ''' Expand the top node
     ''' </summary>
-    Private Sub Expand_Top_Node(ByVal SPtree As __n4048d5bc801d08858d6bc65e.DestinationTreeControl)
+    Private Sub Expand_Top_Node(ByVal SPtree As DestinationTrees.DestinationTreeControl)
 
         If SPtree Is Nothing = False Then
-            Dim top_node As __n4048d5bc801d08858d6bc65e.DestinationTreeNode = Nothing
+            Dim top_node As DestinationTrees.DestinationTreeNode = Nothing
             Try
                 ' Nodes(0) throws on an empty tree; the catch only logs it, so nothing gets
                 ' expanded.
-                top_node = DirectCast(SPtree.Nodes(0), __n4048d5bc801d08858d6bc65e.DestinationTreeNode)
+                top_node = DirectCast(SPtree.Nodes(0), DestinationTrees.DestinationTreeNode)
                 If Not top_node Is Nothing Then
                     top_node.Expand()
                 End If
@@ -1006,7 +1006,7 @@ Public Class ImportForm
         DestinationTreeView.Invoke(New ClearNodeNodes(AddressOf node.Nodes.Clear))
         Try
             _web.Dispose()
-            For Each list As __n9571a7e38acef1757c493517.SharedItem In _web.GetLists()
+            For Each list As RemoteSiteModel.SharedItem In _web.GetLists()
                 Try
                     If list.__n44743630dc4ac83e8f128480() = 1 Then
                         If Not list.IsHidden() Then
@@ -1027,7 +1027,7 @@ Public Class ImportForm
         End Try
     End Sub
 
-    Private Sub LoadFolders(ByVal node As TreeNode, ByVal list As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)
+    Private Sub LoadFolders(ByVal node As TreeNode, ByVal list As RemoteSiteModel.LibraryFolder)
         Dim LoadFirstLevelFolderNodeCount As Boolean = False ' To check whether the Tree node is already expanded or not
         processStatusUpdater.CanCancel = True
         processStatusUpdater.OnProcessStatusUpdate(UiText.dgh())
@@ -1035,11 +1035,11 @@ Public Class ImportForm
         DestinationTreeView.Invoke(New ClearNodeNodes(AddressOf node.Nodes.Clear))
 
         Dim child As TreeNode
-        Dim subFolders As __n9571a7e38acef1757c493517.__nd5b5de99d2c183148bb68d4d
+        Dim subFolders As RemoteSiteModel.SubFolderList
         Try
             list.Dispose()
-            subFolders = list.__n599eb73049ecc196fe421b37()
-            For Each folders As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a In list.__n599eb73049ecc196fe421b37()
+            subFolders = list.GetSubFolders()
+            For Each folders As RemoteSiteModel.LibraryFolder In list.GetSubFolders()
                 Try
                     child = New TreeNode(folders.RpBinZ())
                     child.ImageKey = UiText.dee()     ' -- Added for Folder Images
@@ -1203,7 +1203,7 @@ Public Class ImportForm
     Private Sub PopulateImages()
 
         Dim dr As DataRow
-        For Each dr In _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ().Rows
+        For Each dr In _taskSettings.GetImportItems().GetContentTable().Rows
             ' An existing directory uses the shared folder image unless its path, without trailing
             ' backslashes, ends with UiText.ded(). Everything else gets the shell icon for its
             ' path.
@@ -1281,7 +1281,7 @@ Public Class ImportForm
     Private Function ValidateSourcePath(ByRef strsourcepath As String) As Boolean
         Dim validatedpath As Boolean = False
         Dim existingPath As String
-        Dim array_collection As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a
+        Dim array_collection As RemoteSiteModel.LibraryFolder
         Try
             If Not String.IsNullOrEmpty(strsourcepath) Then
 
@@ -1292,7 +1292,7 @@ Public Class ImportForm
                 strsourcepath = System.Web.HttpUtility.UrlDecode(strsourcepath)
                 existingPath = String.Empty
                 If DestinationTreeView.SelectedNode IsNot Nothing Then
-                    existingPath = DirectCast(DestinationTreeView.SelectedNode, __n4048d5bc801d08858d6bc65e.DestinationTreeNode).__na125081a0ea7a5c88b26f709()
+                    existingPath = DirectCast(DestinationTreeView.SelectedNode, DestinationTrees.DestinationTreeNode).GetFullUrl()
                 End If
 
                 If String.Compare(strsourcepath, existingPath, True, CultureInfo.InvariantCulture) = 0 Then
@@ -1302,7 +1302,7 @@ Public Class ImportForm
                     Try
                         array_collection = _web.Ifpm9(strsourcepath)
 
-                        If Not array_collection Is Nothing AndAlso array_collection.__ncaf97de34d89f8a7e0b0c006() Then
+                        If Not array_collection Is Nothing AndAlso array_collection.ObjectExists() Then
                             validatedpath = True
                         Else
                             validatedpath = False
@@ -1325,7 +1325,7 @@ Public Class ImportForm
     End Function
 
     Private Sub ClearProcessedMemoryLocations()
-        Dim drTbL As DataTable = Nothing
+        Dim itemsTable As DataTable = Nothing
         Dim rows As DataRowCollection = Nothing
         Dim itemCount As Integer = 0
         Dim total_Item As Integer = 0
@@ -1334,8 +1334,8 @@ Public Class ImportForm
         Try
             ' The deletes report no per-row progress, so the progress dialog shows a marquee.
             processStatusUpdater.MarqueeStyle = True
-            drTbL = _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ()
-            rows = drTbL.Rows
+            itemsTable = _taskSettings.GetImportItems().GetContentTable()
+            rows = itemsTable.Rows
             docLibCount = rows.Count
             total_Item = docLibCount
 
@@ -1363,7 +1363,7 @@ Public Class ImportForm
         Finally
             AppEnvironmentHost.GridNativeHelper.LockWindowPainting(System.IntPtr.Zero)
             processStatusUpdater.MarqueeStyle = False
-            drTbL = Nothing
+            itemsTable = Nothing
         End Try
 
     End Sub
@@ -1391,12 +1391,12 @@ Public Class ImportForm
             processStatusUpdater.OnProcessStatusUpdate(UiText.dfg())
             ' Accepting makes the current rows the new baseline, so a later RejectChanges reverts
             ' only edits made after this point.
-            _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ().AcceptChanges()
+            _taskSettings.GetImportItems().GetContentTable().AcceptChanges()
         ElseIf processName = UiText.dfh() Then
             processStatusUpdater.OnProcessStatusUpdate(UiText.dfi())
             ' Rejecting restores rows that Remove All marked Deleted. It also drops rows added
             ' since the last AcceptChanges and undoes order and folder-option edits.
-            _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ().RejectChanges()
+            _taskSettings.GetImportItems().GetContentTable().RejectChanges()
         End If
     End Sub
 
@@ -1773,7 +1773,7 @@ Public Class ImportForm
     ''' This must be set before the dialog is shown, because Shown and the add and remove code read
     ''' it without a check.
     ''' </summary>
-    Public Property Tasksettings() As ImportModel.ContentSource Implements ImportModel.__nfeef056d8539f510519c45c4.Tasksettings
+    Public Property Tasksettings() As ImportModel.ContentSource Implements ImportModel.ITaskSettingsForm.Tasksettings
         Get
             Return Me._taskSettings
         End Get
@@ -1786,11 +1786,11 @@ Public Class ImportForm
     ''' This must be set before Shown; LoadDestinationTreeView reads it, and any error there is only
     ''' logged.
     ''' </summary>
-    Public Property Web As __n9571a7e38acef1757c493517.SiteDataResult Implements ActivityExport.IImportView.Web
+    Public Property Web As RemoteSiteModel.SiteDataResult Implements ActivityExport.IImportView.Web
         Get
             Return Me._web
         End Get
-        Set(ByVal value As __n9571a7e38acef1757c493517.SiteDataResult)
+        Set(ByVal value As RemoteSiteModel.SiteDataResult)
             Me._web = value
         End Set
     End Property

@@ -169,7 +169,7 @@ Partial Public Class SsoDashboardForm
 
                     ' This is the trimmed URL passed by ConnectButton_Click.
                     siteUrl = DirectCast(e.ProcessStartInfo, String)
-                    isLoginPageErrorWSSSite = GlobalSoapConnectionManager.__nf0aee4889e3db025d72c081c(siteUrl, "", Nothing)
+                    isLoginPageErrorWSSSite = GlobalSoapConnectionManager.ConnectToWeb(siteUrl, "", Nothing)
 
                     If isLoginPageErrorWSSSite IsNot Nothing Then
 
@@ -178,13 +178,13 @@ Partial Public Class SsoDashboardForm
                         ' Both the key and the stored connection URL become the URL the connection
                         ' returns, not the text typed by the user. If an exception occurs before
                         ' this point, siteUrl stays empty or keeps the typed text.
-                        siteUrl = isLoginPageErrorWSSSite.__n35486bd99d56c30be7b46863()
+                        siteUrl = isLoginPageErrorWSSSite.GetObjectUrl()
                         urlId = siteUrl
 
                         Try
                             ' A proxy is opened for this one query and closed in the Finally.
                             CreateSoapConnection()
-                            If WebSsoProxy.IsActive(isLoginPageErrorWSSSite.__n35486bd99d56c30be7b46863()) Then
+                            If WebSsoProxy.IsActive(isLoginPageErrorWSSSite.GetObjectUrl()) Then
                                 activityStatus = UiText.ggs()
                                 statusImage = My.Resources.CON_Active
                             Else
@@ -379,9 +379,9 @@ Partial Public Class SsoDashboardForm
                 Dim dataSetFilePath As String
                 Dim fileName As String = String.Format(UiText.gha(), _
                                                        NameRules.PathRules.sgjZ0Z())
-                dataSetFilePath = Path.Combine(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690(), fileName)
-                If Not Directory.Exists(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690()) Then
-                    Directory.CreateDirectory(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690())
+                dataSetFilePath = Path.Combine(NameRules.PathRules.GetSettingsFolder(), fileName)
+                If Not Directory.Exists(NameRules.PathRules.GetSettingsFolder()) Then
+                    Directory.CreateDirectory(NameRules.PathRules.GetSettingsFolder())
                 End If
                 ' An existing file is truncated, so a shorter list leaves no old content at the
                 ' end.
@@ -404,9 +404,9 @@ Partial Public Class SsoDashboardForm
                 Dim dataSetFilePath As String
                 Dim fileName As String = String.Format(UiText.gha(), _
                                                        NameRules.PathRules.sgjZ0Z())
-                dataSetFilePath = Path.Combine(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690(), fileName)
+                dataSetFilePath = Path.Combine(NameRules.PathRules.GetSettingsFolder(), fileName)
                 If File.Exists(dataSetFilePath) Then
-                    m_webSsoDataTable.ReadXml(Path.Combine(NameRules.PathRules.__n7e8286fcb9486e9e54fdd690(), dataSetFilePath))
+                    m_webSsoDataTable.ReadXml(Path.Combine(NameRules.PathRules.GetSettingsFolder(), dataSetFilePath))
                 End If
             End If
         Catch ex As Exception

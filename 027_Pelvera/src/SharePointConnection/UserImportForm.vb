@@ -118,7 +118,7 @@ Public Class UserImportForm
                     ' profile selection loads a credential; otherwise creden stays Nothing and the
                     ' lookup uses the current Windows identity.
                     If (ProfileList.SelectedIndex > 0) Then
-                        creden = AppEnvironmentHost.ProfileHelper.__n09be94e686474b4080022170(ProfileList.Text)
+                        creden = AppEnvironmentHost.ProfileHelper.GetProfileCredential(ProfileList.Text)
                     End If
 
 
@@ -156,7 +156,7 @@ Public Class UserImportForm
     Private Sub FillProfileList()
         ProfileList.Items.Clear()
         ProfileList.Items.Add(UiText.dtb())
-        ProfileList.Items.AddRange(AppEnvironmentHost.ProfileHelper.__n9326507cb5b36068b7c4efee(False))
+        ProfileList.Items.AddRange(AppEnvironmentHost.ProfileHelper.GetStoredProfileNames(False))
         ProfileList.SelectedIndex = 0
     End Sub
 

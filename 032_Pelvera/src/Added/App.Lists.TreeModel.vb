@@ -13,7 +13,7 @@ Namespace App.Lists
     Public Class FolderTreeNode
         Inherits SPTreeNode
 
-        Public SiteCollectionUrl, jtp, jtq, jtr, jts, IconIndex, StorageSize As String
+        Public SiteCollectionUrl, jtp, jtq, FileTag, BaseTypeText, IconIndex, StorageSize As String
         Public Enabled As Boolean = True
         Private ReadOnly _values As List(Of String)
 
@@ -34,13 +34,13 @@ Namespace App.Lists
             _values = values
         End Sub
 
-        Public ReadOnly Property ddh As SPTreeNodeType
+        Public ReadOnly Property NodeKind As SPTreeNodeType
             Get
                 Return Type
             End Get
         End Property
 
-        Public Property ddi As String
+        Public Property NodeUrl As String
             Get
                 Return Url
             End Get
@@ -49,13 +49,13 @@ Namespace App.Lists
             End Set
         End Property
 
-        Public ReadOnly Property ddj As Guid
+        Public ReadOnly Property NodeGuid As Guid
             Get
                 Return Guid
             End Get
         End Property
 
-        Public Property ddk As String
+        Public Property NodeRelativeUrl As String
             Get
                 Return RelativeUrl
             End Get
@@ -64,11 +64,11 @@ Namespace App.Lists
             End Set
         End Property
 
-        Public Sub QX183(ByVal nodeType As SPTreeNodeType)
+        Public Sub SetNodeImage(ByVal nodeType As SPTreeNodeType)
             SetImageInfo(nodeType)
         End Sub
 
-        Public Sub QX183(ByVal templateId As Integer, ByVal configuration As Integer)
+        Public Sub SetNodeImage(ByVal templateId As Integer, ByVal configuration As Integer)
             SetImageInfo(templateId, configuration)
         End Sub
 
@@ -90,7 +90,7 @@ Namespace App.Lists
                 roots.Add(New FolderTreeNode(SPTreeNodeType.OneDriveAdminWeb, AdminCenterUrl, AdminCenterUrl, CType(Nothing, List(Of String))))
             End If
             For Each root As FolderTreeNode In roots
-                root.QX183(root.ddh)
+                root.SetNodeImage(root.NodeKind)
                 root.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, SharePointDefinition.ResourceStrings.fli(), CType(Nothing, List(Of String))))
                 Invoke(New AddChildDelegate(AddressOf Nodes.Add), root)
             Next
@@ -106,8 +106,8 @@ Namespace App.Lists
                 _processed += 1
                 _title = list.Attributes("Title").Value
                 _listGuid = New Guid(list.Attributes("ID").Value)
-                _currentNode = New FolderTreeNode(SPTreeNodeType.Library, _title, _listGuid, _parentNode.ddi, Nothing, If(rootFolder Is Nothing, "/", rootFolder.Value), "/")
-                _currentNode.QX183(CInt(list.Attributes("ServerTemplate").Value), -1)
+                _currentNode = New FolderTreeNode(SPTreeNodeType.Library, _title, _listGuid, _parentNode.NodeUrl, Nothing, If(rootFolder Is Nothing, "/", rootFolder.Value), "/")
+                _currentNode.SetNodeImage(CInt(list.Attributes("ServerTemplate").Value), -1)
                 If _tree.MaxLoadLevel > SPTreeNodeType.Library Then
                     _currentNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, SharePointDefinition.ResourceStrings.fli(), CType(Nothing, List(Of String))))
                 End If
@@ -188,21 +188,21 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Public Sub New(ByVal title As String, ByVal url As String, ByVal location As String, ByVal storage As Long, ByVal total As Integer, ByVal traversed As Integer, ByVal pageCount As Integer)
             ghR9EZ = title
-            iye = url
+            PersonalSiteUrl = url
             Location = location
             StorageSize = storage
-            iyf = total
-            iyg = traversed
-            iyh = pageCount
+            TotalSiteCount = total
+            PassedCount = traversed
+            SitesPerPage = pageCount
         End Sub
 
         Public ReadOnly Property ghR9EZ As String
-        Public ReadOnly Property iye As String
+        Public ReadOnly Property PersonalSiteUrl As String
         Public ReadOnly Property Location As String
         Public ReadOnly Property StorageSize As Long
-        Public ReadOnly Property iyf As Integer
-        Public ReadOnly Property iyg As Integer
-        Public ReadOnly Property iyh As Integer
+        Public ReadOnly Property TotalSiteCount As Integer
+        Public ReadOnly Property PassedCount As Integer
+        Public ReadOnly Property SitesPerPage As Integer
     End Class
 
     Partial Public Class AreaRequestResult
@@ -211,12 +211,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Return AreaName
             End Get
         End Property
-        Public ReadOnly Property iya As Guid
+        Public ReadOnly Property AreaId As Guid
             Get
                 Return AreaGuid
             End Get
         End Property
-        Public ReadOnly Property iyb As String
+        Public ReadOnly Property AreaAddress As String
             Get
                 Return AreaUrl
             End Get
@@ -229,7 +229,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Return Title
             End Get
         End Property
-        Public ReadOnly Property iyc As String
+        Public ReadOnly Property WebAddress As String
             Get
                 Return Url
             End Get

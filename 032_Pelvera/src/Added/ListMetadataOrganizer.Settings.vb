@@ -1,6 +1,6 @@
 ' What App\Export\ListMetadataOrganizer.vb, App\Export\ExportRequest.vb and App\Caching\UrlValidator.vb use and no file
-' holds, written from those files: the organizer's export settings (az) and their three option enums, its
-' Invoke delegate (dc), and the hidden string tables' missing members (placeholders returning their own names).
+' holds, written from those files: the organizer's export settings (ExportRunSettings) and their three option enums, its
+' Invoke delegate (UiCall), and the hidden string tables' missing members (placeholders returning their own names).
 Imports System.Net
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.UI.Utilities
@@ -36,7 +36,7 @@ End Namespace
 Namespace App.Export
 
     ''' <summary>The settings of one metadata export run by ListMetadataOrganizer.</summary>
-    Friend Class az
+    Friend Class ExportRunSettings
         Public Credentials As NetworkCredential
         ''' <summary>The columns to export, keyed by name (display names, until the organizer swaps in InternalExportFieldCollection).</summary>
         Public ExportFieldCollection As New Dictionary(Of String, String)
@@ -51,7 +51,7 @@ Namespace App.Export
     End Class
 
     ''' <summary>A call run through Control.Invoke on the form's thread, returning its result.</summary>
-    Friend Delegate Function dc(Of T)() As T
+    Friend Delegate Function UiCall(Of T)() As T
 
     ''' <summary>Hidden string table: its byte block is in no file, so each member returns its own name.</summary>
     Friend NotInheritable Class ba
@@ -80,7 +80,7 @@ End Namespace
 Namespace App.Caching
 
     ''' <summary>The source a ParsedEntry was read from; the files give it no members.</summary>
-    Public Class di
+    Public Class EntrySource
     End Class
 
 End Namespace

@@ -175,7 +175,7 @@ Namespace GroupAccess
                     Me.n_RoleBindings = Me.GetRoleBindings(Me.z_LoginName)
                 End If
             Catch ex As Exception
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpx(), k.ij.gpy(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpx(), k.ij.gpy(), ex.Message)
             End Try
         End Sub
 
@@ -194,8 +194,8 @@ Namespace GroupAccess
                 Try
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.GetServiceUrl(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
-                    service.Credentials = Me.a_SP_Context.oaEI1.Kvmqi
-                    Me.a_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
+                    service.Credentials = Me.a_SP_Context.SiteConnection.Kvmqi
+                    Me.a_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
 
                     userNodes = service.GetUserCollectionFromGroup(groupLogin)
                     ' Created before the response is checked, so a Nothing response gives an empty
@@ -218,7 +218,7 @@ Namespace GroupAccess
                     End If
                 Catch ex As Exception
                     message = k.ij.fif() & Me.a_SP_Context.hzy & k.ij.μ()
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gqe(), message, groupLogin, ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gqe(), message, groupLogin, ex.Message)
                 Finally
                     ' Runs on every path, so the proxy is disposed even when the call or the
                     ' parsing fails.
@@ -229,7 +229,7 @@ Namespace GroupAccess
                 End Try
                 Return Me.b_UserEntries
             Catch ex As Exception
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gqe(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gqe(), ex.Message)
             End Try
         End Function
 
@@ -265,7 +265,7 @@ Namespace GroupAccess
                             Next
                             Exit For
                         Catch ex As Exception
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpu(), ex.Message, Me.z_LoginName)
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpu(), ex.Message, Me.z_LoginName)
                         End Try
                     Next
                     Return Me.n_RoleBindings
@@ -279,8 +279,8 @@ Namespace GroupAccess
                     Try
                         service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                         service.Url = i.ServiceUrls.GetServiceUrl(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
-                        service.Credentials = Me.a_SP_Context.oaEI1.Kvmqi
-                        Me.a_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
+                        service.Credentials = Me.a_SP_Context.SiteConnection.Kvmqi
+                        Me.a_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
 
                         roleNodes = service.GetRoleCollectionFromGroup(groupLogin)
                         ' Created only after the service call succeeds, so a failed call leaves
@@ -298,7 +298,7 @@ Namespace GroupAccess
                         End If
                     Catch ex As Exception
                         message = k.ij.gqd() & groupLogin & k.ij.μ()
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpw(), message, ex.Message)
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpw(), message, ex.Message)
                     Finally
                         ' Runs on every path, so the proxy is disposed even when the call or the
                         ' parsing fails.
@@ -309,7 +309,7 @@ Namespace GroupAccess
                     End Try
                     Return Me.n_RoleBindings
                 Catch ex As Exception
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpw(), ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpw(), ex.Message)
                 End Try
             End If
         End Function
@@ -472,7 +472,7 @@ Namespace GroupAccess
                     Me.n_RoleBindings = Me.GetRoleBindings(Me.z_GroupName)
                 End If
             Catch ex As Exception
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpx(), k.ij.gpy(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpx(), k.ij.gpy(), ex.Message)
             End Try
         End Sub
 
@@ -503,7 +503,7 @@ Namespace GroupAccess
                             Next
                             Exit For
                         Catch ex As Exception
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpu(), ex.Message, Me.z_GroupName)
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpu(), ex.Message, Me.z_GroupName)
                         End Try
                     Next
                     Return Me.n_RoleBindings
@@ -517,8 +517,8 @@ Namespace GroupAccess
                     Try
                         service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                         service.Url = i.ServiceUrls.GetServiceUrl(Me.b_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
-                        service.Credentials = Me.b_SP_Context.oaEI1.Kvmqi
-                        Me.b_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.b_SP_Context.hzy)
+                        service.Credentials = Me.b_SP_Context.SiteConnection.Kvmqi
+                        Me.b_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, Me.b_SP_Context.hzy)
 
                         roleNodes = service.GetRoleCollectionFromUser(userLogin)
 
@@ -535,7 +535,7 @@ Namespace GroupAccess
                                 ' RnC8G using the node's k.ij.duy() attribute. Other families
                                 ' build the role directly from the node.
                                 If Me.b_SP_Context.iaf.hzb = Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2003 Then
-                                    Dim recordInfo As i.RoleRecord = Me.b_SP_Context.oaEI1.hmc.RnC8G(Me.b_SP_Context.hzy, roleNode.Attributes(k.ij.duy()).Value, Me.b_SP_Context)
+                                    Dim recordInfo As i.RoleRecord = Me.b_SP_Context.SiteConnection.hmc.RnC8G(Me.b_SP_Context.hzy, roleNode.Attributes(k.ij.duy()).Value, Me.b_SP_Context)
                                     Dim recordRole As New RoleItem(Me.b_SP_Context, recordInfo)
                                     Me.n_RoleBindings.ajw(recordRole)
                                 Else
@@ -546,7 +546,7 @@ Namespace GroupAccess
                         End If
                     Catch ex As Exception
                         message = k.ij.gpv() & userLogin & k.ij.μ()
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gpw(), message, ex.Message)
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gpw(), message, ex.Message)
                     Finally
                         If Not service Is Nothing Then
                             service.Dispose()
@@ -555,7 +555,7 @@ Namespace GroupAccess
                     End Try
                     Return Me.n_RoleBindings
                 Catch ex As Exception
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gpw(), ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gpw(), ex.Message)
                 End Try
             End If
 
@@ -677,8 +677,8 @@ Namespace GroupAccess
                     End If
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.GetServiceUrl(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
-                    service.Credentials = Me.c_SP_Context.oaEI1.Kvmqi
-                    Me.c_SP_Context.oaEI1.AssociateCredentialConfiguration(service, siteUrl)
+                    service.Credentials = Me.c_SP_Context.SiteConnection.Kvmqi
+                    Me.c_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, siteUrl)
 
                     Dim principal As Pelvera.SharePoint.Remoting.PeopleManagement.PrincipalInfo = Me.c_SP_Context.q7kwi(userLogin)
                     If Not principal Is Nothing Then
@@ -692,7 +692,7 @@ Namespace GroupAccess
                                 End If
                             Catch ex As Exception
                                 message = k.ij.gpp() & role.hqd & k.ij.gpq() & principal.AccountName & k.ij.μ()
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gps(), message, ex.Message)
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gps(), message, ex.Message)
                             End Try
                         Next
                     End If
@@ -701,7 +701,7 @@ Namespace GroupAccess
                     Exit Sub
                 Catch ex As Exception
                     message = k.ij.gpt() & userLogin & k.ij.μ()
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gps(), message, ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gps(), message, ex.Message)
                     Exit Sub
                 Finally
                     If Not service Is Nothing Then
@@ -710,7 +710,7 @@ Namespace GroupAccess
                     End If
                 End Try
             Catch ex As Exception
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gps(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gps(), ex.Message)
             End Try
         End Sub
 
@@ -733,8 +733,8 @@ Namespace GroupAccess
                     End If
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.GetServiceUrl(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
-                    service.Credentials = Me.c_SP_Context.oaEI1.Kvmqi
-                    Me.c_SP_Context.oaEI1.AssociateCredentialConfiguration(service, siteUrl)
+                    service.Credentials = Me.c_SP_Context.SiteConnection.Kvmqi
+                    Me.c_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, siteUrl)
 
                     ' A failing removal stops the loop. Roles already removed stay removed, and
                     ' the result is False. A Nothing response also lands in the catch and returns
@@ -745,7 +745,7 @@ Namespace GroupAccess
                     removed = True
                 Catch ex As Exception
                     message = k.ij.gpf() & userLogin & k.ij.μ()
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpn(), k.ij.gpo(), message, ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpn(), k.ij.gpo(), message, ex.Message)
                 Finally
                     If Not service Is Nothing Then
                         service.Dispose()
@@ -753,7 +753,7 @@ Namespace GroupAccess
                     End If
                 End Try
             Catch ex As Exception
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpn(), k.ij.gpo(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpn(), k.ij.gpo(), ex.Message)
             End Try
             Return removed
         End Function

@@ -103,20 +103,20 @@ Public Class SiteExplorerControl
         ExplorerTreeView.Nodes.Clear()
 
         ' add root
-        Dim sptRoot As New ItemKey(tNode.ddh, tNode.Text, tNode.jtp, tNode.t8m7L)
-        sptRoot.jtr = tNode.jtr
+        Dim sptRoot As New ItemKey(tNode.NodeKind, tNode.Text, tNode.jtp, tNode.t8m7L)
+        sptRoot.FileTag = tNode.FileTag
         sptRoot.IconIndex = tNode.IconIndex
-        sptRoot.jts = tNode.jts
+        sptRoot.BaseTypeText = tNode.BaseTypeText
         sptRoot.jtt = tNode.jtt
         sptRoot.ListCount = tNode.ListCount
         sptRoot.jtu = tNode.jtu
         ExplorerTreeView.Nodes.Add(sptRoot)
 
         For Each node As ItemKey In tNode.Nodes
-            Dim newNode As New ItemKey(node.ddh, node.Text, node.jtp, node.t8m7L)
-            newNode.jtr = node.jtr
+            Dim newNode As New ItemKey(node.NodeKind, node.Text, node.jtp, node.t8m7L)
+            newNode.FileTag = node.FileTag
             newNode.IconIndex = node.IconIndex
-            newNode.jts = node.jts
+            newNode.BaseTypeText = node.BaseTypeText
             newNode.jtt = node.jtt
             newNode.ListCount = node.ListCount
             newNode.jtu = node.jtu
@@ -295,7 +295,7 @@ Public Class SiteExplorerControl
     End Sub
 
     Private Sub LoadAreaNode(tNode As ItemKey, cancelToken As CancellationToken)
-        If tNode IsNot Nothing AndAlso tNode.ddh = SPTreeNodeType.Area Then
+        If tNode IsNot Nothing AndAlso tNode.NodeKind = SPTreeNodeType.Area Then
             Dim web As SharePointWeb = Nothing
             Try
                 ' This runs on a worker task, so control updates are marshalled when a handle
@@ -319,7 +319,7 @@ Public Class SiteExplorerControl
                     tNode.Nodes.Clear()
                 End If
 
-                web = RequestManager.LegacyCollector.ConnectWeb(tNode.ddi, Nothing, False)
+                web = RequestManager.LegacyCollector.ConnectWeb(tNode.NodeUrl, Nothing, False)
                 CollectSubAreas(tNode, cancelToken)
                 CollectLists(tNode, web, cancelToken)
             Catch ee As Exception
@@ -335,7 +335,7 @@ Public Class SiteExplorerControl
     End Sub
 
     Private Sub LoadWebNode(tNode As ItemKey, cancelToken As CancellationToken)
-        If tNode IsNot Nothing AndAlso (tNode.ddh = SPTreeNodeType.Site Or tNode.ddh = SPTreeNodeType.Web) Then
+        If tNode IsNot Nothing AndAlso (tNode.NodeKind = SPTreeNodeType.Site Or tNode.NodeKind = SPTreeNodeType.Web) Then
             ' A web already stored in the node's Tag is reused. Otherwise it is fetched using the
             ' node's URL.
             Dim web As SharePointWeb = CType(IIf(tNode.Tag Is Nothing, Nothing, CType(tNode.Tag, SharePointWeb)), SharePointWeb)
@@ -353,9 +353,9 @@ Public Class SiteExplorerControl
                     ' Version values up to 1 use the legacy collector, and higher values use the
                     ' modern one.
                     If CInt(RequestManager.SharePointVersion) <= 1 Then
-                        web = RequestManager.LegacyCollector.ConnectWeb(tNode.ddi, Nothing, False)
+                        web = RequestManager.LegacyCollector.ConnectWeb(tNode.NodeUrl, Nothing, False)
                     Else
-                        web = RequestManager.ModernCollector.ConnectWeb(tNode.ddi, Nothing)
+                        web = RequestManager.ModernCollector.ConnectWeb(tNode.NodeUrl, Nothing)
                     End If
                 End If
 
@@ -377,7 +377,7 @@ Public Class SiteExplorerControl
     End Sub
 
     Private Sub LoadLibraryNode(tNode As ItemKey, keepNodes As Boolean, cancelToken As CancellationToken, Optional collectFilesOnly As Boolean = False)
-        If tNode IsNot Nothing AndAlso (tNode.ddh = SPTreeNodeType.Library Or tNode.ddh = SPTreeNodeType.Folder Or tNode.ddh = SPTreeNodeType.DownArrow) Then
+        If tNode IsNot Nothing AndAlso (tNode.NodeKind = SPTreeNodeType.Library Or tNode.NodeKind = SPTreeNodeType.Folder Or tNode.NodeKind = SPTreeNodeType.DownArrow) Then
             Try
                 If Me.IsHandleCreated Then
                     Me.BeginInvoke(New PagingUpdateDelegate(Sub()
@@ -442,7 +442,7 @@ Public Class SiteExplorerControl
         ' the task starts.
         Dim expandTask As System.Threading.Tasks.Task = System.Threading.Tasks.Task.Factory.StartNew(
             Sub()
-                Select Case expandedNode.ddh
+                Select Case expandedNode.NodeKind
                     Case SPTreeNodeType.Area
                         ' Only load children the first time. A node made by the callbacks here
                         ' starts with a single "Loading..." placeholder child, so a descendant
@@ -492,7 +492,7 @@ Public Class SiteExplorerControl
 
             ' The Files tab is shown only for library and folder nodes, and it is put back at
             ' index 1 from the saved page.
-            If node IsNot Nothing AndAlso (node.ddh = SPTreeNodeType.Library Or node.ddh = SPTreeNodeType.Folder) Then
+            If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.Library Or node.NodeKind = SPTreeNodeType.Folder) Then
                 If MainTabControl.TabPages.Count = 1 Then
                     MainTabControl.TabPages.Insert(1, _treeNodeCloned)
                 End If
@@ -512,7 +512,7 @@ Public Class SiteExplorerControl
 
         Dim selectTask As System.Threading.Tasks.Task = System.Threading.Tasks.Task.Factory.StartNew(
             Sub()
-                Select Case node.ddh
+                Select Case node.NodeKind
                     Case SPTreeNodeType.UpArrow
                         ' The up-arrow reloads the parent library with the current position
                         ' unchanged, keeping the nodes it already has.
@@ -577,7 +577,7 @@ Public Class SiteExplorerControl
         Dim cancelToken As CancellationToken = _treeCancellation.Token
         Dim refreshTask As System.Threading.Tasks.Task = System.Threading.Tasks.Task.Factory.StartNew(
             Sub()
-                Select Case _selectedNode.ddh
+                Select Case _selectedNode.NodeKind
                     Case SPTreeNodeType.Area
                         LoadAreaNode(_selectedNode, cancelToken)
                     Case SPTreeNodeType.Web
@@ -741,13 +741,13 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property AreaGuid As Guid Implements IAreaCollector.AreaGuid
             Get
-                Return _parentNode.ddj
+                Return _parentNode.NodeGuid
             End Get
         End Property
 
         Public ReadOnly Property Url As String Implements IRemoteOperation.Url
             Get
-                Return _parentNode.ddi
+                Return _parentNode.NodeUrl
             End Get
         End Property
 
@@ -761,11 +761,11 @@ Public Class SiteExplorerControl
             Dim area As AreaCollectResult = CType(result, AreaCollectResult)
             Try
                 _count += 1
-                _areaNode = New ItemKey(SPTreeNodeType.Area, area.AreaTitle, area.iya, area.iyb, CType(Nothing, List(Of String)), "", "Entire Site")
+                _areaNode = New ItemKey(SPTreeNodeType.Area, area.AreaTitle, area.AreaId, area.AreaAddress, CType(Nothing, List(Of String)), "", "Entire Site")
                 ' The placeholder child makes the area expandable. It is also what makes
                 ' AfterExpand's count equal 1, which triggers the first load.
                 _areaNode.Nodes.Add(New ItemKey(SPTreeNodeType.Search, "Loading...", CType(Nothing, List(Of String))))
-                _areaNode.ToolTipText = "Url: " & area.iyb & vbCrLf & "Title: " & area.AreaTitle & vbCrLf & "Name: " & area.iyb
+                _areaNode.ToolTipText = "Url: " & area.AreaAddress & vbCrLf & "Title: " & area.AreaTitle & vbCrLf & "Name: " & area.AreaAddress
 
                 If Not _cancellationToken.IsCancellationRequested AndAlso _treeView.IsHandleCreated Then
                     ' Invoke runs the add on the UI thread and waits for it. Results that arrive
@@ -827,7 +827,7 @@ Public Class SiteExplorerControl
             Dim web As WebCollectResult = CType(result, WebCollectResult)
             Try
                 _webName = web.ghR9EZ
-                _webUrl = web.iyc
+                _webUrl = web.WebAddress
                 _webTitle = _webName
                 _count += 1
                 _webNode = New ItemKey(SPTreeNodeType.Web, _webName, _webUrl, CType(Nothing, List(Of String)))
@@ -837,7 +837,7 @@ Public Class SiteExplorerControl
                 ' AfterExpand.
                 _webNode.Nodes.Add(New ItemKey(SPTreeNodeType.Search, "Loading...", CType(Nothing, List(Of String))))
                 _webNode.ToolTipText = "Url: " & _webUrl & vbCrLf & "Title: " & _webName & vbCrLf & "Name: " & _webTitle
-                _webNode.QX183(SPTreeNodeType.Web)
+                _webNode.SetNodeImage(SPTreeNodeType.Web)
 
                 If Not _cancellationToken.IsCancellationRequested AndAlso _treeView.IsHandleCreated Then
                     _treeView.Invoke(New TreeNodeAddDelegate(AddressOf _parentNode.Nodes.Add), New Object() {_webNode})
@@ -865,7 +865,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property Url As String Implements IRemoteOperation.Url
             Get
-                Return _parentNode.ddi
+                Return _parentNode.NodeUrl
             End Get
         End Property
     End Class
@@ -977,7 +977,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property Url As String Implements IRemoteOperation.Url
             Get
-                Return _parentNode.ddi
+                Return _parentNode.NodeUrl
             End Get
         End Property
     End Class
@@ -1022,12 +1022,12 @@ Public Class SiteExplorerControl
             ' Paging state lives on the owner control and is shared between loads. It is reset
             ' only when a different library or folder URL is loaded, compared case-insensitively.
             ' The history is restarted with the Nothing entry for the first page.
-            If Not String.Equals(libraryNode.ddk, owner.LastRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
+            If Not String.Equals(libraryNode.NodeRelativeUrl, owner.LastRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
                 _owner.PositionHistory.Clear()
                 _owner.PositionHistory.Add(Nothing)
                 _owner.CurrentPosition = Nothing
                 _owner.PageIndex = 0
-                owner.LastRelativeUrl = libraryNode.ddk
+                owner.LastRelativeUrl = libraryNode.NodeRelativeUrl
             End If
         End Sub
 
@@ -1085,19 +1085,19 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property RelativeUrl As String Implements IListCollectSink.RelativeUrl
             Get
-                Return _libraryNode.ddk
+                Return _libraryNode.NodeRelativeUrl
             End Get
         End Property
 
         Public ReadOnly Property Url As String Implements IRemoteOperation.Url
             Get
-                Return _libraryNode.ddi
+                Return _libraryNode.NodeUrl
             End Get
         End Property
 
         Public ReadOnly Property ListGuid As Guid Implements IListCollectSink.ListGuid
             Get
-                Return _libraryNode.ddj
+                Return _libraryNode.NodeGuid
             End Get
         End Property
 
@@ -1153,7 +1153,7 @@ Public Class SiteExplorerControl
             ' 1 lined up with a distinct page.
             If position IsNot Nothing AndAlso Not _owner.PositionHistory.Contains(position) Then
                 Dim nextPageNode As ItemKey = New ItemKey(SPTreeNodeType.DownArrow)
-                nextPageNode.QX183(SPTreeNodeType.DownArrow)
+                nextPageNode.SetNodeImage(SPTreeNodeType.DownArrow)
                 If _treeView.IsHandleCreated Then
                     _treeView.Invoke(New PagingUpdateDelegate(Sub() _libraryNode.Expand()))
                 Else

@@ -30,7 +30,7 @@ Namespace ActivityLogExport
                     Dim projectSettingsFilePath As String = ActivityLogPath & Strings2.hhv()
 
                     If System.IO.File.Exists(exportProcessDocumentFilePath) Then
-                        spContext.__nbc1a773b0e78cf16b97ba48a().ReadXml(exportProcessDocumentFilePath)
+                        spContext.GetExportProcessResult().ReadXml(exportProcessDocumentFilePath)
                         ' The flag is set only after ReadXml returns, so a throw while reading
                         ' leaves it False. A failure reading the later two files leaves it True,
                         ' and the report goes on with whatever was loaded.
@@ -39,7 +39,7 @@ Namespace ActivityLogExport
 
                     'Reads the XML data to the Library Settings Dataset Instance
                     If System.IO.File.Exists(librarySettingsDocumentFilePath) = True Then
-                        spContext.BWhso().ReadXml(librarySettingsDocumentFilePath)
+                        spContext.GetTaskLibrarySettings().ReadXml(librarySettingsDocumentFilePath)
                     End If
                     If System.IO.File.Exists(projectSettingsFilePath) Then
                         spContext.ProjectSettingsData().ReadXml(projectSettingsFilePath)
@@ -56,8 +56,8 @@ Namespace ActivityLogExport
                 ' replaces the whole report even if the other two files loaded.
                 If exportProcessFileLoaded Then
                     ''Get The DataTables(Export Process Result and Library Settings) 
-                    Dim listProcessStatisticsDt As ExportProcessResult.ListProcessStatisticsDataTable = spContext.__nbc1a773b0e78cf16b97ba48a().ListProcessStatistics
-                    Dim taskProcessDetailsDt As ExportProcessResult.TaskProcessDetailsDataTable = spContext.__nbc1a773b0e78cf16b97ba48a().TaskProcessDetails
+                    Dim listProcessStatisticsDt As ExportProcessResult.ListProcessStatisticsDataTable = spContext.GetExportProcessResult().ListProcessStatistics
+                    Dim taskProcessDetailsDt As ExportProcessResult.TaskProcessDetailsDataTable = spContext.GetExportProcessResult().TaskProcessDetails
                     Dim taskProcessDetailsDr As ExportProcessResult.TaskProcessDetailsRow = Nothing
                     ' Nothing assigned to a value type gives its default, 0 or False.
                     Dim totalTaskErrorCount As Integer = Nothing
@@ -126,15 +126,15 @@ Namespace ActivityLogExport
                     End If
 
 
-                    If spContext.BWhso() IsNot Nothing Then
-                        Dim exportLibraryPairDt As ExportLibraryPairDataTable = spContext.BWhso().ExportLibraryPair
+                    If spContext.GetTaskLibrarySettings() IsNot Nothing Then
+                        Dim exportLibraryPairDt As ExportLibraryPairDataTable = spContext.GetTaskLibrarySettings().ExportLibraryPair
                         Dim libPairsCount As Integer = 0
                         Dim noOfLibPairs As Integer = exportLibraryPairDt.Rows.Count
-                        Dim libraryDt As LibrarySettings.LibraryDataTable = spContext.BWhso().Library
-                        Dim listConTypeDt As ContentTypeDataTable = spContext.BWhso().ContentType
-                        Dim libColumnDt As LibraryColumnDataTable = spContext.BWhso().LibraryColumn
-                        Dim fieldDataTable As AssociatedFieldDataTable = spContext.BWhso().AssociatedField
-                        Dim libournalDt As ExternalContentTypeDataTable = spContext.BWhso().ExternalContentType
+                        Dim libraryDt As LibrarySettings.LibraryDataTable = spContext.GetTaskLibrarySettings().Library
+                        Dim listConTypeDt As ContentTypeDataTable = spContext.GetTaskLibrarySettings().ContentType
+                        Dim libColumnDt As LibraryColumnDataTable = spContext.GetTaskLibrarySettings().LibraryColumn
+                        Dim fieldDataTable As AssociatedFieldDataTable = spContext.GetTaskLibrarySettings().AssociatedField
+                        Dim libournalDt As ExternalContentTypeDataTable = spContext.GetTaskLibrarySettings().ExternalContentType
                         Dim recordExportid As Integer
                         Dim dstnlibrary As String
                         Dim srclibraryrow As LibraryRow
@@ -159,12 +159,12 @@ Namespace ActivityLogExport
                                 activityLogWriter.AddRow(New Object() {CStr(recordExportid) & Strings2.hij(), exportSourceName, dstnlibrary, exportLibraryPairDr.Remarks}, True, False, False)
 
 
-                                Dim selectedJournalAssoc As DataRow() = libournalDt.[Select](Strings2.hik() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(id), Strings2.eev())
+                                Dim selectedJournalAssoc As DataRow() = libournalDt.[Select](Strings2.hik() & RemotingHelpers.CsvFormatter.Quotes(id), Strings2.eev())
 
                                 ' Destination content types are matched by the destination library
                                 ' name, while the external content types and fields above and
                                 ' below are matched by the pair's export index.
-                                Dim selectedContpeAssoc As DataRow() = listConTypeDt.[Select](Strings2.hil() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(dstnlibraryrow.Name), Strings2.eev())
+                                Dim selectedContpeAssoc As DataRow() = listConTypeDt.[Select](Strings2.hil() & RemotingHelpers.CsvFormatter.Quotes(dstnlibraryrow.Name), Strings2.eev())
 
                                 ' The content type section appears only when the pair has external
                                 ' content types. A destination content type with no external match
@@ -211,7 +211,7 @@ Namespace ActivityLogExport
                                     Next
                                 End If
 
-                                Dim selectedColumn As DataRow() = fieldDataTable.[Select](Strings2.hik() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(id), Strings2.hir())
+                                Dim selectedColumn As DataRow() = fieldDataTable.[Select](Strings2.hik() & RemotingHelpers.CsvFormatter.Quotes(id), Strings2.hir())
 
                                 Dim isReqHeaderWritten As Boolean = False
 
@@ -281,7 +281,7 @@ Namespace ActivityLogExport
                 activityLogWriter.OnEndPage()
                 ' Progress reaches 100 only on the normal path. After an exception this is
                 ' skipped, but OnEnd in Finally still runs.
-                ProgressReporter.__na8681e1addc28b345904a4d2(activityLogWriter.ProcessText, 100)
+                ProgressReporter.ShowStatusText(activityLogWriter.ProcessText, 100)
 
             Catch ex As System.Exception
                 Call Logging.LogManager.GetLogger().WriteToLog(Strings2.hfp(), Strings2.hhw(), ex.Message)

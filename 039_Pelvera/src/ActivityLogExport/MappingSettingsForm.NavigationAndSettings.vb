@@ -16,7 +16,7 @@ Partial Public Class MappingSettingsForm
 
     ''' <summary>
     ''' Runs one background action chosen by the key from e.jpY74(). What each position in
-    ''' e.nDYHUZ() holds depends on the case, so callers must pack the argument array to match the
+    ''' e.GetArguments() holds depends on the case, so callers must pack the argument array to match the
     ''' key they send.
     ''' </summary>
     Private Sub HandleActionRequest(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs)
@@ -28,21 +28,21 @@ Partial Public Class MappingSettingsForm
                     BuildReportText()
                     ' Argument 0 is a flag. When it is False, arguments 1 to 7 must all be
                     ' TreeNode values (or Nothing), or the CType conversions throw.
-                    If CBool(e.nDYHUZ()(0)) Then
+                    If CBool(e.GetArguments()(0)) Then
                         ShowReport(True, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     Else
-                        ShowReport(False, CType(e.nDYHUZ()(1), TreeNode), CType(e.nDYHUZ()(2), TreeNode), CType(e.nDYHUZ()(3), TreeNode), CType(e.nDYHUZ()(4), TreeNode), CType(e.nDYHUZ()(5), TreeNode), CType(e.nDYHUZ()(6), TreeNode), CType(e.nDYHUZ()(7), TreeNode))
+                        ShowReport(False, CType(e.GetArguments()(1), TreeNode), CType(e.GetArguments()(2), TreeNode), CType(e.GetArguments()(3), TreeNode), CType(e.GetArguments()(4), TreeNode), CType(e.GetArguments()(5), TreeNode), CType(e.GetArguments()(6), TreeNode), CType(e.GetArguments()(7), TreeNode))
                     End If
                     CompleteReport()
                 End If
             Case Strings2.hza()
-                processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
+                processStatusUpdater.SetMarqueeStyle(True)
                 LoadColumnLists()
-                processStatusUpdater.__na8681e1addc28b345904a4d2(Strings2.fye(), 100)
+                processStatusUpdater.ShowStatusText(Strings2.fye(), 100)
             Case Strings2.hzb()
                 ' The busy indicator is switched on here. The Finally below switches it off on
                 ' every exit path, including after a logged exception.
-                processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
+                processStatusUpdater.SetMarqueeStyle(True)
                 Try
                     Using rootEntry As New DirectoryEntry()
                     rootEntry.Path = Strings2.hzc()
@@ -53,7 +53,7 @@ Partial Public Class MappingSettingsForm
                         Try
                         If String.Compare(childEntry.SchemaClassName, Strings2.Ы(), False) = 0 Then
                             groupNames.Add(childEntry.Name)
-                            processStatusUpdater.__na8681e1addc28b345904a4d2(Strings2.hzd(), 100)
+                            processStatusUpdater.ShowStatusText(Strings2.hzd(), 100)
                         End If
                         Finally
                             childEntry.Dispose()
@@ -65,10 +65,10 @@ Partial Public Class MappingSettingsForm
                 Catch ex As Exception
                     LogManager.GetLogger().WriteToLog(Strings2.fcs(), Strings2.hze(), ex.Message)
                 Finally
-                    processStatusUpdater.__n31a2719482419b0b956ec4ca(False)
+                    processStatusUpdater.SetMarqueeStyle(False)
                 End Try
             Case Strings2.hzf()
-                processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
+                processStatusUpdater.SetMarqueeStyle(True)
                 Try
                     Dim filter As NodeFilter = Nothing
                     ' Only StsProvider.None builds the filter without an owner form. Every other
@@ -79,8 +79,8 @@ Partial Public Class MappingSettingsForm
                     Else
                         filter = New NodeFilter(serverUrl, RemotingRequestBuilder.BuildRequestName(), userCredentials, StsProvider.Office365, Me.FindForm())
                     End If
-                    Dim connection As __n9571a7e38acef1757c493517.SiteConnection = filter.__nf0aee4889e3db025d72c081c(siteUrl, "", Nothing)
-                    Dim targetView As ListView = CType(e.nDYHUZ()(0), ListView)
+                    Dim connection As RemoteSiteModel.SiteConnection = filter.ConnectToWeb(siteUrl, "", Nothing)
+                    Dim targetView As ListView = CType(e.GetArguments()(0), ListView)
                     ' Clearing between BeginUpdate and EndUpdate repaints the view once, not once
                     ' per removed item.
                     targetView.BeginUpdate()
@@ -88,8 +88,8 @@ Partial Public Class MappingSettingsForm
                     targetView.EndUpdate()
                     ' The collector gets the same ListView, so the lists fetched by GetLists land
                     ' in the view that was just cleared.
-                    Dim collector As New ItemCollector(connection.__n35486bd99d56c30be7b46863(), connection.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede(), ListDefinitions.DefinitionType.List, Me, CType(e.nDYHUZ()(0), ListView))
-                    filter.__n0b962b8715ea7f0ad902a6ee(RequestType.GetLists, collector, True, "")
+                    Dim collector As New ItemCollector(connection.GetObjectUrl(), connection.GetObjectVersion().GetServerFamily(), ListDefinitions.DefinitionType.List, Me, CType(e.GetArguments()(0), ListView))
+                    filter.SendRequest(RequestType.GetLists, collector, True, "")
                 Catch ex As Exception
                     Dim errorDialog As New ErrorDialog()
                     errorDialog.ErrorInfo = ex
@@ -98,19 +98,19 @@ Partial Public Class MappingSettingsForm
                     Me.Invoke(New Func(Of DialogResult)(Function() errorDialog.ShowError))
                     LogManager.GetLogger().WriteToLog(Strings2.fcs(), Strings2.hzg(), errorDialog.ErrorInfo.Message)
                 Finally
-                    processStatusUpdater.__n31a2719482419b0b956ec4ca(False)
+                    processStatusUpdater.SetMarqueeStyle(False)
                 End Try
             Case Strings2.hzh()
                 ' Default user mappings are created and saved only when the file is absent. An
                 ' existing file is left as it is. The four permission pairs are added before the
                 ' save call.
-                If Not File.Exists(AccountSettingsStore.__nff623e1c74a1cf6fe4b94e07() & Strings2.hzi()) Then
+                If Not File.Exists(AccountSettingsStore.GetPermissionMappingFolder() & Strings2.hzi()) Then
                     userMappings = UserMappingSettings.__n7c6805c69d6f2747d1d935f8(Strings2.dcm(), False, False, True)
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fyj(), Strings2.ddh()))
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fyk(), Strings2.fyl()))
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fym(), Strings2.fyn()))
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fyo(), Strings2.ddj()))
-                    userMappings.__nae8954d00b42c4f72eb3491d(False, False, True)
+                    userMappings.Persist(False, False, True)
                 End If
                 Dim item As ListViewItem
                 ' TargetListView must already have at least two groups. Group 0 gets five entries
@@ -478,7 +478,7 @@ Partial Public Class MappingSettingsForm
     End Function
 
     Private Sub ApplyMappingSettings()
-        currentMappingSettings.__nae8954d00b42c4f72eb3491d()
+        currentMappingSettings.Persist()
     End Sub
 
     Public Sub ModifyListView(ByVal destination As String, ByVal sourcetype As String, ByVal source As String, ByVal defaultvalue As String, ByVal isItemExists As Boolean) Implements IColumnPage.ModifyListView

@@ -20,9 +20,9 @@ Public Class TaskFolderService
       Dim isCopied As Boolean = False
       ldr = Nothing
       Try
-         ' Nothing is read or written unless RQ2tB accepts the source name. The function then
+         ' Nothing is read or written unless TaskExists accepts the source name. The function then
          ' returns False.
-         If (AccountSettingsStore.RQ2tB(sourceTaskName)) Then
+         If (AccountSettingsStore.TaskExists(sourceTaskName)) Then
             Dim profileStorePath As String
             Dim taskFilePath As String
             Dim ldefaultLookupTemplate As String
@@ -33,7 +33,7 @@ Public Class TaskFolderService
             ' given the destination name.
             ltaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(sourceTaskName, ldefaultLookupTemplate)
             ltaskSettings.SetTaskName(destinationTaskName)
-            ltaskSettings.__n5adfe51adffd5a27f516bbcb(sourceTaskName)
+            ltaskSettings.SetSourceTaskName(sourceTaskName)
             ltaskSettings.ScheduleSettings.UserName = userName
             ltaskSettings.ScheduleSettings.Password = password
             ltaskSettings.ScheduleSettings.HasPasswordChanged = True
@@ -88,11 +88,11 @@ Public Class TaskFolderService
          End If
 
          If (ltaskSettings IsNot Nothing) Then
-            If ltaskSettings.Mr5LDZ() IsNot Nothing Then
-               ltaskSettings.Mr5LDZ().Dispose()
+            If ltaskSettings.GetSourceConnection() IsNot Nothing Then
+               ltaskSettings.GetSourceConnection().Dispose()
             End If
-            If ltaskSettings.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-               ltaskSettings.__nf18de5a3aba2e245b67f739d().Dispose()
+            If ltaskSettings.DestinationConnection() IsNot Nothing Then
+               ltaskSettings.DestinationConnection().Dispose()
             End If
             ltaskSettings = Nothing
          End If
@@ -126,7 +126,7 @@ Public Class TaskFolderService
                Try
                   lTask = TaskSettings.__n7c6805c69d6f2747d1d935f8(fileName, columnMappingFilePath)
 
-                  columnMappingFilePath = lTask.__n092b58ae8835945738faf618()
+                  columnMappingFilePath = lTask.GetTaskType()
 
                   If (String.Compare(lTask.ItemOptions.ReferenceTemplateName, taskName, True, CultureInfo.InvariantCulture) = 0) Then
                      HasReferenceTemplate = True
@@ -141,15 +141,15 @@ Public Class TaskFolderService
                   ' This Finally block also runs on Exit For and Continue For, so each loaded task
                   ' is released before the next folder is read.
                   If (lTask IsNot Nothing) Then
-                     If lTask.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-                        lTask.__nf18de5a3aba2e245b67f739d().Dispose()
+                     If lTask.DestinationConnection() IsNot Nothing Then
+                        lTask.DestinationConnection().Dispose()
                      End If
-                     If lTask.Mr5LDZ() IsNot Nothing Then
-                        lTask.Mr5LDZ().Dispose()
+                     If lTask.GetSourceConnection() IsNot Nothing Then
+                        lTask.GetSourceConnection().Dispose()
                      End If
 
-                     If lTask.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-                        lTask.__nf18de5a3aba2e245b67f739d().Dispose()
+                     If lTask.DestinationConnection() IsNot Nothing Then
+                        lTask.DestinationConnection().Dispose()
                      End If
                      lTask = Nothing
                   End If
@@ -165,7 +165,7 @@ Public Class TaskFolderService
    End Function
 
    ''' <summary>
-   ''' Maps a task folder name to its __n092b58ae8835945738faf618 value. Only tasks whose value
+   ''' Maps a task folder name to its GetTaskType value. Only tasks whose value
    ''' equals eia or ªΕ, ignoring case, are included. Returns an empty map when the folder is
    ''' missing, and a partial map if listing fails.
    ''' </summary>
@@ -192,7 +192,7 @@ Public Class TaskFolderService
 
                Try
                   lTask = TaskSettings.__n7c6805c69d6f2747d1d935f8(fileName, columnMappingFilePath)
-                  columnMappingFilePath = lTask.__n092b58ae8835945738faf618()
+                  columnMappingFilePath = lTask.GetTaskType()
                   If String.Equals(columnMappingFilePath, Strings2.eia(), StringComparison.InvariantCultureIgnoreCase) Or String.Equals(columnMappingFilePath, Strings2.ªΕ(), StringComparison.InvariantCultureIgnoreCase) Then
                      ' Folder names from one listing are distinct, so Add never sees a duplicate
                      ' key here.
@@ -208,11 +208,11 @@ Public Class TaskFolderService
 
                Finally
                   If (lTask IsNot Nothing) Then
-                     If lTask.Mr5LDZ() IsNot Nothing Then
-                        lTask.Mr5LDZ().Dispose()
+                     If lTask.GetSourceConnection() IsNot Nothing Then
+                        lTask.GetSourceConnection().Dispose()
                      End If
-                     If lTask.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-                        lTask.__nf18de5a3aba2e245b67f739d().Dispose()
+                     If lTask.DestinationConnection() IsNot Nothing Then
+                        lTask.DestinationConnection().Dispose()
                      End If
                      lTask = Nothing
                   End If
@@ -260,7 +260,7 @@ Public Class TaskFolderService
                lTaskExists = False
                Try
                   lTask = TaskSettings.__n7c6805c69d6f2747d1d935f8(fileName, columnMappingFilePath)
-                  columnMappingFilePath = lTask.__n092b58ae8835945738faf618()
+                  columnMappingFilePath = lTask.GetTaskType()
 
                   ' Tasks with no value here are skipped, whatever their template fields hold.
                   If Not String.IsNullOrEmpty(columnMappingFilePath) Then
@@ -324,11 +324,11 @@ Public Class TaskFolderService
                   Continue For
                Finally
                   If (lTask IsNot Nothing) Then
-                     If lTask.Mr5LDZ() IsNot Nothing Then
-                        lTask.Mr5LDZ().Dispose()
+                     If lTask.GetSourceConnection() IsNot Nothing Then
+                        lTask.GetSourceConnection().Dispose()
                      End If
-                     If lTask.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-                        lTask.__nf18de5a3aba2e245b67f739d().Dispose()
+                     If lTask.DestinationConnection() IsNot Nothing Then
+                        lTask.DestinationConnection().Dispose()
                      End If
                      lTask = Nothing
                   End If

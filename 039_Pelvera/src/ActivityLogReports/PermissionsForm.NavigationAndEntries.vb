@@ -224,7 +224,7 @@ Partial Public Class PermissionsForm
     End Function
 
     Private Sub SaveSettings()
-        settingsMapping.__nae8954d00b42c4f72eb3491d()
+        settingsMapping.Persist()
     End Sub
 
     ''' <summary>
@@ -361,7 +361,7 @@ Partial Public Class PermissionsForm
                         m_objColumnStore.ColumnManager.MetadataColumns.Add(mline.Trim)
                     End If
                 Next
-                m_objColumnStore.__nae8954d00b42c4f72eb3491d()
+                m_objColumnStore.Persist()
             End If
         Catch ex As Exception
             LogService.GetErrorLogWriter().WriteToLog(ReportStrings.din(), ReportStrings.hqb(), ex.Message)
@@ -380,7 +380,7 @@ Partial Public Class PermissionsForm
         ' The column store is reloaded before the dialog opens.
         Me.m_objColumnStore = ColumnStoreManager.__n7c6805c69d6f2747d1d935f8()
         If frmColumnSync.ShowDialog(Me) = DialogResult.OK Then
-            For Each columnName As String In frmColumnSync.idf.Keys
+            For Each columnName As String In frmColumnSync.CheckedColumns.Keys
                 If Not strExistingColumns.Contains(columnName) Then
                     ' Each name is appended followed by ReportStrings.dsz().
                     txtSharepointColumns.AppendText(String.Concat(columnName, ReportStrings.dsz()))
@@ -402,7 +402,7 @@ Partial Public Class PermissionsForm
 
         If frmColumnSync.ShowDialog(Me) = DialogResult.OK Then
             ' Only the keys of the selected pairs are appended. The values are not used.
-            For Each bind In frmColumnSync.FBTW2Z
+            For Each bind In frmColumnSync.CheckedMetadataColumns
                 If Not strExistingColumns.Contains(bind.Key) Then
                     txtMetadataColumns.AppendText(String.Concat(bind.Key, ReportStrings.dsz()))
                 End If
@@ -478,28 +478,28 @@ Partial Public Class PermissionsForm
             columnOptionsMapping = ColumnCreationOptionsmanager.__n7c6805c69d6f2747d1d935f8(SelectedNodeText)
             ' Each column type uses a different ColumnOptions constructor with different dialog
             ' fields.
-            If frmColumnOption.hst = ReportStrings.eyl() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.Aj9FuZ, frmColumnOption.hss, frmColumnOption.hst, frmColumnOption.tR6XcZ, frmColumnOption.hsw, frmColumnOption.hsu))
-            ElseIf frmColumnOption.hst = ReportStrings.eyd() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.Aj9FuZ, frmColumnOption.hss, frmColumnOption.hst, frmColumnOption.hsu, frmColumnOption.hsv))
+            If frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TermStore, frmColumnOption.TermGroup, frmColumnOption.TargetValue))
+            ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyd() Then
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TargetValue, frmColumnOption.LookupList))
             Else
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.Aj9FuZ, frmColumnOption.hss, frmColumnOption.hst, frmColumnOption.hsu, frmColumnOption.hsx, False))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TargetValue, frmColumnOption.hsx, False))
             End If
 
             If row Is Nothing Then
                 row = m_dtCreateAttributes.NewRow()
-                row(ReportStrings.dfc()) = frmColumnOption.Aj9FuZ
-                row(ReportStrings.dfe()) = frmColumnOption.hss
-                row(ReportStrings.dfg()) = frmColumnOption.hst
-                If frmColumnOption.hst = ReportStrings.eyd() Then
+                row(ReportStrings.dfc()) = frmColumnOption.SourceList
+                row(ReportStrings.dfe()) = frmColumnOption.SourceColumn
+                row(ReportStrings.dfg()) = frmColumnOption.SourceColumnType
+                If frmColumnOption.SourceColumnType = ReportStrings.eyd() Then
                     ' The summary column joins the type-specific values with ReportStrings.hcc().
                     ' Two values are joined for the type eyd() and for other types, and three for
                     ' the type eyl().
-                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsv, ReportStrings.hcc(), frmColumnOption.hsu)
-                ElseIf frmColumnOption.hst = ReportStrings.eyl() Then
-                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.tR6XcZ, ReportStrings.hcc(), frmColumnOption.hsw, ReportStrings.hcc(), frmColumnOption.hsu)
+                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.LookupList, ReportStrings.hcc(), frmColumnOption.TargetValue)
+                ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
+                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.TermStore, ReportStrings.hcc(), frmColumnOption.TermGroup, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 Else
-                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsx, ReportStrings.hcc(), frmColumnOption.hsu)
+                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsx, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 End If
                 m_dtCreateAttributes.Rows.Add(row)
                 m_dtCreateAttributes.AcceptChanges()

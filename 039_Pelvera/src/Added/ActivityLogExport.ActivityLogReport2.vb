@@ -458,7 +458,7 @@ Namespace ActivityLogExport
             Return _processResult
         End Function
 
-        Public Function __nbc1a773b0e78cf16b97ba48a() As ExportProcessResult
+        Public Function GetExportProcessResult() As ExportProcessResult
             Return _processResult
         End Function
 
@@ -470,7 +470,7 @@ Namespace ActivityLogExport
             Return _librarySettings
         End Function
 
-        Public Function BWhso() As Pelvera.XPlica.Exporting.Schema.LibrarySettings
+        Public Function GetTaskLibrarySettings() As Pelvera.XPlica.Exporting.Schema.LibrarySettings
             Return _librarySettings
         End Function
 

@@ -5,7 +5,7 @@ Namespace WizardViews
 
 Partial Public Class ExportViewBase
 
-    Protected Property ppyWz() As SiteConnection
+    Protected Property SourceSiteConnection() As SiteConnection
         Get
             Return SourceLocation
         End Get
@@ -14,7 +14,7 @@ Partial Public Class ExportViewBase
         End Set
     End Property
 
-    Protected Property bzy() As SiteConnection
+    Protected Property DestinationSiteConnection() As SiteConnection
         Get
             Return DestinationLocation
         End Get
@@ -23,7 +23,7 @@ Partial Public Class ExportViewBase
         End Set
     End Property
 
-    Protected Property cae() As SiteConnection
+    Protected Property TargetSiteConnection() As SiteConnection
         Get
             Return DestinationLocation
         End Get

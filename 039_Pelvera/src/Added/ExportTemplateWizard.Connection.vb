@@ -263,19 +263,19 @@ Namespace ActivityLogReports
             MyBase.New(settings, listTask, folderTask, itemTask, False)
         End Sub
 
-        Public WriteOnly Property ghR9EZ() As String
+        Public WriteOnly Property EditorTitle() As String
             Set(ByVal value As String)
                 FormTitle = value
             End Set
         End Property
 
-        Public WriteOnly Property vuLWdZ() As String
+        Public WriteOnly Property EditorBanner() As String
             Set(ByVal value As String)
                 BannerText = value
             End Set
         End Property
 
-        Public WriteOnly Property hxx() As String
+        Public WriteOnly Property ImportCaption() As String
             Set(ByVal value As String)
                 ImportLabelText = value
             End Set

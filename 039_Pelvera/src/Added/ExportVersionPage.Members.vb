@@ -1,7 +1,7 @@
 ' The version label value that the export wizard's version page reads its version range into (declared nowhere under
 ' this name): a label read as a version by the engine's VersionHelper (018), compared by number, written back as
 ' its version text.
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     Public NotInheritable Class VersionLabelValue
 
@@ -12,7 +12,7 @@ Namespace __n9571a7e38acef1757c493517
         End Sub
 
         ''' <summary>The version of a label ("1", "2.5", …); a label that is no version reads as 0.0.0.0.</summary>
-        Public Shared Function __n22fe675f5c16046c8ba132da(ByVal label As String) As VersionLabelValue
+        Public Shared Function ParseLabel(ByVal label As String) As VersionLabelValue
             Return New VersionLabelValue(Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.VersionHelper.GetVersion(label))
         End Function
 

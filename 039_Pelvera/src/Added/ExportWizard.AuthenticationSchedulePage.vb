@@ -45,12 +45,12 @@ Namespace AppHost
     Partial Public NotInheritable Class AccountSettingsStore
 
         ''' <summary>True when the name can be a task's (folder) name.</summary>
-        Public Shared Function __n6dbb310a0f34c2517729254c(ByVal taskName As String) As Boolean
+        Public Shared Function CanBeFileName(ByVal taskName As String) As Boolean
             Return TaskManagerBase.IsValidFileName(taskName)
         End Function
 
         ''' <summary>True when a task of this name is saved.</summary>
-        Public Shared Function RQ2tB(ByVal taskName As String) As Boolean
+        Public Shared Function TaskExists(ByVal taskName As String) As Boolean
             Return TaskManagerBase.IsTaskExists(taskName)
         End Function
 
@@ -67,7 +67,7 @@ Public Module TaskBaseHashedNames
 
     ''' <summary>The task's type, which the page searches for the task kinds it treats apart.</summary>
     <Extension()>
-    Public Function __n092b58ae8835945738faf618(ByVal task As TaskBase) As String
+    Public Function GetTaskType(ByVal task As TaskBase) As String
         Return task.TaskType
     End Function
 

@@ -27,7 +27,7 @@ Namespace AppHost
         End Function
 
         Public Shared Function GetInstallFolder() As String
-            Return __n1ff9d0622a64dc36dd32f1a3()
+            Return GetProgramFolder()
         End Function
 
         Public Shared Function GetServiceName() As String
@@ -56,7 +56,7 @@ Namespace ExportWizard
 
 End Namespace
 
-Namespace __n414d953351baccef18b6b520
+Namespace ServiceChecks
 
     Public NotInheritable Class XPlicaServiceChecker
 

@@ -342,13 +342,13 @@ Namespace CollectionModel
         Private connectedSite As Pelvera.SharePoint.Remoting.SPWeb
 
         ''' <summary>Connects to the site (the mapping templates window's list pickers).</summary>
-        Public Function __nf0aee4889e3db025d72c081c(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As __n9571a7e38acef1757c493517.SiteConnection
+        Public Function ConnectToWeb(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As RemoteSiteModel.SiteConnection
             connectedSite = Connect(url, fileUrl, updater)
-            Return New __n9571a7e38acef1757c493517.SiteConnection(connectedSite)
+            Return New RemoteSiteModel.SiteConnection(connectedSite)
         End Function
 
         ''' <summary>Hands the connected site's lists to the collector (GetLists).</summary>
-        Public Sub __n0b962b8715ea7f0ad902a6ee(ByVal requestType As Pelvera.SharePoint.Remoting.RequestManagement.RequestType, ByVal collector As CollectorBase, ByVal includeAll As Boolean, ByVal filter As String)
+        Public Sub SendRequest(ByVal requestType As Pelvera.SharePoint.Remoting.RequestManagement.RequestType, ByVal collector As CollectorBase, ByVal includeAll As Boolean, ByVal filter As String)
             If connectedSite Is Nothing OrElse requestType <> Pelvera.SharePoint.Remoting.RequestManagement.RequestType.GetLists Then Return
             For Each list As Pelvera.SharePoint.Remoting.SPList In connectedSite.Lists()
                 collector.OnCollect(New ItemCollectResult(list.Title, connectedSite.Url, ItemCollectResult.MemberType.OtherMember))
@@ -359,7 +359,7 @@ Namespace CollectionModel
 
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     ''' <summary>A connected site as the mapping templates window reads it: its address and its version.</summary>
     Public Class SiteConnection
@@ -370,11 +370,11 @@ Namespace __n9571a7e38acef1757c493517
             Me.web = web
         End Sub
 
-        Public Function __n35486bd99d56c30be7b46863() As String
+        Public Function GetObjectUrl() As String
             Return web.Url
         End Function
 
-        Public Function __nb51a80b70327edd44be69cbd() As Pelvera.SharePoint.Remoting.SPVersion
+        Public Function GetObjectVersion() As Pelvera.SharePoint.Remoting.SPVersion
             Return web.Version
         End Function
 
@@ -387,7 +387,7 @@ Namespace WizardViews
     Partial Public Class StatusEventArgs
 
         ''' <summary>The arguments the screen packed with its command key.</summary>
-        Public Function nDYHUZ() As Object()
+        Public Function GetArguments() As Object()
             Return CType(Argument, Object())
         End Function
 
@@ -438,7 +438,7 @@ Namespace AppHost
             Return TaskManagerBase.ListCreationOptionFolderPath
         End Function
 
-        Public Shared Function __nff623e1c74a1cf6fe4b94e07() As String
+        Public Shared Function GetPermissionMappingFolder() As String
             Directory.CreateDirectory(TaskManagerBase.PermissionMappingFolderPath)
             Return TaskManagerBase.PermissionMappingFolderPath & Path.DirectorySeparatorChar
         End Function
@@ -453,7 +453,7 @@ Namespace Pelvera.SharePoint.Remoting
     Public Module SiteConnectionVersion
 
         <System.Runtime.CompilerServices.Extension()>
-        Public Function __n1c94c7bc37d47bde89cffede(ByVal version As SPVersion) As SPVersionFamily
+        Public Function GetServerFamily(ByVal version As SPVersion) As SPVersionFamily
             Return version.Family
         End Function
 

@@ -7,17 +7,17 @@ Namespace WizardViews
     Partial Public Class ProgressReporter
 
         ''' <summary>Starts a run with the screen's key (MetadataForm: StartProcess).</summary>
-        Public Sub __n8ac99317c1eaf9a81127e756(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+        Public Sub RunProcess(ByVal sender As Object, ByVal key As String, ByVal args As Object)
             Run(sender, key, args)
         End Sub
 
         ''' <summary>A running bar while the row count is unknown (MetadataForm: MarqueeStyle).</summary>
-        Public Sub __n31a2719482419b0b956ec4ca(ByVal marquee As Boolean)
+        Public Sub SetMarqueeStyle(ByVal marquee As Boolean)
             ProgressMarquee = marquee
         End Sub
 
         ''' <summary>The status text and percentage (MetadataForm: OnProcessStatusUpdate).</summary>
-        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String, ByVal percent As Integer)
+        Public Sub ShowStatusText(ByVal statusText As String, ByVal percent As Integer)
             UpdateStatus(statusText, percent)
         End Sub
 
@@ -27,7 +27,7 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>The status window (MetadataForm: UpdaterUI).</summary>
-        Public Function __n225c919d3a5af953c53f6bef() As System.Windows.Forms.Form
+        Public Function StatusWindow() As System.Windows.Forms.Form
             Return Dialog
         End Function
 
@@ -49,12 +49,12 @@ Namespace AppHost
     Partial Public NotInheritable Class GridHelper
 
         ''' <summary>Stops the grid's painting while it is filled (MetadataForm: SuspendDrawing).</summary>
-        Public Shared Sub Sz1ySZ(ByVal grid As System.Windows.Forms.DataGridView)
+        Public Shared Sub SuspendGridPainting(ByVal grid As System.Windows.Forms.DataGridView)
             BeginGridUpdate(grid)
         End Sub
 
         ''' <summary>Fits the columns to their contents (MetadataForm: FitColumnWidths).</summary>
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As System.Windows.Forms.DataGridView)
+        Public Shared Sub FitGridColumns(ByVal grid As System.Windows.Forms.DataGridView)
             AutoResizeColumns(grid)
         End Sub
 

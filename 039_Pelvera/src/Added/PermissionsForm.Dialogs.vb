@@ -84,7 +84,7 @@ Namespace ActivityLogReports
             MyBase.New(isMetadata, userName, password, showLists)
         End Sub
 
-        Public ReadOnly Property idf() As Dictionary(Of String, String)
+        Public ReadOnly Property CheckedColumns() As Dictionary(Of String, String)
             Get
                 Return CheckedLibraries
             End Get
@@ -94,7 +94,7 @@ Namespace ActivityLogReports
     Public Class SourceSelectionDialog
         Inherits ActivityLogExport.MetadataColumnPicker
 
-        Public ReadOnly Property FBTW2Z() As Dictionary(Of String, String)
+        Public ReadOnly Property CheckedMetadataColumns() As Dictionary(Of String, String)
             Get
                 Return CheckedLibraries
             End Get
@@ -104,43 +104,43 @@ Namespace ActivityLogReports
     Public Class ColumnOptionDialog
         Inherits ActivityLogExport.TermCreationDialog
 
-        Public ReadOnly Property Aj9FuZ() As String
+        Public ReadOnly Property SourceList() As String
             Get
                 Return EmptyString
             End Get
         End Property
 
-        Public ReadOnly Property hss() As String
+        Public ReadOnly Property SourceColumn() As String
             Get
                 Return SourceColumnName
             End Get
         End Property
 
-        Public ReadOnly Property hst() As String
+        Public ReadOnly Property SourceColumnType() As String
             Get
                 Return ContentType
             End Get
         End Property
 
-        Public ReadOnly Property hsu() As String
+        Public ReadOnly Property TargetValue() As String
             Get
                 Return ShowFieldName
             End Get
         End Property
 
-        Public ReadOnly Property hsv() As String
+        Public ReadOnly Property LookupList() As String
             Get
                 Return TargetListName
             End Get
         End Property
 
-        Public ReadOnly Property tR6XcZ() As String
+        Public ReadOnly Property TermStore() As String
             Get
                 Return TermStoreName
             End Get
         End Property
 
-        Public ReadOnly Property hsw() As String
+        Public ReadOnly Property TermGroup() As String
             Get
                 Return GroupName
             End Get

@@ -11,7 +11,7 @@ Namespace ReferenceSelection
 
     ''' <summary>The site the reference settings dialog reads a list's fields from.</summary>
     Public Interface IRemoteSessionSource
-        Function __n86160922911807d518cf89cb(ByVal url As String, ByRef objectType As RemoteObjectType) As RemoteResponse
+        Function GetObjectAtUrl(ByVal url As String, ByRef objectType As RemoteObjectType) As RemoteResponse
     End Interface
 
     ''' <summary>An opened site (032's SPWeb) as the reference settings dialog reads it.</summary>
@@ -24,7 +24,7 @@ Namespace ReferenceSelection
             Me.web = web
         End Sub
 
-        Public Function __n86160922911807d518cf89cb(ByVal url As String, ByRef objectType As RemoteObjectType) As RemoteResponse Implements IRemoteSessionSource.__n86160922911807d518cf89cb
+        Public Function GetObjectAtUrl(ByVal url As String, ByRef objectType As RemoteObjectType) As RemoteResponse Implements IRemoteSessionSource.GetObjectAtUrl
             Return web.GetRemoteObject(url, objectType)
         End Function
     End Class
@@ -49,7 +49,7 @@ Namespace ReferenceSelection
             Return items
         End Function
 
-        Public Function __nec6e1c77fb34b500939e1aa0() As List(Of ReferenceItem)
+        Public Function GetListFields() As List(Of ReferenceItem)
             Return items
         End Function
     End Class
@@ -101,7 +101,7 @@ Namespace ReferenceSelection
 
         ''' <summary>Opens the site at the address.</summary>
         <Extension()>
-        Public Function __nf0aee4889e3db025d72c081c(ByVal client As SiteServices.SiteClient, ByVal url As String, ByVal fileUrl As String) As IRemoteSessionSource
+        Public Function ConnectToWeb(ByVal client As SiteServices.SiteClient, ByVal url As String, ByVal fileUrl As String) As IRemoteSessionSource
             Return New RemoteSession(client.OpenSite(url, fileUrl))
         End Function
 
@@ -136,7 +136,7 @@ Namespace ReferenceSelection
         End Sub
 
         ''' <summary>The templates' names.</summary>
-        Public Function __nad56baba6db5d957a6d1ec91() As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
+        Public Function GetTemplateNames() As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
             Return Profiles()
         End Function
 
@@ -149,10 +149,10 @@ Namespace ReferenceSelection
 
     Partial Public Class ReferenceSettingsDialog
 
-        Private ppyWz As IRemoteSessionSource
+        Private sessionSource As IRemoteSessionSource
         Private referenceTemplates As TemplateCatalog
         Private currentList As ListDataResult
-        Private SWwCbZ As RemoteListResultWithFields
+        Private currentListResult As RemoteListResultWithFields
 
         ''' <summary>Go loads the fields of a well-formed web address only (the list's own check follows in the load).</summary>
         Private Function IsUrlWellFormed() As Boolean

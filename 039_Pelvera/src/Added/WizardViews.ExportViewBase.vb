@@ -48,7 +48,7 @@ Public MustInherit Class ExportViewBase
         End Get
     End Property
 
-    Protected ReadOnly Property __nc79228f6f72fd3b8f116fcea() As LinkedList(Of String)
+    Protected ReadOnly Property PageOrder() As LinkedList(Of String)
         Get
             Return ViewNames
         End Get
@@ -63,7 +63,7 @@ Public MustInherit Class ExportViewBase
         End Get
     End Property
 
-    Protected ReadOnly Property __n4fcdf216cded4d1ebcf4b029() As Dictionary(Of String, Pelvera.Windows.Application.UI.IView)
+    Protected ReadOnly Property CreatedPages() As Dictionary(Of String, Pelvera.Windows.Application.UI.IView)
         Get
             Return ViewContainer
         End Get
@@ -78,7 +78,7 @@ Public MustInherit Class ExportViewBase
         End Get
     End Property
 
-    Protected ReadOnly Property ISOx2() As Pelvera.Windows.Application.UI.IView
+    Protected ReadOnly Property DisplayedView() As Pelvera.Windows.Application.UI.IView
         Get
             Return GetActiveView()
         End Get
@@ -86,7 +86,7 @@ Public MustInherit Class ExportViewBase
 
     Public Property FirstLoad() As Boolean
 
-    Protected Sub __n0fd4403a1edd3cd6b0ac28e1(ByVal value As Boolean)
+    Protected Sub SetFirstLoad(ByVal value As Boolean)
         FirstLoad = value
     End Sub
 

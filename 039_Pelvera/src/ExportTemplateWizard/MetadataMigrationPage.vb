@@ -1,7 +1,7 @@
 Namespace ExportTemplateWizard
 Public Partial Class MetadataMigrationPage
     Inherits WizardViews.WizardPageBase
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
     Public Sub New(ByVal viewName As String, ByVal taskSetting As Pelvera.XPlica.Exporting.Model.TaskSettings)
         MyBase.New(viewName)
@@ -28,7 +28,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
@@ -40,7 +40,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' VB string equality treats Nothing as equal to String.Empty, so a null NextViewName
             ' also counts as the last view and enables Finish.
@@ -54,7 +54,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             ' A null PreviousViewName compares equal to String.Empty here too, so Back is offered
             ' only when a real name is set.
@@ -68,7 +68,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return Not (Me.Navigator.NextViewName = String.Empty)
         End Get
@@ -80,7 +80,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             ' Going back never runs Validate, so the user can leave this page with unsaved or
             ' unchecked choices.
@@ -327,12 +327,12 @@ Public Partial Class MetadataMigrationPage
                 'Setting Criteria Handling to Task-Condition level property 
                 Me._listMigrationResourceSetting.ApplyMigrationCondition = ListApplyRadio.Checked
                 'Adding rules to TaskSettings
-                For Each cmr As RuleListItem In Me.ListRulesBox.Items
+                For Each boxItem As RuleListItem In Me.ListRulesBox.Items
                     ' The sub-rule is copied only when present; a rule without one is saved with
                     ' SubRules left as the constructor set it.
-                    listRule = New Pelvera.XPlica.Exporting.Model.MigrationRules(cmr.DisplayRule, cmr.InternalRule)
-                    If cmr.SubRule IsNot Nothing Then
-                        listRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(cmr.SubRule.DisplayName, cmr.SubRule.InternalName, cmr.SubRule.Criteria, cmr.SubRule.Value, cmr.SubRule.ValueType, cmr.SubRule.Relation)
+                    listRule = New Pelvera.XPlica.Exporting.Model.MigrationRules(boxItem.DisplayRule, boxItem.InternalRule)
+                    If boxItem.SubRule IsNot Nothing Then
+                        listRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(boxItem.SubRule.DisplayName, boxItem.SubRule.InternalName, boxItem.SubRule.Criteria, boxItem.SubRule.Value, boxItem.SubRule.ValueType, boxItem.SubRule.Relation)
                     End If
                     ' The rule goes into the list captured in the constructor; this matches the
                     ' cleared list only if TaskSettings hands back the same list instance.
@@ -349,10 +349,10 @@ Public Partial Class MetadataMigrationPage
                 'Setting Criteria Handling to Task-Condition level property 
                 Me._folderMigrationResourceSetting.ApplyMigrationCondition = FolderApplyRadio.Checked
                 'Adding rules to TaskSettings
-                For Each cmr As RuleListItem In Me.FolderRulesBox.Items
-                    folderRule = New Pelvera.XPlica.Exporting.Model.MigrationRules(cmr.DisplayRule, cmr.InternalRule)
-                    If cmr.SubRule IsNot Nothing Then
-                        folderRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(cmr.SubRule.DisplayName, cmr.SubRule.InternalName, cmr.SubRule.Criteria, cmr.SubRule.Value, cmr.SubRule.ValueType, cmr.SubRule.Relation)
+                For Each boxItem As RuleListItem In Me.FolderRulesBox.Items
+                    folderRule = New Pelvera.XPlica.Exporting.Model.MigrationRules(boxItem.DisplayRule, boxItem.InternalRule)
+                    If boxItem.SubRule IsNot Nothing Then
+                        folderRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(boxItem.SubRule.DisplayName, boxItem.SubRule.InternalName, boxItem.SubRule.Criteria, boxItem.SubRule.Value, boxItem.SubRule.ValueType, boxItem.SubRule.Relation)
                     End If
                     Me._folderMigrationRules.Add(folderRule)
                 Next
@@ -367,12 +367,12 @@ Public Partial Class MetadataMigrationPage
                 'Setting Criteria Handling to Task-Condition level property 
                 Me._itemMigrationResourceSetting.ApplyMigrationCondition = ItemApplyRadio.Checked
                 'Adding rules to TaskSettings
-                For Each cmr As RuleListItem In Me.ItemRulesBox.Items
-                    Dim amr As Pelvera.XPlica.Exporting.Model.MigrationRules = New Pelvera.XPlica.Exporting.Model.MigrationRules(cmr.DisplayRule, cmr.InternalRule)
-                    If cmr.SubRule IsNot Nothing Then
-                        amr.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(cmr.SubRule.DisplayName, cmr.SubRule.InternalName, cmr.SubRule.Criteria, cmr.SubRule.Value, cmr.SubRule.ValueType, cmr.SubRule.Relation)
+                For Each boxItem As RuleListItem In Me.ItemRulesBox.Items
+                    Dim itemRule As Pelvera.XPlica.Exporting.Model.MigrationRules = New Pelvera.XPlica.Exporting.Model.MigrationRules(boxItem.DisplayRule, boxItem.InternalRule)
+                    If boxItem.SubRule IsNot Nothing Then
+                        itemRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(boxItem.SubRule.DisplayName, boxItem.SubRule.InternalName, boxItem.SubRule.Criteria, boxItem.SubRule.Value, boxItem.SubRule.ValueType, boxItem.SubRule.Relation)
                     End If
-                    Me._itemMigrationRules.Add(amr)
+                    Me._itemMigrationRules.Add(itemRule)
                 Next
 
             End If
@@ -431,9 +431,9 @@ Public Partial Class MetadataMigrationPage
             ' The editor works directly on _TaskSettings; the three flags pick the rule kind, True
             ' in the first place for lists, the second for folders and the third for items.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, True, False, False)
-            ruleEditor.ghR9EZ = ReportStrings.fqk
-            ruleEditor.vuLWdZ = ReportStrings.fql
-            ruleEditor.hxx = ReportStrings.fqb
+            ruleEditor.EditorTitle = ReportStrings.fqk
+            ruleEditor.EditorBanner = ReportStrings.fql
+            ruleEditor.ImportCaption = ReportStrings.fqb
             ' Only OK refreshes the box; on any other result the box keeps its current items.
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 ' The box is rebuilt from TaskSettings, not from the dialog, so it shows only what
@@ -468,9 +468,9 @@ Public Partial Class MetadataMigrationPage
         Try
             ' Folder rules: the second flag is True.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, False, True, False)
-            ruleEditor.ghR9EZ = ReportStrings.fqg
-            ruleEditor.vuLWdZ = ReportStrings.fqh
-            ruleEditor.hxx = ReportStrings.fqb
+            ruleEditor.EditorTitle = ReportStrings.fqg
+            ruleEditor.EditorBanner = ReportStrings.fqh
+            ruleEditor.ImportCaption = ReportStrings.fqb
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 Me.FolderRulesBox.Items.Clear()
                 For Each rule As Pelvera.XPlica.Exporting.Model.MigrationRules In Me._TaskSettings.FolderMetadataRules
@@ -500,9 +500,9 @@ Public Partial Class MetadataMigrationPage
         Try
             ' Item rules: the third flag is True.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, False, False, True)
-            ruleEditor.ghR9EZ = ReportStrings.fpz
-            ruleEditor.vuLWdZ = ReportStrings.fqa
-            ruleEditor.hxx = ReportStrings.fqb
+            ruleEditor.EditorTitle = ReportStrings.fpz
+            ruleEditor.EditorBanner = ReportStrings.fqa
+            ruleEditor.ImportCaption = ReportStrings.fqb
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 Me.ItemRulesBox.Items.Clear()
                 For Each rule As Pelvera.XPlica.Exporting.Model.MigrationRules In Me._TaskSettings.ItemMetadataRules

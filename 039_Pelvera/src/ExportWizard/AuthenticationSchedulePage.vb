@@ -1,6 +1,6 @@
 Namespace ExportWizard
     Partial Public Class AuthenticationSchedulePage
-        Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+        Implements WizardViews.IWizardPageView
 
         Public Sub New(ByVal viewName As String, ByVal settings As Pelvera.XPlica.Exporting.Model.TaskSettings)
             MyBase.New(viewName)
@@ -18,32 +18,32 @@ Namespace ExportWizard
             InitializeComponent()
         End Sub
 
-        Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+        Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
             Get
                 Return True
             End Get
         End Property
 
-        Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+        Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
             Get
                 ' This is the last page when the navigator has no next view.
                 Return Navigator.NextViewName = String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+        Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
             Get
                 Return Not (Navigator.PreviousViewName = String.Empty)
             End Get
         End Property
 
-        Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+        Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
             Get
                 Return Not (Navigator.NextViewName = String.Empty)
             End Get
         End Property
 
-        Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+        Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
             Get
                 Return False
             End Get
@@ -51,11 +51,11 @@ Namespace ExportWizard
 
         Public Sub PopulateFromTask()
             ' handle the display and load logic here
-            If currentTask.__n092b58ae8835945738faf618().Contains(Strings2.dql()) Then
+            If currentTask.GetTaskType().Contains(Strings2.dql()) Then
                 ' ContinueWithWarningsCheck is hidden on every path here. Only the outer Else also
                 ' unchecks it. With retry option "no", both schedule radios and the settings group
                 ' are disabled, which leaves only a manual run.
-                If Not (currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Or currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ftn())) Then
+                If Not (currentTask.GetTaskType().Contains(Strings2.ftm()) Or currentTask.GetTaskType().Contains(Strings2.ftn())) Then
                     Me.ContinueWithWarningsCheck.Visible = False
                     If (currentTask.retry.[option] = Pelvera.XPlica.Exporting.Model.RetrySettings.retry.no) Then
                         Me.NoScheduleRadio.Enabled = False
@@ -135,12 +135,12 @@ Namespace ExportWizard
                     MessageBox.Show(Strings2.ftc(), msgCaption, _
                     MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Return False
-                ElseIf Not AppHost.AccountSettingsStore.__n6dbb310a0f34c2517729254c(Me.TaskNameTextBox.Text.Trim) Then
+                ElseIf Not AppHost.AccountSettingsStore.CanBeFileName(Me.TaskNameTextBox.Text.Trim) Then
                     MessageBox.Show(Me, String.Format(Strings2.eio(), Strings2.ftd()), msgCaption, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Me.TaskNameTextBox.Select()
                     Return False
-                ElseIf AppHost.AccountSettingsStore.RQ2tB(Me.TaskNameTextBox.Text.Trim) Then
+                ElseIf AppHost.AccountSettingsStore.TaskExists(Me.TaskNameTextBox.Text.Trim) Then
                     MessageBox.Show(String.Concat(Strings2.fte(), Me.TaskNameTextBox.Text.Trim, Strings2.ftf()), msgCaption, _
                             MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Me.TaskNameTextBox.Select()
@@ -196,8 +196,8 @@ Namespace ExportWizard
                 End If
             End If
 
-            If (currentTask.__n092b58ae8835945738faf618().Contains(Strings2.eia()) Or _
-                currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ªΕ())) Then
+            If (currentTask.GetTaskType().Contains(Strings2.eia()) Or _
+                currentTask.GetTaskType().Contains(Strings2.ªΕ())) Then
                 currentTask.Metadata.DoesContinueWithWarnings = False
             Else
                 currentTask.Metadata.DoesContinueWithWarnings = Me.ContinueWithWarningsCheck.Checked
@@ -208,8 +208,8 @@ Namespace ExportWizard
         Public Sub StoreSettings()
             ' Set before SaveSchedule, which copies PF7lmZ() into ScheduleTaskName.
             currentTask.SetTaskName(Me.TaskNameTextBox.Text.Trim)
-            If currentTask.__n092b58ae8835945738faf618().Contains(Strings2.eia()) Or _
-                currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ªΕ()) Then
+            If currentTask.GetTaskType().Contains(Strings2.eia()) Or _
+                currentTask.GetTaskType().Contains(Strings2.ªΕ()) Then
                 currentTask.Metadata.DoesContinueWithWarnings = False
             Else
                 currentTask.Metadata.DoesContinueWithWarnings = Me.ContinueWithWarningsCheck.Checked
@@ -360,7 +360,7 @@ Namespace ExportWizard
                             MixedCurrentUserRadio.Checked = True
                             MixedWarningIcon.Visible = False
                             MixedWarningIcon.Tag = String.Empty
-                        ElseIf AppHost.CredentialStore.__n64860a891997523dc3945f89(username) Then
+                        ElseIf AppHost.CredentialStore.ProfileExists(username) Then
                             MixedCustomUserRadio.Checked = True
                             MixedWarningIcon.Visible = False
                             MixedWarningIcon.Tag = String.Empty
@@ -389,7 +389,7 @@ Namespace ExportWizard
                             DestinationWarningIcon.Tag = String.Empty
                         Else
                             CustomUserRadio.Checked = True
-                            If AppHost.CredentialStore.__n64860a891997523dc3945f89(currentTask.SourceSite.UserContextName) Then
+                            If AppHost.CredentialStore.ProfileExists(currentTask.SourceSite.UserContextName) Then
                                 SourceWarningIcon.Visible = False
                                 SourceWarningIcon.Tag = String.Empty
                                 SelectProfile(SourceAccountCombo, currentTask.SourceSite.UserContextName)
@@ -403,7 +403,7 @@ Namespace ExportWizard
                                 SourceAccountCombo.SelectedIndex = -1
                                 SelectProfile(SourceAccountCombo, currentTask.SourceSite.UserContextName)
                             End If
-                            If AppHost.CredentialStore.__n64860a891997523dc3945f89(currentTask.DestinationSite.UserContextName) Then
+                            If AppHost.CredentialStore.ProfileExists(currentTask.DestinationSite.UserContextName) Then
                                 DestinationWarningIcon.Visible = False
                                 DestinationWarningIcon.Tag = String.Empty
                                 SelectProfile(DestinationAccountCombo, currentTask.DestinationSite.UserContextName)
@@ -447,14 +447,14 @@ Namespace ExportWizard
                             currentTask.SourceSite.SaveCredential = True
                             ' This only writes a log entry. The chosen name is saved whether or
                             ' not these checks pass.
-                            If Not AppHost.CredentialStore.__n64860a891997523dc3945f89(sourceUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(sourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(sourceUser) Then
+                            If Not AppHost.CredentialStore.ProfileExists(sourceUser) AndAlso AppHost.CredentialStore.HasUserName(sourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(sourceUser) Then
                                 Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsk(), sourceUser)
                             End If
                             destinationUser = DestinationAccountCombo.Text
                             currentTask.DestinationSite.UseCurrentlyLoggedOnUser = False
                             currentTask.DestinationSite.UserContextName = destinationUser
                             currentTask.DestinationSite.SaveCredential = True
-                            If Not AppHost.CredentialStore.__n64860a891997523dc3945f89(destinationUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(destinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(destinationUser) Then
+                            If Not AppHost.CredentialStore.ProfileExists(destinationUser) AndAlso AppHost.CredentialStore.HasUserName(destinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(destinationUser) Then
                                 Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsl(), destinationUser)
                             End If
                         End If
@@ -483,7 +483,7 @@ Namespace ExportWizard
                                 currentTask.DestinationSite.UserContextName = MixedAccountCombo.Text
                                 currentTask.DestinationSite.SaveCredential = True
                                 mixedDestinationUser = MixedAccountCombo.Text
-                                If Not AppHost.CredentialStore.__n64860a891997523dc3945f89(mixedDestinationUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(mixedDestinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedDestinationUser) Then
+                                If Not AppHost.CredentialStore.ProfileExists(mixedDestinationUser) AndAlso AppHost.CredentialStore.HasUserName(mixedDestinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedDestinationUser) Then
                                     Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsm(), mixedDestinationUser)
                                 End If
                             End If
@@ -500,7 +500,7 @@ Namespace ExportWizard
                                 currentTask.SourceSite.UserContextName = MixedAccountCombo.Text
                                 currentTask.SourceSite.SaveCredential = True
                                 mixedSourceUser = MixedAccountCombo.Text
-                                If Not AppHost.CredentialStore.__n64860a891997523dc3945f89(mixedSourceUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(mixedSourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedSourceUser) Then
+                                If Not AppHost.CredentialStore.ProfileExists(mixedSourceUser) AndAlso AppHost.CredentialStore.HasUserName(mixedSourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedSourceUser) Then
                                     Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsm(), mixedSourceUser)
                                 End If
                             End If
@@ -516,12 +516,12 @@ Namespace ExportWizard
 #End Region
 
 
-        Public Overrides Sub Initialize() Implements WizardViews.__nd37c6febecba7c9bded4ecf5.Initialize
+        Public Overrides Sub Initialize() Implements WizardViews.IWizardPageView.Initialize
             MyBase.Initialize()
             currentTask = CType(Navigator, ActivityLogExport.IExportTaskHost).TaskSettings
         End Sub
 
-        Public Overrides Sub Load() Implements WizardViews.__nd37c6febecba7c9bded4ecf5.Load
+        Public Overrides Sub Load() Implements WizardViews.IWizardPageView.Load
             ' handle the display and load logic here
             MyBase.Load()
             ' The combos must be filled before PopulateFromTask, because LoadCredentials selects
@@ -530,11 +530,11 @@ Namespace ExportWizard
             Me.PopulateFromTask()
         End Sub
 
-        Public Overrides Function Validate() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.Validate
+        Public Overrides Function Validate() As Boolean Implements WizardViews.IWizardPageView.Validate
             Return Me.ValidatePage()
         End Function
 
-        Public Overrides Sub Save() Implements WizardViews.__nd37c6febecba7c9bded4ecf5.Save
+        Public Overrides Sub Save() Implements WizardViews.IWizardPageView.Save
             ' Page values are copied into the task before the base save runs.
             Me.StoreSettings()
             MyBase.Save()
@@ -656,7 +656,7 @@ Namespace ExportWizard
 
 #Region " Private member functions "
         Private Sub SetDefaults()
-            Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.__n02c417124d8d019ed1042cf5(System.Windows.Forms.Application.StartupPath & _
+            Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.SetTaskFilePath(System.Windows.Forms.Application.StartupPath & _
                                                                                               Strings2.dqg())
             ' Set the default values for the schedule task
             Me.ScheduledRunRadio.Checked = False
@@ -900,7 +900,7 @@ Namespace ExportWizard
 
         Private Sub SaveSchedule()
             currentTask.ScheduleSettings.ScheduleTaskName = currentTask.PF7lmZ()
-            Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.__n02c417124d8d019ed1042cf5(System.Windows.Forms.Application.StartupPath & _
+            Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.SetTaskFilePath(System.Windows.Forms.Application.StartupPath & _
                                                                                               Strings2.dqg())
 
             currentTask.ScheduleSettings.EnableSchedule = Me.ScheduledRunRadio.Checked
@@ -1092,7 +1092,7 @@ Namespace ExportWizard
         End Sub
 
         Private Sub LoadCredentialProfiles()
-            Dim credNames() As String = AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(True)
+            Dim credNames() As String = AppHost.CredentialStore.GetStoredProfileNames(True)
 
             Me.MixedAccountCombo.Items.Clear()
             Me.MixedAccountCombo.Items.AddRange(credNames)

@@ -2,7 +2,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.XPlica.Exporting.Model
 Namespace ExportWizard
 Partial Friend Class CredentialsPage
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
     Private siteSettings As TaskSettings
     Private sourceProvider As StsProvider = StsProvider.SharePoint
     Private destinationProvider As StsProvider = StsProvider.SharePoint
@@ -13,27 +13,27 @@ Partial Friend Class CredentialsPage
         Me.siteSettings = taskSettings
         Me.InitializeComponent()
     End Sub
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             Return Not Navigator.PreviousViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return Not Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get
@@ -78,7 +78,7 @@ Partial Friend Class CredentialsPage
                     ' typed, so nothing is written to CredentialStore.
                     Me.SourcePasswordBox.Text = Strings2.duv()
                     Me.SourcePasswordBox.Tag = Strings2.duw()
-                ElseIf AppHost.CredentialStore.__n64860a891997523dc3945f89(Me.siteSettings.SourceSite.UserContextName) Then
+                ElseIf AppHost.CredentialStore.ProfileExists(Me.siteSettings.SourceSite.UserContextName) Then
                     ' Selecting the item raises SourceUserCombo_SelectedIndexChanged. That handler
                     ' runs the same store check and sets the password box again.
                     Me.SelectComboItem(Me.SourceUserCombo, Me.siteSettings.SourceSite.UserContextName)
@@ -110,7 +110,7 @@ Partial Friend Class CredentialsPage
                     Me.DestinationUserCombo.Text = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
                     Me.DestinationPasswordBox.Text = Strings2.duv()
                     Me.DestinationPasswordBox.Tag = Strings2.duw()
-                ElseIf AppHost.CredentialStore.__n64860a891997523dc3945f89(Me.siteSettings.DestinationSite.UserContextName) Then
+                ElseIf AppHost.CredentialStore.ProfileExists(Me.siteSettings.DestinationSite.UserContextName) Then
                     Me.SelectComboItem(Me.DestinationUserCombo, Me.siteSettings.DestinationSite.UserContextName)
                     Me.DestinationPasswordBox.Text = Strings2.duv()
                     Me.DestinationPasswordBox.Tag = Strings2.duw()
@@ -143,11 +143,11 @@ Partial Friend Class CredentialsPage
                 Me.siteSettings.SourceSite.UseCurrentlyLoggedOnUser = False
                 Me.siteSettings.SourceSite.UserContextName = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
                 Me.siteSettings.SourceSite.SaveCredential = False
-                Me.siteSettings.SourceSite.JTTHxZ = Me.sourceIntegratedSetting
+                Me.siteSettings.SourceSite.UsesSharedCredentials = Me.sourceIntegratedSetting
                 Me.siteSettings.SourceSite.AuthenticationMode = SPAuthenticationMode.IntegratedWindows
             Else
                 Me.siteSettings.SourceSite.Provider = StsProvider.SharePoint
-                Me.siteSettings.SourceSite.JTTHxZ = False
+                Me.siteSettings.SourceSite.UsesSharedCredentials = False
                 ' Default for any index the Select Case below does not match. With no selection
                 ' (-1) the site is saved as WindowsSSO.
                 Me.siteSettings.SourceSite.AuthenticationMode = SPAuthenticationMode.WindowsSSO
@@ -173,12 +173,12 @@ Partial Friend Class CredentialsPage
                     userName = Me.SourceUserCombo.Text
                     password = Me.SourcePasswordBox.Text
                     ' Only a typed password reaches CredentialStore. Which of the two store calls
-                    ' runs depends on the result of __n64860a891997523dc3945f89 for the name.
+                    ' runs depends on the result of ProfileExists for the name.
                     If String.Compare(Strings2.duv(), password, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
-                        If AppHost.CredentialStore.__n64860a891997523dc3945f89(userName) Then
-                            AppHost.CredentialStore.__n0b651af0cda3c043356d4578(userName, password)
+                        If AppHost.CredentialStore.ProfileExists(userName) Then
+                            AppHost.CredentialStore.UpdateProfilePassword(userName, password)
                         Else
-                            AppHost.CredentialStore.rUPwU(userName, password)
+                            AppHost.CredentialStore.AddStoredProfile(userName, password)
                         End If
                     End If
                     Me.siteSettings.SourceSite.SaveCredential = True
@@ -195,11 +195,11 @@ Partial Friend Class CredentialsPage
                 Me.siteSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
                 Me.siteSettings.DestinationSite.UserContextName = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
                 Me.siteSettings.DestinationSite.SaveCredential = False
-                Me.siteSettings.DestinationSite.JTTHxZ = Me.destinationIntegratedSetting
+                Me.siteSettings.DestinationSite.UsesSharedCredentials = Me.destinationIntegratedSetting
                 Me.siteSettings.DestinationSite.AuthenticationMode = SPAuthenticationMode.IntegratedWindows
             Else
                 Me.siteSettings.DestinationSite.Provider = StsProvider.SharePoint
-                Me.siteSettings.DestinationSite.JTTHxZ = False
+                Me.siteSettings.DestinationSite.UsesSharedCredentials = False
                 ' Same default as for the source: an unmatched or missing selection is saved as
                 ' WindowsSSO.
                 Me.siteSettings.DestinationSite.AuthenticationMode = SPAuthenticationMode.WindowsSSO
@@ -224,10 +224,10 @@ Partial Friend Class CredentialsPage
                     userName = Me.DestinationUserCombo.Text
                     password = Me.DestinationPasswordBox.Text
                     If String.Compare(Strings2.duv(), password, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
-                        If AppHost.CredentialStore.__n64860a891997523dc3945f89(userName) Then
-                            AppHost.CredentialStore.__n0b651af0cda3c043356d4578(userName, password)
+                        If AppHost.CredentialStore.ProfileExists(userName) Then
+                            AppHost.CredentialStore.UpdateProfilePassword(userName, password)
                         Else
-                            AppHost.CredentialStore.rUPwU(userName, password)
+                            AppHost.CredentialStore.AddStoredProfile(userName, password)
                         End If
                     End If
                     Me.siteSettings.DestinationSite.SaveCredential = True
@@ -252,23 +252,23 @@ Partial Friend Class CredentialsPage
             ' Index -1 (nothing chosen) also counts as below 3, so a user name is then required.
             If Me.SourceAuthCombo.SelectedIndex < 3 Then
                 If String.IsNullOrEmpty(sourceUser) Then
-                    __n74a2824bde629e3a1bc280b5(Me.SourceUserCombo, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ShowFieldError(Me.SourceUserCombo, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
                 ' Rejects a name that starts or ends with dqh, the text used to join domain and
                 ' user, or with elh. Such a name has an empty part on one side.
                 If sourceUser.Trim().StartsWith(Strings2.dqh()) Or sourceUser.Trim().EndsWith(Strings2.dqh()) Or sourceUser.Trim().StartsWith(Strings2.elh()) Or sourceUser.Trim().EndsWith(Strings2.elh()) Then
-                    __n74a2824bde629e3a1bc280b5(Me.SourceUserCombo, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ShowFieldError(Me.SourceUserCombo, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
             End If
             If Me.DestinationAuthCombo.SelectedIndex < 3 Then
                 If String.IsNullOrEmpty(destinationUser) Then
-                    __n74a2824bde629e3a1bc280b5(Me.DestinationUserCombo, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ShowFieldError(Me.DestinationUserCombo, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
                 If destinationUser.Trim().StartsWith(Strings2.dqh()) Or destinationUser.Trim().EndsWith(Strings2.dqh()) Or destinationUser.Trim().StartsWith(Strings2.elh()) Or destinationUser.Trim().EndsWith(Strings2.elh()) Then
-                    __n74a2824bde629e3a1bc280b5(Me.DestinationUserCombo, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ShowFieldError(Me.DestinationUserCombo, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
             End If
@@ -295,7 +295,7 @@ Partial Friend Class CredentialsPage
     Private Sub SourceUserCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceUserCombo.SelectedIndexChanged
         ' For a name the store reports, the password box is filled with duv, so Save keeps the
         ' stored password.
-        If AppHost.CredentialStore.__n64860a891997523dc3945f89(Me.SourceUserCombo.Text) Then
+        If AppHost.CredentialStore.ProfileExists(Me.SourceUserCombo.Text) Then
             Me.SelectComboItem(Me.SourceUserCombo, Me.SourceUserCombo.Text)
             Me.SourcePasswordBox.Text = Strings2.duv()
             Me.SourcePasswordBox.Tag = Strings2.duw()
@@ -314,7 +314,7 @@ Partial Friend Class CredentialsPage
         Me.IsDirty = True
     End Sub
     Private Sub DestinationUserCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationUserCombo.SelectedIndexChanged
-        If AppHost.CredentialStore.__n64860a891997523dc3945f89(Me.DestinationUserCombo.Text) Then
+        If AppHost.CredentialStore.ProfileExists(Me.DestinationUserCombo.Text) Then
             Me.SelectComboItem(Me.DestinationUserCombo, Me.DestinationUserCombo.Text)
             Me.DestinationPasswordBox.Text = Strings2.duv()
             Me.DestinationPasswordBox.Tag = Strings2.duw()
@@ -342,9 +342,9 @@ Partial Friend Class CredentialsPage
     ''' </summary>
     Private Sub RefreshUserLists()
         Me.SourceUserCombo.Items.Clear()
-        Me.SourceUserCombo.Items.AddRange(AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(False))
+        Me.SourceUserCombo.Items.AddRange(AppHost.CredentialStore.GetStoredProfileNames(False))
         Me.DestinationUserCombo.Items.Clear()
-        Me.DestinationUserCombo.Items.AddRange(AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(False))
+        Me.DestinationUserCombo.Items.AddRange(AppHost.CredentialStore.GetStoredProfileNames(False))
     End Sub
     Private Sub SelectComboItem(combo As ComboBox, text As String)
         Try
@@ -359,10 +359,10 @@ Partial Friend Class CredentialsPage
         End Try
     End Sub
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As System.EventArgs)
-        Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.__n1ff9d0622a64dc36dd32f1a3() & Strings2.gbt())
+        Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.GetProgramFolder() & Strings2.gbt())
     End Sub
     Private Sub LinkLabel2_LinkClicked(sender As Object, e As System.EventArgs)
-        Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.__n1ff9d0622a64dc36dd32f1a3() & Strings2.gqi())
+        Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.GetProgramFolder() & Strings2.gqi())
     End Sub
     Private Sub SwitchSourceToIntegratedWindows(sender As Object, e As EventArgs)
         sourceProvider = StsProvider.IntegratedWindows

@@ -463,12 +463,12 @@ Partial Public Class DestinationSitePage
                 If dest.GetVersion().GetFamily() = Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown Then
                     _sitesError = Strings2.UnsupportedVersionMessage()
                 Else
-                    hasXPlicaServices = __n414d953351baccef18b6b520.XPlicaServiceChecker.HasXPlicaServices(dest.GetUrl(), dest.GetCredentials(), m_nodeFilter, dest.GetVersion(), serviceMessage)
+                    hasXPlicaServices = ServiceChecks.XPlicaServiceChecker.HasXPlicaServices(dest.GetUrl(), dest.GetCredentials(), m_nodeFilter, dest.GetVersion(), serviceMessage)
                 End If
             Else
                 _sitesError = String.Empty
             End If
-        Catch ex As __n9571a7e38acef1757c493517.ProcessException
+        Catch ex As RemoteSiteModel.ProcessException
             If ex.InnerException IsNot Nothing Then
                 If TypeOf ex.InnerException Is System.Web.Services.Protocols.SoapException Then
                     _sitesError = If(CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, String.Empty, CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)

@@ -3,10 +3,10 @@ Imports Pelvera.XPlica.Exporting.Model
 Namespace ExportWizard
 Partial Public Class ExportVersionPage
     Inherits WizardViews.WizardPageBase
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
-    Private startVersion As __n9571a7e38acef1757c493517.VersionLabelValue
-    Private endVersion As __n9571a7e38acef1757c493517.VersionLabelValue
+    Private startVersion As RemoteSiteModel.VersionLabelValue
+    Private endVersion As RemoteSiteModel.VersionLabelValue
     Private exportFileOptions As FileOptions
     Private exportTaskSettings As TaskSettings
     Private numberValue As Integer
@@ -18,26 +18,26 @@ Partial Public Class ExportVersionPage
         InitializeComponent()
     End Sub
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only on the last page, where no next view exists.
             Return (Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             Return (Navigator.PreviousViewName <> String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return (Navigator.NextViewName <> String.Empty)
         End Get
@@ -46,7 +46,7 @@ Partial Public Class ExportVersionPage
     ''' <summary>
     ''' Going back skips Validate, so invalid input never blocks the Back button.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get
@@ -75,11 +75,11 @@ Partial Public Class ExportVersionPage
 
                     ' The stored bounds are kept in startVersion and endVersion, so Save still has
                     ' them if Validate never runs.
-                    startVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(exportFileOptions.VersionStartRange)
-                    endVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(exportFileOptions.VersionEndRange)
+                    startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(exportFileOptions.VersionStartRange)
+                    endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(exportFileOptions.VersionEndRange)
 
-                    StartRangeTextBox.Text = CStr(IIf(startVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()), "", startVersion.ToString))
-                    EndRangeTextBox.Text = CStr(IIf(endVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()), "", endVersion.ToString))
+                    StartRangeTextBox.Text = CStr(IIf(startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()), "", startVersion.ToString))
+                    EndRangeTextBox.Text = CStr(IIf(endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()), "", endVersion.ToString))
 
                 Case FileOptions.ExportVersionType.NVersion
                     SpecificRadio.Checked = True
@@ -109,18 +109,18 @@ Partial Public Class ExportVersionPage
         ' Control.Enabled is also false when a parent panel is disabled, so this branch runs only
         ' when Specific and Range are both checked; the same holds for the two branches below.
         If StartRangeTextBox.Enabled And EndRangeTextBox.Enabled Then
-            startVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(StartRangeTextBox.Text.Trim)
-            endVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(EndRangeTextBox.Text.Trim)
+            startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(StartRangeTextBox.Text.Trim)
+            endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(EndRangeTextBox.Text.Trim)
 
             ' A bound equal to the value parsed from Strings2.ªЬ() counts as blank, the same way
             ' Load shows it. One blank bound is allowed, but not both.
-            If startVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()) AndAlso endVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()) Then
-                __n74a2824bde629e3a1bc280b5(StartRangeTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            If startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()) AndAlso endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()) Then
+                ShowFieldError(StartRangeTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 StartRangeTextBox.Focus()
                 StartRangeTextBox.SelectAll()
-            ElseIf Not (startVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ())) AndAlso Not (endVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ())) AndAlso startVersion > endVersion Then
-                __n74a2824bde629e3a1bc280b5(EndRangeTextBox, Strings2.ªа(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ElseIf Not (startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ())) AndAlso Not (endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ())) AndAlso startVersion > endVersion Then
+                ShowFieldError(EndRangeTextBox, Strings2.ªа(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 EndRangeTextBox.Focus()
                 EndRangeTextBox.SelectAll()
@@ -129,14 +129,14 @@ Partial Public Class ExportVersionPage
             ' TryParse leaves numberValue at 0 when it fails, so the negative check is harmless
             ' then. Zero is accepted.
             If Not Integer.TryParse(NumberTextBox.Text.Trim(), numberValue) Or numberValue < 0 Then
-                __n74a2824bde629e3a1bc280b5(NumberTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ShowFieldError(NumberTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 NumberTextBox.Focus()
                 NumberTextBox.SelectAll()
             End If
         ElseIf ListedNumberTextBox.Enabled Then
             If Not Integer.TryParse(ListedNumberTextBox.Text.Trim(), numberValue) Or numberValue < 0 Then
-                __n74a2824bde629e3a1bc280b5(ListedNumberTextBox, Strings2.ªб(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ShowFieldError(ListedNumberTextBox, Strings2.ªб(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 ListedNumberTextBox.Focus()
                 ListedNumberTextBox.SelectAll()
@@ -178,8 +178,8 @@ Partial Public Class ExportVersionPage
 
                     ' The boxes are refilled from the parsed values, so they show the normalized
                     ' form and a blank bound stays empty.
-                    StartRangeTextBox.Text = CStr(IIf(startVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()), "", startVersion.ToString))
-                    EndRangeTextBox.Text = CStr(IIf(endVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()), "", endVersion.ToString))
+                    StartRangeTextBox.Text = CStr(IIf(startVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()), "", startVersion.ToString))
+                    EndRangeTextBox.Text = CStr(IIf(endVersion = RemoteSiteModel.VersionLabelValue.ParseLabel(Strings2.ªЬ()), "", endVersion.ToString))
                 ElseIf NumberRadio.Checked = True Then
                     exportFileOptions.VersionType = FileOptions.ExportVersionType.NVersion
                     exportFileOptions.VersionStartRange = CStr(0)

@@ -3,7 +3,7 @@ Imports Pelvera.XPlica.Exporting.Model
 
 Namespace ExportWizard
 Friend Class SiteCredentialsPage
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
     ''' <summary>
     ''' The settings are kept by reference. Save writes straight into this object.
@@ -20,7 +20,7 @@ Friend Class SiteCredentialsPage
 
     End Sub
 
-    Public ReadOnly Property SupportsBack As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             ' Navigation is driven by the navigator's view names. An empty name means there is no
             ' page in that direction.
@@ -28,26 +28,26 @@ Friend Class SiteCredentialsPage
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only on the last page, when there is no next view.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get
@@ -67,7 +67,7 @@ Friend Class SiteCredentialsPage
             DestinationUserComboBox.Text = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
             PopulateUserLists()
             'Populate source site credential info.
-            If AppHost.CredentialStore.__n64860a891997523dc3945f89(currentSettings.SourceSite.UserContextName) Then
+            If AppHost.CredentialStore.ProfileExists(currentSettings.SourceSite.UserContextName) Then
                 SelectUser(SourceUserComboBox, currentSettings.SourceSite.UserContextName)
                 ' This is placeholder text, not the stored password. Save looks for it to decide
                 ' whether the password was edited.
@@ -77,7 +77,7 @@ Friend Class SiteCredentialsPage
                 SourceUserComboBox.Text = currentSettings.SourceSite.UserContextName
             End If
             'Populate destination site credential info.
-            If AppHost.CredentialStore.__n64860a891997523dc3945f89(currentSettings.DestinationSite.UserContextName) Then
+            If AppHost.CredentialStore.ProfileExists(currentSettings.DestinationSite.UserContextName) Then
                 SelectUser(DestinationUserComboBox, currentSettings.DestinationSite.UserContextName)
                 DestinationPasswordBox.Text = Strings2.duv()
                 DestinationPasswordBox.Tag = Strings2.duw()
@@ -108,18 +108,18 @@ Friend Class SiteCredentialsPage
             currentSettings.SourceSite.UserContextType = SiteCredentialType.UseStoredProfile
             currentSettings.SourceSite.UserContextName = SourceUserComboBox.Text.Trim
             currentSettings.SourceSite.SaveCredential = True
-            currentSettings.SourceSite.JTTHxZ = False
+            currentSettings.SourceSite.UsesSharedCredentials = False
             currentSettings.SourceSite.UseCurrentlyLoggedOnUser = False
             currentSettings.SourceSite.Provider = StsProvider.SharePoint
 
             ' A name already in the store has its password updated. Any other name is added with
             ' whatever password was typed, including an empty one.
-            If AppHost.CredentialStore.__n64860a891997523dc3945f89(usernameOld) Then
+            If AppHost.CredentialStore.ProfileExists(usernameOld) Then
                 ' A password equal to the placeholder text that Load shows, ignoring case, counts
                 ' as unchanged, so the stored password is kept rather than overwritten with the
                 ' placeholder.
                 If (String.Compare(Strings2.duv(), passwordOld, StringComparison.InvariantCultureIgnoreCase) <> 0) Then
-                    AppHost.CredentialStore.__n0b651af0cda3c043356d4578(usernameOld, passwordOld)
+                    AppHost.CredentialStore.UpdateProfilePassword(usernameOld, passwordOld)
                 End If
             Else
                 AppHost.CredentialStore.StoreProfile(usernameOld, passwordOld)
@@ -132,12 +132,12 @@ Friend Class SiteCredentialsPage
             currentSettings.DestinationSite.UserContextName = DestinationUserComboBox.Text.Trim
             currentSettings.DestinationSite.SaveCredential = True
             currentSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
-            currentSettings.DestinationSite.JTTHxZ = False
+            currentSettings.DestinationSite.UsesSharedCredentials = False
             currentSettings.DestinationSite.Provider = StsProvider.SharePoint
 
-            If AppHost.CredentialStore.__n64860a891997523dc3945f89(usernameOld) Then
+            If AppHost.CredentialStore.ProfileExists(usernameOld) Then
                 If (String.Compare(Strings2.duv(), passwordOld, StringComparison.InvariantCultureIgnoreCase) <> 0) Then
-                    AppHost.CredentialStore.__n0b651af0cda3c043356d4578(usernameOld, passwordOld)
+                    AppHost.CredentialStore.UpdateProfilePassword(usernameOld, passwordOld)
                 End If
             Else
                 AppHost.CredentialStore.StoreProfile(usernameOld, passwordOld)
@@ -161,23 +161,23 @@ Friend Class SiteCredentialsPage
 
         Try
             If String.IsNullOrEmpty(UserName) Then
-                __n74a2824bde629e3a1bc280b5(SourceUserComboBox, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ShowFieldError(SourceUserComboBox, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 
             If UserName.Trim.StartsWith(Strings2.dqh()) = True Or UserName.Trim.EndsWith(Strings2.dqh()) = True Or UserName.Trim.StartsWith(Strings2.elh()) = True Or UserName.Trim.EndsWith(Strings2.elh()) = True Then
-                __n74a2824bde629e3a1bc280b5(SourceUserComboBox, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ShowFieldError(SourceUserComboBox, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 
             If String.IsNullOrEmpty(UserName1) Then
-                __n74a2824bde629e3a1bc280b5(DestinationUserComboBox, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ShowFieldError(DestinationUserComboBox, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 
 
             If UserName1.Trim.StartsWith(Strings2.dqh()) = True Or UserName1.Trim.EndsWith(Strings2.dqh()) = True Or UserName1.Trim.StartsWith(Strings2.elh()) = True Or UserName1.Trim.EndsWith(Strings2.elh()) = True Then
-                __n74a2824bde629e3a1bc280b5(DestinationUserComboBox, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ShowFieldError(DestinationUserComboBox, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 
@@ -194,9 +194,9 @@ Friend Class SiteCredentialsPage
 
     Private Sub PopulateUserLists()
         SourceUserComboBox.Items.Clear()
-        SourceUserComboBox.Items.AddRange(AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(False))
+        SourceUserComboBox.Items.AddRange(AppHost.CredentialStore.GetStoredProfileNames(False))
         DestinationUserComboBox.Items.Clear()
-        DestinationUserComboBox.Items.AddRange(AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(False))
+        DestinationUserComboBox.Items.AddRange(AppHost.CredentialStore.GetStoredProfileNames(False))
     End Sub
 
     Private Sub SelectUser(ByVal combobox As ComboBox, ByVal username As String)
@@ -241,7 +241,7 @@ Friend Class SiteCredentialsPage
     Private Sub SourceUserComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceUserComboBox.SelectedIndexChanged
         ' Choosing a stored account shows the placeholder again, so leaving the password untouched
         ' keeps the stored one.
-        If AppHost.CredentialStore.__n64860a891997523dc3945f89(SourceUserComboBox.Text) Then
+        If AppHost.CredentialStore.ProfileExists(SourceUserComboBox.Text) Then
             SelectUser(SourceUserComboBox, SourceUserComboBox.Text)
             SourcePasswordBox.Text = Strings2.duv()
             SourcePasswordBox.Tag = Strings2.duw()
@@ -263,7 +263,7 @@ Friend Class SiteCredentialsPage
     End Sub
 
     Private Sub DestinationUserComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationUserComboBox.SelectedIndexChanged
-        If AppHost.CredentialStore.__n64860a891997523dc3945f89(DestinationUserComboBox.Text) Then
+        If AppHost.CredentialStore.ProfileExists(DestinationUserComboBox.Text) Then
             SelectUser(DestinationUserComboBox, DestinationUserComboBox.Text)
             DestinationPasswordBox.Text = Strings2.duv()
             DestinationPasswordBox.Tag = Strings2.duw()
@@ -282,7 +282,7 @@ Friend Class SiteCredentialsPage
         Try
             ' Opens the help file. Any failure, such as a missing file or program, shows a message
             ' instead of throwing. Both help icons start hidden.
-            Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.__n1ff9d0622a64dc36dd32f1a3() & Strings2.gwn())
+            Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.GetProgramFolder() & Strings2.gwn())
 
         Catch
             MessageBox.Show(Strings2.gbu(), Strings2.euc(), MessageBoxButtons.OK)
@@ -291,7 +291,7 @@ Friend Class SiteCredentialsPage
 
     Private Sub DestinationHelpPictureBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationHelpPictureBox.Click
         Try
-            Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.__n1ff9d0622a64dc36dd32f1a3() & Strings2.gwn())
+            Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.GetProgramFolder() & Strings2.gwn())
 
         Catch
             MessageBox.Show(Strings2.gbu(), Strings2.euc(), MessageBoxButtons.OK)

@@ -175,13 +175,13 @@ Partial Public Class MetadataBrowserForm
     Private Sub MetadataBrowserForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' Paints the form before the first load starts.
         Me.Refresh()
-        processStatusUpdater.__n8ac99317c1eaf9a81127e756(Me, ExportWizard.Strings2.ejd(), Nothing)
+        processStatusUpdater.RunProcess(Me, ExportWizard.Strings2.ejd(), Nothing)
     End Sub
 
     ''' <summary>
     ''' Handles CancelRequested. The flag stops the row loop at its next row.
     ''' </summary>
-    Private Sub processStatusUpdater_ProBarValUpdate(ByVal sender As Object, ByVal e As __ndfced7533a0044bcdb771667) Handles processStatusUpdater.CancelRequested
+    Private Sub processStatusUpdater_ProBarValUpdate(ByVal sender As Object, ByVal e As CancelRequestEventArgs) Handles processStatusUpdater.CancelRequested
         sortingProcess = True
     End Sub
     ''' <summary>
@@ -199,13 +199,13 @@ Partial Public Class MetadataBrowserForm
         ' table, not the page size.
         Dim rowNo As Double = ROWSPERPAGE
         Try
-            processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
+            processStatusUpdater.SetMarqueeStyle(True)
 
             'Disable datagrid
-            AppHost.GridHelper.Sz1ySZ(MetadataDataGridView)
+            AppHost.GridHelper.SuspendGridPainting(MetadataDataGridView)
 
             If HasTotalRowCount Then
-                processStatusUpdater.__na8681e1addc28b345904a4d2(ExportWizard.Strings2.feq(), 0)
+                processStatusUpdater.ShowStatusText(ExportWizard.Strings2.feq(), 0)
                 TotalRowCount = Source.GetTotalRowCount()
             End If
             processStatusUpdater.__nf0af8cc65dc0498c2851cd99(True)
@@ -306,9 +306,9 @@ Partial Public Class MetadataBrowserForm
             MetadataDataGridView.Refresh()
             AppHost.GridHelper.LockWindowPainting(MetadataDataGridView.Handle)
 
-            processStatusUpdater.__n31a2719482419b0b956ec4ca(False)
+            processStatusUpdater.SetMarqueeStyle(False)
 
-            processStatusUpdater.__n225c919d3a5af953c53f6bef().Refresh()
+            processStatusUpdater.StatusWindow().Refresh()
 
             ' Exit Sub here still runs the Finally block, so a cancelled load still reports 100,
             ' sets the buttons and totals only the rows added so far. Rows are read by 1-based i
@@ -333,13 +333,13 @@ Partial Public Class MetadataBrowserForm
 
                 ' Percent of rows added. For example, row 250 of 1000 gives 25; CInt rounds halves
                 ' to even, so 12.5 gives 12.
-                processStatusUpdater.__na8681e1addc28b345904a4d2(ExportWizard.Strings2.fez(), CInt(i / rowNo * 100))
+                processStatusUpdater.ShowStatusText(ExportWizard.Strings2.fez(), CInt(i / rowNo * 100))
             Next
         Catch ex As Exception
             Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.ffa(), ExportWizard.Strings2.ejl(), ex.Message)
         Finally
             ' Reported on every exit, including errors and cancel.
-            processStatusUpdater.__na8681e1addc28b345904a4d2(ExportWizard.Strings2.fez(), 100)
+            processStatusUpdater.ShowStatusText(ExportWizard.Strings2.fez(), 100)
             ' Summary mode hides the paging buttons, so their state and the status line are left
             ' unset.
             If Not summaryModeValue Then
@@ -424,7 +424,7 @@ Partial Public Class MetadataBrowserForm
     ''' <param name="e">Event arguments of BackButton_Click event</param>
     ''' <remarks></remarks>
     Private Sub BackButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackButton.Click
-        processStatusUpdater.__n8ac99317c1eaf9a81127e756(Me, ExportWizard.Strings2.eeg(), Nothing)
+        processStatusUpdater.RunProcess(Me, ExportWizard.Strings2.eeg(), Nothing)
     End Sub
     ''' <summary>
     ''' Event fired while user clicks next
@@ -433,7 +433,7 @@ Partial Public Class MetadataBrowserForm
     ''' <param name="e">Event Arguments for the event </param>
     ''' <remarks></remarks>
     Private Sub NextButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextButton.Click
-        processStatusUpdater.__n8ac99317c1eaf9a81127e756(Me, ExportWizard.Strings2.eec(), Nothing)
+        processStatusUpdater.RunProcess(Me, ExportWizard.Strings2.eec(), Nothing)
     End Sub
 
     Private Sub ChangeButtonsEnabledStateEntry()
@@ -449,7 +449,7 @@ Partial Public Class MetadataBrowserForm
 
     Private Sub ApplyAutosize()
         Me.MetadataDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-        AppHost.GridHelper.__n7a91232eaadbc23fdccf0215(MetadataDataGridView)
+        AppHost.GridHelper.FitGridColumns(MetadataDataGridView)
     End Sub
 
     Private Function CellValueToDouble(ByVal value As Object) As Double

@@ -31,7 +31,7 @@ Partial Public Class ReferenceSettingsDialog
 
 #Region "Constructor"
     Public Sub New(ByVal taskSettings As TaskSettings)
-        Me.SWwCbZ = Nothing
+        Me.currentListResult = Nothing
 
         ' This call is required by the designer.
         InitializeComponent()
@@ -48,13 +48,13 @@ Partial Public Class ReferenceSettingsDialog
 
     Private Sub Notifier_BusyState(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles Notifier.BusyState
 
-        Me.Notifier.__na8681e1addc28b345904a4d2(ResourceStrings.cyy())
+        Me.Notifier.ShowStatusText(ResourceStrings.cyy())
         Dim selectedCommandName As String = e.jpY74()
         If selectedCommandName = ResourceStrings.cyn() Then
             Me.LoadListFields(Me.UrlTextBox.Text.Trim())
         ElseIf selectedCommandName = ResourceStrings.dja() Then
-            Me.Notifier.__na8681e1addc28b345904a4d2(ResourceStrings.bls())
-            Me.Notifier.__n31a2719482419b0b956ec4ca(True)
+            Me.Notifier.ShowStatusText(ResourceStrings.bls())
+            Me.Notifier.SetMarqueeStyle(True)
             Me.isValidMetadata = Me.settings.Lookup.IsValidMetadataTable(Me.settings.BatchOptions.BatchFileName, Me.settings.BatchOptions.BatchSheetName, Me.metadataStatus)
         End If
 
@@ -115,7 +115,7 @@ Partial Public Class ReferenceSettingsDialog
                 If Me.IsUrlWellFormed() Then
                     ' The command name passed here must match the one Notifier_BusyState checks,
                     ' or the load never runs.
-                    Me.Notifier.__n8ac99317c1eaf9a81127e756(Me, ResourceStrings.cyn(), Nothing)
+                    Me.Notifier.RunProcess(Me, ResourceStrings.cyn(), Nothing)
                 End If
             End If
         End If
@@ -194,7 +194,7 @@ Partial Public Class ReferenceSettingsDialog
 
         ' In batch mode the per-list option is hidden and the batch file controls are enabled.
         ' Outside batch mode the saved option decides which panel shows.
-        Dim batchReferenceOption As Boolean = (DirectCast(Me.settings, TaskBase).__n092b58ae8835945738faf618() = ResourceStrings.baj())
+        Dim batchReferenceOption As Boolean = (DirectCast(Me.settings, TaskBase).GetTaskType() = ResourceStrings.baj())
 
         Me.BatchFileLabel.Enabled = batchReferenceOption
         Me.LoadButton.Enabled = batchReferenceOption
@@ -291,7 +291,7 @@ Partial Public Class ReferenceSettingsDialog
 
         Me.TemplateNameComboBox.Items.Clear()
         Dim currentTemplateName As String
-        For Each currentTemplateName In Me.referenceTemplates.__nad56baba6db5d957a6d1ec91()
+        For Each currentTemplateName In Me.referenceTemplates.GetTemplateNames()
             Me.TemplateNameComboBox.Items.Add(currentTemplateName)
         Next
 
@@ -311,7 +311,7 @@ Partial Public Class ReferenceSettingsDialog
         Me.Refresh()
         ' This name must match the batch branch in Notifier_BusyState, which runs the metadata
         ' table check.
-        Me.Notifier.__n8ac99317c1eaf9a81127e756(Me, ResourceStrings.dja(), Nothing)
+        Me.Notifier.RunProcess(Me, ResourceStrings.dja(), Nothing)
         Me.Refresh()
         WindowPaintLock.LockWindowPainting(Me.Handle)
 
@@ -463,8 +463,8 @@ Partial Public Class ReferenceSettingsDialog
             Dim objectType As RemoteObjectType = Nothing
             Dim client As SiteClient = New SiteClient(Me.credentials, ContextFactory.zy())
 
-            Me.ppyWz = client.__nf0aee4889e3db025d72c081c(webUrl, "")
-            response = CType(Me.ppyWz.__n86160922911807d518cf89cb(webUrl, objectType), RemoteResponse)
+            Me.sessionSource = client.ConnectToWeb(webUrl, "")
+            response = CType(Me.sessionSource.GetObjectAtUrl(webUrl, objectType), RemoteResponse)
 
             ' List results are used as they are. For form results, the fields are taken from the
             ' returned form data.
@@ -472,11 +472,11 @@ Partial Public Class ReferenceSettingsDialog
                 Case RemoteObjectType.List
                     Me.currentList = CType(response, ListDataResult)
                 Case RemoteObjectType.Form
-                    Me.SWwCbZ = CType(response, RemoteListResultWithFields)
-                    Me.currentList = Me.SWwCbZ.GetList()
+                    Me.currentListResult = CType(response, RemoteListResultWithFields)
+                    Me.currentList = Me.currentListResult.GetList()
                 Case Else
                     Me.currentList = Nothing
-                    MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
+                    MessageBox.Show(CType(Me.Notifier.StatusWindow(), IWin32Window), ResourceStrings.cyl(), _
                                     AppHost.GetErrorLogWriter().ProductName, _
                                     MessageBoxButtons.OK, _
                                     MessageBoxIcon.Exclamation)
@@ -486,9 +486,9 @@ Partial Public Class ReferenceSettingsDialog
             ' same URL until the text is edited.
             Me.UrlTextBox.Tag = Me.UrlTextBox.Text
             If Me.currentList IsNot Nothing Then
-                If Me.currentList.__nec6e1c77fb34b500939e1aa0() IsNot Nothing Then
+                If Me.currentList.GetListFields() IsNot Nothing Then
                     Dim field As ReferenceItem
-                    For Each field In Me.currentList.__nec6e1c77fb34b500939e1aa0()
+                    For Each field In Me.currentList.GetListFields()
                         Me.AvailableFieldsListBox.Items.Add(field.GetDisplayName())
                     Next
                     ' The list is sorted and uses MultiSimple selection, so this preselects the
@@ -499,11 +499,11 @@ Partial Public Class ReferenceSettingsDialog
         Catch ex As RemoteException
             ' The Tag is cleared after a failure so that Go can retry the same URL.
             Me.UrlTextBox.Tag = ""
-            MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(CType(Me.Notifier.StatusWindow(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.cyn(), ex.Message)
         Catch ex As System.Exception
             Me.UrlTextBox.Tag = ""
-            MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(CType(Me.Notifier.StatusWindow(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.cyn(), ex.Message)
         End Try
 
@@ -518,7 +518,7 @@ Partial Public Class ReferenceSettingsDialog
     ''' </summary>
     Public WriteOnly Property ResultSource() As IRemoteSessionSource
         Set(ByVal value As IRemoteSessionSource)
-            Me.ppyWz = value
+            Me.sessionSource = value
         End Set
     End Property
 

@@ -4,33 +4,33 @@
 using System.Collections.Generic;
 using System.Collections.Specialized;
 using CallbackContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Importing
 {
     public partial class SyncRequest
     {
-        private __n0767a9efde960dde83b429fe[] po, pp;
-        private ImportContext pq;
-        private Dictionary<CacheKey, StringCollection> pr;
+        private NamedField[] entries, sources;
+        private ImportContext envelope;
+        private Dictionary<CacheKey, StringCollection> mappings;
     }
 
     public partial class ResponseState
     {
-        private ContentItem rm, rk;
-        private FileIdentity rl;
+        private ContentItem request, options;
+        private FileIdentity body;
     }
 
     public partial class CallContext
     {
-        private ImportContext ql;
-        private ContentItem qi;
+        private ImportContext request;
+        private ContentItem options;
     }
 
     public partial class FolderQuery
     {
-        private ContentItem sm;
+        private ContentItem options;
         private Pelvera.Dockit.Importing.ProcessManagement.FolderTraversalOption traversal;
-        private DocumentExporter.FolderOption sn;
+        private DocumentExporter.FolderOption folderMode;
     }
 }

@@ -4,9 +4,9 @@ namespace App.Models
 {
     public partial class MetadataImportSettings
     {
-        private FileNameTable eh;
-        private EntryTable ei;
-        private ColumnLookup YRzw9Z = new ColumnLookup();
+        private FileNameTable importProfiles;
+        private EntryTable fieldMappings;
+        private ColumnLookup mappings = new ColumnLookup();
     }
 
     public partial class OptionsRow

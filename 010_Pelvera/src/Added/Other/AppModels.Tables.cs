@@ -12,28 +12,6 @@ namespace App.Models
         {
             get { return Table; }
         }
-
-        /// <summary>Adds a mapping row: option text, source column, destination key, default value.</summary>
-        public void fg(string optionText, string sourceColumn, string destinationKey, string defaultValue)
-        {
-            AddEntry(optionText, sourceColumn, destinationKey, defaultValue);
-        }
-
-        /// <summary>The row of a destination key, or null.</summary>
-        public DataRow ZRm4lZ(string destinationKey)
-        {
-            return FindEntry(destinationKey);
-        }
-
-        public void fh()
-        {
-            ClearEntries();
-        }
-
-        public DataRowCollection fj()
-        {
-            return GetEntries();
-        }
     }
 
     public partial class FileNameTable

@@ -6,18 +6,6 @@ namespace BdcFields
 {
     public partial class SiteContext
     {
-        /// <summary>The site's url (SiteUrl).</summary>
-        internal string czh
-        {
-            get { return webUrl; }
-        }
-
-        /// <summary>The credentials the site's services are called with (Credentials).</summary>
-        internal ICredentials Kvmqi
-        {
-            get { return credentials; }
-        }
-
         /// <summary>The signed-in connection that prepares the site's service proxies (Context).</summary>
         internal RemoteAuthenticator Authenticator
         {
@@ -25,35 +13,9 @@ namespace BdcFields
         }
 
         /// <summary>Opens the sign-in session on the site's url (Settings; Initialize opens it at once).</summary>
-        private void st()
+        private void OpenSession()
         {
             authSession = authenticator.CreateSession(webUrl);
-        }
-
-        internal bool tb(string fileUrl, string comment, Pelvera.Dockit.Importing.Remoting.CheckInType checkInType)
-        {
-            return CheckIn(fileUrl, comment, checkInType);
-        }
-
-        internal string sw(string name, out string userId)
-        {
-            return ResolveUser(name, out userId);
-        }
-
-        internal string QneZzZ(string name, out string groupId)
-        {
-            return ResolveGroup(name, out groupId);
-        }
-
-        internal string sy(string audienceNames, out string resolvedAudiences)
-        {
-            return ResolveAudiences(audienceNames, out resolvedAudiences);
-        }
-
-        /// <summary>The version of the server's import service (SiteInfo).</summary>
-        internal SourceDefinition czk
-        {
-            get { return sourceDefinition; }
         }
     }
 
@@ -77,36 +39,36 @@ namespace BdcFields
 
         /// <summary>The library as the site's list collection names it (its id: the Lists service takes it as the list
         /// name, the metadata service as the list's Guid).</summary>
-        internal string deo
+        internal string ListId
         {
             get { return url; }
         }
 
         /// <summary>The site's column mapper (SiteContext.License), through which the library's managed metadata and
         /// lookup values are resolved.</summary>
-        internal d.ColumnMapper Eqk0U
+        internal d.ColumnMapper SiteColumnMapper
         {
             get { return site.License; }
         }
     }
 
-    /// <summary>The sub-folders (adp) and files (files) of an item, as RemoteAuthenticator's listing fills them.</summary>
+    /// <summary>The sub-folders (folders) and files (files) of an item, as RemoteAuthenticator's listing fills them.</summary>
     public partial class FolderData : System.IDisposable
     {
-        internal System.Collections.Generic.List<SharePointItem> adp;
+        internal System.Collections.Generic.List<SharePointItem> folders;
         internal System.Collections.Generic.List<RemoteDocument> files;
 
         /// <summary>The sub-folders (SharePointItem.ChildItems).</summary>
-        internal System.Collections.ObjectModel.ReadOnlyCollection<SharePointItem> dci
+        internal System.Collections.ObjectModel.ReadOnlyCollection<SharePointItem> SubFolders
         {
-            get { return adp.AsReadOnly(); }
+            get { return folders.AsReadOnly(); }
         }
 
         public void Dispose()
         {
-            if (adp != null)
+            if (folders != null)
             {
-                adp.Clear();
+                folders.Clear();
             }
             if (files != null)
             {
@@ -122,93 +84,13 @@ namespace BdcFields
     }
 }
 
-namespace BdcFields
-{
-    using System.Collections.Generic;
-    using System.Collections.Specialized;
-
-    /// <summary>
-    /// RemoteAuthenticator's requests under the names SiteContext, SharePointItem, RemoteDocument and BdcField call them
-    /// by. The short names follow the order the requests are declared in (SendEncodedRequest … PostFormWithRefParams; the
-    /// two listings share one name); the others are joined by their signatures.
-    /// </summary>
-    internal static class RemoteAuthenticatorNames
-    {
-        /// <summary>Signs a web service proxy of the site in as the connection is (ApplyAuthToSoapClient).</summary>
-        internal static void ant(this RemoteAuthenticator authenticator, System.Web.Services.Protocols.SoapHttpClientProtocol service)
-        {
-            authenticator.ApplyAuthToSoapClient(service);
-        }
-
-        internal static bool amz(this RemoteAuthenticator authenticator, string url)
-        {
-            return authenticator.SendEncodedRequest(url);
-        }
-
-        internal static bool ana(this RemoteAuthenticator authenticator, SharePointItem item, out List<SharePointItem> folders)
-        {
-            return authenticator.ParseChildItems(item, out folders);
-        }
-
-        internal static bool ana(this RemoteAuthenticator authenticator, SharePointItem item, out List<SharePointItem> folders, out List<RemoteDocument> files)
-        {
-            return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
-        }
-
-        internal static bool anb(this RemoteAuthenticator authenticator, string url)
-        {
-            return authenticator.SendDeleteRequest(url);
-        }
-
-        internal static bool anc(this RemoteAuthenticator authenticator, string firstValue, string secondValue)
-        {
-            return authenticator.SendTwoParamRequest(firstValue, secondValue);
-        }
-
-        internal static bool ane(this RemoteAuthenticator authenticator, string value)
-        {
-            return authenticator.SendOneParamRequest(value);
-        }
-
-        internal static bool anf(this RemoteAuthenticator authenticator, string firstValue, string secondValue)
-        {
-            return authenticator.SendCredentialsRequest(firstValue, secondValue);
-        }
-
-        internal static bool ang(this RemoteAuthenticator authenticator, string fileName, NameValueCollection metadata, System.IO.Stream content, bool overwrite, out string result, string location, bool isGetRequest)
-        {
-            return authenticator.PostFormWithResult(fileName, metadata, content, overwrite, out result, location, isGetRequest);
-        }
-
-        internal static bool anh(this RemoteAuthenticator authenticator, string fileName, ref NameValueCollection metadata, System.IO.Stream content, bool overwrite, out string result, string location, bool isGetRequest)
-        {
-            return authenticator.PostFormWithRefParams(fileName, ref metadata, content, overwrite, out result, location, isGetRequest);
-        }
-
-        internal static bool PfXV6Z(this RemoteAuthenticator authenticator, string url, NameValueCollection metadata, out string firstValue, out string secondValue)
-        {
-            return authenticator.SendAndReadPair(url, metadata, out firstValue, out secondValue);
-        }
-
-        internal static bool JDuol(this RemoteAuthenticator authenticator, string url)
-        {
-            return authenticator.SendUrlCommand(url);
-        }
-
-        internal static bool pJdFkZ(this RemoteAuthenticator authenticator, string url, out NameValueCollection properties)
-        {
-            return authenticator.RequestParameters(url, out properties);
-        }
-    }
-}
-
 namespace ListValueSplitter
 {
     public static partial class FieldNameEncoder
     {
         /// <summary>A field's name as the server keys its values: the internal form of the name, each character a name
         /// can't hold written as _xHHHH_ ("Doc Type" gives Doc_x0020_Type).</summary>
-        public static string __nf642d4821b67aa20eb580cb8(string fieldName)
+        public static string EncodeFieldName(string fieldName)
         {
             return System.Xml.XmlConvert.EncodeName(fieldName);
         }

@@ -17,7 +17,7 @@ namespace Contracts
         }
 
         /// <summary>The table (BufferingSettings, DocumentMetadataRow, _data_declarations).</summary>
-        protected DataTable __nfe022c77cf1889b12ae4fc92
+        protected DataTable SettingsTable
         {
             get { return m_DataTable; }
             set { m_DataTable = value; }
@@ -29,11 +29,6 @@ namespace Contracts
             get { return m_DataRow; }
         }
 
-        protected DataRow __nbfcebf0c7665626a77e0be88
-        {
-            get { return m_DataRow; }
-        }
-
         /// <summary>The column the accessor reads or writes next.</summary>
         protected string ColumnName
         {
@@ -41,7 +36,7 @@ namespace Contracts
             set { m_FieldName = value; }
         }
 
-        protected string QcuuO
+        protected string CurrentColumn
         {
             get { return m_FieldName; }
             set { m_FieldName = value; }
@@ -53,24 +48,14 @@ namespace Contracts
             return rowExists;
         }
 
-        protected bool __n454c6f140f66666ed64a6c90()
-        {
-            return rowExists;
-        }
-
         /// <summary>Adds the working row when the table holds none.</summary>
         protected void EnsureRow()
         {
             checkAndCreateRow();
         }
 
-        protected void __n444fcef151d2d7ece3fc9587()
-        {
-            checkAndCreateRow();
-        }
-
         /// <summary>An accessor a table keeps beside its row (CustomPropertySource's custom properties).</summary>
-        protected Export.Data.CustomPropertyAccessor KAtjC { get; set; }
+        protected Export.Data.CustomPropertyAccessor PropertyAccessor { get; set; }
 
         /// <summary>Starts the table with one attribute column per (name, type) pair.</summary>
         protected void CreateTable(string tableName, params object[] columns)
@@ -248,10 +233,10 @@ namespace Evaluation
     }
 
     /// <summary>MetadataImport's import project (ExportJob): an import task's settings, read by the names App.Models'
-    /// task settings use too (ExportContracts.ImportTaskBase: GUYpNZ, __n092b…, __n935c…, pYnjl …).</summary>
-    public abstract class __n41d8c464ee4d97ccfcd2343d : ExportContracts.ImportTaskBase
+    /// task settings use too (ExportContracts.ImportTaskBase: GetSettingsDataSet, GetTaskType, GetTaskName, SetSaveRequested …).</summary>
+    public abstract class ImportProjectBase : ExportContracts.ImportTaskBase
     {
-        protected __n41d8c464ee4d97ccfcd2343d(string projectName, string structureXml) : base(projectName, structureXml)
+        protected ImportProjectBase(string projectName, string structureXml) : base(projectName, structureXml)
         {
         }
     }

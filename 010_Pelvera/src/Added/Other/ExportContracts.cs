@@ -28,7 +28,7 @@ namespace ExportContracts
 
         private bool saveRequested;
 
-        /// <summary>Writes the settings only when the task asked for it (pYnjl) since the last save.</summary>
+        /// <summary>Writes the settings only when the task asked for it (SetSaveRequested) since the last save.</summary>
         public override bool Save()
         {
             if (!saveRequested)
@@ -40,13 +40,13 @@ namespace ExportContracts
         }
 
         /// <summary>Marks the settings to be written by the next Save.</summary>
-        protected void pYnjl(bool value)
+        protected void SetSaveRequested(bool value)
         {
             saveRequested = value;
         }
 
         /// <summary>The saved settings to read ("" for a task not saved yet).</summary>
-        protected string PF7lmZ()
+        protected string GetSavedSettingsFile()
         {
             return System.IO.File.Exists(TaskSettingsFile) ? TaskSettingsFile : "";
         }
@@ -71,37 +71,37 @@ namespace ExportContracts
 
         /// <summary>The task's list of processed items (MetadataImport's ExportJob writes its DataWriter there; TemplateHost
         /// names it GetSourceSite).</summary>
-        protected string __n24a8e812a644296a5c4b74e5()
+        protected string GetTaskSettingsProcessedItemsFile()
         {
             return TaskSettingsProcessedItemsFile;
         }
 
         /// <summary>True for a task created through the re-import feature, whose rows carry complete paths.</summary>
-        protected bool __nccce10372b1a008d6c86f717()
+        protected bool IsCreatedThroughReimport()
         {
             return CreatedThroughReimportFeature;
         }
 
         /// <summary>The task's settings tables.</summary>
-        protected DataSet GUYpNZ()
+        protected DataSet GetSettingsDataSet()
         {
             return Dataset;
         }
 
         /// <summary>The task type.</summary>
-        protected string __n092b58ae8835945738faf618()
+        protected string GetTaskType()
         {
             return TaskType;
         }
 
         /// <summary>The task name, which identifies the task.</summary>
-        protected string __n935c461d61014fb1406ceab9()
+        protected string GetTaskName()
         {
             return TaskName;
         }
 
         /// <summary>The task's folder.</summary>
-        protected string __ne2ec5b4b2793b45b589e2862()
+        protected string GetTaskFolderPath()
         {
             return TaskSettingsFolderPath;
         }
@@ -118,7 +118,7 @@ namespace ExportContracts
     public class ExportWriter : ProductSettings
     {
         /// <summary>The delimiter of the list files.</summary>
-        public string __n7ad174279e48c03a8958ff8e()
+        public string GetListDelimiter()
         {
             return JetTextDelimiter;
         }

@@ -4,21 +4,8 @@ namespace Export.Data
 {
     public partial class FileEntryTable
     {
-        /// <summary>The file ExportToFile writes (ExportPath).</summary>
-        public string ISAgWZ
-        {
-            get { return exportPath; }
-            set { exportPath = value; }
-        }
-
-        /// <summary>Writes the entries to ISAgWZ (ExportToFile).</summary>
-        public void fy()
-        {
-            ExportToFile();
-        }
-
         /// <summary>Reads the entries from the task's file (LoadFromXml).</summary>
-        public bool JBM4O()
+        public bool LoadFromFile()
         {
             return LoadFromXml();
         }

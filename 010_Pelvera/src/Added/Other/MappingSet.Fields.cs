@@ -12,15 +12,15 @@ namespace App.Importing
     public partial class MappingSet
     {
         private FileIdentity libraryIdentity;
-        private ColumnMappingSettings aet;
-        private Dictionary<CacheKey, string> aes;
-        private Dictionary<DataColumn, CacheKey> aeo;
-        private Dictionary<MappingColumns, CacheKey> aek, aem, ael, jwPwW, aen, mflXy;
-        private List<CacheKey> aeg, systemMetadataFields, unmappedItems;
-        private Dictionary<string, CacheKey> aep, aer;
-        private Dictionary<CacheKey, StringCollection> aeq;
+        private ColumnMappingSettings columnMappingSettings;
+        private Dictionary<CacheKey, string> itemLabels;
+        private Dictionary<DataColumn, CacheKey> columnItems;
+        private Dictionary<MappingColumns, CacheKey> textMappings, dateMappings, userMappings, numberMappings, choiceMappings, lookupMappings;
+        private List<CacheKey> mappedItems, systemMetadataFields, unmappedItems;
+        private Dictionary<string, CacheKey> itemsByName, itemsByAlias;
+        private Dictionary<CacheKey, StringCollection> itemValueLists;
         private Dictionary<CacheKey, CacheKey> itemLinks;
-        private CacheKey aee, sdTYiZ, aef;
+        private CacheKey titleItem, secondaryItem, categoryItem;
     }
 
     /// <summary>A source column and the library field it matches.</summary>

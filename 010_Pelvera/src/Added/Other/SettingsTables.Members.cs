@@ -59,18 +59,6 @@ namespace MetadataImport
             get { return ReadValue(nameof(AttachmentPathFormat), DefaultAttachmentPathFormat); }
             set { WriteValue(nameof(AttachmentPathFormat), value, DefaultAttachmentPathFormat); }
         }
-
-        public bool czt
-        {
-            get { return IsPathRequired; }
-            set { IsPathRequired = value; }
-        }
-
-        public int czu
-        {
-            get { return AttachmentPathFormat; }
-            set { AttachmentPathFormat = value; }
-        }
     }
 
     /// <summary>The destination of the project: its production server and user, and the element the path source names
@@ -131,8 +119,7 @@ namespace a
         }
     }
 
-    /// <summary>The output settings of an import task: the folder its settings are kept in (SettingsPath; App.Models'
-    /// ImportJob sets it as dgs).</summary>
+    /// <summary>The output settings of an import task: the folder its settings are kept in (SettingsPath).</summary>
     public partial class ConnectionSettings
     {
         public ConnectionSettings()
@@ -144,12 +131,6 @@ namespace a
         {
             get { return ReadValue(nameof(SettingsPath), ""); }
             set { WriteValue(nameof(SettingsPath), value, ""); }
-        }
-
-        public string dgs
-        {
-            get { return SettingsPath; }
-            set { SettingsPath = value; }
         }
     }
 
@@ -224,7 +205,7 @@ namespace Export.Data
             }
         }
 
-        public void JBM4O()
+        public void LoadFromFile()
         {
             LoadFromXml();
         }

@@ -5,13 +5,13 @@ namespace MetadataImport
 {
     public abstract partial class TemplateHost
     {
-        /// <summary>The task type, which picks the handlers (__n092b…).</summary>
+        /// <summary>The task type, which picks the handlers (GetTaskType).</summary>
         protected string GetWorkingMode()
         {
             return TaskType;
         }
 
-        /// <summary>The saved settings to read, "" for a task not saved yet (PF7lmZ).</summary>
+        /// <summary>The saved settings to read, "" for a task not saved yet (GetSavedSettingsFile).</summary>
         protected string GetSelfPath()
         {
             return System.IO.File.Exists(TaskSettingsFile) ? TaskSettingsFile : "";
@@ -29,19 +29,19 @@ namespace MetadataImport
             RetrieveTaskDetailsFromDataSet();
         }
 
-        /// <summary>Marks the settings to be written by the next Save (pYnjl).</summary>
+        /// <summary>Marks the settings to be written by the next Save (SetSaveRequested).</summary>
         protected void IsReCreateProcess(bool value)
         {
             SetDirty(value);
         }
 
-        /// <summary>The task's folder, where the reports are copied (__ne2ec…).</summary>
+        /// <summary>The task's folder, where the reports are copied (GetTaskFolderPath).</summary>
         protected string GetSynchronizedTextFilePath()
         {
             return TaskSettingsFolderPath;
         }
 
-        /// <summary>The task name, which identifies the task to the source handler (__n935c…).</summary>
+        /// <summary>The task name, which identifies the task to the source handler (GetTaskName).</summary>
         protected string GetDocumentStorageServer()
         {
             return TaskName;
@@ -53,7 +53,7 @@ namespace MetadataImport
             return TaskSettingsCSVFile;
         }
 
-        /// <summary>The task's list of processed items, the table handler's file (__n24a8…).</summary>
+        /// <summary>The task's list of processed items, the table handler's file (GetTaskSettingsProcessedItemsFile).</summary>
         protected string GetSourceSite()
         {
             return TaskSettingsProcessedItemsFile;

@@ -19,9 +19,9 @@ namespace App.IO
 		{
 			if (searchOption == SearchOption.AllDirectories)
 			{
-				return global::g.ac.mb(path, -1, out fileCount, out directoryCount);
+				return global::g.NativeFileMethods.GetFolderSize(path, -1, out fileCount, out directoryCount);
 			}
-			return global::g.ac.mb(path, 0, out fileCount, out directoryCount);
+			return global::g.NativeFileMethods.GetFolderSize(path, 0, out fileCount, out directoryCount);
 		}
 
 		/// <summary>
@@ -31,11 +31,11 @@ namespace App.IO
 		public static string GetFullPath(string path)
 		{
 			StringBuilder stringBuilder = new StringBuilder(path.Length + 1);
-			uint num = global::g.NativeMethods.LHVef(path, (uint)stringBuilder.Capacity, stringBuilder, IntPtr.Zero);
+			uint num = global::g.NativeMethods.GetFullPathName(path, (uint)stringBuilder.Capacity, stringBuilder, IntPtr.Zero);
 			if (num > stringBuilder.Capacity)
 			{
 				stringBuilder.Capacity = (int)num;
-				num = global::g.NativeMethods.LHVef(path, num, stringBuilder, IntPtr.Zero);
+				num = global::g.NativeMethods.GetFullPathName(path, num, stringBuilder, IntPtr.Zero);
 			}
 			return stringBuilder.ToString();
 		}
@@ -58,7 +58,7 @@ namespace App.IO
 			try
 			{
 				long length = path.Length;
-				if (length < (long)global::g.NativeMethods.ku)
+				if (length < (long)global::g.NativeMethods.MaxPath)
 				{
 					return false;
 				}
@@ -77,7 +77,7 @@ namespace App.IO
 		public static bool IsSystemDirectory(string path)
 		{
 			bool flag;
-			if (path.Length >= global::g.NativeMethods.ku)
+			if (path.Length >= global::g.NativeMethods.MaxPath)
 			{
 				FileAttributes fileAttributes = global::g.NativeMethods.GetFileAttributes(LongPathNative.ToExtendedPath(path));
 				return fileAttributes.HasFlag(FileAttributes.System);
@@ -268,11 +268,11 @@ namespace App.IO
 		/// </summary>
 		internal static void EnsureDirectory(string LongPath)
 		{
-			if (LongPath.Length >= global::g.NativeMethods.ku)
+			if (LongPath.Length >= global::g.NativeMethods.MaxPath)
 			{
 				try
 				{
-					if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.lDpGfZ(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
+					if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.CreateDirectory(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
 					{
 						int lastWin32Error = Marshal.GetLastWin32Error();
 						Win32Exception ex = new Win32Exception(lastWin32Error);
@@ -301,7 +301,7 @@ namespace App.IO
 		/// </summary>
 		internal static void EnsureDirectory(string LongPath, string CharacterToCheck)
 		{
-			if (LongPath.Length >= global::g.NativeMethods.ku)
+			if (LongPath.Length >= global::g.NativeMethods.MaxPath)
 			{
 				if (!FileSystemHelper.parentDirectoryCreated)
 				{
@@ -311,7 +311,7 @@ namespace App.IO
 					{
 						text = text.Remove(num);
 					}
-					if (!FileSystemHelper.DirectoryExists(text) && !global::g.NativeMethods.lDpGfZ(LongPathNative.ToExtendedPath(text), IntPtr.Zero))
+					if (!FileSystemHelper.DirectoryExists(text) && !global::g.NativeMethods.CreateDirectory(LongPathNative.ToExtendedPath(text), IntPtr.Zero))
 					{
 						try
 						{
@@ -337,7 +337,7 @@ namespace App.IO
 					FileSystemHelper.parentDirectoryCreated = true;
 				}
 				// The leaf is created only when it does not already exist.
-				if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.lDpGfZ(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
+				if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.CreateDirectory(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
 				{
 					try
 					{
@@ -361,11 +361,11 @@ namespace App.IO
 
 		internal static void DeleteDirectory(string Name, bool Recursive)
 		{
-			// This uses the threshold kv, not ku. The long-path branch ignores Recursive, and a
+			// This uses the threshold MaxDirectoryPath, not MaxPath. The long-path branch ignores Recursive, and a
 			// failure is logged and rethrown.
-			if (Name.Length >= global::g.NativeMethods.kv)
+			if (Name.Length >= global::g.NativeMethods.MaxDirectoryPath)
 			{
-				if (!global::g.NativeMethods.lh(LongPathNative.ToExtendedPath(Name)))
+				if (!global::g.NativeMethods.RemoveDirectory(LongPathNative.ToExtendedPath(Name)))
 				{
 					try
 					{
@@ -405,16 +405,16 @@ namespace App.IO
 			string result;
 			try
 			{
-				if (path.Length < global::g.NativeMethods.ku)
+				if (path.Length < global::g.NativeMethods.MaxPath)
 				{
 					return path;
 				}
 				string extendedPath = Resources.Messages.daf() + path;
-				if (global::g.NativeMethods.le(extendedPath, null, 0) > 0u)
+				if (global::g.NativeMethods.GetShortPathName(extendedPath, null, 0) > 0u)
 				{
-					uint requiredLength = global::g.NativeMethods.le(extendedPath, null, 0);
+					uint requiredLength = global::g.NativeMethods.GetShortPathName(extendedPath, null, 0);
 					char[] buffer = new char[requiredLength];
-					global::g.NativeMethods.le(extendedPath, buffer, buffer.Length);
+					global::g.NativeMethods.GetShortPathName(extendedPath, buffer, buffer.Length);
 					// The first four characters, the prefix added above, are dropped. The text is
 					// then cut at the last NUL. Any failure returns the original path.
 					string trimmedPath = new string(buffer).Substring(4);
@@ -446,9 +446,9 @@ namespace App.IO
 			// The capacity of 255 is used first. If the second call reports a larger length, the
 			// buffer is allocated again at that size and the call repeated.
 			StringBuilder stringBuilder = new StringBuilder(255);
-			global::g.ac.ly(fileName, stringBuilder, stringBuilder.Capacity);
+			global::g.NativeFileMethods.GetShortPathName(fileName, stringBuilder, stringBuilder.Capacity);
 			fileName = stringBuilder.ToString();
-			uint num = global::g.NativeMethods.lb(fileName, stringBuilder, stringBuilder.Capacity);
+			uint num = global::g.NativeMethods.GetLongPathName(fileName, stringBuilder, stringBuilder.Capacity);
 			if (num > 0u && (long)num < stringBuilder.Capacity)
 			{
 				// Only the first character is lower-cased, which typically lowers the drive
@@ -459,7 +459,7 @@ namespace App.IO
 			if (num > 0u)
 			{
 				stringBuilder = new StringBuilder((int)num);
-				num = global::g.NativeMethods.lb(fileName, stringBuilder, stringBuilder.Capacity);
+				num = global::g.NativeMethods.GetLongPathName(fileName, stringBuilder, stringBuilder.Capacity);
 				stringBuilder[0] = char.ToLower(stringBuilder[0]);
 				return stringBuilder.ToString(0, (int)num);
 			}
@@ -493,15 +493,15 @@ namespace App.IO
 			try
 			{
 				string text = DirectoryName + Resources.Messages.bfd() + FileName + FileExtension;
-				if (text.Length >= global::g.NativeMethods.ku)
+				if (text.Length >= global::g.NativeMethods.MaxPath)
 				{
 					string extendedPath = LongPathNative.ToExtendedPath(DirectoryName);
-					if (global::g.NativeMethods.le(extendedPath, null, 0) > 0u)
+					if (global::g.NativeMethods.GetShortPathName(extendedPath, null, 0) > 0u)
 					{
 						string directoryPath = string.Empty;
-						uint requiredLength = global::g.NativeMethods.le(extendedPath, null, 0);
+						uint requiredLength = global::g.NativeMethods.GetShortPathName(extendedPath, null, 0);
 						char[] buffer = new char[requiredLength];
-						global::g.NativeMethods.le(extendedPath, buffer, buffer.Length);
+						global::g.NativeMethods.GetShortPathName(extendedPath, buffer, buffer.Length);
 						// The first four characters, the prefix, are dropped before the directory
 						// is joined to the file name.
 						string trimmedPath = new string(buffer).Substring(4);
@@ -540,7 +540,7 @@ namespace App.IO
 			bool result = false;
 			try
 			{
-				if (psDirectory.Length >= global::g.NativeMethods.ku)
+				if (psDirectory.Length >= global::g.NativeMethods.MaxPath)
 				{
 					bool flag = LongPathNative.TryIsDirectory(psDirectory, out result);
 					result = (flag && result);

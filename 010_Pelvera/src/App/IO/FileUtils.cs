@@ -16,7 +16,7 @@ namespace App.IO
         public static string FormatByteSize(long FileSize)
         {
             System.Text.StringBuilder StrBuilder = new System.Text.StringBuilder(11);
-            NativeMethods.lm(FileSize, StrBuilder, StrBuilder.Capacity);
+            NativeMethods.StrFormatByteSize(FileSize, StrBuilder, StrBuilder.Capacity);
             return StrBuilder.ToString();
         }
 
@@ -46,7 +46,7 @@ namespace App.IO
 
             // Paths at or over the length limit skip FileInfo and read attributes through the
             // extended path form; this branch does not log and does not catch errors.
-            if (FilePath.Length >= NativeMethods.kv)
+            if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
             {
                 FileAttributes Fa;
                 // This call throws when FilePath is null, because Length is read before any null
@@ -153,7 +153,7 @@ namespace App.IO
             {
                 // Paths under the limit are returned unchanged; longer ones keep the file name and
                 // replace the parent folder with its short form.
-                if (LongPath.Length >= NativeMethods.kv)
+                if (LongPath.Length >= NativeMethods.MaxDirectoryPath)
                 {
                     string ShortPath = string.Empty;
                     string Buffer = string.Empty;
@@ -177,11 +177,11 @@ namespace App.IO
                     // The first call with a null buffer asks only for the required length; zero
                     // means failure, and the Win32 error is read right after it so nothing can
                     // overwrite it.
-                    uint ShortPathLength = NativeMethods.le(ShortPath, null, 0);
+                    uint ShortPathLength = NativeMethods.GetShortPathName(ShortPath, null, 0);
                     if (ShortPathLength > 0)
                     {
                         char[] CharShortPath = new char[ShortPathLength];
-                        NativeMethods.le(ShortPath, CharShortPath, CharShortPath.Length);
+                        NativeMethods.GetShortPathName(ShortPath, CharShortPath, CharShortPath.Length);
                         ShortPath = new string(CharShortPath);
                         // The buffer may end in a terminating null, which is cut off before the
                         // path is joined to the file name.
@@ -232,10 +232,10 @@ namespace App.IO
             long Len = 0;
             try
             {
-                if (FilePath.Length >= NativeMethods.kv)
+                if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
                 {
                     NativeMethods.FileInformation Wfad;
-                    using (NativeMethods.NativeFileHandle Handle = NativeMethods.EENMA(LongPathNative.ToExtendedPath(FilePath), out Wfad))
+                    using (NativeMethods.NativeFileHandle Handle = NativeMethods.FindFirstFile(LongPathNative.ToExtendedPath(FilePath), out Wfad))
                     {
                         // The error code is read before any other call, so the Win32 error belongs
                         // to this lookup.
@@ -247,15 +247,15 @@ namespace App.IO
                         }
                     }
                     {
-                        long LargeFileVal = Wfad.lr;
-                        long SmallFileVal = Wfad.lq;
+                        long LargeFileVal = Wfad.nFileSizeLow;
+                        long SmallFileVal = Wfad.nFileSizeHigh;
 
                         if (LargeFileVal < 0)
                         {
                             // A negative low part means the unsigned 32-bit value went negative as
-                            // a long, so adding kw brings it back into range; the high part is
-                            // scaled by kw.
-                            Len = NativeMethods.kw * SmallFileVal + (NativeMethods.kw + LargeFileVal);
+                            // a long, so adding SizeHighMultiplier brings it back into range; the high part is
+                            // scaled by SizeHighMultiplier.
+                            Len = NativeMethods.SizeHighMultiplier * SmallFileVal + (NativeMethods.SizeHighMultiplier + LargeFileVal);
                         }
                         else
                         {
@@ -279,7 +279,7 @@ namespace App.IO
                     {
                         NativeMethods.FileInformation Wfad;
                         NativeMethods.NativeFileHandle Handle;
-                        using (Handle = NativeMethods.EENMA(LongPathNative.ToExtendedPath(FilePath), out Wfad))
+                        using (Handle = NativeMethods.FindFirstFile(LongPathNative.ToExtendedPath(FilePath), out Wfad))
                         {
                             int ErrorCode = Marshal.GetLastWin32Error();
                             if (Handle.IsInvalid)
@@ -289,12 +289,12 @@ namespace App.IO
                             }
                         }
 
-                        long LargeFileVal = Wfad.lr;
-                        long SmallFileVal = Wfad.lq;
+                        long LargeFileVal = Wfad.nFileSizeLow;
+                        long SmallFileVal = Wfad.nFileSizeHigh;
 
                         if (LargeFileVal < 0)
                         {
-                            Len = NativeMethods.kw * SmallFileVal + (NativeMethods.kw + LargeFileVal);
+                            Len = NativeMethods.SizeHighMultiplier * SmallFileVal + (NativeMethods.SizeHighMultiplier + LargeFileVal);
                         }
                         else
                         {
@@ -327,7 +327,7 @@ namespace App.IO
             try
             {
                 NativeMethods.FileInformation Wfad;
-                using (NativeMethods.NativeFileHandle Handle = NativeMethods.EENMA(LongPathNative.ToExtendedPath(FilePath), out Wfad))
+                using (NativeMethods.NativeFileHandle Handle = NativeMethods.FindFirstFile(LongPathNative.ToExtendedPath(FilePath), out Wfad))
                 {
                     int ErrorCode = Marshal.GetLastWin32Error();
                     // An invalid handle is only logged and the method goes on, so the result is
@@ -338,21 +338,21 @@ namespace App.IO
                     }
                 }
 
-                long LargeFileVal = Wfad.lr;
-                long SmallFileVal = Wfad.lq;
+                long LargeFileVal = Wfad.nFileSizeLow;
+                long SmallFileVal = Wfad.nFileSizeHigh;
 
                 // Each FILETIME is joined from its high and low 32-bit halves into one 64-bit
                 // value and converted to local time.
-                FileDate.CreationTime = DateTime.FromFileTime(((long)Wfad.lo.dwHighDateTime << 32) + Wfad.lo.dwLowDateTime);
-                FileDate.LastAccessTime = DateTime.FromFileTime(((long)Wfad.lp.dwHighDateTime << 32) + Wfad.lp.dwLowDateTime);
-                FileDate.ModifyTime = DateTime.FromFileTime(((long)Wfad.klsIE.dwHighDateTime << 32) + Wfad.klsIE.dwLowDateTime);
-                FileDate.FileAttributes = Wfad.lt;
-                FileDate.FileSharingStatus = Wfad.lu;
+                FileDate.CreationTime = DateTime.FromFileTime(((long)Wfad.ftCreationTime.dwHighDateTime << 32) + Wfad.ftCreationTime.dwLowDateTime);
+                FileDate.LastAccessTime = DateTime.FromFileTime(((long)Wfad.ftLastAccessTime.dwHighDateTime << 32) + Wfad.ftLastAccessTime.dwLowDateTime);
+                FileDate.ModifyTime = DateTime.FromFileTime(((long)Wfad.ftLastWriteTime.dwHighDateTime << 32) + Wfad.ftLastWriteTime.dwLowDateTime);
+                FileDate.FileAttributes = Wfad.cFileName;
+                FileDate.FileSharingStatus = Wfad.cAlternateFileName;
 
                 long Len = 0;
                 if (LargeFileVal < 0)
                 {
-                    Len = NativeMethods.kw * SmallFileVal + (NativeMethods.kw + LargeFileVal);
+                    Len = NativeMethods.SizeHighMultiplier * SmallFileVal + (NativeMethods.SizeHighMultiplier + LargeFileVal);
                 }
                 else
                 {
@@ -652,12 +652,12 @@ namespace App.IO
             ExtensnPath = string.Empty;
             try
             {
-                // Only the first ku characters are shortened; the rest is put back unchanged after
+                // Only the first MaxPath characters are shortened; the rest is put back unchanged after
                 // the short part.
-                if (ConvertedPath.Length >= NativeMethods.ku)
+                if (ConvertedPath.Length >= NativeMethods.MaxPath)
                 {
-                    AbsPath = ConvertedPath.Substring(0, NativeMethods.ku);
-                    ExtensnPath = ConvertedPath.Substring(NativeMethods.ku);
+                    AbsPath = ConvertedPath.Substring(0, NativeMethods.MaxPath);
+                    ExtensnPath = ConvertedPath.Substring(NativeMethods.MaxPath);
                 }
                 else
                 {
@@ -670,9 +670,9 @@ namespace App.IO
                 ExtensnPath = AbsPath.Substring(Added) + ExtensnPath;
                 // This length is not checked for zero, so a failed lookup gives an empty short
                 // part followed by the suffix.
-                uint ConvertedBufferStringLength = NativeMethods.le(NetworkLongPath, null, 0);
+                uint ConvertedBufferStringLength = NativeMethods.GetShortPathName(NetworkLongPath, null, 0);
                 char[] LongPathBuffer = new char[ConvertedBufferStringLength];
-                NativeMethods.le(NetworkLongPath, LongPathBuffer, LongPathBuffer.Length);
+                NativeMethods.GetShortPathName(NetworkLongPath, LongPathBuffer, LongPathBuffer.Length);
                 NetworkLongPath = new string(LongPathBuffer);
                 int intNullCaharacterIndex = NetworkLongPath.LastIndexOf('\0');
                 if (intNullCaharacterIndex > -1)
@@ -701,7 +701,7 @@ namespace App.IO
             try
             {
                 long FileValue = FilePath.Length;
-                if (FileValue < NativeMethods.kv)
+                if (FileValue < NativeMethods.MaxDirectoryPath)
                 {
                     return false;
                 }
@@ -724,9 +724,9 @@ namespace App.IO
             {
                 // Long paths use the native delete with the extended form, and a failure is
                 // logged, not thrown.
-                if (FilePath.Length >= NativeMethods.kv)
+                if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
                 {
-                    if (!NativeMethods.lg(LongPathNative.ToExtendedPath(FilePath)))
+                    if (!NativeMethods.DeleteFile(LongPathNative.ToExtendedPath(FilePath)))
                     {
                         int ErrorCode = Marshal.GetLastWin32Error();
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.bpe(), Resources.Messages.daw(), new Win32Exception(ErrorCode).Message);
@@ -749,7 +749,7 @@ namespace App.IO
             bool IsFileSystemFile = false;
             try
             {
-                if (FilePath.Length >= NativeMethods.kv)
+                if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
                 {
                     bool blnDir = false;
                     IsFileSystemFile = LongPathNative.TryIsDirectory(FilePath, out blnDir);
@@ -787,9 +787,9 @@ namespace App.IO
         {
             try
             {
-                // Paths at or over ku are returned as given, because GetFullPath may reject them
+                // Paths at or over MaxPath are returned as given, because GetFullPath may reject them
                 // as too long.
-                if (FilePath.Length >= NativeMethods.ku)
+                if (FilePath.Length >= NativeMethods.MaxPath)
                 {
                     return FilePath;
                 }

@@ -25,7 +25,7 @@ namespace App.IO
 				Uri uri = new Uri(path);
 				if (uri.IsUnc)
 				{
-					path = path.TrimStart(g.NativeMethods.kz);
+					path = path.TrimStart(g.NativeMethods.UncLeadingSeparators);
 					return Resources.Messages.dad() + path;
 				}
 			}
@@ -44,7 +44,7 @@ namespace App.IO
 		{
 			string fullSourcePath = LongPathNative.GetFullPath(sourcePath, Resources.Messages.daj());
 			string fullDestinationPath = LongPathNative.GetFullPath(destinationPath, Resources.Messages.daj());
-			if (!g.NativeMethods.ld(fullSourcePath, fullDestinationPath))
+			if (!g.NativeMethods.MoveFile(fullSourcePath, fullDestinationPath))
 			{
 				throw LongPathNative.CreateLastException();
 			}
@@ -58,7 +58,7 @@ namespace App.IO
 		{
 			sourcePath = LongPathNative.GetFullPath(sourcePath, Resources.Messages.daj());
 			destinationPath = LongPathNative.GetFullPath(destinationPath, Resources.Messages.daj());
-			if (!g.NativeMethods.lc(sourcePath, destinationPath, !overwrite))
+			if (!g.NativeMethods.CopyFile(sourcePath, destinationPath, !overwrite))
 			{
 				throw LongPathNative.CreateLastException();
 			}
@@ -84,7 +84,7 @@ namespace App.IO
 		private static SafeFileHandle OpenHandle(string path, FileMode mode, FileAccess access, FileShare share, FileOptions options)
 		{
 			g.NativeMethods.FileAccess fileAccess = LongPathNative.ToNativeAccess(access);
-			SafeFileHandle safeFileHandle = g.ac.CreateFile(path, fileAccess, (uint)share, IntPtr.Zero, (uint)mode, (uint)options, IntPtr.Zero);
+			SafeFileHandle safeFileHandle = g.NativeFileMethods.CreateFile(path, fileAccess, (uint)share, IntPtr.Zero, (uint)mode, (uint)options, IntPtr.Zero);
 			if (safeFileHandle.IsInvalid)
 			{
 				throw LongPathNative.CreateLastException();
@@ -138,7 +138,7 @@ namespace App.IO
 		/// </summary>
 		private static g.NativeMethods.NativeFileHandle FindFirst(string path, out g.NativeMethods.FileInformation findData)
 		{
-			g.NativeMethods.NativeFileHandle handle = g.NativeMethods.EENMA(path, out findData);
+			g.NativeMethods.NativeFileHandle handle = g.NativeMethods.FindFirstFile(path, out findData);
 			if (handle.IsInvalid)
 			{
 				int lastWin32Error = Marshal.GetLastWin32Error();
@@ -175,12 +175,12 @@ namespace App.IO
 				string fileName;
 				do
 				{
-					fileName = findData.lt;
+					fileName = findData.cFileName;
 					// Entries carrying the System attribute are skipped unless includeSystem is
 					// true.
-					if (includeSystem || (findData.ln & FileAttributes.System) != FileAttributes.System)
+					if (includeSystem || (findData.dwFileAttributes & FileAttributes.System) != FileAttributes.System)
 					{
-						if (LongPathNative.IsDirectoryAttribute(findData.ln))
+						if (LongPathNative.IsDirectoryAttribute(findData.dwFileAttributes))
 						{
 							// The special directory names are always excluded so that callers
 							// never recurse into themselves or their parent.
@@ -192,13 +192,13 @@ namespace App.IO
 						else if (includeFiles)
 						{
 							result.Add(Path.Combine(relativePath, fileName));
-							long sizeLow = findData.lr;
-							long sizeHigh = findData.lq;
+							long sizeLow = findData.nFileSizeLow;
+							long sizeHigh = findData.nFileSizeHigh;
 							// The size comes in two 32-bit halves. A low half that reads as
 							// negative is corrected before it is combined with the high half.
 							if (sizeLow < 0L)
 							{
-								fileSize += g.NativeMethods.kw * sizeHigh + (g.NativeMethods.kw + sizeLow);
+								fileSize += g.NativeMethods.SizeHighMultiplier * sizeHigh + (g.NativeMethods.SizeHighMultiplier + sizeLow);
 							}
 							else
 							{
@@ -207,7 +207,7 @@ namespace App.IO
 						}
 					}
 				}
-				while (g.NativeMethods.lj(handle, out findData));
+				while (g.NativeMethods.FindNextFile(handle, out findData));
 				// The loop ends when the find-next call fails. Error 18 (no more files) is the
 				// normal end; any other code throws.
 				int lastWin32Error = Marshal.GetLastWin32Error();
@@ -262,7 +262,7 @@ namespace App.IO
 			case 123:
 				return new ArgumentException(message, paramName);
 			default:
-				return new IOException(message, g.NativeMethods.lk(errorCode));
+				return new IOException(message, g.NativeMethods.HResultFromWin32(errorCode));
 			}
 		}
 
@@ -270,7 +270,7 @@ namespace App.IO
 		{
 			// The system message text is limited to 512 characters.
 			StringBuilder stringBuilder = new StringBuilder(512);
-			g.NativeMethods.dU7MH(12800, IntPtr.Zero, errorCode, 0, stringBuilder, stringBuilder.Capacity, IntPtr.Zero);
+			g.NativeMethods.FormatMessage(12800, IntPtr.Zero, errorCode, 0, stringBuilder, stringBuilder.Capacity, IntPtr.Zero);
 			return stringBuilder.ToString();
 		}
 
@@ -328,7 +328,7 @@ namespace App.IO
 				Uri uri = new Uri(path);
 				if (uri.IsUnc)
 				{
-					path = path.TrimStart(g.NativeMethods.kz);
+					path = path.TrimStart(g.NativeMethods.UncLeadingSeparators);
 					return Resources.Messages.dad() + path;
 				}
 			}
@@ -388,11 +388,11 @@ namespace App.IO
 			StringBuilder stringBuilder = new StringBuilder(path.Length + 1);
 			// The first call uses a buffer sized to the input. If the result needs more room, the
 			// call returns the required size, and the call is repeated with that capacity.
-			uint num = g.NativeMethods.LHVef(path, (uint)stringBuilder.Capacity, stringBuilder, IntPtr.Zero);
+			uint num = g.NativeMethods.GetFullPathName(path, (uint)stringBuilder.Capacity, stringBuilder, IntPtr.Zero);
 			if (num > stringBuilder.Capacity)
 			{
 				stringBuilder.Capacity = (int)num;
-				num = g.NativeMethods.LHVef(path, num, stringBuilder, IntPtr.Zero);
+				num = g.NativeMethods.GetFullPathName(path, num, stringBuilder, IntPtr.Zero);
 			}
 			// Zero means the native resolution failed, so the last Win32 error is thrown.
 			if (num == 0u)

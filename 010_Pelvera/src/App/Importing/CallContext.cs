@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using CallbackContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Importing
 {
@@ -87,18 +87,18 @@ namespace App.Importing
         /// </summary>
         public CallbackContracts.ImportContext Request
         {
-            get { return ql; }
-            set { ql = value; }
+            get { return request; }
+            set { request = value; }
         }
         public ItemInfo Response
         {
             get { return response; }
             set { response = value; }
         }
-        public __n9571a7e38acef1757c493517.ContentItem Options
+        public RemoteSiteModel.ContentItem Options
         {
-            get { return qi; }
-            set { qi = value; }
+            get { return options; }
+            set { options = value; }
         }
         public bool IsEncrypted
         {

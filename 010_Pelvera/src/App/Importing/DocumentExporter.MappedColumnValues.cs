@@ -160,16 +160,16 @@ namespace App.Importing
 					ContentModel.ContentFile file = currentItem as ContentModel.ContentFile;
 					try
 					{
-						itemName = file.__na125081a0ea7a5c88b26f709();
-						if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cyg())
+						itemName = file.GetFullUrl();
+						if (currentField.GetFieldTypeName() == ImportMessages.cyg())
 						{
 							result = ApplyResolvedValue(file, currentField, currentValue, out message);
 						}
-						else if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cfr() || currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.awk())
+						else if (currentField.GetFieldTypeName() == ImportMessages.cfr() || currentField.GetFieldTypeName() == ImportMessages.awk())
 						{
 							result = ResolveFieldText(file, currentField, currentValue, out message);
 						}
-						else if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cfs())
+						else if (currentField.GetFieldTypeName() == ImportMessages.cfs())
 						{
 							result = SplitAndResolveValues(currentValue, out message);
 							if (!String.IsNullOrEmpty(result))
@@ -181,7 +181,7 @@ namespace App.Importing
 							storedValue = ImportMessages.cfu() + message;
 							// The item receives the bare message, while storedValue gets the
 							// cfu-prefixed form used only in the error log.
-							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
+							file.StageMetadataValue(currentField.GetInternalName(), message);
 						}
 						else if (!(String.Equals(currentField.GetDisplayName(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetInternalName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
@@ -194,7 +194,7 @@ namespace App.Importing
 							String.Equals(currentField.GetInternalName(), ImportMessages.awh(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetInternalName(), ImportMessages.cbo(), StringComparison.InvariantCultureIgnoreCase)))
 						{
-							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
+							string fieldType = currentField.GetFieldTypeName();
 							// For the three cfy/cfz/cga types, the field is marked Local before
 							// the value is converted, so stored dates are read as local time.
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
@@ -202,7 +202,7 @@ namespace App.Importing
 								file.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
-							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), storedValue);
+							file.StageMetadataValue(currentField.GetInternalName(), storedValue);
 						}
 					}
 					catch (System.Exception ex)
@@ -219,16 +219,16 @@ namespace App.Importing
 					ContentModel.ContentItem contentItem = currentItem as ContentModel.ContentItem;
 					try
 					{
-						itemName = contentItem.__na125081a0ea7a5c88b26f709();
-						if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cyg())
+						itemName = contentItem.GetFullUrl();
+						if (currentField.GetFieldTypeName() == ImportMessages.cyg())
 						{
 							result = ApplyResolvedValue(contentItem, currentField, currentValue, out message);
 						}
-						else if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cfr() || currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.awk())
+						else if (currentField.GetFieldTypeName() == ImportMessages.cfr() || currentField.GetFieldTypeName() == ImportMessages.awk())
 						{
 							result = ResolveFieldText(contentItem, currentField, currentValue, out message);
 						}
-						else if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cfs())
+						else if (currentField.GetFieldTypeName() == ImportMessages.cfs())
 						{
 							result = SplitAndResolveValues(currentValue, out message);
 							if (!String.IsNullOrEmpty(result))
@@ -236,7 +236,7 @@ namespace App.Importing
 								result = result + ImportMessages.cft();
 							}
 							storedValue = ImportMessages.cfu() + message;
-							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
+							contentItem.StageMetadataValue(currentField.GetInternalName(), message);
 						}
 						else if (!(String.Equals(currentField.GetDisplayName(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetDisplayName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
@@ -245,13 +245,13 @@ namespace App.Importing
 							String.Equals(currentField.GetDisplayName(), ImportMessages.cgd(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetDisplayName(), ImportMessages.cge(), StringComparison.InvariantCultureIgnoreCase)))
 						{
-							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
+							string fieldType = currentField.GetFieldTypeName();
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
 							{
 								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
-							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), storedValue);
+							contentItem.StageMetadataValue(currentField.GetInternalName(), storedValue);
 						}
 					}
 					catch (System.Exception ex)
@@ -561,7 +561,7 @@ namespace App.Importing
 					ContentModel.ContentFile file = null;
 					file = currentItem as ContentModel.ContentFile;
 					identity = ((ContentModel.ContentFile)currentItem).GetList();
-					foreach (ContentModel.ContentTypeId candidate in identity.__nbdad10256f4eaa36bf307de3())
+					foreach (ContentModel.ContentTypeId candidate in identity.GetContentTypes())
 					{
 						if (String.Compare(candidate.__ne4a280d20f0fb19bff4121a7, name.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 						{
@@ -572,7 +572,7 @@ namespace App.Importing
 							{
 								contentType = candidate;
 								currentTargetField.GetCompiledValue(contentType.Id, ref name, ref resolvedValue, false);
-								file.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
+								file.StageMetadataValue(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
 							{
@@ -589,7 +589,7 @@ namespace App.Importing
 					ContentModel.ContentItem contentItem = null;
 					contentItem = currentItem as ContentModel.ContentItem;
 					identity = ((ContentModel.ContentItem)currentItem).GetList();
-					foreach (ContentModel.ContentTypeId candidate in identity.__nbdad10256f4eaa36bf307de3())
+					foreach (ContentModel.ContentTypeId candidate in identity.GetContentTypes())
 					{
 						if (String.Compare(candidate.__ne4a280d20f0fb19bff4121a7, name.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 						{
@@ -600,9 +600,9 @@ namespace App.Importing
 								// display name and the target field its id; name and resolvedValue
 								// are reused as scratch refs between the two calls.
 								currentSourceField.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref name, ref resolvedValue, false);
-								contentItem.__n0dbb4f2970696647f5a04bd4(currentSourceField.GetInternalName(), resolvedValue);
+								contentItem.StageMetadataValue(currentSourceField.GetInternalName(), resolvedValue);
 								currentTargetField.GetCompiledValue(contentType.Id, ref name, ref resolvedValue, false);
-								contentItem.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
+								contentItem.StageMetadataValue(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
 							{

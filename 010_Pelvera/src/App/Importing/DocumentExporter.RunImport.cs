@@ -176,7 +176,7 @@ namespace App.Importing
                               }
                               // Under the һ mode the row number i is reported as the progress
                               // value. Otherwise the call passes 0 with the Migration state.
-                              if (FormatSource.__n092b58ae8835945738faf618() == ImportMessages.һ())
+                              if (FormatSource.GetTaskType() == ImportMessages.һ())
                               {
                                   if (this.Iok3gZ)
                                   {
@@ -335,7 +335,7 @@ namespace App.Importing
                       fileRecordSize = this.BytesToKilobytes(new FileInfo(folderName).Length);
                       if (this.IsSystemFile(folderName))
                       {
-                          this.CountFolderItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                          this.CountFolderItem(num3, this.libraryIdentity.GetFullUrl(), fileRecordSize);
                           ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.bsa(), new object[] { num3, folderName, ImportMessages.bsb() });
                           return;
                       }
@@ -375,7 +375,7 @@ namespace App.Importing
                               entry.Tag = ImportMessages.boz();
                           }
                           entry.Category = msg;
-                          this.CountFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                          this.CountFileItem(num3, this.libraryIdentity.GetFullUrl(), fileRecordSize);
                           this.WriteEntryLine(entry);
                           return;
                       }
@@ -406,7 +406,7 @@ namespace App.Importing
                                   }
                                   string str33 = this.BuildFolderName(folderName, str32, string.Empty, true, null, ref nameValid, ref msg);
                                   string str34 = directoryRelativeUrl + ImportMessages.bow() + str33;
-                                  functionMM = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str32, str34);
+                                  functionMM = this.libraryIdentity.GetItemAtUrl(str32, str34);
                                   ResponseState state = new ResponseState();
                                   state.Title = folderName;
                                   state.Message = path;
@@ -429,7 +429,7 @@ namespace App.Importing
                                       {
                                           entry.Tag = ImportMessages.boz();
                                       }
-                                      this.CountFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                                      this.CountFileItem(num3, this.libraryIdentity.GetFullUrl(), fileRecordSize);
                                       this.WriteEntryLine(entry);
                                       return;
                                   }
@@ -522,7 +522,7 @@ namespace App.Importing
                       // already recorded in dy is walked even if it is a system folder.
                       if (flag2 && this.IsSystemDirectory(folderName))
                       {
-                          this.ProcessFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), folderName, string.Empty, string.Empty);
+                          this.ProcessFileItem(num3, this.libraryIdentity.GetFullUrl(), folderName, string.Empty, string.Empty);
                           ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.bsa(), new object[] { num3, folderName, ImportMessages.bsk() });
                           return;
                       }
@@ -554,7 +554,7 @@ namespace App.Importing
                               {
                                   string str40 = this.BuildFolderName(folderName, segment, string.Empty, true, null, ref nameValid, ref msg);
                                   str39 = directoryRelativeUrl + ImportMessages.bow() + str40;
-                                  functionMM = this.libraryIdentity.__n605f9407d1c0af6311c4b237(segment, str39);
+                                  functionMM = this.libraryIdentity.GetItemAtUrl(segment, str39);
                                   ResponseState state = new ResponseState();
                                   state.Title = folderName;
                                   state.Message = path;
@@ -577,7 +577,7 @@ namespace App.Importing
                                       {
                                           entry.Tag = ImportMessages.bso();
                                       }
-                                      this.ProcessFolderItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), folderName, functionMM.__na125081a0ea7a5c88b26f709(), string.Empty);
+                                      this.ProcessFolderItem(num3, this.libraryIdentity.GetFullUrl(), folderName, functionMM.GetFullUrl(), string.Empty);
                                       this.WriteEntryLine(entry);
                                       return;
                                   }
@@ -604,7 +604,7 @@ namespace App.Importing
                   {
                       // str38 is still empty here if BuildFolderName threw earlier.
                       str39 = directoryRelativeUrl + ImportMessages.bow() + str38;
-                      functionMinFile = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str38, str39);
+                      functionMinFile = this.libraryIdentity.GetItemAtUrl(str38, str39);
                   }    
                   catch (Exception exception9)
                   {
@@ -780,11 +780,11 @@ namespace App.Importing
                                   }
                                   string str46 = this.BuildFolderName(folderName, str47, string.Empty, true, null, ref nameValid, ref msg);
                                   string str48 = directoryRelativeUrl + ImportMessages.bow() + str46;
-                                  ContentItem functionMM3 = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str47, str48);
+                                  ContentItem functionMM3 = this.libraryIdentity.GetItemAtUrl(str47, str48);
                                   // GetDataRowValues is called again for every segment, and each
                                   // call replaces migrationProperties.
                                   migrationProperties = this.GetDataRowValues(folderName, path, num3, true);
-                                  if (!functionMM3.__ncaf97de34d89f8a7e0b0c006())
+                                  if (!functionMM3.ObjectExists())
                                   {
                                       ResponseState segmentState = new ResponseState();
                                       segmentState.Title = folderName;

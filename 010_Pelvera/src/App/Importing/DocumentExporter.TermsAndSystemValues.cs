@@ -6,7 +6,7 @@ namespace App.Importing
     using Export.Data;
     using Pelvera.DocKIT.Controls;
     using Pelvera.Windows.Application.Logging;
-    using ImportFileMetadata = __n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe;
+    using ImportFileMetadata = RemoteSiteModel.NamedField;
     using SPContentApprovalStatusType = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType;
     using TermDetails = Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails;
 
@@ -102,7 +102,7 @@ namespace App.Importing
                     {
                         // currentTermId must parse as a Guid here. A malformed id throws inside
                         // this try, and the exception text becomes errorMessage.
-                        ret = TermStore.rjzlR(termCache.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(),
+                        ret = TermStore.rjzlR(termCache.GetOwnerList().GetObjectId(),
                                             termCache.GetInternalName(), new Guid(currentTermId),
                                             nonExistingLevelTerm, out errorMessage);
                     }
@@ -177,18 +177,18 @@ namespace App.Importing
                         // Unlike FindTermByPath, this key is rooted at the separator alone and
                         // does not include the cache id.
                         currentTermPath = ImportMessages.ciy() + string.Join(ImportMessages.ciy(), pathTerms, 0, i + 1);
-                        var term = termCache.SM2ZYZ(currentTermPath);
+                        var term = termCache.GetTermAtPath(currentTermPath);
                         if (term == null)
                         {
                             nonExistingLevelTerm = string.Join(ImportMessages.ciy(), pathTerms, i,
                                                                pathTerms.Length - i);
                             break;
                         }
-                        currentTermId = term.__na5a7f92bde307a501b3db89f;
+                        currentTermId = term.RecordId;
                         // The set id of the deepest found level goes with its term id. If no level
                         // was found, both stay at their starting values: an empty Guid and an
                         // empty set id.
-                        currentSetId = term.GBuv3;
+                        currentSetId = term.RecordLabel;
                     }
                     catch (Exception ex)
                     {
@@ -202,7 +202,7 @@ namespace App.Importing
                 {
                     if (hasValidTermName && !string.IsNullOrEmpty(nonExistingLevelTerm))
                     {
-                        ret = termCache.__n6ab846e0b7b8c96c90bff851(currentTermId, currentSetId, nonExistingLevelTerm);
+                        ret = termCache.CreateMissingTerms(currentTermId, currentSetId, nonExistingLevelTerm);
                     }
                 }
                 catch (Exception ex)
@@ -250,9 +250,9 @@ namespace App.Importing
                     switch (ef.MetadataSettings.FileContentTypeOption)
                     {
                         case ContentTypeOptions.UseExistingContentTypes:
-                            if (itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
+                            if (itemIdentity.GetContentTypes() != null && itemIdentity.GetContentTypes().Count > 0)
                             {
-                                contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                contentTypeId = itemIdentity.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case ContentTypeOptions.UseSpecifiedSameContentTypeForAllFiles:
@@ -299,9 +299,9 @@ namespace App.Importing
                                 // If the file property cannot be read, the site default is the
                                 // file identity's first content type, or null when the identity
                                 // has none.
-                                if (itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
+                                if (itemIdentity.GetContentTypes() != null && itemIdentity.GetContentTypes().Count > 0)
                                 {
-                                    contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                                    contentTypeId = itemIdentity.GetContentTypes().GetByInternalNameOrTitle(0);
                                 }
                                 else
                                 {
@@ -351,9 +351,9 @@ namespace App.Importing
                 }
                 // This final fallback applies to every option, even when ef is null, so a file
                 // whose identity has content types never ends up without one.
-                if (contentTypeId == null && itemIdentity.__nbdad10256f4eaa36bf307de3() != null && itemIdentity.__nbdad10256f4eaa36bf307de3().Count > 0)
+                if (contentTypeId == null && itemIdentity.GetContentTypes() != null && itemIdentity.GetContentTypes().Count > 0)
                 {
-                    contentTypeId = itemIdentity.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(0);
+                    contentTypeId = itemIdentity.GetContentTypes().GetByInternalNameOrTitle(0);
                 }
             }
             catch (Exception ex)

@@ -18,7 +18,7 @@ namespace App.Importing
             summary = string.Empty;
             // Folder mode defaults to updating the top folder only; traversal has no default set
             // here.
-            sn = DocumentExporter.FolderOption.UpdateTopFolderOnly;
+            folderMode = DocumentExporter.FolderOption.UpdateTopFolderOnly;
         }
 
 
@@ -96,10 +96,10 @@ namespace App.Importing
             get { return includeHidden; }
             set { includeHidden = value; }
         }
-        public __n9571a7e38acef1757c493517.ContentItem Options
+        public RemoteSiteModel.ContentItem Options
         {
-            get { return sm; }
-            set { sm = value; }
+            get { return options; }
+            set { options = value; }
         }
         /// <summary>
         /// Traversal uses a field declared in another part of this partial class and keeps that
@@ -112,8 +112,8 @@ namespace App.Importing
         }
         public DocumentExporter.FolderOption FolderMode
         {
-            get { return sn; }
-            set { sn = value; }
+            get { return folderMode; }
+            set { folderMode = value; }
         }
     }
 }

@@ -52,7 +52,7 @@ namespace App.Importing
 
             targetPath = string.Empty;
 
-            aes = new System.Collections.Generic.Dictionary<CacheKey, string>();
+            itemLabels = new System.Collections.Generic.Dictionary<CacheKey, string>();
 
 
             bool columnsReadFailed = false;
@@ -63,9 +63,9 @@ namespace App.Importing
             targetPath = target;
 
 
-            // aet selects the constructor's path and is read without a null check whenever
+            // columnMappingSettings selects the constructor's path and is read without a null check whenever
             // identity is non-null.
-            aet = columnSettings;
+            columnMappingSettings = columnSettings;
 
             mappingSettings = settings;
 
@@ -76,32 +76,32 @@ namespace App.Importing
             {
                 libraryIdentity = identity;
 
-                aeo = new Dictionary<DataColumn, CacheKey>();
+                columnItems = new Dictionary<DataColumn, CacheKey>();
 
-                aen = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                choiceMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                aek = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                textMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                mflXy = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                lookupMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                jwPwW = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                numberMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                aem = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                dateMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                ael = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                userMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
 
                 extraNames = new System.Collections.Generic.List<string>();
 
                 reservedNames = new System.Collections.Generic.List<string>();
 
-                aeg = new System.Collections.Generic.List<CacheKey>();
+                mappedItems = new System.Collections.Generic.List<CacheKey>();
 
-                aep = new Dictionary<string, CacheKey>();
+                itemsByName = new Dictionary<string, CacheKey>();
 
-                aer = new Dictionary<string, CacheKey>();
+                itemsByAlias = new Dictionary<string, CacheKey>();
 
-                aeq = new System.Collections.Generic.Dictionary<CacheKey, StringCollection>();
+                itemValueLists = new System.Collections.Generic.Dictionary<CacheKey, StringCollection>();
 
                 systemMetadataFields = new List<CacheKey>();
 
@@ -125,7 +125,7 @@ namespace App.Importing
                     // ColumnMappingMode is tested against 0 only; every other value takes the
                     // mapping path.
                     if (
-                        aet
+                        columnMappingSettings
                             .ColumnMappingMode ==
                         0
                     )
@@ -133,7 +133,7 @@ namespace App.Importing
                         // Every option but ImportSelected matches against the source columns in
                         // this mode.
                         if (
-                            aet
+                            columnMappingSettings
                                 .MetadataImportOption !=
                             Pelvera.Dockit.Importing.Model.MetadataOptions
                                 .ImportSelected
@@ -147,7 +147,7 @@ namespace App.Importing
                                     CacheKey
                                         listField in
                                         libraryIdentity
-                                            .__nec6e1c77fb34b500939e1aa0()
+                                            .GetListFields()
                                 )
                                 {
                                     try
@@ -166,14 +166,14 @@ namespace App.Importing
                                             select new ColumnPair<DataColumn, CacheKey>(theColumn, listField);
 
                                         // A field whose GetInternalName() equals
-                                        // __n33dd9be01c7f2c7e64f0c2fe() has its GetInternalName() recorded
+                                        // GetFieldRef() has its GetInternalName() recorded
                                         // here, before the unmappedItems check for the same field, so that
                                         // check then excludes it. List.Contains uses ordinal,
                                         // case-sensitive equality, so names that differ only in
                                         // case are treated as different.
                                         if (
                                             listField.GetInternalName() ==
-                                                listField.__n33dd9be01c7f2c7e64f0c2fe()
+                                                listField.GetFieldRef()
                                                 &&
                                                 !processedNames.Contains(
                                                     listField.GetInternalName()
@@ -205,19 +205,19 @@ namespace App.Importing
                                                         .@field;
 
 
-                                            // aeo holds at most one field per column. The first
+                                            // columnItems holds at most one field per column. The first
                                             // field to match a column keeps it, and later fields
                                             // matching the same column are not recorded against
-                                            // it. In this branch they are still added to aeg and
+                                            // it. In this branch they are still added to mappedItems and
                                             // passed to AddTermValues.
                                             if (
-                                                !aeo
+                                                !columnItems
                                                     .ContainsKey(
                                                         column
                                                     )
                                             )
                                             {
-                                                aeo
+                                                columnItems
                                                     .Add(
                                                         column,
                                                         matchedField
@@ -231,17 +231,17 @@ namespace App.Importing
                                                 );
 
 
-                                            // aeg is kept free of duplicates under CacheKey
+                                            // mappedItems is kept free of duplicates under CacheKey
                                             // equality. It backs MappedItems and is consulted
                                             // before a field may enter unmappedItems.
                                             if (
-                                                !aeg
+                                                !mappedItems
                                                     .Contains(
                                                         matchedField
                                                     )
                                             )
                                             {
-                                                aeg
+                                                mappedItems
                                                     .Add(
                                                         matchedField
                                                     );
@@ -250,9 +250,9 @@ namespace App.Importing
 
                                         // Special-field detection compares GetInternalName() ordinally and
                                         // case-sensitively. The three cases are exclusive for one
-                                        // field, but across fields the last match wins: aee,
-                                        // sdTYiZ and aef hold the last matching field, or stay
-                                        // null. aef also requires __nb0abfb095c5eae6afe17cf63() to
+                                        // field, but across fields the last match wins: titleItem,
+                                        // secondaryItem and categoryItem hold the last matching field, or stay
+                                        // null. categoryItem also requires GetFieldTypeName() to
                                         // equal awk().
                                         try
                                         {
@@ -266,7 +266,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -279,7 +279,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -292,12 +292,12 @@ namespace App.Importing
                                                     ) &&
                                                 String.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -311,7 +311,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -347,7 +347,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -355,15 +355,15 @@ namespace App.Importing
 
 
                                         // A field enters unmappedItems only when all of these hold:
-                                        // __nebf296fcac8fda7c76028b0c() is true, its GetInternalName() is
-                                        // not a reserved name (ignoring case), it is not in aeg,
+                                        // IsValueRequired() is true, its GetInternalName() is
+                                        // not a reserved name (ignoring case), it is not in mappedItems,
                                         // its GetInternalName() is not in processedNames, and it is not
-                                        // listed already. This check must come after the aeg and
+                                        // listed already. This check must come after the mappedItems and
                                         // processedNames updates for the same field, or mapped
                                         // fields would also be reported as unmapped.
                                         if (
                                             listField
-                                                .__nebf296fcac8fda7c76028b0c()
+                                                .IsValueRequired()
                                             &&
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
@@ -373,7 +373,7 @@ namespace App.Importing
                                                     .InvariantCultureIgnoreCase
                                             )
                                             &&
-                                            !aeg
+                                            !mappedItems
                                                 .Contains(listField)
                                             &&
                                             !processedNames.Contains(
@@ -400,14 +400,14 @@ namespace App.Importing
                             }
                             else
                             {
-                                // No source columns: nothing is added to aeo or aeg, so the unmappedItems
-                                // check below has no need to test aeg.
+                                // No source columns: nothing is added to columnItems or mappedItems, so the unmappedItems
+                                // check below has no need to test mappedItems.
                                 foreach (
                                     CacheKey
                                         listField
                                     in
                                         libraryIdentity
-                                            .__nec6e1c77fb34b500939e1aa0()
+                                            .GetListFields()
                                 )
                                 {
                                     try
@@ -417,7 +417,7 @@ namespace App.Importing
                                                 .GetInternalName()
                                                 ==
                                             listField
-                                                .__n33dd9be01c7f2c7e64f0c2fe()
+                                                .GetFieldRef()
                                             &&
                                             !processedNames.Contains(
                                                 listField
@@ -444,7 +444,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -457,7 +457,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -470,12 +470,12 @@ namespace App.Importing
                                                     ) &&
                                                 string.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -485,7 +485,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -518,7 +518,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -527,7 +527,7 @@ namespace App.Importing
 
                                         if (
                                             listField
-                                                .__nebf296fcac8fda7c76028b0c()
+                                                .IsValueRequired()
                                             &&
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
@@ -563,7 +563,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -576,7 +576,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -589,12 +589,12 @@ namespace App.Importing
                                                     ) &&
                                                 string.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -604,7 +604,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -637,7 +637,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -653,14 +653,14 @@ namespace App.Importing
                         else
                         {
                             // ImportSelected in mode zero: no column or mapping matching happens.
-                            // aeo, aeg and the mapping dictionaries stay empty, and fields are
+                            // columnItems, mappedItems and the mapping dictionaries stay empty, and fields are
                             // only classified.
                             foreach (
                                 CacheKey
                                     listField
                                 in
                                     libraryIdentity
-                                        .__nec6e1c77fb34b500939e1aa0()
+                                        .GetListFields()
                             )
                             {
                                 try
@@ -669,7 +669,7 @@ namespace App.Importing
                                         listField
                                             .GetInternalName() ==
                                             listField
-                                                .__n33dd9be01c7f2c7e64f0c2fe()
+                                                .GetFieldRef()
                                             &&
                                             !processedNames.Contains(
                                                 listField
@@ -696,7 +696,7 @@ namespace App.Importing
                                                 )
                                         )
                                         {
-                                            aee =
+                                            titleItem =
                                                 listField;
                                         }
                                         else if (
@@ -709,7 +709,7 @@ namespace App.Importing
                                                 )
                                         )
                                         {
-                                            sdTYiZ =
+                                            secondaryItem =
                                                 listField;
                                         }
                                         else if (
@@ -722,12 +722,12 @@ namespace App.Importing
                                                 ) &&
                                             string.Equals(
                                                 listField
-                                                    .__nb0abfb095c5eae6afe17cf63(),
+                                                    .GetFieldTypeName(),
                                                 ImportMessages.awk()
                                             )
                                         )
                                         {
-                                            aef =
+                                            categoryItem =
                                                 listField;
                                         }
 
@@ -737,7 +737,7 @@ namespace App.Importing
                                             (
                                                 Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                 identity
-                                                    .__na125081a0ea7a5c88b26f709(),
+                                                    .GetFullUrl(),
                                                 ImportMessages
                                                     .awl()
                                             );
@@ -770,7 +770,7 @@ namespace App.Importing
                                             (
                                                 Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                 identity
-                                                    .__na125081a0ea7a5c88b26f709(),
+                                                    .GetFullUrl(),
                                                 ImportMessages
                                                     .awn()
                                             );
@@ -779,7 +779,7 @@ namespace App.Importing
 
                                     if (
                                         listField
-                                            .__nebf296fcac8fda7c76028b0c()
+                                            .IsValueRequired()
                                         &&
                                         !System.Linq.Enumerable.Contains(
                                             reservedNames,
@@ -817,21 +817,21 @@ namespace App.Importing
                         try
                         {
                             if (
-                                aet
+                                columnMappingSettings
                                     .MetadataImportOption ==
                                 Pelvera.Dockit.Importing.Model.MetadataOptions
                                     .ImportSelected
                             )
                             {
                                 // ImportSelected in mapping mode: only user mappings are
-                                // consulted, never source columns, so aeo stays empty on this
+                                // consulted, never source columns, so columnItems stays empty on this
                                 // path.
                                 foreach (
                                     CacheKey
                                         listField
                                     in
                                         libraryIdentity
-                                            .__nec6e1c77fb34b500939e1aa0()
+                                            .GetListFields()
                                 )
                                 {
                                     try
@@ -840,7 +840,7 @@ namespace App.Importing
                                             listField
                                                 .GetInternalName() ==
                                                 listField
-                                                    .__n33dd9be01c7f2c7e64f0c2fe()
+                                                    .GetFieldRef()
                                                 &&
                                                 !processedNames.Contains(
                                                     listField
@@ -895,11 +895,11 @@ namespace App.Importing
                                                         .mapping;
 
                                             // mapping.type, compared ignoring case, selects
-                                            // exactly one dictionary. awr() goes to aek
-                                            // (TextMappings), aws() to aem (DateMappings), awt()
-                                            // to ael (UserMappings), awu() to jwPwW
-                                            // (NumberMappings), awv() to aen (ChoiceMappings) and
-                                            // aww() to mflXy (LookupMappings). Each dictionary
+                                            // exactly one dictionary. awr() goes to textMappings
+                                            // (TextMappings), aws() to dateMappings (DateMappings), awt()
+                                            // to userMappings (UserMappings), awu() to numberMappings
+                                            // (NumberMappings), awv() to choiceMappings (ChoiceMappings) and
+                                            // aww() to lookupMappings (LookupMappings). Each dictionary
                                             // keeps the first field stored for a given mapping
                                             // entry.
                                             if (
@@ -915,13 +915,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !aek
+                                                    !textMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    aek
+                                                    textMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -941,13 +941,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !aem
+                                                    !dateMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    aem
+                                                    dateMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -967,13 +967,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !ael
+                                                    !userMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    ael
+                                                    userMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -993,13 +993,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !jwPwW
+                                                    !numberMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    jwPwW
+                                                    numberMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1019,13 +1019,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !aen
+                                                    !choiceMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    aen
+                                                    choiceMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1045,13 +1045,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !mflXy
+                                                    !lookupMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    mflXy
+                                                    lookupMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1059,18 +1059,18 @@ namespace App.Importing
                                                 }
                                             }
 
-                                            // The field goes into aeg even when mapping.type
+                                            // The field goes into mappedItems even when mapping.type
                                             // matched none of the six types. Such a field is
                                             // recorded in no mapping dictionary but still never
                                             // reaches unmappedItems.
                                             if (
-                                                !aeg
+                                                !mappedItems
                                                     .Contains(
                                                         matchedField
                                                     )
                                             )
                                             {
-                                                aeg
+                                                mappedItems
                                                     .Add(
                                                         matchedField
                                                     );
@@ -1095,7 +1095,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -1108,7 +1108,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -1121,12 +1121,12 @@ namespace App.Importing
                                                     ) &&
                                                 String.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -1136,7 +1136,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -1169,18 +1169,18 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
                                         }
 
 
-                                        // Here aeg holds fields matched through a mapping, so a
+                                        // Here mappedItems holds fields matched through a mapping, so a
                                         // mapped field is kept out of unmappedItems.
                                         if (
                                             listField
-                                                .__nebf296fcac8fda7c76028b0c()
+                                                .IsValueRequired()
                                             &&
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
@@ -1190,7 +1190,7 @@ namespace App.Importing
                                                     .InvariantCultureIgnoreCase
                                             )
                                             &&
-                                            !aeg
+                                            !mappedItems
                                                 .Contains(listField)
                                             &&
                                             !processedNames.Contains(
@@ -1216,13 +1216,13 @@ namespace App.Importing
                             {
                                 // Other metadata options in mapping mode: source columns are
                                 // matched first, then user mappings, and a mapping can displace a
-                                // direct column match from aeo.
+                                // direct column match from columnItems.
                                 foreach (
                                     CacheKey
                                         listField
                                     in
                                         libraryIdentity
-                                            .__nec6e1c77fb34b500939e1aa0()
+                                            .GetListFields()
                                 )
                                 {
                                     try
@@ -1232,7 +1232,7 @@ namespace App.Importing
                                                 .GetInternalName()
                                                 ==
                                             listField
-                                                .__n33dd9be01c7f2c7e64f0c2fe()
+                                                .GetFieldRef()
                                             &&
                                             !processedNames.Contains(
                                                 listField
@@ -1261,7 +1261,7 @@ namespace App.Importing
 
                                         // Direct column matching must run before mapping matching
                                         // in this branch, because the mapping step below removes
-                                        // columns from aeo. In the reverse order the direct match
+                                        // columns from columnItems. In the reverse order the direct match
                                         // would add back a column that a mapping had already
                                         // claimed.
                                         if (columns != null)
@@ -1277,19 +1277,19 @@ namespace App.Importing
 
                                                 columnField = columnMatches.First().@field;
 
-                                                // Unlike the mode-zero column branch, aeg and
+                                                // Unlike the mode-zero column branch, mappedItems and
                                                 // AddTermValues are reached only when this field is
-                                                // the one that adds the column to aeo. If an earlier
+                                                // the one that adds the column to columnItems. If an earlier
                                                 // field already claimed the column, this field gains
                                                 // nothing from the direct match and can still end up
                                                 // in unmappedItems.
-                                                if (!aeo.ContainsKey(column))
+                                                if (!columnItems.ContainsKey(column))
                                                 {
-                                                    aeo.Add(column, columnField);
+                                                    columnItems.Add(column, columnField);
 
-                                                    if (!aeg.Contains(columnField))
+                                                    if (!mappedItems.Contains(columnField))
                                                     {
-                                                        aeg.Add(columnField);
+                                                        mappedItems.Add(columnField);
                                                     }
 
                                                     AddTermValues(columnField);
@@ -1331,55 +1331,55 @@ namespace App.Importing
                                             {
                                                 // For an awr() mapping, the source column whose name
                                                 // equals the mapping's Destination, ignoring case,
-                                                // is dropped from aeo. That column is then imported
-                                                // through aek only, not also as a direct column
+                                                // is dropped from columnItems. That column is then imported
+                                                // through textMappings only, not also as a direct column
                                                 // match. Remove runs only after the Keys check, so a
                                                 // column that was never added is left alone.
                                                 DataColumn destinationColumn = columns.Find(theColumn => string.Equals(theColumn.ColumnName, mapping.Destination, StringComparison.InvariantCultureIgnoreCase));
 
-                                                if (destinationColumn != null && aeo.Keys.Contains(destinationColumn))
+                                                if (destinationColumn != null && columnItems.Keys.Contains(destinationColumn))
                                                 {
-                                                    aeo.Remove(destinationColumn);
+                                                    columnItems.Remove(destinationColumn);
                                                 }
 
-                                                if (!aek.ContainsKey(mapping))
+                                                if (!textMappings.ContainsKey(mapping))
                                                 {
-                                                    aek.Add(mapping, matchedField);
+                                                    textMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awt(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!ael.ContainsKey(mapping))
+                                                if (!userMappings.ContainsKey(mapping))
                                                 {
-                                                    ael.Add(mapping, matchedField);
+                                                    userMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.aws(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!aem.ContainsKey(mapping))
+                                                if (!dateMappings.ContainsKey(mapping))
                                                 {
-                                                    aem.Add(mapping, matchedField);
+                                                    dateMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awu(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!jwPwW.ContainsKey(mapping))
+                                                if (!numberMappings.ContainsKey(mapping))
                                                 {
-                                                    jwPwW.Add(mapping, matchedField);
+                                                    numberMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awv(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!aen.ContainsKey(mapping))
+                                                if (!choiceMappings.ContainsKey(mapping))
                                                 {
-                                                    aen.Add(mapping, matchedField);
+                                                    choiceMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.aww(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!mflXy.ContainsKey(mapping))
+                                                if (!lookupMappings.ContainsKey(mapping))
                                                 {
-                                                    mflXy.Add(mapping, matchedField);
+                                                    lookupMappings.Add(mapping, matchedField);
                                                 }
                                             }
 
@@ -1391,20 +1391,20 @@ namespace App.Importing
                                                 {
                                                     // For any mapping type, the column whose name equals
                                                     // GetDisplayName() exactly (ordinal, case-sensitive) is
-                                                    // removed from aeo, so the user mapping takes over
+                                                    // removed from columnItems, so the user mapping takes over
                                                     // from the direct column match made earlier for this
                                                     // field. A column that matched only ignoring case,
                                                     // or only through the buq()/bxa() replacement, stays
-                                                    // in aeo unless the awr() branch above removed it.
+                                                    // in columnItems unless the awr() branch above removed it.
                                                     // Dictionary.Remove on an absent key returns false
                                                     // and does not throw.
-                                                    aeo.Remove(exactColumn);
+                                                    columnItems.Remove(exactColumn);
                                                 }
                                             }
 
-                                            if (!aeg.Contains(matchedField))
+                                            if (!mappedItems.Contains(matchedField))
                                             {
-                                                aeg.Add(matchedField);
+                                                mappedItems.Add(matchedField);
                                             }
 
                                             AddTermValues(matchedField);
@@ -1422,7 +1422,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -1435,7 +1435,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -1448,12 +1448,12 @@ namespace App.Importing
                                                     ) &&
                                                 String.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -1463,7 +1463,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awl()
                                                 );
@@ -1496,7 +1496,7 @@ namespace App.Importing
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
-                                                        .__na125081a0ea7a5c88b26f709(),
+                                                        .GetFullUrl(),
                                                     ImportMessages
                                                         .awn()
                                                 );
@@ -1505,7 +1505,7 @@ namespace App.Importing
 
                                         if (
                                             listField
-                                                .__nebf296fcac8fda7c76028b0c()
+                                                .IsValueRequired()
                                             &&
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
@@ -1515,7 +1515,7 @@ namespace App.Importing
                                                     .InvariantCultureIgnoreCase
                                             )
                                             &&
-                                            !aeg
+                                            !mappedItems
                                                 .Contains(listField)
                                             &&
                                             !processedNames.Contains(
@@ -1562,7 +1562,7 @@ namespace App.Importing
                                 (
                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead,
                                     identity
-                                        .__na125081a0ea7a5c88b26f709(),
+                                        .GetFullUrl(),
                                     ImportMessages
                                         .awl()
                                 );
@@ -1571,9 +1571,9 @@ namespace App.Importing
                 }
                 else
                 {
-                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.GetFullUrl(), ImportMessages.awn());
 
-                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.GetFullUrl(), ImportMessages.awn());
                 }
             }
             catch (Exception ex)
@@ -1584,9 +1584,9 @@ namespace App.Importing
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.aun(), ex.Message);
 
 
-                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.GetFullUrl(), ImportMessages.awn());
 
-                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.GetFullUrl(), ImportMessages.awn());
 
 
                 throw;
@@ -1604,64 +1604,64 @@ namespace App.Importing
         public System.Collections.Generic.List<CacheKey> UnmappedItems { get { return unmappedItems; } }
 
         /// <summary>
-        /// AsReadOnly wraps aeg without copying: later additions show through, but callers cannot
+        /// AsReadOnly wraps mappedItems without copying: later additions show through, but callers cannot
         /// add or remove entries.
         /// </summary>
-        public ReadOnlyCollection<CacheKey> MappedItems { get { return aeg.AsReadOnly(); } }
+        public ReadOnlyCollection<CacheKey> MappedItems { get { return mappedItems.AsReadOnly(); } }
 
-        public Dictionary<string, CacheKey> ItemsByName { get { return aep; } }
+        public Dictionary<string, CacheKey> ItemsByName { get { return itemsByName; } }
 
-        public Dictionary<string, CacheKey> ItemsByAlias { get { return aer; } }
+        public Dictionary<string, CacheKey> ItemsByAlias { get { return itemsByAlias; } }
 
         /// <summary>
         /// Null when no field's GetInternalName() equals Л(); when several do, it holds the last one in
         /// field order.
         /// </summary>
-        public CacheKey TitleItem { get { return aee; } }
+        public CacheKey TitleItem { get { return titleItem; } }
 
         /// <summary>
         /// Null when no field's GetInternalName() equals awi(); when several do, it holds the last one in
         /// field order.
         /// </summary>
-        public CacheKey SecondaryItem { get { return sdTYiZ; } }
+        public CacheKey SecondaryItem { get { return secondaryItem; } }
 
         /// <summary>
-        /// Needs both GetInternalName() equal to awj() and __nb0abfb095c5eae6afe17cf63() equal to awk().
+        /// Needs both GetInternalName() equal to awj() and GetFieldTypeName() equal to awk().
         /// Null when no field qualifies, otherwise the last qualifying field.
         /// </summary>
-        public CacheKey CategoryItem { get { return aef; } }
+        public CacheKey CategoryItem { get { return categoryItem; } }
 
         public Dictionary<CacheKey, CacheKey> ItemLinks { get { return itemLinks; } }
 
-        public Dictionary<CacheKey, string> ItemLabels { get { return aes; } }
+        public Dictionary<CacheKey, string> ItemLabels { get { return itemLabels; } }
 
         /// <summary>
         /// The setter swaps the whole dictionary; later AddTermValues calls write into whichever
         /// dictionary is set at that time.
         /// </summary>
-        public System.Collections.Generic.Dictionary<CacheKey, StringCollection> ItemValueLists { get { return aeq; } set { aeq = value; } }
+        public System.Collections.Generic.Dictionary<CacheKey, StringCollection> ItemValueLists { get { return itemValueLists; } set { itemValueLists = value; } }
 
         /// <summary>
         /// Keys are the source DataColumn objects, compared by reference; each column appears at
         /// most once.
         /// </summary>
-        public Dictionary<DataColumn, CacheKey> ColumnItems { get { return aeo; } }
+        public Dictionary<DataColumn, CacheKey> ColumnItems { get { return columnItems; } }
 
         /// <summary>
         /// The mapping dictionaries are returned live and keyed by mapping entry, with the targeted
         /// field as the value. A mapping appears in at most one of them, chosen by its type.
         /// </summary>
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> TextMappings { get { return aek; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> TextMappings { get { return textMappings; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> ChoiceMappings { get { return aen; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> ChoiceMappings { get { return choiceMappings; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> LookupMappings { get { return mflXy; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> LookupMappings { get { return lookupMappings; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> NumberMappings { get { return jwPwW; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> NumberMappings { get { return numberMappings; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> DateMappings { get { return aem; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> DateMappings { get { return dateMappings; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> UserMappings { get { return ael; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> UserMappings { get { return userMappings; } }
 
         #endregion
 
@@ -1691,7 +1691,7 @@ namespace App.Importing
 
         /// <summary>
         /// The first five entries map to fixed strings. The rest look the name up through
-        /// libraryIdentity.__nf5bb058c85b013f27350c177, so they need a non-null libraryIdentity and their result
+        /// libraryIdentity.GetFieldInternalName, so they need a non-null libraryIdentity and their result
         /// depends on that library. Unlisted names come back unchanged, and all comparisons are
         /// ordinal and case-sensitive.
         /// </summary>
@@ -1704,24 +1704,24 @@ namespace App.Importing
             else if (string.Equals(name, ImportMessages.auu())) target = ImportMessages.avr();
             else if (string.Equals(name, ImportMessages.auv())) target = ImportMessages.avs();
             else if (string.Equals(name, ImportMessages.auw())) target = ImportMessages.avt();
-            else if (string.Equals(name, ImportMessages.aux())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.aux());
-            else if (string.Equals(name, ImportMessages.auy())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.auy());
-            else if (string.Equals(name, ImportMessages.auz())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.auz());
-            else if (string.Equals(name, ImportMessages.ava())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.ava());
-            else if (string.Equals(name, ImportMessages.avb())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avb());
-            else if (string.Equals(name, ImportMessages.avc())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avc());
-            else if (string.Equals(name, ImportMessages.avd())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avd());
-            else if (string.Equals(name, ImportMessages.ave())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.ave());
-            else if (string.Equals(name, ImportMessages.avf())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avf());
-            else if (string.Equals(name, ImportMessages.avg())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avg());
-            else if (string.Equals(name, ImportMessages.avh())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avh());
-            else if (string.Equals(name, ImportMessages.avi())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avi());
-            else if (string.Equals(name, ImportMessages.avj())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avj());
-            else if (string.Equals(name, ImportMessages.avk())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avk());
-            else if (string.Equals(name, ImportMessages.avl())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avl());
-            else if (string.Equals(name, ImportMessages.avm())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avm());
-            else if (string.Equals(name, ImportMessages.avn())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avn());
-            else if (string.Equals(name, ImportMessages.avo())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avo());
+            else if (string.Equals(name, ImportMessages.aux())) target = libraryIdentity.GetFieldInternalName(ImportMessages.aux());
+            else if (string.Equals(name, ImportMessages.auy())) target = libraryIdentity.GetFieldInternalName(ImportMessages.auy());
+            else if (string.Equals(name, ImportMessages.auz())) target = libraryIdentity.GetFieldInternalName(ImportMessages.auz());
+            else if (string.Equals(name, ImportMessages.ava())) target = libraryIdentity.GetFieldInternalName(ImportMessages.ava());
+            else if (string.Equals(name, ImportMessages.avb())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avb());
+            else if (string.Equals(name, ImportMessages.avc())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avc());
+            else if (string.Equals(name, ImportMessages.avd())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avd());
+            else if (string.Equals(name, ImportMessages.ave())) target = libraryIdentity.GetFieldInternalName(ImportMessages.ave());
+            else if (string.Equals(name, ImportMessages.avf())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avf());
+            else if (string.Equals(name, ImportMessages.avg())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avg());
+            else if (string.Equals(name, ImportMessages.avh())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avh());
+            else if (string.Equals(name, ImportMessages.avi())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avi());
+            else if (string.Equals(name, ImportMessages.avj())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avj());
+            else if (string.Equals(name, ImportMessages.avk())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avk());
+            else if (string.Equals(name, ImportMessages.avl())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avl());
+            else if (string.Equals(name, ImportMessages.avm())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avm());
+            else if (string.Equals(name, ImportMessages.avn())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avn());
+            else if (string.Equals(name, ImportMessages.avo())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avo());
 
 
             return target;
@@ -1747,20 +1747,20 @@ namespace App.Importing
 
 
         /// <summary>
-        /// Builds a value list only for fields whose __nb0abfb095c5eae6afe17cf63() equals auq() or
+        /// Builds a value list only for fields whose GetFieldTypeName() equals auq() or
         /// aur(), ignoring case. The values are copied into a new StringCollection at call time, so
-        /// later changes to the field's own collection do not show in aeq. Example: a field with 3
+        /// later changes to the field's own collection do not show in itemValueLists. Example: a field with 3
         /// values gives an array of length 3 and a collection of 3 entries in the same order,
         /// duplicates included.
         /// </summary>
         private void AddTermValues(CacheKey listField)
         {
-            if (String.Equals(listField.__nb0abfb095c5eae6afe17cf63(), ImportMessages.auq(), StringComparison.InvariantCultureIgnoreCase) || String.Equals(listField.__nb0abfb095c5eae6afe17cf63(), ImportMessages.aur(), StringComparison.InvariantCultureIgnoreCase))
+            if (String.Equals(listField.GetFieldTypeName(), ImportMessages.auq(), StringComparison.InvariantCultureIgnoreCase) || String.Equals(listField.GetFieldTypeName(), ImportMessages.aur(), StringComparison.InvariantCultureIgnoreCase))
             {
                 // Count is read once to size the array; CopyTo then fills indexes 0 to Count - 1.
-                string[] values = new string[listField.__nc7f9c0771b0438e0da885fae().Count];
+                string[] values = new string[listField.GetChoices().Count];
 
-                listField.__nc7f9c0771b0438e0da885fae().CopyTo(values, 0);
+                listField.GetChoices().CopyTo(values, 0);
 
                 StringCollection valueCollection = new StringCollection();
 
@@ -1769,9 +1769,9 @@ namespace App.Importing
 
                 // The first call for a field wins. Repeat calls for the same field from other
                 // branches build a collection and then discard it.
-                if (!aeq.ContainsKey(listField))
+                if (!itemValueLists.ContainsKey(listField))
                 {
-                    aeq
+                    itemValueLists
                         .Add(
                             listField,
                             valueCollection
@@ -1806,7 +1806,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileCreatedDate, true, CultureInfo.InvariantCulture) == 0)
@@ -1822,7 +1822,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileModifiedDate, true, CultureInfo.InvariantCulture) == 0)
@@ -1838,7 +1838,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderCreatedDate, true, CultureInfo.InvariantCulture) == 0)
@@ -1854,7 +1854,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderModifiedDate, true, CultureInfo.InvariantCulture) == 0)
@@ -1870,7 +1870,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderCreatedBy, true, CultureInfo.InvariantCulture) == 0)
@@ -1886,7 +1886,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderModifiedBy, true, CultureInfo.InvariantCulture) == 0)
@@ -1902,7 +1902,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileCreatedBy, true, CultureInfo.InvariantCulture) == 0)
@@ -1918,7 +1918,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileModifiedBy, true, CultureInfo.InvariantCulture) == 0)
@@ -1934,7 +1934,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentType, true, CultureInfo.InvariantCulture) == 0)
@@ -1950,7 +1950,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentType, true, CultureInfo.InvariantCulture) == 0)
@@ -1968,7 +1968,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
@@ -1991,7 +1991,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)

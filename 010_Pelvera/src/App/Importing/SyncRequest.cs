@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using CallbackContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Importing
 {
@@ -32,26 +32,26 @@ namespace App.Importing
         /// </summary>
         public CallbackContracts.ImportContext Envelope
         {
-            get { return pq; }
-            set { pq = value; }
+            get { return envelope; }
+            set { envelope = value; }
         }
-        public __n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe[] Entries
+        public RemoteSiteModel.NamedField[] Entries
         {
-            get { return po; }
-            set { po = value; }
+            get { return entries; }
+            set { entries = value; }
         }
-        public __n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe[] Sources
+        public RemoteSiteModel.NamedField[] Sources
         {
-            get { return pp; }
-            set { pp = value; }
+            get { return sources; }
+            set { sources = value; }
         }
         /// <summary>
         /// Mappings keys use CacheKey, so lookups depend on that type's equality rules.
         /// </summary>
         public System.Collections.Generic.Dictionary<CacheKey, System.Collections.Specialized.StringCollection> Mappings
         {
-            get { return pr; }
-            set { pr = value; }
+            get { return mappings; }
+            set { mappings = value; }
         }
         public ItemInfo Result
         {

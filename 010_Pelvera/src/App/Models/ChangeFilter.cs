@@ -9,20 +9,20 @@ namespace App.Models
 	{
 		internal ChangeFilter()
 		{
-			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Resources.Messages.deq());
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dep(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deo(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.den(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dem(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.del(), typeof(Pelvera.XPlica.Exporting.Model.ChangedTypes), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.bxq(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable = new DataTable(Resources.Messages.deq());
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dep(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.deo(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.den(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dem(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.del(), typeof(Pelvera.XPlica.Exporting.Model.ChangedTypes), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.bxq(), typeof(string), "", MappingType.Attribute));
 		}
 
 		public DataTable Table
 		{
 			get
 			{
-				return this.__nfe022c77cf1889b12ae4fc92;
+				return this.SettingsTable;
 			}
 		}
 
@@ -30,23 +30,23 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.dep();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.dep();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.dep();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.dep();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -54,23 +54,23 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.deo();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.deo();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.deo();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.deo();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -78,23 +78,23 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.den();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.den();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.den();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.den();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -102,23 +102,23 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.dem();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.dem();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.dem();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.dem();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -126,27 +126,27 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.bxq();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.bxq();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+					return this.Row[this.CurrentColumn].ToString();
 				}
 				return "";
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.bxq();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.bxq();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -154,22 +154,22 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 				}
-				this.QcuuO = Resources.Messages.del();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.del();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (Pelvera.XPlica.Exporting.Model.ChangedTypes)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (Pelvera.XPlica.Exporting.Model.ChangedTypes)this.Row[this.CurrentColumn];
 				}
 				return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.del();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.del();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 	}

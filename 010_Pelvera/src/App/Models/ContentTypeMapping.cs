@@ -101,42 +101,42 @@ internal System.Data.DataTable SchemaTable {
     }
 /// <summary>
 /// Pattern used by the properties below. The getter returns the default, here UseDefault, without
-/// touching the row when __n454c6f140f66666ed64a6c90() returns false. Otherwise it returns the
+/// touching the row when HasRow() returns false. Otherwise it returns the
 /// default when the cell is DBNull, and the stored value in any other case.
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
     get {
-        // This check runs before QcuuO is set or the row is read, so a false result leaves QcuuO
+        // This check runs before CurrentColumn is set or the row is read, so a false result leaves CurrentColumn
         // unchanged.
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
         }
         else {
-            // QcuuO is a single field shared by all accessors. Each accessor overwrites it just
+            // CurrentColumn is a single field shared by all accessors. Each accessor overwrites it just
             // before use, so afterwards it names the column touched last.
-            QcuuO=Resources.Messages.czn();
+            CurrentColumn=Resources.Messages.czn();
             // The cell is compared with the DBNull singleton. A stored default is kept as DBNull,
             // so this branch also covers a value that was explicitly set to UseDefault.
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentTypeOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentTypeOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        // __n444fcef151d2d7ece3fc9587() is called before the column name is set and before the row
+        // EnsureRow() is called before the column name is set and before the row
         // is written. Every setter keeps this order.
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czn();
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czn();
         // UseDefault is stored as DBNull rather than as the enum value. Example: setting ContentType
         // to UseDefault leaves the cell DBNull, and the getter then returns UseDefault. If the default
         // ever changes, the two getter returns and this comparison must change together. Otherwise
         // setting the old default stores DBNull and reads back as the new one.
-        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -144,27 +144,27 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
 /// </summary>
 public string ContentTypeName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czm();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czm();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
                 // The column is typed string, so ToString returns the stored text unchanged.
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czm();
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czm();
         // Only the exact empty string becomes DBNull. "" and an unset cell both read back as "".
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -172,48 +172,48 @@ public string ContentTypeName {
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
         }
         else {
-            QcuuO=Resources.Messages.czl();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czl();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentTypeOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentTypeOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czl();
-        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czl();
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ParentContentTypeName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czk();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czk();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czk();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czk();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -222,140 +222,140 @@ public string ParentContentTypeName {
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.czj();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czj();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czj();
-        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czj();
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ApprovalComment {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czi();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czi();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czi();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czi();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ApprovalReviewer {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czh();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czh();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czh();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czh();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalStatus {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.czg();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czg();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czg();
-        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czg();
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string SecondaryApprovalComment {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czf();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czf();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czf();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czf();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ApprovalWorkflowName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cze();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cze();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cze();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cze();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -364,27 +364,27 @@ public string ApprovalWorkflowName {
 /// </summary>
 public bool IsContentTypeHidden {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.czd();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czd();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
                 // The cast unboxes the stored object. The column is typed bool, so anything stored
                 // through this table is a bool.
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czd();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czd();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -393,25 +393,25 @@ public bool IsContentTypeHidden {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.czc();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czc();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czc();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czc();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -419,25 +419,25 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
 /// </summary>
 public string CreatedDateFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czb();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.czb();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.czb();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.czb();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -445,25 +445,25 @@ public string CreatedDateFormula {
 /// </summary>
 public bool IsCreatedDateLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cza();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cza();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cza();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cza();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -471,71 +471,71 @@ public bool IsCreatedDateLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyz();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyz();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyz();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyz();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ModifiedDateFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyy();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyy();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyy();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyy();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsModifiedDateLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyx();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyx();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyx();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyx();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -544,71 +544,71 @@ public bool IsModifiedDateLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyw();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyw();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyw();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyw();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ModifiedByFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyv();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyv();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyv();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyv();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsModifiedByLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyu();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyu();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyu();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyu();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -616,48 +616,48 @@ public bool IsModifiedByLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyt();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyt();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyt();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyt();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string CreatedByFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cys();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cys();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cys();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cys();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -666,25 +666,25 @@ public string CreatedByFormula {
 /// </summary>
 public string DocumentNumberFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyr();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyr();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (string)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyr();
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyr();
         // The value is stored as given, with no mapping to DBNull. An empty string is kept as ""
         // in the cell, so the row differs from an unset one even though both read back as "".
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -693,24 +693,24 @@ public string DocumentNumberFormula {
 /// </summary>
 public string DocumentNumberPrefix {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyq();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyq();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (string)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyq();
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyq();
         // Stored as given, so "" occupies the cell instead of leaving it DBNull.
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -718,25 +718,25 @@ public string DocumentNumberPrefix {
 /// </summary>
 public bool IsDocumentNumberLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyp();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyp();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyp();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyp();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -745,25 +745,25 @@ public bool IsDocumentNumberLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyo();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyo();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyo();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyo();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -771,48 +771,48 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
 /// </summary>
 public string RetentionFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyn();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyn();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyn();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyn();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsRetentionLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cym();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cym();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cym();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cym();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -820,71 +820,71 @@ public bool IsRetentionLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyl();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyl();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyl();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyl();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ExpirationFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyk();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyk();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyk();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyk();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsExpirationLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyj();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyj();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyj();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyj();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -892,71 +892,71 @@ public bool IsExpirationLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyi();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyi();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyi();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyi();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string StatusFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyh();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyh();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyh();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyh();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsStatusLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyg();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyg();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyg();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyg();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -965,48 +965,48 @@ public bool IsStatusLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyf();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyf();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyf();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyf();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string OwnerFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cye();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cye();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cye();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cye();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1014,25 +1014,25 @@ public string OwnerFormula {
 /// </summary>
 public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
         }
         else {
-            QcuuO=Resources.Messages.cyd();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyd();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyd();
-        if (value==Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyd();
+        if (value==Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1040,25 +1040,25 @@ public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
 /// </summary>
 public string FailSafeValue {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyc();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyc();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyc();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyc();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1067,25 +1067,25 @@ public string FailSafeValue {
 /// </summary>
 public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQueryType {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
         }
         else {
-            QcuuO=Resources.Messages.cyb();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyb();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
             }
             else {
-                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cyb();
-        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cyb();
+        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1094,25 +1094,25 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQuery
 /// </summary>
 public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType FallbackUserIdQueryType {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
         }
         else {
-            QcuuO=Resources.Messages.cya();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cya();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
             }
             else {
-                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cya();
-        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cya();
+        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1120,25 +1120,25 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType FallbackUse
 /// </summary>
 public string MetadataXmlElement {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cxz();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxz();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cxz();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cxz();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1146,25 +1146,25 @@ public string MetadataXmlElement {
 /// </summary>
 public string MetadataXmlRoot {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cxy();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxy();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cxy();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cxy();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1172,25 +1172,25 @@ public string MetadataXmlRoot {
 /// </summary>
 public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOptions {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
         }
         else {
-            QcuuO=Resources.Messages.cxx();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxx();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cxx();
-        if (value==Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cxx();
+        if (value==Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1199,23 +1199,23 @@ public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOptions {
 /// </summary>
 public string MetadataSourceName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cxw();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxw();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (string)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cxw();
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cxw();
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1223,23 +1223,23 @@ public string MetadataSourceName {
 /// </summary>
 public string MetadataTargetName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cxv();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxv();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (string)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cxv();
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cxv();
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1247,25 +1247,25 @@ public string MetadataTargetName {
 /// </summary>
 public bool IsMetadataImportEnabled {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cxu();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxu();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cxu();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cxu();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1274,24 +1274,24 @@ public bool IsMetadataImportEnabled {
 /// </summary>
 public bool IsMetadataOverwriteEnabled {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cxt();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxt();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.cxt();
+        EnsureRow();
+        CurrentColumn=Resources.Messages.cxt();
         // Written without the default-to-DBNull mapping the other bool setters use.
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1300,25 +1300,25 @@ public bool IsMetadataOverwriteEnabled {
 /// </summary>
 public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInFieldAppendMode {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
         }
         else {
-            QcuuO=Resources.Messages.dph();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            CurrentColumn=Resources.Messages.dph();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[CurrentColumn];
                 }
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
-        QcuuO=Resources.Messages.dph();
-        if (value==Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        EnsureRow();
+        CurrentColumn=Resources.Messages.dph();
+        if (value==Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault) Row[CurrentColumn]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>

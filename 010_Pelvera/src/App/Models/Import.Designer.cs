@@ -4,9 +4,9 @@ namespace App.Models {
     ///</summary>
     public class SettingEntry : ExportContracts.SettingsRecord {
         internal SettingEntry() {
-            this.__nfe022c77cf1889b12ae4fc92 = new System.Data.DataTable(Resources.Messages.dew());
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.dev(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.deu(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable = new System.Data.DataTable(Resources.Messages.dew());
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.dev(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.deu(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
         }
         
         /// <summary>
@@ -14,60 +14,60 @@ namespace App.Models {
         ///</summary>
         public System.Data.DataTable Table {
             get {
-                return this.__nfe022c77cf1889b12ae4fc92;
+                return this.SettingsTable;
             }
         }
         
         public string Key {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return global::System.String.Empty;
                 }
                 else {
-                    QcuuO = Resources.Messages.dev();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.dev();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return global::System.String.Empty;
                     }
                     else {
-                        return this.__nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                        return this.Row[CurrentColumn].ToString();
                     }
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
-                QcuuO = Resources.Messages.dev();
+                this.EnsureRow();
+                CurrentColumn = Resources.Messages.dev();
                 if ((global::System.String.Empty.Equals(value) == true)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = global::System.DBNull.Value;
+                    this.Row[CurrentColumn] = global::System.DBNull.Value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
         
         public string Value {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return global::System.String.Empty;
                 }
                 else {
-                    QcuuO = Resources.Messages.deu();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.deu();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return global::System.String.Empty;
                     }
                     else {
-                        return this.__nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                        return this.Row[CurrentColumn].ToString();
                     }
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
-                QcuuO = Resources.Messages.deu();
+                this.EnsureRow();
+                CurrentColumn = Resources.Messages.deu();
                 if ((global::System.String.Empty.Equals(value) == true)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = global::System.DBNull.Value;
+                    this.Row[CurrentColumn] = global::System.DBNull.Value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
@@ -80,11 +80,11 @@ namespace App.Models {
         private ExtraData extras;
 
         internal ConfigOptions() {
-            this.__nfe022c77cf1889b12ae4fc92 = new System.Data.DataTable(Resources.Messages.det());
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.czv(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.czu(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.des(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.der(), typeof(int), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable = new System.Data.DataTable(Resources.Messages.det());
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czv(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czu(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.des(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.der(), typeof(int), global::System.String.Empty, System.Data.MappingType.Attribute));
             this.extras = new ExtraData();
         }
         
@@ -93,7 +93,7 @@ namespace App.Models {
         ///</summary>
         internal System.Data.DataTable Table {
             get {
-                return this.__nfe022c77cf1889b12ae4fc92;
+                return this.SettingsTable;
             }
         }
 
@@ -105,108 +105,108 @@ namespace App.Models {
         
         public bool IsEnabled {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return true;
                 }
                 else {
-                    QcuuO = Resources.Messages.des();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.des();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return true;
                     }
                     else {
-                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                        return ((bool)(this.Row[CurrentColumn]));
                     }
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
-                QcuuO = Resources.Messages.des();
+                this.EnsureRow();
+                CurrentColumn = Resources.Messages.des();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
         
         public int Level {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return 1;
                 }
                 else {
-                    QcuuO = Resources.Messages.der();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.der();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return 1;
                     }
                     else {
-                        return ((int)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                        return ((int)(this.Row[CurrentColumn]));
                     }
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
-                QcuuO = Resources.Messages.der();
+                this.EnsureRow();
+                CurrentColumn = Resources.Messages.der();
                 if ((value == 1)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
 
         public bool IsVisible {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return false;
                 }
                 else {
-                    QcuuO = Resources.Messages.czv();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.czv();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return false;
                     }
                     else {
-                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                        return ((bool)(this.Row[CurrentColumn]));
                     }
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
-                QcuuO = Resources.Messages.czv();
+                this.EnsureRow();
+                CurrentColumn = Resources.Messages.czv();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
         
         public bool IsActive {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return true;
                 }
                 else {
-                    QcuuO = Resources.Messages.czu();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.czu();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return true;
                     }
                     else {
-                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                        return ((bool)(this.Row[CurrentColumn]));
                     }
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
-                QcuuO = Resources.Messages.czu();
+                this.EnsureRow();
+                CurrentColumn = Resources.Messages.czu();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }

@@ -24,7 +24,7 @@ namespace App.Models {
         /// </summary>
         internal MetadataImportSettings() {
             // The table name comes from Messages.ddq() and is fixed for every instance.
-            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.ddq());
+            SettingsTable = new DataTable(Messages.ddq());
 
             //define the table structure
             DataColumn column = new DataColumn(Messages.ddr(), System.Type.GetType("System.Int32"), "", MappingType.Hidden);
@@ -33,37 +33,37 @@ namespace App.Models {
             column.AutoIncrement = true;
             // This column is added first and later becomes the primary key. DataTable then rejects
             // a second row with the same number.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(column);
+            SettingsTable.Columns.Add(column);
 
             // ColumnName and ColumnTitle are the only Element-mapped columns. In the XML form of
             // the table they are child elements, while the others are attributes. Changing a
             // MappingType changes that XML shape.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxz(), System.Type.GetType("System.String"), "", MappingType.Element));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxy(), System.Type.GetType("System.String"), "", MappingType.Element));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxz(), System.Type.GetType("System.String"), "", MappingType.Element));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxy(), System.Type.GetType("System.String"), "", MappingType.Element));
 
             // The enum-typed columns hold boxed enum values. The getters unbox them with a direct
             // cast to the same enum type.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxx(), typeof(Pelvera.Dockit.Importing.Model.MetadataOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxx(), typeof(Pelvera.Dockit.Importing.Model.MetadataOptions), "", MappingType.Attribute));
 
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxw(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddp(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dph(), typeof(Pelvera.Dockit.Importing.Model.FillInFieldAppendType), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxw(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.ddp(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dph(), typeof(Pelvera.Dockit.Importing.Model.FillInFieldAppendType), "", MappingType.Attribute));
 
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cya(), typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddm(), typeof(Pelvera.Dockit.Importing.Model.FailSafeActionType), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddo(), typeof(Pelvera.Dockit.Importing.Model.ColumnMappingOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxt(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddl(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cya(), typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.ddm(), typeof(Pelvera.Dockit.Importing.Model.FailSafeActionType), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.ddo(), typeof(Pelvera.Dockit.Importing.Model.ColumnMappingOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxt(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.ddl(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
 
             //set the default key column
-            __nfe022c77cf1889b12ae4fc92.PrimaryKey = new System.Data.DataColumn[] { column };
+            SettingsTable.PrimaryKey = new System.Data.DataColumn[] { column };
             
             // create related objects
-            eh = new FileNameTable();
-            // eh and ei are created once here. ImportProfiles and FieldMappings hand out these
+            importProfiles = new FileNameTable();
+            // importProfiles and fieldMappings are created once here. ImportProfiles and FieldMappings hand out these
             // same instances.
-            ei = new EntryTable();
+            fieldMappings = new EntryTable();
         }
 
         /// <summary>
@@ -72,40 +72,40 @@ namespace App.Models {
         /// </summary>
         internal DataTable Table {
             get {
-                return __nfe022c77cf1889b12ae4fc92;
+                return SettingsTable;
             }
         }
 
         ///<summary>get/set the name of the column</summary>
         public string ColumnName
         {
-            // The pattern for every accessor: if __n454c6f140f66666ed64a6c90() is false, the
-            // getter returns the default without indexing __nbfcebf0c7665626a77e0be88.
+            // The pattern for every accessor: if HasRow() is false, the
+            // getter returns the default without indexing Row.
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                // QcuuO is an instance field reused by every accessor. It is always assigned right
+                if (!HasRow()) return "";
+                // CurrentColumn is an instance field reused by every accessor. It is always assigned right
                 // before the indexer reads or writes with it.
-                QcuuO = Messages.cxz();
+                CurrentColumn = Messages.cxz();
 
                 // DBNull stands for "not set" and reads back as "". Both a stored "" and an unset
                 // cell give the same result.
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
-                // Setters call __n444fcef151d2d7ece3fc9587() before touching
-                // __nbfcebf0c7665626a77e0be88. Keep that call ahead of the indexer.
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.cxz();
+                // Setters call EnsureRow() before touching
+                // Row. Keep that call ahead of the indexer.
+                EnsureRow();
+                CurrentColumn = Messages.cxz();
 
                 // "" is stored as DBNull, so the empty string never appears in the cell. Reading
                 // it back still gives "".
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -114,22 +114,22 @@ namespace App.Models {
         {
             get
             {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                QcuuO = Messages.cxy();
+                if (!HasRow()) return "";
+                CurrentColumn = Messages.cxy();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.cxy();
+                EnsureRow();
+                CurrentColumn = Messages.cxy();
 
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -138,25 +138,25 @@ namespace App.Models {
         {
             get {
                 // When nothing is set, ImportAll is the value.
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
-                QcuuO = Messages.cxx();
+                if (!HasRow()) return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
+                CurrentColumn = Messages.cxx();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 else
-                    return (Pelvera.Dockit.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.cxx();
+                EnsureRow();
+                CurrentColumn = Messages.cxx();
 
                 // The default is never stored. Setting ImportAll clears the cell to DBNull, and
                 // the getter maps DBNull back to ImportAll, so the round trip holds. The other
                 // enum setters follow the same rule with their own default.
                 if (value == Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -164,23 +164,23 @@ namespace App.Models {
         public string AttributeName
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                QcuuO = Messages.cxw();
+                if (!HasRow()) return "";
+                CurrentColumn = Messages.cxw();
 
                 // DBNull is checked before the (string) cast, so an unset cell never reaches the
                 // cast.
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (string)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.cxw();
+                EnsureRow();
+                CurrentColumn = Messages.cxw();
                 // Unlike ColumnName, the value is stored as given, so "" is kept as "" and not
                 // turned into DBNull. The getter returns "" for both cases. The same holds for
                 // AttributeValue and AttributeNamespace.
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -188,18 +188,18 @@ namespace App.Models {
         public string AttributeValue
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                QcuuO = Messages.cxv();
+                if (!HasRow()) return "";
+                CurrentColumn = Messages.cxv();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (string)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.cxv();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                EnsureRow();
+                CurrentColumn = Messages.cxv();
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -207,18 +207,18 @@ namespace App.Models {
         public string AttributeNamespace
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                QcuuO = Messages.ddp();
+                if (!HasRow()) return "";
+                CurrentColumn = Messages.ddp();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (string)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.ddp();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                EnsureRow();
+                CurrentColumn = Messages.ddp();
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -226,23 +226,23 @@ namespace App.Models {
         public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInAppendMode
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
-                QcuuO = Messages.dph();
+                if (!HasRow()) return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
+                CurrentColumn = Messages.dph();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
                 else
-                    return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dph();
+                EnsureRow();
+                CurrentColumn = Messages.dph();
 
                 // AlwaysAddNewValues is the default here and is stored as DBNull.
                 if (value == Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -250,23 +250,23 @@ namespace App.Models {
         public Pelvera.Dockit.Importing.Model.ColumnMappingOptions ColumnMappingMode
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
-                QcuuO = Messages.ddo();
+                if (!HasRow()) return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
+                CurrentColumn = Messages.ddo();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
                 else
-                    return (Pelvera.Dockit.Importing.Model.ColumnMappingOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.ColumnMappingOptions)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.ddo();
+                EnsureRow();
+                CurrentColumn = Messages.ddo();
 
                 // UseDefault is kept as DBNull and read back as UseDefault.
                 if (value == Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -274,23 +274,23 @@ namespace App.Models {
         public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQuery
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
-                QcuuO = Messages.cya();
+                if (!HasRow()) return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
+                CurrentColumn = Messages.cya();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
                 else
-                    return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.cya();
+                EnsureRow();
+                CurrentColumn = Messages.cya();
 
                 // Identity is the default user id query and is never written to the cell.
                 if (value == Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -298,22 +298,22 @@ namespace App.Models {
         public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
-                QcuuO = Messages.ddm();
+                if (!HasRow()) return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
+                CurrentColumn = Messages.ddm();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 else
-                    return (Pelvera.Dockit.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.ddm();
+                EnsureRow();
+                CurrentColumn = Messages.ddm();
 
                 if (value == Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -325,14 +325,14 @@ namespace App.Models {
                 {
                     // Any exception in this block, not only a missing column, makes the getter
                     // return true.
-                    if (!__n454c6f140f66666ed64a6c90()) return true;
-                    QcuuO = Messages.ddl();
+                    if (!HasRow()) return true;
+                    CurrentColumn = Messages.ddl();
 
                     // An unset cell means true. Only an explicitly stored false turns import off.
-                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                         return true;
                     else
-                        return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                        return (bool)Row[CurrentColumn];
                 }
                 catch 
                 {
@@ -342,11 +342,11 @@ namespace App.Models {
                 }
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.ddl();
+                EnsureRow();
+                CurrentColumn = Messages.ddl();
                 // Both true and false are stored as given. There is no way to clear the cell back
                 // to DBNull through this setter.
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -354,20 +354,20 @@ namespace App.Models {
         public bool ShouldOverwrite
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return true;
-                QcuuO = Messages.cxt();
+                if (!HasRow()) return true;
+                CurrentColumn = Messages.cxt();
 
                 // As with ShouldImport, unset reads as true.
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return true;
                 else
-                    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (bool)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.cxt();
+                EnsureRow();
+                CurrentColumn = Messages.cxt();
                 // Stored as given, like ShouldImport. Once set, the cell keeps a real boolean.
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -375,7 +375,7 @@ namespace App.Models {
         public ColumnLookup Mappings
         {
             get {
-                return YRzw9Z;
+                return mappings;
             }
         }
 
@@ -383,7 +383,7 @@ namespace App.Models {
         public EntryTable FieldMappings
         {
             get {
-                return ei;
+                return fieldMappings;
             }
         }
 
@@ -391,7 +391,7 @@ namespace App.Models {
         public FileNameTable ImportProfiles
         {
             get {
-                return eh;
+                return importProfiles;
             }
         } 
     }
@@ -409,25 +409,25 @@ namespace App.Models {
         /// </summary>
         internal ImportOptions() {
             // The table name comes from Messages.dcu().
-            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.dcu());
+            SettingsTable = new DataTable(Messages.dcu());
 
             //define the table structure
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcs(), typeof(ExistingFileSettingsOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcr(), typeof(CheckedOutUserOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcq(), typeof(DocumentStatusOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcb(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcs(), typeof(ExistingFileSettingsOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcr(), typeof(CheckedOutUserOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcq(), typeof(DocumentStatusOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcb(), System.Type.GetType("System.String"), "", MappingType.Attribute));
             // MajorVersion is an Int32 column and MaxFileSize an Int64 column. Their getters cast
             // to int and long, which must match these types exactly or the unboxing throws.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcp(), System.Type.GetType("System.Int32"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dco(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcn(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cqv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcm(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcp(), System.Type.GetType("System.Int32"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dco(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcn(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cqv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcm(), System.Type.GetType("System.String"), "", MappingType.Attribute));
             // Int64 column. MaxFileSize unboxes it with (long).
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcl(), System.Type.GetType("System.Int64"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dct(), typeof(CheckinCommentsOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dck(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcj(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcl(), System.Type.GetType("System.Int64"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dct(), typeof(CheckinCommentsOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dck(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcj(), System.Type.GetType("System.String"), "", MappingType.Attribute));
         }
 
         /// <summary>
@@ -435,7 +435,7 @@ namespace App.Models {
         /// </summary>
         internal DataTable Table {
             get {
-                return __nfe022c77cf1889b12ae4fc92;
+                return SettingsTable;
             }
         }
 
@@ -443,23 +443,23 @@ namespace App.Models {
         public CheckinCommentsOptions CheckinComments
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return CheckinCommentsOptions.None;
-                QcuuO = Messages.dct();
+                if (!HasRow()) return CheckinCommentsOptions.None;
+                CurrentColumn = Messages.dct();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return CheckinCommentsOptions.None;
                 else
-                    return (CheckinCommentsOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (CheckinCommentsOptions)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dct();
+                EnsureRow();
+                CurrentColumn = Messages.dct();
 
                 // None is the default and is stored as DBNull.
                 if (value == CheckinCommentsOptions.None)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -467,23 +467,23 @@ namespace App.Models {
         public ExistingFileSettingsOptions ExistingFileSettings
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return ExistingFileSettingsOptions.DontOverwrite;
-                QcuuO = Messages.dcs();
+                if (!HasRow()) return ExistingFileSettingsOptions.DontOverwrite;
+                CurrentColumn = Messages.dcs();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return ExistingFileSettingsOptions.DontOverwrite;
                 else
-                    return (ExistingFileSettingsOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (ExistingFileSettingsOptions)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcs();
+                EnsureRow();
+                CurrentColumn = Messages.dcs();
 
                 // DontOverwrite is the default. An unset cell reads as DontOverwrite.
                 if (value == ExistingFileSettingsOptions.DontOverwrite)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -491,23 +491,23 @@ namespace App.Models {
         public CheckedOutUserOptions CheckedOutUser
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return CheckedOutUserOptions.LeaveAsIs;
-                QcuuO = Messages.dcr();
+                if (!HasRow()) return CheckedOutUserOptions.LeaveAsIs;
+                CurrentColumn = Messages.dcr();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return CheckedOutUserOptions.LeaveAsIs;
                 else
-                    return (CheckedOutUserOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (CheckedOutUserOptions)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcr();
+                EnsureRow();
+                CurrentColumn = Messages.dcr();
 
                 // LeaveAsIs is never stored. It reads back from DBNull.
                 if (value == CheckedOutUserOptions.LeaveAsIs)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -515,22 +515,22 @@ namespace App.Models {
         public DocumentStatusOptions DocumentStatus
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return DocumentStatusOptions.CheckIn;
-                QcuuO = Messages.dcq();
+                if (!HasRow()) return DocumentStatusOptions.CheckIn;
+                CurrentColumn = Messages.dcq();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return DocumentStatusOptions.CheckIn;
                 else
-                    return (DocumentStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (DocumentStatusOptions)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcq();
+                EnsureRow();
+                CurrentColumn = Messages.dcq();
 
                 if (value == DocumentStatusOptions.CheckIn)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -538,23 +538,23 @@ namespace App.Models {
         public string Title
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                QcuuO = Messages.dcb();
+                if (!HasRow()) return "";
+                CurrentColumn = Messages.dcb();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcb();
+                EnsureRow();
+                CurrentColumn = Messages.dcb();
 
                 // "" clears the cell, and an unset cell reads as "".
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -562,30 +562,30 @@ namespace App.Models {
         public int MajorVersion
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return 0;
-                QcuuO = Messages.dcp();
+                if (!HasRow()) return 0;
+                CurrentColumn = Messages.dcp();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return 0;
                 else
                 {
                     int majorVersion;
                     // The cell is an Int32 column, so this unboxing cast holds for any stored
                     // value.
-                    majorVersion = (int) __nbfcebf0c7665626a77e0be88[QcuuO];
+                    majorVersion = (int) Row[CurrentColumn];
                     return majorVersion;
                 }
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcp();
+                EnsureRow();
+                CurrentColumn = Messages.dcp();
 
                 // Zero and negative values clear the cell, and the getter then gives 0. For
                 // example, setting -3 reads back as 0 and setting 4 reads back as 4.
                 if (value <= 0) 
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -593,23 +593,23 @@ namespace App.Models {
         public bool IsMajorVersion
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return false;
-                QcuuO = Messages.dco();
+                if (!HasRow()) return false;
+                CurrentColumn = Messages.dco();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return false;
                 else
-                    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (bool)Row[CurrentColumn];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dco();
+                EnsureRow();
+                CurrentColumn = Messages.dco();
 
                 // Only true is ever stored. false clears the cell, which reads back as false.
                 if (value == false) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 } else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = true;
+                    Row[CurrentColumn] = true;
                 }
             }
         }
@@ -621,13 +621,13 @@ namespace App.Models {
                 try
                 {
                     // Any exception here yields false, the same value an unset cell gives.
-                    if (!__n454c6f140f66666ed64a6c90()) return false;
-                    QcuuO = Messages.dcn();
+                    if (!HasRow()) return false;
+                    CurrentColumn = Messages.dcn();
 
-                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                         return false;
                     else
-                        return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                        return (bool)Row[CurrentColumn];
                 }
                 catch 
                 {
@@ -639,9 +639,9 @@ namespace App.Models {
             // Stores true and false as given. Unlike IsMajorVersion, false is kept as a real
             // value.
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcn();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                EnsureRow();
+                CurrentColumn = Messages.dcn();
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -649,23 +649,23 @@ namespace App.Models {
         public string ContentType
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                QcuuO = Messages.cqv();
+                if (!HasRow()) return "";
+                CurrentColumn = Messages.cqv();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.cqv();
+                EnsureRow();
+                CurrentColumn = Messages.cqv();
 
                 // "" is stored as DBNull and reads back as "".
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -675,20 +675,20 @@ namespace App.Models {
             get {
                 // When unset, the value is Messages.ckh(), not "". It is the only string property
                 // here whose default is not empty.
-                if (!__n454c6f140f66666ed64a6c90()) return Messages.ckh();
-                QcuuO = Messages.dcm();
+                if (!HasRow()) return Messages.ckh();
+                CurrentColumn = Messages.dcm();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Messages.ckh();
                 else
-                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (string)Row[CurrentColumn];
             }
             // Stored as given. Setting "" keeps "" and does not fall back to Messages.ckh(). Only
             // DBNull brings that default back.
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcm();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                EnsureRow();
+                CurrentColumn = Messages.dcm();
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -700,13 +700,13 @@ namespace App.Models {
                 long maxFileSize = 1;
                 try
                 {
-                    if (!__n454c6f140f66666ed64a6c90()) return maxFileSize;
-                    QcuuO = Messages.dcl();
+                    if (!HasRow()) return maxFileSize;
+                    CurrentColumn = Messages.dcl();
 
-                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                         return maxFileSize;
                     else
-                        maxFileSize = (long)__nbfcebf0c7665626a77e0be88[QcuuO];
+                        maxFileSize = (long)Row[CurrentColumn];
                 }
                 catch
                 {
@@ -716,15 +716,15 @@ namespace App.Models {
                 return maxFileSize;
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcl();
+                EnsureRow();
+                CurrentColumn = Messages.dcl();
 
                 // Zero and negative values clear the cell, which then reads back as 1, not 0. For
                 // example, setting 0 gives 1 and setting 2048 gives 2048.
                 if (value <= 0)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -732,23 +732,23 @@ namespace App.Models {
         public string TargetPath
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                QcuuO = Messages.dck();
+                if (!HasRow()) return "";
+                CurrentColumn = Messages.dck();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dck();
+                EnsureRow();
+                CurrentColumn = Messages.dck();
 
                 // "" is kept as DBNull. TargetPath reads back "" either way.
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -756,23 +756,23 @@ namespace App.Models {
         public string SourcePath
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
-                QcuuO = Messages.dcj();
+                if (!HasRow()) return "";
+                CurrentColumn = Messages.dcj();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = Messages.dcj();
+                EnsureRow();
+                CurrentColumn = Messages.dcj();
 
                 // "" clears the cell, and an unset SourcePath reads as "".
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 

@@ -75,7 +75,7 @@ namespace App.Models
         private long metadataRowCount;
         private OleDbDataReader mappingDataReader;
         /// <summary>
-        /// Set by the page readers. Once true, a newly created loader skips JBM4O.
+        /// Set by the page readers. Once true, a newly created loader skips LoadFromFile.
         /// </summary>
         private bool isPagedRead;
 
@@ -361,10 +361,10 @@ namespace App.Models
             InitializeSeparators();
             // Stored settings are read only when the base returns a non-empty value. AcceptChanges
             // then marks the loaded data as unchanged.
-            if (base.PF7lmZ() != "")
+            if (base.GetSavedSettingsFile() != "")
             {
                 Read();
-                base.GUYpNZ().AcceptChanges();
+                base.GetSettingsDataSet().AcceptChanges();
                 base.ReadTaskDetails();
             }
             if (!SourceSettings.ShouldOverwrite)
@@ -406,10 +406,10 @@ namespace App.Models
             // This is the only difference from the other constructor. argument goes to SetCustomFilePath
             // before the Read step.
             base.SetCustomFilePath(argument);
-            if (base.PF7lmZ() != "")
+            if (base.GetSavedSettingsFile() != "")
             {
                 Read();
-                base.GUYpNZ().AcceptChanges();
+                base.GetSettingsDataSet().AcceptChanges();
                 base.ReadTaskDetails();
             }
             if (!SourceSettings.ShouldOverwrite)
@@ -491,9 +491,9 @@ namespace App.Models
                         // Hidden. With the flag set, everything except bkv, bsp, bsq and bst is
                         // hidden. Without it, only cvy, cvz, cur and cwa are hidden. The
                         // comparison uses the untrimmed header.
-                        if (base.__n092b58ae8835945738faf618() == Messages.bks() || base.__n092b58ae8835945738faf618() == Messages.bhd() || base.__n092b58ae8835945738faf618() == Messages.bov() || base.__n092b58ae8835945738faf618() == Messages.bow())
+                        if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bhd() || base.GetTaskType() == Messages.bov() || base.GetTaskType() == Messages.bow())
                         {
-                            if (base.__nccce10372b1a008d6c86f717())
+                            if (base.IsCreatedThroughReimport())
                             {
                                 if (!string.Equals(header, Messages.bkv(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bsp(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bsq(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bst(), StringComparison.InvariantCultureIgnoreCase))
                                 {
@@ -525,7 +525,7 @@ namespace App.Models
             {
                 // The bkv column is required for every task type except bfo. bfo requires bsp
                 // instead, checked below.
-                if (base.__n092b58ae8835945738faf618() != Messages.bfo() && batchTable.Columns.IndexOf(Messages.bkv()) == -1)
+                if (base.GetTaskType() != Messages.bfo() && batchTable.Columns.IndexOf(Messages.bkv()) == -1)
                 {
                     hasError = true;
                     errorMessage = Messages.cwc();
@@ -533,7 +533,7 @@ namespace App.Models
                 else
                 {
                     DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cwd());
-                    string taskType = base.__n092b58ae8835945738faf618();
+                    string taskType = base.GetTaskType();
                     if (taskType != null)
                     {
                         if (taskType == Messages.bke() || taskType == Messages.bkf())
@@ -654,7 +654,7 @@ namespace App.Models
             if (!hasError && metadataTable != null)
             {
                 // Same rule as the batch file: bkv is required except for bfo, which needs bsp.
-                if (base.__n092b58ae8835945738faf618() != Messages.bfo() && metadataTable.Columns.IndexOf(Messages.bkv()) == -1)
+                if (base.GetTaskType() != Messages.bfo() && metadataTable.Columns.IndexOf(Messages.bkv()) == -1)
                 {
                     errorMessage = Messages.cvo();
                     hasError = true;
@@ -662,7 +662,7 @@ namespace App.Models
                 else
                 {
                     DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cvp());
-                    string taskType = base.__n092b58ae8835945738faf618();
+                    string taskType = base.GetTaskType();
                     if (taskType != null)
                     {
                         // For bks, bke, bhd and bkf a metadata file with a single column is
@@ -899,23 +899,23 @@ namespace App.Models
             permissionSettings = new App.Permissions.PermissionSettings();
             keyTable = new KeyTable();
             changeFilter = new ChangeFilter();
-            base.GUYpNZ().Tables.Add(sourceTable.Table);
-            base.GUYpNZ().Tables.Add(sourceTable.Columns.InnerTable);
-            base.GUYpNZ().Tables.Add(settingsRow.Table);
-            base.GUYpNZ().Tables.Add(importOptions.Table);
-            base.GUYpNZ().Tables.Add(permissionSettings.Table);
-            base.GUYpNZ().Tables.Add(settingEntry.Table);
-            base.GUYpNZ().Tables.Add(sourceSettings.Table);
-            base.GUYpNZ().Tables.Add(sourceSettings.ImportProfiles.InnerTable);
-            base.GUYpNZ().Tables.Add(sourceSettings.FieldMappings.InnerTable);
-            base.GUYpNZ().Tables.Add(optionsRow.Table);
-            base.GUYpNZ().Tables.Add(optionsRow.Rows.InnerTable);
-            base.GUYpNZ().Tables.Add(configOptions.Table);
-            base.GUYpNZ().Tables.Add(configOptions.Extras.InnerTable);
-            base.GUYpNZ().Tables.Add(optionsTable.Table);
-            base.GUYpNZ().Tables.Add(moveSettings.Table);
-            base.GUYpNZ().Tables.Add(keyTable.Table);
-            base.GUYpNZ().Tables.Add(changeFilter.Table);
+            base.GetSettingsDataSet().Tables.Add(sourceTable.Table);
+            base.GetSettingsDataSet().Tables.Add(sourceTable.Columns.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(settingsRow.Table);
+            base.GetSettingsDataSet().Tables.Add(importOptions.Table);
+            base.GetSettingsDataSet().Tables.Add(permissionSettings.Table);
+            base.GetSettingsDataSet().Tables.Add(settingEntry.Table);
+            base.GetSettingsDataSet().Tables.Add(sourceSettings.Table);
+            base.GetSettingsDataSet().Tables.Add(sourceSettings.ImportProfiles.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(sourceSettings.FieldMappings.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(optionsRow.Table);
+            base.GetSettingsDataSet().Tables.Add(optionsRow.Rows.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(configOptions.Table);
+            base.GetSettingsDataSet().Tables.Add(configOptions.Extras.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(optionsTable.Table);
+            base.GetSettingsDataSet().Tables.Add(moveSettings.Table);
+            base.GetSettingsDataSet().Tables.Add(keyTable.Table);
+            base.GetSettingsDataSet().Tables.Add(changeFilter.Table);
         }
 
         /// <summary>
@@ -925,31 +925,31 @@ namespace App.Models
         {
             // The flag goes to the base before base.Save runs. CopyAttachmentsOnSave alone affects
             // only this flag. Copying needs IsMetadataModified too.
-            base.pYnjl(CopyAttachmentsOnSave || IsMetadataModified);
+            base.SetSaveRequested(CopyAttachmentsOnSave || IsMetadataModified);
             if (!base.Save())
             {
                 return false;
             }
             if (IsMetadataModified)
             {
-                // The writer target is set before fy runs.
-                Writer.ISAgWZ = base.GetTaskSettingsCSVFile();
-                Writer.fy();
+                // The writer target is set before ExportToFile runs.
+                Writer.ExportPath = base.GetTaskSettingsCSVFile();
+                Writer.ExportToFile();
                 if (CopyAttachmentsOnSave)
                 {
                     // Each attachment is copied beside the task only if its source exists, and it
                     // overwrites an earlier copy. Copy errors are not caught here.
                     if (File.Exists(ConfigFilePath))
                     {
-                        File.Copy(ConfigFilePath, string.Concat(base.__ne2ec5b4b2793b45b589e2862(), Messages.cfd()), true);
+                        File.Copy(ConfigFilePath, string.Concat(base.GetTaskFolderPath(), Messages.cfd()), true);
                     }
                     if (File.Exists(SecondaryFilePath))
                     {
-                        File.Copy(SecondaryFilePath, string.Concat(base.__ne2ec5b4b2793b45b589e2862(), Messages.bih()), true);
+                        File.Copy(SecondaryFilePath, string.Concat(base.GetTaskFolderPath(), Messages.bih()), true);
                     }
                     if (File.Exists(AuxiliaryFilePath))
                     {
-                        File.Copy(AuxiliaryFilePath, string.Concat(base.__ne2ec5b4b2793b45b589e2862(), Messages.bip()), true);
+                        File.Copy(AuxiliaryFilePath, string.Concat(base.GetTaskFolderPath(), Messages.bip()), true);
                     }
                 }
             }
@@ -957,28 +957,28 @@ namespace App.Models
         }
 
         /// <summary>
-        /// Each call replaces the loader. JBM4O runs only when no paged read has started on this
+        /// Each call replaces the loader. LoadFromFile runs only when no paged read has started on this
         /// job.
         /// </summary>
         public void InitializeMetadataLoader()
         {
-            loader = new global::Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
-            loader.dhu = base.__n935c461d61014fb1406ceab9();
-            loader.dht = this;
+            loader = new global::Export.Data.MetadataWriter(base.GetTaskType());
+            loader.Credentials = base.GetTaskName();
+            loader.Owner = this;
             if (!IsPagedRead)
             {
-                loader.JBM4O();
+                loader.LoadFromFile();
             }
         }
 
         public void InitializeOutputSettings()
         {
             outputSettings = new a.ConnectionSettings();
-            // dgs is set only when the base returns a non-empty value. Otherwise OutputSettings
+            // SettingsPath is set only when the base returns a non-empty value. Otherwise OutputSettings
             // keeps its own default.
-            if (!string.IsNullOrEmpty(base.PF7lmZ()))
+            if (!string.IsNullOrEmpty(base.GetSavedSettingsFile()))
             {
-                outputSettings.dgs = base.__ne2ec5b4b2793b45b589e2862();
+                outputSettings.SettingsPath = base.GetTaskFolderPath();
             }
         }
 
@@ -988,14 +988,14 @@ namespace App.Models
         /// </summary>
         public void InitializeMetadataWriter()
         {
-            metadataWriter = new MetadataWriter(base.__n092b58ae8835945738faf618(), ConfigFilePath, base.PF7lmZ(), AuxiliaryFilePath);
-            metadataWriter.JBM4O();
+            metadataWriter = new MetadataWriter(base.GetTaskType(), ConfigFilePath, base.GetSavedSettingsFile(), AuxiliaryFilePath);
+            metadataWriter.LoadFromFile();
         }
 
         public void InitializeMappingReader()
         {
             historyView = new HistoryView(this);
-            historyView.JBM4O();
+            historyView.LoadFromFile();
         }
 
         /// <summary>
@@ -1010,7 +1010,7 @@ namespace App.Models
             MetadataSettings settings = new MetadataSettings();
             try
             {
-                DataRow nameRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.љ());
+                DataRow nameRow = SourceSettings.FieldMappings.FindEntry(Messages.љ());
                 string nameColumn, alternateName;
                 MetadataNameOptions nameOption;
                 if (nameRow != null)
@@ -1028,7 +1028,7 @@ namespace App.Models
                     settings.FileName = nameColumn;
                     settings.FolderName = nameColumn;
                 }
-                DataRow createdDateRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.bqa());
+                DataRow createdDateRow = SourceSettings.FieldMappings.FindEntry(Messages.bqa());
                 string createdDateColumn, alternateCreatedDate;
                 MetadataSystemDateUpdateOptions createdDateOption;
                 if (createdDateRow != null)
@@ -1047,7 +1047,7 @@ namespace App.Models
                     settings.FileCreatedDate = createdDateColumn;
                     settings.FolderCreatedDate = createdDateColumn;
                 }
-                DataRow modifiedDateRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.bqb());
+                DataRow modifiedDateRow = SourceSettings.FieldMappings.FindEntry(Messages.bqb());
                 string modifiedDateColumn, alternateModifiedDate;
                 MetadataSystemDateUpdateOptions modifiedDateOption;
                 if (modifiedDateRow != null)
@@ -1064,7 +1064,7 @@ namespace App.Models
                     settings.FileModifiedDate = modifiedDateColumn;
                     settings.FolderModifiedDate = modifiedDateColumn;
                 }
-                DataRow createdByRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cpk());
+                DataRow createdByRow = SourceSettings.FieldMappings.FindEntry(Messages.cpk());
                 string createdByColumn, alternateCreatedBy;
                 MetadataSystemUserUpdateOptions createdByOption;
                 if (createdByRow != null)
@@ -1087,7 +1087,7 @@ namespace App.Models
                     settings.AlternateFileCreatedByType = settings.AlternateFileCreatedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                     settings.AlternateFolderCreatedByType = settings.AlternateFolderCreatedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                 }
-                DataRow modifiedByRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.coy());
+                DataRow modifiedByRow = SourceSettings.FieldMappings.FindEntry(Messages.coy());
                 string modifiedByColumn, alternateModifiedBy;
                 MetadataSystemUserUpdateOptions modifiedByOption;
                 if (modifiedByRow != null)
@@ -1106,7 +1106,7 @@ namespace App.Models
                     settings.AlternateFileModifiedByType = settings.AlternateFileModifiedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                     settings.AlternateFolderModifiedByType = settings.AlternateFolderModifiedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                 }
-                DataRow fileContentTypeRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cre());
+                DataRow fileContentTypeRow = SourceSettings.FieldMappings.FindEntry(Messages.cre());
                 string fileContentTypeColumn;
                 MetadataContentTypeOptions fileContentTypeOption;
                 if (fileContentTypeRow != null)
@@ -1117,7 +1117,7 @@ namespace App.Models
                     settings.FileContentTypeOption = fileContentTypeOption;
                     settings.AlternateFileContentType = fileContentTypeRow[Messages.cve()].ToString();
                 }
-                DataRow approvalStatusRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cva());
+                DataRow approvalStatusRow = SourceSettings.FieldMappings.FindEntry(Messages.cva());
                 string approvalStatusColumn;
                 MetadataContentApprovalStatusOptions approvalStatusOption;
                 if (approvalStatusRow != null)
@@ -1131,7 +1131,7 @@ namespace App.Models
                     settings.AlternateFileContentApprovalStatus = approvalStatusRow[Messages.cve()].ToString();
                     settings.AlternateFolderContentApprovalStatus = approvalStatusRow[Messages.cve()].ToString();
                 }
-                DataRow folderContentTypeRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cuz());
+                DataRow folderContentTypeRow = SourceSettings.FieldMappings.FindEntry(Messages.cuz());
                 string folderContentTypeColumn;
                 MetadataContentTypeOptions folderContentTypeOption;
                 if (folderContentTypeRow != null)
@@ -1142,7 +1142,7 @@ namespace App.Models
                     settings.FolderContentTypeOption = folderContentTypeOption;
                     settings.AlternateFolderContentType = folderContentTypeRow[Messages.cve()].ToString();
                 }
-                DataRow approverCommentRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cvb());
+                DataRow approverCommentRow = SourceSettings.FieldMappings.FindEntry(Messages.cvb());
                 string approverCommentColumn;
                 MetadataApproverCommentOptions approverCommentOption;
                 if (approverCommentRow != null)
@@ -1155,7 +1155,7 @@ namespace App.Models
                     settings.FolderApproverCommentsOption = approverCommentOption;
                     settings.AlternateCheckInComments = approverCommentRow[Messages.cve()].ToString();
                 }
-                DataRow checkInCommentRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cvc());
+                DataRow checkInCommentRow = SourceSettings.FieldMappings.FindEntry(Messages.cvc());
                 if (checkInCommentRow != null)
                 {
                     string checkInCommentColumn = checkInCommentRow[Messages.ч()].ToString();
@@ -1185,7 +1185,7 @@ namespace App.Models
                 // System fields are left out: name, the two dates, the two users, the two content
                 // types, approval status, approver comment and check-in comment. They are compared
                 // case-insensitively, and BuildMetadataSettings handles them instead.
-                foreach (DataRow row in SourceSettings.FieldMappings.fj())
+                foreach (DataRow row in SourceSettings.FieldMappings.GetEntries())
                 {
                     try
                     {
@@ -1475,22 +1475,22 @@ namespace App.Models
         /// <returns><c>true</c> if stored; otherwise, <c>false</c>.</returns>
         public bool ApplyMappingSettings(MappingSettings settings)
         {
-            // Runs before any fg call.
-            SourceSettings.FieldMappings.fh();
+            // Runs before any AddEntry call.
+            SourceSettings.FieldMappings.ClearEntries();
             MetadataSettings metadata = settings.MetadataSettings;
             try
             {
                 // Only the name row is written from MetadataSettings. An alternate value equal to
                 // Messages.cor() is stored as "". The argument order matches the call below:
                 // option text, source column, destination key, default value.
-                SourceSettings.FieldMappings.fg(ConvertOptionToText(metadata.FileNameOption, 0), metadata.FileName, Messages.љ(), metadata.AlternateFileName == Messages.cor() ? "" : metadata.AlternateFileName);
+                SourceSettings.FieldMappings.AddEntry(ConvertOptionToText(metadata.FileNameOption, 0), metadata.FileName, Messages.љ(), metadata.AlternateFileName == Messages.cor() ? "" : metadata.AlternateFileName);
                 foreach (MappingColumns column in settings.ColumnMapping.Columns)
                 {
                     try
                     {
                         // A column that fails is logged and skipped. The method still returns
                         // true.
-                        SourceSettings.FieldMappings.fg(MappingSettings.GetOptionText(column.type), column.Source, column.Destination, column.DefaultValue);
+                        SourceSettings.FieldMappings.AddEntry(MappingSettings.GetOptionText(column.type), column.Source, column.Destination, column.DefaultValue);
                     }
                     catch (Exception ex)
                     {
@@ -1601,7 +1601,7 @@ namespace App.Models
             bool hasError = false;
             string filePath = BatchFilePath;
             string sheetName = BatchFileArgument;
-            // Set before anything else. InitializeMetadataLoader skips loader.JBM4O() when this
+            // Set before anything else. InitializeMetadataLoader skips loader.LoadFromFile() when this
             // flag is true, so it only has that effect if this method runs before Loader is first
             // read.
             IsPagedRead = true;
@@ -1655,7 +1655,7 @@ namespace App.Models
                         {
                             column = new DataColumn();
                             column.ColumnName = header.Trim();
-                            if (base.__n092b58ae8835945738faf618() == Messages.bks() || base.__n092b58ae8835945738faf618() == Messages.bov() || base.__n092b58ae8835945738faf618() == Messages.bow() || base.__n092b58ae8835945738faf618() == Messages.bhd())
+                            if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bov() || base.GetTaskType() == Messages.bow() || base.GetTaskType() == Messages.bhd())
                             {
                                 // Columns are marked Hidden only for multi-row pages. A single-row
                                 // read keeps every column visible.
@@ -1664,7 +1664,7 @@ namespace App.Models
                                     // With the base flag set, every column except bkv, bsp, bsq
                                     // and bst is hidden. Without it, only the six named columns
                                     // are hidden. Comparisons use the untrimmed header.
-                                    if (base.__nccce10372b1a008d6c86f717())
+                                    if (base.IsCreatedThroughReimport())
                                     {
                                         if (!string.Equals(header, Messages.bkv(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bsp(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bsq(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bst(), StringComparison.InvariantCultureIgnoreCase))
                                         {
@@ -2208,7 +2208,7 @@ namespace App.Models
                         connection.Open();
                         // The alternate query is used only for the bfw and bfo task types, and only
                         // when the base flag is set.
-                        if ((taskType == Messages.bfw() || taskType == Messages.bfo()) && base.__nccce10372b1a008d6c86f717())
+                        if ((taskType == Messages.bfw() || taskType == Messages.bfo()) && base.IsCreatedThroughReimport())
                         {
                             query = Messages.cuj();
                         }
@@ -2537,7 +2537,7 @@ namespace App.Models
                         // The shown lines of the task file are parsed with the same separator as
                         // the batch and metadata files.
                         values = GetEntityValues(line);
-                        if ((values != null && base.__n092b58ae8835945738faf618() == Messages.bke()) || base.__n092b58ae8835945738faf618() == Messages.bkf())
+                        if ((values != null && base.GetTaskType() == Messages.bke()) || base.GetTaskType() == Messages.bkf())
                         {
                             // Each cached entry keeps columns 0, 9, 10 and 11, keyed by column 1
                             // as an int. A row needs at least 12 values. Shorter rows, non-numeric
@@ -2579,7 +2579,7 @@ namespace App.Models
             exportWriter = new ExportContracts.ExportWriter();
             Pelvera.Windows.Application.Usage.ProductStatisticsManager.CreateInstance();
             separators = new string[2];
-            separators[0] = exportWriter.__n7ad174279e48c03a8958ff8e();
+            separators[0] = exportWriter.GetListDelimiter();
             if (string.IsNullOrEmpty(separators[0]))
             {
                 separators[0] = Messages.bfy();

@@ -12,90 +12,90 @@ namespace App.Models
 	{
 		internal ImportOptionsTable()
 		{
-			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cxd());
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxc(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxb(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxa(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable = new DataTable(Messages.cxd());
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cxc(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cxb(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cxa(), typeof(bool), "", MappingType.Attribute));
 		}
 		internal DataTable Table
 		{
 			get
 			{
-				return this.__nfe022c77cf1889b12ae4fc92;
+				return this.SettingsTable;
 			}
 		}
 		/// <summary>
 		/// Reads true when there is no row or the value is DBNull, so an unset option means
 		/// allowed. It is false only when false was stored. The setter calls
-		/// __n444fcef151d2d7ece3fc9587 first and writes the value in both branches.
+		/// EnsureRow first and writes the value in both branches.
 		/// </summary>
 		public bool AllowOverwrite
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return true;
 				}
-				this.QcuuO = Messages.cxc();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Messages.cxc();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cxc();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cxc();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public bool AllowAppend
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return true;
 				}
-				this.QcuuO = Messages.cxb();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Messages.cxb();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cxb();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cxb();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public bool AllowDelete
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return true;
 				}
-				this.QcuuO = Messages.cxa();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Messages.cxa();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cxa();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cxa();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 	}

@@ -152,7 +152,7 @@ namespace App.Models
 			}
 		}
 		/// <summary>
-		/// Settings are read only when base.PF7lmZ() is non-empty. AcceptChanges right after Read
+		/// Settings are read only when base.GetSavedSettingsFile() is non-empty. AcceptChanges right after Read
 		/// marks the loaded rows unchanged, so loading alone leaves no pending changes.
 		/// </summary>
 		public MetadataImportSet(string e, string h) : base(e, h)
@@ -160,10 +160,10 @@ namespace App.Models
 			this.job = null;
 			this.report = null;
 			this.history = null;
-			if (base.PF7lmZ() != "")
+			if (base.GetSavedSettingsFile() != "")
 			{
 				this.Read();
-				base.GUYpNZ().AcceptChanges();
+				base.GetSettingsDataSet().AcceptChanges();
 				base.ReadTaskDetails();
 			}
 			if (!this.ConnectionTable.IsMetadataOverwriteEnabled)
@@ -189,7 +189,7 @@ namespace App.Models
 			this.Storage.Value = this.ConnectionTable.MetadataXmlRoot;
 		}
 		/// <summary>
-		/// Same as the two-argument constructor, except that m goes to base.SetCustomFilePath before PF7lmZ is
+		/// Same as the two-argument constructor, except that m goes to base.SetCustomFilePath before GetSavedSettingsFile is
 		/// checked and the settings are read.
 		/// </summary>
 		public MetadataImportSet(string e, string h, string m) : base(e, h)
@@ -198,10 +198,10 @@ namespace App.Models
 			this.report = null;
 			this.history = null;
 			base.SetCustomFilePath(m);
-			if (base.PF7lmZ() != "")
+			if (base.GetSavedSettingsFile() != "")
 			{
 				this.Read();
-				base.GUYpNZ().AcceptChanges();
+				base.GetSettingsDataSet().AcceptChanges();
 				base.ReadTaskDetails();
 			}
 			if (!this.ConnectionTable.IsMetadataOverwriteEnabled)
@@ -268,9 +268,9 @@ namespace App.Models
 					// Every mode except bfo needs the bkv column. In bke mode the message depends
 					// on checkDestinationPath. Later checks overwrite str, so only the last
 					// failing check's message is thrown.
-					if (base.__n092b58ae8835945738faf618() != Messages.bfo() && this.metadata.Columns.IndexOf(Messages.bkv()) == -1)
+					if (base.GetTaskType() != Messages.bfo() && this.metadata.Columns.IndexOf(Messages.bkv()) == -1)
 					{
-						if (base.__n092b58ae8835945738faf618() != Messages.bke())
+						if (base.GetTaskType() != Messages.bke())
 						{
 							str = Messages.cvo();
 							flag = true;
@@ -290,7 +290,7 @@ namespace App.Models
 					{
 						DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cvp());
 						string text;
-						if ((text = base.__n092b58ae8835945738faf618()) != null)
+						if ((text = base.GetTaskType()) != null)
 						{
 							if (text == Messages.bks())
 							{
@@ -417,9 +417,9 @@ namespace App.Models
 					oleDbDataAdapter = new OleDbDataAdapter(string.Format(Messages.bld(), h), stringBuilder.ToString());
 					this.metadata = new DataTable();
 					oleDbDataAdapter.Fill(this.metadata);
-					if (base.__n092b58ae8835945738faf618() != Messages.bfo() && this.metadata.Columns.IndexOf(Messages.bkv()) == -1)
+					if (base.GetTaskType() != Messages.bfo() && this.metadata.Columns.IndexOf(Messages.bkv()) == -1)
 					{
-						if (base.__n092b58ae8835945738faf618() != Messages.bke())
+						if (base.GetTaskType() != Messages.bke())
 						{
 							text = Messages.cvo();
 							flag = true;
@@ -438,7 +438,7 @@ namespace App.Models
 					else
 					{
 						string text2;
-						if ((text2 = base.__n092b58ae8835945738faf618()) != null)
+						if ((text2 = base.GetTaskType()) != null)
 						{
 							if (text2 == Messages.bks())
 							{
@@ -537,43 +537,43 @@ namespace App.Models
 			this.fields = new ConfigOptions();
 			this.options = new ImportOptionsTable();
 			this.validations = new MoveSettings();
-			base.GUYpNZ().Tables.Add(this.sourceTable.Table);
-			base.GUYpNZ().Tables.Add(this.targetTable.Table);
-			base.GUYpNZ().Tables.Add(this.settingsTable.Table);
-			base.GUYpNZ().Tables.Add(this.connectionTable.SchemaTable);
-			base.GUYpNZ().Tables.Add(this.storage.Table);
-			base.GUYpNZ().Tables.Add(this.connectionTable.Lookup.Table);
-			base.GUYpNZ().Tables.Add(this.connectionTable.Options.Table);
-			base.GUYpNZ().Tables.Add(this.fields.Table);
-			base.GUYpNZ().Tables.Add(this.fields.Extras.Table);
-			base.GUYpNZ().Tables.Add(this.options.Table);
-			base.GUYpNZ().Tables.Add(this.validations.Table);
+			base.GetSettingsDataSet().Tables.Add(this.sourceTable.Table);
+			base.GetSettingsDataSet().Tables.Add(this.targetTable.Table);
+			base.GetSettingsDataSet().Tables.Add(this.settingsTable.Table);
+			base.GetSettingsDataSet().Tables.Add(this.connectionTable.SchemaTable);
+			base.GetSettingsDataSet().Tables.Add(this.storage.Table);
+			base.GetSettingsDataSet().Tables.Add(this.connectionTable.Lookup.Table);
+			base.GetSettingsDataSet().Tables.Add(this.connectionTable.Options.Table);
+			base.GetSettingsDataSet().Tables.Add(this.fields.Table);
+			base.GetSettingsDataSet().Tables.Add(this.fields.Extras.Table);
+			base.GetSettingsDataSet().Tables.Add(this.options.Table);
+			base.GetSettingsDataSet().Tables.Add(this.validations.Table);
 			DataRelation dataRelation = new DataRelation(Messages.cxl(), this.connectionTable.SchemaTable.Columns[text], this.connectionTable.Lookup.Table.Columns[text], true);
 			DataRelation dataRelation2 = new DataRelation(Messages.cxm(), this.connectionTable.SchemaTable.Columns[text], this.connectionTable.Options.Table.Columns[text], true);
-			base.GUYpNZ().Relations.Add(dataRelation);
+			base.GetSettingsDataSet().Relations.Add(dataRelation);
 			// Nested is set so that child rows are written inside their schema row when the set is
 			// saved as XML.
 			dataRelation.Nested = true;
-			base.GUYpNZ().Relations.Add(dataRelation2);
+			base.GetSettingsDataSet().Relations.Add(dataRelation2);
 			dataRelation2.Nested = true;
 		}
 		/// <summary>
-		/// pYnjl gets whether anything changed or the metadata is new, before the base save. The
+		/// SetSaveRequested gets whether anything changed or the metadata is new, before the base save. The
 		/// job is updated only in bks mode and only after the base save succeeds. Reading Job here
 		/// may create and start it.
 		/// </summary>
 		public override bool Save()
 		{
-			this.pYnjl(this.IsModified || this.IsNewMetadata);
+			this.SetSaveRequested(this.IsModified || this.IsNewMetadata);
 			if (!base.Save())
 			{
 				bool result = false;
 				return result;
 			}
-			if (base.__n092b58ae8835945738faf618() == Messages.bks())
+			if (base.GetTaskType() == Messages.bks())
 			{
-				this.Job.dhu = base.__n935c461d61014fb1406ceab9();
-				this.Job.hw();
+				this.Job.Credentials = base.GetTaskName();
+				this.Job.Save();
 			}
 			return true;
 		}
@@ -590,7 +590,7 @@ namespace App.Models
 			string str4 = "";
 			if (this.metadata.Columns.IndexOf(Messages.bkv()) != -1)
 			{
-				if (base.__n092b58ae8835945738faf618() == Messages.bks() || base.__n092b58ae8835945738faf618() == Messages.bke())
+				if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bke())
 				{
 					str = Messages.cvp();
 					if (this.metadata.Columns[Messages.bkv()].DataType != typeof(string))
@@ -599,14 +599,14 @@ namespace App.Models
 					}
 				}
 			}
-			else if (base.__n092b58ae8835945738faf618() == Messages.bks() || base.__n092b58ae8835945738faf618() == Messages.bke())
+			else if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bke())
 			{
 				str = Messages.cxg();
 				str2 += Messages.bgg();
 			}
 			if (this.metadata.Columns.IndexOf(Messages.bsp()) != -1)
 			{
-				if (base.__n092b58ae8835945738faf618() == Messages.bke() || base.__n092b58ae8835945738faf618() == Messages.bfo() || base.__n092b58ae8835945738faf618() == Messages.bfw())
+				if (base.GetTaskType() == Messages.bke() || base.GetTaskType() == Messages.bfo() || base.GetTaskType() == Messages.bfw())
 				{
 					str3 += ((str3.Trim() != "") ? Messages.bou() : "");
 					str3 += Messages.cvt();
@@ -617,7 +617,7 @@ namespace App.Models
 					}
 				}
 			}
-			else if (base.__n092b58ae8835945738faf618() == Messages.bfo())
+			else if (base.GetTaskType() == Messages.bfo())
 			{
 				str3 += ((str3.Trim() != "") ? Messages.bou() : "");
 				str3 += Messages.cxi();
@@ -643,9 +643,9 @@ namespace App.Models
 		/// </summary>
 		public void InitializeJob()
 		{
-			this.job = new global::Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
+			this.job = new global::Export.Data.MetadataWriter(base.GetTaskType());
 			string text;
-			if ((text = base.__n092b58ae8835945738faf618()) != null)
+			if ((text = base.GetTaskType()) != null)
 			{
 				if (!(text == Messages.bks()))
 				{
@@ -660,8 +660,8 @@ namespace App.Models
 							{
 								return;
 							}
-							this.job.dhu = this.connectionTable.MetadataXmlElement;
-							this.job.dhv = this.connectionTable.MetadataXmlRoot;
+							this.job.Credentials = this.connectionTable.MetadataXmlElement;
+							this.job.SourceTitle = this.connectionTable.MetadataXmlRoot;
 						}
 					}
 					else
@@ -670,23 +670,23 @@ namespace App.Models
 						{
 							return;
 						}
-						this.job.dhu = this.storage.Key;
-						this.job.dhv = this.storage.Value;
+						this.job.Credentials = this.storage.Key;
+						this.job.SourceTitle = this.storage.Value;
 						this.SkipJobStart = false;
 					}
 				}
 				else
 				{
-					if (base.PF7lmZ() == "")
+					if (base.GetSavedSettingsFile() == "")
 					{
 						return;
 					}
-					this.job.dhu = base.__n935c461d61014fb1406ceab9();
+					this.job.Credentials = base.GetTaskName();
 				}
 			}
 			if (!this.SkipJobStart)
 			{
-				this.job.JBM4O();
+				this.job.LoadFromFile();
 			}
 		}
 		public void LoadReport()

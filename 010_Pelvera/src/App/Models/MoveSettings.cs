@@ -14,64 +14,64 @@ namespace App.Models
         /// </summary>
         internal MoveSettings()
         {
-            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cwm());
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwl(), typeof(System.String), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwk(), typeof(MoveSettings.MoveOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwj(), typeof(System.Boolean), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwi(), typeof(System.Boolean), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwh(), typeof(System.Boolean), "", MappingType.Attribute));
+            SettingsTable = new DataTable(Messages.cwm());
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwl(), typeof(System.String), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwk(), typeof(MoveSettings.MoveOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwj(), typeof(System.Boolean), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwi(), typeof(System.Boolean), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwh(), typeof(System.Boolean), "", MappingType.Attribute));
 
         }
         /// <summary>
         /// Hands out the table this object holds, so changes made through it affect what the
         /// properties read.
         /// </summary>
-        public DataTable Table { get { return __nfe022c77cf1889b12ae4fc92; } }
+        public DataTable Table { get { return SettingsTable; } }
         public System.String Name
         {
             get
             {
                 // If this base check fails, no row is read and the default is returned.
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
-                    // QcuuO is shared by every accessor, so each one sets its own key just before
+                    // CurrentColumn is shared by every accessor, so each one sets its own key just before
                     // indexing the row.
-                    QcuuO = Messages.cwl();
+                    CurrentColumn = Messages.cwl();
 
                     // DBNull means the value was never set or was cleared, and the AppPaths value
                     // stands in.
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
-                        return AppPaths.__nd5cd44803e992bab0b06305a();
+                        return AppPaths.GetMoveRuleDefault();
                     }
                     else
                     {
-                        return __nbfcebf0c7665626a77e0be88[QcuuO].ToString(); // Name
+                        return Row[CurrentColumn].ToString(); // Name
                     }
 
                 }
                 else
                 {
-                    return AppPaths.__nd5cd44803e992bab0b06305a();
+                    return AppPaths.GetMoveRuleDefault();
                 }
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
-                QcuuO = Messages.cwl();
+                CurrentColumn = Messages.cwl();
 
 
                 // An empty name is stored as DBNull, so the getter falls back to the AppPaths
                 // value rather than returning "".
                 if (value == "")
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+                    Row[CurrentColumn] = DBNull.Value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
 
 
@@ -81,12 +81,12 @@ namespace App.Models
         {
             get
             {
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
-                    QcuuO = Messages.cwk();
+                    CurrentColumn = Messages.cwk();
 
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return MoveOptions.DoNotMove;
                     }
@@ -94,7 +94,7 @@ namespace App.Models
                     {
                         // The column is typed MoveOptions, so the stored object unboxes directly
                         // to the enum.
-                        return (MoveSettings.MoveOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]); // MoveMode
+                        return (MoveSettings.MoveOptions)(Row[CurrentColumn]); // MoveMode
                     }
 
                 }
@@ -105,19 +105,19 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
-                QcuuO = Messages.cwk();
+                CurrentColumn = Messages.cwk();
 
 
                 // Zero is stored as DBNull, and the getter reads DBNull back as DoNotMove.
                 if ((int)(value) == 0)
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+                    Row[CurrentColumn] = DBNull.Value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
 
 
@@ -127,19 +127,19 @@ namespace App.Models
         {
             get
             {
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
-                    QcuuO = Messages.cwj();
+                    CurrentColumn = Messages.cwj();
 
                     // An unset column reads as true, so a missing value enables this option.
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // Enabled
+                        return (System.Boolean)(Row[CurrentColumn]); // Enabled
                     }
 
                 }
@@ -150,19 +150,19 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
-                QcuuO = Messages.cwj();
+                CurrentColumn = Messages.cwj();
 
                 // True and false are both written as given; only a column never set reads as the
                 // default true.
                 if ((Boolean)(value) == false)
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -170,18 +170,18 @@ namespace App.Models
         {
             get
             {
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
-                    QcuuO = Messages.cwi();
+                    CurrentColumn = Messages.cwi();
 
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // ShowPrompt
+                        return (System.Boolean)(Row[CurrentColumn]); // ShowPrompt
                     }
 
                 }
@@ -192,17 +192,17 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
-                QcuuO = Messages.cwi();
+                CurrentColumn = Messages.cwi();
 
                 if ((Boolean)(value) == false)
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -210,18 +210,18 @@ namespace App.Models
         {
             get
             {
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
-                    QcuuO = Messages.cwh();
+                    CurrentColumn = Messages.cwh();
 
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // ExtraOption
+                        return (System.Boolean)(Row[CurrentColumn]); // ExtraOption
                     }
 
                 }
@@ -232,17 +232,17 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
-                QcuuO = Messages.cwh();
+                CurrentColumn = Messages.cwh();
 
                 if ((Boolean)(value) == false)
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }

@@ -17,23 +17,23 @@ namespace App.Models
 
 		internal SourceTable()
 		{
-			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cwz());
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.coh(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwy(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwt(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwr(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwq(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cws(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwp(), typeof(StsProvider), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.Ю(), typeof(SPAuthenticationMode), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwx(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable = new DataTable(Messages.cwz());
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.coh(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwy(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwt(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwr(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwq(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cws(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwp(), typeof(StsProvider), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.Ю(), typeof(SPAuthenticationMode), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwx(), typeof(string), "", MappingType.Attribute));
 			this.columns = new FileNameListTable();
 		}
 		internal DataTable Table
 		{
 			get
 			{
-				return this.__nfe022c77cf1889b12ae4fc92;
+				return this.SettingsTable;
 			}
 		}
 		public FileNameListTable Columns
@@ -52,85 +52,85 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Messages.coh();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Messages.coh();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return "";
 				}
-				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				return this.Row[this.CurrentColumn].ToString();
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.coh();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.coh();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public string Url
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Messages.cwy();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Messages.cwy();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return "";
 				}
-				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				return this.Row[this.CurrentColumn].ToString();
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cwy();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cwy();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public string Description
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Messages.cwx();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Messages.cwx();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return "";
 				}
-				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				return this.Row[this.CurrentColumn].ToString();
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cwx();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cwx();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		/// <summary>
-		/// Unlike the other getters, this one does not call __n454c6f140f66666ed64a6c90 first and
+		/// Unlike the other getters, this one does not call HasRow first and
 		/// reads the row directly. It returns cwu when cwt is unset or true. Otherwise it returns
 		/// the quoted Label between cwv and cww, or "" when Label is empty.
 		/// </summary>
@@ -138,8 +138,8 @@ namespace App.Models
 		{
 			get
 			{
-				this.QcuuO = Messages.cwt();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Messages.cwt();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]) || Convert.ToBoolean(this.Row[this.CurrentColumn]))
 				{
 					return Messages.cwu();
 				}
@@ -160,81 +160,81 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return true;
 				}
-				this.QcuuO = Messages.cwt();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+				this.CurrentColumn = Messages.cwt();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || Convert.ToBoolean(this.Row[this.CurrentColumn]);
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cwt();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cwt();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public bool IsRequired
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return false;
 				}
-				this.QcuuO = Messages.cws();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+				this.CurrentColumn = Messages.cws();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && Convert.ToBoolean(this.Row[this.CurrentColumn]);
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cws();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cws();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public string Label
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Messages.cwr();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Messages.cwr();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return "";
 				}
-				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				return this.Row[this.CurrentColumn].ToString();
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cwr();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cwr();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public bool IsDefault
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return false;
 				}
-				this.QcuuO = Messages.cwq();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+				this.CurrentColumn = Messages.cwq();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && Convert.ToBoolean(this.Row[this.CurrentColumn]);
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cwq();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cwq();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		/// <summary>
@@ -245,27 +245,27 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return StsProvider.Tenant;
 				}
-				this.QcuuO = Messages.cwp();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Messages.cwp();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return StsProvider.Tenant;
 				}
-				return (StsProvider)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return (StsProvider)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.cwp();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.cwp();
 				if (value == StsProvider.Tenant)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		/// <summary>
@@ -276,27 +276,27 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return SPAuthenticationMode.Office365Authentication;
 				}
-				this.QcuuO = Messages.Ю();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Messages.Ю();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return SPAuthenticationMode.Office365Authentication;
 				}
-				return (SPAuthenticationMode)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return (SPAuthenticationMode)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Messages.Ю();
+				this.EnsureRow();
+				this.CurrentColumn = Messages.Ю();
 				if (value == SPAuthenticationMode.Office365Authentication)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 	}

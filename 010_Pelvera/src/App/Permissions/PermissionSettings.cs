@@ -11,31 +11,31 @@ namespace App.Permissions
 	{
 		internal PermissionSettings()
 		{
-			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Resources.Messages.dej());
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dei(), typeof(NTFSMappingOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deh(), typeof(LevelofAssignment), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deg(), typeof(AssignmentOption), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.def(), typeof(BreakInheritanceOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dee(), typeof(BreakInheritanceandAssignOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ded(), typeof(ConsolidateandAssignOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.cgt(), typeof(SharePermissionsOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deb(), typeof(SharePermissionAssignmentLevels), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dea(), typeof(GrantPermissionsOption), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dec(), typeof(PermissionsExistingOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddt(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddw(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddx(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddv(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddu(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dek(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddz(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable = new DataTable(Resources.Messages.dej());
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dei(), typeof(NTFSMappingOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.deh(), typeof(LevelofAssignment), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.deg(), typeof(AssignmentOption), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.def(), typeof(BreakInheritanceOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dee(), typeof(BreakInheritanceandAssignOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ded(), typeof(ConsolidateandAssignOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.cgt(), typeof(SharePermissionsOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.deb(), typeof(SharePermissionAssignmentLevels), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dea(), typeof(GrantPermissionsOption), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dec(), typeof(PermissionsExistingOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddt(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddw(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddx(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddv(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddu(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dek(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddz(), typeof(bool), "", MappingType.Attribute));
 		}
 
 		internal DataTable Table
 		{
 			get
 			{
-				return this.__nfe022c77cf1889b12ae4fc92;
+				return this.SettingsTable;
 			}
 		}
 
@@ -43,27 +43,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return NTFSMappingOptions.DoNotAssignNTFSPermissions;
 				}
-				this.QcuuO = Resources.Messages.dei();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.dei();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (NTFSMappingOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (NTFSMappingOptions)this.Row[this.CurrentColumn];
 				}
 				return NTFSMappingOptions.DoNotAssignNTFSPermissions;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.dei();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.dei();
 				if (value == default(NTFSMappingOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -71,27 +71,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return LevelofAssignment.Item;
 				}
-				this.QcuuO = Resources.Messages.deh();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.deh();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (LevelofAssignment)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (LevelofAssignment)this.Row[this.CurrentColumn];
 				}
 				return LevelofAssignment.Item;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.deh();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.deh();
 				if (value == LevelofAssignment.Item)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -99,27 +99,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return AssignmentOption.RespectiveLevels;
 				}
-				this.QcuuO = Resources.Messages.deg();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.deg();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (AssignmentOption)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (AssignmentOption)this.Row[this.CurrentColumn];
 				}
 				return AssignmentOption.RespectiveLevels;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.deg();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.deg();
 				if (value == default(AssignmentOption))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -127,27 +127,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return BreakInheritanceOptions.Break;
 				}
-				this.QcuuO = Resources.Messages.def();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.def();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (BreakInheritanceOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (BreakInheritanceOptions)this.Row[this.CurrentColumn];
 				}
 				return BreakInheritanceOptions.Break;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.def();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.def();
 				if (value == BreakInheritanceOptions.Break)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -155,27 +155,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return BreakInheritanceandAssignOptions.List;
 				}
-				this.QcuuO = Resources.Messages.dee();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.dee();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (BreakInheritanceandAssignOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (BreakInheritanceandAssignOptions)this.Row[this.CurrentColumn];
 				}
 				return BreakInheritanceandAssignOptions.List;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.dee();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.dee();
 				if (value == default(BreakInheritanceandAssignOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -183,27 +183,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return ConsolidateandAssignOptions.List;
 				}
-				this.QcuuO = Resources.Messages.ded();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ded();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (ConsolidateandAssignOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (ConsolidateandAssignOptions)this.Row[this.CurrentColumn];
 				}
 				return ConsolidateandAssignOptions.List;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.ded();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.ded();
 				if (value == default(ConsolidateandAssignOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -211,27 +211,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return SharePermissionsOptions.AssignNTFS;
 				}
-				this.QcuuO = Resources.Messages.cgt();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.cgt();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (SharePermissionsOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (SharePermissionsOptions)this.Row[this.CurrentColumn];
 				}
 				return SharePermissionsOptions.AssignNTFS;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.cgt();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.cgt();
 				if (value == default(SharePermissionsOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -239,27 +239,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return PermissionsExistingOptions.Skip;
 				}
-				this.QcuuO = Resources.Messages.dec();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.dec();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (PermissionsExistingOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (PermissionsExistingOptions)this.Row[this.CurrentColumn];
 				}
 				return PermissionsExistingOptions.Skip;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.dec();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.dec();
 				if (value == default(PermissionsExistingOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -267,27 +267,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return SharePermissionAssignmentLevels.List;
 				}
-				this.QcuuO = Resources.Messages.deb();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.deb();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (SharePermissionAssignmentLevels)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (SharePermissionAssignmentLevels)this.Row[this.CurrentColumn];
 				}
 				return SharePermissionAssignmentLevels.List;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.deb();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.deb();
 				if (value == SharePermissionAssignmentLevels.List)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -295,27 +295,27 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return GrantPermissionsOption.Always;
 				}
-				this.QcuuO = Resources.Messages.dea();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.dea();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (GrantPermissionsOption)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (GrantPermissionsOption)this.Row[this.CurrentColumn];
 				}
 				return GrantPermissionsOption.Always;
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.dea();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.dea();
 				if (value == default(GrantPermissionsOption))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -323,23 +323,23 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return true;
 				}
-				this.QcuuO = Resources.Messages.ddz();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.ddz();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.ddz();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.ddz();
 				if (value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = false;
+				this.Row[this.CurrentColumn] = false;
 			}
 		}
 
@@ -347,23 +347,23 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.dek();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.dek();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.dek();
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.dek();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = true;
+				this.Row[this.CurrentColumn] = true;
 			}
 		}
 
@@ -371,22 +371,22 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddx();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddx();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.ddx();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.ddx();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -394,22 +394,22 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddw();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddw();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.ddw();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.ddw();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -417,22 +417,22 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddv();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddv();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.ddv();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.ddv();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -440,22 +440,22 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddu();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddu();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.ddu();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.ddu();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -463,22 +463,22 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddt();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddt();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.ddt();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				base.EnsureRow();
+				this.CurrentColumn = Resources.Messages.ddt();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 	}

@@ -12,20 +12,20 @@ namespace Export.Data {
         /// column as an XML attribute rather than a child element.
         /// </summary>
         internal BufferingSettings() {
-            this.__nfe022c77cf1889b12ae4fc92 = new global::System.Data.DataTable(FieldNames.bbg());
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbe(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbd(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbc(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbb(), typeof(string), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bba(), typeof(int), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.baz(), typeof(bool), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bay(), typeof(bool), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bax(), typeof(string), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bav(), typeof(string), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bau(), typeof(long), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbf(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bat(), typeof(string), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bas(), typeof(string), "", System.Data.MappingType.Attribute));
+            this.SettingsTable = new global::System.Data.DataTable(FieldNames.bbg());
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbe(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbd(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbc(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbb(), typeof(string), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bba(), typeof(int), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.baz(), typeof(bool), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bay(), typeof(bool), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bax(), typeof(string), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bav(), typeof(string), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bau(), typeof(long), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbf(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bat(), typeof(string), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bas(), typeof(string), "", System.Data.MappingType.Attribute));
         }
 
         /// <summary>
@@ -34,7 +34,7 @@ namespace Export.Data {
         /// </summary>
         internal global::System.Data.DataTable Table {
             get {
-                return __nfe022c77cf1889b12ae4fc92;
+                return SettingsTable;
             }
         }
         
@@ -44,26 +44,26 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions CheckinComments {
             get {
-                // When __n454c6f140f66666ed64a6c90() returns false, every getter returns its
+                // When HasRow() returns false, every getter returns its
                 // default without touching the row.
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
-                QcuuO = FieldNames.bbf();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bbf();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions)(Row[CurrentColumn]));
             }
             set {
                 // Every setter calls this before writing to the row.
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bbf();
+                EnsureRow();
+                CurrentColumn = FieldNames.bbf();
                 if ((((int)(value)) == 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -74,23 +74,23 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions ExistingFileSettings {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
-                QcuuO = FieldNames.bbe();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bbe();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions)(Row[CurrentColumn]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bbe();
+                EnsureRow();
+                CurrentColumn = FieldNames.bbe();
                 if ((((int)(value)) == 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -101,53 +101,53 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions CheckedOutUser {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
-                QcuuO = FieldNames.bbd();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bbd();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions)(Row[CurrentColumn]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bbd();
+                EnsureRow();
+                CurrentColumn = FieldNames.bbd();
                 if ((((int)(value)) == 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
         
         /// <summary>
         /// An empty cell reads as CheckIn, and the setter stores CheckIn as an empty cell, so
-        /// CheckIn survives a round trip. When __n454c6f140f66666ed64a6c90() returns false, this
+        /// CheckIn survives a round trip. When HasRow() returns false, this
         /// getter returns CheckIn too.
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions DocumentStatus {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
-                QcuuO = FieldNames.bbc();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bbc();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)(Row[CurrentColumn]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bbc();
+                EnsureRow();
+                CurrentColumn = FieldNames.bbc();
                 // The test is against the CheckIn member, not against zero as in the other enum
                 // setters.
                 if ((value == global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -158,23 +158,23 @@ namespace Export.Data {
         /// </summary>
         public string Label {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return "";
                 }
-                QcuuO = FieldNames.bbb();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bbb();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return "";
                 }
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bbb();
+                EnsureRow();
+                CurrentColumn = FieldNames.bbb();
                 if ((((string)(value)) == "")) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -185,25 +185,25 @@ namespace Export.Data {
         /// </summary>
         public int Version {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return 0;
                 }
-                QcuuO = FieldNames.bba();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bba();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return 0;
                 }
                 int i = 0;
-                i = ((int)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                i = ((int)(Row[CurrentColumn]));
                 return i;
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bba();
+                EnsureRow();
+                CurrentColumn = FieldNames.bba();
                 if ((value <= 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -213,23 +213,23 @@ namespace Export.Data {
         /// </summary>
         public bool IsPublished {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return false;
                 }
-                QcuuO = FieldNames.baz();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.baz();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return false;
                 }
-                return ((bool)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((bool)(Row[CurrentColumn]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.baz();
+                EnsureRow();
+                CurrentColumn = FieldNames.baz();
                 if ((value == false)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = ((bool)(true));
+                    Row[CurrentColumn] = ((bool)(true));
                 }
             }
         }
@@ -241,69 +241,69 @@ namespace Export.Data {
         public bool IsHidden {
             get {
                 try  {
-                    if (!(__n454c6f140f66666ed64a6c90())) {
+                    if (!(HasRow())) {
                         return false;
                     }
-                    QcuuO = FieldNames.bay();
-                    if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    CurrentColumn = FieldNames.bay();
+                    if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                         return false;
                     }
-                    return ((bool)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                    return ((bool)(Row[CurrentColumn]));
                 }
                 catch  {
                     return false;
                 }
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bay();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = ((bool)(value));
+                EnsureRow();
+                CurrentColumn = FieldNames.bay();
+                Row[CurrentColumn] = ((bool)(value));
             }
         }
         
         public string Author {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return "";
                 }
-                QcuuO = FieldNames.bax();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bax();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return "";
                 }
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bax();
+                EnsureRow();
+                CurrentColumn = FieldNames.bax();
                 if ((((string)(value)) == "")) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = ((string)(value));
+                    Row[CurrentColumn] = ((string)(value));
                 }
             }
         }
         
         /// <summary>
-        /// An empty cell, or a false __n454c6f140f66666ed64a6c90(), yields FieldNames.baw(). The
+        /// An empty cell, or a false HasRow(), yields FieldNames.baw(). The
         /// setter does not turn "" into an empty cell, so a stored "" reads back as "", not as that
         /// default.
         /// </summary>
         public string FolderPath {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return FieldNames.baw();
                 }
-                QcuuO = FieldNames.bav();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bav();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return FieldNames.baw();
                 }
-                return ((string)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((string)(Row[CurrentColumn]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bav();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = ((string)(value));
+                EnsureRow();
+                CurrentColumn = FieldNames.bav();
+                Row[CurrentColumn] = ((string)(value));
             }
         }
         
@@ -315,14 +315,14 @@ namespace Export.Data {
             get {
                 long i = ((long)(1));
                 try  {
-                    if (!(__n454c6f140f66666ed64a6c90())) {
+                    if (!(HasRow())) {
                         return ((long)(1));
                     }
-                    QcuuO = FieldNames.bau();
-                    if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    CurrentColumn = FieldNames.bau();
+                    if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                         return ((long)(1));
                     }
-                    i = ((long)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                    i = ((long)(Row[CurrentColumn]));
                 }
                 catch  {
                     i = ((long)(1));
@@ -330,59 +330,59 @@ namespace Export.Data {
                 return i;
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bau();
+                EnsureRow();
+                CurrentColumn = FieldNames.bau();
                 if ((value <= 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
         
         public string Keywords {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return "";
                 }
-                QcuuO = FieldNames.bat();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bat();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return "";
                 }
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bat();
+                EnsureRow();
+                CurrentColumn = FieldNames.bat();
                 if ((((string)(value)) == "")) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
         
         public string Category {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return "";
                 }
-                QcuuO = FieldNames.bas();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                CurrentColumn = FieldNames.bas();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return "";
                 }
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
-                QcuuO = FieldNames.bas();
+                EnsureRow();
+                CurrentColumn = FieldNames.bas();
                 if ((((string)(value)) == "")) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }

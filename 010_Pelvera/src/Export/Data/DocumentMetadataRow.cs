@@ -3,7 +3,7 @@ namespace Export.Data {
     
     /// <summary>
     /// Typed wrapper over one row of import settings, read and written through
-    /// __nbfcebf0c7665626a77e0be88 by column name. Most value properties follow one rule. A missing
+    /// Row by column name. Most value properties follow one rule. A missing
     /// value (DBNull) reads back as the property's default, and writing that default stores DBNull.
     /// So a column normally holds either DBNull or a non-default value. The properties that break
     /// this rule say so below.
@@ -37,72 +37,72 @@ namespace Export.Data {
         internal DocumentMetadataRow() {
             // The constructor argument is the table name. DataTable also uses it as the row
             // element name when the table is written as XML.
-            this.__nfe022c77cf1889b12ae4fc92 = new global::System.Data.DataTable(ImportMessages.baj());
+            this.SettingsTable = new global::System.Data.DataTable(ImportMessages.baj());
             // The key column is kept in a local because PrimaryKey is set from it at the end.
             // Hidden mapping leaves it out of XML read or written through the table.
             global::System.Data.DataColumn keyColumn = new global::System.Data.DataColumn(ImportMessages.л(), typeof(int), null, global::System.Data.MappingType.Hidden);
             // With the default seed 0 and step 1, rows are numbered 0, 1, 2, … as they are added,
             // so callers never have to supply a key.
             keyColumn.AutoIncrement = true;
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(keyColumn);
+            this.SettingsTable.Columns.Add(keyColumn);
             // Attribute mapping writes the column as an XML attribute on the row element. A column
             // holding DBNull produces no attribute, so a default stored as DBNull leaves nothing
             // in the XML.
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bai(), typeof(global::Pelvera.DocKIT.Controls.ContentTypeOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bah(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bag(), typeof(global::Pelvera.DocKIT.Controls.ContentTypeOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.baf(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bae(), typeof(global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bad(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bac(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bab(), typeof(global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.baa(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azz(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azv(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azu(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azt(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azy(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azx(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azw(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azo(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azn(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azs(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azr(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azq(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azm(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azl(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azh(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azg(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azf(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azk(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azj(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azi(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azc(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azb(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.aza(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.cxy(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.aze(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azd(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bai(), typeof(global::Pelvera.DocKIT.Controls.ContentTypeOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bah(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bag(), typeof(global::Pelvera.DocKIT.Controls.ContentTypeOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.baf(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bae(), typeof(global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bad(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bac(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bab(), typeof(global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.baa(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azz(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azv(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azu(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azt(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azy(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azx(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azw(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azo(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azn(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azs(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azr(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azq(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azm(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azl(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azh(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azg(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azf(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azk(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azj(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azi(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azc(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azb(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.aza(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.cxy(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.aze(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azd(), typeof(string), null, global::System.Data.MappingType.Attribute));
             // Two columns share the UserIDQueryType enum. UserIdQueryType and
             // SecondaryUserIdQueryType read and write them independently.
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayx(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayw(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayz(), typeof(global::Pelvera.Dockit.Importing.Model.FailSafeActionType), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayy(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayx(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayw(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayz(), typeof(global::Pelvera.Dockit.Importing.Model.FailSafeActionType), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayy(), typeof(string), null, global::System.Data.MappingType.Attribute));
             // ElementName and ElementTitle are the only columns mapped as child elements rather
             // than attributes. Changing either mapping changes the XML the table reads and writes.
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayv(), typeof(string), null, global::System.Data.MappingType.Element));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayu(), typeof(string), null, global::System.Data.MappingType.Element));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayt(), typeof(global::Pelvera.Dockit.Importing.Model.MetadataOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ays(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayr(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayq(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayo(), typeof(global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayv(), typeof(string), null, global::System.Data.MappingType.Element));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayu(), typeof(string), null, global::System.Data.MappingType.Element));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayt(), typeof(global::Pelvera.Dockit.Importing.Model.MetadataOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ays(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayr(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayq(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayo(), typeof(global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType), null, global::System.Data.MappingType.Attribute));
             // Set after all columns exist. PrimaryKey makes the key column unique and non-null,
             // and auto-increment satisfies both for every added row.
-            this.__nfe022c77cf1889b12ae4fc92.PrimaryKey = new global::System.Data.DataColumn[] {
+            this.SettingsTable.PrimaryKey = new global::System.Data.DataColumn[] {
                     keyColumn};
             // Both helpers exist from construction on, so ValueSource and DefaultSource never
             // return null.
@@ -116,7 +116,7 @@ namespace Export.Data {
         /// </summary>
         internal global::System.Data.DataTable SchemaTable {
             get {
-                return this.__nfe022c77cf1889b12ae4fc92;
+                return this.SettingsTable;
             }
         }
 
@@ -126,39 +126,39 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
             get {
-                // When base.__n454c6f140f66666ed64a6c90() returns false, the row is not read and
+                // When base.HasRow() returns false, the row is not read and
                 // the default is returned. Every getter in this class opens with this check and
                 // returns the same default as its DBNull branch.
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 this.columnName = ImportMessages.bai();
                 // DBNull.Value.Equals is true only for DBNull itself. A missing value therefore
                 // returns the default instead of reaching the unboxing cast, which would throw on
                 // DBNull.
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 else {
                     // Unboxing works because the column was declared with
                     // typeof(ContentTypeOptions) in the constructor.
-                    return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                // Every setter calls base.__n444fcef151d2d7ece3fc9587() before it touches the row.
+                // Every setter calls base.EnsureRow() before it touches the row.
                 // A new setter should keep that call first.
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bai();
                 // Writing the default stores DBNull, and the getter maps DBNull back to the same
                 // default. For example, setting (ContentTypeOptions)0 stores DBNull and reads back
                 // as (ContentTypeOptions)0. The getter's two returns and this comparison must use
                 // the same value.
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -169,25 +169,25 @@ namespace Export.Data {
         /// </summary>
         public string ContentTypeName {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.bah();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bah();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -198,25 +198,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 this.columnName = ImportMessages.bag();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bag();
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -227,25 +227,25 @@ namespace Export.Data {
         /// </summary>
         public string ParentContentTypeName {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.baf();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.baf();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -257,29 +257,29 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     // Same value as the DBNull branch and the setter comparison. All three must
                     // change together.
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 this.columnName = ImportMessages.bae();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bae();
                 // A status of 5 is never stored. It becomes DBNull, and any other value, including
                 // 0, is stored as given.
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -289,25 +289,25 @@ namespace Export.Data {
         /// </summary>
         public string ApprovalStatusName {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.bad();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bad();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -317,25 +317,25 @@ namespace Export.Data {
         /// </summary>
         public string ApprovalStatusNote {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.bac();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bac();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -346,25 +346,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions PreviousApprovalStatus {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 this.columnName = ImportMessages.bab();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bab();
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -374,25 +374,25 @@ namespace Export.Data {
         /// </summary>
         public string PreviousApprovalNote {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.baa();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.baa();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -402,25 +402,25 @@ namespace Export.Data {
         /// </summary>
         public string Description {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azz();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azz();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -430,25 +430,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsInherited {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azy();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azy();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -459,25 +459,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azx();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azx();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -487,25 +487,25 @@ namespace Export.Data {
         /// </summary>
         public string CreatedDateSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azw();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azw();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -515,25 +515,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsCreatedDateUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azv();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azv();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -543,25 +543,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azu();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azu();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -571,25 +571,25 @@ namespace Export.Data {
         /// </summary>
         public string ModifiedDateSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azt();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azt();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -599,25 +599,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsModifiedDateUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azs();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azs();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -627,25 +627,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions ExpiryDateUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azr();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azr();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -655,25 +655,25 @@ namespace Export.Data {
         /// </summary>
         public string ExpiryDateSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azq();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azq();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -683,25 +683,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsExpiryDateUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azp();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azp();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -711,25 +711,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions ReviewDateUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azo();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azo();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -739,25 +739,25 @@ namespace Export.Data {
         /// </summary>
         public string ReviewDateSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azn();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azn();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -767,23 +767,23 @@ namespace Export.Data {
         /// </summary>
         public string ReviewNote {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azm();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azm();
                 // Unlike most string setters, this one has no "" to DBNull mapping. "" is stored
                 // as "", yet the getter returns "" for both "" and DBNull.
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
         
@@ -792,23 +792,23 @@ namespace Export.Data {
         /// </summary>
         public string ReviewOwner {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azl();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azl();
                 // No "" to DBNull mapping here. A written "" stays in the column as "" instead of
                 // being cleared.
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
 
@@ -817,25 +817,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsReviewOwnerUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azk();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azk();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -845,25 +845,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azj();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azj();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -873,25 +873,25 @@ namespace Export.Data {
         /// </summary>
         public string OwnerSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azi();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azi();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -901,25 +901,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsOwnerUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azh();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azh();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -929,25 +929,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions EditorUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azg();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azg();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -957,25 +957,25 @@ namespace Export.Data {
         /// </summary>
         public string EditorSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azf();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azf();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -985,25 +985,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsEditorUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.cxy();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.cxy();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1013,25 +1013,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions ApproverUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.aze();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.aze();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1041,25 +1041,25 @@ namespace Export.Data {
         /// </summary>
         public string ApproverSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azd();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azd();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1069,25 +1069,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsApproverUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azc();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azc();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1097,25 +1097,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions ContributorUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azb();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azb();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1125,25 +1125,25 @@ namespace Export.Data {
         /// </summary>
         public string ContributorSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.aza();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.aza();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1154,25 +1154,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 }
                 this.columnName = ImportMessages.ayz();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 }
                 else {
-                    return ((global::Pelvera.Dockit.Importing.Model.FailSafeActionType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.FailSafeActionType)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayz();
                 if ((value == global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1182,25 +1182,25 @@ namespace Export.Data {
         /// </summary>
         public string FailSafeDetail {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ayy();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayy();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1211,25 +1211,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQueryType {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 this.columnName = ImportMessages.ayx();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 else {
-                    return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayx();
                 if ((value == ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1240,25 +1240,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType SecondaryUserIdQueryType {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 this.columnName = ImportMessages.ayw();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 else {
-                    return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayw();
                 if ((value == ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1269,25 +1269,25 @@ namespace Export.Data {
         /// </summary>
         public string ElementName {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ayv();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayv();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1297,25 +1297,25 @@ namespace Export.Data {
         /// </summary>
         public string ElementTitle {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ayu();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayu();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1326,25 +1326,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOption {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 }
                 this.columnName = ImportMessages.ayt();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 }
                 else {
-                    return ((global::Pelvera.Dockit.Importing.Model.MetadataOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.MetadataOptions)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayt();
                 if ((value == global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1354,22 +1354,22 @@ namespace Export.Data {
         /// </summary>
         public string MetadataLabel {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ays();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ays();
                 // No "" to DBNull mapping. A written "" is kept as "".
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
         
@@ -1378,22 +1378,22 @@ namespace Export.Data {
         /// </summary>
         public string MetadataKey {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ayr();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayr();
                 // No "" to DBNull mapping. A written "" is kept as "".
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
         
@@ -1402,25 +1402,25 @@ namespace Export.Data {
         /// </summary>
         public bool IsMetadataRequired {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.ayq();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayq();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1430,23 +1430,23 @@ namespace Export.Data {
         /// </summary>
         public bool IsMetadataHidden {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.ayp();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayp();
                 // False is stored as false rather than DBNull, so the column holds a value either
                 // way. The getter returns the same result in both cases.
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
 
@@ -1456,25 +1456,25 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInAppendMode {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
                 }
                 this.columnName = ImportMessages.ayo();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
                 }
                 else {
-                    return ((global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType)(this.Row[this.columnName]));
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayo();
                 if ((value == global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }

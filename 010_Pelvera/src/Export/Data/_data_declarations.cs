@@ -13,67 +13,67 @@ namespace Export.Data {
 /// </summary>
 public class TextValueTable : Contracts.EditableRowBase {
 internal TextValueTable() {
-__nfe022c77cf1889b12ae4fc92 = new DataTable(ImportMessages.bdb());
+SettingsTable = new DataTable(ImportMessages.bdb());
 // MappingType.Attribute makes the column an XML attribute when the table is read or written as
 // XML. The empty expression means the column is not computed.
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bda() , typeof (string), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcz() , typeof (string), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bda() , typeof (string), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcz() , typeof (string), "", MappingType.Attribute));
 }
 #region Data Relations
 /// <summary>
 /// Returns the table built in the constructor, the same instance on every call.
 /// </summary>
-public System.Data.DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
+public System.Data.DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 public string PrimaryText {get {
 
-// When __n454c6f140f66666ed64a6c90() returns false, the getter gives the default without reading
+// When HasRow() returns false, the getter gives the default without reading
 // the row. Every getter below keeps this rule, each with its own default.
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return "";
 
 // Get column name
-QcuuO = ImportMessages.bda();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bda();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return "";
 else
-    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+    return Row[CurrentColumn].ToString();
 
 }set{
 
-// Every setter calls __n444fcef151d2d7ece3fc9587() before it writes to the row.
-__n444fcef151d2d7ece3fc9587();
+// Every setter calls EnsureRow() before it writes to the row.
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bda();
+CurrentColumn = ImportMessages.bda();
 if (value == "") 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public string SecondaryText {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return "";
 
 // Get column name
-QcuuO = ImportMessages.bcz();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bcz();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return "";
 else
-    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+    return Row[CurrentColumn].ToString();
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcz();
+CurrentColumn = ImportMessages.bcz();
 if (value == "") 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 #endregion
 }
@@ -82,18 +82,18 @@ else
 /// </summary>
 public class FlagTable : Contracts.EditableRowBase {
 internal FlagTable() {
-__nfe022c77cf1889b12ae4fc92 = new DataTable(ImportMessages.bcv());
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcu() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bct() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcs() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcr() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcq() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbj() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbb() , typeof (string), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcp() , typeof (string), "", MappingType.Attribute));
+SettingsTable = new DataTable(ImportMessages.bcv());
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcu() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bct() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcs() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcr() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcq() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbj() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbb() , typeof (string), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcp() , typeof (string), "", MappingType.Attribute));
 }
 #region Data Relations
-internal DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
+internal DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 /// <summary>
@@ -101,26 +101,26 @@ internal DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
 /// </summary>
 public bool IsVisible {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bcu();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bcu();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcu();
+CurrentColumn = ImportMessages.bcu();
 if (value == true) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 /// <summary>
 /// The default is false, so only true is stored. The else branch writes the literal true, which is
@@ -128,381 +128,381 @@ else
 /// </summary>
 public bool IsLocked {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bct();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bct();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bct();
+CurrentColumn = ImportMessages.bct();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = true;
+	Row[CurrentColumn] = true;
 }}
 /// <summary>
 /// As with IsVisible, true is the default and is kept as an empty cell.
 /// </summary>
 public bool IsExpanded {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bcs();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bcs();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcs();
+CurrentColumn = ImportMessages.bcs();
 if (value == true) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool IsPinned {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bcr();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bcr();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcr();
+CurrentColumn = ImportMessages.bcr();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = true;
+	Row[CurrentColumn] = true;
 }}
 public bool IsSelected {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bcq();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bcq();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcq();
+CurrentColumn = ImportMessages.bcq();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = true;
+	Row[CurrentColumn] = true;
 }}
 /// <summary>
 /// Uses the same column name source as MoveRuleTable.SkipExisting, but the default here is false.
 /// </summary>
 public bool IsHighlighted {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bbj();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bbj();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbj();
+CurrentColumn = ImportMessages.bbj();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = true;
+	Row[CurrentColumn] = true;
 }}
 public string Title {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return "";
 
 // Get column name
-QcuuO = ImportMessages.bbb();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bbb();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return "";
 else
-    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+    return Row[CurrentColumn].ToString();
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbb();
+CurrentColumn = ImportMessages.bbb();
 if (value == "") 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public int Priority {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return 0;
 
 // Get column name
-QcuuO = ImportMessages.bcp();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bcp();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return 0;
 else {
 	int precedence;
 	// The column holds text, so the stored number is parsed back. Text that does not parse as an
 	// int leaves precedence at 0, the same result as an empty cell.
-	int.TryParse(__nbfcebf0c7665626a77e0be88[QcuuO].ToString(),out precedence);
+	int.TryParse(Row[CurrentColumn].ToString(),out precedence);
 	return precedence;
 }
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcp();
+CurrentColumn = ImportMessages.bcp();
 // Zero and negatives are never stored. Setting -5 empties the cell, and the getter then returns 0,
 // not -5.
 if (value <= 0 ) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 #endregion
 }
 /// <summary>
-/// Two bool columns, plus a CustomPropertyAccessor that is kept in base.KAtjC rather than in the
+/// Two bool columns, plus a CustomPropertyAccessor that is kept in base.PropertyAccessor rather than in the
 /// table.
 /// </summary>
 public class CustomPropertySource : Contracts.EditableRowBase {
 internal CustomPropertySource() {
-__nfe022c77cf1889b12ae4fc92 = new DataTable(ImportMessages.bbs());
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbr() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbq() , typeof (bool), "", MappingType.Attribute));
-base.KAtjC = new CustomPropertyAccessor();
+SettingsTable = new DataTable(ImportMessages.bbs());
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbr() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbq() , typeof (bool), "", MappingType.Attribute));
+base.PropertyAccessor = new CustomPropertyAccessor();
 }
 #region Data Relations
-internal DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
+internal DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 /// <summary>
 /// Returns the accessor created in the constructor, not a value read from the row.
 /// </summary>
 public CustomPropertyAccessor Details {get {
-return base.KAtjC;}}
+return base.PropertyAccessor;}}
 public bool IsCompressed {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bbr();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bbr();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbr();
+CurrentColumn = ImportMessages.bbr();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool IsVerified {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bbq();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bbq();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbq();
+CurrentColumn = ImportMessages.bbq();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 #endregion
 }
 public partial class MoveRuleTable : Contracts.EditableRowBase {
 internal MoveRuleTable() {
-__nfe022c77cf1889b12ae4fc92 = new DataTable(ImportMessages.bbm());
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbl() , typeof (string), "", MappingType.Attribute));
+SettingsTable = new DataTable(ImportMessages.bbm());
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbl() , typeof (string), "", MappingType.Attribute));
 // The column is typed with the enum, and the MoveMode getter relies on this when it casts the cell
 // back to MoveOptions.
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbk() , typeof (MoveRuleTable.MoveOptions), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbj() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbi() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbh() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbk() , typeof (MoveRuleTable.MoveOptions), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbj() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbi() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbh() , typeof (bool), "", MappingType.Attribute));
 }
 #region Data Relations
-public System.Data.DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
+public System.Data.DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 /// <summary>
-/// The default comes from Contracts.AppPaths.__nd5cd44803e992bab0b06305a(). Setting "" empties the
+/// The default comes from Contracts.AppPaths.GetMoveRuleDefault(). Setting "" empties the
 /// cell, so the getter then returns that default, not "".
 /// </summary>
 public string Path {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
-    return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
+if (!HasRow())			
+    return Contracts.AppPaths.GetMoveRuleDefault();
 
 // Get column name
-QcuuO = ImportMessages.bbl();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
-	return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
+CurrentColumn = ImportMessages.bbl();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
+	return Contracts.AppPaths.GetMoveRuleDefault();
 else
-    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+    return Row[CurrentColumn].ToString();
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbl();
+CurrentColumn = ImportMessages.bbl();
 if (value == "") 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public MoveRuleTable.MoveOptions MoveMode {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return MoveRuleTable.MoveOptions.DoNotMove;
 
 // Get column name
-QcuuO = ImportMessages.bbk();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bbk();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return MoveRuleTable.MoveOptions.DoNotMove;
 else
-    return (MoveRuleTable.MoveOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (MoveRuleTable.MoveOptions)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbk();
+CurrentColumn = ImportMessages.bbk();
 // DoNotMove is the default and is kept as an empty cell.
 if (value == MoveRuleTable.MoveOptions.DoNotMove) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool SkipExisting {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bbj();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bbj();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbj();
+CurrentColumn = ImportMessages.bbj();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool KeepSource {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bbi();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bbi();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbi();
+CurrentColumn = ImportMessages.bbi();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool IsEnabled {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bbh();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+CurrentColumn = ImportMessages.bbh();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbh();
+CurrentColumn = ImportMessages.bbh();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 #endregion
 }

@@ -139,14 +139,14 @@ namespace App.Principals
 
                         foreach (RuleEntry entry in entries)
                         {
-                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.xa, entry.vTVfa);
+                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
                             // A sub-rule exists only for a user-defined field that has an internal
                             // name. Only those rules are later checked against the managed
                             // properties.
-                            if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.xg, entry.xf.V5SPPZ,
-                                    entry.xf.xh, entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
+                            if (entry.SubRule != null)
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.SubRule.DisplayName, entry.SubRule.InternalName,
+                                    entry.SubRule.RuleOperator, entry.SubRule.Value, entry.SubRule.Type, entry.SubRule.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -172,7 +172,7 @@ namespace App.Principals
             catch (System.Exception ex)
             {
                 // The query built before the failure is still returned.
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eiy(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eiy(), ex.Message);
             }
 
             return query.ToString();
@@ -249,11 +249,11 @@ namespace App.Principals
 
                         foreach (RuleEntry entry in entries)
                         {
-                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.xa, entry.vTVfa);
+                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
-                            if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.xg, entry.xf.V5SPPZ, entry.xf.xh,
-                                    entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
+                            if (entry.SubRule != null)
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.SubRule.DisplayName, entry.SubRule.InternalName, entry.SubRule.RuleOperator,
+                                    entry.SubRule.Value, entry.SubRule.Type, entry.SubRule.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -273,7 +273,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eik(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eik(), ex.Message);
             }
 
             return query.ToString();
@@ -406,11 +406,11 @@ namespace App.Principals
 
                         foreach (RuleEntry entry in entries)
                         {
-                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.xa, entry.vTVfa);
+                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
-                            if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.xg, entry.xf.V5SPPZ,
-                                    entry.xf.xh, entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
+                            if (entry.SubRule != null)
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.SubRule.DisplayName, entry.SubRule.InternalName,
+                                    entry.SubRule.RuleOperator, entry.SubRule.Value, entry.SubRule.Type, entry.SubRule.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -429,12 +429,12 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383()
+                Diagnostics2.LogHost.GetActiveLogWriter()
                     .WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eie(), ex.Message);
             }
 
             // Logged even after an exception, so the log shows the partial query that is returned.
-            Diagnostics2.LogHost.__n11f437edcd80159c3002a383()
+            Diagnostics2.LogHost.GetActiveLogWriter()
                 .WriteLine(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eie(), query.ToString());
 
             return query.ToString();
@@ -479,7 +479,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.egk(), ResourceStrings.egp(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.egk(), ResourceStrings.egp(), ex.Message);
             }
 
             return result.ToString();
@@ -578,11 +578,11 @@ namespace App.Principals
                 displayRule = string.Format(ResourceStrings.efl(), logicalOperator, propertyInfo.PropertyDisplayName, operatorName, StringExtensions.FormatEscaped(value));
                 entry = new RuleEntry(displayRule, internalRule);
                 // The sub-rule is carried on the entry so the caller can attach it to the rule.
-                entry.xf = subRule;
+                entry.SubRule = subRule;
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.ehf(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.ehf(), ex.Message);
             }
 
             return entry;
@@ -642,7 +642,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.egp(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.egp(), ex.Message);
             }
 
             return result.ToString();
@@ -675,7 +675,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(),
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(),
                     ResourceStrings.egk(), ResourceStrings.egl(), ex.Message);
             }
 
@@ -801,11 +801,11 @@ namespace App.Principals
 
                 entry = new RuleEntry(displayRule, internalRule);
                 // The sub-rule is carried on the entry so the caller can attach it to the rule.
-                entry.xf = subRule;
+                entry.SubRule = subRule;
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.ega(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.ega(), ex.Message);
             }
 
             return entry;

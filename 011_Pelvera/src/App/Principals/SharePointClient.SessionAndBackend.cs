@@ -135,7 +135,7 @@ namespace App.Principals
                 bool succeeded = false;
                 try
                 {
-                    if (Session.ApiHandlerType2 == WebApiHandlerType.Soap) LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ResourceStrings.eyl() });
+                    if (Session.ApiHandlerType2 == WebApiHandlerType.Soap) LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ResourceStrings.eyl() });
 
                     string relativeUrl = await GetServerRelativeUrlAsync(Session.BaseAddress.AbsoluteUri);
 
@@ -152,7 +152,7 @@ namespace App.Principals
                     // only logged, and BaseAddress is not rewritten to match.
                     if (Session.BaseAddress != new Uri(Web.Url))
                     {
-                        LogHost.__n280f089b980c4d8c15c495e0(new Action(ReportBaseAddressChange));
+                        LogHost.Trace(new Action(ReportBaseAddressChange));
                     }
 
                     Lists = new SiteAdminManager(Session);
@@ -166,7 +166,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
                 }
 
                 return succeeded;
@@ -182,14 +182,14 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.eyj(), ResourceStrings.eyk(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.eyj(), ResourceStrings.eyk(), new string[] { ex.Message });
                 }
                 // Reached only after a logged failure, so callers of LazyContext must handle a
                 // null directory.
                 return null;
             }
 
-            private void ReportBaseAddressChange() => LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ResourceStrings.fpv(), Session.BaseAddress.ToString(), Web.Url });
+            private void ReportBaseAddressChange() => LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ResourceStrings.fpv(), Session.BaseAddress.ToString(), Web.Url });
         }
 
         private sealed partial class DefaultSiteContext : Backend
@@ -247,7 +247,7 @@ namespace App.Principals
                                     string body = await response.Content.ReadAsStringAsync();
                                     warning.ResponseBody = body;
 
-                                    LogHost.__n280f089b980c4d8c15c495e0(new Action(warning.LogFetchWarning));
+                                    LogHost.Trace(new Action(warning.LogFetchWarning));
                                 }
 
                                 // An unsupported content type is treated like a failed request and
@@ -259,7 +259,7 @@ namespace App.Principals
                         }
                         else
                         {
-                            LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.eyi(), new string[] { state.ResolvedUrl, response.StatusCode.ToString(), response.ReasonPhrase });
+                            LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.eyi(), new string[] { state.ResolvedUrl, response.StatusCode.ToString(), response.ReasonPhrase });
 
                             // Unauthorized is terminal here but not in GetServerRelativeUrlAsync,
                             // which keeps walking up on every non-success status.
@@ -310,7 +310,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
                 }
 
                 return succeeded;
@@ -368,7 +368,7 @@ namespace App.Principals
                                     string body = await response.Content.ReadAsStringAsync();
                                     holder.WarningDetail = body;
 
-                                    LogHost.__n280f089b980c4d8c15c495e0(new Action(holder.LogWarning));
+                                    LogHost.Trace(new Action(holder.LogWarning));
                                 }
 
                                 // Unlike GetWebAsync, the parent step also runs after a supported
@@ -379,7 +379,7 @@ namespace App.Principals
                             }
                             else
                             {
-                                LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.ers(), new string[] { request.PageUrl, response.StatusCode.ToString() });
+                                LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.ers(), new string[] { request.PageUrl, response.StatusCode.ToString() });
 
                                 if (!TryGetParentUrl(request.PageUrl, out request.PageUrl)) break;
                             }
@@ -389,7 +389,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
                 }
 
                 // Null means no ancestor address produced a value, or an exception was logged.
@@ -412,7 +412,7 @@ namespace App.Principals
                     {
                         var closure = new LogClosure();
                         closure.Message = content.Headers.ContentType?.MediaType;
-                        LogHost.__n280f089b980c4d8c15c495e0(new Action(closure.WriteMessage));
+                        LogHost.Trace(new Action(closure.WriteMessage));
 
                         if (!string.IsNullOrWhiteSpace(closure.Message))
                         {
@@ -424,7 +424,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.exz(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.exz(), new string[] { ex.Message });
                 }
 
                 return supported;
@@ -439,7 +439,7 @@ namespace App.Principals
                 public UrlState UrlHolder;
                 public string ResponseBody;
 
-                internal void LogFetchWarning() => LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.eyi(), new string[] { UrlHolder.ResolvedUrl, ResponseBody });
+                internal void LogFetchWarning() => LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.eyi(), new string[] { UrlHolder.ResolvedUrl, ResponseBody });
             }
             sealed internal class PageRequest
             {
@@ -450,7 +450,7 @@ namespace App.Principals
                 public PageRequest PageHolder;
                 public string WarningDetail;
 
-                internal void LogWarning() => LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.ers(), new string[] { PageHolder.PageUrl, WarningDetail });
+                internal void LogWarning() => LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.ers(), new string[] { PageHolder.PageUrl, WarningDetail });
             }
         }
 

@@ -133,7 +133,7 @@ namespace App.ExportFilters {
         /// between successive calls from ApplyRules. A null composite together with a null
         /// expression means the chain starts fresh, and the query is rebuilt whole on each call.
         /// </summary>
-        public static void ApplyExportRule(Pelvera.SPListX.Exporting.Model.ExportRules rule, ref RuleExpression expression, ref CompositeRule composite, ref string query, __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns, ref bool skipped)
+        public static void ApplyExportRule(Pelvera.SPListX.Exporting.Model.ExportRules rule, ref RuleExpression expression, ref CompositeRule composite, ref string query, RemoteSiteModel.ColumnDefinitions columns, ref bool skipped)
         {
             try
             {
@@ -231,7 +231,7 @@ namespace App.ExportFilters {
 
         /// <summary>
         /// Joins the previous single expression with a new comparison. The first join operator
-        /// chooses the bz group and the second chooses xTt9XZ. An unknown join or operator returns
+        /// chooses the JoinAnd group and the second chooses JoinOr. An unknown join or operator returns
         /// null, and the caller then keeps the query it had.
         /// </summary>
         private static CompositeRule BuildCompositeRule(RuleExpression left, string joinOperator, string operatorText, string fieldName, string fieldType, string fieldValue)
@@ -243,27 +243,27 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt29620Len4()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.і()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.з()))
                     {
@@ -271,15 +271,15 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.br(fieldName) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.br(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -287,7 +287,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
@@ -299,7 +299,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                         }
                         else
                         {
@@ -307,7 +307,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -316,34 +316,34 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                 }
                 else if (string.Equals(joinOperator, StringTable.д()))
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt29620Len4()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.і()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.з()))
                     {
@@ -351,15 +351,15 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.br(fieldName) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.br(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -367,7 +367,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
@@ -377,7 +377,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                         }
                         else
                         {
@@ -385,7 +385,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -394,7 +394,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                 }
             }
@@ -418,27 +418,27 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt29620Len4()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.і()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.з()))
                     {
@@ -446,15 +446,15 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.br(fieldName) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.br(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -462,7 +462,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
@@ -472,7 +472,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                         }
                         else
                         {
@@ -480,7 +480,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -489,34 +489,34 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinAnd(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                 }
                 else if (string.Equals(joinOperator, StringTable.д()))
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt29620Len4()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bp(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.і()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bo(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.з()))
                     {
@@ -524,15 +524,15 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.br(fieldName) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.br(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -540,7 +540,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
@@ -550,7 +550,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                         }
                         else
                         {
@@ -558,7 +558,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -567,7 +567,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.JoinOr(new CompositeRule[] { left, RuleExpression.bs(fieldName, fieldType, fieldValue) });
                     }
                 }
             }
@@ -731,32 +731,32 @@ namespace App.ExportFilters {
                 if (string.Equals(rangeName, StringTable.ReadStringAt42700Len18(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.WithinThisWeek, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt40652Len20(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.WithinThisMonth, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt40184Len18(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.WithinLastWeek, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt39854Len20(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.WithinLastMonth, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt38254Len22(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.LastOneWeek, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
                 else if (string.Equals(rangeName, StringTable.ReadStringAt29776Len24(), StringComparison.InvariantCultureIgnoreCase))
                 {
                     GetDateRange(DateRangeEnum.LastTwoWeek, out time, out time2);
-                    result = RuleGroup.bz(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
+                    result = RuleGroup.JoinAnd(new CompositeRule[] { RuleExpression.bp(fieldName, str, time.ToString(StringTable.Җ())), RuleExpression.bq(fieldName, str, time2.ToString(StringTable.Җ())) });
                 }
             }
             catch (Exception exception)
@@ -902,7 +902,7 @@ namespace App.ExportFilters {
         /// operator and value (after the end delimiter). The field name and type come only from a
         /// matching column; with no match they keep their incoming values.
         /// </summary>
-        private static void ParseRule(string rule, ref string joinOperator, ref string fieldName, ref string fieldType, ref string fieldValue, ref string operatorText, __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns)
+        private static void ParseRule(string rule, ref string joinOperator, ref string fieldName, ref string fieldType, ref string fieldValue, ref string operatorText, RemoteSiteModel.ColumnDefinitions columns)
         {
             try
             {
@@ -913,11 +913,11 @@ namespace App.ExportFilters {
                 string str = string.Empty;
                 string lowerInvariant = string.Empty;
                 ParseFieldType(rule, ref str, ref lowerInvariant);
-                __n9571a7e38acef1757c493517.ColumnDefinition column = FindColumn(columns, lowerInvariant);
+                RemoteSiteModel.ColumnDefinition column = FindColumn(columns, lowerInvariant);
                 if (column != null)
                 {
                     fieldName = column.GetInternalName();
-                    fieldType = column.__nb0abfb095c5eae6afe17cf63();
+                    fieldType = column.GetFieldTypeName();
                 }
                 string str2 = rule.Substring(num2 + 1).Trim();
                 // Null and not-null operators carry no value, so the whole remainder is the
@@ -1147,7 +1147,7 @@ namespace App.ExportFilters {
         /// One shared state runs through all the rules, so their order decides how they nest. The
         /// query holds only the result of the last call.
         /// </summary>
-        public static void ApplyRules(List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, ref string query, __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns, ref bool skipped)
+        public static void ApplyRules(List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, ref string query, RemoteSiteModel.ColumnDefinitions columns, ref bool skipped)
         {
             try
             {
@@ -1176,15 +1176,15 @@ namespace App.ExportFilters {
             }
         }
 
-        public static __n9571a7e38acef1757c493517.ListNode UserResolver
+        public static RemoteSiteModel.ListNode UserResolver
         {
             get
             {
-                return ppyWz;
+                return currentWeb;
             }
             set
             {
-                ppyWz = value;
+                currentWeb = value;
             }
         }
 
@@ -1235,7 +1235,7 @@ namespace App.ExportFilters {
                     }
                     // UserResolver must be set before any rule on a user field is formatted; a
                     // null resolver throws here, and the catch then returns the encoded value.
-                    return (value = UserResolver.__nbfa4b85de1e7b8aef1963cc1(value, Pelvera.SharePoint.Remoting.RequestManagement.UserNameQueryType.ShortName));
+                    return (value = UserResolver.ResolveUserName(value, Pelvera.SharePoint.Remoting.RequestManagement.UserNameQueryType.ShortName));
                 }
                 if (string.Equals(fieldName, StringTable.Ҳ(), StringComparison.InvariantCultureIgnoreCase) && string.Equals(fieldType, StringTable.ҳ(), StringComparison.InvariantCultureIgnoreCase))
                 {
@@ -1306,10 +1306,10 @@ namespace App.ExportFilters {
         /// The first column whose name or second name matches, ignoring case, wins. The result is
         /// null when none match.
         /// </summary>
-        private static __n9571a7e38acef1757c493517.ColumnDefinition FindColumn(__n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns, string name)
+        private static RemoteSiteModel.ColumnDefinition FindColumn(RemoteSiteModel.ColumnDefinitions columns, string name)
         {
-            __n9571a7e38acef1757c493517.ColumnDefinition column = null;
-            foreach (__n9571a7e38acef1757c493517.ColumnDefinition candidate in columns)
+            RemoteSiteModel.ColumnDefinition column = null;
+            foreach (RemoteSiteModel.ColumnDefinition candidate in columns)
             {
                 if (string.Equals(candidate.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase))
                 {

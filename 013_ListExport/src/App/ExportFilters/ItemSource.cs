@@ -196,7 +196,7 @@ namespace App.ExportFilters
                     return;
                 }
                 client = new ExportHostModel.ExportClient();
-                string separator = client.__n7ad174279e48c03a8958ff8e();
+                string separator = client.GetListDelimiter();
                 // An empty separator from the client falls back to a fixed default.
                 if (separator == string.Empty)
                 {
@@ -339,12 +339,12 @@ namespace App.ExportFilters
                 {
                     if (dataTable.Columns.IndexOf(StringTable.Њ()) == -1)
                     {
-                        message = StringTable.Ћ() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(filePath);
+                        message = StringTable.Ћ() + CryptoHelper.FilterFormatter.Quotes(filePath);
                         failed = true;
                     }
                     else if (taskSettings.FileOptions.ExportPhysicalFile && dataTable.Columns.IndexOf(StringTable.Ќ()) == -1)
                     {
-                        message = StringTable.Ў() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(filePath);
+                        message = StringTable.Ў() + CryptoHelper.FilterFormatter.Quotes(filePath);
                         failed = true;
                     }
                     if (!failed)
@@ -360,7 +360,7 @@ namespace App.ExportFilters
                         // are counted by SheetImporter on the first column.
                         if (Path.GetExtension(path).Equals(StringTable.А()))
                         {
-                            rowCount = DataReaders.SheetReader.__nca44371d43233502944d7ab6(path, sheetName, ref message);
+                            rowCount = DataReaders.SheetReader.GetRowCount(path, sheetName, ref message);
                         }
                         else
                         {
@@ -403,12 +403,12 @@ namespace App.ExportFilters
                 {
                     if (dataTable.Columns.IndexOf(StringTable.Њ()) == -1)
                     {
-                        message = StringTable.Ћ() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(filePath);
+                        message = StringTable.Ћ() + CryptoHelper.FilterFormatter.Quotes(filePath);
                         failed = true;
                     }
                     else if (taskSettings.FileOptions.ExportPhysicalFile && dataTable.Columns.IndexOf(StringTable.Ќ()) == -1)
                     {
-                        message = StringTable.Ў() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(filePath);
+                        message = StringTable.Ў() + CryptoHelper.FilterFormatter.Quotes(filePath);
                         failed = true;
                     }
                     if (!failed)

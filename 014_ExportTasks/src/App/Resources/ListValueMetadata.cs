@@ -17,10 +17,10 @@ namespace App.Resources
             try
             {
                 string value = DefaultValue;
-                value = Converters.__n80dd726806ceb6238feabd1c.__n980cb59d964d9ae4a815a331(value);
+                value = Converters.TextConverter.StripIdPrefix(value);
                 // .Result blocks until the locale lookup finishes. The lookup is awaited again for
                 // every value.
-                var localeId = (int)Field.__ne076367b87d8001260849ec1().__n1485d117d4eabeb90db4d9f5().Result;
+                var localeId = (int)Field.GetOwnerList().GetWebLocaleIdAsync().Result;
                 if (localeId == 171)
                 {
                     if (value == StringTable.Ε())
@@ -41,7 +41,7 @@ namespace App.Resources
                     return value;
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt1252Len44(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt1252Len44(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
             return DefaultValue;
         }
 
@@ -53,8 +53,8 @@ namespace App.Resources
             try
             {
                 string value = DefaultValue;
-                value = Converters.__n80dd726806ceb6238feabd1c.__n980cb59d964d9ae4a815a331(value);
-                var localeId = (int)Field.__ne076367b87d8001260849ec1().__n1485d117d4eabeb90db4d9f5().Result;
+                value = Converters.TextConverter.StripIdPrefix(value);
+                var localeId = (int)Field.GetOwnerList().GetWebLocaleIdAsync().Result;
                 if (localeId == 171)
                 {
                     if (value == StringTable.Ε())
@@ -75,7 +75,7 @@ namespace App.Resources
                     return value;
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt1252Len44(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt1252Len44(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
             return DefaultValue;
         }
     }

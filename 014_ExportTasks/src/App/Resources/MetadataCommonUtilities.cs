@@ -24,9 +24,9 @@ namespace App.Resources
             FieldType = string.Empty;
             DefaultValue = string.Empty;
             Field = headerHandler;
-            this.ajg = headerHandler.GetHooks();
+            this.ListHooks = headerHandler.GetHooks();
             ColumnName = headerHandler.GetDisplayName();
-            FieldType = headerHandler.__n78998f793778bde12540f073();
+            FieldType = headerHandler.GetFieldTypeName();
             DefaultValue = defaultValue;
             TaskId = taskId;
         }
@@ -39,71 +39,71 @@ namespace App.Resources
                 // For example, the field-type check for OutcomeChoice must run before Choice and
                 // MultiChoice, and type-name checks earlier in the chain take priority over later
                 // ones.
-                if (string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase) || (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText416() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime))
+                if (string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase) || (headerHandler.GetFieldTypeName() == StringTable.ReadText416() && headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.DateTime))
                 {
                     return new DateTimeMetadata(headerHandler, defaultValue, siteId, targetTimeZoneInfo, prefixCharacterForNumericValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.α())
+                if (headerHandler.GetFieldTypeName() == StringTable.α())
                 {
                     return new PageTitleMetadata(headerHandler, termStore, cachedTaxonomyItems, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt88Len18())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt88Len18())
                 {
                     return new LookupResolver(headerHandler, termStore, cachedTaxonomyItems, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.OutcomeChoice)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.OutcomeChoice)
                 {
                     return new IndexPositionResolver(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.WorkflowStatus || headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.ModStat)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.WorkflowStatus || headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.ModStat)
                 {
                     return new IndexedItemMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.Choice)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.Choice)
                 {
                     return new IndexMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
                 {
                     return new IndexedResolver(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt718Len34())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt718Len34())
                 {
                     return new SplitValueMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt25692Len44())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt25692Len44())
                 {
                     return new MultiValueMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText420())
+                if (headerHandler.GetFieldTypeName() == StringTable.ReadText420())
                 {
                     return new CurrencyMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.Boolean)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.Boolean)
                 {
                     return new DateFormatMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.Г() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.Note)
+                if (headerHandler.GetFieldTypeName() == StringTable.Г() && headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.Note)
                 {
                     return new FormattingResolver(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.А())
+                if (headerHandler.GetFieldTypeName() == StringTable.А())
                 {
                     return new PairMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt4136Len22())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt4136Len22())
                 {
                     return new PairListMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt19694Len24())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt19694Len24())
                 {
                     return new TermPathMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText419())
+                if (headerHandler.GetFieldTypeName() == StringTable.ReadText419())
                 {
                     return new PercentResolver(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText290())
+                if (headerHandler.GetFieldTypeName() == StringTable.ReadText290())
                 {
                     return new ListValueMetadata(headerHandler, defaultValue, taskId);
                 }
@@ -112,7 +112,7 @@ namespace App.Resources
             {
                 // Any failure while building a specific resolver falls through to
                 // PassThroughMetadata, so that column is exported with its default rendering.
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(taskId, headerHandler.GetInternalName(), StringTable.DecodeAt24388Len40(), new string[] { StringTable.DecodeAt23328Len28(), exc2.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(taskId, headerHandler.GetInternalName(), StringTable.DecodeAt24388Len40(), new string[] { StringTable.DecodeAt23328Len28(), exc2.Message });
             }
             return new PassThroughMetadata(headerHandler, defaultValue, taskId);
         }
@@ -187,7 +187,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt24388Len40(), StringTable.DecodeAt19840Len30(), new string[] { exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt24388Len40(), StringTable.DecodeAt19840Len30(), new string[] { exc.Message });
             }
             return result;
         }
@@ -241,7 +241,7 @@ namespace App.Resources
                 }
                 catch (Exception exc)
                 {
-                    DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt24388Len40(), StringTable.DecodeAt19068Len50(), new string[] { sampleString, exc.Message });
+                    DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt24388Len40(), StringTable.DecodeAt19068Len50(), new string[] { sampleString, exc.Message });
                 }
             }
             // This flushes a segment still held in the builder after the last piece, so the final
@@ -290,7 +290,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -313,7 +313,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             return DefaultValue;
         }
@@ -332,14 +332,14 @@ namespace App.Resources
                         // choices, so adding 1 gives a one-based position, with 0 meaning not
                         // found. For example, the third choice becomes 3 and an unknown value
                         // becomes 0.
-                        int num = Field.__nc7f9c0771b0438e0da885fae().IndexOf(text) + 1;
+                        int num = Field.GetChoices().IndexOf(text) + 1;
                         // Dictionary.Add throws on a repeated key, so a value that appears twice
                         // in the cell is logged here and kept only once.
                         dictionary.Add(text, num);
                     }
                     catch (Exception exc2)
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt17244Len36(), exc2.Message });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt17244Len36(), exc2.Message });
                     }
                 }
             }
@@ -364,7 +364,7 @@ namespace App.Resources
                     {
                         // This prepends the formatted entry the same way IndexedResolver does, so
                         // titles come out in reverse enumeration order.
-                        text = PageTitleMetadata.SiswNZ(keyValuePair.Key, keyValuePair.Value.ToString(), formatDetails.customFormat, ItemsById) + StringTable.DecodeAt8610Len2() + text + StringTable.DecodeAt8610Len2();
+                        text = PageTitleMetadata.FormatSingleUser(keyValuePair.Key, keyValuePair.Value.ToString(), formatDetails.customFormat, ItemsById) + StringTable.DecodeAt8610Len2() + text + StringTable.DecodeAt8610Len2();
                         text = text.TrimEnd(new char[] { ';' });
                     }
                 }
@@ -376,7 +376,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -402,7 +402,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             return DefaultValue;
         }
@@ -434,7 +434,7 @@ namespace App.Resources
                     }
                     catch (Exception exc2)
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, StringTable.DecodeAt16730Len42(), StringTable.DecodeAt5336Len22(), new string[] { Field.GetInternalName(), exc2.Message });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, StringTable.DecodeAt16730Len42(), StringTable.DecodeAt5336Len22(), new string[] { Field.GetInternalName(), exc2.Message });
                     }
                 }
             }
@@ -461,7 +461,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt15704Len32(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt15704Len32(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -485,7 +485,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt15704Len32(), StringTable.DecodeAt1972Len14(), new string[] { exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt15704Len32(), StringTable.DecodeAt1972Len14(), new string[] { exc.Message });
             }
             return result;
         }
@@ -522,7 +522,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt15704Len32(), StringTable.DecodeAt1692Len36(), new string[] { exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt15704Len32(), StringTable.DecodeAt1692Len36(), new string[] { exc.Message });
             }
             return new string(array, 0, num);
         }
@@ -546,8 +546,8 @@ namespace App.Resources
                 // The second argument false tells CultureInfo not to use the user's overrides, so
                 // the number format comes only from the culture itself. An unknown culture name
                 // throws, and the catch below logs it.
-                System.Globalization.CultureInfo cultureInfo = new System.Globalization.CultureInfo(Field.__ne076367b87d8001260849ec1().GetWeb().__ncae9a6ca594206e1d7cf8452().Result, false);
-                if (Field.hXm86())
+                System.Globalization.CultureInfo cultureInfo = new System.Globalization.CultureInfo(Field.GetOwnerList().GetWeb().GetLcidAsync().Result, false);
+                if (Field.IsPercentage())
                 {
                     double result = 0.0;
                     int result2 = 0;
@@ -574,7 +574,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt11974Len36(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt11974Len36(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             // This is reached when the value parses as neither an int nor a double, or when an
             // exception occurs. In those cases the export text is empty rather than the raw value.
@@ -592,7 +592,7 @@ namespace App.Resources
             {
                 int num = 0;
                 string text = DefaultValue;
-                IEnumerable<string> choices = Field.__nc7f9c0771b0438e0da885fae();
+                IEnumerable<string> choices = Field.GetChoices();
                 foreach (string text2 in choices)
                 {
                     // The counter goes up before the comparison, so the result is one-based. When
@@ -610,7 +610,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt10916Len50(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt10916Len50(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -630,7 +630,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt10916Len50(), StringTable.DecodeAt10218Len28(), new string[] { exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt10916Len50(), StringTable.DecodeAt10218Len28(), new string[] { exc.Message });
             }
             return customFormat;
         }

@@ -6,7 +6,7 @@ using System.Collections.Generic;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Migration
 {
@@ -18,7 +18,7 @@ namespace App.Migration
         /// Rewrites the association, history and field references in a definition document so they
         /// point at the target site. Lists are resolved by name through ItemLookup.
         /// </summary>
-        private void RewriteSingleReferences(string prevBase64Xml, string newBase64Xml, WorkflowDetails SourceWfDetails, __n9571a7e38acef1757c493517.ExportRequest targetRequest, string srcWfFullName, ref XmlDocument xd, ref string nwAssoBase64Xml)
+        private void RewriteSingleReferences(string prevBase64Xml, string newBase64Xml, WorkflowDetails SourceWfDetails, RemoteSiteModel.ExportRequest targetRequest, string srcWfFullName, ref XmlDocument xd, ref string nwAssoBase64Xml)
         {
             try
             {
@@ -57,7 +57,7 @@ namespace App.Migration
                             // identifier and the bqn suffix, the same format as the history
                             // references below.
                             AssociationNode.Attributes[Strings.clo()].Value =
-                                string.Concat(Strings.bqm(), mappedList1.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                string.Concat(Strings.bqm(), mappedList1.GetObjectId().ToString().ToUpper(), Strings.bqn());
                         }
                         else
                         {
@@ -94,7 +94,7 @@ namespace App.Migration
 
                         DocumentFile assoXpcDoc1 = mappedList1.r0cFN(associationTypeName, string.Concat(assoLibDocLoc1, Strings.bme(), associationTypeName));
 
-                        AssociationNode.Attributes[Strings.clu()].Value = assoXpcDoc1.__n75d6f53eed260574c386292f().ToString();
+                        AssociationNode.Attributes[Strings.clu()].Value = assoXpcDoc1.GetObjectId().ToString();
                     }
 
                     if (mappedList1 != null && AssociationNode.Attributes[Strings.clv()] != null)
@@ -103,7 +103,7 @@ namespace App.Migration
                         // This is the same lookup as above, with the clw suffix added to both the
                         // file name and the path.
                         DocumentFile assoXpcDoc2 = mappedList1.r0cFN(string.Concat(associationTypeName, Strings.clw()), string.Concat(assoLibDocLoc2, Strings.bme(), associationTypeName, Strings.clw()));
-                        AssociationNode.Attributes[Strings.clv()].Value = assoXpcDoc2.__n75d6f53eed260574c386292f().ToString();
+                        AssociationNode.Attributes[Strings.clv()].Value = assoXpcDoc2.GetObjectId().ToString();
                     }
                 }
 
@@ -118,7 +118,7 @@ namespace App.Migration
                         if (mappedRefList != null)
                         {
                             historyNode.Attributes[Strings.cly()].Value =
-                                string.Concat(Strings.bqm(), mappedRefList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                string.Concat(Strings.bqm(), mappedRefList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                         }
                     }
 
@@ -130,7 +130,7 @@ namespace App.Migration
                         if (mappedList2 != null)
                         {
                             historyNode.Attributes[Strings.bsm()].Value =
-                                string.Concat(Strings.bqm(), mappedList2.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                string.Concat(Strings.bqm(), mappedList2.GetObjectId().ToString().ToUpper(), Strings.bqn());
                         }
                         else
                         {
@@ -140,7 +140,7 @@ namespace App.Migration
                             if (mappedList2 != null)
                             {
                                 historyNode.Attributes[Strings.bsm()].Value =
-                                    string.Concat(Strings.bqm(), mappedList2.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                    string.Concat(Strings.bqm(), mappedList2.GetObjectId().ToString().ToUpper(), Strings.bqn());
                             }
                             else
                             {
@@ -157,7 +157,7 @@ namespace App.Migration
                         if (mappedTaskList != null)
                         {
                             historyNode.Attributes[Strings.bsk()].Value =
-                                string.Concat(Strings.bqm(), mappedTaskList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                string.Concat(Strings.bqm(), mappedTaskList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                         }
                         else
                         {
@@ -165,7 +165,7 @@ namespace App.Migration
                             if (mappedTaskList != null)
                             {
                                 historyNode.Attributes[Strings.bsk()].Value =
-                                    string.Concat(Strings.bqm(), mappedTaskList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                    string.Concat(Strings.bqm(), mappedTaskList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                             }
                             else
                             {
@@ -188,7 +188,7 @@ namespace App.Migration
 
                         if (node.Attributes[Strings.bep()] != null)
                         {
-                            _mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(node.Attributes[Strings.bep()].Value);
+                            _mappedNode = ItemLookup.GetContentTypes().GetByInternalNameOrTitle(node.Attributes[Strings.bep()].Value);
                         }
 
                         if (_mappedNode != null)
@@ -197,8 +197,8 @@ namespace App.Migration
                         }
                         else if (hisList != null)
                         {
-                            ContentTypeNode _srcNode = hisList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(node.Attributes[Strings.bep()].Value);
-                            string _prevListPath = ItemLookup.__nbdad10256f4eaa36bf307de3().__n2ecfd0ecc76e720b98bf77ec(_srcNode.ANwih());
+                            ContentTypeNode _srcNode = hisList.GetContentTypes().GetByInternalNameOrTitle(node.Attributes[Strings.bep()].Value);
+                            string _prevListPath = ItemLookup.GetContentTypes().__n2ecfd0ecc76e720b98bf77ec(_srcNode.ANwih());
                             if (!string.IsNullOrEmpty(_prevListPath))
                             {
                                 node.Attributes[Strings.cma()].Value = _prevListPath;
@@ -219,7 +219,7 @@ namespace App.Migration
         /// that order. It then records the workflow unless skipExportRecord is set. The association
         /// and definition files are required, while the history file is optional.
         /// </summary>
-        private bool ExportWorkflowDocument(DocumentSetRef ControlFlowList, __n9571a7e38acef1757c493517.ExportRequest sourceRequest, __n9571a7e38acef1757c493517.ExportRequest targetRequest, WorkflowDetails SourceWfDetails, string SrcWfName, ref List<WorkflowDetails> exportedWfs, bool skipExportRecord = false)
+        private bool ExportWorkflowDocument(DocumentSetRef ControlFlowList, RemoteSiteModel.ExportRequest sourceRequest, RemoteSiteModel.ExportRequest targetRequest, WorkflowDetails SourceWfDetails, string SrcWfName, ref List<WorkflowDetails> exportedWfs, bool skipExportRecord = false)
         {
             try
             {
@@ -231,7 +231,7 @@ namespace App.Migration
                 // which is the workflow name plus the suffix.
                 DocumentFile assoXpcDoc = ControlFlowList.r0cFN(assoDocLoc, string.Concat(assoLibDocLoc, Strings.bme(), assoDocLoc));
 
-                if (!assoXpcDoc.__ncaf97de34d89f8a7e0b0c006())
+                if (!assoXpcDoc.ObjectExists())
                 {
                     Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clb(), new object[] { Strings.clc(), SourceWfDetails.Name, SrcWfName });
 
@@ -278,7 +278,7 @@ namespace App.Migration
 
                 // When the history file is absent, srcHistListXml stays null and is passed on as
                 // null.
-                if (hisXpcDoc.__ncaf97de34d89f8a7e0b0c006())
+                if (hisXpcDoc.ObjectExists())
                 {
                     _xmlStream = OpenDocumentStream(hisXpcDoc, ControlFlowList);
 
@@ -296,8 +296,8 @@ namespace App.Migration
                     // The history file is rewritten and uploaded only when the source site is
                     // SPV15 and the target is a later family. Otherwise it is only read, and its
                     // XML is kept for the export record.
-                    if (ConnectionSettings.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15 &&
-                        (int)targetRequest.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                    if (ConnectionSettings.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15 &&
+                        (int)targetRequest.GetObjectVersion().GetServerFamily() > (int)SPVersionFamily.SPV15)
                     {
                         NormalizeAttributeValues(SourceWfDetails, SrcWfName, ref srcAssoXmlDoc);
 
@@ -322,7 +322,7 @@ namespace App.Migration
                 string wfLibDocumentLocation = string.Concat(ControlFlowList.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), SrcWfName);
 
                 DocumentFile wfXpcDoc = ControlFlowList.r0cFN(wfDocumentLocation, string.Concat(wfLibDocumentLocation, Strings.bme(), wfDocumentLocation));
-                if (!wfXpcDoc.__ncaf97de34d89f8a7e0b0c006())
+                if (!wfXpcDoc.ObjectExists())
                 {
                     Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clg(), new object[] { Strings.clc(), SourceWfDetails.Name, SrcWfName });
 
@@ -344,7 +344,7 @@ namespace App.Migration
                 // This runs only after the association file has been uploaded and the history file
                 // handled. It passes those two files' identifiers as strings, so the definition
                 // document can point at them.
-                RewriteSingleReferences(assoXpcDoc.__nb51a80b70327edd44be69cbd().ToString(), hisXpcDoc.__nb51a80b70327edd44be69cbd().ToString(), SourceWfDetails, targetRequest, SrcWfName, ref srcAssoXmlDoc, ref nwAssoList);
+                RewriteSingleReferences(assoXpcDoc.GetObjectVersion().ToString(), hisXpcDoc.GetObjectVersion().ToString(), SourceWfDetails, targetRequest, SrcWfName, ref srcAssoXmlDoc, ref nwAssoList);
 
                 Stream _wfUploadStream = ToStream(srcAssoXmlDoc.OuterXml);
 
@@ -352,7 +352,7 @@ namespace App.Migration
                 {
                     // The upload call used depends on the version family of the list's site. SPV15
                     // sites use the overload without SInaxZ.
-                    if (ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                    if (ControlFlowList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15)
                     {
                         wfXpcDoc.__nb0cdefc3efcaff5c5eeb0b35(_wfUploadStream, "", false, true);
                     }
@@ -372,7 +372,7 @@ namespace App.Migration
 
                 // The auxiliary file is handled only for SPV15 sources. Its return value is
                 // ignored, so a failure there does not stop the export record.
-                if (sourceRequest.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                if (sourceRequest.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15)
                 {
                     SaveAuxiliaryFile(ControlFlowList, sourceRequest, SourceWfDetails, SrcWfName);
                 }
@@ -380,7 +380,7 @@ namespace App.Migration
                 if (!skipExportRecord)
                 {
                     string assoXmlLoc1 = string.Concat(ItemLookup.__nd2c32921d11dcda04a1047d7(), Strings.bme(), SrcWfName, Strings.bme(), wfDocumentLocation);
-                    string srcAssoListXml = ItemLookup.__nfe4e4e4e8dcc487210b2c31b(srcAssoListXmlOLD, srcWfXml, srcHistListXml, assoXmlLoc1, wfXpcDoc.__nb51a80b70327edd44be69cbd().ToString());
+                    string srcAssoListXml = ItemLookup.__nfe4e4e4e8dcc487210b2c31b(srcAssoListXmlOLD, srcWfXml, srcHistListXml, assoXmlLoc1, wfXpcDoc.GetObjectVersion().ToString());
 
                     // The workflow is counted as exported even when no combined XML is produced.
                     exportedWfs.Add(SourceWfDetails);
@@ -410,7 +410,7 @@ namespace App.Migration
         /// Returns true when the configuration file does not exist, and also after a logged
         /// exception. It returns false only when the stream could not be opened.
         /// </summary>
-        private bool SaveAuxiliaryFile(DocumentSetRef ControlFlowList, __n9571a7e38acef1757c493517.ExportRequest sourceRequest, WorkflowDetails SourceWfDetails, string SrcWfName)
+        private bool SaveAuxiliaryFile(DocumentSetRef ControlFlowList, RemoteSiteModel.ExportRequest sourceRequest, WorkflowDetails SourceWfDetails, string SrcWfName)
         {
             try
             {
@@ -418,7 +418,7 @@ namespace App.Migration
                 string wfConfitLibDocLoc = string.Concat(ControlFlowList.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), SrcWfName);
 
                 DocumentFile wfConfigXpcDoc = ControlFlowList.r0cFN(wfConfigDocLoc, string.Concat(wfConfitLibDocLoc, Strings.bme(), wfConfigDocLoc));
-                if (wfConfigXpcDoc.__ncaf97de34d89f8a7e0b0c006())
+                if (wfConfigXpcDoc.ObjectExists())
                 {
                     Stream _xmlStream = OpenDocumentStream(wfConfigXpcDoc, ControlFlowList);
 
@@ -433,7 +433,7 @@ namespace App.Migration
                     Stream wfConfigUploadStream = st(SourceWfDetails, SrcWfName, _xmlStream);
                     try
                     {
-                        if (ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                        if (ControlFlowList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15)
                         {
                             wfConfigXpcDoc.__nb0cdefc3efcaff5c5eeb0b35(wfConfigUploadStream, "", false, true);
                         }
@@ -481,7 +481,7 @@ namespace App.Migration
             try
             {
                 // Families above SPV15 use the plain download call, with no size check.
-                if ((int)ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                if ((int)ControlFlowList.GetWeb().GetObjectVersion().GetServerFamily() > (int)SPVersionFamily.SPV15)
                 {
                     strm = xpFile.__n0f3305955420f1db4e7d83b2();
                 }
@@ -492,7 +492,7 @@ namespace App.Migration
 
                     // A stream is opened only when this check is false. When it is true, strm
                     // stays null and callers treat the file as unreadable.
-                    lbIsWfConfigFile = ve(xpFile.__naca6d4e37debfe7d592652fd()) > dvw && !gnRTuZ;
+                    lbIsWfConfigFile = ve(xpFile.GetObjectSize()) > dvw && !gnRTuZ;
 
                     isfileSizeLargerthan80k = !lbIsWfConfigFile;
 
@@ -507,7 +507,7 @@ namespace App.Migration
             return strm;
         }
 
-        private void RewriteLookupReferences(WorkflowDetails SourceWfDetails, __n9571a7e38acef1757c493517.ExportRequest sourceRequest, __n9571a7e38acef1757c493517.ExportRequest targetRequest, DocumentSetRef ControlFlowList, String SrcWfName, ref XmlDocument xd)
+        private void RewriteLookupReferences(WorkflowDetails SourceWfDetails, RemoteSiteModel.ExportRequest sourceRequest, RemoteSiteModel.ExportRequest targetRequest, DocumentSetRef ControlFlowList, String SrcWfName, ref XmlDocument xd)
         {
             try
             {
@@ -516,7 +516,7 @@ namespace App.Migration
 
                 // Only the namespace URIs depend on the source version. The prefixes are the same
                 // in both branches, so the same XPath expressions work for either version.
-                if (ConnectionSettings.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                if (ConnectionSettings.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15)
                 {
                     nsmgr.AddNamespace(Strings.cjr(), Strings.cjw());
                     nsmgr.AddNamespace(Strings.cjt(), Strings.ckd());
@@ -540,8 +540,8 @@ namespace App.Migration
                 RewriteLookupAttributes(workflowNodes, taskList, targetRequest, Strings.ckt());
                 RewriteLookupAttributes(listNodes, taskList, targetRequest, Strings.cku());
 
-                if (ConnectionSettings.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15 &&
-                    (int)targetRequest.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                if (ConnectionSettings.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15 &&
+                    (int)targetRequest.GetObjectVersion().GetServerFamily() > (int)SPVersionFamily.SPV15)
                 {
                     // Replacing InnerXml reparses the whole document, so nodes selected earlier no
                     // longer belong to it. The lookup rewrites above must therefore run before
@@ -553,7 +553,7 @@ namespace App.Migration
             catch (Exception ex) { Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.ckv(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message }); }
         }
 
-        private void RewriteLookupAttributes(XmlNodeList nodes, DocumentSetRef taskList, __n9571a7e38acef1757c493517.ExportRequest targetRequest, string logMessage)
+        private void RewriteLookupAttributes(XmlNodeList nodes, DocumentSetRef taskList, RemoteSiteModel.ExportRequest targetRequest, string logMessage)
         {
             foreach (XmlNode node in nodes)
             {
@@ -580,14 +580,14 @@ namespace App.Migration
                             {
                                 // Rewritten references always use the ckp prefix, the upper-case
                                 // identifier and the bqn suffix.
-                                attr.Value = string.Concat(Strings.ckp(), mappedList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                attr.Value = string.Concat(Strings.ckp(), mappedList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                             }
                             else
                             {
                                 mappedList = QIpLJ(targetRequest, srcRefList);
                                 if (mappedList != null)
                                 {
-                                    attr.Value = string.Concat(Strings.ckp(), mappedList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                    attr.Value = string.Concat(Strings.ckp(), mappedList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                                 }
                                 else
                                 {
@@ -600,15 +600,15 @@ namespace App.Migration
                             // The field is located on the source task list and then mapped on the
                             // target. If no mapping exists, the path returned for the source field
                             // is used when it is non-empty. Otherwise the original value stays.
-                            ContentTypeNode srcNode = taskList.__nbdad10256f4eaa36bf307de3().__n40286cf408967f614f96c18d(attr.Value);
-                            ContentTypeNode mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(srcNode.__ne4a280d20f0fb19bff4121a7);
+                            ContentTypeNode srcNode = taskList.GetContentTypes().__n40286cf408967f614f96c18d(attr.Value);
+                            ContentTypeNode mappedNode = ItemLookup.GetContentTypes().GetByInternalNameOrTitle(srcNode.__ne4a280d20f0fb19bff4121a7);
                             if (mappedNode != null)
                             {
                                 attr.Value = mappedNode.Id.ToString();
                             }
                             else
                             {
-                                string prevPath = ItemLookup.__nbdad10256f4eaa36bf307de3().__n2ecfd0ecc76e720b98bf77ec(srcNode.ANwih());
+                                string prevPath = ItemLookup.GetContentTypes().__n2ecfd0ecc76e720b98bf77ec(srcNode.ANwih());
                                 if (!string.IsNullOrEmpty(prevPath))
                                 {
                                     attr.Value = prevPath;

@@ -13,7 +13,7 @@ namespace App.Migration
 {
     public partial class MetadataImporter : RemoteRequestBase, Contracts.IExportHost
     {
-        internal void MigrateItems(__n9571a7e38acef1757c493517.ExportItem source, string path, __n9571a7e38acef1757c493517.ExportItem target, Double progress)
+        internal void MigrateItems(RemoteSiteModel.ExportItem source, string path, RemoteSiteModel.ExportItem target, Double progress)
         {
             // Items are not migrated when only the folder structure is imported. Folders are still
             // migrated in that case (see MigrateFolders).
@@ -25,10 +25,10 @@ namespace App.Migration
                     // request. Because they are shared, two transfers on the same instance must
                     // not run at the same time.
                     dw = Strings.chb();
-                    XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
-                    ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
+                    XPmaEZ = source.GetFullUrl();
+                    dy = source.GetList().GetFullUrl();
+                    ea = target.GetFullUrl();
+                    eb = target.GetList().GetFullUrl();
 
                     
                     // Runs after the fields above are set, since it may read them.
@@ -45,23 +45,23 @@ namespace App.Migration
                     if (ExportConfig.ItemRuleSettings.ApplyMigrationCondition == true && ExportConfig.ItemMetadataRules.Count > 0 && ExportConfig.ItemRuleSettings.MigrateIfRuleSatisfied == true)
                     {
                         List<MigrationRules> drRulData = ExpandSubRules(ExportConfig.ItemMetadataRules);
-                        ApplyMigrationRules(drRulData, FieldMappingSource.__nec6e1c77fb34b500939e1aa0(), false, false);
+                        ApplyMigrationRules(drRulData, FieldMappingSource.GetListFields(), false, false);
                         // When migration is disabled, the reason is cleared so no skip is
                         // reported.
                         if (isMigrationDisabled)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                         }
                         // The item is skipped only when the rules left a non-empty reason in
-                        // N5FvlZ. The remote request is built either way, so the handler has to
+                        // skipReason. The remote request is built either way, so the handler has to
                         // read skipItem.
-                        skipItem = !string.IsNullOrEmpty(N5FvlZ);
+                        skipItem = !string.IsNullOrEmpty(skipReason);
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.GetListTemplateId() != 101)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                             skipItem = false;
                         }
                     }
@@ -71,36 +71,36 @@ namespace App.Migration
                         // above while it runs.
                         request = new MigrationRequest<FileExportHandler>(this, source, path, target, progress);
                         RequestType rqType = RequestType.ExportDocument;
-                        ClientContextFactory.__n0b962b8715ea7f0ad902a6ee(rqType, request, false, "");
+                        ClientContextFactory.SendRequest(rqType, request, false, "");
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     finally
                     {
                         request = null;
-                        N5FvlZ = string.Empty;
+                        skipReason = string.Empty;
                         skipItem = false;
                     }
             }
         }
 
-        internal void MigrateFolders(__n9571a7e38acef1757c493517.ExportItem source, string path, __n9571a7e38acef1757c493517.ExportItem target, Double progress)
+        internal void MigrateFolders(RemoteSiteModel.ExportItem source, string path, RemoteSiteModel.ExportItem target, Double progress)
         {
             if(dvy)
             {
                 MigrationRequest<FolderExportHandler> request = null;
                     
                     dw = Strings.cgz();
-                    XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
-                    ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
+                    XPmaEZ = source.GetFullUrl();
+                    dy = source.GetList().GetFullUrl();
+                    ea = target.GetFullUrl();
+                    eb = target.GetList().GetFullUrl();
 
                     eaBt();
 
@@ -114,20 +114,20 @@ namespace App.Migration
                     if (ExportConfig.FolderRuleSettings.ApplyMigrationCondition == true && ExportConfig.FolderMetadataRules.Count > 0 && ExportConfig.FolderRuleSettings.MigrateIfRuleSatisfied == true)
                     {
                         List<MigrationRules> drRulData = ExpandSubRules(ExportConfig.FolderMetadataRules);
-                        ApplyMigrationRules(drRulData, FieldMappingSource.__nec6e1c77fb34b500939e1aa0(), true, false);
+                        ApplyMigrationRules(drRulData, FieldMappingSource.GetListFields(), true, false);
                         if (isMigrationDisabled)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                         }
                         // The folder is skipped only when the rules left a non-empty reason in
-                        // N5FvlZ. The remote request is sent either way.
-                        skipFolder = !string.IsNullOrEmpty(N5FvlZ);
+                        // skipReason. The remote request is sent either way.
+                        skipFolder = !string.IsNullOrEmpty(skipReason);
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the folder still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.GetListTemplateId() != 101)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                             skipFolder = false;
                         }
                     }
@@ -136,25 +136,25 @@ namespace App.Migration
                     {
                         request = new MigrationRequest<FolderExportHandler>(this, source, path, target, progress);
                         RequestType rqType = RequestType.MigrateFolders;
-                        ClientContextFactory.__n0b962b8715ea7f0ad902a6ee(rqType, request, false, "");
+                        ClientContextFactory.SendRequest(rqType, request, false, "");
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     finally
                     {
                         request = null;
-                        N5FvlZ = string.Empty;
+                        skipReason = string.Empty;
                     }
             }
         }
 
-        internal void MigrateLibraryItems(__n9571a7e38acef1757c493517.ExportItem source, string path, __n9571a7e38acef1757c493517.ExportItem target, Double progress)
+        internal void MigrateLibraryItems(RemoteSiteModel.ExportItem source, string path, RemoteSiteModel.ExportItem target, Double progress)
         {
             // Library items are not migrated when only the folder structure is imported.
             if (!ExportConfig.FolderOptions.ImportFolderStructureOnly && dvy)
@@ -162,10 +162,10 @@ namespace App.Migration
                 MigrationRequest<ItemExportHandler> request = null;
                     
                     dw = Strings.cgx();
-                    XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
-                    ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
+                    XPmaEZ = source.GetFullUrl();
+                    dy = source.GetList().GetFullUrl();
+                    ea = target.GetFullUrl();
+                    eb = target.GetList().GetFullUrl();
 
                     eaBt();
 
@@ -177,18 +177,18 @@ namespace App.Migration
                      if (ExportConfig.ItemRuleSettings.ApplyMigrationCondition == true && ExportConfig.ItemMetadataRules.Count > 0 && ExportConfig.ItemRuleSettings.MigrateIfRuleSatisfied == true)
                     {
                         List<MigrationRules> drRulData = ExpandSubRules(ExportConfig.ItemMetadataRules);
-                        ApplyMigrationRules(drRulData, FieldMappingSource.__nec6e1c77fb34b500939e1aa0(), false, false);
+                        ApplyMigrationRules(drRulData, FieldMappingSource.GetListFields(), false, false);
                         if (isMigrationDisabled)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                         }
-                        skipItem = !string.IsNullOrEmpty(N5FvlZ);
+                        skipItem = !string.IsNullOrEmpty(skipReason);
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.GetListTemplateId() != 101)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                             skipItem = false;
                         }
                     }
@@ -197,42 +197,42 @@ namespace App.Migration
                     {
                         request = new MigrationRequest<ItemExportHandler>(this, source, path, target, progress);
                         RequestType rqType = RequestType.ExportDocument;
-                        ClientContextFactory.__n0b962b8715ea7f0ad902a6ee(rqType, request, false, "");
+                        ClientContextFactory.SendRequest(rqType, request, false, "");
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.GetFullUrl(), target.GetFullUrl());
                     }
                     finally
                     {
                         request = null;
-                        N5FvlZ = string.Empty;
+                        skipReason = string.Empty;
                         skipItem = false;
                     }
              }
         }
 
-        private void MigrateWebElements(__n9571a7e38acef1757c493517.DocumentSetRef element, __n9571a7e38acef1757c493517.ExportRequest source, __n9571a7e38acef1757c493517.ExportRequest target)
+        private void MigrateWebElements(RemoteSiteModel.DocumentSetRef element, RemoteSiteModel.ExportRequest source, RemoteSiteModel.ExportRequest target)
         {
             if (dvy)
             {
-                if (element.__nc70b9b68fafe49b265fd7b7b() != 117)
+                if (element.GetListTemplateId() != 117)
                 {
                     // && binds tighter than ||, so this passes when IsHidden() is false, or when the
                     // element is type 116 and master page import is set to all pages, or when it
                     // is type 123 and theme import is set to all pages. Type 117 was already
                     // turned away above.
-                    if (!element.IsHidden() || element.__nc70b9b68fafe49b265fd7b7b() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.__nc70b9b68fafe49b265fd7b7b() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
+                    if (!element.IsHidden() || element.GetListTemplateId() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.GetListTemplateId() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
                     {
                         // When lists are imported, every element that passed the check above
                         // migrates. Types 116 and 123 first go through te.
                         if(ExportConfig.SiteOptions.ImportList)
                         {
-                            if (element.__nc70b9b68fafe49b265fd7b7b() == 116 || element.__nc70b9b68fafe49b265fd7b7b() == 123)
+                            if (element.GetListTemplateId() == 116 || element.GetListTemplateId() == 123)
                             {
                                 // te runs before MigrateItem for these types, so its work is in
                                 // place before the item is transferred.
@@ -244,7 +244,7 @@ namespace App.Migration
                         { 
                             // Without list import, only master page or theme elements whose option
                             // is set to import all pages are migrated.
-                            if (element.__nc70b9b68fafe49b265fd7b7b() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.__nc70b9b68fafe49b265fd7b7b() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
+                            if (element.GetListTemplateId() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.GetListTemplateId() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
                             {
                                 te(element, source, target);
                                 MigrateItem(element, target, source);

@@ -7,7 +7,7 @@ namespace App.Migration
         /// existing target is newer and the upload is skipped, or when any step throws; the failure
         /// is then logged and reported through oJu9V with a status of -1.
         /// </summary>
-        private bool MigrateFile(__n9571a7e38acef1757c493517.ExportItem exportItem, object source, System.Collections.Hashtable properties)
+        private bool MigrateFile(RemoteSiteModel.ExportItem exportItem, object source, System.Collections.Hashtable properties)
         {
             bool succeeded = true;
             System.IO.Stream stream = null;
@@ -20,8 +20,8 @@ namespace App.Migration
             // this item's names.
             kc = string.Empty;
             tZAXpZ = 0;
-            __n9571a7e38acef1757c493517.DocumentFile documentFile = null;
-            __n9571a7e38acef1757c493517.SourceListItem listItem = null;
+            RemoteSiteModel.DocumentFile documentFile = null;
+            RemoteSiteModel.SourceListItem listItem = null;
             bool isLargeFile = false;
             bool useStream = true;
             bool isPublished = false;
@@ -38,28 +38,28 @@ namespace App.Migration
                     gt = System.DateTime.MinValue;
                     // The exact runtime type is compared, so a subclass of either type matches
                     // neither branch and leaves stream null.
-                    if (typeof(__n9571a7e38acef1757c493517.DocumentFile).Equals(source.GetType()))
+                    if (typeof(RemoteSiteModel.DocumentFile).Equals(source.GetType()))
                     {
-                        documentFile = source as __n9571a7e38acef1757c493517.DocumentFile;
+                        documentFile = source as RemoteSiteModel.DocumentFile;
                         // For a document the existing-version label is looked up from the item's
                         // own URL. For a list item it comes from the parent file's URL instead.
-                        existingVersionLabel = sn(documentFile.__na125081a0ea7a5c88b26f709());
+                        existingVersionLabel = sn(documentFile.GetFullUrl());
                         fileName = documentFile.RpBinZ();
-                        sourceUrl = documentFile.__na125081a0ea7a5c88b26f709();
+                        sourceUrl = documentFile.GetFullUrl();
                         dw = Strings.cmb();
-                        eh = documentFile.__nb51a80b70327edd44be69cbd().ToString();
+                        eh = documentFile.GetObjectVersion().ToString();
                         // A minor part of zero marks a major version, for example 3.0. The flag
                         // feeds SInaxZ and the version-matching rules in the PrependOrAppend
                         // branch.
-                        isMajorVersion = documentFile.__nb51a80b70327edd44be69cbd().Minor == 0;
+                        isMajorVersion = documentFile.GetObjectVersion().Minor == 0;
                         SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && isMajorVersion;
-                        itemSize = ve(documentFile.__naca6d4e37debfe7d592652fd());
-                        wPSmDZ = documentFile.__naca6d4e37debfe7d592652fd();
+                        itemSize = ve(documentFile.GetObjectSize());
+                        wPSmDZ = documentFile.GetObjectSize();
                         itemStatus = documentFile.__n53024a1aa48d930a7d22293a();
-                        itemCreated = documentFile.__n0fc594b1c5bd7c30c6eac959();
-                        itemModified = documentFile.__nd0fc033fe0615cbd05cb88c8();
+                        itemCreated = documentFile.GetTimeCreated();
+                        itemModified = documentFile.GetTimeModified();
                         itemTitle = documentFile.nQbPw();
-                        itemDisplayName = documentFile.__n8656618e6938e81df7f94dcc();
+                        itemDisplayName = documentFile.GetLastModifiedBy();
                         itemVersion = documentFile.PFGFDZ();
                         itemLevel = documentFile.__n857ece109a0b8f81cde4a137();
                         itemOwner = documentFile.__na9ab47c819acd40444456dc7();
@@ -77,7 +77,7 @@ namespace App.Migration
                         // more attempt is made through the proxy protocol layer further down.
                         try
                         {
-                            if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
+                            if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
                                 stream = documentFile.__n0f3305955420f1db4e7d83b2();
                             else if (useStream)
                                 stream = documentFile.__n0f3305955420f1db4e7d83b2(Strings.ү(), Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Direct);
@@ -90,20 +90,20 @@ namespace App.Migration
                             Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmc(), ex.Message);
                         }
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
+                    else if (typeof(RemoteSiteModel.SourceListItem).Equals(source.GetType()))
                     {
-                        listItem = source as __n9571a7e38acef1757c493517.SourceListItem;
+                        listItem = source as RemoteSiteModel.SourceListItem;
                         fileName = listItem.zer9I().RpBinZ();
-                        sourceUrl = listItem.zer9I().__na125081a0ea7a5c88b26f709();
+                        sourceUrl = listItem.zer9I().GetFullUrl();
                         existingVersionLabel = sn(sourceUrl);
-                        dw = Strings.cmd() + listItem.__n75d6f53eed260574c386292f().ToString() + Strings.cil();
-                        eh = listItem.__n75d6f53eed260574c386292f().ToString();
-                        isMajorVersion = listItem.__n75d6f53eed260574c386292f().Minor == 0;
+                        dw = Strings.cmd() + listItem.GetObjectId().ToString() + Strings.cil();
+                        eh = listItem.GetObjectId().ToString();
+                        isMajorVersion = listItem.GetObjectId().Minor == 0;
                         SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && isMajorVersion;
-                        itemSize = ve(listItem.__naca6d4e37debfe7d592652fd());
-                        wPSmDZ = listItem.__naca6d4e37debfe7d592652fd();
+                        itemSize = ve(listItem.GetObjectSize());
+                        wPSmDZ = listItem.GetObjectSize();
                         itemStatus = listItem.__n53024a1aa48d930a7d22293a();
-                        itemCreated = listItem.zer9I().__n0fc594b1c5bd7c30c6eac959();
+                        itemCreated = listItem.zer9I().GetTimeCreated();
                         itemModified = listItem.GetCreated();
                         itemTitle = listItem.zer9I().nQbPw();
                         itemDisplayName = listItem.__n0d26c979d233b36a5ede87a3();
@@ -117,7 +117,7 @@ namespace App.Migration
                         // is.
                         if (!int.TryParse(listItem.PFGFDZ(), out parsedLevel))
                         {
-                            itemLevel = FieldMappingSource.GetWeb().__nd32e3d5cfe2500e731783c59(listItem.PFGFDZ(), Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref userName);
+                            itemLevel = FieldMappingSource.GetWeb().FindUserId(listItem.PFGFDZ(), Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref userName);
                         }
                         else
                         {
@@ -133,7 +133,7 @@ namespace App.Migration
                         {
                             // Unlike the document branch, a list item on SharePoint 2010 or later
                             // always takes the stream path, whatever its size.
-                            if (useStream || FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
+                            if (useStream || FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
                                 stream = listItem.__n0f3305955420f1db4e7d83b2();
                             else
                                 response = listItem.wIdKN();
@@ -172,22 +172,22 @@ namespace App.Migration
                 else
                     fileName = km;
 
-                __n9571a7e38acef1757c493517.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.__n67ac09b0dd1dbc46bcbe3dee() + Strings.bme() + fileName);
+                RemoteSiteModel.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.__n67ac09b0dd1dbc46bcbe3dee() + Strings.bme() + fileName);
 
                 targetName = fileName;
 
                 // kn records that the target did not exist. In LastNVersions mode a rename is then
                 // done only once per item.
-                if (!targetFile.__ncaf97de34d89f8a7e0b0c006())
+                if (!targetFile.ObjectExists())
                     kn = true;
 
                 // NewVersions mode uploads only when the source was modified later than the
-                // target, or when its version number is higher. uODUA remembers a positive
+                // target, or when its version number is higher. newVersionAccepted remembers a positive
                 // decision so that later versions of the same item skip this test.
-                if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions && !uODUA)
+                if (targetFile.ObjectExists() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions && !newVersionAccepted)
                 {
                     bool isNewerVersion = false;
-                    targetFile.__nb51a80b70327edd44be69cbd().ToString();
+                    targetFile.GetObjectVersion().ToString();
                     try
                     {
                         System.Version versionNumber = System.Version.Parse(eh);
@@ -205,11 +205,11 @@ namespace App.Migration
 
                     // A strictly later modified date wins on its own. Equal dates fall back to the
                     // version comparison.
-                    shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
-                    uODUA = shouldUpload;
-                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
+                    shouldUpload = System.DateTime.Compare(itemModified, targetFile.GetTimeModified()) > 0 ? true : isNewerVersion;
+                    newVersionAccepted = shouldUpload;
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.GetTimeModified(), isNewerVersion);
                 }
-                else if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.PrependOrAppend)
+                else if (targetFile.ObjectExists() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.PrependOrAppend)
                 {
                     if (ExportConfig.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion)
                         targetFile = cIeY8Z(targetFile, exportItem);
@@ -217,12 +217,12 @@ namespace App.Migration
                     {
                         // The first version of the history decides the new name. That is 1.0 when
                         // minor versions are off, or x.1 when they are on.
-                        if (isMajorVersion && listItem.__n75d6f53eed260574c386292f().Major == 1)
+                        if (isMajorVersion && listItem.GetObjectId().Major == 1)
                         {
                             targetFile = cIeY8Z(targetFile, exportItem);
                             km = targetFile.RpBinZ();
                         }
-                        else if (!isMajorVersion && listItem.__n75d6f53eed260574c386292f().Minor == 1)
+                        else if (!isMajorVersion && listItem.GetObjectId().Minor == 1)
                         {
                             targetFile = cIeY8Z(targetFile, exportItem);
                             km = targetFile.RpBinZ();
@@ -233,12 +233,12 @@ namespace App.Migration
                         {
                             // For ranged exports the version equal to VersionStartRange opens the
                             // new name instead of version 1.
-                            if (isMajorVersion && listItem.__n75d6f53eed260574c386292f().ToString() == ExportConfig.FileOptions.VersionStartRange)
+                            if (isMajorVersion && listItem.GetObjectId().ToString() == ExportConfig.FileOptions.VersionStartRange)
                             {
                                 targetFile = cIeY8Z(targetFile, exportItem);
                                 km = targetFile.RpBinZ();
                             }
-                            else if (!isMajorVersion && listItem.__n75d6f53eed260574c386292f().ToString() == ExportConfig.FileOptions.VersionStartRange)
+                            else if (!isMajorVersion && listItem.GetObjectId().ToString() == ExportConfig.FileOptions.VersionStartRange)
                             {
                                 targetFile = cIeY8Z(targetFile, exportItem);
                                 km = targetFile.RpBinZ();
@@ -258,11 +258,11 @@ namespace App.Migration
                     else if ((object)listItem == null && AwEuw == 0 && ExportConfig.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion)
                         targetFile = cIeY8Z(targetFile, exportItem);
                 }
-                else if (targetFile.__ncaf97de34d89f8a7e0b0c006() && migrateOnFallback)
+                else if (targetFile.ObjectExists() && migrateOnFallback)
                 {
                     bool isNewerVersion = false;
                     // The result of this call is discarded.
-                    targetFile.__nb51a80b70327edd44be69cbd().ToString();
+                    targetFile.GetObjectVersion().ToString();
                     if (ExportConfig.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion)
                     {
                         try
@@ -281,10 +281,10 @@ namespace App.Migration
                         }
                     }
 
-                    shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
+                    shouldUpload = System.DateTime.Compare(itemModified, targetFile.GetTimeModified()) > 0 ? true : isNewerVersion;
 
                     Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmj(),
-                        itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
+                        itemModified, targetFile.GetTimeModified(), isNewerVersion);
 
                     if (!shouldUpload)
                     {
@@ -295,7 +295,7 @@ namespace App.Migration
                         oJu9V();
                     }
 
-                    uODUA = shouldUpload;
+                    newVersionAccepted = shouldUpload;
                 }
 
                 // This path runs only for published items when the request-manager level is above
@@ -315,9 +315,9 @@ namespace App.Migration
                             documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()] != null)
                             fieldValue = documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()].ToString();
 
-                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().__n35486bd99d56c30be7b46863()))
+                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().GetObjectUrl()))
                         {
-                            Microsoft.SharePoint.Client.List list = context.Web.Lists.GetById(SiteSettings.__n75d6f53eed260574c386292f());
+                            Microsoft.SharePoint.Client.List list = context.Web.Lists.GetById(SiteSettings.GetObjectId());
                             context.Load(list);
                             // The list is loaded first so its versioning flags are available
                             // before the file is created or fetched.
@@ -326,13 +326,13 @@ namespace App.Migration
                             bool versioningEnabled = list.EnableVersioning;
                             bool minorVersionsEnabled = list.EnableMinorVersions;
                             Microsoft.SharePoint.Client.File file = null;
-                            if (!targetFile.__ncaf97de34d89f8a7e0b0c006())
+                            if (!targetFile.ObjectExists())
                             {
-                                file = list.RootFolder.Files.AddTemplateFile(targetFile.__n35486bd99d56c30be7b46863(), Microsoft.SharePoint.Client.TemplateFileType.WikiPage);
+                                file = list.RootFolder.Files.AddTemplateFile(targetFile.GetObjectUrl(), Microsoft.SharePoint.Client.TemplateFileType.WikiPage);
                                 created = true;
                             }
                             else
-                                file = context.Web.GetFileByServerRelativeUrl(targetFile.__n35486bd99d56c30be7b46863());
+                                file = context.Web.GetFileByServerRelativeUrl(targetFile.GetObjectUrl());
                             // AddTemplateFile is queued and runs only at this ExecuteQuery. An
                             // existing URL would make it throw here, which is why the existence
                             // check above chooses between create and fetch.
@@ -354,19 +354,19 @@ namespace App.Migration
                             {
                                 ed = Strings.cmk();
                                 ResultNumber = 1;
-                                ea = targetFile.__na125081a0ea7a5c88b26f709();
+                                ea = targetFile.GetFullUrl();
                                 targetName = targetFile.RpBinZ();
-                                eb = SiteSettings.__na125081a0ea7a5c88b26f709();
-                                if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
+                                eb = SiteSettings.GetFullUrl();
+                                if (typeof(RemoteSiteModel.SourceListItem).Equals(source.GetType()))
                                 {
-                                    XPmaEZ = listItem.zer9I().__na125081a0ea7a5c88b26f709();
-                                    dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
+                                    XPmaEZ = listItem.zer9I().GetFullUrl();
+                                    dy = FieldMappingSource.GetFullUrl();
                                     objectName = listItem.zer9I().RpBinZ();
                                 }
                                 else
                                 {
-                                    XPmaEZ = documentFile.__na125081a0ea7a5c88b26f709();
-                                    dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
+                                    XPmaEZ = documentFile.GetFullUrl();
+                                    dy = FieldMappingSource.GetFullUrl();
                                     objectName = documentFile.RpBinZ();
                                 }
 
@@ -376,19 +376,19 @@ namespace App.Migration
                             {
                                 ResultNumber = 1;
                                 ed = Strings.cml();
-                                ea = targetFile.__na125081a0ea7a5c88b26f709();
+                                ea = targetFile.GetFullUrl();
                                 targetName = targetFile.RpBinZ();
-                                eb = SiteSettings.__na125081a0ea7a5c88b26f709();
-                                if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
+                                eb = SiteSettings.GetFullUrl();
+                                if (typeof(RemoteSiteModel.SourceListItem).Equals(source.GetType()))
                                 {
-                                    XPmaEZ = listItem.zer9I().__na125081a0ea7a5c88b26f709();
-                                    dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
+                                    XPmaEZ = listItem.zer9I().GetFullUrl();
+                                    dy = FieldMappingSource.GetFullUrl();
                                     objectName = listItem.zer9I().RpBinZ();
                                 }
                                 else
                                 {
-                                    XPmaEZ = documentFile.__na125081a0ea7a5c88b26f709();
-                                    dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
+                                    XPmaEZ = documentFile.GetFullUrl();
+                                    dy = FieldMappingSource.GetFullUrl();
                                     objectName = documentFile.RpBinZ();
                                 }
 
@@ -430,18 +430,18 @@ namespace App.Migration
 
                 // Post-upload work runs only when the target now exists, so a failed or skipped
                 // upload registers no alerts, workflows or permissions.
-                if (succeeded && gn && targetFile.__ncaf97de34d89f8a7e0b0c006())
+                if (succeeded && gn && targetFile.ObjectExists())
                 {
-                    if (SiteSettings.__nc70b9b68fafe49b265fd7b7b() == 117 && targetFile.RpBinZ().EndsWith(Strings.cmn(), System.StringComparison.InvariantCultureIgnoreCase))
-                        SiteSettings.GetWeb().VnG6EZ(targetFile.__na125081a0ea7a5c88b26f709());
+                    if (SiteSettings.GetListTemplateId() == 117 && targetFile.RpBinZ().EndsWith(Strings.cmn(), System.StringComparison.InvariantCultureIgnoreCase))
+                        SiteSettings.GetWeb().VnG6EZ(targetFile.GetFullUrl());
 
                     // The ContainsKey guards let several versions of one item register alert and
                     // workflow mappings once, and the first registration is kept.
                     if (ExportConfig.SharePointContentOptions.AlertOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.AlertOptions.Migrate
                         && (object)documentFile != null && (object)targetFile != null && (object)documentFile.__n0e1977c003de40bf4804af25() != null
                         && (object)targetFile.__n0e1977c003de40bf4804af25() != null && jr != null
-                        && !jr.ContainsKey(documentFile.__n0e1977c003de40bf4804af25().__n75d6f53eed260574c386292f()))
-                        jr.Add(documentFile.__n0e1977c003de40bf4804af25().__n75d6f53eed260574c386292f(), targetFile.__n0e1977c003de40bf4804af25().__n75d6f53eed260574c386292f());
+                        && !jr.ContainsKey(documentFile.__n0e1977c003de40bf4804af25().GetObjectId()))
+                        jr.Add(documentFile.__n0e1977c003de40bf4804af25().GetObjectId(), targetFile.__n0e1977c003de40bf4804af25().GetObjectId());
 
                     if (ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
@@ -450,11 +450,11 @@ namespace App.Migration
                         && !ju.ContainsKey(targetFile.__n0e1977c003de40bf4804af25())
                         && ((System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c()).Count > 0)
                     {
-                        System.Collections.Generic.List<__n9571a7e38acef1757c493517.PermissionEntry2> permissionEntries =
-                            new System.Collections.Generic.List<__n9571a7e38acef1757c493517.PermissionEntry2>();
+                        System.Collections.Generic.List<RemoteSiteModel.PermissionEntry2> permissionEntries =
+                            new System.Collections.Generic.List<RemoteSiteModel.PermissionEntry2>();
                         // Entries are copied into a new list so the stored mapping does not depend
                         // on the source collection.
-                        foreach (__n9571a7e38acef1757c493517.PermissionEntry2 entry in (System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c())
+                        foreach (RemoteSiteModel.PermissionEntry2 entry in (System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c())
                             permissionEntries.Add(entry);
                         ju.Add(targetFile.__n0e1977c003de40bf4804af25(), permissionEntries);
                     }
@@ -463,8 +463,8 @@ namespace App.Migration
                     // and k5DmO is set.
                     if (k5DmO && ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
-                        && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
-                        && targetFile.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && targetFile.GetList().GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
                         && (object)documentFile.__n0e1977c003de40bf4804af25() != null && (object)targetFile.__n0e1977c003de40bf4804af25() != null
                         && jv != null && !jv.ContainsKey(targetFile.__n0e1977c003de40bf4804af25()))
                     {
@@ -475,7 +475,7 @@ namespace App.Migration
 
                     if ((object)documentFile != null)
                         v93rl(FieldMappingSource.GetWeb(), SiteSettings.GetWeb(),
-                            documentFile.__na125081a0ea7a5c88b26f709(), targetFile.__na125081a0ea7a5c88b26f709());
+                            documentFile.GetFullUrl(), targetFile.GetFullUrl());
 
                     if (ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                     {
@@ -494,8 +494,8 @@ namespace App.Migration
                                         System.Linq.Enumerable.Cast<MigrationGroup>(ng6c6);
                                     System.Collections.Generic.IEnumerable<MigrationGroup> matches =
                                         System.Linq.Enumerable.Where<MigrationGroup>(groups,
-                                            group => string.Equals(group.dwj.__na125081a0ea7a5c88b26f709(), FieldMappingSource.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)
-                                                && string.Equals(group.dwi.__na125081a0ea7a5c88b26f709(), SiteSettings.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)
+                                            group => string.Equals(group.dwj.GetFullUrl(), FieldMappingSource.GetFullUrl(), System.StringComparison.InvariantCultureIgnoreCase)
+                                                && string.Equals(group.dwi.GetFullUrl(), SiteSettings.GetFullUrl(), System.StringComparison.InvariantCultureIgnoreCase)
                                         );
 
                                     MigrationRecord record = new MigrationRecord();
@@ -549,8 +549,8 @@ namespace App.Migration
                                             System.Linq.Enumerable.Cast<MigrationGroup>(Dji7UZ);
                                         System.Collections.Generic.IEnumerable<MigrationGroup> siteMatches =
                                             System.Linq.Enumerable.Where<MigrationGroup>(siteGroups,
-                                                group => string.Equals(group.dwk, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), System.StringComparison.InvariantCultureIgnoreCase)
-                                                    && string.Equals(group.dwl, SiteSettings.GetWeb().__n35486bd99d56c30be7b46863(), System.StringComparison.InvariantCultureIgnoreCase)
+                                                group => string.Equals(group.dwk, FieldMappingSource.GetWeb().GetObjectUrl(), System.StringComparison.InvariantCultureIgnoreCase)
+                                                    && string.Equals(group.dwl, SiteSettings.GetWeb().GetObjectUrl(), System.StringComparison.InvariantCultureIgnoreCase)
                                             );
                                         if (System.Linq.Enumerable.Count<MigrationGroup>(siteMatches) == 0)
                                         {
@@ -558,8 +558,8 @@ namespace App.Migration
                                             siteGroup.dwm = FieldMappingSource.GetWeb();
                                             siteGroup.sk8iJZ = SiteSettings.GetWeb();
 
-                                            siteGroup.dwk = FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863();
-                                            siteGroup.dwl = SiteSettings.GetWeb().__n35486bd99d56c30be7b46863();
+                                            siteGroup.dwk = FieldMappingSource.GetWeb().GetObjectUrl();
+                                            siteGroup.dwl = SiteSettings.GetWeb().GetObjectUrl();
                                             Dji7UZ.Add(siteGroup);
                                         }
                                     }
@@ -579,7 +579,7 @@ namespace App.Migration
                                     System.String localPath =
                                         string.Empty;
                                     System.Uri siteUri =
-                                        new System.Uri(FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863());
+                                        new System.Uri(FieldMappingSource.GetWeb().GetObjectUrl());
                                     localPath = siteUri.LocalPath;
 
                                     // A root site has an empty local path, so the Strings.bme
@@ -590,7 +590,7 @@ namespace App.Migration
                                     if (localPath != null && localPath != string.Empty)
                                         try
                                         {
-                                            ViewUpdater.auy(localPath, targetFile.__na125081a0ea7a5c88b26f709());
+                                            ViewUpdater.auy(localPath, targetFile.GetFullUrl());
                                         }
                                         catch (System.Exception ex)
                                         {
@@ -630,14 +630,14 @@ namespace App.Migration
                     }
 
                     if (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
-                        MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.__n35486bd99d56c30be7b46863(), targetFile.__na125081a0ea7a5c88b26f709(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
+                        && FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
+                        MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.GetObjectUrl(), targetFile.GetFullUrl(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
 
 
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
                         && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                         || (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
+                        && FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         // A pending operation built while this item ran is queued once and kc is
                         // cleared. Every queued operation is then reported again through oJu9V.
@@ -676,7 +676,7 @@ namespace App.Migration
                         {
                             System.String preservedValue = targetFile.leFw1Z()[Strings.cmt()];
                             targetFile.leFw1Z().Clear();
-                            targetFile.__n0dbb4f2970696647f5a04bd4(Strings.cmt(), preservedValue);
+                            targetFile.StageMetadataValue(Strings.cmt(), preservedValue);
                             targetFile.__nb1de322261b38d327e7f44a5(false, "");
                         }
                     }
@@ -691,7 +691,7 @@ namespace App.Migration
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
                         && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                         || (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
+                        && FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         PendingOperation pendingOperation =
                             new PendingOperation(ea, objectName, targetName, eh, defaultApprovalState, eg, kc,
@@ -714,7 +714,7 @@ namespace App.Migration
                                 targetFile.__n36ae2ca89cc5856aeffc43a5("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
                         }
 
-                        if (succeeded && targetFile.__ncaf97de34d89f8a7e0b0c006())
+                        if (succeeded && targetFile.ObjectExists())
                             SyncFileMetadata(targetFile);
                     }
                     catch (System.Exception ex)
@@ -733,7 +733,7 @@ namespace App.Migration
                 ResultNumber = -1;
                 ed = Strings.cmw();
                 ResultRemarks = ex.Message;
-                ea = exportItem.__na125081a0ea7a5c88b26f709();
+                ea = exportItem.GetFullUrl();
             }
             finally
             {

@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Logging;
 using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.WorkflowServices;
@@ -11,14 +11,14 @@ namespace App.Migration
 {
     public partial class MetadataImporter : RemoteRequestBase, Contracts.IExportHost
     {
-        private string SubscribeWorkflows(List<WorkflowInfo> workflows, __n9571a7e38acef1757c493517.ExportRequest request)
+        private string SubscribeWorkflows(List<WorkflowInfo> workflows, RemoteSiteModel.ExportRequest request)
         {
             string result = string.Empty;
             try
             {
                 // One client context serves the whole loop, so every ExecuteQuery below sends only
                 // the requests queued since the previous call for the current workflow.
-                using (ClientContext clientContext = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().__n35486bd99d56c30be7b46863()))
+                using (ClientContext clientContext = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().GetObjectUrl()))
                 {
                     WorkflowSubscription workflowSubscription = null;
                     DocumentSetRef firstRef = null;
@@ -119,14 +119,14 @@ namespace App.Migration
                                                     // The resolved value is stored as an upper-cased
                                                     // string, because that is the form written into the
                                                     // subscription property further down.
-                                                    firstValue = firstRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                    firstValue = firstRef.GetObjectId().ToString().ToUpper();
                                                 }
                                                 else
                                                 {
                                                     firstRef = QIpLJ(request, firstSource);
                                                     if (firstRef != null)
                                                     {
-                                                        firstValue = firstRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                        firstValue = firstRef.GetObjectId().ToString().ToUpper();
                                                     }
                                                     else
                                                     {
@@ -156,14 +156,14 @@ namespace App.Migration
                                                 secondRef = ItemLookup.__n998eff0a2a508766b4abd925(secondSource.BYp5WZ());
                                                 if (secondRef != null)
                                                 {
-                                                    secondValue = secondRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                    secondValue = secondRef.GetObjectId().ToString().ToUpper();
                                                 }
                                                 else
                                                 {
                                                     secondRef = QIpLJ(request, secondSource);
                                                     if (secondRef != null)
                                                     {
-                                                        secondValue = secondRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                        secondValue = secondRef.GetObjectId().ToString().ToUpper();
                                                     }
                                                     else
                                                     {
@@ -231,7 +231,7 @@ namespace App.Migration
                                                 // Existing subscriptions are read for that single
                                                 // list. A name already present on that list causes
                                                 // the skip below, whatever definition it belongs to.
-                                                WorkflowSubscriptionCollection listSubscriptions = workflowSubscriptionService.EnumerateSubscriptionsByList(SiteSettings.__n75d6f53eed260574c386292f());
+                                                WorkflowSubscriptionCollection listSubscriptions = workflowSubscriptionService.EnumerateSubscriptionsByList(SiteSettings.GetObjectId());
                                                 clientContext.Load(listSubscriptions);
                                                 clientContext.ExecuteQuery();
                                                 bool listSubscriptionExists = false;
@@ -256,14 +256,14 @@ namespace App.Migration
                                                     firstRef = ItemLookup.__n998eff0a2a508766b4abd925(firstSource.BYp5WZ());
                                                     if (firstRef != null)
                                                     {
-                                                        firstValue = firstRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                        firstValue = firstRef.GetObjectId().ToString().ToUpper();
                                                     }
                                                     else
                                                     {
                                                         firstRef = QIpLJ(request, firstSource);
                                                         if (firstRef != null)
                                                         {
-                                                            firstValue = firstRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                            firstValue = firstRef.GetObjectId().ToString().ToUpper();
                                                         }
                                                         else
                                                         {
@@ -283,14 +283,14 @@ namespace App.Migration
                                                     secondRef = ItemLookup.__n998eff0a2a508766b4abd925(secondSource.BYp5WZ());
                                                     if (secondRef != null)
                                                     {
-                                                        secondValue = secondRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                        secondValue = secondRef.GetObjectId().ToString().ToUpper();
                                                     }
                                                     else
                                                     {
                                                         secondRef = QIpLJ(request, secondSource);
                                                         if (secondRef != null)
                                                         {
-                                                            secondValue = secondRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                            secondValue = secondRef.GetObjectId().ToString().ToUpper();
                                                         }
                                                         else
                                                         {
@@ -326,7 +326,7 @@ namespace App.Migration
                                                 // List-type subscriptions always carry the list id
                                                 // as a property, in addition to the optional
                                                 // references.
-                                                workflowSubscription.SetProperty(Strings.bsq(), SiteSettings.__n75d6f53eed260574c386292f().ToString());
+                                                workflowSubscription.SetProperty(Strings.bsq(), SiteSettings.GetObjectId().ToString());
                                                 if (!string.IsNullOrEmpty(secondValue))
                                                 {
                                                     workflowSubscription.SetProperty(Strings.brl(), secondValue);
@@ -337,7 +337,7 @@ namespace App.Migration
                                                 }
                                                 // This queues the publish for the same list id used
                                                 // in the duplicate check above.
-                                                workflowSubscriptionService.PublishSubscriptionForList(workflowSubscription, SiteSettings.__n75d6f53eed260574c386292f());
+                                                workflowSubscriptionService.PublishSubscriptionForList(workflowSubscription, SiteSettings.GetObjectId());
                                                 try
                                                 {
                                                     // A failure on the server is logged under its own
@@ -403,7 +403,7 @@ namespace App.Migration
                 {
                     // Unlike SubscribeWorkflows, a new context is created and disposed for every
                     // workflow.
-                    using (ClientContext clientContext = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().__n35486bd99d56c30be7b46863()))
+                    using (ClientContext clientContext = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().GetObjectUrl()))
                     {
                         Web web = clientContext.Web;
                         Guid definitionId = workflow.DefinitionId;

@@ -4,7 +4,7 @@ Imports Pelvera.SharePoint.Remoting
 Imports System.IO
 Namespace App.MetadataPages
 Partial Public Class LookupPage
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
 #Region "Declarations"
     Private lookup As LookUpInfo
@@ -135,20 +135,20 @@ Partial Public Class LookupPage
 
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bkw(), MessageText.bkx(), ex.Message)
-            __n74a2824bde629e3a1bc280b5(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ClearData()
         Finally
             suppressEvents = False
         End Try
     End Sub
     Private Sub PreviewButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewButton.Click
-        Dim pvf As New c.LookupDialog
+        Dim pvf As New PageDialogs.LookupDialog
         ' These values are written into the task settings before the dialog opens and stay there
         ' after it closes. The file name is lower-cased, as in TaskRunner_DoWork.
         taskSettings.Lookup.FileName = FilePathBox.Text.ToLower
         taskSettings.Lookup.SheetName = SheetBox.Text.ToString
         pvf.dty = rowCount
-        pvf.dtw = taskSettings.Lookup
+        pvf.FilePageReader = taskSettings.Lookup
         pvf.ShowDialog()
         pvf = Nothing
         FindForm.Refresh()
@@ -167,7 +167,7 @@ Partial Public Class LookupPage
             ' Puts the placeholder back at index 0 of each column list, so SetComboItem has an
             ' item to fall back to even when no file is loaded.
             ClearLists()
-            taskSettings = DirectCast(CObj(Navigator), ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZYijfsZ
+            taskSettings = DirectCast(CObj(Navigator), ExportTaskViews.TaskWizardState).CurrentSettings
             ' When the text changes, this raises FilePathBox_TextChanged, which fills SheetBox and
             ' selects its first sheet; the sheet check below relies on that list.
             FilePathBox.Text = taskSettings.Lookup.MetadataFile
@@ -208,7 +208,7 @@ Partial Public Class LookupPage
             ' Visible reads True only when ContentPanel and the page are shown too, so Delete mode
             ' never starts this task.
             If DateTimePanel.Visible = True Then
-                taskRunner.__n8ac99317c1eaf9a81127e756(Me, MessageText.bib(), Nothing)
+                taskRunner.RunProcess(Me, MessageText.bib(), Nothing)
             End If
             If taskSettings.Metadata.AttachmentOption Then
                 SetComboItem(AttachmentColumnBox, taskSettings.Metadata.AttachmentColumn)
@@ -335,16 +335,16 @@ Partial Public Class LookupPage
 
     Public Overrides Function Validate() As Boolean
         If Trim(FilePathBox.Text) = "" Then
-            __n74a2824bde629e3a1bc280b5(FilePathBox, MessageText.bmb(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(FilePathBox, MessageText.bmb(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         ElseIf PreviewButton.Enabled = False Then
-            __n74a2824bde629e3a1bc280b5(FilePathBox, MessageText.bmc(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(FilePathBox, MessageText.bmc(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         ElseIf Not (DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Update) And ReferenceColumnBox.SelectedIndex = 0 Then
-            __n74a2824bde629e3a1bc280b5(ReferenceColumnBox, MessageText.bmd(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(ReferenceColumnBox, MessageText.bmd(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         ElseIf DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Mixed And ActionColumnBox.SelectedIndex = 0 Then
-            __n74a2824bde629e3a1bc280b5(ActionColumnBox, MessageText.bme(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(ActionColumnBox, MessageText.bme(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End If
         Return True
@@ -463,11 +463,11 @@ Partial Public Class LookupPage
             Me.Cursor = Cursors.WaitCursor
             AppHost.WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
             Me.Refresh()
-            taskRunner.__n8ac99317c1eaf9a81127e756(Me, MessageText.blh(), Nothing)
+            taskRunner.RunProcess(Me, MessageText.blh(), Nothing)
             ' lastError and lookupSucceeded are filled by TaskRunner_DoWork for the task started
             ' above.
             If Not String.IsNullOrEmpty(lastError) Then
-                __n74a2824bde629e3a1bc280b5(FilePathBox, lastError, BYp5WZ(), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                ShowFieldError(FilePathBox, lastError, BYp5WZ(), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             End If
             succeeded = lookupSucceeded
             Me.Refresh()
@@ -520,7 +520,7 @@ Partial Public Class LookupPage
             suppressEvents = True
             ' Only in this case does an empty MetadataFile fall back to
             ' BatchOptions.BatchFileName.
-            If String.IsNullOrEmpty(DirectCast(taskSettings, TaskBase).PF7lmZ()) AndAlso DirectCast(taskSettings, TaskBase).__n092b58ae8835945738faf618() = MessageText.blj() Then
+            If String.IsNullOrEmpty(DirectCast(taskSettings, TaskBase).PF7lmZ()) AndAlso DirectCast(taskSettings, TaskBase).GetTaskType() = MessageText.blj() Then
                 If String.IsNullOrEmpty(taskSettings.Lookup.MetadataFile) Then
                     FilePathBox.Text = taskSettings.BatchOptions.BatchFileName
                 Else
@@ -557,16 +557,16 @@ Partial Public Class LookupPage
             lookupSucceeded = False
             lastError = String.Empty
             Try
-                taskRunner.__na8681e1addc28b345904a4d2(MessageText.bli())
-                taskRunner.__n31a2719482419b0b956ec4ca(True)
-                lookupSucceeded = taskSettings.Lookup.__n2f38affb71f54931d61dea9e(FilePathBox.Text.ToLower(), SheetBox.Text.ToString(), rowCount)
+                taskRunner.ShowStatusText(MessageText.bli())
+                taskRunner.SetMarqueeStyle(True)
+                lookupSucceeded = taskSettings.Lookup.ReadList(FilePathBox.Text.ToLower(), SheetBox.Text.ToString(), rowCount)
             Catch ex As Exception
                 lookupSucceeded = False
                 ' The message is shown by LoadLookupData after the task, not raised from here.
                 lastError = ex.Message
             Finally
                 ' Runs on success and failure alike to undo the True call above.
-                taskRunner.__n31a2719482419b0b956ec4ca(False)
+                taskRunner.SetMarqueeStyle(False)
             End Try
         End If
     End Sub
@@ -699,7 +699,7 @@ Partial Public Class LookupPage
     End Sub
 
     Private Sub OnFillInSettings(ByVal sender As Object, ByVal e As System.EventArgs)
-        Using settingsDialog As New c.FillInSettingsDialog(taskSettings.Metadata.AllowFillInSettings)
+        Using settingsDialog As New PageDialogs.FillInSettingsDialog(taskSettings.Metadata.AllowFillInSettings)
             If settingsDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 taskSettings.Metadata.AllowFillInSettings = settingsDialog.drn
                 IsDirty = True
@@ -733,7 +733,7 @@ Partial Public Class LookupPage
 
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bkw(), MessageText.bkx(), ex.Message)
-            __n74a2824bde629e3a1bc280b5(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ' ClearData empties the path, which also disables the sheet panel through
             ' FilePathBox_TextChanged.
             ClearData()

@@ -8,7 +8,7 @@ Namespace App.MetadataPages
 ''' stores them in the task settings' Lookup.
 ''' </summary>
 Public Class TemplateSelectionPage
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
     Private _templateItems As New List(Of String)
     Private _folderItems As New List(Of String)
@@ -34,7 +34,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'Retrieves the Cancel flag
     '</summary>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
@@ -44,7 +44,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'This readonly property returns a flag that determines whether the Finish button should be enabled or disabled. If set to True, the Finish button is enabled.
     '</summary>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only on the last page, where the navigator reports no next view.
             Dim NextView As String = Navigator.NextViewName
@@ -58,7 +58,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'This readonly property can be used to prevent moving to the previous view. When set to True, the Back button is enabled.
     '</summary>
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             ' Back is offered only when the navigator reports a previous view.
             Dim PrevView As String = Navigator.PreviousViewName
@@ -72,7 +72,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'This readonly property can be used to prevent moving to the next view.
     '</summary>
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Dim NextView As String = Navigator.NextViewName
             If (NextView = String.Empty) Then
@@ -85,7 +85,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'This readonly property can be used to enable validation when the view is navigated back.
     '</summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get
@@ -111,8 +111,8 @@ Public Class TemplateSelectionPage
         objAdvancedSettingsDlg.ShowDialog(Me)
         ' After the dialog closes, both lists are rebuilt, using the action names that
         ' ActionRaised switches on.
-        _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bhv(), Nothing)
-        _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bid(), Nothing)
+        _taskRunner.RunProcess(Me, UiStrings.bhv(), Nothing)
+        _taskRunner.RunProcess(Me, UiStrings.bid(), Nothing)
 
     End Sub
     Private Sub ControlsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SeparateMetadataRadioButton.CheckedChanged, EmbeddedMetadataRadioButton.CheckedChanged
@@ -173,12 +173,12 @@ Public Class TemplateSelectionPage
             AppHost.WindowRedrawLock.LockWindowPainting(Me.Handle)
             ' This replaces the settings given to the constructor with the wizard's shared state,
             ' so Save writes to the object the other pages see.
-            ProxyViewSettings = CType(Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZYijfsZ
+            ProxyViewSettings = CType(Navigator, ExportTaskViews.TaskWizardState).CurrentSettings
 
             ' The lists are requested before the saved names are looked up below, because
             ' FindStringExact only finds items already in the combo boxes.
-            _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bhv(), Nothing)
-            _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bid(), Nothing)
+            _taskRunner.RunProcess(Me, UiStrings.bhv(), Nothing)
+            _taskRunner.RunProcess(Me, UiStrings.bid(), Nothing)
 
             ' First selects the embedded option, and every other value selects the separate
             ' option.
@@ -329,10 +329,10 @@ Public Class TemplateSelectionPage
             Case UiStrings.bhv()
 
                 Try
-                    _taskRunner.__na8681e1addc28b345904a4d2(UiStrings.bhw())
+                    _taskRunner.ShowStatusText(UiStrings.bhw())
                     ' This call is made with True here and with False in Finally, so the pair
                     ' stays balanced when listing fails.
-                    _taskRunner.__n31a2719482419b0b956ec4ca(True)
+                    _taskRunner.SetMarqueeStyle(True)
                     If Directory.Exists(AppPaths.GetApplicationFolder() & UiStrings.bhx()) Then
 
                         Dim arrlist As String() = Directory.GetDirectories(AppPaths.GetApplicationFolder() & UiStrings.bhx())
@@ -410,14 +410,14 @@ Public Class TemplateSelectionPage
                     Logging.LogHost.GetErrorLogWriter().WriteToLog(UiStrings.bia(), UiStrings.bic(), objError.Message)
 
                 Finally
-                    _taskRunner.__n31a2719482419b0b956ec4ca(False)
+                    _taskRunner.SetMarqueeStyle(False)
                 End Try
 
             Case UiStrings.bid()
 
                 Try
-                    _taskRunner.__na8681e1addc28b345904a4d2(UiStrings.bhw())
-                    _taskRunner.__n31a2719482419b0b956ec4ca(True)
+                    _taskRunner.ShowStatusText(UiStrings.bhw())
+                    _taskRunner.SetMarqueeStyle(True)
 
                     ' Each list starts with the UiStrings.bie() placeholder, so index 0 means no
                     ' template. Load maps an empty saved name to index 0, and Save maps index 0
@@ -484,7 +484,7 @@ Public Class TemplateSelectionPage
                     DomainTemplateComboBox.SelectedIndex = 0
                     UserTemplateComboBox.SelectedIndex = 0
                     MetadataComboBox.SelectedIndex = 0
-                    _taskRunner.__n31a2719482419b0b956ec4ca(False)
+                    _taskRunner.SetMarqueeStyle(False)
                 End Try
         End Select
 

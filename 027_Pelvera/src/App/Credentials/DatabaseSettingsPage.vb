@@ -44,7 +44,7 @@ Partial Friend Class DatabaseSettingsPage
 
     End Sub
 
-    Public ReadOnly Property ActiveConnection() As __ncc4788e0565f8959b622c539.DatabaseConnection
+    Public ReadOnly Property ActiveConnection() As DataConnections.DatabaseConnection
         Get
             Return connection
         End Get
@@ -59,18 +59,18 @@ Partial Friend Class DatabaseSettingsPage
         MyBase.Update()
         ' This runs for both choices. Every change handler clears this Tag, so a changed choice
         ' passes Nothing until the Tag is set again.
-        settings.GetSite().__n05a32c7c0e3001047d17dadf(CStr(Me.locationTextBox.Tag))
+        settings.GetSite().SetUrl(CStr(Me.locationTextBox.Tag))
 
         If (useDefaultRadioButton.Checked = True) Then
 
             settings.GetSite().SetUseDefaultAccount(True)
-            settings.GetSite().__n719686ca45beaa95579293fc(String.Empty)
-            settings.GetSite().__na82d5fee241cf9494a939147(False)
+            settings.GetSite().SetDomainUserName(String.Empty)
+            settings.GetSite().SetSaveCredentials(False)
 
         Else
 
             settings.GetSite().SetUseDefaultAccount(False)
-            settings.GetSite().__n719686ca45beaa95579293fc(Trim(ProfileComboBox.Text))
+            settings.GetSite().SetDomainUserName(Trim(ProfileComboBox.Text))
 
             Dim dbName As String = Trim(ProfileComboBox.Text)
 
@@ -78,16 +78,16 @@ Partial Friend Class DatabaseSettingsPage
 
             If (ProtectCheckBox.Checked = True) Then
 
-                settings.GetSite().__na82d5fee241cf9494a939147(True)
+                settings.GetSite().SetSaveCredentials(True)
 
-                If ApplicationHost.ProfileStore.__n64860a891997523dc3945f89(dbName) = True Then
+                If ApplicationHost.ProfileStore.ProfileExists(dbName) = True Then
 
                     ' A password equal to the value placed in the box on profile selection is
                     ' taken as unchanged and is not written to the store. The comparison ignores
                     ' case.
                     If pwd.Equals(Global.App.Wizard.Strings2.crz(), StringComparison.InvariantCultureIgnoreCase) = False Then
 
-                        ApplicationHost.ProfileStore.__n0b651af0cda3c043356d4578(dbName, pwd)
+                        ApplicationHost.ProfileStore.UpdateProfilePassword(dbName, pwd)
 
                     End If
 
@@ -104,7 +104,7 @@ Partial Friend Class DatabaseSettingsPage
 
             Else
 
-                settings.GetSite().__na82d5fee241cf9494a939147(False)
+                settings.GetSite().SetSaveCredentials(False)
 
             End If
 
@@ -113,11 +113,11 @@ Partial Friend Class DatabaseSettingsPage
 
 
         ' This is Nothing if no connection run has completed.
-        CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings).Pending = connection
+        CType(GetWizardHost(), ActivityExport.ProjectSettings).Pending = connection
 
         CType(Me.ParentForm, Global.App.Wizard.WizardForm).ChosenCredential = Me.ChosenCredentials
 
-        __ndb357d044f04aac42e76b9f8().SetDirty(Me)
+        GetWizardHost().SetDirty(Me)
 
 
     End Sub
@@ -134,7 +134,7 @@ Partial Friend Class DatabaseSettingsPage
         profilePanel.Enabled = useProfileRadioButton.Checked
         ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
         If (useProfileRadioButton.Checked = True) Then
 
@@ -151,7 +151,7 @@ Partial Friend Class DatabaseSettingsPage
 
         ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
 
     End Sub
@@ -160,7 +160,7 @@ Partial Friend Class DatabaseSettingsPage
 
         ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
         ' Setting Text raises this handler, so code that sets this Tag must do it after setting
         ' Text.
@@ -173,21 +173,21 @@ Partial Friend Class DatabaseSettingsPage
 
         ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
 
     End Sub
 
-    Dim connection As __ncc4788e0565f8959b622c539.DatabaseConnection
+    Dim connection As DataConnections.DatabaseConnection
 
-    Private importSource As Pelvera.DocKIT.Importing.FRXSASpaTOH
+    Private importSource As Pelvera.DocKIT.Importing.SourceLocation
     ''' <summary>
     ''' ApplicationException must be caught before Exception, or the general catch would take it and
     ''' no warning would be set.
     ''' </summary>
     Private Sub ConnectionTask_Run(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles connectionTask.BackgroundTaskCompleted
 
-        connectionTask.__n31a2719482419b0b956ec4ca(True)
+        connectionTask.SetMarqueeStyle(True)
 
 
         Try
@@ -196,7 +196,7 @@ Partial Friend Class DatabaseSettingsPage
             Me.errorMessage = String.Empty
             Me.warningMessage = String.Empty
 
-            Me.connectionTask.__na8681e1addc28b345904a4d2(Global.App.Wizard.Strings2.cuz())
+            Me.connectionTask.ShowStatusText(Global.App.Wizard.Strings2.cuz())
 
 
             ' Disposes the previous connection so only one is held.
@@ -208,11 +208,11 @@ Partial Friend Class DatabaseSettingsPage
 
             End If
 
-            Me.connection = __ncc4788e0565f8959b622c539.DatabaseConnection.__nf0aee4889e3db025d72c081c(Me.importSource, Me.ChosenCredentials)
+            Me.connection = DataConnections.DatabaseConnection.Create(Me.importSource, Me.ChosenCredentials)
 
             ' If this throws, the new connection is released and cleared.
             Try
-                connection.__n68aed4600cc9c8d162cf71fc()
+                connection.Open()
             Catch
                 Me.connection.Dispose()
                 Me.connection = Nothing
@@ -220,7 +220,7 @@ Partial Friend Class DatabaseSettingsPage
             End Try
 
 
-            __n7bd23336528e190ce2b46b27(True)
+            MarkChanged(True)
 
         Catch appEx As ApplicationException
 
@@ -236,14 +236,14 @@ Partial Friend Class DatabaseSettingsPage
         Finally
 
             ' Always paired with the True call at the start, even on failure.
-            connectionTask.__n31a2719482419b0b956ec4ca(False)
+            connectionTask.SetMarqueeStyle(False)
         End Try
 
     End Sub
 
     Private Sub LoadProfiles()
         Me.ProfileComboBox.Items.Clear()
-        Me.ProfileComboBox.Items.AddRange(ApplicationHost.ProfileStore.__n9326507cb5b36068b7c4efee())
+        Me.ProfileComboBox.Items.AddRange(ApplicationHost.ProfileStore.GetStoredProfileNames())
 
     End Sub
 
@@ -309,7 +309,7 @@ Partial Friend Class DatabaseSettingsPage
 
     Private Sub ProtectCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ProtectCheckBox.CheckedChanged
 
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
 
 

@@ -33,12 +33,12 @@ Friend Class CheckInOptionsPanel
             End If
             ' When this flag is set, both status options are locked and the loaded status cannot
             ' be changed.
-            If taskSettings.__nb1107989d6d49927846a8402() Then
+            If taskSettings.IsReImport() Then
                 CheckOutDocumentOption.Enabled = False
                 CheckInDocumentOption.Enabled = False
             End If
 
-            Me.__n7bd23336528e190ce2b46b27(True)
+            Me.MarkChanged(True)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(TaskWizard.ResourceStrings.gma(), TaskWizard.ResourceStrings.ees(), ex.Message)
         Finally
@@ -52,18 +52,18 @@ Friend Class CheckInOptionsPanel
         ' fileSettings is only assigned in UpdateView, so UpdateView must run first. If neither
         ' check-out nor check-in is selected, the stored status is left unchanged.
         If CheckOutDocumentOption.Checked Then
-            fileSettings.__nfe6220c41a8b9192a20b3e31(App2.FileSettingsTypes.DocumentStatusOptions.CheckOut)
+            fileSettings.SetDocumentStatus(App2.FileSettingsTypes.DocumentStatusOptions.CheckOut)
         ElseIf CheckInDocumentOption.Checked Then
-            fileSettings.__nfe6220c41a8b9192a20b3e31(App2.FileSettingsTypes.DocumentStatusOptions.CheckIn)
+            fileSettings.SetDocumentStatus(App2.FileSettingsTypes.DocumentStatusOptions.CheckIn)
         End If
     End Sub
 
     Private Sub DocumentoptionAccessModifierCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckOutDocumentOption.CheckedChanged, CheckInDocumentOption.CheckedChanged, LeaveAsIsOption.CheckedChanged, PublishDocumentOption.CheckedChanged
-        Me.__n7bd23336528e190ce2b46b27(True)
+        Me.MarkChanged(True)
     End Sub
 
     Private Sub txtCheckInComments_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckInCommentsTextBox.TextChanged
-        Me.__n7bd23336528e190ce2b46b27(True)
+        Me.MarkChanged(True)
     End Sub
 
     Private Sub ShowMacroBuilderButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowMacroBuilderButton.Click
@@ -71,8 +71,8 @@ Friend Class CheckInOptionsPanel
         Dim macroItems As Dictionary(Of String, String)
         Try
             macroItems = New Dictionary(Of String, String)
-            If Not String.IsNullOrEmpty(Me.taskSettings.GetSite().__n563a59666f82c071646c05a1()) Then
-                macroItems.Add(TaskWizard.ResourceStrings.glu(), Me.taskSettings.GetSite().__n563a59666f82c071646c05a1())
+            If Not String.IsNullOrEmpty(Me.taskSettings.GetSite().GetDomainUserName()) Then
+                macroItems.Add(TaskWizard.ResourceStrings.glu(), Me.taskSettings.GetSite().GetDomainUserName())
             Else
                 ' Falls back to My.User.Name when the task has no value for this field.
                 macroItems.Add(TaskWizard.ResourceStrings.glu(), My.User.Name)

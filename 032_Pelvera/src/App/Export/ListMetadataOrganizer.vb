@@ -46,7 +46,7 @@ Friend Class ListMetadataOrganizer
     Private ownerForm As Form = Nothing
     Private canMrgProgHndlr As Boolean = True
     Private processIndexMaxVar As Double
-    Private configSett As az
+    Private configSett As ExportRunSettings
     Private strMsg As String = String.Empty
     Private sourceFields As SPFieldCollection = Nothing
     Private SPFamily As SPVersionFamily = SPVersionFamily.SharePoint2007
@@ -59,11 +59,11 @@ Friend Class ListMetadataOrganizer
     Public Sub New(ByVal parentWindow As Form)
         ownerForm = parentWindow
     End Sub
-    Public Property Settings() As az
+    Public Property Settings() As ExportRunSettings
         Get
             Return configSett
         End Get
-        Set(ByVal value As az)
+        Set(ByVal value As ExportRunSettings)
             configSett = value
             ' Settings must not be Nothing here, because Credentials is read straight away.
             credential = configSett.Credentials
@@ -170,7 +170,7 @@ Friend Class ListMetadataOrganizer
                 If ownerForm IsNot Nothing Then
                     ' Invoke shows the box on the thread that owns the form, because this method
                     ' may run off the UI thread.
-                    ownerForm.Invoke(New dc(Of DialogResult)(Function() MessageBox.Show("Unable to load SharePoint columns. Please enter valid SharePoint list or folder URL.", ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)))
+                    ownerForm.Invoke(New UiCall(Of DialogResult)(Function() MessageBox.Show("Unable to load SharePoint columns. Please enter valid SharePoint list or folder URL.", ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)))
 
                     If sourceFields IsNot Nothing Then
                         sourceFields = Nothing
@@ -209,7 +209,7 @@ Friend Class ListMetadataOrganizer
             Dim myWebEx As WebException = webEx
             strMsg = myWebEx.Message
             If ownerForm IsNot Nothing Then
-                ownerForm.Invoke(New dc(Of DialogResult)(Function() MessageBox.Show(myWebEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
+                ownerForm.Invoke(New UiCall(Of DialogResult)(Function() MessageBox.Show(myWebEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
             Else
                 MessageBox.Show(myWebEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
@@ -224,7 +224,7 @@ Friend Class ListMetadataOrganizer
             Dim myEx As Exception = ex
             strMsg = myEx.Message
             If ownerForm IsNot Nothing Then
-                ownerForm.Invoke(New dc(Of DialogResult)(Function() MessageBox.Show(myEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
+                ownerForm.Invoke(New UiCall(Of DialogResult)(Function() MessageBox.Show(myEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
             Else
                 MessageBox.Show(myEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 

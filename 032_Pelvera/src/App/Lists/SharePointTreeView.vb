@@ -414,7 +414,7 @@ Namespace App.Lists
         Public Sub OpenLibrary(ByVal node As FolderTreeNode)
             ' Only a Library can become the root, and only while MaxLoadLevel lies past Library so
             ' its folders can still load.
-            If node IsNot Nothing AndAlso node.ddh = SPTreeNodeType.Library AndAlso node.ddh < MaxLoadLevel Then
+            If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.Library AndAlso node.NodeKind < MaxLoadLevel Then
                 node.Nodes.Clear()
                 node.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                 ' The library becomes the only root and the root type becomes Library, which also
@@ -492,7 +492,7 @@ Namespace App.Lists
                         End If
                         ' Arrow nodes always page through LoadNode, even after the branch above
                         ' has handled them.
-                        If node.ddh = SPTreeNodeType.UpArrow OrElse node.ddh = SPTreeNodeType.DownArrow Then
+                        If node.NodeKind = SPTreeNodeType.UpArrow OrElse node.NodeKind = SPTreeNodeType.DownArrow Then
                             LoadNode(node)
                         End If
                         ' Return still passes through Finally, so EndUpdate runs for both the tree
@@ -558,15 +558,15 @@ Namespace App.Lists
             Dim collector As PersonalSiteCollector = Nothing
             Try
                 Dim skipCount As Integer
-                If node.ddh = SPTreeNodeType.DownArrow Then
+                If node.NodeKind = SPTreeNodeType.DownArrow Then
                     ' The down arrow carries no Tag; the next page starts from CurrentPage, the
-                    ' last iyg value reported by PersonalSiteCollector.OnCollect.
+                    ' last PassedCount value reported by PersonalSiteCollector.OnCollect.
                     collector = New PersonalSiteCollector(Me, CType(node.Parent, FolderTreeNode), CurrentPage, PageSize)
                     ' An arrow sits among its parent's children, so clearing the parent removes
                     ' the previous page and both arrows before the collector adds the new page
                     ' there.
                     ClearNodes(CType(node.Parent, FolderTreeNode))
-                ElseIf node.ddh = SPTreeNodeType.UpArrow Then
+                ElseIf node.NodeKind = SPTreeNodeType.UpArrow Then
                     ' The up arrow's Tag holds the skip count EnableArrow stored. IIf evaluates
                     ' both branches, but CInt(Nothing) is 0, so a missing Tag gives 0; a negative
                     ' count is raised to 0 below.
@@ -611,18 +611,18 @@ Namespace App.Lists
         End Sub
 
         Private Sub LoadArea(ByVal node As FolderTreeNode)
-            If node IsNot Nothing AndAlso node.ddh = SPTreeNodeType.Area Then
+            If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.Area Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezm()) & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezm()) & node.NodeUrl & ResourceStrings.λ())
                 Try
                     ' Areas are always opened through LegacyCollector, whatever SharePointVersion
                     ' is.
-                    web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
+                    web = RequestManager.LegacyCollector.ConnectWeb(node.NodeUrl, Nothing, False)
                     _progressTotal = 100
-                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.foa() & node.ddi & ResourceStrings.λ())
+                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.foa() & node.NodeUrl & ResourceStrings.λ())
                     _progressBase = 0
                     CollectSubAreas(node)
-                    processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), -1)
+                    processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), -1)
                     ' This offset reaches only collectors built after it: the AreaCollector above
                     ' already captured 0, and the ListXmlCollector built in CollectLists captures
                     ' 10.
@@ -630,7 +630,7 @@ Namespace App.Lists
                     If MaxLoadLevel >= SPTreeNodeType.Library Then
                         CollectLists(node, web)
                     End If
-                    processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), 100)
+                    processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), 100)
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fob(), ex.Message)
                 Finally
@@ -643,24 +643,24 @@ Namespace App.Lists
         End Sub
 
         Private Sub LoadWeb(ByVal node As FolderTreeNode)
-            If node IsNot Nothing AndAlso (node.ddh = SPTreeNodeType.Site Or node.ddh = SPTreeNodeType.Web Or node.ddh = SPTreeNodeType.OneDrivePersonalSites) Then
+            If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.Site Or node.NodeKind = SPTreeNodeType.Web Or node.NodeKind = SPTreeNodeType.OneDrivePersonalSites) Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                 Try
                     ' The match ignores case, surrounding spaces and trailing slashes, so
                     ' "/sites/a/" and "/sites/A" reuse _currentWeb without a fetch. The Finally
                     ' below resets whichever web was used, _currentWeb included.
-                    If _currentWeb IsNot Nothing AndAlso String.Equals(node.ddi.Trim().TrimEnd("/"c), _currentWeb.SiteUrl.Trim().TrimEnd("/"c), StringComparison.InvariantCultureIgnoreCase) Then
+                    If _currentWeb IsNot Nothing AndAlso String.Equals(node.NodeUrl.Trim().TrimEnd("/"c), _currentWeb.SiteUrl.Trim().TrimEnd("/"c), StringComparison.InvariantCultureIgnoreCase) Then
                         web = _currentWeb
                     ElseIf RequestManager.SharePointVersion <= 1 Then
-                        web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
+                        web = RequestManager.LegacyCollector.ConnectWeb(node.NodeUrl, Nothing, False)
                     Else
-                        web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
+                        web = RequestManager.ModernCollector.ConnectWeb(node.NodeUrl, Nothing)
                     End If
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), -1)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), -1)
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ead(), ResourceStrings.fnv(), DateTime.Now.ToString(ResourceStrings.edf(), System.Globalization.CultureInfo.InvariantCulture))
                         If MaxLoadLevel >= SPTreeNodeType.Library Then
                             CollectLists(node, web)
@@ -669,13 +669,13 @@ Namespace App.Lists
                         ' Set after CollectLists, so the list collector counts from 0 and only the
                         ' sub-web collector below starts from 10.
                         _progressBase = 10
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnx() & node.ddi & ResourceStrings.λ(), -1)
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnx() & node.NodeUrl & ResourceStrings.λ(), -1)
                         ' Sub-webs load only when LoadChildrenOnly is False, which is not the
                         ' default.
                         If MaxLoadLevel >= SPTreeNodeType.Web AndAlso Not LoadChildrenOnly Then
                             CollectSubWebs(node, web)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fny() & node.ddi & ResourceStrings.λ(), 100)
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fny() & node.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
                     Dim userName As String = GetUserDisplayName()
@@ -691,19 +691,19 @@ Namespace App.Lists
         End Sub
 
         Private Sub LoadOneDriveAdmin(ByVal node As FolderTreeNode)
-            If node IsNot Nothing AndAlso node.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+            If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                 Try
-                    web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
+                    web = RequestManager.ModernCollector.ConnectWeb(node.NodeUrl, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.ddi & ResourceStrings.λ(), -1)
-                        If node.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.NodeUrl & ResourceStrings.λ(), -1)
+                        If node.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                             CollectPersonalSites(node, web)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.ddi & ResourceStrings.λ(), 100)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
                     Dim userName As String
@@ -724,19 +724,19 @@ Namespace App.Lists
             ' Used for arrow nodes: the web is opened from the parent OneDriveAdminWeb node, while
             ' the arrow node itself goes to CollectPersonalSites so it can tell which arrow was
             ' used.
-            If node IsNot Nothing AndAlso parentNode IsNot Nothing AndAlso parentNode.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+            If node IsNot Nothing AndAlso parentNode IsNot Nothing AndAlso parentNode.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & parentNode.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & parentNode.NodeUrl & ResourceStrings.λ())
                 Try
-                    web = RequestManager.ModernCollector.ConnectWeb(parentNode.ddi, Nothing)
+                    web = RequestManager.ModernCollector.ConnectWeb(parentNode.NodeUrl, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.ddi & ResourceStrings.λ(), -1)
-                        If parentNode.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.NodeUrl & ResourceStrings.λ(), -1)
+                        If parentNode.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                             CollectPersonalSites(node, web)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.ddi & ResourceStrings.λ(), 100)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
                     Dim userName As String
@@ -753,35 +753,35 @@ Namespace App.Lists
         End Sub
 
         Private Sub LoadPersonalSite(ByVal node As FolderTreeNode)
-            If node IsNot Nothing AndAlso node.ddh = SPTreeNodeType.OneDrivePersonalSites Then
+            If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.OneDrivePersonalSites Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                 Try
-                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fno() & node.ddi & ResourceStrings.λ())
-                    web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
+                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fno() & node.NodeUrl & ResourceStrings.λ())
+                    web = RequestManager.ModernCollector.ConnectWeb(node.NodeUrl, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), -1)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), -1)
                         _progressBase = 10
                         Dim adminAdded As Boolean = False
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.ddi & ResourceStrings.λ())
-                        If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.NodeUrl & ResourceStrings.λ())
+                        If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.NodeUrl, "") Then
                             adminAdded = True
-                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
-                            ' The paired call takes the parent node's ddi with the site's ddi; the
+                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.NodeUrl & ResourceStrings.λ())
+                            ' The paired call takes the parent node's NodeUrl with the site's NodeUrl; the
                             ' False call below is made only when this True call was.
-                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).ddi, node.ddi, True)
+                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).NodeUrl, node.NodeUrl, True)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnp() & node.ddi & ResourceStrings.λ())
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnp() & node.NodeUrl & ResourceStrings.λ())
                         If MaxLoadLevel >= SPTreeNodeType.Library Then
                             CollectLists(node, web)
                         End If
                         If adminAdded Then
-                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.ddi & ResourceStrings.λ())
-                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).ddi, node.ddi, False)
+                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.NodeUrl & ResourceStrings.λ())
+                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).NodeUrl, node.NodeUrl, False)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), 100)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
                     Dim userName As String
@@ -801,10 +801,10 @@ Namespace App.Lists
             ' And binds tighter than Or here, so a Library always passes while a Folder passes
             ' only when _isViewQueryEnabled is False. Once a ViewRequested handler turns the view
             ' query on, later folder loads stop at this check.
-            If node IsNot Nothing AndAlso (node.ddh = SPTreeNodeType.Library Or node.ddh = SPTreeNodeType.Folder And Not _isViewQueryEnabled) Then
+            If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.Library Or node.NodeKind = SPTreeNodeType.Folder And Not _isViewQueryEnabled) Then
                 ' Cancel is offered only while folders load; Finally turns it off again.
                 processStatusUpdater.CanCancel = True
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                 Try
                     _progressTotal = 1000
                     _progressBase = 0
@@ -812,28 +812,28 @@ Namespace App.Lists
                     ' UseFilesOnlyLoad is on.
                     node.Tag = _progressTotal
                     If _useViewFilter Then
-                        ' The list and its view are fetched again only when the node's ddj differs
+                        ' The list and its view are fetched again only when the node's NodeGuid differs
                         ' from the last one or ForceReload is set; ForceReload is used up by this
                         ' pass.
-                        If Not _lastAreaGuid.Equals(node.ddj) OrElse _forceReload Then
-                            _lastAreaGuid = node.ddj
+                        If Not _lastAreaGuid.Equals(node.NodeGuid) OrElse _forceReload Then
+                            _lastAreaGuid = node.NodeGuid
                             _forceReload = False
                             Dim web As SharePointWeb = Nothing
                             ' Same version split as LoadWeb: above 1 uses ModernCollector,
                             ' otherwise LegacyCollector.
                             If RequestManager.SharePointVersion > 1 Then
-                                web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
+                                web = RequestManager.ModernCollector.ConnectWeb(node.NodeUrl, Nothing)
                             Else
-                                web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
+                                web = RequestManager.LegacyCollector.ConnectWeb(node.NodeUrl, Nothing, False)
                             End If
                             If web IsNot Nothing Then
                                 _viewDefinition = web.Version
-                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnj() & node.ddi & ResourceStrings.λ())
+                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnj() & node.NodeUrl & ResourceStrings.λ())
                                 Dim listDefinition As ListDefinition = web.GetSiteCollectionById(_lastAreaGuid.ToString())
                                 _viewTitle = listDefinition.ParentWebUrl
                                 _viewType = listDefinition.TemplateType
-                                _viewRequest = New ViewCollection2(node.ddi, listDefinition)
-                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnk() & node.ddi & ResourceStrings.λ())
+                                _viewRequest = New ViewCollection2(node.NodeUrl, listDefinition)
+                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnk() & node.NodeUrl & ResourceStrings.λ())
                                 RequestManager.DispatchCollectRequest(RequestType.CollectView, _viewRequest, False, "")
                                 ' Reset before raising ViewRequested, so when no handler sets the
                                 ' args no view is selected and the view query stays off.
@@ -856,22 +856,22 @@ Namespace App.Lists
                     Dim collector As New FolderCollector(Me, node)
                     ' Folders of a list whose template type is 108 load files only, whatever the
                     ' caller passed.
-                    If node.ddh = SPTreeNodeType.Folder AndAlso _viewType = 108 Then
+                    If node.NodeKind = SPTreeNodeType.Folder AndAlso _viewType = 108 Then
                         filesOnly = True
                     End If
                     If filesOnly Then
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnl() & node.ddi & ResourceStrings.λ())
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnl() & node.NodeUrl & ResourceStrings.λ())
                         ' _isFolderLoadCancelled goes with every request, so a cancel during the
                         ' previous load reaches the next dispatch.
                         RequestManager.DispatchCollectRequest(RequestType.CollectFilesOnly, collector, _isFolderLoadCancelled, "")
                         Return
                     End If
-                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnm() & node.ddi & ResourceStrings.λ())
+                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnm() & node.NodeUrl & ResourceStrings.λ())
                     RequestManager.DispatchCollectRequest(RequestType.CollectFolderContent, collector, _isFolderLoadCancelled, "")
                     ' After the folder pass, the view-filtered mode adds a files-only pass with
                     ' the same collector, on SharePointVersion above 1 only.
                     If _useViewFilter Then
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                         If RequestManager.SharePointVersion > 1 Then
                             RequestManager.DispatchCollectRequest(RequestType.CollectFilesOnly, collector, _isFolderLoadCancelled, "")
                         End If
@@ -890,16 +890,16 @@ Namespace App.Lists
                 Dim index As Integer
                 Dim adminAdded As Boolean
                 Try
-                    If node.ddh <= MaxLoadLevel Then
+                    If node.NodeKind <= MaxLoadLevel Then
                         _progressBase = 0
                         index = _progressBase
-                        If node.ddh = SPTreeNodeType.Library Or node.ddh = SPTreeNodeType.Folder Then
+                        If node.NodeKind = SPTreeNodeType.Library Or node.NodeKind = SPTreeNodeType.Folder Then
                             ' With UseFilesOnlyLoad the existing children are listed first and
                             ' then only files are fetched; otherwise the children are cleared and
                             ' everything is fetched again.
                             If UseFilesOnlyLoad Then
                                 _progressTotal = CInt(node.Tag)
-                                If node.ddh <= MaxLoadLevel Then
+                                If node.NodeKind <= MaxLoadLevel Then
                                     childNode = CType(node.FirstNode, FolderTreeNode)
                                     Do While childNode IsNot Nothing
                                         index += 1
@@ -909,7 +909,7 @@ Namespace App.Lists
                                             ' LoadFolderContent stored (1000), so the 50th child
                                             ' reports 5; a node never loaded has no Tag, gets 0
                                             ' and reports no progress.
-                                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & childNode.ddi & ResourceStrings.λ(), CInt(index / _progressTotal * 100))
+                                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & childNode.NodeUrl & ResourceStrings.λ(), CInt(index / _progressTotal * 100))
                                         End If
                                         DetailView.AddItem(childNode)
                                         childNode = CType(childNode.NextNode, FolderTreeNode)
@@ -920,17 +920,17 @@ Namespace App.Lists
                                 Try
                                     ClearNodes(node)
                                     adminAdded = False
-                                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.ddi & ResourceStrings.λ())
-                                    If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
-                                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
+                                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.NodeUrl & ResourceStrings.λ())
+                                    If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.NodeUrl, "") Then
+                                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.NodeUrl & ResourceStrings.λ())
                                         ' Here the pair takes AdminCenterUrl and SiteCollectionUrl, as in
-                                        ' LoadNode, not the parent's ddi used for personal sites.
+                                        ' LoadNode, not the parent's NodeUrl used for personal sites.
                                         RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.SiteCollectionUrl, True)
                                         adminAdded = True
                                     End If
                                     LoadFolderContent(node, False)
                                     If adminAdded Then
-                                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.ddi & ResourceStrings.λ())
+                                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.NodeUrl & ResourceStrings.λ())
                                         RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.SiteCollectionUrl, False)
                                     End If
                                 Catch ex As Exception
@@ -952,12 +952,12 @@ Namespace App.Lists
                                 ' the third reports CInt(37.5) = 38, since CInt rounds halves to
                                 ' even.
                                 _progressTotal = node.GetNodeCount(False)
-                                If node.ddh <= MaxLoadLevel Then
+                                If node.NodeKind <= MaxLoadLevel Then
                                     childNode = CType(node.FirstNode, FolderTreeNode)
                                     Do While childNode IsNot Nothing
                                         index += 1
                                         If _progressTotal > 0 Then
-                                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & childNode.ddi & ResourceStrings.λ(), CInt(index / _progressTotal * 100))
+                                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & childNode.NodeUrl & ResourceStrings.λ(), CInt(index / _progressTotal * 100))
                                         End If
                                         DetailView.AddItem(childNode)
                                         childNode = CType(childNode.NextNode, FolderTreeNode)
@@ -978,11 +978,11 @@ Namespace App.Lists
         Private Sub LoadNode(ByVal node As FolderTreeNode)
             If node IsNot Nothing Then
                 ' Node types past MaxLoadLevel skip the Select below.
-                If node.ddh <= MaxLoadLevel Then
+                If node.NodeKind <= MaxLoadLevel Then
                     Dim adminUrl As String
                     Dim adminAdded As Boolean
                     Dim credentials As System.Net.NetworkCredential
-                    Select Case node.ddh
+                    Select Case node.NodeKind
                         Case SPTreeNodeType.Root
                             LoadRoot(node)
                         Case SPTreeNodeType.PortalSite
@@ -1006,7 +1006,7 @@ Namespace App.Lists
                                 ' load and with False after it; adminAdded keeps the second call
                                 ' tied to the first. ShowNodeInDetailView and LoadPersonalSite use
                                 ' the same pairing.
-                                If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
+                                If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.NodeUrl, "") Then
                                     adminAdded = True
                                     RequestManager.ModernCollector.SetSiteAdmin(adminUrl, node.SiteCollectionUrl, True)
                                 End If
@@ -1020,13 +1020,13 @@ Namespace App.Lists
                     End Select
                 End If
                 ' This second dispatch ignores MaxLoadLevel; arrow nodes are handled only here.
-                If node.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+                If node.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                     LoadOneDriveAdmin(node)
-                ElseIf node.ddh = SPTreeNodeType.OneDrivePersonalSites Then
+                ElseIf node.NodeKind = SPTreeNodeType.OneDrivePersonalSites Then
                     LoadPersonalSite(node)
-                ElseIf node.ddh = SPTreeNodeType.UpArrow Then
+                ElseIf node.NodeKind = SPTreeNodeType.UpArrow Then
                     LoadPersonalSitesPage(node)
-                ElseIf node.ddh = SPTreeNodeType.DownArrow Then
+                ElseIf node.NodeKind = SPTreeNodeType.DownArrow Then
                     LoadPersonalSitesPage(node)
                 End If
             End If
@@ -1042,7 +1042,7 @@ Namespace App.Lists
                     If firstChild IsNot Nothing Then
                         ' A Search-type first child marks a node that has not been loaded;
                         ' ReloadNode, OpenLibrary and the collectors add it.
-                        If firstChild.ddh = SPTreeNodeType.Search Then
+                        If firstChild.NodeKind = SPTreeNodeType.Search Then
                             _loadPending = True
                             StartProcess(node, "")
                             ' The placeholder is removed only after the load, so while it runs the
@@ -1061,12 +1061,12 @@ Namespace App.Lists
                             StartProcess(node, "")
                             Return
                         End If
-                        If node.ddh = SPTreeNodeType.DownArrow OrElse node.ddh = SPTreeNodeType.UpArrow Then
+                        If node.NodeKind = SPTreeNodeType.DownArrow OrElse node.NodeKind = SPTreeNodeType.UpArrow Then
                             StartProcess(node, "")
                         End If
                     End If
                 Catch ex As Exception
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fms(), ex.Message, node.ddi, node.ddh)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fms(), ex.Message, node.NodeUrl, node.NodeKind)
                 Finally
                     Cursor.Current = Cursors.Default
                 End Try
@@ -1160,11 +1160,11 @@ Namespace App.Lists
                             ExpandNodeContent(node)
                             Return
                         End If
-                        If node.ddh = SPTreeNodeType.DownArrow OrElse node.ddh = SPTreeNodeType.UpArrow Then
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Ҝ(), ResourceStrings.jwe(), node.ddh)
+                        If node.NodeKind = SPTreeNodeType.DownArrow OrElse node.NodeKind = SPTreeNodeType.UpArrow Then
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Ҝ(), ResourceStrings.jwe(), node.NodeKind)
                             ' Arrow nodes react to keyboard selection only while Enabled.
                             If node.Enabled Then
-                                ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Ҝ(), ResourceStrings.fna(), node.ddh)
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Ҝ(), ResourceStrings.fna(), node.NodeKind)
                                 ExpandNodeContent(node)
                             End If
                         End If
@@ -1177,7 +1177,7 @@ Namespace App.Lists
                                 node.Expand()
                             End If
                             ExpandNodeContent(node)
-                        ElseIf node.ddh = SPTreeNodeType.DownArrow OrElse node.ddh = SPTreeNodeType.UpArrow Then
+                        ElseIf node.NodeKind = SPTreeNodeType.DownArrow OrElse node.NodeKind = SPTreeNodeType.UpArrow Then
                             ExpandNodeContent(node)
                         End If
                 End Select
@@ -1279,7 +1279,7 @@ Namespace App.Lists
                 ' Extra width for the bold, underlined link font; only the arrow branch uses these
                 ' bounds.
                 bounds.Width += 10
-                If node IsNot Nothing AndAlso (node.ddh = SPTreeNodeType.DownArrow Or node.ddh = SPTreeNodeType.UpArrow) Then
+                If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.DownArrow Or node.NodeKind = SPTreeNodeType.UpArrow) Then
                     linkColor = Color.Blue
                     linkFont = New Font(ResourceStrings.fhj(), 8.0F, FontStyle.Bold Or FontStyle.Underline)
                     TextRenderer.DrawText(e.Graphics, e.Node.Text, linkFont, bounds, linkColor, Color.Transparent, TextFormatFlags.VerticalCenter)
@@ -1331,13 +1331,13 @@ Namespace App.Lists
 
             Public ReadOnly Property AreaGuid As Guid Implements IAreaCollector.AreaGuid
                 Get
-                    Return _parentNode.ddj
+                    Return _parentNode.NodeGuid
                 End Get
             End Property
 
             Public ReadOnly Property Url As String Implements IAreaCollector.Url
                 Get
-                    Return _parentNode.ddi
+                    Return _parentNode.NodeUrl
                 End Get
             End Property
 
@@ -1347,11 +1347,11 @@ Namespace App.Lists
                     _processed += 1
                     _tree.processStatusUpdater.CanCancel = True
                     _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmp() & areaResult.AreaTitle & ResourceStrings.λ(), CInt(_processed / _tree._progressTotal * 100))
-                    _newNode = New FolderTreeNode(SPTreeNodeType.Area, CStr(IIf(_tree.ShowTitles, areaResult.AreaTitle, areaResult.iyb)), areaResult.iya, areaResult.iyb, CType(Nothing, List(Of String)), "", ResourceStrings.Ψ())
+                    _newNode = New FolderTreeNode(SPTreeNodeType.Area, CStr(IIf(_tree.ShowTitles, areaResult.AreaTitle, areaResult.AreaAddress)), areaResult.AreaId, areaResult.AreaAddress, CType(Nothing, List(Of String)), "", ResourceStrings.Ψ())
                     ' Each new area gets a Search placeholder child, so it shows an expand glyph
                     ' and loads on first expand.
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
-                    _newNode.ToolTipText = ResourceStrings.fhb() & areaResult.iyb & ResourceStrings.fmk() & areaResult.AreaTitle & ResourceStrings.fml() & areaResult.iyb
+                    _newNode.ToolTipText = ResourceStrings.fhb() & areaResult.AreaAddress & ResourceStrings.fmk() & areaResult.AreaTitle & ResourceStrings.fml() & areaResult.AreaAddress
                     ' Nodes are added through Invoke so the tree changes on its own thread.
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                     If _tree.IsDetailViewLinked Then
@@ -1398,7 +1398,7 @@ Namespace App.Lists
                 Dim webResult As WebCollectResult = CType(result, WebCollectResult)
                 Try
                     _webTitle = webResult.ghR9EZ
-                    _webUrl = webResult.iyc
+                    _webUrl = webResult.WebAddress
                     ' _displayTitle copies _webTitle, so the node text is the same whichever way
                     ' ShowTitles is set.
                     _displayTitle = _webTitle
@@ -1409,7 +1409,7 @@ Namespace App.Lists
                     _newNode.jtq = webResult.iyd
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                     _newNode.ToolTipText = ResourceStrings.fhb() & _webUrl & ResourceStrings.fmk() & _webTitle & ResourceStrings.fml() & _displayTitle
-                    _newNode.QX183(SPTreeNodeType.Web)
+                    _newNode.SetNodeImage(SPTreeNodeType.Web)
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                     If _tree.IsDetailViewLinked Then
                         _tree.DetailView.AddItem(_newNode)
@@ -1432,7 +1432,7 @@ Namespace App.Lists
 
             Public ReadOnly Property Url As String Implements ICollectProgress.Url
                 Get
-                    Return _parentNode.ddi
+                    Return _parentNode.NodeUrl
                 End Get
             End Property
         End Class
@@ -1471,7 +1471,7 @@ Namespace App.Lists
             Public Sub EnableArrow(ByVal top As Boolean, ByVal bottom As Boolean, Optional ByVal skipCount As Integer = 0) Implements IUserCollectionView.EnableArrow
                 If top Then
                     _newNode = New FolderTreeNode(SPTreeNodeType.UpArrow)
-                    _newNode.QX183(SPTreeNodeType.UpArrow)
+                    _newNode.SetNodeImage(SPTreeNodeType.UpArrow)
                     _newNode.ToolTipText = ResourceStrings.fmn()
                     ' The up arrow remembers where the previous page starts; CollectPersonalSites
                     ' reads this Tag back as the skip count.
@@ -1480,7 +1480,7 @@ Namespace App.Lists
                 End If
                 If bottom Then
                     _newNode = New FolderTreeNode(SPTreeNodeType.DownArrow)
-                    _newNode.QX183(SPTreeNodeType.DownArrow)
+                    _newNode.SetNodeImage(SPTreeNodeType.DownArrow)
                     _newNode.ToolTipText = ResourceStrings.fmo()
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                 End If
@@ -1488,26 +1488,26 @@ Namespace App.Lists
 
             Public Sub OnCollect(ByVal result As CollectResult2) Implements IUserCollectionView.OnCollect
                 Dim pagingResult As PagingResult = CType(result, PagingResult)
-                _tree.CurrentPage = pagingResult.iyg
+                _tree.CurrentPage = pagingResult.PassedCount
                 Try
                     _name = pagingResult.ghR9EZ
-                    _siteUrl = pagingResult.iye
+                    _siteUrl = pagingResult.PersonalSiteUrl
                     _displayTitle = _name
                     _location = pagingResult.Location
                     _storageSize = CStr(pagingResult.StorageSize)
-                    ' Runs on the tree's thread through Invoke. A zero iyf keeps the total already
+                    ' Runs on the tree's thread through Invoke. A zero TotalSiteCount keeps the total already
                     ' known instead of overwriting it with 0.
-                    _tree.Invoke(New PagingUpdateDelegate(Sub() _tree.SetTotalUserCount(CInt(IIf(Not (pagingResult.iyf = 0), pagingResult.iyf, _tree.TotalUserCount)))))
+                    _tree.Invoke(New PagingUpdateDelegate(Sub() _tree.SetTotalUserCount(CInt(IIf(Not (pagingResult.TotalSiteCount = 0), pagingResult.TotalSiteCount, _tree.TotalUserCount)))))
                     _processed += 1
                     _tree.processStatusUpdater.CanCancel = True
-                    ' Progress divides by iyh, so with iyh 25 the tenth site reports 40. A zero
-                    ' iyh makes CInt overflow, and the Catch below shows that as a message box.
-                    _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmj() & _siteUrl & ResourceStrings.λ(), CInt(_processed / pagingResult.iyh * 100))
+                    ' Progress divides by SitesPerPage, so with SitesPerPage 25 the tenth site reports 40. A zero
+                    ' SitesPerPage makes CInt overflow, and the Catch below shows that as a message box.
+                    _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmj() & _siteUrl & ResourceStrings.λ(), CInt(_processed / pagingResult.SitesPerPage * 100))
                     _newNode = New FolderTreeNode(SPTreeNodeType.OneDrivePersonalSites, CStr(IIf(_tree.ShowTitles, _name, _displayTitle)), _siteUrl, CType(Nothing, List(Of String)))
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                     _newNode.SiteCollectionUrl = _siteUrl
                     _newNode.ToolTipText = ResourceStrings.fhb() & _siteUrl & ResourceStrings.fmk() & _name & ResourceStrings.fml() & _displayTitle & ResourceStrings.fmm() & _location
-                    _newNode.QX183(SPTreeNodeType.OneDrivePersonalSites)
+                    _newNode.SetNodeImage(SPTreeNodeType.OneDrivePersonalSites)
                     _newNode.StorageSize = _storageSize
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                     If _tree.IsDetailViewLinked Then
@@ -1615,7 +1615,7 @@ Namespace App.Lists
 
             Public ReadOnly Property Url As String Implements IListCollector.Url
                 Get
-                    Return _parentNode.ddi
+                    Return _parentNode.NodeUrl
                 End Get
             End Property
 
@@ -1667,19 +1667,19 @@ Namespace App.Lists
 
             Public ReadOnly Property RelativeUrl As String Implements ICollectListener.RelativeUrl
                 Get
-                    Return _folderNode.ddk
+                    Return _folderNode.NodeRelativeUrl
                 End Get
             End Property
 
             Public ReadOnly Property Url As String Implements ICollectListener.Url
                 Get
-                    Return _folderNode.ddi
+                    Return _folderNode.NodeUrl
                 End Get
             End Property
 
             Public ReadOnly Property ListGuid As Guid Implements ICollectListener.ListGuid
                 Get
-                    Return _folderNode.ddj
+                    Return _folderNode.NodeGuid
                 End Get
             End Property
 
@@ -1807,42 +1807,42 @@ Namespace App.Lists
                     If rowCount > 0 Then
                         If fileResult.Value.StartsWith(ResourceStrings.flh()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.Site, fileResult.Title, CType(Nothing, List(Of String)))
-                            resultNode.QX183(SPTreeNodeType.Site)
+                            resultNode.SetNodeImage(SPTreeNodeType.Site)
                             _searchResultNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.flj()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.Web, fileResult.Title, CType(Nothing, List(Of String)))
-                            resultNode.QX183(SPTreeNodeType.Web)
+                            resultNode.SetNodeImage(SPTreeNodeType.Web)
                             _searchResultNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.flk()) And Not fileResult.Value.StartsWith(ResourceStrings.fll()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.Library, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
                             resultNode.IconIndex = CStr(iconIndex)
-                            resultNode.jts = CStr(baseType)
-                            resultNode.QX183(iconIndex, -1)
+                            resultNode.BaseTypeText = CStr(baseType)
+                            resultNode.SetNodeImage(iconIndex, -1)
                             _searchResultNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.fll()) Or fileResult.Value.StartsWith(ResourceStrings.flm()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.File, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
                             resultNode.IconIndex = CStr(iconIndex)
-                            resultNode.jts = CStr(baseType)
+                            resultNode.BaseTypeText = CStr(baseType)
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
-                                resultNode.jtr = fileResult.Tag
+                                resultNode.FileTag = fileResult.Tag
                             End If
-                            resultNode.QX183(SPTreeNodeType.File)
+                            resultNode.SetNodeImage(SPTreeNodeType.File)
                         Else
                             resultNode = New FolderTreeNode(SPTreeNodeType.ExternalFile, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
                             resultNode.IconIndex = CStr(iconIndex)
-                            resultNode.jts = CStr(baseType)
+                            resultNode.BaseTypeText = CStr(baseType)
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
-                                resultNode.jtr = fileResult.Tag
+                                resultNode.FileTag = fileResult.Tag
                             End If
-                            resultNode.QX183(SPTreeNodeType.ExternalFile)
+                            resultNode.SetNodeImage(SPTreeNodeType.ExternalFile)
                         End If
 
                         If resultNode IsNot Nothing Then
-                            resultNode.ddk = ""
-                            resultNode.ddi = fileResult.Name
+                            resultNode.NodeRelativeUrl = ""
+                            resultNode.NodeUrl = fileResult.Name
                             ' _resultIndex / 100 * 100 equals _resultIndex, so the seventh result
                             ' reports 7.
                             _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fln(), CInt(_resultIndex / 100 * 100))

@@ -21,7 +21,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public Sub New(ByVal containerControl As Panel, ByVal settings As TaskSettings)
             MyBase.New(containerControl)
-            Me.__n0fd4403a1edd3cd6b0ac28e1(True)
+            Me.SetFirstLoad(True)
             Me.m_taskSettings = settings
         End Sub
 
@@ -43,19 +43,19 @@ Namespace App.ExportTasks
         ''' </summary>
         Public Property SourceWeb As SiteConnection
             Get
-                Return ppyWz
+                Return SourceSiteConnection
             End Get
             Set(ByVal value As SiteConnection)
-                ppyWz = value
+                SourceSiteConnection = value
             End Set
         End Property
 
         Public Property DestinationWeb As SiteConnection
             Get
-                Return bzy
+                Return DestinationSiteConnection
             End Get
             Set(ByVal value As SiteConnection)
-                bzy = value
+                DestinationSiteConnection = value
             End Set
         End Property
 
@@ -64,7 +64,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property SourceCredential As System.Net.ICredentials Implements IExportTaskHost.SourceCredential
             Get
-                Return ppyWz.RequestManager.GetCredentials()
+                Return SourceSiteConnection.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -73,7 +73,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property DestinationCredential As System.Net.ICredentials Implements IExportTaskHost.DestinationCredential
             Get
-                Return bzy.RequestManager.GetCredentials()
+                Return DestinationSiteConnection.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -105,20 +105,20 @@ Namespace App.ExportTasks
         Protected Overrides Sub Initialize()
 
             ' Populates views to be activated
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hba())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbn())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbm())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbf())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.gwm())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hav())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.haw())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hau())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbb())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.has())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hat())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hax())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbd())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.fyc())
+            PageOrder.AddLast(Strings2.hba())
+            PageOrder.AddLast(Strings2.hbn())
+            PageOrder.AddLast(Strings2.hbm())
+            PageOrder.AddLast(Strings2.hbf())
+            PageOrder.AddLast(Strings2.gwm())
+            PageOrder.AddLast(Strings2.hav())
+            PageOrder.AddLast(Strings2.haw())
+            PageOrder.AddLast(Strings2.hau())
+            PageOrder.AddLast(Strings2.hbb())
+            PageOrder.AddLast(Strings2.has())
+            PageOrder.AddLast(Strings2.hat())
+            PageOrder.AddLast(Strings2.hax())
+            PageOrder.AddLast(Strings2.hbd())
+            PageOrder.AddLast(Strings2.fyc())
 
         End Sub
 
@@ -222,7 +222,7 @@ Namespace App.ExportTasks
 
                 If Me.IsDirty Then
 
-                    Select Case ISOx2.ViewName
+                    Select Case DisplayedView.ViewName
 
                         ' A change on this page disables the later pages built from the settings
                         ' it edits.
@@ -270,14 +270,14 @@ Namespace App.ExportTasks
 #Region " Methods "
 
         ''' <summary>
-        ''' Only pages already created and held in __n4fcdf216cded4d1ebcf4b029 are touched. A name
+        ''' Only pages already created and held in CreatedPages are touched. A name
         ''' that was never created or has been removed is ignored.
         ''' </summary>
         Private Sub SetViewEnabled(ByVal name As String, ByVal isEnabled As Boolean)
 
-            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+            If Me.CreatedPages.ContainsKey(name) Then
 
-                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).IsLoaded = isEnabled
+                CType(Me.CreatedPages(name), WizardPageBase).IsLoaded = isEnabled
 
             End If
 
@@ -290,13 +290,13 @@ Namespace App.ExportTasks
         ''' </summary>
         Private Sub InsertViewAfter(ByVal name As String, ByVal nextName As String)
 
-            If Not __nc79228f6f72fd3b8f116fcea.Contains(nextName) Then
+            If Not PageOrder.Contains(nextName) Then
 
-                Dim nextNode As LinkedListNode(Of String) = __nc79228f6f72fd3b8f116fcea.Find(name)
+                Dim nextNode As LinkedListNode(Of String) = PageOrder.Find(name)
 
                 If nextNode IsNot Nothing Then
 
-                    __nc79228f6f72fd3b8f116fcea.AddAfter(nextNode, nextName)
+                    PageOrder.AddAfter(nextNode, nextName)
 
                 End If
 
@@ -305,24 +305,24 @@ Namespace App.ExportTasks
         End Sub
 
         ''' <summary>
-        ''' Drops the page from the order and from __n4fcdf216cded4d1ebcf4b029 before disposing it,
+        ''' Drops the page from the order and from CreatedPages before disposing it,
         ''' so the disposed instance can no longer be reached by name. Either step is skipped if the
         ''' name is absent.
         ''' </summary>
         Private Sub RemoveView(ByVal name As String)
 
-            If __nc79228f6f72fd3b8f116fcea.Contains(name) Then
+            If PageOrder.Contains(name) Then
 
                 ' LinkedList.Remove removes the first match, and InsertViewAfter keeps names
                 ' unique, so this removes the only entry.
-                __nc79228f6f72fd3b8f116fcea.Remove(name)
+                PageOrder.Remove(name)
 
             End If
 
-            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+            If Me.CreatedPages.ContainsKey(name) Then
 
-                Dim view As WizardPageBase = Me.__n4fcdf216cded4d1ebcf4b029(name)
-                Me.__n4fcdf216cded4d1ebcf4b029.Remove(name)
+                Dim view As WizardPageBase = Me.CreatedPages(name)
+                Me.CreatedPages.Remove(name)
                 view.Dispose()
 
             End If
@@ -353,7 +353,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public Sub New(ByVal containerControl As Panel, ByVal settings As TaskSettings)
             MyBase.New(containerControl)
-            Me.__n0fd4403a1edd3cd6b0ac28e1(True)
+            Me.SetFirstLoad(True)
             Me.m_taskSettings = settings
         End Sub
 
@@ -375,19 +375,19 @@ Namespace App.ExportTasks
         ''' </summary>
         Public Property SourceWeb As SiteConnection
             Get
-                Return ppyWz
+                Return SourceSiteConnection
             End Get
             Set(ByVal value As SiteConnection)
-                ppyWz = value
+                SourceSiteConnection = value
             End Set
         End Property
 
         Public Property DestinationWeb As SiteConnection
             Get
-                Return cae
+                Return TargetSiteConnection
             End Get
             Set(ByVal value As SiteConnection)
-                cae = value
+                TargetSiteConnection = value
             End Set
         End Property
 
@@ -396,7 +396,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property SourceCredential As System.Net.ICredentials Implements IExportTaskHost.SourceCredential
             Get
-                Return ppyWz.RequestManager.GetCredentials()
+                Return SourceSiteConnection.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -405,7 +405,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property DestinationCredential As System.Net.ICredentials Implements IExportTaskHost.DestinationCredential
             Get
-                Return cae.RequestManager.GetCredentials()
+                Return TargetSiteConnection.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -438,42 +438,42 @@ Namespace App.ExportTasks
         Protected Overrides Sub Initialize()
 
             ' Populates views to be activated
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hba())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbp())
+            PageOrder.AddLast(Strings2.hba())
+            PageOrder.AddLast(Strings2.hbp())
 
             ' hbo, hbk, hbg and hbj are only listed when the retry option is not ImSJ5l.
             If Me.m_taskSettings.retry.[option] <> RetrySettings.retry.No Then
 
-                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbo())
+                PageOrder.AddLast(Strings2.hbo())
 
                 ' Contains here is a substring test on the returned string.
-                If Not Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftn()) Then
+                If Not Me.m_taskSettings.GetTaskType().Contains(Strings2.ftn()) Then
 
-                    __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbk())
+                    PageOrder.AddLast(Strings2.hbk())
 
                 End If
 
-                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbg())
+                PageOrder.AddLast(Strings2.hbg())
 
-                If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Then
+                If Me.m_taskSettings.GetTaskType().Contains(Strings2.ftm()) Then
 
-                    __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbj())
+                    PageOrder.AddLast(Strings2.hbj())
 
                 End If
 
             End If
 
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbh())
+            PageOrder.AddLast(Strings2.hbh())
 
             ' hbl and hbi are always added together and in this order.
-            If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.gvc()) Or Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.gvd()) Then
+            If Me.m_taskSettings.GetTaskType().Contains(Strings2.gvc()) Or Me.m_taskSettings.GetTaskType().Contains(Strings2.gvd()) Then
 
-                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbl())
-                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbi())
+                PageOrder.AddLast(Strings2.hbl())
+                PageOrder.AddLast(Strings2.hbi())
 
             End If
 
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.fyc())
+            PageOrder.AddLast(Strings2.fyc())
 
         End Sub
 
@@ -559,7 +559,7 @@ Namespace App.ExportTasks
 
                 If Me.IsDirty Then
 
-                    Select Case ISOx2.ViewName
+                    Select Case DisplayedView.ViewName
 
                         Case Strings2.hbk()
 
@@ -603,7 +603,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Protected Overrides Sub Validate()
 
-            If Me.m_taskSettings.__n092b58ae8835945738faf618() <> Strings2.ftn() Then
+            If Me.m_taskSettings.GetTaskType() <> Strings2.ftn() Then
 
                 If Me.m_taskSettings.BulkGeneralSettings.[option] = BulkGeneralSettings.IncludeDescendants.Specify Then
 
@@ -619,7 +619,7 @@ Namespace App.ExportTasks
                     ' and none of the following inserts find their anchor.
                     Me.InsertViewAfter(Strings2.hbk(), Strings2.hbg())
 
-                    If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Then
+                    If Me.m_taskSettings.GetTaskType().Contains(Strings2.ftm()) Then
 
                         ' Worked example: [hba, hbp, hbo, hbk, fyc] becomes [hba, hbp, hbo, hbk,
                         ' hbg, hbj, hbh, fyc]. Pages already present keep their place, so hbh
@@ -651,14 +651,14 @@ Namespace App.ExportTasks
 #Region " Methods "
 
         ''' <summary>
-        ''' Only pages already created and held in __n4fcdf216cded4d1ebcf4b029 are touched. Names
+        ''' Only pages already created and held in CreatedPages are touched. Names
         ''' never created or already removed are ignored.
         ''' </summary>
         Private Sub SetViewEnabled(ByVal name As String, ByVal isEnabled As Boolean)
 
-            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+            If Me.CreatedPages.ContainsKey(name) Then
 
-                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).IsLoaded = isEnabled
+                CType(Me.CreatedPages(name), WizardPageBase).IsLoaded = isEnabled
 
             End If
 
@@ -670,13 +670,13 @@ Namespace App.ExportTasks
         ''' </summary>
         Private Sub InsertViewAfter(ByVal name As String, ByVal nextName As String)
 
-            If Not __nc79228f6f72fd3b8f116fcea.Contains(nextName) Then
+            If Not PageOrder.Contains(nextName) Then
 
-                Dim nextNode As LinkedListNode(Of String) = __nc79228f6f72fd3b8f116fcea.Find(name)
+                Dim nextNode As LinkedListNode(Of String) = PageOrder.Find(name)
 
                 If nextNode IsNot Nothing Then
 
-                    __nc79228f6f72fd3b8f116fcea.AddAfter(nextNode, nextName)
+                    PageOrder.AddAfter(nextNode, nextName)
 
                 End If
 
@@ -685,22 +685,22 @@ Namespace App.ExportTasks
         End Sub
 
         ''' <summary>
-        ''' Drops the page from the order and from __n4fcdf216cded4d1ebcf4b029 before disposing it,
+        ''' Drops the page from the order and from CreatedPages before disposing it,
         ''' so the disposed instance can no longer be reached by name. Either step is skipped if the
         ''' name is absent.
         ''' </summary>
         Private Sub RemoveView(ByVal name As String)
 
-            If __nc79228f6f72fd3b8f116fcea.Contains(name) Then
+            If PageOrder.Contains(name) Then
 
-                __nc79228f6f72fd3b8f116fcea.Remove(name)
+                PageOrder.Remove(name)
 
             End If
 
-            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+            If Me.CreatedPages.ContainsKey(name) Then
 
-                Dim view As WizardPageBase = Me.__n4fcdf216cded4d1ebcf4b029(name)
-                Me.__n4fcdf216cded4d1ebcf4b029.Remove(name)
+                Dim view As WizardPageBase = Me.CreatedPages(name)
+                Me.CreatedPages.Remove(name)
                 view.Dispose()
 
             End If

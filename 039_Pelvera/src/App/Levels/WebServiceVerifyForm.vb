@@ -46,16 +46,16 @@ Partial Public Class WebServiceVerifyForm
     Private Sub BeginWebServiceGetStateRequest(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles mVerificationTask.DoWork
         Try
             Try
-                mVerificationTask.__n31a2719482419b0b956ec4ca(True)
-                mVerificationTask.__na8681e1addc28b345904a4d2(ResourceStrings.bfr())
+                mVerificationTask.SetMarqueeStyle(True)
+                mVerificationTask.ShowStatusText(ResourceStrings.bfr())
                 ev = New SiteClient(mCredential, ContextFactory.zy())
-                ey = ev.__nf0aee4889e3db025d72c081c(mWebServiceUrl, "")
+                ey = ev.ConnectToWeb(mWebServiceUrl, "")
 
                 If (ey IsNot Nothing) Then
                     Try
                         ' Errors from the existence check are kept for display but not logged,
                         ' unlike the outer catches.
-                        isServiceValid = SPFeatureVerifier.VerifyXPlicaServicesExistence(ey.__n35486bd99d56c30be7b46863(), ev, ey.__nb51a80b70327edd44be69cbd())
+                        isServiceValid = SPFeatureVerifier.VerifyXPlicaServicesExistence(ey.GetObjectUrl(), ev, ey.GetObjectVersion())
                     Catch exception As Exception
                         isServiceValid = False
                         error_message = exception.Message
@@ -73,7 +73,7 @@ Partial Public Class WebServiceVerifyForm
             End Try
         Finally
             ' Resets the task flag even when an exception escapes both catches.
-            mVerificationTask.__n31a2719482419b0b956ec4ca(False)
+            mVerificationTask.SetMarqueeStyle(False)
         End Try
     End Sub
 
@@ -102,9 +102,9 @@ Partial Public Class WebServiceVerifyForm
                     ' profile is picked. That value, together with a known profile name, means the
                     ' saved credential is used instead of the typed text.
                     If ((String.Compare(ResourceStrings.bfu(), PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0) _
-                    And (CredentialStore.__n64860a891997523dc3945f89(uNameDomain))) Then
+                    And (CredentialStore.ProfileExists(uNameDomain))) Then
 
-                        mCredential = CredentialStore.__n09be94e686474b4080022170(uNameDomain)
+                        mCredential = CredentialStore.GetProfileCredential(uNameDomain)
                     Else
                         ' A name with the separator strictly inside is split at the first
                         ' separator. For "a<sep>b<sep>c", the domain is "a" and the user name is
@@ -129,7 +129,7 @@ Partial Public Class WebServiceVerifyForm
                 End If
                 ' The result fields are read right after this call, so they must be filled in by
                 ' the time it returns.
-                mVerificationTask.__n8ac99317c1eaf9a81127e756(Me, "", Nothing)
+                mVerificationTask.RunProcess(Me, "", Nothing)
                 StatusLabel.Visible = True
                 WebServiceStatusPictureBox.Visible = True
                 StatusLabel.Text = ""
@@ -172,7 +172,7 @@ Partial Public Class WebServiceVerifyForm
 
     Private Sub LoadProfiles()
         ProfileList.Items.Clear()
-        ProfileList.Items.AddRange(CredentialStore.__n9326507cb5b36068b7c4efee())
+        ProfileList.Items.AddRange(CredentialStore.GetStoredProfileNames())
     End Sub
 
     ''' <summary>

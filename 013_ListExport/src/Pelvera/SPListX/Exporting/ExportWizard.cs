@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the document metadata.
         /// </summary>
         /// <param name="listMetadataDocument">The list metadata document.</param>
-        private void UpdateDocumentMetadata(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a listMetadataDocument)
+        private void UpdateDocumentMetadata(RemoteSiteModel.__n39ffb7a14bf91d51421f087a listMetadataDocument)
         {
             // Every output field is reset before the try block. If the document fails the check
             // below or a getter throws, the fields hold these defaults and not values left over
@@ -33,10 +33,10 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // When this check is false the defaults set above are kept and nothing is logged.
-                if (listMetadataDocument.__ncaf97de34d89f8a7e0b0c006())
+                if (listMetadataDocument.ObjectExists())
                 {
-                    createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
-                    modifiedDate = listMetadataDocument.__nd0fc033fe0615cbd05cb88c8();
+                    createdDate = listMetadataDocument.GetTimeCreated();
+                    modifiedDate = listMetadataDocument.GetTimeModified();
                     // fileName is not reset at the top, so a later throw leaves it with an
                     // earlier value.
                     fileName = listMetadataDocument.RpBinZ();
@@ -53,10 +53,10 @@ namespace Pelvera.SPListX.Exporting
 
                     createdByName = listMetadataDocument.__na9ab47c819acd40444456dc7();
                     modifiedByName = listMetadataDocument.__n4c7869d08b6753c8fb8f4e0c();
-                    fileSize = listMetadataDocument.__naca6d4e37debfe7d592652fd();
+                    fileSize = listMetadataDocument.GetObjectSize();
                     listTitle = listMetadataDocument.GetList().BYp5WZ();
                     listTemplateId =
-                        listMetadataDocument.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                        listMetadataDocument.GetList().GetListTemplateId().ToString();
                     listBaseType =
                         listMetadataDocument.GetList().__n44743630dc4ac83e8f128480().ToString();
                     // Removing the list's path length from the front turns the document path into
@@ -64,9 +64,9 @@ namespace Pelvera.SPListX.Exporting
                     // "/sites/a/Docs" gives "/f/x.docx". Remove throws if the list path is longer
                     // than the document path, and the catch block then logs it.
                     relativePath =
-                        listMetadataDocument.__na125081a0ea7a5c88b26f709().Remove(0,
+                        listMetadataDocument.GetFullUrl().Remove(0,
                                                              listMetadataDocument.GetList().
-                                                                 __na125081a0ea7a5c88b26f709().
+                                                                 GetFullUrl().
                                                                  Length);
                     parentRelativeUrl = listMetadataDocument.__nd8854e557838932bfe799d76().RelativeUrl;
 
@@ -79,20 +79,20 @@ namespace Pelvera.SPListX.Exporting
                         createdByLogin = listMetadataDocument.nQbPw();
                     }
 
-                    if(listMetadataDocument.__n8656618e6938e81df7f94dcc().Contains(b.ar.μ()))
+                    if(listMetadataDocument.GetLastModifiedBy().Contains(b.ar.μ()))
                     {
-                        modifiedByLogin = listMetadataDocument.__n8656618e6938e81df7f94dcc().Substring(listMetadataDocument.__n8656618e6938e81df7f94dcc().IndexOf(b.ar.μ()) + 1);
+                        modifiedByLogin = listMetadataDocument.GetLastModifiedBy().Substring(listMetadataDocument.GetLastModifiedBy().IndexOf(b.ar.μ()) + 1);
                     }
                     else
                     {
-                        modifiedByLogin = listMetadataDocument.__n8656618e6938e81df7f94dcc();
+                        modifiedByLogin = listMetadataDocument.GetLastModifiedBy();
                     }
                 }
             } catch (System.Exception listMetadataCollectionError)
             {
                 // A failure is only logged and never rethrown. The caller then carries on with
                 // whatever fields were assigned before the exception.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ν(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ν(),
                                   b.ar.π(),
                                   listMetadataCollectionError.Message);
             }
@@ -102,7 +102,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the list item metadata.
         /// </summary>
         /// <param name="listMetadataDocument">The list metadata document.</param>
-        private void UpdateListItemMetadata(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b listMetadataDocument)
+        private void UpdateListItemMetadata(RemoteSiteModel.__n5b65c8d2f999be42dfda165b listMetadataDocument)
         {
             // This resets fileTitle but not listTemplateId or listBaseType, which is the opposite
             // of the document variant. Fields that are not reset keep values from the previous
@@ -117,10 +117,10 @@ namespace Pelvera.SPListX.Exporting
             modifiedByName = string.Empty;
             try
             {
-                if (listMetadataDocument.__ncaf97de34d89f8a7e0b0c006())
+                if (listMetadataDocument.ObjectExists())
                 {
-                    createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
-                    modifiedDate = listMetadataDocument.__nd0fc033fe0615cbd05cb88c8();
+                    createdDate = listMetadataDocument.GetTimeCreated();
+                    modifiedDate = listMetadataDocument.GetTimeModified();
                     fileName = GetListItemFileName(listMetadataDocument);
                     // LastIndexOf returns -1 when there is no dot, and -1 + 1 makes the start
                     // index 0. A name without a dot therefore yields the whole name as its
@@ -130,9 +130,9 @@ namespace Pelvera.SPListX.Exporting
                     createdByName = listMetadataDocument.__na9ab47c819acd40444456dc7();
                     modifiedByName = listMetadataDocument.__n4c7869d08b6753c8fb8f4e0c();
                     listTitle = listMetadataDocument.GetList().BYp5WZ();
-                    listTemplateId = listMetadataDocument.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listTemplateId = listMetadataDocument.GetList().GetListTemplateId().ToString();
                     listBaseType = listMetadataDocument.GetList().__n44743630dc4ac83e8f128480().ToString();
-                    relativePath = listMetadataDocument.__na125081a0ea7a5c88b26f709().Remove(0, listMetadataDocument.GetList().__na125081a0ea7a5c88b26f709().Length);
+                    relativePath = listMetadataDocument.GetFullUrl().Remove(0, listMetadataDocument.GetList().GetFullUrl().Length);
                     parentRelativeUrl = listMetadataDocument.__nd8854e557838932bfe799d76().RelativeUrl;
 
                         if (listMetadataDocument.nQbPw().Contains(b.ar.μ()))
@@ -144,18 +144,18 @@ namespace Pelvera.SPListX.Exporting
                             createdByLogin = listMetadataDocument.nQbPw();
                         }
 
-                        if (listMetadataDocument.__n8656618e6938e81df7f94dcc().Contains(b.ar.μ()))
+                        if (listMetadataDocument.GetLastModifiedBy().Contains(b.ar.μ()))
                         {
-                            modifiedByLogin = listMetadataDocument.__n8656618e6938e81df7f94dcc().Substring(listMetadataDocument.__n8656618e6938e81df7f94dcc().IndexOf(b.ar.μ()) + 1);
+                            modifiedByLogin = listMetadataDocument.GetLastModifiedBy().Substring(listMetadataDocument.GetLastModifiedBy().IndexOf(b.ar.μ()) + 1);
                         }
                         else
                         {
-                            modifiedByLogin = listMetadataDocument.__n8656618e6938e81df7f94dcc();
+                            modifiedByLogin = listMetadataDocument.GetLastModifiedBy();
                         }
                 }
             } catch (System.Exception listItemsCollectionError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ν(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ν(),
                                   b.ar.ο(),
                                   listItemsCollectionError.Message);
             }
@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the site metadata.
         /// </summary>
         /// <param name="sites">The sites.</param>
-        private void UpdateSiteMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a sites)
+        private void UpdateSiteMetadata(RemoteSiteModel.LibraryFolder sites)
         {
             // Site fields are reset first so that a failed read keeps the defaults.
             // siteCreatedByLogin and siteModifiedByLogin are not reset, so a throw before the
@@ -200,19 +200,19 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 siteTitle = sites.RpBinZ();
-                siteCreatedDate = sites.__n0fc594b1c5bd7c30c6eac959();
-                siteModifiedDate = sites.__nd0fc033fe0615cbd05cb88c8();
+                siteCreatedDate = sites.GetTimeCreated();
+                siteModifiedDate = sites.GetTimeModified();
                 siteCreatedByName = sites.__na9ab47c819acd40444456dc7();
                 siteModifiedByName = sites.__n4c7869d08b6753c8fb8f4e0c();
                 // This is the site path with the parent path prefix removed. The depth is computed
                 // from this relative path, not from the full URL.
-                siteRelativePath = sites.__na125081a0ea7a5c88b26f709().Remove(0,
-                                                           sites.GetList().__na125081a0ea7a5c88b26f709()
+                siteRelativePath = sites.GetFullUrl().Remove(0,
+                                                           sites.GetList().GetFullUrl()
                                                                 .Length);
                 siteRelativeUrl = sites.RelativeUrl;
                 relativePath = sites.__nd8854e557838932bfe799d76().RelativeUrl;
                 listTitle = sites.GetList().BYp5WZ();
-                parentRelativeUrl = sites.GetList().__n3a21fcf66279c01ec0056d00();
+                parentRelativeUrl = sites.GetList().GetServerRelativePath();
                 siteDepth = GetPathDepth(siteRelativePath);
 
                 if (sites.nQbPw().Contains(b.ar.μ()))
@@ -224,17 +224,17 @@ namespace Pelvera.SPListX.Exporting
                     siteCreatedByLogin = sites.nQbPw();
                 }
 
-                if (sites.__n8656618e6938e81df7f94dcc().Contains(b.ar.μ()))
+                if (sites.GetLastModifiedBy().Contains(b.ar.μ()))
                 {
-                    siteModifiedByLogin = sites.__n8656618e6938e81df7f94dcc().Substring(sites.__n8656618e6938e81df7f94dcc().IndexOf(b.ar.μ()) + 1);
+                    siteModifiedByLogin = sites.GetLastModifiedBy().Substring(sites.GetLastModifiedBy().IndexOf(b.ar.μ()) + 1);
                 }
                 else
                 {
-                    siteModifiedByLogin = sites.__n8656618e6938e81df7f94dcc();
+                    siteModifiedByLogin = sites.GetLastModifiedBy();
                 }
             } catch (System.Exception siteCollectionError)
             {
-               __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ν(),
+               LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ν(),
                                  b.ar.ξ(),
                                  siteCollectionError.Message);
             }
@@ -250,16 +250,16 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 //// Getting the service from server
-                sapWrapper = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(serverName, GetPassword(), allScopes.SourceSite.Provider, connectionOptions);
+                sapWrapper = new RemoteConnection.WebConnection(serverName, GetPassword(), allScopes.SourceSite.Provider, connectionOptions);
                 string siteError = string.Empty;
-                siteConnection = sapWrapper.__nf0aee4889e3db025d72c081c(siteUrl, ref siteError);
+                siteConnection = sapWrapper.ConnectToWeb(siteUrl, ref siteError);
 
                 if (siteConnection != null)
                 {
                     // Only SP2010 and later versions are asked for a search service. An older
                     // version that is not None leaves every status field untouched and returns the
                     // previous urlString.
-                    if (siteConnection.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP2010)
+                    if (siteConnection.GetObjectVersion().GetServerFamily() >= SPVersionFamily.SP2010)
                     {
                         //// Getting the search service
                         searchService = siteConnection.GetSearchService();
@@ -286,7 +286,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                         }
                     }
-                    else if (siteConnection.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.None)
+                    else if (siteConnection.GetObjectVersion().GetServerFamily() == SPVersionFamily.None)
                     {
                         // -900 marks a connection whose server version could not be determined. It
                         // is kept separate from -500, which means an exception was thrown.
@@ -300,7 +300,7 @@ namespace Pelvera.SPListX.Exporting
                 errorDetails = searchServiceError.Message;
                 errorCode = -500;
                 searchStatusMessage = b.ar.κ();
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
                                   b.ar.λ(),
                                   searchServiceError.Message);
             }
@@ -335,7 +335,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception fastSearchError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
                                   b.ar.η(),
                                   fastSearchError.Message);
             }
@@ -379,7 +379,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception whileConstructingNativeQueryError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
                                   b.ar.ζ(),
                                   whileConstructingNativeQueryError.Message);
             }
@@ -406,7 +406,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     query.Append(b.ar.Ϊ() +
-                                 TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(searchRule.AllKeywords) + b.ar.Ϋ());
+                                 TextUtilities.__nf9f807550aebec68990221df.Quotes(searchRule.AllKeywords) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrEmpty(searchRule.ExactPhrase))
@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting
                     // The exact phrase is passed through two helpers, the inner sfiqp first and
                     // then the outer one, in that order.
                     query.Append(b.ar.ά() +
-                             TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(TextUtilities.__nf9f807550aebec68990221df.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
+                             TextUtilities.__nf9f807550aebec68990221df.Quotes(TextUtilities.__nf9f807550aebec68990221df.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrWhiteSpace(searchRule.AnyKeyword))
@@ -471,7 +471,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     query.Append(b.ar.α() +
-                                 TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
+                                 TextUtilities.__nf9f807550aebec68990221df.Quotes(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
                 }
 
                 //// Construction of Refine by site property and DocumentType
@@ -493,12 +493,12 @@ namespace Pelvera.SPListX.Exporting
                 if (!string.IsNullOrEmpty(searchRule.scope) && ValidateSearchScope())
                 {
                     query.Append(b.ar.β() + TextUtilities.__nf9f807550aebec68990221df.sfiqp(b.ar.γ()) +
-                                 b.ar.δ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(selectedScope) +
+                                 b.ar.δ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(selectedScope) +
                                  b.ar.Ϋ());
                 }
             } catch (System.Exception whileConstructingQueryError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(),
                                   b.ar.ε(),
                                   whileConstructingQueryError.Message);
             }
@@ -534,7 +534,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception searchScopeError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(),
                                   b.ar.Ψ(),
                                   searchScopeError.Message);
             }
@@ -572,7 +572,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 propertyType = false;
                                 if (IsMatchingPropertyType(searchRuleItem.SubRules.Type,
-                                           managedProperty.__nb0abfb095c5eae6afe17cf63()))
+                                           managedProperty.GetFieldTypeName()))
                                 {
                                     refiners.Append(searchRuleItem.InternalRule +
                                                     b.ar.Π());
@@ -601,7 +601,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception metadataPropertiesCollectionError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Ξ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Ξ(),
                                   b.ar.Υ(),
                                   metadataPropertiesCollectionError.Message);
             }
@@ -694,7 +694,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception searchResultTypeError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Ξ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Ξ(),
                                   b.ar.Ο(),
                                   searchResultTypeError.Message);
             }
@@ -736,11 +736,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (string.IsNullOrWhiteSpace(qurey))
                             {
-                                qurey = b.ar.Δ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey = b.ar.Δ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                             else
                             {
-                                qurey += b.ar.Ε() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey += b.ar.Ε() + TextUtilities.__nf9f807550aebec68990221df.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                         }
 
@@ -760,9 +760,9 @@ namespace Pelvera.SPListX.Exporting
 
                         ossQuery.__n832193442f143bd7f73e0a90(qurey);
 
-                        ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.__n35486bd99d56c30be7b46863(),
+                        ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.GetObjectUrl(),
                                                                  ossQuery, searchService.__ne4e49f9f48beede450bd055a());
-                        sapWrapper.__n0b962b8715ea7f0ad902a6ee(RequestType.Search, requestHandler, false);
+                        sapWrapper.SendRequest(RequestType.Search, requestHandler, false);
                         // totalRows and the page count come from the query after the request
                         // handler has run the search synchronously.
                         totalRows = System.Convert.ToInt32(ossQuery.__nf39aa3e85a3b7f8f08a00fcd());
@@ -805,9 +805,9 @@ namespace Pelvera.SPListX.Exporting
                             // after each term.
                             fastQuery.__n832193442f143bd7f73e0a90(qurey.Trim());
 
-                            ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.__n35486bd99d56c30be7b46863(),
+                            ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.GetObjectUrl(),
                                                                      fastQuery, searchService.__ne4e49f9f48beede450bd055a());
-                            sapWrapper.__n0b962b8715ea7f0ad902a6ee(RequestType.Search, requestHandler, false);
+                            sapWrapper.SendRequest(RequestType.Search, requestHandler, false);
                             totalRows = System.Convert.ToInt32(fastQuery.__nf39aa3e85a3b7f8f08a00fcd());
                             searchStatusMessage = fastQuery.__n3fdbfa986b86b4011d45958d();
                             numberOfrows = System.Convert.ToInt32(fastQuery.__nf39aa3e85a3b7f8f08a00fcd()) / System.Convert.ToInt32(allScopes.SearchRuleSettings.RowLimit);
@@ -823,7 +823,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception searchResultsError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
                                   b.ar.Μ(),
                                   searchResultsError.Message);
             }
@@ -882,7 +882,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception managedPropertyTypeError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(),
                                   b.ar.Α(),
                                   managedPropertyTypeError.Message);
             }
@@ -899,7 +899,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="authenticationMode">The authentication mode.</param>
         private void WriteToTaskLog(string taskVariableType, string variableType, string rowLimit, string authenticationMode)
         {
-            string contextInfoString = OvKoI.__n7ad174279e48c03a8958ff8e();
+            string contextInfoString = OvKoI.GetListDelimiter();
 
             // An empty context string is replaced by a default, so the log column is never blank.
             if (contextInfoString == string.Empty)
@@ -916,7 +916,7 @@ namespace Pelvera.SPListX.Exporting
                 taskLogWriter.Flush();
             } catch (System.Exception fileLogError)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(),
                                   b.ar.vm(),
                                   fileLogError.Message);
             }

@@ -4,8 +4,8 @@ namespace Pelvera.SPListX.Exporting {
     using System.IO;
     using System.IO.Compression;
     using __na963f81adc3205f5338c655e;
-    using __na20a411797ef57c2117596ae;
-    using __n9571a7e38acef1757c493517;
+    using LogAccess;
+    using RemoteSiteModel;
 
     public partial class ListExporter : u, C0mct, IMetadataTracker {
         internal partial class FileExportWriter : ac
@@ -14,7 +14,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This builds the full local path for one file, or one version of it, and stores it in
             /// to.ku. On any error it logs and returns an empty string.
             /// </summary>
-            public string PrepareExport(string absoluteDestinationPath, __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a sourceFileInstance, __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 version, bool CreateVersionFolder)
+            public string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.__n39ffb7a14bf91d51421f087a sourceFileInstance, RemoteSiteModel.__n756cad307ad31af100b55407 version, bool CreateVersionFolder)
             {
                 string result = string.Empty;
                 try
@@ -25,11 +25,11 @@ namespace Pelvera.SPListX.Exporting {
 
                         if (version == null)
                         {
-                            versionFolder = to.wJ3qdZ(sourceFileInstance, sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            versionFolder = to.wJ3qdZ(sourceFileInstance, sourceFileInstance.GetObjectVersion().ToString());
                         }
                         else
                         {
-                            versionFolder = to.wJ3qdZ(sourceFileInstance, version.__n75d6f53eed260574c386292f().ToString());
+                            versionFolder = to.wJ3qdZ(sourceFileInstance, version.GetObjectId().ToString());
                         }
 
                         // The version folder is created eagerly, even if the file is later skipped
@@ -166,7 +166,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adw(), "PrepareExport", ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.adw(), "PrepareExport", ex.Message);
                 }
 
                 return result;
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting {
                 catch (Exception ex)
                 {
                     result = false;
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adw(), "Cannot Export File.", ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.adw(), "Cannot Export File.", ex.Message);
                 }
 
                 return result;
@@ -209,7 +209,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This expands the user's tag pattern. An empty pattern returns an empty string, which
             /// leaves a masked name that is only the extension.
             /// </summary>
-            public string GetTagName(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a sourceFileInstance, __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 fileVersion, string fileName, string versionFolderName)
+            public string GetTagName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a sourceFileInstance, RemoteSiteModel.__n756cad307ad31af100b55407 fileVersion, string fileName, string versionFolderName)
             {
                 string result = string.Empty;
 
@@ -227,25 +227,25 @@ namespace Pelvera.SPListX.Exporting {
                         // never match.
                         result = result.Replace("$GUID", Guid.NewGuid().ToString("N"));
                         result = result.Replace("$UniqueId", sourceFileInstance.GetList().BYp5WZ());
-                        result = result.Replace("$CreatedDate", sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString("dd-MM-yyyy"));
-                        result = result.Replace("$ModifiedDate", sourceFileInstance.__nd0fc033fe0615cbd05cb88c8().ToString("dd-MM-yyyy"));
+                        result = result.Replace("$CreatedDate", sourceFileInstance.GetTimeCreated().ToString("dd-MM-yyyy"));
+                        result = result.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         result = result.Replace("$FileName", to.DBT0IZ(sourceFileInstance.nQbPw()));
-                        result = result.Replace("$Extension", to.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
-                        result = result.Replace("$MajorVersion", sourceFileInstance.__n75d6f53eed260574c386292f().ToString());
+                        result = result.Replace("$Extension", to.DBT0IZ(sourceFileInstance.GetLastModifiedBy()));
+                        result = result.Replace("$MajorVersion", sourceFileInstance.GetObjectId().ToString());
                         result = result.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
 
                         if (fileVersion == null)
                         {
-                            result = result.Replace("$CurrentVersion", sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            result = result.Replace("$CurrentVersion", sourceFileInstance.GetObjectVersion().ToString());
                         }
                         else
                         {
-                            result = result.Replace("$CurrentVersion", fileVersion.__n75d6f53eed260574c386292f().ToString());
+                            result = result.Replace("$CurrentVersion", fileVersion.GetObjectId().ToString());
                         }
 
                         if (result.Contains("$ParentFolderName"))
                         {
-                            string parent = System.IO.Path.GetDirectoryName(sourceFileInstance.__na125081a0ea7a5c88b26f709());
+                            string parent = System.IO.Path.GetDirectoryName(sourceFileInstance.GetFullUrl());
                             // If the path holds no backslash, LastIndexOf gives -1 and the whole
                             // directory name is kept.
                             result = result.Replace("$ParentFolderName", parent.Substring(parent.LastIndexOf(@"\") + 1));
@@ -302,7 +302,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adu(), "Tagname", ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.adu(), "Tagname", ex.Message);
                 }
 
                 return result;
@@ -336,7 +336,7 @@ namespace Pelvera.SPListX.Exporting {
                     this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.ResultRemarks = bg.adr();
                     this.owner.kx = bg.acy();
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ads(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ads(), ex.Message);
                 }
             }
 
@@ -365,7 +365,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adq(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adq(), ex.Message);
                 }
             }
 
@@ -373,7 +373,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This returns the package path, not the entry path. The entry name is kept in
             /// entryName for the WriteStream call that follows.
             /// </summary>
-            public string PrepareExport(string absoluteDestinationPath, __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a sourceFileInstance, __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 version, bool CreateVersionFolder)
+            public string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.__n39ffb7a14bf91d51421f087a sourceFileInstance, RemoteSiteModel.__n756cad307ad31af100b55407 version, bool CreateVersionFolder)
             {
                 string result = string.Empty;
                 try
@@ -384,11 +384,11 @@ namespace Pelvera.SPListX.Exporting {
                         {
                             // In version-folder mode, result holds the folder name relative to the
                             // package, not a file system path.
-                            result = this.owner.wJ3qdZ(sourceFileInstance, sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            result = this.owner.wJ3qdZ(sourceFileInstance, sourceFileInstance.GetObjectVersion().ToString());
                         }
                         else
                         {
-                            result = this.owner.wJ3qdZ(sourceFileInstance, version.__n75d6f53eed260574c386292f().ToString());
+                            result = this.owner.wJ3qdZ(sourceFileInstance, version.GetObjectId().ToString());
                         }
 
                         string fileNameToUse = String.Empty;
@@ -520,13 +520,13 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adp(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adp(), ex.Message);
                 }
 
                 return this.packagePath;
             }
 
-            public string PrepareAttachmentExport(string absoluteDestinationPath, __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b sourceItemInstance, string filePath)
+            public string PrepareAttachmentExport(string absoluteDestinationPath, RemoteSiteModel.__n5b65c8d2f999be42dfda165b sourceItemInstance, string filePath)
             {
                 try
                 {
@@ -558,7 +558,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ado(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ado(), ex.Message);
                 }
 
                 return this.packagePath;
@@ -618,7 +618,7 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     catch (Exception ex)
                     {
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adn(), ex.Message);
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adn(), ex.Message);
                     }
                 }
                 finally
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting {
                     result = false;
                     this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.kx = "File(s) Cannot Export";
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adi(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adi(), ex.Message);
                 }
 
                 return result;
@@ -827,7 +827,7 @@ namespace Pelvera.SPListX.Exporting {
                     result = false;
                     this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.kx = "Attachment(s) Cannot Export";
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adc(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adc(), ex.Message);
                 }
 
                 return result;
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This is the package version of the tag expansion, and here uniqueness is checked
             /// against archive entries instead of files on disk. It also supports $MinorVersion.
             /// </summary>
-            public string GetTagName(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a sourceFileInstance, __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 fileVersion, string fileName, string versionFolderName)
+            public string GetTagName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a sourceFileInstance, RemoteSiteModel.__n756cad307ad31af100b55407 fileVersion, string fileName, string versionFolderName)
             {
                 string tagToReplace = string.Empty;
 
@@ -851,27 +851,27 @@ namespace Pelvera.SPListX.Exporting {
 
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
-                        tagToReplace = tagToReplace.Replace("$CreatedDate", sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString("dd-MM-yyyy"));
-                        tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceFileInstance.__nd0fc033fe0615cbd05cb88c8().ToString("dd-MM-yyyy"));
+                        tagToReplace = tagToReplace.Replace("$CreatedDate", sourceFileInstance.GetTimeCreated().ToString("dd-MM-yyyy"));
+                        tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$GUID", Guid.NewGuid().ToString("N"));
                         tagToReplace = tagToReplace.Replace("$FileName", this.owner.DBT0IZ(sourceFileInstance.nQbPw()));
-                        tagToReplace = tagToReplace.Replace("$Extension", this.owner.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
-                        tagToReplace = tagToReplace.Replace("$MajorVersion", sourceFileInstance.__n75d6f53eed260574c386292f().ToString());
+                        tagToReplace = tagToReplace.Replace("$Extension", this.owner.DBT0IZ(sourceFileInstance.GetLastModifiedBy()));
+                        tagToReplace = tagToReplace.Replace("$MajorVersion", sourceFileInstance.GetObjectId().ToString());
                         tagToReplace = tagToReplace.Replace("$MinorVersion", sourceFileInstance.__n4c7869d08b6753c8fb8f4e0c().ToString());
                         tagToReplace = tagToReplace.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
 
                         if (fileVersion == null)
                         {
-                            tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceFileInstance.GetObjectVersion().ToString());
                         }
                         else
                         {
-                            tagToReplace = tagToReplace.Replace("$CurrentVersion", fileVersion.__n75d6f53eed260574c386292f().ToString());
+                            tagToReplace = tagToReplace.Replace("$CurrentVersion", fileVersion.GetObjectId().ToString());
                         }
 
                         if (tagToReplace.Contains("$ParentFolderName"))
                         {
-                            string parent = System.IO.Path.GetDirectoryName(sourceFileInstance.__na125081a0ea7a5c88b26f709());
+                            string parent = System.IO.Path.GetDirectoryName(sourceFileInstance.GetFullUrl());
                             tagToReplace = tagToReplace.Replace("$ParentFolderName", parent.Substring(parent.LastIndexOf(@"\") + 1));
                         }
 
@@ -961,7 +961,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.acu(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.acu(), ex.Message);
                 }
 
                 return tagToReplace;
@@ -993,7 +993,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.aci(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.aci(), ex.Message);
                 }
 
                 return createNewPackage;
@@ -1013,7 +1013,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ach(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ach(), ex.Message);
                 }
 
                 return returnValue;
@@ -1023,7 +1023,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This expands the attachment tag pattern. It adds $ParentItemId, formats dates with
             /// the bg.aby() format and numbers collisions against entries at the package root.
             /// </summary>
-            private string GetTagName(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b sourceAttachmentInstance, string fileName)
+            private string GetTagName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b sourceAttachmentInstance, string fileName)
             {
                 string tagToReplace = string.Empty;
 
@@ -1037,10 +1037,10 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$ParentItemId", sourceAttachmentInstance.GetWeb().BYp5WZ());
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
-                        tagToReplace = tagToReplace.Replace("$CreatedDate", sourceAttachmentInstance.__n0fc594b1c5bd7c30c6eac959().ToString(bg.aby()));
-                        tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceAttachmentInstance.__nd0fc033fe0615cbd05cb88c8().ToString(bg.aby()));
+                        tagToReplace = tagToReplace.Replace("$CreatedDate", sourceAttachmentInstance.GetTimeCreated().ToString(bg.aby()));
+                        tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceAttachmentInstance.GetTimeModified().ToString(bg.aby()));
                         tagToReplace = tagToReplace.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
-                        tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceAttachmentInstance.__nb51a80b70327edd44be69cbd().ToString());
+                        tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceAttachmentInstance.GetObjectVersion().ToString());
 
                         string FinaleNameCheck = string.Empty;
                         if (tagToReplace.Contains("$ExportedRevId"))
@@ -1095,7 +1095,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.ace(), bg.acf(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.ace(), bg.acf(), ex.Message);
                 }
 
                 return tagToReplace;

@@ -3,9 +3,9 @@ namespace Pelvera.SPListX.Exporting
     using BtMNGZ;
     using b = BtMNGZ.ar;
     using __nb4d7df16034c50d179745818;
-    using __n8831e52a606fea458d2c00e5;
-    using __na20a411797ef57c2117596ae;
-    using __n9571a7e38acef1757c493517;
+    using RemoteConnection;
+    using LogAccess;
+    using RemoteSiteModel;
     using TextUtilities;
     using Lrplb;
     using t;
@@ -29,7 +29,7 @@ namespace Pelvera.SPListX.Exporting
         {            
             #region Internal constructor
             internal j(ListExporter collector, string url, string relativeUrl, 
-                string viewFilesBasePath, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount)
+                string viewFilesBasePath, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount)
             {
                 mj = collector;
                 
@@ -45,31 +45,31 @@ namespace Pelvera.SPListX.Exporting
                 // Takes the collector's counter as it stands when this object is built.
                 ml = mj.azs;
 
-                ppyWz = mj.ppyWz;
+                currentWeb = mj.currentWeb;
                 currentList = mj.currentList;
                 
                 String CAML = mj.clImz;
 
-                mn = new __n0d77f28bb91e25be3b67b950();
+                mn = new ItemRequestQuery();
                 if (viewInformation != null)
                 {
-                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();                    
+                    viewGuid = viewInformation.GetObjectId();                    
                 }                
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
                 // Adds one entry per field of currentList, each built as b.ar.uw() + converted name +
                 // b.ar.ux(). The built text is set on the query whatever branch follows.
-                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 mn.p2oXJZ(fieldRefBuilder.ToString());
 
                 // The 2007 family adds the b.ar.uy() prefix to anything it builds from the user's
                 // query.
-                if (ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                if (currentWeb.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     // An empty view Guid means no view is used, so only the user's query, or the
                     // prefix alone, goes in.
@@ -77,11 +77,11 @@ namespace Pelvera.SPListX.Exporting
                     {                        
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mn.iNo03Z(b.ar.uy());
+                            mn.SetQueryText(b.ar.uy());
                         }
                         else
                         {
-                            mn.iNo03Z(b.ar.uy() + CAML);
+                            mn.SetQueryText(b.ar.uy() + CAML);
                         }
                     }
                     else
@@ -90,16 +90,16 @@ namespace Pelvera.SPListX.Exporting
                         // second setting are taken as they are.
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mn.SetQueryText(viewInformation.GetCamlQuery().GetCamlQuery());
+                            mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
                             // Both branches that use a view also copy the view setting through
-                            // __nd0dc69db8dcfebf47986b5ae; only the query text differs between
+                            // SetViewFieldsXml; only the query text differs between
                             // them.
-                            mn.iNo03Z(b.ar.uy() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mn.SetQueryText(b.ar.uy() + CAMLMergeClauses(viewInformation.GetCamlQuery().GetCamlQuery(), CAML));
+                            mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
 
@@ -113,38 +113,38 @@ namespace Pelvera.SPListX.Exporting
                             // With no view and no user query, the query depends on which of two
                             // fields the list has. The b.ar.uz() field is checked first, and a
                             // list with neither field gets an empty query.
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
-                                mn.iNo03Z(b.ar.vh());
+                                mn.SetQueryText(b.ar.vh());
                             }
                             else
                             {
-                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
-                                    mn.iNo03Z(b.ar.vc());
+                                    mn.SetQueryText(b.ar.vc());
                                 }
                                 else
                                 {
-                                    mn.iNo03Z(String.Empty);
+                                    mn.SetQueryText(String.Empty);
                                 }
                             }
                         }
                         else
                         {
-                            mn.iNo03Z(CAML);
+                            mn.SetQueryText(CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mn.SetQueryText(viewInformation.GetCamlQuery().GetCamlQuery());
+                            mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mn.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mn.SetQueryText(CAMLMergeClauses(viewInformation.GetCamlQuery().GetCamlQuery(), CAML));
+                            mn.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
                 }
@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -244,7 +244,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -281,7 +281,7 @@ namespace Pelvera.SPListX.Exporting
                 get { return viewGuid; }
             }
 
-            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            public ItemRequestQuery ViewQuery
             {
                 get { return mn; }
             }
@@ -327,31 +327,31 @@ namespace Pelvera.SPListX.Exporting
                     // request type, and the result is dropped without being saved.
                     if (!mj.azy)
                     {
-                        mj.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
+                        mj.currentWeb.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
                         return;
                     }
                     // Results for which this flag is true are skipped here; class k returns on the
                     // opposite value, so it handles only those results.
-                    if (collectResult.__n51b0e44f0f36780eba9f2d55())
+                    if (collectResult.IsFolderResult())
                     {
                         return;
                     }
 
-                    String viewFilesPath = Path.Combine(mi, collectResult.Vr9RTZ());
+                    String viewFilesPath = Path.Combine(mi, collectResult.GetResultPath());
 
                     __n5b65c8d2f999be42dfda165b persistedViews = null;
 
                     try
                     {
-                        persistedViews = currentList.__nb6187859d86067ddf0365e9c(collectResult.yOvfbZ());
+                        persistedViews = currentList.GetItemByUrl(collectResult.yOvfbZ());
 
                         if (persistedViews != null)
                         {
-                            mj.ExportItemAndAttachments(mi, collectResult.Vr9RTZ(), 1, persistedViews, false, ViewGuid);                            
+                            mj.ExportItemAndAttachments(mi, collectResult.GetResultPath(), 1, persistedViews, false, ViewGuid);                            
                         }
                         else
                         {
-                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.ve());
+                            ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.ve());
                         }
                     }
                     catch (Exception ex)
@@ -363,7 +363,7 @@ namespace Pelvera.SPListX.Exporting
                         mj.ec = b.ar.vf();
                         mj.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), ex.Message);
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), ex.Message);
                     }
                     finally
                     {
@@ -384,12 +384,12 @@ namespace Pelvera.SPListX.Exporting
                     // Writes a progress entry every 100 on mj.handledItemCount; a count of 0 also matches.
                     if (mj.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.handledItemCount.ToString());
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vg(), ex.Message);                    
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vg(), ex.Message);                    
                 }
                                              
             }
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting
         private partial class k : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
         {
             #region Internal constructor
-            internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount, String exportlistName)
+            internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount, String exportlistName)
             {
                 mr = collector;
                 
@@ -423,54 +423,54 @@ namespace Pelvera.SPListX.Exporting
                 mu = remainingFilesCount;
                 slfJ7 = remainingFilesCount;
                 mt = mr.azs;
-                QhSTl = exportlistName;
+                parentEntryPath = exportlistName;
 
-                ppyWz = mr.ppyWz;
+                currentWeb = mr.currentWeb;
                 currentList = mr.currentList;
                 
                 String CAML = mr.clImz;
 
-                mv = new __n0d77f28bb91e25be3b67b950();
+                mv = new ItemRequestQuery();
                 if (viewInformation != null)
                 {
                     // The view object is kept so OnCollect can pass it on to mBsTm.
-                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();
-                    yfvVX = viewInformation;
+                    viewGuid = viewInformation.GetObjectId();
+                    listView = viewInformation;
                 }
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 mv.p2oXJZ(fieldRefBuilder.ToString());
 
-                if (ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                if (currentWeb.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     if (viewGuid.Equals(Guid.Empty))
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mv.iNo03Z(b.ar.uy());
+                            mv.SetQueryText(b.ar.uy());
                         }
                         else
                         {
-                            mv.iNo03Z(b.ar.ª() + CAML);
+                            mv.SetQueryText(b.ar.ª() + CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mv.SetQueryText(viewInformation.GetCamlQuery().GetCamlQuery());
+                            mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mv.iNo03Z(b.ar.ª() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mv.SetQueryText(b.ar.ª() + CAMLMergeClauses(viewInformation.GetCamlQuery().GetCamlQuery(), CAML));
+                            mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
 
@@ -481,38 +481,38 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
-                                mv.iNo03Z(b.ar.va());
+                                mv.SetQueryText(b.ar.va());
                             }
                             else
                             {
-                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
-                                    mv.iNo03Z(b.ar.vc());
+                                    mv.SetQueryText(b.ar.vc());
                                 }
                                 else
                                 {
-                                    mv.iNo03Z(String.Empty);
+                                    mv.SetQueryText(String.Empty);
                                 }
                             }
                         }
                         else
                         {
-                            mv.iNo03Z(CAML);
+                            mv.SetQueryText(CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mv.SetQueryText(viewInformation.GetCamlQuery().GetCamlQuery());
+                            mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                         else
                         {
-                            mv.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
-                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                            mv.SetQueryText(CAMLMergeClauses(viewInformation.GetCamlQuery().GetCamlQuery(), CAML));
+                            mv.SetViewFieldsXml(viewInformation.GetViewFieldsXml());
                         }
                     }
                 }
@@ -546,7 +546,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -591,7 +591,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -625,7 +625,7 @@ namespace Pelvera.SPListX.Exporting
                 get { return viewGuid; }
             }
 
-            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            public ItemRequestQuery ViewQuery
             {
                 get { return mv; }
             }
@@ -659,7 +659,7 @@ namespace Pelvera.SPListX.Exporting
                 __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
                 Boolean resultsPersisted = true;
 
-                __na01460f4534938b7c36e111a persistedViews = null;
+                LibraryFolder persistedViews = null;
                 try
                 {
                     // Same once-per-pass reset as in class j, driven by ms.
@@ -674,29 +674,29 @@ namespace Pelvera.SPListX.Exporting
                     // result is dropped.
                     if (!mr.azy)
                     {
-                        mr.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_BINARY);
+                        mr.currentWeb.RequestManager.ZYKeJ(RequestType.NAVISION_GET_BINARY);
                         return;
                     }
-                    if (!collectResult.__n51b0e44f0f36780eba9f2d55())
+                    if (!collectResult.IsFolderResult())
                     {
                         return;
                     }
 
-                    String viewFilesPath = Path.Combine(mq, collectResult.Vr9RTZ());
+                    String viewFilesPath = Path.Combine(mq, collectResult.GetResultPath());
 
                     persistedViews = null;
                     try
                     {
                         persistedViews = currentList.Ifpm9(collectResult.yOvfbZ());
 
-                        if (persistedViews != null && persistedViews.__ncaf97de34d89f8a7e0b0c006())
+                        if (persistedViews != null && persistedViews.ObjectExists())
                         {
                             // mw is incremented before use, so the first folder message carries 1.
-                            String message = String.Format(b.ar.vi(), QhSTl, ++mw);
+                            String message = String.Format(b.ar.vi(), parentEntryPath, ++mw);
 
                             // A false return counts as one more failure on mr.azs and triggers
                             // mr.Lrplb().
-                            if (!mr.mBsTm(collectResult.__n8de5f258ea26856270be522a(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, yfvVX,
+                            if (!mr.mBsTm(collectResult.GetResultListId(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, listView,
                                 new i(message)))
                             {
                                 mr.azs += 1;
@@ -707,7 +707,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Logged when the folder data is null or its check returns false;
                             // nothing is exported for it.
-                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), b.ar.azb());
+                            ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), b.ar.azb());
                         }
                     }
                     catch (Exception ex)
@@ -717,7 +717,7 @@ namespace Pelvera.SPListX.Exporting
                         mr.ec = b.ar.bas();
                         mr.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), ex.Message);
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), ex.Message);
                     }
                     finally
                     {
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.azc(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.azc(), ex.Message);
                 }
             }
 
@@ -813,7 +813,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ayz(), b.ar.wa(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ayz(), b.ar.wa(), ex.Message);
                 }                                                                                
             }
             
@@ -873,11 +873,11 @@ namespace Pelvera.SPListX.Exporting
         {
             #region Internal constructor
             /// <summary>
-            /// Same query building as class j, but the view object is kept in yfvVX and read from
+            /// Same query building as class j, but the view object is kept in listView and read from
             /// there.
             /// </summary>
             internal n(ListExporter collector, string url, string relativeUrl, 
-                string viewFilesBasePath, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount)
+                string viewFilesBasePath, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount)
             {
                 ne = collector;
                 
@@ -891,51 +891,51 @@ namespace Pelvera.SPListX.Exporting
                 slfJ7 = remainingFilesCount;
                 ng = ne.azs;
 
-                ppyWz = ne.ppyWz;
+                currentWeb = ne.currentWeb;
                 currentList = ne.currentList;
                 
                 String CAML = ne.clImz;
 
-                ni = new __n0d77f28bb91e25be3b67b950();
+                ni = new ItemRequestQuery();
                 if (viewInformation != null)
                 {
-                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();
-                    yfvVX = viewInformation;
+                    viewGuid = viewInformation.GetObjectId();
+                    listView = viewInformation;
                 }
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 ni.p2oXJZ(fieldRefBuilder.ToString());
 
-                if (ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                if (currentWeb.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     if (viewGuid.Equals(Guid.Empty))
                     {                        
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.iNo03Z(b.ar.uy());
+                            ni.SetQueryText(b.ar.uy());
                         }
                         else
                         {
-                            ni.iNo03Z(b.ar.uy() + CAML);
+                            ni.SetQueryText(b.ar.uy() + CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            ni.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+                            ni.SetViewFieldsXml(listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            ni.iNo03Z(b.ar.uy() + CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            ni.SetQueryText(b.ar.uy() + CAMLMergeClauses(listView.GetCamlQuery().GetCamlQuery(), CAML));
+                            ni.SetViewFieldsXml(listView.GetViewFieldsXml());
                         }
                     }
 
@@ -946,38 +946,38 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.uz()) != null)
                             {
-                                ni.iNo03Z(b.ar.vh());
+                                ni.SetQueryText(b.ar.vh());
                             }
                             else
                             {
-                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().GetByInternalNameOrTitle(b.ar.vb()) != null)
                                 {
-                                    ni.iNo03Z(b.ar.vc());
+                                    ni.SetQueryText(b.ar.vc());
                                 }
                                 else
                                 {
-                                    ni.iNo03Z(String.Empty);
+                                    ni.SetQueryText(String.Empty);
                                 }
                             }
                         }
                         else
                         {
-                            ni.iNo03Z(CAML);
+                            ni.SetQueryText(CAML);
                         }
                     }
                     else
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            ni.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+                            ni.SetViewFieldsXml(listView.GetViewFieldsXml());
                         }
                         else
                         {
-                            ni.iNo03Z(CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
-                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                            ni.SetQueryText(CAMLMergeClauses(listView.GetCamlQuery().GetCamlQuery(), CAML));
+                            ni.SetViewFieldsXml(listView.GetViewFieldsXml());
                         }
                     }
                 }
@@ -1011,7 +1011,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -1056,7 +1056,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -1087,7 +1087,7 @@ namespace Pelvera.SPListX.Exporting
                 get { return viewGuid; }
             }
 
-            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            public ItemRequestQuery ViewQuery
             {
                 get { return ni; }
             }
@@ -1128,15 +1128,15 @@ namespace Pelvera.SPListX.Exporting
                     
                     if (!ne.azy)
                     {
-                        ne.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
+                        ne.currentWeb.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
                         return;
                     }
-                    if (collectResult.__n51b0e44f0f36780eba9f2d55())
+                    if (collectResult.IsFolderResult())
                     {
                         return;
                     }
 
-                    String viewFilesPath = Path.Combine(nd, collectResult.Vr9RTZ());
+                    String viewFilesPath = Path.Combine(nd, collectResult.GetResultPath());
 
                     __n39ffb7a14bf91d51421f087a persistedViews = null;
 
@@ -1146,13 +1146,13 @@ namespace Pelvera.SPListX.Exporting
                         // exported.
                         persistedViews = currentList.FFk8VZ(collectResult.yOvfbZ());
 
-                        if (persistedViews != null && persistedViews.__ncaf97de34d89f8a7e0b0c006())
+                        if (persistedViews != null && persistedViews.ObjectExists())
                         {
-                            ne.jv(nd, collectResult.Vr9RTZ(), 1, persistedViews, ViewGuid);                            
+                            ne.jv(nd, collectResult.GetResultPath(), 1, persistedViews, ViewGuid);                            
                         }
                         else
                         {
-                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.ayx());
+                            ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.ayx());
                         }
                     }
                     catch (Exception ex)
@@ -1162,7 +1162,7 @@ namespace Pelvera.SPListX.Exporting
                         ne.ec = b.ar.afn();
                         ne.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), ex.Message);
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), ex.Message);
                     }
                     finally
                     {
@@ -1181,12 +1181,12 @@ namespace Pelvera.SPListX.Exporting
                     // Writes a progress entry every 100 on ne.handledItemCount, including at 0.
                     if (ne.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.handledItemCount.ToString());
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayy(), ex.Message);                    
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayy(), ex.Message);                    
                 }
                                              
             }

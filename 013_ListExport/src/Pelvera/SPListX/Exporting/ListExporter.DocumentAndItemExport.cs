@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                     string packagePath;
                     string versionKey;
                     string folderName;
-                    __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a file = null;
+                    RemoteSiteModel.__n39ffb7a14bf91d51421f087a file = null;
 
                     // Placeholders only. Real dates are taken from each version or from the file
                     // just before it is written.
@@ -87,7 +87,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // The caller must pass this document type. Any other object throws
                             // here, and the outer catch logs it as a failure with code -7.
-                            file = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;   
+                            file = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;   
 
                             handledItemCount++;  
                             lq++;  
@@ -96,8 +96,8 @@ namespace Pelvera.SPListX.Exporting
                             // Whether a physical file is exported decides which label is stored in
                             // ks for the result row.
                             ks = hw.FileOptions.ExportPhysicalFile ? bg.ayl() : bg.ayc();
-                            LoggedObjectPath = file.__na125081a0ea7a5c88b26f709();
-                            kt = file.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            LoggedObjectPath = file.GetFullUrl();
+                            kt = file.__nd8854e557838932bfe799d76().GetFullUrl();
                             ku = System.IO.Path.Combine(folderPath, fileName);
                             
                             lf = file.BYp5WZ();
@@ -111,7 +111,7 @@ namespace Pelvera.SPListX.Exporting
                             ld = bg.aek();
                             la = System.DateTime.Now;
                             kv = "";
-                            lt = ot(file.__naca6d4e37debfe7d592652fd());
+                            lt = ot(file.GetObjectSize());
                             
                             versionKey = "";
 
@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Permissions are read on a worker thread while versions download.
                                 // Names ending with the ayn value get no permission lookup.
-                                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9() && !file.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9() && !file.GetFullUrl().EndsWith(bg.ayn()))
                                 {
                                     // The result is awaited through .Result only when metadata is
                                     // written. That call blocks until the lookup ends and rethrows
@@ -202,9 +202,9 @@ namespace Pelvera.SPListX.Exporting
                                     if (!string.IsNullOrEmpty(hj))
                                         je = NgjRL();
 
-                                    using (__n9571a7e38acef1757c493517.M6cBz versions = file.__nc5d083ef33fc02f11b0e801c())
+                                    using (RemoteSiteModel.M6cBz versions = file.__nc5d083ef33fc02f11b0e801c())
                                     {
-                                        foreach (__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 version in versions)
+                                        foreach (RemoteSiteModel.__n756cad307ad31af100b55407 version in versions)
                                         {
 
                                             try
@@ -215,9 +215,9 @@ namespace Pelvera.SPListX.Exporting
                                                 // failed with -7 and the method returns from inside
                                                 // the loop. The per-version finally and the outer
                                                 // finally blocks still run.
-                                                versionKey = wJ3qdZ(file, version.__n75d6f53eed260574c386292f().ToString());
+                                                versionKey = wJ3qdZ(file, version.GetObjectId().ToString());
 
-                                                if (__na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6.__n6dbb310a0f34c2517729254c(versionKey))
+                                                if (__na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6.CanBeFileName(versionKey))
                                                 {
                                                     // Stops the loop as soon as bqj is false, leaving
                                                     // the versions not yet processed unexported.
@@ -226,8 +226,8 @@ namespace Pelvera.SPListX.Exporting
                                                         break; 
                                                     }
 
-                                                    createdDate = version.zer9I().__n0fc594b1c5bd7c30c6eac959(); 
-                                                    modifiedDate = version.zer9I().__nd0fc033fe0615cbd05cb88c8(); 
+                                                    createdDate = version.zer9I().GetTimeCreated(); 
+                                                    modifiedDate = version.zer9I().GetTimeModified(); 
 
                                                     // The per-row fields are reset on every version so a
                                                     // failure on one version is not reported for the
@@ -249,10 +249,10 @@ namespace Pelvera.SPListX.Exporting
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                          ql(-1, version.__n75d6f53eed260574c386292f(), version.GetCreated()))
+                                                          ql(-1, version.GetObjectId(), version.GetCreated()))
                                                     {
-                                                        ld = version.__n75d6f53eed260574c386292f().ToString();
-                                                        jc = ot(version.__naca6d4e37debfe7d592652fd());
+                                                        ld = version.GetObjectId().ToString();
+                                                        jc = ot(version.GetObjectSize());
                                                         lc = jc.ToString();
 
                                                         // Counts and sizes are raised only for versions that
@@ -306,10 +306,10 @@ namespace Pelvera.SPListX.Exporting
                                                                 isWritten = writer.WriteStream(packagePath, version, out isWritten, createdDate, modifiedDate);
                                                             }
 
-                                                            E0Sjd += (ulong)file.__naca6d4e37debfe7d592652fd();
+                                                            E0Sjd += (ulong)file.GetObjectSize();
                                                             
                                                             if (isWritten)
-                                                                jf += version.__naca6d4e37debfe7d592652fd();
+                                                                jf += version.GetObjectSize();
                                                         }
 
 
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 jh = permissionTask.Result;
 
                                                             jf += pl(version.zer9I().GetList(), version.zer9I().GetListItemProperties(),
-                                                                    version.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(),
+                                                                    version.__n90d944290d5a871ef9c998ce(), file.GetFullUrl(),
                                                                     versionPath, jobId, false, null);
                                                         }
                                                     }
@@ -335,13 +335,13 @@ namespace Pelvera.SPListX.Exporting
                                                     ResultNumber = -7;
                                                     ResultRemarks = bg.ayo();
                                                     kx = bg.adh();
-                                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), bg.ayo());
+                                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), bg.ayo());
                                                     return;
                                                 }
                                             }
                                             catch (System.Exception ex)
                                             {
-                                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), ex.Message);
+                                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), ex.Message);
                                             }
                                             finally
                                             {
@@ -351,7 +351,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (jg)
                                                 {
                                                     rb();
-                                                    pq(file.__na125081a0ea7a5c88b26f709() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
+                                                    pq(file.GetFullUrl() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
                                                 }
 
                                             }
@@ -400,7 +400,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     // latestHandled is set only when the filter passes. A file
                                     // that fails it can still be marked skipped below.
-                                    if (ql(-1, file.__nb51a80b70327edd44be69cbd(), file.__nd0fc033fe0615cbd05cb88c8()))
+                                    if (ql(-1, file.GetObjectVersion(), file.GetTimeModified()))
                                     {
                                         latestHandled = true;
 
@@ -414,8 +414,8 @@ namespace Pelvera.SPListX.Exporting
                                                 jg = true;
                                                 isSkipped = false;
 
-                                                createdDate = file.__n0fc594b1c5bd7c30c6eac959();
-                                                modifiedDate = file.__nd0fc033fe0615cbd05cb88c8();
+                                                createdDate = file.GetTimeCreated();
+                                                modifiedDate = file.GetTimeModified();
 
                                                 string latestPath = string.Empty;
                                                 latestPath = System.IO.Path.Combine(folderPath, file.RpBinZ());
@@ -457,10 +457,10 @@ namespace Pelvera.SPListX.Exporting
                                                     }
 
 
-                                                    E0Sjd += (ulong)file.__naca6d4e37debfe7d592652fd();
+                                                    E0Sjd += (ulong)file.GetObjectSize();
 
                                                     if (isWritten)
-                                                        jf += file.__naca6d4e37debfe7d592652fd();
+                                                        jf += file.GetObjectSize();
                                                 }
 
 
@@ -474,7 +474,7 @@ namespace Pelvera.SPListX.Exporting
                                                         jh = permissionTask.Result;
 
                                                 jf+= pl(file.GetList(), file.GetListItemProperties(),
-                                                            file.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(), latestPath, jobId, true, null);
+                                                            file.__n90d944290d5a871ef9c998ce(), file.GetFullUrl(), latestPath, jobId, true, null);
 
                                                       if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                                                       {
@@ -488,7 +488,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // point, which depends on what the writers set.
                                                 if (ResultNumber == 1)
                                                 {
-                                                    po(file.__na125081a0ea7a5c88b26f709(), la, kb, file.__nb51a80b70327edd44be69cbd().ToString());
+                                                    po(file.GetFullUrl(), la, kb, file.GetObjectVersion().ToString());
                                                 }
 
 
@@ -500,7 +500,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         catch (System.Exception ex)
                                         {
-                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayq(), ex.Message);
+                                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayq(), ex.Message);
                                         }
                                         
                                     }
@@ -552,7 +552,7 @@ namespace Pelvera.SPListX.Exporting
                             ResultNumber = -7;
                             ResultRemarks = ex.Message;
                             kx = bg.adh();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayr(), ex.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayr(), ex.Message);
                         }
                     }
                     finally
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
                     ResultNumber = -7;
                     ResultRemarks = ex.Message;
                     kx = bg.adh();
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ays(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ays(), ex.Message);
                 }
                 finally
                 {
@@ -603,8 +603,8 @@ namespace Pelvera.SPListX.Exporting
                     
                             __na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.U8RgD(jf);
                             __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, ZLQ3L, jf, 1.0, hw.__n48427b9fcbd9ec5c6fe2d22f());
-                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, taskMode, jf, 1.0, hw.__n48427b9fcbd9ec5c6fe2d22f());
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
                         }
 
                         if (jg)
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting
                 bool isSkipped = true;
                 // The caller must pass a list item. A wrong type throws before the try block and
                 // is not logged.
-                __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
                 Task<string> permissionTask = null;
                 int attachmentCount = 0;
 
@@ -659,7 +659,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Unlike documents, there is no name check. Permissions start loading at once
                     // so they run alongside the attachment download.
-                    if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                    if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                     {
                         permissionTask = System.Threading.Tasks.Task<string>.Factory.StartNew(() =>
                                                                 {
@@ -671,8 +671,8 @@ namespace Pelvera.SPListX.Exporting
 
 
                     ks = bg.apk();
-                    LoggedObjectPath = item.__na125081a0ea7a5c88b26f709();
-                    kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    LoggedObjectPath = item.GetFullUrl();
+                    kt = item.__nd8854e557838932bfe799d76().GetFullUrl();
                     lf = pj(item);
 
                     
@@ -698,9 +698,9 @@ namespace Pelvera.SPListX.Exporting
                     kv = "";
                     jf = 0;
 
-                    // A list item subfolder is added only when ZLQ3L equals the aex value. In
+                    // A list item subfolder is added only when taskMode equals the aex value. In
                     // other cases ku keeps its earlier value.
-                    if (ZLQ3L == bg.aex())
+                    if (taskMode == bg.aex())
                     {
 
                         string subFolder = og(item, RemoteObjectType.ListItem); 
@@ -717,17 +717,17 @@ namespace Pelvera.SPListX.Exporting
 
                         // Version metadata is only written when the server version code is 1 or
                         // above.
-                        if (hw.Metadata.CreateMetadataFile && (int)item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
+                        if (hw.Metadata.CreateMetadataFile && (int)item.GetList().GetWeb().GetObjectVersion().GetServerFamily() >= 1)
                         {
                             
                             // Versions are skipped for LatestVersion and for list template code
                             // 112, whose history is not walked.
-                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.GetList().__nc70b9b68fafe49b265fd7b7b() != 112)
+                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.GetList().GetListTemplateId() != 112)
                             {
                             
-                                using (__n9571a7e38acef1757c493517.pFFjOZ versions = item.SLiTX())
+                                using (RemoteSiteModel.pFFjOZ versions = item.SLiTX())
                                 {
-                                    foreach (__n9571a7e38acef1757c493517.__nfa028a25f99557938dbefef6 version in versions)
+                                    foreach (RemoteSiteModel.__nfa028a25f99557938dbefef6 version in versions)
                                     {
                                         try
                                         {   
@@ -737,8 +737,8 @@ namespace Pelvera.SPListX.Exporting
                                             }
 
                                             ks = bg.axy();
-                                            LoggedObjectPath = version.__ne4c57ab5376b93f4b1464415().__na125081a0ea7a5c88b26f709();
-                                            kt = version.__ne4c57ab5376b93f4b1464415().__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                            LoggedObjectPath = version.GetByInternalNameOrTitle().GetFullUrl();
+                                            kt = version.GetByInternalNameOrTitle().__nd8854e557838932bfe799d76().GetFullUrl();
                                             lf = pj(item);
                                             OOkLy = 0;
                                             ResultNumber = 0;
@@ -759,13 +759,13 @@ namespace Pelvera.SPListX.Exporting
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||    
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                ql(-1, version.__n75d6f53eed260574c386292f(), version.GetCreated()))
+                                                ql(-1, version.GetObjectId(), version.GetCreated()))
                                             {
 
                                                 isSkipped = false;
 
                                             
-                                            ld = version.__n75d6f53eed260574c386292f().ToString();
+                                            ld = version.GetObjectId().ToString();
 
                                             ly += 1;  
 
@@ -778,8 +778,8 @@ namespace Pelvera.SPListX.Exporting
                                                 if (permissionTask != null)
                                                     jh = permissionTask.Result;
 
-                                                jf += pl(version.__ne4c57ab5376b93f4b1464415().GetList(), version.__n90d944290d5a871ef9c998ce(),
-                                                        version.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(),
+                                                jf += pl(version.GetByInternalNameOrTitle().GetList(), version.__n90d944290d5a871ef9c998ce(),
+                                                        version.__n90d944290d5a871ef9c998ce(), item.GetFullUrl(),
                                                         "", jobId, false, null);
                                             }
 
@@ -794,7 +794,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         catch (System.Exception ex)
                                         {
-                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.axz(), ex.Message);
+                                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.axz(), ex.Message);
                                         }
                                         finally
                                         {
@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // When no version history is walked, only SP2013 sources write a
                                 // row here.
-                                if ( item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
+                                if ( item.GetList().GetWeb().GetObjectVersion().GetServerFamily()==SPVersionFamily.SP2013)
                                 {
                                    rb();
                                  pq(LoggedObjectPath, ku, 1, 1, 0, 0);   
@@ -836,7 +836,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                            ql(-1, item.__nb51a80b70327edd44be69cbd(), item.__nd0fc033fe0615cbd05cb88c8())) 
+                            ql(-1, item.GetObjectVersion(), item.GetTimeModified())) 
                         {
 
                                 isSkipped = false;
@@ -881,8 +881,8 @@ namespace Pelvera.SPListX.Exporting
 
                                 lc = "";
                                 ld = pi(item);
-                                LoggedObjectPath = item.__na125081a0ea7a5c88b26f709();
-                                kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = item.GetFullUrl();
+                                kt = item.__nd8854e557838932bfe799d76().GetFullUrl();
                                 la = System.DateTime.Now;
                               
                                 if (hw.Metadata.CreateMetadataFile)
@@ -895,7 +895,7 @@ namespace Pelvera.SPListX.Exporting
 
 
                                     jf += pl(item.GetList(), item.GetListItemProperties(),
-                                            item.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(), exportedPath, jobId, true, item);
+                                            item.__n90d944290d5a871ef9c998ce(), item.GetFullUrl(), exportedPath, jobId, true, item);
 
                                     if (MetadataFileWriter != null)
                                         ku = MetadataFileWriter.FileName;
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
 
-                                po(item.__na125081a0ea7a5c88b26f709(), la, kb, item.__nb51a80b70327edd44be69cbd().ToString());
+                                po(item.GetFullUrl(), la, kb, item.GetObjectVersion().ToString());
 
 
                                 lr += 1;
@@ -952,7 +952,7 @@ namespace Pelvera.SPListX.Exporting
                         // documents.
                         ResultNumber = -700;
                         ResultRemarks = ex.Message;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.ayh(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.ayh(), ex.Message);
                     }
                     finally
                     {
@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && currentList.__n44743630dc4ac83e8f128480() != 1)    
                          {
 
-                            if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && ResultNumber == 1)
+                            if (item.GetAttachmentList() != null && item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && ResultNumber == 1)
                             {
                              
                                 if (isNested == false)
@@ -1002,8 +1002,8 @@ namespace Pelvera.SPListX.Exporting
                        
                             __na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.U8RgD(jf);
                             __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, ZLQ3L, jf, attachmentCount, hw.__n48427b9fcbd9ec5c6fe2d22f());
-                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, taskMode, jf, attachmentCount, hw.__n48427b9fcbd9ec5c6fe2d22f());
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
                     }
 
 
@@ -1040,13 +1040,13 @@ namespace Pelvera.SPListX.Exporting
             /// adk suffix. Returns ku from the last written attachment, or an empty string when
             /// none were written. attachmentCount rises once per written file.
             /// </summary>
-            private string L65ZJ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, string folderPath, ref int attachmentCount)
+            private string L65ZJ(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string folderPath, ref int attachmentCount)
             {
                 string exportedPath = string.Empty;
                 bool isWritten = false;
                 bool alreadyExists = false;
 
-                __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a attachment = null;
+                RemoteSiteModel.__n39ffb7a14bf91d51421f087a attachment = null;
 
                 ac writer = null;
                 
@@ -1064,13 +1064,13 @@ namespace Pelvera.SPListX.Exporting
 
                     // With no attachments, nothing is packed. The skip reason is logged only when
                     // metadata is off, because otherwise the metadata row covers the item.
-                    if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
+                    if (item.GetAttachmentList() != null && item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
                     {
-                        createdDate = item.__n0fc594b1c5bd7c30c6eac959();
-                        modifiedDate = item.__nd0fc033fe0615cbd05cb88c8();
+                        createdDate = item.GetTimeCreated();
+                        modifiedDate = item.GetTimeModified();
 
                         // The OOkLy flag is cleared for list template code 108.
-                        if ((int)item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                        if ((int)item.GetList().GetListTemplateId() == 108)
                         {
                             OOkLy = 0;
 
@@ -1090,7 +1090,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         writer = new ad(this);
-                        writer.OpenOrCreate(System.IO.Path.Combine(folderPath, item.__n75d6f53eed260574c386292f().ToString() + bg.adk()));
+                        writer.OpenOrCreate(System.IO.Path.Combine(folderPath, item.GetObjectId().ToString() + bg.adk()));
 
 
                         // Attachments are written loose into this staging folder and zipped once
@@ -1098,14 +1098,14 @@ namespace Pelvera.SPListX.Exporting
                         string stagingPath = folderPath + bg.axw();
 
 
-                        foreach (string attachmentName in item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f())
+                        foreach (string attachmentName in item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f())
                         {
 
                             try
                             {
 
-                                attachment = item.__nfc0d25438ea2676ecba47270().QmDoL(attachmentName);
-                                LoggedObjectPath = attachment.__na125081a0ea7a5c88b26f709();
+                                attachment = item.GetAttachmentList().QmDoL(attachmentName);
+                                LoggedObjectPath = attachment.GetFullUrl();
                                 jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
                                 lc = jc.ToString();
 
@@ -1130,12 +1130,12 @@ namespace Pelvera.SPListX.Exporting
 
 
                         
-                                E0Sjd += (ulong)attachment.__naca6d4e37debfe7d592652fd();
+                                E0Sjd += (ulong)attachment.GetObjectSize();
                                 
 
                                 if (isWritten)
                                 {
-                                    if ((int)currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
+                                    if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily()>1)
                                     {
                                         lc = jc.ToString();
 
@@ -1157,7 +1157,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A failure on one attachment is logged and the loop moves on to
                                 // the rest.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
                             }
                             finally
                             {
@@ -1192,7 +1192,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
                 }
                 finally
                 {

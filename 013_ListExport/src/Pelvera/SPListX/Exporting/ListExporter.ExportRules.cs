@@ -143,7 +143,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ө(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ө(), ex.Message);
             }
         }
         /// <summary>
@@ -290,7 +290,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.һ(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.һ(), ex.Message);
             }
             return expandedRules;
         }
@@ -307,7 +307,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ҳ(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ҳ(), ex.Message);
                 return DateTime.MinValue;
             }
             return boundaryDate;
@@ -347,10 +347,10 @@ namespace Pelvera.SPListX.Exporting
                 // VersionLabelValue before comparison. For example, with a range from 1.0 to 2.0, both 1.0
                 // and 2.0 qualify.
                 return (version >=
-                       __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da
+                       RemoteSiteModel.VersionLabelValue.ParseLabel
                            (fz.FileOptions.VersionStartRange.ToString()) &&
                        version <=
-                       __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(fz.FileOptions.VersionEndRange.ToString
+                       RemoteSiteModel.VersionLabelValue.ParseLabel(fz.FileOptions.VersionEndRange.ToString
                            ()));
             }
             if (canExport && fz.FileOptions.VersionType ==
@@ -404,7 +404,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.Ҳ(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.Ҳ(), ex.Message);
             }
             return settingsDate;
         }
@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="index"></param>
 
         private string GetFieldValue(
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field,
+            RemoteSiteModel.RemoteListField field,
             string index)
         {
             Dictionary<string, string> fieldValues = new Dictionary<string, string>();
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.Ұ(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.Ұ(), ex.Message);
             }
 
             return value;
@@ -533,13 +533,13 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception e)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.Ү(), e.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.Ү(), e.Message);
                     }
                 }
             }
             catch (Exception e)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ү(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ү(), e.Message);
             }
         }
         /// <summary>
@@ -689,7 +689,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception e)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
             }
         }
         /// <summary>
@@ -838,7 +838,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception e)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
             }
         }
         /// <summary>
@@ -985,7 +985,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception e)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
             }
         }
         /// <summary>
@@ -1001,9 +1001,9 @@ namespace Pelvera.SPListX.Exporting
                         fz.FieldNameCollection)
                     {
                         foreach (
-                            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339
+                            RemoteSiteModel.RemoteListField
                                 field in (CollectionBase)
-                                      currentList.__nec6e1c77fb34b500939e1aa0())
+                                      currentList.GetListFields())
                         {
                             // A column is skipped when the field's internal name equals Ѓ, or when
                             // a column with that name already exists. The existence check prevents
@@ -1018,20 +1018,20 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // Fields of type Έ get DateTime columns, types Ή and Є get double
                                 // columns, and every other type is stored as string.
-                                if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Έ())
+                                if (field.GetFieldTypeName() == b.ar.Έ())
                                 {
                                     RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  GetInternalName(),
                                                              typeof(DateTime)))
                                         ;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Ή())
+                                else if (field.GetFieldTypeName() == b.ar.Ή())
                                 {
                                     RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  GetInternalName(),
                                                              typeof(double)));
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Є())
+                                else if (field.GetFieldTypeName() == b.ar.Є())
                                 {
                                     RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  GetInternalName(),
@@ -1051,7 +1051,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception e)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ћ(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ћ(), e.Message);
             }
         }
         #endregion

@@ -16,15 +16,15 @@ namespace Pelvera.SPListX.Exporting
         /// on to the next one. Returns true in every other case, including when a step throws,
         /// because each try block only logs the exception.
         /// </summary>
-        private bool mBsTm(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 parentItem, ListExporter.ah context)
+        private bool mBsTm(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, RemoteSiteModel.ListViewInfo parentItem, ListExporter.ah context)
         {
             bool filterFailed = false;
             bool folderCreated = false;
             bool exportFileOnly = false;
             // A null parentItem gives Guid.Empty, and that value is passed on to pl and nw as the
             // parent id.
-            System.Guid parentId = ((parentItem != null) ? parentItem.__n75d6f53eed260574c386292f() : System.Guid.Empty);
-            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a location = null;
+            System.Guid parentId = ((parentItem != null) ? parentItem.GetObjectId() : System.Guid.Empty);
+            RemoteSiteModel.LibraryFolder location = null;
             // Both dates start as the current time. They are used only if the source is not a
             // location, for example for item metadata, where they are set to the current time
             // again below.
@@ -34,7 +34,7 @@ namespace Pelvera.SPListX.Exporting
             string folderPath = exportPath;
             string listUrl = sourceUrl;
             string itemUrl = sourceUrl;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 itemMetadata = null;
+            RemoteSiteModel.SiteList itemMetadata = null;
             bool isItemMetadata = false;
             bool includeFiles = true;
             bool includeItem = true;
@@ -49,7 +49,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // Filled in only when permissions are exported. It holds the server's version,
                 // read as a string, for later use.
-                this.ky = ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString();
+                this.ky = currentWeb.GetObjectVersion().GetServerFamily().ToString();
             }
             try
             {
@@ -57,21 +57,21 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The check uses an exact type match through GetType rather than "is", so a
                     // subclass of either type falls through both branches and location stays null.
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(source.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(source.GetType()))
                     {
-                        location = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)source;
+                        location = (RemoteSiteModel.LibraryFolder)source;
 
-                        createdDate = location.__n0fc594b1c5bd7c30c6eac959();
-                        modifiedDate = location.__nd0fc033fe0615cbd05cb88c8();
+                        createdDate = location.GetTimeCreated();
+                        modifiedDate = location.GetTimeModified();
                         exportFileOnly = false;
                         // qh may clear includeItem or includeFiles for this location. Those flags
                         // later decide in qj what gets exported.
                         qh(location, ref includeItem, ref includeFiles);
 
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(source.GetType()))
+                    else if (typeof(RemoteSiteModel.SiteList).Equals(source.GetType()))
                     {
-                        itemMetadata = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)source;
+                        itemMetadata = (RemoteSiteModel.SiteList)source;
                         location = itemMetadata.RootFolder();
                         createdDate = System.DateTime.Now;
                         modifiedDate = System.DateTime.Now;
@@ -81,25 +81,25 @@ namespace Pelvera.SPListX.Exporting
                         exportFileOnly = (hw.Metadata.MetadataType == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataType.View) || (hw.FileOptions.ExportPhysicalFile && (!hw.Metadata.CreateMetadataFile) && (hw.ViewOptions.ViewOptionType != Pelvera.SPListX.Exporting.Model.ViewOptions.ExportViewOption.DoNotExportView));
                         isItemMetadata = true;
                     }
-                    // umLokZ is computed only when hl is empty. A non-empty hl forces it to false,
+                    // rulesValid is computed only when hl is empty. A non-empty hl forces it to false,
                     // which sends the flow to the branch that reports a filter failure.
                     if (string.IsNullOrEmpty(hl))
                     {
                         if (isItemMetadata)
                         {
-                            this.umLokZ = nv(itemMetadata);
+                            this.rulesValid = nv(itemMetadata);
                         }
                         else
                         {
-                            this.umLokZ = nw(location, exportPath, 1, parentId);
+                            this.rulesValid = nw(location, exportPath, 1, parentId);
                         }
 
                     }
                     else
                     {
-                        this.umLokZ = false;
+                        this.rulesValid = false;
                     }
-                    itemUrl = location.__na125081a0ea7a5c88b26f709(); //location.ItemUrl;
+                    itemUrl = location.GetFullUrl(); //location.ItemUrl;
                     listUrl = sourceUrl;
                     // A trailing separator is removed first. Otherwise LastIndexOf would find the
                     // final character and folderName would come out empty.
@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
                     if (createListFolder && (folderName.Length > 0)) folderPath = System.IO.Path.Combine(folderPath, folderName);
                     this.kr = bg.aov();
                     this.ks = bg.aow();
-                    this.kt = location.__na125081a0ea7a5c88b26f709(); //location.ItemUrl;
+                    this.kt = location.GetFullUrl(); //location.ItemUrl;
                     this.LoggedObjectPath = itemUrl + bg.җ();
 
                     this.ku = folderPath;
@@ -151,7 +151,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             // 108 marks a document set. Document sets never take this branch; they
                             // go to the else branch, which trims the path and may package them.
-                            if (this.umLokZ && location.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (this.rulesValid && location.GetList().GetListTemplateId() != 108)
                             {
                                 if (this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || (currentList.__n44743630dc4ac83e8f128480() != 1))
                                 {
@@ -166,9 +166,9 @@ namespace Pelvera.SPListX.Exporting
                                 // Stops when the parent flags the item and more than just the file
                                 // is being exported. The reason is logged, and false makes the
                                 // caller skip to the next item.
-                                if (parentItem != null && parentItem.__n7833a596e91f83b1fc5ecb62() && !exportFileOnly)
+                                if (parentItem != null && parentItem.GetViewFieldsXml() && !exportFileOnly)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                         bg.aox(),
                                         bg.ә(), String.Format(bg.aoy(), parentItem.BYp5WZ()));
                                     return false;
@@ -181,13 +181,13 @@ namespace Pelvera.SPListX.Exporting
                                 // The directory is set once from the path with its last segment
                                 // removed, so the document set lands at the parent level. ku is
                                 // then restored to the full path.
-                                if (location.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                                if (location.GetList().GetListTemplateId() == 108)
                                 {
                                     //Trim for Document set folder
                                     string currentPath = ku;
                                     ku = currentPath.Substring(0, currentPath.LastIndexOf(bg.acq()));
                                     //Set Export Directory
-                                    CZZm0Z(location.GetList().__na125081a0ea7a5c88b26f709());
+                                    CZZm0Z(location.GetList().GetFullUrl());
                                     ku = currentPath;
                                 }
                                 // A non-empty hl means the filter could not be applied. The
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting
                                     ResultNumber = -4;
                                     kx = bg.aoz();
                                     ResultRemarks = ou(bg.apa(), hl);
-                                    this.lj = string.Concat(bg.apb(), location.GetList().__na125081a0ea7a5c88b26f709(), bg.apc());
+                                    this.lj = string.Concat(bg.apb(), location.GetList().GetFullUrl(), bg.apc());
                                     lw = 0;
                                 }
 
@@ -214,7 +214,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         OOkLy = 0;
                                         kx = bg.adg();
-                                        pq(location.__na125081a0ea7a5c88b26f709(), ku, 0, 0, 0, 0);
+                                        pq(location.GetFullUrl(), ku, 0, 0, 0, 0);
                                     }
                                     else
                                     {
@@ -236,7 +236,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                             bg.apf(), bg.apg(), ex.Message);
                     }
 
@@ -249,8 +249,8 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
-                        bg.aen(), bg.aph(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
+                        bg.aen(), bg.aph(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), listUrl, folderPath });
                 }
             }
             finally
@@ -294,8 +294,8 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
-                        bg.aen(), bg.api(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
+                        bg.aen(), bg.api(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), listUrl, folderPath });
 
                 }
             }

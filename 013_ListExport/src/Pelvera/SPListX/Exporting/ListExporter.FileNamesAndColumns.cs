@@ -18,7 +18,7 @@ namespace Pelvera.SPListX.Exporting
 		/// file name template by replacing placeholders. Returns an empty string when no template
 		/// is configured or when any step throws, so callers must handle an empty name.
 		/// </summary>
-		private string GetVersionFileName(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 version)
+		private string GetVersionFileName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, RemoteSiteModel.__n756cad307ad31af100b55407 version)
 		{
 			string configOutFname = string.Empty;
 			try
@@ -62,11 +62,11 @@ namespace Pelvera.SPListX.Exporting
 					// the version's own value otherwise.
 					if (version == null)
 					{
-						configOutFname = configOutFname.Replace(be.aho(), item.__nb51a80b70327edd44be69cbd().ToString());
+						configOutFname = configOutFname.Replace(be.aho(), item.GetObjectVersion().ToString());
 					}
 					else
 					{
-						configOutFname = configOutFname.Replace(be.aho(), version.__n75d6f53eed260574c386292f().ToString());
+						configOutFname = configOutFname.Replace(be.aho(), version.GetObjectId().ToString());
 					}
 				}
 			}
@@ -74,7 +74,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// Failures are only logged. The partly replaced name is still returned, so some
 				// placeholders may stay unreplaced in it.
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.akx(), ex.Message);
 			}
 
@@ -86,7 +86,7 @@ namespace Pelvera.SPListX.Exporting
 		/// matters, because a later placeholder can match text put in by an earlier one, for
 		/// example an item name that contains placeholder text.
 		/// </summary>
-		private string GetAlternateFileName(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string fileName)
+		private string GetAlternateFileName(RemoteSiteModel.LibraryFolder item, string fileName)
 		{
 			string strValue = string.Empty;
 			try
@@ -97,13 +97,13 @@ namespace Pelvera.SPListX.Exporting
 					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
-					strValue = strValue.Replace(be.ahl(), item.__n0fc594b1c5bd7c30c6eac959().ToString(be.ahd()));
-					strValue = strValue.Replace(be.ahm(), item.__nd0fc033fe0615cbd05cb88c8().ToString(be.ahd()));
+					strValue = strValue.Replace(be.ahl(), item.GetTimeCreated().ToString(be.ahd()));
+					strValue = strValue.Replace(be.ahm(), item.GetTimeModified().ToString(be.ahd()));
 					// A new Guid is made on every call, so the same item never gets the same value
 					// for this placeholder twice.
 					strValue = strValue.Replace(be.ahk(), Guid.NewGuid().ToString(be.ќ()));
 					strValue = strValue.Replace(be.akc(), DBT0IZ(item.nQbPw()));
-					strValue = strValue.Replace(be.akd(), DBT0IZ(item.__n8656618e6938e81df7f94dcc()));
+					strValue = strValue.Replace(be.akd(), DBT0IZ(item.GetLastModifiedBy()));
 					// The indexer result is converted with ToString without a null check. A
 					// missing property throws, and the catch below then returns whatever was built
 					// so far.
@@ -153,7 +153,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bbe(), ex.Message);
 			}
 
@@ -165,7 +165,7 @@ namespace Pelvera.SPListX.Exporting
 		/// template is set or the item check fails. An empty template is not null, so it still
 		/// passes this guard.
 		/// </summary>
-		private string GetAttachmentFolderName(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private string GetAttachmentFolderName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			string strValue = string.Empty;
 			try
@@ -178,7 +178,7 @@ namespace Pelvera.SPListX.Exporting
 					strValue = strValue.Replace(be.arm(), item.GetList().GetWeb().BYp5WZ());
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
-					strValue = strValue.Replace(be.bbb(), item.__n75d6f53eed260574c386292f().ToString());
+					strValue = strValue.Replace(be.bbb(), item.GetObjectId().ToString());
 
 					// Prefers the first property when it is present and otherwise falls back to
 					// the second. The fallback is read without a presence check and throws if that
@@ -204,7 +204,7 @@ namespace Pelvera.SPListX.Exporting
 				// and message, so the caller can see it.
 				ResultNumber = -700;
 				ResultRemarks = ex.Message;
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bbd(), ex.Message);
 			}
 
@@ -230,7 +230,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bba(), ex.Message);
 			}
 
@@ -242,7 +242,7 @@ namespace Pelvera.SPListX.Exporting
 		/// version type. A null template throws at the first Replace, which is logged, and an empty
 		/// string is returned.
 		/// </summary>
-		private string GetVersionFolderName(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, string versionIdentifier)
+		private string GetVersionFolderName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, string versionIdentifier)
 		{
 			string strValue = string.Empty;
 			try
@@ -262,7 +262,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.baz(), ex.Message);
 			}
 
@@ -286,8 +286,8 @@ namespace Pelvera.SPListX.Exporting
 			DateTime createdDate = DateTime.Now;
 			DateTime modifiedDate = DateTime.Now;
 			string fileURL = string.Empty;
-			__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a streamExport = null;
-			__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 streamVersionExport = null;
+			RemoteSiteModel.__n39ffb7a14bf91d51421f087a streamExport = null;
+			RemoteSiteModel.__n756cad307ad31af100b55407 streamVersionExport = null;
 			// Reset before every call. It ends up true only when writing the content failed.
 			exportFailed = false;
 
@@ -298,11 +298,11 @@ namespace Pelvera.SPListX.Exporting
 				{
 					// The exact runtime type is compared, so subclasses of either type fall to the
 					// final branch and are not written.
-					if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(version.GetType()))
+					if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(version.GetType()))
 					{
-						streamExport = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)version;
+						streamExport = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)version;
 
-						fileURL = streamExport.__na125081a0ea7a5c88b26f709();
+						fileURL = streamExport.GetFullUrl();
 						dq = fileName;
 						dz = (string)streamExport.__n90d944290d5a871ef9c998ce()[be.adk()];
 						ge = mq(Convert.ToInt64(streamExport.__n90d944290d5a871ef9c998ce()[be.adb()]));
@@ -312,8 +312,8 @@ namespace Pelvera.SPListX.Exporting
 						// time stays in place until the dates passed in are used at the end.
 						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
-							createdDate = streamExport.__n0fc594b1c5bd7c30c6eac959();
-							modifiedDate = streamExport.__nd0fc033fe0615cbd05cb88c8();
+							createdDate = streamExport.GetTimeCreated();
+							modifiedDate = streamExport.GetTimeModified();
 						}
 						try
 						{
@@ -331,21 +331,21 @@ namespace Pelvera.SPListX.Exporting
 							ResultRemarks = be.bad();
 							ef = be.aiz();
 							writeSuccessful = false;
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { sourceEx.Message, fileURL });
 						}
 					}
-					else if (typeof(__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407).Equals(version.GetType()))
+					else if (typeof(RemoteSiteModel.__n756cad307ad31af100b55407).Equals(version.GetType()))
 					{
-						streamVersionExport = (__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407)version;
+						streamVersionExport = (RemoteSiteModel.__n756cad307ad31af100b55407)version;
 						isVersionItem = true;
-						fileURL = streamVersionExport.__n35486bd99d56c30be7b46863();
+						fileURL = streamVersionExport.GetObjectUrl();
 						dq = fileName;
-						dz = streamVersionExport.__n75d6f53eed260574c386292f().ToString();
-						ge = mq(streamVersionExport.__naca6d4e37debfe7d592652fd());
+						dz = streamVersionExport.GetObjectId().ToString();
+						ge = mq(streamVersionExport.GetObjectSize());
 						dy = ge.ToString();
 
-						createdDate = streamVersionExport.zer9I().__n0fc594b1c5bd7c30c6eac959();
+						createdDate = streamVersionExport.zer9I().GetTimeCreated();
 						modifiedDate = streamVersionExport.GetCreated();
 						try
 						{
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
 							ResultRemarks = be.bad();
 							ef = be.aiz();
 							writeSuccessful = false;
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.baf(), sourceEx.Message, fileURL });
 						}
 					}
@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							writeSuccessful = false;
 							exportFailed = true;
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.bah(), contentExp.Message, fileURL });
 
 							#region Incomplete File Content Handling
@@ -467,7 +467,7 @@ namespace Pelvera.SPListX.Exporting
 								writeSuccessful = false;
 								exportFailed = true;
 
-								__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+								LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.baj(), ex.Message, fileURL });
 							}
 							#endregion
@@ -481,7 +481,7 @@ namespace Pelvera.SPListX.Exporting
 						ef = be.aiz();
 						writeSuccessful = false;
 						string strLogPath = string.Format(be.bal(), fileName, argEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.bam(), strLogPath);
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.bam(), strLogPath);
 					}
 					catch (System.IO.PathTooLongException ptooLongEx)
 					{
@@ -491,7 +491,7 @@ namespace Pelvera.SPListX.Exporting
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.bao(), fileName, ptooLongEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.UnauthorizedAccessException accessEx)
@@ -513,7 +513,7 @@ namespace Pelvera.SPListX.Exporting
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.baq(), fileName, hResult, accessEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.IO.IOException ioEx)
@@ -525,7 +525,7 @@ namespace Pelvera.SPListX.Exporting
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.bas(), fileName, hResult, ioEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.OutOfMemoryException memEx)
@@ -534,7 +534,7 @@ namespace Pelvera.SPListX.Exporting
 						ResultRemarks = be.bat();
 						writeSuccessful = false;
 						string strLogPath = string.Format(be.bau(), fileName, memEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 						ef = be.aiz();
 					}
@@ -545,7 +545,7 @@ namespace Pelvera.SPListX.Exporting
 						string strLogPath = string.Format(be.baw(), fileName, ex.Message);
 						ef = be.aiz();
 						writeSuccessful = false;
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					finally
@@ -601,7 +601,7 @@ namespace Pelvera.SPListX.Exporting
 				ResultRemarks = be.bav();
 				ef = be.aiz();
 				writeSuccessful = false;
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.ajd(), be.bae(), new object[] { contentReadEx.Message, fileURL });
 			}
 			finally
@@ -711,7 +711,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.ags(), be.bac(), new object[] { fileName, ex.Message });
 			}
 		}
@@ -720,9 +720,9 @@ namespace Pelvera.SPListX.Exporting
 		/// Creates the export columns only when a target exists and is enabled. Which physical-file
 		/// columns are added depends on the item's type value being 1 or not.
 		/// </summary>
-		private void CreateExportColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 item)
+		private void CreateExportColumns(RemoteSiteModel.SiteList item)
 		{
-			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
+			if (MetadataFileWriter != null && MetadataFileWriter.IsSuccessful)
 			{
 				try
 				{
@@ -748,7 +748,7 @@ namespace Pelvera.SPListX.Exporting
 					hk = MetadataFileWriter.AddColumn(be.baa(), be.adm(), false);
 
 					// Create the permission columns.
-					if (hc.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
+					if (hc.PermissionOptions.ExportPermission && currentWeb.__n3bb7b983834f2523ff7a01f9())
 					{
 						hi = MetadataFileWriter.AddColumn(be.ayx(), be.adm(), false);
 
@@ -764,13 +764,13 @@ namespace Pelvera.SPListX.Exporting
 				catch (ApplicationException appEx)
 				{
 					bnj = appEx.Message;
-					__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+					LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 							be.azd(), be.bab(), appEx.Message);
 				}
 				catch (Exception ex)
 				{
 					bnj = ex.Message;
-					__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+					LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 							be.azd(), be.bab(), ex.Message);
 				}
 			}
@@ -809,7 +809,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azx(), ex.Message);
 			}
 			finally
@@ -823,7 +823,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Here the lookup order is the reverse of the overload above, and the value is cast to
 		/// string. A value that is not a string throws, and the catch then returns an empty string.
 		/// </summary>
-		private string GetVersionNumber(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private string GetVersionNumber(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			string versionNumber = string.Empty;
 
@@ -847,7 +847,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azv(), ex.Message);
 			}
 			finally
@@ -861,7 +861,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Tries three property sources in order and returns the first one found, or an empty
 		/// string if none is found.
 		/// </summary>
-		private string GetUserFolderRelativePath(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private string GetUserFolderRelativePath(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			string userFileFolderRelativePath = string.Empty;
 
@@ -882,7 +882,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azu(), ex.Message);
 			}
 			finally
@@ -898,7 +898,7 @@ namespace Pelvera.SPListX.Exporting
 		/// from the file properties found by mapped name. Otherwise the value is null. Each column
 		/// is stored back in the table because the column type is copied by value.
 		/// </summary>
-		private void FillMetadataColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 item, bool appendToExportFile, Hashtable itemProp,
+		private void FillMetadataColumns(RemoteSiteModel.SiteList item, bool appendToExportFile, Hashtable itemProp,
 			Hashtable fileProperties)
 		{
 			object value = null;
@@ -911,7 +911,7 @@ namespace Pelvera.SPListX.Exporting
 				// An unknown culture name throws before the loop, so no column is filled and only
 				// the outer log records the failure.
 				listCulture = new CultureInfo(item.__n1d5807abc8184973b577bed1(), false);
-				foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 enmDCol in ColumnSet.bns)
+				foreach (RemoteSiteModel.RemoteListField enmDCol in ColumnSet.bns)
 				{
 					dataColumn = default(aa);
 					dispName = enmDCol.GetInternalName();
@@ -930,7 +930,7 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception dataEx)
 						{
 							error.AppendFormat(be.azp(), enmDCol.BYp5WZ(), dataEx.Message);
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ags(), be.azq(), new object[] { enmDCol.BYp5WZ(), dispName, dataColumn.eHtMe, dataEx.Message });
 						}
 						finally
@@ -951,10 +951,10 @@ namespace Pelvera.SPListX.Exporting
 							he[dispName] = dataColumn;
 						}
 					}
-					else if (fileProperties != null && fileProperties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(dataColumn.e3qLTZ)))
+					else if (fileProperties != null && fileProperties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(dataColumn.e3qLTZ)))
 					{
 						// Loop through the file/folder properties and get the value.
-						value = fileProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(dataColumn.e3qLTZ)];
+						value = fileProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(dataColumn.e3qLTZ)];
 						dataColumn.tc = value;
 
 						try
@@ -1001,7 +1001,7 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception eventEx)
 						{
 							error.AppendFormat(be.azp(), enmDCol.BYp5WZ(), eventEx.Message);
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ags(), be.azq(), new object[] { enmDCol.BYp5WZ(), dispName, dataColumn.eHtMe, eventEx.Message });
 						}
 						finally
@@ -1018,7 +1018,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.ags(), be.azq(), ex.Message);
 			}
 			finally
@@ -1038,7 +1038,7 @@ namespace Pelvera.SPListX.Exporting
 		/// first, then the default format for the type, and then special handling for certain
 		/// types. A null value throws at ToString and is only logged, so nothing is written for it.
 		/// </summary>
-		private void WriteMetadataValue(aa columnData, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataColumn)
+		private void WriteMetadataValue(aa columnData, RemoteSiteModel.RemoteListField metadataColumn)
 		{   // Customize the displayed values for following metadata.
 
 			Pelvera.SPListX.Exporting.Model.MetadataFormats format;
@@ -1123,7 +1123,7 @@ namespace Pelvera.SPListX.Exporting
 				{
 					string error = string.Empty;
 
-					string returnValue = hb.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(),
+					string returnValue = hb.MFcEb().rcq6mZ(currentWeb.__n1953fde343b39b9acb0f4be5(),
 														hb,
 														columnData.tc.ToString(),
 														currentList,
@@ -1166,7 +1166,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azo(), ex.Message);
 			}
 		}

@@ -23,16 +23,16 @@ namespace Pelvera.SPListX.Exporting
             DateTime sourceCreatedDate = DateTime.Now;
             DateTime sourceModifiedDate = DateTime.Now;
             string sourceUrl = string.Empty;
-            __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a fileItem = null;
-            __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 versionItem = null;
+            RemoteSiteModel.__n39ffb7a14bf91d51421f087a fileItem = null;
+            RemoteSiteModel.__n756cad307ad31af100b55407 versionItem = null;
             try
             {
                 if (sourceFile != null)
                 {
-                    if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(sourceFile.GetType()))
+                    if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(sourceFile.GetType()))
                     {
-                        fileItem = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)sourceFile;
-                        sourceUrl = fileItem.__na125081a0ea7a5c88b26f709();
+                        fileItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)sourceFile;
+                        sourceUrl = fileItem.GetFullUrl();
                         dz = targetPath;
                         ei = (string)fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
                         gr = jq(System.Convert.ToInt64(fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acu()]));
@@ -41,8 +41,8 @@ namespace Pelvera.SPListX.Exporting
                         // other types the caller's createdDate and modifiedDate are used later.
                         if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
-                            sourceCreatedDate = fileItem.__n0fc594b1c5bd7c30c6eac959();
-                            sourceModifiedDate = fileItem.__nd0fc033fe0615cbd05cb88c8();
+                            sourceCreatedDate = fileItem.GetTimeCreated();
+                            sourceModifiedDate = fileItem.GetTimeModified();
                         }
                         try
                         {
@@ -55,21 +55,21 @@ namespace Pelvera.SPListX.Exporting
                             ResultRemarks = b.ar.acv();
                             eo = b.ar.acw();
                             isSaved = false;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
                         }
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407).Equals(sourceFile.GetType()))
+                    else if (typeof(RemoteSiteModel.__n756cad307ad31af100b55407).Equals(sourceFile.GetType()))
                     {
-                        versionItem = (__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407)sourceFile;
+                        versionItem = (RemoteSiteModel.__n756cad307ad31af100b55407)sourceFile;
                         isVersion = true;
-                        sourceUrl = versionItem.__n35486bd99d56c30be7b46863();
+                        sourceUrl = versionItem.GetObjectUrl();
                         dz = targetPath;
-                        ei = versionItem.__n75d6f53eed260574c386292f().ToString();
-                        gr = jq(versionItem.__naca6d4e37debfe7d592652fd());
+                        ei = versionItem.GetObjectId().ToString();
+                        gr = jq(versionItem.GetObjectSize());
                         eh = gr.ToString();
                         // A version's created date comes from its parent file, while its modified
                         // date is the version's own.
-                        sourceCreatedDate = versionItem.zer9I().__n0fc594b1c5bd7c30c6eac959();
+                        sourceCreatedDate = versionItem.zer9I().GetTimeCreated();
                         sourceModifiedDate = versionItem.GetCreated();
                         try
                         {
@@ -82,7 +82,7 @@ namespace Pelvera.SPListX.Exporting
                             ResultRemarks = b.ar.acv();
                             eo = b.ar.acw();
                             isSaved = false;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.acy(), ex.Message, sourceUrl });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.acy(), ex.Message, sourceUrl });
                         }
                     }
                     else
@@ -136,7 +136,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             isSaved = false;
                             deleteOnFailure = true;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.adb(), ex.Message, sourceUrl });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.adb(), ex.Message, sourceUrl });
                             try
                             {
                                 // Falls back to the second protocol only if the first attempt
@@ -172,7 +172,7 @@ namespace Pelvera.SPListX.Exporting
                                 eo = b.ar.acw();
                                 isSaved = false;
                                 deleteOnFailure = true;
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.ade(), retryEx.Message, sourceUrl });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.ade(), retryEx.Message, sourceUrl });
                             }
                         }
                     }
@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
                         eo = b.ar.acw();
                         isSaved = false;
                         string message = string.Format(b.ar.adg(), new object[] { targetPath, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.adh(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.adh(), message);
                     }
                     catch (System.IO.PathTooLongException ex)
                     {
@@ -196,7 +196,7 @@ namespace Pelvera.SPListX.Exporting
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adj(), new object[] { targetPath, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (System.UnauthorizedAccessException ex)
                     {
@@ -219,7 +219,7 @@ namespace Pelvera.SPListX.Exporting
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adl(), new object[] { targetPath, hResult, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (System.IO.IOException ex)
                     {
@@ -232,7 +232,7 @@ namespace Pelvera.SPListX.Exporting
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adn(), new object[] { targetPath, hResult, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (OutOfMemoryException ex)
                     {
@@ -240,7 +240,7 @@ namespace Pelvera.SPListX.Exporting
                         ResultRemarks = b.ar.ado();
                         isSaved = false;
                         string message = string.Format(b.ar.adp(), new object[] { targetPath, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                         eo = b.ar.acw();
                     }
                     catch (System.Exception ex)
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                         string message = string.Format(b.ar.adr(), new object[] { targetPath, ex.Message });
                         eo = b.ar.acw();
                         isSaved = false;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     finally
                     {
@@ -304,7 +304,7 @@ namespace Pelvera.SPListX.Exporting
                 ResultRemarks = b.ar.adq();
                 eo = b.ar.acw();
                 isSaved = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
             }
             finally
             {
@@ -411,19 +411,19 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.act(), new object[] { targetPath, ex.Message });
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.act(), new object[] { targetPath, ex.Message });
             }
         }
 
         /// <summary>
-        /// Adds the fixed export-sheet columns, and only when the sheet writer is ready (vf8GbZ).
+        /// Adds the fixed export-sheet columns, and only when the sheet writer is ready (IsSuccessful).
         /// For type 1, a physical-path column is added when files are exported. Other types get
         /// extra path and name columns. Permission columns are added only when permissions are
-        /// exported and ppyWz allows it.
+        /// exported and currentWeb allows it.
         /// </summary>
-        void CreateMetadataColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo)
+        void CreateMetadataColumns(RemoteSiteModel.SiteList listInfo)
         {
-            if ((MetadataFileWriter != null) && (MetadataFileWriter.vf8GbZ == true))
+            if ((MetadataFileWriter != null) && (MetadataFileWriter.IsSuccessful == true))
             {
                 try
                 {
@@ -444,7 +444,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     gh = MetadataFileWriter.AddColumn(b.ar.acp(), b.ar.vn(), false);
 
-                    if ((fz.PermissionOptions.ExportPermission) && (ppyWz.__n3bb7b983834f2523ff7a01f9()))
+                    if ((fz.PermissionOptions.ExportPermission) && (currentWeb.__n3bb7b983834f2523ff7a01f9()))
                     {
                         gf = MetadataFileWriter.AddColumn(b.ar.acq(), b.ar.vn(), false);
                         if (fz.PermissionOptions.CreateInheritedColumn)
@@ -460,12 +460,12 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.ApplicationException ex)
                 {
                     azw = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
                 }
                 catch (System.Exception ex)
                 {
                     azw = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
                 }
             }
         }
@@ -501,7 +501,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ack(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ack(), ex.Message);
             }
             finally
             {
@@ -515,7 +515,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// The check order is the reverse of the Hashtable overload: acg first, then ach.
         /// </summary>
-        string GetFileReference(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+        string GetFileReference(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
             string result = string.Empty;
             try
@@ -538,7 +538,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.aci(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.aci(), ex.Message);
             }
             finally
             {
@@ -551,7 +551,7 @@ namespace Pelvera.SPListX.Exporting
         /// Tries two keys in GetListItemProperties first, then one key in the field values. It returns an empty
         /// string if none is found, or if any lookup throws.
         /// </summary>
-        string GetItemName(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+        string GetItemName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
             string result = string.Empty;
             try
@@ -571,7 +571,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.acf(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.acf(), ex.Message);
             }
             finally
             {
@@ -585,7 +585,7 @@ namespace Pelvera.SPListX.Exporting
         /// comes from itemValues; otherwise it comes from propertyValues. Date-typed values are
         /// normalised with the list's culture.
         /// </summary>
-        void PopulateFieldValues(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo, bool useItemValues, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues)
+        void PopulateFieldValues(RemoteSiteModel.SiteList listInfo, bool useItemValues, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues)
         {
             object rawValue = null;
             string fieldKey = string.Empty;
@@ -599,7 +599,7 @@ namespace Pelvera.SPListX.Exporting
                 // The list's locale is used, so day and month order in date strings is read the
                 // way the site formats them.
                 culture = new System.Globalization.CultureInfo(listInfo.__n1d5807abc8184973b577bed1(), false);
-                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
+                foreach (RemoteSiteModel.RemoteListField column in ColumnSet.azk)
                 {
                     field = new ac();
                     fieldKey = column.GetInternalName();
@@ -619,7 +619,7 @@ namespace Pelvera.SPListX.Exporting
                         catch (System.Exception ex)
                         {
                             errors.AppendFormat(b.ar.aca(), column.BYp5WZ(), ex.Message);
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
                         }
                         finally
                         {
@@ -646,9 +646,9 @@ namespace Pelvera.SPListX.Exporting
 
                     // Property values are keyed by a transformed form of the field's e3qLTZ, not
                     // by fieldKey. The same transform must be used when looking up the value.
-                    if ((propertyValues != null) && (propertyValues.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(field.e3qLTZ))))
+                    if ((propertyValues != null) && (propertyValues.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(field.e3qLTZ))))
                     {
-                        rawValue = propertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(field.e3qLTZ)];
+                        rawValue = propertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(field.e3qLTZ)];
                         field.te = rawValue;
                         try
                         {
@@ -689,7 +689,7 @@ namespace Pelvera.SPListX.Exporting
                         catch (System.Exception ex)
                         {
                             errors.AppendFormat(b.ar.aca(), column.BYp5WZ(), ex.Message);
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
                         }
                         finally
                         {
@@ -706,7 +706,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), ex.Message);
             }
             finally
             {
@@ -724,7 +724,7 @@ namespace Pelvera.SPListX.Exporting
         /// Writes one row of the export sheet: permissions, paths, name, file reference, then every
         /// field value in column order. On success it sets status 1 and increments fb.
         /// </summary>
-        void WriteMetadataRow(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues, string itemPath, string physicalPath, System.Guid listId, bool useItemValues)
+        void WriteMetadataRow(RemoteSiteModel.SiteList listInfo, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues, string itemPath, string physicalPath, System.Guid listId, bool useItemValues)
         {
             // The sheet writer is created on first use, so CreateMetadataColumns has to run before
             // a row is written.
@@ -734,7 +734,7 @@ namespace Pelvera.SPListX.Exporting
             }
             try
             {
-                if ((fz.PermissionOptions.ExportPermission) && (fz.PermissionOptions.ExportItemPermissions) && (ppyWz.__n3bb7b983834f2523ff7a01f9() == true))
+                if ((fz.PermissionOptions.ExportPermission) && (fz.PermissionOptions.ExportItemPermissions) && (currentWeb.__n3bb7b983834f2523ff7a01f9() == true))
                 {
                     MetadataFileWriter.SetValue(gf, gv);
                     if (fz.PermissionOptions.CreateInheritedColumn)
@@ -794,19 +794,19 @@ namespace Pelvera.SPListX.Exporting
                         }
                         string fileReference = GetFileReference(propertyValues);
                         MetadataFileWriter.SetValue(gh, fileReference);
-                        if (MetadataFileWriter.vf8GbZ)
+                        if (MetadataFileWriter.IsSuccessful)
                         {
                             MetadataFileWriter.__na6d1418037554e03621158fd();
                             // ZPW2Q requests a one-off call to kr. The flag is reset right away so
                             // kr runs once per request.
                             if (MetadataFileWriter.ZPW2Q)
                             {
-                                kr(currentList.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.azn);
+                                kr(currentList.GetFullUrl(), MetadataFileWriter.azn);
                                 MetadataFileWriter.ZPW2Q = false;
                             }
                             PopulateFieldValues(listInfo, useItemValues, itemValues, propertyValues);
                             ac field;
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
+                            foreach (RemoteSiteModel.RemoteListField column in ColumnSet.azk)
                             {
                                 try
                                 {
@@ -853,13 +853,13 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 catch (System.Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abu(), ex.Message);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abu(), ex.Message);
                                 }
                             }
                             // dr holds the current column name for error reporting, so it is
                             // cleared when the row is done.
                             dr = "";
-                            MetadataFileWriter.D9k1V();
+                            MetadataFileWriter.SaveMetadata();
                             ResultNumber = 1;
                             fb++;
                             ec = b.ar.abv();
@@ -882,12 +882,12 @@ namespace Pelvera.SPListX.Exporting
                 {
                     ResultNumber = -1;
                     ec = b.ar.abw();
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abx(), ex);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abx(), ex);
                 }
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.aby(), b.ar.abx(), ex);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.aby(), b.ar.abx(), ex);
             }
             finally
             {
@@ -916,7 +916,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abl(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abl(), ex.Message);
             }
         }
 
@@ -936,7 +936,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abk(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abk(), ex.Message);
             }
         }
 
@@ -977,7 +977,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abj(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abj(), ex.Message);
             }
         }
     }

@@ -32,7 +32,7 @@ namespace Pelvera.SPListX.Exporting
             string andNotRelation = b.ar.Ϋ();
             try
             {
-                this.umLokZ = true;
+                this.rulesValid = true;
                 foreach (ExportRules rules in e)
                 {
                     if (rules.SubRules != null)
@@ -41,7 +41,7 @@ namespace Pelvera.SPListX.Exporting
                         // Rules are matched to columns by display name, ignoring case under the
                         // invariant culture. The loop breaks at the first match, so a duplicate
                         // display name later in the list is never used.
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in (IEnumerable)this.currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (RemoteSiteModel.RemoteListField column in (IEnumerable)this.currentList.GetListFields())
                         {
                             // fieldFound is cleared on every column that does not match and set
                             // only on a match. After the loop it shows whether some column matched
@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting
                             // Here the column exists but its type may still differ from the rule's
                             // type. A mismatch skips building a condition and falls through to the
                             // type-mismatch report below.
-                            if (this.IsMatchingFieldType(column.__nb0abfb095c5eae6afe17cf63(), rules.SubRules.Type))
+                            if (this.IsMatchingFieldType(column.GetFieldTypeName(), rules.SubRules.Type))
                             {
                                 string relation;
                                 string originalRule;
@@ -88,11 +88,11 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (subRules.Operator == b.ar.т())
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value + b.ar.ф());
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value + b.ar.ф());
                                 }
                                 else if (subRules.Operator == b.ar.ч())
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ф() + subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + subRules.Value);
                                 }
                                 else if (subRules.Operator == b.ar.ц())
                                 {
@@ -112,7 +112,7 @@ namespace Pelvera.SPListX.Exporting
                                             {
                                                 if (!string.IsNullOrEmpty(choice))
                                                 {
-                                                    condition = condition + relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ф() + choice + b.ar.ф()) + b.ar.ш();
+                                                    condition = condition + relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + choice + b.ar.ф()) + b.ar.ш();
                                                 }
                                             }
                                         }
@@ -124,12 +124,12 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ф() + subRules.Value + b.ar.ф());
+                                        condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + subRules.Value + b.ar.ф());
                                     }
                                 }
                                 else if (subRules.Operator == b.ar.щ())
                                 {
-                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ы() + subRules.Value + b.ar.ь());
+                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ы() + subRules.Value + b.ar.ь());
                                 }
                                 else if (subRules.Type == b.ar.Έ())
                                 {
@@ -157,11 +157,11 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         subRules.Value = subRules.Value + b.ar.ђ();
                                     }
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
                                 }
                                 else
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
                                 }
                                 // Skips a condition that InternalRule already contains. This keeps
                                 // repeated runs over the same rule objects from stacking
@@ -185,18 +185,18 @@ namespace Pelvera.SPListX.Exporting
                             // This point is reached only when the column was found but its type
                             // did not match. The rule is reported in ib and the log, and no
                             // condition is added.
-                            this.umLokZ = false;
+                            this.rulesValid = false;
                             // ib grows with each mismatched rule. A later missing column
                             // overwrites ib.
                             this.ib = this.ib + b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
                             break;
                         }
                         // Collects the names of every rule whose column was not found. ib and eo
                         // are rebuilt each time, so they describe all the missing names so far.
                         if (!fieldFound)
                         {
-                            this.umLokZ = false;
+                            this.rulesValid = false;
                             missingCount++;
                             if (missingCount == 1)
                             {
@@ -204,15 +204,15 @@ namespace Pelvera.SPListX.Exporting
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
                                 // eo names the list given by currentList. It is the same text for the
                                 // first missing column and for later ones.
-                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.GetFullUrl() + b.ar.љ();
                             }
                             else
                             {
                                 missingFields = missingFields + b.ar.њ() + rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.GetFullUrl() + b.ar.љ();
                             }
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
                         }
                     }
                     // Every rule is appended, including rules without SubRules and rules that
@@ -227,7 +227,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // Any failure is only logged. The method returns normally, leaving hv and the rule
                 // objects partly updated.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), exception.Message);
             }
         }
 
@@ -251,13 +251,13 @@ namespace Pelvera.SPListX.Exporting
             string andNotRelation = b.ar.Ϋ();
             try
             {
-                this.umLokZ = true;
+                this.rulesValid = true;
                 foreach (ExportRules rules in e)
                 {
                     if (rules.SubRules != null)
                     {
                         rules.SubRules.DisplayName = rules.SubRules.DisplayName.Replace(b.ar.н(), string.Empty).Trim();
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in (IEnumerable)this.currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (RemoteSiteModel.RemoteListField column in (IEnumerable)this.currentList.GetListFields())
                         {
                             if (!string.Equals(column.GetDisplayName(), rules.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
@@ -265,7 +265,7 @@ namespace Pelvera.SPListX.Exporting
                                 continue;
                             }
                             fieldFound = true;
-                            if (this.IsMatchingFieldType(column.__nb0abfb095c5eae6afe17cf63(), rules.SubRules.Type))
+                            if (this.IsMatchingFieldType(column.GetFieldTypeName(), rules.SubRules.Type))
                             {
                                 string relation;
                                 string originalRule;
@@ -285,11 +285,11 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (subRules.Operator == b.ar.т())
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value + b.ar.ф());
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value + b.ar.ф());
                                 }
                                 else if (subRules.Operator == b.ar.ч())
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ф() + subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + subRules.Value);
                                 }
                                 else if (subRules.Operator == b.ar.ц())
                                 {
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
                                             {
                                                 if (!string.IsNullOrEmpty(choice))
                                                 {
-                                                    condition = condition + relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ф() + choice + b.ar.ф()) + b.ar.ш();
+                                                    condition = condition + relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + choice + b.ar.ф()) + b.ar.ш();
                                                 }
                                             }
                                         }
@@ -313,7 +313,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ф() + subRules.Value + b.ar.ф());
+                                        condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + subRules.Value + b.ar.ф());
                                     }
                                 }
                                 else if (subRules.Operator == b.ar.щ())
@@ -321,7 +321,7 @@ namespace Pelvera.SPListX.Exporting
                                     // This operator produces two conditions on the same column.
                                     // The second uses the raw value, and the and-not marker is
                                     // appended at the end.
-                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ы() + subRules.Value + b.ar.ь()) + b.ar.э() + subRules.InternalName + b.ar.ю() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value) + b.ar.Ϋ();
+                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ы() + subRules.Value + b.ar.ь()) + b.ar.э() + subRules.InternalName + b.ar.ю() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value) + b.ar.Ϋ();
                                 }
                                 else if (subRules.Type == b.ar.Έ())
                                 {
@@ -341,10 +341,10 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         subRules.Value = subRules.Value.Substring(subRules.Value.IndexOf(b.ar.μ()) + 1);
                                     }
-                                    // ppyWz resolves the value as a login name before it is
+                                    // currentWeb resolves the value as a login name before it is
                                     // quoted. The lookup's result goes into the filter, not the
                                     // user's text.
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(ppyWz.__nbfa4b85de1e7b8aef1963cc1(subRules.Value, UserNameQueryType.LoginName));
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(currentWeb.ResolveUserName(subRules.Value, UserNameQueryType.LoginName));
                                 }
                                 else if (subRules.Type == b.ar.vo())
                                 {
@@ -354,7 +354,7 @@ namespace Pelvera.SPListX.Exporting
                                     string approvalStatus = this.MapApprovalStatus(subRules.Value);
                                     // This branch uses relation, so the or marker is added here
                                     // as in the other branches.
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(approvalStatus);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(approvalStatus);
                                 }
                                 else if ((subRules.DisplayName.ToLower() == b.ar.ё()) && (subRules.Type == b.ar.vn()))
                                 {
@@ -363,11 +363,11 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         subRules.Value = subRules.Value + b.ar.ђ();
                                     }
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
                                 }
                                 else
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
                                 }
                                 if (!rules.InternalRule.Contains(condition))
                                 {
@@ -382,28 +382,28 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 break;
                             }
-                            this.umLokZ = false;
+                            this.rulesValid = false;
                             this.ib = this.ib + b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
                             break;
                         }
                         if (!fieldFound)
                         {
-                            this.umLokZ = false;
+                            this.rulesValid = false;
                             missingCount++;
                             if (missingCount == 1)
                             {
                                 missingFields = rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.GetFullUrl() + b.ar.љ();
                             }
                             else
                             {
                                 missingFields = missingFields + b.ar.њ() + rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.GetFullUrl() + b.ar.љ();
                             }
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
                         }
                     }
                     builder.Append(rules.InternalRule + b.ar.Π());
@@ -413,7 +413,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), exception.Message);
             }
         }
 
@@ -494,7 +494,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception exception)
             {
                 isMatch = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ж(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ж(), exception.Message);
             }
             return isMatch;
         }
@@ -518,13 +518,13 @@ namespace Pelvera.SPListX.Exporting
 
         /// <summary>
         /// Copies hw into hz, then replaces each date placeholder with a value from the last run.
-        /// qyHdm is set whenever any placeholder is found, which marks the export as incremental.
+        /// hasDatePlaceholders is set whenever any placeholder is found, which marks the export as incremental.
         /// </summary>
-        private void PrepareFilter(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a e)
+        private void PrepareFilter(RemoteSiteModel.__n39ffb7a14bf91d51421f087a e)
         {
             try
             {
-                this.qyHdm = false;
+                this.hasDatePlaceholders = false;
                 if (this.qFzLeZ != null)
                 {
                     this.qFzLeZ.Delete();
@@ -539,14 +539,14 @@ namespace Pelvera.SPListX.Exporting
                 if (this.hz.Contains(b.ar.Ц()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     // Without a previous run, MinValue is used, so the date condition selects
                     // every item.
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         // One second is added so items stamped exactly at the last run time are
                         // not exported again. For example, 10:00:00 becomes 10:00:01.
-                        lastRun = e.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+                        lastRun = e.GetTimeModified().AddSeconds(1.0);
                     }
                     else
                     {
@@ -560,15 +560,15 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     // Status is reset only when this placeholder is present, before the stored
                     // date is looked up.
                     e.ResetStatus();
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
                         // Looks up this list's row in fr by the value from e. Only a single match
                         // is used; none or several fall back to MinValue.
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -590,10 +590,10 @@ namespace Pelvera.SPListX.Exporting
                 if (this.hz.Contains(b.ar.Ь()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    this.hasDatePlaceholders = true;
+                    if (e.ObjectExists())
                     {
-                        lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+                        lastRun = e.GetTimeCreated().AddSeconds(1.0);
                     }
                     else
                     {
@@ -607,10 +607,10 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    this.hasDatePlaceholders = true;
+                    if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -631,7 +631,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception exception)
             {
                 // Failures are only logged, so hz may hold a partly substituted filter.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.в(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.в(), exception.Message);
             }
         }
 
@@ -639,11 +639,11 @@ namespace Pelvera.SPListX.Exporting
         /// Same steps as the overload above, for another source type. This one uses the b.ar.Э()
         /// prefix for every placeholder after the first two.
         /// </summary>
-        private void PrepareFilter(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e)
+        private void PrepareFilter(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e)
         {
             try
             {
-                this.qyHdm = false;
+                this.hasDatePlaceholders = false;
                 if (this.qFzLeZ != null)
                 {
                     this.qFzLeZ.Delete();
@@ -657,10 +657,10 @@ namespace Pelvera.SPListX.Exporting
                 if (this.hz.Contains(b.ar.Ц()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    this.hasDatePlaceholders = true;
+                    if (e.ObjectExists())
                     {
-                        lastRun = e.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+                        lastRun = e.GetTimeModified().AddSeconds(1.0);
                     }
                     else
                     {
@@ -672,11 +672,11 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     e.ResetStatus();
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -696,10 +696,10 @@ namespace Pelvera.SPListX.Exporting
                 if (this.hz.Contains(b.ar.Ь()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    this.hasDatePlaceholders = true;
+                    if (e.ObjectExists())
                     {
-                        lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+                        lastRun = e.GetTimeCreated().AddSeconds(1.0);
                     }
                     else
                     {
@@ -711,10 +711,10 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    this.hasDatePlaceholders = true;
+                    if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -734,7 +734,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.а(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.а(), exception.Message);
             }
         }
 
@@ -742,11 +742,11 @@ namespace Pelvera.SPListX.Exporting
         /// Same placeholder substitution, but it starts from the basic filter hv and writes the
         /// result to ia.
         /// </summary>
-        private void PrepareFilter(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        private void PrepareFilter(RemoteSiteModel.LibraryFolder e)
         {
             try
             {
-                this.qyHdm = false;
+                this.hasDatePlaceholders = false;
                 if (this.qFzLeZ != null)
                 {
                     this.qFzLeZ.Delete();
@@ -760,10 +760,10 @@ namespace Pelvera.SPListX.Exporting
                 if (this.ia.Contains(b.ar.Ц()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    this.hasDatePlaceholders = true;
+                    if (e.ObjectExists())
                     {
-                        lastRun = e.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1.0);
+                        lastRun = e.GetTimeModified().AddSeconds(1.0);
                     }
                     else
                     {
@@ -775,11 +775,11 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
+                    this.hasDatePlaceholders = true;
                     e.ResetStatus();
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -799,10 +799,10 @@ namespace Pelvera.SPListX.Exporting
                 if (this.ia.Contains(b.ar.Ь()))
                 {
                     DateTime lastRun;
-                    this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    this.hasDatePlaceholders = true;
+                    if (e.ObjectExists())
                     {
-                        lastRun = e.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1.0);
+                        lastRun = e.GetTimeCreated().AddSeconds(1.0);
                     }
                     else
                     {
@@ -814,10 +814,10 @@ namespace Pelvera.SPListX.Exporting
                 {
                     DataRow[] rows = null;
                     string dateText;
-                    this.qyHdm = true;
-                    if (e.__ncaf97de34d89f8a7e0b0c006())
+                    this.hasDatePlaceholders = true;
+                    if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(e.__na125081a0ea7a5c88b26f709()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.Я(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.Я(), exception.Message);
             }
         }
     }

@@ -16,16 +16,16 @@ namespace Pelvera.SPListX.Exporting {
         /// that an item exported before its folders still lands in a full local tree. Folder paths
         /// already written are kept in jq, so each folder is exported at most once per run.
         /// </summary>
-        private void ExportParentFolders(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a listItem, string folderPath, string relativeUrl, System.Guid listId) {
+        private void ExportParentFolders(RemoteSiteModel.__n39ffb7a14bf91d51421f087a listItem, string folderPath, string relativeUrl, System.Guid listId) {
             OOkLy = 1;
             // Runs only when empty top-level folders are not being made up front and the list type
             // check returns 1. In any other case the folders are expected to come from the normal
             // folder pass.
             if (!hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && currentList.__n44743630dc4ac83e8f128480() == 1) {
-                System.Collections.Generic.List<__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> parentFolders = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a>();
-                System.Collections.Generic.Dictionary<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> folderMap = new System.Collections.Generic.Dictionary<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a>();
+                System.Collections.Generic.List<RemoteSiteModel.LibraryFolder> parentFolders = new System.Collections.Generic.List<RemoteSiteModel.LibraryFolder>();
+                System.Collections.Generic.Dictionary<string, RemoteSiteModel.LibraryFolder> folderMap = new System.Collections.Generic.Dictionary<string, RemoteSiteModel.LibraryFolder>();
                 string currentPath = string.Empty;
-                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a parentFolder, currentFolder;
+                RemoteSiteModel.LibraryFolder parentFolder, currentFolder;
                 int index;
                 string timestampPath;
                 System.Collections.Generic.List<System.DateTime> timestamps;
@@ -35,7 +35,7 @@ namespace Pelvera.SPListX.Exporting {
                 int partIndex;
                 bool folderCreated;
                 string contentTypeName;
-                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a pendingParent, pendingFolder;
+                RemoteSiteModel.LibraryFolder pendingParent, pendingFolder;
                 int pendingIndex, parentCount, pendingRemaining, pendingProcessed;
                 string pendingTargetUrl;
                 string[] pendingUrlParts;
@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting {
                     // parentFolders ends up ordered from the nearest parent outwards, and the root
                     // is left out.
                     while (parentFolder != null) {
-                        if (string.Equals(listItem.GetList().__na125081a0ea7a5c88b26f709(), parentFolder.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                        if (string.Equals(listItem.GetList().GetFullUrl(), parentFolder.GetFullUrl(), System.StringComparison.InvariantCultureIgnoreCase)) {
                             break;
                         }
                         parentFolders.Add(currentFolder);
@@ -88,14 +88,14 @@ namespace Pelvera.SPListX.Exporting {
                             if (index >= parentFolders.Count) {
                                 break;
                             }
-                            timestamps.Add(parentFolders[index].__n0fc594b1c5bd7c30c6eac959());
-                            timestamps.Add(parentFolders[index].__nd0fc033fe0615cbd05cb88c8());
+                            timestamps.Add(parentFolders[index].GetTimeCreated());
+                            timestamps.Add(parentFolders[index].GetTimeModified());
                             folderTimestamps.Add(timestampPath, timestamps);
                             timestampPath = timestampPath.Substring(0, timestampPath.LastIndexOf(bg.acq()));
                             index++;
                         }
                     } catch (System.Exception timestampError) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqc(), timestampError.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqc(), timestampError.Message);
                     }
                     remaining = 0;
                     processed = 0;
@@ -104,7 +104,7 @@ namespace Pelvera.SPListX.Exporting {
                     // are created. Enumerable.Reverse is used because Dictionary has no order of
                     // its own, and this relies on insertion order holding while nothing is
                     // removed.
-                    foreach (System.Collections.Generic.KeyValuePair<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> entry in System.Linq.Enumerable.Reverse(folderMap)) {
+                    foreach (System.Collections.Generic.KeyValuePair<string, RemoteSiteModel.LibraryFolder> entry in System.Linq.Enumerable.Reverse(folderMap)) {
                         targetUrl = string.Empty;
                         urlParts = relativeUrl.Split(new char[]{'\\'});
                         // remaining counts the entries not yet processed, this one included. The
@@ -153,17 +153,17 @@ namespace Pelvera.SPListX.Exporting {
                             // to the next one. When that happens the failed path is not added to
                             // jq, so a later item can try it again.
                             ExportFolder(entry.Value, false, true, entry.Key, entry.Key.Substring(entry.Key.LastIndexOf(bg.acq()) + 1), new ListExporter.ah(targetUrl), ref folderCreated);
-                            ExportFolderItem(entry.Value, entry.Key, entry.Value.__na125081a0ea7a5c88b26f709(), listId);
+                            ExportFolderItem(entry.Value, entry.Key, entry.Value.GetFullUrl(), listId);
                             jq.Add(entry.Key);
                         } catch (System.Exception error) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), error.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), error.Message);
                         }
                     }
                 } else if (!jq.Contains(folderPath)) {
                     pendingParent = listItem.__nd8854e557838932bfe799d76();
                     pendingFolder = pendingParent;
                     while (pendingParent != null) {
-                        if (string.Equals(listItem.GetList().__na125081a0ea7a5c88b26f709(), pendingParent.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                        if (string.Equals(listItem.GetList().GetFullUrl(), pendingParent.GetFullUrl(), System.StringComparison.InvariantCultureIgnoreCase)) {
                             break;
                         }
                         parentFolders.Add(pendingFolder);
@@ -180,7 +180,7 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     pendingRemaining = 0;
                     pendingProcessed = 0;
-                    foreach (System.Collections.Generic.KeyValuePair<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> pendingEntry in System.Linq.Enumerable.Reverse(folderMap)) {
+                    foreach (System.Collections.Generic.KeyValuePair<string, RemoteSiteModel.LibraryFolder> pendingEntry in System.Linq.Enumerable.Reverse(folderMap)) {
                         pendingTargetUrl = string.Empty;
                         pendingUrlParts = relativeUrl.Split(new char[]{'\\'});
                         pendingRemaining = folderMap.Count - pendingProcessed;
@@ -205,10 +205,10 @@ namespace Pelvera.SPListX.Exporting {
                                 ob(pendingEntry.Value, listId, pendingEntry.Key);
                             }
                             ExportFolder(pendingEntry.Value, false, true, pendingEntry.Key, pendingEntry.Key.Substring(pendingEntry.Key.LastIndexOf(bg.acq()) + 1), new ListExporter.ah(pendingTargetUrl), ref pendingCreated);
-                            ExportFolderItem(pendingEntry.Value, pendingEntry.Key, pendingEntry.Value.__na125081a0ea7a5c88b26f709(), listId);
+                            ExportFolderItem(pendingEntry.Value, pendingEntry.Key, pendingEntry.Value.GetFullUrl(), listId);
                             jq.Add(pendingEntry.Key);
                         } catch (System.Exception pendingError) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), pendingError.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), pendingError.Message);
                         }
                     }
                 }
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting {
         /// the finally block resets succeeded. The shared counters mb, G5S1RZ, lt and ls are
         /// reported and then set back to zero for the next folder.
         /// </summary>
-        private bool ExportFolder(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, bool useItemStatus, bool createFolder, string folderPath, string folderName, ListExporter.ah location, ref bool folderCreated) {
+        private bool ExportFolder(RemoteSiteModel.LibraryFolder folder, bool useItemStatus, bool createFolder, string folderPath, string folderName, ListExporter.ah location, ref bool folderCreated) {
             bool succeeded = true;
             try {
                 string errorMessage = string.Empty;
@@ -236,9 +236,9 @@ namespace Pelvera.SPListX.Exporting {
                     folderCreated = packageFolderCreated;
                     try {
                         try {
-                            // The folder is only created when it is missing and umLokZ allows it.
+                            // The folder is only created when it is missing and rulesValid allows it.
                             // Because of this, the counters count only folders made here.
-                            if (!a.l.dt(folderPath) && umLokZ) {
+                            if (!a.l.dt(folderPath) && rulesValid) {
                                 mb++;
                                 lz++;
                                 ma++;
@@ -246,13 +246,13 @@ namespace Pelvera.SPListX.Exporting {
                                 a.l.lDpGfZ(folderPath, folderName);
                                 folderCreated = true;
                                 pendingReport = true;
-                                po(folder.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
+                                po(folder.GetFullUrl(), la, kb, bg.aps());
                                 succeeded = true;
                             }
                         } catch (System.Exception ex) {
                             succeeded = false;
                             errorMessage = ex.Message;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
                         }
                     } finally {
                         // The status text has a set priority. A folder created here picks by item
@@ -294,7 +294,7 @@ namespace Pelvera.SPListX.Exporting {
                                 rb();
                                 jj = false;
                                 MB3y8Z = location.ug;
-                                ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                                ps(folder.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                                 mb = 0;
                                 G5S1RZ = 0;
                                 lt = 0d;
@@ -306,7 +306,7 @@ namespace Pelvera.SPListX.Exporting {
                                 }
                                 pendingReport = false;
                                 MB3y8Z = location.ug;
-                                ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                                ps(folder.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                                 mb = 0;
                                 G5S1RZ = 0;
                                 lt = 0d;
@@ -320,14 +320,14 @@ namespace Pelvera.SPListX.Exporting {
                 } else if (!hw.FolderOptions.CreateRootFolder) {
                     MB3y8Z = location.ug;
                     kx = bg.aqa();
-                    ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                    ps(folder.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                     mb = 0;
                     G5S1RZ = 0;
                     lt = 0d;
                     ls = 0d;
                 }
             } catch (System.Exception ex) {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqb(), ex.Message);
             }
             return succeeded;
         }
@@ -337,10 +337,10 @@ namespace Pelvera.SPListX.Exporting {
         /// callers go on to build their paths from it. It returns false only if an exception was
         /// thrown.
         /// </summary>
-        private bool ExportListRootFolder(bool createFolder, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
+        private bool ExportListRootFolder(bool createFolder, RemoteSiteModel.ListViewInfo list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
             bool succeeded = false;
             bool folderRequested = false;
-            System.Guid listId = list != null ? list.__n75d6f53eed260574c386292f() : System.Guid.Empty;
+            System.Guid listId = list != null ? list.GetObjectId() : System.Guid.Empty;
             string errorMessage = string.Empty;
             try {
                 try {
@@ -353,8 +353,8 @@ namespace Pelvera.SPListX.Exporting {
                             errorMessage = string.Empty;
                             kr = bg.aov();
                             ks = bg.apt();
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
-                            LoggedObjectPath = string.Concat(currentList.__na125081a0ea7a5c88b26f709(), bg.җ());
+                            kt = currentList.GetFullUrl();
+                            LoggedObjectPath = string.Concat(currentList.GetFullUrl(), bg.җ());
                             ku = folderPath;
                             lf = list.BYp5WZ();
                             OOkLy = 1;
@@ -387,7 +387,7 @@ namespace Pelvera.SPListX.Exporting {
                 } catch (System.Exception ex) {
                     succeeded = false;
                     errorMessage = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
                 }
             } finally {
                 if (succeeded) {
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting {
                         ma++;
                         G5S1RZ++;
                         MB3y8Z = location.g1ReX();
-                        ps(currentList.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                        ps(currentList.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                         mb = 0;
                         G5S1RZ = 0;
                         lt = 0d;
@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting {
                         folderRequested = false;
                         rb();
                         MB3y8Z = location.g1ReX();
-                        ps(currentList.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                        ps(currentList.GetFullUrl(), ku, mb, G5S1RZ, lt, ls);
                         mb = 0;
                         G5S1RZ = 0;
                         lt = 0d;
@@ -442,10 +442,10 @@ namespace Pelvera.SPListX.Exporting {
         /// with its permissions. It always returns true. Every exception here is swallowed, so a
         /// single folder never stops the export.
         /// </summary>
-        private bool ExportFolderItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, string folderPath, string folderUrl, System.Guid listId) {
+        private bool ExportFolderItem(RemoteSiteModel.LibraryFolder folder, string folderPath, string folderUrl, System.Guid listId) {
             bool exportAsItem;
             System.Threading.Tasks.Task<string> permissionTask;
-            __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType;
+            RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType;
             string itemName;
             System.Func<string> permissionReader = null;
             ListExporter.be closure = new ListExporter.be();
@@ -460,15 +460,15 @@ namespace Pelvera.SPListX.Exporting {
                         // Permissions are read on a background task so they load while the content
                         // type is being looked up. The task result is only waited on in the
                         // metadata branch.
-                        if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9()) {
+                        if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9()) {
                             System.Threading.Tasks.TaskFactory<string> factory = System.Threading.Tasks.Task<string>.Factory;
                             if (permissionReader == null) {
                                 permissionReader = new System.Func<string>(closure.KZhQ4Z);
                             }
                             permissionTask = factory.StartNew(permissionReader);
                         }
-                        kt = closure.folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                        contentType = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(closure.folder.__na9ab47c819acd40444456dc7());
+                        kt = closure.folder.__nd8854e557838932bfe799d76().GetFullUrl();
+                        contentType = currentList.GetContentTypes().GetByInternalNameOrTitle(closure.folder.__na9ab47c819acd40444456dc7());
                         // For lists of type 0, every folder is exported as an item. For type 1,
                         // exportAsItem stays false in both outcomes of the inner check.
                         if (currentList.__n44743630dc4ac83e8f128480() == 1) {
@@ -478,7 +478,7 @@ namespace Pelvera.SPListX.Exporting {
                         } else if (currentList.__n44743630dc4ac83e8f128480() == 0) {
                             exportAsItem = true;
                         }
-                        if (umLokZ) {
+                        if (rulesValid) {
                             if (exportAsItem) {
                                 itemName = pj(closure.folder.__n0e1977c003de40bf4804af25());
                                 ExportItemAndAttachments(folderPath, itemName, 1d, closure.folder.__n0e1977c003de40bf4804af25(), true, listId);
@@ -494,9 +494,9 @@ namespace Pelvera.SPListX.Exporting {
                                     jh = permissionTask.Result;
                                 }
                                 if (hw.Metadata.CreateMetadataFile) {
-                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.__n90d944290d5a871ef9c998ce(), closure.folder.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
+                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.__n90d944290d5a871ef9c998ce(), closure.folder.GetFullUrl(), folderPath, listId, true, (RemoteConnection.__n9d3725be7786878e408922eb)null);
                                 }
-                                po(closure.folder.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
+                                po(closure.folder.GetFullUrl(), la, kb, bg.aps());
                             }
                         }
                     }
@@ -517,13 +517,13 @@ namespace Pelvera.SPListX.Exporting {
         /// reports its own counters through pp(), or through the folder request handler. It returns
         /// false when content import is turned off or limited to the top level, and true otherwise.
         /// </summary>
-        private bool ExportListContents(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, double progressShare, ListExporter.ah location) {
+        private bool ExportListContents(RemoteSiteModel.LibraryFolder folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, RemoteSiteModel.ListViewInfo list, double progressShare, ListExporter.ah location) {
             if (hw.FolderOptions.DoNotImportAnyContent) {
                 return false;
             }
             // Lists not of type 1 use the ae item request with no location. Type-1 lists take the
             // second branch, which uses the ab request tied to the location.
-            if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ) {
+            if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && currentList.__n44743630dc4ac83e8f128480() != 1 && rulesValid) {
                 ListExporter.ListCollector<ListExporter.ae> itemRequest = null;
                 kr = bg.apj();
                 ks = bg.apk();
@@ -548,16 +548,16 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 // SharePoint 2007 sites ignore the filter unless the list template is 101, so the
                 // request is sent unfiltered.
-                if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.GetListTemplateId() != 101) {
                     clImz = string.Empty;
                     hi = false;
                 }
                 try {
                     try {
-                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
-                        hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
+                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, string.Empty);
+                        hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apl(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apl(), ex.Message);
                     }
                 } finally {
                     // Filter state is cleared after every request so it cannot leak into the next
@@ -566,12 +566,12 @@ namespace Pelvera.SPListX.Exporting {
                     clImz = string.Empty;
                     lg = false;
                     hi = false;
-                    pp(folder.__na125081a0ea7a5c88b26f709(), folderPath, lq, lr, lt, ls);
+                    pp(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
                     lq = 0;
                     lr = 0;
                 }
             } else if (!hw.FolderOptions.ImportFolderStructureOnly && bqj) {
-                if (exportItems && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ) {
+                if (exportItems && currentList.__n44743630dc4ac83e8f128480() == 1 && rulesValid) {
                     ListExporter.ListCollector<ListExporter.ab> rootItemRequest = null;
                     kr = bg.apm();
                     ks = bg.brf();
@@ -590,25 +590,25 @@ namespace Pelvera.SPListX.Exporting {
                     } else {
                         clImz = bg.abj();
                     }
-                    if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                    if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.GetListTemplateId() != 101) {
                         clImz = string.Empty;
                         hi = false;
                     }
                     try {
                         try {
-                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
-                            hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
+                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, location.g1ReX());
+                            hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath});
                         } catch (System.Exception ex) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath});
                         }
                     } finally {
                         rootItemRequest = null;
                         clImz = string.Empty;
                         lg = false;
                         hi = false;
-                        pp(folder.__na125081a0ea7a5c88b26f709(), folderPath, lq, lr, lt, ls);
+                        pp(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
                         lq = 0;
                         lr = 0;
                     }
@@ -619,7 +619,7 @@ namespace Pelvera.SPListX.Exporting {
             if (hw.FolderOptions.ImportTopLevelOnly) {
                 return false;
             }
-            if (bqj && umLokZ && exportSubFolders) {
+            if (bqj && rulesValid && exportSubFolders) {
                 ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler> folderRequest = null;
                 kr = bg.apo();
                 ks = bg.app();
@@ -640,18 +640,18 @@ namespace Pelvera.SPListX.Exporting {
                 } else {
                     clImz = bg.aed();
                 }
-                if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.GetListTemplateId() != 101) {
                     clImz = string.Empty;
                     hh = false;
                 }
                 try {
                     try {
-                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
-                        hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
+                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, location.g1ReX());
+                        hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath});
                     } catch (System.Exception ex) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath});
                     }
                 } finally {
                     folderRequest = null;

@@ -61,7 +61,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    credential = (NetworkCredential)__na963f81adc3205f5338c655e.Qen7jZ.__n09be94e686474b4080022170(information.ProfileName);
+                                    credential = (NetworkCredential)__na963f81adc3205f5338c655e.Qen7jZ.GetProfileCredential(information.ProfileName);
                                     if (information.ProfileName.Contains(b.ar.μ()))
                                     {
                                         profileParts = information.ProfileName.Split(new char[] { '\\' });
@@ -109,7 +109,7 @@ namespace Pelvera.SPListX.Exporting
                                 catch (Exception ex)
                                 {
                                     membersWritten = false;
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                                 }
                             }
                         }
@@ -148,7 +148,7 @@ namespace Pelvera.SPListX.Exporting
                             catch (Exception ex)
                             {
                                 ha.Add(groupName);
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                             }
                         }
                     }
@@ -159,7 +159,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                 }
             }
             finally
@@ -171,13 +171,13 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private void GetChildCounts(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, ref bool hasItems, ref bool hasSubFolders)
+        private void GetChildCounts(RemoteSiteModel.LibraryFolder folder, ref bool hasItems, ref bool hasSubFolders)
         {
             try
             {
                 hasItems = true;
                 hasSubFolders = true;
-                if (ppyWz != null && ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SP2010 && folder != null && folder.GetListItemProperties() != null)
+                if (currentWeb != null && currentWeb.GetObjectVersion().GetServerFamily() == SPVersionFamily.SP2010 && folder != null && folder.GetListItemProperties() != null)
                 {
                     Hashtable properties = folder.GetListItemProperties();
                     int itemCount = 0;
@@ -192,7 +192,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     hasSubFolders = folderCount > 0;
                     hasItems = itemCount > 0;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.__na125081a0ea7a5c88b26f709(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.GetFullUrl(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
                     properties = null;
                 }
             }
@@ -200,31 +200,31 @@ namespace Pelvera.SPListX.Exporting
             {
                 hasItems = true;
                 hasSubFolders = true;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.xb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.xb(), ex.Message);
             }
         }
 
-        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 listItem, ListExporter.i status)
+        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, RemoteSiteModel.ListViewInfo listItem, ListExporter.i status)
         {
             bool success = true;
             bool folderProcessed = false;
             string errorMessage = string.Empty;
             bool folderCreated = false, exportItemFolder = false;
-            Guid itemId = listItem != null ? listItem.__n75d6f53eed260574c386292f() : Guid.Empty;
-            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = null;
+            Guid itemId = listItem != null ? listItem.GetObjectId() : Guid.Empty;
+            RemoteSiteModel.LibraryFolder folder = null;
             DateTime createdDate = DateTime.Now;
             DateTime modifiedDate = DateTime.Now;
             string folderName;
             string targetPath = destinationPath;
             string sourceUrl = folderUrl;
             string folderTitle = folderUrl;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 sourceList = null;
+            RemoteSiteModel.SiteList sourceList = null;
             bool isList = false;
             bool hasSubFolders = true;
             bool hasItems = true;
             Task<string> permissionTask;
             bool exportListDirectly;
-            __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 listSettings;
+            RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 listSettings;
             string listFileName, itemFolderName;
             ListExporter.j itemRequest;
             ListExporter.n alternateItemRequest;
@@ -234,24 +234,24 @@ namespace Pelvera.SPListX.Exporting
             ev = 0;
             et = false;
             MB3y8Z = status.mg;
-            ed = ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString();
+            ed = currentWeb.GetObjectVersion().GetServerFamily().ToString();
             try
             {
                 try
                 {
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(source.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(source.GetType()))
                     {
-                        folder = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)source;
-                        createdDate = folder.__n0fc594b1c5bd7c30c6eac959();
-                        modifiedDate = folder.__nd0fc033fe0615cbd05cb88c8();
+                        folder = (RemoteSiteModel.LibraryFolder)source;
+                        createdDate = folder.GetTimeCreated();
+                        modifiedDate = folder.GetTimeModified();
                         exportItemFolder = false;
                         createSubFolder = createSubFolder && (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                         GetChildCounts(folder, ref hasItems, ref hasSubFolders);
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(source.GetType()))
+                    else if (typeof(RemoteSiteModel.SiteList).Equals(source.GetType()))
                     {
-                        sourceList = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)source;
-                        folder = sourceList.__n146b601a6eddf6b8feebfbba();
+                        sourceList = (RemoteSiteModel.SiteList)source;
+                        folder = sourceList.GetRootFolder();
                         createdDate = DateTime.Now;
                         modifiedDate = DateTime.Now;
                         exportItemFolder = fz.Metadata.MetadataType == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataType.View || (fz.FileOptions.ExportPhysicalFile && !fz.Metadata.CreateMetadataFile && !(fz.ViewOptions.ViewOptionType == Pelvera.SPListX.Exporting.Model.ViewOptions.ExportViewOption.DoNotExportView));
@@ -261,14 +261,14 @@ namespace Pelvera.SPListX.Exporting
                     if (string.IsNullOrEmpty(ib))
                     {
                         if (isList)
-                            umLokZ = lo(sourceList);
+                            rulesValid = lo(sourceList);
                         else
-                            umLokZ = lp(folder, destinationPath, 1d);
+                            rulesValid = lp(folder, destinationPath, 1d);
                     }
                     else
-                        umLokZ = false;
+                        rulesValid = false;
 
-                    folderTitle = folder.__na125081a0ea7a5c88b26f709();
+                    folderTitle = folder.GetFullUrl();
                     sourceUrl = folderUrl;
                     if (sourceUrl.EndsWith(b.ar.vp()))
                         sourceUrl = sourceUrl.Substring(0, sourceUrl.LastIndexOf(b.ar.vp()));
@@ -280,7 +280,7 @@ namespace Pelvera.SPListX.Exporting
 
                     dw = b.ar.vq();
                     dx = b.ar.vr();
-                    dy = folder.__na125081a0ea7a5c88b26f709();
+                    dy = folder.GetFullUrl();
                     LoggedObjectPath = folderTitle + b.ar.vp();
                     dz = targetPath;
                     ek = folder.BYp5WZ();
@@ -303,13 +303,13 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (fz.Metadata.ExportMetadataColumns != 0 && !isList)
                             {
-                                if (fz.PermissionOptions.ExportPermission && fz.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                                if (fz.PermissionOptions.ExportPermission && fz.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                                 {
                                     permissionTask = Task<string>.Factory.StartNew(() => GetItemPermissionsXml(folder));
                                 }
                                 folderProcessed = true;
-                                dy = folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                listSettings = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(folder.__na9ab47c819acd40444456dc7());
+                                dy = folder.__nd8854e557838932bfe799d76().GetFullUrl();
+                                listSettings = currentList.GetContentTypes().GetByInternalNameOrTitle(folder.__na9ab47c819acd40444456dc7());
                                 if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
                                     if (listSettings != null && !listSettings.Id.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511())
@@ -317,7 +317,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (currentList.__n44743630dc4ac83e8f128480() == 0)
                                     exportListDirectly = true;
-                                if (umLokZ)
+                                if (rulesValid)
                                 {
                                     if (exportListDirectly)
                                     {
@@ -338,14 +338,14 @@ namespace Pelvera.SPListX.Exporting
                                         if (fz.Metadata.CreateMetadataFile)
                                         {
                                             if (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
-                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
+                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.GetFullUrl(), targetPath, itemId, true);
                                         }
-                                        kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
+                                        kj(folder.GetFullUrl(), ef, df);
                                     }
                                 }
                             }
 
-                            if (umLokZ && folder.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (rulesValid && folder.GetList().GetListTemplateId() != 108)
                             {
                                 if (createSubFolder && fz.FileOptions.ExportPhysicalFile)
                                 {
@@ -355,7 +355,7 @@ namespace Pelvera.SPListX.Exporting
                                     folderProcessed = true;
                                     try
                                     {
-                                        if (!a.u.pg(targetPath) && umLokZ)
+                                        if (!a.u.pg(targetPath) && rulesValid)
                                         {
                                             fg++;
                                             fe++;
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting
                                             a.u.lDpGfZ(targetPath, folderName);
                                             folderCreated = true;
                                             folderProcessed = true;
-                                            kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
+                                            kj(folder.GetFullUrl(), ef, df);
                                             success = true;
                                         }
                                     }
@@ -372,7 +372,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         success = false;
                                         errorMessage = ex.Message;
-                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
+                                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
                                     }
                                     finally
                                     {
@@ -406,7 +406,7 @@ namespace Pelvera.SPListX.Exporting
                                                 it();
                                                 gx = false;
                                                 MB3y8Z = status.mg;
-                                                kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                                kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                                 fg = 0;
                                                 G5S1RZ = 0;
                                                 ey = 0d;
@@ -421,7 +421,7 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                                 folderProcessed = false;
                                                 MB3y8Z = status.mg;
-                                                kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                                kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                                 fg = 0;
                                                 G5S1RZ = 0;
                                                 ey = 0d;
@@ -434,15 +434,15 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     MB3y8Z = status.mg;
                                     ec = b.ar.vy();
-                                    kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                    kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                     fg = 0;
                                     G5S1RZ = 0;
                                     ey = 0d;
                                     ex = 0d;
                                 }
-                                if (listItem != null && listItem.__n7833a596e91f83b1fc5ecb62() && !exportItemFolder)
+                                if (listItem != null && listItem.GetViewFieldsXml() && !exportItemFolder)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vz(), b.ar.wa(), string.Format(b.ar.wb(), listItem.BYp5WZ()));
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vz(), b.ar.wa(), string.Format(b.ar.wb(), listItem.BYp5WZ()));
                                     return false;
                                 }
                                 try
@@ -457,7 +457,7 @@ namespace Pelvera.SPListX.Exporting
                                             errorMessage = string.Empty;
                                             dw = b.ar.vq();
                                             dx = b.ar.wc();
-                                            dy = folder.__na125081a0ea7a5c88b26f709();
+                                            dy = folder.GetFullUrl();
                                             LoggedObjectPath = folderTitle + b.ar.vp();
                                             dz = targetPath;
                                             ek = listItem.BYp5WZ();
@@ -493,7 +493,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     success = false;
                                     errorMessage = ex.Message;
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
                                 }
                                 finally
                                 {
@@ -524,7 +524,7 @@ namespace Pelvera.SPListX.Exporting
                                             ff++;
                                             G5S1RZ++;
                                             MB3y8Z = status.g1ReX();
-                                            kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                            kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                             fg = 0;
                                             G5S1RZ = 0;
                                             ey = 0d;
@@ -535,7 +535,7 @@ namespace Pelvera.SPListX.Exporting
                                             folderProcessed = false;
                                             it();
                                             MB3y8Z = status.g1ReX();
-                                            kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                            kn(folder.GetFullUrl(), dz, fg, G5S1RZ, ey, ex);
                                             fg = 0;
                                             G5S1RZ = 0;
                                             ey = 0d;
@@ -561,7 +561,7 @@ namespace Pelvera.SPListX.Exporting
                                     ec = b.ar.we();
                                     ResultRemarks = jr(b.ar.wf(), ib);
                                     ResultNumber = -4;
-                                    eo = b.ar.wg() + folder.GetList().__na125081a0ea7a5c88b26f709() + b.ar.wh();
+                                    eo = b.ar.wg() + folder.GetList().GetFullUrl() + b.ar.wh();
                                     fb = 0;
                                 }
                                 if (string.IsNullOrEmpty(ec))
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), ex.Message);
                     }
                     finally
                     {
@@ -589,7 +589,7 @@ namespace Pelvera.SPListX.Exporting
                         return false;
                     if (!fz.FolderOptions.ImportFolderStructureOnly && azy)
                     {
-                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ)
+                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() != 1 && rulesValid)
                         {
                             itemRequest = null;
                             dw = b.ar.wj();
@@ -601,18 +601,18 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 wknLd(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wl(), clImz);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wl(), clImz);
                             }
                             try
                             {
                                 try
                                 {
-                                    itemRequest = new ListExporter.j(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
-                                    fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, itemRequest, false);
+                                    itemRequest = new ListExporter.j(this, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level);
+                                    fy.SendRequest(RequestType.ExportListItems, itemRequest, false);
                                 }
                                 catch (Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wm(), ex.Message);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wm(), ex.Message);
                                 }
                             }
                             finally
@@ -620,7 +620,7 @@ namespace Pelvera.SPListX.Exporting
                                 itemRequest = null;
                                 clImz = string.Empty;
                                 el = false;
-                                kk(folder.__na125081a0ea7a5c88b26f709(), targetPath, ev, ew, ey, ex);
+                                kk(folder.GetFullUrl(), targetPath, ev, ew, ey, ex);
                                 ev = 0;
                                 ew = 0;
                             }
@@ -628,7 +628,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     if (!fz.FolderOptions.ImportFolderStructureOnly && azy)
                     {
-                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ)
+                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() == 1 && rulesValid)
                         {
                             alternateItemRequest = null;
                             dw = b.ar.wn();
@@ -640,22 +640,22 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 wknLd(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wp(), clImz);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wp(), clImz);
                             }
                             try
                             {
                                 try
                                 {
-                                    alternateItemRequest = new ListExporter.n(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
-                                    fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, alternateItemRequest, false);
+                                    alternateItemRequest = new ListExporter.n(this, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level);
+                                    fy.SendRequest(RequestType.ExportListItems, alternateItemRequest, false);
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                                 }
                                 catch (Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                                 }
                             }
                             finally
@@ -663,7 +663,7 @@ namespace Pelvera.SPListX.Exporting
                                 alternateItemRequest = null;
                                 clImz = string.Empty;
                                 el = false;
-                                kk(folder.__na125081a0ea7a5c88b26f709(), targetPath, ev, ew, ey, ex);
+                                kk(folder.GetFullUrl(), targetPath, ev, ew, ey, ex);
                                 ev = 0;
                                 ew = 0;
                             }
@@ -673,7 +673,7 @@ namespace Pelvera.SPListX.Exporting
                     if (fz.FolderOptions.ImportTopLevelOnly)
                         return false;
 
-                    if (azy && umLokZ && hasSubFolders)
+                    if (azy && rulesValid && hasSubFolders)
                     {
                         folderRequest = null;
                         dw = b.ar.wr();
@@ -685,22 +685,22 @@ namespace Pelvera.SPListX.Exporting
                         {
                             wknLd(fz.FolderMetadataRules, hv);
                             hx = !string.IsNullOrEmpty(clImz);
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wt(), clImz);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wt(), clImz);
                         }
                         try
                         {
                             try
                             {
-                                folderRequest = new ListExporter.k(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
-                                fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportFolders, folderRequest, false);
+                                folderRequest = new ListExporter.k(this, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level, status.g1ReX());
+                                fy.SendRequest(RequestType.ExportFolders, folderRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                             }
                             catch (Exception ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                             }
                         }
                         finally
@@ -716,7 +716,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                 }
             }
             finally
@@ -733,7 +733,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                 }
             }
             return true;

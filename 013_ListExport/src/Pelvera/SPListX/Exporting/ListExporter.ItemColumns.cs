@@ -1,7 +1,7 @@
-using __na20a411797ef57c2117596ae;
+using LogAccess;
 using __na963f81adc3205f5338c655e;
-using __n9571a7e38acef1757c493517;
-using __n8831e52a606fea458d2c00e5;
+using RemoteSiteModel;
+using RemoteConnection;
 using Microsoft.SharePoint.Client;
 using System;
 using System.Collections;
@@ -20,9 +20,9 @@ namespace Pelvera.SPListX.Exporting
 {
 	public class ListExporter : u, C0mct, IMetadataTracker
 	{
-		private void InitializeColumns(__n91f896a55e0fb7e0201555a4 context)
+		private void InitializeColumns(SiteList context)
 		{
-			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
+			if (MetadataFileWriter != null && MetadataFileWriter.IsSuccessful)
 			{
 				try
 				{
@@ -59,7 +59,7 @@ namespace Pelvera.SPListX.Exporting
 						il = MetadataFileWriter.AddColumn(bg.avc(), bg.aoe(), false);
 						im = MetadataFileWriter.AddColumn(bg.avb(), bg.aoe(), false);
 					}
-					if (hw.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
+					if (hw.PermissionOptions.ExportPermission && currentWeb.__n3bb7b983834f2523ff7a01f9())
 					{
 						id = MetadataFileWriter.AddColumn(bg.auv(), bg.з(), false);
 						if (hw.PermissionOptions.CreateInheritedColumn)
@@ -74,12 +74,12 @@ namespace Pelvera.SPListX.Exporting
 					// An initialization failure is kept in bqt rather than thrown, so the export
 					// goes on with whichever handles were created.
 					bqt = e.Message;
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.awo(), e.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avf(), bg.awo(), e.Message);
 				}
 				catch (Exception ex)
 				{
 					bqt = ex.Message;
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.awo(), ex.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avf(), bg.awo(), ex.Message);
 				}
 			}
 		}
@@ -113,7 +113,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awk(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awk(), ex.Message);
 				return result;
 			}
 			finally
@@ -121,7 +121,7 @@ namespace Pelvera.SPListX.Exporting
 				values = null;
 			}
 		}
-		private void GetDates(Hashtable values, __n91f896a55e0fb7e0201555a4 context, ref string firstDate, ref string secondDate)
+		private void GetDates(Hashtable values, SiteList context, ref string firstDate, ref string secondDate)
 		{
 			try
 			{
@@ -162,7 +162,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awj(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awj(), ex.Message);
 			}
 			finally
 			{
@@ -207,7 +207,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awi(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awi(), ex.Message);
 			}
 			finally
 			{
@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awh(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awh(), ex.Message);
 				return result;
 			}
 			finally
@@ -272,7 +272,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awg(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awg(), ex.Message);
 				return result;
 			}
 			finally
@@ -280,7 +280,7 @@ namespace Pelvera.SPListX.Exporting
 				listItem = null;
 			}
 		}
-		private void FillColumnValues(__n91f896a55e0fb7e0201555a4 context, bool useFieldValues, Hashtable fieldValues, Hashtable properties)
+		private void FillColumnValues(SiteList context, bool useFieldValues, Hashtable fieldValues, Hashtable properties)
 		{
 			object obj = null;
 			string text = string.Empty;
@@ -290,7 +290,7 @@ namespace Pelvera.SPListX.Exporting
 			try
 			{
 				cultureInfo = new CultureInfo(context.__n1d5807abc8184973b577bed1(), false);
-				foreach (__nd840af5e531319a76129f339 item in ColumnSet.bqy)
+				foreach (RemoteListField item in ColumnSet.bqy)
 				{
 					// The column struct is copied out of hy, changed, and stored back under the
 					// same key. Without the write-back, changes to wu would be lost.
@@ -310,7 +310,7 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception ex)
 						{
 							stringBuilder.AppendFormat(bg.avy(), item.BYp5WZ(), ex.Message);
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), item.BYp5WZ(), text, column.eHtMe, ex.Message);
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), item.BYp5WZ(), text, column.eHtMe, ex.Message);
 						}
 						column.wu = obj;
 						if (obj != null && (column.fPbqP == bg.alj() || column.fPbqP == bg.aaj()))
@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
 								// value parses in the site culture. The sign of b3xyB() picks the
 								// direction. A negative value moves the date forward a day, a
 								// positive one moves it back, and zero leaves it unchanged.
-								if (context.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && context.__n44743630dc4ac83e8f128480() == 1 && DateTime.TryParse(column.wu.ToString(), cultureInfo, DateTimeStyles.None, out dateTime))
+								if (context.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && context.__n44743630dc4ac83e8f128480() == 1 && DateTime.TryParse(column.wu.ToString(), cultureInfo, DateTimeStyles.None, out dateTime))
 								{
 									try
 									{
@@ -343,7 +343,7 @@ namespace Pelvera.SPListX.Exporting
 										// and the failure is recorded for the item.
 										dateTime = DateTime.Now;
 										stringBuilder.AppendFormat(bg.avy(), item.BYp5WZ(), ex2.Message);
-										__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.awa(), item.BYp5WZ(), text, ex2.Message);
+										ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.awa(), item.BYp5WZ(), text, ex2.Message);
 									}
 									// Date-only values are written with the site culture's short
 									// date pattern and no time part. For example, under en-US a
@@ -360,11 +360,11 @@ namespace Pelvera.SPListX.Exporting
 						continue;
 					}
 					// Property keys are the column's e3qLTZ name after encoding through
-					// __nf642d4821b67aa20eb580cb8, so the lookup and the read below must use the
+					// EncodeFieldName, so the lookup and the read below must use the
 					// same encoded key.
-					if (properties != null && properties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(column.e3qLTZ)))
+					if (properties != null && properties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(column.e3qLTZ)))
 					{
-						obj = properties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(column.e3qLTZ)];
+						obj = properties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(column.e3qLTZ)];
 						column.wu = obj;
 						try
 						{
@@ -414,14 +414,14 @@ namespace Pelvera.SPListX.Exporting
 								}
 								catch (Exception ex3)
 								{
-									__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.awe(), item.BYp5WZ(), text, ex3.Message);
+									ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.awe(), item.BYp5WZ(), text, ex3.Message);
 								}
 							}
 						}
 						catch (Exception ex4)
 						{
 							stringBuilder.AppendFormat(bg.avy(), item.BYp5WZ(), ex4.Message);
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), item.BYp5WZ(), text, column.eHtMe, ex4.Message);
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), item.BYp5WZ(), text, column.eHtMe, ex4.Message);
 						}
 						finally
 						{
@@ -439,7 +439,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex5)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), ex5.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), ex5.Message);
 			}
 			finally
 			{
@@ -454,7 +454,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 			}
 		}
-		private void WriteColumnValue(ak column, __nd840af5e531319a76129f339 field, __n9d3725be7786878e408922eb listItem)
+		private void WriteColumnValue(ak column, RemoteListField field, __n9d3725be7786878e408922eb listItem)
 		{
 			try
 			{
@@ -471,7 +471,7 @@ namespace Pelvera.SPListX.Exporting
 				// the format for the column's type.
 				if (metadataCustomFormats.Count > 0)
 				{
-					metadataFormats = ni(field.__nb0abfb095c5eae6afe17cf63(), field.BYp5WZ());
+					metadataFormats = ni(field.GetFieldTypeName(), field.BYp5WZ());
 				}
 				else
 				{
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
 				else if (string.Equals(column.fPbqP, bg.avp()))
 				{
 					string error = string.Empty;
-					string text = hv.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(), hv, column.wu.ToString(), currentList, ref error);
+					string text = hv.MFcEb().rcq6mZ(currentWeb.__n1953fde343b39b9acb0f4be5(), hv, column.wu.ToString(), currentList, ref error);
 					if (string.IsNullOrEmpty(error))
 					{
 						MetadataFileWriter.ButXn(text);
@@ -571,7 +571,7 @@ namespace Pelvera.SPListX.Exporting
 								}
 								catch (Exception ex)
 								{
-									__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.avt(), ex.Message);
+									ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.avt(), ex.Message);
 								}
 							}
 						}
@@ -585,7 +585,7 @@ namespace Pelvera.SPListX.Exporting
 						try
 						{
 							string text3 = string.Empty;
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avv(), field.GetDisplayName());
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avv(), field.GetDisplayName());
 							text3 = field.rQfWqZ(listItem as __n5b65c8d2f999be42dfda165b);
 							// For list rows (IsList), rich text is HTML-decoded before writing.
 							// Document rows keep the text as stored.
@@ -597,7 +597,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						catch (Exception ex3)
 						{
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avw(), ex3.Message);
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avw(), ex3.Message);
 							if (MetadataFileWriter.IsList)
 							{
 								MetadataFileWriter.ButXn(HttpUtility.HtmlDecode(column.wu.ToString()));
@@ -624,10 +624,10 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex4)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.avx(), ex4.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.avx(), ex4.Message);
 			}
 		}
-		private double WriteItem(__n91f896a55e0fb7e0201555a4 context, Hashtable fieldValues, Hashtable properties, string fileUrl, string filePath, Guid guid, bool useFieldValues, __n9d3725be7786878e408922eb item)
+		private double WriteItem(SiteList context, Hashtable fieldValues, Hashtable properties, string fileUrl, string filePath, Guid guid, bool useFieldValues, __n9d3725be7786878e408922eb item)
 		{
 			double result = 0.0;
 			StringBuilder stringBuilder = new StringBuilder();
@@ -640,7 +640,7 @@ namespace Pelvera.SPListX.Exporting
 			try
 			{
 				errorNotes = new StringBuilder();
-				if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+				if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
 				{
 					MetadataFileWriter.SetValue(id, jh);
 					if (hw.PermissionOptions.CreateInheritedColumn)
@@ -706,19 +706,19 @@ namespace Pelvera.SPListX.Exporting
 							MetadataFileWriter.SetValue(il, text2);
 							MetadataFileWriter.SetValue(im, secondUser);
 						}
-						if (MetadataFileWriter.vf8GbZ)
+						if (MetadataFileWriter.IsSuccessful)
 						{
 							MetadataFileWriter.__na6d1418037554e03621158fd();
 							// The header row is written once, and the flag is cleared so it is not
 							// repeated.
 							if (MetadataFileWriter.ZPW2Q)
 							{
-								pw(currentList.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.bqx);
+								pw(currentList.GetFullUrl(), MetadataFileWriter.bqx);
 								MetadataFileWriter.ZPW2Q = false;
 							}
 							FillColumnValues(context, useFieldValues, fieldValues, properties);
 							ak column;
-							foreach (__nd840af5e531319a76129f339 field in ColumnSet.bqy)
+							foreach (RemoteListField field in ColumnSet.bqy)
 							{
 								try
 								{
@@ -746,11 +746,11 @@ namespace Pelvera.SPListX.Exporting
 								}
 								catch (Exception ex)
 								{
-									__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avg(), ex.Message);
+									ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avg(), ex.Message);
 								}
 							}
 							km = "";
-							MetadataFileWriter.D9k1V();
+							MetadataFileWriter.SaveMetadata();
 							ResultNumber = 1;
 							lw++;
 							if (!string.IsNullOrEmpty(errorNotes.ToString()))
@@ -788,12 +788,12 @@ namespace Pelvera.SPListX.Exporting
 				{
 					ResultNumber = -1;
 					kx = bg.avi();
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avj(), ex2);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avj(), ex2);
 				}
 			}
 			catch (Exception ex3)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avk(), bg.avj(), ex3);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avk(), bg.avj(), ex3);
 			}
 			finally
 			{

@@ -11,7 +11,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Method to write the XML file in XML mode
         /// </summary>
-        private void WriteItemXml(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 provider, System.Collections.Hashtable htItemValues, string itemURL, string sFileName, Guid lItemId, System.Collections.Generic.Dictionary<string, string> customValues)
+        private void WriteItemXml(RemoteSiteModel.SiteList provider, System.Collections.Hashtable htItemValues, string itemURL, string sFileName, Guid lItemId, System.Collections.Generic.Dictionary<string, string> customValues)
         {
             // The writer is created lazily on first use for this item.
             if (MetadataFileWriter == null)
@@ -21,9 +21,9 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // Item permissions are written only when both permission options are on and the
-                // check on ppyWz passes; the permission column is then taken out of FBTW2Z so the
+                // check on currentWeb passes; the permission column is then taken out of FBTW2Z so the
                 // generic column loop below does not write it a second time.
-                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                 {
                     MetadataFileWriter.SetValue(id, qb(provider, htItemValues[bg.aac()].ToString()));
                     MetadataFileWriter.FBTW2Z.Remove(bg.auv());
@@ -84,7 +84,7 @@ namespace Pelvera.SPListX.Exporting
                     // is written as "a.docx".
                     MetadataFileWriter.SetValue(ih, sFileName.TrimEnd(new char[] { ';' }));
 
-                if (MetadataFileWriter.vf8GbZ)
+                if (MetadataFileWriter.IsSuccessful)
                 {
                     // Columns in bqw have already been written as fixed fields above, so they are
                     // dropped from FBTW2Z. This keeps them out of the per-column loop and stops
@@ -246,12 +246,12 @@ namespace Pelvera.SPListX.Exporting
                         }
                     }
 
-                    MetadataFileWriter.D9k1V();
+                    MetadataFileWriter.SaveMetadata();
                 }
             }
             catch (System.Exception exc)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avd(), bg.ave(), exc.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avd(), bg.ave(), exc.Message);
             }
         }
 
@@ -274,7 +274,7 @@ namespace Pelvera.SPListX.Exporting
 
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auu(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auu(), ex.Message);
             }
         }
 
@@ -293,7 +293,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aut(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aut(), ex.Message);
             }         
         }
         /// <summary>
@@ -335,7 +335,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aus(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aus(), ex.Message);
             }
 
         }
@@ -383,7 +383,7 @@ namespace Pelvera.SPListX.Exporting
 
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aur(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aur(), ex.Message);
             }
         }
 
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aup(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aup(), ex.Message);
             }
 
             return dtRow;
@@ -465,7 +465,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auo(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auo(), ex.Message);
             }
         }
 
@@ -547,7 +547,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aun(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aun(), ex.Message);
             }
         }
 
@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aum(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aum(), ex.Message);
             }
         }
 
@@ -661,7 +661,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aul(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aul(), ex.Message);
             }
             return returnValue;
         }
@@ -721,7 +721,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auk(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auk(), ex.Message);
             }
 
         }
@@ -756,7 +756,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auj(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auj(), ex.Message);
             }
             finally
             {
@@ -795,7 +795,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auj(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auj(), ex.Message);
             }
             finally
             {
@@ -821,10 +821,10 @@ namespace Pelvera.SPListX.Exporting
             {
 
 
-                // The author file is written only for these three ZLQ3L values. For any other
+                // The author file is written only for these three taskMode values. For any other
                 // value, this method does nothing.
-                if (ZLQ3L != bg.atz() &&
-                    ZLQ3L != bg.aua() && ZLQ3L != bg.aex())
+                if (taskMode != bg.atz() &&
+                    taskMode != bg.aua() && taskMode != bg.aex())
                 {
                     return;
                 }
@@ -833,7 +833,7 @@ namespace Pelvera.SPListX.Exporting
                     Directory.CreateDirectory(folderPath);
                 }
                 encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
-                string delimitChar = encObj.__n7ad174279e48c03a8958ff8e();
+                string delimitChar = encObj.GetListDelimiter();
                 // An empty delimiter from the settings object falls back to bg.Τ().
                 if (delimitChar == string.Empty)
                 {
@@ -864,7 +864,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aue(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aue(), ex.Message);
             }
         }
 
@@ -882,7 +882,7 @@ namespace Pelvera.SPListX.Exporting
                     Directory.CreateDirectory(taskLogFolder);
                 }
                 encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
-                string delimitChar = encObj.__n7ad174279e48c03a8958ff8e();
+                string delimitChar = encObj.GetListDelimiter();
                 if (delimitChar == string.Empty)
                 {
                     delimitChar = bg.Τ();
@@ -908,7 +908,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aty(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aty(),
                     ex.Message);
             }
         }
@@ -932,7 +932,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.ati(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.ati(), ex.Message);
             }
         }
 
@@ -992,7 +992,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.ath(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.ath(), ex.Message);
             }
         }
 
@@ -1028,14 +1028,14 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.atb(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.atb(), ex.Message);
             }
         }
 
         private bool ExportItemMetadata(string sItemUrl, string sListUrl, bool bFolder, double lfileSize, object gItemId, string gContentId)
         {
             bool blnReturn = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62> SPDFolderListofListCol = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62>();
+            System.Collections.Generic.List<RemoteSiteModel.ListViewInfo> SPDFolderListofListCol = new System.Collections.Generic.List<RemoteSiteModel.ListViewInfo>();
             try
             {
 
@@ -1063,7 +1063,7 @@ namespace Pelvera.SPListX.Exporting
                 if (SPDFolderListofListCol.Count > 0)
                 {
                     int viewNumber = 0;
-                    foreach (__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 columns in SPDFolderListofListCol)
+                    foreach (RemoteSiteModel.ListViewInfo columns in SPDFolderListofListCol)
                     {
                         // Before each view, XewKZ is reset and the writer is closed and cleared,
                         // so mBsTm opens a fresh writer for that view.
@@ -1088,7 +1088,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.asz(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.asz(), ex.Message);
             }
             return blnReturn;
         }

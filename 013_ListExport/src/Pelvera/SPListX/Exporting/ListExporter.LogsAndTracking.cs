@@ -30,7 +30,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // Only an empty string triggers the fallback; a null result is passed through to
                 // the log line unchanged.
-                string IpAddress = OvKoI.__n7ad174279e48c03a8958ff8e();
+                string IpAddress = OvKoI.GetListDelimiter();
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -78,7 +78,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akl(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akl(), ex.Message);
             }
         }
 
@@ -91,7 +91,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
 
-                string IpAddress = OvKoI.__n7ad174279e48c03a8958ff8e();
+                string IpAddress = OvKoI.GetListDelimiter();
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -108,7 +108,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akj(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akj(), ex.Message);
             }
         }
 
@@ -121,7 +121,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
 
-                string IpAddress = OvKoI.__n7ad174279e48c03a8958ff8e(); ;
+                string IpAddress = OvKoI.GetListDelimiter(); ;
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -154,7 +154,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exx)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akg(), exx.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akg(), exx.Message);
             }
         }
 
@@ -167,7 +167,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The summary line carries fewer fields than the list event line, with QHQfc and
                 // lk in place of the error fields.
-                string IpAddress = OvKoI.__n7ad174279e48c03a8958ff8e(); ;
+                string IpAddress = OvKoI.GetListDelimiter(); ;
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -182,7 +182,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akf(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akf(), ex.Message);
             }
         }
 
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
             ir = Environment.UserDomainName + bg.acq() + Environment.UserName;
             try
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.ajy(), ir);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.ajy(), ir);
 
                 // For the online provider a fixed value replaces the user identity; otherwise om
                 // resolves it from gg.
@@ -209,11 +209,11 @@ namespace Pelvera.SPListX.Exporting
                 else
                     ir = om(gg);
 
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.aka(), ir);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.aka(), ir);
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), ex.Message);
             }
             finally
             {
@@ -225,7 +225,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), bg.akd(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), bg.akd(), ex.Message);
                 }
             }
         }
@@ -295,16 +295,16 @@ namespace Pelvera.SPListX.Exporting
                 else
                     path = hw.Metadata.MetadataFileExportPath;
 
-                // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
+                // When taskMode matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
-                if (ZLQ3L == bg.aex())
+                if (taskMode == bg.aex())
                     _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
                     _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajw(), ex.Message);
             }
         }
         #region Model Properties
@@ -393,22 +393,22 @@ namespace Pelvera.SPListX.Exporting
         /// Adds the column information to the dataset
         /// </summary>
         /// <param name="listViewFormatted">The list view formatted.</param>
-        private void AddListColumnInformation(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listViewFormatted)
+        private void AddListColumnInformation(RemoteSiteModel.SiteList listViewFormatted)
         {
             // A list is fully described only the first time it is seen. Later calls only refresh
             // the parent row's values.
             try
             {
-                DataRow listRow = libraryTable.Rows.Find(listViewFormatted.__na125081a0ea7a5c88b26f709());
+                DataRow listRow = libraryTable.Rows.Find(listViewFormatted.GetFullUrl());
                 if (listRow == null)
                 {
 
                     // The values are positional and must match the column order of libraryTable defined
                     // in CreateLogDataSet.
-                    libraryTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
+                    libraryTable.Rows.Add(listViewFormatted.GetFullUrl(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
                     if (!hw.Metadata.ExportMetadataColumns.Equals(ExportMetadataColumnsOptions.DontExport))
                     {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 format = null;
+                        RemoteSiteModel.RemoteListField format = null;
                         if (hw.Metadata.ExportMetadataColumns == ExportMetadataColumnsOptions.ExportSelected)
                         {
                             foreach (string columnName in ColumnSet.bqz.Keys)
@@ -417,9 +417,9 @@ namespace Pelvera.SPListX.Exporting
                                 // A selected column with no format is still recorded, under its
                                 // own name with a fixed type text and a false flag.
                                 if (format == null)
-                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), columnName, bg.aiw(), false);
+                                    logColumnTable.Rows.Add(listViewFormatted.GetFullUrl(), columnName, bg.aiw(), false);
                                 else
-                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.__nb0abfb095c5eae6afe17cf63(), true);
+                                    logColumnTable.Rows.Add(listViewFormatted.GetFullUrl(), format.BYp5WZ(), format.GetFieldTypeName(), true);
                             }
 
                         }
@@ -427,20 +427,20 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Every known metadata format is recorded with a true flag when all
                             // columns are exported.
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in ColumnSet.bqy)
+                            foreach (RemoteSiteModel.RemoteListField metadataFormat in ColumnSet.bqy)
                             {
-                                logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
+                                logColumnTable.Rows.Add(listViewFormatted.GetFullUrl(), metadataFormat.BYp5WZ(), metadataFormat.GetFieldTypeName(), true);
                             }
                         }
 
                     }
 
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
+                    foreach (RemoteSiteModel.RemoteListField documentLibraryColumnInformation in listViewFormatted.GetListFields())
                     {
-                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
+                        kj.Rows.Add(listViewFormatted.GetFullUrl(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.GetFieldTypeName());
                     }
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
 
                     if (hw.ListRuleSettings.ApplyExportCondition)
                     {
@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting
                             bool found = false;
                             // The scan continues after a match, and found stays true once set.
                             // Only condition fields with no matching column in currentList go to kk.
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (RemoteSiteModel.RemoteListField data in currentList.GetListFields())
                             {
                                 if (string.Equals(data.GetDisplayName(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                 {
@@ -458,7 +458,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             if (found == false)
                             {
-                                kk.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), collection.DisplayName, collection.FieldType, bg.aja());
+                                kk.Rows.Add(listViewFormatted.GetFullUrl(), collection.DisplayName, collection.FieldType, bg.aja());
                             }
                         }
 
@@ -475,14 +475,14 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The array has seven values, so only the first seven columns are overwritten
                     // and the remaining columns keep their values.
-                    listRow.ItemArray = new object[] { listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq };
+                    listRow.ItemArray = new object[] { listViewFormatted.GetFullUrl(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq };
                     libraryTable.AcceptChanges();
                     listRow = null;
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), ex.Message);
             }
         }
 
@@ -500,7 +500,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.aiv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.aiv(), ex.Message);
             }
             finally
             {
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahm(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahm(), ex.Message);
             }
         }
 
@@ -598,11 +598,11 @@ namespace Pelvera.SPListX.Exporting
             string tempSite = string.Empty;
             try
             {
-                // The site key comes from currentList when it exists, otherwise from ObjectUrl when ZLQ3L
+                // The site key comes from currentList when it exists, otherwise from ObjectUrl when taskMode
                 // matches bg.aex(), otherwise empty.
                 if (currentList != null)
-                    tempSite = currentList.__na125081a0ea7a5c88b26f709();
-                else if (ZLQ3L == bg.aex())
+                    tempSite = currentList.GetFullUrl();
+                else if (taskMode == bg.aex())
                     tempSite = ObjectUrl;
                 else
                     tempSite = "";
@@ -635,7 +635,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahl(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahl(), ex.Message);
             }
         }
 
@@ -797,7 +797,7 @@ namespace Pelvera.SPListX.Exporting
 
         private static string GetScopeValue(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
         {
-            return scopes.__n75d6f53eed260574c386292f();
+            return scopes.GetObjectId();
         }
 
         private static bool IsMatchingScopeForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
@@ -807,7 +807,7 @@ namespace Pelvera.SPListX.Exporting
 
         private static string GetScopeValueForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
         {
-            return scopes.__n75d6f53eed260574c386292f();
+            return scopes.GetObjectId();
         }
 
         /// <summary>

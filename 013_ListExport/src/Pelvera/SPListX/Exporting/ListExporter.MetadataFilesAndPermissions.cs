@@ -17,7 +17,7 @@ namespace Pelvera.SPListX.Exporting
         /// text is left in ResultRemarks. objectType is reset first, so a caller that receives null still
         /// sees the reset value and not one left over from a previous call.
         /// </summary>
-        private object WLqt4Z(string url, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 session, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType)
+        private object WLqt4Z(string url, RemoteConnection.WebConnection session, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType)
         {
             object remoteObject = null;
             try
@@ -26,13 +26,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         objectType = (Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType)(0);
                         string message = string.Empty;
-                        ppyWz = session.__nf0aee4889e3db025d72c081c(url, ref message, (WizardViews.__nf8556c77ce787ead4d373311)null);
+                        currentWeb = session.ConnectToWeb(url, ref message, (WizardViews.__nf8556c77ce787ead4d373311)null);
                         // This first tries the connection opened for this address. If that yields
                         // nothing, it falls back to the object resolver of the session.
-                        remoteObject = ppyWz.__n86160922911807d518cf89cb(url, ref objectType);
+                        remoteObject = currentWeb.GetObjectAtUrl(url, ref objectType);
                         if (remoteObject == null)
                         {
-                            remoteObject = session.__n54c1ce1ba6fc50634c15c081().__n86160922911807d518cf89cb(url, ref objectType);
+                            remoteObject = session.__n54c1ce1ba6fc50634c15c081().GetObjectAtUrl(url, ref objectType);
                         }
                     }
                 }
@@ -44,7 +44,7 @@ namespace Pelvera.SPListX.Exporting
                     // which is often more specific than the exception message. It is logged
                     // together with the message.
                     ResultRemarks = soapException.Detail.InnerText;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
                     {
                         url,
                         ResultRemarks,
@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 {
                     ResultRemarks = exception.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
                     {
                         url,
                         exception.Message
@@ -66,12 +66,12 @@ namespace Pelvera.SPListX.Exporting
             finally
             {
                 // The connection opened here is always disposed and cleared, even on failure, so
-                // ppyWz is null once this method returns.
-                if (ppyWz != null)
+                // currentWeb is null once this method returns.
+                if (currentWeb != null)
                 {
                     {
-                        ppyWz.Dispose();
-                        ppyWz = null;
+                        currentWeb.Dispose();
+                        currentWeb = null;
                     }
                 }
             }
@@ -83,7 +83,7 @@ namespace Pelvera.SPListX.Exporting
         /// rebuilt on every path as a map from each column key to its wrapper. The first column
         /// with a given key wins, and later duplicates are skipped.
         /// </summary>
-        private void WriteListMetadataFile(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, System.Guid viewId, string path)
+        private void WriteListMetadataFile(RemoteSiteModel.SiteList list, System.Guid viewId, string path)
         {
             string metadataFilePath = "";
             List<MetadataColumn> metadataColumns = new List<MetadataColumn>();
@@ -94,15 +94,15 @@ namespace Pelvera.SPListX.Exporting
             if (!viewId.Equals(System.Guid.Empty))
             {
                 {
-                    __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view;
+                    RemoteSiteModel.ListViewInfo view;
                     if (list.woNtw().ALLRTZ(viewId))
                     {
                         {
-                            view = list.woNtw().__ne4c57ab5376b93f4b1464415(viewId);
+                            view = list.woNtw().GetByInternalNameOrTitle(viewId);
                             viewName = view.BYp5WZ();
-                            var viewColumns = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+                            var viewColumns = new List<RemoteSiteModel.RemoteListField>();
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in view.GetViewFields())
+                            foreach (RemoteSiteModel.RemoteListField column in view.GetViewFields())
                             {
                                 {
                                     viewColumns.Add(column);
@@ -129,7 +129,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.Metadata.MetadataFileNameMaskSelection = MetadataOptions.MetadataFileNameConventions.UseFileNameMask;
                             viewName = string.Empty;
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.bqy)
+                            foreach (RemoteSiteModel.RemoteListField column in ColumnSet.bqy)
                             {
                                 {
                                     if (!hy.Contains(column.GetInternalName()))
@@ -152,7 +152,7 @@ namespace Pelvera.SPListX.Exporting
                     // created below.
                     CwoPMZ(currentList, ref ColumnSet, false);
                     hy = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.bqy)
+                    foreach (RemoteSiteModel.RemoteListField column in ColumnSet.bqy)
                     {
                         {
                             if (!hy.Contains(column.GetInternalName()))
@@ -228,10 +228,10 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     {
                                                         // The first XLSX writer is used only for one
-                                                        // particular ZLQ3L mode and only when search
+                                                        // particular taskMode mode and only when search
                                                         // buffering is off. Every other case uses the second
                                                         // writer.
-                                                        if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
+                                                        if (taskMode == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
                                                         {
                                                             {
                                                                 MetadataFileWriter = new XlsxMetadataWriter(this);
@@ -273,7 +273,7 @@ namespace Pelvera.SPListX.Exporting
                                             {
                                                 metadataFileName = hw.Metadata.MetadataFileName;
                                                 metadataFileName = metadataFileName.Replace(bg.abs(), list.BYp5WZ());
-                                                metadataFileName = metadataFileName.Replace(bg.acj(), list.__n75d6f53eed260574c386292f().ToString());
+                                                metadataFileName = metadataFileName.Replace(bg.acj(), list.GetObjectId().ToString());
                                                 if (!string.IsNullOrEmpty(viewName))
                                                 {
                                                     {
@@ -344,7 +344,7 @@ namespace Pelvera.SPListX.Exporting
                                         // applies only when the connection reports true, both
                                         // membership and permission export are enabled, and the
                                         // list ID is not excluded through jn.
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()))
                                         {
                                             {
                                                 Parallel.Invoke
@@ -366,7 +366,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (hw.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFilePath))
                                         {
                                             {
-                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, hw.__n092b58ae8835945738faf618());
+                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, hw.GetTaskType());
                                                 ph(list);
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
@@ -384,7 +384,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // CreateNew fails if the file already exists. That
                                                 // failure is caught below, and its message ends up
                                                 // in iq.
-                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, hw.__n092b58ae8835945738faf618());
+                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, hw.GetTaskType());
                                                 // A new file restarts both row counters at 1.
                                                 MetadataFileWriter.bqx = 1;
                                                 resumeRowNumber = 1;
@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
                                                         }
                                                     }
                                                 }
-                                                oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
+                                                oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
                                                     {
@@ -439,7 +439,7 @@ namespace Pelvera.SPListX.Exporting
                                         // address does not end with the ayn suffix. When the
                                         // connection reports false, only a message is stored in
                                         // kz.
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.GetFullUrl().EndsWith(bg.ayn()))
                                         {
                                             {
                                                 op(list);
@@ -447,10 +447,10 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
+                                            if (!currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
                                             {
                                                 {
-                                                    kz = bg.azk() + ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString() + bg.azl();
+                                                    kz = bg.azk() + currentWeb.GetObjectVersion().GetServerFamily().ToString() + bg.azl();
                                                 }
                                             }
                                         }
@@ -476,7 +476,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     {
                         iq = ex.Message;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
                         {
                             bg.azn(),
                             hw.Metadata.MetadataFileExportPath,
@@ -491,7 +491,7 @@ namespace Pelvera.SPListX.Exporting
         /// Overload used for per-file or per-list metadata. Unlike the view overload, this one can
         /// resume a file that is already known, using the stored name, writer mode and row counter.
         /// </summary>
-        private void WriteListMetadataFile(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, string fileName)
+        private void WriteListMetadataFile(RemoteSiteModel.SiteList list, string fileName)
         {
             var metadataFilePath = "";
             if (hw.Metadata.CreateMetadataFile)
@@ -547,7 +547,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.XLSX:
                                                 {
                                                     {
-                                                        if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
+                                                        if (taskMode == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
                                                         {
                                                             {
                                                                 MetadataFileWriter = new XlsxMetadataWriter(this);
@@ -593,10 +593,10 @@ namespace Pelvera.SPListX.Exporting
                                         else
                                         {
                                             {
-                                                metadataFileName = string.Format(bg.azi(), list.BYp5WZ(), list.__n75d6f53eed260574c386292f());
+                                                metadataFileName = string.Format(bg.azi(), list.BYp5WZ(), list.GetObjectId());
                                             }
                                         }
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()))
                                         {
                                             {
                                                 Parallel.Invoke
@@ -615,7 +615,7 @@ namespace Pelvera.SPListX.Exporting
                                         // A file that exists and is known to oq is resumed. It is
                                         // opened under the stored name hu with the stored mode
                                         // QjnIy, and row numbering continues from resumeRowNumber.
-                                        if (System.IO.File.Exists(metadataFilePath) && oq(list.__na125081a0ea7a5c88b26f709(), System.Guid.Empty, metadataFilePath))
+                                        if (System.IO.File.Exists(metadataFilePath) && oq(list.GetFullUrl(), System.Guid.Empty, metadataFilePath))
                                         {
                                             {
                                                 MetadataFileWriter.bqx = resumeRowNumber;
@@ -637,7 +637,7 @@ namespace Pelvera.SPListX.Exporting
                                                         if (hw.Metadata.AppendMetadataFile)
                                                         {
                                                             {
-                                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, ZLQ3L);
+                                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, taskMode);
                                                                 ph(list);
                                                             }
                                                         }
@@ -648,7 +648,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 {
                                                                     // CreateNew with the overwrite flag set makes the
                                                                     // writer replace the existing file.
-                                                                    MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
+                                                                    MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, taskMode);
                                                                     ph(list);
                                                                 }
                                                             }
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
@@ -682,7 +682,7 @@ namespace Pelvera.SPListX.Exporting
                                                 else
                                                 {
                                                     {
-                                                        MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
+                                                        MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, taskMode);
                                                         ph(list);
                                                         var relativePath = null as string;
                                                         lh = MetadataFileWriter.FileName;
@@ -699,7 +699,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
@@ -719,7 +719,7 @@ namespace Pelvera.SPListX.Exporting
                                         li = new List<ListViewInformation>();
                                         lu++;
                                         iq = kn;
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        if (currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.GetFullUrl().EndsWith(bg.ayn()))
                                         {
                                             {
                                                 op(list);
@@ -727,10 +727,10 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
+                                            if (!currentWeb.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
                                             {
                                                 {
-                                                    kz = bg.azk() + ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString() + bg.azl();
+                                                    kz = bg.azk() + currentWeb.GetObjectVersion().GetServerFamily().ToString() + bg.azl();
                                                 }
                                             }
                                         }
@@ -756,7 +756,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     {
                         iq = ex.Message;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
                         {
                             bg.azn(),
                             hw.Metadata.MetadataFileExportPath,
@@ -772,7 +772,7 @@ namespace Pelvera.SPListX.Exporting
         /// E9JvAZ columns are cleared after each row so their values do not carry over into the
         /// next data row. Errors are logged and never rethrown.
         /// </summary>
-        private void op(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        private void op(RemoteSiteModel.SiteList list)
         {
             try
             {
@@ -780,7 +780,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.PermissionOptions.ExportSitePermissions)
                     {
                         {
-                            MetadataFileWriter.SetValue(ic, list.GetWeb().__n35486bd99d56c30be7b46863().ToString());
+                            MetadataFileWriter.SetValue(ic, list.GetWeb().GetObjectUrl().ToString());
                             MetadataFileWriter.SetValue(ie, ia);
                             MetadataFileWriter.SetValue(id, qa(true, false, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)
@@ -803,7 +803,7 @@ namespace Pelvera.SPListX.Exporting
                             // The values must be set before the row is committed by these two
                             // calls. The fields are cleared only after the commit.
                             MetadataFileWriter.__na6d1418037554e03621158fd();
-                            MetadataFileWriter.D9k1V();
+                            MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
                             MetadataFileWriter.SetValue(E9JvAZ, "");
                         }
@@ -811,7 +811,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.PermissionOptions.ExportListPermissions)
                     {
                         {
-                            MetadataFileWriter.SetValue(ic, list.__na125081a0ea7a5c88b26f709());
+                            MetadataFileWriter.SetValue(ic, list.GetFullUrl());
                             MetadataFileWriter.SetValue(ie, ia);
                             MetadataFileWriter.SetValue(id, qa(false, true, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)
@@ -832,7 +832,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                             }
                             MetadataFileWriter.__na6d1418037554e03621158fd();
-                            MetadataFileWriter.D9k1V();
+                            MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
                             MetadataFileWriter.SetValue(E9JvAZ, "");
                         }
@@ -842,7 +842,7 @@ namespace Pelvera.SPListX.Exporting
             catch (System.Exception ex)
             {
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azg(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azg(), ex.Message);
                 }
             }
         }
@@ -890,7 +890,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         {
                                             resumeRowNumber = 1;
-                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aze(), ex.Message);
+                                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aze(), ex.Message);
                                         }
                                     }
                                     result = true;
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
             catch (System.Exception ex)
             {
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azf(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azf(), ex.Message);
                 }
             }
             return result;
@@ -926,7 +926,7 @@ namespace Pelvera.SPListX.Exporting
         /// column set. reset also runs re first. columnSet is passed by ref so that the caller's
         /// field is replaced.
         /// </summary>
-        private void CwoPMZ(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, ref eVnf1Z columnSet, bool reset)
+        private void CwoPMZ(RemoteSiteModel.SiteList list, ref eVnf1Z columnSet, bool reset)
         {
             if (reset)
             {
@@ -986,7 +986,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         {
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in columnSet.bqy)
+                            foreach (RemoteSiteModel.RemoteListField column in columnSet.bqy)
                             {
                                 {
                                     if (!hy.ContainsKey(column.GetInternalName()))
@@ -1002,7 +1002,7 @@ namespace Pelvera.SPListX.Exporting
                     catch (System.Exception ex)
                     {
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
                             {
                                 bg.azc(),
                                 ex.Message
@@ -1019,11 +1019,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 lf = list.BYp5WZ();
                                 OOkLy = 1;
-                                kt = list.__na125081a0ea7a5c88b26f709();
-                                LoggedObjectPath = list.__na125081a0ea7a5c88b26f709();
+                                kt = list.GetFullUrl();
+                                LoggedObjectPath = list.GetFullUrl();
                                 ResultNumber = 1;
                                 ResultRemarks = le;
-                                lj = string.Concat(bg.azd(), list.__na125081a0ea7a5c88b26f709(), bg.ο());
+                                lj = string.Concat(bg.azd(), list.GetFullUrl(), bg.ο());
                                 rb();
                                 ResultRemarks = le;
                                 pq(LoggedObjectPath, ku, 0.0, 0.0, 0.0, 0.0);
@@ -1117,7 +1117,7 @@ namespace Pelvera.SPListX.Exporting
             catch (System.Exception ex)
             {
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.ayz(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.ayz(), ex.Message);
                 }
             }
             return stringBuilder.ToString();
@@ -1140,7 +1140,7 @@ namespace Pelvera.SPListX.Exporting
             catch (System.Exception ex)
             {
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.ayt(), new object[]
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.ayt(), new object[]
                     {
                         value,
                         ex.Message

@@ -1,6 +1,6 @@
 namespace Pelvera.SPListX.Exporting
 {
-	using __na20a411797ef57c2117596ae;
+	using LogAccess;
 	using System;
 	using System.Collections.Generic;
 	using System.Data;
@@ -33,7 +33,7 @@ namespace Pelvera.SPListX.Exporting
 								// from bg.aex() and search buffering is off; a new metadata format
 								// needs its own case here, otherwise MetadataFileWriter keeps whatever it held
 								// before.
-								if ((st.ZLQ3L == bg.aex()) && (!(st.hw.SearchRuleSettings.EnableSearchBuffering)))
+								if ((st.taskMode == bg.aex()) && (!(st.hw.SearchRuleSettings.EnableSearchBuffering)))
 								{
 									st.MetadataFileWriter = new XlsxMetadataWriter((IMetadataTracker)st);
 								}
@@ -61,16 +61,16 @@ namespace Pelvera.SPListX.Exporting
 						{
 							if (st.hw.Metadata.AppendMetadataFile)
 							{
-								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.Append, true, st.ZLQ3L);
+								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.Append, true, st.taskMode);
 							}
 							else if (st.hw.Metadata.OverwriteMetadataFile)
 							{
-								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.ZLQ3L);
+								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.taskMode);
 							}
 						}
 						else
 						{
-							st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.ZLQ3L);
+							st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.taskMode);
 						}
 
 						// The two header columns from afa and, when physical files are exported,
@@ -93,7 +93,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						// Any failure while choosing or opening the exporter is logged and
 						// swallowed, so the export continues without metadata.
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aff(), caught.Message);
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aff(), caught.Message);
 					}
 				}
 			}
@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
 					st.MetadataFileWriter.__na6d1418037554e03621158fd();
 					st.MetadataFileWriter.ButXn(strParam1);
 					st.MetadataFileWriter.ButXn(strParam2);
-					st.MetadataFileWriter.D9k1V();
+					st.MetadataFileWriter.SaveMetadata();
 					// Only the status from aeu is replaced by aev; any other status set earlier is
 					// kept.
 					if (st.kx.Equals(bg.aeu()))
@@ -129,7 +129,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aew(), caught.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aew(), caught.Message);
 				}
 			}
 

@@ -17,7 +17,7 @@ namespace Pelvera.SPListX.Exporting
     using Pelvera.SPListX.Exporting;
     using Pelvera.SPListX.Exporting.Model;
     using Pelvera.SPListX.Exporting.ProcessManagement;
-    using __na20a411797ef57c2117596ae;
+    using LogAccess;
 
     /// <summary>
     /// This class is a core class which implements the .SPLIstX suite exporting functionalities.
@@ -85,7 +85,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // A parse error is logged together with the offending query and swallowed. The
                     // caller only sees a null result.
-                    __n0f2a9dcd9667be9004505617
+                    ErrorLogAccess
                                  .GetErrorLogWriter()
                                  .WriteToLog(
                                      bg.abq(),
@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // On any failure the custom query is returned as is, which is the same outcome
                     // as a missing part.
-                    __n0f2a9dcd9667be9004505617
+                    ErrorLogAccess
                                  .GetErrorLogWriter()
                                  .WriteToLog(
                                      bg.abe(),
@@ -189,8 +189,8 @@ namespace Pelvera.SPListX.Exporting
             /// <param name="parentENodePath"> The parentENode path.</param>
             public void Prepare(
                 ListExporter runnerCore,
-                __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 sourceList,
-                __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view,
+                RemoteSiteModel.SiteList sourceList,
+                RemoteSiteModel.ListViewInfo view,
                 string destinationUrl, string parentENodePath
             )
             {
@@ -198,20 +198,20 @@ namespace Pelvera.SPListX.Exporting
                 // either of them.
                 tx = runnerCore;
                 currentList = sourceList;
-                ppyWz = currentList.GetWeb();
+                currentWeb = currentList.GetWeb();
                 tw = destinationUrl;
-                _listGuid = sourceList.__n75d6f53eed260574c386292f();
+                _listGuid = sourceList.GetObjectId();
 
-                // When view is null, yfvVX and viewGuid keep whatever they held before this call.
+                // When view is null, listView and viewGuid keep whatever they held before this call.
                 if (view != null)
                 {
-                    yfvVX = view;
-                    viewGuid = view.__n75d6f53eed260574c386292f();
+                    listView = view;
+                    viewGuid = view.GetObjectId();
                 }
 
                 // The custom filter is copied once here. A later change to the runner's value is
                 // not seen until Prepare runs again.
-                bIbmf = tx.clImz;
+                filterText = tx.clImz;
             }
 
             /// <summary>
@@ -221,63 +221,63 @@ namespace Pelvera.SPListX.Exporting
             /// <param name="query"> The query.</param>
             ///
             /// <returns> The query.</returns>
-            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(
-                ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query
+            public RemoteSiteModel.ItemRequestQuery GetQueryString(
+                ref RemoteSiteModel.ItemRequestQuery query
             )
             {
                 // This branch depends on the integer value of the version-like property of the
                 // source. At 2 or above, queries built without a view, or merged with one, carry
                 // the bg.abh() prefix. Below 2, no prefix is ever added.
-                if ((int)ppyWz.__nb51a80b70327edd44be69cbd()
-                        .__n1c94c7bc37d47bde89cffede()
+                if ((int)currentWeb.GetObjectVersion()
+                        .GetServerFamily()
                     >= 2)
                 {
                     // An empty view id means "no view". The view's fields are then never applied
                     // to the query.
                     if (viewGuid.Equals(System.Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             // With no view and no custom filter, the query is the prefix alone.
-                            query.iNo03Z(bg.abh());
+                            query.SetQueryText(bg.abh());
                         }
                         else
                         {
-                            query.iNo03Z(
+                            query.SetQueryText(
                                 string.Concat(
-                                    bg.abh(), bIbmf
+                                    bg.abh(), filterText
                                 )
                             );
                         }
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             // With a view but no custom filter, the view's query is used raw,
                             // without the prefix. Only the merged form gets it.
-                            query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
 
                             // The view's field list is applied only in the branches where a view
                             // is set.
-                            query.__nd0dc69db8dcfebf47986b5ae(
-                                yfvVX.__n7833a596e91f83b1fc5ecb62()
+                            query.SetViewFieldsXml(
+                                listView.GetViewFieldsXml()
                             );
                         }
                         else
                         {
-                            query.iNo03Z(
+                            query.SetQueryText(
                                 string.Concat(
                                     bg.abh(),
                                     MergeQuery(
-                                        yfvVX.iNqwMZ().iNqwMZ(),
-                                        bIbmf
+                                        listView.GetCamlQuery().GetCamlQuery(),
+                                        filterText
                                     )
                                 )
                             );
 
-                            query.__nd0dc69db8dcfebf47986b5ae(
-                                yfvVX.__n7833a596e91f83b1fc5ecb62()
+                            query.SetViewFieldsXml(
+                                listView.GetViewFieldsXml()
                             );
                         }
                     }
@@ -286,60 +286,60 @@ namespace Pelvera.SPListX.Exporting
                 {
                     if (viewGuid.Equals(System.Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             // This fallback looks for the field named by bg.abi() first and then
                             // bg.abk(). The first field found decides the default query. If
                             // neither exists, the query is left empty.
                             if (
-                                currentList.__nec6e1c77fb34b500939e1aa0()
-                                      .__ne4c57ab5376b93f4b1464415(bg.abi())
+                                currentList.GetListFields()
+                                      .GetByInternalNameOrTitle(bg.abi())
                                 != null
                             )
                             {
-                                query.iNo03Z(bg.abj());
+                                query.SetQueryText(bg.abj());
                             }
                             else if (
-                                currentList.__nec6e1c77fb34b500939e1aa0()
-                                      .__ne4c57ab5376b93f4b1464415(bg.abk())
+                                currentList.GetListFields()
+                                      .GetByInternalNameOrTitle(bg.abk())
                                 != null
                             )
                             {
-                                query.iNo03Z(bg.abl());
+                                query.SetQueryText(bg.abl());
                             }
                             else
                             {
-                                query.iNo03Z(string.Empty);
+                                query.SetQueryText(string.Empty);
                             }
                         }
                         else
                         {
                             // Below version 2, the custom filter is used verbatim, with no prefix
                             // and no view.
-                            query.iNo03Z(bIbmf);
+                            query.SetQueryText(filterText);
                         }
                     }
                     else
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
-                            query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                            query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
 
-                            query.__nd0dc69db8dcfebf47986b5ae(
-                                yfvVX.__n7833a596e91f83b1fc5ecb62()
+                            query.SetViewFieldsXml(
+                                listView.GetViewFieldsXml()
                             );
                         }
                         else
                         {
-                            query.iNo03Z(
+                            query.SetQueryText(
                                 MergeQuery(
-                                    yfvVX.iNqwMZ().iNqwMZ(),
-                                    bIbmf
+                                    listView.GetCamlQuery().GetCamlQuery(),
+                                    filterText
                                 )
                             );
 
-                            query.__nd0dc69db8dcfebf47986b5ae(
-                                yfvVX.__n7833a596e91f83b1fc5ecb62()
+                            query.SetViewFieldsXml(
+                                listView.GetViewFieldsXml()
                             );
                         }
                     }
@@ -355,11 +355,11 @@ namespace Pelvera.SPListX.Exporting
             /// </summary>
             ///
             /// <param name="itemResult"> The item result.</param>
-            public void Export(__n8831e52a606fea458d2c00e5.__nd9172e51a80f0712c934a77b itemResult)
+            public void Export(RemoteConnection.__nd9172e51a80f0712c934a77b itemResult)
             {
                 // Items flagged this way are skipped before any bookkeeping. The same check is
                 // repeated after the first-item setup and the continue check.
-                if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                if (itemResult.IsFolderResult())
                 {
                     return;
                 }
@@ -382,7 +382,7 @@ namespace Pelvera.SPListX.Exporting
                         // InvalidCastException is raised, which the outer catch logs, so the item
                         // is not exported.
                         tx.bqo
-                            = ((__n8831e52a606fea458d2c00e5.__nac89c6f4c3baaaebcfa10cd7)itemResult)
+                            = ((RemoteConnection.__nac89c6f4c3baaaebcfa10cd7)itemResult)
                               .__nf39aa3e85a3b7f8f08a00fcd();
 
                         tx.bqp = ty++;
@@ -392,12 +392,12 @@ namespace Pelvera.SPListX.Exporting
                     // (request type Exporting) and the item is not saved.
                     if (!tx.bqj)
                     {
-                        tx.ppyWz.RequestManager.ZYKeJ(RequestType.Exporting);
+                        tx.currentWeb.RequestManager.ZYKeJ(RequestType.Exporting);
 
                         return;
                     }
 
-                    if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                    if (itemResult.IsFolderResult())
                     {
                         return;
                     }
@@ -407,10 +407,10 @@ namespace Pelvera.SPListX.Exporting
                     string fileName
                         = Path.Combine(
                               tw,
-                              itemResult.Vr9RTZ()
+                              itemResult.GetResultPath()
                           );
 
-                    __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b xmlNode = null;
+                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b xmlNode = null;
 
                     try
                     {
@@ -419,15 +419,15 @@ namespace Pelvera.SPListX.Exporting
                         // that is parsed with the invariant culture.
                         if (
                             (int)currentList.GetWeb()
-                                  .__nb51a80b70327edd44be69cbd()
-                                  .__n1c94c7bc37d47bde89cffede()
+                                  .GetObjectVersion()
+                                  .GetServerFamily()
                             < 2
                         )
                         {
                             // This may return null. That case is logged below, but it is not
                             // counted as a failure.
                             xmlNode
-                                = currentList.__nb6187859d86067ddf0365e9c(
+                                = currentList.GetItemByUrl(
                                       itemResult.yOvfbZ()
                                   );
                         }
@@ -437,14 +437,14 @@ namespace Pelvera.SPListX.Exporting
                             // that into a failed item with code -11.
                             xmlNode
                                 = tx.currentList
-                                    .__nfa66ca5b2f4facc246ff30ee(
-                                        itemResult.Vr9RTZ(),
-                                        itemResult.__n8de5f258ea26856270be522a(),
-                                        itemResult.__nf457fafc7f1021add2ce0ef8(),
+                                    .GetResultItem(
+                                        itemResult.GetResultPath(),
+                                        itemResult.GetResultListId(),
+                                        itemResult.GetResultItemId(),
                                         (Dictionary<string, object>)itemResult
-                                            .__n314288376d006b03f9e8c2b5(),
+                                            .GetResultFieldValues(),
                                         int.Parse(
-                                            itemResult.zlo9I(),
+                                            itemResult.GetResultLevel(),
                                             CultureInfo.InvariantCulture
                                         )
                                     );
@@ -457,7 +457,7 @@ namespace Pelvera.SPListX.Exporting
                             // there is none.
                             tx.ExportItemAndAttachments(
                                 tw,
-                                itemResult.Vr9RTZ(),
+                                itemResult.GetResultPath(),
                                 1,
                                 xmlNode,
                                 false,
@@ -466,7 +466,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            __n0f2a9dcd9667be9004505617
+                            ErrorLogAccess
                                          .GetErrorLogWriter()
                                          .WriteToLog(
                                              bg.ө(),
@@ -484,7 +484,7 @@ namespace Pelvera.SPListX.Exporting
                         tx.kx = bg.abd();
                         tx.ResultRemarks = exception.Message;
 
-                        __n0f2a9dcd9667be9004505617
+                        ErrorLogAccess
                                      .GetErrorLogWriter()
                                      .WriteToLog(
                                          bg.abe(),
@@ -513,7 +513,7 @@ namespace Pelvera.SPListX.Exporting
                     // example at 100, 200 and 300. It is also logged at 0.
                     if (tx.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617
+                        ErrorLogAccess
                                      .GetErrorLogWriter()
                                      .WriteToLog(
                                          bg.abe(),
@@ -527,7 +527,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // No exception leaves Export. Every failure is logged and the export moves on
                     // to the next item.
-                    __n0f2a9dcd9667be9004505617
+                    ErrorLogAccess
                                  .GetErrorLogWriter()
                                  .WriteToLog(
                                      bg.abe(),
@@ -605,8 +605,8 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private partial class ag : __nb4d7df16034c50d179745818.IIPHnZ, __n8831e52a606fea458d2c00e5.dgJFgZ,
-                           __n8831e52a606fea458d2c00e5.__nf0dd661e32956137fd58a1ea, __n8831e52a606fea458d2c00e5.weXdf
+        private partial class ag : __nb4d7df16034c50d179745818.IIPHnZ, RemoteConnection.dgJFgZ,
+                           RemoteConnection.__nf0dd661e32956137fd58a1ea, RemoteConnection.weXdf
         {
             internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.TT5nA query,
                         Pelvera.SharePoint.Remoting.Search.SearchServiceType serviceType)
@@ -656,11 +656,11 @@ namespace Pelvera.SPListX.Exporting
             ///
             /// <param name="result"> The result.</param>
             public void OnCollect(
-                __n8831e52a606fea458d2c00e5.__nac89c6f4c3baaaebcfa10cd7 result)
+                RemoteConnection.__nac89c6f4c3baaaebcfa10cd7 result)
             {
                 // The start time is logged before the cast, so the entry is written even when the
                 // cast below fails.
-                __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.ҹ(), bg.Һ(), System.DateTime.Now.ToString(bg.һ()));
+                ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.ҹ(), bg.Һ(), System.DateTime.Now.ToString(bg.һ()));
                 // This cast is outside the try. A result of another type escapes OnCollect as an
                 // InvalidCastException.
                 var searchData = (__nb4d7df16034c50d179745818.SearchResultParameters)result;
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // The logged values are the same four, in the same order, that are
                         // dispatched below.
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.Ә(), bg.ә(),
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.Ә(), bg.ә(),
                                                         new object[]
                                                         {
                                                             searchData.BYp5WZ(),
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (Exception exception)
                 {
                     // Errors from dispatching are logged and swallowed.
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.Ә(), bg.ә(), exception.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.Ә(), bg.ә(), exception.Message);
                 }
             }
 
@@ -898,7 +898,7 @@ namespace Pelvera.SPListX.Exporting
                 // over.
                 parentExporter.jh = string.Empty;
 
-                return parentExporter.qb(parentExporter.currentList, zu.__n75d6f53eed260574c386292f().ToString());
+                return parentExporter.qb(parentExporter.currentList, zu.GetObjectId().ToString());
             }
         }
 
@@ -908,7 +908,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 parentExporter.jh = string.Empty;
 
-                return parentExporter.qb(parentExporter.currentList, zw.__n75d6f53eed260574c386292f().ToString());
+                return parentExporter.qb(parentExporter.currentList, zw.GetObjectId().ToString());
             }
         }
 
@@ -954,7 +954,7 @@ namespace Pelvera.SPListX.Exporting
 
         private sealed partial class bf
         {
-            public bool ZkyctZ(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 c)
+            public bool ZkyctZ(RemoteSiteModel.RemoteListField c)
             {
                 // The name is compared ignoring case.
                 return c.GetDisplayName()

@@ -80,7 +80,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfl(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfl(), ex.Message);
                 }
             }
         }
@@ -90,7 +90,7 @@ namespace Pelvera.SPListX.Exporting
         /// name and converted by column type. A failure is logged and stops filling the remaining
         /// fields.
         /// </summary>
-        private void ns(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        private void ns(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -107,7 +107,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (RemoteSiteModel.RemoteListField column in currentList.GetListFields())
                             {
                                 // A field is matched to a column by display name, ignoring case.
                                 // Columns whose internal name is bg.г() are skipped.
@@ -117,7 +117,7 @@ namespace Pelvera.SPListX.Exporting
                                     // Convert.ToString turns a missing or null field into an empty
                                     // string, which the branches below store as DBNull.
                                     value = System.Convert.ToString(item.GetListItemProperties()[columnName]);
-                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    if (column.GetFieldTypeName() == bg.alj())
                                     {
                                         // The text is read as UTC and kept in UTC. Then the offset
                                         // currentList.b3xyB() in minutes is subtracted before the date
@@ -132,7 +132,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    else if (column.GetFieldTypeName() == bg.alk())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -147,7 +147,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    else if (column.GetFieldTypeName() == bg.avn())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    else if (column.GetFieldTypeName() == bg.ali())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -178,7 +178,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    else if (column.GetFieldTypeName() == bg.aoe())
                                     {
                                         XmlElement element = item.fW64OZ();
                                         // The attribute is looked up under the prefix bg.beu()
@@ -204,7 +204,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    else if (column.GetFieldTypeName() == bg.aaj() || column.GetFieldTypeName() == bg.aoc() || column.GetFieldTypeName() == bg.aod() || column.GetFieldTypeName() == bg.ª() || column.GetFieldTypeName() == bg.aob())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -232,7 +232,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same conversion as for list items, but it reads from the folder and takes lookup values
         /// from the folder's XML element.
         /// </summary>
-        private void ns(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder)
+        private void ns(RemoteSiteModel.LibraryFolder folder)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -258,13 +258,13 @@ namespace Pelvera.SPListX.Exporting
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (RemoteSiteModel.RemoteListField column in currentList.GetListFields())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
                                     columnName = column.GetInternalName();
                                     value = System.Convert.ToString(folder.GetListItemProperties()[columnName]);
-                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    if (column.GetFieldTypeName() == bg.alj())
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
                                         {
@@ -275,7 +275,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    else if (column.GetFieldTypeName() == bg.alk())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -286,7 +286,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    else if (column.GetFieldTypeName() == bg.avn())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -297,7 +297,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    else if (column.GetFieldTypeName() == bg.ali())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -315,7 +315,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    else if (column.GetFieldTypeName() == bg.aoe())
                                     {
                                         XmlElement element = folder.__na9167ef792f304e3461429b5();
                                         var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
@@ -333,7 +333,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    else if (column.GetFieldTypeName() == bg.aaj() || column.GetFieldTypeName() == bg.aoc() || column.GetFieldTypeName() == bg.aod() || column.GetFieldTypeName() == bg.ª() || column.GetFieldTypeName() == bg.aob())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -368,7 +368,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same conversion as for list items, but it reads from the file and takes lookup values
         /// from the file's XML element.
         /// </summary>
-        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file)
+        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -386,13 +386,13 @@ namespace Pelvera.SPListX.Exporting
 
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (RemoteSiteModel.RemoteListField column in currentList.GetListFields())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
                                     columnName = column.GetInternalName();
                                     value = System.Convert.ToString(file.GetListItemProperties()[columnName]);
-                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    if (column.GetFieldTypeName() == bg.alj())
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
                                         {
@@ -403,7 +403,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    else if (column.GetFieldTypeName() == bg.alk())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -414,7 +414,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    else if (column.GetFieldTypeName() == bg.avn())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -425,7 +425,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    else if (column.GetFieldTypeName() == bg.ali())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -443,7 +443,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    else if (column.GetFieldTypeName() == bg.aoe())
                                     {
                                         XmlElement element = file.OLJY9();
                                         var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
@@ -461,7 +461,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    else if (column.GetFieldTypeName() == bg.aaj() || column.GetFieldTypeName() == bg.aoc() || column.GetFieldTypeName() == bg.aod() || column.GetFieldTypeName() == bg.ª() || column.GetFieldTypeName() == bg.aob())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -487,7 +487,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -522,9 +522,9 @@ namespace Pelvera.SPListX.Exporting
                     if (filter != string.Empty)
                     {
                         DataRow[] rows = null;
-                        // When qyHdm is set, alternateFilter is used instead of filter. Callers
+                        // When hasDatePlaceholders is set, alternateFilter is used instead of filter. Callers
                         // pass the rule's matching alternate (hj, hk) or null.
-                        if (qyHdm)
+                        if (hasDatePlaceholders)
                         {
                             rows = RuleConditionTable.Select(alternateFilter);
                         }
@@ -555,7 +555,7 @@ namespace Pelvera.SPListX.Exporting
                     // of it, so the caller can show it.
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     error = bg.bes() + ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bet(), ex.Message, he);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bet(), ex.Message, he);
                 }
             }
             return result;
@@ -566,7 +566,7 @@ namespace Pelvera.SPListX.Exporting
         /// set, the item is exported. When hl is non-empty, no rule is evaluated and the item is
         /// not exported.
         /// </summary>
-        public bool nu(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, string targetPath, string fileName, double fileSize)
+        public bool nu(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, string targetPath, string fileName, double fileSize)
         {
             bool export = false;
             MtVniZ(item);
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
                         pXiaR(item);
                         // Built-in properties go in before the field values, so that a field whose
                         // internal name matches a built-in column overwrites it.
-                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, item.__nb51a80b70327edd44be69cbd().ToString());
+                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, item.GetObjectVersion().ToString());
                         string error = string.Empty;
                         ns(item);
                         if (qFzLeZ != null && !String.IsNullOrEmpty(hg))
@@ -617,7 +617,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.ber(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.ber(), ex.Message);
             }
             finally
             {
@@ -630,7 +630,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Decides whether a file is exported. forceExport skips every rule check.
         /// </summary>
-        public bool s5Kdi(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file, string targetPath, string fileName, double fileSize, bool forceExport)
+        public bool s5Kdi(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file, string targetPath, string fileName, double fileSize, bool forceExport)
         {
             bool export = false;
             ZOFov(file);
@@ -650,7 +650,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         pXiaR(file);
                         string error = string.Empty;
-                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, file.__nb51a80b70327edd44be69cbd().ToString());
+                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, file.GetObjectVersion().ToString());
                         FillRuleRow(file);
                         var result = nt(out error, hg, hj);
                         if (result == MetadataRuleValidationResult.Satisfied && hw.ItemRuleSettings.ExportIfRuleSatisfied)
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beq(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beq(), ex.Message);
             }
             finally
             {
@@ -690,7 +690,7 @@ namespace Pelvera.SPListX.Exporting
         /// alternate. Lists have no created or modified times, so the current time and a size of 1
         /// are used.
         /// </summary>
-        public bool nv(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        public bool nv(RemoteSiteModel.SiteList list)
         {
             bool export = false;
             ny(list);
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                 if (hw.ListRuleSettings.ApplyExportCondition && hw.MetadataRules.Count > 0)
                 {
                     pXiaR();
-                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.RootFolder().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.RootFolder().__n8656618e6938e81df7f94dcc(), list.RootFolder().__n8656618e6938e81df7f94dcc(), listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.RootFolder().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.RootFolder().GetLastModifiedBy(), list.RootFolder().GetLastModifiedBy(), listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                     var error = string.Empty;
                     MetadataRuleValidationResult result = nt(out error, he, null);
                     if (result == MetadataRuleValidationResult.Satisfied && hw.ListRuleSettings.ExportIfRuleSatisfied)
@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bep(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bep(), ex.Message);
             }
             finally
             {
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting
         /// Decides whether a folder is exported and, for folders whose content type id starts with
         /// bg.apd(), may prepare the package folder and write its metadata file.
         /// </summary>
-        public bool nw(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, string targetFolder, double size, System.Guid listId)
+        public bool nw(RemoteSiteModel.LibraryFolder folder, string targetFolder, double size, System.Guid listId)
         {
             bool export = false;
             oa(folder);
@@ -800,7 +800,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beo(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beo(), ex.Message);
             }
             finally
             {
@@ -854,13 +854,13 @@ namespace Pelvera.SPListX.Exporting
                             startDate = endDate.AddDays(-6);
                             break;
                         default:
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), bg.beh());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), bg.beh());
                             break;
                     }
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinThisMonth)
@@ -873,7 +873,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bei(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bei(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinLastWeek)
@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bej(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bej(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinLastMonth)
@@ -930,7 +930,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bek(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bek(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.ChangedOnToday)
@@ -943,7 +943,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bel(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bel(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.ChangedOnYesterday)
@@ -954,7 +954,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bem(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bem(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.LastOneWeek)
@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ben(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ben(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.LastTwoWeek)
@@ -980,7 +980,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bri(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bri(), ex.Message);
                 }
             }
             rangeStart = startDate;
@@ -991,7 +991,7 @@ namespace Pelvera.SPListX.Exporting
         /// Fills the list-level fields used by nr. The item and version fields are cleared because
         /// a list has none.
         /// </summary>
-        private void ny(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        private void ny(RemoteSiteModel.SiteList list)
         {
             listTemplateId = string.Empty;
             listBaseType = string.Empty;
@@ -999,7 +999,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 if (list != null)
                 {
-                    listTemplateId = list.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listTemplateId = list.GetListTemplateId().ToString();
                     listBaseType = list.__n44743630dc4ac83e8f128480().ToString();
                     oAwdGZ = list.RootFolder().RelativeUrl;
                     gy = list.BYp5WZ();
@@ -1010,15 +1010,15 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bee(), bg.bef(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bee(), bg.bef(), ex.Message);
             }
         }
 
         /// <summary>
         /// Reads the item's properties into the fields used by nr. The date fields default to now,
-        /// and they are only set from the item when item.__ncaf97de34d89f8a7e0b0c006() is true.
+        /// and they are only set from the item when item.ObjectExists() is true.
         /// </summary>
-        private void MtVniZ(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
         {
             y0wycZ = string.Empty;
             WHr13Z = System.DateTime.Now;
@@ -1031,10 +1031,10 @@ namespace Pelvera.SPListX.Exporting
             hb = string.Empty;
             try
             {
-                if (item.__ncaf97de34d89f8a7e0b0c006())
+                if (item.ObjectExists())
                 {
-                    WHr13Z = item.__n0fc594b1c5bd7c30c6eac959();
-                    gr = item.__nd0fc033fe0615cbd05cb88c8();
+                    WHr13Z = item.GetTimeCreated();
+                    gr = item.GetTimeModified();
                     gq = item.RpBinZ();
                     // The extension is whatever follows the last dot, and hc is the name before
                     // it. hc is not cleared above, so a name without a dot keeps the previous hc.
@@ -1046,11 +1046,11 @@ namespace Pelvera.SPListX.Exporting
                     }
                     gv = item.__na9ab47c819acd40444456dc7();
                     hb = item.__n4c7869d08b6753c8fb8f4e0c();
-                    jc = item.__naca6d4e37debfe7d592652fd();
+                    jc = item.GetObjectSize();
                     gy = item.GetList().BYp5WZ();
-                    listTemplateId = item.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listTemplateId = item.GetList().GetListTemplateId().ToString();
                     listBaseType = item.GetList().__n44743630dc4ac83e8f128480().ToString();
-                    hOgfZZ = item.__n35486bd99d56c30be7b46863();
+                    hOgfZZ = item.GetObjectUrl();
                     oAwdGZ = item.__nd8854e557838932bfe799d76().RelativeUrl;
                     BP2AZ = item.wnHs5Z();
                     PjDBl = item.__nfbb4381c5839b645d20d1643();
@@ -1058,7 +1058,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bed(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bed(), ex.Message);
             }
         }
     }

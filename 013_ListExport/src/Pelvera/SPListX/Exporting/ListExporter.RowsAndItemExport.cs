@@ -5,12 +5,12 @@ using System.Data;
 using System.IO;
 using System.Threading.Tasks;
 using Model = Pelvera.SPListX.Exporting.Model;
-using Log = __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617;
-using ExportList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
-using ExportItem = __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
-using ItemVersion = __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407;
-using VersionCollection = __n9571a7e38acef1757c493517.M6cBz;
-using ListField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using Log = LogAccess.ErrorLogAccess;
+using ExportList = RemoteSiteModel.SiteList;
+using ExportItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+using ItemVersion = RemoteSiteModel.__n756cad307ad31af100b55407;
+using VersionCollection = RemoteSiteModel.M6cBz;
+using ListField = RemoteSiteModel.RemoteListField;
 using ExportSession = __na963f81adc3205f5338c655e.__nb572e6d50f507556cf64d7e2;
 using PathValidator = __na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6;
 
@@ -65,9 +65,9 @@ namespace Pelvera.SPListX.Exporting
                                     this.MetadataFileWriter = new AccessExporter(this);
                                     break;
                                 case Model.MetadataOptions.MetadataFileType.XLSX:
-                                    // XlsxMetadataWriter is used only when ZLQ3L equals b.ar.bam() and search
+                                    // XlsxMetadataWriter is used only when taskMode equals b.ar.bam() and search
                                     // buffering is off. Every other XLSX case uses Mou8UZ.
-                                    if (this.ZLQ3L == b.ar.bam() && !this.fz.SearchRuleSettings.EnableSearchBuffering)
+                                    if (this.taskMode == b.ar.bam() && !this.fz.SearchRuleSettings.EnableSearchBuffering)
                                     {
                                         this.MetadataFileWriter = new XlsxMetadataWriter(this);
                                     }
@@ -85,7 +85,7 @@ namespace Pelvera.SPListX.Exporting
                             }
 
                             String metadataFileName = string.Empty;
-                            metadataFileName = string.Format(b.ar.agl(), p_list.BYp5WZ(), p_list.__n75d6f53eed260574c386292f());
+                            metadataFileName = string.Format(b.ar.agl(), p_list.BYp5WZ(), p_list.GetObjectId());
 
                             // The stamp is added before the full path is built, so the existence
                             // checks and the resume lookup below use the stamped name.
@@ -94,9 +94,9 @@ namespace Pelvera.SPListX.Exporting
                                 metadataFileName = string.Format(b.ar.aeu(), metadataFileName, System.DateTime.Now.ToString(b.ar.adx()));
                             }
 
-                            if (this.ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile && this.fz.PermissionOptions.ExportPermission)
+                            if (this.currentWeb.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile && this.fz.PermissionOptions.ExportPermission)
                             {
-                                if (!hb.Contains(p_list.__n75d6f53eed260574c386292f().ToString()))
+                                if (!hb.Contains(p_list.GetObjectId().ToString()))
                                 {
                                     // Parallel.Invoke returns only after kK finishes, so this work
                                     // is done before the metadata file is opened. It happens only
@@ -108,7 +108,7 @@ namespace Pelvera.SPListX.Exporting
                             // The && keeps jo from running unless the file exists. jo must run
                             // before Open because it fills fv, QjnIy and resumeRowNumber from the saved row.
                             // The writer is then reopened under the stored name fv rather than
-                            // metadataFileName, and with QjnIy in place of ZLQ3L.
+                            // metadataFileName, and with QjnIy in place of taskMode.
                             if (File.Exists(metadataFilePath) && this.jo(p_list, Guid.Empty, metadataFilePath))
                             {
                                 // Unlike the two branches below, this branch does not set em, call
@@ -121,12 +121,12 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 if (this.fz.Metadata.AppendMetadataFile)
                                 {
-                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.Append, true, this.ZLQ3L);
+                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.Append, true, this.taskMode);
                                     this.ke(p_list);
                                 }
                                 else if (this.fz.Metadata.OverwriteMetadataFile)
                                 {
-                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.ZLQ3L);
+                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.taskMode);
                                     this.ke(p_list);
                                 }
                                 // sourceName keeps the part of NAS0d after the first b.ar.м() and
@@ -145,7 +145,7 @@ namespace Pelvera.SPListX.Exporting
                                         sourceName = sourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
+                                this.oENLoZ(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
@@ -155,7 +155,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.ZLQ3L);
+                                this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.taskMode);
                                 this.ke(p_list);
                                 String newSourceName = null;
                                 this.em = this.MetadataFileWriter.FileName;
@@ -168,7 +168,7 @@ namespace Pelvera.SPListX.Exporting
                                         newSourceName = newSourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
+                                this.oENLoZ(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
@@ -183,17 +183,17 @@ namespace Pelvera.SPListX.Exporting
                             this.gl = this.ds;
                             // Site and list permission rows are written only when the list key is
                             // not already in hb.
-                            if (this.ppyWz.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
+                            if (this.currentWeb.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
                             {
-                                if (!hb.Contains(p_list.__n75d6f53eed260574c386292f().ToString()))
+                                if (!hb.Contains(p_list.GetObjectId().ToString()))
                                 {
                                     this.jn(p_list);
                                 }
 
                             }
-                            if (!this.ppyWz.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
+                            if (!this.currentWeb.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
                             {
-                                this.ee = string.Concat(b.ar.ago(), this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString(), b.ar.agp());
+                                this.ee = string.Concat(b.ar.ago(), this.currentWeb.GetObjectVersion().GetServerFamily().ToString(), b.ar.agp());
                             }
 
                         }
@@ -229,7 +229,7 @@ namespace Pelvera.SPListX.Exporting
            {
                if (this.fz.PermissionOptions.ExportSitePermissions)
                {
-                   this.MetadataFileWriter.SetValue(this.ge, p_list.GetWeb().__n35486bd99d56c30be7b46863().ToString());
+                   this.MetadataFileWriter.SetValue(this.ge, p_list.GetWeb().GetObjectUrl().ToString());
                    this.MetadataFileWriter.SetValue(this.gg, this.gc);
                    this.MetadataFileWriter.SetValue(this.gf, this.kv(true, false, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
                            this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
                    }
                    this.MetadataFileWriter.__na6d1418037554e03621158fd();
-                   this.MetadataFileWriter.D9k1V();
+                   this.MetadataFileWriter.SaveMetadata();
                    // gf and E9JvAZ are cleared after the row so later rows written through MetadataFileWriter
                    // do not carry this row's permission text. ge and gg are overwritten by the
                    // next row instead.
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                }
                if (this.fz.PermissionOptions.ExportListPermissions)
                {
-                   this.MetadataFileWriter.SetValue(this.ge, p_list.__na125081a0ea7a5c88b26f709());
+                   this.MetadataFileWriter.SetValue(this.ge, p_list.GetFullUrl());
                    this.MetadataFileWriter.SetValue(this.gg, this.gc);
                    this.MetadataFileWriter.SetValue(this.gf, this.kv(false, true, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
@@ -261,7 +261,7 @@ namespace Pelvera.SPListX.Exporting
                            this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
                    }
                    this.MetadataFileWriter.__na6d1418037554e03621158fd();
-                   this.MetadataFileWriter.D9k1V();
+                   this.MetadataFileWriter.SaveMetadata();
                    this.MetadataFileWriter.SetValue(this.gf, "");
                    this.MetadataFileWriter.SetValue(this.E9JvAZ, "");
 
@@ -286,7 +286,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 if (this.zTROh.Rows.Count > 0 )
                 {
-                    DataRow dr = this.zTROh.Rows.Find(new object[] { p_list.__na125081a0ea7a5c88b26f709(), p_guid, p_filePath });
+                    DataRow dr = this.zTROh.Rows.Find(new object[] { p_list.GetFullUrl(), p_guid, p_filePath });
                     if (dr != null) 
                     {
                         this.fv = dr[b.ar.zl()].ToString();
@@ -396,11 +396,11 @@ namespace Pelvera.SPListX.Exporting
                    {
                        this.ek = p_list.BYp5WZ();
                         this.OOkLy = 1;
-                       this.dy = p_list.__na125081a0ea7a5c88b26f709();
-                       this.LoggedObjectPath = p_list.__na125081a0ea7a5c88b26f709();
+                       this.dy = p_list.GetFullUrl();
+                       this.LoggedObjectPath = p_list.GetFullUrl();
                        this.ResultNumber = 1;
                       this.ResultRemarks = this.ej;
-                       this.eo = string.Concat(b.ar.agh(), p_list.__na125081a0ea7a5c88b26f709(), b.ar.љ());
+                       this.eo = string.Concat(b.ar.agh(), p_list.GetFullUrl(), b.ar.љ());
                        this.it();
                        // ResultRemarks is set again after it() so kl is given ej whatever it() left in the
                        // field.
@@ -565,8 +565,8 @@ namespace Pelvera.SPListX.Exporting
                     this.ev++;
                     this.dw = b.ar.afp();
                     this.dx = (this.fz.FileOptions.ExportPhysicalFile) ? b.ar.afq() : b.ar.aff();
-                    this.LoggedObjectPath = t_ItemSPListX.__na125081a0ea7a5c88b26f709();
-                    this.dy = t_ItemSPListX.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    this.LoggedObjectPath = t_ItemSPListX.GetFullUrl();
+                    this.dy = t_ItemSPListX.__nd8854e557838932bfe799d76().GetFullUrl();
                     // exportedFileName is still empty here, and Path.Combine with an empty second
                     // part returns the first, so dz is the item folder itself.
                     this.dz = Path.Combine(p_itemExportPath, exportedFileName);
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
                     // Items that ln rejects go to the else branch below and are counted in fh.
                     if (this.ln(t_ItemSPListX, p_itemExportPath, p_fileName, 1d))
                     {
-                        if (this.fz.PermissionOptions.ExportPermission && this.fz.PermissionOptions.ExportItemPermissions && this.ppyWz.__n3bb7b983834f2523ff7a01f9())
+                        if (this.fz.PermissionOptions.ExportPermission && this.fz.PermissionOptions.ExportItemPermissions && this.currentWeb.__n3bb7b983834f2523ff7a01f9())
                         {
                             permTask = System.Threading.Tasks.Task<String>.Factory.StartNew(() => this.FFJ9wf_C());
                         }
@@ -606,13 +606,13 @@ namespace Pelvera.SPListX.Exporting
                                     try
                                     {
                                         exportedFileName = p_fileName;
-                                        versionFolderName = wJ3qdZ(t_ItemSPListX, t_versionItemSPListX.__n75d6f53eed260574c386292f().ToString());
+                                        versionFolderName = wJ3qdZ(t_ItemSPListX, t_versionItemSPListX.GetObjectId().ToString());
                                         // A version folder name that fails validation ends the
                                         // whole item, not just this version. Status becomes -7 and
                                         // the method returns, so no later version and no latest
                                         // version is exported. Both finally blocks still run and
                                         // report the item.
-                                        if (PathValidator.__n6dbb310a0f34c2517729254c(versionFolderName))
+                                        if (PathValidator.CanBeFileName(versionFolderName))
                                         {
                                             if (!this.azy)
                                             {
@@ -620,8 +620,8 @@ namespace Pelvera.SPListX.Exporting
                                                 // latest-version block checks azy again itself.
                                                 break;
                                             }
-                                            t_CreatedTimeVersion = t_versionItemSPListX.zer9I().__n0fc594b1c5bd7c30c6eac959();
-                                            t_ModifiedTimeVersion = t_versionItemSPListX.zer9I().__nd0fc033fe0615cbd05cb88c8();
+                                            t_CreatedTimeVersion = t_versionItemSPListX.zer9I().GetTimeCreated();
+                                            t_ModifiedTimeVersion = t_versionItemSPListX.zer9I().GetTimeModified();
                                             // Status fields are cleared so each reported version
                                             // row starts without the previous version's values.
                                             this.ResultNumber = 0;
@@ -641,7 +641,7 @@ namespace Pelvera.SPListX.Exporting
                                                 || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificVersions
                                                 || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificDateVersions
                                                     || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.MajorVersions)
-                                                        && lc(-1, t_versionItemSPListX.__n75d6f53eed260574c386292f(), t_versionItemSPListX.GetCreated()))
+                                                        && lc(-1, t_versionItemSPListX.GetObjectId(), t_versionItemSPListX.GetCreated()))
                                             {
                                                 // Without version folders, every version goes to the
                                                 // item folder under the same name unless
@@ -654,8 +654,8 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     versionExportPath = p_itemExportPath;
                                                 }
-                                                this.ei = t_versionItemSPListX.__n75d6f53eed260574c386292f().ToString();
-                                                this.gr = jq(t_versionItemSPListX.__naca6d4e37debfe7d592652fd());
+                                                this.ei = t_versionItemSPListX.GetObjectId().ToString();
+                                                this.gr = jq(t_versionItemSPListX.GetObjectSize());
                                                 this.eh = this.gr.ToString();
                                                 fd++;
                                                 this.totalSize = this.totalSize + this.gr;
@@ -673,7 +673,7 @@ namespace Pelvera.SPListX.Exporting
                                                     {
                                                         String fileNameWithListColumnOptions = string.Empty;
                                                         String fileExtension;
-                                                        fileExtension = Path.GetExtension(t_ItemSPListX.__na125081a0ea7a5c88b26f709());
+                                                        fileExtension = Path.GetExtension(t_ItemSPListX.GetFullUrl());
                                                         fileNameWithListColumnOptions = jz(t_ItemSPListX, t_versionItemSPListX);
                                                         exportedFileName = fileNameWithListColumnOptions + fileExtension;
                                                         versionFilePath = Path.Combine(versionExportPath, exportedFileName);
@@ -683,7 +683,7 @@ namespace Pelvera.SPListX.Exporting
                                                     if (a.t.pb(versionFilePath) && this.fz.FileOptions.FileMaskingOption)
                                                     {
                                                         String maskedFileName = "";
-                                                        String maskedExtension = Path.GetExtension(t_ItemSPListX.__na125081a0ea7a5c88b26f709());
+                                                        String maskedExtension = Path.GetExtension(t_ItemSPListX.GetFullUrl());
                                                         maskedFileName = cep2nZ(t_ItemSPListX, t_versionItemSPListX, versionFilePath);
                                                         exportedFileName = maskedFileName + maskedExtension;
                                                         versionFilePath = Path.Combine(versionExportPath, exportedFileName);
@@ -710,7 +710,7 @@ namespace Pelvera.SPListX.Exporting
                                                         // gv holds its value before kh writes the row.
                                                         this.gv = permTask.Result;
                                                     }
-                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), versionFilePath, p_uniqueId, false);
+                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.GetFullUrl(), versionFilePath, p_uniqueId, false);
                                                 }
                                             }
                                         }
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (this.gu)
                                         {
                                             this.it();
-                                            this.kl(string.Concat(t_ItemSPListX.__na125081a0ea7a5c88b26f709(), b.ar.vp(), this.ei, b.ar.afd()), this.dz, 1d, 1d, 0d, 0d);
+                                            this.kl(string.Concat(t_ItemSPListX.GetFullUrl(), b.ar.vp(), this.ei, b.ar.afd()), this.dz, 1d, 1d, 0d, 0d);
                                         }
                                     }
 
@@ -770,7 +770,7 @@ namespace Pelvera.SPListX.Exporting
                             || (this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificVersions
                                         || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificDateVersions
                                             || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.MajorVersions)
-                                                && lc(-1, t_ItemSPListX.__nb51a80b70327edd44be69cbd(), t_ItemSPListX.__nd0fc033fe0615cbd05cb88c8()))
+                                                && lc(-1, t_ItemSPListX.GetObjectVersion(), t_ItemSPListX.GetTimeModified()))
                         {
                             try
                             {
@@ -784,7 +784,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     if (this.fz.Metadata.CreateMetadataFile)
                                     {
-                                        versionFolderName = wJ3qdZ(t_ItemSPListX, t_ItemSPListX.__nb51a80b70327edd44be69cbd().ToString());
+                                        versionFolderName = wJ3qdZ(t_ItemSPListX, t_ItemSPListX.GetObjectVersion().ToString());
                                         String latestFilePath;
                                         String latestExportFolder = string.Empty;
                                         if (this.fz.FileOptions.CreateLatestVersionFolder && !this.fz.FileOptions.VersionFileOption)
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                                             //File name from filter
                                             String fileNameWithListColumnOptions = string.Empty;
                                             String fileExtension;
-                                            fileExtension = Path.GetExtension(t_ItemSPListX.__na125081a0ea7a5c88b26f709());
+                                            fileExtension = Path.GetExtension(t_ItemSPListX.GetFullUrl());
                                             fileNameWithListColumnOptions = jz(t_ItemSPListX, null);
                                             exportedFileName = fileNameWithListColumnOptions + fileExtension;
                                             latestFilePath = Path.Combine(latestExportFolder, exportedFileName);
@@ -817,7 +817,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (this.fz.FileOptions.ExportPhysicalFile && a.t.pb(latestFilePath) && this.fz.FileOptions.FileMaskingOption)
                                         {
                                             String maskedFileName = "";
-                                            String maskedExtension = Path.GetExtension(t_ItemSPListX.__na125081a0ea7a5c88b26f709());
+                                            String maskedExtension = Path.GetExtension(t_ItemSPListX.GetFullUrl());
                                             maskedFileName = cep2nZ(t_ItemSPListX, null, latestFilePath);
                                             exportedFileName = maskedFileName + maskedExtension;
                                             latestFilePath = Path.Combine(latestExportFolder, exportedFileName);
@@ -825,10 +825,10 @@ namespace Pelvera.SPListX.Exporting
                                         // The path given to kh mirrors the one jw builds below. A
                                         // change to a folder or naming rule in one place needs the
                                         // same change in the other.
-                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), latestFilePath, p_uniqueId, true);
+                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.GetFullUrl(), latestFilePath, p_uniqueId, true);
                                         // kj runs only when kh leaves ResultNumber at 1.
                                         if (this.ResultNumber == 1)
-                                            this.kj(t_ItemSPListX.__na125081a0ea7a5c88b26f709(), this.ef, this.df);
+                                            this.kj(t_ItemSPListX.GetFullUrl(), this.ef, this.df);
                                         this.ew += 1;
                                     }
                                     if (this.fz.FileOptions.CreateLatestVersionFolder && !this.fz.FileOptions.VersionFileOption)
@@ -840,7 +840,7 @@ namespace Pelvera.SPListX.Exporting
                                         this.totalSize = this.totalSize + this.gr;
                                         // When this name fails validation, no file is written for
                                         // the latest version.
-                                        if (PathValidator.__n6dbb310a0f34c2517729254c(versionFolderName))
+                                        if (PathValidator.CanBeFileName(versionFolderName))
                                         {
                                             latestVersionFolder = Path.Combine(p_itemExportPath, versionFolderName);
                                             jw(t_ItemSPListX, latestVersionFolder, exportedFileName, p_itemObject);
@@ -957,8 +957,8 @@ namespace Pelvera.SPListX.Exporting
            {
                if (fz.FileOptions.ExportPhysicalFile)
                {
-                   DateTime t_CreatedTimeVersion = p_listItem.__n0fc594b1c5bd7c30c6eac959();
-                   DateTime t_ModifiedTimeVersion = p_listItem.__nd0fc033fe0615cbd05cb88c8();
+                   DateTime t_CreatedTimeVersion = p_listItem.GetTimeCreated();
+                   DateTime t_ModifiedTimeVersion = p_listItem.GetTimeModified();
 
                    if (!a.u.pg(p_folderPath))
                        a.u.lDpGfZ(p_folderPath);
@@ -971,7 +971,7 @@ namespace Pelvera.SPListX.Exporting
                         //File name from filter
                         String fileNameWithListColumnOptions = string.Empty;
                         String fileExtension;
-                        fileExtension = Path.GetExtension(p_listItem.__na125081a0ea7a5c88b26f709());
+                        fileExtension = Path.GetExtension(p_listItem.GetFullUrl());
                         fileNameWithListColumnOptions = jz(p_listItem, null);
                         fileName = fileNameWithListColumnOptions + fileExtension;
                         filePath = Path.Combine(p_folderPath, fileName);
@@ -979,7 +979,7 @@ namespace Pelvera.SPListX.Exporting
                    if (a.t.pb(filePath) && this.fz.FileOptions.FileMaskingOption)
                    {
                        String maskedFileName = "";
-                       String maskedExtension = Path.GetExtension(p_listItem.__na125081a0ea7a5c88b26f709());
+                       String maskedExtension = Path.GetExtension(p_listItem.GetFullUrl());
                        maskedFileName = cep2nZ(p_listItem, null, filePath);
                        fileName = maskedFileName + maskedExtension;
                        filePath = Path.Combine(p_folderPath, fileName);

@@ -41,9 +41,9 @@ namespace Pelvera.SPListX.Exporting
                     hw.appendCustomCamlQuery = false;
                 }
                 List<ExportRules> whereRules = NIB2R(rules);
-                // umLokZ starts true and is cleared whenever a rule's field is missing or its type
+                // rulesValid starts true and is cleared whenever a rule's field is missing or its type
                 // is incompatible.
-                umLokZ = true;
+                rulesValid = true;
                 foreach (ExportRules rule in whereRules)
                 {
                     if (rule.SubRules != null)
@@ -55,9 +55,9 @@ namespace Pelvera.SPListX.Exporting
                         if (string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bgn(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase)
                             || string.Equals(rule.SubRules.InternalName, bg.abi(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
                             {
-                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
+                                modifiedByName = currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()).GetDisplayName();
                             }
                             // modifiedByName is declared outside the loop. If the lookup returns
                             // null, DisplayName gets the value found for an earlier rule, or an
@@ -66,14 +66,14 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (RemoteSiteModel.RemoteListField field in currentList.GetListFields())
                         {
 
                             if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 fieldFound = true;
 
-                                if (nq(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                if (nq(field.GetFieldTypeName(), rule.SubRules.Type))
                                 {
                                     subRule = rule.SubRules;
                                     subRule.DisplayName = field.GetDisplayName();
@@ -95,11 +95,11 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else if (subRule.Operator == bg.bgr())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value + bg.adj());
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value + bg.adj());
                                     }
                                     else if (subRule.Operator == bg.bgt())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.adj() + subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value);
                                     }
                                     else if (subRule.Operator == bg.bgu())
                                     {
@@ -119,7 +119,7 @@ namespace Pelvera.SPListX.Exporting
                                                     // every item is empty, the condition stays empty.
                                                     if (!string.IsNullOrEmpty(value))
                                                     {
-                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.adj() + value + bg.adj()) + bg.bgw();
+                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
                                                     }
                                                 }
                                             }
@@ -130,12 +130,12 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.adj() + subRule.Value + bg.adj());
+                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value + bg.adj());
                                         }
                                     }
                                     else if (subRule.Operator == bg.bgx())
                                     {
-                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value) + bg.Ќ();
+                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value) + bg.Ќ();
                                     }
                                     else if (subRule.Type == bg.alj())
                                     {
@@ -162,11 +162,11 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value + bg.bhe();
                                         }
 
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
                                     }
                                     // The rule objects are changed in place, so running this
                                     // method again on the same rules would find the condition
@@ -192,24 +192,24 @@ namespace Pelvera.SPListX.Exporting
                                 // name exists but nq rejects its type. A match on type breaks out
                                 // before this line, so the rule is logged here as having an
                                 // incompatible field type.
-                                umLokZ = false;
+                                rulesValid = false;
                                 hl += bg.bhf() + rule.SubRules.DisplayName + bg.bhg();
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
 
                                 break;
                             }
 
                         }
                         // On a SharePoint 2010 site a rule whose field cannot be found is treated
-                        // as found. No missing-field message is logged and umLokZ is not cleared
+                        // as found. No missing-field message is logged and rulesValid is not cleared
                         // for it.
-                        if (!fieldFound && currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+                        if (!fieldFound && currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
                         {
                             fieldFound = true;
                         }
                         if (!fieldFound)
                         {
-                            umLokZ = false;
+                            rulesValid = false;
                             missingCount++;
                             // The first missing field starts the list. Later ones are appended
                             // after the bg.ы() separator, and hl and lj are rebuilt each time so
@@ -218,15 +218,15 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 missingFields = rule.SubRules.DisplayName;
                                 hl = bg.bhm() + missingFields + bg.bhj();
-                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.GetFullUrl() + bg.ο();
                             }
                             else
                             {
                                 missingFields += bg.ы() + rule.SubRules.DisplayName;
                                 hl = bg.bhi() + missingFields + bg.bhn();
-                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.GetFullUrl() + bg.ο();
                             }
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), hl);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), hl);
                         }
 
 
@@ -239,8 +239,8 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                umLokZ = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), ex.Message);
+                rulesValid = false;
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), ex.Message);
             }
         }
         /// <summary>
@@ -269,7 +269,7 @@ namespace Pelvera.SPListX.Exporting
                     hw.appendCustomCamlQuery = false;
                 }
                 List<ExportRules> whereRules = NIB2R(rules);
-                umLokZ = true;
+                rulesValid = true;
                 foreach (ExportRules rule in whereRules)
                 {
                     if (rule.SubRules != null)
@@ -277,22 +277,22 @@ namespace Pelvera.SPListX.Exporting
                         if (string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bgn(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase)
                             || string.Equals(rule.SubRules.InternalName, bg.abi(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
                             {
-                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
+                                modifiedByName = currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()).GetDisplayName();
                             }
                             rule.SubRules.DisplayName = modifiedByName;
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (RemoteSiteModel.RemoteListField field in currentList.GetListFields())
                         {
 
                             if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 fieldFound = true;
 
-                                if (nq(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                if (nq(field.GetFieldTypeName(), rule.SubRules.Type))
                                 {
                                     subRule = rule.SubRules;
                                     subRule.DisplayName = field.GetDisplayName();
@@ -311,11 +311,11 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else if (subRule.Operator == bg.bgr())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value + bg.adj());
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value + bg.adj());
                                     }
                                     else if (subRule.Operator == bg.bgt())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.adj() + subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value);
                                     }
                                     else if (subRule.Operator == bg.bgu())
                                     {
@@ -329,7 +329,7 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     if (!string.IsNullOrEmpty(value))
                                                     {
-                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.adj() + value + bg.adj()) + bg.bgw();
+                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
                                                     }
                                                 }
                                             }
@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.adj() + subRule.Value + bg.adj());
+                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value + bg.adj());
                                         }
                                     }
                                     else if (subRule.Operator == bg.bgx())
@@ -345,7 +345,7 @@ namespace Pelvera.SPListX.Exporting
                                         // Produces a compound condition on the same field. One
                                         // part wraps the value with bg.bgz()/bg.bha(), and the
                                         // other uses the raw value, closed by bg.Ќ().
-                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value) + bg.Ќ();
+                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value) + bg.Ќ();
                                     }
                                     else if (subRule.Type == bg.alj())
                                     {
@@ -367,7 +367,7 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value.Substring(subRule.Value.IndexOf(bg.acq()) + 1);
 
                                         }
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
                                     }
                                     else if (subRule.Type == bg.ali())
                                     {
@@ -375,7 +375,7 @@ namespace Pelvera.SPListX.Exporting
                                         // recognise, so an unknown value still produces a
                                         // condition, with an empty value.
                                         string mappedValue = np(subRule.Value);
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(mappedValue);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(mappedValue);
                                     }
                                     else if (subRule.DisplayName.ToLower() == bg.ava() && subRule.Type == bg.з())
                                     {
@@ -385,11 +385,11 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value + bg.bhe();
                                         }
 
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
                                     }
                                     if (rule.InternalRule.Contains(condition))
                                     {
@@ -406,34 +406,34 @@ namespace Pelvera.SPListX.Exporting
                                         break;
                                     }
                                 }
-                                umLokZ = false;
+                                rulesValid = false;
                                 hl += bg.bhf() + rule.SubRules.DisplayName + bg.bhg();
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
                                 break;
                             }
                         }
-                        if (!fieldFound && currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+                        if (!fieldFound && currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
                         {
                             fieldFound = true;
                         }
                         if (!fieldFound)
                         {
-                            umLokZ = false;
+                            rulesValid = false;
                             missingCount++;
                             if (missingCount == 1)
                             {
                                 missingFields = rule.SubRules.DisplayName;
                                 
                                 hl = bg.bhi()  + missingFields + bg.bhj();
-                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.GetFullUrl() + bg.ο();
                             }
                             else
                             {
                                 missingFields += bg.ы() + rule.SubRules.DisplayName; 
                                 hl = bg.bhi() +  missingFields + bg.bhj();
-                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.GetFullUrl() + bg.ο();
                             }
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), hl);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), hl);
                         }
                     }
                     // hg is rebuilt after every rule, so a rule that throws leaves the earlier
@@ -444,8 +444,8 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                umLokZ = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), ex.Message);
+                rulesValid = false;
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), ex.Message);
             }
         }
 
@@ -543,7 +543,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception ex)
             {
                 isMatch = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bgi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bgi(), ex.Message);
             }
             return isMatch;
         }
@@ -567,15 +567,15 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Copies hg into hj and replaces each date placeholder with a condition based on source's
         /// previous export. qFzLeZ and RuleConditionTable are cleared first so no earlier result is mixed with
-        /// the new one. qyHdm is set when any placeholder was present.
+        /// the new one. hasDatePlaceholders is set when any placeholder was present.
         /// </summary>
-        private void pXiaR(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a source)
+        private void pXiaR(RemoteSiteModel.__n39ffb7a14bf91d51421f087a source)
         {            
             LEjUr = string.Empty;
             
             try
             {                
-                qyHdm = false;
+                hasDatePlaceholders = false;
                 if (qFzLeZ != null)
                 {
                     qFzLeZ.Delete();
@@ -588,14 +588,14 @@ namespace Pelvera.SPListX.Exporting
                 hj = hg.ToString();
                 if (hj.Contains(bg.bfv()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime firstCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
                         // The cutoff is one second after the stored time, so 10:00:00 becomes
                         // 10:00:01. If the earlier check is false, DateTime.MinValue is used
                         // instead, which imposes no lower bound.
-                        firstCutoff = source.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1);
+                        firstCutoff = source.GetTimeModified().AddSeconds(1);
                     }
                     else
                     {
@@ -607,16 +607,16 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hj.Contains(bg.bfo()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DataRow[] matchingRows = null;
                     string lastValue;
 
                     // The status is reset before the earlier check is read again for this
                     // placeholder.
                     source.ResetStatus();
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(source.__na125081a0ea7a5c88b26f709()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         // The previous export is used only when exactly one row matches this
                         // list's name. Zero rows or several rows fall back to DateTime.MinValue.
                         if (matchingRows != null && matchingRows.Length == 1)
@@ -656,11 +656,11 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hj.Contains(bg.bfq()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime secondCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
+                        secondCutoff = source.GetTimeCreated().AddSeconds(1);
                     }
                     else
                     {
@@ -671,11 +671,11 @@ namespace Pelvera.SPListX.Exporting
                 // This placeholder reads only column 1 and does not call ResetStatus first.
                 if (hj.Contains(bg.bga()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     string lastValue;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(source.__na125081a0ea7a5c88b26f709()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bgc(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bgc(), ex.Message);
             }
         }
 
@@ -704,12 +704,12 @@ namespace Pelvera.SPListX.Exporting
         /// Works like the overload above for this source type, but uses the bg.bfm(), bg.bfs() and
         /// bg.bfn()/bg.bfr() variants. Here LEjUr stays empty when no single row matches.
         /// </summary>
-        private void pXiaR(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b source)
+        private void pXiaR(RemoteSiteModel.__n5b65c8d2f999be42dfda165b source)
         {
             LEjUr = string.Empty;
             try
             {
-                qyHdm = false;
+                hasDatePlaceholders = false;
                 if (qFzLeZ != null)
                 {
                     qFzLeZ.Delete();
@@ -722,11 +722,11 @@ namespace Pelvera.SPListX.Exporting
                 hj = hg.ToString();
                 if (hj.Contains(bg.bfm()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime firstCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        firstCutoff = source.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1);
+                        firstCutoff = source.GetTimeModified().AddSeconds(1);
                     }
                     else
                     {
@@ -737,13 +737,13 @@ namespace Pelvera.SPListX.Exporting
                 if (hj.Contains(bg.bfo()))
                 {
                     DataRow[] matchingRows = null;
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     string lastValue;
 
                     source.ResetStatus();
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(source.__na125081a0ea7a5c88b26f709()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -772,11 +772,11 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hj.Contains(bg.bfq()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime secondCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
+                        secondCutoff = source.GetTimeCreated().AddSeconds(1);
                     }
                     else
                     {
@@ -786,11 +786,11 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hj.Contains(bg.bfs()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
 
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(source.__na125081a0ea7a5c88b26f709()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -812,7 +812,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfu(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfu(), ex.Message);
             }
         }
 
@@ -820,12 +820,12 @@ namespace Pelvera.SPListX.Exporting
         /// Fills the placeholders in hf, which nn builds, and writes the result into hk. It does
         /// not touch LEjUr and adds no extra column-3 value.
         /// </summary>
-        private void pXiaR(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a source)
+        private void pXiaR(RemoteSiteModel.LibraryFolder source)
         {
             
             try
             {
-                qyHdm = false;
+                hasDatePlaceholders = false;
                 if (qFzLeZ != null)
                 {
                     qFzLeZ.Delete();
@@ -838,11 +838,11 @@ namespace Pelvera.SPListX.Exporting
                 hk = hf.ToString();
                 if (hk.Contains(bg.bfm()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime firstCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        firstCutoff = source.__nd0fc033fe0615cbd05cb88c8().AddSeconds(1);
+                        firstCutoff = source.GetTimeModified().AddSeconds(1);
                     }
                     else
                     {
@@ -852,15 +852,15 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hk.Contains(bg.bfo()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DataRow[] matchingRows = null;
                     string lastValue;
 
                     // The status is reset before the earlier check is read again for this lookup.
                     source.ResetStatus();
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(source.__na125081a0ea7a5c88b26f709()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -880,11 +880,11 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hk.Contains(bg.bfq()))
                 {
-                    qyHdm = true;
+                    hasDatePlaceholders = true;
                     DateTime secondCutoff;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    if (source.ObjectExists())
                     {
-                        secondCutoff = source.__n0fc594b1c5bd7c30c6eac959().AddSeconds(1);
+                        secondCutoff = source.GetTimeCreated().AddSeconds(1);
                     }
                     else
                     {
@@ -894,10 +894,10 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (hk.Contains(bg.bfs()))
                 {
-                    qyHdm = true;
-                    if (source.__ncaf97de34d89f8a7e0b0c006())
+                    hasDatePlaceholders = true;
+                    if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(source.__na125081a0ea7a5c88b26f709()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -920,7 +920,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.brj(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.brj(), ex.Message);
             }
         }
 

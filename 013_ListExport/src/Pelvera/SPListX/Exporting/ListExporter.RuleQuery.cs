@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
         /// ImportTopLevelOnly is set, or when the folder-structure flag blocks a non-view export.
         /// It returns true otherwise, including when the outer catch has swallowed an exception.
         /// </summary>
-        private bool mBsTm(string folderUrl, string exportDirectory, bool createItemFolder, double folderLevel, object obj, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 listItemHasFolderStructureInformationFlag, l createFolderStructureAction)
+        private bool mBsTm(string folderUrl, string exportDirectory, bool createItemFolder, double folderLevel, object obj, RemoteSiteModel.ListViewInfo listItemHasFolderStructureInformationFlag, l createFolderStructureAction)
         {
             bool status = true;
             bool isFileExceptionOccurred = false;
@@ -24,15 +24,15 @@ namespace Pelvera.SPListX.Exporting
             bool alreadyExportedVersionFound = false;
             // id is Guid.Empty when no flag object is passed. The view-export subfolder branch
             // further down requires a non-empty id.
-            Guid id = listItemHasFolderStructureInformationFlag != null ? listItemHasFolderStructureInformationFlag.__n75d6f53eed260574c386292f() : Guid.Empty;
-            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a listItem = null;
+            Guid id = listItemHasFolderStructureInformationFlag != null ? listItemHasFolderStructureInformationFlag.GetObjectId() : Guid.Empty;
+            RemoteSiteModel.LibraryFolder listItem = null;
             DateTime createdDate, modifiedDate;
             createdDate = DateTime.Now;
             modifiedDate = DateTime.Now;
             string saveDirectory = exportDirectory;
             string listRootFolderPath = folderUrl;
             string tempList = folderUrl;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 previousVersionInfo = null;
+            RemoteSiteModel.SiteList previousVersionInfo = null;
             bool isViewItemsExport = false;
             bool checkFolderPermissions = true;
             bool itemsHavePermissions = true;
@@ -45,7 +45,7 @@ namespace Pelvera.SPListX.Exporting
             MB3y8Z = createFolderStructureAction.nw;
             if (hc.PermissionOptions.ExportPermission)
             {
-                du = ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString();
+                du = currentWeb.GetObjectVersion().GetServerFamily().ToString();
             }
             try
             {
@@ -55,21 +55,21 @@ namespace Pelvera.SPListX.Exporting
                     // falls through both branches. If obj matches neither, listItem stays null and
                     // the first dereference after this block throws. The outer catch logs that and
                     // the method still returns true.
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(obj.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(obj.GetType()))
                     {
-                        listItem = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)obj;
-                        createdDate = listItem.__n0fc594b1c5bd7c30c6eac959();
-                        modifiedDate = listItem.__nd0fc033fe0615cbd05cb88c8();
+                        listItem = (RemoteSiteModel.LibraryFolder)obj;
+                        createdDate = listItem.GetTimeCreated();
+                        modifiedDate = listItem.GetTimeModified();
                         isViewItemsExport = false;
                         // The item folder is kept only when the caller asked for it and the item
                         // has content, or when empty items still get a top-level folder.
                         createItemFolder = createItemFolder && (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                         ly(listItem, ref checkFolderPermissions, ref itemsHavePermissions);
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(obj.GetType()))
+                    else if (typeof(RemoteSiteModel.SiteList).Equals(obj.GetType()))
                     {
-                        previousVersionInfo = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)obj;
-                        listItem = previousVersionInfo.__n146b601a6eddf6b8feebfbba();
+                        previousVersionInfo = (RemoteSiteModel.SiteList)obj;
+                        listItem = previousVersionInfo.GetRootFolder();
                         // Versions carry no dates of their own here, so any retained created or
                         // modified date becomes the current time.
                         createdDate = DateTime.Now;
@@ -79,23 +79,23 @@ namespace Pelvera.SPListX.Exporting
                         createItemFolder = createItemFolder && (previousVersionInfo.__nca6afaa0bee23aa7b51b4e07() > 0 || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                     }
 
-                    // A non-empty gd forces umLokZ to false. That skips the whole export branch
+                    // A non-empty gd forces rulesValid to false. That skips the whole export branch
                     // and leads to the else branch further down, which records the gd message with
                     // status -4.
                     if (string.IsNullOrEmpty(gd))
                     {
                         if (alreadyExportedVersionFound)
                         {
-                            umLokZ = ki(previousVersionInfo);
+                            rulesValid = ki(previousVersionInfo);
                         }
                         else
                         {
-                            umLokZ = kj(listItem, exportDirectory, 1, id);
+                            rulesValid = kj(listItem, exportDirectory, 1, id);
                         }
                     }
-                    else { umLokZ = false; }
+                    else { rulesValid = false; }
 
-                    tempList = listItem.__na125081a0ea7a5c88b26f709();
+                    tempList = listItem.GetFullUrl();
                     listRootFolderPath = folderUrl;
                     // A trailing separator is trimmed so the last path segment is never empty.
                     // When the path holds no separator, LastIndexOf gives -1 and the start index 0
@@ -112,7 +112,7 @@ namespace Pelvera.SPListX.Exporting
 
                     dm = be.ats();
                     dn = be.att();
-                    dp = listItem.__na125081a0ea7a5c88b26f709();
+                    dp = listItem.GetFullUrl();
                     LoggedObjectPath = tempList + be.afq();
                     dq = saveDirectory;
                     eb = listItem.BYp5WZ();
@@ -138,7 +138,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (hc.Metadata.ExportMetadataColumns != Model.MetadataOptions.ExportMetadataColumn.NoneColumns && !alreadyExportedVersionFound)
                             {
-                                if (hc.PermissionOptions.ExportPermission && hc.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                                if (hc.PermissionOptions.ExportPermission && hc.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                                 {
                                     // Runs alongside the metadata work. Any exception inside the
                                     // task is swallowed and turns into an empty string, so a
@@ -166,8 +166,8 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
                                 fileCreationReponse = true;
-                                dp = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(listItem.__na9ab47c819acd40444456dc7());
+                                dp = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
+                                RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.GetContentTypes().GetByInternalNameOrTitle(listItem.__na9ab47c819acd40444456dc7());
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
                                 // leave it false, so those items take the metadata-file path
@@ -184,7 +184,7 @@ namespace Pelvera.SPListX.Exporting
                                     status1 = true;
                                 }
 
-                                if (umLokZ)
+                                if (rulesValid)
                                 {
                                     if (status1)
                                     {
@@ -208,11 +208,11 @@ namespace Pelvera.SPListX.Exporting
                                         {
                                             if (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                             {
-                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, id, true);
+                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.GetFullUrl(), saveDirectory, id, true);
                                             }
                                         }
 
-                                        lh(listItem.__na125081a0ea7a5c88b26f709(), dw, cw, be.ћ());
+                                        lh(listItem.GetFullUrl(), dw, cw, be.ћ());
                                     }
                                 }
                             }
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting
                             // Items whose GetList type value is 108 never create a folder here.
                             // They go to the else branch, which calls CZZm0Z with dq temporarily
                             // cut back by one path segment.
-                            if (umLokZ == true && listItem.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (rulesValid == true && listItem.GetList().GetListTemplateId() != 108)
                             {
                                 if (createItemFolder && hc.FileOptions.ExportPhysicalFile)
                                 {
@@ -238,7 +238,7 @@ namespace Pelvera.SPListX.Exporting
                                         // The counters and lDpGfZ run only for a directory that
                                         // does not exist yet. Re-exporting into an existing folder
                                         // adds nothing to ex, ev, ew or G5S1RZ.
-                                        if (!a.aj.wa(saveDirectory) && umLokZ == true)
+                                        if (!a.aj.wa(saveDirectory) && rulesValid == true)
                                         {
                                             ex++;
                                             ev++;
@@ -247,7 +247,7 @@ namespace Pelvera.SPListX.Exporting
                                             a.aj.lDpGfZ(saveDirectory, folderNameExportItem);
                                             isFileExceptionOccurred = true;
                                             fileCreationReponse = true;
-                                            lh(listItem.__na125081a0ea7a5c88b26f709(), dw, cw, be.ћ());
+                                            lh(listItem.GetFullUrl(), dw, cw, be.ћ());
                                             status = true;
                                         }
                                     }
@@ -255,7 +255,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         status = false;
                                         exceptionMessage = exc.Message;
-                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
+                                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
                                     }
                                     finally
                                     {
@@ -272,11 +272,11 @@ namespace Pelvera.SPListX.Exporting
 
                                             if (isFileExceptionOccurred)
                                             {
-                                                if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(obj.GetType()))
+                                                if (typeof(RemoteSiteModel.SiteList).Equals(obj.GetType()))
                                                 {
                                                     dt = be.atx();
                                                 }
-                                                else if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(obj.GetType()))
+                                                else if (typeof(RemoteSiteModel.LibraryFolder).Equals(obj.GetType()))
                                                 {
                                                     if (packageFolderCreated)
                                                     {
@@ -331,7 +331,7 @@ namespace Pelvera.SPListX.Exporting
                                                 jn();
                                                 gl = false;
                                                 MB3y8Z = createFolderStructureAction.nw;
-                                                ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                                ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                                 ex = 0;
                                                 G5S1RZ = 0;
                                                 ep = 0;
@@ -347,7 +347,7 @@ namespace Pelvera.SPListX.Exporting
 
                                                 fileCreationReponse = false;
                                                 MB3y8Z = createFolderStructureAction.nw;
-                                                ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                                ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                                 ex = 0;
                                                 G5S1RZ = 0;
                                                 ep = 0;
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     MB3y8Z = createFolderStructureAction.nw;
                                     dt = be.aua();
-                                    ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                    ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                     ex = 0;
                                     G5S1RZ = 0;
                                     ep = 0;
@@ -374,9 +374,9 @@ namespace Pelvera.SPListX.Exporting
                                 // This return happens before the subfolder block and before any
                                 // item or folder request is queued. The outer finally still runs
                                 // and may stamp dates on saveDirectory.
-                                if (listItemHasFolderStructureInformationFlag != null && listItemHasFolderStructureInformationFlag.__n7833a596e91f83b1fc5ecb62() && (!isViewItemsExport))
+                                if (listItemHasFolderStructureInformationFlag != null && listItemHasFolderStructureInformationFlag.GetViewFieldsXml() && (!isViewItemsExport))
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.aub(), be.als(), string.Format(be.auc(), listItemHasFolderStructureInformationFlag.BYp5WZ()));
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.aub(), be.als(), string.Format(be.auc(), listItemHasFolderStructureInformationFlag.BYp5WZ()));
                                     return false;
                                 }
 
@@ -402,7 +402,7 @@ namespace Pelvera.SPListX.Exporting
                                             exceptionMessage = string.Empty;
                                             dm = be.ats();
                                             dn = be.aud();
-                                            dp = listItem.__na125081a0ea7a5c88b26f709();
+                                            dp = listItem.GetFullUrl();
                                             LoggedObjectPath = tempList + be.afq();
                                             dq = saveDirectory;
                                             eb = listItemHasFolderStructureInformationFlag.BYp5WZ();
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     status = false;
                                     exceptionMessage = exc.Message;
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
                                 }
                                 finally
                                 {
@@ -481,7 +481,7 @@ namespace Pelvera.SPListX.Exporting
                                             // while the item-folder block above uses nw. The two
                                             // sets of progress rows are told apart this way.
                                             MB3y8Z = createFolderStructureAction.g1ReX();
-                                            ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                            ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                             ex = 0;
                                             G5S1RZ = 0;
                                             ep = 0;
@@ -492,7 +492,7 @@ namespace Pelvera.SPListX.Exporting
                                             fileCreationReponse = false;
                                             jn();
                                             MB3y8Z = createFolderStructureAction.g1ReX();
-                                            ll(listItem.__na125081a0ea7a5c88b26f709(), dq, ex, G5S1RZ, ep, eo);
+                                            ll(listItem.GetFullUrl(), dq, ex, G5S1RZ, ep, eo);
                                             ex = 0;
                                             G5S1RZ = 0;
                                             ep = 0;
@@ -514,7 +514,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                if (listItem.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
+                                if (listItem.GetList().GetListTemplateId() == 108)
                                 {
                                     string listRootFolder = dq;
                                     // dq is expected to contain the be.ζ() separator. LastIndexOf
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
                                     // content checks below still run. dq is restored after CZZm0Z
                                     // so later code sees the full path.
                                     dq = listRootFolder.Substring(0, listRootFolder.LastIndexOf(be.ζ()));
-                                    CZZm0Z(listItem.GetList().__na125081a0ea7a5c88b26f709());
+                                    CZZm0Z(listItem.GetList().GetFullUrl());
                                     dq = listRootFolder;
                                 }
 
@@ -535,7 +535,7 @@ namespace Pelvera.SPListX.Exporting
                                     // -4 marks an item skipped because of gd. es is cleared along
                                     // with it.
                                     ResultNumber = -4;
-                                    ef = be.aug() + listItem.GetList().__na125081a0ea7a5c88b26f709() + be.auh();
+                                    ef = be.aug() + listItem.GetList().GetFullUrl() + be.auh();
                                     es = 0;
                                 }
 
@@ -549,7 +549,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         OOkLy = 0;
                                         dt = be.aii();
-                                        lj(listItem.__na125081a0ea7a5c88b26f709(), dq, 0, 0, 0, 0);
+                                        lj(listItem.GetFullUrl(), dq, 0, 0, 0, 0);
                                     }
                                     else
                                     {
@@ -570,7 +570,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception exc)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exc.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exc.Message);
                     }
                     finally
                     {
@@ -595,7 +595,7 @@ namespace Pelvera.SPListX.Exporting
                         // Two item-request blocks follow with the same steps. They differ only in
                         // the request type parameter, t here and p below, and in which currentList
                         // value (not 1 versus exactly 1) selects them.
-                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ == true)
+                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() != 1 && rulesValid == true)
                         {
                             ListCollector<t> itemsRequest = null;
                             dm = be.auj();
@@ -632,21 +632,21 @@ namespace Pelvera.SPListX.Exporting
 
                             // On an SP2007 site the rule query is dropped unless the currentList type
                             // value is 101, so every item is requested unfiltered.
-                            if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                                && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                            if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                                && currentList.GetListTemplateId() != 101)
                             {
                                 clImz = String.Empty;
                                 ga = false;
                             }
                             try
                             {
-                                itemsRequest = new ListCollector<t>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                    currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
-                                hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
+                                itemsRequest = new ListCollector<t>(this, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory,
+                                    currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
+                                hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
                             }
                             catch (Exception exc)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aul(), exc.Message);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aul(), exc.Message);
                             }
                             finally
                             {
@@ -656,7 +656,7 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = string.Empty;
                                 ec = false;
                                 ga = false;
-                                li(listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, em, en, ep, eo);
+                                li(listItem.GetFullUrl(), saveDirectory, em, en, ep, eo);
                                 em = 0;
                                 en = 0;
                             }
@@ -664,7 +664,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     if (!hc.FolderOptions.ImportFolderStructureOnly && bnl)
                     {
-                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ == true)
+                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() == 1 && rulesValid == true)
                         {
                             ListCollector<p> userItemsRequest = null;
                             dm = be.aum();
@@ -692,34 +692,34 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = be.ajz();
                             }
 
-                            if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                                && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                            if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                                && currentList.GetListTemplateId() != 101)
                             {
                                 clImz = String.Empty;
                                 ga = false;
                             }
                             try
                             {
-                                userItemsRequest = new ListCollector<p>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                    currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
-                                hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
+                                userItemsRequest = new ListCollector<p>(this, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory,
+                                    currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
+                                hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException e)
                             {
                                 // SoapException is caught separately so the log gets its Detail
                                 // text and not just the generic message.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                             }
                             catch (Exception exc)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                             }
                             finally
                             {
                                 clImz = string.Empty;
                                 ec = false;
                                 ga = false;
-                                li(listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, em, en, ep, eo);
+                                li(listItem.GetFullUrl(), saveDirectory, em, en, ep, eo);
                                 em = 0;
                                 en = 0;
                             }
@@ -735,7 +735,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Subfolders are queued only when itemsHavePermissions from ly is still true.
                     // checkFolderPermissions, which gates the item requests, is not used here.
-                    if (bnl && umLokZ == true && itemsHavePermissions)
+                    if (bnl && rulesValid == true && itemsHavePermissions)
                     {
                         ListCollector<FilesAndFoldersHandler> foldersRequest = null;
                         dm = be.aup();
@@ -767,25 +767,25 @@ namespace Pelvera.SPListX.Exporting
                             clImz = be.ajl();
                         }
 
-                        if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                            && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                            && currentList.GetListTemplateId() != 101)
                         {
                             clImz = String.Empty;
                             fz = false;
                         }
                         try
                         {
-                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
-                            hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
+                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory,
+                                currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
+                            hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                         }
                         catch (Exception exc)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                         }
                         finally
                         {
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                 }
             }
             finally
@@ -826,7 +826,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                 }
             }
 
@@ -988,7 +988,7 @@ namespace Pelvera.SPListX.Exporting
                     // Each rule's placeholder yt is replaced by the matching field's GetInternalName()
                     // value when a field matches. Otherwise it is replaced by the eventValue
                     // parsed from the rule.
-                    IEnumerable<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> field = listColumns.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>().Where(ruleFilter.ZJmZmZ);
+                    IEnumerable<RemoteSiteModel.RemoteListField> field = listColumns.Cast<RemoteSiteModel.RemoteListField>().Where(ruleFilter.ZJmZmZ);
                     if (field.Count() > 0)
                     {
                         clImz = clImz.Replace(ruleFilter.yt, field.FirstOrDefault().GetInternalName());
@@ -1009,7 +1009,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.atr(), exc.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.atr(), exc.Message);
             }
         }
 
@@ -1084,7 +1084,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.akj(), be.atj(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.akj(), be.atj(), ex.Message);
             }
             return expandedRules;
         }
@@ -1104,7 +1104,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.akj(), be.atf(), exc.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.akj(), be.atf(), exc.Message);
             }
             return DateTime.MinValue;
         }

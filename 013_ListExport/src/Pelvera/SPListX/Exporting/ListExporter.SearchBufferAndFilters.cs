@@ -9,8 +9,8 @@ using System.Collections.Generic;
 using System.IO;
 using System.Globalization;
 using __na963f81adc3205f5338c655e;
-using Logger = __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617;
-using VersionSelector = __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94;
+using Logger = LogAccess.ErrorLogAccess;
+using VersionSelector = RemoteConnection.WebConnection;
 
 namespace Pelvera.SPListX.Exporting
 {
@@ -34,9 +34,9 @@ namespace Pelvera.SPListX.Exporting
                 // otherwise.
                 if (currentList != null)
                 {
-                    stringFieldValue = currentList.__na125081a0ea7a5c88b26f709();
+                    stringFieldValue = currentList.GetFullUrl();
                 }
-                else if (ZLQ3L == b.ar.bam())
+                else if (taskMode == b.ar.bam())
                 {
                     stringFieldValue = ObjectUrl;
                 }
@@ -236,12 +236,12 @@ namespace Pelvera.SPListX.Exporting
             clImz = string.Empty;
             ib = b.ar.aab();
             ImportedMetadataTable = new DataTable();
-            umLokZ = true;
+            rulesValid = true;
             // The REST search service is the default; in search mode, items are queried only when
             // searchServiceType is something other than REST. A REST setting is reported with status -900
             // when the site is SharePoint 2010, and with -801 otherwise.
             searchServiceType = SearchServiceType.RestSearchService;
-            Iok3gZ = implementItemLevelSecurity;
+            useItemLevelSecurity = implementItemLevelSecurity;
             bOaGt = exportCurrentAndPreviousDocumentSetVersions;
             // This overwrites the default given to u8iPj a few lines above, so the caller's folder
             // URL wins.
@@ -282,9 +282,9 @@ namespace Pelvera.SPListX.Exporting
             // Because && binds tighter than ||, this branch runs whenever a batch sheet name is
             // set, whatever the export type. The first part applies only when the type is the aaq
             // value and a batch file name is set.
-            if (ZLQ3L == b.ar.aaq() && fz.BatchOptions.BatchFileName != b.ar.aab() || fz.BatchOptions.BatchSheetName != b.ar.aab())
+            if (taskMode == b.ar.aaq() && fz.BatchOptions.BatchFileName != b.ar.aab() || fz.BatchOptions.BatchSheetName != b.ar.aab())
             {
-                if (ZLQ3L == b.ar.aaq())
+                if (taskMode == b.ar.aaq())
                 {
                     M6LcrZ();
                 }
@@ -293,7 +293,7 @@ namespace Pelvera.SPListX.Exporting
                     gk = b.ar.І();
                 }
             }
-            else if (ZLQ3L == b.ar.bam() && fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.KeywordMode)
+            else if (taskMode == b.ar.bam() && fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.KeywordMode)
             {
                 M6LcrZ();
             }
@@ -306,7 +306,7 @@ namespace Pelvera.SPListX.Exporting
             // Browse-mode search reads its rows from SearchItems; everything else reads from
             // ExportItems. The export loop must use the same source, which it decides with the
             // same test.
-            if ((fz.__n092b58ae8835945738faf618() == b.ar.bam()) && (fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.BrowseMode))
+            if ((fz.GetTaskType() == b.ar.bam()) && (fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.BrowseMode))
             {
                 fn = fz.SearchItems.GetTotalRowCount();
             }
@@ -416,7 +416,7 @@ namespace Pelvera.SPListX.Exporting
                     //Getting List
                     try
                     {
-                        if ((fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.BrowseMode) && fz.__n092b58ae8835945738faf618() == b.ar.bam())
+                        if ((fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.BrowseMode) && fz.GetTaskType() == b.ar.bam())
                         {
                             // Reading a single row at index iResultIndex keeps only one result in
                             // memory at a time. A read failure leaves the row null and that index
@@ -486,11 +486,11 @@ namespace Pelvera.SPListX.Exporting
 
                         string webTemplate = null;
 
-                        if (fz.__n092b58ae8835945738faf618() == b.ar.aap())
+                        if (fz.GetTaskType() == b.ar.aap())
                         {
                             webTemplate = (DBNull.Value.Equals(searchResultRow[b.ar.ajd()])) ? string.Empty : searchResultRow[b.ar.ajd()].ToString();
                         }
-                        else if (fz.__n092b58ae8835945738faf618() == b.ar.aaq())
+                        else if (fz.GetTaskType() == b.ar.aaq())
                         {
                             // For the aaq export type, the path's suffix picks the template. The
                             // path is also cut back to its last vp separator, so it names the
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
 
                         try
                         {
-                            if (ZLQ3L == b.ar.bam())
+                            if (taskMode == b.ar.bam())
                             {
                                 // Search mode applies the search rules to the item path, then runs
                                 // the query only when the search service is not REST and ig holds
@@ -787,7 +787,7 @@ namespace Pelvera.SPListX.Exporting
                                     ec = b.ar.Θ();
                                     ResultRemarks = b.ar.aab();
                                 }
-                                else if (ih != null && ih.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Sp2010 && searchServiceType == SearchServiceType.RestSearchService)
+                                else if (ih != null && ih.GetObjectVersion().GetServerFamily() == SPVersionFamily.Sp2010 && searchServiceType == SearchServiceType.RestSearchService)
                                 {
                                     ResultNumber = -900;
                                     ec = b.ar.ajs();
@@ -815,9 +815,9 @@ namespace Pelvera.SPListX.Exporting
                                 // loaded already.
                                 if (listName == string.Empty || (((string.Compare(listName, ObjectUrl, true,
                                     CultureInfo.InvariantCulture) != 0) &&
-                                    !TextUtilities.__nf9f807550aebec68990221df.__n23ba5b2611ecc51b6cc8f592(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
+                                    !TextUtilities.__nf9f807550aebec68990221df.StartsWithOrdinal(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
                                 {
-                                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                                    TaskRunnerEventSource.ShowServerBusy(true);
                                     dw = b.ar.ais();
                                     dx = b.ar.ait();
                                     LoggedObjectPath = ObjectUrl;
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting
                                     // the last loaded list.
                                     if (remoteObject == null || remoteObjectType == RemoteObjectType.Web)
                                     {
-                                        listName = currentList == null ? string.Empty : currentList.__n146b601a6eddf6b8feebfbba().__na125081a0ea7a5c88b26f709();
+                                        listName = currentList == null ? string.Empty : currentList.GetRootFolder().GetFullUrl();
                                         url = ResultRemarks == b.ar.aab() ? b.ar.bao() : ResultRemarks;
                                         eo = b.ar.acw();
                                         ResultNumber = -700;
@@ -871,13 +871,13 @@ namespace Pelvera.SPListX.Exporting
 
                                         if (remoteObjectType == RemoteObjectType.List)
                                         {
-                                            if (ppyWz != null)
+                                            if (currentWeb != null)
                                             {
-                                                ppyWz.Dispose();
-                                                ppyWz = null;
+                                                currentWeb.Dispose();
+                                                currentWeb = null;
                                             }
 
-                                            ppyWz = (__n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193)remoteObject;
+                                            currentWeb = (RemoteSiteModel.ConnectedSiteInfo)remoteObject;
                                         }
                                         else
                                         {
@@ -887,26 +887,26 @@ namespace Pelvera.SPListX.Exporting
 
                                             if (remoteObjectType == RemoteObjectType.RecycleBin)
                                             {
-                                                currentList = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                                                ppyWz = currentList.GetWeb();
+                                                currentList = (RemoteSiteModel.SiteList)remoteObject;
+                                                currentWeb = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
-                                                __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
+                                                RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
                                                 currentList = folder.GetList();
-                                                ppyWz = currentList.GetWeb();
+                                                currentWeb = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.File)
                                             {
-                                                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a file = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
+                                                RemoteSiteModel.LibraryFolder file = (RemoteSiteModel.LibraryFolder)remoteObject;
                                                 currentList = file.GetList();
-                                                ppyWz = currentList.GetWeb();
+                                                currentWeb = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
-                                                __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                                                RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
                                                 currentList = documentSetVersion.GetList();
-                                                ppyWz = currentList.GetWeb();
+                                                currentWeb = currentList.GetWeb();
                                             }
 
                                             // currentList is null here when the object type is none of
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
                                             if (currentList != null)
                                             {
                                                 CwoPMZ(currentList, ref ColumnSet, true);
-                                                listName = currentList.__na125081a0ea7a5c88b26f709();
+                                                listName = currentList.GetFullUrl();
 
                                                 if (fz.ListRuleSettings.ApplyExportCondition ||
                                                     fz.FolderRuleSettings.ApplyExportCondition ||
@@ -956,7 +956,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (currentList != null)
                                 {
                                     PrepareCustomMetadataRuleTableStructure();
-                                    listColumns = currentList.__nec6e1c77fb34b500939e1aa0();
+                                    listColumns = currentList.GetListFields();
                                     b.x.jYmgP = currentList.b3xyB();
                                     b.x.baf = currentList.__n44743630dc4ac83e8f128480();
                                     b.x.bae = currentList.GetWeb();
@@ -965,9 +965,9 @@ namespace Pelvera.SPListX.Exporting
                                         break;
                                     }
                                 }
-                                else if (ppyWz != null)
+                                else if (currentWeb != null)
                                 {
-                                    __n9571a7e38acef1757c493517.__na19a8af2e4d59f1f55aa12f5 documentSetProperties = ppyWz.B6Xkh();
+                                    RemoteSiteModel.__na19a8af2e4d59f1f55aa12f5 documentSetProperties = currentWeb.B6Xkh();
 
                                     if (documentSetProperties != null && !Guid.Equals(documentSetProperties.gXBce(), Guid.Empty))
                                     {
@@ -975,7 +975,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        ji(ppyWz, gc, ref url, ref listName, filterParam);
+                                        ji(currentWeb, gc, ref url, ref listName, filterParam);
                                     }
                                 }
                                 else
@@ -996,7 +996,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             }
             // The closing step runs even when preparation fails or the loop stops early.
-            __n62b29913badc1e235d352426();
+            CloseExport();
         }
 
         /// <summary>
@@ -1060,7 +1060,7 @@ namespace Pelvera.SPListX.Exporting
 
                     if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                     {
-                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remotelist;
+                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.GetWeb().BYp5WZ());
@@ -1069,19 +1069,19 @@ namespace Pelvera.SPListX.Exporting
                         // The timestamp is taken at the time this method is called, not at the
                         // start of the export run.
                         eventTitle = eventTitle.Replace(b.ar.adw(), System.DateTime.Now.ToString(b.ar.adx()));
-                        eventTitle = eventTitle.Replace(b.ar.ael(), kb(documentSetVersion.__n8656618e6938e81df7f94dcc()));
+                        eventTitle = eventTitle.Replace(b.ar.ael(), kb(documentSetVersion.GetLastModifiedBy()));
                         eventTitle = eventTitle.Replace(b.ar.aek(), kb(documentSetVersion.nQbPw()));
                     }
                     else if (remoteObjectType == RemoteObjectType.Folder)
                     {
-                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remotelist;
+                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), folder.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), folder.GetWeb().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), folder.__na9ab47c819acd40444456dc7());
                         eventTitle = eventTitle.Replace(b.ar.adw(), System.DateTime.Now.ToString(b.ar.adx()));
-                        eventTitle = eventTitle.Replace(b.ar.ael(), kb(folder.__n8656618e6938e81df7f94dcc()));
+                        eventTitle = eventTitle.Replace(b.ar.ael(), kb(folder.GetLastModifiedBy()));
                         eventTitle = eventTitle.Replace(b.ar.aek(), kb(folder.nQbPw()));
                     }
                 }

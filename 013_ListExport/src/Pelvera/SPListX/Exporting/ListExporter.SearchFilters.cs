@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // A field with a matching display name has its name replaced in the query
                         // by the internal name from GetInternalName. Otherwise the rule's own text is used.
-                        var matches = from field in listColumns.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>() where field.EvJwZ() == fieldName select field;
+                        var matches = from field in listColumns.Cast<RemoteSiteModel.RemoteListField>() where field.EvJwZ() == fieldName select field;
                         if (matches.Count() > 0)
                         {
                             clImz = clImz.Replace(fieldName, matches.FirstOrDefault().GetInternalName());
@@ -179,7 +179,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(),
                     bg.aou(), ex.Message);
             }
         }
@@ -238,7 +238,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.aoi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.aoi(), ex.Message);
             }
             // If an exception occurs, this holds only the rules added before it.
             return returnRules;
@@ -255,7 +255,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.act(), bg.aoa(), ex.Message);
                 return System.DateTime.MinValue;
             }
@@ -297,8 +297,8 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The range includes both ends. The bounds are parsed from the start and end range
                 // values of the settings.
-                return ((vn >= __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionStartRange.ToString())
-                    && vn <= __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionEndRange.ToString())));
+                return ((vn >= RemoteSiteModel.VersionLabelValue.ParseLabel(hw.FileOptions.VersionStartRange.ToString())
+                    && vn <= RemoteSiteModel.VersionLabelValue.ParseLabel(hw.FileOptions.VersionEndRange.ToString())));
             }
             else if (bProceed && hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions)
             {
@@ -348,7 +348,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.act(), bg.any(), ex.Message);
             }
             return exportEndDate;
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
         /// and duplicate texts are skipped without using up a number. An index that is not found
         /// returns null, not an empty string.
         /// </summary>
-        private string qm(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 web, string expXml)
+        private string qm(RemoteSiteModel.RemoteListField web, string expXml)
         {
             Dictionary<string, string> dicLookup = new Dictionary<string, string>();
             string strLookup = string.Empty;
@@ -379,7 +379,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(),
                     bg.anx(), ex.Message);
             }
             return strLookup;
@@ -394,13 +394,13 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                this.hv = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(gf, gi(), gh, hw.SourceSite.Provider, OVau3Z);
+                this.hv = new RemoteConnection.WebConnection(gf, gi(), gh, hw.SourceSite.Provider, OVau3Z);
                 this.hv.SetConnectionType(ConnectionType.COM);
                 System.String errorMsg = String.Empty;
-                jw = hv.__nf0aee4889e3db025d72c081c(webUrl, ref errorMsg, null);
+                jw = hv.ConnectToWeb(webUrl, ref errorMsg, null);
                 if (jw != null)
                 {
-                    if (jw.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP2007)
+                    if (jw.GetObjectVersion().GetServerFamily() >= SPVersionFamily.SP2007)
                     {
                         this.ju = jw.GetSearchService();
                         if (ju != null)
@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
                                     // here, so the search can go on without them.
                                     this.js = ju.__n7ed5691269936f9d224384a6();
                                     this.scopeDisplayGroups = ju.GetScopes();
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                         bg.ama(), bg.ant(), new object[] { this.scopeDisplayGroups.__nf39aa3e85a3b7f8f08a00fcd().ToString(), this.js.__nf39aa3e85a3b7f8f08a00fcd().ToString() });
                                 }
                                 catch (System.Exception)
@@ -446,7 +446,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else
                     {
-                        if (jw.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPNone)
+                        if (jw.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPNone)
                         {
                             this.ResultNumber = -900;
                             this.kx = bg.anu();
@@ -460,7 +460,7 @@ namespace Pelvera.SPListX.Exporting
                 this.ResultRemarks = ex.Message;
                 this.ResultNumber = -500;
                 this.searchErrorMessage = bg.anw();
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.ama(), bg.ant(), ex.Message);
             }
             return searchServiceType;
@@ -479,12 +479,12 @@ namespace Pelvera.SPListX.Exporting
                 this.ATidJ = webUrl;
                 // jw is set inside qn. If the connection there failed, jw may be null, and this
                 // line throws into the catch below.
-                if (jw.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() <= SPVersionFamily.SP2010)
+                if (jw.GetObjectVersion().GetServerFamily() <= SPVersionFamily.SP2010)
                 {
-                    rule.WebUrl = jw.__n35486bd99d56c30be7b46863();
+                    rule.WebUrl = jw.GetObjectUrl();
                     if (serviceType == SearchServiceType.FAST)
                     {
-                        this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n03907e2e682faa1a98fe681b(
+                        this.ib.Append(DestinationTrees.UFHjgZ.__n03907e2e682faa1a98fe681b(
                             rule, this.js,
                             this.scopeDisplayGroups, ref this.searchErrorMessage, hw.SearchRuleSettings.PropertyCollection));
                     }
@@ -494,7 +494,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (serviceType == SearchServiceType.None)
                     {
-                        this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.JGBmp(
+                        this.ib.Append(DestinationTrees.UFHjgZ.JGBmp(
                             rule, this.js,
                             this.scopeDisplayGroups, ref this.searchErrorMessage, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
                     }
@@ -502,14 +502,14 @@ namespace Pelvera.SPListX.Exporting
                 else
                 {
                     rule.WebUrl = webUrl;
-                    this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n618e39e3415f0a516f85d333(
+                    this.ib.Append(DestinationTrees.UFHjgZ.__n618e39e3415f0a516f85d333(
                         rule, this.js,
                         this.scopeDisplayGroups, ref this.searchErrorMessage, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.ama(),
                     bg.ans(), ex.Message);
             }
@@ -546,7 +546,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.ama(),
                     bg.anr(), ex.Message);
             }
@@ -567,7 +567,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.ang() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(rule.AllKeywords) + bg.Ќ());
+                    ib.Append(bg.ang() + TextUtilities.__nf9f807550aebec68990221df.Quotes(rule.AllKeywords) + bg.Ќ());
                 }
                 if (!string.IsNullOrEmpty(rule.ExactPhrase))
                 {
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.anh() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(TextUtilities.__nf9f807550aebec68990221df.sfiqp(rule.ExactPhrase)) + bg.Ќ());
+                    ib.Append(bg.anh() + TextUtilities.__nf9f807550aebec68990221df.Quotes(TextUtilities.__nf9f807550aebec68990221df.sfiqp(rule.ExactPhrase)) + bg.Ќ());
                 }
                 if (!string.IsNullOrWhiteSpace(rule.AnyKeyword))
                 {
@@ -614,7 +614,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.anm() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(rule.NoneOfTheseWords) + bg.Ќ());
+                    ib.Append(bg.anm() + TextUtilities.__nf9f807550aebec68990221df.Quotes(rule.NoneOfTheseWords) + bg.Ќ());
                 }
                 if (rule.Rules.Count > 0)
                 {
@@ -634,12 +634,12 @@ namespace Pelvera.SPListX.Exporting
                 if (!string.IsNullOrEmpty(rule.Scope) && IsActiveScope())
                 {
                     ib.Append(bg.ann()
-                        + TextUtilities.__nf9f807550aebec68990221df.sfiqp(bg.ano()) + bg.anp() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.jt) + bg.Ќ());
+                        + TextUtilities.__nf9f807550aebec68990221df.sfiqp(bg.ano()) + bg.anp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.jt) + bg.Ќ());
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.aen(), bg.anq(), ex.Message);
             }
         }
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.aen(), bg.ane(), ex.Message);
             }
             return retval;
@@ -695,7 +695,7 @@ namespace Pelvera.SPListX.Exporting
                             if (string.Compare(filterRule.subRules.DisplayName, metaData.__n313a0c4f1a3f0045bf215c1c(), StringComparison.InvariantCultureIgnoreCase) == 0)
                             {
                                 matchFound = true;
-                                if (qv(filterRule.subRules.type, metaData.__nb0abfb095c5eae6afe17cf63()))
+                                if (qv(filterRule.subRules.type, metaData.GetFieldTypeName()))
                                 {
                                     filter_.Append(filterRule.InternalRule + bg.Ұ());
                                 }
@@ -732,7 +732,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.amz(), bg.ana(), ex.Message);
             }
             return filter_.ToString();

@@ -1,6 +1,6 @@
 namespace Pelvera.SPListX.Exporting
 {
-	using __na20a411797ef57c2117596ae;
+	using LogAccess;
 	using System;
 	using System.IO;
 	public partial class ListExporter
@@ -40,7 +40,7 @@ namespace Pelvera.SPListX.Exporting
 						tc.Lrplb();
 						tc.lk = "";
 
-						tc.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+						tc.TaskRunnerEventSource.ShowServerBusy(false);
 
 						// Names with no extension are skipped entirely, leaving status untouched
 						// apart from the reset above, yet the finally block still runs.
@@ -86,8 +86,8 @@ namespace Pelvera.SPListX.Exporting
 							__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.U8RgD((double)a.k.df(tc.ku));
 
 							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(tc.gc, tc.ZLQ3L, (double)a.k.df(tc.ku), 1d, tc.hw.__n48427b9fcbd9ec5c6fe2d22f());
-							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(tc.gc, tc.taskMode, (double)a.k.df(tc.ku), 1d, tc.hw.__n48427b9fcbd9ec5c6fe2d22f());
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
 							// Order matters: a stopped run outranks cancellation, which outranks
 							// an exhausted evaluation limit.
 							if (!tc.bqm)
@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
 						tc.kx = bg.adh();
 						tc.rb();
 						tc.pq(fileUrl, tc.ku, 0d, 0d, 0d, 0d);
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aeo(), caught.Message);
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aeo(), caught.Message);
 					}
 				}
 				finally

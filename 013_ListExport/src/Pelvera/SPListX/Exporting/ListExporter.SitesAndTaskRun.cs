@@ -29,13 +29,13 @@ namespace Pelvera.SPListX.Exporting
         /// cancellation or the evaluation limit, and None otherwise. An exception on one site is
         /// logged and the loop continues with the next site.
         /// </summary>
-        private ListExporter.ProcessState ProcessSites(__n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193 sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
+        private ListExporter.ProcessState ProcessSites(RemoteSiteModel.ConnectedSiteInfo sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
         {
             string sitePath = string.Empty;
             try
             {
                 rl();
-                __n9571a7e38acef1757c493517.WebListCollection webs;
+                RemoteSiteModel.WebListCollection webs;
                 webs = null;
                 if (hw.ListRuleSettings.ApplyExportCondition == true)
                 {
@@ -43,7 +43,7 @@ namespace Pelvera.SPListX.Exporting
                     // having no condition.
                     string exportCondition = b.g.cf(hw.MetadataRules, hw.ListRuleSettings.ExportIfRuleSatisfied);
                     if (!string.IsNullOrEmpty(exportCondition))
-                        webs = sites.__n8a6a254d3c7a65a15dbc8b2c(exportCondition);
+                        webs = sites.QueryLists(exportCondition);
                     else
                         webs = sites.GetLists();
                 }
@@ -52,7 +52,7 @@ namespace Pelvera.SPListX.Exporting
                 if (webs.Count > 0)
                 {
                     ia = exportPath;
-                    foreach (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo in webs)
+                    foreach (RemoteSiteModel.SiteList listInfo in webs)
                     {
                         try
                         {
@@ -70,12 +70,12 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     // Once an entry whose type value is 101 is seen, the flag is
                                     // set, and later entries skip of() entirely.
-                                    if (hw.appendCustomCamlQuery == false && listInfo.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    if (hw.appendCustomCamlQuery == false && listInfo.GetListTemplateId() == 101)
                                     {
                                         of();
                                         hw.appendCustomCamlQuery = true;
                                     }
-                                    else if (hw.appendCustomCamlQuery == false && listInfo.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                    else if (hw.appendCustomCamlQuery == false && listInfo.GetListTemplateId() != 101)
                                         of();
                                 }
                                 nn(hw.FolderMetadataRules);
@@ -83,10 +83,10 @@ namespace Pelvera.SPListX.Exporting
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
                                 CwoPMZ(listInfo, ref ColumnSet, true);
-                                ObjectUrl = listInfo.__na125081a0ea7a5c88b26f709();
-                                currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
-                                LoggedObjectPath = listInfo.__na125081a0ea7a5c88b26f709();
-                                listColumns = listInfo.__nec6e1c77fb34b500939e1aa0();
+                                ObjectUrl = listInfo.GetFullUrl();
+                                currentUrl = listInfo.GetFullUrl();
+                                LoggedObjectPath = listInfo.GetFullUrl();
+                                listColumns = listInfo.GetListFields();
                                 b.f.jYmgP = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
                                 // Root folder creation is forced on while this site is exported;
@@ -107,7 +107,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A null entry is logged and reported as a row with zero counts,
                                 // and the loop moves on.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.baq());
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.baq());
                                 currentUrl = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = sourcePath;
@@ -122,14 +122,14 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (Exception ex)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.bas(), ex.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.bas(), ex.Message);
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -147,25 +147,25 @@ namespace Pelvera.SPListX.Exporting
                 lm = true;
                 // re() runs only when no URL is stored yet or the stored one differs from this
                 // site's URL.
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                     re();
-                if (ZLQ3L == bg.atz() || ZLQ3L == bg.aua() || ZLQ3L == bg.aex())
+                if (taskMode == bg.atz() || taskMode == bg.aua() || taskMode == bg.aex())
                 {
                     kr = bg.bai();
                     ks = bg.baj();
                     Lrplb();
                     RemoteObjectType objectType = default(RemoteObjectType);
                     // The remote type reported through objectType chooses which branch below runs.
-                    object remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
+                    object remoteObject = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objectType);
+                    TaskRunnerEventSource.ShowServerBusy(false);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
                     {
                         // Establish Web for Processing
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                        ObjectUrl = web.__na125081a0ea7a5c88b26f709();
+                        RemoteSiteModel.SiteList web = (RemoteSiteModel.SiteList)remoteObject;
+                        ObjectUrl = web.GetFullUrl();
                         kv = bg.ψ();
                         lg = true;
                         XewKZ = 0;
@@ -174,11 +174,11 @@ namespace Pelvera.SPListX.Exporting
                             // Skipping the root URL length plus one also drops the separator after
                             // the root. With a 20 character root, the relative path starts at
                             // index 21.
-                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.GetFullUrl();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -202,8 +202,8 @@ namespace Pelvera.SPListX.Exporting
                         // Establish Library for Processing
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                        ObjectUrl = list.__na125081a0ea7a5c88b26f709();
+                        RemoteSiteModel.LibraryFolder list = (RemoteSiteModel.LibraryFolder)remoteObject;
+                        ObjectUrl = list.GetFullUrl();
                         kv = bg.ban();
                         lg = true;
                         XewKZ = 0;
@@ -211,11 +211,11 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.GetFullUrl();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -234,8 +234,8 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPFolder)
                     {
                         // Processing Folder
-                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                        ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
+                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        ObjectUrl = folder.GetFullUrl();
                         lg = true;
                         lo = true;
                         // LastIndexOf returns -1 when the separator is absent. Adding one then
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         LoggedObjectPath = ObjectUrl;
-                        kt = currentList.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.GetFullUrl();
                         ku = folderPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -290,8 +290,8 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPListItem)
                     {
                         // Establish Item for Processing
-                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                        ObjectUrl = item.__na125081a0ea7a5c88b26f709();
+                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        ObjectUrl = item.GetFullUrl();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         itemName = TruncateFileName(itemName);
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         LoggedObjectPath = ObjectUrl;
-                        kt = currentList.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.GetFullUrl();
                         ku = itemPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting
                         else
                         { mh = ExportResult.Complete; }
                     }
-                    else if (hw.__n092b58ae8835945738faf618() != bg.aex())
+                    else if (hw.GetTaskType() != bg.aex())
                     {
                         ResultNumber = -3;
                         kx = bg.bao();
@@ -345,7 +345,7 @@ namespace Pelvera.SPListX.Exporting
                         pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                     }
                 }
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
                 // An unset result (zero) is treated like Complete here, so a run where no object
                 // type branch assigned a result still gets a final status chosen from failedCount and
                 // lm.
@@ -378,7 +378,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -393,9 +393,9 @@ namespace Pelvera.SPListX.Exporting
                 rg(currentList);
                 XqWYD();
                 lm = true;
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                     re();
-                if (ZLQ3L != null && ZLQ3L == bg.aex())
+                if (taskMode != null && taskMode == bg.aex())
                 {
                     kr = bg.bai();
                     ks = bg.baj();
@@ -411,9 +411,9 @@ namespace Pelvera.SPListX.Exporting
                     // up here by URL.
                     if (objectType == default(RemoteObjectType))
                     {
-                        remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
+                        remoteObject = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objectType);
                     }
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    TaskRunnerEventSource.ShowServerBusy(false);
                     // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder
                     // and item branches also set afv themselves.
                     if (hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow || objectType < RemoteObjectType.SPWeb)
@@ -421,10 +421,10 @@ namespace Pelvera.SPListX.Exporting
                     else
                         lk = bg.bak();
                     // The type is still default after lookup, so the URL could not be resolved. It
-                    // is reported unless YkOpB is set.
+                    // is reported unless failureRecorded is set.
                     if (objectType == default(RemoteObjectType))
                     {
-                        if (YkOpB == false)
+                        if (failureRecorded == false)
                         {
                             ResultNumber = -700;
                             OOkLy = 0;
@@ -434,22 +434,22 @@ namespace Pelvera.SPListX.Exporting
                             pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             ri();
                             rj();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), ObjectUrl);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), ObjectUrl);
                         }
                     }
                     else if (objectType == RemoteObjectType.SPWeb && hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow)
                     {
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                        ObjectUrl = web.__na125081a0ea7a5c88b26f709();
+                        RemoteSiteModel.SiteList web = (RemoteSiteModel.SiteList)remoteObject;
+                        ObjectUrl = web.GetFullUrl();
                         if (nv(currentList))
                         {
-                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.GetFullUrl();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -469,17 +469,17 @@ namespace Pelvera.SPListX.Exporting
                     {
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                        ObjectUrl = list.__na125081a0ea7a5c88b26f709();
+                        RemoteSiteModel.LibraryFolder list = (RemoteSiteModel.LibraryFolder)remoteObject;
+                        ObjectUrl = list.GetFullUrl();
                         if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.GetFullUrl();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -497,8 +497,8 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPFolder)
                     {
                         lk = bg.afv();
-                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                        ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
+                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        ObjectUrl = folder.GetFullUrl();
                         lo = true;
                         string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         folderName = TruncateFileName(folderName);
@@ -512,7 +512,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         LoggedObjectPath = ObjectUrl;
-                        kt = currentList.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.GetFullUrl();
                         ku = folderPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -547,8 +547,8 @@ namespace Pelvera.SPListX.Exporting
                     {
                         lk = bg.afv();
                         // Establish Item for Processing
-                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                        ObjectUrl = item.__na125081a0ea7a5c88b26f709();
+                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        ObjectUrl = item.GetFullUrl();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         itemName = TruncateFileName(itemName);
@@ -562,7 +562,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         LoggedObjectPath = ObjectUrl;
-                        kt = currentList.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.GetFullUrl();
                         ku = itemPath;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -596,7 +596,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 // PublishProgress runs for every search hit, even when no branch ran.
                 PublishProgress();
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
                 if (mh == ExportResult.Complete || mh == 0)
                 {
                     if (failedCount > 0)
@@ -623,7 +623,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting
         /// object. A failure to close still emits the progress and status steps through the finally
         /// block.
         /// </summary>
-        internal override void __n62b29913badc1e235d352426()
+        internal override void CloseExport()
         {
             try
             {
@@ -662,7 +662,7 @@ namespace Pelvera.SPListX.Exporting
                         iq = ou(iq, bg.bae() + ex.Message);
                         // Each close failure is counted, which later downgrades a Complete result.
                         taskErrorCount++;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.baf(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.baf(), ex.Message);
                     }
                     finally
                     {
@@ -693,19 +693,19 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), bg.bah(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), bg.bah(), ex.Message);
             }
             try
             {
                 // The two connections are alternatives. At most one of them is closed per call.
-                if (Iok3gZ == false || ZLQ3L != bg.atz())
+                if (useItemLevelSecurity == false || taskMode != bg.atz())
                     hw.ExportItems.CloseConnection();
-                else if (Iok3gZ == false || ZLQ3L != bg.aex() || hw.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+                else if (useItemLevelSecurity == false || taskMode != bg.aex() || hw.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
                     hw.SearchItems.CloseConnection();
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), ex.Message);
             }
             // A run that otherwise completed is downgraded to Incomplete when any error was
             // counted in taskErrorCount, such as a failed close here or a failed batch file load.
@@ -730,12 +730,12 @@ namespace Pelvera.SPListX.Exporting
                 {
                     a.l.lDpGfZ(gd);
                 }
-                hw = Pelvera.SPListX.Exporting.Model.TaskSettings.fq(gc, ZLQ3L);
+                hw = Pelvera.SPListX.Exporting.Model.TaskSettings.fq(gc, taskMode);
                 // Stored credentials are loaded only for scheduled runs that saved them.
                 // Interactive runs keep the values gf and gg already hold.
                 if (isScheduledRun == true && hw.SourceSite.SaveCredentials == true)
                 {
-                    gg = __na963f81adc3205f5338c655e.Qen7jZ.__n09be94e686474b4080022170(hw.SourceSite.DomainUserName);
+                    gg = __na963f81adc3205f5338c655e.Qen7jZ.GetProfileCredential(hw.SourceSite.DomainUserName);
                     gf = gg;
                 }
                 rd();
@@ -755,7 +755,7 @@ namespace Pelvera.SPListX.Exporting
                 iw = ix > 0;
                 __n4298f007b9e97f2cb81a2057();
                 jn.Clear();
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
                 if (mh == ExportResult.Complete)
                 {
                     runResult = RunTaskResult.Complete;
@@ -785,9 +785,9 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), taskName, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), taskName, ex.Message);
             }
-            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), runResult.ToString());
+            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), runResult.ToString());
             return runResult;
         }
         /// <summary>
@@ -803,7 +803,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(this.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(this.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
             }
             return false;
         }
@@ -840,7 +840,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.baa(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.baa(), ex.Message);
             }
             return userName;
         }
@@ -899,13 +899,13 @@ namespace Pelvera.SPListX.Exporting
                 else
                 {
                     ip = bg.azv();
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azw(), bg.azx());
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azw(), bg.azx());
                 }
             }
             catch (Exception ex)
             {
                 taskErrorCount++;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azy(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azy(), ex.Message);
                 // A missing file gets a fixed message. Otherwise the exception text itself is
                 // shown.
                 if (!File.Exists(hw.BatchOptions.BatchFileName))

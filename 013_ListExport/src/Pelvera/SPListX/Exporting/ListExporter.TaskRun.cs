@@ -19,7 +19,7 @@ using System.Reflection;
 using System.Threading.Tasks;
 using System.Collections.Concurrent;
 using __na963f81adc3205f5338c655e;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using ko;
 using ks;
 using __na125081a0ea7a5c88b26f709;
@@ -51,12 +51,12 @@ namespace Pelvera.SPListX.Exporting
                 er = true;
                 // iw is re-run when TBRI1Z was never set or no longer matches currentList's current
                 // value, so cached state follows the active connection.
-                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.GetFullUrl())
                 {
                     iw();
                 }
 
-                if (ZLQ3L == b.ar.bam())
+                if (taskMode == b.ar.bam())
                 {
                     dw = b.ar.ahj();
                     dx = b.ar.ahk();
@@ -71,9 +71,9 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
 
                     RemoteObjectType objectType = (RemoteObjectType)0;
-                    object requestObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
+                    object requestObject = currentList.GetWeb().GetObjectAtUrl(ObjectUrl, ref objectType);
 
-                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    TaskRunnerEventSource.ShowServerBusy(false);
 
                     // ep takes the ahl value for search by method, and for any object type below
                     // 2. Otherwise it takes the ahm value.
@@ -83,11 +83,11 @@ namespace Pelvera.SPListX.Exporting
                         ep = b.ar.ahm();
 
                     // The object type stays at the zero value it was set to above unless the
-                    // lookup changes it. In that case, when YkOpB is false, a failed status row is
+                    // lookup changes it. In that case, when failureRecorded is false, a failed status row is
                     // written and logged.
                     if (objectType == (RemoteObjectType)0)
                     {
-                        if (!YkOpB)
+                        if (!failureRecorded)
                         {
                             ResultNumber = -700;
                             OOkLy = 0;
@@ -98,7 +98,7 @@ namespace Pelvera.SPListX.Exporting
                             kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             ja();
                             jb();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ahp(), objectType.ToString(), ObjectUrl);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ahp(), objectType.ToString(), ObjectUrl);
                         }
                     }
                     else if (objectType == (RemoteObjectType)2 && fz.SearchRuleSettings.SearchEnumeration == SearchRuleSettings.SearchEnumerationType.SearchByMethod)
@@ -106,8 +106,8 @@ namespace Pelvera.SPListX.Exporting
                         azr = 1;
                         azs = 0;
 
-                        var eListManager = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)requestObject;
-                        ObjectUrl = eListManager.__na125081a0ea7a5c88b26f709();
+                        var eListManager = (RemoteSiteModel.SiteList)requestObject;
+                        ObjectUrl = eListManager.GetFullUrl();
 
                         if (lo(currentList))
                         {
@@ -115,13 +115,13 @@ namespace Pelvera.SPListX.Exporting
                             // character after it. With a prefix of length 20, the relative path
                             // starts at index 21. When ObjectUrl is no longer than the prefix, the
                             // relative path is empty.
-                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)),
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
                         else
                         {
-                            dy = currentList.__na125081a0ea7a5c88b26f709();
+                            dy = currentList.GetFullUrl();
                             dz = "";
                             er = false;
                             ec = b.ar.wi();
@@ -146,18 +146,18 @@ namespace Pelvera.SPListX.Exporting
                         azr = 1;
                         azs = 0;
 
-                        var eListViewManager = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)requestObject;
-                        ObjectUrl = eListViewManager.__na125081a0ea7a5c88b26f709();
+                        var eListViewManager = (RemoteSiteModel.LibraryFolder)requestObject;
+                        ObjectUrl = eListViewManager.GetFullUrl();
 
                         if (lo(currentList))
                         {
-                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1),
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
                         else
                         {
-                            dy = currentList.__na125081a0ea7a5c88b26f709();
+                            dy = currentList.GetFullUrl();
                             dz = "";
                             er = false;
                             ec = b.ar.wi();
@@ -176,8 +176,8 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == (RemoteObjectType)4)
                     {
                         ep = b.ar.ahl();
-                        var folderListItem = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)requestObject;
-                        ObjectUrl = folderListItem.__na125081a0ea7a5c88b26f709();
+                        var folderListItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)requestObject;
+                        ObjectUrl = folderListItem.GetFullUrl();
 
                         et = true;
                         // When the separator is missing, LastIndexOf returns -1 and the +1 makes
@@ -190,7 +190,7 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         LoggedObjectPath = ObjectUrl;
-                        dy = currentList.__na125081a0ea7a5c88b26f709();
+                        dy = currentList.GetFullUrl();
                         dz = rootFolder;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -228,8 +228,8 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == (RemoteObjectType)5)
                     {
                         ep = b.ar.ahl();
-                        var fileListItem = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)requestObject;
-                        ObjectUrl = fileListItem.__na125081a0ea7a5c88b26f709();
+                        var fileListItem = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)requestObject;
+                        ObjectUrl = fileListItem.GetFullUrl();
 
                         et = true;
                         // As with folders, a path with no separator gives index 0, and the whole
@@ -242,7 +242,7 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         LoggedObjectPath = ObjectUrl;
-                        dy = currentList.__na125081a0ea7a5c88b26f709();
+                        dy = currentList.GetFullUrl();
                         dz = rootFolder;
                         ResultNumber = 0;
                         ResultRemarks = "";
@@ -278,7 +278,7 @@ namespace Pelvera.SPListX.Exporting
                 }
 
                 PublishProgress();
-                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                TaskRunnerEventSource.ShowServerBusy(false);
 
                 // Incomplete is never assigned in this method, but fl can already hold it from
                 // earlier processing. It then gets the same status text as Complete.
@@ -314,7 +314,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     b.ar.vl(), b.ar.ahp(), ex.Message);
             }
 
@@ -326,7 +326,7 @@ namespace Pelvera.SPListX.Exporting
         /// counted. The metadata writer must be closed before currentList is disposed, because the
         /// recovery path in finally still reads currentList.
         /// </summary>
-        internal override void __n62b29913badc1e235d352426()
+        internal override void CloseExport()
         {
             #region Logging data into output files
 
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         gl = jr(gl, b.ar.ahf() + ex.Message);
                         taskErrorCount++;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
                     }
                     finally
                     {
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), b.ar.ahi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), b.ar.ahi(), ex.Message);
             }
 
             #endregion
@@ -399,18 +399,18 @@ namespace Pelvera.SPListX.Exporting
             #region Close connections to Sources
             try
             {
-                // The else branch is reached only when Iok3gZ is true and ZLQ3L equals aap. There
-                // it reduces to closing the search connection when ZLQ3L differs from bam or the
+                // The else branch is reached only when useItemLevelSecurity is true and taskMode equals aap. There
+                // it reduces to closing the search connection when taskMode differs from bam or the
                 // search is not in browse mode.
-                if (!Iok3gZ || ZLQ3L != b.ar.aap())
+                if (!useItemLevelSecurity || taskMode != b.ar.aap())
                     fz.ExportItems.CloseConnection();
-                else if (!Iok3gZ || ZLQ3L != b.ar.bam() ||
+                else if (!useItemLevelSecurity || taskMode != b.ar.bam() ||
                                                 fz.SearchOptions.SearchBy != SearchOptions.SearchOptionsType.BrowseMode)
                     fz.SearchItems.CloseConnection();
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), ex.Message);
             }
             #endregion
 
@@ -436,13 +436,13 @@ namespace Pelvera.SPListX.Exporting
                 // The temp directory is created only when it is missing.
                 if (!a.u.pg(cx)) a.u.lDpGfZ(cx);
 
-                fz = TaskSettings.oa(cw, ZLQ3L);
+                fz = TaskSettings.oa(cw, taskMode);
 
                 // Stored credentials are read only for scheduled runs whose source site has
                 // credential saving enabled. Interactive runs keep the existing values.
                 if (isScheduledRun && fz.SourceSite.SaveCredentials)
                 {
-                    da = Qen7jZ.__n09be94e686474b4080022170(fz.SourceSite.DomainUserName);
+                    da = Qen7jZ.GetProfileCredential(fz.SourceSite.DomainUserName);
                     cz = da;
                 }
 
@@ -469,7 +469,7 @@ namespace Pelvera.SPListX.Exporting
                 __n4298f007b9e97f2cb81a2057();
                 hb.Clear();
 
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), fl.ToString());
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), fl.ToString());
 
                 // Incomplete and CouldntContinue both map to InCompleteByException. Any other fl
                 // value keeps that default.
@@ -484,10 +484,10 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), taskName, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), taskName, ex.Message);
             }
 
-            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), runResult.ToString());
+            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), runResult.ToString());
             return runResult;
         }
 
@@ -504,7 +504,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
                 return false;
             }
             return false;
@@ -533,7 +533,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aha(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aha(), ex.Message);
             }
             return sharedNetworkPath;
         }
@@ -601,12 +601,12 @@ namespace Pelvera.SPListX.Exporting
                     return true;
                 }
                 gk = b.ar.agv();
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agw(), b.ar.agx());
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agw(), b.ar.agx());
             }
             catch (Exception ex)
             {
                 taskErrorCount++;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agy(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agy(), ex.Message);
                 // When the batch file is absent, gk gets the fixed agz text instead of the
                 // exception message.
                 if (!System.IO.File.Exists(fz.BatchOptions.BatchFileName)) gk = b.ar.agz();
@@ -622,7 +622,7 @@ namespace Pelvera.SPListX.Exporting
         /// does it fall back to the request manager's own lookup. On error it returns null and
         /// records the reason in ResultRemarks.
         /// </summary>
-        private object GetRequestObject(String ListUrl, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 requestManager, ref RemoteObjectType objectType)
+        private object GetRequestObject(String ListUrl, RemoteConnection.WebConnection requestManager, ref RemoteObjectType objectType)
         {
             object requestObject = null;
             try
@@ -630,13 +630,13 @@ namespace Pelvera.SPListX.Exporting
                 objectType = (RemoteObjectType)0;
                 string eListManagersTempFileName = string.Empty;
 
-                ppyWz = requestManager.__nf0aee4889e3db025d72c081c(ListUrl, ref eListManagersTempFileName);
+                currentWeb = requestManager.ConnectToWeb(ListUrl, ref eListManagersTempFileName);
 
-                requestObject = ppyWz.__n86160922911807d518cf89cb(ListUrl, ref objectType);
+                requestObject = currentWeb.GetObjectAtUrl(ListUrl, ref objectType);
 
                 if (requestObject == null)
                 {
-                    requestObject = requestManager.__n54c1ce1ba6fc50634c15c081().__n86160922911807d518cf89cb(ListUrl, ref objectType);
+                    requestObject = requestManager.__n54c1ce1ba6fc50634c15c081().GetObjectAtUrl(ListUrl, ref objectType);
                 }
             }
             catch (System.Web.Services.Protocols.SoapException ex)
@@ -644,20 +644,20 @@ namespace Pelvera.SPListX.Exporting
                 // For SOAP faults, the detail text from the server is kept instead of the generic
                 // message.
                 ResultRemarks = ex.Detail.InnerText;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ResultRemarks, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ResultRemarks, ex.Message);
             }
             catch (Exception ex)
             {
                 ResultRemarks = ex.Message;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ex.Message);
             }
             finally
             {
-                // ppyWz is always disposed and set to null here, so it never outlives this call.
-                if ((object)ppyWz != null)
+                // currentWeb is always disposed and set to null here, so it never outlives this call.
+                if ((object)currentWeb != null)
                 {
-                    ppyWz.Dispose();
-                    ppyWz = null;
+                    currentWeb.Dispose();
+                    currentWeb = null;
                 }
             }
             return requestObject;
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
         /// When metadata output is enabled, it then opens the metadata writer MetadataFileWriter and records
         /// the file in en and metadataFileNames.
         /// </summary>
-        private void LogMetadata(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 eListManager, System.Guid ViewId)
+        private void LogMetadata(RemoteSiteModel.SiteList eListManager, System.Guid ViewId)
         {
             ai viewScope = new ai();
             viewScope.parentExporter = this;
@@ -677,14 +677,14 @@ namespace Pelvera.SPListX.Exporting
             ListViewInformation listViewInformation = new ListViewInformation();
             if (!ViewId.Equals(System.Guid.Empty))
             {
-                __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 eView = null;
+                RemoteSiteModel.ListViewInfo eView = null;
                 if (eListManager.woNtw().ALLRTZ(ViewId))
                 {
-                    eView = eListManager.woNtw().__ne4c57ab5376b93f4b1464415(ViewId);
+                    eView = eListManager.woNtw().GetByInternalNameOrTitle(ViewId);
                     viewScope.Bmtde = eView.BYp5WZ();
-                    List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> viewFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+                    List<RemoteSiteModel.RemoteListField> viewFields = new List<RemoteSiteModel.RemoteListField>();
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in eView.GetViewFields())
+                    foreach (RemoteSiteModel.RemoteListField field in eView.GetViewFields())
                     {
                         viewFields.Add(field);
                         // A field key that appears more than once keeps its first entry in gb.
@@ -705,7 +705,7 @@ namespace Pelvera.SPListX.Exporting
                     viewScope.Bmtde = string.Empty;
 
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)
+                    foreach (RemoteSiteModel.RemoteListField field in ColumnSet.azk)
                     {
                         if (!gb.Contains(field.GetInternalName()))
                         {
@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
                 CwoPMZ(currentList, ref ColumnSet, false);
 
                 gb = new Hashtable();
-                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)
+                foreach (RemoteSiteModel.RemoteListField field in ColumnSet.azk)
                 {
                     if (!gb.Contains(field.GetInternalName()))
                     {
@@ -763,15 +763,15 @@ namespace Pelvera.SPListX.Exporting
                                 case MetadataOptions.MetadataFileType.MDB: MetadataFileWriter = new AccessExporter((IMetadataTracker)this); break;
                                 // The XLSX writer XlsxMetadataWriter is used only in the bam mode with search
                                 // buffering off. Every other XLSX case uses Mou8UZ.
-                                case MetadataOptions.MetadataFileType.XLSX: if (ZLQ3L == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
+                                case MetadataOptions.MetadataFileType.XLSX: if (taskMode == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
                                         MetadataFileWriter = new XlsxMetadataWriter((IMetadataTracker)this); else MetadataFileWriter = new Mou8UZ(this); break;
                                 case MetadataOptions.MetadataFileType.XML: MetadataFileWriter = new NaK7n((IMetadataTracker)this); break;
                             }
                             fileScope.metadataFileName = string.Empty;
                             if (!String.IsNullOrEmpty(viewScope.Bmtde))
-                                fileScope.metadataFileName = String.Format(b.ar.ags(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f(), kb(viewScope.Bmtde));
+                                fileScope.metadataFileName = String.Format(b.ar.ags(), eListManager.BYp5WZ(), eListManager.GetObjectId(), kb(viewScope.Bmtde));
                             else
-                                fileScope.metadataFileName = String.Format(b.ar.agl(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f());
+                                fileScope.metadataFileName = String.Format(b.ar.agl(), eListManager.BYp5WZ(), eListManager.GetObjectId());
 
                             // The timestamp is added to the name before the existence check below.
                             // This means a timestamped name usually points to a new file rather
@@ -779,12 +779,12 @@ namespace Pelvera.SPListX.Exporting
                             if (fz.Metadata.TagTimeStampMetadataFile)
                                 fileScope.metadataFileName = String.Format(b.ar.aeu(), fileScope.metadataFileName, System.DateTime.Now.ToString(b.ar.adx()));
 
-                            if (ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile &&
+                            if (currentWeb.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile &&
                                 fz.PermissionOptions.ExportPermission)
                             {
                                 // hb tracks lists whose permissions were already handled. It is
                                 // cleared at the start of each RunTask.
-                                if (!hb.Contains(eListManager.__n75d6f53eed260574c386292f().ToString()))
+                                if (!hb.Contains(eListManager.GetObjectId().ToString()))
                                 {
                                     // Parallel.Invoke blocks until uh finishes, so the membership
                                     // file is complete before the metadata file is opened.
@@ -800,7 +800,7 @@ namespace Pelvera.SPListX.Exporting
                             // message is stored in gl.
                             if (fz.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFileNameWithPath))
                             {
-                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.__n092b58ae8835945738faf618());
+                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.GetTaskType());
                                 ke(eListManager);
                                 if (fz.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML)
                                 {
@@ -811,7 +811,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
+                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.GetTaskType());
                                 MetadataFileWriter.azn = 1;
                                 resumeRowNumber = 1;
                                 ke(eListManager);
@@ -829,7 +829,7 @@ namespace Pelvera.SPListX.Exporting
                                         metadataFileTitle = metadataFileTitle.Remove(indexOfExtension);
                                     }
                                 }
-                                oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, fileScope.metadataFileName, ViewId, metadataFileTitle);
+                                oENLoZ(eListManager.GetFullUrl(), MetadataFileWriter.FileName, fileScope.metadataFileName, ViewId, metadataFileTitle);
                                 if (fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
@@ -854,19 +854,19 @@ namespace Pelvera.SPListX.Exporting
                             // gl is reset to ds once a metadata file has been set up.
                             gl = ds;
 
-                            if (ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
+                            if (currentWeb.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
                             {
-                                 if (!hb.Contains(eListManager.__n75d6f53eed260574c386292f().ToString()))
+                                 if (!hb.Contains(eListManager.GetObjectId().ToString()))
                                 {
                                     jn(eListManager);
                                 }
                             }
-                            // When permission export is requested but ppyWz reports false, ee
-                            // records a notice built from the ppyWz value instead.
-                            if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
+                            // When permission export is requested but currentWeb reports false, ee
+                            // records a notice built from the currentWeb value instead.
+                            if (!currentWeb.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
                             {
                                 ee = b.ar.ago() +
-                                    ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString()
+                                    currentWeb.GetObjectVersion().GetServerFamily().ToString()
                                     + b.ar.agp();
                             }
                         }
@@ -881,7 +881,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (Exception ex)
                 {
                     gl = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), b.ar.agr(),
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), b.ar.agr(),
                                                     fz.Metadata.MetadataFileExportPath, ex.Message);
                 }
             }

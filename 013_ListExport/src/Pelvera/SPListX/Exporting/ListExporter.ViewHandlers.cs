@@ -6,9 +6,9 @@ namespace Pelvera.SPListX.Exporting
 	using System.Xml;
 	using Pelvera.SPListX;
 	using Pelvera.SPListX.Exporting;
-	using __na20a411797ef57c2117596ae;
-	using __n9571a7e38acef1757c493517;
-	using __n8831e52a606fea458d2c00e5;
+	using LogAccess;
+	using RemoteSiteModel;
+	using RemoteConnection;
 	using Pelvera.SPListX.Exporting.ProcessManagement;
 	using System.Data;
 	using System.IO;
@@ -27,9 +27,9 @@ namespace Pelvera.SPListX.Exporting
 			/// </summary>
 			public ab()
 			{
-				QhSTl = string.Empty;
+				parentEntryPath = string.Empty;
 				viewGuid = Guid.Empty;
-				bIbmf = string.Empty;
+				filterText = string.Empty;
 				te = 0;
 			}
 
@@ -70,7 +70,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception obj)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
 				}
 				return returnXmlNode;
 			}
@@ -129,7 +129,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.abn(), caught.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.abn(), caught.Message);
 				}
 				return appendFilter;
 			}
@@ -144,7 +144,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// This handler returns at once for items the check flags, which the folder handler
 				// keeps instead.
-				if (itemResult.__n51b0e44f0f36780eba9f2d55())
+				if (itemResult.IsFolderResult())
 				{
 					return;
 				}
@@ -168,25 +168,25 @@ namespace Pelvera.SPListX.Exporting
 					// nothing.
 					if (!td.bqj)
 					{
-						td.ppyWz.RequestManager.ZYKeJ(RequestType.FilesCount);
+						td.currentWeb.RequestManager.ZYKeJ(RequestType.FilesCount);
 						return;
 					}
 					try
 					{
-						td.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+						td.TaskRunnerEventSource.ShowServerBusy(false);
 
 						// Get spListItem
-						if ((int)currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
 						{
 							listItem = currentList.FFk8VZ(itemResult.yOvfbZ());
 						}
 						else
 						{
-							listItem = currentList.r0cFN(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
+							listItem = currentList.r0cFN(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
 						}
-						if (listItem.__ncaf97de34d89f8a7e0b0c006())
+						if (listItem.ObjectExists())
 						{
-							td.oz(G5yZ2, itemResult.Vr9RTZ(), 1d, listItem, viewGuid, QhSTl);
+							td.oz(G5yZ2, itemResult.GetResultPath(), 1d, listItem, viewGuid, parentEntryPath);
 						}
 					}
 					catch (Exception caught)
@@ -195,7 +195,7 @@ namespace Pelvera.SPListX.Exporting
 						td.ResultNumber = -11;
 						td.kx = bg.aee();
 						td.ResultRemarks = caught.Message;
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), new object[] { caught.Message, caught.StackTrace });
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), new object[] { caught.Message, caught.StackTrace });
 					}
 					finally
 					{
@@ -217,41 +217,41 @@ namespace Pelvera.SPListX.Exporting
 					if ((td.handledItemCount != 0)
 						&& (td.handledItemCount % 100 == 0))
 					{
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.handledItemCount);
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.handledItemCount);
 					}
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeh(), caught.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeh(), caught.Message);
 				}
 			}
 
-			public __n0d77f28bb91e25be3b67b950 GetQueryString(ref __n0d77f28bb91e25be3b67b950 query)
+			public ItemRequestQuery GetQueryString(ref ItemRequestQuery query)
 			{
 				// From level 2 up, the query strings start with the prefix abh when no view is
 				// set.
-				if ((int)ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
+				if ((int)currentWeb.GetObjectVersion().GetServerFamily() >= 2)
 				{
                     
                     if (viewGuid.Equals(Guid.Empty))
                     {
-						query.iNo03Z(bg.abh());
-						if (!string.IsNullOrEmpty(bIbmf)){
+						query.SetQueryText(bg.abh());
+						if (!string.IsNullOrEmpty(filterText)){
 							
 							// With a filter, the earlier call is followed by a second one that
 							// adds the filter after the prefix.
-							query.iNo03Z(bg.abh() + bIbmf);
+							query.SetQueryText(bg.abh() + filterText);
 						}
                     }
-					else if (string.IsNullOrEmpty(bIbmf))
+					else if (string.IsNullOrEmpty(filterText))
 					{
-						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+						query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 					else
 					{
-						query.iNo03Z(bg.abh() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+						query.SetQueryText(bg.abh() + AppendFilter(listView.GetCamlQuery().GetCamlQuery(), filterText));
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 				}
                 //SPListManager without Caml
@@ -259,33 +259,33 @@ namespace Pelvera.SPListX.Exporting
                 {
                     if (viewGuid.Equals(Guid.Empty))
                     {
-                        if (string.IsNullOrEmpty(bIbmf))
+                        if (string.IsNullOrEmpty(filterText))
                         {
                             // Without a view or a filter, the field named by abi is preferred over
                             // abk; with neither field the query is empty.
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
                             {
-                                query.iNo03Z(bg.abj());
+                                query.SetQueryText(bg.abj());
                             }
-                            else if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
+                            else if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abk()) != null)
                             {
-                                query.iNo03Z(bg.abl());
+                                query.SetQueryText(bg.abl());
                             }
                             else
-								query.iNo03Z(String.Empty);
+								query.SetQueryText(String.Empty);
                         }else
-                            query.iNo03Z(bIbmf);
+                            query.SetQueryText(filterText);
 
                     }
-                    else if (string.IsNullOrEmpty(bIbmf))
+                    else if (string.IsNullOrEmpty(filterText))
                     {
-                        query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-                        query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+                        query.SetViewFieldsXml(listView.GetViewFieldsXml());
                     }
                     else
                     {
-                        query.iNo03Z(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
-                        query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        query.SetQueryText(AppendFilter(listView.GetCamlQuery().GetCamlQuery(), filterText));
+                        query.SetViewFieldsXml(listView.GetViewFieldsXml());
                     }
                 }
 
@@ -300,21 +300,21 @@ namespace Pelvera.SPListX.Exporting
 			/// <param name="view">              The view.</param>
 			/// <param name="destinationUrl">    The destination URL.</param>
 			/// <param name="parentENodePath">   The parent E node path.</param>
-			public void Prepare(ListExporter runnerCore, __n91f896a55e0fb7e0201555a4 sourceList, __nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+			public void Prepare(ListExporter runnerCore, SiteList sourceList, ListViewInfo view, string destinationUrl, string parentENodePath)
 			{
 				
 				td = runnerCore;
 				currentList = sourceList;
-				ppyWz = currentList.GetWeb();
+				currentWeb = currentList.GetWeb();
 				G5yZ2 = destinationUrl;
-				QhSTl = parentENodePath;
+				parentEntryPath = parentENodePath;
 
 				if (view != null)
 				{
-					yfvVX = view;
-					viewGuid = view.__n75d6f53eed260574c386292f();
+					listView = view;
+					viewGuid = view.GetObjectId();
 				}
-				bIbmf = td.clImz;
+				filterText = td.clImz;
 			}
 
 		}
@@ -330,7 +330,7 @@ namespace Pelvera.SPListX.Exporting
 			/// </summary>
 			public FilesAndFoldersHandler()
 			{
-				bIbmf = string.Empty;
+				filterText = string.Empty;
 				tk = 0;
 			}
 
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception obj)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
 				}
 				return returnXmlNode;
 			}
@@ -420,7 +420,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception obj)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.abn(), obj.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.abn(), obj.Message);
 				}
 				return appendFilter;
 			}
@@ -435,51 +435,51 @@ namespace Pelvera.SPListX.Exporting
 			/// <param name="view">              The view.</param>
 			/// <param name="destinationUrl">    The destination URL.</param>
 			/// <param name="parentENodePath">   The parent E node path.</param>
-			public void Prepare(ListExporter runnerCore, __n91f896a55e0fb7e0201555a4 sourceList, __nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+			public void Prepare(ListExporter runnerCore, SiteList sourceList, ListViewInfo view, string destinationUrl, string parentENodePath)
 			{
 				tj = runnerCore;
 				// Unlike the file handler, the list and its manager are taken from the runner
 				// core, not from sourceList.
-				th = sourceList.__na125081a0ea7a5c88b26f709();
+				th = sourceList.GetFullUrl();
 				ti = destinationUrl;
-				_listGuid = sourceList.__n75d6f53eed260574c386292f();
-				QhSTl = parentENodePath;
-				ppyWz = tj.ppyWz;
+				_listGuid = sourceList.GetObjectId();
+				parentEntryPath = parentENodePath;
+				currentWeb = tj.currentWeb;
 				currentList = tj.currentList;
 				if (view != null)
 				{
-					viewGuid = view.__n75d6f53eed260574c386292f();
-					yfvVX = view;
+					viewGuid = view.GetObjectId();
+					listView = view;
 				}
-				bIbmf = tj.clImz;
+				filterText = tj.clImz;
 			}
 
-			public __n0d77f28bb91e25be3b67b950 GetQueryString(ref __n0d77f28bb91e25be3b67b950 query)
+			public ItemRequestQuery GetQueryString(ref ItemRequestQuery query)
 			{
-				if ((int)ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
+				if ((int)currentWeb.GetObjectVersion().GetServerFamily() >= 2)
 				{
 					if (viewGuid.Equals(Guid.Empty))
 					{
-						if (string.IsNullOrEmpty(bIbmf))
+						if (string.IsNullOrEmpty(filterText))
 						{
-							query.iNo03Z(bg.abh());
+							query.SetQueryText(bg.abh());
 						}
 						else
 						{
 							// Folder queries use the prefix aec when a filter is present, not abh
 							// as the file handler does.
-							query.iNo03Z(bg.aec() + bIbmf);
+							query.SetQueryText(bg.aec() + filterText);
 						}
 					}
-					else if (string.IsNullOrEmpty(bIbmf))
+					else if (string.IsNullOrEmpty(filterText))
 					{
-						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+						query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 					else
 					{
-						query.iNo03Z(bg.aec() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+						query.SetQueryText(bg.aec() + AppendFilter(listView.GetCamlQuery().GetCamlQuery(), filterText));
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 				}
 				else
@@ -488,30 +488,30 @@ namespace Pelvera.SPListX.Exporting
 					if (viewGuid.Equals(Guid.Empty))
 					{
 						
-						if (string.IsNullOrEmpty(bIbmf))
+						if (string.IsNullOrEmpty(filterText))
 						{
-							if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+							if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abi()) != null)
 							{
-								query.iNo03Z(bg.aed());
+								query.SetQueryText(bg.aed());
 							}
-							else if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
+							else if (currentList.GetListFields().GetByInternalNameOrTitle(bg.abk()) != null)
 							{
-								query.iNo03Z(bg.abl());
+								query.SetQueryText(bg.abl());
 							}
 							else
-								query.iNo03Z(String.Empty);
+								query.SetQueryText(String.Empty);
 						}else
-							query.iNo03Z(bIbmf);
+							query.SetQueryText(filterText);
 					}
-					else if (string.IsNullOrEmpty(bIbmf))
+					else if (string.IsNullOrEmpty(filterText))
 					{
-						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+						query.SetQueryText(listView.GetCamlQuery().GetCamlQuery());
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 					else
 					{
-						query.iNo03Z(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
-						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+						query.SetQueryText(AppendFilter(listView.GetCamlQuery().GetCamlQuery(), filterText));
+						query.SetViewFieldsXml(listView.GetViewFieldsXml());
 					}
 
 				}
@@ -526,7 +526,7 @@ namespace Pelvera.SPListX.Exporting
 			public void Export(__nd9172e51a80f0712c934a77b itemResult)
 			{
 				bool success = true;
-				__na01460f4534938b7c36e111a foldeListItemr = null;
+				LibraryFolder foldeListItemr = null;
 				try
 				{
 					success = true;
@@ -539,12 +539,12 @@ namespace Pelvera.SPListX.Exporting
 					}
 					if (!tj.bqj)
 					{
-						tj.ppyWz.RequestManager.ZYKeJ(RequestType.FoldersCount);
+						tj.currentWeb.RequestManager.ZYKeJ(RequestType.FoldersCount);
 						return;
 					}
 					// Only items that pass this check are folders worth exporting; all others are
 					// skipped.
-					if (!itemResult.__n51b0e44f0f36780eba9f2d55())
+					if (!itemResult.IsFolderResult())
 					{
 						return;
 					}
@@ -552,27 +552,27 @@ namespace Pelvera.SPListX.Exporting
 					try
 					{
 						// Get spFolderItem
-						if ((int)currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
 						{
 							foldeListItemr = currentList.Ifpm9(itemResult.yOvfbZ());
 						}
 						else
 						{
-							foldeListItemr = currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
+							foldeListItemr = currentList.GetItemAtUrl(itemResult.GetResultPath(), itemResult.GetResultListId(), itemResult.GetResultItemId(), itemResult.GetResultFieldValues());
 						}
-						if (null != foldeListItemr && foldeListItemr.__ncaf97de34d89f8a7e0b0c006())
+						if (null != foldeListItemr && foldeListItemr.ObjectExists())
 						{
 							tj.GfrrfZ++;
 							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n65f00f7251479e7f22027be3(tj.gc, tj.ZLQ3L, tj.hw.__n48427b9fcbd9ec5c6fe2d22f());
-							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.UpdateFolderProcessed(tj.gc, tj.taskMode, tj.hw.__n48427b9fcbd9ec5c6fe2d22f());
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.Persist();
 							// Each folder gets a path from the parent path and a running number;
 							// tl is never reset, so numbers stay unique within this handler.
-							string currentENodePath = string.Format(bg.Ҹ(), QhSTl, tl += 1);
+							string currentENodePath = string.Format(bg.Ҹ(), parentEntryPath, tl += 1);
 
 							// When mBsTm returns false, bqp is increased here so the processed
 							// count still moves on.
-							if (!tj.mBsTm(itemResult.__n8de5f258ea26856270be522a(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, yfvVX, new ah(currentENodePath)))
+							if (!tj.mBsTm(itemResult.GetResultListId(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, listView, new ah(currentENodePath)))
 							{
 								tj.bqp++;
 								tj.Lrplb();
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), bg.ady());
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), bg.ady());
 						}
 					}
 					catch (Exception caught)
@@ -589,7 +589,7 @@ namespace Pelvera.SPListX.Exporting
 						tj.ResultNumber = -11;
 						tj.kx = bg.adz();
 						tj.ResultRemarks = caught.Message;
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), caught.Message);
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), caught.Message);
 					}
 					finally
 					{
@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aea(), bg.aeb(), caught.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aea(), bg.aeb(), caught.Message);
 				}
 			}
 		}

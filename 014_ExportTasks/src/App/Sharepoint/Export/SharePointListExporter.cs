@@ -18,7 +18,7 @@ namespace App.Sharepoint.Export
             // The field is set to the empty string first, then replaced by the title argument,
             // which may itself be null.
             this.listTitle = string.Empty;
-            this.ahx = exporter;
+            this.listEngine = exporter;
             this.apiContext = context;
             this.currentList = options;
             this.listTitle = title;
@@ -34,17 +34,17 @@ namespace App.Sharepoint.Export
             try
             {
                 ExportTasks.ExportContext context = new ExportTasks.ExportContext();
-                context.qs = this.currentList;
+                context.TargetList = this.currentList;
                 context.title = this.listTitle;
                 context.definition = this.target;
                 // The resolved info has to be on the context before the context is handed on, so
                 // this await comes before the call on the next line.
-                context.info = await this.ahx.ResolveItemAsync(context);
-                await this.ahx.crx.ow(context);
+                context.info = await this.listEngine.ResolveItemAsync(context);
+                await this.listEngine.RecordQueue.PostItemAsync(context);
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.Д(), StringTable.З(), new string[] { exception.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.Д(), StringTable.З(), new string[] { exception.Message });
             }
         }
 
@@ -54,18 +54,18 @@ namespace App.Sharepoint.Export
             {
                 // When no metadata rules apply, nothing is exported and the method returns without
                 // logging.
-                if (await this.ahx.HasMetadataRulesAsync(this.currentList))
+                if (await this.listEngine.HasMetadataRulesAsync(this.currentList))
                 {
                     // The metadata step is awaited to completion before the queue item is
                     // processed, so the rules are in place before export starts.
-                    await this.ahx.cru.ow(new ExportTasks.MetadataExporter(this.ahx, this.currentList)).ConfigureAwait(false);
-                    ExportTasks.ExportContext context = new ExportTasks.ExportContext() { qs = this.currentList, title = this.listTitle, definition = this.target };
-                    await this.ahx.ProcessQueueItemAsync(context);
+                    await this.listEngine.MetadataHandler.PostItemAsync(new ExportTasks.MetadataExporter(this.listEngine, this.currentList)).ConfigureAwait(false);
+                    ExportTasks.ExportContext context = new ExportTasks.ExportContext() { TargetList = this.currentList, title = this.listTitle, definition = this.target };
+                    await this.listEngine.ProcessQueueItemAsync(context);
                 }
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.Д(), StringTable.Ж(), new string[] { exception.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.Д(), StringTable.Ж(), new string[] { exception.Message });
             }
         }
 
@@ -80,7 +80,7 @@ namespace App.Sharepoint.Export
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.Д(), StringTable.Е(), new string[] { exception.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.Д(), StringTable.Е(), new string[] { exception.Message });
             }
         }
     }

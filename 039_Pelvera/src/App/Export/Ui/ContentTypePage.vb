@@ -9,7 +9,7 @@ Imports vORP7Z
 
 Namespace App.Export.Ui
 Friend Class ContentTypePage
-    Implements WizardFramework.__nd37c6febecba7c9bded4ecf5
+    Implements WizardFramework.IWizardPageView
     Private taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
     Private metadata As MetadataSettings
     Private lookup As GdtO3pejFw
@@ -19,28 +19,28 @@ Friend Class ContentTypePage
         InitializeComponent()
         InitializeContentPane()
     End Sub
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardFramework.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardFramework.IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only when there is no next view name.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardFramework.IWizardPageView.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardFramework.IWizardPageView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardFramework.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get
@@ -130,14 +130,14 @@ Friend Class ContentTypePage
                         ' A blank or whitespace-only name is rejected, but Save stores the text
                         ' untrimmed, so leading and trailing spaces are kept.
                         If Trim(Me.FolderNameTextBox.Text) = "" Then
-                            __n74a2824bde629e3a1bc280b5(Me.FolderNameTextBox, ResourceStrings.byq(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            ShowFieldError(Me.FolderNameTextBox, ResourceStrings.byq(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Return False
                         End If
                     Case Pelvera.XPlica.Exporting.Model.ContentTypeOptions.CompareWithMetadataFile
                         ' With no metadata file or no columns, the name combos stay empty, so this
                         ' mode cannot pass until a file with columns is set.
                         If Me.FolderNameCombo.SelectedItem Is Nothing Then
-                            __n74a2824bde629e3a1bc280b5(Me.FolderNameCombo, ResourceStrings.byr(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            ShowFieldError(Me.FolderNameCombo, ResourceStrings.byr(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Return False
                         End If
                 End Select
@@ -146,12 +146,12 @@ Friend Class ContentTypePage
                 Select Case Me.FileModeCombo.SelectedIndex + 1
                     Case Pelvera.XPlica.Exporting.Model.ContentTypeOptions.CreateContentType
                         If Trim(Me.FileNameTextBox.Text) = "" Then
-                            __n74a2824bde629e3a1bc280b5(Me.FileNameTextBox, ResourceStrings.bys(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            ShowFieldError(Me.FileNameTextBox, ResourceStrings.bys(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Return False
                         End If
                     Case Pelvera.XPlica.Exporting.Model.ContentTypeOptions.CompareWithMetadataFile
                         If Me.FileNameCombo.SelectedItem Is Nothing Then
-                            __n74a2824bde629e3a1bc280b5(Me.FileNameCombo, ResourceStrings.byt(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            ShowFieldError(Me.FileNameCombo, ResourceStrings.byt(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Return False
                         End If
                 End Select
@@ -308,7 +308,7 @@ Friend Class ContentTypePage
     ''' every mode.
     ''' </summary>
     Private Sub InitializeContentPane()
-        Dim objectName As String = DirectCast(Me.taskSettings, Pelvera.XPlica.TaskBase).__n092b58ae8835945738faf618()
+        Dim objectName As String = DirectCast(Me.taskSettings, Pelvera.XPlica.TaskBase).GetTaskType()
         Me.FolderModeCombo.Items.Clear()
         Me.FolderModeCombo.Items.Add(ResourceStrings.byk())
         Me.FolderModeCombo.Items.Add(ResourceStrings.byl())

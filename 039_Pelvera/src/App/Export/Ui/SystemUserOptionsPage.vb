@@ -3,7 +3,7 @@ Imports Pelvera.XPlica
 
 Namespace App.Export.Ui
 Friend Class SystemUserOptionsPage
-    Implements __nd37c6febecba7c9bded4ecf5
+    Implements IWizardPageView
 
     ''' <summary>
     ''' Assigned in Load. If Save runs before Load, metadata is Nothing, the exception is logged and
@@ -25,32 +25,32 @@ Friend Class SystemUserOptionsPage
         PopulateOptionCombos()
     End Sub
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements __nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements __nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only on the last page, when no next view is named.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements __nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements IWizardPageView.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements __nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements IWizardPageView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements __nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements IWizardPageView.ValidateOnBack
         Get
             ' Going back skips Validate, so incomplete choices do not block the Back button.
             Return False
@@ -64,7 +64,7 @@ Friend Class SystemUserOptionsPage
         Try
             lookup = taskSettings.Lookup
             metadata = taskSettings.Metadata
-            If (taskSettings.__n092b58ae8835945738faf618() = ResourceStrings.bac()) Then
+            If (taskSettings.GetTaskType() = ResourceStrings.bac()) Then
                 isLocked = True
                 FolderOptionsPanel.Enabled = Not isLocked
                 FileOptionsPanel.Enabled = Not isLocked
@@ -84,7 +84,7 @@ Friend Class SystemUserOptionsPage
             ' For these task types the file created-by box is disabled and keeps its current
             ' checked state instead of the saved flag. The option switch below can still uncheck
             ' it or set its mode combo.
-            If (taskSettings.__n092b58ae8835945738faf618() = ResourceStrings.bbz()) Or (taskSettings.__n092b58ae8835945738faf618() = ResourceStrings.bca()) Then
+            If (taskSettings.GetTaskType() = ResourceStrings.bbz()) Or (taskSettings.GetTaskType() = ResourceStrings.bca()) Then
                 ImportFileCreatedByCheck.Enabled = False
             Else
                 ImportFileCreatedByCheck.Checked = metadata.ImportFileCreatedBy
@@ -205,7 +205,7 @@ Friend Class SystemUserOptionsPage
                             ' skips the test. While the column list is empty, SelectedItem stays
                             ' Nothing and this check fails.
                             If FolderCreatedByUserCombo.Visible AndAlso FolderCreatedByUserCombo.Enabled AndAlso FolderCreatedByUserCombo.SelectedItem Is Nothing Then
-                                __n74a2824bde629e3a1bc280b5(FolderCreatedByUserCombo, ResourceStrings.bbu(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                ShowFieldError(FolderCreatedByUserCombo, ResourceStrings.bbu(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Return False
                             End If
                     End Select
@@ -214,7 +214,7 @@ Friend Class SystemUserOptionsPage
                     Select Case FolderModifiedByCombo.Text
                         Case ResourceStrings.bbr()
                             If FolderModifiedByUserCombo.Visible AndAlso FolderModifiedByUserCombo.Enabled AndAlso FolderModifiedByUserCombo.SelectedItem Is Nothing Then
-                                __n74a2824bde629e3a1bc280b5(FolderModifiedByUserCombo, ResourceStrings.bbv(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                ShowFieldError(FolderModifiedByUserCombo, ResourceStrings.bbv(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Return False
                             End If
                     End Select
@@ -225,7 +225,7 @@ Friend Class SystemUserOptionsPage
                     Select Case FileCreatedByCombo.Text
                         Case ResourceStrings.bbr()
                             If FileCreatedByUserCombo.Visible AndAlso FileCreatedByUserCombo.Enabled AndAlso FileCreatedByUserCombo.SelectedItem Is Nothing Then
-                                __n74a2824bde629e3a1bc280b5(FileCreatedByUserCombo, ResourceStrings.bbw(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                ShowFieldError(FileCreatedByUserCombo, ResourceStrings.bbw(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Return False
                             End If
                     End Select
@@ -234,7 +234,7 @@ Friend Class SystemUserOptionsPage
                     Select Case FileModifiedByCombo.Text
                         Case ResourceStrings.bbr()
                             If FileModifiedByUserCombo.Visible AndAlso FileModifiedByUserCombo.Enabled AndAlso FileModifiedByUserCombo.SelectedItem Is Nothing Then
-                                __n74a2824bde629e3a1bc280b5(FileModifiedByUserCombo, ResourceStrings.bbx(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                ShowFieldError(FileModifiedByUserCombo, ResourceStrings.bbx(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Return False
                             End If
                     End Select
@@ -612,7 +612,7 @@ Friend Class SystemUserOptionsPage
     ''' the lists free of duplicates.
     ''' </summary>
     Private Sub PopulateOptionCombos()
-        Dim _tasktype As String = taskSettings.__n092b58ae8835945738faf618()
+        Dim _tasktype As String = taskSettings.GetTaskType()
 
         FolderCreatedByCombo.Items.Clear()
         FolderCreatedByCombo.Items.Add(ResourceStrings.bbp())

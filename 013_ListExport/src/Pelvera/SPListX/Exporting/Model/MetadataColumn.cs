@@ -22,13 +22,13 @@ namespace Pelvera.SPListX.Exporting.Model
         /// <summary>
         /// Copies name and type from a column definition; a null column throws.
         /// </summary>
-        public MetadataColumn(__n9571a7e38acef1757c493517.ColumnDefinition column)
+        public MetadataColumn(RemoteSiteModel.ColumnDefinition column)
         {
             this.Name = "";
             this.Type = "";
 
             this.Name = column.BYp5WZ();
-            this.Type = column.__nb0abfb095c5eae6afe17cf63();
+            this.Type = column.GetFieldTypeName();
         }
     }
 }

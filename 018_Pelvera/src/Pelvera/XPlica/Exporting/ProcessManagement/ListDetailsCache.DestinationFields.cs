@@ -9,8 +9,8 @@ using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using DocumentFormat.OpenXml.Vml.Office;
 using Microsoft.SharePoint.Client;
 using Pelvera.XPlica.Exporting.Model;
-using IContentTypeField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
-using ISourceList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using IContentTypeField = RemoteSiteModel.RemoteListField;
+using ISourceList = RemoteSiteModel.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -41,13 +41,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // without changing the template can match nothing.
                         if (_taskSettings.Lookup.UseInternalNameForMapping)
                         {
-                            cFields = from dField in _destinationList.__nec6e1c77fb34b500939e1aa0().Cast<IContentTypeField>()
+                            cFields = from dField in _destinationList.GetListFields().Cast<IContentTypeField>()
                                       where string.Equals(dField.GetInternalName(), mColumns.Destination, StringComparison.InvariantCultureIgnoreCase)
                                       select dField;
                         }
                         else
                         {
-                            cFields = from dField in _destinationList.__nec6e1c77fb34b500939e1aa0().Cast<IContentTypeField>()
+                            cFields = from dField in _destinationList.GetListFields().Cast<IContentTypeField>()
                                       where string.Equals(dField.GetDisplayName(), mColumns.Destination, StringComparison.InvariantCultureIgnoreCase)
                                       select dField;
                         }
@@ -157,7 +157,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // The Contains check stops a field from being added twice when several paths
                 // associate it. Contains on a List is a linear scan.
-                if (field.__n2be1950d2dd4266c5f2a8466() && !_localLookupCachingFields.Contains(field))
+                if (field.IsLookup() && !_localLookupCachingFields.Contains(field))
                     _localLookupCachingFields.Add(field);
             }
             catch (Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaListManagement15.br.aey(), XPlicaListManagement15.br.agh(), ex.Message); }
@@ -167,7 +167,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         /// <summary>
         /// First the candidate fields are collected from both lists. Then a candidate is kept only
-        /// when its GetInternalName() equals the __n33dd9be01c7f2c7e64f0c2fe() value of some field in either
+        /// when its GetInternalName() equals the GetFieldRef() value of some field in either
         /// list. The two fixed names below are then added directly when they exist.
         /// </summary>
         private void PrepareTaxonomyHiddenNoteFields()
@@ -175,16 +175,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             List<IContentTypeField> chFields = new List<IContentTypeField>();
             try
             {
-                foreach (IContentTypeField field in _sourceList.__nec6e1c77fb34b500939e1aa0())
+                foreach (IContentTypeField field in _sourceList.GetListFields())
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == XPlicaListManagement15.br.adl())
+                    if (field.GetFieldTypeName() == XPlicaListManagement15.br.adl())
                     {
                         chFields.Add(field);
                     }
                 }
-                foreach (IContentTypeField field in _destinationList.__nec6e1c77fb34b500939e1aa0())
+                foreach (IContentTypeField field in _destinationList.GetListFields())
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == XPlicaListManagement15.br.adl())
+                    if (field.GetFieldTypeName() == XPlicaListManagement15.br.adl())
                     {
                         chFields.Add(field);
                     }
@@ -194,33 +194,33 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // for each match.
                 foreach (IContentTypeField ctField in chFields)
                 {
-                    foreach (IContentTypeField sField in _sourceList.__nec6e1c77fb34b500939e1aa0())
+                    foreach (IContentTypeField sField in _sourceList.GetListFields())
                     {
-                        if (ctField.GetInternalName() == sField.__n33dd9be01c7f2c7e64f0c2fe())
+                        if (ctField.GetInternalName() == sField.GetFieldRef())
                             _taxonomyHiddenNoteFields.Add(ctField);
                     }
-                    foreach (IContentTypeField dField in _destinationList.__nec6e1c77fb34b500939e1aa0())
+                    foreach (IContentTypeField dField in _destinationList.GetListFields())
                     {
-                        if (ctField.GetInternalName() == dField.__n33dd9be01c7f2c7e64f0c2fe())
+                        if (ctField.GetInternalName() == dField.GetFieldRef())
                             _taxonomyHiddenNoteFields.Add(ctField);
                     }
                 }
 
                 // A lookup that does not find the name returns null, so each fixed name is added
                 // only for the lists that contain it.
-                IContentTypeField sHiddenNoteField = _sourceList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adm());
+                IContentTypeField sHiddenNoteField = _sourceList.GetListFields().GetByInternalNameOrTitle(XPlicaListManagement15.br.adm());
                 if (sHiddenNoteField != null)
                     _taxonomyHiddenNoteFields.Add(sHiddenNoteField);
 
-                IContentTypeField sHiddenNoteMultiField = _sourceList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adn());
+                IContentTypeField sHiddenNoteMultiField = _sourceList.GetListFields().GetByInternalNameOrTitle(XPlicaListManagement15.br.adn());
                 if (sHiddenNoteMultiField != null)
                     _taxonomyHiddenNoteFields.Add(sHiddenNoteMultiField);
 
-                IContentTypeField dHiddenNoteField = _destinationList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adm());
+                IContentTypeField dHiddenNoteField = _destinationList.GetListFields().GetByInternalNameOrTitle(XPlicaListManagement15.br.adm());
                 if (dHiddenNoteField != null)
                     _taxonomyHiddenNoteFields.Add(dHiddenNoteField);
 
-                IContentTypeField dHiddenNoteMultiField = _destinationList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adn());
+                IContentTypeField dHiddenNoteMultiField = _destinationList.GetListFields().GetByInternalNameOrTitle(XPlicaListManagement15.br.adn());
                 if (dHiddenNoteMultiField != null)
                     _taxonomyHiddenNoteFields.Add(dHiddenNoteMultiField);
 

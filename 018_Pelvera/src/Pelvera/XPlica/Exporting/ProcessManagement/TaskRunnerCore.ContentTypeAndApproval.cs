@@ -76,11 +76,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		{
 			bool isUpdated = true;
 			_actionName = ResourceStrings.bkl();
-			_actionSource = sourceFolder.__na125081a0ea7a5c88b26f709();
-			_actionSourceBaseURL = sourceFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-			_actionDestination = targetFolder.__na125081a0ea7a5c88b26f709();
-			_actionDestinationBaseURL = targetFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-			_actionSorceItemID = sourceFolder.__n75d6f53eed260574c386292f().ToString();
+			_actionSource = sourceFolder.GetFullUrl();
+			_actionSourceBaseURL = sourceFolder.__nd8854e557838932bfe799d76().GetFullUrl();
+			_actionDestination = targetFolder.GetFullUrl();
+			_actionDestinationBaseURL = targetFolder.__nd8854e557838932bfe799d76().GetFullUrl();
+			_actionSorceItemID = sourceFolder.GetObjectId().ToString();
 			_actionResult = 0;
 			_actionRemarks = "";
 			_actionStatus = "";
@@ -99,7 +99,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				{
 					try
 					{
-						isUpdated = targetFolder.D9k1V();
+						isUpdated = targetFolder.SaveMetadata();
 					}
 					catch (Exception ex)
 					{
@@ -284,7 +284,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				_destinationContentType = null;
 				if (contentTypeName != null)
 				{
-					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+					_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
 						// A file may not take a destination content type whose ID starts with this
@@ -292,9 +292,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
 							_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+							file.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+							file.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 						}
 						else
 						{
@@ -307,7 +307,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						// metadata or the value read through the destination list's GetWeb chain
 						// is above 1. When that value is 1 or less, this condition guarantees
 						// _x64updater is not null further down.
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 						{
 							// Only FromSource tries to add the type. With any other
 							// option, the method returns an empty string and leaves the content
@@ -317,13 +317,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
-								sourceContentTypes.Add(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName));
+								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
 								// When the value is above 1, the destination list associates the
 								// source type itself. Otherwise the x64 updater associates it by
 								// name.
-								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+								if ((int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
@@ -339,7 +339,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									{
 										contentTypeNames.Add(sourceContentType.__ne4a280d20f0fb19bff4121a7);
 									}
-									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.BYp5WZ());
+									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.GetServiceListName());
 								}
 								// On association errors, the action is reported at list level:
 								// result -1, list URLs and ID, and one error per line. It is
@@ -347,10 +347,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								if (associationErrors != null && associationErrors.Count() > 0)
 								{
 									_actionResult = -1;
-									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
-									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
+									_actionSourceBaseURL = _sourceList.GetFullUrl();
+									_actionDestinationBaseURL = _destinationList.GetFullUrl();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
-									_actionSorceItemID = _sourceList.__n75d6f53eed260574c386292f().ToString();
+									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();
 									foreach (string error in associationErrors)
 									{
@@ -362,16 +362,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								else
 								{
-									_destinationList.__n0bbd361442aae25a93022d76();
+									_destinationList.ClearCachedContentTypes();
 									// The type is looked up again after the association, so the
 									// newly added type is the one applied.
-									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										file.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+										file.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{
@@ -409,27 +409,27 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				_destinationContentType = null;
 				if (contentTypeName != null)
 				{
-					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+					_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
 						_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+						item.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 						_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+						item.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 					}
 					if (_destinationContentType == null)
 					{
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 						{
 							if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.FromSource)
 							{
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
-								sourceContentTypes.Add(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName));
-								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
+								if ((int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
@@ -445,15 +445,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									{
 										contentTypeNames.Add(sourceContentType.__ne4a280d20f0fb19bff4121a7);
 									}
-									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.BYp5WZ());
+									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.GetServiceListName());
 								}
 								if (associationErrors != null && associationErrors.Count() > 0)
 								{
 									_actionResult = -1;
-									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
-									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
+									_actionSourceBaseURL = _sourceList.GetFullUrl();
+									_actionDestinationBaseURL = _destinationList.GetFullUrl();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
-									_actionSorceItemID = _sourceList.__n75d6f53eed260574c386292f().ToString();
+									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();
 									foreach (string error in associationErrors)
 									{
@@ -465,14 +465,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								else
 								{
-									_destinationList.__n0bbd361442aae25a93022d76();
-									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+									_destinationList.ClearCachedContentTypes();
+									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										item.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+										item.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{
@@ -510,15 +510,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				_destinationContentType = null;
 				if (contentTypeName != null)
 				{
-					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+					_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
 						if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
 							_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+							targetFolder.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+							targetFolder.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 						}
 						else
 						{
@@ -527,17 +527,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 					if (_destinationContentType == null)
 					{
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 						{
 							if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.FromSource)
 							{
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
-								sourceContentTypes.Add(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName));
-								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
+								if ((int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
@@ -553,15 +553,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									{
 										contentTypeNames.Add(sourceContentType.__ne4a280d20f0fb19bff4121a7);
 									}
-									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.BYp5WZ());
+									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.GetServiceListName());
 								}
 								if (associationErrors != null && associationErrors.Count() > 0)
 								{
 									_actionResult = -1;
-									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
-									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
+									_actionSourceBaseURL = _sourceList.GetFullUrl();
+									_actionDestinationBaseURL = _destinationList.GetFullUrl();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
-									_actionSorceItemID = _sourceList.__n75d6f53eed260574c386292f().ToString();
+									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();
 									foreach (string error in associationErrors)
 									{
@@ -573,14 +573,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								else
 								{
-									_destinationList.__n0bbd361442aae25a93022d76();
-									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+									_destinationList.ClearCachedContentTypes();
+									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 									if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										targetFolder.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+										targetFolder.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{

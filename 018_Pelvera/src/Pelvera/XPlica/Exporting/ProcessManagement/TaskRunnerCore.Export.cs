@@ -21,8 +21,8 @@ using Pelvera.SharePoint.Remoting.SharePoint;
 using DocumentFormat.OpenXml.CustomProperties;
 
 using RemotingConstants = Pelvera.SharePoint.Remoting.RemotingConstants;
-using ExtendedList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
-using ExtendedColumn = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using ExtendedList = RemoteSiteModel.SiteList;
+using ExtendedColumn = RemoteSiteModel.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -49,7 +49,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         ResultRemarks = "";
                                         cn = s8MOg.p.afh();
-                                        cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                        cl = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                         ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
@@ -65,7 +65,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         {
                                             cn = s8MOg.p.afp();
                                         }
-                                        cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                        cl = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                         ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
@@ -77,13 +77,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     ResultNumber = -7;
                                     ResultRemarks = ex.Message;
                                     cn = s8MOg.p.afj();
-                                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
+                                    RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
                                 }
                                 finally
                                 {
                                     // Runs even after a failure, so cr always holds the item's
                                     // final status.
-                                    cr = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                                    cr = listItem.GetObjectVersion().ToString();
                                 }
                             }
                         }
@@ -101,7 +101,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         ResultNumber = -7;
                         ResultRemarks = ex.Message;
                         cn = s8MOg.p.afj();
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
                     }
                     finally
                     {
@@ -165,7 +165,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// and the remote service is reachable, targetFolder is reassigned to the path of
         /// sourceFolder joined with fr.
         /// </summary>
-        private void G6XRp(string sourceName, r61hVZ.__na01460f4534938b7c36e111a sourceFolder, double progressStep, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem, ref r61hVZ.__na01460f4534938b7c36e111a targetFolder)
+        private void G6XRp(string sourceName, r61hVZ.LibraryFolder sourceFolder, double progressStep, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem, ref r61hVZ.LibraryFolder targetFolder)
         {
             bool succeeded = false;
             if (kr(listItem, sourceName, progressStep))
@@ -190,7 +190,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         ResultRemarks = "";
                                         cn = s8MOg.p.afh();
-                                        cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                        cl = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                         ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
@@ -206,7 +206,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         }
 
                                         cn = s8MOg.p.afi();
-                                        cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                        cl = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
                                         ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
@@ -218,14 +218,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     ResultNumber = -7;
                                     ResultRemarks = ex.Message;
                                     cn = s8MOg.p.afj();
-                                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
+                                    RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
                                 }
                                 finally
                                 {
                                     // Unlike kx, the status reset happens in finally, so it also
                                     // runs after a failed write.
                                     listItem.ResetStatus();
-                                    cr = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                                    cr = listItem.GetObjectVersion().ToString();
                                 }
                             }
                         }
@@ -243,7 +243,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         ResultNumber = -7;
                         ResultRemarks = ex.Message;
                         cn = s8MOg.p.afj();
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
                     }
                     finally
                     {
@@ -300,7 +300,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             rows = jq(key);
             // An existing entry is handled with __nbcc0a91c7bd58cc4d081c7cc only when either
             // overwrite option is chosen, and never when fc is set.
-            if (listItem.__ncaf97de34d89f8a7e0b0c006() && !fc)
+            if (listItem.ObjectExists() && !fc)
             {
                 if (dr.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.Overwrite || dr.FileOptions.UserCheckedOutAction == Pelvera.XPlica.Exporting.Model.FileOptions.CheckedOutUserOptions.Overwrite)
                 {
@@ -423,12 +423,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 catch (System.Exception ex)
                 {
-                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.adg(), s8MOg.p.afc(), ex.Message);
+                    RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.adg(), s8MOg.p.afc(), ex.Message);
                 }
-                succeeded = file.D9k1V();
+                succeeded = file.SaveMetadata();
 
-                itemStatus = file.__nb51a80b70327edd44be69cbd().ToString();
-                itemVersion = file.__naca6d4e37debfe7d592652fd().ToString();
+                itemStatus = file.GetObjectVersion().ToString();
+                itemVersion = file.GetObjectSize().ToString();
             }
             catch (System.Exception ex)
             {
@@ -447,7 +447,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.zm(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.zm(), ex.Message);
                     }
                     ResultNumber = -800;
                     cn = s8MOg.p.adi();
@@ -462,7 +462,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.afe(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.afe(), ex.Message);
                     }
                     ResultRemarks = "";
                     cn = s8MOg.p.aff();
@@ -474,7 +474,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <summary>
         /// Writes a list item. SharePoint12 targets go through lj and the update details; other
         /// versions use the remote service when it is reachable. Any other case falls back to
-        /// D9k1V. Failure sets status -800 and adds the error to the existing message without
+        /// SaveMetadata. Failure sets status -800 and adds the error to the existing message without
         /// replacing it.
         /// </summary>
         private bool ky(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, out string itemStatus, out string itemVersion)
@@ -490,9 +490,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 co = System.DateTime.Now;
                 ci = s8MOg.p.afa();
-                ck = listItem.__na125081a0ea7a5c88b26f709();
+                ck = listItem.GetFullUrl();
 
-                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
+                if (dv.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
                 {
                     updateDetails = lj(listItem);
                     // The remote write is used only when there is something to send: _versionSuppressRequired,
@@ -501,7 +501,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (IsRomWSAccessible)
                         {
-                            if (listItem.__ncaf97de34d89f8a7e0b0c006())
+                            if (listItem.ObjectExists())
                             {
                                 dz.UpdateListItem(listItem, _versionSuppressRequired, updateDetails);
                             }
@@ -512,21 +512,21 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         else
                         {
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
                         }
                     }
                     else
                     {
-                        succeeded = listItem.D9k1V();
+                        succeeded = listItem.SaveMetadata();
                     }
                 }
                 else if (IsRomWSAccessible)
                 {
                     listItem.__n99d790ba6c131d657552087c(s8MOg.p.aax());
 
-                    if (listItem.__ncaf97de34d89f8a7e0b0c006())
+                    if (listItem.ObjectExists())
                     {
-                        if (dv.__nc70b9b68fafe49b265fd7b7b() == 108 || dv.__nc70b9b68fafe49b265fd7b7b() == 103)
+                        if (dv.GetListTemplateId() == 108 || dv.GetListTemplateId() == 103)
                         {
                             dz.UpdateListItem(listItem, true);
                         }
@@ -534,10 +534,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             if (UUlxKZ)
                             {
-                                // isNew is read before D9k1V so that it describes the item before
+                                // isNew is read before SaveMetadata so that it describes the item before
                                 // it is saved.
-                                bool isNew = !listItem.__ncaf97de34d89f8a7e0b0c006();
-                                succeeded = listItem.D9k1V();
+                                bool isNew = !listItem.ObjectExists();
+                                succeeded = listItem.SaveMetadata();
 
                                 if (isNew)
                                 {
@@ -549,7 +549,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             }
                             else
                             {
-                                succeeded = listItem.D9k1V();
+                                succeeded = listItem.SaveMetadata();
                             }
                         }
                     }
@@ -557,8 +557,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (UUlxKZ)
                         {
-                            bool isNew = !listItem.__ncaf97de34d89f8a7e0b0c006();
-                            succeeded = listItem.D9k1V();
+                            bool isNew = !listItem.ObjectExists();
+                            succeeded = listItem.SaveMetadata();
 
                             if (isNew)
                             {
@@ -568,12 +568,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         else
                         {
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
                         }
                     }
 
                     listItem.ResetStatus();
-                    itemStatus = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                    itemStatus = listItem.GetObjectVersion().ToString();
 
                     // A failing lm check is only added as a warning message; it does not mark the
                     // write as failed.
@@ -587,12 +587,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 else
                 {
-                    succeeded = listItem.D9k1V();
+                    succeeded = listItem.SaveMetadata();
                 }
 
                 listItem.ResetStatus();
 
-                itemStatus = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                itemStatus = listItem.GetObjectVersion().ToString();
             }
             catch (System.Exception ex)
             {
@@ -632,13 +632,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 co = System.DateTime.Now;
                 ci = s8MOg.p.afa();
-                ck = listItem.__na125081a0ea7a5c88b26f709();
+                ck = listItem.GetFullUrl();
 
                 if (IsRomWSAccessible)
                 {
-                    listItem.__n0dbb4f2970696647f5a04bd4(s8MOg.p.Һ(), fr);
+                    listItem.StageMetadataValue(s8MOg.p.Һ(), fr);
 
-                    if (listItem.__ncaf97de34d89f8a7e0b0c006())
+                    if (listItem.ObjectExists())
                     {
                         dz.UpdateListItemByID(listItem, _versionSuppressRequired);
                     }
@@ -646,26 +646,26 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (UUlxKZ)
                         {
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
                             dz.UpdateListItemByID(listItem, _versionSuppressRequired);
                         }
                         else
                         {
                             listItem.__n99d790ba6c131d657552087c(s8MOg.p.Һ());
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
                         }
 
                     }
                 }
                 else
                 {
-                    succeeded = listItem.D9k1V();
+                    succeeded = listItem.SaveMetadata();
                 }
 
                 // The result of lm is ignored here, unlike in ky.
                 lm(listItem);
 
-                itemStatus = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                itemStatus = listItem.GetObjectVersion().ToString();
             }
             catch (System.Exception ex)
             {
@@ -706,7 +706,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 dv.__n965495fcc50b36c6074d23f6(false);
                 foreach (System.Data.DataColumn column in du.ExternalSourceAssociatedFields.Keys)
                 {
-                    r61hVZ.__nd840af5e531319a76129f339 field = null;
+                    r61hVZ.RemoteListField field = null;
                     try
                     {
                         field = du.ExternalSourceAssociatedFields[column];
@@ -721,19 +721,19 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                         string message = la(file, field, value, out assignedValue, AssignMetadataFrom.LookUp);
 
-                        yIXDe(field, value, assignedValue, message, summary, ref hasChanges);
+                        CheckRequiredValue(field, value, assignedValue, message, summary, ref hasChanges);
                     }
 
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
                     }
                 }
                 return summary.Length == 0 ? string.Empty : summary.ToString();
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
             }
             finally
             {
@@ -756,7 +756,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 UUlxKZ = false;
                 foreach (System.Data.DataColumn column in du.ExternalSourceAssociatedFields.Keys)
                 {
-                    r61hVZ.__nd840af5e531319a76129f339 field = null;
+                    r61hVZ.RemoteListField field = null;
                     try
                     {
                         field = du.ExternalSourceAssociatedFields[column];
@@ -771,18 +771,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                         string message = la(listItem, field, value, out assignedValue, TaskRunnerCore.AssignMetadataFrom.LookUp);
 
-                        yIXDe(field, value, assignedValue, message, summary, ref hasChanges);
+                        CheckRequiredValue(field, value, assignedValue, message, summary, ref hasChanges);
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
                     }
                 }
                 return summary.Length == 0 ? string.Empty : summary.ToString();
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
             }
             finally
             {
@@ -795,7 +795,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Dispatches on the exact runtime type, so subclasses of the three item types match
         /// nothing, and assignedValue then stays null.
         /// </summary>
-        private void PfXV6Z(__n83f100b874dda354e66bd637.__n9d3725be7786878e408922eb item, r61hVZ.__nd840af5e531319a76129f339 field, string value, out string assignedValue)
+        private void PfXV6Z(__n83f100b874dda354e66bd637.__n9d3725be7786878e408922eb item, r61hVZ.RemoteListField field, string value, out string assignedValue)
         {
             assignedValue = null;
             AssignMetadataFrom source = AssignMetadataFrom.SharePoint;
@@ -808,10 +808,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     la(file, field, value, out assignedValue, source);
                     file = null;
                 }
-                else if (typeof(r61hVZ.__na01460f4534938b7c36e111a).Equals(item.GetType()))
+                else if (typeof(r61hVZ.LibraryFolder).Equals(item.GetType()))
                 {
-                    r61hVZ.__na01460f4534938b7c36e111a folder = null;
-                    folder = item as r61hVZ.__na01460f4534938b7c36e111a;
+                    r61hVZ.LibraryFolder folder = null;
+                    folder = item as r61hVZ.LibraryFolder;
                     la(folder, field, value, out assignedValue, source);
                     folder = null;
                 }
@@ -825,7 +825,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aex(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aex(), ex.Message);
             }
         }
 
@@ -834,7 +834,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// and for types aek and ael the value is set by the helper; every other type stores
         /// storedValue.
         /// </summary>
-        private string la(r61hVZ.__n39ffb7a14bf91d51421f087a file, r61hVZ.__nd840af5e531319a76129f339 field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.__n39ffb7a14bf91d51421f087a file, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -843,19 +843,19 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             try
             {
-                if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.Π())
+                if (field.GetFieldTypeName() == s8MOg.p.Π())
                 {
                     message = uBzz8Z(file, field, value, out assignedValue);
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aek() || field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.ael())
+                    if (field.GetFieldTypeName() == s8MOg.p.aek() || field.GetFieldTypeName() == s8MOg.p.ael())
                     {
                         message = jd(file, field, value, out assignedValue);
                     }
                     else
                     {
-                        if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aem())
+                        if (field.GetFieldTypeName() == s8MOg.p.aem())
                         {
                             // Lookup values for type aem are taken as they are, while values from
                             // SharePoint are converted by iz, which can add a message.
@@ -879,20 +879,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // in the summary instead of as exceptions.
                             message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                         }
-                        file.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), storedValue);
+                        file.StageMetadataValue(field.GetInternalName(), storedValue);
                     }
                 }
             }
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aew(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aew(), ex.Message);
             }
 
             return message;
         }
 
-        private string la(r61hVZ.__na01460f4534938b7c36e111a folder, r61hVZ.__nd840af5e531319a76129f339 field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.LibraryFolder folder, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -901,17 +901,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             try
             {
-                if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.Π())
+                if (field.GetFieldTypeName() == s8MOg.p.Π())
                 {
                     message = uBzz8Z(folder, field, value, out assignedValue);
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aek() || field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.ael())
+                    if (field.GetFieldTypeName() == s8MOg.p.aek() || field.GetFieldTypeName() == s8MOg.p.ael())
                     {
                         message = jd(folder, field, value, out assignedValue);
                     }
-                    else if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aem())
+                    else if (field.GetFieldTypeName() == s8MOg.p.aem())
                     {
                         if (source == AssignMetadataFrom.LookUp)
                         {
@@ -937,11 +937,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // value is written.
                     if (dv.__n44743630dc4ac83e8f128480() == 1)
                     {
-                        folder.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), storedValue);
+                        folder.StageMetadataValue(field.GetInternalName(), storedValue);
                     }
                     else
                     {
-                        folder.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), assignedValue);
+                        folder.StageMetadataValue(field.GetInternalName(), assignedValue);
                     }
 
                 }
@@ -949,13 +949,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aev(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aev(), ex.Message);
             }
 
             return message;
         }
 
-        private string la(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, r61hVZ.__nd840af5e531319a76129f339 field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -967,18 +967,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // Setting UUlxKZ here is what makes ky and kz use the remote update path for this
                 // item.
-                if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.Π())
+                if (field.GetFieldTypeName() == s8MOg.p.Π())
                 {
                     UUlxKZ = true;
                     message = uBzz8Z(listItem, field, value, out assignedValue);
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aek() || field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.ael())
+                    if (field.GetFieldTypeName() == s8MOg.p.aek() || field.GetFieldTypeName() == s8MOg.p.ael())
                     {
                         message = jd(listItem, field, value, out assignedValue);
                     }
-                    else if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aem())
+                    else if (field.GetFieldTypeName() == s8MOg.p.aem())
                     {
                         if (source == AssignMetadataFrom.LookUp)
                         {
@@ -995,7 +995,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         storedValue = s8MOg.p.aeo() + assignedValue;
                     }
-                    else if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aep())
+                    else if (field.GetFieldTypeName() == s8MOg.p.aep())
                     {
                         if (!string.IsNullOrEmpty(value))
                         {
@@ -1009,7 +1009,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 value = value.Trim();
                                 System.DateTime date = System.Convert.ToDateTime(value);
-                                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
+                                if (dv.GetWeb().GetObjectVersion().GetServerFamily() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
                                     && !string.Equals(field.GetDisplayName(), s8MOg.p.yv(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     // Shifts the date back by dv.b3xyB() minutes; for example, if
@@ -1024,7 +1024,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 System.DateTime date = System.Convert.ToDateTime(value);
                                 // Values without the marker are shifted only for SharePoint11
                                 // targets.
-                                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint11)
+                                if (dv.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint11)
                                 {
                                     date = date.AddMinutes((double)(-(dv.b3xyB())));
                                 }
@@ -1041,13 +1041,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                     }
                     if (setValue)
-                        listItem.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), assignedValue);
+                        listItem.StageMetadataValue(field.GetInternalName(), assignedValue);
 
                     // Assigning the field named Ι also sets aet to fn and records fn in fr, which
                     // G6XRp and kz later use.
                     if ((field.GetInternalName() == s8MOg.p.Ι()))
                     {
-                        listItem.__n0dbb4f2970696647f5a04bd4(s8MOg.p.aet(), fn);
+                        listItem.StageMetadataValue(s8MOg.p.aet(), fn);
                         fr = fn;
                     }
                 }
@@ -1055,7 +1055,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aeu(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aeu(), ex.Message);
             }
 
             return message;
@@ -1067,7 +1067,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// list are kept, joined with adv; for example, "a;b;c" where only a and c are known gives
         /// a, adv, c. Matching is exact and case-sensitive.
         /// </summary>
-        private string lb(r61hVZ.__nd840af5e531319a76129f339 field, string values)
+        private string lb(r61hVZ.RemoteListField field, string values)
         {
             string[] parts = null;
             string result = string.Empty;
@@ -1085,7 +1085,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     parts = values.Split(';');
                     foreach (string part in parts)
                     {
-                        if (field.__nc7f9c0771b0438e0da885fae().Contains(part))
+                        if (field.GetChoices().Contains(part))
                         {
                             result = result + part + s8MOg.p.adv();
                         }
@@ -1101,7 +1101,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aej(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aej(), ex.Message);
             }
 
             return result;
@@ -1113,12 +1113,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 if (listItem != null)
                 {
-                    listItem.__n0dbb4f2970696647f5a04bd4(s8MOg.p.aax(), value);
+                    listItem.StageMetadataValue(s8MOg.p.aax(), value);
                 }
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aei(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aei(), ex.Message);
             }
         }
 
@@ -1141,7 +1141,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     dv.__n9d60999e0873437f81ae32ae(culture.DateTimeFormat.ShortDatePattern + s8MOg.p.acx() + culture.DateTimeFormat.LongTimePattern);
                     dv.__n4390fbaffb518faa00719c01(default(Pelvera.Office.SharePoint.Remoting.RequestManagement.UserIDQueryType));
 
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 field in du.SourceLibraryMetadataColumns.Keys)
+                    foreach (r61hVZ.RemoteListField field in du.SourceLibraryMetadataColumns.Keys)
                     {
                         column = du.SourceLibraryMetadataColumns[field];
                         if (field != null)
@@ -1162,7 +1162,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 // A null column value is still recorded in the summary, with an
                                 // empty value and no message.
-                                yIXDe(field, value, assignedValue, message, summary, ref hasChanges);
+                                CheckRequiredValue(field, value, assignedValue, message, summary, ref hasChanges);
                             }
                         }
                     }
@@ -1171,7 +1171,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aeg(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aeg(), ex.Message);
             }
             finally
             {

@@ -15,7 +15,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// and may be redirected by checkwhethercanimport or ProceedCopyingItem. If iscurrent is
         /// false, nothing is copied and the item counts as handled.
         /// </summary>
-        void ProcessItem(r61hVZ.__na01460f4534938b7c36e111a s_source, r61hVZ.__n5b65c8d2f999be42dfda165b s_list, r61hVZ.__na01460f4534938b7c36e111a s_root_dest, bool iscurrent, double total, out r61hVZ.__na01460f4534938b7c36e111a s_out_dest) {
+        void ProcessItem(r61hVZ.LibraryFolder s_source, r61hVZ.__n5b65c8d2f999be42dfda165b s_list, r61hVZ.LibraryFolder s_root_dest, bool iscurrent, double total, out r61hVZ.LibraryFolder s_out_dest) {
             bool result = false;
             bool is_error = false;
             bool is_folder_import_error = false;
@@ -28,11 +28,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 InitializeItem(s_list);
                 if (iscurrent) {
                     sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.yvCvqZ;
-                    sSourcePath = s_source.__na125081a0ea7a5c88b26f709();
-                    sFDL = s_source.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    sSourcePath = s_source.GetFullUrl();
+                    sFDL = s_source.__nd8854e557838932bfe799d76().GetFullUrl();
                     sSourceName = s_source.BYp5WZ();
-                    sSLCL = s_out_dest.__na125081a0ea7a5c88b26f709();
-                    sSLFDL = s_out_dest.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    sSLCL = s_out_dest.GetFullUrl();
+                    sSLFDL = s_out_dest.__nd8854e557838932bfe799d76().GetFullUrl();
                     sSLFP = s_out_dest.BYp5WZ();
                     sStatus = 0;
                     sErrorMessage = "";
@@ -55,11 +55,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             s_list.RpBinZ();
                             totalitemscount++;
                             sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.yvCvqZ;
-                            sSourcePath = s_list.__na125081a0ea7a5c88b26f709();
-                            sFDL = s_list.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            sSourcePath = s_list.GetFullUrl();
+                            sFDL = s_list.__nd8854e557838932bfe799d76().GetFullUrl();
                             sSourceName = FindParentItem(s_list);
-                            sSLCL = s_root_dest.__na125081a0ea7a5c88b26f709();
-                            sSLFDL = s_root_dest.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            sSLCL = s_root_dest.GetFullUrl();
+                            sSLFDL = s_root_dest.__nd8854e557838932bfe799d76().GetFullUrl();
                             sStatus = 0;
                             sErrorMessage = "";
                             sDescription = "";
@@ -71,7 +71,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             // Earlier versions are walked only when the setting is not
                             // LatestVersion and the value read from s_list through this chain is
                             // at least 1.
-                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1) {
+                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.GetList().GetWeb().GetObjectVersion().GetServerFamily() >= 1) {
                                 using (r61hVZ.pFFjOZ versions = s_list.SLiTX()) {
                                     // Worked example for LastNVersions: with 10 versions and
                                     // VersionNRange 3, startindex becomes 10 - 3 + 1 = 8. The loop
@@ -115,8 +115,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                             // PreviousVersions copies every version. The other
                                             // types copy a version only when haspreviousversion
                                             // accepts its index, number and time.
-                                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || haspreviousversion(startindex, version.__n75d6f53eed260574c386292f(), version.GetCreated())) {
-                                                sVersion = version.__n75d6f53eed260574c386292f().ToString();
+                                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || haspreviousversion(startindex, version.GetObjectId(), version.GetCreated())) {
+                                                sVersion = version.GetObjectId().ToString();
                                                 sMigrationLogID = currentimportingitemid.ToString();
                                                 totalprevversions++;
                                                 processedprogress += currentimportingitemid;
@@ -129,7 +129,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                             }
                                         } catch (Exception e) {
                                             is_error = true;
-                                            bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqzadZ, e.Message);
+                                            ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqzadZ, e.Message);
                                         }
                                         finally {
                                             if (is_error) {
@@ -152,11 +152,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             sIsMajorVersion = false;
                             sIsCurrentVersion = false;
                             is_error = false;
-                            sVersion = s_list.__nb51a80b70327edd44be69cbd().ToString();
+                            sVersion = s_list.GetObjectVersion().ToString();
                             // The current version is always copied for LatestVersion,
                             // PreviousVersions and LastNVersions. For any other version type it is
                             // copied only when haspreviousversion, given the index -1, accepts it.
-                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LastNVersions || haspreviousversion(-1, s_list.__nb51a80b70327edd44be69cbd(), s_list.__nd0fc033fe0615cbd05cb88c8())) {
+                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LastNVersions || haspreviousversion(-1, s_list.GetObjectVersion(), s_list.GetTimeModified())) {
                                 try {
                                     if (CanProceed && !forcesuspendreqqueted) {
                                         processedprogress += currentimportingitemid;
@@ -173,7 +173,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                     }
                                 } catch (Exception e) {
                                     is_error = true;
-                                    bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqycdZ, e.Message);
+                                    ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqycdZ, e.Message);
                                 }
                             }
                         } catch (Exception e) {
@@ -182,7 +182,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             sStatus = -7;
                             sErrorMessage = e.Message;
                             sStatusText = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqywdZ;
-                            bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwbdZ, e.Message);
+                            ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwbdZ, e.Message);
                         }
                     }
                 } else {
@@ -194,7 +194,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 sStatus = -7;
                 sErrorMessage = e.Message;
                 sStatusText = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyvdZ;
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwbdZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwbdZ, e.Message);
             }
             finally {
                 // is_folder_import_error still being true means no copy call finished. While the
@@ -207,7 +207,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 // finished, even if that copy returned false.
                 if (!is_folder_import_error) {
                     __neb8e40d572004dcfc5f37f2a.__nb572e6d50f507556cf64d7e2.__n7de03e01a18803236d03966f();
-                    AddImportedItems(s_list.__na125081a0ea7a5c88b26f709(), sLogTime, sImportedItemsList);
+                    AddImportedItems(s_list.GetFullUrl(), sLogTime, sImportedItemsList);
                 }
                 if (is_error) {
                     errortraced();
@@ -216,7 +216,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 // error text and version of this item.
                 update_log_header();
                 if (forcesuspendreqqueted) {
-                    bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyYdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwcdZ, s_list.__na125081a0ea7a5c88b26f709(), __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.wt);
+                    ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyYdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwcdZ, s_list.GetFullUrl(), __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.wt);
                 }
                 // sTargetItem is a field that ProceedCopyingItem fills. It is disposed and cleared
                 // here so that the next item never sees this item's target.
@@ -241,7 +241,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                 }
             } catch (Exception e) {
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqweaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqweaZ, e.Message);
             }
             return arg_settings;
         }
@@ -252,14 +252,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         r61hVZ.__na19a8af2e4d59f1f55aa12f5 FindMatchingListItem(r61hVZ.__na19a8af2e4d59f1f55aa12f5 s_current_this_list_item, r61hVZ.__na19a8af2e4d59f1f55aa12f5 s_selected_list_item) {
             r61hVZ.__na19a8af2e4d59f1f55aa12f5 arg_settings = null;
             try {
-                foreach (r61hVZ.__na19a8af2e4d59f1f55aa12f5 item in s_selected_list_item.__n28273976d8f756900d80353c()) {
+                foreach (r61hVZ.__na19a8af2e4d59f1f55aa12f5 item in s_selected_list_item.GetSubFolderNodes()) {
                     if (string.Equals(item.GetName(), s_current_this_list_item.GetName(), StringComparison.InvariantCultureIgnoreCase)) {
                         arg_settings = item;
                         break;
                     }
                 }
             } catch (Exception e) {
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwfaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwfaZ, e.Message);
             }
             return arg_settings;
         }
@@ -268,16 +268,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// ignoring case. When nothing matches, sTargetList keeps its earlier value and that value
         /// is returned, which may be a list from a previous call or null.
         /// </summary>
-        r61hVZ.__n91f896a55e0fb7e0201555a4 FindTargetList(r61hVZ.__na657a6fa8c5435c9bef2a193 s_current_this_list_item, r61hVZ.__n91f896a55e0fb7e0201555a4 s_selected_list_item) {
+        r61hVZ.SiteList FindTargetList(r61hVZ.__na657a6fa8c5435c9bef2a193 s_current_this_list_item, r61hVZ.SiteList s_selected_list_item) {
             try {
-                foreach (r61hVZ.__n91f896a55e0fb7e0201555a4 item in sTargetWeb.GetLists()) {
+                foreach (r61hVZ.SiteList item in sTargetWeb.GetLists()) {
                     if (string.Equals(s_selected_list_item.BYp5WZ(), item.BYp5WZ(), StringComparison.InvariantCultureIgnoreCase)) {
                         sTargetList = item;
                         break;
                     }
                 }
             } catch (Exception e) {
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwhaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwhaZ, e.Message);
             }
             return sTargetList;
         }
@@ -372,7 +372,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     MigrateAttachmentsFromReferenceFile(sTargetItem);
                 }
             } catch (Exception e) {
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqygbZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqygbZ, e.Message);
             }
         }
         /// <summary>
@@ -382,7 +382,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// </summary>
         void LoadReferenceXml(string sxRefXMLPath) {
             try {
-                if (sMigrationSettings.__n092b58ae8835945738faf618() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxjdZ) {
+                if (sMigrationSettings.GetTaskType() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxjdZ) {
                     if (System.IO.File.Exists(sxRefXMLPath)) {
                         sxRefDataSet = new System.Data.DataSet();
                         sxRefDataSet.ReadXml(sxRefXMLPath);
@@ -395,7 +395,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                 }
             } catch (Exception e) {
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjaZ, e.Message);
             }
         }
         /// <summary>
@@ -416,7 +416,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     break;
                 }
             } catch (Exception e) {
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyqdZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyqdZ, e.Message);
             }
             return true;
         }
@@ -462,11 +462,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 // With no match, the column name stays empty, sLoadReferenceFromConfig stays true,
                 // and a reference message naming the list is built for the log.
                 if (string.IsNullOrEmpty(sSourceColumnName)) {
-                    sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlbZ + sSourceList.__nc70b9b68fafe49b265fd7b7b().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwqbZ;
-                    bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, sErrorMessage, sSourceList.__n44743630dc4ac83e8f128480().ToString());
+                    sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlbZ + sSourceList.GetListTemplateId().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwqbZ;
+                    ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, sErrorMessage, sSourceList.__n44743630dc4ac83e8f128480().ToString());
                 }
             } catch (Exception e) {
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, e.Message);
             }
         }
         /// <summary>
@@ -481,9 +481,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string sQuery = string.Empty;
             try {
                 if (sMigrationSettings.ItemOptions.SpecificReferenceOption == Pelvera.XPlica.Exporting.Model.SpecificReferenceOption.ThisSite) {
-                    if (string.Equals(sSourceList.GetWeb().__n35486bd99d56c30be7b46863(), sMigrationSettings.ItemOptions.siteUrl)) {
+                    if (string.Equals(sSourceList.GetWeb().GetObjectUrl(), sMigrationSettings.ItemOptions.siteUrl)) {
                         sSourceColumnName = sMigrationSettings.ItemOptions.ReferenceColumn;
-                    } else if (sMigrationSettings.ItemOptions.ApplyToSubSites && sSourceList.GetWeb().__n35486bd99d56c30be7b46863().StartsWith(sMigrationSettings.ItemOptions.siteUrl)) {
+                    } else if (sMigrationSettings.ItemOptions.ApplyToSubSites && sSourceList.GetWeb().GetObjectUrl().StartsWith(sMigrationSettings.ItemOptions.siteUrl)) {
                         sSourceColumnName = sMigrationSettings.ItemOptions.ReferenceColumn;
                     } else {
                         sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqweaZ;
@@ -492,7 +492,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     // Single quotes are doubled because a DataTable.Select filter ends a string
                     // literal at a lone quote. A path containing an apostrophe would otherwise
                     // break the filter.
-                    sQuery = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwhbZ + (sSourceList.__na125081a0ea7a5c88b26f709() ?? string.Empty).Replace("'", "''") + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
+                    sQuery = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwhbZ + (sSourceList.GetFullUrl() ?? string.Empty).Replace("'", "''") + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
                     if (sxRefTable != null) {
                         drIPathMatch = sxRefTable.Select(sQuery);
                         // Only the first matching row is used when the reference table holds
@@ -504,13 +504,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         }
                     }
                     if (string.IsNullOrEmpty(sSourceColumnName)) {
-                        sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjbZ + sSourceList.__na125081a0ea7a5c88b26f709() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
-                        bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwmaZ, sSourceList.__na125081a0ea7a5c88b26f709(), sSourceList.__nc70b9b68fafe49b265fd7b7b().ToString());
+                        sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjbZ + sSourceList.GetFullUrl() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
+                        ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwmaZ, sSourceList.GetFullUrl(), sSourceList.GetListTemplateId().ToString());
                     }
                 }
             } catch (Exception e) {
                 sSourceColumnName = "";
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwkaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwkaZ, e.Message);
             }
         }
         /// <summary>
@@ -520,27 +520,27 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             sColumnValue = "";
             string hResolvedUserLoginName = string.Empty;
             try {
-                if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                if (sSourceList.GetListFields() != null && s_spitemad != null) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.GetListFields()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             // A null field value throws here, and the catch block then leaves
                             // sColumnValue empty.
                             sColumnValue = s_spitemad.GetListItemProperties()[item.GetInternalName()].ToString();
-                            if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
+                            if (item.GetFieldTypeName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 // For a user column, only the text after the first separator is
                                 // kept. If the target site cannot resolve that login, the stripped
                                 // text is kept rather than cleared.
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
-                                hResolvedUserLoginName = sTargetList.GetWeb().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
+                                hResolvedUserLoginName = sTargetList.GetWeb().ResolveUserName(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
                                 if (string.IsNullOrEmpty(hResolvedUserLoginName)) {
                                     break;
                                 }
                                 sColumnValue = hResolvedUserLoginName;
                                 break;
-                            } else if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqurhl) {
+                            } else if (item.GetFieldTypeName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqurhl) {
                                 if (string.IsNullOrEmpty(sColumnValue)) {
                                     break;
                                 }
@@ -569,7 +569,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 sColumnValue = "";
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlaZ, e.Message);
             }
         }
         /// <summary>
@@ -580,22 +580,22 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             sColumnValue = "";
             string hResolvedUserLoginName = string.Empty;
             try {
-                if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                if (sSourceList.GetListFields() != null && s_spitemad != null) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.GetListFields()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             sColumnValue = s_spitemad.GetListItemProperties()[item.GetInternalName()].ToString();
-                            if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
+                            if (item.GetFieldTypeName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
-                                hResolvedUserLoginName = sTargetList.GetWeb().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
+                                hResolvedUserLoginName = sTargetList.GetWeb().ResolveUserName(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
                                 if (string.IsNullOrEmpty(hResolvedUserLoginName)) {
                                     break;
                                 }
                                 sColumnValue = hResolvedUserLoginName;
                                 break;
-                            } else if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqurhl) {
+                            } else if (item.GetFieldTypeName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqurhl) {
                                 if (string.IsNullOrEmpty(sColumnValue)) {
                                     break;
                                 }
@@ -616,7 +616,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 sColumnValue = "";
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlaZ, e.Message);
             }
         }
         /// <summary>
@@ -626,8 +626,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// </summary>
         void FindTargetColumn(string sColumnName) {
             try {
-                if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null) {
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                if (sSourceList.GetListFields() != null) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.GetListFields()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             FindTargetColumnItem(item.GetDisplayName());
@@ -637,7 +637,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 sTargetItemColumn = null;
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwkbZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwkbZ, e.Message);
             }
         }
         /// <summary>
@@ -646,8 +646,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// </summary>
         void FindTargetColumnItem(string sColumnName) {
             try {
-                if (sTargetList.__nec6e1c77fb34b500939e1aa0() != null) {
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 item in sTargetList.__nec6e1c77fb34b500939e1aa0()) {
+                if (sTargetList.GetListFields() != null) {
+                    foreach (r61hVZ.RemoteListField item in sTargetList.GetListFields()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColItem = item;
                             break;
@@ -656,13 +656,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 sTargetItemColItem = null;
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwwbZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwwbZ, e.Message);
             }
         }
         /// <summary>
         /// Import item external method
         /// </summary>
-        bool ImportItemContent(r61hVZ.__na01460f4534938b7c36e111a itemsettings, object spitemad) {
+        bool ImportItemContent(r61hVZ.LibraryFolder itemsettings, object spitemad) {
             bool back = true;
             System.IO.Stream item_contentdata = null;
             string item_Name = "";
@@ -679,15 +679,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     if (typeof(r61hVZ.__n39ffb7a14bf91d51421f087a).Equals(spitemad.GetType())) {
                         spfile = spitemad as r61hVZ.__n39ffb7a14bf91d51421f087a;
                         item_Name = spfile.RpBinZ();
-                        item_Path = spfile.__na125081a0ea7a5c88b26f709();
+                        item_Path = spfile.GetFullUrl();
                         sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwxbZ;
-                        sVersion = spfile.__nb51a80b70327edd44be69cbd().ToString();
-                        sIsMajorVersion = spfile.__nb51a80b70327edd44be69cbd().Minor == 0;
+                        sVersion = spfile.GetObjectVersion().ToString();
+                        sIsMajorVersion = spfile.GetObjectVersion().Minor == 0;
                         sVersionLevel = spfile.__n53024a1aa48d930a7d22293a();
-                        sIsInSecondaryStorage = spfile.__n0fc594b1c5bd7c30c6eac959();
-                        sModifiedTime = spfile.__nd0fc033fe0615cbd05cb88c8();
+                        sIsInSecondaryStorage = spfile.GetTimeCreated();
+                        sModifiedTime = spfile.GetTimeModified();
                         sItemOwner = spfile.nQbPw();
-                        sVersionComments = spfile.__n8656618e6938e81df7f94dcc();
+                        sVersionComments = spfile.GetLastModifiedBy();
                         sVersionAuthor = spfile.__na9ab47c819acd40444456dc7();
                         sIsArchiveVersion = spfile.__n4c7869d08b6753c8fb8f4e0c();
                         sItemProperties = spfile.__n0d3891ea263c6e4fd46ec63c();
@@ -698,19 +698,19 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             item_contentdata = spfile.__n0f3305955420f1db4e7d83b2();
                         } catch (Exception e) {
                             bskip_sharepoint_attachments = true;
-                            bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
+                            ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
                         }
                     } else if (typeof(r61hVZ.__n756cad307ad31af100b55407).Equals(spitemad.GetType())) {
                         spversion_f = spitemad as r61hVZ.__n756cad307ad31af100b55407;
                         item_Name = spversion_f.zer9I().RpBinZ();
-                        item_Path = spversion_f.zer9I().__na125081a0ea7a5c88b26f709();
-                        sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ + spversion_f.__n75d6f53eed260574c386292f().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxabZ;
-                        sVersion = spversion_f.__n75d6f53eed260574c386292f().ToString();
+                        item_Path = spversion_f.zer9I().GetFullUrl();
+                        sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ + spversion_f.GetObjectId().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxabZ;
+                        sVersion = spversion_f.GetObjectId().ToString();
                         // A version counts as major when its minor part is 0. For example, 3.0 is
                         // major and 3.2 is not.
-                        sIsMajorVersion = spversion_f.__n75d6f53eed260574c386292f().Minor == 0;
+                        sIsMajorVersion = spversion_f.GetObjectId().Minor == 0;
                         sVersionLevel = spversion_f.__n53024a1aa48d930a7d22293a();
-                        sIsInSecondaryStorage = spversion_f.zer9I().__n0fc594b1c5bd7c30c6eac959();
+                        sIsInSecondaryStorage = spversion_f.zer9I().GetTimeCreated();
                         sModifiedTime = spversion_f.GetCreated();
                         sItemOwner = spversion_f.zer9I().nQbPw();
                         sVersionComments = spversion_f.__n0d26c979d233b36a5ede87a3();
@@ -722,7 +722,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             item_contentdata = spversion_f.__n0f3305955420f1db4e7d83b2();
                         } catch (Exception e) {
                             bskip_sharepoint_attachments = true;
-                            bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ, e.Message);
+                            ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ, e.Message);
                         }
                     } else {
                         item_contentdata = null;
@@ -743,8 +743,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         r61hVZ.__n39ffb7a14bf91d51421f087a spftp_currentserveritem = sTargetList.r0cFN(item_Name, itemsettings.__n67ac09b0dd1dbc46bcbe3dee() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + item_Name);
                         // With NewVersions, an existing target file is overwritten only when the
                         // source is strictly newer. Equal times skip it.
-                        if (spftp_currentserveritem.__ncaf97de34d89f8a7e0b0c006() && sMigrationSettings.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions) {
-                            is_import_ok = System.DateTime.Compare(sModifiedTime, spftp_currentserveritem.__nd0fc033fe0615cbd05cb88c8()) > 0;
+                        if (spftp_currentserveritem.ObjectExists() && sMigrationSettings.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions) {
+                            is_import_ok = System.DateTime.Compare(sModifiedTime, spftp_currentserveritem.GetTimeModified()) > 0;
                         }
                         // is_import_ok only gates document libraries. For other list types the
                         // item is always imported.
@@ -760,7 +760,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 back = false;
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
                 sStatus = -1;
                 sStatusText = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxpfZ;
                 sErrorMessage = e.Message;
@@ -793,17 +793,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 spfilead = sTargetList.r0cFN(s_designated_path, nonascii_char_path);
                 if (sTargetList.__n7fdda53cd8d6e63ad811fd09()) {
-                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.GetWeb().__n35486bd99d56c30be7b46863(), spfilead.__na125081a0ea7a5c88b26f709());
+                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.GetWeb().GetObjectUrl(), spfilead.GetFullUrl());
                     if (!string.IsNullOrEmpty(ssite_url)) {
                         // The site URL plus one character is cut off to make the folder relative.
                         // Example: with a 20-character site URL, the relative part starts at index
                         // 21. This assumes the routed URL starts with the site URL.
-                        srelative_url = ssite_url.Substring(sTargetList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1);
+                        srelative_url = ssite_url.Substring(sTargetList.GetWeb().GetObjectUrl().Length + 1);
                         dest_path = srelative_url + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + s_designated_path;
                     }
                 }
             } catch (Exception e) {
-                bqw3o.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyObZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyObZ, e.Message);
             }
             return dest_path;
         }

@@ -25,8 +25,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             m_HttpRequestManager = httpManager
             ' The other CSOMRequestManager files read the same manager under these names.
             _parentHttpRequestManager = httpManager
-            ek = httpManager
-            crm = httpManager
+            _contextManager = httpManager
+            _versionsManager = httpManager
             _httpRequestManager = httpManager
         End Sub
 

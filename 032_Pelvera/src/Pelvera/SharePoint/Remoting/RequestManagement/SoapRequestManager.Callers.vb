@@ -216,15 +216,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 CollectStandardSearchResultCompleted(sender, e)
             End Sub
 
-            Private Sub aeo()
+            Private Sub RequestNextSearchResults()
                 SendNextSearchResultRequest()
             End Sub
 
-            Private Sub aep()
+            Private Sub RequestNextStandardResults()
                 SendNextStandardSearchResultRequest()
             End Sub
 
-            Private Sub aem(ByVal request As ISearchCollectRequest)
+            Private Sub RestartCollect(ByVal request As ISearchCollectRequest)
                 DoCollect(request)
             End Sub
 
@@ -241,18 +241,18 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Partial Private Class ListItemCollector
 
             ''' <summary>State of one list item collection: the request and the collector serving it.</summary>
-            Private NotInheritable Class bl
-                Friend csj As IListItemCollectRequest
-                Friend csk As ListItemCollector
+            Private NotInheritable Class ItemCollectState
+                Friend ItemRequest As IListItemCollectRequest
+                Friend OwnerCollector As ListItemCollector
 
                 ''' <summary>Keeps the schema of this collection in the collector's cache for the next request on the list.</summary>
-                Friend Sub csl()
-                    Dim cache As ListItemCollectorCache = csk.acf
-                    cache.CachedUrl = csj.Url
-                    cache.CachedListGuid = csj.ListGuid
-                    cache.CachedFieldTypes = csk.acx
-                    cache.CachedFolders = csk.adf
-                    cache.CachedItems = csk.FieldBatches
+                Friend Sub StoreInCache()
+                    Dim cache As ListItemCollectorCache = OwnerCollector._collectorCache
+                    cache.CachedUrl = ItemRequest.Url
+                    cache.CachedListGuid = ItemRequest.ListGuid
+                    cache.CachedFieldTypes = OwnerCollector._fieldTypes
+                    cache.CachedFolders = OwnerCollector._lookupFields
+                    cache.CachedItems = OwnerCollector.FieldBatches
                 End Sub
             End Class
 
@@ -276,17 +276,17 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Private Partial Class ListItemCollectorCache
 
-            Friend Function adw(ByVal request As IListItemCollectRequest, ByVal viewFieldsNode As Xml.XmlElement) As Boolean
+            Friend Function MatchesRequest(ByVal request As IListItemCollectRequest, ByVal viewFieldsNode As Xml.XmlElement) As Boolean
                 Return MatchCache(request, viewFieldsNode)
             End Function
 
-            Friend ReadOnly Property adv() As Hashtable
+            Friend ReadOnly Property FieldMap() As Hashtable
                 Get
                     Return CachedFieldTypes
                 End Get
             End Property
 
-            Friend ReadOnly Property adu() As List(Of String)
+            Friend ReadOnly Property LookupFields() As List(Of String)
                 Get
                     Return CachedFolders
                 End Get

@@ -18,11 +18,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If isMatch Then
                         Me._retryCount = (Me._retryCount + 1)
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
-                        ' Blocks the calling thread for 10 seconds before aep is called again.
-                        ' _retryCount stays non-zero, so this reply is not parsed and aei is not set
+                        ' Blocks the calling thread for 10 seconds before RequestNextStandardResults is called again.
+                        ' _retryCount stays non-zero, so this reply is not parsed and _searchCompletedSignal is not set
                         ' here.
                         Thread.Sleep(10000)
-                        Me.aep()
+                        Me.RequestNextStandardResults()
 
                     Else
                         isMatch = searchResult.Contains("System.Runtime.InteropServices.COMException") And Me._retryCount <= 5
@@ -30,13 +30,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me._retryCount = (Me._retryCount + 1)
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                             Thread.Sleep(10000)
-                            Me.aep()
+                            Me.RequestNextStandardResults()
 
                         Else
                             'Added to handle invalid managed property exception in search baed backup/restore UI enhancements
                             isMatch = searchResult.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException")
                             If isMatch Then
-                                Me.EpQHT.SearchQuery.ErrorMessage = "Property doesn't exist or is used in a manner inconsistent with schema settings."
+                                Me._collectRequest.SearchQuery.ErrorMessage = "Property doesn't exist or is used in a manner inconsistent with schema settings."
                                 Me._retryCount = 0
                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                             Else
@@ -45,40 +45,40 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 ' matched. Each one releases the wait and skips parsing.
                                 isMatch = searchResult.Contains("ERROR_NO_RESULTS_FOUND")
                                 If isMatch Then
-                                    Me.aei.[Set]()
+                                    Me._searchCompletedSignal.[Set]()
                                     Return
                                 End If
 
                                 isMatch = searchResult.Contains("ERROR_NO_RESPONSE")
                                 If isMatch Then
-                                    Me.ctTJP = New System.Xml.XmlDocument()
+                                    Me._resultDocument = New System.Xml.XmlDocument()
                                     ' With no resolver, DTDs or entities referenced by the reply
                                     ' are not fetched while loading.
-                                    Me.ctTJP.XmlResolver = Nothing
+                                    Me._resultDocument.XmlResolver = Nothing
                                     ' The reply text is prefixed with an XML declaration before
                                     ' loading.
-                                    Me.ctTJP.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
-                                    Dim debugMessages As XmlNodeList = ctTJP.GetElementsByTagName("DebugErrorMessage")
+                                    Me._resultDocument.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
+                                    Dim debugMessages As XmlNodeList = _resultDocument.GetElementsByTagName("DebugErrorMessage")
                                     isMatch = debugMessages.Count > 0
                                     If isMatch Then
                                         ' Only the first DebugErrorMessage is kept. With none,
                                         ' ErrorMessage is left unchanged.
-                                        Me.EpQHT.SearchQuery.ErrorMessage = debugMessages(0).InnerText
+                                        Me._collectRequest.SearchQuery.ErrorMessage = debugMessages(0).InnerText
                                     End If
 
-                                    Me.aei.[Set]()
+                                    Me._searchCompletedSignal.[Set]()
                                     Return
                                 End If
 
                                 isMatch = searchResult.Contains("ERROR_BAD_QUERY")
                                 If isMatch Then
-                                    Me.aei.[Set]()
+                                    Me._searchCompletedSignal.[Set]()
                                     Return
                                 End If
 
-                                ' Reached once six retries have been used. ael counts these 2
+                                ' Reached once six retries have been used. _pauseCount counts these 2
                                 ' minute pauses and vedGhZ grows by 100 per pause, so after three
-                                ' pauses it is 300 higher. Below 5, aem is called again; from 5
+                                ' pauses it is 300 higher. Below 5, RestartCollect is called again; from 5
                                 ' on, the wait is released.
                                 isMatch = Me._retryCount > 5
                                 If isMatch Then
@@ -86,17 +86,17 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Thread.Sleep(120000)
                                     RemoveHandler Me.attachedSearchService.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
                                     Me.vedGhZ = (Me.vedGhZ + 100)
-                                    Me.ael = (Me.ael + 1)
+                                    Me._pauseCount = (Me._pauseCount + 1)
 
-                                    isMatch = Me.ael < 5
+                                    isMatch = Me._pauseCount < 5
                                     If isMatch Then
-                                        Me.aem(Me.EpQHT)
+                                        Me.RestartCollect(Me._collectRequest)
                                         Return
                                     End If
 
-                                    isMatch = Me.ael >= 5
+                                    isMatch = Me._pauseCount >= 5
                                     If isMatch Then
-                                        Me.aei.[Set]()
+                                        Me._searchCompletedSignal.[Set]()
                                         Return
                                     End If
 
@@ -111,25 +111,25 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     isMatch = (Me._retryCount = 0)
                     If isMatch Then
                         Try
-                            Me.aej = Nothing
-                            Me.ctTJP = New System.Xml.XmlDocument()
-                            Me.ctTJP.XmlResolver = Nothing
-                            Me.ctTJP.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
-                            Me.aej = ctTJP.GetElementsByTagName("Properties")
-                            Me.aee = ctTJP.GetElementsByTagName("TotalAvailable")
+                            Me._propertyNodes = Nothing
+                            Me._resultDocument = New System.Xml.XmlDocument()
+                            Me._resultDocument.XmlResolver = Nothing
+                            Me._resultDocument.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
+                            Me._propertyNodes = _resultDocument.GetElementsByTagName("Properties")
+                            Me._totalAvailableNodes = _resultDocument.GetElementsByTagName("TotalAvailable")
                             ' Count is reset first, so a reply without TotalAvailable reports 0.
                             ' With several TotalAvailable nodes, the last one that parses as a
                             ' number wins. One that fails to parse is logged and the earlier value
                             ' is kept.
                             Me._totalAvailable = 0
-                            Me.EpQHT.SearchQuery.Count = CStr(0)
-                            isMatch = (Not (Me.aee) Is Nothing)
+                            Me._collectRequest.SearchQuery.Count = CStr(0)
+                            isMatch = (Not (Me._totalAvailableNodes) Is Nothing)
                             If isMatch Then
-                                For Each countNode As XmlNode In Me.aee
+                                For Each countNode As XmlNode In Me._totalAvailableNodes
                                     Me._countNode = countNode
                                     Try
                                         Me._totalAvailable = CLng(Me._countNode.InnerText)
-                                        Me.EpQHT.SearchQuery.Count = CStr(Me._totalAvailable)
+                                        Me._collectRequest.SearchQuery.Count = CStr(Me._totalAvailable)
 
                                     Catch ex As Exception
                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Processing count node list", ex.Message)
@@ -144,16 +144,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Dim title As String = String.Empty, path As String = String.Empty, contentClass As String = String.Empty
                         Dim created As DateTime = DateTime.MinValue, modified As DateTime = DateTime.MinValue
 
-                        isMatch = (Not (Me.aej) Is Nothing)
+                        isMatch = (Not (Me._propertyNodes) Is Nothing)
                         If isMatch Then
                             Dim propertiesElement As System.Xml.XmlElement
                             ' Each Properties element is one hit, and each hit is passed to
                             ' OnCollect.
-                            For index As Integer = 0 To (Me.aej.Count - 1)
+                            For index As Integer = 0 To (Me._propertyNodes.Count - 1)
                                 title = String.Empty : path = String.Empty : contentClass = String.Empty
                                 created = DateTime.MinValue : modified = DateTime.MinValue
                                 Try
-                                    propertiesElement = CType(Me.aej.Item(index), System.Xml.XmlElement)
+                                    propertiesElement = CType(Me._propertyNodes.Item(index), System.Xml.XmlElement)
 
                                     isMatch = (Not (propertiesElement) Is Nothing)
                                     If isMatch Then
@@ -165,7 +165,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                                 ' Add throw; this is logged and the first value is
                                                 ' kept. A property with fewer than three children is
                                                 ' skipped in the same way.
-                                                Me.aek.Add(propertyNode.ChildNodes(0).InnerText.ToUpper(), propertyNode.ChildNodes(2).InnerText)
+                                                Me._hitPropertyValues.Add(propertyNode.ChildNodes(0).InnerText.ToUpper(), propertyNode.ChildNodes(2).InnerText)
 
                                             Catch ex As Exception
                                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Loading search results into dictionary", ex.Message)
@@ -173,31 +173,31 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         Next
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("TITLE")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("TITLE")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("TITLE"))) Then
-                                            title = Me.aek("TITLE")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("TITLE"))) Then
+                                            title = Me._hitPropertyValues("TITLE")
                                         End If
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("PATH")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("PATH")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("PATH"))) Then
-                                            path = Me.aek("PATH")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("PATH"))) Then
+                                            path = Me._hitPropertyValues("PATH")
                                         End If
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("CONTENTCLASS")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("CONTENTCLASS")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("CONTENTCLASS"))) Then
-                                            contentClass = Me.aek("CONTENTCLASS")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("CONTENTCLASS"))) Then
+                                            contentClass = Me._hitPropertyValues("CONTENTCLASS")
                                         End If
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("CREATED")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("CREATED")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("CREATED"))) Then
-                                            Dim createdValue As String = Me.aek("CREATED")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("CREATED"))) Then
+                                            Dim createdValue As String = Me._hitPropertyValues("CREATED")
                                             Try
                                                 ' Only the text before the first space is parsed.
                                                 Dim createdParts As String() = createdValue.Split(New Char() {CType(" ", Char)}, StringSplitOptions.RemoveEmptyEntries)
@@ -222,10 +222,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         End If
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("LASTMODIFIEDTIME")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("LASTMODIFIEDTIME")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("LASTMODIFIEDTIME"))) Then
-                                            Dim modifiedValue As String = Me.aek("LASTMODIFIEDTIME")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("LASTMODIFIEDTIME"))) Then
+                                            Dim modifiedValue As String = Me._hitPropertyValues("LASTMODIFIEDTIME")
 
                                             Try
                                                 ' Only the text before the first space is parsed.
@@ -255,7 +255,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     ' Every hit carries the same total from TotalAvailable, not a
                                     ' per-hit count.
                                     result.ItemCount = Me._totalAvailable
-                                    Me.EpQHT.OnCollect(result)
+                                    Me._collectRequest.OnCollect(result)
 
                                 Catch ex As Exception
                                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Loading search results into dictionary", ex.Message)
@@ -264,12 +264,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     ' Clearing after every hit, even a failed one, is required.
                                     ' Without it the next hit's Add calls would throw on the names
                                     ' left over from this one.
-                                    Me.aek.Clear()
+                                    Me._hitPropertyValues.Clear()
                                 End Try
 
                                 ' Cancellation is checked only after a hit has been passed to
-                                ' OnCollect. The loop then stops and aei is still set below.
-                                isMatch = Me.adx.CancelRequested
+                                ' OnCollect. The loop then stops and _searchCompletedSignal is still set below.
+                                isMatch = Me._searchRequestManager.CancelRequested
                                 If isMatch Then
                                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Engine execution terminated due to user cancellation")
                                     Exit For
@@ -278,9 +278,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
 
                         ' Released once all hits are handled or the user cancels.
-                        Me.aei.[Set]()
+                        Me._searchCompletedSignal.[Set]()
                     Else
-                        ' A retry is pending, so nothing is parsed and aei is not set. aeh becomes
+                        ' A retry is pending, so nothing is parsed and _searchCompletedSignal is not set. aeh becomes
                         ' 10 on the third retry and 5 on the fifth.
                         isMatch = Me._retryCount = 3
                         If isMatch Then
@@ -296,9 +296,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchItemCollector", "ProcessStandardSearchResult", ex.Message)
-                    ' Any unexpected failure still sets aei, so a thread waiting on it is
+                    ' Any unexpected failure still sets _searchCompletedSignal, so a thread waiting on it is
                     ' released.
-                    Me.aei.[Set]()
+                    Me._searchCompletedSignal.[Set]()
                 End Try
             End Sub
 

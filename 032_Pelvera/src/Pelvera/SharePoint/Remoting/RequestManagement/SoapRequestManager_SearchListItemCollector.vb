@@ -51,11 +51,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me.managedPropertyIdVsNames = New Dictionary(Of String, String)
                 Me.searchCompleted = New AutoResetEvent(False)
                 ' SoapRequestManager.SearchListItemCollector.QueryCompletion/.StandardResults.vb read the same request, manager, signal and property
-                ' table as EpQHT, adx, aei and aek.
-                Me.EpQHT = collectRequest
-                Me.adx = requestManager
-                Me.aei = Me.searchCompleted
-                Me.aek = Me.managedPropertyIdVsNames
+                ' table as _collectRequest, _searchRequestManager, _searchCompletedSignal and _hitPropertyValues.
+                Me._collectRequest = collectRequest
+                Me._searchRequestManager = requestManager
+                Me._searchCompletedSignal = Me.searchCompleted
+                Me._hitPropertyValues = Me.managedPropertyIdVsNames
             End Sub
 
             ''' <summary>

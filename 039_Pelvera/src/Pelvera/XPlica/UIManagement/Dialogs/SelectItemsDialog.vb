@@ -812,16 +812,16 @@ Public Class SelectItemsDialog
                                     Catch ex As Exception
 
                                     End Try
-                                    Dim staus123 As Boolean = False
+                                    Dim itemAdded As Boolean = False
 
                                     ' For MOSS2007 sources the site template argument is empty;
                                     ' all others pass the Classic resource value.
                                     If _sourceWeb.WebVersion.Family = SPVersionFamily.webservicesMOSS2007 Then
-                                        staus123 = Me.Invoke(New AddItem(AddressOf _taskSettings.ExportItems.Add), selectedNode.Url, strDestinationPath, selectedNode.Text, _sourceListUrl, ResourceUtils.GetString("blank_subsite", True), Chr(34) & Chr(34), curNodeItemType, False, False, True, "", Convert.ToInt16(selectedDestinationNode.BaseType), traversal, False, InventorytextVal, "", "", "", False, False, strTraversal, selectedNode.WebTemplate, selectedDestinationNode.WebTemplate)
+                                        itemAdded = Me.Invoke(New AddItem(AddressOf _taskSettings.ExportItems.Add), selectedNode.Url, strDestinationPath, selectedNode.Text, _sourceListUrl, ResourceUtils.GetString("blank_subsite", True), Chr(34) & Chr(34), curNodeItemType, False, False, True, "", Convert.ToInt16(selectedDestinationNode.BaseType), traversal, False, InventorytextVal, "", "", "", False, False, strTraversal, selectedNode.WebTemplate, selectedDestinationNode.WebTemplate)
                                     Else
-                                        staus123 = Me.Invoke(New AddItem(AddressOf _taskSettings.ExportItems.Add), selectedNode.Url, strDestinationPath, selectedNode.Text, _sourceListUrl, ResourceUtils.GetString("blank_subsite", True), Chr(34) & Chr(34), curNodeItemType, False, False, True, ResourceUtils.GetString("Classic", True), Convert.ToInt16(selectedDestinationNode.BaseType), traversal, False, InventorytextVal, "", "", "", False, False, strTraversal, selectedNode.WebTemplate, selectedDestinationNode.WebTemplate)
+                                        itemAdded = Me.Invoke(New AddItem(AddressOf _taskSettings.ExportItems.Add), selectedNode.Url, strDestinationPath, selectedNode.Text, _sourceListUrl, ResourceUtils.GetString("blank_subsite", True), Chr(34) & Chr(34), curNodeItemType, False, False, True, ResourceUtils.GetString("Classic", True), Convert.ToInt16(selectedDestinationNode.BaseType), traversal, False, InventorytextVal, "", "", "", False, False, strTraversal, selectedNode.WebTemplate, selectedDestinationNode.WebTemplate)
                                     End If
-                                    If Not staus123 Then
+                                    If Not itemAdded Then
                                         arrValue.AppendLine(selectedNode.Url)
 
                                     Else
@@ -1030,15 +1030,15 @@ Public Class SelectItemsDialog
                 Dim selectedNode As String = CType(e.ProcessStartInfo, String)
                 Dim TempselectedNode As String = String.Empty
                 Dim _webTemplateType As SPWebBrowser = _sourceWeb.RequestManager.GetNodeInfo(selectedNode, TempselectedNode, Nothing)
-                Dim DM652010_1 As String
+                Dim hostName As String
                 Dim Web2 As SPMetadataRemoteUpdater
                 Dim SOMout2 As String
                 Dim SOM_webtemplate2 As String
                 Try
                     If Not _webTemplateType Is Nothing Then
                         If _webTemplateType.WebVersion.Family <= SPVersionFamily.webservicesMOSS2010 Then
-                            DM652010_1 = ""
-                            If SPFeatureVerifier.VerifyXPlicaServicesExistence(_webTemplateType.ConnectedSiteUrl, _webTemplateType.LibraryUrl, _sourceWeb.RequestManager, _webTemplateType.WebVersion, DM652010_1) Then
+                            hostName = ""
+                            If SPFeatureVerifier.VerifyXPlicaServicesExistence(_webTemplateType.ConnectedSiteUrl, _webTemplateType.LibraryUrl, _sourceWeb.RequestManager, _webTemplateType.WebVersion, hostName) Then
 
                                 Web2 = New SPMetadataRemoteUpdater(_webTemplateType.ConnectedSiteUrl, _webTemplateType.LibraryUrl, _webTemplateType.RequestManager, _webTemplateType.WebVersion)
                                 If Not Web2 Is Nothing Then

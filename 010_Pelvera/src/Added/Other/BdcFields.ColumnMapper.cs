@@ -43,26 +43,26 @@ namespace d
 
         /// <summary>The external-data record of the list's column for the entity instance and value; null, with the
         /// reason in message, when there is none.</summary>
-        internal FieldResolution qLDL2Z(string webUrl, string listId, string fieldName, string instanceId, string value, out string message)
+        internal FieldResolution GetPropertyID(string webUrl, string listId, string fieldName, string instanceId, string value, out string message)
         {
             LobSystemDetails details = Updater.GetPropertyID(webUrl, listId, fieldName, instanceId, value, out message);
             return details == null ? null : new FieldResolution(details);
         }
 
         /// <summary>The identifier of an external-data value as the service encodes it.</summary>
-        internal string aae(string value)
+        internal string GetEncodedPropertyID(string value)
         {
             return Updater.GetEncodedPropertyID(value);
         }
 
         /// <summary>The terms of the list's column with the label, at most limit of them.</summary>
-        internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] zz(Guid listId, string fieldName, string label, int limit)
+        internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] GetTermsByLabel(Guid listId, string fieldName, string label, int limit)
         {
             return ToImporterTerms(Updater.GetTermsByLabel(listId, fieldName, label, limit));
         }
 
         /// <summary>Creates the terms of the path below the parent term.</summary>
-        internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails rjzlR(Guid listId, string fieldName, Guid parentId, string path, out string message)
+        internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails AddTerms(Guid listId, string fieldName, Guid parentId, string path, out string message)
         {
             message = string.Empty;
             Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails[] created = { Updater.AddTerms(listId, fieldName, parentId, path) };
@@ -70,13 +70,13 @@ namespace d
         }
 
         /// <summary>The directory path of an account (LDAP://…).</summary>
-        internal string pgQ0jZ(string accountName)
+        internal string GetADsPath(string accountName)
         {
             return Updater.GetADsPath(accountName);
         }
 
         /// <summary>The site's global audiences.</summary>
-        internal Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience[] zy()
+        internal Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience[] LoadGlobalAudience()
         {
             Pelvera.XPlica.Exporting.XPlicaListManagement12.SPGlobalAudience[] audiences = Updater.LoadGlobalAudience();
             if (audiences == null)
@@ -133,25 +133,25 @@ namespace d
             }
 
             /// <summary>The record's field name.</summary>
-            internal string aal
+            internal string PropertyFieldName
             {
                 get { return details.PropertyFieldName; }
             }
 
             /// <summary>The record's key.</summary>
-            internal string Wum8w
+            internal string PropertyFieldKey
             {
                 get { return details.PropertyFieldKey; }
             }
 
             /// <summary>The record's encoded key (the value the column stores).</summary>
-            internal string aam
+            internal string EncodedPropertyFieldKey
             {
                 get { return details.EncodedPropertyFieldKey; }
             }
 
             /// <summary>The record's secondary fields and values.</summary>
-            internal List<LookupEntry> aan
+            internal List<LookupEntry> SecondaryBdcValues
             {
                 get
                 {
@@ -178,7 +178,7 @@ namespace d
             }
 
             /// <summary>The secondary field's name.</summary>
-            internal string aao
+            internal string SecondaryFieldName
             {
                 get { return details.SecondaryBdcFieldName; }
             }

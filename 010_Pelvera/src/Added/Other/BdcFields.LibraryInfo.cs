@@ -30,7 +30,7 @@ namespace BdcFields
         private FillInFieldAppendType appendType = FillInFieldAppendType.UseSharePointDefault;
 
         /// <summary>How the library's fill-in columns take new values; by default each column's own setting.</summary>
-        internal FillInFieldAppendType dew
+        internal FillInFieldAppendType FillInAppendType
         {
             get { return appendType; }
             set { appendType = value; }
@@ -43,7 +43,7 @@ namespace BdcFields
         }
 
         /// <summary>The library's title.</summary>
-        internal string deu
+        internal string ListTitle
         {
             get { return ListAttribute("Title"); }
         }
@@ -58,7 +58,7 @@ namespace BdcFields
                 {
                     return null;
                 }
-                string webPath = new Uri(site.czh).AbsolutePath.TrimEnd('/');
+                string webPath = new Uri(site.SiteUrl).AbsolutePath.TrimEnd('/');
                 if (rootFolder.StartsWith(webPath + "/", StringComparison.OrdinalIgnoreCase))
                 {
                     rootFolder = rootFolder.Substring(webPath.Length);
@@ -68,7 +68,7 @@ namespace BdcFields
         }
 
         /// <summary>The library's columns.</summary>
-        internal ReadOnlyCollection<BdcField> dep
+        internal ReadOnlyCollection<BdcField> ListColumns
         {
             get
             {
@@ -113,8 +113,8 @@ namespace BdcFields
                 try
                 {
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
-                    listService.Url = string.Concat(site.czh, Resources.ResourceStrings.arm());
-                    listService.Credentials = site.Kvmqi;
+                    listService.Url = string.Concat(site.SiteUrl, Resources.ResourceStrings.arm());
+                    listService.Credentials = site.Credentials;
                     site.Authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
                     listElement = (XmlElement)listService.GetList(url);
                 }

@@ -11,18 +11,6 @@ namespace Export.Data
 {
     public partial class MetadataWriter
     {
-        /// <summary>The source's title (SourceTitle): a library's title, a restructure element's title.</summary>
-        public string dhv
-        {
-            get { return SourceTitle; }
-            set { SourceTitle = value; }
-        }
-
-        /// <summary>Save under the name MetadataImportSet calls it by.</summary>
-        public bool hw()
-        {
-            return Save();
-        }
     }
 }
 
@@ -38,12 +26,6 @@ namespace MetadataImport
 
         /// <summary>The file the data is kept in.</summary>
         public string SourceSitePhysicalPath { get; set; }
-
-        public string dfq
-        {
-            get { return SourceSitePhysicalPath; }
-            set { SourceSitePhysicalPath = value; }
-        }
 
         /// <summary>The data's lines.</summary>
         public List<string> Lines
@@ -63,7 +45,7 @@ namespace MetadataImport
             return true;
         }
 
-        public bool JBM4O()
+        public bool LoadFromFile()
         {
             return LoadConfiguredDetails();
         }
@@ -81,11 +63,6 @@ namespace MetadataImport
                 Directory.CreateDirectory(folder);
             }
             File.WriteAllLines(SourceSitePhysicalPath, lines);
-        }
-
-        public void apj()
-        {
-            SetDescription();
         }
     }
 }

@@ -54,7 +54,7 @@ namespace Export.Data
         }
 
         /// <summary>LoadFromXml under the name App.Models' ImportJob calls it by.</summary>
-        public bool JBM4O()
+        public bool LoadFromFile()
         {
             return LoadFromXml();
         }
@@ -178,9 +178,9 @@ namespace MetadataImport
     /// <summary>
     /// The export files of a working mode (ImportDocument.ExportHandler, ExportJob.OutputWriter): Export.Data's import log
     /// (FileEntryTable, ImportJob.ImportWriter) under these projects' names – the entries written to the task's list of
-    /// items (DestinationSite/dcc = ExportPath, SetDescription/adk = ExportToFile), read from its log file
-    /// (LoadConfiguredDetails/JBM4O = LoadFromXml; ConfirmReportPath/dce), its auxiliary file being the error report
-    /// (ReportPathForManualUse/mil4K, ErrorPath/dcf). A handler made for a working mode alone is handed neither file.
+    /// items (DestinationSite = ExportPath, SetDescription = ExportToFile), read from its log file
+    /// (LoadConfiguredDetails/LoadFromFile = LoadFromXml; ConfirmReportPath), its auxiliary file being the error report
+    /// (ReportPathForManualUse, ErrorPath). A handler made for a working mode alone is handed neither file.
     /// </summary>
     public class ExportFileHandler : Export.Data.FileEntryTable
     {
@@ -194,18 +194,7 @@ namespace MetadataImport
             set { ExportPath = value; }
         }
 
-        public string dcc
-        {
-            get { return ExportPath; }
-            set { ExportPath = value; }
-        }
-
         public void SetDescription()
-        {
-            ExportToFile();
-        }
-
-        public void adk()
         {
             ExportToFile();
         }
@@ -220,27 +209,12 @@ namespace MetadataImport
             get { return LogFilePath; }
         }
 
-        public string dce
-        {
-            get { return LogFilePath; }
-        }
-
         public string ReportPathForManualUse
         {
             get { return AuxiliaryFilePath; }
         }
 
-        public string mil4K
-        {
-            get { return AuxiliaryFilePath; }
-        }
-
         public string ErrorPath
-        {
-            get { return AuxiliaryFilePath; }
-        }
-
-        public string dcf
         {
             get { return AuxiliaryFilePath; }
         }
@@ -251,23 +225,6 @@ namespace MetadataImport
     {
         public JobExporter(string workingMode) : base(workingMode)
         {
-        }
-
-        public string dej
-        {
-            get { return SourcePath; }
-            set { SourcePath = value; }
-        }
-
-        public string dek
-        {
-            get { return SourceTitle; }
-            set { SourceTitle = value; }
-        }
-
-        public bool aip()
-        {
-            return Save();
         }
     }
 
@@ -328,7 +285,7 @@ namespace MetadataImport
         }
     }
 
-    /// <summary>The project's queries and their details (Details; ExportJob's names KAttG and InnerTable).</summary>
+    /// <summary>The project's queries and their details (Details; ExportJob's name InnerTable).</summary>
     public partial class QueryContext
     {
         private readonly DetailTable details;
@@ -345,11 +302,6 @@ namespace MetadataImport
         }
 
         public DetailTable Details
-        {
-            get { return details; }
-        }
-
-        public DetailTable KAttG
         {
             get { return details; }
         }

@@ -5,12 +5,12 @@
 ' that node type too.
 Imports Pelvera.SharePoint.Remoting.UI
 
-Namespace __n4048d5bc801d08858d6bc65e
+Namespace DestinationTrees
 
     Public Interface RemoteTreeNode
         Inherits DestinationTreeNode
         ''' <summary>The node's kind by the other version's number.</summary>
-        Shadows ReadOnly Property __nf709115adf08c2bcdd76ebee As Integer
+        Shadows ReadOnly Property NodeType As Integer
     End Interface
 
     ''' <summary>The other version's numbers of the node kinds FileBrowserForm names: 256 a library, 128 a folder.</summary>
@@ -43,11 +43,11 @@ End Namespace
 Namespace Pelvera.SharePoint.Remoting.UI
 
     Partial Public Class SPTreeNode
-        Implements __n4048d5bc801d08858d6bc65e.RemoteTreeNode
+        Implements DestinationTrees.RemoteTreeNode
 
-        Private ReadOnly Property RemoteNodeType As Integer Implements __n4048d5bc801d08858d6bc65e.RemoteTreeNode.__nf709115adf08c2bcdd76ebee
+        Private ReadOnly Property RemoteNodeType As Integer Implements DestinationTrees.RemoteTreeNode.NodeType
             Get
-                Return __n4048d5bc801d08858d6bc65e.RemoteTreeNodeTypes.ToNumber(Type)
+                Return DestinationTrees.RemoteTreeNodeTypes.ToNumber(Type)
             End Get
         End Property
     End Class

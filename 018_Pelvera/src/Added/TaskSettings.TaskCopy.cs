@@ -14,19 +14,19 @@ namespace Pelvera.XPlica.Exporting.Model
         }
 
         /// <summary>SetSourceTaskName: the task this one was copied from.</summary>
-        public void __n5adfe51adffd5a27f516bbcb(string sourceTaskName)
+        public void SetSourceTaskName(string sourceTaskName)
         {
             SourceTaskName = sourceTaskName;
         }
 
         /// <summary>GetSourceConnection: these settings are read from their XML file and open no connection (null).</summary>
-        public IDisposable Mr5LDZ()
+        public IDisposable GetSourceConnection()
         {
             return null;
         }
 
-        /// <summary>GetDestinationConnection: as Mr5LDZ, no connection is open (null).</summary>
-        public IDisposable __nf18de5a3aba2e245b67f739d()
+        /// <summary>GetDestinationConnection: as GetSourceConnection, no connection is open (null).</summary>
+        public IDisposable DestinationConnection()
         {
             return null;
         }

@@ -36,10 +36,10 @@ namespace App.Importing
 			string parentPath = string.Empty;
 			string webRelativeUrl = string.Empty;
 			SyncRequest retCtxObject = null;
-			__n9571a7e38acef1757c493517.ContentTypeId fileSystemInfo = null;
-			__n9571a7e38acef1757c493517.FileIdentity spIdentity = null;
-			__n9571a7e38acef1757c493517.ContentItem spTargetItem = null;
-			__n9571a7e38acef1757c493517.ContentItem spOptionsItem = null;
+			RemoteSiteModel.ContentTypeId fileSystemInfo = null;
+			RemoteSiteModel.FileIdentity spIdentity = null;
+			RemoteSiteModel.ContentItem spTargetItem = null;
+			RemoteSiteModel.ContentItem spOptionsItem = null;
 			ItemInfo logInfo = null;
 			CallContext sPCtxObject = null;
 			Dictionary<string, object> parentProps = null;
@@ -70,11 +70,11 @@ namespace App.Importing
 				{
 					if (Iok3gZ)
 					{
-						if (spTargetItem.__ncaf97de34d89f8a7e0b0c006())
+						if (spTargetItem.ObjectExists())
 						{
 							if (!isCompleted)
 							{
-								ProcessFileItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), "", "", "");
+								ProcessFileItem(folderLibIDAsFlId, spIdentity.GetFullUrl(), "", "", "");
 								logInfo.Tag = Export.Data.ImportMessages.cya();
 								logInfo.Priority = 20;
 								WriteEntryLine(logInfo);
@@ -83,7 +83,7 @@ namespace App.Importing
 						else
 						{
 							logInfo.Priority = 1;
-							CountFailedItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), isCompleted);
+							CountFailedItem(folderLibIDAsFlId, spIdentity.GetFullUrl(), isCompleted);
 							WriteEntryLine(logInfo);
 						}
 						ReportProgress(Export.Data.ImportMessages.bpa(), folderLibIDAsFlId, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
@@ -91,9 +91,9 @@ namespace App.Importing
 					}
 					try
 					{
-						fileSystemInfo = (__n9571a7e38acef1757c493517.ContentTypeId) retCtxObject.Sources[0].wcGBFZ;
+						fileSystemInfo = (RemoteSiteModel.ContentTypeId) retCtxObject.Sources[0].wcGBFZ;
 						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bpc(), Export.Data.ImportMessages.bpd());
-						if (!spTargetItem.__ncaf97de34d89f8a7e0b0c006())
+						if (!spTargetItem.ObjectExists())
 						{
 							// The first branch is taken only when the source type starts with the
 							// value from bpe(), eq is set and its flag is on, and the response
@@ -105,7 +105,7 @@ namespace App.Importing
 									// The call through eq is used only for the Hosted version
 									// family. Every other family goes through the item's own
 									// method.
-									if (eq != null && eq.cwf && fa.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Hosted)
+									if (eq != null && eq.cwf && fa.GetObjectVersion().GetServerFamily() == SPVersionFamily.Hosted)
 									{
 										isImported = eq.aha(spTargetItem.__nd8854e557838932bfe799d76().RelativeUrl, fileSystemInfo.Id, spTargetItem.RpBinZ(), true);
 									}
@@ -217,7 +217,7 @@ namespace App.Importing
 							}
 							if (isImported)
 							{
-								CountFailedItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), isCompleted);
+								CountFailedItem(folderLibIDAsFlId, spIdentity.GetFullUrl(), isCompleted);
 								isProcessed = true;
 								try
 								{
@@ -236,7 +236,7 @@ namespace App.Importing
 							// cCiCT becomes true if either flag is set. It is written before the
 							// call to le and the progress report that follow.
 							cCiCT = isProcessed ? true : isUnderLimitLevel;
-							le(spTargetItem.__na125081a0ea7a5c88b26f709(), parentPath, fv, fu);
+							le(spTargetItem.GetFullUrl(), parentPath, fv, fu);
 							ReportProgress(Export.Data.ImportMessages.bpb(), 0L, updateStateAtStart);
 						}
 						else
@@ -244,7 +244,7 @@ namespace App.Importing
 							isImported = true;
 							if (!isCompleted)
 							{
-								ProcessFileItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), "", "", "");
+								ProcessFileItem(folderLibIDAsFlId, spIdentity.GetFullUrl(), "", "", "");
 							}
 							ReportProgress(Export.Data.ImportMessages.bpb(), 0L, updateStateAtStart);
 						}
@@ -326,11 +326,11 @@ namespace App.Importing
 						}
 						if (isCompleted)
 						{
-							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.__na125081a0ea7a5c88b26f709(), "", "", "");
+							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.GetFullUrl(), "", "", "");
 						}
 						else
 						{
-							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.__na125081a0ea7a5c88b26f709(), parentPath, spTargetItem.__na125081a0ea7a5c88b26f709(), errorText);
+							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.GetFullUrl(), parentPath, spTargetItem.GetFullUrl(), errorText);
 						}
 					}
 					// For complete responses, a successful import is logged only when it was
@@ -375,12 +375,12 @@ namespace App.Importing
 			double timeUsed = 0;
 			string spCtxFullPath = string.Empty;
 			string spCtxValue = string.Empty;
-			__n9571a7e38acef1757c493517.ContentFile webObj = null;
-			__n9571a7e38acef1757c493517.FileIdentity identity = null;
+			RemoteSiteModel.ContentFile webObj = null;
+			RemoteSiteModel.FileIdentity identity = null;
 			CallContext spCtxObject = null;
 			ItemInfo errorLog = null;
 			SyncRequest retCtxObject = null;
-			__n8831e52a606fea458d2c00e5.DocumentItem currentMigObject = null;
+			RemoteConnection.DocumentItem currentMigObject = null;
 			try
 			{
 				spCtxObject = context;
@@ -389,7 +389,7 @@ namespace App.Importing
 				timeUsed = spCtxObject.Weight;
 				spCtxFullPath = spCtxObject.Title;
 				spCtxValue = spCtxObject.Mode;
-				webObj = currentMigObject as __n9571a7e38acef1757c493517.ContentFile;
+				webObj = currentMigObject as RemoteSiteModel.ContentFile;
 				identity = webObj.GetList();
 				// When file import is disallowed, the method returns early. This return also skips
 				// the progress report and the disposal further down.
@@ -411,7 +411,7 @@ namespace App.Importing
 					// and control passes to the outer catch.
 					completeItemName = spCtxValue.Substring(spCtxValue.LastIndexOf(Export.Data.ImportMessages.bow()) + 1);
 					subParentPath = spCtxValue.Substring(0, spCtxValue.LastIndexOf(Export.Data.ImportMessages.bow()));
-					if (webObj.__ncaf97de34d89f8a7e0b0c006())
+					if (webObj.ObjectExists())
 					{
 						string nmAtnr = completeItemName;
 						int cnt = 0;
@@ -452,7 +452,7 @@ namespace App.Importing
 							completeItemName = completeItemName.Trim() + strExt;
 							subOldItemName = subParentPath + Export.Data.ImportMessages.bow() + completeItemName;
 							webObj = identity.r0cFN(completeItemName, subOldItemName);
-						} while (webObj.__ncaf97de34d89f8a7e0b0c006());
+						} while (webObj.ObjectExists());
 					}
 				}
 				spCtxObject.Request = webObj;
@@ -467,7 +467,7 @@ namespace App.Importing
 					else
 					{
 						WriteEntryLine(retCtxObject.Result);
-						CountMigratedItem(folderLibIDAsFlId, identity.__na125081a0ea7a5c88b26f709(), context.Weight);
+						CountMigratedItem(folderLibIDAsFlId, identity.GetFullUrl(), context.Weight);
 					}
 				}
 			}
@@ -491,7 +491,7 @@ namespace App.Importing
 				WriteEntryLine(errorLog);
 				// identity can still be null here if the failure happened before it was assigned.
 				// In that case the file item is counted without a name.
-				CountFileItem(folderLibIDAsFlId, identity != null ? identity.__na125081a0ea7a5c88b26f709() : null, timeUsed);
+				CountFileItem(folderLibIDAsFlId, identity != null ? identity.GetFullUrl() : null, timeUsed);
 			}
 			if (Iok3gZ)
 			{
@@ -522,9 +522,9 @@ namespace App.Importing
 			string impResult = string.Empty;
 			string exErrorMsg = string.Empty;
 			string nwCurPath = string.Empty;
-			__n9571a7e38acef1757c493517.ContentFile wbObj = null;
-			__n9571a7e38acef1757c493517.ContentItem lstObj = null;
-			__n9571a7e38acef1757c493517.FileIdentity identity = null;
+			RemoteSiteModel.ContentFile wbObj = null;
+			RemoteSiteModel.ContentItem lstObj = null;
+			RemoteSiteModel.FileIdentity identity = null;
 			FolderQuery llCtxObj = null;
 			Dictionary<string, object> llItemProps = null;
 			try
@@ -536,7 +536,7 @@ namespace App.Importing
 				nwCurPath = GetRelativePath(identity, exErrorMsg);
 				llItemProps = GetDataRowValues(exErrorMsg, exErrorMsg, llCtxObj.MaxItems, true);
 				wbObj = identity.FFk8VZ(nwCurPath);
-				if (!wbObj.__ncaf97de34d89f8a7e0b0c006())
+				if (!wbObj.ObjectExists())
 				{
 					try
 					{
@@ -553,9 +553,9 @@ namespace App.Importing
 							errorLog.Category = "";
 							errorLog.Priority = 0;
 							errorLog.Tag = Export.Data.ImportMessages.boq();
-							UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.__na125081a0ea7a5c88b26f709(), ex);
+							UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.GetFullUrl(), ex);
 							WriteEntryLine(errorLog);
-							ProcessFolderItem(query.MaxItems, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
+							ProcessFolderItem(query.MaxItems, identity.GetFullUrl(), "", lstObj.GetFullUrl(), "");
 							return;
 						}
 						ProcessEntry(lstObj, llCtxObj.MaxItems, llItemProps, impResult, llCtxObj.FolderMode);
@@ -601,10 +601,10 @@ namespace App.Importing
 		/// end set in a fixed order: can-continue first, then cancellation, then the evaluation
 		/// limit.
 		/// </summary>
-		private bool ProcessEntry(__n8831e52a606fea458d2c00e5.DocumentItem entry, int itemId, Dictionary<string, object> itemProps, string prefix, FolderOption folderOption)
+		private bool ProcessEntry(RemoteConnection.DocumentItem entry, int itemId, Dictionary<string, object> itemProps, string prefix, FolderOption folderOption)
 		{
-			__n9571a7e38acef1757c493517.ContentFile webObj = null;
-			__n9571a7e38acef1757c493517.ContentItem lstObj = null;
+			RemoteSiteModel.ContentFile webObj = null;
+			RemoteSiteModel.ContentItem lstObj = null;
 			Dictionary<string, object> impLstProps = null;
 			try
 			{
@@ -619,15 +619,15 @@ namespace App.Importing
 					SyncRequest retObj = SaveFile(vlLstCtxObj);
 					// The exact runtime type is compared, so subclasses of either type match
 					// neither branch.
-					if (typeof(__n9571a7e38acef1757c493517.ContentFile).Equals(entry.GetType()))
+					if (typeof(RemoteSiteModel.ContentFile).Equals(entry.GetType()))
 					{
-						webObj = entry as __n9571a7e38acef1757c493517.ContentFile;
+						webObj = entry as RemoteSiteModel.ContentFile;
 						if (retObj.ShowProgress && ProcessFile(webObj, string.Empty, "", itemId))
 						{
 							if (Iok3gZ)
 							{
 								WriteEntryLine(retObj.Result);
-								CountMigratedItem(itemId, webObj.GetList().__na125081a0ea7a5c88b26f709(), 0);
+								CountMigratedItem(itemId, webObj.GetList().GetFullUrl(), 0);
 							}
 							else
 							{
@@ -637,15 +637,15 @@ namespace App.Importing
 							}
 						}
 					}
-					else if (typeof(__n9571a7e38acef1757c493517.ContentItem).Equals(entry.GetType()))
+					else if (typeof(RemoteSiteModel.ContentItem).Equals(entry.GetType()))
 					{
-						lstObj = entry as __n9571a7e38acef1757c493517.ContentItem;
+						lstObj = entry as RemoteSiteModel.ContentItem;
 						if (retObj.ShowProgress && ProcessFolderItem(lstObj, Export.Data.ImportMessages.beb(), "", itemId, true))
 						{
 							if (Iok3gZ)
 							{
 								WriteEntryLine(retObj.Result);
-								CountFailedItem(itemId, lstObj.GetList().__na125081a0ea7a5c88b26f709(), false);
+								CountFailedItem(itemId, lstObj.GetList().GetFullUrl(), false);
 							}
 							else
 							{
@@ -704,11 +704,11 @@ namespace App.Importing
 			string reportMsg = string.Empty;
 			string clearMsg = string.Empty;
 			SyncRequest migObj = null;
-			__n9571a7e38acef1757c493517.ContentFile webObj = null;
-			__n9571a7e38acef1757c493517.ContentItem lstObj = null;
-			__n9571a7e38acef1757c493517.FileIdentity identity = null;
+			RemoteSiteModel.ContentFile webObj = null;
+			RemoteSiteModel.ContentItem lstObj = null;
+			RemoteSiteModel.FileIdentity identity = null;
 			ItemInfo errorLog = null;
-			__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe[] fbrTblRow = null;
+			RemoteSiteModel.NamedField[] fbrTblRow = null;
 			try
 			{
 				migObj = request;
@@ -718,9 +718,9 @@ namespace App.Importing
 				itemPriority = errorLog.Priority;
 				reportMsg = errorLog.Tag;
 				startProStat = errorLog.Category;
-				if (typeof(__n9571a7e38acef1757c493517.ContentFile).Equals(migObj.Envelope.GetType()))
+				if (typeof(RemoteSiteModel.ContentFile).Equals(migObj.Envelope.GetType()))
 				{
-					webObj = migObj.Envelope as __n9571a7e38acef1757c493517.ContentFile;
+					webObj = migObj.Envelope as RemoteSiteModel.ContentFile;
 					identity = webObj.GetList();
 					strVl = Export.Data.ImportMessages.bog();
 					// Column index 7 of the source rows is read directly. If the array has fewer
@@ -742,7 +742,7 @@ namespace App.Importing
 					}
 					catch (Exception checkOutError)
 					{
-						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bem(), Export.Data.ImportMessages.boh(), webObj.__na125081a0ea7a5c88b26f709(), checkOutError.Message);
+						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bem(), Export.Data.ImportMessages.boh(), webObj.GetFullUrl(), checkOutError.Message);
 					}
 					// In this step, priority 11 marks success and -11 marks a failed update. The
 					// metadata pass below then runs again whatever the result here.
@@ -771,14 +771,14 @@ namespace App.Importing
 						jg(identity, webObj, fbrTblRow);
 						itemPriority = 11;
 						reportMsg = Export.Data.ImportMessages.boi();
-						CountMigratedItem(count, identity.__na125081a0ea7a5c88b26f709(), 0);
+						CountMigratedItem(count, identity.GetFullUrl(), 0);
 					}
 					catch (Exception updateError)
 					{
 						itemPriority = -11;
 						reportMsg = Export.Data.ImportMessages.boj();
 						startProStat = updateError.Message;
-						CountFileItem(count, identity.__na125081a0ea7a5c88b26f709(), 0);
+						CountFileItem(count, identity.GetFullUrl(), 0);
 					}
 					try
 					{
@@ -798,23 +798,23 @@ namespace App.Importing
 					}
 					catch (Exception metadataError)
 					{
-						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bem(), Export.Data.ImportMessages.bok(), webObj.__na125081a0ea7a5c88b26f709(), metadataError.Message);
+						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bem(), Export.Data.ImportMessages.bok(), webObj.GetFullUrl(), metadataError.Message);
 					}
 					startProStat += clearMsg;
 					webObj.ResetStatus();
 					// The size is converted to a long before being passed to BytesToKilobytes.
-					errorLog.Weight = BytesToKilobytes(Convert.ToInt64(webObj.__naca6d4e37debfe7d592652fd()));
-					errorLog.Status = webObj.__nb51a80b70327edd44be69cbd().ToString();
+					errorLog.Weight = BytesToKilobytes(Convert.ToInt64(webObj.GetObjectSize()));
+					errorLog.Status = webObj.GetObjectVersion().ToString();
 					errorLog.Tag = reportMsg;
 					errorLog.Category = startProStat;
 					errorLog.Priority = itemPriority;
 				}
-				else if (typeof(__n9571a7e38acef1757c493517.ContentItem).Equals(migObj.Envelope.GetType()))
+				else if (typeof(RemoteSiteModel.ContentItem).Equals(migObj.Envelope.GetType()))
 				{
-					lstObj = migObj.Envelope as __n9571a7e38acef1757c493517.ContentItem;
+					lstObj = migObj.Envelope as RemoteSiteModel.ContentItem;
 					identity = lstObj.GetList();
 					strVl = Export.Data.ImportMessages.bol();
-					if (!lstObj.__ncaf97de34d89f8a7e0b0c006())
+					if (!lstObj.ObjectExists())
 					{
 						// A folder that fails the check is logged with priority -702. Its list
 						// object is disposed here, because the method returns before the shared
@@ -822,22 +822,22 @@ namespace App.Importing
 						errorLog.Priority = -702;
 						errorLog.Category = Export.Data.ImportMessages.bom();
 						errorLog.Tag = Export.Data.ImportMessages.bon();
-						UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.__na125081a0ea7a5c88b26f709(), ex);
+						UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.GetFullUrl(), ex);
 						WriteEntryLine(errorLog);
-						ProcessFolderItem(count, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
+						ProcessFolderItem(count, identity.GetFullUrl(), "", lstObj.GetFullUrl(), "");
 						lstObj.Dispose();
 						lstObj = null;
 						return;
 					}
 					try
 					{
-						// D9k1V reports its message through the ref argument. That message is
+						// SaveMetadata reports its message through the ref argument. That message is
 						// logged as the category when the call returns false, which gives priority
 						// -7.
-						if (lstObj.D9k1V(ref clearMsg))
+						if (lstObj.SaveMetadata(ref clearMsg))
 						{
 							jg(identity, lstObj, fbrTblRow);
-							CountFailedItem(count, identity.__na125081a0ea7a5c88b26f709(), false);
+							CountFailedItem(count, identity.GetFullUrl(), false);
 							errorLog.Priority = 7;
 							errorLog.Tag = Export.Data.ImportMessages.boi();
 						}
@@ -846,7 +846,7 @@ namespace App.Importing
 							errorLog.Priority = -7;
 							errorLog.Category = clearMsg;
 							errorLog.Tag = Export.Data.ImportMessages.boo();
-							ProcessFolderItem(count, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
+							ProcessFolderItem(count, identity.GetFullUrl(), "", lstObj.GetFullUrl(), "");
 						}
 					}
 					catch (Exception folderError)
@@ -854,7 +854,7 @@ namespace App.Importing
 						errorLog.Priority = -23;
 						errorLog.Tag = Export.Data.ImportMessages.boo();
 						errorLog.Category = folderError.Message;
-						ProcessFolderItem(count, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
+						ProcessFolderItem(count, identity.GetFullUrl(), "", lstObj.GetFullUrl(), "");
 					}
 				}
 			}

@@ -1,6 +1,6 @@
 // The mapping templates under the names 039's mapping templates window (ActivityLogExport.MappingSettingsForm) calls
 // them by (another version's store API): a template of that name – the saved one, or a new one when none is saved –
-// (create – For039.MappingSettings.cs –, Create, Retrieve, Load, New and the hashed LoadOrCreate), emptied (ResetMapping), renamed before it is saved under
+// (create – MappingSettings.NewTemplate.cs –, Create, Retrieve, Load, New and the hashed LoadOrCreate), emptied (ResetMapping), renamed before it is saved under
 // the new name (Rename), deleted (DeleteMapping) and saved (the hashed Save). The SharePoint templates, not Office 365's.
 namespace Pelvera.XPlica
 {
@@ -9,7 +9,7 @@ namespace Pelvera.XPlica
         public static MappingSettings Retrieve(string templateName) { return CreateInstance(templateName, false); }
         public static MappingSettings Load(string templateName) { return CreateInstance(templateName, false); }
         public static MappingSettings __n7c6805c69d6f2747d1d935f8(string templateName) { return CreateInstance(templateName, false); }
-        public void __nae8954d00b42c4f72eb3491d() { Save(); }
+        public void Persist() { Save(); }
         public void Rename(string templateName) { TemplateName = templateName; }
         public void ResetMapping(string templateName)
         {
@@ -24,7 +24,7 @@ namespace Pelvera.XPlica
         public static UserMappingSettings Create(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
         public static UserMappingSettings Retrieve(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
         public static UserMappingSettings __n7c6805c69d6f2747d1d935f8(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
-        public void __nae8954d00b42c4f72eb3491d(bool isUserFile, bool isDomainFile, bool isPermissionFile) { Save(isUserFile, isDomainFile, isPermissionFile); }
+        public void Persist(bool isUserFile, bool isDomainFile, bool isPermissionFile) { Save(isUserFile, isDomainFile, isPermissionFile); }
         public void Rename(string templateName) { TemplateName = templateName; }
         public void ResetMapping(string templateName)
         {
