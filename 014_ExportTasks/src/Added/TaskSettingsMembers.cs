@@ -8,7 +8,7 @@ namespace ExportTasks
     internal static class TaskSettingsMembers
     {
         /// <summary>The running job's id, as the action logs write it: the session's job id, else the default.</summary>
-        internal static string PF7lmZ(this Pelvera.SPListX.TaskBase task)
+        internal static string GetJobId(this Pelvera.SPListX.TaskBase task)
         {
             string jobId = SessionInfo.GetJobIDFromHashTable();
             return jobId == string.Empty ? StringTable.DefaultJobId() : jobId;
