@@ -3,7 +3,7 @@
 ' member as its built twin (Wizard/Pages/DocumentStatusPage) reads the same options:
 ' - GetFileOptions = the task's file options (010's FileOptions; FileOptionsAccessor: GetDocumentStatus / SetDocumentStatus = DocumentStatus read /
 '   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
-' - the lock of the status choice (IsReImport) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
+' - the lock of the status choice (IsReImport) = IsTaskReimport; ITaskSettings.GetTaskName = the task's name
 '   and GetSite().GetDomainUserName = the site account's user (the two macro fields the twin offers);
 ' - the panel's own MarkChanged = IsDirty.
 Namespace App.Scheduling
@@ -47,7 +47,7 @@ Namespace App2
             Return New App.Scheduling.FileOptionsAccessor(FileOptions)
         End Function
 
-        Public Function PF7lmZ() As String Implements Contracts.ITaskNameSource.PF7lmZ
+        Public Function GetTaskName() As String Implements Contracts.ITaskNameSource.GetTaskName
             Return TaskName
         End Function
 
@@ -67,7 +67,7 @@ End Namespace
 Namespace Contracts
 
     Public Interface ITaskNameSource
-        Function PF7lmZ() As String
+        Function GetTaskName() As String
     End Interface
 
     Partial Public Interface ITaskSettings

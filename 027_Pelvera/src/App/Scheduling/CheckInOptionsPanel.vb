@@ -28,7 +28,7 @@ Friend Class CheckInOptionsPanel
                     CheckInDocumentOption.Checked = True
             End Select
 
-            If CType(taskSettings, Contracts.ITaskSettings).PF7lmZ() <> String.Empty Then
+            If CType(taskSettings, Contracts.ITaskSettings).GetTaskName() <> String.Empty Then
 
             End If
             ' When this flag is set, both status options are locked and the loaded status cannot
@@ -77,8 +77,8 @@ Friend Class CheckInOptionsPanel
                 ' Falls back to My.User.Name when the task has no value for this field.
                 macroItems.Add(TaskWizard.ResourceStrings.glu(), My.User.Name)
             End If
-            If Not String.IsNullOrEmpty(CType(taskSettings, Contracts.ITaskSettings).PF7lmZ()) Then
-                macroItems.Add(TaskWizard.ResourceStrings.gbf(), CType(taskSettings, Contracts.ITaskSettings).PF7lmZ())
+            If Not String.IsNullOrEmpty(CType(taskSettings, Contracts.ITaskSettings).GetTaskName()) Then
+                macroItems.Add(TaskWizard.ResourceStrings.gbf(), CType(taskSettings, Contracts.ITaskSettings).GetTaskName())
             Else
 
                 macroItems.Add(TaskWizard.ResourceStrings.gbf(), TaskWizard.ResourceStrings.glv())
