@@ -441,10 +441,10 @@ Public Class RuleEditorForm
                 WebRuleSettings = settings.WebRuleSettings
                 MetadataRules = settings.WebMetadataRules
 
-                ' The saved choice is restored only when CType(settings, TaskBase).PF7lmZ()
+                ' The saved choice is restored only when CType(settings, TaskBase).GetTaskName()
                 ' returns text and rules exist; otherwise Import is checked. And evaluates both
                 ' sides.
-                If Not String.IsNullOrEmpty(CType(settings, Pelvera.XPlica.TaskBase).PF7lmZ()) And settings.WebMetadataRules.Count > 0 Then
+                If Not String.IsNullOrEmpty(CType(settings, Pelvera.XPlica.TaskBase).GetTaskName()) And settings.WebMetadataRules.Count > 0 Then
                     Me.ImportRadioButton.Checked = WebRuleSettings.MigrateIfRuleSatisfied
                     Me.DontImportRadioButton.Checked = Not WebRuleSettings.MigrateIfRuleSatisfied
                 Else
@@ -479,7 +479,7 @@ Public Class RuleEditorForm
                 ListRuleSettings = settings.ListRuleSettings
                 MetadataRules = settings.ListMetadataRules
 
-                If Not String.IsNullOrEmpty(CType(settings, Pelvera.XPlica.TaskBase).PF7lmZ()) And settings.ListMetadataRules.Count > 0 Then
+                If Not String.IsNullOrEmpty(CType(settings, Pelvera.XPlica.TaskBase).GetTaskName()) And settings.ListMetadataRules.Count > 0 Then
                     Me.ImportRadioButton.Checked = ListRuleSettings.MigrateIfRuleSatisfied
                     Me.DontImportRadioButton.Checked = Not ListRuleSettings.MigrateIfRuleSatisfied
                 Else
@@ -512,7 +512,7 @@ Public Class RuleEditorForm
                 FolderRuleSettings = settings.FolderRuleSettings
                 MetadataRules = settings.FolderMetadataRules
 
-                If Not String.IsNullOrEmpty(CType(settings, Pelvera.XPlica.TaskBase).PF7lmZ()) And settings.FolderMetadataRules.Count > 0 Then
+                If Not String.IsNullOrEmpty(CType(settings, Pelvera.XPlica.TaskBase).GetTaskName()) And settings.FolderMetadataRules.Count > 0 Then
                     Me.ImportRadioButton.Checked = FolderRuleSettings.MigrateIfRuleSatisfied
                     Me.DontImportRadioButton.Checked = Not FolderRuleSettings.MigrateIfRuleSatisfied
                 Else
@@ -547,7 +547,7 @@ Public Class RuleEditorForm
                 ItemRuleSettings = settings.ItemRuleSettings
                 MetadataRules = settings.ItemMetadataRules
 
-                If Not String.IsNullOrEmpty(CType(settings, Pelvera.XPlica.TaskBase).PF7lmZ()) And settings.ItemMetadataRules.Count > 0 Then
+                If Not String.IsNullOrEmpty(CType(settings, Pelvera.XPlica.TaskBase).GetTaskName()) And settings.ItemMetadataRules.Count > 0 Then
                     Me.ImportRadioButton.Checked = ItemRuleSettings.MigrateIfRuleSatisfied
                     Me.DontImportRadioButton.Checked = Not ItemRuleSettings.MigrateIfRuleSatisfied
                 Else

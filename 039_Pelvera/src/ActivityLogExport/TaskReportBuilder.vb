@@ -1677,7 +1677,7 @@ Namespace ActivityLogExport
                         AppendRow(ExportWizard.Strings2.hoy(), ExportWizard.Strings2.hpc())
                     End If
 
-                    AppendRow(ExportWizard.Strings2.hpd(), varTask.PF7lmZ())
+                    AppendRow(ExportWizard.Strings2.hpd(), varTask.GetTaskName())
 
                 Catch ex As Exception
                     Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.hmk(), ExportWizard.Strings2.hpe(), ex.Message)

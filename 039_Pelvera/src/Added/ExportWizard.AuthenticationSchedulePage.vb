@@ -8,7 +8,7 @@
 '    IsTaskExists) and the "run now" choice it hands on (TaskManagerBase.RunTaskNow);
 '  - CredentialStore (022's Added/AppHost.CredentialStore.vb, with all its members): the two account tests of the page's log line for a chosen account that is no stored profile
 '    (a judgement, the names being hashed: a name was given, and it is not the signed-on account);
-'  - the task's type and its name setter under the hashed names (as PF7lmZ reads the name, Added/RemotingHelpers.vb).
+'  - the task's type and its name setter under the hashed names (as GetTaskName reads the name, 035 cs/MappingSettings.StoreApi.cs).
 Imports System.Runtime.CompilerServices
 Imports Pelvera.XPlica
 
@@ -71,7 +71,7 @@ Public Module TaskBaseHashedNames
         Return task.TaskType
     End Function
 
-    ''' <summary>Names the task (PF7lmZ reads the name back).</summary>
+    ''' <summary>Names the task (GetTaskName reads the name back).</summary>
     <Extension()>
     Public Sub SetTaskName(ByVal task As TaskBase, ByVal taskName As String)
         task.TaskName = taskName

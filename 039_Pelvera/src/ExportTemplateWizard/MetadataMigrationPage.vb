@@ -133,14 +133,14 @@ Public Partial Class MetadataMigrationPage
         Try
 
             'Selecting the option based on Task-Condition setting
-            If Not String.IsNullOrEmpty(Me._TaskSettings.PF7lmZ()) Then
+            If Not String.IsNullOrEmpty(Me._TaskSettings.GetTaskName()) Then
                 ' Setting Checked raises the CheckedChanged handlers only when the value actually
                 ' changes, so loading can set IsDirty and toggle the box, button and label; if the
                 ' designer default None stays checked, no handler runs.
                 Me.ListApplyRadio.Checked = Me._listMigrationResourceSetting.ApplyMigrationCondition
                 Me.ListNoneRadio.Checked = Not Me._listMigrationResourceSetting.ApplyMigrationCondition
             Else
-                ' When PF7lmZ() returns null or empty, the stored ApplyMigrationCondition is
+                ' When GetTaskName() returns null or empty, the stored ApplyMigrationCondition is
                 ' ignored and None is forced.
                 Me.ListNoneRadio.Checked = True
             End If
@@ -181,7 +181,7 @@ Public Partial Class MetadataMigrationPage
         Try
 
             'Selecting the option based on Task-Condition setting
-            If Not String.IsNullOrEmpty(Me._TaskSettings.PF7lmZ()) Then
+            If Not String.IsNullOrEmpty(Me._TaskSettings.GetTaskName()) Then
                 Me.FolderApplyRadio.Checked = Me._folderMigrationResourceSetting.ApplyMigrationCondition
                 Me.FolderNoneRadio.Checked = Not Me._folderMigrationResourceSetting.ApplyMigrationCondition
             Else
@@ -229,7 +229,7 @@ Public Partial Class MetadataMigrationPage
     Private Sub LoadItemCondition()
         Try
             'Selecting the option based on Task-Condition setting
-            If Not String.IsNullOrEmpty(Me._TaskSettings.PF7lmZ()) Then
+            If Not String.IsNullOrEmpty(Me._TaskSettings.GetTaskName()) Then
                 Me.ItemApplyRadio.Checked = Me._itemMigrationResourceSetting.ApplyMigrationCondition
                 Me.ItemNoneRadio.Checked = Not Me._itemMigrationResourceSetting.ApplyMigrationCondition
             Else

@@ -78,9 +78,9 @@ Namespace ExportWizard
                 ' and StoreSettings write it back unless eia or ªΕ is present.
                 Me.ContinueWithWarningsCheck.Checked = Me.currentTask.Metadata.DoesContinueWithWarnings
                 SetDefaults()
-                If Me.currentTask.PF7lmZ() <> String.Empty Then
-                    Me.TaskNameTextBox.Text = Me.currentTask.PF7lmZ()
-                    originalTaskName = Me.currentTask.PF7lmZ()
+                If Me.currentTask.GetTaskName() <> String.Empty Then
+                    Me.TaskNameTextBox.Text = Me.currentTask.GetTaskName()
+                    originalTaskName = Me.currentTask.GetTaskName()
                     Me.TaskNameTextBox.ReadOnly = True
                 Else
                     Me.TaskNameTextBox.Text = ""
@@ -206,7 +206,7 @@ Namespace ExportWizard
         End Function
 
         Public Sub StoreSettings()
-            ' Set before SaveSchedule, which copies PF7lmZ() into ScheduleTaskName.
+            ' Set before SaveSchedule, which copies GetTaskName() into ScheduleTaskName.
             currentTask.SetTaskName(Me.TaskNameTextBox.Text.Trim)
             If currentTask.GetTaskType().Contains(Strings2.eia()) Or _
                 currentTask.GetTaskType().Contains(Strings2.ªΕ()) Then
@@ -899,7 +899,7 @@ Namespace ExportWizard
         End Sub
 
         Private Sub SaveSchedule()
-            currentTask.ScheduleSettings.ScheduleTaskName = currentTask.PF7lmZ()
+            currentTask.ScheduleSettings.ScheduleTaskName = currentTask.GetTaskName()
             Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.SetTaskFilePath(System.Windows.Forms.Application.StartupPath & _
                                                                                               Strings2.dqg())
 

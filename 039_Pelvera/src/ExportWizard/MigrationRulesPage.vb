@@ -85,9 +85,9 @@ Public Partial Class MigrationRulesPage
 
         ' Any failure is logged and swallowed, so the tab can be left partly filled.
         Try
-            ' When PF7lmZ returns nothing, the stored radio choice is ignored and the level
+            ' When GetTaskName returns nothing, the stored radio choice is ignored and the level
             ' defaults to copy-everything. The rule list below is still filled.
-            If Not String.IsNullOrEmpty(_migrationTaskSettings.PF7lmZ()) Then
+            If Not String.IsNullOrEmpty(_migrationTaskSettings.GetTaskName()) Then
 
                 WebConditionalRadio.Checked = _webRuleSettings.ApplyMigrationCondition
                 WebAlwaysRadio.Checked = Not _webRuleSettings.ApplyMigrationCondition
@@ -125,7 +125,7 @@ Public Partial Class MigrationRulesPage
     Private Sub PopulateListRules()
 
         Try
-            If Not String.IsNullOrEmpty(_migrationTaskSettings.PF7lmZ()) Then
+            If Not String.IsNullOrEmpty(_migrationTaskSettings.GetTaskName()) Then
 
                 ListConditionalRadio.Checked = _listRuleSettings.ApplyMigrationCondition
                 ListAlwaysRadio.Checked = Not _listRuleSettings.ApplyMigrationCondition
@@ -157,7 +157,7 @@ Public Partial Class MigrationRulesPage
 
     Private Sub PopulateFolderRules()
         Try
-            If Not String.IsNullOrEmpty(_migrationTaskSettings.PF7lmZ()) Then
+            If Not String.IsNullOrEmpty(_migrationTaskSettings.GetTaskName()) Then
 
                 FolderConditionalRadio.Checked = _folderRuleSettings.ApplyMigrationCondition
                 FolderAlwaysRadio.Checked = Not _folderRuleSettings.ApplyMigrationCondition
@@ -201,7 +201,7 @@ Public Partial Class MigrationRulesPage
     End Sub
     Private Sub PopulateItemRules()
         Try
-            If Not String.IsNullOrEmpty(_migrationTaskSettings.PF7lmZ()) Then
+            If Not String.IsNullOrEmpty(_migrationTaskSettings.GetTaskName()) Then
 
                 ItemConditionalRadio.Checked = _itemRuleSettings.ApplyMigrationCondition
                 ItemAlwaysRadio.Checked = Not _itemRuleSettings.ApplyMigrationCondition
