@@ -360,7 +360,7 @@ Public Class DestinationSitePage
         Dim taskName As String
 
         Try
-            taskName = e.jpY74()
+            taskName = e.ProcessName
             If taskName = MessageText.bwg Then
                 ' Both tasks set this True on entry, and the Finally always resets it to False.
                 taskRunner.SetMarqueeStyle(True)

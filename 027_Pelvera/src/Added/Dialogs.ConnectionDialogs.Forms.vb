@@ -21,7 +21,7 @@ Namespace Dialogs
         ''' site's content into the folder, file, list and other names; dou its libraries' folders and files into the
         ''' site folder and file names.</summary>
         Private Sub SummaryTask_BackgroundTaskCompleted(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles SummaryTask.BackgroundTaskCompleted
-            Select Case e.jpY74()
+            Select Case e.ProcessName
                 Case Strings2.dot()
                     FetchMoveSummary(CType(e.nDYHUZ()(0), ConnectionTypes.SiteContext))
                 Case Strings2.dou()

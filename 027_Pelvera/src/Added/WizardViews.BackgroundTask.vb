@@ -83,13 +83,6 @@ Namespace WizardViews
             MyBase.New(processName, processStartInfo)
         End Sub
 
-        ''' <summary>The name of the process that starts.</summary>
-        Public ReadOnly Property jpY74() As String
-            Get
-                Return ProcessName
-            End Get
-        End Property
-
         ''' <summary>What the process was started with.</summary>
         Public Function nDYHUZ() As Object
             Return ProcessStartInfo

@@ -1360,7 +1360,7 @@ Public Class FileBrowserForm
     ''' clears the grid, czg accepts and czi rejects the pending changes in the bound table.
     ''' </summary>
     Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles taskRunner.ProcessStarted
-        Dim taskName As String = e.jpY74
+        Dim taskName As String = e.ProcessName
 
         Select Case taskName
             Case Strings2.Ф

@@ -219,7 +219,7 @@ Public Class PermissionsForm
     End Sub
 
     Private Sub _TaskListAssignObj_BackgroundTaskCompleted(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles _TaskListAssignObj.BackgroundTaskCompleted
-        Select Case e.jpY74()
+        Select Case e.ProcessName
             Case Strings2.dnc()
                 Try
                     LoadSitePermissions(CType(e.nDYHUZ()(0), SiteContext))

@@ -134,7 +134,7 @@ Public Class ShareSelectionForm
     ''' callers pass first: a TreeNode for Ф, and a path-and-mode Object array for dne.
     ''' </summary>
     Private Sub ScanTask_BackgroundTaskCompleted(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles ScanTask.BackgroundTaskCompleted
-        Select Case e.jpY74
+        Select Case e.ProcessName
             Case Strings2.Ф
                 Me.LoadNode(CType(e.nDYHUZ, TreeNode))
             Case Strings2.dne

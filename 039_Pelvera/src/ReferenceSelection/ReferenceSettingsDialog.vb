@@ -49,7 +49,7 @@ Partial Public Class ReferenceSettingsDialog
     Private Sub Notifier_BusyState(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles Notifier.BusyState
 
         Me.Notifier.ShowStatusText(ResourceStrings.cyy())
-        Dim selectedCommandName As String = e.jpY74()
+        Dim selectedCommandName As String = e.ProcessName
         If selectedCommandName = ResourceStrings.cyn() Then
             Me.LoadListFields(Me.UrlTextBox.Text.Trim())
         ElseIf selectedCommandName = ResourceStrings.dja() Then

@@ -550,7 +550,7 @@ Partial Public Class LookupPage
     End Sub
 
     Private Sub TaskRunner_DoWork(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.DoWork
-        Dim taskName As String = e.jpY74()
+        Dim taskName As String = e.ProcessName
         ' Only the lookup task is handled here. lookupSucceeded and lastError are reset first so
         ' LoadLookupData never reads the result of an earlier run.
         If taskName = MessageText.blh() Then

@@ -324,7 +324,7 @@ Public Class TemplateSelectionPage
     ''' </summary>
     Private Sub _taskRunner_ActionRaised(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles _taskRunner.ActionRaised
 
-        Select Case e.jpY74()
+        Select Case e.ProcessName
 
             Case UiStrings.bhv()
 
