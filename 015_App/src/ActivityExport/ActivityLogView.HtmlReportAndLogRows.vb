@@ -13,7 +13,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         processStatusUpdater1.__nf0af8cc65dc0498c2851cd99(False)
         ' The status text is compared against two resource strings. A value matching neither
         ' leaves only the call above in effect.
-        Select Case e.jpY74()
+        Select Case e.Key
             Case StringResources.cqe()
                 ' CType throws InvalidCastException if the payload is not this type. This handler
                 ' has no Catch, so the exception leaves the event.

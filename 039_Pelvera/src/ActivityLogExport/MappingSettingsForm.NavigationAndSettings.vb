@@ -15,12 +15,12 @@ Partial Public Class MappingSettingsForm
     Implements IColumnEditor, IColumnPage, IFormState
 
     ''' <summary>
-    ''' Runs one background action chosen by the key from e.jpY74(). What each position in
+    ''' Runs one background action chosen by the key from e.GetKey(). What each position in
     ''' e.GetArguments() holds depends on the case, so callers must pack the argument array to match the
     ''' key they send.
     ''' </summary>
     Private Sub HandleActionRequest(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs)
-        Select Case (e.jpY74())
+        Select Case (e.GetKey())
             Case Strings2.hyz()
                 ' The report is built, shown and completed only when InitializeReport returns
                 ' True. Otherwise this case does nothing.

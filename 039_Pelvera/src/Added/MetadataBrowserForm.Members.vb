@@ -1,7 +1,7 @@
 ' The members that MetadataViewer.MetadataBrowserForm calls under hashed names and no file holds. The form is part 027's
 ' SharePointConnection/MetadataForm in another version (the same paged grid over a data file reader), so each name is
 ' the member that form calls at the same place: the progress reporter's run, busy bar, status with percentage, cancel
-' button and status window, the run's key, and the grid's painting lock and column fit.
+' button and status window, and the grid's painting lock and column fit.
 Namespace WizardViews
 
     Partial Public Class ProgressReporter
@@ -29,15 +29,6 @@ Namespace WizardViews
         ''' <summary>The status window (MetadataForm: UpdaterUI).</summary>
         Public Function StatusWindow() As System.Windows.Forms.Form
             Return Dialog
-        End Function
-
-    End Class
-
-    Partial Public Class StatusEventArgs
-
-        ''' <summary>The key the run was started with (the page the screen moves to).</summary>
-        Public Function jpY74() As String
-            Return Key
         End Function
 
     End Class

@@ -217,7 +217,7 @@ Partial Public Class MetadataBrowserForm
 
             ' Matches the string NextButton_Click passes. Any other value, such as the one from
             ' Shown, resets to the first page.
-            If e.jpY74() = ExportWizard.Strings2.eec() Then
+            If e.GetKey() = ExportWizard.Strings2.eec() Then
                 'next click
                 currentpage = currentpage + ROWSPERPAGE
                 ' Stepping past the total pulls the offset back to 1000 below it. For example,
@@ -231,7 +231,7 @@ Partial Public Class MetadataBrowserForm
                 If currentpage < 0 Then
                     currentpage = 0
                 End If
-            ElseIf e.jpY74() = ExportWizard.Strings2.eeg() Then
+            ElseIf e.GetKey() = ExportWizard.Strings2.eeg() Then
                 'back click
                 currentpage = currentpage - ROWSPERPAGE
                 If currentpage < 0 Then
