@@ -293,7 +293,7 @@ Namespace ActivityReports
 
                 Case ReportStrings.crt()
                     Dim treeGrid As ExportControls.ContentTree = CType(activityLogPage.ContentTreeView, ExportControls.ContentTree)
-                    AppEnvironment.NativeHandles.Sz1ySZ(treeGrid)
+                    AppEnvironment.NativeHandles.LockGridPainting(treeGrid)
                     ' Tree rows are cleared before the columns so no row is left pointing at a
                     ' removed column.
                     treeGrid.GetTreeRows().Clear()

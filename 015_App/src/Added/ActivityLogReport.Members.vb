@@ -131,7 +131,7 @@ Namespace AppEnvironment
         End Sub
 
         ''' <summary>Locks the tree grid's redrawing.</summary>
-        Public Shared Sub Sz1ySZ(ByVal grid As Control)
+        Public Shared Sub LockGridPainting(ByVal grid As Control)
             SetActiveHandle(grid.Handle)
         End Sub
 
