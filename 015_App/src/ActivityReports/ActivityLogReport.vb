@@ -349,7 +349,7 @@ Namespace ActivityReports
                     ' follows the toggle's current state, not a default.
                     activityTipBrowser.DocumentText = Nothing
 
-                    AppEnvironment.NativeHandles.PFlbh(treeGrid)
+                    AppEnvironment.NativeHandles.FitGridColumns(treeGrid)
 
                 ' This builds the same flat grid as RebuildExportGrid, with two differences. It
                 ' adds no cwm column, and it leaves the filter combo and group label visibility

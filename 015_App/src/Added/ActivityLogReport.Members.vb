@@ -144,10 +144,6 @@ Namespace AppEnvironment
         Public Shared Sub ResizeColumns(ByVal grid As Control)
             FitGridColumns(grid)
         End Sub
-
-        Public Shared Sub PFlbh(ByVal grid As Control)
-            FitGridColumns(grid)
-        End Sub
     End Class
 End Namespace
 
