@@ -48,7 +48,7 @@ Public Class CategoryColorForm
 
         Try
             Dim catFile As String = Contracts.AppPaths.GetCategoryFilePath()
-            Contracts.GridHelper.Sz1ySZ(CategoriesGrid)
+            Contracts.GridHelper.BeginColumnFill(CategoriesGrid)
             If CategoriesGrid.InvokeRequired Then
                 Contracts.GridHelper.ClearRows(CategoriesGrid)
             Else

@@ -1156,7 +1156,7 @@ Partial Public Class ImportResultsForm
             Try
 
                 processStatusUpdater.MarqueeStyle = True
-                GridHelper.Sz1ySZ(Me.SummaryGridView)
+                GridHelper.BeginColumnFill(Me.SummaryGridView)
                 processStatusUpdater.CanCancel = True
 
                 _loading = False

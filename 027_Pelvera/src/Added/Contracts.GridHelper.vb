@@ -24,7 +24,7 @@ Namespace Contracts
         End Sub
 
         ''' <summary>Locks the grid and sizes its columns to fill it (ended by PFlbh).</summary>
-        Public Shared Sub Sz1ySZ(ByVal grid As DataGridView)
+        Public Shared Sub BeginColumnFill(ByVal grid As DataGridView)
             DataGridHelper.FitColumns(grid)
         End Sub
 
