@@ -31,7 +31,7 @@ Public Class CategoryColorForm
 
         ' Add any initialization after the InitializeComponent() call.
         LoadDefaultCategories()
-        Contracts.GridHelper.PFlbh(CategoriesGrid)
+        Contracts.GridHelper.EndColumnFill(CategoriesGrid)
         LoadColorComboBox()
         ' This is set after loading, but before the Load event, which applies it to the Delete
         ' button.

@@ -23,13 +23,13 @@ Namespace Contracts
             LockWindowPainting(handle)
         End Sub
 
-        ''' <summary>Locks the grid and sizes its columns to fill it (ended by PFlbh).</summary>
+        ''' <summary>Locks the grid and sizes its columns to fill it (ended by EndColumnFill).</summary>
         Public Shared Sub BeginColumnFill(ByVal grid As DataGridView)
             DataGridHelper.FitColumns(grid)
         End Sub
 
         ''' <summary>Keeps the filled widths, widens narrow columns and unlocks painting.</summary>
-        Public Shared Sub PFlbh(ByVal grid As DataGridView)
+        Public Shared Sub EndColumnFill(ByVal grid As DataGridView)
             DataGridHelper.AutoSizeColumns(grid)
         End Sub
 
