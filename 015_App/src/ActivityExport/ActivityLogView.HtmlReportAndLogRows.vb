@@ -17,7 +17,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Case StringResources.cqe()
                 ' CType throws InvalidCastException if the payload is not this type. This handler
                 ' has no Catch, so the exception leaves the event.
-                StartExport(CType(e.nDYHUZ(), TreeGridControls.__n6dba1da4e26fd197616d7f1f))
+                StartExport(CType(e.Argument, TreeGridControls.__n6dba1da4e26fd197616d7f1f))
             Case StringResources.cqf()
                 processStatusUpdater1.SetMarqueeStyle(True)
                 processStatusUpdater1.ShowStatusText(StringResources.cqd(), 100)

@@ -157,7 +157,7 @@ Namespace ActivityReports
 
         <System.Runtime.CompilerServices.Extension>
         Public Function GetArgument(ByVal e As WizardViews.ProgressEventArgs) As Object
-            Return e.nDYHUZ()
+            Return e.ProcessStartInfo()
         End Function
     End Module
 

@@ -23,9 +23,9 @@ Namespace Dialogs
         Private Sub SummaryTask_BackgroundTaskCompleted(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles SummaryTask.BackgroundTaskCompleted
             Select Case e.ProcessName
                 Case Strings2.dot()
-                    FetchMoveSummary(CType(e.nDYHUZ()(0), ConnectionTypes.SiteContext))
+                    FetchMoveSummary(CType(e.ProcessStartInfo()(0), ConnectionTypes.SiteContext))
                 Case Strings2.dou()
-                    FetchMoveFolderSummary(CType(e.nDYHUZ()(0), ConnectionTypes.SiteContext))
+                    FetchMoveFolderSummary(CType(e.ProcessStartInfo()(0), ConnectionTypes.SiteContext))
             End Select
         End Sub
     End Class

@@ -83,11 +83,6 @@ Namespace WizardViews
             MyBase.New(processName, processStartInfo)
         End Sub
 
-        ''' <summary>What the process was started with.</summary>
-        Public Function nDYHUZ() As Object
-            Return ProcessStartInfo
-        End Function
-
         ''' <summary>The name of the process that starts.</summary>
         Public ReadOnly Property StatusMessage() As String
             Get

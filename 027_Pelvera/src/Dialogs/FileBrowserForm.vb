@@ -1364,9 +1364,9 @@ Public Class FileBrowserForm
 
         Select Case taskName
             Case Strings2.Ф
-                PopulateNode(e.nDYHUZ)
+                PopulateNode(e.ProcessStartInfo)
             Case Strings2.љ
-                LoadRemoteNode(e.nDYHUZ)
+                LoadRemoteNode(e.ProcessStartInfo)
             Case Strings2.cze
                 AddImportingFolderstoGrid()
             Case Strings2.czf

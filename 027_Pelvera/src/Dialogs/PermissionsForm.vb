@@ -222,7 +222,7 @@ Public Class PermissionsForm
         Select Case e.ProcessName
             Case Strings2.dnc()
                 Try
-                    LoadSitePermissions(CType(e.nDYHUZ()(0), SiteContext))
+                    LoadSitePermissions(CType(e.ProcessStartInfo()(0), SiteContext))
                 Catch tse As SharePointException
                     ' Only a SharePointException without an inner exception has its message kept
                     ' in _ExceptionError.
@@ -239,7 +239,7 @@ Public Class PermissionsForm
                 End Try
             Case Strings2.dnd()
                 Try
-                    LoadExtraPrincipals(CType(e.nDYHUZ()(0), SiteContext))
+                    LoadExtraPrincipals(CType(e.ProcessStartInfo()(0), SiteContext))
                 Catch tse As SharePointException
                     If Not tse.InnerException Is Nothing Then
                     Else
@@ -251,10 +251,10 @@ Public Class PermissionsForm
                     _ExceptionError = ex.Message
                 End Try
             Case Strings2.dne()
-                Dim Folderpath = e.nDYHUZ()(0).ToString()
+                Dim Folderpath = e.ProcessStartInfo()(0).ToString()
                 ' The second element must be numeric text. It is parsed before the Try below, so
                 ' that Catch does not cover it.
-                Dim Typecode = Integer.Parse(e.nDYHUZ()(1).ToString())
+                Dim Typecode = Integer.Parse(e.ProcessStartInfo()(1).ToString())
                 Try
                     ' A file path processes only that entry. A directory processes itself plus its
                     ' immediate children. A path that is neither does nothing.
@@ -266,7 +266,7 @@ Public Class PermissionsForm
                 Catch ex As Exception
                 End Try
             Case Strings2.dnf()
-                Dim Folderpath = e.nDYHUZ()(0).ToString()
+                Dim Folderpath = e.ProcessStartInfo()(0).ToString()
                 Try
                     If File.Exists(Folderpath) Then
                         TaskListAssignFolderListItems(Folderpath)
@@ -279,8 +279,8 @@ Public Class PermissionsForm
             Case Strings2.dng()
                 _TaskListAssignObj.SetMarqueeStyle(True)
                 _TaskListAssignObj.ShowStatusText(Strings2.crq())
-                Dim SiteURL = e.nDYHUZ()(0).ToString()
-                Dim ListName = e.nDYHUZ()(1).ToString()
+                Dim SiteURL = e.ProcessStartInfo()(0).ToString()
+                Dim ListName = e.ProcessStartInfo()(1).ToString()
                 Try
                     Dim TargetList As New ReportTableReader
                     If TargetList.ReadList(SiteURL, ListName, False) Then
@@ -333,8 +333,8 @@ Public Class PermissionsForm
             Case Strings2.dnj()
                 _TaskListAssignObj.SetMarqueeStyle(True)
                 _TaskListAssignObj.ShowStatusText(Strings2.crq())
-                Dim SiteURL = e.nDYHUZ()(0).ToString()
-                Dim LibName = e.nDYHUZ()(1).ToString()
+                Dim SiteURL = e.ProcessStartInfo()(0).ToString()
+                Dim LibName = e.ProcessStartInfo()(1).ToString()
                 Try
                     Dim TargetList As New ReportTableReader
                     If TargetList.ReadList(SiteURL, LibName, False) Then

@@ -130,16 +130,16 @@ Public Class ShareSelectionForm
         End Try
     End Sub
     ''' <summary>
-    ''' The Case keys match the second argument callers give RunTask. nDYHUZ is cast to what those
+    ''' The Case keys match the second argument callers give RunTask. ProcessStartInfo is cast to what those
     ''' callers pass first: a TreeNode for Ф, and a path-and-mode Object array for dne.
     ''' </summary>
     Private Sub ScanTask_BackgroundTaskCompleted(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles ScanTask.BackgroundTaskCompleted
         Select Case e.ProcessName
             Case Strings2.Ф
-                Me.LoadNode(CType(e.nDYHUZ, TreeNode))
+                Me.LoadNode(CType(e.ProcessStartInfo, TreeNode))
             Case Strings2.dne
-                Dim folderPath As String = e.nDYHUZ()(0).ToString
-                Dim isShared As Integer = Integer.Parse(e.nDYHUZ()(1).ToString)
+                Dim folderPath As String = e.ProcessStartInfo()(0).ToString
+                Dim isShared As Integer = Integer.Parse(e.ProcessStartInfo()(1).ToString)
                 Try
                     ' A ticked file is read directly. A folder goes through ScanPath, which walks
                     ' its whole subtree.
@@ -155,8 +155,8 @@ Public Class ShareSelectionForm
                 Finally
                 End Try
             Case Strings2.dnf
-                Dim localpath As String = e.nDYHUZ()(0).ToString
-                Dim isShared As Integer = Integer.Parse(e.nDYHUZ()(1).ToString)
+                Dim localpath As String = e.ProcessStartInfo()(0).ToString
+                Dim isShared As Integer = Integer.Parse(e.ProcessStartInfo()(1).ToString)
                 Try
                     If System.IO.File.Exists(localpath) Then
                         Me.ReadLocalPermissions(localpath)
