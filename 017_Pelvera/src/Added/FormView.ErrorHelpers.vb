@@ -68,7 +68,7 @@ Namespace Pelvera.Windows.Application.Usage
 End Namespace
 
 ' The navigator base members under the names that 022's other-version navigators (DocKitTaskNavigation) read:
-' ListItems is the step order (ViewNames), FormViewsHash the created views (ViewContainer), ISOx2 the current view.
+' ListItems is the step order (ViewNames), FormViewsHash the created views (ViewContainer).
 Namespace Pelvera.Windows.Application.UI
 
     Partial Public Class NavigatorBase
@@ -82,12 +82,6 @@ Namespace Pelvera.Windows.Application.UI
         Protected ReadOnly Property FormViewsHash() As Dictionary(Of String, IView)
             Get
                 Return ViewContainer
-            End Get
-        End Property
-
-        Protected ReadOnly Property ISOx2() As FormView
-            Get
-                Return CurrentView
             End Get
         End Property
 

@@ -126,7 +126,7 @@ Namespace DocKitTaskNavigation
             Try
                 If Me.IsDirty Then
 
-                    Select Case MyBase.ISOx2.ViewName
+                    Select Case MyBase.CurrentView.ViewName
 
                         Case AllListUpdatingWizard.ResourceStrings.cav
                             ' Validate may add or remove car, cas and cau before the dependent

@@ -243,7 +243,7 @@ Namespace DocKitTaskNavigation
                 ' calls the base, so a failure here never stops the page from being left.
                 If Me.IsDirty Then
 
-                    Select Case MyBase.ISOx2.ViewName
+                    Select Case MyBase.CurrentView.ViewName
 
                         Case AllListUpdatingWizard.ResourceStrings.cbj
 
