@@ -187,7 +187,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Inherits RequestResult
 
         Public Sub New(ByVal title As String, ByVal url As String, ByVal location As String, ByVal storage As Long, ByVal total As Integer, ByVal traversed As Integer, ByVal pageCount As Integer)
-            ghR9EZ = title
+            PersonalSiteTitle = title
             PersonalSiteUrl = url
             Location = location
             StorageSize = storage
@@ -196,7 +196,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             SitesPerPage = pageCount
         End Sub
 
-        Public ReadOnly Property ghR9EZ As String
+        Public ReadOnly Property PersonalSiteTitle As String
         Public ReadOnly Property PersonalSiteUrl As String
         Public ReadOnly Property Location As String
         Public ReadOnly Property StorageSize As Long

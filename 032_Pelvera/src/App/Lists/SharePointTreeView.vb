@@ -1490,7 +1490,7 @@ Namespace App.Lists
                 Dim pagingResult As PagingResult = CType(result, PagingResult)
                 _tree.CurrentPage = pagingResult.PassedCount
                 Try
-                    _name = pagingResult.ghR9EZ
+                    _name = pagingResult.PersonalSiteTitle
                     _siteUrl = pagingResult.PersonalSiteUrl
                     _displayTitle = _name
                     _location = pagingResult.Location
