@@ -224,11 +224,6 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     End Class
 
     Partial Public Class WebRequestResult
-        Public ReadOnly Property ghR9EZ As String
-            Get
-                Return Title
-            End Get
-        End Property
         Public ReadOnly Property WebAddress As String
             Get
                 Return Url

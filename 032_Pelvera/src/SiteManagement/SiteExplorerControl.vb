@@ -826,7 +826,7 @@ Public Class SiteExplorerControl
         Public Sub OnCollect(result As CollectResult2) Implements ICollectCallback.OnCollect
             Dim web As WebCollectResult = CType(result, WebCollectResult)
             Try
-                _webName = web.ghR9EZ
+                _webName = web.Title
                 _webUrl = web.WebAddress
                 _webTitle = _webName
                 _count += 1

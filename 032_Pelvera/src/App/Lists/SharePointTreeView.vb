@@ -1397,7 +1397,7 @@ Namespace App.Lists
             Public Sub OnCollect(ByVal result As CollectResult2) Implements ICollectProgress.OnCollect
                 Dim webResult As WebCollectResult = CType(result, WebCollectResult)
                 Try
-                    _webTitle = webResult.ghR9EZ
+                    _webTitle = webResult.Title
                     _webUrl = webResult.WebAddress
                     ' _displayTitle copies _webTitle, so the node text is the same whichever way
                     ' ShowTitles is set.
