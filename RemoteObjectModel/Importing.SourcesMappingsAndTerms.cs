@@ -14,10 +14,10 @@ namespace RemoteSiteModel
     {
     }
 
-    /// <summary>A field of a list by its title (V5SPPZ) and name.</summary>
+    /// <summary>A field of a list by its internal name and title.</summary>
     public class NamedField
     {
-        public string V5SPPZ;
+        public string InternalName;
         public string __ne4a280d20f0fb19bff4121a7;
     }
 

@@ -598,7 +598,7 @@ namespace DocumentImport
 			{
 				// Invariant culture and case-insensitive, so a title differing only in case still
 				// matches.
-				return string.Equals(field.V5SPPZ, mapping.GetInternalName(), StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(field.InternalName, mapping.GetInternalName(), StringComparison.InvariantCultureIgnoreCase);
 			}
 		}
 		
@@ -615,7 +615,7 @@ namespace DocumentImport
 			
 			public bool MatchesSecondValue(RemoteSiteModel.NamedField field)
 			{
-				return string.Equals(field.V5SPPZ, name, StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(field.InternalName, name, StringComparison.InvariantCultureIgnoreCase);
 			}
 			
 			public bool MatchesThirdValue(RemoteSiteModel.ColumnMapping columnMapping)
