@@ -83,7 +83,7 @@ Public Class TaskFolderService
          End If
 
          If vprofileSettings IsNot Nothing Then
-            vprofileSettings.GUYpNZ().Dispose()
+            vprofileSettings.GetConnection().Dispose()
             vprofileSettings = Nothing
          End If
 

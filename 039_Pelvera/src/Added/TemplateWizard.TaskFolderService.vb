@@ -1,6 +1,6 @@
 ' What ActivityLogExport.TaskFolderService (the mapping templates window's task service: copy a task, the tasks that use
 ' a template) names and no file holds. Its other version, ActivityLogReports/TaskOperations.vb, names the members:
-' GetRootPath = CredentialHelper.GetRootPath (the tasks folder), GUYpNZ = GetConnection; ITaskFolderBase stands where that
+' GetRootPath = CredentialHelper.GetRootPath (the tasks folder), GetConnection; ITaskFolderBase stands where that
 ' version inherits TaskOperationsBase, and neither version calls a member of it.
 Imports Pelvera.XPlica
 
@@ -22,7 +22,7 @@ Namespace AppHost
         End Function
 
         ''' <summary>GetConnection: the store keeps its settings in folders and holds no open connection (Nothing).</summary>
-        Public Function GUYpNZ() As IDisposable
+        Public Function GetConnection() As IDisposable
             Return Nothing
         End Function
 
