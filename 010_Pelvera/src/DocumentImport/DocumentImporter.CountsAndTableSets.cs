@@ -27,7 +27,7 @@ namespace DocumentImport
 			{
 				// The separator comes from the import options. An empty value falls back to the
 				// resource default, and the same rule holds in every log writer below.
-				string separator = OvKoI.GetListDelimiter();
+				string separator = importOptions.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -70,7 +70,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.GetListDelimiter();
+				string separator = importOptions.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -91,7 +91,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.GetListDelimiter();
+				string separator = importOptions.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -112,7 +112,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.GetListDelimiter();
+				string separator = importOptions.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -620,7 +620,7 @@ namespace DocumentImport
 
             // The options object must exist before any log writer runs, since each writer reads
             // the separator from it.
-            OvKoI = new ImportOptions();
+            importOptions = new ImportOptions();
             
             // The tables are built before the schema step, and registration with ay happens last,
             // once the instance is fully set up.
