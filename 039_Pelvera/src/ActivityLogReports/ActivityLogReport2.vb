@@ -58,7 +58,7 @@ Partial Public Class ActivityLogReport2
             ' show as 12 and then the text from gsq.
             brp.Text = _Count & ReportStrings.gsq()
             mcRrlZ.Text = upgrade & ReportStrings.gte()
-            u4BFy.Text = skip & ReportStrings.gsr()
+            lblSkippedCount.Text = skip & ReportStrings.gsr()
             brq.Text = repair & ReportStrings.gtf()
             Dim faile_update As String = String.Empty
             Dim sucess_update As String = String.Empty
