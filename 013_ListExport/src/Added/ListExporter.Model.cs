@@ -558,7 +558,6 @@ namespace ListExport
         public static string GetTaskType(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
         public static string GetListType(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
         public static string GetProfileName(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetTaskName(); }
-        public static string PF7lmZ(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetTaskName(); }
         public static string GetSiteName(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.SourceSite.URL; }
         public static string __n48427b9fcbd9ec5c6fe2d22f(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
         public static string GetStorageMaximumLimit(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }

@@ -6,11 +6,6 @@ namespace Pelvera.SPListX
 {
     public partial class TaskBase
     {
-        /// <summary>
-        /// The task's name under the name 015's condition form calls (empty for a task not saved yet).
-        /// </summary>
-        public string PF7lmZ() { return GetTaskName(); }
-
         /// <summary>Names the task (the schedule page sets the name typed for a new task).</summary>
         public void SetTaskName(string taskName) { TaskName = taskName ?? string.Empty; }
     }

@@ -503,7 +503,7 @@ namespace ListExport
                         // Each placeholder token in the pattern is replaced with its value. The
                         // date values all use the same format string.
                         alternateFileName = alternateFileName.Replace(ExportStrings.Σ(), DateTime.Now.ToString(ExportStrings.Τ()));
-                        alternateFileName = alternateFileName.Replace(ExportStrings.Υ(), xe.ExportSettings.PF7lmZ());
+                        alternateFileName = alternateFileName.Replace(ExportStrings.Υ(), xe.ExportSettings.GetTaskName());
                         alternateFileName = alternateFileName.Replace(ExportStrings.β(), System.Guid.NewGuid().ToString(ExportStrings.γ()));
                         alternateFileName = alternateFileName.Replace(ExportStrings.Φ(), createdDate.ToString(ExportStrings.Τ()));
                         alternateFileName = alternateFileName.Replace(ExportStrings.Ψ(), modifiedDate.ToString(ExportStrings.Τ()));

@@ -254,7 +254,7 @@ namespace ListExport
                         tagName = owner.taskSettings.FileOptions.AlternateFileName;
                         tagName = tagName.Replace(StringTable.ReadText063(), sourceFileInstance.GetList().BYp5WZ());
                         tagName = tagName.Replace(StringTable.ReadStringAt2212Len22(), System.DateTime.Now.ToString(StringTable.ReadStringAt14974Len30()));
-                        tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.taskSettings.PF7lmZ());
+                        tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.taskSettings.GetTaskName());
                         tagName = tagName.Replace(StringTable.ReadStringAt11708Len26(), sourceFileInstance.GetTimeCreated().ToString(StringTable.ReadStringAt14974Len30()));
                         tagName = tagName.Replace(StringTable.ReadStringAt6Len28(), sourceFileInstance.GetTimeModified().ToString(StringTable.ReadStringAt14974Len30()));
                         tagName = tagName.Replace(StringTable.ReadStringAt6276Len12(), Guid.NewGuid().ToString(StringTable.қ()));

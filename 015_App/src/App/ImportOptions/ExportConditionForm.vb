@@ -285,7 +285,7 @@ Public Class ExportConditionForm
 
     ''' <summary>
     ''' Restores the rules and the Import/Don't Import choice for each flag that is set. The saved
-    ''' choice is used only when PF7lmZ() is non-empty and the collection has rules; otherwise
+    ''' choice is used only when GetTaskName() is non-empty and the collection has rules; otherwise
     ''' Import is selected. With several flags set, each later branch clears RulesList and replaces
     ''' the earlier rules.
     ''' </summary>
@@ -293,7 +293,7 @@ Public Class ExportConditionForm
         Try
             If list Then
                 _listRuleSettings = taskSettings.ListRuleSettings
-                If Not String.IsNullOrEmpty(taskSettings.PF7lmZ()) And taskSettings.MetadataRules.Count > 0 Then
+                If Not String.IsNullOrEmpty(taskSettings.GetTaskName()) And taskSettings.MetadataRules.Count > 0 Then
                     ImportRadioButton.Checked = _listRuleSettings.ExportIfRuleSatisfied
                     DontImportRadioButton.Checked = Not _listRuleSettings.ExportIfRuleSatisfied
                 Else
@@ -320,7 +320,7 @@ Public Class ExportConditionForm
 
             If folder Then
                 _folderRuleSettings = taskSettings.FolderRuleSettings
-                If Not String.IsNullOrEmpty(taskSettings.PF7lmZ()) And taskSettings.FolderMetadataRules.Count > 0 Then
+                If Not String.IsNullOrEmpty(taskSettings.GetTaskName()) And taskSettings.FolderMetadataRules.Count > 0 Then
                     ImportRadioButton.Checked = _folderRuleSettings.ExportIfRuleSatisfied
                     DontImportRadioButton.Checked = Not _folderRuleSettings.ExportIfRuleSatisfied
                 Else
@@ -350,7 +350,7 @@ Public Class ExportConditionForm
 
             If isItem Then
                 _itemRuleSettings = taskSettings.ItemRuleSettings
-                If Not String.IsNullOrEmpty(taskSettings.PF7lmZ()) And taskSettings.ItemMetadataRules.Count > 0 Then
+                If Not String.IsNullOrEmpty(taskSettings.GetTaskName()) And taskSettings.ItemMetadataRules.Count > 0 Then
                     ImportRadioButton.Checked = _itemRuleSettings.ExportIfRuleSatisfied
                     DontImportRadioButton.Checked = Not _itemRuleSettings.ExportIfRuleSatisfied
                 Else

@@ -222,7 +222,7 @@ namespace Pelvera.SPListX.Exporting {
                         // Dates use the fixed dd-MM-yyyy form, so a date written as 05-03-2024
                         // never contains path separators.
                         result = result.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
-                        result = result.Replace("$JobID", to.hw.PF7lmZ());
+                        result = result.Replace("$JobID", to.hw.GetTaskName());
                         // Each call makes a fresh GUID, so two names built from the same pattern
                         // never match.
                         result = result.Replace("$GUID", Guid.NewGuid().ToString("N"));
@@ -850,7 +850,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$UniqueId", sourceFileInstance.GetList().BYp5WZ());
 
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
-                        tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
+                        tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.GetTaskName());
                         tagToReplace = tagToReplace.Replace("$CreatedDate", sourceFileInstance.GetTimeCreated().ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceFileInstance.GetTimeModified().ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$GUID", Guid.NewGuid().ToString("N"));
@@ -1036,7 +1036,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$UniqueId", sourceAttachmentInstance.GetList().BYp5WZ());
                         tagToReplace = tagToReplace.Replace("$ParentItemId", sourceAttachmentInstance.GetWeb().BYp5WZ());
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
-                        tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
+                        tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.GetTaskName());
                         tagToReplace = tagToReplace.Replace("$CreatedDate", sourceAttachmentInstance.GetTimeCreated().ToString(bg.aby()));
                         tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceAttachmentInstance.GetTimeModified().ToString(bg.aby()));
                         tagToReplace = tagToReplace.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));

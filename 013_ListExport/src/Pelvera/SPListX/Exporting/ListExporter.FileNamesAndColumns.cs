@@ -96,7 +96,7 @@ namespace Pelvera.SPListX.Exporting
 					strValue = hc.FileOptions.AlternateFileName;
 					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
-					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
+					strValue = strValue.Replace(be.ahj(), hc.GetTaskName());
 					strValue = strValue.Replace(be.ahl(), item.GetTimeCreated().ToString(be.ahd()));
 					strValue = strValue.Replace(be.ahm(), item.GetTimeModified().ToString(be.ahd()));
 					// A new Guid is made on every call, so the same item never gets the same value
@@ -176,7 +176,7 @@ namespace Pelvera.SPListX.Exporting
 					strValue = hc.FileOptions.AttachmentFolderName;
 					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
 					strValue = strValue.Replace(be.arm(), item.GetList().GetWeb().BYp5WZ());
-					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
+					strValue = strValue.Replace(be.ahj(), hc.GetTaskName());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.bbb(), item.GetObjectId().ToString());
 

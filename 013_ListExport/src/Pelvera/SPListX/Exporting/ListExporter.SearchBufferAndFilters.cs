@@ -1064,7 +1064,7 @@ namespace Pelvera.SPListX.Exporting
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.GetWeb().BYp5WZ());
-                        eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
+                        eventTitle = eventTitle.Replace(b.ar.aec(), fz.GetTaskName());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), documentSetVersion.__na9ab47c819acd40444456dc7());
                         // The timestamp is taken at the time this method is called, not at the
                         // start of the export run.
@@ -1078,7 +1078,7 @@ namespace Pelvera.SPListX.Exporting
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), folder.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), folder.GetWeb().BYp5WZ());
-                        eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
+                        eventTitle = eventTitle.Replace(b.ar.aec(), fz.GetTaskName());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), folder.__na9ab47c819acd40444456dc7());
                         eventTitle = eventTitle.Replace(b.ar.adw(), System.DateTime.Now.ToString(b.ar.adx()));
                         eventTitle = eventTitle.Replace(b.ar.ael(), kb(folder.GetLastModifiedBy()));

@@ -281,9 +281,9 @@ Friend Class ExportRulesPage
     Private Sub LoadConfig(ByVal settings As TaskSettings)
         Dim subRules As MetadataSubRules = Nothing
         listRuleSettings = settings.ListRuleSettings
-        ' When settings.PF7lmZ() is empty, Import is forced on instead of reading
+        ' When settings.GetTaskName() is empty, Import is forced on instead of reading
         ' ExportIfRuleSatisfied.
-        If Not String.IsNullOrEmpty(settings.PF7lmZ()) Then
+        If Not String.IsNullOrEmpty(settings.GetTaskName()) Then
             ImportRadioButton.Checked = listRuleSettings.ExportIfRuleSatisfied
             DontImportRadioButton.Checked = Not listRuleSettings.ExportIfRuleSatisfied
         Else
