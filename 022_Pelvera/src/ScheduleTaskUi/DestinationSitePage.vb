@@ -150,7 +150,7 @@ Public Class DestinationSitePage
             Else
                 ' The saved password is not restored; the credential carries only the name and
                 ' domain. Leaving credentialsChanged False makes ConnectToSite prompt for
-                ' credentials before connecting when PF7lmZ is set.
+                ' credentials before connecting when GetTaskName is set.
                 Me.credentialsChanged = False
                 Me.CredentialsButton.Text = Me.settings.DestinationSite.UserContextName
                 Me.credentials = New System.Net.NetworkCredential(Me.settings.DestinationSite.UserContextName, "", Me.settings.DestinationSite.DomainName)
@@ -288,10 +288,10 @@ Public Class DestinationSitePage
             If Me.UrlTextBox.Tag <> "" Then
                 Return True
             End If
-            ' With no PF7lmZ, or with freshly chosen credentials, the connection starts at once.
+            ' With no GetTaskName, or with freshly chosen credentials, the connection starts at once.
             ' Otherwise the user is asked for credentials first, and retryConnect makes that
             ' prompt succeed on OK.
-            If String.IsNullOrEmpty(Me.settings.PF7lmZ) Or Me.credentialsChanged Then
+            If String.IsNullOrEmpty(Me.settings.GetTaskName) Or Me.credentialsChanged Then
                 Me.StartTask(Nothing, MessageText.bwg)
             Else
                 Me.retryConnect = 1
@@ -381,9 +381,9 @@ Public Class DestinationSitePage
                 ' this value in the Tag as the connected marker.
                 Me.settings.DestinationSite.URL = Me.remoteSite.GetObjectUrl
                 taskRunner.ShowStatusText(MessageText.bwi + remoteSite.GetObjectUrl + MessageText.ekh)
-                ' Without PF7lmZ the object is resolved from the entered address; otherwise it is
+                ' Without GetTaskName the object is resolved from the entered address; otherwise it is
                 ' resolved from the saved target library URL.
-                If String.IsNullOrEmpty(Me.settings.PF7lmZ) Then
+                If String.IsNullOrEmpty(Me.settings.GetTaskName) Then
                     Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.siteUrl, Me.objectType)
                 Else
                     Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
@@ -448,7 +448,7 @@ Public Class DestinationSitePage
     Private Sub RefreshTargetObject()
 
         If Not Me.remoteSite Is Nothing Then
-            If String.IsNullOrEmpty(Me.settings.PF7lmZ) Then
+            If String.IsNullOrEmpty(Me.settings.GetTaskName) Then
                 Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.siteUrl, Me.objectType)
             Else
                 Me.remoteObject = Me.remoteSite.GetObjectAtUrl(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)

@@ -5,7 +5,7 @@ namespace Pelvera.DocKIT.AllList
 {
     public abstract partial class TaskBase
     {
-        public string PF7lmZ() => TaskName;
+        public string GetTaskName() => TaskName;
     }
 }
 

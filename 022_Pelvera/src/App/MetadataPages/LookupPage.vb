@@ -520,7 +520,7 @@ Partial Public Class LookupPage
             suppressEvents = True
             ' Only in this case does an empty MetadataFile fall back to
             ' BatchOptions.BatchFileName.
-            If String.IsNullOrEmpty(DirectCast(taskSettings, TaskBase).PF7lmZ()) AndAlso DirectCast(taskSettings, TaskBase).GetTaskType() = MessageText.blj() Then
+            If String.IsNullOrEmpty(DirectCast(taskSettings, TaskBase).GetTaskName()) AndAlso DirectCast(taskSettings, TaskBase).GetTaskType() = MessageText.blj() Then
                 If String.IsNullOrEmpty(taskSettings.Lookup.MetadataFile) Then
                     FilePathBox.Text = taskSettings.BatchOptions.BatchFileName
                 Else

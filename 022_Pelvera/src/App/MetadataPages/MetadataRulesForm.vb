@@ -299,7 +299,7 @@ Friend Class MetadataRulesForm
 
         ' The saved import mode is used only when this call returns a non-empty string; otherwise
         ' the mode defaults to import-if-satisfied.
-        If Not String.IsNullOrEmpty(CType(mrsetSetting, Pelvera.DocKIT.AllList.TaskBase).PF7lmZ()) Then
+        If Not String.IsNullOrEmpty(CType(mrsetSetting, Pelvera.DocKIT.AllList.TaskBase).GetTaskName()) Then
             Me.ImportIfSatisfiedRadio.Checked = Me._UpdateRuleSettings.ImportIfRuleSatisfied
             Me.ImportIfNotSatisfiedRadio.Checked = Not Me._UpdateRuleSettings.ImportIfRuleSatisfied
         Else
