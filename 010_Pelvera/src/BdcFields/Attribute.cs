@@ -254,10 +254,10 @@ namespace BdcFields {
 
             try {
                 if (!string.IsNullOrEmpty(studentstring)) {
-                    ma1rray = ParseEncodedValues(studentstring).ToArray(typeof(string)) as Array;
+                    ma1rray = ParseEncodedValues(studentstring).ToArray(typeof(string));
                 }
                 if (!string.IsNullOrEmpty(studentreplacestring)) {
-                    ma2rray = ParseEncodedValues(studentreplacestring).ToArray(typeof(string)) as Array;
+                    ma2rray = ParseEncodedValues(studentreplacestring).ToArray(typeof(string));
                 }
                 if (ma1rray != null && ma2rray != null && ma1rray.Length > 0 && ma1rray.Length == ma2rray.Length) {
                     filterMap = new Dictionary<string, string>();

@@ -277,7 +277,7 @@ namespace BdcFields
                 // Assign windows credentials for SharePoint site authentication
                 webs.Credentials = credentials;
 
-                site.Context.ApplyAuthToSoapClient((SoapHttpClientProtocol)webs);
+                site.Context.ApplyAuthToSoapClient(webs);
 
                 // Refresh the site metadata
                 site.metaInfo = (XmlElement)webs.GetWeb(ResourceStrings.bej());
@@ -341,7 +341,7 @@ namespace BdcFields
                 // Assign windows credentials for SharePoint site authentication
                 webs.Credentials = credentials;
 
-                authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)webs);
+                authenticator.ApplyAuthToSoapClient(webs);
 
                 // Pull collection of webs under the current web
                 collection = (XmlElement)webs.GetWebCollection();
@@ -402,7 +402,7 @@ namespace BdcFields
                 // Assign windows credentials for SharePoint site authentication
                 listService.Credentials = credentials;
 
-                authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
+                authenticator.ApplyAuthToSoapClient(listService);
 
                 // Pull collection of lists under the current web
                 collection = (XmlElement)listService.GetListCollection();
@@ -523,7 +523,7 @@ namespace BdcFields
                 // Assign windows credentials for SharePoint site authentication
                 webs.Credentials = credentials;
 
-                authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)webs);
+                authenticator.ApplyAuthToSoapClient(webs);
 
                 // Pull collection of field metadata, under the current web
                 columnsElement = (XmlElement)webs.GetColumns();
@@ -666,7 +666,7 @@ namespace BdcFields
                     // Assign windows credentials for SharePoint site authentication
                     userGroup.Credentials = ClientCredentials;
 
-                    Context.ApplyAuthToSoapClient((SoapHttpClientProtocol)userGroup);
+                    Context.ApplyAuthToSoapClient(userGroup);
 
                     // Pull the collection of users under the current site
                     response = userGroup.GetUserCollectionFromSite();
@@ -742,7 +742,7 @@ namespace BdcFields
                     // Assign windows credentials for SharePoint site authentication
                     userGroup.Credentials = ClientCredentials;
 
-                    Context.ApplyAuthToSoapClient((SoapHttpClientProtocol)userGroup);
+                    Context.ApplyAuthToSoapClient(userGroup);
 
                     // Pull the collection of groups under the current site
                     response = userGroup.GetGroupCollectionFromSite();
@@ -1276,7 +1276,7 @@ namespace BdcFields
                 // Assign windows credentials for SharePoint site authentication
                 listService.Credentials = credentials;
 
-                authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
+                authenticator.ApplyAuthToSoapClient(listService);
 
                 // Perform checkout
                 listService.CheckOutFile(string.Concat(webUrl, ResourceStrings.Ρ(), fileUrl), ResourceStrings.bkr(), "");
@@ -1314,7 +1314,7 @@ namespace BdcFields
                 // Assign windows credentials for SharePoint site authentication
                 listService.Credentials = credentials;
 
-                authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
+                authenticator.ApplyAuthToSoapClient(listService);
 
                 // Undo the checkout
                 listService.UndoCheckOut(string.Concat(webUrl, ResourceStrings.Ρ(), fileUrl));
@@ -1349,7 +1349,7 @@ namespace BdcFields
                 // Assign windows credentials for SharePoint site authentication
                 listService.Credentials = credentials;
 
-                authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
+                authenticator.ApplyAuthToSoapClient(listService);
 
                 // Perform check in
                 listService.CheckInFile(string.Concat(webUrl, ResourceStrings.Ρ(), fileUrl), comment, string.Format(ResourceStrings.bkq(), (int)checkInType));
@@ -1392,7 +1392,7 @@ namespace BdcFields
                 // Assign windows credentials for SharePoint site authentication
                 people.Credentials = credentials;
 
-                authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)people);
+                authenticator.ApplyAuthToSoapClient(people);
 
                 Pelvera.Dockit.Importing.PeopleManagement.PrincipalInfo[] principals = people.ResolvePrincipals(new string[] { name }, Pelvera.Dockit.Importing.PeopleManagement.SPPrincipalType.All, true);
 

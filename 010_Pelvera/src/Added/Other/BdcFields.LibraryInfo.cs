@@ -115,7 +115,7 @@ namespace BdcFields
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
                     listService.Url = string.Concat(site.SiteUrl, Resources.ResourceStrings.arm());
                     listService.Credentials = site.Credentials;
-                    site.Authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
+                    site.Authenticator.ApplyAuthToSoapClient(listService);
                     listElement = (XmlElement)listService.GetList(url);
                 }
                 catch (Exception ex)

@@ -82,7 +82,7 @@ namespace Contracts
         protected void WriteValue<T>(string column, T value, T defaultValue)
         {
             checkAndCreateRow();
-            m_DataRow[column] = Equals(value, defaultValue) ? (object)System.DBNull.Value : value;
+            m_DataRow[column] = Equals(value, defaultValue) ? System.DBNull.Value : value;
         }
     }
 

@@ -58,7 +58,7 @@ namespace App.IO
 			try
 			{
 				long length = path.Length;
-				if (length < (long)global::g.NativeMethods.MaxPath)
+				if (length < g.NativeMethods.MaxPath)
 				{
 					return false;
 				}
@@ -449,7 +449,7 @@ namespace App.IO
 			global::g.NativeFileMethods.GetShortPathName(fileName, stringBuilder, stringBuilder.Capacity);
 			fileName = stringBuilder.ToString();
 			uint num = global::g.NativeMethods.GetLongPathName(fileName, stringBuilder, stringBuilder.Capacity);
-			if (num > 0u && (long)num < stringBuilder.Capacity)
+			if (num > 0u && num < stringBuilder.Capacity)
 			{
 				// Only the first character is lower-cased, which typically lowers the drive
 				// letter. Returns null when the native call returns 0.

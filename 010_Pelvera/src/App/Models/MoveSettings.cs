@@ -111,7 +111,7 @@ namespace App.Models
 
 
                 // Zero is stored as DBNull, and the getter reads DBNull back as DoNotMove.
-                if ((int)(value) == 0)
+                if (value == 0)
                 {
                     Row[CurrentColumn] = DBNull.Value;
                 }
@@ -156,7 +156,7 @@ namespace App.Models
 
                 // True and false are both written as given; only a column never set reads as the
                 // default true.
-                if ((Boolean)(value) == false)
+                if (value == false)
                 {
                     Row[CurrentColumn] = value;
                 }
@@ -196,7 +196,7 @@ namespace App.Models
 
                 CurrentColumn = Messages.cwi();
 
-                if ((Boolean)(value) == false)
+                if (value == false)
                 {
                     Row[CurrentColumn] = value;
                 }
@@ -236,7 +236,7 @@ namespace App.Models
 
                 CurrentColumn = Messages.cwh();
 
-                if ((Boolean)(value) == false)
+                if (value == false)
                 {
                     Row[CurrentColumn] = value;
                 }

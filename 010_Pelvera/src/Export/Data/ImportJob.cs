@@ -629,7 +629,7 @@ namespace Export.Data
                                 System.Data.DataRow newrow = metadatatable.NewRow();
                                 // More values than columns throws here, and the line is logged and
                                 // skipped. Fewer values leave the rest at their default.
-                                newrow.ItemArray = (object[])vals;
+                                newrow.ItemArray = vals;
                                 metadatatable.Rows.Add(newrow);
                             }
                             count++;

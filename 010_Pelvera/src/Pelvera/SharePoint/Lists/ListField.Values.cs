@@ -41,7 +41,7 @@ namespace Pelvera.SharePoint.Lists
                 return null;
             SP.ClientRuntimeContext context = _field.Context;
             Guid parentId;
-            Taxonomy.TermSetItem parent = Guid.TryParse(parentTermId, out parentId) && parentId != Guid.Empty ? (Taxonomy.TermSetItem)termSet.GetTerm(parentId) : termSet;
+            Taxonomy.TermSetItem parent = Guid.TryParse(parentTermId, out parentId) && parentId != Guid.Empty ? termSet.GetTerm(parentId) : termSet;
             int lcid = _parentList != null && _parentList.Web != null ? _parentList.Web.LcidOfWeb : 1033;
             Taxonomy.Term term = null;
             foreach (string name in termsPath.Split(new[] { '|' }, StringSplitOptions.RemoveEmptyEntries).Select(n => n.Trim()))

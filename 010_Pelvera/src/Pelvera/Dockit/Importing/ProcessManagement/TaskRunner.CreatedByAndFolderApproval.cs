@@ -43,7 +43,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 olist = listDetails;
                 metadataDetails = metadata; absoluteSourcePath1 = absoluteSourcePath;
                 taxonomyField.Name = ValueConstants.SP_FILECREATEDBY;
-                if ((object)_mappingSettings != null)
+                if (_mappingSettings != null)
                 {
                     // A non-empty message here means the service cannot set system users. The
                     // whole mapping is then skipped and only a PartialError with that message is
@@ -221,7 +221,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 absPath = absoluteSourcePath;
                 olist = ofileDetails.List;
                 taxonomyField.Name = ValueConstants.SP_MODIFIEDBY;
-                if ((object)_mappingSettings != null)
+                if (_mappingSettings != null)
                 {
                     // The second argument differs from the created-by call, so the service check
                     // is made for the modified-by field.
@@ -365,7 +365,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 metadataDetails = metadata;
                 absoluteSourcePath1 = absoluteSourcePath;
                 taxonomyField.Name = ValueConstants.SP_CHECKINCOMMENTS;
-                if ((object)_mappingSettings != null)
+                if (_mappingSettings != null)
                 {
                     switch (_mappingSettings.MetadataSettings.CheckInCommentOption)
                     {
@@ -430,7 +430,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 olist1 = olist;
                 // This method reads _taskSettings, not _mappingSettings. When no folder content
                 // type is configured, only the default-type step below runs.
-                if ((object)_taskSettings.FolderContentType != null)
+                if (_taskSettings.FolderContentType != null)
                 {
                     switch (_taskSettings.FolderContentType.SourceType)
                     {
@@ -483,10 +483,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 // Fallback when no type was resolved and the list has content types. The list
                 // default is used only if its name starts with the publishing-workflow prefix. Any
                 // other default gives null, so the folder keeps the type the list gives it.
-                if ((object)contentType == null && olist1.ContentTypeCount > 0)
+                if (contentType == null && olist1.ContentTypeCount > 0)
                 {
                     contentType = olist1.DefaultContentType;
-                    if ((object)contentType != null)
+                    if (contentType != null)
                     {
                         if (contentType.Name.StartsWith(ValueConstants.SP_PUBLISHINGWORKFLOW))
                         { propertyValue = SetContentType(ofolderDetails, contentType.StringId, ocontentTypeDetails, ocontentTypeIDDetails, ref contentType); }
@@ -521,7 +521,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 olist = listDetails;
                 absLocalPath = absoluteSourcePath;
                 taxonomyField.Name = ValueConstants.SP_APPROVALSTATUS;
-                if ((object)_mappingSettings != null)
+                if (_mappingSettings != null)
                 {
                     // A non-empty result means content approval cannot be set on this list. That
                     // message is stored as PartialError without the success prefix the other paths
@@ -653,7 +653,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 taxonomyField.Name = ValueConstants.SP_APPROVALCOMMENTS;
                 // The settings object is checked for null before MetadataSettings is read. If it
                 // is null, the && stops, and an empty comment is returned.
-                if ((object)_mappingSettings != null &&
+                if (_mappingSettings != null &&
                     _mappingSettings.MetadataSettings.FolderContentApprovalStatus != ContentApprovalStatusOptions.None)
                 {
                     switch (_mappingSettings.MetadataSettings.FolderApproverCommentsOption)

@@ -630,7 +630,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 Dictionary<string, object> m = metadata;
                 _actionName = "EnumerateFiles";
                 _actionDestination = destinationFolder.GetUrl();
-                UpdateRunnerUI(_actionName, (long)entryIndex, UIUpdateState.Updating);
+                UpdateRunnerUI(_actionName, entryIndex, UIUpdateState.Updating);
 
                 try
                 {
@@ -677,7 +677,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 Dictionary<string, object> m = metadata;
                 _actionName = "EnumerateFolders";
                 _actionDestination = destinationFolder.GetUrl();
-                UpdateRunnerUI(_actionName, (long)entryIndex, UIUpdateState.Updating);
+                UpdateRunnerUI(_actionName, entryIndex, UIUpdateState.Updating);
 
                 try
                 {
@@ -1216,7 +1216,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         // value when the request protocol type is above 2, and on
                                         // older protocols it gets the business-data prefix in
                                         // front.
-                                        if (typeof(ListDataRemoteObject).Equals(((object)remoteObject).GetType()))
+                                        if (typeof(ListDataRemoteObject).Equals(remoteObject.GetType()))
                                         {
                                             value = compiledValue;
                                         }
@@ -1256,7 +1256,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                                     {
                                                         if (string.Equals(fname, f.GetName(), StringComparison.InvariantCultureIgnoreCase))
                                                         {
-                                                            if (typeof(ListItemRemoteObject).Equals(((object)remoteObject).GetType()))
+                                                            if (typeof(ListItemRemoteObject).Equals(remoteObject.GetType()))
                                                             {
                                                                 SetMetadataValue(remoteObject, f, pair.Value == null ? "" : pair.Value.ToString(), out fstln);
                                                             }
@@ -1307,12 +1307,12 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         {
             // Types are compared exactly, so subclasses of these remote object types are ignored
             // and nothing is written for them.
-            if (typeof(ListItemRemoteObject).Equals(((object)remoteObject).GetType()))
+            if (typeof(ListItemRemoteObject).Equals(remoteObject.GetType()))
             {
                 ((ListItemRemoteObject)remoteObject).SetPropertyValue(internalName, compiledValue);
             }
 
-            else if (typeof(ListRemoteObject).Equals(((object)remoteObject).GetType()))
+            else if (typeof(ListRemoteObject).Equals(remoteObject.GetType()))
             {
                 ((ListRemoteObject)remoteObject).SetPropertyValue(internalName, compiledValue);
             }

@@ -494,7 +494,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                         else if (_taskSettings.IncrementalMigrationDetails.SinceLastImport)
                         {
-                            (spFileUpload as SPFileUploadWeb).ResetStatus();
+                            spFileUpload.ResetStatus();
                             // Imported items are keyed by destination location and physical path
                             // together. Column 2 holds the time used as the lower bound.
                             DataRow currentFileDetails = _tableImportedItems.Rows.Find(new object[] { spFileUpload.DestinationLocation, physicalPath });

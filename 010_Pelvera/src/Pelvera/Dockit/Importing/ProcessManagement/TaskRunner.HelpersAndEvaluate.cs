@@ -323,7 +323,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// </summary>
         double GetSizeFromBytesToKB(long sizeInBytes)
         {
-            double sizeInKiloBytes = (double)sizeInBytes;
+            double sizeInKiloBytes = sizeInBytes;
             if (sizeInKiloBytes > 0)
             {
                 sizeInKiloBytes /= 1024;

@@ -56,7 +56,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 trackInfo = new DestinationItemDetails();
                 itemToMigrate = item;
                 index = itemToMigrate.EntryIndex;
-                docIt = itemToMigrate.RemoteObject as DocitFileInfo;
+                docIt = itemToMigrate.RemoteObject;
                 parentFolder = itemToMigrate.ParentFolder;
                 propertyValue = itemToMigrate.Values;
                 sPath = itemToMigrate.SourcePath;

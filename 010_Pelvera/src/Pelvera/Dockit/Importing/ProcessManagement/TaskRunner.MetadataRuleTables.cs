@@ -766,7 +766,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 {
                     _isQualifiedForLastImport = true;
                     // Reset the status every file
-                    ((FileMetadataObject)mdObj).ResetStatus();
+                    mdObj.ResetStatus();
 
                     String modificationConditionString;
                     if (mdObj.IsSharePointMetadataObject()) // SharePoint doucemnt

@@ -400,7 +400,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 // MapDependents is taken only from the role-assignment template.
                                 // The NTFS option is read even when that template yields no
                                 // mapping.
-                                _isMapDependents = ((MappingBase)_placeHolder).MapDependents;
+                                _isMapDependents = _placeHolder.MapDependents;
                             }
                             _ntfsMappingOption = _taskSettings.PermissionsMappingOptions.NTFSPermissionsMappingOptions;
                         }

@@ -14,7 +14,7 @@ namespace Pelvera.Dockit.Importing.Model.IO
         public static Dictionary<string, string> GetSpecificFileProperties(string path)
         {
             FileSystemSecurity security = System.IO.Directory.Exists(path)
-                ? (FileSystemSecurity)System.IO.Directory.GetAccessControl(path, AccessControlSections.Owner)
+                ? System.IO.Directory.GetAccessControl(path, AccessControlSections.Owner)
                 : System.IO.File.GetAccessControl(path, AccessControlSections.Owner);
             var properties = new Dictionary<string, string>();
             properties[Names.NT_FSO_FILE_OWNER] = security.GetOwner(typeof(NTAccount)).Value;

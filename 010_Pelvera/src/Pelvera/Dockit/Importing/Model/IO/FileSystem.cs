@@ -76,7 +76,7 @@ namespace Pelvera.Dockit.Importing.Model.IO
         /// has no length).</summary>
         public static FileContentProperties GetFileProperties(string path)
         {
-            FileSystemInfo info = System.IO.Directory.Exists(path) ? (FileSystemInfo)new DirectoryInfo(path) : new FileInfo(path);
+            FileSystemInfo info = System.IO.Directory.Exists(path) ? new DirectoryInfo(path) : new FileInfo(path);
             return new FileContentProperties
             {
                 CreationTime = info.CreationTime,
