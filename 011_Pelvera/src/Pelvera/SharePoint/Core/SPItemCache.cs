@@ -35,7 +35,7 @@ namespace Pelvera.SharePoint.Core
             {
                 try
                 {
-                    using (Lists lists = new Lists((ISoapWebRequestConfigurator)soapConfigurator))
+                    using (Lists lists = new Lists(soapConfigurator))
                     {
                         lists.Url = listItem.ContainingList.ParentWeb.Url + "/_vti_bin/lists.asmx";
                         Guid listId = listItem.ContainingList.ID;

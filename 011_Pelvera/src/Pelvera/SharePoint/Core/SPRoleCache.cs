@@ -74,11 +74,11 @@ namespace Pelvera.SharePoint.Core
             Type = role.SelectSingleNode(UILocalized.RoleNodeTypeXPath.Localize(), SPClaimsContext.DefaultNamespaces).EnsureAvailability(UILocalized.RoleNodeTypeException.Localize()).Value;
             Name = role.SelectSingleNode(UILocalized.RoleNodeNameXPath.Localize(), SPClaimsContext.DefaultNamespaces).EnsureAvailability(UILocalized.RoleNodeNameException.Localize()).Value;
 
-            long mask1 = (long)role.SelectSingleNode(UILocalized.RoleNodePermissionMask1XPath.Localize(), SPClaimsContext.DefaultNamespaces).ValueAsLong;
-            long mask2 = (long)role.SelectSingleNode(UILocalized.RoleNodePermissionMask2XPath.Localize(), SPClaimsContext.DefaultNamespaces).ValueAsLong;
+            long mask1 = role.SelectSingleNode(UILocalized.RoleNodePermissionMask1XPath.Localize(), SPClaimsContext.DefaultNamespaces).ValueAsLong;
+            long mask2 = role.SelectSingleNode(UILocalized.RoleNodePermissionMask2XPath.Localize(), SPClaimsContext.DefaultNamespaces).ValueAsLong;
             // The high 32 bits come from the first mask node and the low 32 bits from the second;
             // for example mask1 = 1 and mask2 = 3 give 0x100000003.
-            PermissionMask = ((long)(mask1 << 32 | mask2));
+            PermissionMask = mask1 << 32 | mask2;
             // The flag list is derived once here, so changing PermissionMask later does not update
             // PermissionKinds.
             PermissionKinds = GetPermissionsFromMask((ulong)PermissionMask);
@@ -138,7 +138,7 @@ namespace Pelvera.SharePoint.Core
                     if (kind == PermissionKind.EmptyMask || kind == PermissionKind.FullMask)
                         continue;
 
-                    ulong val1 = (ulong)1;
+                    ulong val1 = 1;
                     // PermissionKind values are one-based bit positions, so kind N is tested
                     // against bit N - 1; for example a kind with value 1 checks bit 0 (mask value
                     // 1), and value 5 checks bit 4 (mask value 16).
