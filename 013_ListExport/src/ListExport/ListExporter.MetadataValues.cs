@@ -52,8 +52,8 @@ namespace ListExport
                             document = (DocumentRecord)exportObject;
                             itemId = document.GetItemId();
                             currentFilePath = filePath;
-                            currentFileName = (string)document.GetItemProperties()[(object)StringTable.ReadStringAt3606Len48()];
-                            currentFileSize = ToKilobyteCount(Convert.ToInt64(document.GetItemProperties()[(object)StringTable.ReadStringAt1942Len24()]));
+                            currentFileName = (string)document.GetItemProperties()[StringTable.ReadStringAt3606Len48()];
+                            currentFileSize = ToKilobyteCount(Convert.ToInt64(document.GetItemProperties()[StringTable.ReadStringAt1942Len24()]));
                             currentFileSizeText = currentFileSize.ToString();
                             // Only source kind 1 reads the item's own dates here; other kinds rely
                             // on the dates passed in.
@@ -171,13 +171,13 @@ namespace ListExport
                                         // The size is kept in the same unit as the count set from
                                         // the item properties earlier; the properties keep bytes.
                                         currentFileSize = ToKilobyteCount(writer.BaseStream.Length);
-                                        if (document.GetItemProperties().ContainsKey((object)StringTable.ReadStringAt1942Len24()))
+                                        if (document.GetItemProperties().ContainsKey(StringTable.ReadStringAt1942Len24()))
                                         {
-                                            document.GetItemProperties()[(object)StringTable.ReadStringAt1942Len24()] = (object)writer.BaseStream.Length;
+                                            document.GetItemProperties()[StringTable.ReadStringAt1942Len24()] = writer.BaseStream.Length;
                                         }
                                         else
                                         {
-                                            document.GetItemProperties().Add((object)StringTable.ReadStringAt1942Len24(), (object)writer.BaseStream.Length);
+                                            document.GetItemProperties().Add(StringTable.ReadStringAt1942Len24(), writer.BaseStream.Length);
                                         }
                                     }
                                     exportFailed = false;
@@ -535,13 +535,13 @@ namespace ListExport
             {
                 if (properties != null)
                 {
-                    if (properties.ContainsKey((object)StringTable.ReadStringAt23068Len32()))
+                    if (properties.ContainsKey(StringTable.ReadStringAt23068Len32()))
                     {
-                        filename = properties[(object)StringTable.ReadStringAt23068Len32()] != null ? properties[(object)StringTable.ReadStringAt23068Len32()].ToString() : "";
+                        filename = properties[StringTable.ReadStringAt23068Len32()] != null ? properties[StringTable.ReadStringAt23068Len32()].ToString() : "";
                     }
-                    else if (properties.Contains((object)StringTable.ReadStringAt3606Len48()))
+                    else if (properties.Contains(StringTable.ReadStringAt3606Len48()))
                     {
-                        filename = properties[(object)StringTable.ReadStringAt3606Len48()] != null ? properties[(object)StringTable.ReadStringAt3606Len48()].ToString() : "";
+                        filename = properties[StringTable.ReadStringAt3606Len48()] != null ? properties[StringTable.ReadStringAt3606Len48()].ToString() : "";
                         if (!string.IsNullOrEmpty(filename))
                         {
                             filename = filename.Replace(StringTable.ReadText0532(), "");
@@ -579,18 +579,18 @@ namespace ListExport
 
                 if (properties != null)
                 {
-                    if (properties.ContainsKey((object)StringTable.ReadStringAt8Len16()))
+                    if (properties.ContainsKey(StringTable.ReadStringAt8Len16()))
                     {
-                        modifiedon = properties[(object)StringTable.ReadStringAt8Len16()] != null ? properties[(object)StringTable.ReadStringAt8Len16()].ToString() : "";
+                        modifiedon = properties[StringTable.ReadStringAt8Len16()] != null ? properties[StringTable.ReadStringAt8Len16()].ToString() : "";
                     }
-                    else if (properties.Contains((object)StringTable.ReadStringAt19548Len40()))
+                    else if (properties.Contains(StringTable.ReadStringAt19548Len40()))
                     {
-                        modifiedon = properties[(object)StringTable.ReadStringAt19548Len40()] != null ? properties[(object)StringTable.ReadStringAt19548Len40()].ToString() : "";
+                        modifiedon = properties[StringTable.ReadStringAt19548Len40()] != null ? properties[StringTable.ReadStringAt19548Len40()].ToString() : "";
                     }
 
-                    if (properties.ContainsKey((object)StringTable.ReadDateHeaderName()))
+                    if (properties.ContainsKey(StringTable.ReadDateHeaderName()))
                     {
-                        modifiedby = properties[(object)StringTable.ReadDateHeaderName()] != null ? properties[(object)StringTable.ReadDateHeaderName()].ToString() : "";
+                        modifiedby = properties[StringTable.ReadDateHeaderName()] != null ? properties[StringTable.ReadDateHeaderName()].ToString() : "";
                     }
 
                     // A null from a ref argument would pass this test and TryParse would just
@@ -598,7 +598,7 @@ namespace ListExport
                     if (modifiedon != string.Empty)
                     {
                         DateTime dateTime = DateTime.Now;
-                        if (DateTime.TryParse(modifiedon, (IFormatProvider)enUS, DateTimeStyles.AssumeUniversal, out dateTime))
+                        if (DateTime.TryParse(modifiedon, enUS, DateTimeStyles.AssumeUniversal, out dateTime))
                         {
                             try
                             {
@@ -612,7 +612,7 @@ namespace ListExport
                     if (modifiedby != string.Empty)
                     {
                         DateTime dateTime = DateTime.Now;
-                        if (DateTime.TryParse(modifiedby, (IFormatProvider)enUS, DateTimeStyles.AssumeUniversal, out dateTime))
+                        if (DateTime.TryParse(modifiedby, enUS, DateTimeStyles.AssumeUniversal, out dateTime))
                         {
                             try
                             {
@@ -646,13 +646,13 @@ namespace ListExport
             {
                 if (properties != null)
                 {
-                    if (properties.ContainsKey((object)StringTable.ReadStringAt16220Len12()))
+                    if (properties.ContainsKey(StringTable.ReadStringAt16220Len12()))
                     {
-                        modifiedbyemail = properties[(object)StringTable.ReadStringAt16220Len12()] != null ? properties[(object)StringTable.ReadStringAt16220Len12()].ToString() : "";
+                        modifiedbyemail = properties[StringTable.ReadStringAt16220Len12()] != null ? properties[StringTable.ReadStringAt16220Len12()].ToString() : "";
                     }
-                    else if (properties.Contains((object)StringTable.ReadStringAt15826Len28()))
+                    else if (properties.Contains(StringTable.ReadStringAt15826Len28()))
                     {
-                        modifiedbyemail = properties[(object)StringTable.ReadStringAt15826Len28()] != null ? properties[(object)StringTable.ReadStringAt15826Len28()].ToString() : "";
+                        modifiedbyemail = properties[StringTable.ReadStringAt15826Len28()] != null ? properties[StringTable.ReadStringAt15826Len28()].ToString() : "";
                         if (modifiedbyemail.Contains(StringTable.ReadText114()))
                         {
                             string userName = DocumentRecord.ExtractLoginName(modifiedbyemail);
@@ -660,13 +660,13 @@ namespace ListExport
                         }
                     }
 
-                    if (properties.ContainsKey((object)StringTable.ReadStringAt14874Len12()))
+                    if (properties.ContainsKey(StringTable.ReadStringAt14874Len12()))
                     {
-                        modifiedby = properties[(object)StringTable.ReadStringAt14874Len12()] != null ? properties[(object)StringTable.ReadStringAt14874Len12()].ToString() : "";
+                        modifiedby = properties[StringTable.ReadStringAt14874Len12()] != null ? properties[StringTable.ReadStringAt14874Len12()].ToString() : "";
                     }
-                    else if (properties.Contains((object)StringTable.ReadStringAt14454Len20()))
+                    else if (properties.Contains(StringTable.ReadStringAt14454Len20()))
                     {
-                        modifiedby = properties[(object)StringTable.ReadStringAt14454Len20()] != null ? properties[(object)StringTable.ReadStringAt14454Len20()].ToString() : "";
+                        modifiedby = properties[StringTable.ReadStringAt14454Len20()] != null ? properties[StringTable.ReadStringAt14454Len20()].ToString() : "";
                         if (modifiedby.Contains(StringTable.ReadText114()))
                         {
                             string userName = DocumentRecord.ExtractLoginName(modifiedby);
@@ -696,13 +696,13 @@ namespace ListExport
             {
                 if (item != null && item.GetItemProperties() != null)
                 {
-                    if (item.GetItemProperties().Contains((object)StringTable.ReadStringAt3606Len48()))
+                    if (item.GetItemProperties().Contains(StringTable.ReadStringAt3606Len48()))
                     {
-                        filename = (string)item.GetItemProperties()[(object)StringTable.ReadStringAt3606Len48()];
+                        filename = (string)item.GetItemProperties()[StringTable.ReadStringAt3606Len48()];
                     }
-                    else if (item.GetItemProperties().ContainsKey((object)StringTable.ReadStringAt23068Len32()))
+                    else if (item.GetItemProperties().ContainsKey(StringTable.ReadStringAt23068Len32()))
                     {
-                        filename = (string)item.GetItemProperties()[(object)StringTable.ReadStringAt23068Len32()];
+                        filename = (string)item.GetItemProperties()[StringTable.ReadStringAt23068Len32()];
                     }
                     else
                     {
@@ -730,17 +730,17 @@ namespace ListExport
             string filename = string.Empty;
             try
             {
-                if (item.GetFieldValues().Contains((object)StringTable.ReadText0262()))
+                if (item.GetFieldValues().Contains(StringTable.ReadText0262()))
                 {
-                    filename = item.GetFieldValues()[(object)StringTable.ReadText0262()].ToString();
+                    filename = item.GetFieldValues()[StringTable.ReadText0262()].ToString();
                 }
-                else if (item.GetFieldValues().Contains((object)StringTable.ReadModifiedFieldKey()))
+                else if (item.GetFieldValues().Contains(StringTable.ReadModifiedFieldKey()))
                 {
-                    filename = item.GetFieldValues()[(object)StringTable.ReadModifiedFieldKey()].ToString();
+                    filename = item.GetFieldValues()[StringTable.ReadModifiedFieldKey()].ToString();
                 }
-                else if (item.GetItemProperties().Contains((object)StringTable.ReadText0482()))
+                else if (item.GetItemProperties().Contains(StringTable.ReadText0482()))
                 {
-                    filename = item.GetItemProperties()[(object)StringTable.ReadText0482()].ToString();
+                    filename = item.GetItemProperties()[StringTable.ReadText0482()].ToString();
                 }
             }
             catch (Exception ex)
@@ -774,7 +774,7 @@ namespace ListExport
                 {
                     columnInfo = new ColumnInfo();
                     columnName = column.GetColumnName();
-                    columnInfo = (ColumnInfo)columnValues[(object)columnName];
+                    columnInfo = (ColumnInfo)columnValues[columnName];
                     value = null;
                     if (useItemValues)
                     {
@@ -782,13 +782,13 @@ namespace ListExport
                         {
                             if (itemValues != null)
                             {
-                                value = itemValues[(object)columnName];
+                                value = itemValues[columnName];
                             }
                         }
                         catch (Exception ex)
                         {
-                            errors.AppendFormat(StringTable.ReadText0422(), (object)column.GetColumnDisplayName(), (object)ex.Message);
-                            LogProvider.GetLogger().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText0432(), new object[] { column.GetColumnDisplayName(), columnName, (object)columnInfo.IsNullable, ex.Message });
+                            errors.AppendFormat(StringTable.ReadText0422(), column.GetColumnDisplayName(), ex.Message);
+                            LogProvider.GetLogger().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText0432(), new object[] { column.GetColumnDisplayName(), columnName, columnInfo.IsNullable, ex.Message });
                         }
                         finally
                         {
@@ -806,7 +806,7 @@ namespace ListExport
                                         // leaves the day as is.
                                         if (context.GetConnection().GetServerInfo().GetVersionFamily() == SPVersionFamily.Foundation2010 && context.GetSourceKind() == 1)
                                         {
-                                            if (DateTime.TryParse(columnInfo.DefaultValue.ToString(), (IFormatProvider)culture, DateTimeStyles.None, out dateTime))
+                                            if (DateTime.TryParse(columnInfo.DefaultValue.ToString(), culture, DateTimeStyles.None, out dateTime))
                                             {
                                                 try
                                                 {
@@ -822,7 +822,7 @@ namespace ListExport
                                                 catch (Exception ex)
                                                 {
                                                     dateTime = DateTime.Now;
-                                                    errors.AppendFormat(StringTable.ReadText0422(), (object)column.GetColumnDisplayName(), (object)ex.Message);
+                                                    errors.AppendFormat(StringTable.ReadText0422(), column.GetColumnDisplayName(), ex.Message);
                                                     LogProvider.GetLogger().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText0442(), new object[] { column.GetColumnDisplayName(), columnName, ex.Message });
                                                 }
                                                 finally
@@ -832,7 +832,7 @@ namespace ListExport
                                             }
                                         }
                                     }
-                                    else if (DateTime.TryParse(columnInfo.DefaultValue.ToString(), (IFormatProvider)culture, DateTimeStyles.AssumeUniversal, out dateTime))
+                                    else if (DateTime.TryParse(columnInfo.DefaultValue.ToString(), culture, DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
                                         try
                                         {
@@ -844,7 +844,7 @@ namespace ListExport
                                     }
                                 }
                             }
-                            columnValues[(object)columnName] = columnInfo;
+                            columnValues[columnName] = columnInfo;
                         }
                     }
                     else if (fieldValues != null && fieldValues.ContainsKey(CryptoHelper.FieldNameResolver.GetColumnKey(columnInfo.CanonicalType)))
@@ -866,15 +866,15 @@ namespace ListExport
                                             // parse; only the first also converts to UTC, so the
                                             // same instant may come out differently depending on
                                             // which pattern matched.
-                                            if (DateTime.TryParseExact(columnInfo.DefaultValue.ToString(), StringTable.ReadText0452(), (IFormatProvider)culture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dateTime1))
+                                            if (DateTime.TryParseExact(columnInfo.DefaultValue.ToString(), StringTable.ReadText0452(), culture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dateTime1))
                                             {
                                                 columnInfo.DefaultValue = dateTime1.ToString();
                                             }
-                                            else if (DateTime.TryParseExact(columnInfo.DefaultValue.ToString(), StringTable.ReadText0462(), (IFormatProvider)culture, DateTimeStyles.AssumeUniversal, out dateTime1))
+                                            else if (DateTime.TryParseExact(columnInfo.DefaultValue.ToString(), StringTable.ReadText0462(), culture, DateTimeStyles.AssumeUniversal, out dateTime1))
                                             {
                                                 columnInfo.DefaultValue = dateTime1.ToString();
                                             }
-                                            else if (DateTime.TryParse(columnInfo.DefaultValue.ToString(), (IFormatProvider)culture, DateTimeStyles.AssumeUniversal, out dateTime1))
+                                            else if (DateTime.TryParse(columnInfo.DefaultValue.ToString(), culture, DateTimeStyles.AssumeUniversal, out dateTime1))
                                             {
                                                 columnInfo.DefaultValue = dateTime1.ToString();
                                             }
@@ -883,7 +883,7 @@ namespace ListExport
                                     else
                                     {
                                         DateTime dateTime1 = DateTime.Now;
-                                        if (!columnInfo.IsLookup && DateTime.TryParse(columnInfo.DefaultValue.ToString(), (IFormatProvider)culture, DateTimeStyles.AssumeUniversal, out dateTime1))
+                                        if (!columnInfo.IsLookup && DateTime.TryParse(columnInfo.DefaultValue.ToString(), culture, DateTimeStyles.AssumeUniversal, out dateTime1))
                                         {
                                             try
                                             {
@@ -914,12 +914,12 @@ namespace ListExport
                         }
                         catch (Exception ex)
                         {
-                            errors.AppendFormat(StringTable.ReadText0422(), (object)column.GetColumnDisplayName(), (object)ex.Message);
-                            LogProvider.GetLogger().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText0432(), new object[] { column.GetColumnDisplayName(), columnName, (object)columnInfo.IsNullable, ex.Message });
+                            errors.AppendFormat(StringTable.ReadText0422(), column.GetColumnDisplayName(), ex.Message);
+                            LogProvider.GetLogger().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText0432(), new object[] { column.GetColumnDisplayName(), columnName, columnInfo.IsNullable, ex.Message });
                         }
                         finally
                         {
-                            columnValues[(object)columnName] = columnInfo;
+                            columnValues[columnName] = columnInfo;
                         }
                     }
                     else
@@ -927,7 +927,7 @@ namespace ListExport
                         // Columns with no matching field value are reset to null so a value from
                         // the previous item is not reused.
                         columnInfo.DefaultValue = value;
-                        columnValues[(object)columnName] = columnInfo;
+                        columnValues[columnName] = columnInfo;
                     }
                 }
             }

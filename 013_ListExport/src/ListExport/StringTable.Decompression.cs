@@ -23,19 +23,19 @@ namespace ListExport
 			uint result;
 			if (byteCount == 1)
 			{
-				result = (uint)data[offset];
+				result = data[offset];
 			}
 			else if (byteCount == 2)
 			{
-				result = (uint)data[offset] + (uint)((uint)data[offset + 1] << 8);
+				result = data[offset] + ((uint)data[offset + 1] << 8);
 			}
 			else if (byteCount == 3)
 			{
-				result = (uint)data[offset] + ((uint)((uint)data[offset + 1] << 8) + (uint)((uint)data[offset + 2] << 16));
+				result = data[offset] + (((uint)data[offset + 1] << 8) + ((uint)data[offset + 2] << 16));
 			}
 			else if (byteCount == 4)
 			{
-				result = (uint)data[offset] + (uint)((uint)data[offset + 1] << 8) + (uint)((uint)data[offset + 2] << 16) + (uint)((uint)data[offset + 3] << 24);
+				result = data[offset] + ((uint)data[offset + 1] << 8) + ((uint)data[offset + 2] << 16) + ((uint)data[offset + 3] << 24);
 			}
 			else
 			{
@@ -61,7 +61,7 @@ namespace ListExport
 			int result;
 			if (StringTable.ReadUnsigned(data, offset, 4) != 961696590u)
 			{
-				int headerFieldSize = (((int)data[offset] & 2) == 2) ? 4 : 1;
+				int headerFieldSize = ((data[offset] & 2) == 2) ? 4 : 1;
 				uint value = StringTable.ReadUnsigned(data, offset + headerFieldSize + 1, headerFieldSize);
 				// The mask keeps only headerFieldSize bytes, so a 1-byte field is masked with
 				// 0xFF.
@@ -83,7 +83,7 @@ namespace ListExport
 			int result;
 			if (StringTable.ReadUnsigned(data, offset, 4) != 961696590u)
 			{
-				int headerFieldSize = (((int)data[offset] & 2) == 2) ? 4 : 1;
+				int headerFieldSize = ((data[offset] & 2) == 2) ? 4 : 1;
 				uint value = StringTable.ReadUnsigned(data, offset + 1, headerFieldSize);
 				result = (int)(value & (uint.MaxValue >> (4 - headerFieldSize) * 8));
 			}
@@ -278,11 +278,11 @@ namespace ListExport
 			}
 			else
 			{
-				int headerFieldSize = (((int)source[sourceOffset] & 2) == 2) ? 4 : 1;
+				int headerFieldSize = ((source[sourceOffset] & 2) == 2) ? 4 : 1;
 				// The header is a flag byte plus two size fields, so it is 3 bytes with 1-byte
 				// fields or 9 bytes with 4-byte fields.
 				int headerLength = 2 * headerFieldSize + 1;
-				if (((int)source[sourceOffset] & 1) == 1)
+				if ((source[sourceOffset] & 1) == 1)
 				{
 					StringTable.DecodeLz(source, sourceOffset + headerLength, compressedSize, destination, destinationOffset, size);
 				}

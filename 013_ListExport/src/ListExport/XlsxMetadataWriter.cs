@@ -152,7 +152,7 @@ namespace ListExport
                         FieldSpec column = _formattedColumns[i];
                         // A missing value is written as an empty string rather than being skipped,
                         // so cells stay aligned with the header columns.
-                        fieldValue = _tableDataRow[(object)column.Key];
+                        fieldValue = _tableDataRow[column.Key];
                         string strValue = fieldValue != null ? fieldValue.ToString() : "";
                         WriteCell(column, strValue, i);
                     }

@@ -594,7 +594,7 @@ namespace App.ExportFilters {
                     {
                         // Shifts the parsed time back by TimeOffsetMinutes before taking the date.
                         // For example, with an offset of 120, 01:30 becomes the previous day.
-                        value = minValue.AddMinutes((double)-TimeOffsetMinutes).Date.ToString(StringTable.Җ());
+                        value = minValue.AddMinutes(-TimeOffsetMinutes).Date.ToString(StringTable.Җ());
                     }
                 }
                 else if (string.Equals(fieldType, StringTable.ү()))
@@ -1022,7 +1022,7 @@ namespace App.ExportFilters {
                     time3 = DateTime.Today.Date;
                     // Subtracting Day-1 gives the first of the month. For example, the 17th minus
                     // 16 days is the 1st.
-                    time2 = time3.AddDays((double)(1 - time3.Day));
+                    time2 = time3.AddDays(1 - time3.Day);
                 }
                 catch (Exception exception2)
                 {
@@ -1081,8 +1081,8 @@ namespace App.ExportFilters {
                     // Going back Day days lands on the last day of the previous month. For
                     // example, March 17th minus 17 is February 28th or 29th, and the start is then
                     // the 1st of that month.
-                    time3 = time.AddDays((double)-time.Day);
-                    time2 = time3.AddDays((double)(1 - time3.Day));
+                    time3 = time.AddDays(-time.Day);
+                    time2 = time3.AddDays(1 - time3.Day);
                 }
                 catch (Exception exception4)
                 {
@@ -1214,7 +1214,7 @@ namespace App.ExportFilters {
                     time = DateTime.MinValue;
                     if (DateTime.TryParse(value, out time))
                     {
-                        return (value = time.AddMinutes((double)-TimeOffsetMinutes).Date.ToString(StringTable.Җ()));
+                        return (value = time.AddMinutes(-TimeOffsetMinutes).Date.ToString(StringTable.Җ()));
                     }
                 }
                 else if (string.Equals(fieldType, StringTable.ү(), StringComparison.InvariantCultureIgnoreCase))
