@@ -190,7 +190,7 @@ namespace ExportTasks
         internal SqliteWriter Database => itemDatabase;
 
         /// <summary>The path of the task-wide item database, as CreateDatabaseAsync builds it.</summary>
-        internal static string DatabasePath => string.Format(App.Resources.StringTable.DatabasePathFormat(), string.Concat(AppFolders.GetDataFolder(), App.Resources.StringTable.PathSeparatorText(), ((Pelvera.SPListX.TaskBase)TaskSettings).GetTaskName()), App.Resources.StringTable.DatabaseKey());
+        internal static string DatabasePath => string.Format(App.Resources.StringTable.DatabasePathFormat(), string.Concat(AppFolders.GetDataFolder(), App.Resources.StringTable.PathSeparatorText(), TaskSettings.GetTaskName()), App.Resources.StringTable.DatabaseKey());
 
         /// <summary>What the tasks did.</summary>
         internal TransferStatistics TransferTally => transferStatistics;

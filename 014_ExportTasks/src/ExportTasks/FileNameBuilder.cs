@@ -52,7 +52,7 @@ namespace ExportTasks
 					// Replacements run in this order, so a value inserted early that contains a
 					// later token text will itself be replaced.
 					result = result.Replace(StringTable.ReadDateToken(), DateTime.Now.ToString(StringTable.ReadDateFormat()));
-					result = result.Replace(StringTable.ReadTextAt16792Length20(), ((TaskBase)SharePointListExporter.TaskSettings).GetTaskName());
+					result = result.Replace(StringTable.ReadTextAt16792Length20(), SharePointListExporter.TaskSettings.GetTaskName());
 					result = result.Replace(StringTable.ReadTextAt20728Length12(), Guid.NewGuid().ToString(StringTable.DecodeAt132Len2()));
 					result = result.Replace(StringTable.ReadTextAt20414Length26(), Convert.ToDateTime(this.item.GetCreated(), CultureInfo.InvariantCulture).ToString(StringTable.ReadDateFormat()));
 					result = result.Replace(StringTable.ReadTextAt20260Length28(), Convert.ToDateTime(this.item.GetModified(), CultureInfo.InvariantCulture).ToString(StringTable.ReadDateFormat()));
@@ -205,7 +205,7 @@ namespace ExportTasks
 					string fullFileTitle = array[num - 2];
 					result = SharePointListExporter.TaskSettings.FileOptions.AlternateFileName.Trim();
 					result = result.Replace(StringTable.ReadDateToken(), DateTime.Now.ToString(StringTable.ReadDateFormat()));
-					result = result.Replace(StringTable.ReadTextAt16792Length20(), ((TaskBase)SharePointListExporter.TaskSettings).GetTaskName());
+					result = result.Replace(StringTable.ReadTextAt16792Length20(), SharePointListExporter.TaskSettings.GetTaskName());
 					result = result.Replace(StringTable.ReadTextAt20728Length12(), Guid.NewGuid().ToString(StringTable.DecodeAt132Len2()));
 					result = result.Replace(StringTable.ReadTextAt20414Length26(), Convert.ToDateTime(this.item.GetCreated(), CultureInfo.InvariantCulture).ToString(StringTable.ReadDateFormat()));
 					result = result.Replace(StringTable.ReadTextAt20260Length28(), Convert.ToDateTime(this.item.GetModified(), CultureInfo.InvariantCulture).ToString(StringTable.ReadDateFormat()));
@@ -364,7 +364,7 @@ namespace ExportTasks
 					text = text.Replace(StringTable.ReadTextAt6480Length20(), this.item.GetTitle());
 					text = text.Replace(StringTable.ReadTextAt7204Length20(), this.item.GetList().GetTitle());
 					text = text.Replace(StringTable.ReadWebTitleToken(), this.item.GetList().GetWeb().GetTitle());
-					text = text.Replace(StringTable.ReadTextAt16792Length20(), ((TaskBase)SharePointListExporter.TaskSettings).GetTaskName());
+					text = text.Replace(StringTable.ReadTextAt16792Length20(), SharePointListExporter.TaskSettings.GetTaskName());
 					text = text.Replace(StringTable.ReadDateToken(), DateTime.Now.ToString(StringTable.ReadDateFormat()));
 				}
 			}

@@ -34,7 +34,7 @@ namespace ExportTasks
             bool result;
             bool flag = true;
             // The item count is narrowed to int; a count above int.MaxValue would not fit.
-            itemCount = (int)exportOptions.GetItemCount();
+            itemCount = exportOptions.GetItemCount();
             ruleLevel = 1;
             totalSize = exportOptions.GetTotalSize();
             try

@@ -266,11 +266,11 @@ namespace ExportTasks
                 // The settings file is copied into the activity folder on every run. File.Copy
                 // without overwrite throws if the copy already exists, and the outer catch then
                 // returns FailedInPreExecution.
-                File.Copy(((TaskBase)base.settings).GetSettingsFilePath(), string.Concat(ServerConnectionBase.DefaultLibraryName, StringTable.SettingsCopyName()));
+                File.Copy(settings.GetSettingsFilePath(), string.Concat(ServerConnectionBase.DefaultLibraryName, StringTable.SettingsCopyName()));
 
-                if (File.Exists(((TaskBase)base.settings).GetSourceFilePath()))
+                if (File.Exists(settings.GetSourceFilePath()))
                 {
-                    File.Copy(((TaskBase)base.settings).GetSourceFilePath(), string.Concat(ServerConnectionBase.DefaultLibraryName, StringTable.ReadText214()));
+                    File.Copy(settings.GetSourceFilePath(), string.Concat(ServerConnectionBase.DefaultLibraryName, StringTable.ReadText214()));
                 }
 
                 this.maxFileNameLength = base.settings.FileOptions.MaxAllowedFileNameLength;
@@ -581,7 +581,7 @@ namespace ExportTasks
                         var listId = string.Empty;
                         var viewName = string.Empty;
 
-                        if (((TaskBase)base.settings).GetTaskType() == StringTable.DetailedTaskType())
+                        if (settings.GetTaskType() == StringTable.DetailedTaskType())
                         {
                             option = System.DBNull.Value.Equals(row[StringTable.OptionColumnName()]) ? "" : row[StringTable.OptionColumnName()].ToString();
                             viewName = System.DBNull.Value.Equals(row[StringTable.ViewColumnName()]) ? "" : row[StringTable.ViewColumnName()].ToString();
@@ -599,7 +599,7 @@ namespace ExportTasks
                                 listId = System.DBNull.Value.Equals(row[StringTable.ListIdColumnName()]) ? "" : row[StringTable.ListIdColumnName()].ToString();
                             }
                         }
-                        else if (((TaskBase)base.settings).GetTaskType() == StringTable.UrlTaskType())
+                        else if (settings.GetTaskType() == StringTable.UrlTaskType())
                         {
                             var originalUrl = sourceUrl;
 
@@ -1300,7 +1300,7 @@ namespace ExportTasks
             {
                 // This database is task-wide and named after the task. Each list gets its own
                 // store in ResolveItemAsync.
-                itemDatabase = new SqliteWriter(string.Format(StringTable.DatabasePathFormat(), string.Concat(AppFolders.GetDataFolder(), StringTable.PathSeparatorText(), ((TaskBase)base.settings).GetTaskName()), StringTable.DatabaseKey()), default(CancellationToken));
+                itemDatabase = new SqliteWriter(string.Format(StringTable.DatabasePathFormat(), string.Concat(AppFolders.GetDataFolder(), StringTable.PathSeparatorText(), settings.GetTaskName()), StringTable.DatabaseKey()), default(CancellationToken));
                 await itemDatabase.CreateOrOpenAsync();
 
                 var command = new SQLiteCommand(string.Format(StringTable.CreateTableFormat(), StringTable.ItemTableName()));
@@ -1368,10 +1368,10 @@ namespace ExportTasks
                 if (definition.ItemKind == ItemType.List || definition.ItemKind == default(ItemType) || definition.ItemKind == ItemType.SubSite)
                 {
                     Interlocked.Increment(ref counters.SkippedItemCount);
-                    Interlocked.Add(ref counters.ExportedFieldCount, (long)list.GetFieldCount());
+                    Interlocked.Add(ref counters.ExportedFieldCount, list.GetFieldCount());
 
                     var items = await list.GetListItemsAsync();
-                    Interlocked.Add(ref counters.FailedItemCount, (long)items.Count);
+                    Interlocked.Add(ref counters.FailedItemCount, items.Count);
 
                     // The callback returns CanContinue, so the enumerator is told after every item
                     // whether the run may go on.
@@ -1829,7 +1829,7 @@ namespace ExportTasks
         private bool OpenSourceReader()
         {
             try {
-                if (((TaskBase)base.settings).GetTaskType() == StringTable.SearchTaskType() && base.settings.SearchOptions.SearchBy == SearchKind.FileContents)
+                if (settings.GetTaskType() == StringTable.SearchTaskType() && base.settings.SearchOptions.SearchBy == SearchKind.FileContents)
                 {
                     totalRowCount = base.settings.GetSearchSource().GetTotalRowCount();
 

@@ -29,15 +29,15 @@ namespace ExportTasks
             cancellationToken = token;
             sessionId = Guid.NewGuid();
             batchBlock = new BatchBlock<SQLiteCommand>(50, new GroupingDataflowBlockOptions { BoundedCapacity = 50 });
-            writerBlock = new ActionBlock<SQLiteCommand[]>((Func<SQLiteCommand[], Task>)((entities) =>
+            writerBlock = new ActionBlock<SQLiteCommand[]>((entities) =>
             {
                 return this.WriteBatchAsync(entities);
-            }), new ExecutionDataflowBlockOptions
+            }, new ExecutionDataflowBlockOptions
             {
                 BoundedCapacity = 1,
                 MaxDegreeOfParallelism = 1
             });
-            this.batchBlock.LinkTo((ITargetBlock<SQLiteCommand[]>) this.writerBlock, new DataflowLinkOptions()
+            this.batchBlock.LinkTo(writerBlock, new DataflowLinkOptions()
             {
                 PropagateCompletion = true
             });
@@ -417,7 +417,7 @@ namespace ExportTasks
         /// </summary>
         internal void Close2()
         {
-            if ((object) this.connection != null)
+            if (connection != null)
             {
                 (this.connection).Close();
                 this.connection.Dispose();

@@ -91,7 +91,7 @@ namespace FileSystem
                     if (filemode == System.IO.FileMode.Append)
                         fileaccess = NativeFileMethods.FileAccess.FileAppend;
                     else
-                        fileaccess = (NativeFileMethods.FileAccess)(NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write);
+                        fileaccess = NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write;
                     // The FileMode value is cast directly to the native creation disposition. The
                     // opened file is not shared with any other opener.
                     FileHandle = NativeFileMethods.CreateFile(ToExtendedPath(filepath),
@@ -152,7 +152,7 @@ namespace FileSystem
                         ofilemode = NativeFileMethods.CreationDisposition.OpenExisting;
                     }
                     else
-                        ofileaccess = (NativeFileMethods.FileAccess)(NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write);
+                        ofileaccess = NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write;
 
                     FileHandle = NativeFileMethods.CreateFile(ToExtendedPath(filepath),
                          ofileaccess,
@@ -288,8 +288,8 @@ namespace FileSystem
                             new string[] { StringTable.ReadTextAt31970Length38(), new System.ComponentModel.Win32Exception(lastError).Message });
                         return 0;
                     }
-                    var hi = (uint)ofilesize.nFileSizeHigh;
-                    var lo = (uint)ofilesize.nFileSizeLow;
+                    var hi = ofilesize.nFileSizeHigh;
+                    var lo = ofilesize.nFileSizeLow;
                     // Joins the two 32-bit halves. For example, hi 1 and lo 5 give 4294967301.
                     return fileSize = ((long)hi << 32) + lo;
                 }
@@ -441,7 +441,7 @@ namespace FileSystem
         {
             sHadle = NativeFileMethods.CreateFile(
                 ToExtendedPath(filepath),
-                (NativeFileMethods.FileAccess)(NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write),
+                NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write,
                 NativeFileMethods.FileShare.Read | NativeFileMethods.FileShare.Write,
                 IntPtr.Zero,
                 NativeFileMethods.CreationDisposition.OpenExisting,

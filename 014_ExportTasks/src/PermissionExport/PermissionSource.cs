@@ -114,7 +114,7 @@ namespace PermissionExport
 							Group group = new Group();
 							group.OwnerTitle = siteGroup.OwnerTitle;
 							group.Name = siteGroup.LoginName;
-							group.ID = ((Principal)siteGroup).Id.ToString();
+							group.ID = siteGroup.Id.ToString();
 							// The two type checks are independent; if neither key matches, the
 							// group's Type is left unset.
 							if (siteContext.PrincipalType == StringTable.ReadText027())
@@ -147,14 +147,14 @@ namespace PermissionExport
 					using (ClientContext clientContext = xmlClient.CreateClientContext(siteContext.GetList().GetWeb().GetUrl()))
 					{
 						SiteGroup siteGroup = clientContext.Web.SiteGroups.GetById(groupId);
-						clientContext.Load(siteGroup, (SiteGroup g) => ((Principal)g).Id, (SiteGroup g) => g.LoginName, (SiteGroup g) => g.OwnerTitle);
+						clientContext.Load(siteGroup, (SiteGroup g) => g.Id, (SiteGroup g) => g.LoginName, (SiteGroup g) => g.OwnerTitle);
 						await clientContext.ExecuteQueryAsync();
 						if (siteGroup != null)
 						{
 							Group group = new Group();
 							group.OwnerTitle = siteGroup.OwnerTitle;
 							group.Name = siteGroup.LoginName;
-							group.ID = ((Principal)siteGroup).Id.ToString();
+							group.ID = siteGroup.Id.ToString();
 							if (principalType == StringTable.ReadText027())
 							{
 								group.Type = StringTable.ReadText028();
@@ -186,12 +186,12 @@ namespace PermissionExport
 					using (ClientContext clientContext = xmlClient.CreateClientContext(siteContext.GetList().GetWeb().GetUrl()))
 					{
 						SiteGroup siteGroup = clientContext.Web.SiteGroups.GetById(Convert.ToInt32(group.ID));
-						clientContext.Load(siteGroup, (SiteGroup g) => ((Principal)g).Id, (SiteGroup g) => g.LoginName, (SiteGroup g) => g.OwnerTitle);
+						clientContext.Load(siteGroup, (SiteGroup g) => g.Id, (SiteGroup g) => g.LoginName, (SiteGroup g) => g.OwnerTitle);
 						await clientContext.ExecuteQueryAsync();
 						if (siteGroup != null)
 						{
 							string loginName = siteGroup.LoginName;
-							group.ID = ((Principal)siteGroup).Id.ToString();
+							group.ID = siteGroup.Id.ToString();
 							group.Name = loginName;
 							group.OwnerTitle = siteGroup.OwnerTitle;
 							if (group.Name.Contains(StringTable.ReadText020()))
@@ -226,16 +226,16 @@ namespace PermissionExport
 				try
 				{
 					XPathDocument xPathDocument = await xmlClient.GetXmlAsync(string.Format(StringTable.RoleAssignmentsUrlFormat(), siteContext.GetList().GetWeb().GetUrl(), siteContext.GetList().GetId().ToString(), siteContext.GetItemId()));
-					XPathNodeIterator xPathNodeIterator = xPathDocument.CreateNavigator().Select(StringTable.ReadText016(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces);
+					XPathNodeIterator xPathNodeIterator = xPathDocument.CreateNavigator().Select(StringTable.ReadText016(), ExportApi.ExportHooks.DefaultNamespaces);
 					string principalName = string.Empty;
 					string roles = string.Empty;
 					while (xPathNodeIterator.MoveNext())
 					{
-						XPathNavigator xPathNavigator = (XPathNavigator)xPathNodeIterator.Current;
-						int num = xPathNavigator.SelectSingleNode(StringTable.PrincipalIdPath(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).ValueAsInt;
+						XPathNavigator xPathNavigator = xPathNodeIterator.Current;
+						int num = xPathNavigator.SelectSingleNode(StringTable.PrincipalIdPath(), ExportApi.ExportHooks.DefaultNamespaces).ValueAsInt;
 						XPathNavigator xPathNavigator2 = (await xmlClient.GetXmlAsync(string.Format(StringTable.MemberUrlFormat(), siteContext.GetList().GetWeb().GetUrl(), siteContext.GetList().GetId().ToString(), siteContext.GetItemId(), num)))?.CreateNavigator();
-						string value = xPathNavigator2?.SelectSingleNode(StringTable.LoginNamePath(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
-						string value2 = xPathNavigator2?.SelectSingleNode(StringTable.TitlePath(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
+						string value = xPathNavigator2?.SelectSingleNode(StringTable.LoginNamePath(), ExportApi.ExportHooks.DefaultNamespaces).Value;
+						string value2 = xPathNavigator2?.SelectSingleNode(StringTable.TitlePath(), ExportApi.ExportHooks.DefaultNamespaces).Value;
 						XPathNavigator xPathNavigator3 = xPathNavigator2;
 						string value3;
 						if (xPathNavigator3 == null)
@@ -244,7 +244,7 @@ namespace PermissionExport
 						}
 						else
 						{
-							value3 = xPathNavigator3.SelectSingleNode(StringTable.PrincipalTypePath(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
+							value3 = xPathNavigator3.SelectSingleNode(StringTable.PrincipalTypePath(), ExportApi.ExportHooks.DefaultNamespaces).Value;
 						}
 						string principalType = value3;
 						// Groups are shown by their title and other principals by their login
@@ -274,9 +274,9 @@ namespace PermissionExport
 							XPathDocument xPathDocument2 = await xmlClient.GetXmlAsync(string.Format(StringTable.RoleBindingsUrlFormat(), siteContext.GetList().GetWeb().GetUrl(), siteContext.GetList().GetId().ToString(), siteContext.GetItemId(), num));
 							if (xPathDocument2 != null)
 							{
-								foreach (XPathNavigator item in xPathDocument2.CreateNavigator().Select(StringTable.ReadText016(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces))
+								foreach (XPathNavigator item in xPathDocument2.CreateNavigator().Select(StringTable.ReadText016(), ExportApi.ExportHooks.DefaultNamespaces))
 								{
-									string value4 = item.SelectSingleNode(StringTable.RoleNamePath(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
+									string value4 = item.SelectSingleNode(StringTable.RoleNamePath(), ExportApi.ExportHooks.DefaultNamespaces).Value;
 									roles = roles + value4 + StringTable.RoleSeparator();
 								}
 								// Trims only commas, so trailing separator characters other than a
@@ -319,14 +319,14 @@ namespace PermissionExport
 					XPathDocument xPathDocument = await xmlClient.GetXmlAsync(string.Format(StringTable.ReadText025(), siteContext.GetWeb().GetUrl(), groupId));
 					if (xPathDocument != null)
 					{
-						foreach (XPathNavigator item in xPathDocument.CreateNavigator().Select(StringTable.ReadText016(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces))
+						foreach (XPathNavigator item in xPathDocument.CreateNavigator().Select(StringTable.ReadText016(), ExportApi.ExportHooks.DefaultNamespaces))
 						{
 							Group group = new Group();
-							string name = item.SelectSingleNode(StringTable.ReadText019(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
+							string name = item.SelectSingleNode(StringTable.ReadText019(), ExportApi.ExportHooks.DefaultNamespaces).Value;
 							group.Name = name;
-							string iD = item.SelectSingleNode(StringTable.ReadText017(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
+							string iD = item.SelectSingleNode(StringTable.ReadText017(), ExportApi.ExportHooks.DefaultNamespaces).Value;
 							group.ID = iD;
-							string ownerTitle = item.SelectSingleNode(StringTable.ReadText026(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
+							string ownerTitle = item.SelectSingleNode(StringTable.ReadText026(), ExportApi.ExportHooks.DefaultNamespaces).Value;
 							group.OwnerTitle = ownerTitle;
 							if (principalType == StringTable.ReadText027())
 							{
@@ -363,7 +363,7 @@ namespace PermissionExport
 					{
 						return;
 					}
-					foreach (XPathNavigator item in xPathDocument.CreateNavigator().Select(StringTable.ReadText016(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces))
+					foreach (XPathNavigator item in xPathDocument.CreateNavigator().Select(StringTable.ReadText016(), ExportApi.ExportHooks.DefaultNamespaces))
 					{
 						// A malformed member entry is logged and skipped, so the remaining members
 						// are still added.
@@ -371,9 +371,9 @@ namespace PermissionExport
 						{
 							// ValueAsInt throws on a non-numeric id, which is caught by the
 							// per-member handler.
-							int num = item.SelectSingleNode(StringTable.ReadText017(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).ValueAsInt;
-							string value = item.SelectSingleNode(StringTable.ReadText018(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
-							string value2 = item.SelectSingleNode(StringTable.ReadText019(), (IXmlNamespaceResolver)ExportApi.ExportHooks.DefaultNamespaces).Value;
+							int num = item.SelectSingleNode(StringTable.ReadText017(), ExportApi.ExportHooks.DefaultNamespaces).ValueAsInt;
+							string value = item.SelectSingleNode(StringTable.ReadText018(), ExportApi.ExportHooks.DefaultNamespaces).Value;
+							string value2 = item.SelectSingleNode(StringTable.ReadText019(), ExportApi.ExportHooks.DefaultNamespaces).Value;
 							if (value2.Contains(StringTable.ReadText020()))
 							{
 								memberName = value2.Substring(value2.LastIndexOf(StringTable.ReadText020()) + 1);

@@ -20,7 +20,7 @@ namespace App.Resources
                 value = Converters.TextConverter.StripIdPrefix(value);
                 // .Result blocks until the locale lookup finishes. The lookup is awaited again for
                 // every value.
-                var localeId = (int)Field.GetOwnerList().GetWebLocaleIdAsync().Result;
+                var localeId = Field.GetOwnerList().GetWebLocaleIdAsync().Result;
                 if (localeId == 171)
                 {
                     if (value == StringTable.Ε())
@@ -54,7 +54,7 @@ namespace App.Resources
             {
                 string value = DefaultValue;
                 value = Converters.TextConverter.StripIdPrefix(value);
-                var localeId = (int)Field.GetOwnerList().GetWebLocaleIdAsync().Result;
+                var localeId = Field.GetOwnerList().GetWebLocaleIdAsync().Result;
                 if (localeId == 171)
                 {
                     if (value == StringTable.Ε())
