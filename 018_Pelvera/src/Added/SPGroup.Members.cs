@@ -217,7 +217,7 @@ namespace Pelvera.XPlica.Exporting
                 if (!string.IsNullOrEmpty(owner))
                 {
                     bool ownerIsGroup = string.Equals(ownerType, Pelvera.XPlica.Exporting.Properties.Resources.AD_GROUPS, StringComparison.InvariantCultureIgnoreCase);
-                    created.Owner = ownerIsGroup ? (Csom.Principal)context.Web.SiteGroups.GetByName(owner) : context.Web.EnsureUser(owner);
+                    created.Owner = ownerIsGroup ? context.Web.SiteGroups.GetByName(owner) : context.Web.EnsureUser(owner);
                     created.Update();
                     context.ExecuteQuery();
                 }
@@ -311,7 +311,7 @@ namespace Pelvera.XPlica.Exporting
             {
                 Csom.ClientContext context = web.RequestManager.CreateClientContext(web.Url);
                 Csom.Group group = context.Web.SiteGroups.GetByName(groupName);
-                Csom.Principal owner = UserGroupOf(web, ownerName) != null ? (Csom.Principal)context.Web.SiteGroups.GetByName(ownerName) : context.Web.EnsureUser(ownerName);
+                Csom.Principal owner = UserGroupOf(web, ownerName) != null ? context.Web.SiteGroups.GetByName(ownerName) : context.Web.EnsureUser(ownerName);
                 group.Owner = owner;
                 group.Update();
                 context.ExecuteQuery();

@@ -60,7 +60,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     if (_itemIndex == 0)
                     {
                         _runnerCore.ProcessIndex = 0;
-                        _runnerCore.ProcessIndexMax = ((AsyncItemResult)itemResult).TotalItemsCount;
+                        _runnerCore.ProcessIndexMax = itemResult.TotalItemsCount;
                         _runnerCore.ProcessIndex = _itemIndex++;
                     }
                     if (!_runnerCore.CanProceed)

@@ -26,8 +26,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <summary>The kinds of object a role assignment is reported for (032's RemoteObjectType: items are ListItem).</summary>
         internal enum ObjectType
         {
-            List = (int)RemoteObjectType.List,
-            Item = (int)RemoteObjectType.ListItem
+            List = RemoteObjectType.List,
+            Item = RemoteObjectType.ListItem
         }
 
         /// <summary>A list's base type (IXPlicaList.GetListType).</summary>

@@ -193,7 +193,7 @@ namespace Pelvera.XPlica.Exporting.Model
             }
             set
             {
-                _fileName = (String)value;
+                _fileName = value;
             }
         }
 
@@ -208,7 +208,7 @@ namespace Pelvera.XPlica.Exporting.Model
             }
             set
             {
-                this._dataTable = (DataTable)value;
+                this._dataTable = value;
             }
         }
     }

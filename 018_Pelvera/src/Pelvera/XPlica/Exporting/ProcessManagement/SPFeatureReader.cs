@@ -158,7 +158,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // matching row is used when the id appears more than once.
                 DataRow featureRow = _table.Select(string.Format(Constants.FeatureIdFilter, StringFormat.Quotes(FeatureId))).FirstOrDefault();
                 // A DBNull display name is skipped, so it falls through to the id fallback below.
-                if (featureRow != null && featureRow[Constants.FeatureDisplayNameColumn] != (object)DBNull.Value)
+                if (featureRow != null && featureRow[Constants.FeatureDisplayNameColumn] != DBNull.Value)
                 {
                     displayName = featureRow[Constants.FeatureDisplayNameColumn].ToString();
                 }

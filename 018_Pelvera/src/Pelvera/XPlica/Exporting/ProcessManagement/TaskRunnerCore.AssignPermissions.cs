@@ -158,14 +158,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (siteGroup != null)
                         {
-                            Microsoft.SharePoint.Client.RoleAssignment roleAssignments = (list as SecurableObject).RoleAssignments.GetByPrincipal(siteGroup);
+                            Microsoft.SharePoint.Client.RoleAssignment roleAssignments = list.RoleAssignments.GetByPrincipal(siteGroup);
                             roleAssignments.RoleDefinitionBindings.RemoveAll();
                             roleAssignments.Update();
                             context.ExecuteQuery();
                         }
                         else if (siteUser != null)
                         {
-                            Microsoft.SharePoint.Client.RoleAssignment roleAssignments = (list as SecurableObject).RoleAssignments.GetByPrincipal(siteUser);
+                            Microsoft.SharePoint.Client.RoleAssignment roleAssignments = list.RoleAssignments.GetByPrincipal(siteUser);
                             roleAssignments.RoleDefinitionBindings.RemoveAll();
                             roleAssignments.Update();
                             context.ExecuteQuery();
@@ -184,13 +184,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (siteGroup != null)
                         {
-                            roleAssignments = (list as SecurableObject).RoleAssignments.GetByPrincipal(siteGroup);
+                            roleAssignments = list.RoleAssignments.GetByPrincipal(siteGroup);
                             context.Load(roleAssignments, assignment => assignment.RoleDefinitionBindings);
                             context.ExecuteQuery();
                         }
                         else if (siteUser != null)
                         {
-                            roleAssignments = (list as SecurableObject).RoleAssignments.GetByPrincipal(siteUser);
+                            roleAssignments = list.RoleAssignments.GetByPrincipal(siteUser);
                             context.Load(roleAssignments, assignment => assignment.RoleDefinitionBindings);
                             context.ExecuteQuery();
 

@@ -140,7 +140,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             // With zero rows the division gives positive infinity rather than throwing, since it
             // is floating point; one row gives 100, four rows give 25 per item.
-            _overallProgressIndex = (1d / (double)_importSourceCount) * 100;
+            _overallProgressIndex = (1d / _importSourceCount) * 100;
             ProcessIndexMax = 1;
             ProcessIndex = 0;
             string filepath1 = string.Empty;

@@ -489,7 +489,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 					// ListItemUpdate takes the raw value. Every other update type gets the value
 					// with a leading colon.
-					if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(((object)remoteObject).GetType()))
+					if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(remoteObject.GetType()))
 					{
 						value = compiledValue;
 					}
@@ -515,7 +515,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						{
 							//Business data processing (Prefix with LOB or MMSLink or NLB
 							compiledValue = secondaryValue.SecondaryBdcFieldValue;
-							if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(((object)remoteObject).GetType()))
+							if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(remoteObject.GetType()))
 							{
 								value = compiledValue;
 							}
@@ -545,7 +545,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									{
 										// Skips the field itself and applies only the first other
 										// field whose internal name matches, ignoring case.
-										if ((!((object)metadataType).Equals((object)field)) && (string.Equals(bdcIdentifier, metadataType.GetInternalName(), StringComparison.InvariantCultureIgnoreCase)))
+										if ((!metadataType.Equals(field)) && (string.Equals(bdcIdentifier, metadataType.GetInternalName(), StringComparison.InvariantCultureIgnoreCase)))
 										{
 											//WE GOT A HIT
 											SetMetadata(remoteObject, metadataType, secondaryValue.SecondaryBdcFieldValue, out errorMessage);
@@ -587,15 +587,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		{
 			// Dispatch is by exact runtime type. Any other type, including a subclass of these
 			// three, is ignored without writing a value.
-			if (typeof(Pelvera.SharePoint.Remoting.SPFile).Equals(((object)remoteObject).GetType()))
+			if (typeof(Pelvera.SharePoint.Remoting.SPFile).Equals(remoteObject.GetType()))
 			{
 				((Pelvera.SharePoint.Remoting.SPFile)remoteObject).SetFieldValue(internalName, compiledValue);
 			}
-			else if (typeof(Pelvera.SharePoint.Remoting.SPFolder).Equals(((object)remoteObject).GetType()))
+			else if (typeof(Pelvera.SharePoint.Remoting.SPFolder).Equals(remoteObject.GetType()))
 			{
 				((Pelvera.SharePoint.Remoting.SPFolder)remoteObject).SetFieldValue(internalName, compiledValue);
 			}
-			else if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(((object)remoteObject).GetType()))
+			else if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(remoteObject.GetType()))
 			{
 				((Pelvera.SharePoint.Remoting.SPListItem)remoteObject).SetFieldValue(internalName, compiledValue);
 			}

@@ -42,7 +42,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         if ((this._x64updater != null && this._x64updater.CanUpdateSystemMetadata) || _destinationList.VersionFamily() > SPVersionFamily.SP2010)
         {
           this._actionName = SPDMS_XPlicaListManagement15.i._Contenttype + sourceContentType.Name + SPDMS_XPlicaListManagement15.i._MigratingStatus;
-          this.UpdateRunnerUI(this._actionName, (long)this._index, TaskRunnerCore.UIUpdateState.Migration);
+          this.UpdateRunnerUI(this._actionName, _index, TaskRunnerCore.UIUpdateState.Migration);
 
           ErrorLog.ActiveErrorLogWriter.WriteToLog(SPDMS_XPlicaListManagement15.i._CONTENTYPEEXPORT, SPDMS_XPlicaListManagement15.i._CONTENTTYPEDETAIL, SPDMS_XPlicaListManagement15.i._CONTENTTYPENAMEKEY, sourceContentType.Name, sourceContentType.RawScopeWebURL, sourceContentType.RawGroup, sourceContentType.RawDescription);
           // Only SP2010, SP2013 and SPO2013 destinations are handled. Any other family falls
@@ -205,7 +205,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         if ((this._x64updater != null && this._x64updater.CanUpdateSystemMetadata) || _destinationWeb.VersionFamily() > SPVersionFamily.SP2010)
         {
           this._actionName = SPDMS_XPlicaListManagement15.i._Contenttype + sourceContentType.Name + SPDMS_XPlicaListManagement15.i._MigratingStatus;
-          this.UpdateRunnerUI(this._actionName, (long)this._index, TaskRunnerCore.UIUpdateState.Migration);
+          this.UpdateRunnerUI(this._actionName, _index, TaskRunnerCore.UIUpdateState.Migration);
 
           ErrorLog.ActiveErrorLogWriter.WriteToLog(SPDMS_XPlicaListManagement15.i._CONTENTYPEEXPORT, SPDMS_XPlicaListManagement15.i._CONTENTTYPEDETAIL, SPDMS_XPlicaListManagement15.i._WEBCONTENTTYPENAMEKEY, sourceContentType.Name, sourceContentType.RawScopeWebURL, sourceContentType.RawDescription, sourceContentType.RawGroup);
           switch (_destinationWeb.VersionFamily())
@@ -367,7 +367,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         itemContentType = contentType; // Source Content type
       }
       this._actionName = SPDMS_XPlicaListManagement15.i._ASSOCIATECONTENT + contentType.Name + SPDMS_XPlicaListManagement15.i._MigratingStatus;
-      this.UpdateRunnerUI(this._actionName, (long)this._index, TaskRunnerCore.UIUpdateState.Migration);
+      this.UpdateRunnerUI(this._actionName, _index, TaskRunnerCore.UIUpdateState.Migration);
       string[] processStatus = new string[] { };
       string remarks = string.Empty;
       // Built-in types (announcement, document, folder, event) are compared case-insensitively and

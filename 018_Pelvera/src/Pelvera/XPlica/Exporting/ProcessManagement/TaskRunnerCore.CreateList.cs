@@ -48,7 +48,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // This matches the source list's numeric template type against the templates read
                 // from the source. If none match, templateName stays empty and the
                 // missing-template message below is built with an empty name.
-                IEnumerable<tpListTemplateType> listTemp = from tpListTemplateType template in (IEnumerable)_sourceListTemplates
+                IEnumerable<tpListTemplateType> listTemp = from tpListTemplateType template in _sourceListTemplates
                                                            where template.Type == sourceList.BaseTemplate
                                                            select template;
 
@@ -61,7 +61,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     targetTemplateName = MapListTemplate(templateName);
                     if (!string.IsNullOrEmpty(targetTemplateName))
                     {
-                        IEnumerable<tpListTemplateType> listTargetTemplate = from tpListTemplateType template in (IEnumerable)_targetListTemplates
+                        IEnumerable<tpListTemplateType> listTargetTemplate = from tpListTemplateType template in _targetListTemplates
                                                                              where string.Equals(template.InternalName, targetTemplateName, StringComparison.InvariantCultureIgnoreCase)
                                                                              select template;
                         if (listTargetTemplate.Any())
@@ -74,7 +74,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 // This query is deferred, so it reads TemplateID as it stands when Any() or
                 // First() runs, which is after any remapping above.
-                IEnumerable<tpListTemplateType> listTarTemp = from tpListTemplateType template in (IEnumerable)_targetListTemplates
+                IEnumerable<tpListTemplateType> listTarTemp = from tpListTemplateType template in _targetListTemplates
                                                               where template.Type == listCreationDetail.TemplateID
                                                               select template;
 

@@ -387,7 +387,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
 
                     //Web
-                    UpdateRunnerUI(_actionName, (long)_index, TaskRunnerCore.UIUpdateState.Migration);
+                    UpdateRunnerUI(_actionName, _index, TaskRunnerCore.UIUpdateState.Migration);
                     
                                          
                         // A reimport row for the same source marked with the completed state

@@ -19,7 +19,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         // ProcessIndexMax is read from the first item only, so every ItemResult
                         // passed here must be an AsyncItemResult or the cast throws and the outer
                         // catch logs it.
-                        _runnerCore.ProcessIndexMax = ((AsyncItemResult)itemResult).TotalItemsCount;
+                        _runnerCore.ProcessIndexMax = itemResult.TotalItemsCount;
                         // _itemIndex goes from 0 to 1 here, so the progress maximum is set once
                         // per handler instance; later items skip this block.
                         _runnerCore.ProcessIndex = _itemIndex++;
@@ -257,7 +257,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     //TotalItem Count Calculation
                     if (_itemIndex == 0) {
                         _runnerCore.ProcessIndex = 0;
-                        _runnerCore.ProcessIndexMax = ((AsyncItemResult)itemResult).TotalItemsCount;
+                        _runnerCore.ProcessIndexMax = itemResult.TotalItemsCount;
                         _runnerCore.ProcessIndex = _itemIndex++;
                     }
                     // Same cancellation rule as the folder handler, but the flush targets bulk

@@ -335,7 +335,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                         // Looks for an existing web part entry for this page
                                                         // and this target list, so that one page is never
                                                         // registered twice.
-                                                        IEnumerable<WebPartManager> _arr = ((IEnumerable)_rootPageWebparts).Cast<WebPartManager>().Where(mgr => string.Equals(mgr.SourceURl, _sourceList.ParentWeb.Url.Trim().TrimEnd('/') + "/" + fileName, StringComparison.InvariantCultureIgnoreCase) && string.Equals(mgr.TargetList.Url, _destinationList.Url, StringComparison.InvariantCultureIgnoreCase));
+                                                        IEnumerable<WebPartManager> _arr = _rootPageWebparts.Cast<WebPartManager>().Where(mgr => string.Equals(mgr.SourceURl, _sourceList.ParentWeb.Url.Trim().TrimEnd('/') + "/" + fileName, StringComparison.InvariantCultureIgnoreCase) && string.Equals(mgr.TargetList.Url, _destinationList.Url, StringComparison.InvariantCultureIgnoreCase));
 
                                                         FileWebParts _boj = new FileWebParts();
                                                         _boj.SourceFileName = fileName;

@@ -656,7 +656,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             metadataRow = GetMetadataRowForFolder(absoluteSourceFolderPath);
             if (metadataRow != null && metadataRow.Length > 0)
             {
-                _metadataRow = (DataRow)metadataRow[0];
+                _metadataRow = metadataRow[0];
             }
         }
         #endregion
@@ -716,7 +716,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             if (rows != null && rows.Length > 0)
             {
                 _isMetatdataEntryAvailable = true;
-                _metadataRow = (DataRow)rows[0];
+                _metadataRow = rows[0];
             }
             else if (_metadataTable != null)
             {

@@ -422,7 +422,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 							// The progress number advances only for rows that passed validation
 							// and were not skipped by a failure.
-							UpdateRunnerUI(Constants.CALCULATINGCOUNT, (long)currentItemNumber, UIUpdateState.Calculation);
+							UpdateRunnerUI(Constants.CALCULATINGCOUNT, currentItemNumber, UIUpdateState.Calculation);
 							currentItemNumber++;
 							#endregion
 						}

@@ -294,7 +294,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                         user = clientContext.Web.EnsureUser(userId);
                                                     }
 
-                                                    Principal principal = group != null ? (Principal)group : user;
+                                                    Principal principal = group != null ? group : user;
 
                                                     try
                                                     {

@@ -453,7 +453,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					// Combines finished lists with the share of the current list. Example: with a
 					// ratio of 25 per list, 1 list done and the current list at 50% of 4 lists, 25
 					// + 50/4 = 37.5, which is reported as 37.
-					this.compoundProgress = (this.completedListCount * this.listProgressRatio) + ((double)this.currentProgress / (double)this.totalListCount);
+					this.compoundProgress = (this.completedListCount * this.listProgressRatio) + (currentProgress / (double)this.totalListCount);
 				}
 
 				// The message sent to listeners is the source URL; the destination URL is passed

@@ -672,7 +672,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                         try
                                         {
-                                            ((ISPOptimizedFile)targetFile).ResetStatus();
+                                            targetFile.ResetStatus();
                                             // The optimized file status is reset before check-in.
                                             // Check-in happens only when versioning is enabled,
                                             // and it uses OverwriteCheckIn with an empty comment.

@@ -59,7 +59,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // SharePoint 2010 family. Newer destinations are updated without checkout, and
                     // isCheckedOut stays false, so the finally block neither checks in nor undoes
                     // anything for them.
-                    if (_destinationList.IsMOSSSharePointVersion && (int)_destinationList.ParentWeb.Version.MajorComponent <= (int)SPVersionFamily.MOSS2010)
+                    if (_destinationList.IsMOSSSharePointVersion && _destinationList.ParentWeb.Version.MajorComponent <= (int)SPVersionFamily.MOSS2010)
                     {
                         (file as SPObject).ResetStatus();
 
@@ -173,7 +173,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // SharePoint 2010 and newer take the system-field path. Older servers go through
                 // the web service only when it is reachable, and otherwise fall back to a plain
                 // Update.
-                if ((int)_destinationList.ParentWeb.Version.MajorComponent >= (int)SPVersionFamily.MOSS2010)
+                if (_destinationList.ParentWeb.Version.MajorComponent >= (int)SPVersionFamily.MOSS2010)
                 {
                     PrepareSystemFieldsUpdateDetails(item);
                     // System data is persisted before Update whenever version suppression, BDC
@@ -195,7 +195,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // 2010 family get a second persist after a successful update, while 2010
                     // itself does not.
                     if (isUpdationSuccess && _destinationList.RootFolderType == XPlicaListManagement15.FolderType.XMLFormLibrary
-                        && (int)_destinationList.ParentWeb.Version.MajorComponent > (int)SPVersionFamily.MOSS2010)
+                        && _destinationList.ParentWeb.Version.MajorComponent > (int)SPVersionFamily.MOSS2010)
                     {
                         this.PersistSystemData(item, true, true);
                     }
@@ -270,7 +270,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _actionDestination = item.FilePhysicalPath.WebUrl;
 
                 // Break permissions if source item is same version and permissions are active
-                if (isUpdationSuccess && _isLatestVersion && (object)item != null && _taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate && _sourceList.ParentWeb.Version.MajorComponent > 0)
+                if (isUpdationSuccess && _isLatestVersion && item != null && _taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate && _sourceList.ParentWeb.Version.MajorComponent > 0)
                 {
                     // Permissions are re-applied when the option type is List or Both, or when it
                     // is Document during a web-level migration. Document without web-level
@@ -362,7 +362,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 #region Break role inheritance if the folder has unique role assignments
                 // Break permissions if source folder is same version and permissions are active
-                if (_isLatestVersion && (object)item != null && _taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate && _sourceList.ParentWeb.Version.MajorComponent > 0)
+                if (_isLatestVersion && item != null && _taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate && _sourceList.ParentWeb.Version.MajorComponent > 0)
                 {
                     if ((isWebLevelMigration && (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)) || ((_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List) || (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)))
                     {
@@ -418,7 +418,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     try
                     {
                         // Skip the ID values handled by the XPlica Exporter System
-                        if ((object)loopField == null || string.Compare("ID", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
+                        if (loopField == null || string.Compare("ID", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
 
                             || string.Compare("FileSystemObjectType", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
 
@@ -508,7 +508,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     try
                     {
                         // Skip the ID values handled by the XPlica Exporter System
-                        if ((object)loopField == null || string.Compare("ID", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
+                        if (loopField == null || string.Compare("ID", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
 
                             || string.Compare("FileSystemObjectType", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
 
@@ -574,7 +574,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     try
                     {
                         // Skip the ID values handled by the XPlica Exporter System
-                        if ((object)loopField == null || string.Compare("ID", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
+                        if (loopField == null || string.Compare("ID", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
 
                             || string.Compare("FileSystemObjectType", loopField.InternalName, true, System.Globalization.CultureInfo.InvariantCulture) == 0
 

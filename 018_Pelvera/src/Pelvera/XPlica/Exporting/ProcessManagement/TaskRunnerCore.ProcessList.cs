@@ -73,9 +73,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 _actionName = AppResources.StatusListExport;
                 _actionResult = 0;
-                _actionSource = _sourceList != null ? (string)_sourceList.GetLocation() : "";
-                _actionSourceItemName = _sourceList != null ? (string)_sourceList.GetTitle() : "";
-                _actionDestination = (string)destinationWeb.GetUrl();
+                _actionSource = _sourceList != null ? _sourceList.GetLocation() : "";
+                _actionSourceItemName = _sourceList != null ? _sourceList.GetTitle() : "";
+                _actionDestination = destinationWeb.GetUrl();
                 _actionRemarks = "";
                 _actionInfo = "";
 
@@ -158,9 +158,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 return true;
                             }
-                            _actionSourceBaseURL = (string)(_sourceList.GetWeb().GetUrl());
+                            _actionSourceBaseURL = _sourceList.GetWeb().GetUrl();
                             _actionSourceItemName = _sourceList.GetTitle();
-                            _actionDestinationBaseURL = (string)(_destinationList.GetWeb().GetUrl());
+                            _actionDestinationBaseURL = _destinationList.GetWeb().GetUrl();
                             _actionDestinationItemName = _sourceList.GetTitle();
                             _actionSorceItemID = _sourceList.GetId().ToString();
                             _actionStatus = AppResources.Ignored;
@@ -208,8 +208,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             TrackImportProcess();
                         }
 
-                        _sourcePath = (string)_sourceList.GetLocation();
-                        _destinationPath = (string)_destinationList.GetLocation();
+                        _sourcePath = _sourceList.GetLocation();
+                        _destinationPath = _destinationList.GetLocation();
 
                         // Users are resolved by domain name on both lists. Dates and times on both
                         // use the task's lookup formats, so values compare the same way on each
@@ -242,8 +242,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
 
                         _actionName = AppResources.StatusContentExport;
-                        _actionSourceBaseURL = (string)(_sourceList.GetWeb().GetUrl());
-                        _actionDestinationBaseURL = (string)(_destinationWeb.GetUrl());
+                        _actionSourceBaseURL = _sourceList.GetWeb().GetUrl();
+                        _actionDestinationBaseURL = _destinationWeb.GetUrl();
                         _actionSorceItemID = _sourceList.GetId().ToString();
 
                         UpdateRunnerUI(_actionName, _index, UIUpdateState.Migration);
@@ -399,8 +399,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         if (_isTaskReimport && !_isElligleForListExport)
                         {
                             _entryListIgnored++;
-                            _destinationPath = (string)_destinationList.GetLocation();
-                            _sourcePath = (string)_sourceList.GetLocation();
+                            _destinationPath = _destinationList.GetLocation();
+                            _sourcePath = _sourceList.GetLocation();
                         }
                     }
 
@@ -451,11 +451,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             else
                                 _actionStatus = AppResources.ListRecreated;
 
-                            _actionSourceItemName = (string)_sourceList.GetTitle();
+                            _actionSourceItemName = _sourceList.GetTitle();
                             _actionDestinationItemName = _destinationList.GetTitle();
                             _actionResult = 1;
-                            _actionSource = (string)_sourceList.GetLocation();
-                            _actionDestination = (string)_destinationList.GetLocation();
+                            _actionSource = _sourceList.GetLocation();
+                            _actionDestination = _destinationList.GetLocation();
                             _entryListCompleted++;
 
                             TrackImportProcess();
@@ -1281,12 +1281,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (_sourceList != null)
                         {
-                            _actionSourceBaseURL = (string)_sourceList.GetLocation();
-                            _actionSource = (string)_sourceList.GetLocation();
-                            _actionSourceItemName = (string)_sourceList.GetTitle();
+                            _actionSourceBaseURL = _sourceList.GetLocation();
+                            _actionSource = _sourceList.GetLocation();
+                            _actionSourceItemName = _sourceList.GetTitle();
                             _actionSourceFileVersion = AppResources.GenStringEmpty;
                             _actionDestinationItemName = "";
-                            _actionDestinationBaseURL = (string)destinationWeb.GetUrl();
+                            _actionDestinationBaseURL = destinationWeb.GetUrl();
                             _actionDestinationFileVersion = AppResources.GenStringEmpty;
 
                             // A missing destination list is reported with result 2 and ends

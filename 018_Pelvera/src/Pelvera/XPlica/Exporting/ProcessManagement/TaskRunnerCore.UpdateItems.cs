@@ -746,7 +746,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 			if (selectedRows != null && selectedRows.Length > 0)
 			{
 				_isMetatdataEntryAvailable = true;
-				_metadataRow = selectedRows[0] as DataRow;
+				_metadataRow = selectedRows[0];
 			}
 			else if (_metadataTable != null)
 			{

@@ -316,7 +316,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				{
 					if (destinationFile.Delete())
 					{
-						(destinationFile as SPFile).ResetStatus();
+						destinationFile.ResetStatus();
 					}
 					else
 					{
@@ -527,7 +527,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 						bool isCheckedOutExisting = false;
 						destinationFile.CheckIn(checkInComment, ref isCheckedOutExisting);
-						(destinationFile as SPFile).ResetStatus();
+						destinationFile.ResetStatus();
 						// isCheckedOutExisting is set by CheckIn, and it decides whether the
 						// outcome is recorded as Success or as Information.
 						if (isCheckedOutExisting)
@@ -791,7 +791,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 							{
 								try
 								{
-									(destinationFile as SPFile).ResetStatus();
+									destinationFile.ResetStatus();
 									if (destinationFile.IsCheckedOut)
 									{
 										if (checkoutRequired)
@@ -894,7 +894,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						if (checkoutRequired)
 						{
-							(destinationFile as SPFile).ResetStatus();
+							destinationFile.ResetStatus();
 							if (destinationFile.IsCheckedOut)
 							{
 								destinationFile.CheckIn(string.Empty, CheckInType.MinorCheckIn);

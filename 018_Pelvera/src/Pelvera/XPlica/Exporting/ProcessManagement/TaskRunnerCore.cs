@@ -229,7 +229,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// </summary>
             void IInventoryRequestHandler.OnCollect(InventoryCollectCompleteArg result)
             {
-                if ((int)result.GetNodeType() == (int)TreeviewXML_BrowserData.NodeType.List)
+                if (result.GetNodeType() == (int)TreeviewXML_BrowserData.NodeType.List)
                 {
                     _runnerCore._totalItemsCount++;
                     _runnerCore._entryItemsCount++;
@@ -247,14 +247,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
 
                 }
-                else if ((int)result.GetNodeType() == (int)TreeviewXML_BrowserData.NodeType.DocumentLibrary)
+                else if (result.GetNodeType() == (int)TreeviewXML_BrowserData.NodeType.DocumentLibrary)
                 {
                     _runnerCore._totalItemsCount++;
                     _runnerCore._entryItemsCount++;
 
                     XMLWriter.AppendInventoryXml(_runnerCore._taskHistoryPath + Resources.BrowserInventory_Location, _runnerCore._taskName, _entryIndex.ToString(), result.GetText(), result.GetUrl(), result.GetItemsCount().ToString(), Resources.Inventory_ColumnList, Resources.Inventory_ColumnList, "", true, Resources.Inventory_ColumnDocumentLibrary);
                 }
-                else if ((int)result.GetNodeType() == (int)TreeviewXML_BrowserData.NodeType.DocumentLibrarySite)
+                else if (result.GetNodeType() == (int)TreeviewXML_BrowserData.NodeType.DocumentLibrarySite)
                 {
                     _runnerCore._totalListsCount++;
                     _runnerCore._entryListsCount++;
@@ -266,7 +266,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     XMLWriter.AppendInventoryXml(_runnerCore._taskHistoryPath + Resources.BrowserInventory_Location, _runnerCore._taskName, _entryIndex.ToString(), result.GetText(), result.GetUrl(), result.GetItemsCount().ToString(), Resources.Inventory_ColumnList, Resources.Inventory_ColumnList, "", true, Resources.Inventory_ColumnPublishingLibrary);
                 }
-                else if ((int)result.GetNodeType() == (int)TreeviewXML_BrowserData.NodeType.Site)
+                else if (result.GetNodeType() == (int)TreeviewXML_BrowserData.NodeType.Site)
                 {
                     _runnerCore._totalWebsCount++;
                     _runnerCore._entryWebsCount++;
