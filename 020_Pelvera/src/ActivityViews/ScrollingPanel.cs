@@ -89,7 +89,7 @@ namespace ActivityViews
             this.itemsComboBox.TabIndex = 0;
 
             this.Controls.Add(this.panel);
-            this.Font = new System.Drawing.Font("Tahoma", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.Font = new System.Drawing.Font("Tahoma", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 0);
             this.Name = "ScrollingPanel";
             this.Size = new System.Drawing.Size(253, 23);
 

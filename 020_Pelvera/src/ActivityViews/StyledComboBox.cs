@@ -31,8 +31,8 @@ namespace ActivityViews {
     /// selected SelectedItem is null and the cast result cannot be dereferenced.
     /// </summary>
     public new string SelectedText {
-      get { return ((ComboItem)(Object)SelectedItem).Text; }
-      set { ((ComboItem)(Object)SelectedItem).Text = value; }
+      get { return ((ComboItem)SelectedItem).Text; }
+      set { ((ComboItem)SelectedItem).Text = value; }
     }
 
     #endregion
@@ -73,9 +73,9 @@ namespace ActivityViews {
         ComboItem item = (ComboItem)Items[args.Index];
         using (SolidBrush brush = new SolidBrush(args.ForeColor)) {
           if (item.Text.StartsWith("--")) {
-            args.Graphics.DrawString(item.Text, new Font("Tahoma", 8.25f, FontStyle.Bold, GraphicsUnit.Point, ((byte)(0))), brush, args.Bounds);
+            args.Graphics.DrawString(item.Text, new Font("Tahoma", 8.25f, FontStyle.Bold, GraphicsUnit.Point, 0), brush, args.Bounds);
           } else {
-            args.Graphics.DrawString(item.Text, new Font("Tahoma", 8.25f, FontStyle.Regular, GraphicsUnit.Point, ((byte)(0))), brush, args.Bounds);
+            args.Graphics.DrawString(item.Text, new Font("Tahoma", 8.25f, FontStyle.Regular, GraphicsUnit.Point, 0), brush, args.Bounds);
           }
         }
         using (Pen pen = new Pen(Color.Black)) {

@@ -80,7 +80,7 @@ namespace Pelvera.DocKIT.Controls
             this.errorProvider1.ContainerControl = this;
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
-            this.Font = new System.Drawing.Font("Tahoma", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.Font = new System.Drawing.Font("Tahoma", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 0);
             this.Name = "Page";
             this.Size = new System.Drawing.Size(534, 230);
             ((System.ComponentModel.ISupportInitialize)(this.errorProvider1)).EndInit();
