@@ -201,7 +201,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
 
                         // The row count is taken from the ID column of the whole file, not from
                         // the single row loaded.
-                        rowCount = ((ReplacementDataFile)this).GetRowCount(Consts.CSV_ID);
+                        rowCount = this.GetRowCount(Consts.CSV_ID);
                     }
                 }
             }

@@ -92,7 +92,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         // The path is passed through StringFormat.Quotes before it goes into the
                         // select filter, so a path containing quote characters does not break the
                         // filter expression.
-                        foundRows = this._metadataTable.Select(string.Format(i.pd(), (object)(StringFormat.Quotes((object)absoluteSourceFolderPath))));
+                        foundRows = this._metadataTable.Select(string.Format(i.pd(), StringFormat.Quotes(absoluteSourceFolderPath)));
                     }
                 }
                 else if ((this._taskType == i.к() && this._folderMetadataTable != null && this._folderMetadataTable.Rows.Count > 0))

@@ -644,8 +644,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 if (_canIncludeInOverallProgress)
                 {
                     // Overall percentage calculation should be based on import source count. 
-                    _overallPercentageCompleted = _overallProgressIndex * (double)_importSourceIndex
-                        + ((double)_percentageCompleted / (double)_importSourceCount);
+                    _overallPercentageCompleted = _overallProgressIndex * _importSourceIndex
+                        + (_percentageCompleted / (double)_importSourceCount);
                 }
 
                 string overallTotalItemCount = _importSourceCount.ToString();
