@@ -1454,7 +1454,7 @@ namespace Pelvera.DocKIT.Services
 
                     if (selectedItemFile != null)
                     {
-                        if ((int)selectedItemFile.CheckOutStatus != (int)SPFile.SPCheckOutStatus.None)
+                        if (selectedItemFile.CheckOutStatus != (int)SPFile.SPCheckOutStatus.None)
                         {
                             selectedItemFile.CheckIn(comments, SPCheckinType.OverwriteCheckIn);
                             isValid = true;
@@ -1657,7 +1657,7 @@ namespace Pelvera.DocKIT.Services
                                     if (bdcEntityInst != null)
                                     {
                                         #region FIND PRIMARY IDENTIFIER FIELD
-                                        Identifier PrimaryIdentifier = bdcEntityInst.Entity.GetIdentifiers()[0] as Identifier;
+                                        Identifier PrimaryIdentifier = bdcEntityInst.Entity.GetIdentifiers()[0];
 
                                         IdentifierType bdcFieldType = PrimaryIdentifier.IdentifierType;
                                         string entityIdentifierFieldName = PrimaryIdentifier.Name;
