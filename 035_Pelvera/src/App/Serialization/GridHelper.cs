@@ -18,11 +18,11 @@ namespace  App.Serialization
         {
             DataGridViewRow _row = new DataGridViewRow();
             _row.CreateCells(contentGridView, rowValues);
-            contentGridView.Invoke(new AddRowDelegate(contentGridView.Rows.Add), (object)_row);
+            contentGridView.Invoke(new AddRowDelegate(contentGridView.Rows.Add), _row);
         }
         public static void AddRow( DataGridView contentGridView, DataGridViewRow _row)
         {
-            contentGridView.Invoke(new AddRowDelegate(contentGridView.Rows.Add), (object)_row);
+            contentGridView.Invoke(new AddRowDelegate(contentGridView.Rows.Add), _row);
         }
         public static void ClearRows( DataGridView contentGridView)
         {

@@ -123,7 +123,7 @@ namespace App.Views
             _dataGridViewCellStyle2.BackColor = System.Drawing.SystemColors.Control;
             _dataGridViewCellStyle2.Font = new System.Drawing.Font("Microsoft Sans Serif",
             8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point,
-            ((System.Byte)(0)));
+            0);
             _dataGridViewCellStyle2.ForeColor = System.Drawing.SystemColors.WindowText;
             _dataGridViewCellStyle2.SelectionBackColor = System.Drawing.SystemColors.Highlight;
             _dataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText;
@@ -136,7 +136,7 @@ namespace App.Views
             _dataGridViewCellStyle3.BackColor = System.Drawing.SystemColors.Window;
             _dataGridViewCellStyle3.Font = new System.Drawing.Font("Microsoft Sans Serif",
             8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point,
-            ((System.Byte)(0)));
+            0);
             _dataGridViewCellStyle3.ForeColor = System.Drawing.SystemColors.ControlText;
             _dataGridViewCellStyle3.Padding = new Padding(3, 2, 3, 2);
             _dataGridViewCellStyle3.SelectionBackColor = System.Drawing.SystemColors.MenuBar;
@@ -153,7 +153,7 @@ namespace App.Views
             _dataGridViewCellStyle4.BackColor = System.Drawing.SystemColors.Control;
             _dataGridViewCellStyle4.Font = new System.Drawing.Font("Microsoft Sans Serif",
             8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point,
-            ((System.Byte)(0)));
+            0);
             _dataGridViewCellStyle4.ForeColor = System.Drawing.SystemColors.WindowText;
             _dataGridViewCellStyle4.SelectionBackColor = System.Drawing.SystemColors.Highlight;
             _dataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.HighlightText;
