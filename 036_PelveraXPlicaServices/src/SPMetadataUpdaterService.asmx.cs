@@ -2326,7 +2326,7 @@ namespace Pelvera.XPlica.Services
         private String GenerateTicket()
         {
             byte[] objArray = new Byte[16];
-            Array.Clear((Array) objArray, 0 , 16 );
+            Array.Clear(objArray, 0 , 16 );
             using (System.Security.Cryptography.RandomNumberGenerator rnd = System.Security.Cryptography.RandomNumberGenerator.Create())
                 rnd.GetBytes(objArray);
             string toBeAlt = ServiceConstantsAdapter.MiddleTicket();
@@ -2369,7 +2369,7 @@ namespace Pelvera.XPlica.Services
                 objTicket = new Guid(strTicket);                
                 byte[] objTicketArray = objTicket.ToByteArray();
                 byte[] objTicketArrayTemp = new byte[6];
-                Array.Clear((Array) objTicketArrayTemp, 0, 6);
+                Array.Clear(objTicketArrayTemp, 0, 6);
                 int i=2, j=0;
                 while(i<=12)
                 {
@@ -2408,12 +2408,12 @@ namespace Pelvera.XPlica.Services
 					// Assign the rule class length.
 					if (intStartPosition < objStrRequestTokenArray.Length)
 					{
-						intRuleLength = (int)objStrRequestTokenArray[intStartPosition];
+						intRuleLength = objStrRequestTokenArray[intStartPosition];
 
 						if ((intRuleLength != -1) && (intRuleLength < objStrRequestTokenArray.Length))
 						{							
 							// Assign the request token.
-							intRequestToken = (int)objStrRequestTokenArray[intRuleLength];
+							intRequestToken = objStrRequestTokenArray[intRuleLength];
 						}// Check rule class
 					}// Check start position length
 				}// Check rule token is null
