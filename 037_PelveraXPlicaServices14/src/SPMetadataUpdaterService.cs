@@ -2179,7 +2179,7 @@ namespace Pelvera.XPlica.Services14
                                         if (string.Equals(lobSystemDetail.EncodedPropertyFieldKey, encodedIdentifier, StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             IEntityInstance current = entity.FindSpecific(old.GetIdentity(), lobSystemInstance);
-                                            ICollection<IMethodInstance> mis = ((IDataClass)entity).GetMethodInstances(MethodInstanceType.SpecificFinder).Values;
+                                            ICollection<IMethodInstance> mis = entity.GetMethodInstances(MethodInstanceType.SpecificFinder).Values;
                                             string viewName = string.Empty;
                                             foreach (var mi in mis)
                                             {
