@@ -58,7 +58,7 @@ namespace RemoteSiteModel
         public TermServiceClient.TermRecord CreateMissingTerms(string parentId, string remainingPath)
         {
             Guid parentGuid = new Guid(parentId);
-            TermSetItem parent = parentGuid == Guid.Empty ? (TermSetItem)termSet : termSet.GetTerm(parentGuid);
+            TermSetItem parent = parentGuid == Guid.Empty ? termSet : termSet.GetTerm(parentGuid);
             TermServiceClient.TermRecord result = null;
             foreach (string label in SplitPath(remainingPath))
             {
