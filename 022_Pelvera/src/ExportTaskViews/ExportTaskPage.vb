@@ -1656,7 +1656,7 @@ Partial Public Class ExportTaskPage
 
 #End Region
 
-#Region "PCTRL62 Migration Code"
+#Region "Migration Code"
 
     ''' <summary>
     ''' Opens the lookup dialog for the link clicked in the report.

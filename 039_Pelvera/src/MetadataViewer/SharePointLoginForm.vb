@@ -171,7 +171,7 @@ Namespace MetadataViewer
 #End Region
 
 #Region "Form Operations"
-        'TFS:178685 - Unable to edit and Export the Changes in XPlica
+        'Unable to edit and Export the Changes in XPlica
         Private Sub SharePointLoginForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
             LoadServerProfile()
             ' This is set after the profiles load because the change raises SelectedIndexChanged,

@@ -183,7 +183,6 @@ Partial Public Class SPFile
 
     Public ReadOnly Property MetadataSize() As String
         Get
-            'bug 36270
             Try
                 ' MetadataSize and MetadataSizeFromProperties share m_MetadataSize. Whichever is
                 ' read first fixes the value for both until the field is emptied. ASCII turns each
@@ -205,7 +204,6 @@ Partial Public Class SPFile
 
     Public ReadOnly Property MetadataSizeFromProperties() As String
         Get
-            'bug 36270
             Try
                 If String.IsNullOrEmpty(m_MetadataSize) Then
                     Dim sb As New StringBuilder
@@ -339,7 +337,6 @@ Partial Public Class SPFile
 
     Public ReadOnly Property ID() As Integer
         Get
-            'Bug 11812
             Return m_ID
         End Get
     End Property
@@ -868,7 +865,6 @@ Partial Public Class SPFile
                 ' this command within the request.
                 methodObj.ID = "1"
                 methodObj.Field.Add(New XFieldListItem("ID", Me.ID.ToString))
-                'Bug 20862
                 methodObj.Field.Add(New XFieldListItem("FileRef", Me.AbsoluteUrl))
                 Dim nodeSoapResponse As System.Xml.XmlElement = Me.ParentWeb.RequestManager.Soap.UpdateListItems(Me.ParentWeb.Url, String.Empty, Me.ContainingList.ID.ToString, String.Empty, methodObj)
 
@@ -918,7 +914,6 @@ Partial Public Class SPFile
             ' first.
             LoadItemProperties()
         End If
-        'Bug 16142
         If Me.ParentWeb.RequestManager.VersionFamily > SPVersionFamily.SharePoint2007 Then
             If String.Compare("URL", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                 If String.IsNullOrEmpty(columnValueRpcText) Then
@@ -1046,7 +1041,6 @@ Partial Public Class SPFile
 
                 Try
                     Dim retNode As System.Xml.XmlElement
-                    'Bug 35232
                     Dim folderRelativeUrl As String = Me.ParentFolder.FolderUrl
                     ' When the parent folder is the list root, the list's original server-relative
                     ' URL is sent instead.
@@ -1466,7 +1460,7 @@ Partial Public Class SPFile
             End If
 
             'bug :5958 begin
-            Dim propertiesNodeList As XmlNodeList = wpDoc.GetElementsByTagName("properties") 'Bug 5958
+            Dim propertiesNodeList As XmlNodeList = wpDoc.GetElementsByTagName("properties")
             If ((Not propertiesNodeList Is Nothing) And (propertiesNodeList.Count > 0)) Then
                 For Each objXMLNode As XmlNode In propertiesNodeList(0).ChildNodes
                     If (Not objXMLNode.Attributes("name") Is Nothing) Then
@@ -1765,7 +1759,6 @@ Partial Public Class SPFile
         Dim newUrl As String = url
         Dim listServerRootUrl As String = String.Empty
 
-        'Bug 24180
         If ContainingList.ParentWeb.Version.Family > SPVersionFamily.SharePoint2007 Then
             listServerRootUrl = ContainingList.OriginalServerRelativeUrl
         Else
@@ -1809,7 +1802,6 @@ Partial Public Class SPFile
 
         Public Sub OnCollect(ByVal result As RequestManagement.RequestResult) Implements RequestManagement.IListItemCollectRequest.OnCollect
             Dim xNode As XmlElement = CType(result, ListItemRequestResultEx).ListItemNode
-            'Bug 15161
             Dim flgIsFolder As Boolean = False
             ' Only ows_FSObjType can mark a row as a folder; a value ending in ";#1" does. Rows
             ' without that attribute are always treated as files in both branches.
@@ -1913,7 +1905,7 @@ Partial Public Class SPFile
 
                 ViewQuery.ViewFields = viewFields.ToString()
 
-                'Bug 35857 Added Order by clause to retrieve only the one item for the input filename
+                'Added Order by clause to retrieve only the one item for the input filename
                 If objFile.ParentWeb.Version.Family >= SPVersionFamily.SharePoint2010 Then
                     ' The file name is XML-escaped so characters such as '&' or '<' cannot break
                     ' the CAML. Rows are matched on FileLeafRef within the folder given by
@@ -2020,8 +2012,7 @@ Partial Public Class SPFile
                     End If
                 End If
 
-                'Bug 28044
-                Dim propertiesNodeList As XmlNodeList = webpartXMLDoc.GetElementsByTagName("properties") 'Bug 5958
+                Dim propertiesNodeList As XmlNodeList = webpartXMLDoc.GetElementsByTagName("properties")
                 If ((Not propertiesNodeList Is Nothing) And (propertiesNodeList.Count > 0)) Then
                     For Each objXMLNode As XmlNode In propertiesNodeList(0).ChildNodes
                         If (Not objXMLNode.Attributes("name") Is Nothing) Then
@@ -2063,7 +2054,6 @@ Partial Public Class SPFile
                 Try
 
                     If flgSuccess Then
-                        'Bug 41706
                         If Not Me.m_WebPartZones Is Nothing Then
                             Dim storageKeyFound As Boolean = False
                             For Each webpartZone As WebPartZoneDetails In Me.m_WebPartZones
@@ -2122,7 +2112,7 @@ Partial Public Class SPFile
                         strMessage = strMessage + "[" + strWebPartTitle + "] Webpart could not be created" + vbNewLine
                         ' Reset after recording the failure so the next part is tried. The title
                         ' and zone kept here let the caller retry from FailedWebparts.
-                        flgSuccess = True   'Bug 11104
+                        flgSuccess = True
                     End If
                 Catch ex2003 As SoapException
                     strMessage = strMessage + ex2003.Detail.InnerText + vbNewLine

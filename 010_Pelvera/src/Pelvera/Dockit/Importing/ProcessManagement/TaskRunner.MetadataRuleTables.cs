@@ -281,7 +281,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
                 // The fixed file columns are added only for local import. For remote imports the
                 // table holds only the renamed metadata columns.
-                if (_taskType != Constants.TaskTypeRemoteImporting && _taskType != Constants.TaskTypeOneDriveRemoteImporting) // Only displayed for local import (TFS:1366832)
+                if (_taskType != Constants.TaskTypeRemoteImporting && _taskType != Constants.TaskTypeOneDriveRemoteImporting) // Only displayed for local import
                 {
                     ReadOnlyCollection<string> customProperties = null;
                     // customProperties is always null here, so this block never adds columns.
@@ -542,7 +542,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         dc.ColumnName += Constants.ColumnZone;
                     }
                 }
-                if (_taskType != Constants.TaskTypeRemoteImporting && _taskType != Constants.TaskTypeOneDriveRemoteImporting) // Only displayed for local import (TFS:1366832)
+                if (_taskType != Constants.TaskTypeRemoteImporting && _taskType != Constants.TaskTypeOneDriveRemoteImporting) // Only displayed for local import
                 {
                     ReadOnlyCollection<string> customProperties = null;
                     if (customProperties != null && customProperties.Count > 0)

@@ -497,10 +497,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 			{
 				if (_destinationList.TemplateId != 1)
 				{
-					/*Bug-31788_Start*/
 					_isPreExportActionDone = false;
 					GetUploadFileName(file.FileName);
-					/*Bug-31788_End*/
 
 					if (_taskSettings.ItemOptions.ItemAction == ItemActionOptions.DoNotImport)
 					{

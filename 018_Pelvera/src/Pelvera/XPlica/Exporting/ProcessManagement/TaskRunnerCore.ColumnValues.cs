@@ -663,7 +663,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // the whole method with an empty result.
                                 colum = this._copylibraryMetadataTable[field.InternalName];
 
-                                #region Bug 59292 - Date and Time Format mismatch between source and destination when migrating DateTimeCalculatedColumn (text output)
+                                #region Date and Time Format mismatch between source and destination when migrating DateTimeCalculatedColumn (text output)
 
                                 if (colum.ColumnValue != null)
                                 {
@@ -679,7 +679,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         metadataValue = colum.ColumnValue.ToString();
                                     }
                                 }
-                                #endregion Bug 59292 - Date and Time Format mismatch between source and destination when migrating DateTimeCalculatedColumn (text output)
+                                #endregion Date and Time Format mismatch between source and destination when migrating DateTimeCalculatedColumn (text output)
 
                                 if (string.Equals(field.Type, Constants.MetadataColumn.Lookup, StringComparison.InvariantCultureIgnoreCase) ||
                                     string.Equals(field.Type, Constants.MetadataColumn.UserCustom, StringComparison.InvariantCultureIgnoreCase))

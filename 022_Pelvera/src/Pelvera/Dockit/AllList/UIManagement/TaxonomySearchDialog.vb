@@ -100,7 +100,6 @@ Partial Public Class TaxonomySearchDialog
                         Dim termLabel As String = String.Empty
                         Dim termPath As String = String.Empty
                         Try
-                            'TDI:DT37645
                             termLabel = uploadTerm.TermLabel
                             termPath = uploadTerm.TermPath.Replace(Constants.DataSeparator, Constants.TermSeparator)
 
@@ -109,7 +108,7 @@ Partial Public Class TaxonomySearchDialog
                             i += 1
 
                             'Add new row
-                            'TDI:DT37645 - This takes the TermPath from the objects and adds terms by default to the guid row, else term will be displayed with its path which is wrong
+                            'This takes the TermPath from the objects and adds terms by default to the guid row, else term will be displayed with its path which is wrong
                             Dim term As New DataGridViewRow
                             term.CreateCells(TermRecordsDatagridView, termLabel, termPath)
                             ' The Tag copies the path, but both result properties read the cells,
@@ -169,7 +168,6 @@ Partial Public Class TaxonomySearchDialog
                         Dim termLabel As String = String.Empty
                         Dim termPath As String = String.Empty
                         Try
-                            'TDI:DT37645
                             termLabel = uploadTerm.Term
                             termPath = uploadTerm.TermPath.Replace(Constants.DataSeparator, Constants.TermSeparator)
 
@@ -186,7 +184,7 @@ Partial Public Class TaxonomySearchDialog
                             i += 1
 
                             'Add new row
-                            'TDI:DT37645 - This takes the TermPath from the objects and adds terms by default to the guid row, else term will be displayed with its path which is wrong
+                            'This takes the TermPath from the objects and adds terms by default to the guid row, else term will be displayed with its path which is wrong
                             Dim term As New DataGridViewRow
                             term.CreateCells(TermRecordsDatagridView, termLabel, termPath)
                             term.Tag = termPath

@@ -220,7 +220,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             Else
                 newnode.ToolTipText = tagValue
             End If
-            'For Bug 12377 recycle bin is added in tree view
+            'Recycle bin is added in tree view
             If String.Equals(bo.tr(), ImgKey, StringComparison.InvariantCultureIgnoreCase) Then
                 newnode.Name = bo.tr()
             End If

@@ -69,7 +69,7 @@ Partial Public Class ColumnMappingPage
                                                           Where Not columnMappingCombo.Items.Contains(New System.IO.FileInfo(item).Name)
                                                           Select New System.IO.FileInfo(item).Name).ToArray()
 
-                    '2.5.2.0_F006:Column mapping screen the separator used in combo and the separator available in the file path is same- refer 6200
+                    'Column mapping screen the separator used in combo and the separator available in the file path is same
                     Dim comboMap = From values As String In columnMappingCombo.Items
                                    Let collection = (From item In folderEntries
                                                      Where columnMappingCombo.Items.Contains(New System.IO.FileInfo(item).Name)
@@ -148,7 +148,7 @@ Partial Public Class ColumnMappingPage
                             ElseIf mode = 1 Then
                                 'mode 1 is SharePoint Column so we can declare the STRING AS SPTitle
                                 Dim LstSPNonEMptycolumns As ComboBox = DirectCast(ControlPanel.Controls(index + 1), ComboBox)
-                                '2.5.2.0_F006:Column mapping screen the separator used in combo and the separator available in the file path is same- refer 6200
+                                'Column mapping screen the separator used in combo and the separator available in the file path is same
                                 'StringComparer.InvariantCultureIgnoreCase- Compares two Strings without sensetivity.
                                 If _nonEmptyColumns.Contains(LstSPNonEMptycolumns.Text, StringComparer.InvariantCultureIgnoreCase) Then
                                     ' The whole list is joined with msgComma and a trailing comma
@@ -182,11 +182,11 @@ Partial Public Class ColumnMappingPage
     Dim _mappedColumnsList As New List(Of ColumnInfo)
 
     Dim _isTemplatSelection As Boolean = False
-    '4.5.1.0_F002:Change in Navigation Button Caption and Template cycle-refer Bugid 3190
+    'Change in Navigation Button Caption and Template cycle
     Dim _isColumnMappingTemplateEdited As Boolean = False
     Dim _isTemplateEditedAndDropDownSelected As Boolean = False
     Dim _focused As Boolean = False
-    '4.5.1.0_F012:Column mapping grid messed up after applying template - Refer Bugid 3393
+    'Column mapping grid messed up after applying template
     Dim _isnew As Boolean = False
     Dim _isAddingColumnMappings As Boolean = False
     ''' <summary>
@@ -257,7 +257,7 @@ Partial Public Class ColumnMappingPage
 
     Private Sub columnMappingCombo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles columnMappingCombo.SelectedIndexChanged
         Try
-            '4.5.1.0_F013:Column mapping grid messed up after applying template - Refer Bugid 3394
+            'Column mapping grid messed up after applying template
 
             If _isUpdateColumnMappingTemplateControl = True And _OffWindowUpdate Then
 
@@ -274,13 +274,13 @@ Partial Public Class ColumnMappingPage
         End Try
     End Sub
 
-    '4.5.1.0_F002:Change in Navigation Button Caption and Template cycle-refer Bugid 3192
+    'Change in Navigation Button Caption and Template cycle
     Private Sub btnRestoreMapping_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRestoreMapping.Click
         Try
             ' Same flag pattern as the template selection; restore reloads whichever template is
             ' currently selected in the combo.
             _isTemplatSelection = True
-            '4.5.7.0_I0024:If changes are done in current template but user clicks  restore button-refer bug 5139
+            'If changes are done in current template but user clicks  restore button
             processStatusUpdater.StartProcess(Me, CaptionResources.BtnSpProcess, columnMappingCombo.SelectedItem)
             _isTemplatSelection = False
 
@@ -293,7 +293,7 @@ Partial Public Class ColumnMappingPage
     End Sub
 
     'This method handles the dropdown template 
-    '4.5.1.0_F004:Column mapping population issue while applying temaplate -Refer bug 3277
+    'Column mapping population issue while applying temaplate
     Private Sub columnMappingCombo_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles columnMappingCombo.MouseClick
         ' Templates are re-read on every click and key press, so folders added or removed on disk
         ' show up without reopening the page.
@@ -303,8 +303,8 @@ Partial Public Class ColumnMappingPage
     Private Sub columnMappingCombo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles columnMappingCombo.KeyDown
         CollectTemplates()
     End Sub
-    '4.5.4.0_F0010:Simplify column mapping screen to increase visibility
-    'Attach event Selection change committed  for all  Mapping Comboboxs- refer bug 4602
+    'Simplify column mapping screen to increase visibility
+    'Attach event Selection change committed  for all  Mapping Comboboxs
     Private Sub OnSelecttonCommited(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim cmbo As GroupingCombobox = DirectCast(sender, GroupingCombobox)
         ' HighlightIndex follows only committed selections, not every index change. The sender
@@ -322,7 +322,7 @@ Partial Public Class ColumnMappingPage
 
 
     Dim _columnCollection As New ObservableCollection(Of Pelvera.Dockit.UIManagement.Wizard.Pages.GroupingColumns)
-    'This list is used to find out whether the combobox is enabled  for mapfields for SP created fields-refer bug 4528
+    'This list is used to find out whether the combobox is enabled  for mapfields for SP created fields
     Dim _PreLoadColumns As New List(Of String)({CaptionResources.SourceAuthor, CaptionResources.SourceLanguage, CaptionResources.SourceTitle,
                                                       CaptionResources.SourcePageCount, CaptionResources.SourceComments, CaptionResources.SourceContentStatus, CaptionResources.Appsetting_Logs_Level})
 

@@ -504,9 +504,7 @@ Public Class TaskSettingsView
         End If
 
         Dim bIsScheduled As Boolean = optCreateSchedule.Checked
-        'Bug#1861
         IsDirty = True
-        'Bug#1861
 
         If bIsScheduled Then
             Me.TabControl.SelectedIndex = 1
