@@ -293,7 +293,7 @@ Namespace ActivityReports
 
                 Case ReportStrings.crt()
                     Dim treeGrid As ExportControls.ContentTree = CType(activityLogPage.ContentTreeView, ExportControls.ContentTree)
-                    AppEnvironment.NativeHandles.Sz1ySZ(treeGrid)
+                    AppEnvironment.NativeHandles.LockGridPainting(treeGrid)
                     ' Tree rows are cleared before the columns so no row is left pointing at a
                     ' removed column.
                     treeGrid.GetTreeRows().Clear()
@@ -349,7 +349,7 @@ Namespace ActivityReports
                     ' follows the toggle's current state, not a default.
                     activityTipBrowser.DocumentText = Nothing
 
-                    AppEnvironment.NativeHandles.PFlbh(treeGrid)
+                    AppEnvironment.NativeHandles.FitGridColumns(treeGrid)
 
                 ' This builds the same flat grid as RebuildExportGrid, with two differences. It
                 ' adds no cwm column, and it leaves the filter combo and group label visibility

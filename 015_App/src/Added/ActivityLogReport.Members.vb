@@ -131,7 +131,7 @@ Namespace AppEnvironment
         End Sub
 
         ''' <summary>Locks the tree grid's redrawing.</summary>
-        Public Shared Sub Sz1ySZ(ByVal grid As Control)
+        Public Shared Sub LockGridPainting(ByVal grid As Control)
             SetActiveHandle(grid.Handle)
         End Sub
 
@@ -142,10 +142,6 @@ Namespace AppEnvironment
         End Sub
 
         Public Shared Sub ResizeColumns(ByVal grid As Control)
-            FitGridColumns(grid)
-        End Sub
-
-        Public Shared Sub PFlbh(ByVal grid As Control)
             FitGridColumns(grid)
         End Sub
     End Class
@@ -161,7 +157,7 @@ Namespace ActivityReports
 
         <System.Runtime.CompilerServices.Extension>
         Public Function GetArgument(ByVal e As WizardViews.ProgressEventArgs) As Object
-            Return e.nDYHUZ()
+            Return e.ProcessStartInfo()
         End Function
     End Module
 

@@ -31,7 +31,7 @@ Public Class CategoryColorForm
 
         ' Add any initialization after the InitializeComponent() call.
         LoadDefaultCategories()
-        Contracts.GridHelper.PFlbh(CategoriesGrid)
+        Contracts.GridHelper.EndColumnFill(CategoriesGrid)
         LoadColorComboBox()
         ' This is set after loading, but before the Load event, which applies it to the Delete
         ' button.
@@ -48,7 +48,7 @@ Public Class CategoryColorForm
 
         Try
             Dim catFile As String = Contracts.AppPaths.GetCategoryFilePath()
-            Contracts.GridHelper.Sz1ySZ(CategoriesGrid)
+            Contracts.GridHelper.BeginColumnFill(CategoriesGrid)
             If CategoriesGrid.InvokeRequired Then
                 Contracts.GridHelper.ClearRows(CategoriesGrid)
             Else

@@ -84,18 +84,6 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>The name of the process that starts.</summary>
-        Public ReadOnly Property jpY74() As String
-            Get
-                Return ProcessName
-            End Get
-        End Property
-
-        ''' <summary>What the process was started with.</summary>
-        Public Function nDYHUZ() As Object
-            Return ProcessStartInfo
-        End Function
-
-        ''' <summary>The name of the process that starts.</summary>
         Public ReadOnly Property StatusMessage() As String
             Get
                 Return ProcessName

@@ -1360,13 +1360,13 @@ Public Class FileBrowserForm
     ''' clears the grid, czg accepts and czi rejects the pending changes in the bound table.
     ''' </summary>
     Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles taskRunner.ProcessStarted
-        Dim taskName As String = e.jpY74
+        Dim taskName As String = e.ProcessName
 
         Select Case taskName
             Case Strings2.Ф
-                PopulateNode(e.nDYHUZ)
+                PopulateNode(e.ProcessStartInfo)
             Case Strings2.љ
-                LoadRemoteNode(e.nDYHUZ)
+                LoadRemoteNode(e.ProcessStartInfo)
             Case Strings2.cze
                 AddImportingFolderstoGrid()
             Case Strings2.czf

@@ -520,7 +520,7 @@ Partial Public Class LookupPage
             suppressEvents = True
             ' Only in this case does an empty MetadataFile fall back to
             ' BatchOptions.BatchFileName.
-            If String.IsNullOrEmpty(DirectCast(taskSettings, TaskBase).PF7lmZ()) AndAlso DirectCast(taskSettings, TaskBase).GetTaskType() = MessageText.blj() Then
+            If String.IsNullOrEmpty(DirectCast(taskSettings, TaskBase).GetTaskName()) AndAlso DirectCast(taskSettings, TaskBase).GetTaskType() = MessageText.blj() Then
                 If String.IsNullOrEmpty(taskSettings.Lookup.MetadataFile) Then
                     FilePathBox.Text = taskSettings.BatchOptions.BatchFileName
                 Else
@@ -550,7 +550,7 @@ Partial Public Class LookupPage
     End Sub
 
     Private Sub TaskRunner_DoWork(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.DoWork
-        Dim taskName As String = e.jpY74()
+        Dim taskName As String = e.ProcessName
         ' Only the lookup task is handled here. lookupSucceeded and lastError are reset first so
         ' LoadLookupData never reads the result of an earlier run.
         If taskName = MessageText.blh() Then
