@@ -449,7 +449,7 @@ Partial Public Class LookupPage
     Private Sub LoadSheetNames()
         SheetBox.Items.Clear()
         Try
-            SheetBox.Items.AddRange(AppHost.SheetReader.__n27855e2fed64a8b1ecc96c58(FilePathBox.Text).ToArray())
+            SheetBox.Items.AddRange(AppHost.SheetReader.GetSheetNames(FilePathBox.Text).ToArray())
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.blo(), MessageText.blp(), ex.Message)
         End Try
