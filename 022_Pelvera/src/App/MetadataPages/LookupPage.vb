@@ -589,10 +589,10 @@ Partial Public Class LookupPage
         Try
             resourceStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(MessageText.blf())
             If resourceStream IsNot Nothing Then
-                If Not Directory.Exists(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438()) Then
-                    Directory.CreateDirectory(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438())
+                If Not Directory.Exists(AppHost.CredentialNameHelper.SampleFolder()) Then
+                    Directory.CreateDirectory(AppHost.CredentialNameHelper.SampleFolder())
                 End If
-                targetStream = New FileStream(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blg(), FileMode.Create, FileAccess.ReadWrite)
+                targetStream = New FileStream(AppHost.CredentialNameHelper.SampleFolder() & MessageText.blg(), FileMode.Create, FileAccess.ReadWrite)
                 reader = New StreamReader(resourceStream)
                 ' StreamReader and StreamWriter decode and re-encode the content, so this path
                 ' suits text; SaveSampleMenuItem_Click copies bytes unchanged.
@@ -604,7 +604,7 @@ Partial Public Class LookupPage
                     ' another application opens it.
                     writer.Flush()
                 End If
-                Process.Start(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blg())
+                Process.Start(AppHost.CredentialNameHelper.SampleFolder() & MessageText.blg())
             End If
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
@@ -630,10 +630,10 @@ Partial Public Class LookupPage
         Try
             resourceStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(MessageText.blb())
             If resourceStream IsNot Nothing Then
-                If Not Directory.Exists(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438()) Then
-                    Directory.CreateDirectory(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438())
+                If Not Directory.Exists(AppHost.CredentialNameHelper.SampleFolder()) Then
+                    Directory.CreateDirectory(AppHost.CredentialNameHelper.SampleFolder())
                 End If
-                targetStream = New FileStream(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blc(), FileMode.Create, FileAccess.ReadWrite)
+                targetStream = New FileStream(AppHost.CredentialNameHelper.SampleFolder() & MessageText.blc(), FileMode.Create, FileAccess.ReadWrite)
                 writer = New BinaryWriter(targetStream)
                 If writer IsNot Nothing Then
                     ' VB array bounds are inclusive, so this holds 4097 bytes. Only the count
@@ -651,7 +651,7 @@ Partial Public Class LookupPage
                     ' another application opens it.
                     writer.Flush()
                 End If
-                Process.Start(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blc())
+                Process.Start(AppHost.CredentialNameHelper.SampleFolder() & MessageText.blc())
             End If
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
