@@ -129,7 +129,7 @@ Partial Public Class LookupPage
             FilePathBox.Text = FileDialog.FileName
             ClearButton.Enabled = True
             StatusLabel.Text = ""
-            If __nadd4e7a7ed5025ef5aa647d2(FilePathBox) = "" Then
+            If GetFieldError(FilePathBox) = "" Then
                 LoadLookupData()
             End If
 
@@ -727,7 +727,7 @@ Partial Public Class LookupPage
             FilePathBox.Text = FileDialog.FileName
             ClearButton.Enabled = True
             StatusLabel.Text = ""
-            If __nadd4e7a7ed5025ef5aa647d2(FilePathBox) = "" Then
+            If GetFieldError(FilePathBox) = "" Then
                 LoadLookupData()
             End If
 
