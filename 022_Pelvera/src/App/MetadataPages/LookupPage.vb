@@ -118,11 +118,11 @@ Partial Public Class LookupPage
             suppressEvents = True
             If FileDialog.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
                 ' Reset the directory. - To avoid ExcelReader Error.
-                Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
+                Environment.CurrentDirectory = AppHost.CredentialNameHelper.StartupFolder()
                 Return
             End If
             ' Reset the directory. - To avoid ExcelReader Error.
-            Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
+            Environment.CurrentDirectory = AppHost.CredentialNameHelper.StartupFolder()
             IsDirty = True
             ClearError()
             Me.Refresh()
@@ -716,11 +716,11 @@ Partial Public Class LookupPage
             suppressEvents = True
             If FileDialog.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
                 ' Reset the directory. - To avoid ExcelReader Error.
-                Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
+                Environment.CurrentDirectory = AppHost.CredentialNameHelper.StartupFolder()
                 Return
             End If
             ' Reset the directory. - To avoid ExcelReader Error.
-            Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
+            Environment.CurrentDirectory = AppHost.CredentialNameHelper.StartupFolder()
             IsDirty = True
             ClearError()
             Me.Refresh()
