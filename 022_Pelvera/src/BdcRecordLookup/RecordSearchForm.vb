@@ -175,10 +175,10 @@ Public Class RecordSearchForm
                 ' Mapping keys are URL-encoded field names, encoded the same way as in
                 ' SearchListItemInBdc. For example, "Customer Name" becomes "Customer+Name".
                 Dim fieldKey As String = System.Web.HttpUtility.UrlEncode(_bdcField.__nfe992a2d57fd59caf07fdf47())
-                If (_bdcField.__nc312caf21eec4c970d231878().ContainsKey(fieldKey)) Then
+                If (_bdcField.AssociatedProperites().ContainsKey(fieldKey)) Then
                     selectedFieldTitle = _bdcField.GetDisplayName()
                     Dim binding As String
-                    Dim mappedFieldKey As String = _bdcField.__nc312caf21eec4c970d231878()(fieldKey)
+                    Dim mappedFieldKey As String = _bdcField.AssociatedProperites()(fieldKey)
                     binding = GetFieldDisplayName(mappedFieldKey)
                     ' Columns were added with the display name as their name. GetFieldDisplayName
                     ' must yield the same text here, or the cell lookup fails.
@@ -228,9 +228,9 @@ Public Class RecordSearchForm
 
                     For Each se As Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SecondaryBdcDetails In list.SecondaryBdcValues
                         encodedFieldName = System.Web.HttpUtility.UrlEncode(se.SecondaryBdcFieldName)
-                        If _bdcField.__nc312caf21eec4c970d231878().ContainsKey(encodedFieldName) Then
+                        If _bdcField.AssociatedProperites().ContainsKey(encodedFieldName) Then
                             selectedFieldTitle = _bdcField.GetDisplayName()
-                            valueToBind = _bdcField.__nc312caf21eec4c970d231878()(encodedFieldName)
+                            valueToBind = _bdcField.AssociatedProperites()(encodedFieldName)
                             Dim bindingValue As String = GetFieldDisplayName(valueToBind)
                             Me.AddColumnToDataGrid(BDCRecordsDatagridView, bindingValue, bindingValue)
                         End If
@@ -253,8 +253,8 @@ Public Class RecordSearchForm
                     cellValues.Add(list.PropertyFieldKey)
                     For Each se As Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SecondaryBdcDetails In list.SecondaryBdcValues
                         encodedFieldName = System.Web.HttpUtility.UrlEncode(se.SecondaryBdcFieldName)
-                        If _bdcField.__nc312caf21eec4c970d231878().ContainsKey(encodedFieldName) Then
-                            valueToBind = _bdcField.__nc312caf21eec4c970d231878()(encodedFieldName)
+                        If _bdcField.AssociatedProperites().ContainsKey(encodedFieldName) Then
+                            valueToBind = _bdcField.AssociatedProperites()(encodedFieldName)
                             cellValues.Add(se.SecondaryBdcFieldValue)
                         End If
                     Next
