@@ -62,7 +62,7 @@ Public Class RecordSearchForm
         Dim field As String
         Try
             'acuiting primary field value and Secondary key values
-            listFields = recordService.__n86edbaa8ecb01ddecc6247f0(_bdcField, primaryBdcFieldKey)
+            listFields = recordService.GetBdcFilters(_bdcField, primaryBdcFieldKey)
             ' If the call returns Nothing, For Each throws, and the error is logged with the combo
             ' box left empty.
             For Each field In listFields
