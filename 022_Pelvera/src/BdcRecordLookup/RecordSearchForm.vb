@@ -174,7 +174,7 @@ Public Class RecordSearchForm
             If selectRow IsNot Nothing Then
                 ' Mapping keys are URL-encoded field names, encoded the same way as in
                 ' SearchListItemInBdc. For example, "Customer Name" becomes "Customer+Name".
-                Dim fieldKey As String = System.Web.HttpUtility.UrlEncode(_bdcField.__nfe992a2d57fd59caf07fdf47())
+                Dim fieldKey As String = System.Web.HttpUtility.UrlEncode(_bdcField.EncodedPropertyFieldKey())
                 If (_bdcField.AssociatedProperites().ContainsKey(fieldKey)) Then
                     selectedFieldTitle = _bdcField.GetDisplayName()
                     Dim binding As String
