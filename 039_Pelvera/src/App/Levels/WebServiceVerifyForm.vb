@@ -28,7 +28,7 @@ Partial Public Class WebServiceVerifyForm
     Private Function ValidateUI() As Boolean
         ' Whitespace-only input counts as empty.
         If Trim(URLTextBox.Text) = "" Then
-            MessageBox.Show(ResourceStrings.dqs(), MVAtg.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            MessageBox.Show(ResourceStrings.dqs(), MessageResources.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             Return False
         End If
 
@@ -36,7 +36,7 @@ Partial Public Class WebServiceVerifyForm
         If (SpecifiedCredentialRadioButton.Checked) _
         AndAlso (String.IsNullOrEmpty(ProfileList.Text)) Then
 
-            MessageBox.Show(ResourceStrings.bfy(), MVAtg.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            MessageBox.Show(ResourceStrings.bfy(), MessageResources.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             Return False
         End If
 
@@ -117,7 +117,7 @@ Partial Public Class WebServiceVerifyForm
                             ' A name that starts or ends with either separator is rejected, and no
                             ' check runs.
                             If (uNameDomain.StartsWith(ResourceStrings.Ѕ()) Or uNameDomain.EndsWith(ResourceStrings.Ѕ()) Or uNameDomain.StartsWith(ResourceStrings.bfz()) Or uNameDomain.EndsWith(ResourceStrings.bfz())) Then
-                                MessageBox.Show(ResourceStrings.dln(), MVAtg.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                                MessageBox.Show(ResourceStrings.dln(), MessageResources.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
 
                                 Exit Sub
                             End If
@@ -159,7 +159,7 @@ Partial Public Class WebServiceVerifyForm
                     StatusLabel.Visible = True
                     WebServiceStatusPictureBox.Visible = False
                     WebServiceStatusBox.Visible = False
-                    MessageBox.Show(error_message, MVAtg.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                    MessageBox.Show(error_message, MessageResources.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 End If
             End If
 
