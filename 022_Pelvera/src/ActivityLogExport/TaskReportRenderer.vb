@@ -11,7 +11,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     ''' rendered until Load is called.
     ''' </summary>
     Public Sub New(ByVal sTaskDetails As String, ByVal sActionsTask As String, ByVal Browser As System.Windows.Forms.WebBrowser, ByVal sStorage_Path As String)
-        akd = sTaskDetails
+        _taskName = sTaskDetails
         ZLQ3L = sActionsTask
         ake = Browser
         akf = sStorage_Path
@@ -92,7 +92,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 ' Cleared before parsing so that a failed parse leaves TaskAccountName empty
                 ' rather than holding the previous task's account.
                 akh = String.Empty
-                objTaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(akd, ZLQ3L, akf)
+                objTaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(_taskName, ZLQ3L, akf)
                 akh = GetTaskAccountName(objTaskSettings)
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cnb(), FormulaStrings.cnc(), ex.Message)
