@@ -12,7 +12,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     ''' </summary>
     Public Sub New(ByVal sTaskDetails As String, ByVal sActionsTask As String, ByVal Browser As System.Windows.Forms.WebBrowser, ByVal sStorage_Path As String)
         _taskName = sTaskDetails
-        ZLQ3L = sActionsTask
+        _taskType = sActionsTask
         ake = Browser
         akf = sStorage_Path
     End Sub
@@ -92,7 +92,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 ' Cleared before parsing so that a failed parse leaves TaskAccountName empty
                 ' rather than holding the previous task's account.
                 akh = String.Empty
-                objTaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(_taskName, ZLQ3L, akf)
+                objTaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(_taskName, _taskType, akf)
                 akh = GetTaskAccountName(objTaskSettings)
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cnb(), FormulaStrings.cnc(), ex.Message)
@@ -102,16 +102,16 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
             ' If parsing failed, objTaskSettings stays Nothing and only the wrapper lines before
             ' and after are written, around the error text.
             If objTaskSettings IsNot Nothing Then
-                ' ZLQ3L chooses which set of sections is rendered. Any value matching neither
+                ' _taskType chooses which set of sections is rendered. Any value matching neither
                 ' branch gives an empty body. WriteUpdateRules and WriteActionSettings are shared
                 ' by both branches.
-                If ZLQ3L = FormulaStrings.К() Then
+                If _taskType = FormulaStrings.К() Then
                     WriteMetadataFileSettings(objTaskSettings)
                     WriteTemplateSettings(objTaskSettings)
                     WriteLookupOptions(objTaskSettings)
                     WriteUpdateRules(objTaskSettings)
                     WriteActionSettings(objTaskSettings)
-                ElseIf ZLQ3L = FormulaStrings.cha() Then
+                ElseIf _taskType = FormulaStrings.cha() Then
                     WriteDestinationSettings(objTaskSettings)
                     WriteMetadataColumns(objTaskSettings)
                     WriteLevelOptions(objTaskSettings)
@@ -573,7 +573,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
 
                 Dim sAttributeManagement As String
 
-                If ZLQ3L = FormulaStrings.К() Then
+                If _taskType = FormulaStrings.К() Then
                     StartSection()
 
                     WriteSectionTitle(FormulaStrings.cke())
