@@ -13,7 +13,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     Public Sub New(ByVal sTaskDetails As String, ByVal sActionsTask As String, ByVal Browser As System.Windows.Forms.WebBrowser, ByVal sStorage_Path As String)
         _taskName = sTaskDetails
         _taskType = sActionsTask
-        ake = Browser
+        _contentBrowser = Browser
         akf = sStorage_Path
     End Sub
 
@@ -136,7 +136,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         ' The page is handed to the browser in one piece here. The builder is then emptied and
         ' released, so any Write call after this point throws until Load runs InitializeReport
         ' again.
-        ake.DocumentText = aki.ToString
+        _contentBrowser.DocumentText = aki.ToString
         aki.Remove(0, aki.Length)
         aki = Nothing
     End Sub
