@@ -14,7 +14,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         _taskName = sTaskDetails
         _taskType = sActionsTask
         _contentBrowser = Browser
-        akf = sStorage_Path
+        _taskSettingsPath = sStorage_Path
     End Sub
 
     Public Sub Load()
@@ -92,7 +92,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 ' Cleared before parsing so that a failed parse leaves TaskAccountName empty
                 ' rather than holding the previous task's account.
                 akh = String.Empty
-                objTaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(_taskName, _taskType, akf)
+                objTaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(_taskName, _taskType, _taskSettingsPath)
                 akh = GetTaskAccountName(objTaskSettings)
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cnb(), FormulaStrings.cnc(), ex.Message)
