@@ -30,10 +30,10 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
 
     Public Property CancelLoad As Boolean
         Get
-            Return akg
+            Return _cancelLoad
         End Get
         Set(ByVal value As Boolean)
-            akg = value
+            _cancelLoad = value
         End Set
     End Property
 
