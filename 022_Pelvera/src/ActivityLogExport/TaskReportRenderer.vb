@@ -43,10 +43,10 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     ''' </summary>
     Public Property TaskAccountName As String
         Get
-            Return akh
+            Return _taskAccountName
         End Get
         Set(ByVal value As String)
-            akh = value
+            _taskAccountName = value
         End Set
     End Property
 
@@ -91,9 +91,9 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
             Try
                 ' Cleared before parsing so that a failed parse leaves TaskAccountName empty
                 ' rather than holding the previous task's account.
-                akh = String.Empty
+                _taskAccountName = String.Empty
                 objTaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(_taskName, _taskType, _taskSettingsPath)
-                akh = GetTaskAccountName(objTaskSettings)
+                _taskAccountName = GetTaskAccountName(objTaskSettings)
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cnb(), FormulaStrings.cnc(), ex.Message)
                 aki.AppendLine(FormulaStrings.cnd() & ex.Message & FormulaStrings.cne())
