@@ -58,7 +58,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Dim bSuccess As Boolean = False
 
         Try
-            aki = New System.Text.StringBuilder
+            _documentTextBuilder = New System.Text.StringBuilder
             bSuccess = True
         Catch ex As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cnb(), FormulaStrings.cnu(), ex.Message)
@@ -67,26 +67,26 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     End Function
 
     Private Sub WriteReportHeader()
-        aki.AppendLine(FormulaStrings.cng())
-        aki.AppendLine(FormulaStrings.cnh())
-        aki.AppendLine(FormulaStrings.cni())
-        aki.AppendLine(FormulaStrings.cnj())
-        aki.AppendLine(FormulaStrings.cnk())
-        aki.AppendLine(FormulaStrings.cnl())
-        aki.AppendLine(FormulaStrings.cnm())
-        aki.AppendLine(FormulaStrings.cnn())
-        aki.AppendLine(FormulaStrings.cno())
-        aki.AppendLine(FormulaStrings.cnp())
-        aki.AppendLine(FormulaStrings.cnq())
-        aki.AppendLine(FormulaStrings.cnr())
-        aki.AppendLine(FormulaStrings.cns())
-        aki.AppendLine(FormulaStrings.cnt())
+        _documentTextBuilder.AppendLine(FormulaStrings.cng())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnh())
+        _documentTextBuilder.AppendLine(FormulaStrings.cni())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnj())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnk())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnl())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnm())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnn())
+        _documentTextBuilder.AppendLine(FormulaStrings.cno())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnp())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnq())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnr())
+        _documentTextBuilder.AppendLine(FormulaStrings.cns())
+        _documentTextBuilder.AppendLine(FormulaStrings.cnt())
     End Sub
 
     Private Sub WriteTaskSettings()
         Dim objTaskSettings As TaskSettings = Nothing
         Try
-            aki.AppendLine(FormulaStrings.cna())
+            _documentTextBuilder.AppendLine(FormulaStrings.cna())
 
             Try
                 ' Cleared before parsing so that a failed parse leaves TaskAccountName empty
@@ -96,7 +96,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 _taskAccountName = GetTaskAccountName(objTaskSettings)
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cnb(), FormulaStrings.cnc(), ex.Message)
-                aki.AppendLine(FormulaStrings.cnd() & ex.Message & FormulaStrings.cne())
+                _documentTextBuilder.AppendLine(FormulaStrings.cnd() & ex.Message & FormulaStrings.cne())
             End Try
 
             ' If parsing failed, objTaskSettings stays Nothing and only the wrapper lines before
@@ -123,7 +123,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 End If
             End If
 
-            aki.AppendLine(FormulaStrings.cnf())
+            _documentTextBuilder.AppendLine(FormulaStrings.cnf())
         Catch ex As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cjo(), FormulaStrings.cnc(), ex.Message)
         Finally
@@ -132,38 +132,38 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     End Sub
 
     Private Sub WriteReportFooter()
-        aki.AppendLine(FormulaStrings.cmz())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmz())
         ' The page is handed to the browser in one piece here. The builder is then emptied and
         ' released, so any Write call after this point throws until Load runs InitializeReport
         ' again.
-        _contentBrowser.DocumentText = aki.ToString
-        aki.Remove(0, aki.Length)
-        aki = Nothing
+        _contentBrowser.DocumentText = _documentTextBuilder.ToString
+        _documentTextBuilder.Remove(0, _documentTextBuilder.Length)
+        _documentTextBuilder = Nothing
     End Sub
 
     Private Sub StartSection()
-        aki.AppendLine(FormulaStrings.cmy())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmy())
     End Sub
 
     Private Sub EndSection()
-        aki.AppendLine(FormulaStrings.cmx())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmx())
     End Sub
 
     ''' <summary>
     ''' Title markup sits between the section opening and the table. Callers open the section first.
     ''' </summary>
     Private Sub WriteSectionTitle(ByVal sTable As String)
-        aki.AppendLine(FormulaStrings.cmt())
-        aki.AppendLine(FormulaStrings.cmu() & sTable & FormulaStrings.cmv())
-        aki.AppendLine(FormulaStrings.cmw())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmt())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmu() & sTable & FormulaStrings.cmv())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmw())
     End Sub
 
     Private Sub StartPropertyTable()
-        aki.AppendLine(FormulaStrings.cms())
+        _documentTextBuilder.AppendLine(FormulaStrings.cms())
     End Sub
 
     Private Sub WriteTableBreak()
-        aki.AppendLine(FormulaStrings.cmr())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmr())
     End Sub
 
     ''' <summary>
@@ -171,28 +171,28 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     ''' built from these rows.
     ''' </summary>
     Private Sub WriteProperty(ByVal sPropertyName As String, ByVal sValue As String)
-        aki.AppendLine(FormulaStrings.cml())
-        aki.AppendLine(FormulaStrings.cmp() & sPropertyName & FormulaStrings.cmq())
-        aki.AppendLine(FormulaStrings.cmm() & sValue & FormulaStrings.cmn())
-        aki.AppendLine(FormulaStrings.cmo())
-        aki.AppendLine("")
+        _documentTextBuilder.AppendLine(FormulaStrings.cml())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmp() & sPropertyName & FormulaStrings.cmq())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmm() & sValue & FormulaStrings.cmn())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmo())
+        _documentTextBuilder.AppendLine("")
     End Sub
 
     ''' <summary>
     ''' Writes one row of four value cells with the same row markup as WriteProperty.
     ''' </summary>
     Private Sub WriteFourValueRow(ByVal sProperty1 As String, ByVal sProperty2 As String, ByVal sProperty3 As String, ByVal sProperty4 As String)
-        aki.AppendLine(FormulaStrings.cml())
-        aki.AppendLine(FormulaStrings.cmm() & sProperty1 & FormulaStrings.cmn())
-        aki.AppendLine(FormulaStrings.cmm() & sProperty2 & FormulaStrings.cmn())
-        aki.AppendLine(FormulaStrings.cmm() & sProperty3 & FormulaStrings.cmn())
-        aki.AppendLine(FormulaStrings.cmm() & sProperty4 & FormulaStrings.cmn())
-        aki.AppendLine(FormulaStrings.cmo())
-        aki.AppendLine("")
+        _documentTextBuilder.AppendLine(FormulaStrings.cml())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmm() & sProperty1 & FormulaStrings.cmn())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmm() & sProperty2 & FormulaStrings.cmn())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmm() & sProperty3 & FormulaStrings.cmn())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmm() & sProperty4 & FormulaStrings.cmn())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmo())
+        _documentTextBuilder.AppendLine("")
     End Sub
 
     Private Sub EndPropertyTable()
-        aki.AppendLine(FormulaStrings.cmk())
+        _documentTextBuilder.AppendLine(FormulaStrings.cmk())
     End Sub
 
     Private Sub WriteDestinationSettings(ByVal objTasksettings As TaskSettings)
@@ -717,9 +717,9 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
 
                     StartPropertyTable()
 
-                    aki.AppendLine(FormulaStrings.cjq())
-                    aki.AppendLine(FormulaStrings.cju())
-                    aki.AppendLine(FormulaStrings.cjs())
+                    _documentTextBuilder.AppendLine(FormulaStrings.cjq())
+                    _documentTextBuilder.AppendLine(FormulaStrings.cju())
+                    _documentTextBuilder.AppendLine(FormulaStrings.cjs())
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cjo(), FormulaStrings.cjv(), ex.Message)
                 Finally
@@ -747,9 +747,9 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
 
                     StartPropertyTable()
 
-                    aki.AppendLine(FormulaStrings.cjq())
-                    aki.AppendLine(FormulaStrings.cjr())
-                    aki.AppendLine(FormulaStrings.cjs())
+                    _documentTextBuilder.AppendLine(FormulaStrings.cjq())
+                    _documentTextBuilder.AppendLine(FormulaStrings.cjr())
+                    _documentTextBuilder.AppendLine(FormulaStrings.cjs())
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cjo(), FormulaStrings.cjt(), ex.Message)
                 Finally
