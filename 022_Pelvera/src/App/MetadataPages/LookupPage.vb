@@ -142,15 +142,15 @@ Partial Public Class LookupPage
         End Try
     End Sub
     Private Sub PreviewButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewButton.Click
-        Dim pvf As New PageDialogs.LookupDialog
+        Dim previewDialog As New PageDialogs.LookupDialog
         ' These values are written into the task settings before the dialog opens and stay there
         ' after it closes. The file name is lower-cased, as in TaskRunner_DoWork.
         taskSettings.Lookup.FileName = FilePathBox.Text.ToLower
         taskSettings.Lookup.SheetName = SheetBox.Text.ToString
-        pvf.dty = rowCount
-        pvf.FilePageReader = taskSettings.Lookup
-        pvf.ShowDialog()
-        pvf = Nothing
+        previewDialog.dty = rowCount
+        previewDialog.FilePageReader = taskSettings.Lookup
+        previewDialog.ShowDialog()
+        previewDialog = Nothing
         FindForm.Refresh()
     End Sub
     Private Sub ClearButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearButton.Click
