@@ -147,7 +147,7 @@ Partial Public Class LookupPage
         ' after it closes. The file name is lower-cased, as in TaskRunner_DoWork.
         taskSettings.Lookup.FileName = FilePathBox.Text.ToLower
         taskSettings.Lookup.SheetName = SheetBox.Text.ToString
-        previewDialog.dty = rowCount
+        previewDialog.RowCount = rowCount
         previewDialog.FilePageReader = taskSettings.Lookup
         previewDialog.ShowDialog()
         previewDialog = Nothing
