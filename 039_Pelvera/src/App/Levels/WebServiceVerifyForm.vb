@@ -48,14 +48,14 @@ Partial Public Class WebServiceVerifyForm
             Try
                 mVerificationTask.SetMarqueeStyle(True)
                 mVerificationTask.ShowStatusText(ResourceStrings.bfr())
-                ev = New SiteClient(mCredential, ContextFactory.zy())
-                ey = ev.ConnectToWeb(mWebServiceUrl, "")
+                _requestManager = New SiteClient(mCredential, ContextFactory.zy())
+                ey = _requestManager.ConnectToWeb(mWebServiceUrl, "")
 
                 If (ey IsNot Nothing) Then
                     Try
                         ' Errors from the existence check are kept for display but not logged,
                         ' unlike the outer catches.
-                        isServiceValid = SPFeatureVerifier.VerifyXPlicaServicesExistence(ey.GetObjectUrl(), ev, ey.GetObjectVersion())
+                        isServiceValid = SPFeatureVerifier.VerifyXPlicaServicesExistence(ey.GetObjectUrl(), _requestManager, ey.GetObjectVersion())
                     Catch exception As Exception
                         isServiceValid = False
                         error_message = exception.Message
