@@ -49,13 +49,13 @@ Partial Public Class WebServiceVerifyForm
                 mVerificationTask.SetMarqueeStyle(True)
                 mVerificationTask.ShowStatusText(ResourceStrings.bfr())
                 _requestManager = New SiteClient(mCredential, ContextFactory.zy())
-                ey = _requestManager.ConnectToWeb(mWebServiceUrl, "")
+                _destinationWeb = _requestManager.ConnectToWeb(mWebServiceUrl, "")
 
-                If (ey IsNot Nothing) Then
+                If (_destinationWeb IsNot Nothing) Then
                     Try
                         ' Errors from the existence check are kept for display but not logged,
                         ' unlike the outer catches.
-                        isServiceValid = SPFeatureVerifier.VerifyXPlicaServicesExistence(ey.GetObjectUrl(), _requestManager, ey.GetObjectVersion())
+                        isServiceValid = SPFeatureVerifier.VerifyXPlicaServicesExistence(_destinationWeb.GetObjectUrl(), _requestManager, _destinationWeb.GetObjectVersion())
                     Catch exception As Exception
                         isServiceValid = False
                         error_message = exception.Message
