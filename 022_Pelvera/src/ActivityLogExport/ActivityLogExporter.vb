@@ -306,36 +306,36 @@ Partial Public Class ActivityLogExporter
 
             Case ResourceStrings.PendingRecommendations()
 
-                Dim bnl As New GridLoader(Me, _
+                Dim loader As New GridLoader(Me, _
                     CType(bnlPendingRecommendation.ContentView, DataGridView), _
                     ResourceStrings.PendingRecommendationsFilter())
-                RunExport(bnl)
+                RunExport(loader)
 
             Case ResourceStrings.AuditedResults()
 
-                Dim bnl As New GridLoader(Me, _
+                Dim loader As New GridLoader(Me, _
                     CType(bnlAuditedResult.ContentView, DataGridView), _
                     ResourceStrings.AuditedResultsFilter())
                 ' Flags go in the order errors, warnings, ignored, success, which is not the order
                 ' the buttons are declared in. Keep this call in step with the WriteDataRows
                 ' parameter order.
-                WriteDataRows(bnl, btnShowErrors.Checked, btnShowWarnings.Checked, btnShowIgnored.Checked, btnShowSuccess.Checked)
+                WriteDataRows(loader, btnShowErrors.Checked, btnShowWarnings.Checked, btnShowIgnored.Checked, btnShowSuccess.Checked)
 
             Case ResourceStrings.Files()
 
-                Dim bnl As New GridLoader(Me, _
+                Dim loader As New GridLoader(Me, _
                     CType(bnlFiles.ContentView, DataGridView), _
                     ResourceStrings.FilesFilter())
                 ' Only the warnings and errors buttons are read, and warnings comes first here,
                 ' the reverse of the WriteDataRows call above.
-                FillFilteredReport(bnl, btnShowWarningsFiles.Checked, btnShowErrorsFiles.Checked)
+                FillFilteredReport(loader, btnShowWarningsFiles.Checked, btnShowErrorsFiles.Checked)
 
             Case ResourceStrings.Result()
 
-                Dim bnl As New GridLoader(Me, _
+                Dim loader As New GridLoader(Me, _
                     CType(bnlResultFilter.ContentView, DataGridView), _
                     ResourceStrings.ResultFilter())
-                FillRecentReport(bnl)
+                FillRecentReport(loader)
 
             Case ResourceStrings.Details()
                 LoadLog()
