@@ -373,8 +373,8 @@ Partial Public Class ActivityLogExporter
         UpdateHost.OnProcessStatusUpdate(ResourceStrings.LoadingConsoleLog(), 0)
         ' The path is joined by plain concatenation, so ActivityLogPath and the resource name
         ' between them must supply the directory separator.
-        Dim bln As New TaskReportRenderer(TaskName, TaskType, CType(bnlDetails.ContentView, WebBrowser), ActivityLogPath & ResourceStrings.AuditedResultsDetailsXML())
-        bln.Load()
+        Dim taskSummary As New TaskReportRenderer(TaskName, TaskType, CType(bnlDetails.ContentView, WebBrowser), ActivityLogPath & ResourceStrings.AuditedResultsDetailsXML())
+        taskSummary.Load()
         UpdateHost.OnProcessStatusUpdate(ResourceStrings.LoadingConsoleLog(), 100)
     End Sub
 
