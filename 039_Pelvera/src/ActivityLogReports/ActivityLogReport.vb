@@ -28,8 +28,8 @@ Partial Public Class ActivityLogReport
 
         Try
             'Open the Database connection.
-            Dim cnc As New System.Text.StringBuilder(ConnectionStringBuilder.Build(ActivityLogPath & ReportStrings.grx(), connectionKey))
-            conn = New OleDbConnection(cnc.ToString())
+            Dim builder As New System.Text.StringBuilder(ConnectionStringBuilder.Build(ActivityLogPath & ReportStrings.grx(), connectionKey))
+            conn = New OleDbConnection(builder.ToString())
             conn.Open()
 
             noOfRecords = 0
