@@ -168,7 +168,7 @@ Partial Public Class ActivityLogExporter
                         actdrw(ResourceStrings.cqn()) = IIf(ActivityReader(ResourceStrings.cqp()) Is DBNull.Value, "", ActivityReader(ResourceStrings.cqp()))
                         actdrw(ResourceStrings.coo()) = IIf(ActivityReader(ResourceStrings.coo()) Is DBNull.Value, "", ActivityReader(ResourceStrings.coo()))
                         actdrw(ResourceStrings.com()) = IIf(ActivityReader(ResourceStrings.com()) Is DBNull.Value, "", ActivityReader(ResourceStrings.com()))
-                        actdrw(ResourceStrings.cqo()) = IIf(ActivityReader(ResourceStrings.cqo()) Is DBNull.Value, Nothing, ahz)
+                        actdrw(ResourceStrings.cqo()) = IIf(ActivityReader(ResourceStrings.cqo()) Is DBNull.Value, Nothing, _infoIcon)
                         actdrw(ResourceStrings.cos()) = IIf(ActivityReader(ResourceStrings.cos()) Is DBNull.Value, "", ActivityReader(ResourceStrings.cos()))
                         actdtb.Rows.Add(actdrw)
                         i += 1
@@ -340,7 +340,7 @@ Partial Public Class ActivityLogExporter
                         actdrw(ResourceStrings.cqn()) = IIf(ActivityReader(ResourceStrings.cqp()) Is DBNull.Value, "", ActivityReader(ResourceStrings.cqp()))
                         actdrw(ResourceStrings.coo()) = IIf(ActivityReader(ResourceStrings.coo()) Is DBNull.Value, "", ActivityReader(ResourceStrings.coo()))
                         actdrw(ResourceStrings.com()) = IIf(ActivityReader(ResourceStrings.com()) Is DBNull.Value, "", ActivityReader(ResourceStrings.com()))
-                        actdrw(ResourceStrings.cqo()) = IIf(ActivityReader(ResourceStrings.cqo()) Is DBNull.Value, Nothing, ahz)
+                        actdrw(ResourceStrings.cqo()) = IIf(ActivityReader(ResourceStrings.cqo()) Is DBNull.Value, Nothing, _infoIcon)
                         actdrw(ResourceStrings.cos()) = IIf(ActivityReader(ResourceStrings.cos()) Is DBNull.Value, "", ActivityReader(ResourceStrings.cos()))
                         actdtb.Rows.Add(actdrw)
                         i += 1
