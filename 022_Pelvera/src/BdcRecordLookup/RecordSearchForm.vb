@@ -214,7 +214,7 @@ Public Class RecordSearchForm
             filterValue = searchValue
             filterFieldName = searchFieldName
 
-            searchResult = recordService.IJXup(_bdcField, searchFieldName, searchValue, stringPrimarybdcfieldkey)
+            searchResult = recordService.GetBdcSecondaryFields(_bdcField, searchFieldName, searchValue, stringPrimarybdcfieldkey)
             If searchResult IsNot Nothing Then
                 matchCount = searchResult.Length
                 ' A Nothing result leaves the previous rows and matchCount in place.
