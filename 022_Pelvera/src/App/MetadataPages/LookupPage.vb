@@ -467,7 +467,7 @@ Partial Public Class LookupPage
             ' lastError and lookupSucceeded are filled by TaskRunner_DoWork for the task started
             ' above.
             If Not String.IsNullOrEmpty(lastError) Then
-                ShowFieldError(FilePathBox, lastError, BYp5WZ(), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                ShowFieldError(FilePathBox, lastError, Title(), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             End If
             succeeded = lookupSucceeded
             Me.Refresh()
