@@ -30,7 +30,7 @@ Public Class RecordSearchForm
         ' The count label stays hidden until a search has run.
         MatchedRecordLabel.Visible = False
         _bdcField = fieldMap
-        fs = connector
+        _requestManager = connector
         recordService = New ListUpdaterEngine.LookupService(serializedDocumentId, connector)
     End Sub
 
