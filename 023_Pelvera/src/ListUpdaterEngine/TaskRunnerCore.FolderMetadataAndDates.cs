@@ -711,14 +711,14 @@ namespace ListUpdaterEngine
 						RemoteSiteModel.RemoteListField attribute = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+							gr.SetDateTimeKind(DateTimeKind.Unspecified);
 							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+							gr.SetDateTimeKind(DateTimeKind.Utc);
 						}
 						else
 						{
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+							gr.SetDateTimeKind(DateTimeKind.Utc);
 							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
 						}
@@ -889,15 +889,15 @@ namespace ListUpdaterEngine
 						RemoteSiteModel.RemoteListField attribute2 = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+							gr.SetDateTimeKind(DateTimeKind.Unspecified);
 							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+							gr.SetDateTimeKind(DateTimeKind.Utc);
 							// Returning here ends the method after the modified date, which is the
 							// last step.
 							return;
 						}
-						gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+						gr.SetDateTimeKind(DateTimeKind.Utc);
 						e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
 						e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
 						return;

@@ -37,7 +37,7 @@ namespace ListUpdaterEngine
 				// The date kind is switched to Unspecified only while values are converted; the
 				// finally block always puts it back to Utc, even when an exception ends the loop
 				// early.
-				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+				gr.SetDateTimeKind(DateTimeKind.Unspecified);
 				foreach (DataColumn column in gs.bbk)
 				{
 					// A failure on one column is logged and the loop moves to the next column, so
@@ -109,7 +109,7 @@ namespace ListUpdaterEngine
 			}
 			finally
 			{
-				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+				gr.SetDateTimeKind(DateTimeKind.Utc);
 			}
 
 			// Reached only when the outer catch fires, so a caller cannot tell a logged failure
@@ -128,7 +128,7 @@ namespace ListUpdaterEngine
 
 			try
 			{
-				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+				gr.SetDateTimeKind(DateTimeKind.Unspecified);
 
 				foreach (DataColumn column in gs.bbk)
 				{
@@ -304,7 +304,7 @@ namespace ListUpdaterEngine
 			}
 			finally
 			{
-				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+				gr.SetDateTimeKind(DateTimeKind.Utc);
 			}
 
 			return string.Empty;

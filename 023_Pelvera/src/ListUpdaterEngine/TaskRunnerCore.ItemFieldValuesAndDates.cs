@@ -27,7 +27,7 @@ namespace ListUpdaterEngine
             {
                 // Field values in this pass are built with gr set to Local. The finally block
                 // switches it back.
-                gr.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Local);
+                gr.SetDateTimeKind(System.DateTimeKind.Local);
 
                 // UUlxKZ is cleared at the start of every build.
                 UUlxKZ = false;
@@ -129,7 +129,7 @@ namespace ListUpdaterEngine
             {
                 // This runs on normal return and after a logged exception alike. It restores the
                 // Utc kind set at the top, so later calls through gr do not inherit Local.
-                gr.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                gr.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
             
@@ -148,7 +148,7 @@ namespace ListUpdaterEngine
             try
             {
                 // Same Local setting as in BuildFieldValues. Here no finally block restores Utc.
-                gr.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Local);
+                gr.SetDateTimeKind(System.DateTimeKind.Local);
 
                 UUlxKZ = false;
                 List<DataColumn> columns = new List<DataColumn>();
@@ -521,14 +521,14 @@ namespace ListUpdaterEngine
                             // The kind on gr is switched only for this one write and put back to
                             // Utc right after. Later writes through gr therefore keep assuming
                             // UTC.
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+                            gr.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(createdField, createdDate.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            gr.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            gr.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(createdField, createdDateUtc.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
                         }
@@ -682,14 +682,14 @@ namespace ListUpdaterEngine
                         // Otherwise the item's own modified date is written as UTC.
                         if (hq.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+                            gr.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(modifiedField, hp.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            gr.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            gr.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(modifiedField, hq.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
                         }

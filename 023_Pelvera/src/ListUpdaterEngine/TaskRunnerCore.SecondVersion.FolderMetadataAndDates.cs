@@ -789,13 +789,13 @@ namespace ListUpdaterEngine
                         RemoteSiteModel.RemoteListField createdColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                            this.gp.SetDateTimeKind(System.DateTimeKind.Unspecified);
                             e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.qPBhn.ToString(a.y.akq()));
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                            this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else
                         {
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                            this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
                             e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.dn.ToString(a.y.akq()));
                         }
                     }
@@ -950,13 +950,13 @@ namespace ListUpdaterEngine
                         RemoteSiteModel.RemoteListField modifiedColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                            this.gp.SetDateTimeKind(System.DateTimeKind.Unspecified);
                             e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dp.ToString(a.y.akq()));
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                            this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else
                         {
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                            this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
                             e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dq.ToString(a.y.akq()));
                         }
                     }

@@ -31,7 +31,7 @@ namespace ListUpdaterEngine
             // sets it back to Utc, even after a caught exception.
             try
             {
-                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                gp.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 columns = null;
                 if (alternateColumns)
@@ -104,7 +104,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                gp.SetDateTimeKind(DateTimeKind.Utc);
             }
             // Reached only after an exception in the outer block, which has already been logged.
             return string.Empty;
@@ -138,7 +138,7 @@ namespace ListUpdaterEngine
             string result;
             try
             {
-                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                gp.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 // The new list is replaced straight away by one of the two column sets below.
                 columns = new System.Collections.Generic.List<DataColumn>();
@@ -317,7 +317,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                gp.SetDateTimeKind(DateTimeKind.Utc);
             }
             return result;
         }
@@ -517,13 +517,13 @@ namespace ListUpdaterEngine
                         // to Utc.
                         if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+                            gp.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(createdField, createdDate.ToString(a.y.akq()));
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            gp.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            gp.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(createdField, createdDateUtc.ToString(a.y.akq()));
                         }
                     }
@@ -689,13 +689,13 @@ namespace ListUpdaterEngine
                         // stale date.
                         if (dm.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+                            gp.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(modifiedField, dl.ToString(a.y.akq()));
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            gp.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            gp.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(modifiedField, dm.ToString(a.y.akq()));
                         }
                     }

@@ -389,7 +389,7 @@ namespace ListUpdaterEngine {
             {
                 // fq is switched to Unspecified date handling while values are converted, and
                 // finally restores Utc. This also happens after an exception or an early return.
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
                 // Every column is tried on its own. An exception in one column is logged and the
                 // loop moves on to the next column.
                 foreach (System.Data.DataColumn column in this.fp.awc)
@@ -576,7 +576,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                this.fq.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -598,7 +598,7 @@ namespace ListUpdaterEngine {
             string error;
             try
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
                 foreach (System.Data.DataColumn column in this.fp.awc)
                 {
                     try
@@ -659,7 +659,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                this.fq.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -687,7 +687,7 @@ namespace ListUpdaterEngine {
             string userName;
             try
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
                 foreach (System.Data.DataColumn column in this.fp.awc)
                 {
                     try
@@ -823,7 +823,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                this.fq.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
