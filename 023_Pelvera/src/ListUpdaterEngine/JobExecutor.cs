@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
     using DocumentItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
     using ContentItem = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
     using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
-    using LoginNameParser = __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca;
+    using LoginNameParser = __nd696e69bc17857f94b8e2375.NTFSAttributeReader;
     using JobExecutorAllList = d;
     using IJobExecution = __nd696e69bc17857f94b8e2375.C0mct;
 

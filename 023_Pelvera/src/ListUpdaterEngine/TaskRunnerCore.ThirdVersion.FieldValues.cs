@@ -143,7 +143,7 @@ namespace ListUpdaterEngine
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
-                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
@@ -377,7 +377,7 @@ namespace ListUpdaterEngine
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
-                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
@@ -799,7 +799,7 @@ namespace ListUpdaterEngine
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
-                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)

@@ -381,7 +381,7 @@ namespace ListUpdaterEngine {
             string mappedUser;
             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList;
             string mappedDomain;
-            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser;
+            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser;
             string domainName;
             string userName;
             string[] sourceDomains;
@@ -520,7 +520,7 @@ namespace ListUpdaterEngine {
                             {
                                 domainsList = this.dx.PermissionsMapping.DomainsList;
                                 mappedDomain = string.Empty;
-                                accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 domainName = accountParser.GetDomainName(value);
                                 userName = accountParser.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
@@ -682,7 +682,7 @@ namespace ListUpdaterEngine {
             string mappedUser;
             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList;
             string mappedDomain;
-            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser;
+            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser;
             string domainName;
             string userName;
             try
@@ -780,7 +780,7 @@ namespace ListUpdaterEngine {
                             {
                                 domainsList = this.dx.PermissionsMapping.DomainsList;
                                 mappedDomain = string.Empty;
-                                accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 domainName = accountParser.GetDomainName(value);
                                 userName = accountParser.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)

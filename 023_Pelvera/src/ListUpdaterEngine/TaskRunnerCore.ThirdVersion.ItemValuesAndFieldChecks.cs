@@ -227,7 +227,7 @@ namespace ListUpdaterEngine
                             {
                                 List<MappingDomains> domainsList = dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
-                                __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 string domainName = accountParser.GetDomainName(mappedValue);
                                 string logonName = accountParser.umsqI(mappedValue);
                                 

@@ -133,7 +133,7 @@ namespace ListUpdaterEngine {
                             this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             // GetDomainName and umsqI split the original name into the parts that are
                             // matched and rebuilt below.
                             string actualDomainValue = objCreatedBy.GetDomainName(createdByUser);
@@ -269,7 +269,7 @@ namespace ListUpdaterEngine {
                             this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string actualDomainValue = objCreatedBy.GetDomainName(modifiedByUser);
                             string actualUsername = objCreatedBy.umsqI(modifiedByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
@@ -437,7 +437,7 @@ namespace ListUpdaterEngine {
                             this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string actualDomainValue = objCreatedBy.GetDomainName(createdByUser);
                             string actualUsername = objCreatedBy.umsqI(createdByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
@@ -612,7 +612,7 @@ namespace ListUpdaterEngine {
                             this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string actualDomainValue = objCreatedBy.GetDomainName(modifiedByUser);
                             string actualUsername = objCreatedBy.umsqI(modifiedByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
