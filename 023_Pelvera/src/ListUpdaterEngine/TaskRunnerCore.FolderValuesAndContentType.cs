@@ -6,7 +6,7 @@ using System.Globalization;
 using System.Text;
 using Pelvera.DocKIT.Controls;
 using Pelvera.Windows.Application.Text;
-using AccountNameParser = __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26;
+using AccountNameParser = __nd696e69bc17857f94b8e2375.NTFSAttributeReader;
 using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
 using ContentTypeSource = Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource;
 using DocKITListManagement12 = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;

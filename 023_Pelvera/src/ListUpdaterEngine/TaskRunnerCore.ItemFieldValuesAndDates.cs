@@ -267,7 +267,7 @@ namespace ListUpdaterEngine
                                             if ((he != null) && !string.IsNullOrEmpty(sourceValue))
                                             {
                                                 List<Pelvera.DocKIT.Controls.MappingDomains> domainMappings = he.PermissionsMapping.DomainsList;
-                                                __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
+                                                __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                                 string domainName = accountParser.GetDomainName(userName);
                                                 string accountName = accountParser.umsqI(userName);
                                                 mappedName = userName;

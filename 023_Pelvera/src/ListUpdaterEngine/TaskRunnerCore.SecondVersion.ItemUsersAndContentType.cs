@@ -151,7 +151,7 @@ namespace ListUpdaterEngine
                             this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.DomainTemplateName, false, true);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string domainName = accountParser.GetDomainName(createdBy);
                             string userName = accountParser.umsqI(createdBy);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
@@ -347,7 +347,7 @@ namespace ListUpdaterEngine
                             this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.DomainTemplateName, false, true);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string domainName = accountParser.GetDomainName(modifiedBy);
                             string userName = accountParser.umsqI(modifiedBy);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)

@@ -131,7 +131,7 @@ namespace ListUpdaterEngine
             StringBuilder resolvedUsers;
             string lookupResult;
             System.Collections.Generic.List<MappingDomains> domainsList;
-            __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser;
+            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser;
             string domainName;
             string accountName;
             string[] sourceDomains;
@@ -244,7 +244,7 @@ namespace ListUpdaterEngine
                                             if (da != null && !string.IsNullOrEmpty(sourceValue))
                                             {
                                                 domainsList = da.PermissionsMapping.DomainsList;
-                                                accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
+                                                accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                                 domainName = accountParser.GetDomainName(sourceUser);
                                                 accountName = accountParser.umsqI(sourceUser);
                                                 // The domain rewrite starts again from the raw
