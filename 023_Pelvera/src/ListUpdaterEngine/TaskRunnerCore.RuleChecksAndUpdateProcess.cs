@@ -262,7 +262,7 @@ namespace ListUpdaterEngine
         {
         }
 
-        internal override bool __n5c1e09783da1c7be7dfb7583()
+        internal override bool PrepareUpdateProcess()
         {
             nf();
             nk();
@@ -337,7 +337,7 @@ namespace ListUpdaterEngine
             string parentListItemFolderPath = string.Empty;
             string message = string.Empty;
 
-            if (__n5c1e09783da1c7be7dfb7583() && BeginUpdateProcess())
+            if (PrepareUpdateProcess() && BeginUpdateProcess())
             {
                 for (int rowIndex = 0; rowIndex < kf; rowIndex++)
                 {

@@ -30,7 +30,7 @@ namespace ListUpdaterEngine
             String siteError = string.Empty;
             String errorMessage = string.Empty;
             
-            if ((  ((__n5c1e09783da1c7be7dfb7583())) && BeginUpdateProcess()))
+            if ((  ((PrepareUpdateProcess())) && BeginUpdateProcess()))
             {
                 for (int  rowIndex = 0 ; rowIndex < fz ; rowIndex ++ )
                 {

@@ -29,7 +29,7 @@ namespace ListUpdaterEngine
             string connectedSiteUrl = string.Empty;
             string tempCompletionStatement = string.Empty;
             System.Data.DataRow itemToUpdate = null;
-            if (__n5c1e09783da1c7be7dfb7583() && BeginUpdateProcess())
+            if (PrepareUpdateProcess() && BeginUpdateProcess())
             {
                 int rowCounter = 0;
                 int pageRowCounter = 0;
