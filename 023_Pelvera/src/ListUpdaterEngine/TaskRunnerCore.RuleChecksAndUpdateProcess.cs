@@ -332,7 +332,7 @@ namespace ListUpdaterEngine
             return true;
         }
 
-        internal override void __nd4f19ef5d6c4534da34a22ef()
+        internal override void UpdateProcess()
         {
             string parentListItemFolderPath = string.Empty;
             string message = string.Empty;

@@ -22,7 +22,7 @@ namespace ListUpdaterEngine
         /// both checks in the opening condition pass. EndUpdateProcess is called once at the end, even when
         /// no row ran.
         /// </summary>
-        internal override void __nd4f19ef5d6c4534da34a22ef()
+        internal override void UpdateProcess()
         {
             // Holds the URL of the last site that opened. An empty value makes the next row open a
             // site again, so every failure path resets it to empty.

@@ -24,7 +24,7 @@ namespace ListUpdaterEngine
 {
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
-        internal override void __nd4f19ef5d6c4534da34a22ef()
+        internal override void UpdateProcess()
         {
             string connectedSiteUrl = string.Empty;
             string tempCompletionStatement = string.Empty;
