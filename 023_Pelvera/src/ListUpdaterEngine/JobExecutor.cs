@@ -415,7 +415,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    isContentTypeField = this.fw.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName());
+                    isContentTypeField = this.fw.FieldNames.Contains(field.GetInternalName());
                 }
                 bool choiceValuesHandled = false;
                 // For choice-type fields already tracked in fp.awe, each new non-blank value from

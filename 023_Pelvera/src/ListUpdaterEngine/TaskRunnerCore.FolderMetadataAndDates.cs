@@ -292,7 +292,7 @@ namespace ListUpdaterEngine
 						// set, has no default, is not already mapped in gs.bbn and its value on
 						// the item is empty. Each missing attribute sets hh, which makes mt reject
 						// the item.
-						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.GetInternalName()) && value.GetDefaultValue() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.GetInternalName()))
+						if (value != null && value.q4CKF() && gu.FieldNames.Contains(value.GetInternalName()) && value.GetDefaultValue() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.GetInternalName()))
 						{
 							hh = true;
 							if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))

@@ -430,7 +430,7 @@ namespace ListUpdaterEngine
 				}
 				else
 				{
-					isContentTypeField = gu.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName());
+					isContentTypeField = gu.FieldNames.Contains(field.GetInternalName());
 				}
 
 				// For these two field types, the values are split as multi-values and merged into

@@ -776,7 +776,7 @@ namespace ListUpdaterEngine
 				{
 					foreach (RemoteSiteModel.RemoteListField field in this.gp.GetListFields())
 					{
-						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
+						if (field != null && field.q4CKF() && this.gs.FieldNames.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{
 							this.dd = true;
 							if (this.MetadataValidationMessage != string.Empty && !this.MetadataValidationMessage.EndsWith(a.y.ε()))

@@ -334,7 +334,7 @@ namespace ListUpdaterEngine
                         // gq.ayi.
                         if (((((mappedColumn != null) 
                                         && (mappedColumn.q4CKF() == true)) 
-                                        && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.GetInternalName()) == true) 
+                                        && (((this.gs.FieldNames.Contains(mappedColumn.GetInternalName()) == true) 
                                         && (string.Equals(mappedColumn.GetDefaultValue(), string.Empty, StringComparison.Ordinal) == true)))) 
                                         && (this.gq.ayi.ContainsValue(mappedColumn) == false)))
                         {

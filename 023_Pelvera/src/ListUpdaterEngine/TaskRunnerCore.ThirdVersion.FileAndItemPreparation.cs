@@ -506,7 +506,7 @@ namespace ListUpdaterEngine
                     // value, is not already mapped in fp.awf, and is empty on the item. All of
                     // these conditions must hold.
                     if (field != null && field.q4CKF() &&
-                        fw.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) &&
+                        fw.FieldNames.Contains(field.GetInternalName()) &&
                         field.GetDefaultValue() == string.Empty &&
                         !fp.awf.ContainsValue(field) &&
                         item != null &&

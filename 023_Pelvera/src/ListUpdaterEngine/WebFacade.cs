@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
                         {
                             if (metaData.q4CKF())
                             {
-                                if (_metadataColumnsList.__n52f93d682d7c9df3b8bd9705.Contains(metaData.GetInternalName()))
+                                if (_metadataColumnsList.FieldNames.Contains(metaData.GetInternalName()))
                                 {
                                     if (metaData.GetDefaultValue() == string.Empty)
                                     {
