@@ -751,7 +751,7 @@ namespace ListUpdaterEngine
                                     gy = _referenceField.GetInternalName();
                                     if (_referenceField.IsCreationRdoCbxTxt())
                                     {
-                                        _referenceField.__n35d335074b2cd36341ea26db(ft);
+                                        _referenceField.ProcessOptionCXBXTV(ft);
                                     }
                                 }
                                 else

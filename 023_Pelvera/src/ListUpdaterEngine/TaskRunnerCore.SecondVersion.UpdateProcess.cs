@@ -529,7 +529,7 @@ namespace ListUpdaterEngine
                                             gw = _referenceField.GetInternalName();
                                             if ((_referenceField.IsCreationRdoCbxTxt()))
                                             {
-                                                _referenceField.__n35d335074b2cd36341ea26db(cn);
+                                                _referenceField.ProcessOptionCXBXTV(cn);
                                             }
                                         }
                                         else
