@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
                     {
                         // A separate client context is built for the folder's site, so the loads
                         // and the ExecuteQuery below go to that site.
-                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.GetWeb().GetObjectUrl());
+                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.GetNewClientContext(exportSource.GetWeb().GetObjectUrl());
                         string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
                         // The folder is reached through GetFolderByServerRelativeUrl and its
                         // ListItemAllFields, using the server URL from the export source.

@@ -315,7 +315,7 @@ namespace App.Migration
                             documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()] != null)
                             fieldValue = documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()].ToString();
 
-                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().GetObjectUrl()))
+                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.GetNewClientContext(SiteSettings.GetWeb().GetObjectUrl()))
                         {
                             Microsoft.SharePoint.Client.List list = context.Web.Lists.GetById(SiteSettings.GetObjectId());
                             context.Load(list);

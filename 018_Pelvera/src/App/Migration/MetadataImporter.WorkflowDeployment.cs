@@ -18,7 +18,7 @@ namespace App.Migration
             {
                 // One client context serves the whole loop, so every ExecuteQuery below sends only
                 // the requests queued since the previous call for the current workflow.
-                using (ClientContext clientContext = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().GetObjectUrl()))
+                using (ClientContext clientContext = ClientContextFactory2.GetNewClientContext(SiteSettings.GetWeb().GetObjectUrl()))
                 {
                     WorkflowSubscription workflowSubscription = null;
                     DocumentSetRef firstRef = null;
@@ -403,7 +403,7 @@ namespace App.Migration
                 {
                     // Unlike SubscribeWorkflows, a new context is created and disposed for every
                     // workflow.
-                    using (ClientContext clientContext = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().GetObjectUrl()))
+                    using (ClientContext clientContext = ClientContextFactory2.GetNewClientContext(SiteSettings.GetWeb().GetObjectUrl()))
                     {
                         Web web = clientContext.Web;
                         Guid definitionId = workflow.DefinitionId;
