@@ -137,9 +137,9 @@ namespace ListUpdaterEngine
 		/// Same prefix walk as CreateMissingTermPath, but it works through spWeb. It also carries the parent of
 		/// the last existing term, because the creation call needs both ids.
 		/// </summary>
-		internal static RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 lz(RemoteSiteModel.RemoteListField spWeb, string lookuColumnValue)
+		internal static RemoteSiteModel.RemoteListField.RfL7g.TermRecord lz(RemoteSiteModel.RemoteListField spWeb, string lookuColumnValue)
 		{
-			RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
+			RemoteSiteModel.RemoteListField.RfL7g.TermRecord termDetails = null;
 			string errorMessage = string.Empty;
 			if (spWeb != null)
 			{
@@ -188,7 +188,7 @@ namespace ListUpdaterEngine
 							// This prefix starts with the separator and has no root, unlike
 							// CreateMissingTermPath.
 							currentPath = b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
-							RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.GetTermAtPath(currentPath);
+							RemoteSiteModel.RemoteListField.RfL7g.TermRecord existingTerm = spWeb.GetTermAtPath(currentPath);
 							if (existingTerm == null)
 							{
 								remainingPath = string.Join(b.y.ajn(), pathParts, i, pathParts.Length - i);

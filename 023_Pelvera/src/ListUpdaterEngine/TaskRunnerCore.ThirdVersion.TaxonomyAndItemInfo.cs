@@ -73,7 +73,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                     } else if ((object)field != null) {
-                        RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(trimmed);
+                        RemoteSiteModel.RemoteListField.RfL7g.TermRecord term = field.GetTermAtPath(trimmed);
                         if ((object)term == null && field.AllowsFillIn()) {
                             try {
                                 term = ig(field, trimmed);
@@ -183,7 +183,7 @@ namespace ListUpdaterEngine {
                     } else if ((object)field != null) {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
-                            RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(label);
+                            RemoteSiteModel.RemoteListField.RfL7g.TermRecord term = field.GetTermAtPath(label);
                             if ((object)term == null && field.AllowsFillIn()) {
                                 try {
                                     term = ig(field, label);
@@ -379,8 +379,8 @@ namespace ListUpdaterEngine {
         /// Same walk as CreateMissingTermPath, but using the field's own lookup and create calls. The parent
         /// starts at Guid.Empty, so a fully missing path is created under that empty id.
         /// </summary>
-        internal static RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 ig(RemoteSiteModel.RemoteListField field, string termPath) {
-            RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
+        internal static RemoteSiteModel.RemoteListField.RfL7g.TermRecord ig(RemoteSiteModel.RemoteListField field, string termPath) {
+            RemoteSiteModel.RemoteListField.RfL7g.TermRecord created = null;
             string failure = string.Empty;
             if ((object)field != null && field.AllowsFillIn()) {
                 string[] parts = termPath.Split(new string[] { u.apc() }, System.StringSplitOptions.RemoveEmptyEntries);
@@ -411,7 +411,7 @@ namespace ListUpdaterEngine {
                         // Prefixes here start with a bare separator rather than the field's root
                         // value.
                         string partialPath = string.Concat(u.apc(), string.Join(u.apc(), parts, 0, index + 1));
-                        RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.GetTermAtPath(partialPath);
+                        RemoteSiteModel.RemoteListField.RfL7g.TermRecord existing = field.GetTermAtPath(partialPath);
                         if ((object)existing == null) {
                             missingPath = string.Join(u.apc(), parts, index, parts.Length - index);
                             break;
