@@ -245,7 +245,7 @@ namespace ListUpdaterEngine
                         document.xv51Z(gn.Metadata.AllowFillInSettings);
                         document.WUPQ8(gn.Lookup.DateFormat);
                         document.__ne2304aa79d13676e3e48afbd(gn.Lookup.TimeFormat);
-                        __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489 xConverter = new __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489();
+                        __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();
                         document.SetDefaultTaxonomyFetchCount(xConverter.YI8x8Z());
                         bay = xConverter.__n75f75c089f39007b2e097d60();
                     }

@@ -172,7 +172,7 @@ namespace ListUpdaterEngine
                         try
                         {
                             listObject.xv51Z(fl.Metadata.AllowFillInSettings);
-                            __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489 bvc = new __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489();
+                            __nd696e69bc17857f94b8e2375.TaskManager bvc = new __nd696e69bc17857f94b8e2375.TaskManager();
                             listObject.SetDefaultTaxonomyFetchCount(bvc.YI8x8Z());
                             awk = bvc.__n75f75c089f39007b2e097d60();
                         }
