@@ -247,7 +247,7 @@ namespace ListUpdaterEngine
                         document.__ne2304aa79d13676e3e48afbd(gn.Lookup.TimeFormat);
                         __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();
                         document.SetDefaultTaxonomyFetchCount(xConverter.YI8x8Z());
-                        bay = xConverter.__n75f75c089f39007b2e097d60();
+                        bay = xConverter.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
                     }
                     catch (System.Exception Ex)
                     {

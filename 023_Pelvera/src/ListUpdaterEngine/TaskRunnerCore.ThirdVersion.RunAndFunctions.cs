@@ -174,7 +174,7 @@ namespace ListUpdaterEngine
                             listObject.xv51Z(fl.Metadata.AllowFillInSettings);
                             __nd696e69bc17857f94b8e2375.TaskManager bvc = new __nd696e69bc17857f94b8e2375.TaskManager();
                             listObject.SetDefaultTaxonomyFetchCount(bvc.YI8x8Z());
-                            awk = bvc.__n75f75c089f39007b2e097d60();
+                            awk = bvc.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
                         }
                         catch (System.Exception ex)
                         {
