@@ -246,7 +246,7 @@ namespace ListUpdaterEngine
                         document.WUPQ8(gn.Lookup.DateFormat);
                         document.__ne2304aa79d13676e3e48afbd(gn.Lookup.TimeFormat);
                         __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();
-                        document.SetDefaultTaxonomyFetchCount(xConverter.YI8x8Z());
+                        document.SetDefaultTaxonomyFetchCount(xConverter.MaxTaxonomyRetrieveCount());
                         bay = xConverter.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
                     }
                     catch (System.Exception Ex)

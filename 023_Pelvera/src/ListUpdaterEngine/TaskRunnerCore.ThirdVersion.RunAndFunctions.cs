@@ -173,7 +173,7 @@ namespace ListUpdaterEngine
                         {
                             listObject.xv51Z(fl.Metadata.AllowFillInSettings);
                             __nd696e69bc17857f94b8e2375.TaskManager bvc = new __nd696e69bc17857f94b8e2375.TaskManager();
-                            listObject.SetDefaultTaxonomyFetchCount(bvc.YI8x8Z());
+                            listObject.SetDefaultTaxonomyFetchCount(bvc.MaxTaxonomyRetrieveCount());
                             awk = bvc.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
                         }
                         catch (System.Exception ex)
