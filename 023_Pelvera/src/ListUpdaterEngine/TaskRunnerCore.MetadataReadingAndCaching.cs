@@ -233,7 +233,7 @@ namespace ListUpdaterEngine
             try
             {
                 reader = connection.ConnectToWeb(fileName, ref error, null);
-                reader.xv51Z(gn.Metadata.AllowFillInSettings);
+                reader.SetButtonSettings(gn.Metadata.AllowFillInSettings);
 
                 document = reader.wcqjtZ(fileName);
                 if (document != null)
@@ -242,7 +242,7 @@ namespace ListUpdaterEngine
                     {
                         // Settings are applied to the document before it is returned. If any step
                         // throws, the conversion value falls back to 100 and bay is forced true.
-                        document.xv51Z(gn.Metadata.AllowFillInSettings);
+                        document.SetButtonSettings(gn.Metadata.AllowFillInSettings);
                         document.WUPQ8(gn.Lookup.DateFormat);
                         document.__ne2304aa79d13676e3e48afbd(gn.Lookup.TimeFormat);
                         __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();

@@ -161,7 +161,7 @@ namespace ListUpdaterEngine
             try
             {
                 site = processor.ConnectToWeb(listUrl, ref errorMessage);
-                site.xv51Z(fl.Metadata.AllowFillInSettings);
+                site.SetButtonSettings(fl.Metadata.AllowFillInSettings);
                 listObject = site.wcqjtZ(listUrl);
 
                 if (listObject != null)
@@ -171,7 +171,7 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            listObject.xv51Z(fl.Metadata.AllowFillInSettings);
+                            listObject.SetButtonSettings(fl.Metadata.AllowFillInSettings);
                             __nd696e69bc17857f94b8e2375.TaskManager bvc = new __nd696e69bc17857f94b8e2375.TaskManager();
                             listObject.SetDefaultTaxonomyFetchCount(bvc.MaxTaxonomyRetrieveCount());
                             awk = bvc.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
