@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                         // Settings are applied to the document before it is returned. If any step
                         // throws, the conversion value falls back to 100 and bay is forced true.
                         document.SetButtonSettings(gn.Metadata.AllowFillInSettings);
-                        document.WUPQ8(gn.Lookup.DateFormat);
+                        document.SetDateFormat(gn.Lookup.DateFormat);
                         document.__ne2304aa79d13676e3e48afbd(gn.Lookup.TimeFormat);
                         __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();
                         document.SetDefaultTaxonomyFetchCount(xConverter.MaxTaxonomyRetrieveCount());
