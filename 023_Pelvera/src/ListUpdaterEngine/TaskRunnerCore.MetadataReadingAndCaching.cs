@@ -244,7 +244,7 @@ namespace ListUpdaterEngine
                         // throws, the conversion value falls back to 100 and bay is forced true.
                         document.SetButtonSettings(gn.Metadata.AllowFillInSettings);
                         document.SetDateFormat(gn.Lookup.DateFormat);
-                        document.__ne2304aa79d13676e3e48afbd(gn.Lookup.TimeFormat);
+                        document.SetTimeFormat(gn.Lookup.TimeFormat);
                         __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();
                         document.SetDefaultTaxonomyFetchCount(xConverter.MaxTaxonomyRetrieveCount());
                         bay = xConverter.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
