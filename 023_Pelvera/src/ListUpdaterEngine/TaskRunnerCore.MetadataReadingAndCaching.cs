@@ -225,7 +225,7 @@ namespace ListUpdaterEngine
 
         private bool bav { get { return false; } }
 
-        private RemoteSiteModel.SiteList wcqjtZ(string fileName, RemoteConnection.WebConnection connection, ref string errormessage)
+        private RemoteSiteModel.SiteList GetList(string fileName, RemoteConnection.WebConnection connection, ref string errormessage)
         {
             RemoteSiteModel.ConnectedSiteInfo reader = null;
             RemoteSiteModel.SiteList document = null;
@@ -235,7 +235,7 @@ namespace ListUpdaterEngine
                 reader = connection.ConnectToWeb(fileName, ref error, null);
                 reader.SetButtonSettings(gn.Metadata.AllowFillInSettings);
 
-                document = reader.wcqjtZ(fileName);
+                document = reader.GetList(fileName);
                 if (document != null)
                 {
                     try

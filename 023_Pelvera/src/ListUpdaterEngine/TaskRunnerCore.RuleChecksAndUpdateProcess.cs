@@ -694,7 +694,7 @@ namespace ListUpdaterEngine
 
                             gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
                             gm.UseClientObjectModel(gn.DestinationSite.UseCsomApi);
-                            gr = wcqjtZ(gk, gm, ref message);
+                            gr = GetList(gk, gm, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb
                             // picks a different field name when it is 1, so the same value changes
                             // how the field is looked up.

@@ -467,9 +467,9 @@ namespace ListUpdaterEngine
                                     , gl.DestinationSite.Provider, null);
                                     gk.UseClientObjectModel(gl.DestinationSite.UseCsomApi);
                                     
-                                    // wcqjtZ opens the site for the path. On failure it returns
+                                    // GetList opens the site for the path. On failure it returns
                                     // null and may put a reason into siteError.
-                                    gp = wcqjtZ(gi,gk,ref siteError);
+                                    gp = GetList(gi,gk,ref siteError);
                                     if ((gp != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
@@ -559,7 +559,7 @@ namespace ListUpdaterEngine
                                     }
                                     else
                                     {
-                                        // A null site gets a fallback reason when wcqjtZ gave
+                                        // A null site gets a fallback reason when GetList gave
                                         // none, so the status never shows an empty error.
                                         errorMessage = string.IsNullOrEmpty(siteError) ? "Unable to Ascertain Reason that led to Failure" : siteError;
                                         previousSiteUrl = string.Empty;

@@ -162,7 +162,7 @@ namespace ListUpdaterEngine
             {
                 site = processor.ConnectToWeb(listUrl, ref errorMessage);
                 site.SetButtonSettings(fl.Metadata.AllowFillInSettings);
-                listObject = site.wcqjtZ(listUrl);
+                listObject = site.GetList(listUrl);
 
                 if (listObject != null)
                 {
