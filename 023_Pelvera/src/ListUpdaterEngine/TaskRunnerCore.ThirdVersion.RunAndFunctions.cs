@@ -174,7 +174,7 @@ namespace ListUpdaterEngine
                             listObject.SetButtonSettings(fl.Metadata.AllowFillInSettings);
                             __nd696e69bc17857f94b8e2375.TaskManager bvc = new __nd696e69bc17857f94b8e2375.TaskManager();
                             listObject.SetDefaultTaxonomyFetchCount(bvc.MaxTaxonomyRetrieveCount());
-                            awk = bvc.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
+                            UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = bvc.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
                         }
                         catch (System.Exception ex)
                         {
@@ -183,9 +183,9 @@ namespace ListUpdaterEngine
                                u.ҝ(),
                                u.act(), listUrl, site.GetObjectUrl(), ex.Message);
                             // If the batch setting cannot be applied, the list falls back to 100
-                            // and awk is forced to true, so processing can continue.
+                            // and UseDistinuguisedNameForSecurityDistributionGroupInSP2010 is forced to true, so processing can continue.
                             listObject.SetDefaultTaxonomyFetchCount(100);
-                            awk = true;
+                            UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = true;
                         }
 
                         try
