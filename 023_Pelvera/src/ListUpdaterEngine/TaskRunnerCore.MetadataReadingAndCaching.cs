@@ -241,19 +241,19 @@ namespace ListUpdaterEngine
                     try
                     {
                         // Settings are applied to the document before it is returned. If any step
-                        // throws, the conversion value falls back to 100 and bay is forced true.
+                        // throws, the conversion value falls back to 100 and UseDistinuguisedNameForSecurityDistributionGroupInSP2010 is forced true.
                         document.SetButtonSettings(gn.Metadata.AllowFillInSettings);
                         document.SetDateFormat(gn.Lookup.DateFormat);
                         document.SetTimeFormat(gn.Lookup.TimeFormat);
                         __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();
                         document.SetDefaultTaxonomyFetchCount(xConverter.MaxTaxonomyRetrieveCount());
-                        bay = xConverter.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
+                        UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = xConverter.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
                     }
                     catch (System.Exception Ex)
                     {
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.ή(), b.y.anq(), fileName, reader.GetObjectUrl(), Ex.Message);
                         document.SetDefaultTaxonomyFetchCount(100);
-                        bay = true;
+                        UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = true;
                     }
                     try
                     {
