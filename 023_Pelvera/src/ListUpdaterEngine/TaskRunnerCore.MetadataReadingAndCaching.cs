@@ -264,7 +264,7 @@ namespace ListUpdaterEngine
                             gt.Dispose();
                             gt = null;
                         }
-                        gt = new b.rEaQf(reader.GetObjectUrl(), connection);
+                        gt = new b.SPMetadataRemoteUpdater(reader.GetObjectUrl(), connection);
                     }
                     catch (System.Exception t)
                     {

@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
                                 fs = null;
                             }
 
-                            fs = new b.rEaQf(site.GetObjectUrl(), processor);
+                            fs = new b.SPMetadataRemoteUpdater(site.GetObjectUrl(), processor);
 
                         }
                         catch (System.Exception ex)
