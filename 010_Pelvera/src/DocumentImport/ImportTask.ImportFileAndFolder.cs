@@ -128,12 +128,12 @@ namespace DocumentImport
                                         targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqa(), createdLocal.ToString());
                                         // The DateTimeKind is stored next to each date so the
                                         // target knows whether the text is local or UTC time.
-                                        targetSource.__na8e3d726f580eb7071e9ef5a(Resources.Messages.bqa(), DateTimeKind.Local);
+                                        targetSource.SetSpecialFieldValue(Resources.Messages.bqa(), DateTimeKind.Local);
                                     }
                                 }
                                 else {
                                     targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqa(), createdUtc.ToString());
-                                    targetSource.__na8e3d726f580eb7071e9ef5a(Resources.Messages.bqa(), DateTimeKind.Utc);
+                                    targetSource.SetSpecialFieldValue(Resources.Messages.bqa(), DateTimeKind.Utc);
                                 }
                             }
                             if (xl != null && xl.MetadataSettings.ImportFileModifiedDate) {
@@ -141,12 +141,12 @@ namespace DocumentImport
                                     if(modifiedLocal.CompareTo(DateTime.MinValue)>0)
                                     {
                                         targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqb(), modifiedLocal.ToString());
-                                        targetSource.__na8e3d726f580eb7071e9ef5a(Resources.Messages.bqb(), DateTimeKind.Local);
+                                        targetSource.SetSpecialFieldValue(Resources.Messages.bqb(), DateTimeKind.Local);
                                     }
                                 }
                                 else {
                                     targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqb(),modifiedUtc.ToString());
-                                    targetSource.__na8e3d726f580eb7071e9ef5a(Resources.Messages.bqb(),DateTimeKind.Utc);
+                                    targetSource.SetSpecialFieldValue(Resources.Messages.bqb(),DateTimeKind.Utc);
                                 }
                             }
                             // When the author option is off or the author equals the doy

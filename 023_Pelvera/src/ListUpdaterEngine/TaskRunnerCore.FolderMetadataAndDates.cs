@@ -516,7 +516,7 @@ namespace ListUpdaterEngine
 						// For the listed types the date kind is marked Local before conversion.
 						if (arg == b.y.agc() || arg == b.y.agd() || arg == b.y.age())
 						{
-							e.__na8e3d726f580eb7071e9ef5a(h.GetInternalName(), DateTimeKind.Local);
+							e.SetSpecialFieldValue(h.GetInternalName(), DateTimeKind.Local);
 						}
 						else if (arg == b.y.agf())
 						{
@@ -713,14 +713,14 @@ namespace ListUpdaterEngine
 						{
 							gr.SetDateTimeKind(DateTimeKind.Unspecified);
 							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
-							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
+							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Unspecified);
 							gr.SetDateTimeKind(DateTimeKind.Utc);
 						}
 						else
 						{
 							gr.SetDateTimeKind(DateTimeKind.Utc);
 							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
-							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
+							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Utc);
 						}
 					}
 				}
@@ -891,7 +891,7 @@ namespace ListUpdaterEngine
 						{
 							gr.SetDateTimeKind(DateTimeKind.Unspecified);
 							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
-							e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
+							e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Unspecified);
 							gr.SetDateTimeKind(DateTimeKind.Utc);
 							// Returning here ends the method after the modified date, which is the
 							// last step.
@@ -899,7 +899,7 @@ namespace ListUpdaterEngine
 						}
 						gr.SetDateTimeKind(DateTimeKind.Utc);
 						e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
-						e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
+						e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Utc);
 						return;
 					}
 				}

@@ -523,14 +523,14 @@ namespace ListUpdaterEngine
                             // UTC.
                             gr.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(createdField, createdDate.ToString(b.y.afs()));
-                            item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
+                            item.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Unspecified);
                             gr.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
                             gr.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(createdField, createdDateUtc.ToString(b.y.afs()));
-                            item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
+                            item.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Utc);
                         }
                     }
                 }
@@ -684,14 +684,14 @@ namespace ListUpdaterEngine
                         {
                             gr.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(modifiedField, hp.ToString(b.y.afs()));
-                            item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
+                            item.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Unspecified);
                             gr.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
                             gr.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(modifiedField, hq.ToString(b.y.afs()));
-                            item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
+                            item.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Utc);
                         }
                     }
                 }

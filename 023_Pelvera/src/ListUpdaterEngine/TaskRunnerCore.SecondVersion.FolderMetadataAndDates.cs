@@ -605,7 +605,7 @@ namespace ListUpdaterEngine
                                             || ((columnType == a.y.ala()) 
                                             || (columnType == a.y.alb()))))
                                 {
-                                    e.__na8e3d726f580eb7071e9ef5a(column.GetInternalName(), System.DateTimeKind.Local);
+                                    e.SetSpecialFieldValue(column.GetInternalName(), System.DateTimeKind.Local);
                                 }
                             }
                             result = column.GetCompiledValue(value, ref importedColumnType, ref columnTypeText, false);

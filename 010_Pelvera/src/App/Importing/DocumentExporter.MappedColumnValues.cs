@@ -199,7 +199,7 @@ namespace App.Importing
 							// the value is converted, so stored dates are read as local time.
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
 							{
-								file.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
+								file.SetSpecialFieldValue(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
 							file.StageMetadataValue(currentField.GetInternalName(), storedValue);
@@ -248,7 +248,7 @@ namespace App.Importing
 							string fieldType = currentField.GetFieldTypeName();
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
 							{
-								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
+								contentItem.SetSpecialFieldValue(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
 							contentItem.StageMetadataValue(currentField.GetInternalName(), storedValue);
