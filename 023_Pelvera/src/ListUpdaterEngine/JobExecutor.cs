@@ -227,7 +227,7 @@ namespace ListUpdaterEngine
                         {
                             // The value written is er, not ey or userID. The resolved ID is used
                             // only to decide whether to write.
-                            folder.__n0e1977c003de40bf4804af25().StageMetadataValue(createdByField, this.er);
+                            folder.GetListItems().StageMetadataValue(createdByField, this.er);
                         }
                     }
                 }
@@ -381,7 +381,7 @@ namespace ListUpdaterEngine
                         {
                             // Writes es, then returns. This is the last step, so the return only
                             // skips the end of the method.
-                            folder.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedByField, this.es);
+                            folder.GetListItems().StageMetadataValue(modifiedByField, this.es);
                             return;
                         }
                     }

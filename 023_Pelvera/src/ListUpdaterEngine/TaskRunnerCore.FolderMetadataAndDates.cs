@@ -712,14 +712,14 @@ namespace ListUpdaterEngine
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.SetDateTimeKind(DateTimeKind.Unspecified);
-							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
+							e.GetListItems().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Unspecified);
 							gr.SetDateTimeKind(DateTimeKind.Utc);
 						}
 						else
 						{
 							gr.SetDateTimeKind(DateTimeKind.Utc);
-							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
+							e.GetListItems().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Utc);
 						}
 					}
@@ -890,7 +890,7 @@ namespace ListUpdaterEngine
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.SetDateTimeKind(DateTimeKind.Unspecified);
-							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
+							e.GetListItems().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Unspecified);
 							gr.SetDateTimeKind(DateTimeKind.Utc);
 							// Returning here ends the method after the modified date, which is the
@@ -898,7 +898,7 @@ namespace ListUpdaterEngine
 							return;
 						}
 						gr.SetDateTimeKind(DateTimeKind.Utc);
-						e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
+						e.GetListItems().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
 						e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Utc);
 						return;
 					}

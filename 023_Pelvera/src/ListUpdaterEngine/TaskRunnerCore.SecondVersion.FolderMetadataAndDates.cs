@@ -790,13 +790,13 @@ namespace ListUpdaterEngine
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.SetDateTimeKind(System.DateTimeKind.Unspecified);
-                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.qPBhn.ToString(a.y.akq()));
+                            e.GetListItems().StageMetadataValue(createdColumn, this.qPBhn.ToString(a.y.akq()));
                             this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else
                         {
                             this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
-                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.dn.ToString(a.y.akq()));
+                            e.GetListItems().StageMetadataValue(createdColumn, this.dn.ToString(a.y.akq()));
                         }
                     }
                 }
@@ -951,13 +951,13 @@ namespace ListUpdaterEngine
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.SetDateTimeKind(System.DateTimeKind.Unspecified);
-                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dp.ToString(a.y.akq()));
+                            e.GetListItems().StageMetadataValue(modifiedColumn, this.dp.ToString(a.y.akq()));
                             this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else
                         {
                             this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
-                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dq.ToString(a.y.akq()));
+                            e.GetListItems().StageMetadataValue(modifiedColumn, this.dq.ToString(a.y.akq()));
                         }
                     }
                 }

@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             le();
             // This must run after ApplyMetadata and le, because it reads the values they have set
             // on the item.
-            ReportEmptyRequiredFields(file.__n0e1977c003de40bf4804af25());
+            ReportEmptyRequiredFields(file.GetListItems());
 
             // The default stays ErrorOccurred when no rule check runs. The skip branch below
             // treats that default as a rule error.

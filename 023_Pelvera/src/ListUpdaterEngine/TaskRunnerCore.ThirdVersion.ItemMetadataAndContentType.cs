@@ -98,7 +98,7 @@ namespace ListUpdaterEngine {
                             {
                                 if (isLibrary)
                                 {
-                                    file = item.__n0e1977c003de40bf4804af25();
+                                    file = item.GetListItems();
                                     // With VersionSuppressRequired, qu is called instead of SaveMetadata,
                                     // so success stays true and the later steps still run. Without
                                     // it but with UUlxKZ, SaveMetadata runs first and qu is called
@@ -125,7 +125,7 @@ namespace ListUpdaterEngine {
                                     if (((success == true) 
                                                 && this.ix(item, this.B7msN)))
                                     {
-                                        file = item.__n0e1977c003de40bf4804af25();
+                                        file = item.GetListItems();
                                     }
                                     if (success == true)
                                     {

@@ -558,7 +558,7 @@ namespace ListUpdaterEngine {
             RemoteSiteModel.__n5b65c8d2f999be42dfda165b listItem = null;
             try {
                 if (useListItem) {
-                    listItem = source.__n0e1977c003de40bf4804af25();
+                    listItem = source.GetListItems();
                     // A null list item throws into the catch below, and the defaults set above
                     // stay in place.
                     if (listItem.ObjectExists()) {

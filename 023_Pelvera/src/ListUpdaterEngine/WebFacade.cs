@@ -83,7 +83,7 @@ namespace ListUpdaterEngine
 
             if (isFolder)
             {
-                UpdateFolderColumns(Item.__n0e1977c003de40bf4804af25());
+                UpdateFolderColumns(Item.GetListItems());
             }
             else
             {
@@ -100,7 +100,7 @@ namespace ListUpdaterEngine
                 {
                     if (isFolder)
                     {
-                        CreateVersionsTable(Item.__n0e1977c003de40bf4804af25(), true);
+                        CreateVersionsTable(Item.GetListItems(), true);
                     }
                     else
                     {
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine
                         _MdRule.Metadata.FolderContentType = _remoteEvent.MetadataSettings.FolderContentType;
                         if (isFolder)
                         {
-                            CreateVersionsTable(Item.__n0e1977c003de40bf4804af25(), true);
+                            CreateVersionsTable(Item.GetListItems(), true);
                         }
                         else
                         {
@@ -137,7 +137,7 @@ namespace ListUpdaterEngine
                     {
                         // The out parameter overwrites _hasConflictingColumns, so a later reset
                         // step that also writes it decides the final value.
-                        strParentFullPath = UpdateContentApprovalStatus(Item.__n0e1977c003de40bf4804af25(), CurrentItem, out _hasConflictingColumns, true);
+                        strParentFullPath = UpdateContentApprovalStatus(Item.GetListItems(), CurrentItem, out _hasConflictingColumns, true);
                         _UpdateStatus = JoinString(_UpdateStatus, strParentFullPath);
                     }
                     else
@@ -292,8 +292,8 @@ namespace ListUpdaterEngine
                         {
                             if (isFolder)
                             {
-                                Item.__n0e1977c003de40bf4804af25().StageMetadataValue("OverrideApprovalStatus", _ApprovalStatus.ToString());
-                                Item.__n0e1977c003de40bf4804af25().StageMetadataValue("OverrideApprovalComments", _ApproverComments);
+                                Item.GetListItems().StageMetadataValue("OverrideApprovalStatus", _ApprovalStatus.ToString());
+                                Item.GetListItems().StageMetadataValue("OverrideApprovalComments", _ApproverComments);
                             }
                         }
                     }
@@ -326,7 +326,7 @@ namespace ListUpdaterEngine
                     {
                         // CurrentItem may be null here, because this step, unlike the approval
                         // step, does not check _isFileItem.
-                        strUpdated = ResetFolderToApproved(Item.__n0e1977c003de40bf4804af25(), CurrentItem, out _hasConflictingColumns, true);
+                        strUpdated = ResetFolderToApproved(Item.GetListItems(), CurrentItem, out _hasConflictingColumns, true);
                         _UpdateStatus = JoinString(_UpdateStatus, strUpdated);
                     }
                     else
@@ -358,7 +358,7 @@ namespace ListUpdaterEngine
                     string strUpdated = string.Empty;
                     if (isFolder)
                     {
-                        strUpdated = ResetFolderToDraft(Item.__n0e1977c003de40bf4804af25(), CurrentItem, out _hasConflictingColumns, true);
+                        strUpdated = ResetFolderToDraft(Item.GetListItems(), CurrentItem, out _hasConflictingColumns, true);
                         _UpdateStatus = JoinString(_UpdateStatus, strUpdated);
                     }
                     else

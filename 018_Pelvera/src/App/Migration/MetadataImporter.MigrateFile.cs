@@ -438,25 +438,25 @@ namespace App.Migration
                     // The ContainsKey guards let several versions of one item register alert and
                     // workflow mappings once, and the first registration is kept.
                     if (ExportConfig.SharePointContentOptions.AlertOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.AlertOptions.Migrate
-                        && (object)documentFile != null && (object)targetFile != null && (object)documentFile.__n0e1977c003de40bf4804af25() != null
-                        && (object)targetFile.__n0e1977c003de40bf4804af25() != null && jr != null
-                        && !jr.ContainsKey(documentFile.__n0e1977c003de40bf4804af25().GetObjectId()))
-                        jr.Add(documentFile.__n0e1977c003de40bf4804af25().GetObjectId(), targetFile.__n0e1977c003de40bf4804af25().GetObjectId());
+                        && (object)documentFile != null && (object)targetFile != null && (object)documentFile.GetListItems() != null
+                        && (object)targetFile.GetListItems() != null && jr != null
+                        && !jr.ContainsKey(documentFile.GetListItems().GetObjectId()))
+                        jr.Add(documentFile.GetListItems().GetObjectId(), targetFile.GetListItems().GetObjectId());
 
                     if (ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
-                        && (object)documentFile != null && (object)targetFile != null && (object)documentFile.__n0e1977c003de40bf4804af25() != null
-                        && (object)targetFile.__n0e1977c003de40bf4804af25() != null && ju != null
-                        && !ju.ContainsKey(targetFile.__n0e1977c003de40bf4804af25())
-                        && ((System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c()).Count > 0)
+                        && (object)documentFile != null && (object)targetFile != null && (object)documentFile.GetListItems() != null
+                        && (object)targetFile.GetListItems() != null && ju != null
+                        && !ju.ContainsKey(targetFile.GetListItems())
+                        && ((System.Collections.CollectionBase)documentFile.GetListItems().__n94fdd11cfb912fdac9f4450c()).Count > 0)
                     {
                         System.Collections.Generic.List<RemoteSiteModel.PermissionEntry2> permissionEntries =
                             new System.Collections.Generic.List<RemoteSiteModel.PermissionEntry2>();
                         // Entries are copied into a new list so the stored mapping does not depend
                         // on the source collection.
-                        foreach (RemoteSiteModel.PermissionEntry2 entry in (System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c())
+                        foreach (RemoteSiteModel.PermissionEntry2 entry in (System.Collections.CollectionBase)documentFile.GetListItems().__n94fdd11cfb912fdac9f4450c())
                             permissionEntries.Add(entry);
-                        ju.Add(targetFile.__n0e1977c003de40bf4804af25(), permissionEntries);
+                        ju.Add(targetFile.GetListItems(), permissionEntries);
                     }
 
                     // Active workflow names are recorded only when both ends run SharePoint 2013
@@ -465,12 +465,12 @@ namespace App.Migration
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
                         && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
                         && targetFile.GetList().GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
-                        && (object)documentFile.__n0e1977c003de40bf4804af25() != null && (object)targetFile.__n0e1977c003de40bf4804af25() != null
-                        && jv != null && !jv.ContainsKey(targetFile.__n0e1977c003de40bf4804af25()))
+                        && (object)documentFile.GetListItems() != null && (object)targetFile.GetListItems() != null
+                        && jv != null && !jv.ContainsKey(targetFile.GetListItems()))
                     {
-                        System.Collections.Generic.List<string> workflowNames = GetItemActiveWorkflowNames(documentFile.__n0e1977c003de40bf4804af25());
+                        System.Collections.Generic.List<string> workflowNames = GetItemActiveWorkflowNames(documentFile.GetListItems());
                         if (workflowNames.Count > 0)
-                            jv.Add(targetFile.__n0e1977c003de40bf4804af25(), workflowNames);
+                            jv.Add(targetFile.GetListItems(), workflowNames);
                     }
 
                     if ((object)documentFile != null)

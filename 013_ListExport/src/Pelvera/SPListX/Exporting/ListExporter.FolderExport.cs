@@ -480,8 +480,8 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         if (rulesValid) {
                             if (exportAsItem) {
-                                itemName = pj(closure.folder.__n0e1977c003de40bf4804af25());
-                                ExportItemAndAttachments(folderPath, itemName, 1d, closure.folder.__n0e1977c003de40bf4804af25(), true, listId);
+                                itemName = pj(closure.folder.GetListItems());
+                                ExportItemAndAttachments(folderPath, itemName, 1d, closure.folder.GetListItems(), true, listId);
                                 CZZm0Z(folderUrl);
                                 LoggedObjectPath = string.Concat(folderUrl, bg.җ());
                                 OOkLy = 1;

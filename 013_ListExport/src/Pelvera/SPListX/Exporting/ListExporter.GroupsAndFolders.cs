@@ -321,8 +321,8 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     if (exportListDirectly)
                                     {
-                                        listFileName = kg(folder.__n0e1977c003de40bf4804af25());
-                                        ExportItemAndAttachments(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
+                                        listFileName = kg(folder.GetListItems());
+                                        ExportItemAndAttachments(targetPath, listFileName, 1d, folder.GetListItems(), true, itemId);
                                         CZZm0Z(folderTitle);
                                         LoggedObjectPath = folderTitle + b.ar.vp();
                                         OOkLy = 1;

@@ -188,8 +188,8 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     if (status1)
                                     {
-                                        string folderPath = lc(listItem.__n0e1977c003de40bf4804af25());
-                                        ExportItemAndAttachments(saveDirectory, folderPath, 1, listItem.__n0e1977c003de40bf4804af25(), true, id);
+                                        string folderPath = lc(listItem.GetListItems());
+                                        ExportItemAndAttachments(saveDirectory, folderPath, 1, listItem.GetListItems(), true, id);
                                         CZZm0Z(tempList);
 
                                         LoggedObjectPath = tempList + be.afq();
