@@ -45,7 +45,7 @@ namespace a
                             {
                                 // A null field or a null property value skips the parse entirely,
                                 // which leaves hc unchanged and records no message.
-                                if (createdField != null && folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(createdField.InternalName)] != null)
+                                if (createdField != null && folder.ListItemProperties[TextUtilities.FieldNameEncoder.EncodeFieldName(createdField.InternalName)] != null)
                                 {
                                     try
                                     {
@@ -54,7 +54,7 @@ namespace a
                                         // only sees errors from reading the property or from
                                         // ToString. dateText is still empty at this point, so the
                                         // logged text carries no value.
-                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(createdField.InternalName)].ToString(), out hc);
+                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.FieldNameEncoder.EncodeFieldName(createdField.InternalName)].ToString(), out hc);
                                     }
                                     catch (System.Exception ex)
                                     {
@@ -238,13 +238,13 @@ namespace a
 
                             if (jt.SystemFields.TryGetValue(bo.bnu(), out modifiedField))
                             {
-                                if (modifiedField != null && folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(modifiedField.InternalName)] != null)
+                                if (modifiedField != null && folder.ListItemProperties[TextUtilities.FieldNameEncoder.EncodeFieldName(modifiedField.InternalName)] != null)
                                 {
                                     try
                                     {
                                         // A failed TryParse sets he to MinValue without a message,
                                         // so no alternate date is tried for it.
-                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(modifiedField.InternalName)].ToString(), out he);
+                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.FieldNameEncoder.EncodeFieldName(modifiedField.InternalName)].ToString(), out he);
                                     }
                                     catch (System.Exception ex)
                                     {
@@ -412,14 +412,14 @@ namespace a
 
                             if (jt.SystemFields.TryGetValue(bo.bnj(), out lastUpdatedField))
                             {
-                                if (lastUpdatedField != null && folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(lastUpdatedField.InternalName)] != null)
+                                if (lastUpdatedField != null && folder.ListItemProperties[TextUtilities.FieldNameEncoder.EncodeFieldName(lastUpdatedField.InternalName)] != null)
                                 {
                                     try
                                     {
                                         // TryParse failure leaves hf at MinValue without a
                                         // message. A null field or property leaves hf and hg
                                         // untouched.
-                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(lastUpdatedField.InternalName)].ToString(), out hf);
+                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.FieldNameEncoder.EncodeFieldName(lastUpdatedField.InternalName)].ToString(), out hf);
                                     }
                                     catch (System.Exception ex)
                                     {
@@ -736,14 +736,14 @@ namespace a
                             // stands on entry. Nothing is read from the server.
                             if (jt.SystemFields.TryGetValue(bo.aus(), out createdField))
                             {
-                                if (createdField != null && (itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(createdField.InternalName)] != null))
+                                if (createdField != null && (itemPropertyValues[TextUtilities.FieldNameEncoder.EncodeFieldName(createdField.InternalName)] != null))
                                 {
 
                                     try
                                     {
                                         // TryParse failure sets createdDateUtc to MinValue without a
                                         // message.
-                                        System.DateTime.TryParse(itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(createdField.InternalName)].ToString(), out createdDateUtc);
+                                        System.DateTime.TryParse(itemPropertyValues[TextUtilities.FieldNameEncoder.EncodeFieldName(createdField.InternalName)].ToString(), out createdDateUtc);
                                     }
                                     catch (System.Exception ex)
                                     {
@@ -899,13 +899,13 @@ namespace a
                             // Nothing is read from the server.
                             if (jt.SystemFields.TryGetValue(bo.aut(), out modifiedField))
                             {
-                                if (modifiedField != null && (itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(modifiedField.InternalName)] != null))
+                                if (modifiedField != null && (itemPropertyValues[TextUtilities.FieldNameEncoder.EncodeFieldName(modifiedField.InternalName)] != null))
                                 {
 
                                     try
                                     {
                                         // A failed TryParse sets hb to MinValue without a message.
-                                        System.DateTime.TryParse(itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(modifiedField.InternalName)].ToString(), out hb);
+                                        System.DateTime.TryParse(itemPropertyValues[TextUtilities.FieldNameEncoder.EncodeFieldName(modifiedField.InternalName)].ToString(), out hb);
                                     }
                                     catch (System.Exception ex)
                                     {

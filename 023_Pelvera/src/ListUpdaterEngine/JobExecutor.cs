@@ -426,7 +426,7 @@ namespace ListUpdaterEngine
                     if (this.fp.awe.ContainsKey(field))
                     {
                         StringCollection knownValues = this.fp.awe[field];
-                        foreach (string value in TextUtilities.__n66bd94bb5555c071efd6c080.disuv(choiceValues))
+                        foreach (string value in TextUtilities.FieldNameEncoder.disuv(choiceValues))
                         {
                             if (!(string.IsNullOrEmpty(value.Trim()) || this.ContainsIgnoringCase(knownValues, value)))
                             {

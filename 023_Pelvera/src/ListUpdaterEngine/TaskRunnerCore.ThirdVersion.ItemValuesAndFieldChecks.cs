@@ -306,7 +306,7 @@ namespace ListUpdaterEngine
                     string[] parts = null;
                     if(value.StartsWith(u.ajs()) && value.EndsWith(u.ajs()))
                     {
-                        parts = TextUtilities.__n66bd94bb5555c071efd6c080.disuv(value);
+                        parts = TextUtilities.FieldNameEncoder.disuv(value);
                     }
                     else
                     {

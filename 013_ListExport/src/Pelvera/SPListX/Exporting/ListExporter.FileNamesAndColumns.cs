@@ -951,10 +951,10 @@ namespace Pelvera.SPListX.Exporting
 							he[dispName] = dataColumn;
 						}
 					}
-					else if (fileProperties != null && fileProperties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(dataColumn.e3qLTZ)))
+					else if (fileProperties != null && fileProperties.ContainsKey(TextUtilities.FieldNameEncoder.EncodeFieldName(dataColumn.e3qLTZ)))
 					{
 						// Loop through the file/folder properties and get the value.
-						value = fileProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(dataColumn.e3qLTZ)];
+						value = fileProperties[TextUtilities.FieldNameEncoder.EncodeFieldName(dataColumn.e3qLTZ)];
 						dataColumn.tc = value;
 
 						try

@@ -646,9 +646,9 @@ namespace Pelvera.SPListX.Exporting
 
                     // Property values are keyed by a transformed form of the field's e3qLTZ, not
                     // by fieldKey. The same transform must be used when looking up the value.
-                    if ((propertyValues != null) && (propertyValues.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(field.e3qLTZ))))
+                    if ((propertyValues != null) && (propertyValues.ContainsKey(TextUtilities.FieldNameEncoder.EncodeFieldName(field.e3qLTZ))))
                     {
-                        rawValue = propertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(field.e3qLTZ)];
+                        rawValue = propertyValues[TextUtilities.FieldNameEncoder.EncodeFieldName(field.e3qLTZ)];
                         field.te = rawValue;
                         try
                         {

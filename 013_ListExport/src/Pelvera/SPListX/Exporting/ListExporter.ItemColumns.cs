@@ -362,9 +362,9 @@ namespace Pelvera.SPListX.Exporting
 					// Property keys are the column's e3qLTZ name after encoding through
 					// EncodeFieldName, so the lookup and the read below must use the
 					// same encoded key.
-					if (properties != null && properties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(column.e3qLTZ)))
+					if (properties != null && properties.ContainsKey(TextUtilities.FieldNameEncoder.EncodeFieldName(column.e3qLTZ)))
 					{
-						obj = properties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(column.e3qLTZ)];
+						obj = properties[TextUtilities.FieldNameEncoder.EncodeFieldName(column.e3qLTZ)];
 						column.wu = obj;
 						try
 						{
