@@ -14,7 +14,7 @@ namespace ListUpdaterEngine
     using FieldDefinition = RemoteSiteModel.RemoteListField;
     using DocumentItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
     using ContentItem = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
-    using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
+    using ContentTypeDefinition = RemoteSiteModel.ContentTypeInfo;
     using LoginNameParser = __nd696e69bc17857f94b8e2375.NTFSAttributeReader;
     using JobExecutorAllList = d;
     using IJobExecution = __nd696e69bc17857f94b8e2375.C0mct;

@@ -7,7 +7,7 @@ using System.Text;
 using Pelvera.DocKIT.Controls;
 using Pelvera.Windows.Application.Text;
 using AccountNameParser = __nd696e69bc17857f94b8e2375.NTFSAttributeReader;
-using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
+using ContentTypeDefinition = RemoteSiteModel.ContentTypeInfo;
 using ContentTypeSource = Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource;
 using DocKITListManagement12 = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
 using DocumentItemData = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;

@@ -591,7 +591,7 @@ namespace ListUpdaterEngine
                 {
                     if (isFolder)
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in gp.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
@@ -620,7 +620,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in gp.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {

@@ -934,7 +934,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
+                    foreach (RemoteSiteModel.ContentTypeInfo contentType in this.fq.GetContentTypes())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
@@ -984,7 +984,7 @@ namespace ListUpdaterEngine {
                 {
                     if ((isFolder == true))
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in this.fq.GetContentTypes())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
@@ -1004,7 +1004,7 @@ namespace ListUpdaterEngine {
                     }
                     else
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in this.fq.GetContentTypes())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
@@ -1050,7 +1050,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
+                    foreach (RemoteSiteModel.ContentTypeInfo contentType in this.fq.GetContentTypes())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {

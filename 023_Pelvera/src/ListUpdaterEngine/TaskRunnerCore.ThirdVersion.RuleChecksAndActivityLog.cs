@@ -1011,7 +1011,7 @@ namespace ListUpdaterEngine
                         e.__ne8c9393ff2519c6b3e0ef511(), e.rlHaW(), e.__n1c5b1d8e326d96069b1abf1a(), e.__n44743630dc4ac83e8f128480().ToString(), e.gZyGOZ(), awl);
 
                     bool isfirstItem = true;
-                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 rc in e.GetContentTypes())
+                    foreach (RemoteSiteModel.ContentTypeInfo rc in e.GetContentTypes())
                     {
                         // Only the first content type in the library's order is passed true.
                         lOsF0Z.AddContentTypeRow(librowItem, rc.__ne4a280d20f0fb19bff4121a7, isfirstItem);

@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting {
         private bool ExportFolderItem(RemoteSiteModel.LibraryFolder folder, string folderPath, string folderUrl, System.Guid listId) {
             bool exportAsItem;
             System.Threading.Tasks.Task<string> permissionTask;
-            RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType;
+            RemoteSiteModel.ContentTypeInfo contentType;
             string itemName;
             System.Func<string> permissionReader = null;
             ListExporter.be closure = new ListExporter.be();

@@ -224,7 +224,7 @@ namespace Pelvera.SPListX.Exporting
             bool hasItems = true;
             Task<string> permissionTask;
             bool exportListDirectly;
-            RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 listSettings;
+            RemoteSiteModel.ContentTypeInfo listSettings;
             string listFileName, itemFolderName;
             ListExporter.j itemRequest;
             ListExporter.n alternateItemRequest;

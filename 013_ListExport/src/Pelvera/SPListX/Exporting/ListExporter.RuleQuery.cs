@@ -167,7 +167,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 fileCreationReponse = true;
                                 dp = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
-                                RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.GetContentTypes().GetByInternalNameOrTitle(listItem.__na9ab47c819acd40444456dc7());
+                                RemoteSiteModel.ContentTypeInfo recurrenceData = currentList.GetContentTypes().GetByInternalNameOrTitle(listItem.__na9ab47c819acd40444456dc7());
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
                                 // leave it false, so those items take the metadata-file path
