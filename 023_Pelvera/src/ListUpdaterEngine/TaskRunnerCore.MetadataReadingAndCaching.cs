@@ -404,7 +404,7 @@ namespace ListUpdaterEngine
                     }
 
                     // rj is applied only when _referenceField exists and its check returns true.
-                    if (_referenceField != null && _referenceField.IsCreationRdoCbxTxt())
+                    if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
                         gs.rj(_referenceField);
                     }

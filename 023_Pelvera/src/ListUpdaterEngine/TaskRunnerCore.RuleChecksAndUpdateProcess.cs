@@ -749,7 +749,7 @@ namespace ListUpdaterEngine
                                     // the file.
                                     gw = _referenceField.GetDisplayName();
                                     gy = _referenceField.GetInternalName();
-                                    if (_referenceField.IsCreationRdoCbxTxt())
+                                    if (_referenceField.__ncf41e033f3c781e2bc94b62d())
                                     {
                                         _referenceField.ProcessOptionCXBXTV(ft);
                                     }

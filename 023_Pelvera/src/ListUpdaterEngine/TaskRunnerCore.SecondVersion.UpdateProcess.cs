@@ -527,7 +527,7 @@ namespace ListUpdaterEngine
                                         {
                                             gu = _referenceField.GetDisplayName();
                                             gw = _referenceField.GetInternalName();
-                                            if ((_referenceField.IsCreationRdoCbxTxt()))
+                                            if ((_referenceField.__ncf41e033f3c781e2bc94b62d()))
                                             {
                                                 _referenceField.ProcessOptionCXBXTV(cn);
                                             }

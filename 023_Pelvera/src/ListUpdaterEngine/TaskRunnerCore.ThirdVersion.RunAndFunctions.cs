@@ -407,7 +407,7 @@ namespace ListUpdaterEngine
                         }
                     // After all items are handled, the collected results are passed to the
                     // processor, but only when _referenceField reports it has any.
-                    if (_referenceField != null && _referenceField.IsCreationRdoCbxTxt())
+                    if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
                         fp.cr(_referenceField);
                     }
