@@ -464,7 +464,7 @@ namespace ListUpdaterEngine
 			if (!hf || HasBlockingWarnings)
 			{
 				WriteItemResult();
-				eaBt();
+				UpdateImportProcessUI();
 				return false;
 			}
 			// A missing required value overrides any earlier status with -800, increments ju and
@@ -477,7 +477,7 @@ namespace ListUpdaterEngine
 				ResultRemarks = b.y.agn();
 				errorDetails = string.Empty;
 				WriteItemResult();
-				eaBt();
+				UpdateImportProcessUI();
 				return false;
 			}
 			return true;

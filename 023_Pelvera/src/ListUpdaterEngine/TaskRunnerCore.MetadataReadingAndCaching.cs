@@ -391,10 +391,10 @@ namespace ListUpdaterEngine
                         {
                             jj = b.y.ano();
                             XPmaEZ = value.GetDisplayName();
-                            // jk must hold ft before eaBt runs. The same ft is then passed to the
+                            // jk must hold ft before UpdateImportProcessUI runs. The same ft is then passed to the
                             // value.
                             jk = ft;
-                            eaBt();
+                            UpdateImportProcessUI();
                             value.__n29c2943c8ef53aa50dfb40b3(ft);
                         }
                         catch(System.Exception ex)

@@ -647,7 +647,7 @@ namespace ListUpdaterEngine
                         gk = lk(gk);
                         jo = gk;
                         jk = gk;
-                        eaBt();
+                        UpdateImportProcessUI();
 
                         // DBNull.Value.Equals on a string is always false here, so only an empty
                         // path skips the row.
@@ -690,7 +690,7 @@ namespace ListUpdaterEngine
                             // in between leaves by continue, so that false call never runs for
                             // them.
                             TaskRunnerEventSource.ShowServerBusy(true);
-                            eaBt();
+                            UpdateImportProcessUI();
 
                             gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
                             gm.UseClientObjectModel(gn.DestinationSite.UseCsomApi);
@@ -924,7 +924,7 @@ namespace ListUpdaterEngine
                             kg = true;
                             currentStepPercent = 100;
                             ke = (ke + 1);
-                            eaBt();
+                            UpdateImportProcessUI();
                             nk();
                             // Eval-limit and cancellation results stop the whole batch, not just
                             // this row.

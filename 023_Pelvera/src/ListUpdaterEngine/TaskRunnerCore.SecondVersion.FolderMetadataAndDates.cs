@@ -390,7 +390,7 @@ namespace ListUpdaterEngine
         
         /// <summary>
         /// Runs the whole preparation for one folder item. Returns false when the item must be
-        /// skipped; the skip paths call WriteItemResult and eaBt before returning.
+        /// skipped; the skip paths call WriteItemResult and UpdateImportProcessUI before returning.
         /// </summary>
         private System.Boolean PrepareFolderItem(RemoteSiteModel.LibraryFolder e)
         {
@@ -537,7 +537,7 @@ namespace ListUpdaterEngine
             if (((this.db == false) 
                         || (this.HasBlockingWarnings == true))) {
                 this.WriteItemResult();
-                this.eaBt();
+                this.UpdateImportProcessUI();
                 return false;
             }
             else {
@@ -551,7 +551,7 @@ namespace ListUpdaterEngine
                     this.ResultRemarks = a.y.ali();
                     this.errorDetails = string.Empty;
                     this.WriteItemResult();
-                    this.eaBt();
+                    this.UpdateImportProcessUI();
                     return false;
                 }
             }

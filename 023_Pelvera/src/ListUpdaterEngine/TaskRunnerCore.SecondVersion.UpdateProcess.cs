@@ -408,7 +408,7 @@ namespace ListUpdaterEngine
                             gi = ka(gi);
                             fi = gi;
                             fe = gi;
-                            eaBt();
+                            UpdateImportProcessUI();
                             
                             // A row with an empty path is logged and skipped before any site is
                             // opened.
@@ -457,7 +457,7 @@ namespace ListUpdaterEngine
                                     gp = null;
                                 }
                                 TaskRunnerEventSource.ShowServerBusy(true);
-                                eaBt();
+                                UpdateImportProcessUI();
                                 // A new request context is built for each site change. It is told
                                 // whether to use the client object model API before the site is
                                 // opened.
@@ -701,7 +701,7 @@ namespace ListUpdaterEngine
                                 ga = true;
                                 currentStepPercent = 100;
                                 fy++;
-                                eaBt();
+                                UpdateImportProcessUI();
                                 ji();
                                 // An expired evaluation period or a user cancel stops the whole
                                 // run after this row's status is written.
@@ -1014,7 +1014,7 @@ namespace ListUpdaterEngine
                     ResultRemarks = "Target Folder Not Found on Destination. Use Options To Specify Unavailable Folders to be Created";
                     ff = "Folder not Available on Destination";
                     WriteItemResult();
-                    eaBt();
+                    UpdateImportProcessUI();
                 }
             }
             catch(System.Exception xs)

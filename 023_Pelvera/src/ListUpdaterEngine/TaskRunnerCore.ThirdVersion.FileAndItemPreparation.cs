@@ -740,7 +740,7 @@ namespace ListUpdaterEngine
                 // return below does not add it.
                 awv += progress;
                 WriteItemResult();
-                eaBt();
+                UpdateImportProcessUI();
                 return false;
             }
 
@@ -753,7 +753,7 @@ namespace ListUpdaterEngine
                 ha = u.adx();
                 ha += u.aou();
                 WriteItemResult();
-                eaBt();
+                UpdateImportProcessUI();
                 return false;
             }
 
@@ -921,7 +921,7 @@ namespace ListUpdaterEngine
                 }
                 awv += progress;
                 WriteItemResult();
-                eaBt();
+                UpdateImportProcessUI();
                 return false;
             }
 
@@ -932,7 +932,7 @@ namespace ListUpdaterEngine
                 ha = u.adx();
                 ha += u.aou();
                 WriteItemResult();
-                eaBt();
+                UpdateImportProcessUI();
                 return false;
             }
 
@@ -979,7 +979,7 @@ namespace ListUpdaterEngine
                         {
                             ResultNumber = 2;
                             awv += progress;
-                            eaBt();
+                            UpdateImportProcessUI();
                             return true;
                         }
                         break;
@@ -1003,7 +1003,7 @@ namespace ListUpdaterEngine
                                 }
                                 WriteItemResult();
                                 awv += progress;
-                                eaBt();
+                                UpdateImportProcessUI();
                                 ef = true;
                                 return false;
                             }
@@ -1031,7 +1031,7 @@ namespace ListUpdaterEngine
                                         hl++;
                                         WriteItemResult();
                                         awv += progress;
-                                        eaBt();
+                                        UpdateImportProcessUI();
                                         return false;
                                     }
                                     break;
@@ -1046,7 +1046,7 @@ namespace ListUpdaterEngine
                                         ha = u.aor();
                                         WriteItemResult();
                                         awv += progress;
-                                        eaBt();
+                                        UpdateImportProcessUI();
                                         ef = true;
                                         return false;
                                     }
@@ -1069,7 +1069,7 @@ namespace ListUpdaterEngine
                     ha = u.aor();
                     WriteItemResult();
                     awv += progress;
-                    eaBt();
+                    UpdateImportProcessUI();
                     ef = true;
                     return false;
                 }

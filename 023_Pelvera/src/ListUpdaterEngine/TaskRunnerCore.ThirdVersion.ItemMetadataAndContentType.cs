@@ -71,7 +71,7 @@ namespace ListUpdaterEngine {
             this.ResultRemarks = "";
             this.ha = "";
             this.hb = System.DateTime.Now;
-            this.eaBt();
+            this.UpdateImportProcessUI();
             this.hj++;
             // The update block is skipped for delete actions and when the item's value from this
             // method equals fq's. Deletion is handled further down instead.
@@ -325,7 +325,7 @@ namespace ListUpdaterEngine {
             // awv accumulates the progress steps. For example, four items with a step of 2.5 add
             // 10.
             this.awv = (this.awv + progressStep);
-            this.eaBt();
+            this.UpdateImportProcessUI();
             return success;
         }
         

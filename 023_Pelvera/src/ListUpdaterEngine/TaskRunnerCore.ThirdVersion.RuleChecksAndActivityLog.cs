@@ -729,7 +729,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Calculate percentage of the progress done and report it.
         /// </summary>
-        private void eaBt()
+        private void UpdateImportProcessUI()
         {
             string activity = "";
             try

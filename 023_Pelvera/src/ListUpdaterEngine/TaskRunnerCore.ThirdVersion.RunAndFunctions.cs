@@ -394,7 +394,7 @@ namespace ListUpdaterEngine
                             gy = u.acp();
                             XPmaEZ = item.GetDisplayName();
                             gz = dn;
-                            eaBt();
+                            UpdateImportProcessUI();
                             item.__n29c2943c8ef53aa50dfb40b3(dn);
                         }
 
