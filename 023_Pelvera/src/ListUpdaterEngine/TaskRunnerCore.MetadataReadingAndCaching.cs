@@ -395,7 +395,7 @@ namespace ListUpdaterEngine
                             // value.
                             jk = ft;
                             UpdateImportProcessUI();
-                            value.__n29c2943c8ef53aa50dfb40b3(ft);
+                            value.LocalCacheAllData(ft);
                         }
                         catch(System.Exception ex)
                         {

@@ -395,7 +395,7 @@ namespace ListUpdaterEngine
                             XPmaEZ = item.GetDisplayName();
                             gz = dn;
                             UpdateImportProcessUI();
-                            item.__n29c2943c8ef53aa50dfb40b3(dn);
+                            item.LocalCacheAllData(dn);
                         }
 
                         catch (System.Exception ex)
