@@ -353,7 +353,7 @@ namespace ListUpdaterEngine
                 }
                 // gs is rebuilt from the current mappings and is processed right away.
                 gs = new eVnf1Z(this.gr, this.gn, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
-                RdqBsZ();
+                PerformLocalCaching();
             }
         }
 
@@ -377,7 +377,7 @@ namespace ListUpdaterEngine
             return System.Math.Round(kbytes / 1024);
         }
 
-        private void RdqBsZ()
+        private void PerformLocalCaching()
         {
             try
             {
