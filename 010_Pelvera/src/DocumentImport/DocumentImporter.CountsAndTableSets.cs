@@ -177,7 +177,7 @@ namespace DocumentImport
 					dateFormat = AppConfig2.DateFormats.dbf;
 				}
 				// The cast to int truncates toward zero, so 8.5 is passed as 8.
-				_eventSource.__nb394c3d17d2110ec285b16dc(ez, dateFormat, currentPath, currentStepPercent, (int)elapsed);
+				_eventSource.OnTaskRunnerStatusUpdate(ez, dateFormat, currentPath, currentStepPercent, (int)elapsed);
 			}
 			catch (Exception ex)
 			{

@@ -547,10 +547,10 @@ namespace ListExport {
 
                 // Only this mode passes list counts. The other call leaves them out.
                 if (pathWinSharePoint == ExportStrings.й()) {
-                    ExportFilter.__nb394c3d17d2110ec285b16dc(searchStatus, ListRootUrl, targetPath, PercentageOfCompletion, (int)overallProgress,
+                    ExportFilter.OnTaskRunnerStatusUpdate(searchStatus, ListRootUrl, targetPath, PercentageOfCompletion, (int)overallProgress,
                         currentItemName, currentOperation, (ulong)totalLists, (ulong)completedLists, itemsProcessed, itemsFailed, elapsedTime);
                 } else {
-                    ExportFilter.__nb394c3d17d2110ec285b16dc(searchStatus, ListRootUrl, targetPath, PercentageOfCompletion, (int)overallProgress,
+                    ExportFilter.OnTaskRunnerStatusUpdate(searchStatus, ListRootUrl, targetPath, PercentageOfCompletion, (int)overallProgress,
                         currentItemName, currentOperation, itemsProcessed, itemsFailed, elapsedTime);
                 }
             }

@@ -742,7 +742,7 @@ namespace ListUpdaterEngine
                     progressPercentage = percentPerStep * hp + (currentStepPercent / (double)hq);
                 }
                 activity = XPmaEZ;
-                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, currentStepPercent, (int)progressPercentage);
+                _eventSource.OnTaskRunnerStatusUpdate(gy, activity, gz, currentStepPercent, (int)progressPercentage);
             }
             catch (Exception ex)
             {

@@ -715,7 +715,7 @@ namespace Pelvera.SPListX.Exporting
                 progress = b.ar.Β();
                 // Progress is reported before the query is sent, and earlier results are cleared
                 // so that pages do not pile up.
-                TaskRunnerEventSource.__nb394c3d17d2110ec285b16dc(b.ar.Γ(), __nebf03ec72cfba04d3cdb36ea.japLs(-734619677), __nebf03ec72cfba04d3cdb36ea.japLs(-531628), 0, 0);
+                TaskRunnerEventSource.OnTaskRunnerStatusUpdate(b.ar.Γ(), __nebf03ec72cfba04d3cdb36ea.japLs(-734619677), __nebf03ec72cfba04d3cdb36ea.japLs(-531628), 0, 0);
                 ClearSearchResults();
                 if (siteConnection != null)
                 {

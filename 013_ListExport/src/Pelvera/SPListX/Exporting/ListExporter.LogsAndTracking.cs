@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
                 // When taskMode matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
                 if (taskMode == bg.aex())
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.OnTaskRunnerStatusUpdate(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.OnTaskRunnerStatusUpdate(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {

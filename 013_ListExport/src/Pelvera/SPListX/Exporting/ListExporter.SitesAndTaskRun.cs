@@ -724,7 +724,7 @@ namespace Pelvera.SPListX.Exporting
             RunTaskResult runResult = RunTaskResult.Incomplete;
             try
             {
-                TaskRunnerEventSource.__nb394c3d17d2110ec285b16dc(bg.bab(), "", "", 0, 0, 0UL, 0UL, 0UL, 0UL, 0UL);
+                TaskRunnerEventSource.OnTaskRunnerStatusUpdate(bg.bab(), "", "", 0, 0, 0UL, 0UL, 0UL, 0UL, 0UL);
                 // The output folder must exist before the settings files are copied into it.
                 if (!a.l.dt(gd))
                 {

@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
             #region Ensure temp directory
             try
             {
-                TaskRunnerEventSource.__nb394c3d17d2110ec285b16dc(b.ar.ahb(), "", "", 0, 0);
+                TaskRunnerEventSource.OnTaskRunnerStatusUpdate(b.ar.ahb(), "", "", 0, 0);
 
                 // The temp directory is created only when it is missing.
                 if (!a.u.pg(cx)) a.u.lDpGfZ(cx);
