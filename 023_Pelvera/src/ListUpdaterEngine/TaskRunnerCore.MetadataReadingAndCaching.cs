@@ -390,7 +390,7 @@ namespace ListUpdaterEngine
                         try
                         {
                             jj = b.y.ano();
-                            XPmaEZ = value.GetDisplayName();
+                            _actionSource = value.GetDisplayName();
                             // jk must hold ft before UpdateImportProcessUI runs. The same ft is then passed to the
                             // value.
                             jk = ft;

@@ -356,7 +356,7 @@ namespace ListUpdaterEngine
                         {
                             if (gn.IsBatchFileUsedAsLookupFile)
                             {
-                                XPmaEZ = gn.Lookup.MetadataFile;
+                                _actionSource = gn.Lookup.MetadataFile;
                                 // Each pass reads a page of a single row at rowIndex, so only one
                                 // row is held in memory at a time.
                                 gn.Lookup.ReadPage(rowIndex, 1, false);
@@ -365,7 +365,7 @@ namespace ListUpdaterEngine
                         }
                         else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
                         {
-                            XPmaEZ = gn.DestinationSite.TargetLibraryUrl.Trim();
+                            _actionSource = gn.DestinationSite.TargetLibraryUrl.Trim();
                             gn.UpdateItems.ReadPage(rowIndex, 1, false);
                             dr = gn.UpdateItems.bas.Rows[0];
                         }

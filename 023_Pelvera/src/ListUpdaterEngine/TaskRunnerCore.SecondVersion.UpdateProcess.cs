@@ -52,7 +52,7 @@ namespace ListUpdaterEngine
                         a.y.um() && 
                          gl.IsBatchFileUsedAsLookupFile))
                         {
-                            XPmaEZ = gl.Lookup.MetadataFile;
+                            _actionSource = gl.Lookup.MetadataFile;
                             // Each row is fetched as a one-row page, so Rows[0] is always the row
                             // at rowIndex. A failed read is caught below and also leaves row null.
                             gl.Lookup.ReadPage(rowIndex,1,false);
@@ -62,7 +62,7 @@ namespace ListUpdaterEngine
                          a.y.ώ() || ZLQ3L == 
                          a.y.Э()))
                         {
-                            XPmaEZ = gl.DestinationSite.TargetLibraryUrl.Trim();
+                            _actionSource = gl.DestinationSite.TargetLibraryUrl.Trim();
                             gl.UpdateItems.ReadPage(rowIndex,1,false);
                             row = gl.UpdateItems.axz.Rows[0];
                         }

@@ -741,7 +741,7 @@ namespace ListUpdaterEngine
                     // result is 62.5, which is reported as 62.
                     progressPercentage = percentPerStep * hp + (currentStepPercent / (double)hq);
                 }
-                activity = XPmaEZ;
+                activity = _actionSource;
                 _eventSource.OnTaskRunnerStatusUpdate(gy, activity, gz, currentStepPercent, (int)progressPercentage);
             }
             catch (Exception ex)

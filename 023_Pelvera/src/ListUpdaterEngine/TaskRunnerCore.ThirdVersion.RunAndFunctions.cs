@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                         try
                         {
                             gy = u.acp();
-                            XPmaEZ = item.GetDisplayName();
+                            _actionSource = item.GetDisplayName();
                             gz = dn;
                             UpdateImportProcessUI();
                             item.LocalCacheAllData(dn);
