@@ -104,9 +104,9 @@ namespace ListUpdaterEngine
                     // The account captured here, before any fallback, is the one the user and
                     // domain mappings below match against.
                     sourceUser = this.fa;
-                    // Fallbacks run only when there is an error, dv exists, and ZLQ3L equals
+                    // Fallbacks run only when there is an error, dv exists, and _taskType equals
                     // u.ua(). If any of these fails, the error stays as it is.
-                    if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this.ZLQ3L != u.ua()))
+                    if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this._taskType != u.ua()))
                     {
                         // Comparing against u.aiv() is treated as "no alternate configured". In
                         // that case only the u.ajl() note is appended, errorMessage stays
@@ -291,7 +291,7 @@ namespace ListUpdaterEngine
                             break;
                     }
                     sourceUser = this.modifiedByAccount;
-                    if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this.ZLQ3L != u.ua()))
+                    if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this._taskType != u.ua()))
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -645,7 +645,7 @@ namespace ListUpdaterEngine
                 }
                 // Fallback to the alternate content type, under the same conditions as the user
                 // fallback.
-                if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this.ZLQ3L != u.ua()))
+                if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this._taskType != u.ua()))
                 {
                     if (!string.Equals(this.dv.MetadataSettings.AlternateFileContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                     {
@@ -731,7 +731,7 @@ namespace ListUpdaterEngine
                             this.fd = u.ajh() + this.fl.Metadata.FolderContentTypeOption.ToString() + u.aji();
                             break;
                     }
-                    if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this.ZLQ3L != u.ua()))
+                    if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this._taskType != u.ua()))
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -792,7 +792,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                     }
-                    if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this.ZLQ3L != u.ua()))
+                    if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this._taskType != u.ua()))
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFileContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -871,7 +871,7 @@ namespace ListUpdaterEngine
                         this.fd = u.ajh() + this.fl.Metadata.FolderContentTypeOption.ToString() + u.aji();
                         break;
                 }
-                if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this.ZLQ3L != u.ua()))
+                if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this._taskType != u.ua()))
                 {
                     if (!string.Equals(this.dv.MetadataSettings.AlternateFolderContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                     {

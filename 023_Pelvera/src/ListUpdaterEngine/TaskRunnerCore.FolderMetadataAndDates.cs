@@ -25,7 +25,7 @@ namespace ListUpdaterEngine
 			array = AfjeB(e.GetFullUrl());
 			// Both branches pick the row the same way; only this branch also passes the row to
 			// CopySourceRow before kp runs.
-			if (ZLQ3L == b.y.aec())
+			if (_taskType == b.y.aec())
 			{
 				if (array != null && array.Length != 0)
 				{
@@ -76,7 +76,7 @@ namespace ListUpdaterEngine
 					MetadataValidationMessage = lf(MetadataValidationMessage, value);
 					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					ApplyFolderDateMetadata(e);
 				}
@@ -90,7 +90,7 @@ namespace ListUpdaterEngine
 					gn.Metadata.FolderModifiedDate = hd.MetadataSettings.FolderModifiedDate;
 					ApplyFolderDateMetadata(e);
 				}
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					mq(e);
 				}
@@ -111,7 +111,7 @@ namespace ListUpdaterEngine
 				approvalStatusError = "";
 				hn = false;
 				qsvqbZ = false;
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					approvalStatusError = na(true, gr);
 				}
@@ -359,7 +359,7 @@ namespace ListUpdaterEngine
 					metadataRuleValidationResult = kr(out text);
 					if (metadataRuleValidationResult == MetadataRuleValidationResult.Satisfied)
 					{
-						if ((ZLQ3L == b.y.Ћ() && gz == ItemActionOptions.Delete) ? gn.DeleteRuleSettings.ImportIfRuleSatisfied : gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+						if ((_taskType == b.y.Ћ() && gz == ItemActionOptions.Delete) ? gn.DeleteRuleSettings.ImportIfRuleSatisfied : gn.UpdateRuleSettings.ImportIfRuleSatisfied)
 						{
 							hf = true;
 						}
@@ -368,7 +368,7 @@ namespace ListUpdaterEngine
 					{
 						// In this mode a failed delete rule is judged by the delete settings; in
 						// every other case the update settings decide.
-						if (ZLQ3L == b.y.Ћ())
+						if (_taskType == b.y.Ћ())
 						{
 							if (gz == ItemActionOptions.Delete)
 							{
@@ -656,7 +656,7 @@ namespace ListUpdaterEngine
 						{
 							// The alternate created date is used only in this mode; a successful
 							// fallback is recorded through hn and is not raised as a warning.
-							if (ZLQ3L == b.y.aec())
+							if (_taskType == b.y.aec())
 							{
 								if (!string.Equals(hd.MetadataSettings.AlternateFolderCreatedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 								{
@@ -836,7 +836,7 @@ namespace ListUpdaterEngine
 					{
 						if (hd != null)
 						{
-							if (ZLQ3L == b.y.aec())
+							if (_taskType == b.y.aec())
 							{
 								if (!string.Equals(hd.MetadataSettings.AlternateFolderModifiedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 								{

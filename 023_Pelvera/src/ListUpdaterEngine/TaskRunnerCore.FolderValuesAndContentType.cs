@@ -61,7 +61,7 @@ namespace ListUpdaterEngine
 							|| string.Compare(b.y.adv(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.adw(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.в(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
-							|| processedFields.Contains(field) || mn(item, field) || (ZLQ3L == b.y.aec()
+							|| processedFields.Contains(field) || mn(item, field) || (_taskType == b.y.aec()
 								&& !gp.Contains(column.ColumnName)))
 						{
 							continue;

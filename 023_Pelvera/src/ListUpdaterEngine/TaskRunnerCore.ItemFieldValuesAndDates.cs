@@ -77,8 +77,8 @@ namespace ListUpdaterEngine
                         {
                             continue;
                         }
-                        // When ZLQ3L equals aec, only columns named in gp are processed.
-                        if (ZLQ3L == b.y.aec() && !gp.Contains(column.ColumnName))
+                        // When _taskType equals aec, only columns named in gp are processed.
+                        if (_taskType == b.y.aec() && !gp.Contains(column.ColumnName))
                         {
                             continue;
                         }
@@ -455,9 +455,9 @@ namespace ListUpdaterEngine
                                 break;
                             }
                     }
-                    // The alternate created date applies only when ZLQ3L equals aec and hd is set.
+                    // The alternate created date applies only when _taskType equals aec and hd is set.
                     // It is tried after any error from the chosen option.
-                    if ((!string.IsNullOrEmpty(createdError) && hd != null) && (ZLQ3L == b.y.aec()))
+                    if ((!string.IsNullOrEmpty(createdError) && hd != null) && (_taskType == b.y.aec()))
                     {
                         if (!string.Equals(hd.MetadataSettings.AlternateFileCreatedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -633,7 +633,7 @@ namespace ListUpdaterEngine
                     }
                     // Same fallback rules as for the created date, using AlternateFileModifiedDate
                     // and the afu suffix.
-                    if ((!string.IsNullOrEmpty(modifiedError) && hd != null)  && (ZLQ3L == b.y.aec()))
+                    if ((!string.IsNullOrEmpty(modifiedError) && hd != null)  && (_taskType == b.y.aec()))
                     {
                         if (!string.Equals(hd.MetadataSettings.AlternateFileModifiedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
                         {

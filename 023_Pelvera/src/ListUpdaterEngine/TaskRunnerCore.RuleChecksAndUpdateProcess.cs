@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                         // that Select uses by default still returns it.
                         qFzLeZ.AcceptChanges();
                     }
-                    if (ZLQ3L == b.y.Ћ())
+                    if (_taskType == b.y.Ћ())
                     {
                         if (gz == ItemActionOptions.UpdateAll || gz == ItemActionOptions.UpdateOrCreate)
                         {
@@ -115,7 +115,7 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Delete-only form of kr. Outside the ZLQ3L == Ћ mode, or when deleteRuleFilter is empty, it returns
+        /// Delete-only form of kr. Outside the _taskType == Ћ mode, or when deleteRuleFilter is empty, it returns
         /// ErrorOccurred.
         /// </summary>
         private MetadataRuleValidationResult ks(out string message)
@@ -133,7 +133,7 @@ namespace ListUpdaterEngine
                         qFzLeZ.AcceptChanges();
                     }
 
-                    if (ZLQ3L == b.y.Ћ())
+                    if (_taskType == b.y.Ћ())
                     {
                         if (deleteRuleFilter != string.Empty)
                         {
@@ -304,7 +304,7 @@ namespace ListUpdaterEngine
             }
             try
             {
-                if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                 {
                     string tmpMessage = string.Empty;
                     kf = gn.UpdateItems.GetTotalRowCount(out tmpMessage);
@@ -352,7 +352,7 @@ namespace ListUpdaterEngine
                     {
                         // In metadata mode dr is only set when the batch file is the lookup.
                         // Otherwise dr stays null and every row is logged and skipped.
-                        if (ZLQ3L == b.y.aec())
+                        if (_taskType == b.y.aec())
                         {
                             if (gn.IsBatchFileUsedAsLookupFile)
                             {
@@ -363,7 +363,7 @@ namespace ListUpdaterEngine
                                 dr = gn.Lookup.bam.Rows[0];
                             }
                         }
-                        else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                        else if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                         {
                             _actionSource = gn.DestinationSite.TargetLibraryUrl.Trim();
                             gn.UpdateItems.ReadPage(rowIndex, 1, false);
@@ -394,7 +394,7 @@ namespace ListUpdaterEngine
                     fileLocation = string.Empty;
                     B7msN = string.Empty;
 
-                    if (ZLQ3L == b.y.aec())
+                    if (_taskType == b.y.aec())
                     {
                         try
                         {
@@ -535,7 +535,7 @@ namespace ListUpdaterEngine
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqy(), error.Message);
                         }
                     }
-                    else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                    else if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                     {
                         // This column is read without the IndexOf check used in metadata mode, so
                         // the update file must contain it.
@@ -560,7 +560,7 @@ namespace ListUpdaterEngine
 
                     try
                     {
-                        if (ZLQ3L == b.y.Ћ())
+                        if (_taskType == b.y.Ћ())
                         {
                             // When the mode is not Ћ, the folder rule comes from gx, the value of
                             // the reference column. An unrecognised gx falls back to the same
@@ -700,7 +700,7 @@ namespace ListUpdaterEngine
                             // how the field is looked up.
                             if (gr != null && gr.__n44743630dc4ac83e8f128480() != 1)
                             {
-                                if (ZLQ3L == b.y.Ћ())
+                                if (_taskType == b.y.Ћ())
                                 {
                                     mu(gr);
                                     PrepareCustomMetadataRuleTableStructure();
@@ -819,7 +819,7 @@ namespace ListUpdaterEngine
 
                     if (jr == null)
                     {
-                        if (ZLQ3L == b.y.Ћ())
+                        if (_taskType == b.y.Ћ())
                         {
                             // Clearing the cached path here means the next row opens its list
                             // again even if it shares this row's path.
@@ -882,7 +882,7 @@ namespace ListUpdaterEngine
 
                     // Metadata mode needs a target object. Update mode with a null jr has already
                     // left the row above.
-                    if (ZLQ3L == b.y.aec() && jr == null)
+                    if (_taskType == b.y.aec() && jr == null)
                     {
                         ResultNumber = -2;
                         ResultRemarks = b.y.aro();

@@ -479,7 +479,7 @@ namespace ListUpdaterEngine
 						rows = new DataRow[] { this.gl.Lookup.axl.Rows[0] };
 					}
 				}
-				else if (this.ZLQ3L == a.y.ώ() && this._fileMetadataTable != null && this._fileMetadataTable.Rows.Count > 0)
+				else if (this._taskType == a.y.ώ() && this._fileMetadataTable != null && this._fileMetadataTable.Rows.Count > 0)
 				{
 					rows = new DataRow[] { this._fileMetadataTable.Rows[0] };
 				}
@@ -510,7 +510,7 @@ namespace ListUpdaterEngine
 			}
 			// In the um mode, the row is also passed to CopySourceRow before hq runs. The other two modes
 			// only record the row.
-			if (this.ZLQ3L == a.y.um())
+			if (this._taskType == a.y.um())
 			{
 				if (rows != null && rows.Length != 0)
 				{
@@ -521,7 +521,7 @@ namespace ListUpdaterEngine
 				this.hq(this.createdDate, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
 				this.FillRuleRow(item);
 			}
-			else if (this.ZLQ3L == a.y.ώ() || this.ZLQ3L == a.y.Э())
+			else if (this._taskType == a.y.ώ() || this._taskType == a.y.Э())
 			{
 				if (rows != null && rows.Length != 0)
 				{
@@ -553,7 +553,7 @@ namespace ListUpdaterEngine
 					// by a later step that adds nothing.
 					this.ubryP = (this.ubryP || this.MetadataValidationMessage != string.Empty);
 				}
-				if (this.ZLQ3L == a.y.ώ())
+				if (this._taskType == a.y.ώ())
 				{
 					this.il(item);
 				}
@@ -567,7 +567,7 @@ namespace ListUpdaterEngine
 					this.gl.Metadata.FileModifiedDate = this.cz.MetadataSettings.FileModifiedDate;
 					this.il(item);
 				}
-				if (this.ZLQ3L == a.y.ώ())
+				if (this._taskType == a.y.ώ())
 				{
 					this.im(item);
 				}
@@ -586,7 +586,7 @@ namespace ListUpdaterEngine
 				this.approvalStatusError = "";
 				this.dj = false;
 				this.qsvqbZ = false;
-				if (this.ZLQ3L == a.y.ώ())
+				if (this._taskType == a.y.ώ())
 				{
 					this.approvalStatusError = this.iy(true, this.gp);
 				}

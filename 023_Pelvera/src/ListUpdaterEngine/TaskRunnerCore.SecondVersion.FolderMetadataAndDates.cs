@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
             matchingRows = AfjeB(e.GetFullUrl());
             // Both branches record the match the same way; only this branch also passes the row to
             // CopySourceRow before hq runs.
-            if (ZLQ3L == a.y.um())
+            if (_taskType == a.y.um())
             {
                 if (((matchingRows != null) 
                             && (matchingRows.Length != 0)))
@@ -86,7 +86,7 @@ namespace ListUpdaterEngine
                     this.ubryP = ((this.ubryP 
                                 || (this.MetadataValidationMessage != string.Empty)));
                 }
-                if ((ZLQ3L == a.y.ώ()))
+                if ((_taskType == a.y.ώ()))
                 {
                     this.SetFolderDates(e);
                 }
@@ -105,7 +105,7 @@ namespace ListUpdaterEngine
                         this.SetFolderDates(e);
                     }
                 }
-                if ((ZLQ3L == a.y.ώ()))
+                if ((_taskType == a.y.ώ()))
                 {
                     this.im(e);
                 }
@@ -129,7 +129,7 @@ namespace ListUpdaterEngine
                 this.approvalStatusError = "";
                 this.dj = false;
                 this.qsvqbZ = false;
-                if ((ZLQ3L == a.y.ώ()))
+                if ((_taskType == a.y.ώ()))
                 {
                     this.approvalStatusError = this.iy(true, this.gp);
                 }
@@ -427,7 +427,7 @@ namespace ListUpdaterEngine
                     {
                         // Only this mode picks the delete or update rule by action. The other mode
                         // always uses the update rule.
-                        if ((ZLQ3L == a.y.ώ()))
+                        if ((_taskType == a.y.ώ()))
                         {
                             if ((this.gx == TaskRunnerCore.ItemActionOptions.Delete))
                             {
@@ -736,7 +736,7 @@ namespace ListUpdaterEngine
                     // The alternate date from cz is only used in the um() mode.
                     if ((((false == System.String.IsNullOrEmpty(createdError)) 
                                 && (null != this.cz) 
-                                && (ZLQ3L == a.y.um()))))
+                                && (_taskType == a.y.um()))))
                     {
                         if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderCreatedDate, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
                         {
@@ -901,7 +901,7 @@ namespace ListUpdaterEngine
                     }
                     if ((((false == System.String.IsNullOrEmpty(modifiedError)) 
                                 && (null != this.cz) 
-                                && (ZLQ3L == a.y.um()))))
+                                && (_taskType == a.y.um()))))
                     {
                         if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderModifiedDate, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
                         {

@@ -81,9 +81,9 @@ namespace ListUpdaterEngine
                     // This captures the unmapped login before any fallback runs. The user and
                     // domain mappings look up this original value and never the alternate account.
                     createdBy = this.eKgRG;
-                    // Fallbacks apply only when cz is present and ZLQ3L matches the expected mode.
+                    // Fallbacks apply only when cz is present and _taskType matches the expected mode.
                     // In any other mode the first error stands.
-                    if (!string.IsNullOrEmpty(createdByError) && this.cz != null && this.ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(createdByError) && this.cz != null && this._taskType == a.y.um())
                     {
                         // When the alternate equals the marker string from aje, no lookup is made
                         // at all. The item is treated as resolved through co, and the mapping
@@ -290,7 +290,7 @@ namespace ListUpdaterEngine
                             break;
                     }
                     modifiedBy = this.dx;
-                    if (!string.IsNullOrEmpty(modifiedByError) && this.cz != null && this.ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(modifiedByError) && this.cz != null && this._taskType == a.y.um())
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileModifiedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -472,7 +472,7 @@ namespace ListUpdaterEngine
                             this.el = a.y.ajl() + this.gl.Metadata.FolderContentTypeOption.ToString() + a.y.ajm();
                             break;
                     }
-                    if (!string.IsNullOrEmpty(this.el) && this.cz != null && this.ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(this.el) && this.cz != null && this._taskType == a.y.um())
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFolderContentType, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                     }
-                    if (!string.IsNullOrEmpty(this.el) && this.cz != null && this.ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(this.el) && this.cz != null && this._taskType == a.y.um())
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileContentType, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -798,7 +798,7 @@ namespace ListUpdaterEngine
                         result = this.ImportedMetadataTable.Select(string.Format(a.y.alt(), Pelvera.Windows.Application.Text.StringFormat.Quotes(key)));
                     }
                 }
-                else if (this.ZLQ3L == a.y.ώ() && this._folderMetadataTable != null && this._folderMetadataTable.Rows.Count > 0)
+                else if (this._taskType == a.y.ώ() && this._folderMetadataTable != null && this._folderMetadataTable.Rows.Count > 0)
                 {
                     result = new DataRow[1] { this._folderMetadataTable.Rows[0] };
                 }

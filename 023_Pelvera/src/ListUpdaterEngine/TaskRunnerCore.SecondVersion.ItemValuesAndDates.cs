@@ -60,7 +60,7 @@ namespace ListUpdaterEngine
                             string.Compare(a.y.ajb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.ade(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.Λ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
-                            processedFields.Contains(field) || ij(item, field) || (ZLQ3L == a.y.um() && !gn.Contains(column.ColumnName))) continue;
+                            processedFields.Contains(field) || ij(item, field) || (_taskType == a.y.um() && !gn.Contains(column.ColumnName))) continue;
                         // Recording the field first means that two columns mapped to the same
                         // field write it only once, and the first column wins.
                         processedFields.Add(field);
@@ -459,7 +459,7 @@ namespace ListUpdaterEngine
                     // The alternate date applies only in the um mode with settings present. An aje
                     // value means "use now": no parse is tried, and dj marks the error as a
                     // warning.
-                    if (!string.IsNullOrEmpty(createdError) && cz != null && ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(createdError) && cz != null && _taskType == a.y.um())
                     {
                         if (!string.Equals(cz.MetadataSettings.AlternateFileCreatedDate, a.y.aje(),
                             StringComparison.InvariantCultureIgnoreCase))
@@ -635,7 +635,7 @@ namespace ListUpdaterEngine
                             modifiedError = string.Concat(a.y.ajt(), gl.Metadata.FileModifiedDateOptions.ToString(), a.y.akr());
                             break;
                     }
-                    if (!string.IsNullOrEmpty(modifiedError) && cz != null && ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(modifiedError) && cz != null && _taskType == a.y.um())
                     {
                         if (!string.Equals(cz.MetadataSettings.AlternateFileModifiedDate, a.y.aje(),
                             StringComparison.InvariantCultureIgnoreCase))

@@ -48,7 +48,7 @@ namespace ListUpdaterEngine
                         // Mode um with the batch file as lookup reads from the lookup source.
                         // Modes ώ and Э read from the update-items source. Any other mode leaves
                         // row null, and the row is then logged as unreadable.
-                        if ((ZLQ3L == 
+                        if ((_taskType == 
                         a.y.um() && 
                          gl.IsBatchFileUsedAsLookupFile))
                         {
@@ -58,8 +58,8 @@ namespace ListUpdaterEngine
                             gl.Lookup.ReadPage(rowIndex,1,false);
                             row = gl.Lookup.axl.Rows[0];
                         }
-                        else if ((ZLQ3L == 
-                         a.y.ώ() || ZLQ3L == 
+                        else if ((_taskType == 
+                         a.y.ώ() || _taskType == 
                          a.y.Э()))
                         {
                             _actionSource = gl.DestinationSite.TargetLibraryUrl.Trim();
@@ -105,7 +105,7 @@ namespace ListUpdaterEngine
                         fileLocation = string.Empty;
                         B7msN = string.Empty;
                         
-                        if ((ZLQ3L == a.y.um())) 
+                        if ((_taskType == a.y.um())) 
                         {
                                 try
                                 {
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
                                         xs.Message);
                                 }
                         }
-                        else if (ZLQ3L == a.y.ώ() || ZLQ3L == a.y.Э() )
+                        else if (_taskType == a.y.ώ() || _taskType == a.y.Э() )
                         {
                                 // Modes ώ and Э take the action from a fixed "Action" column. The
                                 // match to "Delete" is case-sensitive. Any other value, empty
@@ -313,7 +313,7 @@ namespace ListUpdaterEngine
                         {
                             // Mode ώ always deletes folder items at once. The reference text is
                             // not used to choose a delete style here.
-                            if (ZLQ3L == a.y.ώ())
+                            if (_taskType == a.y.ώ())
                             {
                                 if ((gx == ItemActionOptions.Delete || gx == ItemActionOptions.DeleteAll))
                                 {
@@ -475,7 +475,7 @@ namespace ListUpdaterEngine
                                         // Mode ώ resolves the key field straight away. The other
                                         // modes run CheckMetadataRules first and call PrepareCustomMetadataRuleTableStructure only when gt is
                                         // still empty after it.
-                                        if (ZLQ3L == a.y.ώ())
+                                        if (_taskType == a.y.ώ())
                                         {
                                             ir(gp);
                                             PrepareCustomMetadataRuleTableStructure();
@@ -600,7 +600,7 @@ namespace ListUpdaterEngine
                         if ((fl == null))
                         {
                             // if folder not exists then fl will be null
-                            if ((ZLQ3L == a.y.ώ()))
+                            if ((_taskType == a.y.ώ()))
                             {
                                 previousSiteUrl = string.Empty;
                                 ResultNumber = -700;
@@ -661,7 +661,7 @@ namespace ListUpdaterEngine
                         
                         // In mode um a target that is still missing is reported as a missing
                         // delete folder. The code is -2 here, unlike the -700 used in mode ώ.
-                        if (ZLQ3L == a.y.um() && fl == null)
+                        if (_taskType == a.y.um() && fl == null)
                         {
                             ResultNumber = -2;
                             ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
@@ -806,7 +806,7 @@ namespace ListUpdaterEngine
                 // Later" turns any action except Delete into UpdateAll. The value "r, ar" turns
                 // Delete into DeleteAll and anything else into UpdateAll. gi is also set to the
                 // trimmed path.
-                if ((ZLQ3L == a.y.um()))
+                if ((_taskType == a.y.um()))
                 {
                     if (remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList || remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder  )
                     {
@@ -931,7 +931,7 @@ namespace ListUpdaterEngine
                     // Mode ώ works on the resolved target directly. The other modes look the item
                     // up by the key field value under the folder, so objectType is reset to
                     // Unknown first.
-                    if (ZLQ3L == a.y.ώ())
+                    if (_taskType == a.y.ώ())
                     {
                         result = targetResult;
                     }

@@ -723,7 +723,7 @@ namespace ListUpdaterEngine
 						rows = new DataRow[] { gn.Lookup.bam.Rows[0] };
 					}
 				}
-				else if (ZLQ3L == b.y.Ћ())
+				else if (_taskType == b.y.Ћ())
 				{
 					if ((_fileMetadataTable != null) && (_fileMetadataTable.Rows.Count > 0))
 					{
@@ -757,7 +757,7 @@ namespace ListUpdaterEngine
 				spFile.__nbcc0a91c7bd58cc4d081c7cc();
 			}
 
-			if (ZLQ3L == b.y.aec())
+			if (_taskType == b.y.aec())
 			{
 				if (rows != null && rows.Length != 0)
 				{
@@ -770,7 +770,7 @@ namespace ListUpdaterEngine
 				FillRuleRow(spFile);
 			}
 
-			else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+			else if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
 			{
 				if (rows != null && rows.Length != 0)
 				{
@@ -809,7 +809,7 @@ namespace ListUpdaterEngine
 					ubryP = ubryP || MetadataValidationMessage != string.Empty;
 				}
 
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					mp(spFile);
 				}
@@ -827,7 +827,7 @@ namespace ListUpdaterEngine
 						mp(spFile);
 					}
 				}
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					mq(spFile);
 				}
@@ -849,7 +849,7 @@ namespace ListUpdaterEngine
 				approvalStatusError = "";
 				hn = false;
 				qsvqbZ = false;
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					approvalStatusError = na(true, gr);
 				}

@@ -38,7 +38,7 @@ namespace ListUpdaterEngine
 
             // Only this branch calls CopySourceRow with the matched row. The branch below records the row
             // but skips that call.
-            if (ZLQ3L == u.ua())
+            if (_taskType == u.ua())
             {
                 if (rows != null && rows.Length != 0)
                 {
@@ -51,7 +51,7 @@ namespace ListUpdaterEngine
                 lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 lg(file);
             }
-            else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
+            else if (_taskType == u.º() || _taskType == u.tz())
             {
                 if (rows != null && rows.Length != 0)
                 {
@@ -90,7 +90,7 @@ namespace ListUpdaterEngine
                 ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 jp(file);
             }
@@ -105,7 +105,7 @@ namespace ListUpdaterEngine
                 jp(file);
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 jq(file);
             }
@@ -123,7 +123,7 @@ namespace ListUpdaterEngine
             // approvalStatusError holds the approval-status error text. It is cleared first so that only errors
             // from this pass are reported later.
             approvalStatusError = "";
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 approvalStatusError = jw(true);
             }
@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
                 }
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 RNqCc(file);
             }
@@ -279,7 +279,7 @@ namespace ListUpdaterEngine
                 item.__nbcc0a91c7bd58cc4d081c7cc();
             }
 
-            if (ZLQ3L == u.ua())
+            if (_taskType == u.ua())
             {
                 if (rows != null && rows.Length != 0)
                 {
@@ -290,7 +290,7 @@ namespace ListUpdaterEngine
                 lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 FillRuleRow(item);
             }
-            else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
+            else if (_taskType == u.º() || _taskType == u.tz())
             {
                 if (rows != null && rows.Length != 0)
                 {
@@ -326,7 +326,7 @@ namespace ListUpdaterEngine
                 ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 jp(item);
             }
@@ -341,7 +341,7 @@ namespace ListUpdaterEngine
                 jp(item);
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 jq(item);
             }
@@ -357,7 +357,7 @@ namespace ListUpdaterEngine
             }
 
             approvalStatusError = "";
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 approvalStatusError = jw(true);
             }
@@ -594,7 +594,7 @@ namespace ListUpdaterEngine
                     {
                         // A satisfied rule sets dy only if the setting that matches the action
                         // imports on satisfaction. Otherwise dy keeps its prior value.
-                        if ((ZLQ3L == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        if ((_taskType == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -603,7 +603,7 @@ namespace ListUpdaterEngine
                     {
                         // Only in this mode does a Delete action consult the delete rule's
                         // setting. All other cases use the update rule's setting.
-                        if (ZLQ3L == u.º())
+                        if (_taskType == u.º())
                         {
                             if (gc == ItemActionOptions.Delete)
                             {
@@ -683,7 +683,7 @@ namespace ListUpdaterEngine
                 {
                     ha += u.aco();
                 }
-                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adt() : u.adu();
+                ha += (_taskType == u.º() || _taskType == u.ua()) ? u.adt() : u.adu();
             }
 
             if (ea)
@@ -697,7 +697,7 @@ namespace ListUpdaterEngine
                 {
                     ha += u.aco();
                 }
-                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adv() : u.adw();
+                ha += (_taskType == u.º() || _taskType == u.ua()) ? u.adv() : u.adw();
             }
 
             // Blocking warnings set their own header only when no earlier message exists.
@@ -746,7 +746,7 @@ namespace ListUpdaterEngine
 
             // In this mode, an empty _fileMetadataTable table skips every action except Delete and
             // DeleteAttachments, with status 20.
-            if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
+            if (_taskType == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
                 _fileMetadataTable != null && _fileMetadataTable.Rows.Count <= 0)
             {
                 ResultNumber = 20;
@@ -790,14 +790,14 @@ namespace ListUpdaterEngine
                     ruleResult = lh(out ruleMessage);
                     if (ruleResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        if ((ZLQ3L == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        if ((_taskType == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
                     }
                     else if (ruleResult == MetadataRuleValidationResult.NotSatisfied)
                     {
-                        if (ZLQ3L == u.º())
+                        if (_taskType == u.º())
                         {
                             if (gc == ItemActionOptions.Delete)
                             {
@@ -871,7 +871,7 @@ namespace ListUpdaterEngine
                 {
                     ha += u.aco();
                 }
-                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adt() : u.adu();
+                ha += (_taskType == u.º() || _taskType == u.ua()) ? u.adt() : u.adu();
             }
 
             if (ea)
@@ -885,7 +885,7 @@ namespace ListUpdaterEngine
                 {
                     ha += u.aco();
                 }
-                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adv() : u.adw();
+                ha += (_taskType == u.º() || _taskType == u.ua()) ? u.adv() : u.adw();
             }
 
             if (HasBlockingWarnings && ha == "")
@@ -925,7 +925,7 @@ namespace ListUpdaterEngine
                 return false;
             }
 
-            if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
+            if (_taskType == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
                 _fileMetadataTable != null && _fileMetadataTable.Rows.Count <= 0)
             {
                 ResultNumber = 20;

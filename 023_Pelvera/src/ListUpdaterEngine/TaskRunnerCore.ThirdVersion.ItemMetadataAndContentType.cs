@@ -224,7 +224,7 @@ namespace ListUpdaterEngine {
             // This is the ua mode handling. When ga differs from to, a delete runs hu first. If hu
             // returns false the item is removed with jk; if it returns true the item is marked
             // with -800 and the ajc/ajd texts instead.
-            if ((this.ZLQ3L == u.ua()))
+            if ((this._taskType == u.ua()))
             {
                 if ((this.ga != u.to()))
                 {
@@ -279,7 +279,7 @@ namespace ListUpdaterEngine {
             // ProcessRootFolderOnly is also set. Otherwise nZeH5 is cleared before descending.
             if ((this.fl.FolderOptions.ProcessTopLevelOnly == true))
             {
-                if ((this.ZLQ3L == u.ua()))
+                if ((this._taskType == u.ua()))
                 {
                     if ((this.fl.FolderOptions.TraverseFolderForDeleteAction != 0))
                     {
@@ -417,7 +417,7 @@ namespace ListUpdaterEngine {
                                     || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
-                                    || ((this.ZLQ3L == u.ua()) 
+                                    || ((this._taskType == u.ua()) 
                                     && (this.fm.Contains(column) == false)))
                         {
                             continue;
@@ -426,7 +426,7 @@ namespace ListUpdaterEngine {
                         // writes it, and the later ones hit the processedFields check.
                         processedFields.Add(field);
                         value = string.Empty;
-                        if ((this.ZLQ3L == u.ua()))
+                        if ((this._taskType == u.ua()))
                         {
                             if (((this.ImportedMetadataTable.Columns.Contains(column.ColumnName) == true) 
                                         && (this.fl.Lookup.MappingOption == 0)))
@@ -619,7 +619,7 @@ namespace ListUpdaterEngine {
                                     || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
-                                    || ((this.ZLQ3L == u.ua()) 
+                                    || ((this._taskType == u.ua()) 
                                     && (this.fn.Contains(column.ColumnName) == false)))
                         {
                             continue;
@@ -835,7 +835,7 @@ namespace ListUpdaterEngine {
         /// </summary>
         private bool IsMetadataColumn(bool isFolder, System.Data.DataColumn column)
         {
-            if ((this.ZLQ3L == u.º()))
+            if ((this._taskType == u.º()))
             {
                 if ((isFolder == true))
                 {
@@ -865,7 +865,7 @@ namespace ListUpdaterEngine {
         /// </summary>
         private bool IsFolderMetadataColumn(System.Data.DataColumn column)
         {
-            if ((this.ZLQ3L == u.º()))
+            if ((this._taskType == u.º()))
             {
                 foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this.fl.FolderMetadataColumns)
                 {
@@ -884,7 +884,7 @@ namespace ListUpdaterEngine {
         /// </summary>
         private bool IsFileMetadataColumn(System.Data.DataColumn column)
         {
-            if ((this.ZLQ3L == u.º()))
+            if ((this._taskType == u.º()))
             {
                 foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this.fl.FileMetadataColumns)
                 {

@@ -66,7 +66,7 @@ namespace ListUpdaterEngine
                             string.Compare(u.μ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             processedFields.Contains(field) || 
                             jl(target, field) ||
-                            (ZLQ3L == u.ua() && !fn.Contains(column.ColumnName))) continue;
+                            (_taskType == u.ua() && !fn.Contains(column.ColumnName))) continue;
                         
                         // A field is recorded before it is written. A second column that maps to
                         // the same field is then skipped, so the first column in list order wins.
@@ -524,7 +524,7 @@ namespace ListUpdaterEngine
                     // The alternate created date is tried only when there was an error, the dv
                     // settings exist, and the mode equals u.ua(). A configured value equal to
                     // u.aiv() means there is no alternate, and a note is appended instead.
-                    if(!string.IsNullOrEmpty(createdDateError) && dv != null && ZLQ3L == u.ua())
+                    if(!string.IsNullOrEmpty(createdDateError) && dv != null && _taskType == u.ua())
                     {
                         if(!string.Equals(dv.MetadataSettings.AlternateFileCreatedDate, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -637,7 +637,7 @@ namespace ListUpdaterEngine
                             break;
                     }
                     
-                    if(!string.IsNullOrEmpty(modifiedDateError) && dv != null && ZLQ3L == u.ua())
+                    if(!string.IsNullOrEmpty(modifiedDateError) && dv != null && _taskType == u.ua())
                     {
                         if(!string.Equals(dv.MetadataSettings.AlternateFileModifiedDate, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {

@@ -168,7 +168,7 @@ namespace ListUpdaterEngine
                         // The row is marked unchanged after it is added to the table.
                         qFzLeZ.AcceptChanges();
                     }
-                    if (ZLQ3L == u.º())
+                    if (_taskType == u.º())
                     {
                         // An action value of 0 is treated the same as UpdateAll.
                         if((gc == 0) || (gc == ItemActionOptions.UpdateAll))
@@ -269,7 +269,7 @@ namespace ListUpdaterEngine
                     }
                     // The delete rule is evaluated only in this mode. In any other mode the method
                     // returns ErrorOccurred.
-                    if (ZLQ3L == u.º())
+                    if (_taskType == u.º())
                     {
                         if (deleteRuleFilter != string.Empty)
                         {

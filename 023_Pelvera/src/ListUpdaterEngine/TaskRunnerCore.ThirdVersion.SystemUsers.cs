@@ -76,9 +76,9 @@ namespace ListUpdaterEngine {
                     // The originally resolved name is captured before any fallback. The user and
                     // domain mappings match against this name, not against the alternate user.
                     createdByUser = this.eKgRG;
-                    // The fallbacks run only when resolution failed, dv is present and ZLQ3L
+                    // The fallbacks run only when resolution failed, dv is present and _taskType
                     // equals u.ua(). Otherwise the error stays as it is.
-                    if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
+                    if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         // An alternate setting equal to u.aiv() (case-insensitive) means no
                         // alternate is configured. The alternate lookup is skipped and u.ajl() is
                         // appended instead.
@@ -225,7 +225,7 @@ namespace ListUpdaterEngine {
                     modifiedByUser = this.et;
                     // The same fallback order applies as for created by: alternate user, then user
                     // mapping, then domain mapping.
-                    if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
+                    if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
                             this.es = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
@@ -369,9 +369,9 @@ namespace ListUpdaterEngine {
                             break;
                     }
                     createdByUser = this.eKgRG;
-                    // The fallback chain runs only when resolution failed, dv is present and ZLQ3L
+                    // The fallback chain runs only when resolution failed, dv is present and _taskType
                     // equals u.ua().
-                    if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
+                    if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
                             this.er = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             createdByUserId = Convert.ToInt32(this.er);
@@ -552,7 +552,7 @@ namespace ListUpdaterEngine {
                             break;
                     }
                     modifiedByUser = this.et;
-                    if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
+                    if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
                             this.es = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);

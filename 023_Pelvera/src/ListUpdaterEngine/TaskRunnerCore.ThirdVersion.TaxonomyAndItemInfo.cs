@@ -596,7 +596,7 @@ namespace ListUpdaterEngine {
                         // is not tried and null is returned.
                         rows = new System.Data.DataRow[] { ImportedMetadataTable.Rows[0] };
                     }
-                } else if (ZLQ3L == u.º() && _fileMetadataTable != null && _fileMetadataTable.Rows.Count > 0) {
+                } else if (_taskType == u.º() && _fileMetadataTable != null && _fileMetadataTable.Rows.Count > 0) {
                     rows = new System.Data.DataRow[] { _fileMetadataTable.Rows[0] };
                 }
             } catch (System.Exception error) {
