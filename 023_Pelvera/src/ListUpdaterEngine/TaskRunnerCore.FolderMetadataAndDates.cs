@@ -59,14 +59,14 @@ namespace ListUpdaterEngine
 			// run.
 			if (gz != ItemActionOptions.Delete)
 			{
-				if (gn.GetTaskType() == b.y.Ћ())
+				if (_taskSettings.GetTaskType() == b.y.Ћ())
 				{
 					Hd6Am(e);
 				}
 				else if (hd != null)
 				{
-					gn.Metadata.FolderContentTypeOption = hd.MetadataSettings.FolderContentTypeOption;
-					gn.Metadata.FolderContentType = hd.MetadataSettings.FolderContentType;
+					_taskSettings.Metadata.FolderContentTypeOption = hd.MetadataSettings.FolderContentTypeOption;
+					_taskSettings.Metadata.FolderContentType = hd.MetadataSettings.FolderContentType;
 					Hd6Am(e);
 				}
 				if (hi && it != null)
@@ -82,12 +82,12 @@ namespace ListUpdaterEngine
 				}
 				else if (hd != null)
 				{
-					gn.Metadata.ImportFolderCreatedDate = hd.MetadataSettings.ImportFolderCreatedDate;
-					gn.Metadata.FolderCreatedDateOptions = hd.MetadataSettings.FolderCreatedDateOptions;
-					gn.Metadata.FolderCreatedDate = hd.MetadataSettings.FolderCreatedDate;
-					gn.Metadata.ImportFolderModifiedDate = hd.MetadataSettings.ImportFolderModifiedDate;
-					gn.Metadata.FolderModifiedDateOptions = hd.MetadataSettings.FolderModifiedDateOptions;
-					gn.Metadata.FolderModifiedDate = hd.MetadataSettings.FolderModifiedDate;
+					_taskSettings.Metadata.ImportFolderCreatedDate = hd.MetadataSettings.ImportFolderCreatedDate;
+					_taskSettings.Metadata.FolderCreatedDateOptions = hd.MetadataSettings.FolderCreatedDateOptions;
+					_taskSettings.Metadata.FolderCreatedDate = hd.MetadataSettings.FolderCreatedDate;
+					_taskSettings.Metadata.ImportFolderModifiedDate = hd.MetadataSettings.ImportFolderModifiedDate;
+					_taskSettings.Metadata.FolderModifiedDateOptions = hd.MetadataSettings.FolderModifiedDateOptions;
+					_taskSettings.Metadata.FolderModifiedDate = hd.MetadataSettings.FolderModifiedDate;
 					ApplyFolderDateMetadata(e);
 				}
 				if (_taskType == b.y.Ћ())
@@ -96,14 +96,14 @@ namespace ListUpdaterEngine
 				}
 				else if (hd != null)
 				{
-					gn.Metadata.ImportFolderCreatedBy = hd.MetadataSettings.ImportFolderCreatedBy;
-					gn.Metadata.FolderCreatedByOptions = hd.MetadataSettings.FolderCreatedByOptions;
-					gn.Metadata.FolderCreatedBy = hd.MetadataSettings.FolderCreatedBy;
+					_taskSettings.Metadata.ImportFolderCreatedBy = hd.MetadataSettings.ImportFolderCreatedBy;
+					_taskSettings.Metadata.FolderCreatedByOptions = hd.MetadataSettings.FolderCreatedByOptions;
+					_taskSettings.Metadata.FolderCreatedBy = hd.MetadataSettings.FolderCreatedBy;
 					// The folder modified-by import flag is taken from the folder setting
 					// ImportFolderModifiedBy.
-					gn.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFolderModifiedBy;
-					gn.Metadata.FolderModifiedByOptions = hd.MetadataSettings.FolderModifiedByOptions;
-					gn.Metadata.FolderModifiedBy = hd.MetadataSettings.FolderModifiedBy;
+					_taskSettings.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFolderModifiedBy;
+					_taskSettings.Metadata.FolderModifiedByOptions = hd.MetadataSettings.FolderModifiedByOptions;
+					_taskSettings.Metadata.FolderModifiedBy = hd.MetadataSettings.FolderModifiedBy;
 					mq(e);
 				}
 				// Approval state is reset per item so a message or warning from the previous item
@@ -118,10 +118,10 @@ namespace ListUpdaterEngine
 				else if (hd != null)
 				{
 					approvalStatusError = na(true, gr);
-					gn.Metadata.FolderContentApprovalStatus = hd.MetadataSettings.FolderContentApprovalStatus;
-					gn.Metadata.FolderContentApprovalStatusColumnName = hd.MetadataSettings.FolderContentApprovalStatusColumnName;
-					gn.Metadata.FolderApproverCommentsOption = hd.MetadataSettings.FolderApproverCommentsOption;
-					gn.Metadata.FolderContentApprovalStatusComment = hd.MetadataSettings.FolderContentApprovalStatusComment;
+					_taskSettings.Metadata.FolderContentApprovalStatus = hd.MetadataSettings.FolderContentApprovalStatus;
+					_taskSettings.Metadata.FolderContentApprovalStatusColumnName = hd.MetadataSettings.FolderContentApprovalStatusColumnName;
+					_taskSettings.Metadata.FolderApproverCommentsOption = hd.MetadataSettings.FolderApproverCommentsOption;
+					_taskSettings.Metadata.FolderContentApprovalStatusComment = hd.MetadataSettings.FolderContentApprovalStatusComment;
 				}
 				try
 				{
@@ -129,7 +129,7 @@ namespace ListUpdaterEngine
 					// reported as a warning and the status switch is skipped.
 					if (approvalStatusError == "")
 					{
-						switch (gn.Metadata.FolderContentApprovalStatus)
+						switch (_taskSettings.Metadata.FolderContentApprovalStatus)
 						{
 						case MetadataContentApprovalStatusOptions.Pending:
 							approvalStatusError = "";
@@ -141,40 +141,40 @@ namespace ListUpdaterEngine
 						case MetadataContentApprovalStatusOptions.MatchingValues:
 							if (array != null && array.Length != 0)
 							{
-								if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderContentApprovalStatusColumnName))
+								if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderContentApprovalStatusColumnName))
 								{
-									approvalStatusError = mv(array[0][gn.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
+									approvalStatusError = mv(array[0][_taskSettings.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
 								}
 								else
 								{
-									approvalStatusError = b.y.aek() + gn.Metadata.FolderContentApprovalStatusColumnName + b.y.ael();
+									approvalStatusError = b.y.aek() + _taskSettings.Metadata.FolderContentApprovalStatusColumnName + b.y.ael();
 								}
 								iv = "";
 							}
 							break;
 						default:
 							approvalStatusError = "";
-							iu = gn.Metadata.FolderContentApprovalStatus;
+							iu = _taskSettings.Metadata.FolderContentApprovalStatus;
 							iv = "";
 							break;
 						}
 						// Comments are only set for non-pending statuses; Pending has already
 						// cleared iv.
-						if (gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Pending)
+						if (_taskSettings.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Pending)
 						{
-							switch (gn.Metadata.FolderApproverCommentsOption)
+							switch (_taskSettings.Metadata.FolderApproverCommentsOption)
 							{
 							case MetadataApproverCommentOptions.DoNotUpdate:
 								iv = "";
 								break;
 							case MetadataApproverCommentOptions.MatchingColumn:
-								if (array != null && array.Length != 0 && ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderContentApprovalStatusComment))
+								if (array != null && array.Length != 0 && ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderContentApprovalStatusComment))
 								{
-									iv = array[0][gn.Metadata.FolderContentApprovalStatusComment].ToString();
+									iv = array[0][_taskSettings.Metadata.FolderContentApprovalStatusComment].ToString();
 								}
 								break;
 							default:
-								iv = nb(gn.Metadata.FolderContentApprovalStatusComment, true);
+								iv = nb(_taskSettings.Metadata.FolderContentApprovalStatusComment, true);
 								break;
 							}
 						}
@@ -359,7 +359,7 @@ namespace ListUpdaterEngine
 					metadataRuleValidationResult = kr(out text);
 					if (metadataRuleValidationResult == MetadataRuleValidationResult.Satisfied)
 					{
-						if ((_taskType == b.y.Ћ() && gz == ItemActionOptions.Delete) ? gn.DeleteRuleSettings.ImportIfRuleSatisfied : gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+						if ((_taskType == b.y.Ћ() && gz == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
 						{
 							hf = true;
 						}
@@ -372,17 +372,17 @@ namespace ListUpdaterEngine
 						{
 							if (gz == ItemActionOptions.Delete)
 							{
-								if (!gn.DeleteRuleSettings.ImportIfRuleSatisfied)
+								if (!_taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
 								{
 									hf = true;
 								}
 							}
-							else if (!gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+							else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
 							{
 								hf = true;
 							}
 						}
-						else if (!gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+						else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
 						{
 							hf = true;
 						}
@@ -542,7 +542,7 @@ namespace ListUpdaterEngine
 		/// </summary>
 		private void ApplyFolderDateMetadata(RemoteSiteModel.LibraryFolder e)
 		{
-			if (gn.Metadata.ImportFolderCreatedDate)
+			if (_taskSettings.Metadata.ImportFolderCreatedDate)
 			{
 				string text = "";
 				string text2 = "";
@@ -552,7 +552,7 @@ namespace ListUpdaterEngine
 				text2 = CheckServiceStatusForSystemDate(false, true);
 				if (string.IsNullOrEmpty(text2))
 				{
-					switch (gn.Metadata.FolderCreatedDateOptions)
+					switch (_taskSettings.Metadata.FolderCreatedDateOptions)
 					{
 					case MetadataSystemDateUpdateOptions.CurrentDate:
 						qPBhn = DateTime.Now;
@@ -561,7 +561,7 @@ namespace ListUpdaterEngine
 						qPBhn = DateTime.MinValue;
 						try
 						{
-							qPBhn = DateTime.Parse(gn.Metadata.FolderCreatedDate, CultureInfo.CurrentCulture);
+							qPBhn = DateTime.Parse(_taskSettings.Metadata.FolderCreatedDate, CultureInfo.CurrentCulture);
 						}
 						catch (Exception ex)
 						{
@@ -570,7 +570,7 @@ namespace ListUpdaterEngine
 								b.y.afk(),
 								ex.Message,
 								b.y.afl(),
-								gn.Metadata.FolderCreatedDate,
+								_taskSettings.Metadata.FolderCreatedDate,
 								b.y.afm()
 							});
 							qPBhn = DateTime.Now;
@@ -580,22 +580,22 @@ namespace ListUpdaterEngine
 						qPBhn = DateTime.MinValue;
 						if (it != null)
 						{
-							if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderCreatedDate))
+							if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderCreatedDate))
 							{
-								text = it[gn.Metadata.FolderCreatedDate].ToString();
+								text = it[_taskSettings.Metadata.FolderCreatedDate].ToString();
 							}
 							else
 							{
 								// A missing column still yields a parseable "now" value, so
 								// parsing succeeds and only the column error is reported.
 								text = DateTime.Now.ToString();
-								text2 = b.y.aek() + gn.Metadata.FolderCreatedDate + b.y.ael();
+								text2 = b.y.aek() + _taskSettings.Metadata.FolderCreatedDate + b.y.ael();
 							}
 							// Uses an exact parse when a date or time format is configured. For
 							// example, "dd/MM/yyyy" plus the separator plus "HH:mm" must match the
 							// cell text exactly, independent of the machine culture; with both
 							// formats blank, the current culture is used.
-							string str = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+							string str = _taskSettings.Lookup.DateFormat + b.y.aam() + _taskSettings.Lookup.TimeFormat;
 							try
 							{
 								if (str.Trim() == "")
@@ -612,7 +612,7 @@ namespace ListUpdaterEngine
 								text2 = string.Concat(new string[]
 								{
 									b.y.adk(),
-									gn.Metadata.FolderCreatedDate,
+									_taskSettings.Metadata.FolderCreatedDate,
 									b.y.afn(),
 									ex2.Message,
 									b.y.aam(),
@@ -647,7 +647,7 @@ namespace ListUpdaterEngine
 						break;
 					}
 					default:
-						text2 = b.y.aeu() + gn.Metadata.FolderCreatedDateOptions.ToString() + b.y.afo();
+						text2 = b.y.aeu() + _taskSettings.Metadata.FolderCreatedDateOptions.ToString() + b.y.afo();
 						break;
 					}
 					if (!string.IsNullOrEmpty(text2))
@@ -730,7 +730,7 @@ namespace ListUpdaterEngine
 					hk = true;
 				}
 			}
-			if (gn.Metadata.ImportFolderModifiedDate)
+			if (_taskSettings.Metadata.ImportFolderModifiedDate)
 			{
 				string text5 = "";
 				string text6 = "";
@@ -740,7 +740,7 @@ namespace ListUpdaterEngine
 				text6 = CheckServiceStatusForSystemDate(false, false);
 				if (string.IsNullOrEmpty(text6))
 				{
-					switch (gn.Metadata.FolderModifiedDateOptions)
+					switch (_taskSettings.Metadata.FolderModifiedDateOptions)
 					{
 					case MetadataSystemDateUpdateOptions.CurrentDate:
 						hs = DateTime.Now;
@@ -749,7 +749,7 @@ namespace ListUpdaterEngine
 						hs = DateTime.MinValue;
 						try
 						{
-							hs = DateTime.Parse(gn.Metadata.FolderModifiedDate, CultureInfo.CurrentCulture);
+							hs = DateTime.Parse(_taskSettings.Metadata.FolderModifiedDate, CultureInfo.CurrentCulture);
 						}
 						catch (Exception ex5)
 						{
@@ -758,7 +758,7 @@ namespace ListUpdaterEngine
 								b.y.afk(),
 								ex5.Message,
 								b.y.afl(),
-								gn.Metadata.FolderModifiedDate,
+								_taskSettings.Metadata.FolderModifiedDate,
 								b.y.afm()
 							});
 							hs = DateTime.Now;
@@ -770,16 +770,16 @@ namespace ListUpdaterEngine
 						hs = DateTime.Now;
 						if (it != null)
 						{
-							if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderModifiedDate))
+							if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderModifiedDate))
 							{
-								text5 = it[gn.Metadata.FolderModifiedDate].ToString();
+								text5 = it[_taskSettings.Metadata.FolderModifiedDate].ToString();
 							}
 							else
 							{
 								text5 = DateTime.Now.ToString();
-								text6 = b.y.aek() + gn.Metadata.FolderModifiedDate + b.y.ael();
+								text6 = b.y.aek() + _taskSettings.Metadata.FolderModifiedDate + b.y.ael();
 							}
-							string str = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+							string str = _taskSettings.Lookup.DateFormat + b.y.aam() + _taskSettings.Lookup.TimeFormat;
 							try
 							{
 								if (str.Trim() == "")
@@ -796,7 +796,7 @@ namespace ListUpdaterEngine
 								text6 = string.Concat(new string[]
 								{
 									b.y.adk(),
-									gn.Metadata.FolderModifiedDate,
+									_taskSettings.Metadata.FolderModifiedDate,
 									b.y.afn(),
 									ex6.Message,
 									b.y.aam(),
@@ -829,7 +829,7 @@ namespace ListUpdaterEngine
 						break;
 					}
 					default:
-						text6 = b.y.aeu() + gn.Metadata.FolderModifiedDateOptions.ToString() + b.y.aft();
+						text6 = b.y.aeu() + _taskSettings.Metadata.FolderModifiedDateOptions.ToString() + b.y.aft();
 						break;
 					}
 					if (!string.IsNullOrEmpty(text6))

@@ -48,18 +48,18 @@ namespace ListUpdaterEngine
                 // request is sent only if at least one section applied.
                 spUpdateDetails.UpdateType = SPMetadataUpdateType.UpdateNone;
                 spUpdateDetails.IsFolder = true;
-                spUpdateDetails.AllowUnsafeUpdates = this.gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+                spUpdateDetails.AllowUnsafeUpdates = this._taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
-                if (this.gr.__ne8c9393ff2519c6b3e0ef511() && this.gn.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)
+                if (this.gr.__ne8c9393ff2519c6b3e0ef511() && this._taskSettings.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)
                 {
                     spUpdateDetails.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
                     spUpdateDetails.ApprovalStatusType = this.iu;
                     spUpdateDetails.Comment = this.iv;
                 }
-                if (this.gn.Metadata.ImportFolderCreatedDate || this.gn.Metadata.ImportFolderModifiedDate)
+                if (this._taskSettings.Metadata.ImportFolderCreatedDate || this._taskSettings.Metadata.ImportFolderModifiedDate)
                 {
                     spUpdateDetails.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
-                    if (this.gn.Metadata.ImportFolderCreatedDate)
+                    if (this._taskSettings.Metadata.ImportFolderCreatedDate)
                     {
                         spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
                         // DateTime.MinValue in hr means no UTC created date was captured, so the
@@ -75,7 +75,7 @@ namespace ListUpdaterEngine
                             spUpdateDetails.Created = hr;
                         }
                     }
-                    if (this.gn.Metadata.ImportFolderModifiedDate)
+                    if (this._taskSettings.Metadata.ImportFolderModifiedDate)
                     {
                         spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
                         // Same fallback as the created date: ht at DateTime.MinValue selects the
@@ -101,11 +101,11 @@ namespace ListUpdaterEngine
                     // When neither the created-by nor the modified-by option is set, the final
                     // else still selects UpdateLastModifiedBy, so a user value alone is enough to
                     // change the editor.
-                    if (gn.Metadata.ImportFolderCreatedBy && gn.Metadata.ImportFolderModifiedBy)
+                    if (_taskSettings.Metadata.ImportFolderCreatedBy && _taskSettings.Metadata.ImportFolderModifiedBy)
                     {
                         spUpdateDetails.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
                     }
-                    else if (gn.Metadata.ImportFolderCreatedBy)
+                    else if (_taskSettings.Metadata.ImportFolderCreatedBy)
                     {
                         spUpdateDetails.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
                     }
@@ -156,14 +156,14 @@ namespace ListUpdaterEngine
             {
                 _bExportSuccessful = bExportSuccessful;
                 _bNative = bNative;
-                if (this.gn.Metadata != null)
+                if (this._taskSettings.Metadata != null)
                 {
                     if (_bExportSuccessful)
                     {
 
                         // File dates are only reported when the options ask for them and gt will
                         // not do the update itself (gt null, or neither bbs nor bbt set).
-                        if ((this.gn.Metadata.ImportFileCreatedDate || this.gn.Metadata.ImportFileModifiedDate) &&
+                        if ((this._taskSettings.Metadata.ImportFileCreatedDate || this._taskSettings.Metadata.ImportFileModifiedDate) &&
                             (gt == null || (!this.gt.bbs && !this.gt.bbt)))
                         {
                             
@@ -183,7 +183,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        if (this.gn.Metadata.ImportFolderCreatedDate || this.gn.Metadata.ImportFolderModifiedDate)
+                        if (this._taskSettings.Metadata.ImportFolderCreatedDate || this._taskSettings.Metadata.ImportFolderModifiedDate)
                         {
                             if ((gt == null || (!this.gt.bbs && !this.gt.bbt)))
                             {
@@ -228,12 +228,12 @@ namespace ListUpdaterEngine
             {
                 _bExportSuccessful = bExportSuccessful;
                 _bNative = bNative;
-                if (this.gn.Metadata != null)
+                if (this._taskSettings.Metadata != null)
                 {
                     if (_bExportSuccessful)
                     {
 
-                        if ((this.gn.Metadata.ImportFileCreatedBy || this.gn.Metadata.ImportFileModifiedBy) &&
+                        if ((this._taskSettings.Metadata.ImportFileCreatedBy || this._taskSettings.Metadata.ImportFileModifiedBy) &&
                             (gt == null || (!this.gt.bbs && !this.gt.bbt)))
                         {
                             
@@ -251,7 +251,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        if (this.gn.Metadata.ImportFolderCreatedBy || this.gn.Metadata.ImportFolderModifiedBy)
+                        if (this._taskSettings.Metadata.ImportFolderCreatedBy || this._taskSettings.Metadata.ImportFolderModifiedBy)
                         {
                             if (gt == null || (!this.gt.bbs && !this.gt.bbt))
                             {
@@ -299,7 +299,7 @@ namespace ListUpdaterEngine
                 {
                     // For a successful export the file approval option is checked; for the other
                     // case the folder approval option is used.
-                    if (gn.Metadata != null && gn.Metadata.FileContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None &&
+                    if (_taskSettings.Metadata != null && _taskSettings.Metadata.FileContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None &&
                         (gt == null || (!this.gt.bbs && !this.gt.bbt)))
                     {
                         // The export source's own check chooses between the two status words; it
@@ -316,7 +316,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    if (gn.Metadata != null && gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)
+                    if (_taskSettings.Metadata != null && _taskSettings.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)
                     {
                         if (gt == null || (!this.gt.bbs && !this.gt.bbt))
                         {
@@ -410,7 +410,7 @@ namespace ListUpdaterEngine
                 // option is enabled.
                 if (hd != null)
                 {
-                    if (gn.Metadata.ImportFolderCreatedDate || gn.Metadata.ImportFolderModifiedDate || gn.Metadata.ImportFolderCreatedBy || gn.Metadata.ImportFolderModifiedBy || gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)                                                                                                            
+                    if (_taskSettings.Metadata.ImportFolderCreatedDate || _taskSettings.Metadata.ImportFolderModifiedDate || _taskSettings.Metadata.ImportFolderCreatedBy || _taskSettings.Metadata.ImportFolderModifiedBy || _taskSettings.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)                                                                                                            
                     {
                         // A separate client context is built for the folder's site, so the loads
                         // and the ExecuteQuery below go to that site.
@@ -443,7 +443,7 @@ namespace ListUpdaterEngine
                             bool _bDone = true;
                             if (_bDone)
                             {                                                                                                       // Update of Itemwise Created, Modified SystemDates and Users  
-                                if (gn.Metadata.ImportFolderCreatedDate || gn.Metadata.ImportFolderModifiedDate || gn.Metadata.ImportFolderCreatedBy || gn.Metadata.ImportFolderModifiedBy)
+                                if (_taskSettings.Metadata.ImportFolderCreatedDate || _taskSettings.Metadata.ImportFolderModifiedDate || _taskSettings.Metadata.ImportFolderCreatedBy || _taskSettings.Metadata.ImportFolderModifiedBy)
                                 {
                                     // The try/finally runs on the server in one batch; the finally
                                     // part restores the list settings even if an item update in
@@ -479,7 +479,7 @@ namespace ListUpdaterEngine
                                             // snapshot.
                                             folderList.Update();
 
-                                            if (gn.Metadata.ImportFolderCreatedDate)
+                                            if (_taskSettings.Metadata.ImportFolderCreatedDate)
                                             {
                                                 // Same MinValue fallback as in the gt path: no UTC
                                                 // created date means the local qPBhn value is used.
@@ -492,7 +492,7 @@ namespace ListUpdaterEngine
                                                     liFolderItem[kj.Created] = hr;
                                                 }
                                             }
-                                            if (gn.Metadata.ImportFolderModifiedDate)
+                                            if (_taskSettings.Metadata.ImportFolderModifiedDate)
                                             {
                                                 if (ht.CompareTo(DateTime.MinValue) == 0)
                                                 {
@@ -504,7 +504,7 @@ namespace ListUpdaterEngine
                                                 }
                                             }
 
-                                            if (this.gn.Metadata.ImportFolderCreatedBy)
+                                            if (this._taskSettings.Metadata.ImportFolderCreatedBy)
                                             {
                                                 if (ii == "@@")
                                                 {
@@ -525,7 +525,7 @@ namespace ListUpdaterEngine
                                                 // same rule.
                                                 liFolderItem[kj.Author] = folderClientContext.Web.CurrentUser.Id;
                                             }
-                                            if (this.gn.Metadata.ImportFolderModifiedBy)
+                                            if (this._taskSettings.Metadata.ImportFolderModifiedBy)
                                             {
                                                 if (ij == "@@")
                                                 {
@@ -585,7 +585,7 @@ namespace ListUpdaterEngine
                             }
                             // Approval is written as its own request only when the item path did
                             // not already write it and a folder approval option is set.
-                            if (gr.__ne8c9393ff2519c6b3e0ef511() && _bContentApprovalUpdateCompletedViaItemInsert == false && gn.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)           // content approval status update
+                            if (gr.__ne8c9393ff2519c6b3e0ef511() && _bContentApprovalUpdateCompletedViaItemInsert == false && _taskSettings.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)           // content approval status update
                             {
                                     liFolderItem[kj.Content_Approval_Status] = (int)this.iu;
                                     liFolderItem[kj.ContentApprovalStatus] = this.iv;
@@ -775,9 +775,9 @@ namespace ListUpdaterEngine
             try
             {
                 // Checking whether the specific actual error needs to be counted as errors or not
-                if (gn.ErrorNumbers.Contains(this.ResultNumber))
+                if (_taskSettings.ErrorNumbers.Contains(this.ResultNumber))
                 {
-                    if (this.jd == ResultNumber && this.gn.Metadata.CountAsError)
+                    if (this.jd == ResultNumber && this._taskSettings.Metadata.CountAsError)
                     {
                         sameErrorCount++;
                     }

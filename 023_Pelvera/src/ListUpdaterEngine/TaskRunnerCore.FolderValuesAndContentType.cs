@@ -242,7 +242,7 @@ namespace ListUpdaterEngine
 						{
 							// he is replaced by the domain template's settings, so later items see
 							// this object in the user-mapping step.
-							he = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.DomainTemplateName, false, true);
+							he = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
 
 							if (he != null && he.PermissionsMapping.DomainsList.Count > 0)
 							{
@@ -582,7 +582,7 @@ namespace ListUpdaterEngine
 			get
 			{
 				// True only when warnings must not be ignored and ubryP is set.
-				if (!gn.Metadata.DoesContinueWithWarnings)
+				if (!_taskSettings.Metadata.DoesContinueWithWarnings)
 				{
 					if (ubryP)
 					{
@@ -603,25 +603,25 @@ namespace ListUpdaterEngine
 				details = new SPMetadataUpdateDetails();
 
 				details.UpdateType = SPMetadataUpdateType.UpdateNone;
-				details.SuppressVersion = gn.FileOptions.VersionSuppressRequired;
-				details.AllowUnsafeUpdates = gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+				details.SuppressVersion = _taskSettings.FileOptions.VersionSuppressRequired;
+				details.AllowUnsafeUpdates = _taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
 				if (gt != null && gt.bbs)
 				{
 					// Status option 5 turns off the approval update even when the list supports
 					// it.
-					if (gr.__ne8c9393ff2519c6b3e0ef511() && gn.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
+					if (gr.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
 						details.ApprovalStatusType = iu;
 						details.Comment = iv;
 					}
 
-					if (gn.Metadata.ImportFileCreatedDate || gn.Metadata.ImportFileModifiedDate)
+					if (_taskSettings.Metadata.ImportFileCreatedDate || _taskSettings.Metadata.ImportFileModifiedDate)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
 
-						if (gn.Metadata.ImportFileCreatedDate)
+						if (_taskSettings.Metadata.ImportFileCreatedDate)
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
 
@@ -639,7 +639,7 @@ namespace ListUpdaterEngine
 							}
 						}
 
-						if (gn.Metadata.ImportFileModifiedDate)
+						if (_taskSettings.Metadata.ImportFileModifiedDate)
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
 
@@ -663,11 +663,11 @@ namespace ListUpdaterEngine
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateSystemUsers;
 
-						if (gn.Metadata.ImportFileCreatedBy && gn.Metadata.ImportFileModifiedBy)
+						if (_taskSettings.Metadata.ImportFileCreatedBy && _taskSettings.Metadata.ImportFileModifiedBy)
 						{
 							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
 						}
-						else if (gn.Metadata.ImportFileCreatedBy)
+						else if (_taskSettings.Metadata.ImportFileCreatedBy)
 						{
 							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
 						}
@@ -704,22 +704,22 @@ namespace ListUpdaterEngine
 				details.UpdateType = SPMetadataUpdateType.UpdateNone;
 				// Unlike mx, the version is always suppressed here, whatever the file options say.
 				details.SuppressVersion = true;
-				details.AllowUnsafeUpdates = gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+				details.AllowUnsafeUpdates = _taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
 				if (gt != null && gt.bbs)
 				{
-					if (gr.__ne8c9393ff2519c6b3e0ef511() && gn.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
+					if (gr.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
 						details.ApprovalStatusType = iu;
 						details.Comment = iv;
 					}
 
-					if (gn.Metadata.ImportFileCreatedDate || gn.Metadata.ImportFileModifiedDate)
+					if (_taskSettings.Metadata.ImportFileCreatedDate || _taskSettings.Metadata.ImportFileModifiedDate)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
 
-						if (gn.Metadata.ImportFileCreatedDate)
+						if (_taskSettings.Metadata.ImportFileCreatedDate)
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
 
@@ -735,7 +735,7 @@ namespace ListUpdaterEngine
 							}
 						}
 
-						if (gn.Metadata.ImportFileModifiedDate)
+						if (_taskSettings.Metadata.ImportFileModifiedDate)
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
 
@@ -755,11 +755,11 @@ namespace ListUpdaterEngine
 					if (hy != b.y.acc() || hz != b.y.acc())
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateSystemUsers;
-						if (gn.Metadata.ImportFileCreatedBy && gn.Metadata.ImportFileModifiedBy)
+						if (_taskSettings.Metadata.ImportFileCreatedBy && _taskSettings.Metadata.ImportFileModifiedBy)
 						{
 							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
 						}
-						else if (gn.Metadata.ImportFileCreatedBy)
+						else if (_taskSettings.Metadata.ImportFileCreatedBy)
 						{
 							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
 						}

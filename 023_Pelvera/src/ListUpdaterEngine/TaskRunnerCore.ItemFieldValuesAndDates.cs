@@ -223,7 +223,7 @@ namespace ListUpdaterEngine
                         {
                             if ((field.GetFieldTypeName() == b.y.aee()) || (field.GetFieldTypeName() == b.y.aef()))
                             {
-                                he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.UserTemplateName, true, false);
+                                he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                                 // User and domain mapping only run for fields of type aee or aef,
                                 // with a non-empty value and at least one user mapping. Otherwise
                                 // the value from the first mm call is used.
@@ -263,7 +263,7 @@ namespace ListUpdaterEngine
                                         // user-mapped or raw name is kept.
                                         if (lookupResult == b.y.acc() || lookupResult == b.y.aeg())
                                         {
-                                            he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.DomainTemplateName, false, true);
+                                            he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                                             if ((he != null) && !string.IsNullOrEmpty(sourceValue))
                                             {
                                                 List<Pelvera.DocKIT.Controls.MappingDomains> domainMappings = he.PermissionsMapping.DomainsList;
@@ -345,7 +345,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void UpdateSystemDates(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
-            if (gn.Metadata.ImportFileCreatedDate)
+            if (_taskSettings.Metadata.ImportFileCreatedDate)
             {
                 string createdError = "";
                 createdError = "";
@@ -365,7 +365,7 @@ namespace ListUpdaterEngine
                     // that.
                     createdDateUtc = baseDate;
 
-                    Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions options = gn.Metadata.FileCreatedDateOptions;
+                    Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions options = _taskSettings.Metadata.FileCreatedDateOptions;
                     switch (options)
                     {
                         case Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions.CurrentClientDateTime:
@@ -379,11 +379,11 @@ namespace ListUpdaterEngine
                                     // A SpecificDate that cannot be parsed in the current culture
                                     // falls back to the current local time. The parse error is
                                     // kept so that the fallback and flag logic below still see it.
-                                    createdDate = DateTime.Parse(gn.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                    createdDate = DateTime.Parse(_taskSettings.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                                 }
                                 catch (Exception ex)
                                 {
-                                    createdError = b.y.afk() + ex.Message + b.y.afl() + gn.Metadata.FileCreatedDate + b.y.afm();
+                                    createdError = b.y.afk() + ex.Message + b.y.afl() + _taskSettings.Metadata.FileCreatedDate + b.y.afm();
                                     createdDate = DateTime.Now;
                                 }
                                 break;
@@ -393,9 +393,9 @@ namespace ListUpdaterEngine
                                 createdDate = DateTime.Now;
                                 if (it != null)
                                 {
-                                    if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FileCreatedDate))
+                                    if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileCreatedDate))
                                     {
-                                        createdText = it[gn.Metadata.FileCreatedDate].ToString();
+                                        createdText = it[_taskSettings.Metadata.FileCreatedDate].ToString();
                                     }
                                     else
                                     {
@@ -404,9 +404,9 @@ namespace ListUpdaterEngine
                                         // that text does not fit the exact format, the parse error
                                         // replaces the missing-column error.
                                         createdText = DateTime.Now.ToString();
-                                        createdError = b.y.aek() + gn.Metadata.FileCreatedDate + b.y.ael();
+                                        createdError = b.y.aek() + _taskSettings.Metadata.FileCreatedDate + b.y.ael();
                                     }
-                                    string dateFormat = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+                                    string dateFormat = _taskSettings.Lookup.DateFormat + b.y.aam() + _taskSettings.Lookup.TimeFormat;
                                     try
                                     {
                                         // A format that is blank after trimming means free parsing
@@ -423,7 +423,7 @@ namespace ListUpdaterEngine
                                     }
                                     catch (Exception ex)
                                     {
-                                        createdError = b.y.adk() + gn.Metadata.FileCreatedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(createdText);
+                                        createdError = b.y.adk() + _taskSettings.Metadata.FileCreatedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(createdText);
                                         createdDate = DateTime.Now;
                                     }
                                 }
@@ -451,7 +451,7 @@ namespace ListUpdaterEngine
                             {
                                 // An option not handled above leaves createdDate unchanged and only
                                 // reports the option name as an error.
-                                createdError = b.y.aeu() + gn.Metadata.FileCreatedDateOptions.ToString() + b.y.afo();
+                                createdError = b.y.aeu() + _taskSettings.Metadata.FileCreatedDateOptions.ToString() + b.y.afo();
                                 break;
                             }
                     }
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
                     RHTEP = lf(b.y.afr(), createdError);
                 }
             }
-            if (gn.Metadata.ImportFileModifiedDate)
+            if (_taskSettings.Metadata.ImportFileModifiedDate)
             {
                 string modifiedText = "";
                 string modifiedError = "";
@@ -555,7 +555,7 @@ namespace ListUpdaterEngine
                 modifiedError = this.CheckServiceStatusForSystemDate(true, false);
                 if (string.IsNullOrEmpty(modifiedError))
                 {
-                    switch (gn.Metadata.FileModifiedDateOptions)
+                    switch (_taskSettings.Metadata.FileModifiedDateOptions)
                     {
                         case Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions.CurrentClientDateTime:
                             hp = DateTime.Now;
@@ -565,11 +565,11 @@ namespace ListUpdaterEngine
                                 hp = DateTime.MinValue;
                                 try
                                 {
-                                    hp = DateTime.Parse(gn.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
+                                    hp = DateTime.Parse(_taskSettings.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
                                 }
                                 catch (Exception ex)
                                 {
-                                    modifiedError = b.y.afk() + ex.Message + b.y.afl() + gn.Metadata.FileModifiedDate + b.y.afm();
+                                    modifiedError = b.y.afk() + ex.Message + b.y.afl() + _taskSettings.Metadata.FileModifiedDate + b.y.afm();
                                     hp = DateTime.Now;
                                 }
                                 break;
@@ -579,16 +579,16 @@ namespace ListUpdaterEngine
                                 hp = DateTime.Now;
                                 if (it != null)
                                 {
-                                    if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FileModifiedDate))
+                                    if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileModifiedDate))
                                     {
-                                        modifiedText = it[gn.Metadata.FileModifiedDate].ToString();
+                                        modifiedText = it[_taskSettings.Metadata.FileModifiedDate].ToString();
                                     }
                                     else
                                     {
                                         modifiedText = DateTime.Now.ToString();
-                                        modifiedError = b.y.aek() + gn.Metadata.FileModifiedDate + b.y.ael();
+                                        modifiedError = b.y.aek() + _taskSettings.Metadata.FileModifiedDate + b.y.ael();
                                     }
-                                    string dateFormat = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+                                    string dateFormat = _taskSettings.Lookup.DateFormat + b.y.aam() + _taskSettings.Lookup.TimeFormat;
                                     try
                                     {
                                         if (dateFormat.Trim() == "")
@@ -602,7 +602,7 @@ namespace ListUpdaterEngine
                                     }
                                     catch (Exception ex)
                                     {
-                                        modifiedError = b.y.adk() + gn.Metadata.FileModifiedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(modifiedText);
+                                        modifiedError = b.y.adk() + _taskSettings.Metadata.FileModifiedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(modifiedText);
                                         hp = DateTime.Now;
                                     }
                                 }
@@ -627,7 +627,7 @@ namespace ListUpdaterEngine
                             }
                         default:
                             {
-                                modifiedError = b.y.aeu() + gn.Metadata.FileModifiedDateOptions.ToString() + b.y.aft();
+                                modifiedError = b.y.aeu() + _taskSettings.Metadata.FileModifiedDateOptions.ToString() + b.y.aft();
                                 break;
                             }
                     }

@@ -10,15 +10,15 @@ namespace ListUpdaterEngine
         {
             try
             {
-                if (gn.Lookup.ef(gn.Lookup.MetadataFile, gn.Lookup.MetadataSheet))
+                if (_taskSettings.Lookup.ef(_taskSettings.Lookup.MetadataFile, _taskSettings.Lookup.MetadataSheet))
                 {
                     metadataFileStatus = b.y.anu();
-                    ImportedMetadataTable = gn.Lookup.bam;
+                    ImportedMetadataTable = _taskSettings.Lookup.bam;
                     go = new System.Collections.Generic.List<System.Data.DataColumn>();
                     // && binds tighter than ||, so UseModel alone takes every sheet column, while
                     // UseTemplate takes every column only when the template name matches and
                     // MetadataOption is ImportAll. Every other case goes to the mapping switch.
-                    if (gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && gn.Lookup.TemplateName == b.y.anv() && gn.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
+                    if (_taskSettings.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || _taskSettings.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && _taskSettings.Lookup.TemplateName == b.y.anv() && _taskSettings.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
                     {
                         foreach (System.Data.DataColumn dataColumn in ImportedMetadataTable.Columns)
                         {
@@ -29,7 +29,7 @@ namespace ListUpdaterEngine
                     {
                         System.Collections.Generic.List<string> sourceColumns = new System.Collections.Generic.List<string>();
                         System.Collections.Generic.List<string> destinationColumns = new System.Collections.Generic.List<string>();
-                        switch (gn.Lookup.MetadataOption)
+                        switch (_taskSettings.Lookup.MetadataOption)
                         {
                             case Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll:
                                 // Only mappings whose type equals aed add a column, and it is
@@ -74,7 +74,7 @@ namespace ListUpdaterEngine
                 taskErrorCount++;
                 // The user message depends on whether the metadata file exists: a missing file
                 // gets a fixed message, otherwise the exception text is shown.
-                if (!System.IO.File.Exists(gn.Lookup.MetadataFile))
+                if (!System.IO.File.Exists(_taskSettings.Lookup.MetadataFile))
                 {
                     metadataFileStatus = b.y.anx();
                 }
@@ -92,17 +92,17 @@ namespace ListUpdaterEngine
             rowsCount = 0;
             // Paginate is set before loading and stays true even if loading fails. rowsCount stays
             // 0 unless ef sets it.
-            gn.Paginate = true;
+            _taskSettings.Paginate = true;
             try
             {
-                if (gn.Lookup.ef(gn.Lookup.MetadataFile, gn.Lookup.MetadataSheet, out rowsCount))
+                if (_taskSettings.Lookup.ef(_taskSettings.Lookup.MetadataFile, _taskSettings.Lookup.MetadataSheet, out rowsCount))
                 {
                     metadataFileStatus = b.y.anu();
-                    ImportedMetadataTable = gn.Lookup.bam;
+                    ImportedMetadataTable = _taskSettings.Lookup.bam;
                     go = new System.Collections.Generic.List<System.Data.DataColumn>();
                     // Same precedence as in la: the ImportAll and template-name tests apply only
                     // to the UseTemplate half of the ||.
-                    if (gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && gn.Lookup.TemplateName == b.y.anv() && gn.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
+                    if (_taskSettings.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || _taskSettings.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && _taskSettings.Lookup.TemplateName == b.y.anv() && _taskSettings.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
                     {
                         foreach (System.Data.DataColumn dataColumn in ImportedMetadataTable.Columns)
                         {
@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
                     {
                         System.Collections.Generic.List<string> sourceColumns = new System.Collections.Generic.List<string>();
                         System.Collections.Generic.List<string> destinationColumns = new System.Collections.Generic.List<string>();
-                        switch (gn.Lookup.MetadataOption)
+                        switch (_taskSettings.Lookup.MetadataOption)
                         {
                             case Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll:
                                 foreach (Pelvera.DocKIT.Controls.MappingColumns Mappingcolumn in hd.ColumnMapping.Columns)
@@ -148,7 +148,7 @@ namespace ListUpdaterEngine
             {
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anw(), ex.Message);
                 taskErrorCount++;
-                if (!System.IO.File.Exists(gn.Lookup.MetadataFile))
+                if (!System.IO.File.Exists(_taskSettings.Lookup.MetadataFile))
                 {
                     metadataFileStatus = b.y.anx();
                 }
@@ -173,7 +173,7 @@ namespace ListUpdaterEngine
                 // only if at least one column exists, so an empty list gives a table with no rows.
                 System.Data.DataRow dr = _folderMetadataTable.NewRow();
 
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata FolderMetadata in gn.FolderMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata FolderMetadata in _taskSettings.FolderMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = FolderMetadata.ColumnName;
@@ -182,19 +182,19 @@ namespace ListUpdaterEngine
                     _folderMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = FolderMetadata.Value;
                 }
-                if (gn.FolderMetadataColumns != null && gn.FolderMetadataColumns.Count > 0)
+                if (_taskSettings.FolderMetadataColumns != null && _taskSettings.FolderMetadataColumns.Count > 0)
                 {
                     _folderMetadataTable.Rows.Add(dr);
                 }
                 dr = _fileMetadataTable.NewRow();
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata FileMetadata in gn.FileMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata FileMetadata in _taskSettings.FileMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = FileMetadata.ColumnName;
                     _fileMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = FileMetadata.Value;
                 }
-                if (gn.FileMetadataColumns != null && gn.FileMetadataColumns.Count > 0)
+                if (_taskSettings.FileMetadataColumns != null && _taskSettings.FileMetadataColumns.Count > 0)
                 {
                     _fileMetadataTable.Rows.Add(dr);
                 }
@@ -233,7 +233,7 @@ namespace ListUpdaterEngine
             try
             {
                 reader = connection.ConnectToWeb(fileName, ref error, null);
-                reader.SetButtonSettings(gn.Metadata.AllowFillInSettings);
+                reader.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
 
                 document = reader.GetList(fileName);
                 if (document != null)
@@ -242,9 +242,9 @@ namespace ListUpdaterEngine
                     {
                         // Settings are applied to the document before it is returned. If any step
                         // throws, the conversion value falls back to 100 and UseDistinuguisedNameForSecurityDistributionGroupInSP2010 is forced true.
-                        document.SetButtonSettings(gn.Metadata.AllowFillInSettings);
-                        document.SetDateFormat(gn.Lookup.DateFormat);
-                        document.SetTimeFormat(gn.Lookup.TimeFormat);
+                        document.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
+                        document.SetDateFormat(_taskSettings.Lookup.DateFormat);
+                        document.SetTimeFormat(_taskSettings.Lookup.TimeFormat);
                         __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();
                         document.SetDefaultTaxonomyFetchCount(xConverter.MaxTaxonomyRetrieveCount());
                         UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = xConverter.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
@@ -352,7 +352,7 @@ namespace ListUpdaterEngine
                     }
                 }
                 // gs is rebuilt from the current mappings and is processed right away.
-                gs = new eVnf1Z(this.gr, this.gn, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
+                gs = new eVnf1Z(this.gr, this._taskSettings, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
                 PerformLocalCaching();
             }
         }

@@ -273,17 +273,17 @@ namespace ListUpdaterEngine
         {
             // The mapping settings are rebuilt on every call, so any earlier mapping is replaced.
             hd = Pelvera.DocKIT.Controls.MappingSettings.__n7c6805c69d6f2747d1d935f8("");
-            hd.MetadataSettings = gn.cy();
-            hd.ColumnMapping = gn.cz();
+            hd.MetadataSettings = _taskSettings.cy();
+            hd.ColumnMapping = _taskSettings.cz();
             try
             {
-                if (gn.Lookup.MetadataFile != "")
+                if (_taskSettings.Lookup.MetadataFile != "")
                 {
                     metadataFileStatus = "";
 
                     // When the batch file also serves as the lookup file, lb sets kf. In update
                     // modes kf is read again below, so that value is replaced there.
-                    if (gn.IsBatchFileUsedAsLookupFile)
+                    if (_taskSettings.IsBatchFileUsedAsLookupFile)
                     {
                         lb(out kf);
                     }
@@ -307,7 +307,7 @@ namespace ListUpdaterEngine
                 if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                 {
                     string tmpMessage = string.Empty;
-                    kf = gn.UpdateItems.GetTotalRowCount(out tmpMessage);
+                    kf = _taskSettings.UpdateItems.GetTotalRowCount(out tmpMessage);
                     // -1 with a message means the count failed. The exception is caught right
                     // below, and kf stays -1, so the row loop does not run.
                     if (kf == -1 && !string.IsNullOrEmpty(tmpMessage))
@@ -354,20 +354,20 @@ namespace ListUpdaterEngine
                         // Otherwise dr stays null and every row is logged and skipped.
                         if (_taskType == b.y.aec())
                         {
-                            if (gn.IsBatchFileUsedAsLookupFile)
+                            if (_taskSettings.IsBatchFileUsedAsLookupFile)
                             {
-                                _actionSource = gn.Lookup.MetadataFile;
+                                _actionSource = _taskSettings.Lookup.MetadataFile;
                                 // Each pass reads a page of a single row at rowIndex, so only one
                                 // row is held in memory at a time.
-                                gn.Lookup.ReadPage(rowIndex, 1, false);
-                                dr = gn.Lookup.bam.Rows[0];
+                                _taskSettings.Lookup.ReadPage(rowIndex, 1, false);
+                                dr = _taskSettings.Lookup.bam.Rows[0];
                             }
                         }
                         else if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                         {
-                            _actionSource = gn.DestinationSite.TargetLibraryUrl.Trim();
-                            gn.UpdateItems.ReadPage(rowIndex, 1, false);
-                            dr = gn.UpdateItems.bas.Rows[0];
+                            _actionSource = _taskSettings.DestinationSite.TargetLibraryUrl.Trim();
+                            _taskSettings.UpdateItems.ReadPage(rowIndex, 1, false);
+                            dr = _taskSettings.UpdateItems.bas.Rows[0];
                         }
                     }
                     catch (Exception error)
@@ -398,9 +398,9 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            gw = gn.Metadata.ReferenceColumn;
-                            actionColumnName = gn.Metadata.ActionColumn;
-                            attachmentColumn = gn.Metadata.AttachmentColumn;
+                            gw = _taskSettings.Metadata.ReferenceColumn;
+                            actionColumnName = _taskSettings.Metadata.ActionColumn;
+                            attachmentColumn = _taskSettings.Metadata.AttachmentColumn;
                             // The Љ and Ј columns are optional. When a column is absent, its field
                             // keeps the empty value it was reset to above.
                             if (dr.Table.Columns.IndexOf(b.y.Љ()) != -1)
@@ -412,7 +412,7 @@ namespace ListUpdaterEngine
                                 fileLocation = (DBNull.Value.Equals(dr[b.y.Ј()]) ? "" : dr[b.y.Ј()].ToString());
                             }
 
-                            if (gn.Metadata.ReferenceOption)
+                            if (_taskSettings.Metadata.ReferenceOption)
                             {
                                 jp = string.Empty;
                                 if (dr.Table.Columns.IndexOf(gw) != -1)
@@ -430,11 +430,11 @@ namespace ListUpdaterEngine
                             // rowAction and rowAttachment are not reset for each row. When the column is
                             // missing or the option is off, the value from the previous row
                             // carries over.
-                            if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(actionColumnName) != -1)
+                            if (_taskSettings.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(actionColumnName) != -1)
                             {
                                 rowAction = (DBNull.Value.Equals(dr[actionColumnName]) ? "" : dr[actionColumnName].ToString());
                             }
-                            if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(attachmentColumn) != -1)
+                            if (_taskSettings.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(attachmentColumn) != -1)
                             {
                                 rowAttachment = (DBNull.Value.Equals(dr[attachmentColumn]) ? "" : dr[attachmentColumn].ToString());
                             }
@@ -446,11 +446,11 @@ namespace ListUpdaterEngine
 
                         try
                         {
-                            if (gn.Metadata.MixedActionOption)
+                            if (_taskSettings.Metadata.MixedActionOption)
                             {
                                 // Version suppression is reset on every row, so only the action
                                 // matched by aqt or aqu turns it on for that row alone.
-                                gn.FileOptions.VersionSuppressRequired = false;
+                                _taskSettings.FileOptions.VersionSuppressRequired = false;
                                 // An empty action cell leaves gz unchanged, so the row runs with
                                 // the previous row's action.
                                 if (!string.IsNullOrEmpty(rowAction))
@@ -474,7 +474,7 @@ namespace ListUpdaterEngine
                                     else if (string.Compare(rowAction, b.y.aqt(), true) == 0 || string.Compare(rowAction, b.y.aqu(), true) == 0)
                                     {
                                         gz = ItemActionOptions.Update;
-                                        gn.FileOptions.VersionSuppressRequired = true;
+                                        _taskSettings.FileOptions.VersionSuppressRequired = true;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqv(), true) == 0)
                                     {
@@ -492,7 +492,7 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                switch (gn.Metadata.ItemAction)
+                                switch (_taskSettings.Metadata.ItemAction)
                                 {
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.CreateNew:
                                         gz = ItemActionOptions.CreateNew;
@@ -513,7 +513,7 @@ namespace ListUpdaterEngine
                                     // back to the base action type from GetActionType.
                                     default:
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqw());
-                                        switch (gn.GetActionType())
+                                        switch (_taskSettings.GetActionType())
                                         {
                                             case BaseActionType.Update:
                                                 gz = ItemActionOptions.Update;
@@ -599,38 +599,38 @@ namespace ListUpdaterEngine
                             {
                                 if (gx == b.y.ara())
                                 {
-                                    gn.FolderOptions.ProcessAllFolders = true;
-                                    gn.FolderOptions.ProcessFolderItems = true;
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gn.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }
                                 else if (gx == b.y.aij())
                                 {
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = true;
-                                    gn.FolderOptions.ProcessTopLevelOnly = true;
-                                    gn.FolderOptions.ProcessAllFolders = false;
-                                    gn.FolderOptions.ProcessFolderItems = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = true;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
                                 else if (gx == b.y.arb())
                                 {
-                                    gn.FolderOptions.ProcessAllFolders = true;
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gn.FolderOptions.ProcessTopLevelOnly = false;
-                                    gn.FolderOptions.ProcessFolderItems = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
                                 else if (gx == b.y.arc())
                                 {
-                                    gn.FolderOptions.ProcessFolderItems = true;
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gn.FolderOptions.ProcessTopLevelOnly = false;
-                                    gn.FolderOptions.ProcessAllFolders = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = false;
                                 }
                                 else
                                 {
-                                    gn.FolderOptions.ProcessAllFolders = true;
-                                    gn.FolderOptions.ProcessFolderItems = true;
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gn.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }
                             }
                         }
@@ -692,8 +692,8 @@ namespace ListUpdaterEngine
                             TaskRunnerEventSource.ShowServerBusy(true);
                             UpdateImportProcessUI();
 
-                            gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
-                            gm.UseClientObjectModel(gn.DestinationSite.UseCsomApi);
+                            gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
+                            gm.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                             gr = GetList(gk, gm, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb
                             // picks a different field name when it is 1, so the same value changes
@@ -727,12 +727,12 @@ namespace ListUpdaterEngine
                                         if (_referenceField == null || string.Compare(gw, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0)
                                         {
                                             // In this case the reference option is switched off on
-                                            // the shared settings object gn, so every later row in
+                                            // the shared settings object _taskSettings, so every later row in
                                             // the batch runs without it.
                                             if (_referenceField != null && _referenceField.GetInternalName() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
                                             {
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arj());
-                                                gn.Metadata.ReferenceOption = false;
+                                                _taskSettings.Metadata.ReferenceOption = false;
                                             }
                                             else
                                             {
@@ -858,7 +858,7 @@ namespace ListUpdaterEngine
                             // A missing folder is only created when the CreateUnavailableFolders
                             // option is on. If ky cannot create it, the row gets -2 and the handle
                             // is disposed before the loop moves on.
-                            if (!newList.ObjectExists() && gn.FolderOptions.CreateUnavailableFolders)
+                            if (!newList.ObjectExists() && _taskSettings.FolderOptions.CreateUnavailableFolders)
                             {
                                 if (!ky(ref newList))
                                 {

@@ -20,8 +20,8 @@ namespace ListUpdaterEngine
             {
                 // The two flags are read once here, and CopySourceRow, kp, kq and FillRuleRow all do nothing
                 // unless at least one of them is set.
-                fy = gn.UpdateRuleSettings.ApplyImportCondition;
-                ZISES = gn.DeleteRuleSettings.ApplyImportCondition;
+                fy = _taskSettings.UpdateRuleSettings.ApplyImportCondition;
+                ZISES = _taskSettings.DeleteRuleSettings.ApplyImportCondition;
                 if (fy || ZISES)
                 {
                     // The table is built only when an update or delete rule uses the import
@@ -68,17 +68,17 @@ namespace ListUpdaterEngine
                     bool fzUpdate = true;
                     try
                     {
-                        if (gn.metadataRules != null && gn.metadataRules.Count > 0)
+                        if (_taskSettings.metadataRules != null && _taskSettings.metadataRules.Count > 0)
                         {
                             // kl runs before km. Both reset fz, so when both rule lists are
                             // present, the update result is kept and combined with the delete one.
-                            kl(gn.metadataRules);
+                            kl(_taskSettings.metadataRules);
                             fzUpdate = fz;
                         }
 
-                        if (gn.deleteRules != null && gn.deleteRules.Count > 0)
+                        if (_taskSettings.deleteRules != null && _taskSettings.deleteRules.Count > 0)
                         {
-                            km(gn.deleteRules);
+                            km(_taskSettings.deleteRules);
                             fz = fz && fzUpdate;
                         }
                     }
@@ -164,7 +164,7 @@ namespace ListUpdaterEngine
                         }
                     }
 
-                    fz = fz && (gn.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
+                    fz = fz && (_taskSettings.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
                     // ga is assigned on every pass, so after the loop it holds the full joined
                     // text, trimmed of the trailing separator.
                     ga = sb.ToString().Trim();
@@ -207,7 +207,7 @@ namespace ListUpdaterEngine
                             fz = false;
                         }
                     }
-                    fz = fz && (gn.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
+                    fz = fz && (_taskSettings.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
                     deleteRuleFilter = sb.ToString().Trim();
                 }
             }
@@ -314,7 +314,7 @@ namespace ListUpdaterEngine
             try
             {
                 umLokZ = true;
-                List<UpdateRules> metadataRules = gn.metadataRules;
+                List<UpdateRules> metadataRules = _taskSettings.metadataRules;
                 foreach (UpdateRules rule in metadataRules)
                 {
                     if (rule.SubRules != null)

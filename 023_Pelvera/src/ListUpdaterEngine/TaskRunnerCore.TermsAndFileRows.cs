@@ -718,9 +718,9 @@ namespace ListUpdaterEngine
 			{
 				if (ImportedMetadataTable != null)
 				{
-					if (gn.IsBatchFileUsedAsLookupFile)
+					if (_taskSettings.IsBatchFileUsedAsLookupFile)
 					{
-						rows = new DataRow[] { gn.Lookup.bam.Rows[0] };
+						rows = new DataRow[] { _taskSettings.Lookup.bam.Rows[0] };
 					}
 				}
 				else if (_taskType == b.y.Ћ())
@@ -785,18 +785,18 @@ namespace ListUpdaterEngine
 			// above.
 			if (gz != ItemActionOptions.Delete && gz != ItemActionOptions.DeleteAll)
 			{
-				if (gn.GetTaskType() == b.y.Ћ())
+				if (_taskSettings.GetTaskType() == b.y.Ћ())
 				{
 					Hd6Am(spFile, false);
 				}
 				else
 				{
 					// In the non-Ћ modes, every step below first copies its settings from hd into
-					// gn.Metadata and is skipped entirely when hd is null.
+					// _taskSettings.Metadata and is skipped entirely when hd is null.
 					if (hd != null)
 					{
-						gn.Metadata.FileContentTypeOption = hd.MetadataSettings.FileContentTypeOption;
-						gn.Metadata.FileContentType = hd.MetadataSettings.FileContentType;
+						_taskSettings.Metadata.FileContentTypeOption = hd.MetadataSettings.FileContentTypeOption;
+						_taskSettings.Metadata.FileContentType = hd.MetadataSettings.FileContentType;
 						Hd6Am(spFile, false);
 					}
 				}
@@ -817,13 +817,13 @@ namespace ListUpdaterEngine
 				{
 					if (hd != null)
 					{
-						gn.Metadata.ImportFileCreatedDate = hd.MetadataSettings.ImportFileCreatedDate;
-						gn.Metadata.FileCreatedDateOptions = hd.MetadataSettings.FileCreatedDateOptions;
-						gn.Metadata.FileCreatedDate = hd.MetadataSettings.FileCreatedDate;
+						_taskSettings.Metadata.ImportFileCreatedDate = hd.MetadataSettings.ImportFileCreatedDate;
+						_taskSettings.Metadata.FileCreatedDateOptions = hd.MetadataSettings.FileCreatedDateOptions;
+						_taskSettings.Metadata.FileCreatedDate = hd.MetadataSettings.FileCreatedDate;
 
-						gn.Metadata.ImportFileModifiedDate = hd.MetadataSettings.ImportFileModifiedDate;
-						gn.Metadata.FileModifiedDateOptions = hd.MetadataSettings.FileModifiedDateOptions;
-						gn.Metadata.FileModifiedDate = hd.MetadataSettings.FileModifiedDate;
+						_taskSettings.Metadata.ImportFileModifiedDate = hd.MetadataSettings.ImportFileModifiedDate;
+						_taskSettings.Metadata.FileModifiedDateOptions = hd.MetadataSettings.FileModifiedDateOptions;
+						_taskSettings.Metadata.FileModifiedDate = hd.MetadataSettings.FileModifiedDate;
 						mp(spFile);
 					}
 				}
@@ -835,12 +835,12 @@ namespace ListUpdaterEngine
 				{
 					if (hd != null)
 					{
-						gn.Metadata.ImportFileCreatedBy = hd.MetadataSettings.ImportFileCreatedBy;
-						gn.Metadata.FileCreatedByOptions = hd.MetadataSettings.FileCreatedByOptions;
-						gn.Metadata.FileCreatedBy = hd.MetadataSettings.FileCreatedBy;
-						gn.Metadata.ImportFileModifiedBy = hd.MetadataSettings.ImportFileModifiedBy;
-						gn.Metadata.FileModifiedByOptions = hd.MetadataSettings.FileModifiedByOptions;
-						gn.Metadata.FileModifiedBy = hd.MetadataSettings.FileModifiedBy;
+						_taskSettings.Metadata.ImportFileCreatedBy = hd.MetadataSettings.ImportFileCreatedBy;
+						_taskSettings.Metadata.FileCreatedByOptions = hd.MetadataSettings.FileCreatedByOptions;
+						_taskSettings.Metadata.FileCreatedBy = hd.MetadataSettings.FileCreatedBy;
+						_taskSettings.Metadata.ImportFileModifiedBy = hd.MetadataSettings.ImportFileModifiedBy;
+						_taskSettings.Metadata.FileModifiedByOptions = hd.MetadataSettings.FileModifiedByOptions;
+						_taskSettings.Metadata.FileModifiedBy = hd.MetadataSettings.FileModifiedBy;
 						mq(spFile);
 					}
 				}
@@ -857,10 +857,10 @@ namespace ListUpdaterEngine
 				{
 					if (hd != null)
 					{
-						gn.Metadata.FileContentApprovalStatus = hd.MetadataSettings.FileContentApprovalStatus;
-						gn.Metadata.FileContentApprovalStatusColumnName = hd.MetadataSettings.FileContentApprovalStatusColumnName;
-						gn.Metadata.FileApproverCommentsOption = hd.MetadataSettings.FileApproverCommentsOption;
-						gn.Metadata.FileContentApprovalStatusComment = hd.MetadataSettings.FileContentApprovalStatusComment;
+						_taskSettings.Metadata.FileContentApprovalStatus = hd.MetadataSettings.FileContentApprovalStatus;
+						_taskSettings.Metadata.FileContentApprovalStatusColumnName = hd.MetadataSettings.FileContentApprovalStatusColumnName;
+						_taskSettings.Metadata.FileApproverCommentsOption = hd.MetadataSettings.FileApproverCommentsOption;
+						_taskSettings.Metadata.FileContentApprovalStatusComment = hd.MetadataSettings.FileContentApprovalStatusComment;
 						approvalStatusError = na(true, gr);
 					}
 				}
@@ -869,7 +869,7 @@ namespace ListUpdaterEngine
 				// a mapping it is always resolved here, even when na returned text.
 				if (approvalStatusError == "" || (spFile.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
 				{
-					switch (gn.Metadata.FileContentApprovalStatus)
+					switch (_taskSettings.Metadata.FileContentApprovalStatus)
 					{
 						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft:
 							approvalStatusError = "";
@@ -882,14 +882,14 @@ namespace ListUpdaterEngine
 							// as they were.
 							if (rows != null && rows.Length != 0)
 							{
-								if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusColumnName))
+								if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
 								{
-									approvalStatusError = mv(rows[0][gn.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+									approvalStatusError = mv(rows[0][_taskSettings.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
 								}
 								else
 								{
 									// A missing column produces a message instead of a status.
-									approvalStatusError = b.y.aek() + gn.Metadata.FileContentApprovalStatusColumnName + b.y.ael();
+									approvalStatusError = b.y.aek() + _taskSettings.Metadata.FileContentApprovalStatusColumnName + b.y.ael();
 								}
 								iv = "";
 							}
@@ -898,16 +898,16 @@ namespace ListUpdaterEngine
 						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.AlternateOnly:
 						default:
 							approvalStatusError = "";
-							iu = gn.Metadata.FileContentApprovalStatus;
+							iu = _taskSettings.Metadata.FileContentApprovalStatus;
 							iv = "";
 							break;
 					}
 
 					// Draft has no approver comment, so comments are resolved only for other
 					// statuses.
-					if (gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
+					if (_taskSettings.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
 					{
-						switch (gn.Metadata.FileApproverCommentsOption)
+						switch (_taskSettings.Metadata.FileApproverCommentsOption)
 						{
 							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.Empty:
 								iv = "";
@@ -916,16 +916,16 @@ namespace ListUpdaterEngine
 							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.ColumnName:
 								if (rows != null && rows.Length != 0)
 								{
-									if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusComment))
+									if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusComment))
 									{
-										iv = rows[0][gn.Metadata.FileContentApprovalStatusComment].ToString();
+										iv = rows[0][_taskSettings.Metadata.FileContentApprovalStatusComment].ToString();
 									}
 								}
 								break;
 
 							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.CustomText:
 							default:
-								iv = nb(gn.Metadata.FileContentApprovalStatusComment, true);
+								iv = nb(_taskSettings.Metadata.FileContentApprovalStatusComment, true);
 								break;
 						}
 					}
@@ -969,7 +969,7 @@ namespace ListUpdaterEngine
 
 					// Status and comment fields are written only when the library's check passes
 					// and the status is not Draft.
-					if (spFile.GetWeb().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
+					if (spFile.GetWeb().__n3bb7b983834f2523ff7a01f9() && _taskSettings.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
 					{
 						spFile.StageMetadataValue(b.y.к(), iu.ToString());
 						spFile.StageMetadataValue(b.y.в(), iv);
