@@ -474,9 +474,9 @@ namespace ListUpdaterEngine
 				{
 					// Rows[0] throws if the lookup table is empty. The catch logs the error along
 					// with itemKey and returns null.
-					if (this.gl.IsBatchFileUsedAsLookupFile)
+					if (this._taskSettings.IsBatchFileUsedAsLookupFile)
 					{
-						rows = new DataRow[] { this.gl.Lookup.axl.Rows[0] };
+						rows = new DataRow[] { this._taskSettings.Lookup.axl.Rows[0] };
 					}
 				}
 				else if (this._taskType == a.y.ώ() && this._fileMetadataTable != null && this._fileMetadataTable.Rows.Count > 0)
@@ -535,14 +535,14 @@ namespace ListUpdaterEngine
 			// apply to them.
 			if (this.gx != TaskRunnerCore.ItemActionOptions.Delete && this.gx != TaskRunnerCore.ItemActionOptions.DeleteAll)
 			{
-				if (this.gl.GetTaskType() == a.y.ώ())
+				if (this._taskSettings.GetTaskType() == a.y.ώ())
 				{
 					this.Hd6Am(item, false);
 				}
 				else if (this.cz != null)
 				{
-					this.gl.Metadata.FileContentTypeOption = this.cz.MetadataSettings.FileContentTypeOption;
-					this.gl.Metadata.FileContentType = this.cz.MetadataSettings.FileContentType;
+					this._taskSettings.Metadata.FileContentTypeOption = this.cz.MetadataSettings.FileContentTypeOption;
+					this._taskSettings.Metadata.FileContentType = this.cz.MetadataSettings.FileContentType;
 					this.Hd6Am(item, false);
 				}
 				if (this.de && this.en != null)
@@ -559,12 +559,12 @@ namespace ListUpdaterEngine
 				}
 				else if (this.cz != null)
 				{
-					this.gl.Metadata.ImportFileCreatedDate = this.cz.MetadataSettings.ImportFileCreatedDate;
-					this.gl.Metadata.FileCreatedDateOptions = this.cz.MetadataSettings.FileCreatedDateOptions;
-					this.gl.Metadata.FileCreatedDate = this.cz.MetadataSettings.FileCreatedDate;
-					this.gl.Metadata.ImportFileModifiedDate = this.cz.MetadataSettings.ImportFileModifiedDate;
-					this.gl.Metadata.FileModifiedDateOptions = this.cz.MetadataSettings.FileModifiedDateOptions;
-					this.gl.Metadata.FileModifiedDate = this.cz.MetadataSettings.FileModifiedDate;
+					this._taskSettings.Metadata.ImportFileCreatedDate = this.cz.MetadataSettings.ImportFileCreatedDate;
+					this._taskSettings.Metadata.FileCreatedDateOptions = this.cz.MetadataSettings.FileCreatedDateOptions;
+					this._taskSettings.Metadata.FileCreatedDate = this.cz.MetadataSettings.FileCreatedDate;
+					this._taskSettings.Metadata.ImportFileModifiedDate = this.cz.MetadataSettings.ImportFileModifiedDate;
+					this._taskSettings.Metadata.FileModifiedDateOptions = this.cz.MetadataSettings.FileModifiedDateOptions;
+					this._taskSettings.Metadata.FileModifiedDate = this.cz.MetadataSettings.FileModifiedDate;
 					this.il(item);
 				}
 				if (this._taskType == a.y.ώ())
@@ -573,12 +573,12 @@ namespace ListUpdaterEngine
 				}
 				else if (this.cz != null)
 				{
-					this.gl.Metadata.ImportFileCreatedBy = this.cz.MetadataSettings.ImportFileCreatedBy;
-					this.gl.Metadata.FileCreatedByOptions = this.cz.MetadataSettings.FileCreatedByOptions;
-					this.gl.Metadata.FileCreatedBy = this.cz.MetadataSettings.FileCreatedBy;
-					this.gl.Metadata.ImportFileModifiedBy = this.cz.MetadataSettings.ImportFileModifiedBy;
-					this.gl.Metadata.FileModifiedByOptions = this.cz.MetadataSettings.FileModifiedByOptions;
-					this.gl.Metadata.FileModifiedBy = this.cz.MetadataSettings.FileModifiedBy;
+					this._taskSettings.Metadata.ImportFileCreatedBy = this.cz.MetadataSettings.ImportFileCreatedBy;
+					this._taskSettings.Metadata.FileCreatedByOptions = this.cz.MetadataSettings.FileCreatedByOptions;
+					this._taskSettings.Metadata.FileCreatedBy = this.cz.MetadataSettings.FileCreatedBy;
+					this._taskSettings.Metadata.ImportFileModifiedBy = this.cz.MetadataSettings.ImportFileModifiedBy;
+					this._taskSettings.Metadata.FileModifiedByOptions = this.cz.MetadataSettings.FileModifiedByOptions;
+					this._taskSettings.Metadata.FileModifiedBy = this.cz.MetadataSettings.FileModifiedBy;
 					this.im(item);
 				}
 				// Approval state is reset here so that each item's approval result starts from
@@ -592,10 +592,10 @@ namespace ListUpdaterEngine
 				}
 				else if (this.cz != null)
 				{
-					this.gl.Metadata.FileContentApprovalStatus = this.cz.MetadataSettings.FileContentApprovalStatus;
-					this.gl.Metadata.FileContentApprovalStatusColumnName = this.cz.MetadataSettings.FileContentApprovalStatusColumnName;
-					this.gl.Metadata.FileApproverCommentsOption = this.cz.MetadataSettings.FileApproverCommentsOption;
-					this.gl.Metadata.FileContentApprovalStatusComment = this.cz.MetadataSettings.FileContentApprovalStatusComment;
+					this._taskSettings.Metadata.FileContentApprovalStatus = this.cz.MetadataSettings.FileContentApprovalStatus;
+					this._taskSettings.Metadata.FileContentApprovalStatusColumnName = this.cz.MetadataSettings.FileContentApprovalStatusColumnName;
+					this._taskSettings.Metadata.FileApproverCommentsOption = this.cz.MetadataSettings.FileApproverCommentsOption;
+					this._taskSettings.Metadata.FileContentApprovalStatusComment = this.cz.MetadataSettings.FileContentApprovalStatusComment;
 					this.approvalStatusError = this.iy(true, this.gp);
 				}
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
@@ -603,7 +603,7 @@ namespace ListUpdaterEngine
 				// empty on entry, cz may be null.
 				if (this.approvalStatusError == "" || item.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.RealTime && this.cz != null)
 				{
-					switch (this.gl.Metadata.FileContentApprovalStatus)
+					switch (this._taskSettings.Metadata.FileContentApprovalStatus)
 					{
 					case ContentApprovalStatusOptions.None:
 						this.approvalStatusError = "";
@@ -613,19 +613,19 @@ namespace ListUpdaterEngine
 					case ContentApprovalStatusOptions.FromColumnInTheSubsiteFile:
 						if (rows != null && rows.Length != 0)
 						{
-							if (rows[0].Table.Columns.Contains(this.gl.Metadata.FileContentApprovalStatusColumnName))
+							if (rows[0].Table.Columns.Contains(this._taskSettings.Metadata.FileContentApprovalStatusColumnName))
 							{
 								// The status is taken from the named column of the metadata row.
 								// If that column is missing, a message naming the column is built
 								// instead.
-								this.approvalStatusError = this.it(rows[0][this.gl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+								this.approvalStatusError = this.it(rows[0][this._taskSettings.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
 							}
 							else
 							{
 								this.approvalStatusError = string.Concat(new string[]
 								{
 									a.y.yo(),
-									this.gl.Metadata.FileContentApprovalStatusColumnName,
+									this._taskSettings.Metadata.FileContentApprovalStatusColumnName,
 									a.y.yp()
 								});
 							}
@@ -634,15 +634,15 @@ namespace ListUpdaterEngine
 						break;
 					default:
 						this.approvalStatusError = "";
-						this.eo = this.gl.Metadata.FileContentApprovalStatus;
+						this.eo = this._taskSettings.Metadata.FileContentApprovalStatus;
 						this.ep = "";
 						break;
 					}
 					// Approver comments are only considered when an approval status is being
 					// applied at all.
-					if (this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
+					if (this._taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
 					{
-						switch (this.gl.Metadata.FileApproverCommentsOption)
+						switch (this._taskSettings.Metadata.FileApproverCommentsOption)
 						{
 						case ApproverCommentOptions.None:
 							this.ep = "";
@@ -650,14 +650,14 @@ namespace ListUpdaterEngine
 						case ApproverCommentOptions.FromColumnInTheSubsiteFile:
 							if (rows != null && rows.Length != 0)
 							{
-								if (rows[0].Table.Columns.Contains(this.gl.Metadata.FileContentApprovalStatusComment))
+								if (rows[0].Table.Columns.Contains(this._taskSettings.Metadata.FileContentApprovalStatusComment))
 								{
-									this.ep = rows[0][this.gl.Metadata.FileContentApprovalStatusComment].ToString();
+									this.ep = rows[0][this._taskSettings.Metadata.FileContentApprovalStatusComment].ToString();
 								}
 							}
 							break;
 						default:
-							this.ep = this.iz(this.gl.Metadata.FileContentApprovalStatusComment, true);
+							this.ep = this.iz(this._taskSettings.Metadata.FileContentApprovalStatusComment, true);
 							break;
 						}
 					}
@@ -702,7 +702,7 @@ namespace ListUpdaterEngine
 					}
 					// The status and comment are written to the item only when the item's list
 					// passes the GetWeb check and a status option is selected.
-					if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
+					if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && this._taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
 					{
 						item.StageMetadataValue(a.y.Υ(), this.eo.ToString());
 						item.StageMetadataValue(a.y.Λ(), this.ep);

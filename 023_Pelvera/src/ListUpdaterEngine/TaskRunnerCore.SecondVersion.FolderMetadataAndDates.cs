@@ -61,9 +61,9 @@ namespace ListUpdaterEngine
             // A folder being deleted needs no metadata, so none of the steps below run for it.
             if ((this.gx != TaskRunnerCore.ItemActionOptions.Delete))
             {
-                // In the other mode the content type settings are first copied from cz into gl,
+                // In the other mode the content type settings are first copied from cz into _taskSettings,
                 // and nothing is applied when cz is null.
-                if ((this.gl.GetTaskType() == a.y.ώ()))
+                if ((this._taskSettings.GetTaskType() == a.y.ώ()))
                 {
                     this.Hd6Am(e);
                 }
@@ -71,8 +71,8 @@ namespace ListUpdaterEngine
                 {
                     if ((null != this.cz))
                     {
-                        this.gl.Metadata.FolderContentTypeOption = this.cz.MetadataSettings.FolderContentTypeOption;
-                        this.gl.Metadata.FolderContentType = this.cz.MetadataSettings.FolderContentType;
+                        this._taskSettings.Metadata.FolderContentTypeOption = this.cz.MetadataSettings.FolderContentTypeOption;
+                        this._taskSettings.Metadata.FolderContentType = this.cz.MetadataSettings.FolderContentType;
                         this.Hd6Am(e);
                     }
                 }
@@ -95,13 +95,13 @@ namespace ListUpdaterEngine
                     if ((null != this.cz))
                     {
                         // The created and modified date settings are copied from cz before
-                        // SetFolderDates reads them from gl.
-                        this.gl.Metadata.ImportFolderCreatedDate = this.cz.MetadataSettings.ImportFolderCreatedDate;
-                        this.gl.Metadata.FolderCreatedDateOptions = this.cz.MetadataSettings.FolderCreatedDateOptions;
-                        this.gl.Metadata.FolderCreatedDate = this.cz.MetadataSettings.FolderCreatedDate;
-                        this.gl.Metadata.ImportFolderModifiedDate = this.cz.MetadataSettings.ImportFolderModifiedDate;
-                        this.gl.Metadata.FolderModifiedDateOptions = this.cz.MetadataSettings.FolderModifiedDateOptions;
-                        this.gl.Metadata.FolderModifiedDate = this.cz.MetadataSettings.FolderModifiedDate;
+                        // SetFolderDates reads them from _taskSettings.
+                        this._taskSettings.Metadata.ImportFolderCreatedDate = this.cz.MetadataSettings.ImportFolderCreatedDate;
+                        this._taskSettings.Metadata.FolderCreatedDateOptions = this.cz.MetadataSettings.FolderCreatedDateOptions;
+                        this._taskSettings.Metadata.FolderCreatedDate = this.cz.MetadataSettings.FolderCreatedDate;
+                        this._taskSettings.Metadata.ImportFolderModifiedDate = this.cz.MetadataSettings.ImportFolderModifiedDate;
+                        this._taskSettings.Metadata.FolderModifiedDateOptions = this.cz.MetadataSettings.FolderModifiedDateOptions;
+                        this._taskSettings.Metadata.FolderModifiedDate = this.cz.MetadataSettings.FolderModifiedDate;
                         this.SetFolderDates(e);
                     }
                 }
@@ -113,14 +113,14 @@ namespace ListUpdaterEngine
                 {
                     if ((null != this.cz))
                     {
-                        this.gl.Metadata.ImportFolderCreatedBy = this.cz.MetadataSettings.ImportFolderCreatedBy;
-                        this.gl.Metadata.FolderCreatedByOptions = this.cz.MetadataSettings.FolderCreatedByOptions;
-                        this.gl.Metadata.FolderCreatedBy = this.cz.MetadataSettings.FolderCreatedBy;
+                        this._taskSettings.Metadata.ImportFolderCreatedBy = this.cz.MetadataSettings.ImportFolderCreatedBy;
+                        this._taskSettings.Metadata.FolderCreatedByOptions = this.cz.MetadataSettings.FolderCreatedByOptions;
+                        this._taskSettings.Metadata.FolderCreatedBy = this.cz.MetadataSettings.FolderCreatedBy;
                         // The modified-by import flag is taken from the folder setting
                         // ImportFolderModifiedBy.
-                        this.gl.Metadata.ImportFolderModifiedBy = this.cz.MetadataSettings.ImportFolderModifiedBy;
-                        this.gl.Metadata.FolderModifiedByOptions = this.cz.MetadataSettings.FolderModifiedByOptions;
-                        this.gl.Metadata.FolderModifiedBy = this.cz.MetadataSettings.FolderModifiedBy;
+                        this._taskSettings.Metadata.ImportFolderModifiedBy = this.cz.MetadataSettings.ImportFolderModifiedBy;
+                        this._taskSettings.Metadata.FolderModifiedByOptions = this.cz.MetadataSettings.FolderModifiedByOptions;
+                        this._taskSettings.Metadata.FolderModifiedBy = this.cz.MetadataSettings.FolderModifiedBy;
                         this.im(e);
                     }
                 }
@@ -138,10 +138,10 @@ namespace ListUpdaterEngine
                     if ((null != this.cz))
                     {
                         this.approvalStatusError = this.iy(true, this.gp);
-                        this.gl.Metadata.FolderContentApprovalStatus = this.cz.MetadataSettings.FolderContentApprovalStatus;
-                        this.gl.Metadata.FolderContentApprovalStatusColumnName = this.cz.MetadataSettings.FolderContentApprovalStatusColumnName;
-                        this.gl.Metadata.FolderApproverCommentsOption = this.cz.MetadataSettings.FolderApproverCommentsOption;
-                        this.gl.Metadata.FolderContentApprovalStatusComment = this.cz.MetadataSettings.FolderContentApprovalStatusComment;
+                        this._taskSettings.Metadata.FolderContentApprovalStatus = this.cz.MetadataSettings.FolderContentApprovalStatus;
+                        this._taskSettings.Metadata.FolderContentApprovalStatusColumnName = this.cz.MetadataSettings.FolderContentApprovalStatusColumnName;
+                        this._taskSettings.Metadata.FolderApproverCommentsOption = this.cz.MetadataSettings.FolderApproverCommentsOption;
+                        this._taskSettings.Metadata.FolderContentApprovalStatusComment = this.cz.MetadataSettings.FolderContentApprovalStatusComment;
                     }
                 }
                 try
@@ -150,7 +150,7 @@ namespace ListUpdaterEngine
                     // non-empty result from iy is treated as an error and prefixed below.
                     if ((this.approvalStatusError == ""))
                     {
-                        switch (this.gl.Metadata.FolderContentApprovalStatus)
+                        switch (this._taskSettings.Metadata.FolderContentApprovalStatus)
                         {
                             case Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending:
                                 this.approvalStatusError = "";
@@ -165,14 +165,14 @@ namespace ListUpdaterEngine
                                 {
                                     // A missing status column gives an error message naming that
                                     // column instead of throwing on the row indexer.
-                                    if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusColumnName))
+                                    if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusColumnName))
                                     {
-                                        this.approvalStatusError = this.it(matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
+                                        this.approvalStatusError = this.it(matchingRows[0][this._taskSettings.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
                                     }
                                     else
                                     {
                                         this.approvalStatusError = ((a.y.yo() 
-                                                    + (this.gl.Metadata.FolderContentApprovalStatusColumnName 
+                                                    + (this._taskSettings.Metadata.FolderContentApprovalStatusColumnName 
                                                     + a.y.yp())));
                                     }
                                     this.ep = "";
@@ -180,15 +180,15 @@ namespace ListUpdaterEngine
                                 break;
                             default:
                                 this.approvalStatusError = "";
-                                this.eo = this.gl.Metadata.FolderContentApprovalStatus;
+                                this.eo = this._taskSettings.Metadata.FolderContentApprovalStatus;
                                 this.ep = "";
                                 break;
                         }
                         // Pending status never carries an approver comment, so the comment is only
                         // read for the other statuses.
-                        if ((this.gl.Metadata.FolderContentApprovalStatus != Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending))
+                        if ((this._taskSettings.Metadata.FolderContentApprovalStatus != Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending))
                         {
-                            switch (this.gl.Metadata.FolderApproverCommentsOption)
+                            switch (this._taskSettings.Metadata.FolderApproverCommentsOption)
                             {
                                 case Pelvera.DocKIT.Controls.ApproverCommentOptions.None:
                                     this.ep = "";
@@ -198,13 +198,13 @@ namespace ListUpdaterEngine
                                     // set by the status switch above.
                                     if ((((matchingRows != null) 
                                                     && ((matchingRows.Length != 0) 
-                                                    && this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusComment)))))
+                                                    && this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusComment)))))
                                     {
-                                        this.ep = matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusComment].ToString();
+                                        this.ep = matchingRows[0][this._taskSettings.Metadata.FolderContentApprovalStatusComment].ToString();
                                     }
                                     break;
                                 default:
-                                    this.ep = this.iz(this.gl.Metadata.FolderContentApprovalStatusComment, true);
+                                    this.ep = this.iz(this._taskSettings.Metadata.FolderContentApprovalStatusComment, true);
                                     break;
                             }
                         }
@@ -417,8 +417,8 @@ namespace ListUpdaterEngine
                     {
                         // The Satisfied case looks at both rule settings together, whatever the
                         // current action.
-                        if (((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == true) 
-                                    || (this.gl.DeleteRuleSettings.ImportIfRuleSatisfied == true)))
+                        if (((this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied == true) 
+                                    || (this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied == true)))
                         {
                             this.db = true;
                         }
@@ -431,14 +431,14 @@ namespace ListUpdaterEngine
                         {
                             if ((this.gx == TaskRunnerCore.ItemActionOptions.Delete))
                             {
-                                if ((this.gl.DeleteRuleSettings.ImportIfRuleSatisfied == false))
+                                if ((this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied == false))
                                 {
                                     this.db = true;
                                 }
                             }
                             else
                             {
-                                if ((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == false))
+                                if ((this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied == false))
                                 {
                                     this.db = true;
                                 }
@@ -446,7 +446,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            if ((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == false))
+                            if ((this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied == false))
                             {
                                 this.db = true;
                             }
@@ -629,7 +629,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void SetFolderDates(RemoteSiteModel.LibraryFolder e)
         {
-            if ((this.gl.Metadata.ImportFolderCreatedDate == true))
+            if ((this._taskSettings.Metadata.ImportFolderCreatedDate == true))
             {
                 System.String createdValue = "";
                 System.String createdError = "";
@@ -641,7 +641,7 @@ namespace ListUpdaterEngine
                 createdError = this.CheckServiceStatusForSystemDate(false, true);
                 if ((System.String.IsNullOrEmpty(createdError) == true))
                 {
-                    switch (this.gl.Metadata.FolderCreatedDateOptions)
+                    switch (this._taskSettings.Metadata.FolderCreatedDateOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Now:
                             this.qPBhn = System.DateTime.Now;
@@ -653,14 +653,14 @@ namespace ListUpdaterEngine
                                 // The manual date is parsed with the current culture, so the same
                                 // text can give different dates on machines with different
                                 // regional settings.
-                                this.qPBhn = System.DateTime.Parse(this.gl.Metadata.FolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this.qPBhn = System.DateTime.Parse(this._taskSettings.Metadata.FolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
                             }
                             catch (System.Exception ex)
                             {
                                 createdError = ((a.y.akj() 
                                             + (ex.Message 
                                             + (a.y.akk() 
-                                            + (this.gl.Metadata.FolderCreatedDate + a.y.yt())))));
+                                            + (this._taskSettings.Metadata.FolderCreatedDate + a.y.yt())))));
                                 this.qPBhn = System.DateTime.Now;
                             }
                             break;
@@ -670,23 +670,23 @@ namespace ListUpdaterEngine
                             this.qPBhn = System.DateTime.MinValue;
                             if ((null != this.en))
                             {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderCreatedDate))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderCreatedDate))
                                 {
-                                    createdValue = this.en[this.gl.Metadata.FolderCreatedDate].ToString();
+                                    createdValue = this.en[this._taskSettings.Metadata.FolderCreatedDate].ToString();
                                 }
                                 else
                                 {
                                     createdValue = System.DateTime.Now.ToString();
                                     createdError = ((a.y.yo() 
-                                                + (this.gl.Metadata.FolderCreatedDate 
+                                                + (this._taskSettings.Metadata.FolderCreatedDate 
                                                 + a.y.yp())));
                                 }
                                 // With a date format "dd/MM/yyyy" and a time format "HH:mm", and
                                 // zd() as the joiner, the exact pattern is the two joined. If both
                                 // are blank only the joiner is left, and Trim turns it into empty,
                                 // which falls back to a culture parse.
-                                System.String createdFormat = (this.gl.Lookup.DateFormat 
-                                            + (a.y.zd() + this.gl.Lookup.TimeFormat));
+                                System.String createdFormat = (this._taskSettings.Lookup.DateFormat 
+                                            + (a.y.zd() + this._taskSettings.Lookup.TimeFormat));
                                 try
                                 {
                                     if ((createdFormat.Trim() == string.Empty))
@@ -701,7 +701,7 @@ namespace ListUpdaterEngine
                                 catch (System.Exception ex)
                                 {
                                     createdError = ((a.y.ys() 
-                                                + (this.gl.Metadata.FolderCreatedDate 
+                                                + (this._taskSettings.Metadata.FolderCreatedDate 
                                                 + (a.y.akl() 
                                                 + (ex.Message 
                                                 + (a.y.zd() 
@@ -730,7 +730,7 @@ namespace ListUpdaterEngine
                             break;
                         default:
                             createdError = (a.y.ajt() 
-                                        + (this.gl.Metadata.FolderCreatedDateOptions.ToString() + a.y.akm()));
+                                        + (this._taskSettings.Metadata.FolderCreatedDateOptions.ToString() + a.y.akm()));
                             break;
                     }
                     // The alternate date from cz is only used in the um() mode.
@@ -806,7 +806,7 @@ namespace ListUpdaterEngine
                     this.dg = true;
                 }
             }
-            if ((this.gl.Metadata.ImportFolderModifiedDate == true))
+            if ((this._taskSettings.Metadata.ImportFolderModifiedDate == true))
             {
                 System.String modifiedValue = "";
                 System.String modifiedError = "";
@@ -816,7 +816,7 @@ namespace ListUpdaterEngine
                 modifiedError = this.CheckServiceStatusForSystemDate(false, false);
                 if ((System.String.IsNullOrEmpty(modifiedError) == true))
                 {
-                    switch (this.gl.Metadata.FolderModifiedDateOptions)
+                    switch (this._taskSettings.Metadata.FolderModifiedDateOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Now:
                             this.dp = System.DateTime.Now;
@@ -825,14 +825,14 @@ namespace ListUpdaterEngine
                             this.dp = System.DateTime.MinValue;
                             try
                             {
-                                this.dp = System.DateTime.Parse(this.gl.Metadata.FolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this.dp = System.DateTime.Parse(this._taskSettings.Metadata.FolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
                             }
                             catch (System.Exception ex)
                             {
                                 modifiedError = ((a.y.akj() 
                                             + (ex.Message 
                                             + (a.y.akk() 
-                                            + (this.gl.Metadata.FolderModifiedDate + a.y.yt())))));
+                                            + (this._taskSettings.Metadata.FolderModifiedDate + a.y.yt())))));
                                 this.dp = System.DateTime.Now;
                             }
                             break;
@@ -842,19 +842,19 @@ namespace ListUpdaterEngine
                             this.dp = System.DateTime.Now;
                             if ((null != this.en))
                             {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderModifiedDate))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderModifiedDate))
                                 {
-                                    modifiedValue = this.en[this.gl.Metadata.FolderModifiedDate].ToString();
+                                    modifiedValue = this.en[this._taskSettings.Metadata.FolderModifiedDate].ToString();
                                 }
                                 else
                                 {
                                     modifiedValue = System.DateTime.Now.ToString();
                                     modifiedError = ((a.y.yo() 
-                                                + (this.gl.Metadata.FolderModifiedDate 
+                                                + (this._taskSettings.Metadata.FolderModifiedDate 
                                                 + a.y.yp())));
                                 }
-                                System.String modifiedFormat = (this.gl.Lookup.DateFormat 
-                                            + (a.y.zd() + this.gl.Lookup.TimeFormat));
+                                System.String modifiedFormat = (this._taskSettings.Lookup.DateFormat 
+                                            + (a.y.zd() + this._taskSettings.Lookup.TimeFormat));
                                 try
                                 {
                                     if ((modifiedFormat.Trim() == string.Empty))
@@ -869,7 +869,7 @@ namespace ListUpdaterEngine
                                 catch (System.Exception ex)
                                 {
                                     modifiedError = ((a.y.ys() 
-                                                + (this.gl.Metadata.FolderModifiedDate 
+                                                + (this._taskSettings.Metadata.FolderModifiedDate 
                                                 + (a.y.akl() 
                                                 + (ex.Message 
                                                 + (a.y.zd() 
@@ -896,7 +896,7 @@ namespace ListUpdaterEngine
                             break;
                         default:
                             modifiedError = (a.y.ajt() 
-                                        + (this.gl.Metadata.FolderModifiedDateOptions.ToString() + a.y.akr()));
+                                        + (this._taskSettings.Metadata.FolderModifiedDateOptions.ToString() + a.y.akr()));
                             break;
                     }
                     if ((((false == System.String.IsNullOrEmpty(modifiedError)) 

@@ -14,7 +14,7 @@ namespace ListUpdaterEngine
         {
             // The creator and modifier blocks are independent. Either can run without the other,
             // and each resets its own flags and messages before it starts.
-            if (this.gl.Metadata.ImportFileCreatedBy)
+            if (this._taskSettings.Metadata.ImportFileCreatedBy)
             {
                 int createdById = 0;
                 string alternateError = string.Empty;
@@ -31,13 +31,13 @@ namespace ListUpdaterEngine
                 string createdByError = this.ix(true, true);
                 if (string.IsNullOrEmpty(createdByError))
                 {
-                    switch (this.gl.Metadata.FileCreatedByOptions)
+                    switch (this._taskSettings.Metadata.FileCreatedByOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.eKgRG = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
-                            this.eKgRG = this.gl.Metadata.FileCreatedBy;
+                            this.eKgRG = this._taskSettings.Metadata.FileCreatedBy;
                             this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             // The resolver's result is converted to an integer, and any value of
                             // zero or less counts as "user not found".
@@ -55,13 +55,13 @@ namespace ListUpdaterEngine
                             {
                                 // When the column is missing, an error is recorded and the lookup
                                 // below is skipped.
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FileCreatedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileCreatedBy))
                                 {
-                                    this.eKgRG = this.en[this.gl.Metadata.FileCreatedBy].ToString();
+                                    this.eKgRG = this.en[this._taskSettings.Metadata.FileCreatedBy].ToString();
                                 }
                                 else
                                 {
-                                    createdByError = a.y.yo() + this.gl.Metadata.FileCreatedBy + a.y.yp();
+                                    createdByError = a.y.yo() + this._taskSettings.Metadata.FileCreatedBy + a.y.yp();
                                 }
                                 if (string.IsNullOrEmpty(createdByError))
                                 {
@@ -75,7 +75,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            createdByError = a.y.ajt() + this.gl.Metadata.FileCreatedByOptions.ToString() + a.y.aju();
+                            createdByError = a.y.ajt() + this._taskSettings.Metadata.FileCreatedByOptions.ToString() + a.y.aju();
                             break;
                     }
                     // This captures the unmapped login before any fallback runs. The user and
@@ -119,7 +119,7 @@ namespace ListUpdaterEngine
                         // zero or less, so the error is re-issued.
                         if (!string.IsNullOrEmpty(createdByError) && !this.dj)
                         {
-                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.UserTemplateName, true, false);
+                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingUsers> usersList = this.da.PermissionsMapping.UsersList;
                             string mappedUser = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers userMapping in usersList)
@@ -148,7 +148,7 @@ namespace ListUpdaterEngine
                         // error message uses the same text as the user-mapping failure.
                         if (!string.IsNullOrEmpty(createdByError) && !this.dj)
                         {
-                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.DomainTemplateName, false, true);
+                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
                             __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
@@ -225,7 +225,7 @@ namespace ListUpdaterEngine
             }
             // This mirrors the creator block, using dx/dw/dz for the values, di for the failure
             // flag and _modifiedByErrorDescription for the message.
-            if (this.gl.Metadata.ImportFileModifiedBy)
+            if (this._taskSettings.Metadata.ImportFileModifiedBy)
             {
                 int modifiedById = 0;
                 string alternateError = string.Empty;
@@ -236,13 +236,13 @@ namespace ListUpdaterEngine
                 string modifiedByError = this.ix(true, false);
                 if (string.IsNullOrEmpty(modifiedByError))
                 {
-                    switch (this.gl.Metadata.FileModifiedByOptions)
+                    switch (this._taskSettings.Metadata.FileModifiedByOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.dx = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
-                            this.dx = this.gl.Metadata.FileModifiedBy;
+                            this.dx = this._taskSettings.Metadata.FileModifiedBy;
                             this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
@@ -253,13 +253,13 @@ namespace ListUpdaterEngine
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.LookupFile:
                             if (this.en != null)
                             {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FileModifiedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileModifiedBy))
                                 {
-                                    this.dx = this.en[this.gl.Metadata.FileModifiedBy].ToString();
+                                    this.dx = this.en[this._taskSettings.Metadata.FileModifiedBy].ToString();
                                 }
                                 else
                                 {
-                                    modifiedByError = a.y.yo() + this.gl.Metadata.FileModifiedBy + a.y.yp();
+                                    modifiedByError = a.y.yo() + this._taskSettings.Metadata.FileModifiedBy + a.y.yp();
                                 }
                                 if (string.IsNullOrEmpty(modifiedByError))
                                 {
@@ -286,7 +286,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            modifiedByError = a.y.ajt() + this.gl.Metadata.FileModifiedByOptions.ToString() + a.y.akd();
+                            modifiedByError = a.y.ajt() + this._taskSettings.Metadata.FileModifiedByOptions.ToString() + a.y.akd();
                             break;
                     }
                     modifiedBy = this.dx;
@@ -317,7 +317,7 @@ namespace ListUpdaterEngine
                         }
                         if (!string.IsNullOrEmpty(modifiedByError) && !this.dj)
                         {
-                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.UserTemplateName, true, false);
+                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingUsers> usersList = this.da.PermissionsMapping.UsersList;
                             string mappedUser = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers userMapping in usersList)
@@ -344,7 +344,7 @@ namespace ListUpdaterEngine
                         }
                         if (!string.IsNullOrEmpty(modifiedByError) && !this.dj)
                         {
-                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.DomainTemplateName, false, true);
+                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
                             __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
@@ -424,7 +424,7 @@ namespace ListUpdaterEngine
             {
                 if (isFolder)
                 {
-                    switch (this.gl.Metadata.FolderContentTypeOption)
+                    switch (this._taskSettings.Metadata.FolderContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
                             if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
@@ -435,11 +435,11 @@ namespace ListUpdaterEngine
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
-                            this.AddContentTypeSource(this.gl.Metadata.FolderContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Specific);
-                            this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FolderContentType, isFolder);
+                            this.AddContentTypeSource(this._taskSettings.Metadata.FolderContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Specific);
+                            this.el = this.ApplyContentType(itemUpdate, this._taskSettings.Metadata.FolderContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
-                            contentTypeName = this.jy(this.gl.Metadata.FolderContentType, this.en, out this._FunctionerrorMessage);
+                            contentTypeName = this.jy(this._taskSettings.Metadata.FolderContentType, this.en, out this._FunctionerrorMessage);
                             this.AddContentTypeSource(contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Function);
                             this.el = this.ApplyContentType(itemUpdate, contentTypeName, isFolder);
                             // For the Function option, the message is formatted together with the
@@ -450,15 +450,15 @@ namespace ListUpdaterEngine
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
                             if (this.en != null)
                             {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentType))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentType))
                                 {
-                                    this.ek = this.en[this.gl.Metadata.FolderContentType].ToString();
+                                    this.ek = this.en[this._taskSettings.Metadata.FolderContentType].ToString();
                                     this.AddContentTypeSource(this.ek, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
                                     this.el = this.ApplyContentType(itemUpdate, this.ek, isFolder);
                                 }
                                 else
                                 {
-                                    this.el = a.y.yo() + this.gl.Metadata.FolderContentType + a.y.yp();
+                                    this.el = a.y.yo() + this._taskSettings.Metadata.FolderContentType + a.y.yp();
                                 }
                             }
                             else
@@ -469,7 +469,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            this.el = a.y.ajl() + this.gl.Metadata.FolderContentTypeOption.ToString() + a.y.ajm();
+                            this.el = a.y.ajl() + this._taskSettings.Metadata.FolderContentTypeOption.ToString() + a.y.ajm();
                             break;
                     }
                     if (!string.IsNullOrEmpty(this.el) && this.cz != null && this._taskType == a.y.um())
@@ -504,7 +504,7 @@ namespace ListUpdaterEngine
                 {
                     // The file branch has no default case, so an unknown option leaves el empty
                     // and is not reported.
-                    switch (this.gl.Metadata.FileContentTypeOption)
+                    switch (this._taskSettings.Metadata.FileContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
                             if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
@@ -513,10 +513,10 @@ namespace ListUpdaterEngine
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
-                            this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FileContentType, isFolder);
+                            this.el = this.ApplyContentType(itemUpdate, this._taskSettings.Metadata.FileContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
-                            this.el = this.ApplyContentType(itemUpdate, this.jy(this.gl.Metadata.FileContentType, this.en, out this._FunctionerrorMessage), isFolder);
+                            this.el = this.ApplyContentType(itemUpdate, this.jy(this._taskSettings.Metadata.FileContentType, this.en, out this._FunctionerrorMessage), isFolder);
                             this.el = string.Format(a.y.ajk(), this.el, this._FunctionerrorMessage);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
@@ -524,7 +524,7 @@ namespace ListUpdaterEngine
                             {
                                 // Unlike the folder branch, this does not check that the column
                                 // exists. A missing column throws and ends in the catch below.
-                                string lookupContentType = this.en[this.gl.Metadata.FileContentType].ToString();
+                                string lookupContentType = this.en[this._taskSettings.Metadata.FileContentType].ToString();
                                 this.el = this.ApplyContentType(itemUpdate, lookupContentType, isFolder);
                             }
                             else
@@ -785,11 +785,11 @@ namespace ListUpdaterEngine
             {
                 if (this.ImportedMetadataTable != null)
                 {
-                    if (this.gl.IsBatchFileUsedAsLookupFile)
+                    if (this._taskSettings.IsBatchFileUsedAsLookupFile)
                     {
                         // When the batch file doubles as the lookup file, its first row is always
                         // used and the key is ignored. An empty table throws and is logged.
-                        result = new DataRow[1] { this.gl.Lookup.axl.Rows[0] };
+                        result = new DataRow[1] { this._taskSettings.Lookup.axl.Rows[0] };
                     }
                     else
                     {

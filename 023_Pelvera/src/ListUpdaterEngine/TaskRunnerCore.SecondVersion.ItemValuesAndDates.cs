@@ -205,7 +205,7 @@ namespace ListUpdaterEngine
                         {
                             if (field.GetFieldTypeName() == a.y.tg() || field.GetFieldTypeName() == a.y.ajg())
                             {
-                                da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gl.Lookup.UserTemplateName, true, false);
+                                da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                                 if (da != null && da.PermissionsMapping.UsersList.Count > 0)
                                 {
                                     // The value is split on ';' into names. Empty entries are kept
@@ -240,7 +240,7 @@ namespace ListUpdaterEngine
                                             // This overwrites da with the domain template. Later
                                             // names in the same value still loop over the
                                             // usersList captured above.
-                                            da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gl.Lookup.DomainTemplateName, false, true);
+                                            da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                                             if (da != null && !string.IsNullOrEmpty(sourceValue))
                                             {
                                                 domainsList = da.PermissionsMapping.DomainsList;
@@ -339,7 +339,7 @@ namespace ListUpdaterEngine
             string modifiedFormat;
             string modifiedSource;
             RemoteSiteModel.RemoteListField modifiedField;
-            if (gl.Metadata.ImportFileCreatedDate)
+            if (_taskSettings.Metadata.ImportFileCreatedDate)
             {
                 createdText = "";
                 createdError = "";
@@ -356,7 +356,7 @@ namespace ListUpdaterEngine
                     // source-document date was read, and the write step further down depends on
                     // that.
                     createdDateUtc = minDate;
-                    SystemDateUpdateOptions createdOption = gl.Metadata.FileCreatedDateOptions;
+                    SystemDateUpdateOptions createdOption = _taskSettings.Metadata.FileCreatedDateOptions;
                     switch (createdOption)
                     {
                         case SystemDateUpdateOptions.Now:
@@ -368,7 +368,7 @@ namespace ListUpdaterEngine
                             {
                                 // The fixed date is parsed with the current UI culture. A string
                                 // saved under one culture may fail to parse under another.
-                                createdDate = DateTime.Parse(gl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(_taskSettings.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch (Exception ex)
                             {
@@ -376,7 +376,7 @@ namespace ListUpdaterEngine
                                 parts[0] = a.y.akj();
                                 parts[1] = ex.Message;
                                 parts[2] = a.y.akk();
-                                parts[3] = gl.Metadata.FileCreatedDate;
+                                parts[3] = _taskSettings.Metadata.FileCreatedDate;
                                 parts[4] = a.y.yt();
                                 createdError = string.Concat(parts);
                                 // On a parse failure the time falls back to now and the error is
@@ -390,9 +390,9 @@ namespace ListUpdaterEngine
                             createdDate = DateTime.Now;
                             if (en != null)
                             {
-                                if (ImportedMetadataTable.Columns.Contains(gl.Metadata.FileCreatedDate))
+                                if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileCreatedDate))
                                 {
-                                    createdText = en[gl.Metadata.FileCreatedDate].ToString();
+                                    createdText = en[_taskSettings.Metadata.FileCreatedDate].ToString();
                                 }
                                 else
                                 {
@@ -400,12 +400,12 @@ namespace ListUpdaterEngine
                                     // can also fail the exact-format parse and replace the error
                                     // below.
                                     createdText = DateTime.Now.ToString();
-                                    createdError = string.Concat(a.y.yo(), gl.Metadata.FileCreatedDate, a.y.yp());
+                                    createdError = string.Concat(a.y.yo(), _taskSettings.Metadata.FileCreatedDate, a.y.yp());
                                 }
                                 // The date and time formats are joined with zd. When both are
                                 // empty the trimmed format is empty, and the culture's lenient
                                 // Parse is used instead of ParseExact.
-                                createdFormat = string.Concat(gl.Lookup.DateFormat, a.y.zd(), gl.Lookup.TimeFormat);
+                                createdFormat = string.Concat(_taskSettings.Lookup.DateFormat, a.y.zd(), _taskSettings.Lookup.TimeFormat);
                                 try
                                 {
                                     if (createdFormat.Trim() == "")
@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
                                 {
                                     string[] parts = new string[6];
                                     parts[0] = a.y.ys();
-                                    parts[1] = gl.Metadata.FileCreatedDate;
+                                    parts[1] = _taskSettings.Metadata.FileCreatedDate;
                                     parts[2] = a.y.akl();
                                     parts[3] = ex.Message;
                                     parts[4] = a.y.zd();
@@ -453,7 +453,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            createdError = string.Concat(a.y.ajt(), gl.Metadata.FileCreatedDateOptions.ToString(), a.y.akm());
+                            createdError = string.Concat(a.y.ajt(), _taskSettings.Metadata.FileCreatedDateOptions.ToString(), a.y.akm());
                             break;
                     }
                     // The alternate date applies only in the um mode with settings present. An aje
@@ -534,7 +534,7 @@ namespace ListUpdaterEngine
                     RHTEP = jv(a.y.akp(), createdError);
                 }
             }
-            if (gl.Metadata.ImportFileModifiedDate)
+            if (_taskSettings.Metadata.ImportFileModifiedDate)
             {
                 modifiedText = "";
                 modifiedError = "";
@@ -546,7 +546,7 @@ namespace ListUpdaterEngine
                 modifiedError = CheckServiceStatusForSystemDate(true, false);
                 if (string.IsNullOrEmpty(modifiedError))
                 {
-                    switch (gl.Metadata.FileModifiedDateOptions)
+                    switch (_taskSettings.Metadata.FileModifiedDateOptions)
                     {
                         case SystemDateUpdateOptions.Now:
                             dl = DateTime.Now;
@@ -555,7 +555,7 @@ namespace ListUpdaterEngine
                             dl = DateTime.MinValue;
                             try
                             {
-                                dl = DateTime.Parse(gl.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
+                                dl = DateTime.Parse(_taskSettings.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
                             }
                             catch (Exception ex)
                             {
@@ -563,7 +563,7 @@ namespace ListUpdaterEngine
                                 parts[0] = a.y.akj();
                                 parts[1] = ex.Message;
                                 parts[2] = a.y.akk();
-                                parts[3] = gl.Metadata.FileModifiedDate;
+                                parts[3] = _taskSettings.Metadata.FileModifiedDate;
                                 parts[4] = a.y.yt();
                                 modifiedError = string.Concat(parts);
                                 dl = DateTime.Now;
@@ -573,16 +573,16 @@ namespace ListUpdaterEngine
                             dl = DateTime.Now;
                             if (en != null)
                             {
-                                if (ImportedMetadataTable.Columns.Contains(gl.Metadata.FileModifiedDate))
+                                if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileModifiedDate))
                                 {
-                                    modifiedText = en[gl.Metadata.FileModifiedDate].ToString();
+                                    modifiedText = en[_taskSettings.Metadata.FileModifiedDate].ToString();
                                 }
                                 else
                                 {
                                     modifiedText = DateTime.Now.ToString();
-                                    modifiedError = string.Concat(a.y.yo(), gl.Metadata.FileModifiedDate, a.y.yp());
+                                    modifiedError = string.Concat(a.y.yo(), _taskSettings.Metadata.FileModifiedDate, a.y.yp());
                                 }
-                                modifiedFormat = string.Concat(gl.Lookup.DateFormat, a.y.zd(), gl.Lookup.TimeFormat);
+                                modifiedFormat = string.Concat(_taskSettings.Lookup.DateFormat, a.y.zd(), _taskSettings.Lookup.TimeFormat);
                                 try
                                 {
                                     if (modifiedFormat.Trim() == "")
@@ -598,7 +598,7 @@ namespace ListUpdaterEngine
                                 {
                                     string[] parts = new string[6];
                                     parts[0] = a.y.ys();
-                                    parts[1] = gl.Metadata.FileModifiedDate;
+                                    parts[1] = _taskSettings.Metadata.FileModifiedDate;
                                     parts[2] = a.y.akl();
                                     parts[3] = ex.Message;
                                     parts[4] = a.y.zd();
@@ -632,7 +632,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            modifiedError = string.Concat(a.y.ajt(), gl.Metadata.FileModifiedDateOptions.ToString(), a.y.akr());
+                            modifiedError = string.Concat(a.y.ajt(), _taskSettings.Metadata.FileModifiedDateOptions.ToString(), a.y.akr());
                             break;
                     }
                     if (!string.IsNullOrEmpty(modifiedError) && cz != null && _taskType == a.y.um())

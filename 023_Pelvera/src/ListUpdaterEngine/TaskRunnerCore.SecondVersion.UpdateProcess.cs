@@ -50,21 +50,21 @@ namespace ListUpdaterEngine
                         // row null, and the row is then logged as unreadable.
                         if ((_taskType == 
                         a.y.um() && 
-                         gl.IsBatchFileUsedAsLookupFile))
+                         _taskSettings.IsBatchFileUsedAsLookupFile))
                         {
-                            _actionSource = gl.Lookup.MetadataFile;
+                            _actionSource = _taskSettings.Lookup.MetadataFile;
                             // Each row is fetched as a one-row page, so Rows[0] is always the row
                             // at rowIndex. A failed read is caught below and also leaves row null.
-                            gl.Lookup.ReadPage(rowIndex,1,false);
-                            row = gl.Lookup.axl.Rows[0];
+                            _taskSettings.Lookup.ReadPage(rowIndex,1,false);
+                            row = _taskSettings.Lookup.axl.Rows[0];
                         }
                         else if ((_taskType == 
                          a.y.ώ() || _taskType == 
                          a.y.Э()))
                         {
-                            _actionSource = gl.DestinationSite.TargetLibraryUrl.Trim();
-                            gl.UpdateItems.ReadPage(rowIndex,1,false);
-                            row = gl.UpdateItems.axz.Rows[0];
+                            _actionSource = _taskSettings.DestinationSite.TargetLibraryUrl.Trim();
+                            _taskSettings.UpdateItems.ReadPage(rowIndex,1,false);
+                            row = _taskSettings.UpdateItems.axz.Rows[0];
                         }
                        
                     }
@@ -109,9 +109,9 @@ namespace ListUpdaterEngine
                         {
                                 try
                                 {
-                                    gu = gl.Metadata.ReferenceColumn;
-                                    actionColumnName = gl.Metadata.ActionColumn;
-                                    attachmentColumn = gl.Metadata.AttachmentColumn;
+                                    gu = _taskSettings.Metadata.ReferenceColumn;
+                                    actionColumnName = _taskSettings.Metadata.ActionColumn;
+                                    attachmentColumn = _taskSettings.Metadata.AttachmentColumn;
 
                                     // Path and FileLoc are optional columns. A missing column or
                                     // DBNull gives an empty string, never null.
@@ -127,7 +127,7 @@ namespace ListUpdaterEngine
                                     // The reference value is read only when the reference option
                                     // is on. When it is off, both gv and fj are cleared, so
                                     // nothing from the previous row stays in them.
-                                    if (gl.Metadata.ReferenceOption)
+                                    if (_taskSettings.Metadata.ReferenceOption)
                                     {
                                         fj = string.Empty;
                                         if ( row.Table.Columns.IndexOf(gu) != -1)
@@ -145,7 +145,7 @@ namespace ListUpdaterEngine
                                     // When the action or attachment column is absent, rowAction or
                                     // rowAttachment keeps whatever the previous row set, because neither
                                     // is reset for each row here.
-                                    if (gl.Metadata.MixedActionOption)
+                                    if (_taskSettings.Metadata.MixedActionOption)
                                     {
                                         if (row.Table.Columns.IndexOf(actionColumnName) != -1)
                                         {
@@ -153,7 +153,7 @@ namespace ListUpdaterEngine
                                         }
                                     }
                                     
-                                    if (gl.Metadata.AttachmentOption)
+                                    if (_taskSettings.Metadata.AttachmentOption)
                                     {
                                         if (row.Table.Columns.IndexOf(attachmentColumn) != -1)
                                         {
@@ -173,12 +173,12 @@ namespace ListUpdaterEngine
                                 try
                                 {
                                     
-                                    if (gl.Metadata.MixedActionOption)
+                                    if (_taskSettings.Metadata.MixedActionOption)
                                     {
                                         // The version-suppress flag is cleared on every
                                         // mixed-action row. Only the minor-version actions set it
                                         // again, so it never carries over from an earlier row.
-                                        gl.FileOptions.VersionSuppressRequired=false;
+                                        _taskSettings.FileOptions.VersionSuppressRequired=false;
                                         // An empty action cell leaves gx as it was, so the row
                                         // runs with the previous row's action.
                                         if (!string.IsNullOrEmpty(rowAction))
@@ -211,7 +211,7 @@ namespace ListUpdaterEngine
                                             case "add new minor version":
                                             case "save as minor version":
                                                 gx = ItemActionOptions.Update;
-                                                gl.FileOptions.VersionSuppressRequired=true;
+                                                _taskSettings.FileOptions.VersionSuppressRequired=true;
                                                 break;
                                             case "delete":
                                                     gx = ItemActionOptions.Delete;
@@ -229,7 +229,7 @@ namespace ListUpdaterEngine
                                     {
                                     // With one action for all rows, the model's action is turned
                                     // into the update action. OverwriteVersion becomes Update.
-                                    switch(gl.Metadata.ItemAction)
+                                    switch(_taskSettings.Metadata.ItemAction)
                                     {
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.CreateNew:
                                                 gx = ItemActionOptions.CreateNew;
@@ -256,7 +256,7 @@ namespace ListUpdaterEngine
                                                 // ones, the common Action property decides instead.
                                                 // Continue becomes Update and Delete becomes Delete.
                                                 // Anything else gives None.
-                                                switch (gl.GetActionType())
+                                                switch (_taskSettings.GetActionType())
                                                 {
                                                     case BaseActionType.Continue :
                                                         gx = ItemActionOptions.Update;
@@ -354,38 +354,38 @@ namespace ListUpdaterEngine
                                 }
                                 else if (gv=="Delete Folder Items Instantly")
                                 {
-                                    gl.FolderOptions.ProcessAllFolders = true;
-                                    gl.FolderOptions.ProcessFolderItems = true;
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gl.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }
                                 else if (gv=="Delete Folder Items Later")
                                 {
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = true;
-                                    gl.FolderOptions.ProcessTopLevelOnly = true;
-                                    gl.FolderOptions.ProcessAllFolders = false;
-                                    gl.FolderOptions.ProcessFolderItems = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = true;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
                                 else if (gv=="Delete Top-Level Non-Folder Items")
                                 {
-                                    gl.FolderOptions.ProcessAllFolders = true;
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gl.FolderOptions.ProcessTopLevelOnly = false;
-                                    gl.FolderOptions.ProcessFolderItems = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
                                 else if (gv=="Delete Item but Keep Folders Intact")
                                 {
-                                    gl.FolderOptions.ProcessFolderItems = true;
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gl.FolderOptions.ProcessTopLevelOnly = false;
-                                    gl.FolderOptions.ProcessAllFolders = false;                                
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = false;                                
                                 }
                                 else
                                 {
-                                    gl.FolderOptions.ProcessAllFolders = true;
-                                    gl.FolderOptions.ProcessFolderItems = true;
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gl.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }								
                             }
                         }
@@ -464,8 +464,8 @@ namespace ListUpdaterEngine
                                 gk = new RemoteConnection.WebConnection(
                                     cq
                                     , cr(), IpjYiZ 
-                                    , gl.DestinationSite.Provider, null);
-                                    gk.UseClientObjectModel(gl.DestinationSite.UseCsomApi);
+                                    , _taskSettings.DestinationSite.Provider, null);
+                                    gk.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                                     
                                     // GetList opens the site for the path. On failure it returns
                                     // null and may put a reason into siteError.
@@ -509,7 +509,7 @@ namespace ListUpdaterEngine
                                                         a.y.xz(), 
                                                         "nxZDiZ.ExecUpdateDataSource",
                                                         "No Reference Column Found and Duplicate Test Option was Set to Reference" );
-                                                        gl.Metadata.ReferenceOption = false;
+                                                        _taskSettings.Metadata.ReferenceOption = false;
                                                     }
                                                     else
                                                     {
@@ -635,7 +635,7 @@ namespace ListUpdaterEngine
                                 {
                                     // When folder creation is off, fl stays null and the row goes
                                     // on to processing with a null target.
-                                    if ((gl.FolderOptions.CreateUnavailableFolders) ) 
+                                    if ((_taskSettings.FolderOptions.CreateUnavailableFolders) ) 
                                     {
                                         if (!(jo(ref folder )))
                                         {
