@@ -52,7 +52,7 @@ namespace ListUpdaterEngine
                             // With MappingOption 0 and a row column of the same name, the raw cell
                             // is used as it is and is not trimmed. Every other case goes through
                             // the column mappings.
-                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)_taskSettings.Lookup.MappingOption == 0)
                             {
                                 value = row[column.ColumnName].ToString();
                             }
@@ -111,7 +111,7 @@ namespace ListUpdaterEngine
                         {
                             // The user template is loaded again for each failing field and stored
                             // in this.dx. A null result skips user mapping.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                             if (this.dx != null)
                             {
                                 var users = this.dx.PermissionsMapping.UsersList;
@@ -138,7 +138,7 @@ namespace ListUpdaterEngine
                         {
                             // If the field still fails, the domain template is loaded. The value
                             // is split by the helper into a domain part and an account part.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                             if (this.dx != null)
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;
@@ -350,7 +350,7 @@ namespace ListUpdaterEngine
                         }
                         if (!string.IsNullOrEmpty(error))
                         {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                             if (this.dx != null)
                             {
                                 var users = this.dx.PermissionsMapping.UsersList;
@@ -372,7 +372,7 @@ namespace ListUpdaterEngine
 
                         if (!string.IsNullOrEmpty(error))
                         {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                             if (this.dx != null)
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;
@@ -642,7 +642,7 @@ namespace ListUpdaterEngine
             {
                 if (field != null)
                 {
-                    if (string.Compare(fl.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                    if (string.Compare(_taskSettings.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                     {
                         // CreateNew and OverwriteItem write the reference column. For
                         // UpdateOrCreate the item decides. Any other action value falls through
@@ -720,7 +720,7 @@ namespace ListUpdaterEngine
 
                         if (_taskType == u.ua())
                         {
-                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)_taskSettings.Lookup.MappingOption == 0)
                             {
                                 value = row[column.ColumnName].ToString();
                             }
@@ -772,7 +772,7 @@ namespace ListUpdaterEngine
                         }
                         if (!string.IsNullOrEmpty(error))
                         {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                             if (this.dx != null)
                             {
                                 var users = this.dx.PermissionsMapping.UsersList;
@@ -794,7 +794,7 @@ namespace ListUpdaterEngine
 
                         if (!string.IsNullOrEmpty(error))
                         {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                             if (this.dx != null)
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;

@@ -29,8 +29,8 @@ namespace ListUpdaterEngine
                 // The reset applies only when the user chose to overwrite, either for existing
                 // files or for files checked out by others. With any other option the current
                 // state is kept.
-                if (fl.FileOptions.Option == ExistingFileSettingsOptions.Overwrite ||
-                    fl.FileOptions.UserCheckedOutAction == CheckedOutUserOptions.Overwrite)
+                if (_taskSettings.FileOptions.Option == ExistingFileSettingsOptions.Overwrite ||
+                    _taskSettings.FileOptions.UserCheckedOutAction == CheckedOutUserOptions.Overwrite)
                 {
                     file.__nbcc0a91c7bd58cc4d081c7cc();
                 }
@@ -67,16 +67,16 @@ namespace ListUpdaterEngine
                 return;
             }
 
-            // In this mode the settings already in fl are used as they stand. In other modes dv's
-            // settings are first copied into fl, and the step is skipped when dv is null.
-            if (fl.GetTaskType() == u.º())
+            // In this mode the settings already in _taskSettings are used as they stand. In other modes dv's
+            // settings are first copied into _taskSettings, and the step is skipped when dv is null.
+            if (_taskSettings.GetTaskType() == u.º())
             {
                 Hd6Am(file);
             }
             else if (dv != null)
             {
-                fl.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
-                fl.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
+                _taskSettings.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
+                _taskSettings.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
                 Hd6Am(file);
             }
 
@@ -96,12 +96,12 @@ namespace ListUpdaterEngine
             }
             else if (dv != null)
             {
-                fl.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
-                fl.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
-                fl.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
-                fl.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
-                fl.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
-                fl.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
+                _taskSettings.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
+                _taskSettings.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
+                _taskSettings.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
+                _taskSettings.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
+                _taskSettings.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
+                _taskSettings.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
                 jp(file);
             }
 
@@ -111,12 +111,12 @@ namespace ListUpdaterEngine
             }
             else if (dv != null)
             {
-                fl.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
-                fl.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
-                fl.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
-                fl.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
-                fl.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
-                fl.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
+                _taskSettings.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
+                _taskSettings.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
+                _taskSettings.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
+                _taskSettings.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
+                _taskSettings.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
+                _taskSettings.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
                 jq(file);
             }
 
@@ -129,10 +129,10 @@ namespace ListUpdaterEngine
             }
             else if (dv != null)
             {
-                fl.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
-                fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
-                fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
-                fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
+                _taskSettings.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
+                _taskSettings.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
+                _taskSettings.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
+                _taskSettings.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
                 approvalStatusError = jw(true);
             }
 
@@ -140,7 +140,7 @@ namespace ListUpdaterEngine
             // fg keep their earlier values.
             if (approvalStatusError == "")
             {
-                switch (fl.Metadata.FileContentApprovalStatus)
+                switch (_taskSettings.Metadata.FileContentApprovalStatus)
                 {
                     case ContentApprovalStatusOptions.Default:
                         approvalStatusError = "";
@@ -153,13 +153,13 @@ namespace ListUpdaterEngine
                             // If the configured column is missing from the source table, an error
                             // naming the column is built instead of reading the row. A blank
                             // column name can therefore end up in the message.
-                            if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            if (rows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
                             {
-                                approvalStatusError = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                                approvalStatusError = js(rows[0][_taskSettings.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
                             else
                             {
-                                approvalStatusError = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                                approvalStatusError = string.Concat(u.aaq(), _taskSettings.Metadata.FileContentApprovalStatusColumnName, u.aar());
                             }
                             fg = "";
                         }
@@ -169,16 +169,16 @@ namespace ListUpdaterEngine
                         // Any value other than Default or MapFromColumn is cast straight to
                         // SPContentApprovalStatusType. The two enums must therefore keep matching
                         // numeric values.
-                        ff = (SPContentApprovalStatusType)fl.Metadata.FileContentApprovalStatus;
+                        ff = (SPContentApprovalStatusType)_taskSettings.Metadata.FileContentApprovalStatus;
                         fg = "";
                         break;
                 }
 
                 // Default forces Pending with an empty comment, so approver comments are evaluated
                 // only for explicit statuses.
-                if (fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                if (_taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
-                    switch (fl.Metadata.FileApproverCommentsOption)
+                    switch (_taskSettings.Metadata.FileApproverCommentsOption)
                     {
                         case ApproverCommentOptions.None:
                             fg = "";
@@ -187,13 +187,13 @@ namespace ListUpdaterEngine
                             // If the comment column is missing or no row matched, fg keeps
                             // whatever the status switch set, which is an empty string in every
                             // branch that ran.
-                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusComment))
                             {
-                                fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
+                                fg = rows[0][_taskSettings.Metadata.FileContentApprovalStatusComment].ToString();
                             }
                             break;
                         default:
-                            fg = jx(fl.Metadata.FileContentApprovalStatusComment, true);
+                            fg = jx(_taskSettings.Metadata.FileContentApprovalStatusComment, true);
                             break;
                     }
                 }
@@ -205,8 +205,8 @@ namespace ListUpdaterEngine
             }
             else if (dv != null)
             {
-                fl.FileOptions.DefaultCheckInCommentOption = dv.MetadataSettings.CheckInCommentOption;
-                fl.FileOptions.CheckInComments = dv.MetadataSettings.CheckInComments;
+                _taskSettings.FileOptions.DefaultCheckInCommentOption = dv.MetadataSettings.CheckInCommentOption;
+                _taskSettings.FileOptions.CheckInComments = dv.MetadataSettings.CheckInComments;
                 RNqCc(file);
             }
 
@@ -306,14 +306,14 @@ namespace ListUpdaterEngine
                 return;
             }
 
-            if (fl.GetTaskType() == u.º())
+            if (_taskSettings.GetTaskType() == u.º())
             {
                 Hd6Am(item, false);
             }
             else if (dv != null)
             {
-                fl.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
-                fl.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
+                _taskSettings.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
+                _taskSettings.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
                 Hd6Am(item, false);
             }
 
@@ -332,12 +332,12 @@ namespace ListUpdaterEngine
             }
             else if (dv != null)
             {
-                fl.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
-                fl.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
-                fl.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
-                fl.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
-                fl.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
-                fl.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
+                _taskSettings.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
+                _taskSettings.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
+                _taskSettings.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
+                _taskSettings.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
+                _taskSettings.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
+                _taskSettings.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
                 jp(item);
             }
 
@@ -347,12 +347,12 @@ namespace ListUpdaterEngine
             }
             else if (dv != null)
             {
-                fl.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
-                fl.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
-                fl.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
-                fl.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
-                fl.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
-                fl.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
+                _taskSettings.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
+                _taskSettings.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
+                _taskSettings.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
+                _taskSettings.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
+                _taskSettings.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
+                _taskSettings.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
                 jq(item);
             }
 
@@ -363,11 +363,11 @@ namespace ListUpdaterEngine
             }
             else if (dv != null)
             {
-                fl.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
-                fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
-                fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
-                fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
-                // Here jw runs after dv's approval settings are copied into fl, as in the file
+                _taskSettings.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
+                _taskSettings.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
+                _taskSettings.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
+                _taskSettings.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
+                // Here jw runs after dv's approval settings are copied into _taskSettings, as in the file
                 // overload.
                 approvalStatusError = jw(true);
             }
@@ -377,7 +377,7 @@ namespace ListUpdaterEngine
             bool isOnline = item.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePointOnline;
             if (approvalStatusError == "" || (isOnline && dv != null))
             {
-                switch (fl.Metadata.FileContentApprovalStatus)
+                switch (_taskSettings.Metadata.FileContentApprovalStatus)
                 {
                     case ContentApprovalStatusOptions.Default:
                         approvalStatusError = "";
@@ -387,39 +387,39 @@ namespace ListUpdaterEngine
                     case ContentApprovalStatusOptions.MapFromColumn:
                         if (rows != null && rows.Length != 0)
                         {
-                            if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            if (rows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
                             {
-                                approvalStatusError = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                                approvalStatusError = js(rows[0][_taskSettings.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
                             else
                             {
-                                approvalStatusError = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                                approvalStatusError = string.Concat(u.aaq(), _taskSettings.Metadata.FileContentApprovalStatusColumnName, u.aar());
                             }
                             fg = "";
                         }
                         break;
                     default:
                         approvalStatusError = "";
-                        ff = (SPContentApprovalStatusType)fl.Metadata.FileContentApprovalStatus;
+                        ff = (SPContentApprovalStatusType)_taskSettings.Metadata.FileContentApprovalStatus;
                         fg = "";
                         break;
                 }
 
-                if (fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                if (_taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
-                    switch (fl.Metadata.FileApproverCommentsOption)
+                    switch (_taskSettings.Metadata.FileApproverCommentsOption)
                     {
                         case ApproverCommentOptions.None:
                             fg = "";
                             break;
                         case ApproverCommentOptions.MapFromColumn:
-                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusComment))
                             {
-                                fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
+                                fg = rows[0][_taskSettings.Metadata.FileContentApprovalStatusComment].ToString();
                             }
                             break;
                         default:
-                            fg = jx(fl.Metadata.FileContentApprovalStatusComment, true);
+                            fg = jx(_taskSettings.Metadata.FileContentApprovalStatusComment, true);
                             break;
                     }
                 }
@@ -427,7 +427,7 @@ namespace ListUpdaterEngine
                 // The status and comment are written as item fields only when this check on the
                 // item passes and the status is explicit. A Default status leaves the fields
                 // untouched.
-                if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && _taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
                     item.StageMetadataValue(u.τ(), ff.ToString());
                     item.StageMetadataValue(u.μ(), fg);
@@ -594,7 +594,7 @@ namespace ListUpdaterEngine
                     {
                         // A satisfied rule sets dy only if the setting that matches the action
                         // imports on satisfaction. Otherwise dy keeps its prior value.
-                        if ((_taskType == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        if ((_taskType == u.º() && gc == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -607,17 +607,17 @@ namespace ListUpdaterEngine
                         {
                             if (gc == ItemActionOptions.Delete)
                             {
-                                if (!fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                                if (!_taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
                                 {
                                     dy = true;
                                 }
                             }
-                            else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                            else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                             {
                                 dy = true;
                             }
                         }
-                        else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -790,7 +790,7 @@ namespace ListUpdaterEngine
                     ruleResult = lh(out ruleMessage);
                     if (ruleResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        if ((_taskType == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        if ((_taskType == u.º() && gc == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -801,17 +801,17 @@ namespace ListUpdaterEngine
                         {
                             if (gc == ItemActionOptions.Delete)
                             {
-                                if (!fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                                if (!_taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
                                 {
                                     dy = true;
                                 }
                             }
-                            else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                            else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                             {
                                 dy = true;
                             }
                         }
-                        else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -946,7 +946,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return !fl.Metadata.DoesContinueWithWarnings && ubryP;
+                return !_taskSettings.Metadata.DoesContinueWithWarnings && ubryP;
             }
         }
 
@@ -970,7 +970,7 @@ namespace ListUpdaterEngine
             if (!ee)
             {
                 ee = true;
-                switch (fl.FileOptions.Option)
+                switch (_taskSettings.FileOptions.Option)
                 {
                     case ExistingFileSettingsOptions.DontOverwrite:
                         // DontOverwrite returns true with status 2 and adds the progress share.
@@ -1019,7 +1019,7 @@ namespace ListUpdaterEngine
                     case ExistingFileSettingsOptions.CreateNewVersion:
                         if (file.__n3a58cf484cbab43c1b6169c8())
                         {
-                            switch (fl.FileOptions.UserCheckedOutAction)
+                            switch (_taskSettings.FileOptions.UserCheckedOutAction)
                             {
                                 case CheckedOutUserOptions.LeaveAsIs:
                                     // LeaveAsIs skips the file and counts it in hl. This branch

@@ -18,18 +18,18 @@ namespace ListUpdaterEngine {
         {
             try
             {
-                switch (this.fl.FileOptions.DefaultCheckInCommentOption)
+                switch (this._taskSettings.FileOptions.DefaultCheckInCommentOption)
                 {
                     case Pelvera.DocKIT.Controls.CheckInCommentOptions.CommentsFromXml:
                         this.ev = document.__n53024a1aa48d930a7d22293a();
                         break;
                     case Pelvera.DocKIT.Controls.CheckInCommentOptions.FixedValue:
-                        this.ev = this.fl.FileOptions.CheckInComments;
+                        this.ev = this._taskSettings.FileOptions.CheckInComments;
                         break;
                     case Pelvera.DocKIT.Controls.CheckInCommentOptions.FromMetadataColumn:
-                        if (this.ImportedMetadataTable.Columns.Contains(this.fl.FileOptions.CheckInComments))
+                        if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.FileOptions.CheckInComments))
                         {
-                            this.ev = this.fe[this.fl.FileOptions.CheckInComments].ToString();
+                            this.ev = this.fe[this._taskSettings.FileOptions.CheckInComments].ToString();
                         }
                         break;
                 }
@@ -103,9 +103,9 @@ namespace ListUpdaterEngine {
                                     // so success stays true and the later steps still run. Without
                                     // it but with UUlxKZ, SaveMetadata runs first and qu is called
                                     // afterwards with true, even if SaveMetadata failed.
-                                    if (this.fl.FileOptions.VersionSuppressRequired == true)
+                                    if (this._taskSettings.FileOptions.VersionSuppressRequired == true)
                                     {
-                                        this.fs.qu(file, this.fl.FileOptions.VersionSuppressRequired);
+                                        this.fs.qu(file, this._taskSettings.FileOptions.VersionSuppressRequired);
                                     }
                                     else
                                     {
@@ -244,7 +244,7 @@ namespace ListUpdaterEngine {
                     }
                     // With ReferenceOption set, processing stops after the first item in this
                     // mode. Traversal, disposal and the progress step below are not reached.
-                    if ((this.fl.Metadata.ReferenceOption == true))
+                    if ((this._taskSettings.Metadata.ReferenceOption == true))
                     {
                         return false;
                     }
@@ -255,7 +255,7 @@ namespace ListUpdaterEngine {
                     // folder traversal for delete is on. The result of jk is returned, so child
                     // handling is skipped.
                     if (((item.Equals(this.VfFML) == false) 
-                                    && (this.fl.FolderOptions.TraverseFolderForDeleteAction == 0)))
+                                    && (this._taskSettings.FolderOptions.TraverseFolderForDeleteAction == 0)))
                     {
                         if (this.jc(item, item.GetFullUrl(), isLibrary))
                         {
@@ -277,18 +277,18 @@ namespace ListUpdaterEngine {
             // With ProcessTopLevelOnly set, the descent into hv is stopped in ua mode only when
             // traversal for delete is on. In other modes it is stopped only when
             // ProcessRootFolderOnly is also set. Otherwise nZeH5 is cleared before descending.
-            if ((this.fl.FolderOptions.ProcessTopLevelOnly == true))
+            if ((this._taskSettings.FolderOptions.ProcessTopLevelOnly == true))
             {
                 if ((this._taskType == u.ua()))
                 {
-                    if ((this.fl.FolderOptions.TraverseFolderForDeleteAction != 0))
+                    if ((this._taskSettings.FolderOptions.TraverseFolderForDeleteAction != 0))
                     {
                         return false;
                     }
                 }
                 else
                 {
-                    if ((this.fl.FolderOptions.ProcessRootFolderOnly == true))
+                    if ((this._taskSettings.FolderOptions.ProcessRootFolderOnly == true))
                     {
                         return false;
                     }
@@ -299,7 +299,7 @@ namespace ListUpdaterEngine {
             // With ProcessWithFolderStructure set, the folder itself is deleted after hv has
             // handled its contents. VfFML is never deleted here and jc must accept the item. The
             // same hu test and -800 marking are used as above.
-            if (((this.fl.FolderOptions.ProcessWithFolderStructure == true) 
+            if (((this._taskSettings.FolderOptions.ProcessWithFolderStructure == true) 
                         && ((this.gc == ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
                         && ((item.Equals(this.VfFML) == false) 
                         && this.jc(item, item.GetFullUrl(), isLibrary)))))
@@ -342,7 +342,7 @@ namespace ListUpdaterEngine {
                 {
                     // The name comparison ignores case and uses the invariant culture, so "Ref"
                     // and "REF" match.
-                    if ((string.Compare(this.fl.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                    if ((string.Compare(this._taskSettings.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                     {
                         switch (this.gc)
                         {
@@ -429,7 +429,7 @@ namespace ListUpdaterEngine {
                         if ((this._taskType == u.ua()))
                         {
                             if (((this.ImportedMetadataTable.Columns.Contains(column.ColumnName) == true) 
-                                        && (this.fl.Lookup.MappingOption == 0)))
+                                        && (this._taskSettings.Lookup.MappingOption == 0)))
                             {
                                 // The row's column names use '#' where field names have '.'. For
                                 // example, field "Doc.Type" is read from row column "Doc#Type".
@@ -492,7 +492,7 @@ namespace ListUpdaterEngine {
                             // After a failed conversion the user template is loaded again for each
                             // field. The raw value is looked up case-insensitively. With no match,
                             // nothing is retried and the error stands.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             if ((this.dx != null))
                             {
                                 usersList = this.dx.PermissionsMapping.UsersList;
@@ -515,7 +515,7 @@ namespace ListUpdaterEngine {
                         {
                             // The domain template is tried last, only when the user mapping did
                             // not clear the error.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             if ((this.dx != null))
                             {
                                 domainsList = this.dx.PermissionsMapping.DomainsList;
@@ -775,7 +775,7 @@ namespace ListUpdaterEngine {
                         {
                             // dx is replaced with the domain template here, so the next column's
                             // user step works with the domain template's settings.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             if ((this.dx != null))
                             {
                                 domainsList = this.dx.PermissionsMapping.DomainsList;
@@ -839,7 +839,7 @@ namespace ListUpdaterEngine {
             {
                 if ((isFolder == true))
                 {
-                    foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this.fl.FolderMetadataColumns)
+                    foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this._taskSettings.FolderMetadataColumns)
                     {
                         if ((column.ColumnName.Trim() == folderColumn.ColumnName.Trim()))
                         {
@@ -848,7 +848,7 @@ namespace ListUpdaterEngine {
                     }
                     return false;
                 }
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this.fl.FileMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this._taskSettings.FileMetadataColumns)
                 {
                     if ((column.ColumnName.Trim() == fileColumn.ColumnName.Trim()))
                     {
@@ -867,7 +867,7 @@ namespace ListUpdaterEngine {
         {
             if ((this._taskType == u.º()))
             {
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this.fl.FolderMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this._taskSettings.FolderMetadataColumns)
                 {
                     if ((column.ColumnName.Trim() == folderColumn.ColumnName.Trim()))
                     {
@@ -886,7 +886,7 @@ namespace ListUpdaterEngine {
         {
             if ((this._taskType == u.º()))
             {
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this.fl.FileMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this._taskSettings.FileMetadataColumns)
                 {
                     if ((column.ColumnName.Trim() == fileColumn.ColumnName.Trim()))
                     {

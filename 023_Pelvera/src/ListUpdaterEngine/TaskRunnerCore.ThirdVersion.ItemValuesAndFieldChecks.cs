@@ -194,7 +194,7 @@ namespace ListUpdaterEngine
                         // user matches, jn is not called again and the earlier error stands.
                         if(! String.IsNullOrEmpty(errorMessage))
                         {
-                            dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                             
                             if(dx != null)
                             {
@@ -221,7 +221,7 @@ namespace ListUpdaterEngine
                         // the mapped user.
                         if(! String.IsNullOrEmpty(errorMessage))
                         {
-                            dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                             
                             if(dx != null)
                             {
@@ -420,11 +420,11 @@ namespace ListUpdaterEngine
             bool alternateDateApplied = false;
             if(validationError == "")
             {
-                if(fl.Metadata.ImportFileCreatedDate)
+                if(_taskSettings.Metadata.ImportFileCreatedDate)
                 {
                     string createdDateValue = "";
                     string createdDateError = "";
-                    switch(fl.Metadata.FileCreatedDateOptions)
+                    switch(_taskSettings.Metadata.FileCreatedDateOptions)
                     {
                         case SystemDateUpdateOptions.None:
                             
@@ -441,11 +441,11 @@ namespace ListUpdaterEngine
                                 // Custom dates are parsed with the current culture, so the same
                                 // text can give a different date on machines with different
                                 // regional settings.
-                                createdDate = DateTime.Parse(fl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(_taskSettings.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch(Exception ex)
                             {
-                                createdDateError = u.akk() + ex.Message + u.akl() + fl.Metadata.FileCreatedDate + u.aaf();
+                                createdDateError = u.akk() + ex.Message + u.akl() + _taskSettings.Metadata.FileCreatedDate + u.aaf();
                                 createdDate = DateTime.MinValue;
                             }
                             break;
@@ -459,21 +459,21 @@ namespace ListUpdaterEngine
                                 // When the configured column is missing, the current time is used
                                 // as the text to parse, and an error is still recorded. That error
                                 // can start the alternate-date fallback below.
-                                if(ImportedMetadataTable.Columns.Contains(fl.Metadata.FileCreatedDate))
+                                if(ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileCreatedDate))
                                 {
-                                    createdDateValue = fe[fl.Metadata.FileCreatedDate].ToString();
+                                    createdDateValue = fe[_taskSettings.Metadata.FileCreatedDate].ToString();
                                 }
                                 else
                                 {
                                     createdDateValue = DateTime.Now.ToString();
-                                    createdDateError = u.aaq() + fl.Metadata.FileCreatedDate + u.aar();
+                                    createdDateError = u.aaq() + _taskSettings.Metadata.FileCreatedDate + u.aar();
                                 }
                                 
                                 // Date and time formats are joined with u.vz(). When the result
                                 // trims to empty, a culture-aware parse is used. Otherwise
                                 // ParseExact with the invariant culture requires the text to match
                                 // the format exactly.
-                                string dateTimeFormat = fl.Lookup.DateFormat + u.vz() + fl.Lookup.TimeFormat;
+                                string dateTimeFormat = _taskSettings.Lookup.DateFormat + u.vz() + _taskSettings.Lookup.TimeFormat;
                                 
                                 try
                                 {
@@ -488,7 +488,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(createdDateValue);
+                                    createdDateError = u.zh() + _taskSettings.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(createdDateValue);
                                     createdDate = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
@@ -517,7 +517,7 @@ namespace ListUpdaterEngine
                             
                         default:
                             
-                            createdDateError = u.ajw() + fl.Metadata.FileCreatedDateOptions.ToString() + u.akn();
+                            createdDateError = u.ajw() + _taskSettings.Metadata.FileCreatedDateOptions.ToString() + u.akn();
                             break;
                     }
                     
@@ -557,11 +557,11 @@ namespace ListUpdaterEngine
                 
                 // The modified date follows the same rules as the created date, using the
                 // FileModifiedDate settings and writing to ei.
-                if(fl.Metadata.ImportFileModifiedDate)
+                if(_taskSettings.Metadata.ImportFileModifiedDate)
                 {
                     string modifiedDateValue = "";
                     string modifiedDateError = "";
-                    switch(fl.Metadata.FileModifiedDateOptions)
+                    switch(_taskSettings.Metadata.FileModifiedDateOptions)
                     {
                         case SystemDateUpdateOptions.None:
                             ei = DateTime.MinValue;
@@ -570,11 +570,11 @@ namespace ListUpdaterEngine
                             ei = DateTime.MinValue;
                             try
                             {
-                                ei = DateTime.Parse(fl.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
+                                ei = DateTime.Parse(_taskSettings.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
                             }
                             catch(Exception ex)
                             {
-                                modifiedDateError = u.akk() + ex.Message + u.akl() + fl.Metadata.FileModifiedDate + u.aaf();
+                                modifiedDateError = u.akk() + ex.Message + u.akl() + _taskSettings.Metadata.FileModifiedDate + u.aaf();
                                 ei = DateTime.MinValue;
                             }
                             break;
@@ -583,17 +583,17 @@ namespace ListUpdaterEngine
                             ei = DateTime.MinValue;
                             if(fe != null)
                             {
-                                if(ImportedMetadataTable.Columns.Contains(fl.Metadata.FileModifiedDate))
+                                if(ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileModifiedDate))
                                 {
-                                    modifiedDateValue = fe[fl.Metadata.FileModifiedDate].ToString();
+                                    modifiedDateValue = fe[_taskSettings.Metadata.FileModifiedDate].ToString();
                                 }
                                 else
                                 {
                                     modifiedDateValue = DateTime.Now.ToString();
-                                    modifiedDateError = u.aaq() + fl.Metadata.FileModifiedDate + u.aar();
+                                    modifiedDateError = u.aaq() + _taskSettings.Metadata.FileModifiedDate + u.aar();
                                 }
                                 
-                                string modifiedDateFormat = fl.Lookup.DateFormat + u.vz() + fl.Lookup.TimeFormat;
+                                string modifiedDateFormat = _taskSettings.Lookup.DateFormat + u.vz() + _taskSettings.Lookup.TimeFormat;
                                 
                                 try
                                 {
@@ -608,7 +608,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(modifiedDateValue);
+                                    modifiedDateError = u.zh() + _taskSettings.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(modifiedDateValue);
                                     ei = DateTime.MinValue;
                                     
                                     MetadataValidationMessage = kp(MetadataValidationMessage, modifiedDateError);
@@ -633,7 +633,7 @@ namespace ListUpdaterEngine
                             break;
                             
                         default:
-                            modifiedDateError = u.ajw() + fl.Metadata.FileModifiedDateOptions.ToString() + u.akq();
+                            modifiedDateError = u.ajw() + _taskSettings.Metadata.FileModifiedDateOptions.ToString() + u.akq();
                             break;
                     }
                     

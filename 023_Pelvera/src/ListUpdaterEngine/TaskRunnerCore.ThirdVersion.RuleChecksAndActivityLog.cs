@@ -489,12 +489,12 @@ namespace ListUpdaterEngine
         {
             try
             {
-                // Only errors listed in fl.ErrorNumbers are counted, and only while
-                // fl.Metadata.CountAsError holds. Any other result restarts the count at this
+                // Only errors listed in _taskSettings.ErrorNumbers are counted, and only while
+                // _taskSettings.Metadata.CountAsError holds. Any other result restarts the count at this
                 // error.
-                if (fl.ErrorNumbers.Contains(ResultNumber))
+                if (_taskSettings.ErrorNumbers.Contains(ResultNumber))
                 {
-                    if (gr == ResultNumber && fl.Metadata.CountAsError)
+                    if (gr == ResultNumber && _taskSettings.Metadata.CountAsError)
                     {
                         sameErrorCount++;
                     }

@@ -20,8 +20,8 @@ namespace ListUpdaterEngine
             {
                 // Either flag turns on the whole import-condition path. The row setters check the
                 // same pair.
-                this.ge = this.fl.UpdateRuleSettings.ApplyImportCondition;
-                this.ZISES = this.fl.DeleteRuleSettings.ApplyImportCondition;
+                this.ge = this._taskSettings.UpdateRuleSettings.ApplyImportCondition;
+                this.ZISES = this._taskSettings.DeleteRuleSettings.ApplyImportCondition;
 
                 if (this.ge || this.ZISES)
                 {
@@ -56,8 +56,8 @@ namespace ListUpdaterEngine
 
                     try
                     {
-                        List<UpdateRules> updateRules = this.fl.metadataRules;
-                        List<DeleteRules> deleteRules = this.fl.deleteRules;
+                        List<UpdateRules> updateRules = this._taskSettings.metadataRules;
+                        List<DeleteRules> deleteRules = this._taskSettings.deleteRules;
 
                         // A null or empty rule list leaves the filter for that action unset.
                         // When both are present, the update result is kept and combined with
@@ -139,7 +139,7 @@ namespace ListUpdaterEngine
 
                     // This runs on every pass, so gf also stays false whenever the folder content
                     // type option is DoNotShowContentType.
-                    this.gf = this.gf && fl.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
+                    this.gf = this.gf && _taskSettings.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
                     // gg is rewritten on every pass with the filter built so far. After the loop
                     // it holds the full expression. After an exception it holds only the rules
                     // that completed.
@@ -177,7 +177,7 @@ namespace ListUpdaterEngine
                             this.gf = false;
                         }
                     }
-                    this.gf = this.gf && fl.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
+                    this.gf = this.gf && _taskSettings.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
                     // The delete expression is kept in deleteRuleFilter, apart from the update expression in
                     // gg.
                     this.deleteRuleFilter = filter.ToString().Trim();
@@ -231,7 +231,7 @@ namespace ListUpdaterEngine
             try
             {
                 this.umLokZ = true;
-                List<UpdateRules> updateRules = this.fl.metadataRules;
+                List<UpdateRules> updateRules = this._taskSettings.metadataRules;
                 foreach (UpdateRules rule in updateRules)
                 {
                     if (rule.SubRules != null)

@@ -33,7 +33,7 @@ namespace ListUpdaterEngine
 
                 dr = _folderMetadataTable.NewRow();
 
-                foreach (FolderMetadata folderColumn in fl.FolderMetadataColumns)
+                foreach (FolderMetadata folderColumn in _taskSettings.FolderMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = folderColumn.ColumnName;
@@ -43,21 +43,21 @@ namespace ListUpdaterEngine
                 }
                 // The value row is added only when columns exist, so a table with no columns has
                 // no rows.
-                if (fl.FolderMetadataColumns != null && fl.FolderMetadataColumns.Count > 0)
+                if (_taskSettings.FolderMetadataColumns != null && _taskSettings.FolderMetadataColumns.Count > 0)
                 {
                     _folderMetadataTable.Rows.Add(dr);
                 }
 
 
                 dr = _fileMetadataTable.NewRow();
-                foreach (FileMetadata fileColumn in fl.FileMetadataColumns)
+                foreach (FileMetadata fileColumn in _taskSettings.FileMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = fileColumn.ColumnName;
                     _fileMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = fileColumn.Value;
                 }
-                if (fl.FileMetadataColumns != null && fl.FileMetadataColumns.Count > 0)
+                if (_taskSettings.FileMetadataColumns != null && _taskSettings.FileMetadataColumns.Count > 0)
                 {
                     _fileMetadataTable.Rows.Add(dr);
 
@@ -97,7 +97,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                if (fl.UpdateItems.ry(fl.BatchOptions.BatchFileName, fl.BatchOptions.BatchSheetName, out hq))
+                if (_taskSettings.UpdateItems.ry(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out hq))
                 {
 
                     fu = u.xv();
@@ -123,7 +123,7 @@ namespace ListUpdaterEngine
                   ex.Message);
                 // A missing batch file gets its own status text. Other read errors show the
                 // exception message.
-                if (!File.Exists(fl.BatchOptions.BatchFileName))
+                if (!File.Exists(_taskSettings.BatchOptions.BatchFileName))
                 {
                     fu = u.ada();
                 }
@@ -161,7 +161,7 @@ namespace ListUpdaterEngine
             try
             {
                 site = processor.ConnectToWeb(listUrl, ref errorMessage);
-                site.SetButtonSettings(fl.Metadata.AllowFillInSettings);
+                site.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
                 listObject = site.GetList(listUrl);
 
                 if (listObject != null)
@@ -171,7 +171,7 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            listObject.SetButtonSettings(fl.Metadata.AllowFillInSettings);
+                            listObject.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
                             __nd696e69bc17857f94b8e2375.TaskManager bvc = new __nd696e69bc17857f94b8e2375.TaskManager();
                             listObject.SetDefaultTaxonomyFetchCount(bvc.MaxTaxonomyRetrieveCount());
                             UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = bvc.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
@@ -221,7 +221,7 @@ namespace ListUpdaterEngine
 
                     // The list parses dates with the lookup date format, then u.vz(), then the
                     // time format.
-                    listObject.__n9d60999e0873437f81ae32ae(fl.Lookup.DateFormat + u.vz() + fl.Lookup.TimeFormat);
+                    listObject.__n9d60999e0873437f81ae32ae(_taskSettings.Lookup.DateFormat + u.vz() + _taskSettings.Lookup.TimeFormat);
                     
                     // Any item processor from an earlier list is dropped. PrepareItemProcessor
                     // builds a new one for this list.
@@ -330,7 +330,7 @@ namespace ListUpdaterEngine
 
                 }
                 fp = new eVnf1Z(
-                    this.fq, this.fl,
+                    this.fq, this._taskSettings,
                      this.fm, this.fn, this.HCi25, DHnxq, verifySystemUserUpdate);
                 // The flag is cleared after the processor exists and before items run.
                 // ProcessItems depends on that fresh state.
@@ -854,9 +854,9 @@ namespace ListUpdaterEngine
                 string value = functionRow[u.abn()].ToString();
                 string dateFormat = string.Empty;
 
-                if (fl != null)
+                if (_taskSettings != null)
                 {
-                    dateFormat = fl.Lookup.DateFormat;
+                    dateFormat = _taskSettings.Lookup.DateFormat;
 
                 }
                 if (value != null && value.Contains(u.abo()))
@@ -885,9 +885,9 @@ namespace ListUpdaterEngine
                 string monthFormat = functionRow[u.abq()].ToString();
                 string dateFormat = string.Empty;
 
-                if (fl != null)
+                if (_taskSettings != null)
                 {
-                    dateFormat = fl.Lookup.DateFormat;
+                    dateFormat = _taskSettings.Lookup.DateFormat;
                 }
 
                 string month = string.Empty;
@@ -1003,7 +1003,7 @@ namespace ListUpdaterEngine
                 DateTime secondDate = DateTime.Now;
                 string firstValue = functionRow[u.abn()].ToString();
                 string secondValue = functionRow[u.abq()].ToString();
-                string dateFormat = fl.Lookup.DateFormat;
+                string dateFormat = _taskSettings.Lookup.DateFormat;
 
                 // A field without a column reference is parsed as a date here. Column references
                 // are read and parsed below.
@@ -1212,7 +1212,7 @@ namespace ListUpdaterEngine
             {
                 // Version suppression applies only under the update-version policy, and only when
                 // the file options request it.
-                return this.gc == VersioningPolicyOptions.UpdateVersion && this.fl.FileOptions.VersionSuppressRequired;
+                return this.gc == VersioningPolicyOptions.UpdateVersion && this._taskSettings.FileOptions.VersionSuppressRequired;
             }
         }
 

@@ -6,8 +6,8 @@ namespace ListUpdaterEngine {
     
     /// <summary>
     /// Decides the created-by and modified-by users for the current migrated file. Settings come
-    /// from fl.Metadata, fallback settings come from dv, and the mapping templates come from
-    /// fl.Lookup. The resolved names and lookup results are kept in eKgRG/er (created by) and et/es
+    /// from _taskSettings.Metadata, fallback settings come from dv, and the mapping templates come from
+    /// _taskSettings.Lookup. The resolved names and lookup results are kept in eKgRG/er (created by) and et/es
     /// (modified by).
     /// </summary>
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct {
@@ -27,15 +27,15 @@ namespace ListUpdaterEngine {
             this.eg = false;
             string createdByUser = "";
             if ((preCheckMessage == "")) {
-                if (this.fl.Metadata.ImportFileCreatedBy) {
+                if (this._taskSettings.Metadata.ImportFileCreatedBy) {
                     string createdByError = "";
-                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions createdByOption = this.fl.Metadata.FileCreatedByOptions;
+                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions createdByOption = this._taskSettings.Metadata.FileCreatedByOptions;
                     switch (createdByOption) {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.eKgRG = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
-                            this.eKgRG = this.fl.Metadata.FileCreatedBy;
+                            this.eKgRG = this._taskSettings.Metadata.FileCreatedBy;
                             // A lookup result equal to u.ahc() counts as "user not found" in this
                             // overload. The overload below treats any result of zero or less as
                             // not found.
@@ -49,15 +49,15 @@ namespace ListUpdaterEngine {
                             // When fe is null, nothing runs here. There is no lookup and no error,
                             // and eKgRG keeps whatever value it already held.
                             if ((this.fe != null)) {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileCreatedBy)) {
-                                    this.eKgRG = this.fe[this.fl.Metadata.FileCreatedBy].ToString();
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileCreatedBy)) {
+                                    this.eKgRG = this.fe[this._taskSettings.Metadata.FileCreatedBy].ToString();
                                 }
                                 else {
                                     // A missing column does not stop the lookup on the next line.
                                     // That lookup uses whatever eKgRG already holds, and if it
                                     // fails, its error replaces this message.
                                     createdByError = (u.aaq() 
-                                                + (this.fl.Metadata.FileCreatedBy + u.aar()));
+                                                + (this._taskSettings.Metadata.FileCreatedBy + u.aar()));
                                 }
                                 this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
@@ -70,7 +70,7 @@ namespace ListUpdaterEngine {
                             // MigrationUser has no case for created by, so choosing it ends up
                             // here as an error.
                             createdByError = (u.ajw() 
-                                        + (this.fl.Metadata.FileCreatedByOptions.ToString() + u.ajx()));
+                                        + (this._taskSettings.Metadata.FileCreatedByOptions.ToString() + u.ajx()));
                             break;
                     }
                     // The originally resolved name is captured before any fallback. The user and
@@ -104,7 +104,7 @@ namespace ListUpdaterEngine {
                         if ((!string.IsNullOrEmpty(createdByError) && (this.eg == false))) {
                             // The user mapping is tried only while an error remains and the
                             // alternate user was not used.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             List<Pelvera.DocKIT.Controls.MappingUsers> lstMappingUser = this.dx.PermissionsMapping.UsersList;
                             string destinationUserName = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers user in lstMappingUser) {
@@ -130,7 +130,7 @@ namespace ListUpdaterEngine {
                         if ((!string.IsNullOrEmpty(createdByError) && (this.eg == false))) {
                             // The domain mapping is the last fallback and runs under the same
                             // condition as the user mapping.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
                             __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
@@ -172,19 +172,19 @@ namespace ListUpdaterEngine {
                         }
                     }
                 }
-                if (this.fl.Metadata.ImportFileModifiedBy) {
+                if (this._taskSettings.Metadata.ImportFileModifiedBy) {
                     string modifiedByError = "";
                     // Created-by and modified-by resolve independently, so eg is reset here before
                     // the modified-by fallbacks.
                     this.eg = false;
                     string modifiedByUser = "";
-                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions modifiedByOption = this.fl.Metadata.FileModifiedByOptions;
+                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions modifiedByOption = this._taskSettings.Metadata.FileModifiedByOptions;
                     switch (modifiedByOption) {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.et = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
-                            this.et = this.fl.Metadata.FileModifiedBy;
+                            this.et = this._taskSettings.Metadata.FileModifiedBy;
                             this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
@@ -193,12 +193,12 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileModifiedBy)) {
-                                    this.et = this.fe[this.fl.Metadata.FileModifiedBy].ToString();
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileModifiedBy)) {
+                                    this.et = this.fe[this._taskSettings.Metadata.FileModifiedBy].ToString();
                                 }
                                 else {
                                     modifiedByError = (u.aaq() 
-                                                + (this.fl.Metadata.FileModifiedBy + u.aar()));
+                                                + (this._taskSettings.Metadata.FileModifiedBy + u.aar()));
                                 }
                                 this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.es == u.ahc())) {
@@ -219,7 +219,7 @@ namespace ListUpdaterEngine {
                             break;
                         default:
                             modifiedByError = (u.ajw() 
-                                        + (this.fl.Metadata.FileModifiedByOptions.ToString() + u.akd()));
+                                        + (this._taskSettings.Metadata.FileModifiedByOptions.ToString() + u.akd()));
                             break;
                     }
                     modifiedByUser = this.et;
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine {
                             modifiedByError = (modifiedByError + u.ajl());
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             List<Pelvera.DocKIT.Controls.MappingUsers> lstMappingUser = this.dx.PermissionsMapping.UsersList;
                             string destinationUserName = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers user in lstMappingUser) {
@@ -266,7 +266,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
                             __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
@@ -308,7 +308,7 @@ namespace ListUpdaterEngine {
                 this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                 // With the TakeAction fail-safe, dz is also set. What dz triggers is handled
                 // elsewhere.
-                if ((this.fl.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
+                if ((this._taskSettings.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
                     this.dz = true;
                 }
             }
@@ -323,7 +323,7 @@ namespace ListUpdaterEngine {
             string preCheckMessage = "";
             preCheckMessage = jv(true);
             if ((preCheckMessage == "")) {
-                if (this.fl.Metadata.ImportFileCreatedBy) {
+                if (this._taskSettings.Metadata.ImportFileCreatedBy) {
                     string createdByError = "";
                     // The ID keeps the result of the latest successful lookup. If a later fallback
                     // makes no lookup, the earlier ID is still the one checked and written.
@@ -331,13 +331,13 @@ namespace ListUpdaterEngine {
                     string alternateError = string.Empty;
                     this.eg = false;
                     string createdByUser = "";
-                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions createdByOption = this.fl.Metadata.FileCreatedByOptions;
+                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions createdByOption = this._taskSettings.Metadata.FileCreatedByOptions;
                     switch (createdByOption) {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.eKgRG = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
-                            this.eKgRG = this.fl.Metadata.FileCreatedBy;
+                            this.eKgRG = this._taskSettings.Metadata.FileCreatedBy;
                             this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             // A result that converts to zero or less means the user was not found.
                             createdByUserId = Convert.ToInt32(this.er);
@@ -348,12 +348,12 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileCreatedBy)) {
-                                    this.eKgRG = this.fe[this.fl.Metadata.FileCreatedBy].ToString();
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileCreatedBy)) {
+                                    this.eKgRG = this.fe[this._taskSettings.Metadata.FileCreatedBy].ToString();
                                 }
                                 else {
                                     createdByError = (u.aaq() 
-                                                + (this.fl.Metadata.FileCreatedBy + u.aar()));
+                                                + (this._taskSettings.Metadata.FileCreatedBy + u.aar()));
                                 }
                                 this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
@@ -365,7 +365,7 @@ namespace ListUpdaterEngine {
                             break;
                         default:
                             createdByError = (u.ajw() 
-                                        + (this.fl.Metadata.FileCreatedByOptions.ToString() + u.ajx()));
+                                        + (this._taskSettings.Metadata.FileCreatedByOptions.ToString() + u.ajx()));
                             break;
                     }
                     createdByUser = this.eKgRG;
@@ -406,7 +406,7 @@ namespace ListUpdaterEngine {
                             createdByError = (createdByError + u.akj());
                         }
                         if ((!string.IsNullOrEmpty(createdByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             List<Pelvera.DocKIT.Controls.MappingUsers> lstMappingUser = this.dx.PermissionsMapping.UsersList;
                             string destinationUserName = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers user in lstMappingUser) {
@@ -434,7 +434,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                         if ((!string.IsNullOrEmpty(createdByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
                             __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
@@ -494,7 +494,7 @@ namespace ListUpdaterEngine {
                 }
                 // Modified by follows the same steps as created by, with its own eg reset, its own
                 // messages, and the extra MigrationUser option.
-                if (this.fl.Metadata.ImportFileModifiedBy) {
+                if (this._taskSettings.Metadata.ImportFileModifiedBy) {
                     string modifiedByError = "";
                     int modifiedByUserId = 0;
                     // A failure of the alternate user is kept apart here, so a failed alternate
@@ -502,13 +502,13 @@ namespace ListUpdaterEngine {
                     string alternateModifiedError = string.Empty;
                     this.eg = false;
                     string modifiedByUser = "";
-                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions modifiedByOption = this.fl.Metadata.FileModifiedByOptions;
+                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions modifiedByOption = this._taskSettings.Metadata.FileModifiedByOptions;
                     switch (modifiedByOption) {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.et = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
-                            this.et = this.fl.Metadata.FileModifiedBy;
+                            this.et = this._taskSettings.Metadata.FileModifiedBy;
                             this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
@@ -518,12 +518,12 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileModifiedBy)) {
-                                    this.et = this.fe[this.fl.Metadata.FileModifiedBy].ToString();
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileModifiedBy)) {
+                                    this.et = this.fe[this._taskSettings.Metadata.FileModifiedBy].ToString();
                                 }
                                 else {
                                     modifiedByError = (u.aaq() 
-                                                + (this.fl.Metadata.FileModifiedBy + u.aar()));
+                                                + (this._taskSettings.Metadata.FileModifiedBy + u.aar()));
                                 }
                                 this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 // A result of zero or less counts as not found, just as for
@@ -548,7 +548,7 @@ namespace ListUpdaterEngine {
                             break;
                         default:
                             modifiedByError = (u.ajw() 
-                                        + (this.fl.Metadata.FileModifiedByOptions.ToString() + u.akd()));
+                                        + (this._taskSettings.Metadata.FileModifiedByOptions.ToString() + u.akd()));
                             break;
                     }
                     modifiedByUser = this.et;
@@ -583,7 +583,7 @@ namespace ListUpdaterEngine {
                             modifiedByError = (modifiedByError + u.akj());
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             List<Pelvera.DocKIT.Controls.MappingUsers> lstMappingUser = this.dx.PermissionsMapping.UsersList;
                             string destinationUserName = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers user in lstMappingUser) {
@@ -609,7 +609,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
                             __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
@@ -669,7 +669,7 @@ namespace ListUpdaterEngine {
                 // TakeAction, dz is set.
                 this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, preCheckMessage);
                 this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
-                if ((this.fl.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
+                if ((this._taskSettings.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
                     this.dz = true;
                 }
             }

@@ -591,7 +591,7 @@ namespace ListUpdaterEngine {
             System.Data.DataRow[] rows = null;
             try {
                 if (ImportedMetadataTable != null) {
-                    if (fl.IsBatchFileUsedAsLookupFile) {
+                    if (_taskSettings.IsBatchFileUsedAsLookupFile) {
                         // The first table wins when present. If its flag is off, the second table
                         // is not tried and null is returned.
                         rows = new System.Data.DataRow[] { ImportedMetadataTable.Rows[0] };
