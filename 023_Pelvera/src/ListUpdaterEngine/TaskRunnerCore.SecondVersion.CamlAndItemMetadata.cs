@@ -408,10 +408,10 @@ namespace ListUpdaterEngine
 			this.el = "";
 			this.en = null;
 			this.go = new List<RemoteSiteModel.RemoteListField>();
-			// The default approval status is Pending, or Draft when the gp check passes.
+			// The default approval status is Pending, or Draft when the _destinationList check passes.
 			// ApplyItemMetadata can later override this.
 			this.eo = SPContentApprovalStatusType.Pending;
-			if (this.gp.__n1c5b1d8e326d96069b1abf1a())
+			if (this._destinationList.__n1c5b1d8e326d96069b1abf1a())
 			{
 				this.eo = SPContentApprovalStatusType.Draft;
 			}
@@ -588,7 +588,7 @@ namespace ListUpdaterEngine
 				this.qsvqbZ = false;
 				if (this._taskType == a.y.ώ())
 				{
-					this.approvalStatusError = this.iy(true, this.gp);
+					this.approvalStatusError = this.iy(true, this._destinationList);
 				}
 				else if (this.cz != null)
 				{
@@ -596,7 +596,7 @@ namespace ListUpdaterEngine
 					this._taskSettings.Metadata.FileContentApprovalStatusColumnName = this.cz.MetadataSettings.FileContentApprovalStatusColumnName;
 					this._taskSettings.Metadata.FileApproverCommentsOption = this.cz.MetadataSettings.FileApproverCommentsOption;
 					this._taskSettings.Metadata.FileContentApprovalStatusComment = this.cz.MetadataSettings.FileContentApprovalStatusComment;
-					this.approvalStatusError = this.iy(true, this.gp);
+					this.approvalStatusError = this.iy(true, this._destinationList);
 				}
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
 				// or when the list's version family is RealTime and cz is set. When approvalStatusError is
@@ -663,7 +663,7 @@ namespace ListUpdaterEngine
 					}
 					// A non-empty approvalStatusError here means the requested status could not be used. An
 					// alternate status other than the aje value is tried next when cz is set; if no
-					// alternate is configured, a fixed message is chosen based on gp. In both cases
+					// alternate is configured, a fixed message is chosen based on _destinationList. In both cases
 					// dj marks the result as a final message.
 					if (!string.IsNullOrEmpty(this.approvalStatusError) && this.cz != null)
 					{
@@ -684,7 +684,7 @@ namespace ListUpdaterEngine
 						else
 						{
 							this.dj = true;
-							if (this.gp.__n1c5b1d8e326d96069b1abf1a())
+							if (this._destinationList.__n1c5b1d8e326d96069b1abf1a())
 							{
 								this.approvalStatusError = a.y.anf();
 							}
@@ -774,7 +774,7 @@ namespace ListUpdaterEngine
 			{
 				try
 				{
-					foreach (RemoteSiteModel.RemoteListField field in this.gp.GetListFields())
+					foreach (RemoteSiteModel.RemoteListField field in this._destinationList.GetListFields())
 					{
 						if (field != null && field.q4CKF() && this.gs.FieldNames.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{

@@ -131,13 +131,13 @@ namespace ListUpdaterEngine
                 this.qsvqbZ = false;
                 if ((_taskType == a.y.ώ()))
                 {
-                    this.approvalStatusError = this.iy(true, this.gp);
+                    this.approvalStatusError = this.iy(true, this._destinationList);
                 }
                 else
                 {
                     if ((null != this.cz))
                     {
-                        this.approvalStatusError = this.iy(true, this.gp);
+                        this.approvalStatusError = this.iy(true, this._destinationList);
                         this._taskSettings.Metadata.FolderContentApprovalStatus = this.cz.MetadataSettings.FolderContentApprovalStatus;
                         this._taskSettings.Metadata.FolderContentApprovalStatusColumnName = this.cz.MetadataSettings.FolderContentApprovalStatusColumnName;
                         this._taskSettings.Metadata.FolderApproverCommentsOption = this.cz.MetadataSettings.FolderApproverCommentsOption;
@@ -227,7 +227,7 @@ namespace ListUpdaterEngine
                             else
                             {
                                 this.dj = true;
-                                if (this.gp.__n1c5b1d8e326d96069b1abf1a())
+                                if (this._destinationList.__n1c5b1d8e326d96069b1abf1a())
                                 {
                                     this.approvalStatusError = a.y.alo();
                                 }
@@ -327,7 +327,7 @@ namespace ListUpdaterEngine
             {
                 if ((this.gs != null))
                 {
-                    foreach (RemoteSiteModel.RemoteListField mappedColumn in this.gp.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField mappedColumn in this._destinationList.GetListFields())
                     {
                         // A column is checked only if it is non-null, q4CKF() is true, it is
                         // listed in gs, GetDefaultValue() is empty, and it is not already a value in
@@ -786,16 +786,16 @@ namespace ListUpdaterEngine
                     // is then reset to Utc. A field value is written as Utc.
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        RemoteSiteModel.RemoteListField createdColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
+                        RemoteSiteModel.RemoteListField createdColumn = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
-                            this.gp.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
                             e.GetListItems().StageMetadataValue(createdColumn, this.qPBhn.ToString(a.y.akq()));
-                            this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else
                         {
-                            this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
                             e.GetListItems().StageMetadataValue(createdColumn, this.dn.ToString(a.y.akq()));
                         }
                     }
@@ -947,16 +947,16 @@ namespace ListUpdaterEngine
                     }
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        RemoteSiteModel.RemoteListField modifiedColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
+                        RemoteSiteModel.RemoteListField modifiedColumn = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ua());
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
-                            this.gp.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
                             e.GetListItems().StageMetadataValue(modifiedColumn, this.dp.ToString(a.y.akq()));
-                            this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else
                         {
-                            this.gp.SetDateTimeKind(System.DateTimeKind.Utc);
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
                             e.GetListItems().StageMetadataValue(modifiedColumn, this.dq.ToString(a.y.akq()));
                         }
                     }

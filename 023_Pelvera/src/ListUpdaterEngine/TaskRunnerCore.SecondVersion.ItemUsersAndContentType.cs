@@ -38,7 +38,7 @@ namespace ListUpdaterEngine
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
                             this.eKgRG = this._taskSettings.Metadata.FileCreatedBy;
-                            this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             // The resolver's result is converted to an integer, and any value of
                             // zero or less counts as "user not found".
                             createdById = System.Convert.ToInt32(this.dv);
@@ -65,7 +65,7 @@ namespace ListUpdaterEngine
                                 }
                                 if (string.IsNullOrEmpty(createdByError))
                                 {
-                                    this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                    this.dv = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                     createdById = System.Convert.ToInt32(this.dv);
                                     if (createdById <= 0)
                                     {
@@ -90,7 +90,7 @@ namespace ListUpdaterEngine
                         // steps are skipped.
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileCreatedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dv = this.gp.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this._destinationList.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             createdById = System.Convert.ToInt32(this.dv);
                             if (createdById <= 0)
                             {
@@ -132,7 +132,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dv = this.gp.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this._destinationList.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -180,7 +180,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dv = this.gp.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this._destinationList.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -208,7 +208,7 @@ namespace ListUpdaterEngine
                     // positive.
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField authorField = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.Ί());
+                        RemoteSiteModel.RemoteListField authorField = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.Ί());
                         // The first clause adds nothing to the second. The write depends only on
                         // createdById > 0, as in the editor block below.
                         if ((string.IsNullOrEmpty(createdByError) && createdById > 0) || createdById > 0)
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
                             this.dx = this._taskSettings.Metadata.FileModifiedBy;
-                            this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this._destinationList.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -263,7 +263,7 @@ namespace ListUpdaterEngine
                                 }
                                 if (string.IsNullOrEmpty(modifiedByError))
                                 {
-                                    this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                    this.dw = this._destinationList.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                     modifiedById = System.Convert.ToInt32(this.dw);
                                     if (modifiedById <= 0)
                                     {
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileModifiedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dw = this.gp.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this._destinationList.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -330,7 +330,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dw = this.gp.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this._destinationList.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -369,7 +369,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dw = this.gp.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this._destinationList.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                     }
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField editorField = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.Ώ());
+                        RemoteSiteModel.RemoteListField editorField = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.Ώ());
                         // As for the author field, the editor is written only for a strictly
                         // positive id.
                         if ((string.IsNullOrEmpty(modifiedByError) && modifiedById > 0) || modifiedById > 0)
@@ -427,11 +427,11 @@ namespace ListUpdaterEngine
                     switch (this._taskSettings.Metadata.FolderContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
-                            if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
+                            if (this._destinationList.GetContentTypes() != null && this._destinationList.GetContentTypes().Count > 0)
                             {
                                 // The Default option sets gs to the list's first content type and
                                 // writes nothing to the item.
-                                this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
+                                this.gs = this._destinationList.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
@@ -507,9 +507,9 @@ namespace ListUpdaterEngine
                     switch (this._taskSettings.Metadata.FileContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
-                            if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
+                            if (this._destinationList.GetContentTypes() != null && this._destinationList.GetContentTypes().Count > 0)
                             {
-                                this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
+                                this.gs = this._destinationList.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
@@ -529,9 +529,9 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
+                                if (this._destinationList.GetContentTypes() != null && this._destinationList.GetContentTypes().Count > 0)
                                 {
-                                    this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
+                                    this.gs = this._destinationList.GetContentTypes().GetByInternalNameOrTitle(0);
                                 }
                                 else
                                 {
@@ -558,7 +558,7 @@ namespace ListUpdaterEngine
                             this.dj = true;
                             // This assumes the list has at least one content type. An empty
                             // collection throws here and is logged by the catch.
-                            this.el = a.y.ajn() + this.gp.GetContentTypes().GetByInternalNameOrTitle(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
+                            this.el = a.y.ajn() + this._destinationList.GetContentTypes().GetByInternalNameOrTitle(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
                         }
                     }
                     if (!string.IsNullOrEmpty(this.el) && !this.dj)
@@ -591,7 +591,7 @@ namespace ListUpdaterEngine
                 {
                     if (isFolder)
                     {
-                        foreach (RemoteSiteModel.ContentTypeInfo contentType in gp.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in _destinationList.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
@@ -620,7 +620,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        foreach (RemoteSiteModel.ContentTypeInfo contentType in gp.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in _destinationList.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {

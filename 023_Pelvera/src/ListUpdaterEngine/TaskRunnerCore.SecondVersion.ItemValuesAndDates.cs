@@ -31,7 +31,7 @@ namespace ListUpdaterEngine
             // sets it back to Utc, even after a caught exception.
             try
             {
-                gp.SetDateTimeKind(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 columns = null;
                 if (alternateColumns)
@@ -104,7 +104,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                gp.SetDateTimeKind(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             // Reached only after an exception in the outer block, which has already been logged.
             return string.Empty;
@@ -138,7 +138,7 @@ namespace ListUpdaterEngine
             string result;
             try
             {
-                gp.SetDateTimeKind(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 // The new list is replaced straight away by one of the two column sets below.
                 columns = new System.Collections.Generic.List<DataColumn>();
@@ -234,7 +234,7 @@ namespace ListUpdaterEngine
                                         // The resolved name is checked against the site. The afd
                                         // and ajh results lead to a retry through the domain
                                         // mapping.
-                                        lookupResult = gp.GetWeb().FindUserId(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
+                                        lookupResult = _destinationList.GetWeb().FindUserId(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
                                         if (lookupResult == a.y.afd() || lookupResult == a.y.ajh())
                                         {
                                             // This overwrites da with the domain template. Later
@@ -317,7 +317,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                gp.SetDateTimeKind(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return result;
         }
@@ -511,19 +511,19 @@ namespace ListUpdaterEngine
                     }
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        createdField = gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
+                        createdField = _destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
                         // A MinValue createdDateUtc means no source date was read. createdDate is written with
                         // the Unspecified kind so it is not shifted, and the kind is then set back
                         // to Utc.
                         if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gp.SetDateTimeKind(DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(createdField, createdDate.ToString(a.y.akq()));
-                            gp.SetDateTimeKind(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gp.SetDateTimeKind(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(createdField, createdDateUtc.ToString(a.y.akq()));
                         }
                     }
@@ -683,19 +683,19 @@ namespace ListUpdaterEngine
                     }
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        modifiedField = gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
+                        modifiedField = _destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ua());
                         // Unlike createdDateUtc, dm is never reset at the start of this method. A value
                         // from an earlier item can still hold, and it makes this branch write that
                         // stale date.
                         if (dm.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gp.SetDateTimeKind(DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(modifiedField, dl.ToString(a.y.akq()));
-                            gp.SetDateTimeKind(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gp.SetDateTimeKind(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(modifiedField, dm.ToString(a.y.akq()));
                         }
                     }

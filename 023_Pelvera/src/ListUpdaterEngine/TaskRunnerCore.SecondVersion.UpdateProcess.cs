@@ -450,11 +450,11 @@ namespace ListUpdaterEngine
                                 // The earlier site object is finished with UpdateListFieldDefinitions and disposed
                                 // before the next one opens, so only one site object is held at a
                                 // time.
-                                if (gp != null)
+                                if (_destinationList != null)
                                 {
                                     UpdateListFieldDefinitions(gq,cq);                                                 
-                                    gp.Dispose();
-                                    gp = null;
+                                    _destinationList.Dispose();
+                                    _destinationList = null;
                                 }
                                 TaskRunnerEventSource.ShowServerBusy(true);
                                 UpdateImportProcessUI();
@@ -469,22 +469,22 @@ namespace ListUpdaterEngine
                                     
                                     // GetList opens the site for the path. On failure it returns
                                     // null and may put a reason into siteError.
-                                    gp = GetList(gi,gk,ref siteError);
-                                    if ((gp != null))
+                                    _destinationList = GetList(gi,gk,ref siteError);
+                                    if ((_destinationList != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
                                         // modes run CheckMetadataRules first and call PrepareCustomMetadataRuleTableStructure only when gt is
                                         // still empty after it.
                                         if (_taskType == a.y.ώ())
                                         {
-                                            ir(gp);
+                                            ir(_destinationList);
                                             PrepareCustomMetadataRuleTableStructure();
                                             ResolveKeyField();
                                         }
                                         else 
                                         {
                                             gt = "";
-                                            ir(gp);
+                                            ir(_destinationList);
                                             CheckMetadataRules();
                                             if (string.IsNullOrEmpty(gt) )
                                             {
@@ -546,9 +546,9 @@ namespace ListUpdaterEngine
                                         CwoPMZ();
                                         // The site's own URL is remembered here, not the row path.
                                         // Later rows are compared against this URL.
-                                        previousSiteUrl = gp.GetFullUrl(); // To Remember Url
-                                        fi = gp.GetFullUrl();
-                                        FgEbh(gp);
+                                        previousSiteUrl = _destinationList.GetFullUrl(); // To Remember Url
+                                        fi = _destinationList.GetFullUrl();
+                                        FgEbh(_destinationList);
                                         fe = gi;
                                         fh = a.y.adh();
                                         ResultRemarks = "";
@@ -616,13 +616,13 @@ namespace ListUpdaterEngine
                                 // path with the root prefix removed. Otherwise the site's relative
                                 // URL is put in front of the rest of the path beyond the site URL.
                                 // This assumes the path starts with that prefix.
-                                if (string.Equals(gp.GetServerRelativePath(), "/", StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(_destinationList.GetServerRelativePath(), "/", StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    folderUrl = gi.Substring(gp.GetWeb().GetObjectUrl().Length);
+                                    folderUrl = gi.Substring(_destinationList.GetWeb().GetObjectUrl().Length);
                                 }
                                 else
                                 {
-                                    folderUrl =  gp.__nd6920f26fbc576f9aa67dc63() + gi.Substring(gp.GetFullUrl().Length);
+                                    folderUrl =  _destinationList.__nd6920f26fbc576f9aa67dc63() + gi.Substring(_destinationList.GetFullUrl().Length);
                                 }
                                 // One trailing slash is removed so the folder lookup gets a URL
                                 // with no empty last segment.
@@ -630,7 +630,7 @@ namespace ListUpdaterEngine
                                 {
                                     folderUrl = folderUrl.Substring(0,folderUrl.LastIndexOf("/"));
                                 }
-                                RemoteSiteModel.LibraryFolder folder = gp.Ifpm9(folderUrl);
+                                RemoteSiteModel.LibraryFolder folder = _destinationList.Ifpm9(folderUrl);
                                 if (!folder.ObjectExists()) // if not avail then create
                                 {
                                     // When folder creation is off, fl stays null and the row goes
@@ -739,16 +739,16 @@ namespace ListUpdaterEngine
             try
             {
                 _referenceField = null;
-                if (gp.__n44743630dc4ac83e8f128480() == 1)
+                if (_destinationList.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gp.GetListFields().GetByInternalNameOrTitle("Reference"); 
+                    _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle("Reference"); 
                 }
                 else
                 {
-                    _referenceField = gp.GetListFields().GetByInternalNameOrTitle(a.y.tv());
+                    _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(a.y.tv());
                     if ((_referenceField == null))
                     {
-                        _referenceField = gp.GetListFields().GetByInternalNameOrTitle(a.y.adf());
+                        _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(a.y.adf());
                     }
                 }
             }
@@ -773,25 +773,25 @@ namespace ListUpdaterEngine
             // All trailing slashes are removed so that "a/b/" and "a/b" hit the same cache entry.
             targetPath = targetPath.TrimEnd("/".ToCharArray());
 
-            if ((gp != null))
+            if ((_destinationList != null))
             {
                 remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown;
                 // The cache is compared ignoring case. When the path matches, the cached object
                 // and its kind are returned without any call to the server.
                 if ((gb == string.Empty || string.Compare(gb,targetPath,true, CultureInfo.InvariantCulture) != 0))
                 {
-                    if ((string.Equals(gp.GetFullUrl().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
+                    if ((string.Equals(_destinationList.GetFullUrl().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
                     {
                         remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList;
                         gb = targetPath;
-                        result = gp;
+                        result = _destinationList;
                         cachedTargetObjectType = remoteObjectType;
                         gc = result;
                     }
                     else
                     {
                         gb = targetPath;
-                        result = gp.GetObjectAtUrl(targetPath,ref remoteObjectType);  
+                        result = _destinationList.GetObjectAtUrl(targetPath,ref remoteObjectType);  
                         cachedTargetObjectType = remoteObjectType;
                         gc = result;
                     }
@@ -912,7 +912,7 @@ namespace ListUpdaterEngine
 						String subFolderUrl = string.Empty;
 
 						subFolderUrl = string.Concat(folder.RelativeUrl, "/", fileLocation);                               
-						folder = gp.Ifpm9(subFolderUrl);
+						folder = _destinationList.Ifpm9(subFolderUrl);
 						if ((!folder.ObjectExists()))
 						{
 							if ((!jo(ref folder)))
@@ -989,7 +989,7 @@ namespace ListUpdaterEngine
                 {
                     // For a list, the handler works on the list's root folder from the open site,
                     // not on the object that was passed in.
-                    RemoteSiteModel.LibraryFolder folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.RootFolder() : (targetResult as RemoteSiteModel.LibraryFolder );
+                    RemoteSiteModel.LibraryFolder folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? _destinationList.RootFolder() : (targetResult as RemoteSiteModel.LibraryFolder );
                     jp( gx,folder,true,true);                        
                     if (folder != null && !object.ReferenceEquals(folder, gc))
                     {
