@@ -402,17 +402,17 @@ namespace ListUpdaterEngine
                         {
                             // Reading row["Path"] throws when the column is absent. That failure
                             // is logged and the row is skipped.
-                            gi = (DBNull.Value.Equals(row["Path"])) ? "" : row["Path"].ToString();
+                            _destinationPath = (DBNull.Value.Equals(row["Path"])) ? "" : row["Path"].ToString();
                             // ka turns the raw path into the form used for the site and target
                             // matching below.
-                            gi = ka(gi);
-                            fi = gi;
-                            fe = gi;
+                            _destinationPath = ka(_destinationPath);
+                            fi = _destinationPath;
+                            fe = _destinationPath;
                             UpdateImportProcessUI();
                             
                             // A row with an empty path is logged and skipped before any site is
                             // opened.
-                            if ((DBNull.Value.Equals(gi) || (string.IsNullOrEmpty(gi))))
+                            if ((DBNull.Value.Equals(_destinationPath) || (string.IsNullOrEmpty(_destinationPath))))
                             {
                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                 a.y.xz(), 
@@ -434,15 +434,15 @@ namespace ListUpdaterEngine
                         
                         // fe and fi are set to the row's path again here.
                         fd = a.y.aei();
-                        fe = gi;
-                        fi = gi;
+                        fe = _destinationPath;
+                        fi = _destinationPath;
 
                         // The site is reopened only when there is no previous site, or when the
                         // path is neither equal to the previous site URL (ignoring case) nor
                         // matched by the previous URL followed by the pattern from aej. Rows under
                         // the same site reuse the open connection.
-                        if ((previousSiteUrl == string.Empty || ((string.Compare(previousSiteUrl, gi, true, CultureInfo.InvariantCulture) != 0)
-                            && (!Pelvera.Windows.Application.Text.StringFormat.IsLike(gi.ToLower(), previousSiteUrl.ToLower() + a.y.aej())))))
+                        if ((previousSiteUrl == string.Empty || ((string.Compare(previousSiteUrl, _destinationPath, true, CultureInfo.InvariantCulture) != 0)
+                            && (!Pelvera.Windows.Application.Text.StringFormat.IsLike(_destinationPath.ToLower(), previousSiteUrl.ToLower() + a.y.aej())))))
                         {
                             siteError = string.Empty;
                             try
@@ -469,7 +469,7 @@ namespace ListUpdaterEngine
                                     
                                     // GetList opens the site for the path. On failure it returns
                                     // null and may put a reason into siteError.
-                                    _destinationList = GetList(gi,gk,ref siteError);
+                                    _destinationList = GetList(_destinationPath,gk,ref siteError);
                                     if ((_destinationList != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
@@ -549,7 +549,7 @@ namespace ListUpdaterEngine
                                         previousSiteUrl = _destinationList.GetFullUrl(); // To Remember Url
                                         fi = _destinationList.GetFullUrl();
                                         FgEbh(_destinationList);
-                                        fe = gi;
+                                        fe = _destinationPath;
                                         fh = a.y.adh();
                                         ResultRemarks = "";
                                         ff = "";
@@ -596,7 +596,7 @@ namespace ListUpdaterEngine
                         }
                         // GetTargetObject returns null when the path does not resolve on the open
                         // site. fm receives the kind of object that was found.
-                        fl = GetTargetObject(gi,row,ref fm);
+                        fl = GetTargetObject(_destinationPath,row,ref fm);
                         if ((fl == null))
                         {
                             // if folder not exists then fl will be null
@@ -618,11 +618,11 @@ namespace ListUpdaterEngine
                                 // This assumes the path starts with that prefix.
                                 if (string.Equals(_destinationList.GetServerRelativePath(), "/", StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    folderUrl = gi.Substring(_destinationList.GetWeb().GetObjectUrl().Length);
+                                    folderUrl = _destinationPath.Substring(_destinationList.GetWeb().GetObjectUrl().Length);
                                 }
                                 else
                                 {
-                                    folderUrl =  _destinationList.__nd6920f26fbc576f9aa67dc63() + gi.Substring(_destinationList.GetFullUrl().Length);
+                                    folderUrl =  _destinationList.__nd6920f26fbc576f9aa67dc63() + _destinationPath.Substring(_destinationList.GetFullUrl().Length);
                                 }
                                 // One trailing slash is removed so the folder lookup gets a URL
                                 // with no empty last segment.
@@ -804,7 +804,7 @@ namespace ListUpdaterEngine
 
                 // In mode um a list or folder target can widen the action. "Delete Folder Items
                 // Later" turns any action except Delete into UpdateAll. The value "r, ar" turns
-                // Delete into DeleteAll and anything else into UpdateAll. gi is also set to the
+                // Delete into DeleteAll and anything else into UpdateAll. _destinationPath is also set to the
                 // trimmed path.
                 if ((_taskType == a.y.um()))
                 {
@@ -812,7 +812,7 @@ namespace ListUpdaterEngine
                     {
                         if (!string.IsNullOrEmpty(gv) && gx != ItemActionOptions.CreateNew)
                         {
-                            gi = targetPath;
+                            _destinationPath = targetPath;
                             if (gv == "Delete Folder Items Later")
                             {
                                 if (gx != ItemActionOptions.Delete)
@@ -1000,7 +1000,7 @@ namespace ListUpdaterEngine
                 else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem) 
                 {
                     item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
-                    SLnl6Z(gx,item,gi);                                              
+                    SLnl6Z(gx,item,_destinationPath);                                              
                     
                     if (item != null)
                     {
