@@ -461,15 +461,15 @@ namespace ListUpdaterEngine
                                 // A new request context is built for each site change. It is told
                                 // whether to use the client object model API before the site is
                                 // opened.
-                                gk = new RemoteConnection.WebConnection(
+                                _destinationRequestManager = new RemoteConnection.WebConnection(
                                     cq
                                     , cr(), IpjYiZ 
                                     , _taskSettings.DestinationSite.Provider, null);
-                                    gk.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
+                                    _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                                     
                                     // GetList opens the site for the path. On failure it returns
                                     // null and may put a reason into siteError.
-                                    _destinationList = GetList(_destinationPath,gk,ref siteError);
+                                    _destinationList = GetList(_destinationPath,_destinationRequestManager,ref siteError);
                                     if ((_destinationList != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
