@@ -541,11 +541,11 @@ namespace ListUpdaterEngine
                 return false;
             }
             else {
-                // A missing required value rejects the item with code -800 and counts it in fo.
+                // A missing required value rejects the item with code -800 and counts it in _fileErrors.
                 // Warnings gathered so far are replaced by a fixed message.
                 if ((this.dd == true))
                 {
-                    this.fo = (this.fo + 1);
+                    this._fileErrors = (this._fileErrors + 1);
                     this.ResultNumber = -800;
                     this.ff = a.y.ack();
                     this.ResultRemarks = a.y.ali();

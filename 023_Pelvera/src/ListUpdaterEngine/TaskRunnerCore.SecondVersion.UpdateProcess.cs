@@ -537,7 +537,7 @@ namespace ListUpdaterEngine
                                             ResultNumber = -700;
                                             ResultRemarks = "";
                                             ff = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
-                                            fo++;
+                                            _fileErrors++;
                                             WriteItemResult();
                                             ji();
                                             continue;
@@ -566,7 +566,7 @@ namespace ListUpdaterEngine
                                         ResultNumber = -700;
                                         ResultRemarks = errorMessage;
                                         ff = "Site or Folder not Found";
-                                        fo++;
+                                        _fileErrors++;
                                         ji();
                                         WriteItemResult();
                                         continue;
@@ -580,12 +580,12 @@ namespace ListUpdaterEngine
                                 a.y.aep(),
                                 xs.Message);                                                           
                                 // Any exception while opening the site is handled like a missing
-                                // site. The row is marked -700, counted in fo, and skipped.
+                                // site. The row is marked -700, counted in _fileErrors, and skipped.
                                 previousSiteUrl = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = xs.Message;
                                 ff = "Site or Folder not Found";                                
-                                fo++;
+                                _fileErrors++;
                                 ji();
                                 WriteItemResult();
                                 continue;
