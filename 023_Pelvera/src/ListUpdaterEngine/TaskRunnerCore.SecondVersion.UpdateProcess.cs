@@ -406,7 +406,7 @@ namespace ListUpdaterEngine
                             // ka turns the raw path into the form used for the site and target
                             // matching below.
                             _destinationPath = ka(_destinationPath);
-                            fi = _destinationPath;
+                            _actionBaseUrl = _destinationPath;
                             fe = _destinationPath;
                             UpdateImportProcessUI();
                             
@@ -432,10 +432,10 @@ namespace ListUpdaterEngine
                             continue;
                         }
                         
-                        // fe and fi are set to the row's path again here.
+                        // fe and _actionBaseUrl are set to the row's path again here.
                         fd = a.y.aei();
                         fe = _destinationPath;
-                        fi = _destinationPath;
+                        _actionBaseUrl = _destinationPath;
 
                         // The site is reopened only when there is no previous site, or when the
                         // path is neither equal to the previous site URL (ignoring case) nor
@@ -547,7 +547,7 @@ namespace ListUpdaterEngine
                                         // The site's own URL is remembered here, not the row path.
                                         // Later rows are compared against this URL.
                                         previousSiteUrl = _destinationList.GetFullUrl(); // To Remember Url
-                                        fi = _destinationList.GetFullUrl();
+                                        _actionBaseUrl = _destinationList.GetFullUrl();
                                         FgEbh(_destinationList);
                                         fe = _destinationPath;
                                         fh = a.y.adh();
@@ -884,18 +884,18 @@ namespace ListUpdaterEngine
 					{            
 						RemoteSiteModel.SiteList list = targetResult as RemoteSiteModel.SiteList;	
 						folder = list.RootFolder();         
-                        fi = folder.GetFullUrl();
+                        _actionBaseUrl = folder.GetFullUrl();
 					}
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder )
 					{            
 						folder = targetResult as RemoteSiteModel.LibraryFolder;	
-						fi = folder.GetFullUrl();
+						_actionBaseUrl = folder.GetFullUrl();
 					}	
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
 						RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;	
 						folder = item.GetList().RootFolder();					
-					    fi = folder.GetFullUrl();
+					    _actionBaseUrl = folder.GetFullUrl();
             }
 
 					if (folder == null)
