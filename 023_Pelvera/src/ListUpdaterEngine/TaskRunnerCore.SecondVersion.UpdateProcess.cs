@@ -407,7 +407,7 @@ namespace ListUpdaterEngine
                             // matching below.
                             _destinationPath = ka(_destinationPath);
                             _actionBaseUrl = _destinationPath;
-                            fe = _destinationPath;
+                            _actionDestination = _destinationPath;
                             UpdateImportProcessUI();
                             
                             // A row with an empty path is logged and skipped before any site is
@@ -432,9 +432,9 @@ namespace ListUpdaterEngine
                             continue;
                         }
                         
-                        // fe and _actionBaseUrl are set to the row's path again here.
+                        // _actionDestination and _actionBaseUrl are set to the row's path again here.
                         fd = a.y.aei();
-                        fe = _destinationPath;
+                        _actionDestination = _destinationPath;
                         _actionBaseUrl = _destinationPath;
 
                         // The site is reopened only when there is no previous site, or when the
@@ -549,7 +549,7 @@ namespace ListUpdaterEngine
                                         previousSiteUrl = _destinationList.GetFullUrl(); // To Remember Url
                                         _actionBaseUrl = _destinationList.GetFullUrl();
                                         FgEbh(_destinationList);
-                                        fe = _destinationPath;
+                                        _actionDestination = _destinationPath;
                                         fh = a.y.adh();
                                         ResultRemarks = "";
                                         ff = "";
