@@ -417,7 +417,7 @@ namespace ListUpdaterEngine
 			}
 			this.ep = "";
 			this.approvalStatusError = "";
-			this.fh = a.y.adh();
+			this._actionDestinationFileVersion = a.y.adh();
 		}
 
 		/// <summary>

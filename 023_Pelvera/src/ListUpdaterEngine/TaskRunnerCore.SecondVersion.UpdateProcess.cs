@@ -37,7 +37,7 @@ namespace ListUpdaterEngine
                     System.Data.DataRow row = null;
                     // The per-row status fields are reset at the top of each pass so that a row's
                     // result never carries the previous row's message or code.
-                    fh = a.y.adh();
+                    _actionDestinationFileVersion = a.y.adh();
                     ResultRemarks = "";
                         ff = "";
                     ResultNumber = 0;
@@ -550,7 +550,7 @@ namespace ListUpdaterEngine
                                         _actionBaseUrl = _destinationList.GetFullUrl();
                                         FgEbh(_destinationList);
                                         _actionDestination = _destinationPath;
-                                        fh = a.y.adh();
+                                        _actionDestinationFileVersion = a.y.adh();
                                         ResultRemarks = "";
                                         ff = "";
                                         ResultNumber = 0;
