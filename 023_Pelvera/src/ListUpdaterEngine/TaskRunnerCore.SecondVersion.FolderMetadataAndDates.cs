@@ -474,7 +474,7 @@ namespace ListUpdaterEngine
                 if ((ruleResult == TaskRunnerCore.MetadataRuleValidationResult.ErrorOccurred))
                 {
                     this.ResultNumber = -704;
-                    this.ff = a.y.ald();
+                    this._actionStatus = a.y.ald();
                     if ((this.umLokZ == true))
                     {
                         this.ResultRemarks = ruleMessage;
@@ -487,7 +487,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     this.ResultNumber = 20;
-                    this.ff = a.y.ale();
+                    this._actionStatus = a.y.ale();
                     this.fq = (this.fq + 1);
                 }
             }
@@ -547,7 +547,7 @@ namespace ListUpdaterEngine
                 {
                     this._fileErrors = (this._fileErrors + 1);
                     this.ResultNumber = -800;
-                    this.ff = a.y.ack();
+                    this._actionStatus = a.y.ack();
                     this.ResultRemarks = a.y.ali();
                     this.errorDetails = string.Empty;
                     this.WriteItemResult();

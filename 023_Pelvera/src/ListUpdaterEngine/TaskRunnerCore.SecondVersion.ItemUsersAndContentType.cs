@@ -677,7 +677,7 @@ namespace ListUpdaterEngine
                         succeeded = listItem.__n751e1d710104b7dcb595cd24(name);
                         if (succeeded)
                         {
-                            this.ff = a.y.aly() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
+                            this._actionStatus = a.y.aly() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
                         }
                     }
                 }
@@ -701,7 +701,7 @@ namespace ListUpdaterEngine
                 if (!succeeded)
                 {
                     ResultNumber = -705;
-                    this.ff = a.y.alz() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
+                    this._actionStatus = a.y.alz() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
                     if (errorDetail != string.Empty)
                     {
                         ResultRemarks = jv(ResultRemarks, errorDetail);

@@ -39,7 +39,7 @@ namespace ListUpdaterEngine
                     // result never carries the previous row's message or code.
                     _actionDestinationFileVersion = a.y.adh();
                     ResultRemarks = "";
-                        ff = "";
+                        _actionStatus = "";
                     ResultNumber = 0;
                     
                     try
@@ -536,7 +536,7 @@ namespace ListUpdaterEngine
                                         {
                                             ResultNumber = -700;
                                             ResultRemarks = "";
-                                            ff = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
+                                            _actionStatus = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
                                             _fileErrors++;
                                             WriteItemResult();
                                             ji();
@@ -552,7 +552,7 @@ namespace ListUpdaterEngine
                                         _actionDestination = _destinationPath;
                                         _actionDestinationFileVersion = a.y.adh();
                                         ResultRemarks = "";
-                                        ff = "";
+                                        _actionStatus = "";
                                         ResultNumber = 0;
                                         XqWYD();
                                         jd();
@@ -565,7 +565,7 @@ namespace ListUpdaterEngine
                                         previousSiteUrl = string.Empty;
                                         ResultNumber = -700;
                                         ResultRemarks = errorMessage;
-                                        ff = "Site or Folder not Found";
+                                        _actionStatus = "Site or Folder not Found";
                                         _fileErrors++;
                                         ji();
                                         WriteItemResult();
@@ -584,7 +584,7 @@ namespace ListUpdaterEngine
                                 previousSiteUrl = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = xs.Message;
-                                ff = "Site or Folder not Found";                                
+                                _actionStatus = "Site or Folder not Found";                                
                                 _fileErrors++;
                                 ji();
                                 WriteItemResult();
@@ -605,7 +605,7 @@ namespace ListUpdaterEngine
                                 previousSiteUrl = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
-                                ff = "Target Folder does not Exist For Deletion";
+                                _actionStatus = "Target Folder does not Exist For Deletion";
                                 WriteItemResult();
                                 continue;
                             }
@@ -641,7 +641,7 @@ namespace ListUpdaterEngine
                                         {
                                             ResultNumber = -2;
                                             ResultRemarks = "Unable to Create Folders along the Specified Path";
-                                            ff = "Folders not Available in Path";
+                                            _actionStatus = "Folders not Available in Path";
                                             WriteItemResult();                                           
                                             folder.Dispose();
                                             folder = null;
@@ -665,7 +665,7 @@ namespace ListUpdaterEngine
                         {
                             ResultNumber = -2;
                             ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
-                            ff = "Target Folder does not Exist For Deletion";
+                            _actionStatus = "Target Folder does not Exist For Deletion";
                             WriteItemResult();
                         }
                         else if (ProcessTargetObject(fl,fm))
@@ -678,24 +678,24 @@ namespace ListUpdaterEngine
                                     // completed with errors, and not as success.
                                     if (failedCount > 0 && updateResult == UpdateResult.DoneWithoutReport)
                                     {
-                                        ff = "Completed With Errors";
+                                        _actionStatus = "Completed With Errors";
                                     }
                                     else
                                     {
-                                        ff = "Completed Successfully";
+                                        _actionStatus = "Completed Successfully";
                                     }
                                 }
                                 else if (updateResult == UpdateResult.CouldntContinue ) 
                                 {
-                                    ff = "Completed With Errors";
+                                    _actionStatus = "Completed With Errors";
                                 }
                                 else if (updateResult == UpdateResult.InCompleteByEvalLimit ) 
                                 {
-                                    ff = "Job InComplete.. Evaluation Period Expired";
+                                    _actionStatus = "Job InComplete.. Evaluation Period Expired";
                                 }
                                 else if (updateResult == UpdateResult.InCompleteByCancellation ) 
                                 {
-                                    ff = "Job InComplete.. Interrupted By User";
+                                    _actionStatus = "Job InComplete.. Interrupted By User";
                                 }
                                 
                                 ga = true;
@@ -919,7 +919,7 @@ namespace ListUpdaterEngine
 							{
 								ResultNumber = -2;
 								ResultRemarks = a.y.acz();
-								ff = "Folders not Available in Path";
+								_actionStatus = "Folders not Available in Path";
 								WriteItemResult();                        
 								folder.Dispose();
 								folder = null;
@@ -1012,7 +1012,7 @@ namespace ListUpdaterEngine
                 {
                     ResultNumber = -702;
                     ResultRemarks = "Target Folder Not Found on Destination. Use Options To Specify Unavailable Folders to be Created";
-                    ff = "Folder not Available on Destination";
+                    _actionStatus = "Folder not Available on Destination";
                     WriteItemResult();
                     UpdateImportProcessUI();
                 }
