@@ -539,7 +539,7 @@ namespace ListUpdaterEngine
                                             _actionStatus = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
                                             _fileErrors++;
                                             WriteItemResult();
-                                            ji();
+                                            TrackListItemProcessCount();
                                             continue;
                                         }
                                         
@@ -567,7 +567,7 @@ namespace ListUpdaterEngine
                                         ResultRemarks = errorMessage;
                                         _actionStatus = "Site or Folder not Found";
                                         _fileErrors++;
-                                        ji();
+                                        TrackListItemProcessCount();
                                         WriteItemResult();
                                         continue;
                                     }
@@ -586,7 +586,7 @@ namespace ListUpdaterEngine
                                 ResultRemarks = xs.Message;
                                 _actionStatus = "Site or Folder not Found";                                
                                 _fileErrors++;
-                                ji();
+                                TrackListItemProcessCount();
                                 WriteItemResult();
                                 continue;
                             }
@@ -702,7 +702,7 @@ namespace ListUpdaterEngine
                                 currentStepPercent = 100;
                                 fy++;
                                 UpdateImportProcessUI();
-                                ji();
+                                TrackListItemProcessCount();
                                 // An expired evaluation period or a user cancel stops the whole
                                 // run after this row's status is written.
                                 if ( updateResult == UpdateResult.InCompleteByEvalLimit || updateResult == UpdateResult.InCompleteByCancellation)
