@@ -543,7 +543,7 @@ namespace ListUpdaterEngine
                                             continue;
                                         }
                                         
-                                        CwoPMZ();
+                                        CacheList();
                                         // The site's own URL is remembered here, not the row path.
                                         // Later rows are compared against this URL.
                                         previousSiteUrl = _destinationList.GetFullUrl(); // To Remember Url
