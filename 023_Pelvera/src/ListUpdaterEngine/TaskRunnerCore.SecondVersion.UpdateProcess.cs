@@ -548,7 +548,7 @@ namespace ListUpdaterEngine
                                         // Later rows are compared against this URL.
                                         previousSiteUrl = _destinationList.GetFullUrl(); // To Remember Url
                                         _actionBaseUrl = _destinationList.GetFullUrl();
-                                        FgEbh(_destinationList);
+                                        UpdateExportLibrarySettings(_destinationList);
                                         _actionDestination = _destinationPath;
                                         _actionDestinationFileVersion = a.y.adh();
                                         ResultRemarks = "";
