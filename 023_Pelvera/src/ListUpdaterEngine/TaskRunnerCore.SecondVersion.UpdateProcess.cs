@@ -554,7 +554,7 @@ namespace ListUpdaterEngine
                                         ResultRemarks = "";
                                         _actionStatus = "";
                                         ResultNumber = 0;
-                                        XqWYD();
+                                        SerializeLibrarySettings();
                                         jd();
                                     }
                                     else
