@@ -109,7 +109,7 @@ namespace ListUpdaterEngine
                         {
                                 try
                                 {
-                                    gu = _taskSettings.Metadata.ReferenceColumn;
+                                    _referenceColumnDisplayName = _taskSettings.Metadata.ReferenceColumn;
                                     actionColumnName = _taskSettings.Metadata.ActionColumn;
                                     attachmentColumn = _taskSettings.Metadata.AttachmentColumn;
 
@@ -130,9 +130,9 @@ namespace ListUpdaterEngine
                                     if (_taskSettings.Metadata.ReferenceOption)
                                     {
                                         fj = string.Empty;
-                                        if ( row.Table.Columns.IndexOf(gu) != -1)
+                                        if ( row.Table.Columns.IndexOf(_referenceColumnDisplayName) != -1)
                                         {
-                                            gv = (DBNull.Value.Equals(row[gu])) ? "" : row[gu].ToString();
+                                            gv = (DBNull.Value.Equals(row[_referenceColumnDisplayName])) ? "" : row[_referenceColumnDisplayName].ToString();
                                             fj = gv;
                                         }
                                     }
@@ -492,18 +492,18 @@ namespace ListUpdaterEngine
                                             }
                                             ResolveKeyField();
                                             // For any action other than CreateNew, the key field
-                                            // must match the reference column gu. When it does not
+                                            // must match the reference column _referenceColumnDisplayName. When it does not
                                             // match, it is looked up again by name through hu.
                                             if ((gx != ItemActionOptions.CreateNew))
                                             {
-                                                if ((_referenceField == null || string.Compare(gu, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0))
+                                                if ((_referenceField == null || string.Compare(_referenceColumnDisplayName, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0))
                                                 {
                                                     // When the default key is "Reference" but the
                                                     // reference column name is just the placeholder
                                                     // "reference column", reference matching is turned
                                                     // off for the rest of the run instead of looking the
                                                     // column up.
-                                                    if ((_referenceField != null && _referenceField.GetInternalName() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
+                                                    if ((_referenceField != null && _referenceField.GetInternalName() == "Reference" && string.Compare(_referenceColumnDisplayName, "reference column", true, CultureInfo.InvariantCulture) == 0))
                                                     {
                                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                                         a.y.xz(), 
@@ -513,7 +513,7 @@ namespace ListUpdaterEngine
                                                     }
                                                     else
                                                     {
-                                                        _referenceField = hu(gu);
+                                                        _referenceField = hu(_referenceColumnDisplayName);
                                                     }
                                                 }
                                             }
@@ -525,7 +525,7 @@ namespace ListUpdaterEngine
                                         // again.
                                         if ((_referenceField != null))
                                         {
-                                            gu = _referenceField.GetDisplayName();
+                                            _referenceColumnDisplayName = _referenceField.GetDisplayName();
                                             gw = _referenceField.GetInternalName();
                                             if ((_referenceField.__ncf41e033f3c781e2bc94b62d()))
                                             {
