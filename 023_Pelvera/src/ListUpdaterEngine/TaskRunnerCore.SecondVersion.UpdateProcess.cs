@@ -125,21 +125,21 @@ namespace ListUpdaterEngine
                                     }
 
                                     // The reference value is read only when the reference option
-                                    // is on. When it is off, both gv and fj are cleared, so
+                                    // is on. When it is off, both gv and _actionReferenceValue are cleared, so
                                     // nothing from the previous row stays in them.
                                     if (_taskSettings.Metadata.ReferenceOption)
                                     {
-                                        fj = string.Empty;
+                                        _actionReferenceValue = string.Empty;
                                         if ( row.Table.Columns.IndexOf(_referenceColumnDisplayName) != -1)
                                         {
                                             gv = (DBNull.Value.Equals(row[_referenceColumnDisplayName])) ? "" : row[_referenceColumnDisplayName].ToString();
-                                            fj = gv;
+                                            _actionReferenceValue = gv;
                                         }
                                     }
                                     else
                                     {
                                         gv = "";
-                                        fj = "";
+                                        _actionReferenceValue = "";
                                     }
 
                                     // When the action or attachment column is absent, rowAction or
@@ -877,7 +877,7 @@ namespace ListUpdaterEngine
             object result = null;
 		  	RemoteSiteModel.LibraryFolder folder = null;
 
-            fj = gv;
+            _actionReferenceValue = gv;
 					// A target of any other kind leaves folder null, and the row is then reported
 					// as a missing folder.
 					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
