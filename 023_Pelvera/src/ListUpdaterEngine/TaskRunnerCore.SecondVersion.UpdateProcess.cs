@@ -32,7 +32,7 @@ namespace ListUpdaterEngine
             
             if ((  ((PrepareUpdateProcess())) && BeginUpdateProcess()))
             {
-                for (int  rowIndex = 0 ; rowIndex < fz ; rowIndex ++ )
+                for (int  rowIndex = 0 ; rowIndex < _importSourceCount ; rowIndex ++ )
                 {
                     System.Data.DataRow row = null;
                     // The per-row status fields are reset at the top of each pass so that a row's
