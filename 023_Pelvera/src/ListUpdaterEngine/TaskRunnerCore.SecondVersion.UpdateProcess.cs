@@ -87,7 +87,7 @@ namespace ListUpdaterEngine
                             a.y.adj(),
                             rowIndex.ToString());
                     }
-                    else if ((!axb))
+                    else if ((!CanProceed))
                     {
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                             a.y.xz(), 
