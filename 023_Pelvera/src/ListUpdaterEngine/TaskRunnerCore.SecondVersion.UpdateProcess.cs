@@ -98,7 +98,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        ga = false;
+                        _canIncludeInOverallProgress = false;
                         // Records which row is being worked, for the progress and status calls
                         // further down.
                         fc = rowIndex;
@@ -698,7 +698,7 @@ namespace ListUpdaterEngine
                                     _actionStatus = "Job InComplete.. Interrupted By User";
                                 }
                                 
-                                ga = true;
+                                _canIncludeInOverallProgress = true;
                                 currentStepPercent = 100;
                                 fy++;
                                 UpdateImportProcessUI();
