@@ -101,7 +101,7 @@ namespace ListUpdaterEngine
                         _canIncludeInOverallProgress = false;
                         // Records which row is being worked, for the progress and status calls
                         // further down.
-                        fc = rowIndex;
+                        _sourceIndex = rowIndex;
                         fileLocation = string.Empty;
                         B7msN = string.Empty;
                         
