@@ -997,15 +997,15 @@ namespace ListUpdaterEngine
                 if (this.kg)
                 {
                     // Progress is the current batch index ke times percentPerStep plus the share of currentStepPercent
-                    // over kf. kf of 0 gives infinity or NaN, and the (int) cast below then gives
+                    // over _importSourceCount. _importSourceCount of 0 gives infinity or NaN, and the (int) cast below then gives
                     // an undefined value.
-                    this.progressPercentage = (Convert.ToDouble(this.percentPerStep) * this.ke) + ((double)this.currentStepPercent / (double)this.kf);
+                    this.progressPercentage = (Convert.ToDouble(this.percentPerStep) * this.ke) + ((double)this.currentStepPercent / (double)this._importSourceCount);
                 }
 
-                string nextPercentage = this.kf.ToString();
+                string nextPercentage = this._importSourceCount.ToString();
 
                 // The batch number is shown as ke + 1, so the first batch (ke = 0) reads as 1.
-                string percentageStatus = String.Format(Queries.BatchStatus, (this.ke + 1).ToString(), this.kf.ToString());
+                string percentageStatus = String.Format(Queries.BatchStatus, (this.ke + 1).ToString(), this._importSourceCount.ToString());
 
                 string successTextInfo = String.Format(Queries.ExportTraceText, handledItemCount.ToString(), jz.ToString());
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());

@@ -281,11 +281,11 @@ namespace ListUpdaterEngine
                 {
                     metadataFileStatus = "";
 
-                    // When the batch file also serves as the lookup file, lb sets kf. In update
-                    // modes kf is read again below, so that value is replaced there.
+                    // When the batch file also serves as the lookup file, lb sets _importSourceCount. In update
+                    // modes _importSourceCount is read again below, so that value is replaced there.
                     if (_taskSettings.IsBatchFileUsedAsLookupFile)
                     {
-                        lb(out kf);
+                        lb(out _importSourceCount);
                     }
                     else
                     {
@@ -307,10 +307,10 @@ namespace ListUpdaterEngine
                 if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                 {
                     string tmpMessage = string.Empty;
-                    kf = _taskSettings.UpdateItems.GetTotalRowCount(out tmpMessage);
+                    _importSourceCount = _taskSettings.UpdateItems.GetTotalRowCount(out tmpMessage);
                     // -1 with a message means the count failed. The exception is caught right
-                    // below, and kf stays -1, so the row loop does not run.
-                    if (kf == -1 && !string.IsNullOrEmpty(tmpMessage))
+                    // below, and _importSourceCount stays -1, so the row loop does not run.
+                    if (_importSourceCount == -1 && !string.IsNullOrEmpty(tmpMessage))
                     {
                         throw new Exception(tmpMessage);
                     }
@@ -325,10 +325,10 @@ namespace ListUpdaterEngine
             // ke starts at -1 and goes up by one each time a row reaches kw, so after the first
             // completed row it is 0.
             ke = -1;
-            // kf comes from the lookup or update file and is never checked for zero before this
-            // division, so kf = 0 makes 1.0 / kf positive infinity and the step is Infinity rather
-            // than an exception. Example: kf = 400 gives 0.25 percent per row.
-            percentPerStep = (1.0 / kf) * 100.0;
+            // _importSourceCount comes from the lookup or update file and is never checked for zero before this
+            // division, so _importSourceCount = 0 makes 1.0 / _importSourceCount positive infinity and the step is Infinity rather
+            // than an exception. Example: _importSourceCount = 400 gives 0.25 percent per row.
+            percentPerStep = (1.0 / _importSourceCount) * 100.0;
             return true;
         }
 
@@ -339,7 +339,7 @@ namespace ListUpdaterEngine
 
             if (PrepareUpdateProcess() && BeginUpdateProcess())
             {
-                for (int rowIndex = 0; rowIndex < kf; rowIndex++)
+                for (int rowIndex = 0; rowIndex < _importSourceCount; rowIndex++)
                 {
                     DataRow dr = null;
 
