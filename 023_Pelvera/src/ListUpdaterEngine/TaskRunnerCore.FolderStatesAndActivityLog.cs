@@ -832,7 +832,7 @@ namespace ListUpdaterEngine
                         , sTxtEnclosure
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jn)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestinationFileVersion)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
@@ -890,7 +890,7 @@ namespace ListUpdaterEngine
                     , sTxtEnclosure
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jn)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestinationFileVersion)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
@@ -1041,13 +1041,13 @@ namespace ListUpdaterEngine
                     if (typeof(RemoteSiteModel.LibraryFolder).Equals(exportObject.GetType()))
                     {
                         _exportFile = exportObject as RemoteSiteModel.LibraryFolder;
-                        // When the file equals gr's own item, the values come from gr, and jn is
+                        // When the file equals gr's own item, the values come from gr, and _actionDestinationFileVersion is
                         // set only in this branch.
                         if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
                         {
                             jo = this.gr.GetWeb().GetObjectUrl();
                             jp = this.gr.BYp5WZ();
-                            jn = this.gr.GetObjectVersion().ToString();
+                            _actionDestinationFileVersion = this.gr.GetObjectVersion().ToString();
                         }
                         else
                         {

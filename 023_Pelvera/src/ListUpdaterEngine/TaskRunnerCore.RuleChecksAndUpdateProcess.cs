@@ -343,7 +343,7 @@ namespace ListUpdaterEngine
                 {
                     DataRow dr = null;
 
-                    jn = b.y.aiv();
+                    _actionDestinationFileVersion = b.y.aiv();
                     ResultRemarks = "";
                     jl = "";
                     ResultNumber = 0;
@@ -773,7 +773,7 @@ namespace ListUpdaterEngine
                                 jo = gr.GetFullUrl();
                                 FgEbh(gr);
                                 jk = gk;
-                                jn = b.y.aiv();
+                                _actionDestinationFileVersion = b.y.aiv();
                                 ResultRemarks = "";
                                 jl = "";
                                 ResultNumber = 0;

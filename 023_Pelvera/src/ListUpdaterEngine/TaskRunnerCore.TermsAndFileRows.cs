@@ -666,7 +666,7 @@ namespace ListUpdaterEngine
 			}
 			iv = "";
 			approvalStatusError = "";
-			jn = b.y.aiv();
+			_actionDestinationFileVersion = b.y.aiv();
 		}
 
 		/// <summary>
