@@ -408,7 +408,7 @@ namespace ListUpdaterEngine
 					// -704 marks an error while evaluating the rule; 20 marks an item skipped
 					// because its rule was not met, and that case increments jw.
 					ResultNumber = -704;
-					jl = b.y.agh();
+					_actionStatus = b.y.agh();
 					if (umLokZ)
 					{
 						ResultRemarks = text;
@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
 				else
 				{
 					ResultNumber = 20;
-					jl = b.y.agi();
+					_actionStatus = b.y.agi();
 					jw++;
 				}
 			}
@@ -473,7 +473,7 @@ namespace ListUpdaterEngine
 			{
 				ju++;
 				ResultNumber = -800;
-				jl = b.y.agm();
+				_actionStatus = b.y.agm();
 				ResultRemarks = b.y.agn();
 				errorDetails = string.Empty;
 				WriteItemResult();

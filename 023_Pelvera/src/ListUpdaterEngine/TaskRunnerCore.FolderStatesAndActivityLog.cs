@@ -835,7 +835,7 @@ namespace ListUpdaterEngine
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestinationFileVersion)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionStatus)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails)
@@ -857,9 +857,9 @@ namespace ListUpdaterEngine
                     // Status "1300" is reported through nk, then the error columns are cleared so
                     // the next record does not carry this row's errors.
                     updateResult = UpdateResult.Incomplete;
-                    jl = "1300";
+                    _actionStatus = "1300";
                     this.nk();
-                    jl = string.Empty;
+                    _actionStatus = string.Empty;
                     ResultRemarks = string.Empty;
                     errorDetails = string.Empty;
                 }
@@ -893,7 +893,7 @@ namespace ListUpdaterEngine
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestinationFileVersion)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionStatus)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails));
@@ -981,7 +981,7 @@ namespace ListUpdaterEngine
             // reset error log columns
             ResultRemarks = string.Empty;
             errorDetails = string.Empty;
-            jl = string.Empty;
+            _actionStatus = string.Empty;
             this.jm = System.DateTime.Now;
         }
 

@@ -345,7 +345,7 @@ namespace ListUpdaterEngine
 
                     _actionDestinationFileVersion = b.y.aiv();
                     ResultRemarks = "";
-                    jl = "";
+                    _actionStatus = "";
                     ResultNumber = 0;
 
                     try
@@ -760,7 +760,7 @@ namespace ListUpdaterEngine
                                     // failed with -700 and skipped.
                                     ResultNumber = -700;
                                     ResultRemarks = "";
-                                    jl = b.y.ark();
+                                    _actionStatus = b.y.ark();
                                     ju++;
                                     WriteItemResult();
                                     nk();
@@ -775,7 +775,7 @@ namespace ListUpdaterEngine
                                 jk = gk;
                                 _actionDestinationFileVersion = b.y.aiv();
                                 ResultRemarks = "";
-                                jl = "";
+                                _actionStatus = "";
                                 ResultNumber = 0;
                                 XqWYD();
 
@@ -789,7 +789,7 @@ namespace ListUpdaterEngine
                                 parentListItemFolderPath = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = localMessage;
-                                jl = b.y.arm();
+                                _actionStatus = b.y.arm();
                                 ju++;
                                 nk();
                                 WriteItemResult();
@@ -804,7 +804,7 @@ namespace ListUpdaterEngine
                             parentListItemFolderPath = string.Empty;
                             ResultNumber = -700;
                             ResultRemarks = error.Message;
-                            jl = b.y.arm();
+                            _actionStatus = b.y.arm();
                             ju++;
                             nk();
                             WriteItemResult();
@@ -826,7 +826,7 @@ namespace ListUpdaterEngine
                             parentListItemFolderPath = string.Empty;
                             ResultNumber = -700;
                             ResultRemarks = b.y.aro();
-                            jl = b.y.arp();
+                            _actionStatus = b.y.arp();
                             ju++;
                             WriteItemResult();
                             continue;
@@ -864,7 +864,7 @@ namespace ListUpdaterEngine
                                 {
                                     ResultNumber = -2;
                                     ResultRemarks = b.y.arq();
-                                    jl = b.y.aqa();
+                                    _actionStatus = b.y.aqa();
                                     WriteItemResult();
                                     newList.Dispose();
                                     newList = null;
@@ -886,7 +886,7 @@ namespace ListUpdaterEngine
                     {
                         ResultNumber = -2;
                         ResultRemarks = b.y.aro();
-                        jl = b.y.arr();
+                        _actionStatus = b.y.arr();
                         WriteItemResult();
                         continue;
                     }
@@ -901,24 +901,24 @@ namespace ListUpdaterEngine
                             {
                                 if (failedCount > 0 && updateResult == UpdateResult.None)
                                 {
-                                    jl = b.y.bcb();
+                                    _actionStatus = b.y.bcb();
                                 }
                                 else
                                 {
-                                    jl = b.y.ars();
+                                    _actionStatus = b.y.ars();
                                 }
                             }
                             else if (updateResult == UpdateResult.CouldntContinue)
                             {
-                                jl = b.y.bcb();
+                                _actionStatus = b.y.bcb();
                             }
                             else if (updateResult == UpdateResult.InCompleteByEvalLimit)
                             {
-                                jl = b.y.art();
+                                _actionStatus = b.y.art();
                             }
                             else if (updateResult == UpdateResult.InCompleteByCancellation)
                             {
-                                jl = b.y.aru();
+                                _actionStatus = b.y.aru();
                             }
 
                             kg = true;
