@@ -357,7 +357,7 @@ namespace ListUpdaterEngine
             }
         }
 
-        private bool baw { get { return Pelvera.Windows.Application.Usage.EvalRestrictor.CanAllowFileImport == true && bba == true && bbb == false; } }
+        private bool CanProceed { get { return Pelvera.Windows.Application.Usage.EvalRestrictor.CanAllowFileImport == true && bba == true && bbb == false; } }
 
         /// <summary>
         /// Converts KB to MB, with at least 1 for any positive size. Examples: -5 or 0 gives 0, 300

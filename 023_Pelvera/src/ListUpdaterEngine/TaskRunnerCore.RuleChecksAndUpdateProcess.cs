@@ -381,8 +381,8 @@ namespace ListUpdaterEngine
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqg(), rowIndex.ToString());
                         continue;
                     }
-                    // baw being false stops the whole loop, not just this row.
-                    if (!baw)
+                    // CanProceed being false stops the whole loop, not just this row.
+                    if (!CanProceed)
                     {
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqh(), rowIndex.ToString());
                         break;
