@@ -994,7 +994,7 @@ namespace ListUpdaterEngine
             {
                 // Calculate progress percentage in current batch
 
-                if (this.kg)
+                if (this._canIncludeInOverallProgress)
                 {
                     // Progress is the current batch index ke times percentPerStep plus the share of currentStepPercent
                     // over _importSourceCount. _importSourceCount of 0 gives infinity or NaN, and the (int) cast below then gives

@@ -252,7 +252,7 @@ namespace ListUpdaterEngine
             jh = string.Empty;
             jo = "";
             jp = "";
-            kg = true;
+            _canIncludeInOverallProgress = true;
             nh();
             nj();
             ProductStatisticsManager.CreateInstance();
@@ -388,7 +388,7 @@ namespace ListUpdaterEngine
                         break;
                     }
 
-                    kg = false;
+                    _canIncludeInOverallProgress = false;
                     ji = rowIndex;
 
                     fileLocation = string.Empty;
@@ -921,7 +921,7 @@ namespace ListUpdaterEngine
                                 _actionStatus = b.y.aru();
                             }
 
-                            kg = true;
+                            _canIncludeInOverallProgress = true;
                             currentStepPercent = 100;
                             ke = (ke + 1);
                             UpdateImportProcessUI();
