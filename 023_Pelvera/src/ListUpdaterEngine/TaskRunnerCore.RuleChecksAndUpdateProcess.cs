@@ -389,7 +389,7 @@ namespace ListUpdaterEngine
                     }
 
                     _canIncludeInOverallProgress = false;
-                    ji = rowIndex;
+                    _sourceIndex = rowIndex;
 
                     fileLocation = string.Empty;
                     B7msN = string.Empty;
