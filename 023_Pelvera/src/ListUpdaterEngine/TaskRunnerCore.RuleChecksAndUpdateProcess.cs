@@ -185,7 +185,7 @@ namespace ListUpdaterEngine
             DHnxq = "";
             verifySystemUserUpdate = "";
             gv = "";
-            gw = "";
+            _referenceColumnDisplayName = "";
             gx = "";
             gy = "";
             actionColumnName = "";
@@ -398,7 +398,7 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            gw = _taskSettings.Metadata.ReferenceColumn;
+                            _referenceColumnDisplayName = _taskSettings.Metadata.ReferenceColumn;
                             actionColumnName = _taskSettings.Metadata.ActionColumn;
                             attachmentColumn = _taskSettings.Metadata.AttachmentColumn;
                             // The Љ and Ј columns are optional. When a column is absent, its field
@@ -415,9 +415,9 @@ namespace ListUpdaterEngine
                             if (_taskSettings.Metadata.ReferenceOption)
                             {
                                 jp = string.Empty;
-                                if (dr.Table.Columns.IndexOf(gw) != -1)
+                                if (dr.Table.Columns.IndexOf(_referenceColumnDisplayName) != -1)
                                 {
-                                    gx = (DBNull.Value.Equals(dr[gw]) ? "" : dr[gw].ToString());
+                                    gx = (DBNull.Value.Equals(dr[_referenceColumnDisplayName]) ? "" : dr[_referenceColumnDisplayName].ToString());
                                     jp = gx;
                                 }
                             }
@@ -719,24 +719,24 @@ namespace ListUpdaterEngine
                                     }
                                     LDJZb();
 
-                                    // CreateNew needs no reference field, so the lookup by gw is
-                                    // skipped. _referenceField is also kept when it already matches gw, to
+                                    // CreateNew needs no reference field, so the lookup by _referenceColumnDisplayName is
+                                    // skipped. _referenceField is also kept when it already matches _referenceColumnDisplayName, to
                                     // avoid walking the field collection again.
                                     if (gz != ItemActionOptions.CreateNew)
                                     {
-                                        if (_referenceField == null || string.Compare(gw, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0)
+                                        if (_referenceField == null || string.Compare(_referenceColumnDisplayName, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0)
                                         {
                                             // In this case the reference option is switched off on
                                             // the shared settings object _taskSettings, so every later row in
                                             // the batch runs without it.
-                                            if (_referenceField != null && _referenceField.GetInternalName() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
+                                            if (_referenceField != null && _referenceField.GetInternalName() == b.y.adw() && string.Compare(_referenceColumnDisplayName, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
                                             {
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arj());
                                                 _taskSettings.Metadata.ReferenceOption = false;
                                             }
                                             else
                                             {
-                                                _referenceField = kt(gw);
+                                                _referenceField = kt(_referenceColumnDisplayName);
                                             }
                                         }
                                     }
@@ -744,10 +744,10 @@ namespace ListUpdaterEngine
 
                                 if (_referenceField != null)
                                 {
-                                    // gw and gy are taken from the field that was found, so later
+                                    // _referenceColumnDisplayName and gy are taken from the field that was found, so later
                                     // rows compare against its real name and not the spelling from
                                     // the file.
-                                    gw = _referenceField.GetDisplayName();
+                                    _referenceColumnDisplayName = _referenceField.GetDisplayName();
                                     gy = _referenceField.GetInternalName();
                                     if (_referenceField.__ncf41e033f3c781e2bc94b62d())
                                     {
