@@ -837,7 +837,7 @@ namespace ListUpdaterEngine
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionStatus)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionReferenceValue)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails)
                         );
                     iw.Flush();
@@ -895,7 +895,7 @@ namespace ListUpdaterEngine
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionStatus)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionReferenceValue)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails));
                     ix.Flush();
                 }
@@ -1032,7 +1032,7 @@ namespace ListUpdaterEngine
                     // Both URLs are cleared first so a failure below cannot leave values from the
                     // previous item.
                     jo = string.Empty;  // reset server file url
-                    jp = string.Empty;  // reset export URL
+                    _actionReferenceValue = string.Empty;  // reset export URL
                     RemoteSiteModel.LibraryFolder _exportFile;
                     RemoteSiteModel.__n5b65c8d2f999be42dfda165b _exportFolder;
 
@@ -1046,7 +1046,7 @@ namespace ListUpdaterEngine
                         if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
                         {
                             jo = this.gr.GetWeb().GetObjectUrl();
-                            jp = this.gr.BYp5WZ();
+                            _actionReferenceValue = this.gr.BYp5WZ();
                             _actionDestinationFileVersion = this.gr.GetObjectVersion().ToString();
                         }
                         else
@@ -1057,11 +1057,11 @@ namespace ListUpdaterEngine
                             // because Trim is called on it.
                             if (string.IsNullOrEmpty(gy.Trim()) == false)
                             {
-                                jp = (_exportFile.GetListItemProperties() != null) ? _exportFile.GetListItemProperties()[gy].ToString() : string.Empty;                                
+                                _actionReferenceValue = (_exportFile.GetListItemProperties() != null) ? _exportFile.GetListItemProperties()[gy].ToString() : string.Empty;                                
                             }
-                            if(string.IsNullOrEmpty(jp))
+                            if(string.IsNullOrEmpty(_actionReferenceValue))
                             {
-                                jp = _exportFile.RpBinZ();
+                                _actionReferenceValue = _exportFile.RpBinZ();
                             }
                         }
                     }
@@ -1071,12 +1071,12 @@ namespace ListUpdaterEngine
                         jo = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
                         if (string.IsNullOrEmpty(gy.Trim()) == false)
                         {
-                            jp = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;
+                            _actionReferenceValue = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;
                         }
-                        if (string.IsNullOrEmpty(jp))
+                        if (string.IsNullOrEmpty(_actionReferenceValue))
                         {
                             // For folders the fallback is gx when set, otherwise RpBinZ.
-                            jp = (string.IsNullOrEmpty(gx)) ? _exportFolder.RpBinZ() : gx;
+                            _actionReferenceValue = (string.IsNullOrEmpty(gx)) ? _exportFolder.RpBinZ() : gx;
                         }
                     }
                 }
@@ -1089,7 +1089,7 @@ namespace ListUpdaterEngine
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", "NA, export object is null");
                 jo = string.Empty;
-                jp = string.Empty;
+                _actionReferenceValue = string.Empty;
             }            
         }
 

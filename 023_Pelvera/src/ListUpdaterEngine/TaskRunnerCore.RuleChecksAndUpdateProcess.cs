@@ -251,7 +251,7 @@ namespace ListUpdaterEngine
             TBRI1Z = string.Empty;
             jh = string.Empty;
             jo = "";
-            jp = "";
+            _actionReferenceValue = "";
             _canIncludeInOverallProgress = true;
             nh();
             nj();
@@ -414,17 +414,17 @@ namespace ListUpdaterEngine
 
                             if (_taskSettings.Metadata.ReferenceOption)
                             {
-                                jp = string.Empty;
+                                _actionReferenceValue = string.Empty;
                                 if (dr.Table.Columns.IndexOf(_referenceColumnDisplayName) != -1)
                                 {
                                     gx = (DBNull.Value.Equals(dr[_referenceColumnDisplayName]) ? "" : dr[_referenceColumnDisplayName].ToString());
-                                    jp = gx;
+                                    _actionReferenceValue = gx;
                                 }
                             }
                             else
                             {
                                 gx = "";
-                                jp = "";
+                                _actionReferenceValue = "";
                             }
 
                             // rowAction and rowAttachment are not reset for each row. When the column is
