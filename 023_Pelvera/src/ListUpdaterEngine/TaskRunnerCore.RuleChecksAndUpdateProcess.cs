@@ -179,7 +179,7 @@ namespace ListUpdaterEngine
             gf = new string[] { b.y.asa(), b.y.asb(), b.y.asc(), b.y.amj(), b.y.asd() };
             gg = new Regex(b.y.ase(), RegexOptions.IgnoreCase);
             gh = new char[] { '"', '/', ' ' };
-            gk = string.Empty;
+            _destinationPath = string.Empty;
             gl = string.Empty;
             metadataFileStatus = string.Empty;
             DHnxq = "";
@@ -642,16 +642,16 @@ namespace ListUpdaterEngine
 
                     try
                     {
-                        gk = (DBNull.Value.Equals(dr[b.y.abu()]) ? "" : dr[b.y.abu()].ToString());
-                        // gk is normalised by lk before it serves as the path key for this row.
-                        gk = lk(gk);
-                        jo = gk;
-                        jk = gk;
+                        _destinationPath = (DBNull.Value.Equals(dr[b.y.abu()]) ? "" : dr[b.y.abu()].ToString());
+                        // _destinationPath is normalised by lk before it serves as the path key for this row.
+                        _destinationPath = lk(_destinationPath);
+                        jo = _destinationPath;
+                        jk = _destinationPath;
                         UpdateImportProcessUI();
 
                         // DBNull.Value.Equals on a string is always false here, so only an empty
                         // path skips the row.
-                        if (DBNull.Value.Equals(gk) || string.IsNullOrEmpty(gk))
+                        if (DBNull.Value.Equals(_destinationPath) || string.IsNullOrEmpty(_destinationPath))
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.are(), rowIndex.ToString());
                             continue;
@@ -665,13 +665,13 @@ namespace ListUpdaterEngine
 
                     jj = b.y.arh();
 
-                    jk = gk;
-                    jo = gk;
+                    jk = _destinationPath;
+                    jo = _destinationPath;
                     // && binds tighter than ||, so the list is reopened when no list is open yet,
-                    // or when gk differs from the cached path and is not like that path plus the
+                    // or when _destinationPath differs from the cached path and is not like that path plus the
                     // ari suffix. Rows under the same parent path reuse the open list gr.
-                    if (parentListItemFolderPath == string.Empty || string.Compare(parentListItemFolderPath, gk, true, CultureInfo.InvariantCulture) != 0
-                        && !StringFormat.IsLike(gk.ToLower(), parentListItemFolderPath.ToLower() + b.y.ari()))
+                    if (parentListItemFolderPath == string.Empty || string.Compare(parentListItemFolderPath, _destinationPath, true, CultureInfo.InvariantCulture) != 0
+                        && !StringFormat.IsLike(_destinationPath.ToLower(), parentListItemFolderPath.ToLower() + b.y.ari()))
                     {
                         message = string.Empty;
                         try
@@ -694,7 +694,7 @@ namespace ListUpdaterEngine
 
                             gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
                             gm.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
-                            gr = GetList(gk, gm, ref message);
+                            gr = GetList(_destinationPath, gm, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb
                             // picks a different field name when it is 1, so the same value changes
                             // how the field is looked up.
@@ -772,7 +772,7 @@ namespace ListUpdaterEngine
                                 parentListItemFolderPath = gr.GetFullUrl();
                                 jo = gr.GetFullUrl();
                                 FgEbh(gr);
-                                jk = gk;
+                                jk = _destinationPath;
                                 _actionDestinationFileVersion = b.y.aiv();
                                 ResultRemarks = "";
                                 _actionStatus = "";
@@ -813,9 +813,9 @@ namespace ListUpdaterEngine
                         TaskRunnerEventSource.ShowServerBusy(false);
                     }
 
-                    // ku locates the target for gk within the open list gr and sets js to its
+                    // ku locates the target for _destinationPath within the open list gr and sets js to its
                     // object type.
-                    jr = ku(gk, dr, ref js);
+                    jr = ku(_destinationPath, dr, ref js);
 
                     if (jr == null)
                     {
@@ -835,17 +835,17 @@ namespace ListUpdaterEngine
                         {
                             string tmpFileDirectory = string.Empty;
                             // When the directory value equals the separator µ, the directory part
-                            // is taken by cutting off the root prefix from gk. Otherwise it is
-                            // built from the list's own base plus the rest of gk after the cached
+                            // is taken by cutting off the root prefix from _destinationPath. Otherwise it is
+                            // built from the list's own base plus the rest of _destinationPath after the cached
                             // folder path.
                             if (string.Equals(gr.GetServerRelativePath(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                tmpFileDirectory = gk.Substring(gr.GetWeb().GetObjectUrl().Length);
+                                tmpFileDirectory = _destinationPath.Substring(gr.GetWeb().GetObjectUrl().Length);
                             }
                             else
                             {
                                 gr.GetFullUrl();
-                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + gk.Substring(gr.GetFullUrl().Length);
+                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + _destinationPath.Substring(gr.GetFullUrl().Length);
                             }
                             // A trailing separator is cut off at its last occurrence, so a path
                             // ending in µ loses only that final separator.
