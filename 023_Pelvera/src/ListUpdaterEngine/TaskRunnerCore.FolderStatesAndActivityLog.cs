@@ -836,7 +836,7 @@ namespace ListUpdaterEngine
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionStatus)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionBaseUrl)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionReferenceValue)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails)
                         );
@@ -894,7 +894,7 @@ namespace ListUpdaterEngine
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionStatus)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionBaseUrl)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionReferenceValue)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails));
                     ix.Flush();
@@ -1031,7 +1031,7 @@ namespace ListUpdaterEngine
                 {
                     // Both URLs are cleared first so a failure below cannot leave values from the
                     // previous item.
-                    jo = string.Empty;  // reset server file url
+                    _actionBaseUrl = string.Empty;  // reset server file url
                     _actionReferenceValue = string.Empty;  // reset export URL
                     RemoteSiteModel.LibraryFolder _exportFile;
                     RemoteSiteModel.__n5b65c8d2f999be42dfda165b _exportFolder;
@@ -1045,13 +1045,13 @@ namespace ListUpdaterEngine
                         // set only in this branch.
                         if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
                         {
-                            jo = this.gr.GetWeb().GetObjectUrl();
+                            _actionBaseUrl = this.gr.GetWeb().GetObjectUrl();
                             _actionReferenceValue = this.gr.BYp5WZ();
                             _actionDestinationFileVersion = this.gr.GetObjectVersion().ToString();
                         }
                         else
                         {
-                            jo = _exportFile.__nd8854e557838932bfe799d76().GetFullUrl(); 
+                            _actionBaseUrl = _exportFile.__nd8854e557838932bfe799d76().GetFullUrl(); 
                             // A non-empty gy names a property whose value is used as the export
                             // URL; an empty result falls back to RpBinZ. gy must not be null,
                             // because Trim is called on it.
@@ -1068,7 +1068,7 @@ namespace ListUpdaterEngine
                     else if(typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
                     {
                         _exportFolder = exportObject as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
-                        jo = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
+                        _actionBaseUrl = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
                         if (string.IsNullOrEmpty(gy.Trim()) == false)
                         {
                             _actionReferenceValue = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;
@@ -1088,7 +1088,7 @@ namespace ListUpdaterEngine
             else
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", "NA, export object is null");
-                jo = string.Empty;
+                _actionBaseUrl = string.Empty;
                 _actionReferenceValue = string.Empty;
             }            
         }

@@ -250,7 +250,7 @@ namespace ListUpdaterEngine
             _eventSource = new ExportEventSource();
             TBRI1Z = string.Empty;
             jh = string.Empty;
-            jo = "";
+            _actionBaseUrl = "";
             _actionReferenceValue = "";
             _canIncludeInOverallProgress = true;
             nh();
@@ -645,7 +645,7 @@ namespace ListUpdaterEngine
                         _destinationPath = (DBNull.Value.Equals(dr[b.y.abu()]) ? "" : dr[b.y.abu()].ToString());
                         // _destinationPath is normalised by lk before it serves as the path key for this row.
                         _destinationPath = lk(_destinationPath);
-                        jo = _destinationPath;
+                        _actionBaseUrl = _destinationPath;
                         jk = _destinationPath;
                         UpdateImportProcessUI();
 
@@ -666,7 +666,7 @@ namespace ListUpdaterEngine
                     jj = b.y.arh();
 
                     jk = _destinationPath;
-                    jo = _destinationPath;
+                    _actionBaseUrl = _destinationPath;
                     // && binds tighter than ||, so the list is reopened when no list is open yet,
                     // or when _destinationPath differs from the cached path and is not like that path plus the
                     // ari suffix. Rows under the same parent path reuse the open list gr.
@@ -770,7 +770,7 @@ namespace ListUpdaterEngine
                                 CwoPMZ();
 
                                 parentListItemFolderPath = gr.GetFullUrl();
-                                jo = gr.GetFullUrl();
+                                _actionBaseUrl = gr.GetFullUrl();
                                 FgEbh(gr);
                                 jk = _destinationPath;
                                 _actionDestinationFileVersion = b.y.aiv();
