@@ -831,7 +831,7 @@ namespace ListUpdaterEngine
                     iw.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}"
                         , sTxtEnclosure
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestination)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestinationFileVersion)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
@@ -889,7 +889,7 @@ namespace ListUpdaterEngine
                     ix.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}"
                     , sTxtEnclosure
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestination)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestinationFileVersion)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)

@@ -391,9 +391,9 @@ namespace ListUpdaterEngine
                         {
                             jj = b.y.ano();
                             _actionSource = value.GetDisplayName();
-                            // jk must hold ft before UpdateImportProcessUI runs. The same ft is then passed to the
+                            // _actionDestination must hold ft before UpdateImportProcessUI runs. The same ft is then passed to the
                             // value.
-                            jk = ft;
+                            _actionDestination = ft;
                             UpdateImportProcessUI();
                             value.LocalCacheAllData(ft);
                         }

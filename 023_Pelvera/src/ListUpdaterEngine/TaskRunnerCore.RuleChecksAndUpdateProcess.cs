@@ -646,7 +646,7 @@ namespace ListUpdaterEngine
                         // _destinationPath is normalised by lk before it serves as the path key for this row.
                         _destinationPath = lk(_destinationPath);
                         _actionBaseUrl = _destinationPath;
-                        jk = _destinationPath;
+                        _actionDestination = _destinationPath;
                         UpdateImportProcessUI();
 
                         // DBNull.Value.Equals on a string is always false here, so only an empty
@@ -665,7 +665,7 @@ namespace ListUpdaterEngine
 
                     jj = b.y.arh();
 
-                    jk = _destinationPath;
+                    _actionDestination = _destinationPath;
                     _actionBaseUrl = _destinationPath;
                     // && binds tighter than ||, so the list is reopened when no list is open yet,
                     // or when _destinationPath differs from the cached path and is not like that path plus the
@@ -772,7 +772,7 @@ namespace ListUpdaterEngine
                                 parentListItemFolderPath = gr.GetFullUrl();
                                 _actionBaseUrl = gr.GetFullUrl();
                                 FgEbh(gr);
-                                jk = _destinationPath;
+                                _actionDestination = _destinationPath;
                                 _actionDestinationFileVersion = b.y.aiv();
                                 ResultRemarks = "";
                                 _actionStatus = "";
