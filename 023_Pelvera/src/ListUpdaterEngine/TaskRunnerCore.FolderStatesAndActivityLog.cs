@@ -1011,7 +1011,7 @@ namespace ListUpdaterEngine
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
                 string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
 
-                this._eventSource.OnTaskRunnerStatusUpdate(this.jj, (int)this.progressPercentage, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
+                this._eventSource.OnTaskRunnerStatusUpdate(this._actionName, (int)this.progressPercentage, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
             }
             catch (Exception e)
             {

@@ -389,7 +389,7 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            jj = b.y.ano();
+                            _actionName = b.y.ano();
                             _actionSource = value.GetDisplayName();
                             // _actionDestination must hold ft before UpdateImportProcessUI runs. The same ft is then passed to the
                             // value.

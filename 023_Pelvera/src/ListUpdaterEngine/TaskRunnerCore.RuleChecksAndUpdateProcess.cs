@@ -663,7 +663,7 @@ namespace ListUpdaterEngine
                         continue;
                     }
 
-                    jj = b.y.arh();
+                    _actionName = b.y.arh();
 
                     _actionDestination = _destinationPath;
                     _actionBaseUrl = _destinationPath;
