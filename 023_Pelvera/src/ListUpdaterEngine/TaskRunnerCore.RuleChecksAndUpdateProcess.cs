@@ -692,9 +692,9 @@ namespace ListUpdaterEngine
                             TaskRunnerEventSource.ShowServerBusy(true);
                             UpdateImportProcessUI();
 
-                            gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
-                            gm.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
-                            gr = GetList(_destinationPath, gm, ref message);
+                            _destinationRequestManager = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
+                            _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
+                            gr = GetList(_destinationPath, _destinationRequestManager, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb
                             // picks a different field name when it is 1, so the same value changes
                             // how the field is looked up.
