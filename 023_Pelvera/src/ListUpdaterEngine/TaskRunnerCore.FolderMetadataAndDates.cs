@@ -113,11 +113,11 @@ namespace ListUpdaterEngine
 				qsvqbZ = false;
 				if (_taskType == b.y.Ћ())
 				{
-					approvalStatusError = na(true, gr);
+					approvalStatusError = na(true, _destinationList);
 				}
 				else if (hd != null)
 				{
-					approvalStatusError = na(true, gr);
+					approvalStatusError = na(true, _destinationList);
 					_taskSettings.Metadata.FolderContentApprovalStatus = hd.MetadataSettings.FolderContentApprovalStatus;
 					_taskSettings.Metadata.FolderContentApprovalStatusColumnName = hd.MetadataSettings.FolderContentApprovalStatusColumnName;
 					_taskSettings.Metadata.FolderApproverCommentsOption = hd.MetadataSettings.FolderApproverCommentsOption;
@@ -197,7 +197,7 @@ namespace ListUpdaterEngine
 							else
 							{
 								hn = true;
-								if (gr.__n1c5b1d8e326d96069b1abf1a())
+								if (_destinationList.__n1c5b1d8e326d96069b1abf1a())
 								{
 									approvalStatusError = b.y.agu();
 								}
@@ -286,7 +286,7 @@ namespace ListUpdaterEngine
 			{
 				if (gu != null)
 				{
-					foreach (RemoteSiteModel.RemoteListField value in (CollectionBase)gr.GetListFields())
+					foreach (RemoteSiteModel.RemoteListField value in (CollectionBase)_destinationList.GetListFields())
 					{
 						// An attribute counts as missing only if it is required, belongs to gu's
 						// set, has no default, is not already mapped in gs.bbn and its value on
@@ -705,20 +705,20 @@ namespace ListUpdaterEngine
 						}
 					}
 					// Attribute-kind toggling around the write means an explicit value is stored
-					// as Unspecified and a rule date as Utc; gr is always left in Utc.
+					// as Unspecified and a rule date as Utc; _destinationList is always left in Utc.
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						RemoteSiteModel.RemoteListField attribute = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
+						RemoteSiteModel.RemoteListField attribute = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.acb());
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
-							gr.SetDateTimeKind(DateTimeKind.Unspecified);
+							_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
 							e.GetListItems().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Unspecified);
-							gr.SetDateTimeKind(DateTimeKind.Utc);
+							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 						}
 						else
 						{
-							gr.SetDateTimeKind(DateTimeKind.Utc);
+							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 							e.GetListItems().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Utc);
 						}
@@ -886,18 +886,18 @@ namespace ListUpdaterEngine
 					}
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						RemoteSiteModel.RemoteListField attribute2 = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
+						RemoteSiteModel.RemoteListField attribute2 = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.Р());
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
-							gr.SetDateTimeKind(DateTimeKind.Unspecified);
+							_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
 							e.GetListItems().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Unspecified);
-							gr.SetDateTimeKind(DateTimeKind.Utc);
+							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 							// Returning here ends the method after the modified date, which is the
 							// last step.
 							return;
 						}
-						gr.SetDateTimeKind(DateTimeKind.Utc);
+						_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 						e.GetListItems().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
 						e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Utc);
 						return;

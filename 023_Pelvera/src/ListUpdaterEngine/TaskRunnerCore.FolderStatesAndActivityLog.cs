@@ -50,7 +50,7 @@ namespace ListUpdaterEngine
                 spUpdateDetails.IsFolder = true;
                 spUpdateDetails.AllowUnsafeUpdates = this._taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
-                if (this.gr.__ne8c9393ff2519c6b3e0ef511() && this._taskSettings.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)
+                if (this._destinationList.__ne8c9393ff2519c6b3e0ef511() && this._taskSettings.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)
                 {
                     spUpdateDetails.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
                     spUpdateDetails.ApprovalStatusType = this.iu;
@@ -433,7 +433,7 @@ namespace ListUpdaterEngine
                         // The library settings and the live list settings are captured as SPListSettings
                         // snapshots before any change; updates go ahead only when ol reports they
                         // match.
-                        SPListSettings fLibrarySettings = new SPListSettings(gr);
+                        SPListSettings fLibrarySettings = new SPListSettings(_destinationList);
                         SPListSettings fListSeettings = new SPListSettings(folderList);
                         if (fLibrarySettings.ol(fListSeettings))
                         {
@@ -456,16 +456,16 @@ namespace ListUpdaterEngine
                                             // For an approved status the approval fields are
                                             // written and the item updated first, before the list
                                             // settings change.
-                                            if (gr.__ne8c9393ff2519c6b3e0ef511() && iu == SPContentApprovalStatusType.Approved)
+                                            if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && iu == SPContentApprovalStatusType.Approved)
                                             {
                                                 liFolderItem[kj.Content_Approval_Status] = (int)this.iu;
                                                 liFolderItem[kj.ContentApprovalStatus] = this.iv;
                                                 liFolderItem.Update();
                                                 _bContentApprovalUpdateCompletedViaItemInsert = true;
                                             }
-                                            else if (gr.__ne8c9393ff2519c6b3e0ef511() == false && gr.__n1c5b1d8e326d96069b1abf1a())
+                                            else if (_destinationList.__ne8c9393ff2519c6b3e0ef511() == false && _destinationList.__n1c5b1d8e326d96069b1abf1a())
                                             {
-                                                // Moderation is switched on only when gr reports the
+                                                // Moderation is switched on only when _destinationList reports the
                                                 // first condition false and the second true; the
                                                 // finally block sets it back to the snapshot value.
                                                 folderList.EnableModeration = true;
@@ -545,7 +545,7 @@ namespace ListUpdaterEngine
                                             // status is written again so the server accepts it;
                                             // the finally block restores moderation. Pending is
                                             // treated as already done.
-                                            if (gr.__ne8c9393ff2519c6b3e0ef511())
+                                            if (_destinationList.__ne8c9393ff2519c6b3e0ef511())
                                             {
                                                 if (iu == SPContentApprovalStatusType.Approved)
                                                 {
@@ -585,7 +585,7 @@ namespace ListUpdaterEngine
                             }
                             // Approval is written as its own request only when the item path did
                             // not already write it and a folder approval option is set.
-                            if (gr.__ne8c9393ff2519c6b3e0ef511() && _bContentApprovalUpdateCompletedViaItemInsert == false && _taskSettings.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)           // content approval status update
+                            if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && _bContentApprovalUpdateCompletedViaItemInsert == false && _taskSettings.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)           // content approval status update
                             {
                                     liFolderItem[kj.Content_Approval_Status] = (int)this.iu;
                                     liFolderItem[kj.ContentApprovalStatus] = this.iv;
@@ -1041,13 +1041,13 @@ namespace ListUpdaterEngine
                     if (typeof(RemoteSiteModel.LibraryFolder).Equals(exportObject.GetType()))
                     {
                         _exportFile = exportObject as RemoteSiteModel.LibraryFolder;
-                        // When the file equals gr's own item, the values come from gr, and _actionDestinationFileVersion is
+                        // When the file equals _destinationList's own item, the values come from _destinationList, and _actionDestinationFileVersion is
                         // set only in this branch.
-                        if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
+                        if (_exportFile.Equals(_destinationList.RootFolder()))        // sharepoint model
                         {
-                            _actionBaseUrl = this.gr.GetWeb().GetObjectUrl();
-                            _actionReferenceValue = this.gr.BYp5WZ();
-                            _actionDestinationFileVersion = this.gr.GetObjectVersion().ToString();
+                            _actionBaseUrl = this._destinationList.GetWeb().GetObjectUrl();
+                            _actionReferenceValue = this._destinationList.BYp5WZ();
+                            _actionDestinationFileVersion = this._destinationList.GetObjectVersion().ToString();
                         }
                         else
                         {

@@ -37,7 +37,7 @@ namespace ListUpdaterEngine
 				// The date kind is switched to Unspecified only while values are converted; the
 				// finally block always puts it back to Utc, even when an exception ends the loop
 				// early.
-				gr.SetDateTimeKind(DateTimeKind.Unspecified);
+				_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
 				foreach (DataColumn column in gs.bbk)
 				{
 					// A failure on one column is logged and the loop moves to the next column, so
@@ -109,7 +109,7 @@ namespace ListUpdaterEngine
 			}
 			finally
 			{
-				gr.SetDateTimeKind(DateTimeKind.Utc);
+				_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 			}
 
 			// Reached only when the outer catch fires, so a caller cannot tell a logged failure
@@ -128,7 +128,7 @@ namespace ListUpdaterEngine
 
 			try
 			{
-				gr.SetDateTimeKind(DateTimeKind.Unspecified);
+				_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
 
 				foreach (DataColumn column in gs.bbk)
 				{
@@ -304,7 +304,7 @@ namespace ListUpdaterEngine
 			}
 			finally
 			{
-				gr.SetDateTimeKind(DateTimeKind.Utc);
+				_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 			}
 
 			return string.Empty;
@@ -323,7 +323,7 @@ namespace ListUpdaterEngine
 
 				if (contentTypeName != null)
 				{
-					foreach (ContentTypeDefinition contentType in gr.GetContentTypes())
+					foreach (ContentTypeDefinition contentType in _destinationList.GetContentTypes())
 					{
 						if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, CultureInfo.InvariantCulture) == 0)
 						{
@@ -536,7 +536,7 @@ namespace ListUpdaterEngine
 				// recognised status overrides both, and an unrecognised one keeps the default and
 				// returns a message.
 				iu = SPContentApprovalStatusType.Pending;
-				if (!ignoreDraft && gr.__n1c5b1d8e326d96069b1abf1a())
+				if (!ignoreDraft && _destinationList.__n1c5b1d8e326d96069b1abf1a())
 				{
 					iu = SPContentApprovalStatusType.Draft;
 				}
@@ -610,7 +610,7 @@ namespace ListUpdaterEngine
 				{
 					// Status option 5 turns off the approval update even when the list supports
 					// it.
-					if (gr.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
+					if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
 						details.ApprovalStatusType = iu;
@@ -708,7 +708,7 @@ namespace ListUpdaterEngine
 
 				if (gt != null && gt.bbs)
 				{
-					if (gr.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
+					if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
 						details.ApprovalStatusType = iu;

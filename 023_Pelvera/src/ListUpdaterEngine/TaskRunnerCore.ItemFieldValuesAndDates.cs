@@ -25,9 +25,9 @@ namespace ListUpdaterEngine
 
             try
             {
-                // Field values in this pass are built with gr set to Local. The finally block
+                // Field values in this pass are built with _destinationList set to Local. The finally block
                 // switches it back.
-                gr.SetDateTimeKind(System.DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(System.DateTimeKind.Local);
 
                 // UUlxKZ is cleared at the start of every build.
                 UUlxKZ = false;
@@ -128,8 +128,8 @@ namespace ListUpdaterEngine
             finally
             {
                 // This runs on normal return and after a logged exception alike. It restores the
-                // Utc kind set at the top, so later calls through gr do not inherit Local.
-                gr.SetDateTimeKind(System.DateTimeKind.Utc);
+                // Utc kind set at the top, so later calls through _destinationList do not inherit Local.
+                _destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
             
@@ -148,7 +148,7 @@ namespace ListUpdaterEngine
             try
             {
                 // Same Local setting as in BuildFieldValues. Here no finally block restores Utc.
-                gr.SetDateTimeKind(System.DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(System.DateTimeKind.Local);
 
                 UUlxKZ = false;
                 List<DataColumn> columns = new List<DataColumn>();
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine
                                                 }
                                             }
                                         }
-                                        lookupResult = gr.GetWeb().FindUserId(mappedName, UserIDQueryType.UserName, ref userId);
+                                        lookupResult = _destinationList.GetWeb().FindUserId(mappedName, UserIDQueryType.UserName, ref userId);
                                         // The domain fallback runs when the lookup still returns
                                         // the initial acc value or returns aeg. Otherwise the
                                         // user-mapped or raw name is kept.
@@ -511,24 +511,24 @@ namespace ListUpdaterEngine
                     // and flags set above are recorded either way.
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField createdField = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
+                        RemoteSiteModel.RemoteListField createdField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.acb());
                         // Equality with DateTime.MinValue is what picks the branch. When createdDateUtc
                         // still holds the value derived from baseDate, the computed createdDate is
                         // written with Unspecified kind. When it holds the item's own value from
                         // the Original cases, that value is written as UTC.
                         if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
-                            // The kind on gr is switched only for this one write and put back to
-                            // Utc right after. Later writes through gr therefore keep assuming
+                            // The kind on _destinationList is switched only for this one write and put back to
+                            // Utc right after. Later writes through _destinationList therefore keep assuming
                             // UTC.
-                            gr.SetDateTimeKind(DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(createdField, createdDate.ToString(b.y.afs()));
                             item.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Unspecified);
-                            gr.SetDateTimeKind(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gr.SetDateTimeKind(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(createdField, createdDateUtc.ToString(b.y.afs()));
                             item.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Utc);
                         }
@@ -677,19 +677,19 @@ namespace ListUpdaterEngine
 
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField modifiedField = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
+                        RemoteSiteModel.RemoteListField modifiedField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.Р());
                         // hq equal to MinValue writes the computed hp with Unspecified kind.
                         // Otherwise the item's own modified date is written as UTC.
                         if (hq.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gr.SetDateTimeKind(DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(modifiedField, hp.ToString(b.y.afs()));
                             item.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Unspecified);
-                            gr.SetDateTimeKind(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gr.SetDateTimeKind(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(modifiedField, hq.ToString(b.y.afs()));
                             item.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Utc);
                         }

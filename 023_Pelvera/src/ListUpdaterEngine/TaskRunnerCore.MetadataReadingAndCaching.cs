@@ -314,7 +314,7 @@ namespace ListUpdaterEngine
 
         private void CwoPMZ()
         {
-            if (gr != null)
+            if (_destinationList != null)
             {
                 if (gs != null)
                 {
@@ -352,7 +352,7 @@ namespace ListUpdaterEngine
                     }
                 }
                 // gs is rebuilt from the current mappings and is processed right away.
-                gs = new eVnf1Z(this.gr, this._taskSettings, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
+                gs = new eVnf1Z(this._destinationList, this._taskSettings, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
                 PerformLocalCaching();
             }
         }
@@ -399,7 +399,7 @@ namespace ListUpdaterEngine
                         }
                         catch(System.Exception ex)
                         {
-                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.anp(), value.BYp5WZ(), gr.GetFullUrl(), ex.Message);
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.anp(), value.BYp5WZ(), _destinationList.GetFullUrl(), ex.Message);
                         }
                     }
 

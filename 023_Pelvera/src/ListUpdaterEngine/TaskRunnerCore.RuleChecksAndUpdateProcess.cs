@@ -669,7 +669,7 @@ namespace ListUpdaterEngine
                     _actionBaseUrl = _destinationPath;
                     // && binds tighter than ||, so the list is reopened when no list is open yet,
                     // or when _destinationPath differs from the cached path and is not like that path plus the
-                    // ari suffix. Rows under the same parent path reuse the open list gr.
+                    // ari suffix. Rows under the same parent path reuse the open list _destinationList.
                     if (parentListItemFolderPath == string.Empty || string.Compare(parentListItemFolderPath, _destinationPath, true, CultureInfo.InvariantCulture) != 0
                         && !StringFormat.IsLike(_destinationPath.ToLower(), parentListItemFolderPath.ToLower() + b.y.ari()))
                     {
@@ -679,11 +679,11 @@ namespace ListUpdaterEngine
                             // The previous list is handed to UpdateListFieldDefinitions together with gs and fw before
                             // it is disposed, so it is still usable during that call and only
                             // released after it.
-                            if (gr != null)
+                            if (_destinationList != null)
                             {
                                 UpdateListFieldDefinitions(gs, fw);
-                                gr.Dispose();
-                                gr = null;
+                                _destinationList.Dispose();
+                                _destinationList = null;
                             }
 
                             // Paired with the false call after the try block. Every failure path
@@ -694,15 +694,15 @@ namespace ListUpdaterEngine
 
                             _destinationRequestManager = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
                             _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
-                            gr = GetList(_destinationPath, _destinationRequestManager, ref message);
+                            _destinationList = GetList(_destinationPath, _destinationRequestManager, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb
                             // picks a different field name when it is 1, so the same value changes
                             // how the field is looked up.
-                            if (gr != null && gr.__n44743630dc4ac83e8f128480() != 1)
+                            if (_destinationList != null && _destinationList.__n44743630dc4ac83e8f128480() != 1)
                             {
                                 if (_taskType == b.y.Ћ())
                                 {
-                                    mu(gr);
+                                    mu(_destinationList);
                                     PrepareCustomMetadataRuleTableStructure();
                                     LDJZb();
                                 }
@@ -711,7 +711,7 @@ namespace ListUpdaterEngine
                                     // gv is cleared first so CheckMetadataRules can set it. If it stays empty,
                                     // PrepareCustomMetadataRuleTableStructure runs as the fallback.
                                     gv = "";
-                                    mu(gr);
+                                    mu(_destinationList);
                                     CheckMetadataRules();
                                     if (string.IsNullOrEmpty(gv))
                                     {
@@ -769,9 +769,9 @@ namespace ListUpdaterEngine
 
                                 CwoPMZ();
 
-                                parentListItemFolderPath = gr.GetFullUrl();
-                                _actionBaseUrl = gr.GetFullUrl();
-                                FgEbh(gr);
+                                parentListItemFolderPath = _destinationList.GetFullUrl();
+                                _actionBaseUrl = _destinationList.GetFullUrl();
+                                FgEbh(_destinationList);
                                 _actionDestination = _destinationPath;
                                 _actionDestinationFileVersion = b.y.aiv();
                                 ResultRemarks = "";
@@ -813,7 +813,7 @@ namespace ListUpdaterEngine
                         TaskRunnerEventSource.ShowServerBusy(false);
                     }
 
-                    // ku locates the target for _destinationPath within the open list gr and sets js to its
+                    // ku locates the target for _destinationPath within the open list _destinationList and sets js to its
                     // object type.
                     jr = ku(_destinationPath, dr, ref js);
 
@@ -838,14 +838,14 @@ namespace ListUpdaterEngine
                             // is taken by cutting off the root prefix from _destinationPath. Otherwise it is
                             // built from the list's own base plus the rest of _destinationPath after the cached
                             // folder path.
-                            if (string.Equals(gr.GetServerRelativePath(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(_destinationList.GetServerRelativePath(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                tmpFileDirectory = _destinationPath.Substring(gr.GetWeb().GetObjectUrl().Length);
+                                tmpFileDirectory = _destinationPath.Substring(_destinationList.GetWeb().GetObjectUrl().Length);
                             }
                             else
                             {
-                                gr.GetFullUrl();
-                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + _destinationPath.Substring(gr.GetFullUrl().Length);
+                                _destinationList.GetFullUrl();
+                                tmpFileDirectory = _destinationList.__nd6920f26fbc576f9aa67dc63() + _destinationPath.Substring(_destinationList.GetFullUrl().Length);
                             }
                             // A trailing separator is cut off at its last occurrence, so a path
                             // ending in µ loses only that final separator.
@@ -854,7 +854,7 @@ namespace ListUpdaterEngine
                                 tmpFileDirectory = tmpFileDirectory.Substring(0, tmpFileDirectory.LastIndexOf(b.y.µ()));
                             }
 
-                            RemoteSiteModel.LibraryFolder newList = gr.Ifpm9(tmpFileDirectory);
+                            RemoteSiteModel.LibraryFolder newList = _destinationList.Ifpm9(tmpFileDirectory);
                             // A missing folder is only created when the CreateUnavailableFolders
                             // option is on. If ky cannot create it, the row gets -2 and the handle
                             // is disposed before the loop moves on.
@@ -955,16 +955,16 @@ namespace ListUpdaterEngine
             try
             {
                 _referenceField = null;
-                if (gr.__n44743630dc4ac83e8f128480() == 1)
+                if (_destinationList.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.adw());
+                    _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.adw());
                 }
                 else
                 {
-                    _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.К());
+                    _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.К());
                     if (_referenceField == null)
                     {
-                        _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.aqd());
+                        _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.aqd());
                     }
                 }
             }
@@ -984,9 +984,9 @@ namespace ListUpdaterEngine
             RemoteSiteModel.RemoteListField foundField = null;
             try
             {
-                if (gr != null)
+                if (_destinationList != null)
                 {
-                    foreach (RemoteSiteModel.RemoteListField field in gr.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                     {
                         try
                         {

@@ -230,7 +230,7 @@ namespace ListUpdaterEngine
             {
                 if (RuleConditionTable != null)
                 {
-                    foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField code in _destinationList.GetListFields())
                     {
                         if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                         {
@@ -321,7 +321,7 @@ namespace ListUpdaterEngine
                     {
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField code in _destinationList.GetListFields())
                             {
                                 // Rules are matched to columns by display name. The built text
                                 // points at the suffixed internal name, which is the column PrepareCustomMetadataRuleTableStructure
@@ -680,8 +680,8 @@ namespace ListUpdaterEngine
                         // The offset from b3xyB is subtracted in minutes. For example, with an
                         // offset of 330, 10:00 becomes 04:30, which can move the short date back
                         // by one day.
-                        createddate = created.AddMinutes(-gr.b3xyB());
-                        modifieddate = modified.AddMinutes(-gr.b3xyB());
+                        createddate = created.AddMinutes(-_destinationList.b3xyB());
+                        modifieddate = modified.AddMinutes(-_destinationList.b3xyB());
                         // These DateTime columns are given short date strings, so the time part is
                         // dropped and the DataColumn parses the string back using the current
                         // culture.
@@ -749,7 +749,7 @@ namespace ListUpdaterEngine
                         }
 
                         #region
-                        foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField code in _destinationList.GetListFields())
                         {
                             if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                             {
@@ -761,7 +761,7 @@ namespace ListUpdaterEngine
                                     // value.
                                     if (DateTime.TryParse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                     {
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
                                         qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
@@ -854,7 +854,7 @@ namespace ListUpdaterEngine
                         if (liveRow.GetListItemProperties() != null)
                         {
                             #region
-                            foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField code in _destinationList.GetListFields())
                             {
                                 if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                                 {
@@ -863,7 +863,7 @@ namespace ListUpdaterEngine
                                         #region
                                         if (DateTime.TryParse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                         {
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                         }
                                         else
                                             qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;

@@ -657,10 +657,10 @@ namespace ListUpdaterEngine
 			iq = "";
 			it = null;
 			gq = new List<RemoteSiteModel.RemoteListField>();
-			// Approval defaults to Pending and becomes Draft only when gr's check is true.
+			// Approval defaults to Pending and becomes Draft only when _destinationList's check is true.
 			iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 
-			if (gr.__n1c5b1d8e326d96069b1abf1a())
+			if (_destinationList.__n1c5b1d8e326d96069b1abf1a())
 			{
 				iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
 			}
@@ -851,7 +851,7 @@ namespace ListUpdaterEngine
 				qsvqbZ = false;
 				if (_taskType == b.y.Ћ())
 				{
-					approvalStatusError = na(true, gr);
+					approvalStatusError = na(true, _destinationList);
 				}
 				else
 				{
@@ -861,7 +861,7 @@ namespace ListUpdaterEngine
 						_taskSettings.Metadata.FileContentApprovalStatusColumnName = hd.MetadataSettings.FileContentApprovalStatusColumnName;
 						_taskSettings.Metadata.FileApproverCommentsOption = hd.MetadataSettings.FileApproverCommentsOption;
 						_taskSettings.Metadata.FileContentApprovalStatusComment = hd.MetadataSettings.FileContentApprovalStatusComment;
-						approvalStatusError = na(true, gr);
+						approvalStatusError = na(true, _destinationList);
 					}
 				}
 
@@ -948,7 +948,7 @@ namespace ListUpdaterEngine
 						else
 						{
 							hn = true;
-							if (gr.__n1c5b1d8e326d96069b1abf1a())
+							if (_destinationList.__n1c5b1d8e326d96069b1abf1a())
 							{
 								approvalStatusError = b.y.ais();
 							}
