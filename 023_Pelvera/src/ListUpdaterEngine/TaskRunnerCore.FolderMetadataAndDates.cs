@@ -467,11 +467,11 @@ namespace ListUpdaterEngine
 				UpdateImportProcessUI();
 				return false;
 			}
-			// A missing required value overrides any earlier status with -800, increments ju and
+			// A missing required value overrides any earlier status with -800, increments _fileErrors and
 			// clears errorDetails.
 			if (hh)
 			{
-				ju++;
+				_fileErrors++;
 				ResultNumber = -800;
 				_actionStatus = b.y.agm();
 				ResultRemarks = b.y.agn();

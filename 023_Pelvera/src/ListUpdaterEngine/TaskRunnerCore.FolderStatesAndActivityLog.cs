@@ -1009,7 +1009,7 @@ namespace ListUpdaterEngine
 
                 string successTextInfo = String.Format(Queries.ExportTraceText, handledItemCount.ToString(), jz.ToString());
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
-                string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
+                string errorTextInfo = String.Format(Queries.ExportTraceText, _fileErrors.ToString(), jt.ToString());
 
                 this._eventSource.OnTaskRunnerStatusUpdate(this._actionName, (int)this.progressPercentage, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
             }

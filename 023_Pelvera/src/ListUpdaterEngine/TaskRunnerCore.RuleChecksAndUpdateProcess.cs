@@ -761,7 +761,7 @@ namespace ListUpdaterEngine
                                     ResultNumber = -700;
                                     ResultRemarks = "";
                                     _actionStatus = b.y.ark();
-                                    ju++;
+                                    _fileErrors++;
                                     WriteItemResult();
                                     nk();
                                     continue;
@@ -790,7 +790,7 @@ namespace ListUpdaterEngine
                                 ResultNumber = -700;
                                 ResultRemarks = localMessage;
                                 _actionStatus = b.y.arm();
-                                ju++;
+                                _fileErrors++;
                                 nk();
                                 WriteItemResult();
                                 continue;
@@ -805,7 +805,7 @@ namespace ListUpdaterEngine
                             ResultNumber = -700;
                             ResultRemarks = error.Message;
                             _actionStatus = b.y.arm();
-                            ju++;
+                            _fileErrors++;
                             nk();
                             WriteItemResult();
                             continue;
@@ -827,7 +827,7 @@ namespace ListUpdaterEngine
                             ResultNumber = -700;
                             ResultRemarks = b.y.aro();
                             _actionStatus = b.y.arp();
-                            ju++;
+                            _fileErrors++;
                             WriteItemResult();
                             continue;
                         }
