@@ -854,11 +854,11 @@ namespace ListUpdaterEngine
                         // increment error counter for resumption control
                         this.IncrementErrorCount();
                     }
-                    // Status "1300" is reported through nk, then the error columns are cleared so
+                    // Status "1300" is reported through TrackListItemProcessCount, then the error columns are cleared so
                     // the next record does not carry this row's errors.
                     updateResult = UpdateResult.Incomplete;
                     _actionStatus = "1300";
-                    this.nk();
+                    this.TrackListItemProcessCount();
                     _actionStatus = string.Empty;
                     ResultRemarks = string.Empty;
                     errorDetails = string.Empty;

@@ -265,7 +265,7 @@ namespace ListUpdaterEngine
         internal override bool PrepareUpdateProcess()
         {
             nf();
-            nk();
+            TrackListItemProcessCount();
             return true;
         }
 
@@ -320,7 +320,7 @@ namespace ListUpdaterEngine
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.arx(), b.y.arz(), error.Message);
             }
-            nk();
+            TrackListItemProcessCount();
             W1Lgh();
             // ke starts at -1 and goes up by one each time a row reaches kw, so after the first
             // completed row it is 0.
@@ -763,7 +763,7 @@ namespace ListUpdaterEngine
                                     _actionStatus = b.y.ark();
                                     _fileErrors++;
                                     WriteItemResult();
-                                    nk();
+                                    TrackListItemProcessCount();
                                     continue;
                                 }
 
@@ -791,7 +791,7 @@ namespace ListUpdaterEngine
                                 ResultRemarks = localMessage;
                                 _actionStatus = b.y.arm();
                                 _fileErrors++;
-                                nk();
+                                TrackListItemProcessCount();
                                 WriteItemResult();
                                 continue;
                             }
@@ -806,7 +806,7 @@ namespace ListUpdaterEngine
                             ResultRemarks = error.Message;
                             _actionStatus = b.y.arm();
                             _fileErrors++;
-                            nk();
+                            TrackListItemProcessCount();
                             WriteItemResult();
                             continue;
                         }
@@ -925,7 +925,7 @@ namespace ListUpdaterEngine
                             currentStepPercent = 100;
                             ke = (ke + 1);
                             UpdateImportProcessUI();
-                            nk();
+                            TrackListItemProcessCount();
                             // Eval-limit and cancellation results stop the whole batch, not just
                             // this row.
                             if (updateResult == UpdateResult.InCompleteByEvalLimit || updateResult == UpdateResult.InCompleteByCancellation)
