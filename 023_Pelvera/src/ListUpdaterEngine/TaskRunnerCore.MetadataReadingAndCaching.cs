@@ -278,7 +278,7 @@ namespace ListUpdaterEngine
                     }
                 }
                 // gs is disposed on every path that returns normally, even when no document was
-                // read, so it must be rebuilt (see CwoPMZ) before it is used again.
+                // read, so it must be rebuilt (see CacheList) before it is used again.
                 if (gs != null)
                 {
                     gs.Dispose();
@@ -312,7 +312,7 @@ namespace ListUpdaterEngine
             return null;
         }
 
-        private void CwoPMZ()
+        private void CacheList()
         {
             if (_destinationList != null)
             {

@@ -767,7 +767,7 @@ namespace ListUpdaterEngine
                                     continue;
                                 }
 
-                                CwoPMZ();
+                                CacheList();
 
                                 parentListItemFolderPath = _destinationList.GetFullUrl();
                                 _actionBaseUrl = _destinationList.GetFullUrl();
