@@ -771,7 +771,7 @@ namespace ListUpdaterEngine
 
                                 parentListItemFolderPath = _destinationList.GetFullUrl();
                                 _actionBaseUrl = _destinationList.GetFullUrl();
-                                FgEbh(_destinationList);
+                                UpdateExportLibrarySettings(_destinationList);
                                 _actionDestination = _destinationPath;
                                 _actionDestinationFileVersion = b.y.aiv();
                                 ResultRemarks = "";
