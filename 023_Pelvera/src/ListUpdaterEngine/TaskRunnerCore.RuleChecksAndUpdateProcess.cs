@@ -777,7 +777,7 @@ namespace ListUpdaterEngine
                                 ResultRemarks = "";
                                 _actionStatus = "";
                                 ResultNumber = 0;
-                                XqWYD();
+                                SerializeLibrarySettings();
 
                                 nf();
                             }
