@@ -1052,12 +1052,12 @@ namespace ListUpdaterEngine
                         else
                         {
                             _actionBaseUrl = _exportFile.__nd8854e557838932bfe799d76().GetFullUrl(); 
-                            // A non-empty gy names a property whose value is used as the export
-                            // URL; an empty result falls back to RpBinZ. gy must not be null,
+                            // A non-empty _referenceColumnInternalName names a property whose value is used as the export
+                            // URL; an empty result falls back to RpBinZ. _referenceColumnInternalName must not be null,
                             // because Trim is called on it.
-                            if (string.IsNullOrEmpty(gy.Trim()) == false)
+                            if (string.IsNullOrEmpty(_referenceColumnInternalName.Trim()) == false)
                             {
-                                _actionReferenceValue = (_exportFile.GetListItemProperties() != null) ? _exportFile.GetListItemProperties()[gy].ToString() : string.Empty;                                
+                                _actionReferenceValue = (_exportFile.GetListItemProperties() != null) ? _exportFile.GetListItemProperties()[_referenceColumnInternalName].ToString() : string.Empty;                                
                             }
                             if(string.IsNullOrEmpty(_actionReferenceValue))
                             {
@@ -1069,9 +1069,9 @@ namespace ListUpdaterEngine
                     {
                         _exportFolder = exportObject as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
                         _actionBaseUrl = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
-                        if (string.IsNullOrEmpty(gy.Trim()) == false)
+                        if (string.IsNullOrEmpty(_referenceColumnInternalName.Trim()) == false)
                         {
-                            _actionReferenceValue = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;
+                            _actionReferenceValue = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[_referenceColumnInternalName].ToString() : string.Empty;
                         }
                         if (string.IsNullOrEmpty(_actionReferenceValue))
                         {
@@ -1082,7 +1082,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception e)
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", e.Message, this.gy);
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", e.Message, this._referenceColumnInternalName);
                 }
             }
             else

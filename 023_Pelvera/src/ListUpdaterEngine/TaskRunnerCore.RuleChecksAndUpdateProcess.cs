@@ -187,7 +187,7 @@ namespace ListUpdaterEngine
             gv = "";
             _referenceColumnDisplayName = "";
             gx = "";
-            gy = "";
+            _referenceColumnInternalName = "";
             actionColumnName = "";
             rowAction = "";
             attachmentColumn = "";
@@ -744,11 +744,11 @@ namespace ListUpdaterEngine
 
                                 if (_referenceField != null)
                                 {
-                                    // _referenceColumnDisplayName and gy are taken from the field that was found, so later
+                                    // _referenceColumnDisplayName and _referenceColumnInternalName are taken from the field that was found, so later
                                     // rows compare against its real name and not the spelling from
                                     // the file.
                                     _referenceColumnDisplayName = _referenceField.GetDisplayName();
-                                    gy = _referenceField.GetInternalName();
+                                    _referenceColumnInternalName = _referenceField.GetInternalName();
                                     if (_referenceField.__ncf41e033f3c781e2bc94b62d())
                                     {
                                         _referenceField.ProcessOptionCXBXTV(ft);
