@@ -651,8 +651,8 @@ namespace ListUpdaterEngine
                 // activityLogPath is joined to the subpath by plain string concatenation, so it
                 // must already end with a path separator if the subpath does not begin with one.
                 this.taskLogFolder = activityLogPath + Pelvera.DocKIT.CollectorRuntimes.ErrorLogPath;
-                // ft is set here but is not used anywhere else in this method.
-                ft =activityLogPath + Pelvera.DocKIT.CollectorRuntimes.TaskLogPath;
+                // _taskRunUpdationPath is set here but is not used anywhere else in this method.
+                _taskRunUpdationPath =activityLogPath + Pelvera.DocKIT.CollectorRuntimes.TaskLogPath;
                 if (!System.IO.Directory.Exists(this.taskLogFolder))
                 {
                     System.IO.Directory.CreateDirectory(this.taskLogFolder);

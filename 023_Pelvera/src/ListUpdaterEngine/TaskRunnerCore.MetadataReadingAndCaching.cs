@@ -391,11 +391,11 @@ namespace ListUpdaterEngine
                         {
                             _actionName = b.y.ano();
                             _actionSource = value.GetDisplayName();
-                            // _actionDestination must hold ft before UpdateImportProcessUI runs. The same ft is then passed to the
+                            // _actionDestination must hold _taskRunUpdationPath before UpdateImportProcessUI runs. The same _taskRunUpdationPath is then passed to the
                             // value.
-                            _actionDestination = ft;
+                            _actionDestination = _taskRunUpdationPath;
                             UpdateImportProcessUI();
-                            value.LocalCacheAllData(ft);
+                            value.LocalCacheAllData(_taskRunUpdationPath);
                         }
                         catch(System.Exception ex)
                         {

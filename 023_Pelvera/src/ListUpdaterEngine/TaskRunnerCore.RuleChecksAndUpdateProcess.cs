@@ -751,7 +751,7 @@ namespace ListUpdaterEngine
                                     _referenceColumnInternalName = _referenceField.GetInternalName();
                                     if (_referenceField.__ncf41e033f3c781e2bc94b62d())
                                     {
-                                        _referenceField.ProcessOptionCXBXTV(ft);
+                                        _referenceField.ProcessOptionCXBXTV(_taskRunUpdationPath);
                                     }
                                 }
                                 else
