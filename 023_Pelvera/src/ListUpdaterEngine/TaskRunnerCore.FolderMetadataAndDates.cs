@@ -289,10 +289,10 @@ namespace ListUpdaterEngine
 					foreach (RemoteSiteModel.RemoteListField value in (CollectionBase)_destinationList.GetListFields())
 					{
 						// An attribute counts as missing only if it is required, belongs to gu's
-						// set, has no default, is not already mapped in gs.bbn and its value on
+						// set, has no default, is not already mapped in _listCache.bbn and its value on
 						// the item is empty. Each missing attribute sets hh, which makes mt reject
 						// the item.
-						if (value != null && value.q4CKF() && gu.FieldNames.Contains(value.GetInternalName()) && value.GetDefaultValue() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.GetInternalName()))
+						if (value != null && value.q4CKF() && gu.FieldNames.Contains(value.GetInternalName()) && value.GetDefaultValue() == string.Empty && !_listCache.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.GetInternalName()))
 						{
 							hh = true;
 							if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))

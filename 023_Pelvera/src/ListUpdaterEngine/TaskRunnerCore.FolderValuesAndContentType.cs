@@ -38,7 +38,7 @@ namespace ListUpdaterEngine
 				// finally block always puts it back to Utc, even when an exception ends the loop
 				// early.
 				_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
-				foreach (DataColumn column in gs.bbk)
+				foreach (DataColumn column in _listCache.bbk)
 				{
 					// A failure on one column is logged and the loop moves to the next column, so
 					// one bad field never stops the others from being validated.
@@ -49,7 +49,7 @@ namespace ListUpdaterEngine
 						// system names, when already handled for this item, or when mn reports
 						// them as excluded; processedFields keeps a field that several columns map
 						// to from being validated twice.
-						field = gs.FieldsByColumn[column];
+						field = _listCache.FieldsByColumn[column];
 						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
@@ -130,12 +130,12 @@ namespace ListUpdaterEngine
 			{
 				_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
 
-				foreach (DataColumn column in gs.bbk)
+				foreach (DataColumn column in _listCache.bbk)
 				{
 					try
 					{
 						field = null;
-						field = gs.FieldsByColumn[column];
+						field = _listCache.FieldsByColumn[column];
 
 						// Same skip rules as PreProcessData, except that a column must always be listed in
 						// HCi25 to be processed here.
@@ -333,13 +333,13 @@ namespace ListUpdaterEngine
 							// is returned.
 							if (gu.Id.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								gs.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+								_listCache.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
-								item.StageMetadataValue(gs.bbi.GetInternalName(), fieldValue);
+								item.StageMetadataValue(_listCache.bbi.GetInternalName(), fieldValue);
 
-								gs.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldValue, ref fieldText, false);
+								_listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldValue, ref fieldText, false);
 
-								item.StageMetadataValue(gs.BtwH3Z.GetInternalName(), fieldValue);
+								item.StageMetadataValue(_listCache.BtwH3Z.GetInternalName(), fieldValue);
 								break;
 							}
 							else
@@ -434,11 +434,11 @@ namespace ListUpdaterEngine
 				}
 
 				// For these two field types, the values are split as multi-values and merged into
-				// gs.bbm without duplicates, trimmed and compared case-insensitively; the empty
+				// _listCache.bbm without duplicates, trimmed and compared case-insensitively; the empty
 				// check first removes the separator text from the converted value.
-				if ((field.GetFieldTypeName() == b.y.Є() || field.GetFieldTypeName() == b.y.Ѕ()) && gs.bbm.ContainsKey(field))
+				if ((field.GetFieldTypeName() == b.y.Є() || field.GetFieldTypeName() == b.y.Ѕ()) && _listCache.bbm.ContainsKey(field))
 				{
-					StringCollection existingValues = gs.bbm[field];
+					StringCollection existingValues = _listCache.bbm[field];
 
 					string[] values = RpcText.SplitRpcMultiValueString(sourceValue);
 
@@ -504,9 +504,9 @@ namespace ListUpdaterEngine
 
 		private void AddContentTypeSource(string contentTypeKey, ContentTypeSource source)
 		{
-			if (!gs.ContentTypeSources.ContainsKey(contentTypeKey))
+			if (!_listCache.ContentTypeSources.ContainsKey(contentTypeKey))
 			{
-				gs.ContentTypeSources.Add(contentTypeKey, source);
+				_listCache.ContentTypeSources.Add(contentTypeKey, source);
 			}
 		}
 

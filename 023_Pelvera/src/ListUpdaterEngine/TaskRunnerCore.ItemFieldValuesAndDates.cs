@@ -34,11 +34,11 @@ namespace ListUpdaterEngine
                 List<DataColumn> columns = null;
                 if (useSecondaryColumns)
                 {
-                    columns = gs.bbk;
+                    columns = _listCache.bbk;
                 }
                 else
                 {
-                    columns = gs.bbj;
+                    columns = _listCache.bbj;
                 }
                 foreach (DataColumn column in columns)
                 {
@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                     // columns are still processed.
                     try
                     {
-                        field = gs.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         if (field == null)
                         {
                             continue;
@@ -154,17 +154,17 @@ namespace ListUpdaterEngine
                 List<DataColumn> columns = new List<DataColumn>();
                     if (useSecondaryColumns)
                     {
-                        columns = gs.bbk;
+                        columns = _listCache.bbk;
                     }
                     else
                     {
-                        columns = gs.bbj;
+                        columns = _listCache.bbj;
                     }
                 foreach (DataColumn column in columns)
                 {
                     try
                     {
-                        field = gs.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         if (field == null)
                         {
                             continue;

@@ -277,12 +277,12 @@ namespace ListUpdaterEngine
                         ls();
                     }
                 }
-                // gs is disposed on every path that returns normally, even when no document was
+                // _listCache is disposed on every path that returns normally, even when no document was
                 // read, so it must be rebuilt (see CacheList) before it is used again.
-                if (gs != null)
+                if (_listCache != null)
                 {
-                    gs.Dispose();
-                    gs = null;
+                    _listCache.Dispose();
+                    _listCache = null;
                 }
                 return document;
             }
@@ -316,10 +316,10 @@ namespace ListUpdaterEngine
         {
             if (_destinationList != null)
             {
-                if (gs != null)
+                if (_listCache != null)
                 {
-                    gs.Dispose();
-                    gs = null;
+                    _listCache.Dispose();
+                    _listCache = null;
                 }
                 gp = new System.Collections.Generic.List<string>();
                 HCi25 = new System.Collections.Generic.List<string>();
@@ -351,8 +351,8 @@ namespace ListUpdaterEngine
                         }
                     }
                 }
-                // gs is rebuilt from the current mappings and is processed right away.
-                gs = new eVnf1Z(this._destinationList, this._taskSettings, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
+                // _listCache is rebuilt from the current mappings and is processed right away.
+                _listCache = new eVnf1Z(this._destinationList, this._taskSettings, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
                 PerformLocalCaching();
             }
         }
@@ -381,11 +381,11 @@ namespace ListUpdaterEngine
         {
             try
             {
-                if (gs != null)
+                if (_listCache != null)
                 {
                     // A failure on one value is logged and skipped, so the remaining values are
                     // still processed.
-                    foreach (RemoteSiteModel.RemoteListField value in gs.bbo)
+                    foreach (RemoteSiteModel.RemoteListField value in _listCache.bbo)
                     {
                         try
                         {
@@ -406,7 +406,7 @@ namespace ListUpdaterEngine
                     // rj is applied only when _referenceField exists and its check returns true.
                     if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
-                        gs.rj(_referenceField);
+                        _listCache.rj(_referenceField);
                     }
                 }
             }

@@ -676,12 +676,12 @@ namespace ListUpdaterEngine
                         message = string.Empty;
                         try
                         {
-                            // The previous list is handed to UpdateListFieldDefinitions together with gs and fw before
+                            // The previous list is handed to UpdateListFieldDefinitions together with _listCache and fw before
                             // it is disposed, so it is still usable during that call and only
                             // released after it.
                             if (_destinationList != null)
                             {
-                                UpdateListFieldDefinitions(gs, fw);
+                                UpdateListFieldDefinitions(_listCache, fw);
                                 _destinationList.Dispose();
                                 _destinationList = null;
                             }
