@@ -264,7 +264,7 @@ namespace ListUpdaterEngine
 
         internal override bool PrepareUpdateProcess()
         {
-            nf();
+            ClearTrackEntries();
             TrackListItemProcessCount();
             return true;
         }
@@ -779,7 +779,7 @@ namespace ListUpdaterEngine
                                 ResultNumber = 0;
                                 SerializeLibrarySettings();
 
-                                nf();
+                                ClearTrackEntries();
                             }
                             else
                             {
