@@ -742,7 +742,7 @@ namespace ListUpdaterEngine
                     progressPercentage = percentPerStep * hp + (currentStepPercent / (double)hq);
                 }
                 activity = _actionSource;
-                _eventSource.OnTaskRunnerStatusUpdate(gy, activity, gz, currentStepPercent, (int)progressPercentage);
+                _eventSource.OnTaskRunnerStatusUpdate(_actionName, activity, gz, currentStepPercent, (int)progressPercentage);
             }
             catch (Exception ex)
             {

@@ -391,7 +391,7 @@ namespace ListUpdaterEngine
                     foreach (RemoteSiteModel.RemoteListField item in fp.awg)
                         try
                         {
-                            gy = u.acp();
+                            _actionName = u.acp();
                             _actionSource = item.GetDisplayName();
                             gz = dn;
                             UpdateImportProcessUI();
