@@ -562,7 +562,7 @@ namespace ListUpdaterEngine
             // start fresh.
             hb = DateTime.Now;
             ih();
-            gz = file.GetFullUrl();
+            _actionDestination = file.GetFullUrl();
             ls(file);
             MtVniZ(file);
             // ed records whether the file already exists before metadata is applied. hd is set
@@ -768,7 +768,7 @@ namespace ListUpdaterEngine
         {
             hb = DateTime.Now;
             ih();
-            gz = item.GetFullUrl();
+            _actionDestination = item.GetFullUrl();
             ls(item);
             ZOFov(item);
             ed = item.ObjectExists();

@@ -54,7 +54,7 @@ namespace ListUpdaterEngine {
         }
         
         /// <summary>
-        /// Runs one item through update, delete and folder traversal. Status fields (_actionName, gz, ResultNumber,
+        /// Runs one item through update, delete and folder traversal. Status fields (_actionName, _actionDestination, ResultNumber,
         /// ResultRemarks, ha, hb) are reset at the start so nothing carries over from the previous item. hj
         /// counts every call and hk counts only successful updates. Returns false to stop the
         /// caller when a delete or folder option says this item ends the run.
@@ -66,7 +66,7 @@ namespace ListUpdaterEngine {
             string itemUrl = item.GetFullUrl();
             RemoteSiteModel.__n5b65c8d2f999be42dfda165b file = null;
             this._actionName = u.aiy();
-            this.gz = item.GetFullUrl();
+            this._actionDestination = item.GetFullUrl();
             this.ResultNumber = 0;
             this.ResultRemarks = "";
             this.ha = "";

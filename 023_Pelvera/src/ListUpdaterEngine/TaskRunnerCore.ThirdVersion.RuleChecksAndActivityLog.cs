@@ -589,7 +589,7 @@ namespace ListUpdaterEngine
 
                 if (gj != null)
                 {
-                    gj.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
+                    gj.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(_actionDestination),
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),  
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
                     gj.Flush();
@@ -641,7 +641,7 @@ namespace ListUpdaterEngine
 
                 if (gk != null)
                 {
-                    gk.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
+                    gk.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(_actionDestination),
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), 
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
                     gk.Flush();
@@ -742,7 +742,7 @@ namespace ListUpdaterEngine
                     progressPercentage = percentPerStep * hp + (currentStepPercent / (double)hq);
                 }
                 activity = _actionSource;
-                _eventSource.OnTaskRunnerStatusUpdate(_actionName, activity, gz, currentStepPercent, (int)progressPercentage);
+                _eventSource.OnTaskRunnerStatusUpdate(_actionName, activity, _actionDestination, currentStepPercent, (int)progressPercentage);
             }
             catch (Exception ex)
             {
@@ -974,7 +974,7 @@ namespace ListUpdaterEngine
             hb = DateTime.Now;
             hc = u.vr();
 
-            gz = sourceString;
+            _actionDestination = sourceString;
             hd = "";
 
             ResultRemarks = "";
@@ -1083,7 +1083,7 @@ namespace ListUpdaterEngine
                                         continue;
                                     }
 
-                                    // This logs a failed rule item and overwrites ResultNumber, gz, hd,
+                                    // This logs a failed rule item and overwrites ResultNumber, _actionDestination, hd,
                                     // ha and ResultRemarks for the current item.
                                     A0qkz(e.GetFullUrl(), item.ColumnName, "");
                                     _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);

@@ -393,7 +393,7 @@ namespace ListUpdaterEngine
                         {
                             _actionName = u.acp();
                             _actionSource = item.GetDisplayName();
-                            gz = dn;
+                            _actionDestination = dn;
                             UpdateImportProcessUI();
                             item.LocalCacheAllData(dn);
                         }
