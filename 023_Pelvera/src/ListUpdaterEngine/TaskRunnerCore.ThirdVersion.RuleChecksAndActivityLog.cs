@@ -373,10 +373,10 @@ namespace ListUpdaterEngine
             bool result = false;
             try
             {
-                // The folder path and the dn path are both built from the given log path by
+                // The folder path and the _taskRunUpdationPath path are both built from the given log path by
                 // appending fixed suffixes.
                 taskLogFolder = activityLogPath + u.wv();
-                dn = activityLogPath + u.ww();
+                _taskRunUpdationPath = activityLogPath + u.ww();
                 
                 if (!Directory.Exists(taskLogFolder))
                 {

@@ -393,9 +393,9 @@ namespace ListUpdaterEngine
                         {
                             _actionName = u.acp();
                             _actionSource = item.GetDisplayName();
-                            _actionDestination = dn;
+                            _actionDestination = _taskRunUpdationPath;
                             UpdateImportProcessUI();
-                            item.LocalCacheAllData(dn);
+                            item.LocalCacheAllData(_taskRunUpdationPath);
                         }
 
                         catch (System.Exception ex)
