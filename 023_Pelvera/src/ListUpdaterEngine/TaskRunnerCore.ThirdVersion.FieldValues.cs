@@ -26,16 +26,16 @@ namespace ListUpdaterEngine
                 // finally block, so it is restored even when a column or the whole loop throws.
                 fq.SetDateTimeKind(DateTimeKind.Local);
 
-                foreach (DataColumn column in fp.awb)
+                foreach (DataColumn column in _listCache.awb)
                 {
                     field = null;
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         // A column is skipped when it has no field, when the field matches one of
                         // the fixed names checked here, when its field was already filled by an
                         // earlier column, or when jl excludes it. With several columns bound to
-                        // one field, only the first one in fp.awb is written. When _taskType equals
+                        // one field, only the first one in _listCache.awb is written. When _taskType equals
                         // u.ua(), only columns listed in fm are used.
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || _taskType == u.ua() && !fm.Contains(column))
                         {
@@ -231,12 +231,12 @@ namespace ListUpdaterEngine
             {
                 fq.SetDateTimeKind(DateTimeKind.Local);
 
-                foreach (DataColumn column in fp.awb)
+                foreach (DataColumn column in _listCache.awb)
                 {
                     field = null;
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         // Same skip rules as the other builders, except that with _taskType equal to
                         // u.ua() the column name must be listed in fn.
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || _taskType == u.ua() && !fn.Contains(column.ColumnName))
@@ -306,13 +306,13 @@ namespace ListUpdaterEngine
             {
                 fq.SetDateTimeKind(DateTimeKind.Local);
 
-                foreach (DataColumn column in fp.awb)
+                foreach (DataColumn column in _listCache.awb)
                 {
                     field = null;
                     mapping = null;
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || !HCi25.Contains(column.ColumnName))
                         {
                             continue;
@@ -675,7 +675,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Same flow as the BuildFieldValues above, for this item type. useSecondaryColumns selects
-        /// fp.awc instead of fp.awb.
+        /// _listCache.awc instead of _listCache.awb.
         /// </summary>
         private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
@@ -697,18 +697,18 @@ namespace ListUpdaterEngine
                 System.Collections.Generic.List<DataColumn> columns = null;
                 if (useSecondaryColumns)
                 {
-                    columns = fp.awc;
+                    columns = _listCache.awc;
                 }
                 else
                 {
-                    columns = fp.awb;
+                    columns = _listCache.awb;
                 }
                 foreach (DataColumn column in columns)
                 {
                     mapping = null;
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         // field is not reset per column. If the lookup throws, the catch below
                         // logs the exception with no further effect.
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || _taskType == u.ua() && !fm.Contains(column))

@@ -503,12 +503,12 @@ namespace ListUpdaterEngine
                 foreach (RemoteListField field in fq.GetListFields())
                 {
                     // A field counts only if it passes q4CKF, is in fw's set, has an empty GetDefaultValue
-                    // value, is not already mapped in fp.awf, and is empty on the item. All of
+                    // value, is not already mapped in _listCache.awf, and is empty on the item. All of
                     // these conditions must hold.
                     if (field != null && field.q4CKF() &&
                         fw.FieldNames.Contains(field.GetInternalName()) &&
                         field.GetDefaultValue() == string.Empty &&
-                        !fp.awf.ContainsValue(field) &&
+                        !_listCache.awf.ContainsValue(field) &&
                         item != null &&
                         IsFieldValueEmpty(item, field.GetInternalName()))
                     {

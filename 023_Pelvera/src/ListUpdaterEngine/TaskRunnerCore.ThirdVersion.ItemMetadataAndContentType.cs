@@ -47,9 +47,9 @@ namespace ListUpdaterEngine {
         /// </summary>
         private void AddContentTypeSource(string contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource source)
         {
-            if ((this.fp.ContentTypeSources.ContainsKey(contentTypeName) == false))
+            if ((this._listCache.ContentTypeSources.ContainsKey(contentTypeName) == false))
             {
-                this.fp.ContentTypeSources.Add(contentTypeName, source);
+                this._listCache.ContentTypeSources.Add(contentTypeName, source);
             }
         }
         
@@ -392,12 +392,12 @@ namespace ListUpdaterEngine {
                 this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
                 // Every column is tried on its own. An exception in one column is logged and the
                 // loop moves on to the next column.
-                foreach (System.Data.DataColumn column in this.fp.awc)
+                foreach (System.Data.DataColumn column in this._listCache.awc)
                 {
                     try
                     {
                         field = null;
-                        field = this.fp.FieldsByColumn[column];
+                        field = this._listCache.FieldsByColumn[column];
                         // Columns are skipped when they have no field, match either of the two
                         // excluded internal names, or have one of the excluded field types. They
                         // are also skipped when their field was already handled or
@@ -599,12 +599,12 @@ namespace ListUpdaterEngine {
             try
             {
                 this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
-                foreach (System.Data.DataColumn column in this.fp.awc)
+                foreach (System.Data.DataColumn column in this._listCache.awc)
                 {
                     try
                     {
                         field = null;
-                        field = this.fp.FieldsByColumn[column];
+                        field = this._listCache.FieldsByColumn[column];
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -688,12 +688,12 @@ namespace ListUpdaterEngine {
             try
             {
                 this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
-                foreach (System.Data.DataColumn column in this.fp.awc)
+                foreach (System.Data.DataColumn column in this._listCache.awc)
                 {
                     try
                     {
                         field = null;
-                        field = this.fp.FieldsByColumn[column];
+                        field = this._listCache.FieldsByColumn[column];
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -943,10 +943,10 @@ namespace ListUpdaterEngine {
                             // matching name with that prefix gives the aiq message instead.
                             if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                             {
-                                this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                document.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
-                                this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                document.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                this._listCache.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                document.StageMetadataValue(this._listCache.awa.GetInternalName(), fieldValue);
+                                this._listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                document.StageMetadataValue(this._listCache.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aiq(), contentTypeName);
@@ -991,10 +991,10 @@ namespace ListUpdaterEngine {
                                 this.fw = contentType;
                                 if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
-                                    this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
-                                    this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                    file.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                    this._listCache.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                    file.StageMetadataValue(this._listCache.awa.GetInternalName(), fieldValue);
+                                    this._listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                    file.StageMetadataValue(this._listCache.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.ain(), contentTypeName);
@@ -1011,10 +1011,10 @@ namespace ListUpdaterEngine {
                                 this.fw = contentType;
                                 if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
-                                    this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
-                                    this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                    file.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                    this._listCache.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                    file.StageMetadataValue(this._listCache.awa.GetInternalName(), fieldValue);
+                                    this._listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                    file.StageMetadataValue(this._listCache.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.aio(), contentTypeName);
@@ -1057,10 +1057,10 @@ namespace ListUpdaterEngine {
                             this.fw = contentType;
                             if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                             {
-                                this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                item.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
-                                this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                item.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                this._listCache.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                item.StageMetadataValue(this._listCache.awa.GetInternalName(), fieldValue);
+                                this._listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                item.StageMetadataValue(this._listCache.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aik(), contentTypeName);

@@ -33,11 +33,11 @@ namespace ListUpdaterEngine
                 List<DataColumn> columns = null;
                 if(useAlternateColumns)
                 {
-                    columns = fp.awc;
+                    columns = _listCache.awc;
                 }
                 else
                 {
-                    columns = fp.awb;
+                    columns = _listCache.awb;
                 }
                 
                 // Which column list is walked depends on the flag. Both lists are read as they
@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         
                         // Columns are skipped when they have no mapped field, when the field
                         // matches one of the listed internal names or types, when the field was
@@ -136,18 +136,18 @@ namespace ListUpdaterEngine
                 List<DataColumn> columns = new List<DataColumn>();
                 if(useAlternateColumns)
                 {
-                    columns = fp.awc;
+                    columns = _listCache.awc;
                 }
                 else
                 {
-                    columns = fp.awb;
+                    columns = _listCache.awb;
                 }
                 
                 foreach(DataColumn column in columns)
                 {
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         
                         if(field == null ||
                             string.Compare(u.vp(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
@@ -294,9 +294,9 @@ namespace ListUpdaterEngine
             {
                 result = value;
                 
-                if(fp.awe.ContainsKey(field))
+                if(_listCache.awe.ContainsKey(field))
                 {
-                    StringCollection allowedValues = fp.awe[field];
+                    StringCollection allowedValues = _listCache.awe[field];
                     
                     // A value that both starts and ends with u.ajs() is treated as delimited by
                     // u.ajs() and split by disuv. Any other value is split on ';' and rebuilt with
@@ -372,9 +372,9 @@ namespace ListUpdaterEngine
             {
                 result = value.Trim();
                 
-                if(fp.awe.ContainsKey(field))
+                if(_listCache.awe.ContainsKey(field))
                 {
-                    StringCollection allowedValues = fp.awe[field];
+                    StringCollection allowedValues = _listCache.awe[field];
                     
                     if(! string.IsNullOrEmpty(value))
                     {

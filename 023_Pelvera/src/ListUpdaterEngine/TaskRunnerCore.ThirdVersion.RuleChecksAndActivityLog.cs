@@ -1062,14 +1062,14 @@ namespace ListUpdaterEngine
                     // The library row is added only together with a new pair.
                     lu(e);
 
-                    if (fp != null)
+                    if (_listCache != null)
                     {
-                        foreach (DataColumn item in fp.FieldsByColumn.Keys)
+                        foreach (DataColumn item in _listCache.FieldsByColumn.Keys)
                         {
                             RemoteSiteModel.RemoteListField cabitem = null;
                             try
                             {
-                                cabitem = fp.FieldsByColumn[item];
+                                cabitem = _listCache.FieldsByColumn[item];
                                 if (cabitem != null)
                                 {
                                     _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.GetFieldTypeName(), true, cabitem.IsValueRequired(), 1);
@@ -1112,11 +1112,11 @@ namespace ListUpdaterEngine
                     exLibRow.Remarks = ha;
                     exLibRow.AcceptChanges();
 
-                    if (fp != null)
+                    if (_listCache != null)
                     {
                         // External content types are added on every call, including when the pair
                         // already existed.
-                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in fp.ContentTypeSources)
+                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in _listCache.ContentTypeSources)
                         {
                             gv.AddExternalContentTypeRow(exLibRow, cts.Key, (int)cts.Value);
                         }

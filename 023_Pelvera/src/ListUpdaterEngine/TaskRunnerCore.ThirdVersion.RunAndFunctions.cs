@@ -225,7 +225,7 @@ namespace ListUpdaterEngine
                     
                     // Any item processor from an earlier list is dropped. PrepareItemProcessor
                     // builds a new one for this list.
-                    if (fp != null) { fp.Dispose(); fp = null; }
+                    if (_listCache != null) { _listCache.Dispose(); _listCache = null; }
 
 
                     return listObject;
@@ -281,10 +281,10 @@ namespace ListUpdaterEngine
             if (this.fq != null)
             {
 
-                if (fp != null)
+                if (_listCache != null)
                 {
-                    fp.Dispose();
-                    fp = null;
+                    _listCache.Dispose();
+                    _listCache = null;
                 }
                 this.fn = new System.Collections.Generic.List<string>();
                 this.HCi25 = new System.Collections.Generic.List<string>();
@@ -329,7 +329,7 @@ namespace ListUpdaterEngine
                     }
 
                 }
-                fp = new eVnf1Z(
+                _listCache = new eVnf1Z(
                     this.fq, this._taskSettings,
                      this.fm, this.fn, this.HCi25, DHnxq, verifySystemUserUpdate);
                 // The flag is cleared after the processor exists and before items run.
@@ -383,12 +383,12 @@ namespace ListUpdaterEngine
 
             try
             {
-                if (fp != null)
+                if (_listCache != null)
                 {
 
                     // Each item has its own try block, so one failing item is logged and the rest
                     // still run.
-                    foreach (RemoteSiteModel.RemoteListField item in fp.awg)
+                    foreach (RemoteSiteModel.RemoteListField item in _listCache.awg)
                         try
                         {
                             _actionName = u.acp();
@@ -409,7 +409,7 @@ namespace ListUpdaterEngine
                     // processor, but only when _referenceField reports it has any.
                     if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
-                        fp.cr(_referenceField);
+                        _listCache.cr(_referenceField);
                     }
 
                 }
