@@ -105,14 +105,14 @@ namespace ListUpdaterEngine {
                                     // afterwards with true, even if SaveMetadata failed.
                                     if (this._taskSettings.FileOptions.VersionSuppressRequired == true)
                                     {
-                                        this.fs.qu(file, this._taskSettings.FileOptions.VersionSuppressRequired);
+                                        this._x64updater.qu(file, this._taskSettings.FileOptions.VersionSuppressRequired);
                                     }
                                     else
                                     {
                                         if (this.UUlxKZ == true)
                                         {
                                             success = file.SaveMetadata();
-                                            this.fs.qu(file, true);
+                                            this._x64updater.qu(file, true);
                                         }
                                         else
                                         {

@@ -142,7 +142,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return fs != null && fs.axc;
+                return _x64updater != null && _x64updater.axc;
             }
         }
 
@@ -191,20 +191,20 @@ namespace ListUpdaterEngine
                         try
                         {
                             // The previous reader is disposed before it is replaced, so only one
-                            // is ever held. If construction fails, fs stays null and
+                            // is ever held. If construction fails, _x64updater stays null and
                             // IsListReaderReady reports false.
-                            if (fs != null)
+                            if (_x64updater != null)
                             {
-                                fs.Dispose();
-                                fs = null;
+                                _x64updater.Dispose();
+                                _x64updater = null;
                             }
 
-                            fs = new b.SPMetadataRemoteUpdater(site.GetObjectUrl(), processor);
+                            _x64updater = new b.SPMetadataRemoteUpdater(site.GetObjectUrl(), processor);
 
                         }
                         catch (System.Exception ex)
                         {
-                            fs = null;
+                            _x64updater = null;
                             ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                  u.ui(),
                                  u.acu(),

@@ -28,7 +28,7 @@ namespace ListUpdaterEngine {
                     // A leading ';' passes this check and is looked up as part of the label.
                     if (trimmed.IndexOf(';') > 0) {
                         error = string.Concat(u.apm(), field.GetDisplayName(), u.ajk());
-                    } else if (fs != null && fs.axc) {
+                    } else if (_x64updater != null && _x64updater.axc) {
                         Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = FindTerm(field, trimmed, lcid);
                         if (term == null && field.AllowsFillIn()) {
                             try {
@@ -123,7 +123,7 @@ namespace ListUpdaterEngine {
                     // fixed prefix. No term lookup happens.
                     if (field.GetInternalName().Equals(u.apv(), System.StringComparison.InvariantCultureIgnoreCase)) {
                         uqd8VZ(listItem, u.apw(), string.Concat(u.alb(), trimmed));
-                    } else if (fs != null && fs.axc) {
+                    } else if (_x64updater != null && _x64updater.axc) {
                         // Empty entries are dropped, so "A;;B" and "A;B;" both give two labels.
                         // Each label is resolved on its own, and one failing label does not stop
                         // the rest.
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine {
             string parentPath = string.Empty;
             string candidatePath = string.Empty;
             try {
-                if (fs != null && fs.axc) {
+                if (_x64updater != null && _x64updater.axc) {
                     text = termText.Trim();
                     label = text;
                     // The text is split at the last separator only. For "A/B/C" (using "/" here
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                             parentPath = text.Substring(0, separatorIndex).Trim();
                         }
                     }
-                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.GetOwnerList().GetObjectId(), field.GetInternalName(), label, lcid);
+                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = _x64updater.ra(field.GetOwnerList().GetObjectId(), field.GetInternalName(), label, lcid);
                     if (terms != null && terms.Length > 0) {
                         if (hasPath) {
                             foreach (Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term in terms) {
@@ -363,7 +363,7 @@ namespace ListUpdaterEngine {
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = fs.rjzlR(field.GetOwnerList().GetObjectId(), field.GetInternalName(), new System.Guid(parentId), missingPath);
+                        created = _x64updater.rjzlR(field.GetOwnerList().GetObjectId(), field.GetInternalName(), new System.Guid(parentId), missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;
