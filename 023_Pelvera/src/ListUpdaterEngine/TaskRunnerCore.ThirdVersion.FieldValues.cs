@@ -24,7 +24,7 @@ namespace ListUpdaterEngine
             {
                 // The kind is switched to Local for the whole pass and put back to Utc in the
                 // finally block, so it is restored even when a column or the whole loop throws.
-                fq.SetDateTimeKind(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
 
                 foreach (DataColumn column in _listCache.awb)
                 {
@@ -211,7 +211,7 @@ namespace ListUpdaterEngine
             {
                 // This runs on every exit path, including the early returns, so the Local setting
                 // never outlasts this call.
-                fq.SetDateTimeKind(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -229,7 +229,7 @@ namespace ListUpdaterEngine
             string value, sourceValue, resultValue, error;
             try
             {
-                fq.SetDateTimeKind(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
 
                 foreach (DataColumn column in _listCache.awb)
                 {
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.SetDateTimeKind(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -304,7 +304,7 @@ namespace ListUpdaterEngine
             string value, resultValue, error = string.Empty;
             try
             {
-                fq.SetDateTimeKind(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
 
                 foreach (DataColumn column in _listCache.awb)
                 {
@@ -425,7 +425,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.SetDateTimeKind(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -688,7 +688,7 @@ namespace ListUpdaterEngine
             string error = string.Empty;
             try
             {
-                fq.SetDateTimeKind(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
 
                 // The flag is cleared before the loop, so after the call it shows only whether
                 // this row touched a u.akw() field.
@@ -853,7 +853,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.SetDateTimeKind(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }

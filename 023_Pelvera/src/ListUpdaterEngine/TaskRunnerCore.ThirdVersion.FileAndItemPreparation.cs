@@ -500,7 +500,7 @@ namespace ListUpdaterEngine
 
             try
             {
-                foreach (RemoteListField field in fq.GetListFields())
+                foreach (RemoteListField field in _destinationList.GetListFields())
                 {
                     // A field counts only if it passes q4CKF, is in fw's set, has an empty GetDefaultValue
                     // value, is not already mapped in _listCache.awf, and is empty on the item. All of

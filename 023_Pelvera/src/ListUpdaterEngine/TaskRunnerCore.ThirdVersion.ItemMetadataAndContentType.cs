@@ -74,9 +74,9 @@ namespace ListUpdaterEngine {
             this.UpdateImportProcessUI();
             this.hj++;
             // The update block is skipped for delete actions and when the item's value from this
-            // method equals fq's. Deletion is handled further down instead.
+            // method equals _destinationList's. Deletion is handled further down instead.
             if (((this.gc != ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
-                        && (this.fq.GetFullUrl() != item.GetFullUrl())))
+                        && (this._destinationList.GetFullUrl() != item.GetFullUrl())))
             {
                 this.ls(item);
                 // jc decides whether this item takes part at all. Items it rejects get no status,
@@ -387,9 +387,9 @@ namespace ListUpdaterEngine {
             string[] sourceDomains;
             try
             {
-                // fq is switched to Unspecified date handling while values are converted, and
+                // _destinationList is switched to Unspecified date handling while values are converted, and
                 // finally restores Utc. This also happens after an exception or an early return.
-                this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
                 // Every column is tried on its own. An exception in one column is logged and the
                 // loop moves on to the next column.
                 foreach (System.Data.DataColumn column in this._listCache.awc)
@@ -576,7 +576,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.SetDateTimeKind(System.DateTimeKind.Utc);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -598,7 +598,7 @@ namespace ListUpdaterEngine {
             string error;
             try
             {
-                this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
                 foreach (System.Data.DataColumn column in this._listCache.awc)
                 {
                     try
@@ -659,7 +659,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.SetDateTimeKind(System.DateTimeKind.Utc);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -687,7 +687,7 @@ namespace ListUpdaterEngine {
             string userName;
             try
             {
-                this.fq.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
                 foreach (System.Data.DataColumn column in this._listCache.awc)
                 {
                     try
@@ -823,7 +823,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.SetDateTimeKind(System.DateTimeKind.Utc);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -934,7 +934,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (RemoteSiteModel.ContentTypeInfo contentType in this.fq.GetContentTypes())
+                    foreach (RemoteSiteModel.ContentTypeInfo contentType in this._destinationList.GetContentTypes())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
@@ -984,7 +984,7 @@ namespace ListUpdaterEngine {
                 {
                     if ((isFolder == true))
                     {
-                        foreach (RemoteSiteModel.ContentTypeInfo contentType in this.fq.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in this._destinationList.GetContentTypes())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
@@ -1004,7 +1004,7 @@ namespace ListUpdaterEngine {
                     }
                     else
                     {
-                        foreach (RemoteSiteModel.ContentTypeInfo contentType in this.fq.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in this._destinationList.GetContentTypes())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
@@ -1050,7 +1050,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (RemoteSiteModel.ContentTypeInfo contentType in this.fq.GetContentTypes())
+                    foreach (RemoteSiteModel.ContentTypeInfo contentType in this._destinationList.GetContentTypes())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {

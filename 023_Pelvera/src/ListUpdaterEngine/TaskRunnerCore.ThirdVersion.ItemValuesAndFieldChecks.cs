@@ -27,7 +27,7 @@ namespace ListUpdaterEngine
                 // Date handling switches to local time only for the length of this pass. The
                 // finally block below sets it back to UTC on every exit path, including a return
                 // from inside the try.
-                fq.SetDateTimeKind(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 
                 List<DataColumn> columns = null;
@@ -109,7 +109,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.SetDateTimeKind(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             // Reached only after the outer catch has logged an exception. Any messages collected
             // up to that point are dropped.
@@ -130,7 +130,7 @@ namespace ListUpdaterEngine
             
             try
             {
-                fq.SetDateTimeKind(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 
                 List<DataColumn> columns = new List<DataColumn>();
@@ -275,7 +275,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.SetDateTimeKind(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }

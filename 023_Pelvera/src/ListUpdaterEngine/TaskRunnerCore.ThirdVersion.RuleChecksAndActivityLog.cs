@@ -43,7 +43,7 @@ namespace ListUpdaterEngine
                         // is logged instead.
                         if (e.GetListItemProperties() != null)
                         {
-                            foreach (RemoteSiteModel.RemoteListField f in fq.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField f in _destinationList.GetListFields())
                             {
                                 if (f.q4CKF())
                                 {
@@ -53,7 +53,7 @@ namespace ListUpdaterEngine
                                         if (f.GetFieldTypeName() == u.xo())
                                         {
                                             // The text is read as UTC with the invariant culture.
-                                            // It is then moved back by fq.b3xyB() minutes and cut
+                                            // It is then moved back by _destinationList.b3xyB() minutes and cut
                                             // to a short date string in the current culture. For
                                             // example, 2020-03-01T00:30:00Z with a value of 60
                                             // gives 2020-02-29 23:30, which is stored as the date
@@ -61,7 +61,7 @@ namespace ListUpdaterEngine
                                             if (DateTime.TryParse(e.GetListItemProperties()[f.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                                             out tempDate))
                                             {
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = (tempDate.AddMinutes(-fq.b3xyB())).ToShortDateString();
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = (tempDate.AddMinutes(-_destinationList.b3xyB())).ToShortDateString();
                                             }
                                             else
                                             {
@@ -307,9 +307,9 @@ namespace ListUpdaterEngine
 
             try
             {
-                if (fq != null)
+                if (_destinationList != null)
                 {
-                    foreach (RemoteSiteModel.RemoteListField item in fq.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField item in _destinationList.GetListFields())
                     {
                         try
                         {
@@ -767,13 +767,13 @@ namespace ListUpdaterEngine
                     if (typeof(RemoteSiteModel.LibraryFolder).Equals(e.GetType()))
                     {
                         RemoteSiteModel.LibraryFolder sitem = e as RemoteSiteModel.LibraryFolder;
-                        // The library's own root item takes its location, name and hd from fq
+                        // The library's own root item takes its location, name and hd from _destinationList
                         // instead of from item values.
-                        if (sitem.Equals(fq.GetRootFolder()))
+                        if (sitem.Equals(_destinationList.GetRootFolder()))
                         {
-                            he = fq.GetWeb().GetObjectUrl();
-                            hf = fq.BYp5WZ();
-                            hd = fq.GetObjectVersion().ToString();
+                            he = _destinationList.GetWeb().GetObjectUrl();
+                            hf = _destinationList.BYp5WZ();
+                            hd = _destinationList.GetObjectVersion().ToString();
                         }
                         else
                         {

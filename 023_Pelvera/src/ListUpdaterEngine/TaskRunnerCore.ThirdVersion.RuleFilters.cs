@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
             {
                 if (this.RuleConditionTable != null)
                 {
-                    foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                     {
                         if (field.q4CKF() && field.GetInternalName() != u.xn() && !this.RuleConditionTable.Columns.Contains(field.GetInternalName() + u.xp()))
                         {
@@ -240,7 +240,7 @@ namespace ListUpdaterEngine
                         // already carry an expression are appended to the filter unchanged.
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                             {
                                 // Matching is by display name. The first field that matches is
                                 // used, and the break below ends the search.
@@ -614,10 +614,10 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        // Both dates are moved back by the offset in minutes from fq.b3xyB(). For
+                        // Both dates are moved back by the offset in minutes from _destinationList.b3xyB(). For
                         // example, an offset of 60 turns 10:30 into 9:30.
-                        new_createddate = createddate.AddMinutes(-fq.b3xyB());
-                        new_modifiedddate =  modifieddate.AddMinutes(-fq.b3xyB());
+                        new_createddate = createddate.AddMinutes(-_destinationList.b3xyB());
+                        new_modifiedddate =  modifieddate.AddMinutes(-_destinationList.b3xyB());
 
                         // These columns get only the date part. The short date string is converted
                         // back to a DateTime at midnight when stored.
@@ -685,7 +685,7 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
@@ -695,7 +695,7 @@ namespace ListUpdaterEngine
                                     {
                                         // The date is parsed as UTC and moved back by the same
                                         // minute offset as the file dates, then kept as date only.
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
                                     {
@@ -768,7 +768,7 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
@@ -777,7 +777,7 @@ namespace ListUpdaterEngine
                                     if (DateTime.TryParse(item.GetListItemProperties()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
                                         // Same offset and date-only rule as the other overload.
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
                                     {

@@ -271,14 +271,14 @@ namespace ListUpdaterEngine
         }
         /// <summary>
         /// Collects the trimmed, distinct destination columns for files and folders, skipping those
-        /// ending in u.to(). It then builds a fresh processor and runs it. Nothing happens while fq
+        /// ending in u.to(). It then builds a fresh processor and runs it. Nothing happens while _destinationList
         /// is null.
         /// </summary>
         private void PrepareItemProcessor()
         {
 
            
-            if (this.fq != null)
+            if (this._destinationList != null)
             {
 
                 if (_listCache != null)
@@ -330,7 +330,7 @@ namespace ListUpdaterEngine
 
                 }
                 _listCache = new eVnf1Z(
-                    this.fq, this._taskSettings,
+                    this._destinationList, this._taskSettings,
                      this.fm, this.fn, this.HCi25, DHnxq, verifySystemUserUpdate);
                 // The flag is cleared after the processor exists and before items run.
                 // ProcessItems depends on that fresh state.
@@ -403,7 +403,7 @@ namespace ListUpdaterEngine
                             ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                u.ut(),
                                u.acq(),
-                               item.BYp5WZ(), fq.GetFullUrl(), ex.Message);
+                               item.BYp5WZ(), _destinationList.GetFullUrl(), ex.Message);
                         }
                     // After all items are handled, the collected results are passed to the
                     // processor, but only when _referenceField reports it has any.

@@ -39,7 +39,7 @@ namespace ListUpdaterEngine {
                             // A lookup result equal to u.ahc() counts as "user not found" in this
                             // overload. The overload below treats any result of zero or less as
                             // not found.
-                            this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.er == u.ahc())) {
                                 createdByError = (u.ajv() 
                                             + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
@@ -59,7 +59,7 @@ namespace ListUpdaterEngine {
                                     createdByError = (u.aaq() 
                                                 + (this._taskSettings.Metadata.FileCreatedBy + u.aar()));
                                 }
-                                this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
                                                 + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
@@ -83,7 +83,7 @@ namespace ListUpdaterEngine {
                         // alternate is configured. The alternate lookup is skipped and u.ajl() is
                         // appended instead.
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.er = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.er == u.ahc())) {
                                 createdByError = (u.ajy() 
                                             + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.er = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
                                                 + TextUtilities.__nf9f807550aebec68990221df.Quotes(destinationUserName));
@@ -163,7 +163,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.er = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
                                                 + TextUtilities.__nf9f807550aebec68990221df.Quotes(DestinationDomain));
@@ -185,7 +185,7 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
                             this.et = this._taskSettings.Metadata.FileModifiedBy;
-                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
                                             + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
@@ -200,7 +200,7 @@ namespace ListUpdaterEngine {
                                     modifiedByError = (u.aaq() 
                                                 + (this._taskSettings.Metadata.FileModifiedBy + u.aar()));
                                 }
-                                this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.es == u.ahc())) {
                                     modifiedByError = (u.akc() 
                                                 + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
@@ -211,7 +211,7 @@ namespace ListUpdaterEngine {
                             // MigrationUser takes the name from e, the migration account. This
                             // option exists only for modified by.
                             this.et = e.GetLastModifiedBy();
-                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
                                             + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
@@ -227,7 +227,7 @@ namespace ListUpdaterEngine {
                     // mapping, then domain mapping.
                     if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.es = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
                                             + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
@@ -253,7 +253,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.es = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.es != u.ahc())) {
                                     modifiedByError = "";
                                 }
@@ -288,7 +288,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.es = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             }
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
@@ -338,7 +338,7 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
                             this.eKgRG = this._taskSettings.Metadata.FileCreatedBy;
-                            this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             // A result that converts to zero or less means the user was not found.
                             createdByUserId = Convert.ToInt32(this.er);
                             if ((createdByUserId <= 0)) {
@@ -355,7 +355,7 @@ namespace ListUpdaterEngine {
                                     createdByError = (u.aaq() 
                                                 + (this._taskSettings.Metadata.FileCreatedBy + u.aar()));
                                 }
-                                this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                                 if ((createdByUserId <= 0)) {
                                     createdByError = (u.ajy() 
@@ -373,7 +373,7 @@ namespace ListUpdaterEngine {
                     // equals u.ua().
                     if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.er = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             createdByUserId = Convert.ToInt32(this.er);
                             // A failure of the alternate user is collected separately in
                             // alternateError. That keeps a failed lookup from being taken as a
@@ -418,7 +418,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.er = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                                 if ((createdByUserId > 0)) {
                                     createdByError = "";
@@ -463,7 +463,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.er = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                             }
                             // If no domain entry matched, the ID from the earlier steps is checked
@@ -481,7 +481,7 @@ namespace ListUpdaterEngine {
                     // The field is written only when the check on e passes. Otherwise the user is
                     // resolved and logged but never stored.
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        RemoteSiteModel.RemoteListField SharePointUser = this.fq.GetListFields().GetByInternalNameOrTitle(u.έ());
+                        RemoteSiteModel.RemoteListField SharePointUser = this._destinationList.GetListFields().GetByInternalNameOrTitle(u.έ());
                         // Both halves require an ID above zero, so any resolved ID is written,
                         // including when a note about the alternate user is present.
                         if (((string.IsNullOrEmpty(createdByError) && (createdByUserId > 0)) 
@@ -509,7 +509,7 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
                             this.et = this._taskSettings.Metadata.FileModifiedBy;
-                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
                                 modifiedByError = (u.akc() 
@@ -525,7 +525,7 @@ namespace ListUpdaterEngine {
                                     modifiedByError = (u.aaq() 
                                                 + (this._taskSettings.Metadata.FileModifiedBy + u.aar()));
                                 }
-                                this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 // A result of zero or less counts as not found, just as for
                                 // created by.
                                 modifiedByUserId = Convert.ToInt32(this.es);
@@ -539,7 +539,7 @@ namespace ListUpdaterEngine {
                             // MigrationUser resolves to the account running the migration, taken
                             // from e.
                             this.et = e.GetLastModifiedBy();
-                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
                                 modifiedByError = (u.akc() 
@@ -554,7 +554,7 @@ namespace ListUpdaterEngine {
                     modifiedByUser = this.et;
                     if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.es = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             // A failed alternate leads to the message replacement below, and the
                             // mappings are still tried.
@@ -595,7 +595,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.es = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 modifiedByUserId = Convert.ToInt32(this.es);
                                 if ((modifiedByUserId > 0)) {
                                     modifiedByError = "";
@@ -637,7 +637,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.es = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 modifiedByUserId = Convert.ToInt32(this.es);
                             }
                             // If no domain entry matched, the earlier ID still applies.
@@ -652,7 +652,7 @@ namespace ListUpdaterEngine {
                     this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, modifiedByError);
                     this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        RemoteSiteModel.RemoteListField modifiedByField = this.fq.GetListFields().GetByInternalNameOrTitle(u.ΰ());
+                        RemoteSiteModel.RemoteListField modifiedByField = this._destinationList.GetListFields().GetByInternalNameOrTitle(u.ΰ());
                         // The condition reduces to modifiedByUserId > 0. Any positive ID is
                         // written, whether or not a note was logged.
                         if (((string.IsNullOrEmpty(modifiedByError) && (modifiedByUserId > 0)) 

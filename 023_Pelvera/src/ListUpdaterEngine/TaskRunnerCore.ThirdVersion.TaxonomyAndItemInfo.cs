@@ -459,7 +459,7 @@ namespace ListUpdaterEngine {
             // A fresh list per item. The ie methods add each field to it at most once.
             fo = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
-            if (fq.__n1c5b1d8e326d96069b1abf1a()) {
+            if (_destinationList.__n1c5b1d8e326d96069b1abf1a()) {
                 ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
             }
             fg = "";
