@@ -38,10 +38,10 @@ namespace ListUpdaterEngine
             // The return value is always true on every path here; callers treat it as "proceed
             // with the default update".
             bool _bDoDefaultOperation = true;
-            // When gt is present with bbs set, the update is handed to gt as one
+            // When _x64updater is present with bbs set, the update is handed to _x64updater as one
             // SPMetadataUpdateDetails request; otherwise the folder item is edited directly
             // through the client object model.
-            if (gt != null && gt.bbs)
+            if (_x64updater != null && _x64updater.bbs)
             {
                 SPMetadataUpdateDetails spUpdateDetails = new SPMetadataUpdateDetails();
                 // Starts with no update flags; each section below ORs in its own flag, so the
@@ -122,7 +122,7 @@ namespace ListUpdaterEngine
                 // costs no request.
                 if (spUpdateDetails.UpdateType != SPMetadataUpdateType.UpdateNone) 
                 {
-                    this.gt.qRNq2Z(exportSource.GetFullUrl(), spUpdateDetails);
+                    this._x64updater.qRNq2Z(exportSource.GetFullUrl(), spUpdateDetails);
                 }
             }
             else
@@ -147,7 +147,7 @@ namespace ListUpdaterEngine
         private string GetImportFileDateState(bool bExportSuccessful, bool bNative)
         {
             // Returns "FILE|1" or "META|1" for a successful export, "FILE|0" or "META|0" for the
-            // folder case, or an empty string when no date import applies or gt has bbs or bbt
+            // folder case, or an empty string when no date import applies or _x64updater has bbs or bbt
             // set.
             string _sResult = string.Empty;
             bool _bExportSuccessful = false;
@@ -161,10 +161,10 @@ namespace ListUpdaterEngine
                     if (_bExportSuccessful)
                     {
 
-                        // File dates are only reported when the options ask for them and gt will
-                        // not do the update itself (gt null, or neither bbs nor bbt set).
+                        // File dates are only reported when the options ask for them and _x64updater will
+                        // not do the update itself (_x64updater null, or neither bbs nor bbt set).
                         if ((this._taskSettings.Metadata.ImportFileCreatedDate || this._taskSettings.Metadata.ImportFileModifiedDate) &&
-                            (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                            (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt)))
                         {
                             
                             if (_bNative)
@@ -185,7 +185,7 @@ namespace ListUpdaterEngine
                     {
                         if (this._taskSettings.Metadata.ImportFolderCreatedDate || this._taskSettings.Metadata.ImportFolderModifiedDate)
                         {
-                            if ((gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                            if ((_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt)))
                             {
                                 if (_bNative)
                                 {
@@ -219,7 +219,7 @@ namespace ListUpdaterEngine
         /// <returns></returns>
         private string GetImportFileUserState(bool bExportSuccessful, bool bNative)
         {
-            // Returns "FILE|0" or "META|0" when a user import applies and gt will not handle it,
+            // Returns "FILE|0" or "META|0" when a user import applies and _x64updater will not handle it,
             // otherwise an empty string; unlike the date state, both branches append "|0".
             string _sResult = string.Empty;
             bool _bExportSuccessful = false;
@@ -234,7 +234,7 @@ namespace ListUpdaterEngine
                     {
 
                         if ((this._taskSettings.Metadata.ImportFileCreatedBy || this._taskSettings.Metadata.ImportFileModifiedBy) &&
-                            (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                            (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt)))
                         {
                             
                             if(_bNative)
@@ -253,7 +253,7 @@ namespace ListUpdaterEngine
                     {
                         if (this._taskSettings.Metadata.ImportFolderCreatedBy || this._taskSettings.Metadata.ImportFolderModifiedBy)
                         {
-                            if (gt == null || (!this.gt.bbs && !this.gt.bbt))
+                            if (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt))
                             {
                                 
                                 if (_bNative)
@@ -300,7 +300,7 @@ namespace ListUpdaterEngine
                     // For a successful export the file approval option is checked; for the other
                     // case the folder approval option is used.
                     if (_taskSettings.Metadata != null && _taskSettings.Metadata.FileContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None &&
-                        (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                        (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt)))
                     {
                         // The export source's own check chooses between the two status words; it
                         // is called the same way in both branches.
@@ -318,7 +318,7 @@ namespace ListUpdaterEngine
                 {
                     if (_taskSettings.Metadata != null && _taskSettings.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)
                     {
-                        if (gt == null || (!this.gt.bbs && !this.gt.bbt))
+                        if (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt))
                         {
                             if (_exportFile.__ne8c9393ff2519c6b3e0ef511())
                             {
@@ -481,7 +481,7 @@ namespace ListUpdaterEngine
 
                                             if (_taskSettings.Metadata.ImportFolderCreatedDate)
                                             {
-                                                // Same MinValue fallback as in the gt path: no UTC
+                                                // Same MinValue fallback as in the _x64updater path: no UTC
                                                 // created date means the local qPBhn value is used.
                                                 if (hr.CompareTo(DateTime.MinValue) == 0)
                                                 {

@@ -606,7 +606,7 @@ namespace ListUpdaterEngine
 				details.SuppressVersion = _taskSettings.FileOptions.VersionSuppressRequired;
 				details.AllowUnsafeUpdates = _taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
-				if (gt != null && gt.bbs)
+				if (_x64updater != null && _x64updater.bbs)
 				{
 					// Status option 5 turns off the approval update even when the list supports
 					// it.
@@ -706,7 +706,7 @@ namespace ListUpdaterEngine
 				details.SuppressVersion = true;
 				details.AllowUnsafeUpdates = _taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
-				if (gt != null && gt.bbs)
+				if (_x64updater != null && _x64updater.bbs)
 				{
 					if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
 					{
@@ -775,9 +775,9 @@ namespace ListUpdaterEngine
 					if (details.UpdateType != SPMetadataUpdateType.UpdateNone)
 					{
 						// Nothing is sent when no update was requested, and the method then
-						// returns true; it returns false only when gt.LoCwbZ fails or an exception
+						// returns true; it returns false only when _x64updater.LoCwbZ fails or an exception
 						// is caught.
-						updated = gt.LoCwbZ(item, details);
+						updated = _x64updater.LoCwbZ(item, details);
 					}
 				}
 			}

@@ -219,9 +219,9 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Reads false while gt is null.
+        /// Reads false while _x64updater is null.
         /// </summary>
-        private bool bau { get { return gt == null ? false : gt.bbs; } }
+        private bool bau { get { return _x64updater == null ? false : _x64updater.bbs; } }
 
         private bool bav { get { return false; } }
 
@@ -257,23 +257,23 @@ namespace ListUpdaterEngine
                     }
                     try
                     {
-                        if (gt != null)
+                        if (_x64updater != null)
                         {
-                            // Only one gt is kept. The previous one is disposed before it is
-                            // replaced, and a failed creation leaves gt null so bau reads false.
-                            gt.Dispose();
-                            gt = null;
+                            // Only one _x64updater is kept. The previous one is disposed before it is
+                            // replaced, and a failed creation leaves _x64updater null so bau reads false.
+                            _x64updater.Dispose();
+                            _x64updater = null;
                         }
-                        gt = new b.SPMetadataRemoteUpdater(reader.GetObjectUrl(), connection);
+                        _x64updater = new b.SPMetadataRemoteUpdater(reader.GetObjectUrl(), connection);
                     }
                     catch (System.Exception t)
                     {
-                        gt = null;
+                        _x64updater = null;
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anr(), fileName, reader.GetObjectUrl(), t.Message);
                     }
                     finally
                     {
-                        // ls runs whether or not gt could be created.
+                        // ls runs whether or not _x64updater could be created.
                         ls();
                     }
                 }

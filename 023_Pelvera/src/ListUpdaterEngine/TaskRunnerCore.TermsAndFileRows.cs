@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
 							{
 								// new Guid throws FormatException if termGuid is not in GUID form.
 								// That message is then rethrown below as an ApplicationException.
-								termDetails = gt.rjzlR(spWeb.GetOwnerList().GetObjectId(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
+								termDetails = _x64updater.rjzlR(spWeb.GetOwnerList().GetObjectId(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
 							}
 						}
 					}
