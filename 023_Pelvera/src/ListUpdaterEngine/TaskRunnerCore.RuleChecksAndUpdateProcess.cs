@@ -23,7 +23,7 @@ namespace ListUpdaterEngine
     public partial class TaskRunnerCore : n, C0mct
     {
         /// <summary>
-        /// Loads only the current row qFzLeZ into RuleConditionTable, then checks whether a row filter matches
+        /// Loads only the current row _metadataRuleRow into RuleConditionTable, then checks whether a row filter matches
         /// it. Exactly one match gives Satisfied, anything else gives NotSatisfied. ErrorOccurred
         /// is returned when RuleConditionTable is null, when the mode or action has no filter branch, or when
         /// the filter throws.
@@ -39,12 +39,12 @@ namespace ListUpdaterEngine
                     // The table must hold only this row, otherwise Select could count matches from
                     // earlier rows.
                     RuleConditionTable.Rows.Clear();
-                    if (qFzLeZ != null)
+                    if (_metadataRuleRow != null)
                     {
-                        RuleConditionTable.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(_metadataRuleRow);
                         // AcceptChanges leaves the row in the Unchanged state, so the state filter
                         // that Select uses by default still returns it.
-                        qFzLeZ.AcceptChanges();
+                        _metadataRuleRow.AcceptChanges();
                     }
                     if (_taskType == b.y.Ћ())
                     {
@@ -127,10 +127,10 @@ namespace ListUpdaterEngine
                 try
                 {
                     RuleConditionTable.Rows.Clear();
-                    if (qFzLeZ != null)
+                    if (_metadataRuleRow != null)
                     {
-                        RuleConditionTable.Rows.Add(qFzLeZ);
-                        qFzLeZ.AcceptChanges();
+                        RuleConditionTable.Rows.Add(_metadataRuleRow);
+                        _metadataRuleRow.AcceptChanges();
                     }
 
                     if (_taskType == b.y.Ћ())

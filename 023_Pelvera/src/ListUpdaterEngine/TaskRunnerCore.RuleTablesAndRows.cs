@@ -550,7 +550,7 @@ namespace ListUpdaterEngine
             {
                 qyHdm = false;
                 // The row is dropped so that the next fill method creates a new one with NewRow.
-                if (qFzLeZ != null) { qFzLeZ.Delete(); qFzLeZ = null; }
+                if (_metadataRuleRow != null) { _metadataRuleRow.Delete(); _metadataRuleRow = null; }
                 if (RuleConditionTable != null) { RuleConditionTable.Rows.Clear(); }
                 rowFilter = ga;
             }
@@ -638,13 +638,13 @@ namespace ListUpdaterEngine
                 {
                     if (RuleConditionTable != null)
                     {
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
                         if (sourceRow != null)
                         {
-                            qFzLeZ.ItemArray = sourceRow.ItemArray;
+                            _metadataRuleRow.ItemArray = sourceRow.ItemArray;
                         }
                     }
                 }
@@ -672,9 +672,9 @@ namespace ListUpdaterEngine
                 {
                     if (RuleConditionTable != null)
                     {
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
 
                         // The offset from b3xyB is subtracted in minutes. For example, with an
@@ -685,38 +685,38 @@ namespace ListUpdaterEngine
                         // These DateTime columns are given short date strings, so the time part is
                         // dropped and the DataColumn parses the string back using the current
                         // culture.
-                        qFzLeZ[b.y.asq()] = createddate.ToShortDateString();
-                        qFzLeZ[b.y.asr()] = modifieddate.ToShortDateString();
+                        _metadataRuleRow[b.y.asq()] = createddate.ToShortDateString();
+                        _metadataRuleRow[b.y.asr()] = modifieddate.ToShortDateString();
 
                         // When modBy is empty, both full timestamp columns get DateTime.MinValue
                         // instead of the item's dates.
                         if (string.IsNullOrEmpty(modBy))
                         {
-                            qFzLeZ[b.y.ass()] = DateTime.MinValue.ToString(b.y.afs());
-                            qFzLeZ[b.y.ast()] = DateTime.MinValue.ToString(b.y.afs());
+                            _metadataRuleRow[b.y.ass()] = DateTime.MinValue.ToString(b.y.afs());
+                            _metadataRuleRow[b.y.ast()] = DateTime.MinValue.ToString(b.y.afs());
                         }
                         else
                         {
-                            qFzLeZ[b.y.ass()] = createddate.ToString(b.y.afs());
-                            qFzLeZ[b.y.ast()] = modifieddate.ToString(b.y.afs());
+                            _metadataRuleRow[b.y.ass()] = createddate.ToString(b.y.afs());
+                            _metadataRuleRow[b.y.ast()] = modifieddate.ToString(b.y.afs());
                         }
 
-                        qFzLeZ[b.y.asu()] = le(size);
+                        _metadataRuleRow[b.y.asu()] = le(size);
                         // Both columns are cleared first, so only one of them ever holds modBy:
                         // asw for an added item and asv otherwise.
-                        qFzLeZ[b.y.asv()] = string.Empty;
-                        qFzLeZ[b.y.asw()] = string.Empty;
+                        _metadataRuleRow[b.y.asv()] = string.Empty;
+                        _metadataRuleRow[b.y.asw()] = string.Empty;
                         if (isAdd)
-                            qFzLeZ[b.y.asw()] = modBy;
+                            _metadataRuleRow[b.y.asw()] = modBy;
                         else
-                            qFzLeZ[b.y.asv()] = modBy;
-                        qFzLeZ[b.y.bcc()] = appBy;
-                        qFzLeZ[b.y.asx()] = Status;
-                        qFzLeZ[b.y.asy()] = FileName;
-                        qFzLeZ[b.y.asz()] = ListGroup;
-                        qFzLeZ[b.y.ata()] = FileRef;
-                        qFzLeZ[b.y.atb()] = libName;
-                        qFzLeZ[b.y.atc()] = SiteUrl;
+                            _metadataRuleRow[b.y.asv()] = modBy;
+                        _metadataRuleRow[b.y.bcc()] = appBy;
+                        _metadataRuleRow[b.y.asx()] = Status;
+                        _metadataRuleRow[b.y.asy()] = FileName;
+                        _metadataRuleRow[b.y.asz()] = ListGroup;
+                        _metadataRuleRow[b.y.ata()] = FileRef;
+                        _metadataRuleRow[b.y.atb()] = libName;
+                        _metadataRuleRow[b.y.atc()] = SiteUrl;
                     }
                 }
                 catch (Exception er)
@@ -743,9 +743,9 @@ namespace ListUpdaterEngine
                 {
                     if (RuleConditionTable != null)
                     {
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
 
                         #region
@@ -761,10 +761,10 @@ namespace ListUpdaterEngine
                                     // value.
                                     if (DateTime.TryParse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                     {
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                     #endregion
                                 }
                                 else if (code.GetFieldTypeName() == b.y.asl())
@@ -774,10 +774,10 @@ namespace ListUpdaterEngine
                                     {
                                         // double.Parse uses the current culture. Text that is not
                                         // numeric throws, and the rest of the row is skipped.
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString());
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString());
                                     }
                                     else
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = 0;
                                     #endregion
                                 }
                                 else if (code.GetFieldTypeName() == b.y.asm())
@@ -787,10 +787,10 @@ namespace ListUpdaterEngine
                                     {
                                         // Empty values become 0.0, so an empty field and a real
                                         // zero look the same to the filter.
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString());
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString());
                                     }
                                     else
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = 0.0;
                                     #endregion
                                 }
                                 else if (code.GetFieldTypeName() == b.y.adm())
@@ -801,12 +801,12 @@ namespace ListUpdaterEngine
                                         // Only an exact match with aiv is mapped to arw. Any other
                                         // non-empty text becomes anu, and empty text stays empty.
                                         if (sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString() == b.y.aiv())
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.arw();
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = b.y.arw();
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.anu();
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = b.y.anu();
                                     }
                                     else
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = "";
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = "";
                                     #endregion Boolean
                                 }
                                 else
@@ -814,7 +814,7 @@ namespace ListUpdaterEngine
                                     #region
                                     // All other types are copied as text. A missing column name in
                                     // the source record throws, and the catch below logs it.
-                                    qFzLeZ[code.GetInternalName() + b.y.ask()] = sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString();
+                                    _metadataRuleRow[code.GetInternalName() + b.y.ask()] = sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString();
                                     #endregion All
                                 }
                             }
@@ -844,9 +844,9 @@ namespace ListUpdaterEngine
                 {
                     if (RuleConditionTable != null)
                     {
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
 
                         // If the live row has no field data, the item is logged and none of the
@@ -863,10 +863,10 @@ namespace ListUpdaterEngine
                                         #region
                                         if (DateTime.TryParse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                         {
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                         }
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                         #endregion
                                     }
                                     else if (code.GetFieldTypeName() == b.y.asl())
@@ -876,10 +876,10 @@ namespace ListUpdaterEngine
                                         {
                                             // Same conversion rule as in kq: parsing in the
                                             // current culture.
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString());
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString());
                                         }
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = 0;
                                         #endregion
                                     }
                                     else if (code.GetFieldTypeName() == b.y.asm())
@@ -887,10 +887,10 @@ namespace ListUpdaterEngine
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
                                         {
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString());
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString());
                                         }
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = 0.0;
                                         #endregion
                                     }
                                     else if (code.GetFieldTypeName() == b.y.adm())
@@ -899,18 +899,18 @@ namespace ListUpdaterEngine
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
                                         {
                                             if (liveRow.GetListItemProperties()[code.GetInternalName()].ToString() == b.y.aiv())
-                                                qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.arw();
+                                                _metadataRuleRow[code.GetInternalName() + b.y.ask()] = b.y.arw();
                                             else
-                                                qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.anu();
+                                                _metadataRuleRow[code.GetInternalName() + b.y.ask()] = b.y.anu();
                                         }
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = "";
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = "";
                                         #endregion Boolean
                                     }
                                     else
                                     {
                                         #region
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = liveRow.GetListItemProperties()[code.GetInternalName()].ToString();
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = liveRow.GetListItemProperties()[code.GetInternalName()].ToString();
                                         #endregion All
                                     }
                                 }

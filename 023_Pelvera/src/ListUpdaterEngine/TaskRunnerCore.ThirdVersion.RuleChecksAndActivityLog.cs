@@ -34,9 +34,9 @@ namespace ListUpdaterEngine
                         // One row is created and reused for every item. Each mapped field
                         // overwrites its own column, so a column that no field writes keeps the
                         // value from the previous item.
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
 
                         // When the item has no values, the row is left as it was and the item name
@@ -61,14 +61,14 @@ namespace ListUpdaterEngine
                                             if (DateTime.TryParse(e.GetListItemProperties()[f.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                                             out tempDate))
                                             {
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = (tempDate.AddMinutes(-_destinationList.b3xyB())).ToShortDateString();
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = (tempDate.AddMinutes(-_destinationList.b3xyB())).ToShortDateString();
                                             }
                                             else
                                             {
                                                 // An unparseable or empty date is stored as
                                                 // DateTime.MinValue, so a rule compares against the
                                                 // minimum date rather than failing.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = DateTime.MinValue;
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = DateTime.MinValue;
                                             }
                                         }
                                         else if (f.GetFieldTypeName() == u.xq())
@@ -77,13 +77,13 @@ namespace ListUpdaterEngine
                                             {
                                                 // The text is parsed as a double in the current
                                                 // culture, so a fractional part is kept.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
                                             }
                                             else
                                             {
                                                 // An empty number is stored as 0, so a rule cannot
                                                 // tell an empty value from a real zero.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = 0;
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = 0;
                                             }
                                         }
                                         else if (f.GetFieldTypeName() == u.xr())
@@ -92,11 +92,11 @@ namespace ListUpdaterEngine
                                             {
                                                 // This is parsed with the current culture, so the
                                                 // decimal separator of the machine applies.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
                                             }
                                             else
                                             {
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = 0d;
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = 0d;
                                             }
                                         }
                                         else if (f.GetFieldTypeName() == u.xt())
@@ -108,24 +108,24 @@ namespace ListUpdaterEngine
                                                 // u.xv().
                                                 if (e.GetListItemProperties()[f.GetInternalName()].ToString() == u.vr())
                                                 {
-                                                    qFzLeZ[f.GetInternalName() + u.xp()] = u.xu();
+                                                    _metadataRuleRow[f.GetInternalName() + u.xp()] = u.xu();
                                                 }
                                                 else
                                                 {
-                                                    qFzLeZ[f.GetInternalName() + u.xp()] = u.xv();
+                                                    _metadataRuleRow[f.GetInternalName() + u.xp()] = u.xv();
                                                 }
                                             }
                                             else
                                             {
                                                 // An empty value becomes an empty string here, not a
                                                 // false value.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = "";
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = "";
                                             }
                                         }
                                         else
                                         {
                                             // Other field types are copied as their text.
-                                            qFzLeZ[f.GetInternalName() + u.xp()] = e.GetListItemProperties()[f.GetInternalName()].ToString();
+                                            _metadataRuleRow[f.GetInternalName() + u.xp()] = e.GetListItemProperties()[f.GetInternalName()].ToString();
                                         }
                                     }
                                 }
@@ -162,11 +162,11 @@ namespace ListUpdaterEngine
                     // The table always holds at most this one row. Select therefore returns one
                     // row exactly when the current item meets the expression.
                     RuleConditionTable.Rows.Clear();
-                    if (qFzLeZ != null)
+                    if (_metadataRuleRow != null)
                     {
-                        RuleConditionTable.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(_metadataRuleRow);
                         // The row is marked unchanged after it is added to the table.
-                        qFzLeZ.AcceptChanges();
+                        _metadataRuleRow.AcceptChanges();
                     }
                     if (_taskType == u.º())
                     {
@@ -262,10 +262,10 @@ namespace ListUpdaterEngine
                 try
                 {
                     RuleConditionTable.Rows.Clear();
-                    if (qFzLeZ != null)
+                    if (_metadataRuleRow != null)
                     {
-                        RuleConditionTable.Rows.Add(qFzLeZ);
-                        qFzLeZ.AcceptChanges();
+                        RuleConditionTable.Rows.Add(_metadataRuleRow);
+                        _metadataRuleRow.AcceptChanges();
                     }
                     // The delete rule is evaluated only in this mode. In any other mode the method
                     // returns ErrorOccurred.

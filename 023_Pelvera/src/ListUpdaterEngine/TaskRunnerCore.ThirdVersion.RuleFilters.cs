@@ -485,12 +485,12 @@ namespace ListUpdaterEngine
             try
             {
                 this.qyHdm = false;
-                if (this.qFzLeZ != null)
+                if (this._metadataRuleRow != null)
                 {
                     // The row came from NewRow and was never added, so Delete only discards it.
                     // Setting it to null makes the next setter create a fresh row.
-                    this.qFzLeZ.Delete();
-                    this.qFzLeZ = null;
+                    this._metadataRuleRow.Delete();
+                    this._metadataRuleRow = null;
                 }
                 if (this.RuleConditionTable != null)
                 {
@@ -577,8 +577,8 @@ namespace ListUpdaterEngine
                 {
                     if (this.RuleConditionTable != null)
                     {
-                        if (this.qFzLeZ == null)
-                            this.qFzLeZ = this.RuleConditionTable.NewRow();
+                        if (this._metadataRuleRow == null)
+                            this._metadataRuleRow = this.RuleConditionTable.NewRow();
 
                         if (dr != null)
                         {
@@ -587,7 +587,7 @@ namespace ListUpdaterEngine
                             // was cloned from ImportedMetadataTable, so the imported columns come first and in the
                             // same order. The file-property and custom columns after them are left
                             // as they were.
-                            this.qFzLeZ.ItemArray = itemArray;
+                            this._metadataRuleRow.ItemArray = itemArray;
                         }
                     }
                 }
@@ -609,9 +609,9 @@ namespace ListUpdaterEngine
                 {
                     if (this.RuleConditionTable != null)
                     {
-                        if (this.qFzLeZ == null)
+                        if (this._metadataRuleRow == null)
                         {
-                            this.qFzLeZ = this.RuleConditionTable.NewRow();
+                            this._metadataRuleRow = this.RuleConditionTable.NewRow();
                         }
 
                         // Both dates are moved back by the offset in minutes from _destinationList.b3xyB(). For
@@ -621,41 +621,41 @@ namespace ListUpdaterEngine
 
                         // These columns get only the date part. The short date string is converted
                         // back to a DateTime at midnight when stored.
-                        qFzLeZ[u.ya()] = new_createddate.ToShortDateString();
-                        qFzLeZ[u.yb()] = new_modifiedddate.ToShortDateString();
+                        _metadataRuleRow[u.ya()] = new_createddate.ToShortDateString();
+                        _metadataRuleRow[u.yb()] = new_modifiedddate.ToShortDateString();
 
                         // With no author, the full date-time columns are set to DateTime.MinValue
                         // and not the real dates.
                         if (string.IsNullOrEmpty(createdBy))
                         {
-                            qFzLeZ[u.yc()] = DateTime.MinValue.ToString(u.yd());
-                            qFzLeZ[u.ye()] = DateTime.MinValue.ToString(u.yd());
+                            _metadataRuleRow[u.yc()] = DateTime.MinValue.ToString(u.yd());
+                            _metadataRuleRow[u.ye()] = DateTime.MinValue.ToString(u.yd());
                         }
                         else
                         {
-                            qFzLeZ[u.yc()] = new_createddate.ToString(u.yd());
-                            qFzLeZ[u.ye()] = new_modifiedddate.ToString(u.yd());
+                            _metadataRuleRow[u.yc()] = new_createddate.ToString(u.yd());
+                            _metadataRuleRow[u.ye()] = new_modifiedddate.ToString(u.yd());
                         }
 
                         // The size is stored as the result of kn, not the raw byte count.
-                        qFzLeZ[u.yf()] = kn(fileSize);
+                        _metadataRuleRow[u.yf()] = kn(fileSize);
                         // Both author columns are cleared first, so only the one picked by flag
                         // holds createdBy and the other stays empty.
-                        qFzLeZ[u.yg()] = string.Empty;
-                        qFzLeZ[u.yh()] = string.Empty;
+                        _metadataRuleRow[u.yg()] = string.Empty;
+                        _metadataRuleRow[u.yh()] = string.Empty;
 
                         if (flag)
-                            qFzLeZ[u.yh()] = createdBy;
+                            _metadataRuleRow[u.yh()] = createdBy;
                         else
-                            qFzLeZ[u.yg()] = createdBy;
+                            _metadataRuleRow[u.yg()] = createdBy;
 
-                        qFzLeZ[u.yj()] = internalurl;
-                        qFzLeZ[u.ym()] = externalUrl;
-                        qFzLeZ[u.yl()] = fileName;
-                        qFzLeZ[u.yn()] = title;
-                        qFzLeZ[u.yi()] = modifiedBy;
-                        qFzLeZ[u.yo()] = documentversion;
-                        qFzLeZ[u.yk()] = documentrelativerurl;
+                        _metadataRuleRow[u.yj()] = internalurl;
+                        _metadataRuleRow[u.ym()] = externalUrl;
+                        _metadataRuleRow[u.yl()] = fileName;
+                        _metadataRuleRow[u.yn()] = title;
+                        _metadataRuleRow[u.yi()] = modifiedBy;
+                        _metadataRuleRow[u.yo()] = documentversion;
+                        _metadataRuleRow[u.yk()] = documentrelativerurl;
                     }
                 }
                 catch (Exception ex)
@@ -680,9 +680,9 @@ namespace ListUpdaterEngine
                 {
                     if (this.RuleConditionTable != null)
                     {
-                        if (this.qFzLeZ == null)
+                        if (this._metadataRuleRow == null)
                         {
-                            this.qFzLeZ = this.RuleConditionTable.NewRow();
+                            this._metadataRuleRow = this.RuleConditionTable.NewRow();
                         }
 
                         foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
@@ -695,13 +695,13 @@ namespace ListUpdaterEngine
                                     {
                                         // The date is parsed as UTC and moved back by the same
                                         // minute offset as the file dates, then kept as date only.
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
                                     {
                                         // A date that does not parse is stored as
                                         // DateTime.MinValue and not left empty.
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
                                 else if (field.GetFieldTypeName() == u.xq())
@@ -709,18 +709,18 @@ namespace ListUpdaterEngine
                                     // The value is parsed as double, so a fractional part is
                                     // kept. An empty value stores 0.
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = 0;
                                 }
                                 else if (field.GetFieldTypeName() == u.xr())
                                 {
                                     // double.Parse uses the current culture. An empty value stores
                                     // 0.0.
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = 0.0;
                                 }
                                 else if (field.GetFieldTypeName() == u.xt())
                                 {
@@ -729,15 +729,15 @@ namespace ListUpdaterEngine
                                         // Only an exact match with u.vr() maps to u.xu(). Every
                                         // other non-empty value maps to u.xv().
                                         if (item.GetListItemProperties()[field.GetInternalName()].ToString() == u.vr())
-                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xu();
+                                            this._metadataRuleRow[field.GetInternalName() + u.xp()] = u.xu();
                                         else
-                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xv();
+                                            this._metadataRuleRow[field.GetInternalName() + u.xp()] = u.xv();
                                     }
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = "";
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = "";
                                 }
                                 else
-                                    this.qFzLeZ[field.GetInternalName() + u.xp()] = item.GetListItemProperties()[field.GetInternalName()].ToString();
+                                    this._metadataRuleRow[field.GetInternalName() + u.xp()] = item.GetListItemProperties()[field.GetInternalName()].ToString();
                             }
                         }
                     }
@@ -763,9 +763,9 @@ namespace ListUpdaterEngine
                 {
                     if (this.RuleConditionTable != null)
                     {
-                        if (this.qFzLeZ == null)
+                        if (this._metadataRuleRow == null)
                         {
-                            this.qFzLeZ = this.RuleConditionTable.NewRow();
+                            this._metadataRuleRow = this.RuleConditionTable.NewRow();
                         }
 
                         foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
@@ -777,42 +777,42 @@ namespace ListUpdaterEngine
                                     if (DateTime.TryParse(item.GetListItemProperties()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
                                         // Same offset and date-only rule as the other overload.
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
                                     {
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
                                 else if (field.GetFieldTypeName() == u.xq())
                                 {
                                     // Same rule: the value is parsed as double.
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = 0;
                                 }
                                 else if (field.GetFieldTypeName() == u.xr())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = 0.0;
                                 }
                                 else if (field.GetFieldTypeName() == u.xt())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
                                     {
                                         if (item.GetListItemProperties()[field.GetInternalName()].ToString() == u.vr())
-                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xu();
+                                            this._metadataRuleRow[field.GetInternalName() + u.xp()] = u.xu();
                                         else
-                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xv();
+                                            this._metadataRuleRow[field.GetInternalName() + u.xp()] = u.xv();
                                     }
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = "";
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = "";
                                 }
                                 else
-                                    this.qFzLeZ[field.GetInternalName() + u.xp()] = item.GetListItemProperties()[field.GetInternalName()].ToString();
+                                    this._metadataRuleRow[field.GetInternalName() + u.xp()] = item.GetListItemProperties()[field.GetInternalName()].ToString();
                             }
                         }
                     }
