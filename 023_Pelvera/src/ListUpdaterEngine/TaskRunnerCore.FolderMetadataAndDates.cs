@@ -356,7 +356,7 @@ namespace ListUpdaterEngine
 			{
 				if (umLokZ)
 				{
-					metadataRuleValidationResult = kr(out text);
+					metadataRuleValidationResult = ValidateMetadataRule(out text);
 					if (metadataRuleValidationResult == MetadataRuleValidationResult.Satisfied)
 					{
 						if ((_taskType == b.y.Ћ() && gz == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)

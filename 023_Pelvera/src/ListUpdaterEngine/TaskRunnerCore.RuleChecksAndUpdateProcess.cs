@@ -28,7 +28,7 @@ namespace ListUpdaterEngine
         /// is returned when RuleConditionTable is null, when the mode or action has no filter branch, or when
         /// the filter throws.
         /// </summary>
-        private MetadataRuleValidationResult kr(out string message)
+        private MetadataRuleValidationResult ValidateMetadataRule(out string message)
         {
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
@@ -115,7 +115,7 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Delete-only form of kr. Outside the _taskType == Ћ mode, or when deleteRuleFilter is empty, it returns
+        /// Delete-only form of ValidateMetadataRule. Outside the _taskType == Ћ mode, or when deleteRuleFilter is empty, it returns
         /// ErrorOccurred.
         /// </summary>
         private MetadataRuleValidationResult ks(out string message)
