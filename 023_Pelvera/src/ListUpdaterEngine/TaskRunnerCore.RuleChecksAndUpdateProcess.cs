@@ -118,7 +118,7 @@ namespace ListUpdaterEngine
         /// Delete-only form of ValidateMetadataRule. Outside the _taskType == Ћ mode, or when deleteRuleFilter is empty, it returns
         /// ErrorOccurred.
         /// </summary>
-        private MetadataRuleValidationResult ks(out string message)
+        private MetadataRuleValidationResult ValidateDeleteRule(out string message)
         {
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
