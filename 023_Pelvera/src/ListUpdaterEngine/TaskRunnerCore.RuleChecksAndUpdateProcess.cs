@@ -736,7 +736,7 @@ namespace ListUpdaterEngine
                                             }
                                             else
                                             {
-                                                _referenceField = kt(_referenceColumnDisplayName);
+                                                _referenceField = GetReferenceField(_referenceColumnDisplayName);
                                             }
                                         }
                                     }
@@ -979,7 +979,7 @@ namespace ListUpdaterEngine
         /// comparison does not trim fieldName. Returns the first match, or null when none matches
         /// or the lookup throws.
         /// </summary>
-        private RemoteSiteModel.RemoteListField kt(string fieldName)
+        private RemoteSiteModel.RemoteListField GetReferenceField(string fieldName)
         {
             RemoteSiteModel.RemoteListField foundField = null;
             try
