@@ -493,7 +493,7 @@ namespace ListUpdaterEngine
                                             ResolveKeyField();
                                             // For any action other than CreateNew, the key field
                                             // must match the reference column _referenceColumnDisplayName. When it does not
-                                            // match, it is looked up again by name through hu.
+                                            // match, it is looked up again by name through GetReferenceField.
                                             if ((gx != ItemActionOptions.CreateNew))
                                             {
                                                 if ((_referenceField == null || string.Compare(_referenceColumnDisplayName, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0))
@@ -513,7 +513,7 @@ namespace ListUpdaterEngine
                                                     }
                                                     else
                                                     {
-                                                        _referenceField = hu(_referenceColumnDisplayName);
+                                                        _referenceField = GetReferenceField(_referenceColumnDisplayName);
                                                     }
                                                 }
                                             }
