@@ -415,7 +415,7 @@ namespace ListUpdaterEngine
 					}
 					else
 					{
-						ResultRemarks = gv;
+						ResultRemarks = _prepareInternalRuleError;
 					}
 				}
 				else

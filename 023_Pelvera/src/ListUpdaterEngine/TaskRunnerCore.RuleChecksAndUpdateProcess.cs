@@ -184,7 +184,7 @@ namespace ListUpdaterEngine
             metadataFileStatus = string.Empty;
             DHnxq = "";
             verifySystemUserUpdate = "";
-            gv = "";
+            _prepareInternalRuleError = "";
             _referenceColumnDisplayName = "";
             gx = "";
             _referenceColumnInternalName = "";
@@ -708,12 +708,12 @@ namespace ListUpdaterEngine
                                 }
                                 else
                                 {
-                                    // gv is cleared first so CheckMetadataRules can set it. If it stays empty,
+                                    // _prepareInternalRuleError is cleared first so CheckMetadataRules can set it. If it stays empty,
                                     // PrepareCustomMetadataRuleTableStructure runs as the fallback.
-                                    gv = "";
+                                    _prepareInternalRuleError = "";
                                     mu(_destinationList);
                                     CheckMetadataRules();
-                                    if (string.IsNullOrEmpty(gv))
+                                    if (string.IsNullOrEmpty(_prepareInternalRuleError))
                                     {
                                         PrepareCustomMetadataRuleTableStructure();
                                     }

@@ -303,7 +303,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Checks every update rule against the mapped columns and builds the filter text for rules
         /// that have no InternalRule yet. Any mismatch sets umLokZ to false and adds a message to
-        /// gv. Unlike kl, this always overwrites ga with the rebuilt text.
+        /// _prepareInternalRuleError. Unlike kl, this always overwrites ga with the rebuilt text.
         /// </summary>
         private void CheckMetadataRules()
         {
@@ -413,7 +413,7 @@ namespace ListUpdaterEngine
                                     else
                                     {
                                         umLokZ = false;
-                                        gv += b.y.aua() + rule.SubRules.DisplayName + b.y.aub();
+                                        _prepareInternalRuleError += b.y.aua() + rule.SubRules.DisplayName + b.y.aub();
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(),
                                                 b.y.auc(),
                                                 b.y.aua() + rule.SubRules.DisplayName + b.y.aub());
@@ -452,7 +452,7 @@ namespace ListUpdaterEngine
                         if (!columnavail)
                         {
                             umLokZ = false;
-                            gv += b.y.auf() + rule.SubRules.DisplayName + b.y.aug();
+                            _prepareInternalRuleError += b.y.auf() + rule.SubRules.DisplayName + b.y.aug();
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(),
                                     b.y.auc(),
                                     b.y.auf() + rule.SubRules.DisplayName + b.y.aug());
@@ -460,7 +460,7 @@ namespace ListUpdaterEngine
                         if (!checkvalues)
                         {
                             umLokZ = false;
-                            gv += b.y.auf() + rule.SubRules.Value + b.y.auh();
+                            _prepareInternalRuleError += b.y.auf() + rule.SubRules.Value + b.y.auh();
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(),
                                    b.y.auc(),
                                    b.y.auf() + rule.SubRules.Value + b.y.aui());
