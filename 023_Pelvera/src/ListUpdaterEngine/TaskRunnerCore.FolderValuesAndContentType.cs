@@ -368,7 +368,7 @@ namespace ListUpdaterEngine
 			return "";
 		}
 
-		private void mu(ItemReference reference)
+		private void GatherDestinationListInformation(ItemReference reference)
 		{
 			listTemplateId = string.Empty;
 			listBaseType = string.Empty;

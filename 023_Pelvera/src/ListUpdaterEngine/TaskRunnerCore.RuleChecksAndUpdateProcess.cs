@@ -702,7 +702,7 @@ namespace ListUpdaterEngine
                             {
                                 if (_taskType == b.y.Ћ())
                                 {
-                                    mu(_destinationList);
+                                    GatherDestinationListInformation(_destinationList);
                                     PrepareCustomMetadataRuleTableStructure();
                                     LDJZb();
                                 }
@@ -711,7 +711,7 @@ namespace ListUpdaterEngine
                                     // _prepareInternalRuleError is cleared first so CheckMetadataRules can set it. If it stays empty,
                                     // PrepareCustomMetadataRuleTableStructure runs as the fallback.
                                     _prepareInternalRuleError = "";
-                                    mu(_destinationList);
+                                    GatherDestinationListInformation(_destinationList);
                                     CheckMetadataRules();
                                     if (string.IsNullOrEmpty(_prepareInternalRuleError))
                                     {
