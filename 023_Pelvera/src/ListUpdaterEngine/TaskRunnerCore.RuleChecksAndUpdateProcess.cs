@@ -695,7 +695,7 @@ namespace ListUpdaterEngine
                             _destinationRequestManager = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
                             _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                             _destinationList = GetList(_destinationPath, _destinationRequestManager, ref message);
-                            // A result of 1 from this call is treated here as unusable. LDJZb
+                            // A result of 1 from this call is treated here as unusable. PerformDefaultReferenceFieldAssociation
                             // picks a different field name when it is 1, so the same value changes
                             // how the field is looked up.
                             if (_destinationList != null && _destinationList.__n44743630dc4ac83e8f128480() != 1)
@@ -704,7 +704,7 @@ namespace ListUpdaterEngine
                                 {
                                     GatherDestinationListInformation(_destinationList);
                                     PrepareCustomMetadataRuleTableStructure();
-                                    LDJZb();
+                                    PerformDefaultReferenceFieldAssociation();
                                 }
                                 else
                                 {
@@ -717,7 +717,7 @@ namespace ListUpdaterEngine
                                     {
                                         PrepareCustomMetadataRuleTableStructure();
                                     }
-                                    LDJZb();
+                                    PerformDefaultReferenceFieldAssociation();
 
                                     // CreateNew needs no reference field, so the lookup by _referenceColumnDisplayName is
                                     // skipped. _referenceField is also kept when it already matches _referenceColumnDisplayName, to
@@ -950,7 +950,7 @@ namespace ListUpdaterEngine
         /// Otherwise К is tried first, then aqd. _referenceField is null when nothing is found or the lookup
         /// throws.
         /// </summary>
-        private void LDJZb()
+        private void PerformDefaultReferenceFieldAssociation()
         {
             try
             {
