@@ -57,7 +57,7 @@ namespace ListUpdaterEngine
 			kq(e);
 			// For a delete action none of the metadata is applied; only the row lookup, kp and kq
 			// run.
-			if (gz != ItemActionOptions.Delete)
+			if (_action != ItemActionOptions.Delete)
 			{
 				if (_taskSettings.GetTaskType() == b.y.Ћ())
 				{
@@ -359,7 +359,7 @@ namespace ListUpdaterEngine
 					metadataRuleValidationResult = ValidateMetadataRule(out text);
 					if (metadataRuleValidationResult == MetadataRuleValidationResult.Satisfied)
 					{
-						if ((_taskType == b.y.Ћ() && gz == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
+						if ((_taskType == b.y.Ћ() && _action == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
 						{
 							hf = true;
 						}
@@ -370,7 +370,7 @@ namespace ListUpdaterEngine
 						// every other case the update settings decide.
 						if (_taskType == b.y.Ћ())
 						{
-							if (gz == ItemActionOptions.Delete)
+							if (_action == ItemActionOptions.Delete)
 							{
 								if (!_taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
 								{

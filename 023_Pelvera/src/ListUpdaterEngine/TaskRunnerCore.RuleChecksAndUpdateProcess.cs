@@ -48,7 +48,7 @@ namespace ListUpdaterEngine
                     }
                     if (_taskType == b.y.Ћ())
                     {
-                        if (gz == ItemActionOptions.UpdateAll || gz == ItemActionOptions.UpdateOrCreate)
+                        if (_action == ItemActionOptions.UpdateAll || _action == ItemActionOptions.UpdateOrCreate)
                         {
                             // With an empty filter result stays ErrorOccurred, because no filter
                             // branch runs.
@@ -65,7 +65,7 @@ namespace ListUpdaterEngine
                                 }
                             }
                         }
-                        else if (gz == ItemActionOptions.Delete && deleteRuleFilter != string.Empty)
+                        else if (_action == ItemActionOptions.Delete && deleteRuleFilter != string.Empty)
                         {
                             DataRow[] rows = RuleConditionTable.Select(deleteRuleFilter);
                             if ((rows != null) && (rows.Length == 1))
@@ -192,7 +192,7 @@ namespace ListUpdaterEngine
             rowAction = "";
             attachmentColumn = "";
             rowAttachment = "";
-            gz = ItemActionOptions.UpdateOrCreate;
+            _action = ItemActionOptions.UpdateOrCreate;
             ha = FolderDeleteOption.None;
             yHLRAZ = true;
             B7msN = string.Empty;
@@ -451,42 +451,42 @@ namespace ListUpdaterEngine
                                 // Version suppression is reset on every row, so only the action
                                 // matched by aqt or aqu turns it on for that row alone.
                                 _taskSettings.FileOptions.VersionSuppressRequired = false;
-                                // An empty action cell leaves gz unchanged, so the row runs with
+                                // An empty action cell leaves _action unchanged, so the row runs with
                                 // the previous row's action.
                                 if (!string.IsNullOrEmpty(rowAction))
                                 {
                                     if (string.Compare(rowAction, b.y.aqj(), true) == 0 || string.Compare(rowAction, b.y.aqk(), true) == 0 || string.Compare(rowAction, b.y.aql(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.Update;
+                                        _action = ItemActionOptions.Update;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqm(), true) == 0 || string.Compare(rowAction, b.y.aqn(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.UpdateOrCreate;
+                                        _action = ItemActionOptions.UpdateOrCreate;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqo(), true) == 0 || string.Compare(rowAction, b.y.aqp(), true) == 0 || string.Compare(rowAction, b.y.aqq(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.CreateNew;
+                                        _action = ItemActionOptions.CreateNew;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqr(), true) == 0 || string.Compare(rowAction, b.y.aqs(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.OverwriteItem;
+                                        _action = ItemActionOptions.OverwriteItem;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqt(), true) == 0 || string.Compare(rowAction, b.y.aqu(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.Update;
+                                        _action = ItemActionOptions.Update;
                                         _taskSettings.FileOptions.VersionSuppressRequired = true;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqv(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.Delete;
+                                        _action = ItemActionOptions.Delete;
                                     }
                                     else if (string.Compare(rowAction, b.y.aoj(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.DeleteAttachments;
+                                        _action = ItemActionOptions.DeleteAttachments;
                                     }
                                     else
                                     {
-                                        gz = ItemActionOptions.None;
+                                        _action = ItemActionOptions.None;
                                     }
                                 }
                             }
@@ -495,19 +495,19 @@ namespace ListUpdaterEngine
                                 switch (_taskSettings.Metadata.ItemAction)
                                 {
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.CreateNew:
-                                        gz = ItemActionOptions.CreateNew;
+                                        _action = ItemActionOptions.CreateNew;
                                         break;
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.UpdateOrCreate:
-                                        gz = ItemActionOptions.UpdateOrCreate;
+                                        _action = ItemActionOptions.UpdateOrCreate;
                                         break;
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteItem:
-                                        gz = ItemActionOptions.OverwriteItem;
+                                        _action = ItemActionOptions.OverwriteItem;
                                         break;
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteVersion:
-                                        gz = ItemActionOptions.Update;
+                                        _action = ItemActionOptions.Update;
                                         break;
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.Delete:
-                                        gz = ItemActionOptions.Delete;
+                                        _action = ItemActionOptions.Delete;
                                         break;
                                     // When the configured action is not mapped, the action falls
                                     // back to the base action type from GetActionType.
@@ -516,13 +516,13 @@ namespace ListUpdaterEngine
                                         switch (_taskSettings.GetActionType())
                                         {
                                             case BaseActionType.Update:
-                                                gz = ItemActionOptions.Update;
+                                                _action = ItemActionOptions.Update;
                                                 break;
                                             case BaseActionType.Delete:
-                                                gz = ItemActionOptions.Delete;
+                                                _action = ItemActionOptions.Delete;
                                                 break;
                                             default:
-                                                gz = ItemActionOptions.None;
+                                                _action = ItemActionOptions.None;
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqx());
                                                 break;
                                         }
@@ -545,16 +545,16 @@ namespace ListUpdaterEngine
                             // ZISES picks single-item Delete. When it is false, DeleteAll is used.
                             if (ZISES)
                             {
-                                gz = ItemActionOptions.Delete;
+                                _action = ItemActionOptions.Delete;
                             }
                             else
                             {
-                                gz = ItemActionOptions.DeleteAll;
+                                _action = ItemActionOptions.DeleteAll;
                             }
                         }
                         else
                         {
-                            gz = ItemActionOptions.UpdateAll;
+                            _action = ItemActionOptions.UpdateAll;
                         }
                     }
 
@@ -565,14 +565,14 @@ namespace ListUpdaterEngine
                             // When the mode is not Ћ, the folder rule comes from gx, the value of
                             // the reference column. An unrecognised gx falls back to the same
                             // defaults used when it is empty.
-                            if (gz == ItemActionOptions.Delete || gz == ItemActionOptions.DeleteAll)
+                            if (_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll)
                             {
                                 ha = FolderDeleteOption.DeleteFolderItemsInstantly;
                             }
                         }
                         else
                         {
-                            if (gz == ItemActionOptions.Delete || gz == ItemActionOptions.DeleteAll)
+                            if (_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll)
                             {
                                 if (gx == b.y.ara())
                                 {
@@ -722,7 +722,7 @@ namespace ListUpdaterEngine
                                     // CreateNew needs no reference field, so the lookup by _referenceColumnDisplayName is
                                     // skipped. _referenceField is also kept when it already matches _referenceColumnDisplayName, to
                                     // avoid walking the field collection again.
-                                    if (gz != ItemActionOptions.CreateNew)
+                                    if (_action != ItemActionOptions.CreateNew)
                                     {
                                         if (_referenceField == null || string.Compare(_referenceColumnDisplayName, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0)
                                         {
@@ -831,7 +831,7 @@ namespace ListUpdaterEngine
                             WriteItemResult();
                             continue;
                         }
-                        else if (gz == ItemActionOptions.CreateNew || gz == ItemActionOptions.UpdateOrCreate || gz == ItemActionOptions.OverwriteItem || bax)
+                        else if (_action == ItemActionOptions.CreateNew || _action == ItemActionOptions.UpdateOrCreate || _action == ItemActionOptions.OverwriteItem || bax)
                         {
                             string tmpFileDirectory = string.Empty;
                             // When the directory value equals the separator µ, the directory part

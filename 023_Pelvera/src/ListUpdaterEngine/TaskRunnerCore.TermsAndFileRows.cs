@@ -783,7 +783,7 @@ namespace ListUpdaterEngine
 
 			// Delete actions skip all metadata updates. Only the file's properties are loaded
 			// above.
-			if (gz != ItemActionOptions.Delete && gz != ItemActionOptions.DeleteAll)
+			if (_action != ItemActionOptions.Delete && _action != ItemActionOptions.DeleteAll)
 			{
 				if (_taskSettings.GetTaskType() == b.y.Ћ())
 				{
