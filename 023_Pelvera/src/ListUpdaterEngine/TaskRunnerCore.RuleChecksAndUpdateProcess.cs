@@ -676,12 +676,12 @@ namespace ListUpdaterEngine
                         message = string.Empty;
                         try
                         {
-                            // The previous list is handed to UpdateListFieldDefinitions together with _listCache and fw before
+                            // The previous list is handed to UpdateListFieldDefinitions together with _listCache and _destinationCredentials before
                             // it is disposed, so it is still usable during that call and only
                             // released after it.
                             if (_destinationList != null)
                             {
-                                UpdateListFieldDefinitions(_listCache, fw);
+                                UpdateListFieldDefinitions(_listCache, _destinationCredentials);
                                 _destinationList.Dispose();
                                 _destinationList = null;
                             }
@@ -692,7 +692,7 @@ namespace ListUpdaterEngine
                             TaskRunnerEventSource.ShowServerBusy(true);
                             UpdateImportProcessUI();
 
-                            _destinationRequestManager = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
+                            _destinationRequestManager = new RemoteConnection.WebConnection(_destinationCredentials, fx(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
                             _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                             _destinationList = GetList(_destinationPath, _destinationRequestManager, ref message);
                             // A result of 1 from this call is treated here as unusable. PerformDefaultReferenceFieldAssociation
