@@ -692,7 +692,7 @@ namespace ListUpdaterEngine
                             TaskRunnerEventSource.ShowServerBusy(true);
                             UpdateImportProcessUI();
 
-                            _destinationRequestManager = new RemoteConnection.WebConnection(_destinationCredentials, GetRequestParity(), IpjYiZ, _taskSettings.DestinationSite.Provider, null);
+                            _destinationRequestManager = new RemoteConnection.WebConnection(_destinationCredentials, GetRequestParity(), _authentication, _taskSettings.DestinationSite.Provider, null);
                             _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                             _destinationList = GetList(_destinationPath, _destinationRequestManager, ref message);
                             // A result of 1 from this call is treated here as unusable. PerformDefaultReferenceFieldAssociation
