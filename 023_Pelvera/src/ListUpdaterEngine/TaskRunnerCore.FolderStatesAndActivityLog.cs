@@ -1075,8 +1075,8 @@ namespace ListUpdaterEngine
                         }
                         if (string.IsNullOrEmpty(_actionReferenceValue))
                         {
-                            // For folders the fallback is gx when set, otherwise RpBinZ.
-                            _actionReferenceValue = (string.IsNullOrEmpty(gx)) ? _exportFolder.RpBinZ() : gx;
+                            // For folders the fallback is _referenceValue when set, otherwise RpBinZ.
+                            _actionReferenceValue = (string.IsNullOrEmpty(_referenceValue)) ? _exportFolder.RpBinZ() : _referenceValue;
                         }
                     }
                 }

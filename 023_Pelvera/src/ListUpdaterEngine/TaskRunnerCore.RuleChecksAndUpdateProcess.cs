@@ -186,7 +186,7 @@ namespace ListUpdaterEngine
             verifySystemUserUpdate = "";
             _prepareInternalRuleError = "";
             _referenceColumnDisplayName = "";
-            gx = "";
+            _referenceValue = "";
             _referenceColumnInternalName = "";
             actionColumnName = "";
             rowAction = "";
@@ -417,13 +417,13 @@ namespace ListUpdaterEngine
                                 _actionReferenceValue = string.Empty;
                                 if (dr.Table.Columns.IndexOf(_referenceColumnDisplayName) != -1)
                                 {
-                                    gx = (DBNull.Value.Equals(dr[_referenceColumnDisplayName]) ? "" : dr[_referenceColumnDisplayName].ToString());
-                                    _actionReferenceValue = gx;
+                                    _referenceValue = (DBNull.Value.Equals(dr[_referenceColumnDisplayName]) ? "" : dr[_referenceColumnDisplayName].ToString());
+                                    _actionReferenceValue = _referenceValue;
                                 }
                             }
                             else
                             {
-                                gx = "";
+                                _referenceValue = "";
                                 _actionReferenceValue = "";
                             }
 
@@ -562,8 +562,8 @@ namespace ListUpdaterEngine
                     {
                         if (_taskType == b.y.Ћ())
                         {
-                            // When the mode is not Ћ, the folder rule comes from gx, the value of
-                            // the reference column. An unrecognised gx falls back to the same
+                            // When the mode is not Ћ, the folder rule comes from _referenceValue, the value of
+                            // the reference column. An unrecognised _referenceValue falls back to the same
                             // defaults used when it is empty.
                             if (_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll)
                             {
@@ -574,19 +574,19 @@ namespace ListUpdaterEngine
                         {
                             if (_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll)
                             {
-                                if (gx == b.y.ara())
+                                if (_referenceValue == b.y.ara())
                                 {
                                     ha = FolderDeleteOption.DeleteFolderItemsInstantly;
                                 }
-                                else if (gx == b.y.aij())
+                                else if (_referenceValue == b.y.aij())
                                 {
                                     ha = FolderDeleteOption.DeleteTopLevelItemsOnly;
                                 }
-                                else if (gx == b.y.arb())
+                                else if (_referenceValue == b.y.arb())
                                 {
                                     ha = FolderDeleteOption.DeleteFolderItems;
                                 }
-                                else if (gx == b.y.arc())
+                                else if (_referenceValue == b.y.arc())
                                 {
                                     ha = FolderDeleteOption.DeleteItemButKeepFoldersIntact;
                                 }
@@ -597,28 +597,28 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                if (gx == b.y.ara())
+                                if (_referenceValue == b.y.ara())
                                 {
                                     _taskSettings.FolderOptions.ProcessAllFolders = true;
                                     _taskSettings.FolderOptions.ProcessFolderItems = true;
                                     _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
                                     _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }
-                                else if (gx == b.y.aij())
+                                else if (_referenceValue == b.y.aij())
                                 {
                                     _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = true;
                                     _taskSettings.FolderOptions.ProcessTopLevelOnly = true;
                                     _taskSettings.FolderOptions.ProcessAllFolders = false;
                                     _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
-                                else if (gx == b.y.arb())
+                                else if (_referenceValue == b.y.arb())
                                 {
                                     _taskSettings.FolderOptions.ProcessAllFolders = true;
                                     _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
                                     _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                     _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
-                                else if (gx == b.y.arc())
+                                else if (_referenceValue == b.y.arc())
                                 {
                                     _taskSettings.FolderOptions.ProcessFolderItems = true;
                                     _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
