@@ -125,20 +125,20 @@ namespace ListUpdaterEngine
                                     }
 
                                     // The reference value is read only when the reference option
-                                    // is on. When it is off, both gv and _actionReferenceValue are cleared, so
+                                    // is on. When it is off, both _referenceValue and _actionReferenceValue are cleared, so
                                     // nothing from the previous row stays in them.
                                     if (_taskSettings.Metadata.ReferenceOption)
                                     {
                                         _actionReferenceValue = string.Empty;
                                         if ( row.Table.Columns.IndexOf(_referenceColumnDisplayName) != -1)
                                         {
-                                            gv = (DBNull.Value.Equals(row[_referenceColumnDisplayName])) ? "" : row[_referenceColumnDisplayName].ToString();
-                                            _actionReferenceValue = gv;
+                                            _referenceValue = (DBNull.Value.Equals(row[_referenceColumnDisplayName])) ? "" : row[_referenceColumnDisplayName].ToString();
+                                            _actionReferenceValue = _referenceValue;
                                         }
                                     }
                                     else
                                     {
-                                        gv = "";
+                                        _referenceValue = "";
                                         _actionReferenceValue = "";
                                     }
 
@@ -322,7 +322,7 @@ namespace ListUpdaterEngine
                             }
                             else 
                             { 
-                                // In the other modes the reference text gv doubles as the
+                                // In the other modes the reference text _referenceValue doubles as the
                                 // folder-handling choice. For delete actions it picks gy, and an
                                 // unknown value falls back to deleting folder items at once.
                                 if ((gx == ItemActionOptions.Delete || gx == ItemActionOptions.DeleteAll))
@@ -331,19 +331,19 @@ namespace ListUpdaterEngine
                                     // example, "Delete Folder Items Later" maps to
                                     // DeleteTopLevelItemsOnly. The mapping must be kept exactly as
                                     // written.
-                                    if (gv=="Delete Folder Items Instantly")
+                                    if (_referenceValue=="Delete Folder Items Instantly")
                                     {
                                         gy = FolderDeleteOption.DeleteFolderItemsInstantly;
                                     }
-                                    else if (gv=="Delete Folder Items Later")
+                                    else if (_referenceValue=="Delete Folder Items Later")
                                     {
                                         gy = FolderDeleteOption.DeleteTopLevelItemsOnly;
                                     }
-                                    else if (gv=="Delete Top-Level Non-Folder Items")
+                                    else if (_referenceValue=="Delete Top-Level Non-Folder Items")
                                     {
                                         gy = FolderDeleteOption.DeleteFolderItems;
                                     }
-                                    else if (gv=="Delete Item but Keep Folders Intact")
+                                    else if (_referenceValue=="Delete Item but Keep Folders Intact")
                                     {
                                         gy = FolderDeleteOption.DeleteItemButKeepFoldersIntact;
                                     }
@@ -352,28 +352,28 @@ namespace ListUpdaterEngine
                                         gy = FolderDeleteOption.DeleteFolderItemsInstantly;
                                     }
                                 }
-                                else if (gv=="Delete Folder Items Instantly")
+                                else if (_referenceValue=="Delete Folder Items Instantly")
                                 {
                                     _taskSettings.FolderOptions.ProcessAllFolders = true;
                                     _taskSettings.FolderOptions.ProcessFolderItems = true;
                                     _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
                                     _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }
-                                else if (gv=="Delete Folder Items Later")
+                                else if (_referenceValue=="Delete Folder Items Later")
                                 {
                                     _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = true;
                                     _taskSettings.FolderOptions.ProcessTopLevelOnly = true;
                                     _taskSettings.FolderOptions.ProcessAllFolders = false;
                                     _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
-                                else if (gv=="Delete Top-Level Non-Folder Items")
+                                else if (_referenceValue=="Delete Top-Level Non-Folder Items")
                                 {
                                     _taskSettings.FolderOptions.ProcessAllFolders = true;
                                     _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
                                     _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                     _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
-                                else if (gv=="Delete Item but Keep Folders Intact")
+                                else if (_referenceValue=="Delete Item but Keep Folders Intact")
                                 {
                                     _taskSettings.FolderOptions.ProcessFolderItems = true;
                                     _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
@@ -810,17 +810,17 @@ namespace ListUpdaterEngine
                 {
                     if (remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList || remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder  )
                     {
-                        if (!string.IsNullOrEmpty(gv) && gx != ItemActionOptions.CreateNew)
+                        if (!string.IsNullOrEmpty(_referenceValue) && gx != ItemActionOptions.CreateNew)
                         {
                             _destinationPath = targetPath;
-                            if (gv == "Delete Folder Items Later")
+                            if (_referenceValue == "Delete Folder Items Later")
                             {
                                 if (gx != ItemActionOptions.Delete)
                                 {
                                     gx = ItemActionOptions.UpdateAll;
                                 }
                             }
-                            else if (gv == "r, ar")
+                            else if (_referenceValue == "r, ar")
                             {
                                 if (gx == ItemActionOptions.Delete)
                                 {
@@ -877,7 +877,7 @@ namespace ListUpdaterEngine
             object result = null;
 		  	RemoteSiteModel.LibraryFolder folder = null;
 
-            _actionReferenceValue = gv;
+            _actionReferenceValue = _referenceValue;
 					// A target of any other kind leaves folder null, and the row is then reported
 					// as a missing folder.
 					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
@@ -938,7 +938,7 @@ namespace ListUpdaterEngine
                     else
                     {
                         objectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown;        
-                        String fieldValue = hv(_referenceField,gv);                    
+                        String fieldValue = hv(_referenceField,_referenceValue);                    
                         result = folder.vcnxQZ(fieldValue, ref objectType, Pelvera.SharePoint.Remoting.SPViewScope.Default);
                     }
                     
