@@ -533,7 +533,7 @@ namespace ListUpdaterEngine
 			}
 			// Delete actions skip every metadata step; only the file properties gathered above
 			// apply to them.
-			if (this.gx != TaskRunnerCore.ItemActionOptions.Delete && this.gx != TaskRunnerCore.ItemActionOptions.DeleteAll)
+			if (this._action != TaskRunnerCore.ItemActionOptions.Delete && this._action != TaskRunnerCore.ItemActionOptions.DeleteAll)
 			{
 				if (this._taskSettings.GetTaskType() == a.y.ώ())
 				{

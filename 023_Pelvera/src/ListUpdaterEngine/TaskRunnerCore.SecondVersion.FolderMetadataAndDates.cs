@@ -59,7 +59,7 @@ namespace ListUpdaterEngine
             }
             this.hr(e);
             // A folder being deleted needs no metadata, so none of the steps below run for it.
-            if ((this.gx != TaskRunnerCore.ItemActionOptions.Delete))
+            if ((this._action != TaskRunnerCore.ItemActionOptions.Delete))
             {
                 // In the other mode the content type settings are first copied from cz into _taskSettings,
                 // and nothing is applied when cz is null.
@@ -429,7 +429,7 @@ namespace ListUpdaterEngine
                         // always uses the update rule.
                         if ((_taskType == a.y.ώ()))
                         {
-                            if ((this.gx == TaskRunnerCore.ItemActionOptions.Delete))
+                            if ((this._action == TaskRunnerCore.ItemActionOptions.Delete))
                             {
                                 if ((this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied == false))
                                 {

@@ -179,7 +179,7 @@ namespace ListUpdaterEngine
                                         // mixed-action row. Only the minor-version actions set it
                                         // again, so it never carries over from an earlier row.
                                         _taskSettings.FileOptions.VersionSuppressRequired=false;
-                                        // An empty action cell leaves gx as it was, so the row
+                                        // An empty action cell leaves _action as it was, so the row
                                         // runs with the previous row's action.
                                         if (!string.IsNullOrEmpty(rowAction))
                                         {
@@ -191,36 +191,36 @@ namespace ListUpdaterEngine
                                             case "retag":
                                             case "retag selected (update tag)":
                                             case "retag all (update tag)":
-                                                    gx = ItemActionOptions.Update;
+                                                    _action = ItemActionOptions.Update;
                                                     break;
                                             case "retag na":
                                             case "retag and transfer binary":
-                                                    gx = ItemActionOptions.UpdateOrCreate;
+                                                    _action = ItemActionOptions.UpdateOrCreate;
                                                     break;
                                             case "create new":
                                             case "new":
                                             case "create new only":
-                                                    gx = ItemActionOptions.CreateNew;
+                                                    _action = ItemActionOptions.CreateNew;
                                                     break;
                                             case "add new version":
                                             case "add one version":
-                                                    gx = ItemActionOptions.OverwriteItem;
+                                                    _action = ItemActionOptions.OverwriteItem;
                                                     break;
                                             // Minor-version actions are run as Update with
                                             // versioning suppressed, not as OverwriteItem.
                                             case "add new minor version":
                                             case "save as minor version":
-                                                gx = ItemActionOptions.Update;
+                                                _action = ItemActionOptions.Update;
                                                 _taskSettings.FileOptions.VersionSuppressRequired=true;
                                                 break;
                                             case "delete":
-                                                    gx = ItemActionOptions.Delete;
+                                                    _action = ItemActionOptions.Delete;
                                                     break;
                                             case "delete attachments":
-                                                    gx = ItemActionOptions.DeleteAttachments;
+                                                    _action = ItemActionOptions.DeleteAttachments;
                                                     break;
                                             default:
-                                                    gx = ItemActionOptions.None;
+                                                    _action = ItemActionOptions.None;
                                                     break;
                                         }
                                         }
@@ -232,19 +232,19 @@ namespace ListUpdaterEngine
                                     switch(_taskSettings.Metadata.ItemAction)
                                     {
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.CreateNew:
-                                                gx = ItemActionOptions.CreateNew;
+                                                _action = ItemActionOptions.CreateNew;
                                                 break;
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.UpdateOrCreate:
-                                                gx = ItemActionOptions.UpdateOrCreate;
+                                                _action = ItemActionOptions.UpdateOrCreate;
                                                 break;
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteItem:
-                                                gx = ItemActionOptions.OverwriteItem;
+                                                _action = ItemActionOptions.OverwriteItem;
                                                 break;
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteVersion:
-                                                gx = ItemActionOptions.Update;
+                                                _action = ItemActionOptions.Update;
                                                 break;
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.Delete:
-                                                gx = ItemActionOptions.Delete;
+                                                _action = ItemActionOptions.Delete;
                                                 break;
                                             default:
                                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
@@ -259,13 +259,13 @@ namespace ListUpdaterEngine
                                                 switch (_taskSettings.GetActionType())
                                                 {
                                                     case BaseActionType.Continue :
-                                                        gx = ItemActionOptions.Update;
+                                                        _action = ItemActionOptions.Update;
                                                         break;
                                                     case BaseActionType.Delete :
-                                                        gx = ItemActionOptions.Delete;
+                                                        _action = ItemActionOptions.Delete;
                                                         break;
                                                     default :
-                                                        gx = ItemActionOptions.None;
+                                                        _action = ItemActionOptions.None;
                                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                                         a.y.xz(), 
                                                         "nxZDiZ.ExecUpdateDataSource",
@@ -296,16 +296,16 @@ namespace ListUpdaterEngine
                                     // ZISES picks a single Delete over DeleteAll.
                                     if (ZISES)
                                     {
-                                        gx = ItemActionOptions.Delete;
+                                        _action = ItemActionOptions.Delete;
                                     }
                                     else
                                     {
-                                        gx = ItemActionOptions.DeleteAll;
+                                        _action = ItemActionOptions.DeleteAll;
                                     }
                                 }
                                 else
                                 {
-                                    gx = ItemActionOptions.UpdateAll;
+                                    _action = ItemActionOptions.UpdateAll;
                                 }
                         }
 
@@ -315,7 +315,7 @@ namespace ListUpdaterEngine
                             // not used to choose a delete style here.
                             if (_taskType == a.y.ώ())
                             {
-                                if ((gx == ItemActionOptions.Delete || gx == ItemActionOptions.DeleteAll))
+                                if ((_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll))
                                 {
                                     gy = FolderDeleteOption.DeleteFolderItemsInstantly;
                                 }
@@ -325,7 +325,7 @@ namespace ListUpdaterEngine
                                 // In the other modes the reference text _referenceValue doubles as the
                                 // folder-handling choice. For delete actions it picks gy, and an
                                 // unknown value falls back to deleting folder items at once.
-                                if ((gx == ItemActionOptions.Delete || gx == ItemActionOptions.DeleteAll))
+                                if ((_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll))
                                 {
                                     // The text labels do not match the enum names they map to. For
                                     // example, "Delete Folder Items Later" maps to
@@ -494,7 +494,7 @@ namespace ListUpdaterEngine
                                             // For any action other than CreateNew, the key field
                                             // must match the reference column _referenceColumnDisplayName. When it does not
                                             // match, it is looked up again by name through GetReferenceField.
-                                            if ((gx != ItemActionOptions.CreateNew))
+                                            if ((_action != ItemActionOptions.CreateNew))
                                             {
                                                 if ((_referenceField == null || string.Compare(_referenceColumnDisplayName, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0))
                                                 {
@@ -609,7 +609,7 @@ namespace ListUpdaterEngine
                                 WriteItemResult();
                                 continue;
                             }
-                            else if ((gx == ItemActionOptions.CreateNew || gx == ItemActionOptions.UpdateOrCreate  || gx == ItemActionOptions.OverwriteItem || axc) )
+                            else if ((_action == ItemActionOptions.CreateNew || _action == ItemActionOptions.UpdateOrCreate  || _action == ItemActionOptions.OverwriteItem || axc) )
                             {
                                 string folderUrl = string.Empty;
                                 // When the site is at the server root, the folder URL is the row
@@ -810,25 +810,25 @@ namespace ListUpdaterEngine
                 {
                     if (remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList || remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder  )
                     {
-                        if (!string.IsNullOrEmpty(_referenceValue) && gx != ItemActionOptions.CreateNew)
+                        if (!string.IsNullOrEmpty(_referenceValue) && _action != ItemActionOptions.CreateNew)
                         {
                             _destinationPath = targetPath;
                             if (_referenceValue == "Delete Folder Items Later")
                             {
-                                if (gx != ItemActionOptions.Delete)
+                                if (_action != ItemActionOptions.Delete)
                                 {
-                                    gx = ItemActionOptions.UpdateAll;
+                                    _action = ItemActionOptions.UpdateAll;
                                 }
                             }
                             else if (_referenceValue == "r, ar")
                             {
-                                if (gx == ItemActionOptions.Delete)
+                                if (_action == ItemActionOptions.Delete)
                                 {
-                                    gx = ItemActionOptions.DeleteAll;
+                                    _action = ItemActionOptions.DeleteAll;
                                 }
                                 else
                                 {
-                                    gx = ItemActionOptions.UpdateAll;
+                                    _action = ItemActionOptions.UpdateAll;
                                 }
                             }
                         }
@@ -946,7 +946,7 @@ namespace ListUpdaterEngine
                     // folder does not exist the kind stays Unknown, and ApplyUpdateProcess then
                     // reports the folder as missing.
                     if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown || 
-                        gx == ItemActionOptions.CreateNew)
+                        _action == ItemActionOptions.CreateNew)
                     {
                         ResolveFolderItem(folder,ref result,ref objectType);
                     }
@@ -990,7 +990,7 @@ namespace ListUpdaterEngine
                     // For a list, the handler works on the list's root folder from the open site,
                     // not on the object that was passed in.
                     RemoteSiteModel.LibraryFolder folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? _destinationList.RootFolder() : (targetResult as RemoteSiteModel.LibraryFolder );
-                    jp( gx,folder,true,true);                        
+                    jp( _action,folder,true,true);                        
                     if (folder != null && !object.ReferenceEquals(folder, gc))
                     {
                         folder.Dispose();
@@ -1000,7 +1000,7 @@ namespace ListUpdaterEngine
                 else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem) 
                 {
                     item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
-                    SLnl6Z(gx,item,_destinationPath);                                              
+                    SLnl6Z(_action,item,_destinationPath);                                              
                     
                     if (item != null)
                     {
