@@ -433,7 +433,7 @@ namespace ListUpdaterEngine
                         }
                         
                         // _actionDestination and _actionBaseUrl are set to the row's path again here.
-                        fd = a.y.aei();
+                        _actionName = a.y.aei();
                         _actionDestination = _destinationPath;
                         _actionBaseUrl = _destinationPath;
 
