@@ -760,7 +760,7 @@ namespace ListUpdaterEngine
 		/// <summary>
 		/// Reports required fields that are still empty on the item, appending one message per
 		/// field to MetadataValidationMessage and setting dd. Fields are skipped when they fail q4CKF, when their name
-		/// is not in gs's set, when GetDefaultValue is non-empty, or when they are already mapped in gq.ayi.
+		/// is not in gs's set, when GetDefaultValue is non-empty, or when they are already mapped in _listCache.ayi.
 		/// </summary>
 		private void CheckRequiredFields(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
@@ -776,7 +776,7 @@ namespace ListUpdaterEngine
 				{
 					foreach (RemoteSiteModel.RemoteListField field in this._destinationList.GetListFields())
 					{
-						if (field != null && field.q4CKF() && this.gs.FieldNames.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
+						if (field != null && field.q4CKF() && this.gs.FieldNames.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this._listCache.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{
 							this.dd = true;
 							if (this.MetadataValidationMessage != string.Empty && !this.MetadataValidationMessage.EndsWith(a.y.ε()))

@@ -331,12 +331,12 @@ namespace ListUpdaterEngine
                     {
                         // A column is checked only if it is non-null, q4CKF() is true, it is
                         // listed in gs, GetDefaultValue() is empty, and it is not already a value in
-                        // gq.ayi.
+                        // _listCache.ayi.
                         if (((((mappedColumn != null) 
                                         && (mappedColumn.q4CKF() == true)) 
                                         && (((this.gs.FieldNames.Contains(mappedColumn.GetInternalName()) == true) 
                                         && (string.Equals(mappedColumn.GetDefaultValue(), string.Empty, StringComparison.Ordinal) == true)))) 
-                                        && (this.gq.ayi.ContainsValue(mappedColumn) == false)))
+                                        && (this._listCache.ayi.ContainsValue(mappedColumn) == false)))
                         {
                             if (((e != null) 
                                         && (this.IsFieldValueEmpty(e, mappedColumn.GetInternalName()) == true)))

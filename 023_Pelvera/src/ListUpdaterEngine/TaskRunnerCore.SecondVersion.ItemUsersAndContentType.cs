@@ -602,12 +602,12 @@ namespace ListUpdaterEngine
                                 // an error instead of looking further.
                                 if (this.gs.Id.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
+                                    _listCache.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     // Folders write secondValue from each GetCompiledValue split, while
                                     // files write firstValue.
-                                    itemUpdate.StageMetadataValue(gq.ayd.GetInternalName(), secondValue);
-                                    gq.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
-                                    itemUpdate.StageMetadataValue(gq.BtwH3Z.GetInternalName(), secondValue);
+                                    itemUpdate.StageMetadataValue(_listCache.ayd.GetInternalName(), secondValue);
+                                    _listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
+                                    itemUpdate.StageMetadataValue(_listCache.BtwH3Z.GetInternalName(), secondValue);
                                     break;
                                 }
                                 else
@@ -627,10 +627,10 @@ namespace ListUpdaterEngine
                                 this.gs = contentType;
                                 if (!this.gs.Id.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
-                                    itemUpdate.StageMetadataValue(gq.ayd.GetInternalName(), firstValue);
-                                    gq.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
-                                    itemUpdate.StageMetadataValue(gq.BtwH3Z.GetInternalName(), firstValue);
+                                    _listCache.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
+                                    itemUpdate.StageMetadataValue(_listCache.ayd.GetInternalName(), firstValue);
+                                    _listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
+                                    itemUpdate.StageMetadataValue(_listCache.BtwH3Z.GetInternalName(), firstValue);
                                     break;
                                 }
                                 else

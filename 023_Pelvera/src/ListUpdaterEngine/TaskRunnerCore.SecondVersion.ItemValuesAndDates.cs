@@ -35,9 +35,9 @@ namespace ListUpdaterEngine
                 UUlxKZ = false;
                 columns = null;
                 if (alternateColumns)
-                    columns = gq.ayf;
+                    columns = _listCache.ayf;
                 else
-                    columns = gq.aye;
+                    columns = _listCache.aye;
                 // Each column has its own try block, so a failure on one field is logged and the
                 // loop goes on with the next column.
                 foreach (DataColumn column in columns)
@@ -47,7 +47,7 @@ namespace ListUpdaterEngine
                         // A column is skipped when it has no field, when the field matches one of
                         // the listed names, when the field was already handled, when ij rejects
                         // it, or, in the um mode, when the column is not in gn.
-                        field = gq.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         if (field == null ||
                             string.Compare(a.y.aek(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.Σ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
@@ -143,14 +143,14 @@ namespace ListUpdaterEngine
                 // The new list is replaced straight away by one of the two column sets below.
                 columns = new System.Collections.Generic.List<DataColumn>();
                 if (alternateColumns)
-                    columns = gq.ayf;
+                    columns = _listCache.ayf;
                 else
-                    columns = gq.aye;
+                    columns = _listCache.aye;
                 foreach (DataColumn column in columns)
                 {
                     try
                     {
-                        field = gq.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         // The same skip rules as the plain pass, except the column must be in
                         // HCi25 in every mode.
                         if (field == null ||

@@ -452,7 +452,7 @@ namespace ListUpdaterEngine
                                 // time.
                                 if (_destinationList != null)
                                 {
-                                    UpdateListFieldDefinitions(gq,cq);                                                 
+                                    UpdateListFieldDefinitions(_listCache,cq);                                                 
                                     _destinationList.Dispose();
                                     _destinationList = null;
                                 }
