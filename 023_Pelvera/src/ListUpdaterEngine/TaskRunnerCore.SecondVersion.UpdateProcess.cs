@@ -452,7 +452,7 @@ namespace ListUpdaterEngine
                                 // time.
                                 if (_destinationList != null)
                                 {
-                                    UpdateListFieldDefinitions(_listCache,cq);                                                 
+                                    UpdateListFieldDefinitions(_listCache,_destinationCredentials);                                                 
                                     _destinationList.Dispose();
                                     _destinationList = null;
                                 }
@@ -462,7 +462,7 @@ namespace ListUpdaterEngine
                                 // whether to use the client object model API before the site is
                                 // opened.
                                 _destinationRequestManager = new RemoteConnection.WebConnection(
-                                    cq
+                                    _destinationCredentials
                                     , cr(), IpjYiZ 
                                     , _taskSettings.DestinationSite.Provider, null);
                                     _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
