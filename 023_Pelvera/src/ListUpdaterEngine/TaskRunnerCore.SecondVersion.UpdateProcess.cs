@@ -463,7 +463,7 @@ namespace ListUpdaterEngine
                                 // opened.
                                 _destinationRequestManager = new RemoteConnection.WebConnection(
                                     _destinationCredentials
-                                    , cr(), IpjYiZ 
+                                    , GetRequestParity(), IpjYiZ 
                                     , _taskSettings.DestinationSite.Provider, null);
                                     _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                                     
