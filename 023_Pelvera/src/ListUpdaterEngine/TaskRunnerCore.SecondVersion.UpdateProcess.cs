@@ -463,7 +463,7 @@ namespace ListUpdaterEngine
                                 // opened.
                                 _destinationRequestManager = new RemoteConnection.WebConnection(
                                     _destinationCredentials
-                                    , GetRequestParity(), IpjYiZ 
+                                    , GetRequestParity(), _authentication 
                                     , _taskSettings.DestinationSite.Provider, null);
                                     _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                                     
