@@ -403,9 +403,9 @@ namespace ListUpdaterEngine
                             // Reading row["Path"] throws when the column is absent. That failure
                             // is logged and the row is skipped.
                             _destinationPath = (DBNull.Value.Equals(row["Path"])) ? "" : row["Path"].ToString();
-                            // ka turns the raw path into the form used for the site and target
+                            // UnescapeDataString turns the raw path into the form used for the site and target
                             // matching below.
-                            _destinationPath = ka(_destinationPath);
+                            _destinationPath = UnescapeDataString(_destinationPath);
                             _actionBaseUrl = _destinationPath;
                             _actionDestination = _destinationPath;
                             UpdateImportProcessUI();
