@@ -643,8 +643,8 @@ namespace ListUpdaterEngine
                     try
                     {
                         _destinationPath = (DBNull.Value.Equals(dr[b.y.abu()]) ? "" : dr[b.y.abu()].ToString());
-                        // _destinationPath is normalised by lk before it serves as the path key for this row.
-                        _destinationPath = lk(_destinationPath);
+                        // _destinationPath is normalised by UnescapeDataString before it serves as the path key for this row.
+                        _destinationPath = UnescapeDataString(_destinationPath);
                         _actionBaseUrl = _destinationPath;
                         _actionDestination = _destinationPath;
                         UpdateImportProcessUI();
