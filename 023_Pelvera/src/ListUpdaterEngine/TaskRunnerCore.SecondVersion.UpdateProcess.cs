@@ -477,14 +477,14 @@ namespace ListUpdaterEngine
                                         // still empty after it.
                                         if (_taskType == a.y.ώ())
                                         {
-                                            ir(_destinationList);
+                                            GatherDestinationListInformation(_destinationList);
                                             PrepareCustomMetadataRuleTableStructure();
                                             ResolveKeyField();
                                         }
                                         else 
                                         {
                                             gt = "";
-                                            ir(_destinationList);
+                                            GatherDestinationListInformation(_destinationList);
                                             CheckMetadataRules();
                                             if (string.IsNullOrEmpty(gt) )
                                             {
