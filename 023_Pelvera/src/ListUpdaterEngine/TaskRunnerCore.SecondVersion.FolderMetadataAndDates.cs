@@ -481,7 +481,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        this.ResultRemarks = this.gt;
+                        this.ResultRemarks = this._prepareInternalRuleError;
                     }
                 }
                 else

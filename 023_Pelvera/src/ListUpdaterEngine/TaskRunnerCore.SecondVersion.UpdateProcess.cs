@@ -473,7 +473,7 @@ namespace ListUpdaterEngine
                                     if ((_destinationList != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
-                                        // modes run CheckMetadataRules first and call PrepareCustomMetadataRuleTableStructure only when gt is
+                                        // modes run CheckMetadataRules first and call PrepareCustomMetadataRuleTableStructure only when _prepareInternalRuleError is
                                         // still empty after it.
                                         if (_taskType == a.y.ώ())
                                         {
@@ -483,10 +483,10 @@ namespace ListUpdaterEngine
                                         }
                                         else 
                                         {
-                                            gt = "";
+                                            _prepareInternalRuleError = "";
                                             GatherDestinationListInformation(_destinationList);
                                             CheckMetadataRules();
-                                            if (string.IsNullOrEmpty(gt) )
+                                            if (string.IsNullOrEmpty(_prepareInternalRuleError) )
                                             {
                                                 PrepareCustomMetadataRuleTableStructure();
                                             }
