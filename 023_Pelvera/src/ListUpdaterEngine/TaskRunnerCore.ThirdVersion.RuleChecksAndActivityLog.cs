@@ -734,7 +734,7 @@ namespace ListUpdaterEngine
             string activity = "";
             try
             {
-                if (hr)
+                if (_canIncludeInOverallProgress)
                 {
                     // Overall progress equals the completed share plus this step's percentage
                     // divided by hq. For example, with percentPerStep 2, hp 25, currentStepPercent 50 and hq 4, the
