@@ -737,9 +737,9 @@ namespace ListUpdaterEngine
                 if (_canIncludeInOverallProgress)
                 {
                     // Overall progress equals the completed share plus this step's percentage
-                    // divided by hq. For example, with percentPerStep 2, _importSourceIndex 25, currentStepPercent 50 and hq 4, the
+                    // divided by _importSourceCount. For example, with percentPerStep 2, _importSourceIndex 25, currentStepPercent 50 and _importSourceCount 4, the
                     // result is 62.5, which is reported as 62.
-                    progressPercentage = percentPerStep * _importSourceIndex + (currentStepPercent / (double)hq);
+                    progressPercentage = percentPerStep * _importSourceIndex + (currentStepPercent / (double)_importSourceCount);
                 }
                 activity = _actionSource;
                 _eventSource.OnTaskRunnerStatusUpdate(_actionName, activity, _actionDestination, currentStepPercent, (int)progressPercentage);

@@ -90,14 +90,14 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Reads the batch sheet into hq and sets the status text fu. Returns true only on a
+        /// Reads the batch sheet into _importSourceCount and sets the status text fu. Returns true only on a
         /// successful read.
         /// </summary>
         private bool LoadBatchItems()
         {
             try
             {
-                if (_taskSettings.UpdateItems.ry(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out hq))
+                if (_taskSettings.UpdateItems.ry(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out _importSourceCount))
                 {
 
                     fu = u.xv();
