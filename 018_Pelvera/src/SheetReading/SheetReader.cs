@@ -44,7 +44,7 @@ namespace SheetReading {
 						fieldContent.ContentTable.Columns[App.Migration.Strings.ªњ()].AutoIncrement = false;
 					}
 				} else {
-					fieldContent.ContentTable = SheetReaders.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, sheetName, ref strMessage);
+					fieldContent.ContentTable = SheetReaders.WorkbookReader.GetExtractedMetadataTable(fieldContent.FileName, sheetName, ref strMessage);
 				}
 				isError = true;
 			} catch(System.Exception exp) {
@@ -81,7 +81,7 @@ namespace SheetReading {
 					if(startIndex == 0) {
 						count++;
 					}
-					fieldContent.ContentTable = SheetReaders.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, fieldContent.SheetName, startIndex + 1, count, ref strMessage);
+					fieldContent.ContentTable = SheetReaders.WorkbookReader.GetExtractedMetadataTable(fieldContent.FileName, fieldContent.SheetName, startIndex + 1, count, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 					isError = true;
@@ -117,7 +117,7 @@ namespace SheetReading {
 					isError = true;
 				} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 					try {
-						fieldContent.ContentTable = fieldContent.OpenXMLReader.__na6ef1e51e6f1236497c60285(1);
+						fieldContent.ContentTable = fieldContent.OpenXMLReader.GetExtractedMetadataTable(1);
 					} catch(System.Exception exp) {
 						Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 						isError = true;
@@ -137,7 +137,7 @@ namespace SheetReading {
 			// type must be set.
 			if(fieldContent.FileName.EndsWith(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 				fieldContent.ContentTable.Rows.Clear();
-				fieldContent.ContentTable = fieldContent.OpenXMLReader.__na6ef1e51e6f1236497c60285(startIndex + 1);
+				fieldContent.ContentTable = fieldContent.OpenXMLReader.GetExtractedMetadataTable(startIndex + 1);
 			} else {
 				fieldContent.ContentTable.Rows.Clear();
 				fieldContent.ContentTable = fieldContent.Reader.XufqjZ(fieldContent.FileName,reader.GetListDelimiter(), startIndex + 1, ref strMessage);

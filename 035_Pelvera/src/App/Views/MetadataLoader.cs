@@ -39,7 +39,7 @@ namespace App.Views
             {
                 try
                 {
-                    metadataTable = ExcelImporter.__na6ef1e51e6f1236497c60285(file, password, 1, 1, ref errorMessage); if (string.IsNullOrEmpty(errorMessage)) ExcelImporter.GetRowCount(file, password, ref errorMessage);
+                    metadataTable = ExcelImporter.GetExtractedMetadataTable(file, password, 1, 1, ref errorMessage); if (string.IsNullOrEmpty(errorMessage)) ExcelImporter.GetRowCount(file, password, ref errorMessage);
                 }
                 catch (Exception ex) { error = true; errorMessage = ex.Message; }
             }
