@@ -35,7 +35,7 @@ namespace SheetReading {
 					}
 					System.Data.DataTable tempDataTable = fieldContent.ContentTable;
 					Contracts.ReaderOptions reader = new Contracts.ReaderOptions();
-					SheetReaders.TableFileReader.XufqjZ(fieldContent.FileName, reader.GetListDelimiter(), ref tempDataTable, ref strMessage);
+					SheetReaders.TableFileReader.GetCSVMetadataTable(fieldContent.FileName, reader.GetListDelimiter(), ref tempDataTable, ref strMessage);
 					fieldContent.ContentTable = tempDataTable;
 					// Accepting changes marks the loaded rows Unchanged, so a later delete leaves
 					// an original version that AddRow can read.
@@ -89,7 +89,7 @@ namespace SheetReading {
 			} else {
 				try {
 					string fileNameTemp = fieldContent.FileName;
-                    fieldContent.ContentTable = SheetReaders.TableFileReader.XufqjZ(fileNameTemp, reader.GetListDelimiter(), startIndex + 1, count, ref strMessage);
+                    fieldContent.ContentTable = SheetReaders.TableFileReader.GetCSVMetadataTable(fileNameTemp, reader.GetListDelimiter(), startIndex + 1, count, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
 					isError = true;
@@ -125,7 +125,7 @@ namespace SheetReading {
 				} else {
 					try {
 						string fileNameTemp = fieldContent.FileName;
-						fieldContent.ContentTable = fieldContent.Reader.XufqjZ(fileNameTemp,reader.GetListDelimiter(), 0, ref strMessage);
+						fieldContent.ContentTable = fieldContent.Reader.GetCSVMetadataTable(fileNameTemp,reader.GetListDelimiter(), 0, ref strMessage);
 					} catch(System.Exception exp) {
 						Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
 						isError = true;
@@ -140,7 +140,7 @@ namespace SheetReading {
 				fieldContent.ContentTable = fieldContent.OpenXMLReader.GetExtractedMetadataTable(startIndex + 1);
 			} else {
 				fieldContent.ContentTable.Rows.Clear();
-				fieldContent.ContentTable = fieldContent.Reader.XufqjZ(fieldContent.FileName,reader.GetListDelimiter(), startIndex + 1, ref strMessage);
+				fieldContent.ContentTable = fieldContent.Reader.GetCSVMetadataTable(fieldContent.FileName,reader.GetListDelimiter(), startIndex + 1, ref strMessage);
 			}
 			if(isError) {
 				throw new System.Exception(strMessage);
