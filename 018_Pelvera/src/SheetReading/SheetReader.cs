@@ -169,7 +169,7 @@ namespace SheetReading {
 				}
 			} else {
 				try {
-					count = SheetReaders.TableFileReader.__n8810e84ff28171d30e6db192(fieldContent.FileName, ref strMessage);
+					count = SheetReaders.TableFileReader.GetFileLinesCount(fieldContent.FileName, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªғ(), exp.Message);
 					isError = true;

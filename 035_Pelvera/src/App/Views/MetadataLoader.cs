@@ -48,7 +48,7 @@ namespace App.Views
                 try
                 {
                     ProductSettings _fi = new ProductSettings(); string _delimiter = _fi.JetTextDelimiter;
-                    metadataTable = SpreadsheetReader.GetCSVMetadataTable(file, _delimiter, 1, 1, ref errorMessage); if (string.IsNullOrEmpty(errorMessage)) SpreadsheetReader.__n8810e84ff28171d30e6db192(file, ref errorMessage);
+                    metadataTable = SpreadsheetReader.GetCSVMetadataTable(file, _delimiter, 1, 1, ref errorMessage); if (string.IsNullOrEmpty(errorMessage)) SpreadsheetReader.GetFileLinesCount(file, ref errorMessage);
                 }
                 catch (Exception ex) { error = true; errorMessage = ex.Message; }
             }
