@@ -555,13 +555,13 @@ namespace ListUpdaterEngine
 					switch (_taskSettings.Metadata.FolderCreatedDateOptions)
 					{
 					case MetadataSystemDateUpdateOptions.CurrentDate:
-						qPBhn = DateTime.Now;
+						_folderTimeCreated = DateTime.Now;
 						break;
 					case MetadataSystemDateUpdateOptions.SpecifyDateValue:
-						qPBhn = DateTime.MinValue;
+						_folderTimeCreated = DateTime.MinValue;
 						try
 						{
-							qPBhn = DateTime.Parse(_taskSettings.Metadata.FolderCreatedDate, CultureInfo.CurrentCulture);
+							_folderTimeCreated = DateTime.Parse(_taskSettings.Metadata.FolderCreatedDate, CultureInfo.CurrentCulture);
 						}
 						catch (Exception ex)
 						{
@@ -573,11 +573,11 @@ namespace ListUpdaterEngine
 								_taskSettings.Metadata.FolderCreatedDate,
 								b.y.afm()
 							});
-							qPBhn = DateTime.Now;
+							_folderTimeCreated = DateTime.Now;
 						}
 						break;
 					case MetadataSystemDateUpdateOptions.MatchingColumn:
-						qPBhn = DateTime.MinValue;
+						_folderTimeCreated = DateTime.MinValue;
 						if (it != null)
 						{
 							if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderCreatedDate))
@@ -600,11 +600,11 @@ namespace ListUpdaterEngine
 							{
 								if (str.Trim() == "")
 								{
-									qPBhn = DateTime.Parse(text, CultureInfo.CurrentCulture);
+									_folderTimeCreated = DateTime.Parse(text, CultureInfo.CurrentCulture);
 								}
 								else
 								{
-									qPBhn = DateTime.ParseExact(text, str.Trim(), CultureInfo.InvariantCulture);
+									_folderTimeCreated = DateTime.ParseExact(text, str.Trim(), CultureInfo.InvariantCulture);
 								}
 							}
 							catch (Exception ex2)
@@ -618,12 +618,12 @@ namespace ListUpdaterEngine
 									b.y.aam(),
 									StringFormat.Quotes(text)
 								});
-								qPBhn = DateTime.Now;
+								_folderTimeCreated = DateTime.Now;
 							}
 						}
 						break;
 					// Rule-based options take the item's own date into hr; when hr is still
-					// MinValue the chosen qPBhn value is written instead.
+					// MinValue the chosen _folderTimeCreated value is written instead.
 					case MetadataSystemDateUpdateOptions.RuleAuthorModifiedDate:
 					case MetadataSystemDateUpdateOptions.RuleAuthorCreatedDate:
 					{
@@ -660,15 +660,15 @@ namespace ListUpdaterEngine
 							{
 								if (!string.Equals(hd.MetadataSettings.AlternateFolderCreatedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									qPBhn = DateTime.MinValue;
+									_folderTimeCreated = DateTime.MinValue;
 									try
 									{
-										qPBhn = DateTime.Parse(hd.MetadataSettings.AlternateFolderCreatedDate, CultureInfo.CurrentCulture);
+										_folderTimeCreated = DateTime.Parse(hd.MetadataSettings.AlternateFolderCreatedDate, CultureInfo.CurrentCulture);
 										text2 = string.Empty;
 									}
 									catch (Exception ex4)
 									{
-										qPBhn = DateTime.MinValue;
+										_folderTimeCreated = DateTime.MinValue;
 										text2 = string.Concat(new string[]
 										{
 											b.y.afk(),
@@ -712,7 +712,7 @@ namespace ListUpdaterEngine
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
 							_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
-							e.GetListItems().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
+							e.GetListItems().StageMetadataValue(attribute, _folderTimeCreated.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Unspecified);
 							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 						}

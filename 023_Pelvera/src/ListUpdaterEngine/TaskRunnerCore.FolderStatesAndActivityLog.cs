@@ -63,11 +63,11 @@ namespace ListUpdaterEngine
                     {
                         spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
                         // DateTime.MinValue in hr means no UTC created date was captured, so the
-                        // local value in qPBhn is sent and tagged Local instead.
+                        // local value in _folderTimeCreated is sent and tagged Local instead.
                         if (hr.CompareTo(DateTime.MinValue) == 0)
                         {
                             spUpdateDetails.CreatedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Local;
-                            spUpdateDetails.Created = qPBhn;
+                            spUpdateDetails.Created = _folderTimeCreated;
                         }
                         else
                         {
@@ -482,10 +482,10 @@ namespace ListUpdaterEngine
                                             if (_taskSettings.Metadata.ImportFolderCreatedDate)
                                             {
                                                 // Same MinValue fallback as in the _x64updater path: no UTC
-                                                // created date means the local qPBhn value is used.
+                                                // created date means the local _folderTimeCreated value is used.
                                                 if (hr.CompareTo(DateTime.MinValue) == 0)
                                                 {
-                                                    liFolderItem[kj.Created] = qPBhn;
+                                                    liFolderItem[kj.Created] = _folderTimeCreated;
                                                 }
                                                 else
                                                 {

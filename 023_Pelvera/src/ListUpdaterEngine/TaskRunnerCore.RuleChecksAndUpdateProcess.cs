@@ -202,7 +202,7 @@ namespace ListUpdaterEngine
             createdDateUtc = DateTime.MinValue;
             hp = DateTime.Now;
             hq = DateTime.MinValue;
-            qPBhn = DateTime.Now;
+            _folderTimeCreated = DateTime.Now;
             hr = DateTime.MinValue;
             hs = DateTime.Now;
             ht = DateTime.MinValue;
