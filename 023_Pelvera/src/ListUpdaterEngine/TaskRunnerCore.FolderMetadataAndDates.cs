@@ -622,7 +622,7 @@ namespace ListUpdaterEngine
 							}
 						}
 						break;
-					// Rule-based options take the item's own date into hr; when hr is still
+					// Rule-based options take the item's own date into _folderTimeCreatedUtc; when _folderTimeCreatedUtc is still
 					// MinValue the chosen _folderTimeCreated value is written instead.
 					case MetadataSystemDateUpdateOptions.RuleAuthorModifiedDate:
 					case MetadataSystemDateUpdateOptions.RuleAuthorCreatedDate:
@@ -630,7 +630,7 @@ namespace ListUpdaterEngine
 						string text4 = "";
 						try
 						{
-							hr = e.GetTimeCreated();
+							_folderTimeCreatedUtc = e.GetTimeCreated();
 						}
 						catch (Exception ex3)
 						{
@@ -642,7 +642,7 @@ namespace ListUpdaterEngine
 								text4,
 								b.y.afm()
 							});
-							hr = DateTime.MinValue;
+							_folderTimeCreatedUtc = DateTime.MinValue;
 						}
 						break;
 					}
@@ -709,7 +709,7 @@ namespace ListUpdaterEngine
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
 						RemoteSiteModel.RemoteListField attribute = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.acb());
-						if (hr.CompareTo(DateTime.MinValue) == 0)
+						if (_folderTimeCreatedUtc.CompareTo(DateTime.MinValue) == 0)
 						{
 							_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
 							e.GetListItems().StageMetadataValue(attribute, _folderTimeCreated.ToString(b.y.afs()));
@@ -719,7 +719,7 @@ namespace ListUpdaterEngine
 						else
 						{
 							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
-							e.GetListItems().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
+							e.GetListItems().StageMetadataValue(attribute, _folderTimeCreatedUtc.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Utc);
 						}
 					}

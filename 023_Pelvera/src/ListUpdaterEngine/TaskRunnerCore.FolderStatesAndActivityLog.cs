@@ -62,9 +62,9 @@ namespace ListUpdaterEngine
                     if (this._taskSettings.Metadata.ImportFolderCreatedDate)
                     {
                         spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
-                        // DateTime.MinValue in hr means no UTC created date was captured, so the
+                        // DateTime.MinValue in _folderTimeCreatedUtc means no UTC created date was captured, so the
                         // local value in _folderTimeCreated is sent and tagged Local instead.
-                        if (hr.CompareTo(DateTime.MinValue) == 0)
+                        if (_folderTimeCreatedUtc.CompareTo(DateTime.MinValue) == 0)
                         {
                             spUpdateDetails.CreatedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Local;
                             spUpdateDetails.Created = _folderTimeCreated;
@@ -72,7 +72,7 @@ namespace ListUpdaterEngine
                         else
                         {
                             spUpdateDetails.CreatedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Utc;
-                            spUpdateDetails.Created = hr;
+                            spUpdateDetails.Created = _folderTimeCreatedUtc;
                         }
                     }
                     if (this._taskSettings.Metadata.ImportFolderModifiedDate)
@@ -483,13 +483,13 @@ namespace ListUpdaterEngine
                                             {
                                                 // Same MinValue fallback as in the _x64updater path: no UTC
                                                 // created date means the local _folderTimeCreated value is used.
-                                                if (hr.CompareTo(DateTime.MinValue) == 0)
+                                                if (_folderTimeCreatedUtc.CompareTo(DateTime.MinValue) == 0)
                                                 {
                                                     liFolderItem[kj.Created] = _folderTimeCreated;
                                                 }
                                                 else
                                                 {
-                                                    liFolderItem[kj.Created] = hr;
+                                                    liFolderItem[kj.Created] = _folderTimeCreatedUtc;
                                                 }
                                             }
                                             if (_taskSettings.Metadata.ImportFolderModifiedDate)

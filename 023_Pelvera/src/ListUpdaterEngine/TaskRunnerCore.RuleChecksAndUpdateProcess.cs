@@ -203,7 +203,7 @@ namespace ListUpdaterEngine
             hp = DateTime.Now;
             hq = DateTime.MinValue;
             _folderTimeCreated = DateTime.Now;
-            hr = DateTime.MinValue;
+            _folderTimeCreatedUtc = DateTime.MinValue;
             hs = DateTime.Now;
             ht = DateTime.MinValue;
             itemCreatedDate = DateTime.Now;
