@@ -743,13 +743,13 @@ namespace ListUpdaterEngine
 					switch (_taskSettings.Metadata.FolderModifiedDateOptions)
 					{
 					case MetadataSystemDateUpdateOptions.CurrentDate:
-						hs = DateTime.Now;
+						_folderTimeLastModified = DateTime.Now;
 						break;
 					case MetadataSystemDateUpdateOptions.SpecifyDateValue:
-						hs = DateTime.MinValue;
+						_folderTimeLastModified = DateTime.MinValue;
 						try
 						{
-							hs = DateTime.Parse(_taskSettings.Metadata.FolderModifiedDate, CultureInfo.CurrentCulture);
+							_folderTimeLastModified = DateTime.Parse(_taskSettings.Metadata.FolderModifiedDate, CultureInfo.CurrentCulture);
 						}
 						catch (Exception ex5)
 						{
@@ -761,13 +761,13 @@ namespace ListUpdaterEngine
 								_taskSettings.Metadata.FolderModifiedDate,
 								b.y.afm()
 							});
-							hs = DateTime.Now;
+							_folderTimeLastModified = DateTime.Now;
 						}
 						break;
 					case MetadataSystemDateUpdateOptions.MatchingColumn:
 						// Unlike created, an unmatched modified date defaults to now, but a parse
 						// failure yields MinValue.
-						hs = DateTime.Now;
+						_folderTimeLastModified = DateTime.Now;
 						if (it != null)
 						{
 							if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderModifiedDate))
@@ -784,11 +784,11 @@ namespace ListUpdaterEngine
 							{
 								if (str.Trim() == "")
 								{
-									hs = DateTime.Parse(text5, CultureInfo.CurrentCulture);
+									_folderTimeLastModified = DateTime.Parse(text5, CultureInfo.CurrentCulture);
 								}
 								else
 								{
-									hs = DateTime.ParseExact(text5, str.Trim(), CultureInfo.InvariantCulture);
+									_folderTimeLastModified = DateTime.ParseExact(text5, str.Trim(), CultureInfo.InvariantCulture);
 								}
 							}
 							catch (Exception ex6)
@@ -802,7 +802,7 @@ namespace ListUpdaterEngine
 									b.y.aam(),
 									StringFormat.Quotes(text5)
 								});
-								hs = DateTime.MinValue;
+								_folderTimeLastModified = DateTime.MinValue;
 							}
 						}
 						break;
@@ -840,15 +840,15 @@ namespace ListUpdaterEngine
 							{
 								if (!string.Equals(hd.MetadataSettings.AlternateFolderModifiedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									hs = DateTime.MinValue;
+									_folderTimeLastModified = DateTime.MinValue;
 									try
 									{
-										hs = DateTime.Parse(hd.MetadataSettings.AlternateFolderModifiedDate, CultureInfo.CurrentCulture);
+										_folderTimeLastModified = DateTime.Parse(hd.MetadataSettings.AlternateFolderModifiedDate, CultureInfo.CurrentCulture);
 										text6 = string.Empty;
 									}
 									catch (Exception ex8)
 									{
-										hs = DateTime.MinValue;
+										_folderTimeLastModified = DateTime.MinValue;
 										text6 = string.Concat(new string[]
 										{
 											b.y.afk(),
@@ -890,7 +890,7 @@ namespace ListUpdaterEngine
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
 							_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
-							e.GetListItems().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
+							e.GetListItems().StageMetadataValue(attribute2, _folderTimeLastModified.ToString(b.y.afs()));
 							e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Unspecified);
 							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 							// Returning here ends the method after the modified date, which is the

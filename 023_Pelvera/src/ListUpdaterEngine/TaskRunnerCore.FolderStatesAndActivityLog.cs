@@ -79,11 +79,11 @@ namespace ListUpdaterEngine
                     {
                         spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
                         // Same fallback as the created date: ht at DateTime.MinValue selects the
-                        // local hs value and the Local kind.
+                        // local _folderTimeLastModified value and the Local kind.
                         if (ht.CompareTo(DateTime.MinValue) == 0)
                         {
                             spUpdateDetails.ModifiedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Local;
-                            spUpdateDetails.Modified = hs;
+                            spUpdateDetails.Modified = _folderTimeLastModified;
                         }
                         else
                         {
@@ -496,7 +496,7 @@ namespace ListUpdaterEngine
                                             {
                                                 if (ht.CompareTo(DateTime.MinValue) == 0)
                                                 {
-                                                    liFolderItem[kj.Modified] = hs;
+                                                    liFolderItem[kj.Modified] = _folderTimeLastModified;
                                                 }
                                                 else
                                                 {

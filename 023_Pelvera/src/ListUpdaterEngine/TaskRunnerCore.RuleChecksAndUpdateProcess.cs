@@ -204,7 +204,7 @@ namespace ListUpdaterEngine
             hq = DateTime.MinValue;
             _folderTimeCreated = DateTime.Now;
             _folderTimeCreatedUtc = DateTime.MinValue;
-            hs = DateTime.Now;
+            _folderTimeLastModified = DateTime.Now;
             ht = DateTime.MinValue;
             itemCreatedDate = DateTime.Now;
             hu = DateTime.MinValue;
