@@ -812,7 +812,7 @@ namespace ListUpdaterEngine
 						string text8 = "";
 						try
 						{
-							ht = e.GetTimeModified();
+							_folderTimeLastModifiedUtc = e.GetTimeModified();
 						}
 						catch (Exception ex7)
 						{
@@ -824,7 +824,7 @@ namespace ListUpdaterEngine
 								text8,
 								b.y.afm()
 							});
-							ht = DateTime.MinValue;
+							_folderTimeLastModifiedUtc = DateTime.MinValue;
 						}
 						break;
 					}
@@ -887,7 +887,7 @@ namespace ListUpdaterEngine
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
 						RemoteSiteModel.RemoteListField attribute2 = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.Р());
-						if (ht.CompareTo(DateTime.MinValue) == 0)
+						if (_folderTimeLastModifiedUtc.CompareTo(DateTime.MinValue) == 0)
 						{
 							_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
 							e.GetListItems().StageMetadataValue(attribute2, _folderTimeLastModified.ToString(b.y.afs()));
@@ -898,7 +898,7 @@ namespace ListUpdaterEngine
 							return;
 						}
 						_destinationList.SetDateTimeKind(DateTimeKind.Utc);
-						e.GetListItems().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
+						e.GetListItems().StageMetadataValue(attribute2, _folderTimeLastModifiedUtc.ToString(b.y.afs()));
 						e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Utc);
 						return;
 					}

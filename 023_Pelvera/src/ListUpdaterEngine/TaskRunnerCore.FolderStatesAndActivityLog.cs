@@ -78,9 +78,9 @@ namespace ListUpdaterEngine
                     if (this._taskSettings.Metadata.ImportFolderModifiedDate)
                     {
                         spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
-                        // Same fallback as the created date: ht at DateTime.MinValue selects the
+                        // Same fallback as the created date: _folderTimeLastModifiedUtc at DateTime.MinValue selects the
                         // local _folderTimeLastModified value and the Local kind.
-                        if (ht.CompareTo(DateTime.MinValue) == 0)
+                        if (_folderTimeLastModifiedUtc.CompareTo(DateTime.MinValue) == 0)
                         {
                             spUpdateDetails.ModifiedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Local;
                             spUpdateDetails.Modified = _folderTimeLastModified;
@@ -88,7 +88,7 @@ namespace ListUpdaterEngine
                         else
                         {
                             spUpdateDetails.ModifiedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Utc;
-                            spUpdateDetails.Modified = ht;
+                            spUpdateDetails.Modified = _folderTimeLastModifiedUtc;
                         }
                     }
                 }
@@ -494,13 +494,13 @@ namespace ListUpdaterEngine
                                             }
                                             if (_taskSettings.Metadata.ImportFolderModifiedDate)
                                             {
-                                                if (ht.CompareTo(DateTime.MinValue) == 0)
+                                                if (_folderTimeLastModifiedUtc.CompareTo(DateTime.MinValue) == 0)
                                                 {
                                                     liFolderItem[kj.Modified] = _folderTimeLastModified;
                                                 }
                                                 else
                                                 {
-                                                    liFolderItem[kj.Modified] = ht;
+                                                    liFolderItem[kj.Modified] = _folderTimeLastModifiedUtc;
                                                 }
                                             }
 

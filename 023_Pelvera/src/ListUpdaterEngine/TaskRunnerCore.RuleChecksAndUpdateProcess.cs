@@ -205,7 +205,7 @@ namespace ListUpdaterEngine
             _folderTimeCreated = DateTime.Now;
             _folderTimeCreatedUtc = DateTime.MinValue;
             _folderTimeLastModified = DateTime.Now;
-            ht = DateTime.MinValue;
+            _folderTimeLastModifiedUtc = DateTime.MinValue;
             itemCreatedDate = DateTime.Now;
             hu = DateTime.MinValue;
             hv = string.Empty;
