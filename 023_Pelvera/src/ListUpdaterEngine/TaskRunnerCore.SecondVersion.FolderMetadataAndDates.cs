@@ -644,16 +644,16 @@ namespace ListUpdaterEngine
                     switch (this._taskSettings.Metadata.FolderCreatedDateOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Now:
-                            this.qPBhn = System.DateTime.Now;
+                            this._folderTimeCreated = System.DateTime.Now;
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Manual:
-                            this.qPBhn = System.DateTime.MinValue;
+                            this._folderTimeCreated = System.DateTime.MinValue;
                             try
                             {
                                 // The manual date is parsed with the current culture, so the same
                                 // text can give different dates on machines with different
                                 // regional settings.
-                                this.qPBhn = System.DateTime.Parse(this._taskSettings.Metadata.FolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this._folderTimeCreated = System.DateTime.Parse(this._taskSettings.Metadata.FolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
                             }
                             catch (System.Exception ex)
                             {
@@ -661,13 +661,13 @@ namespace ListUpdaterEngine
                                             + (ex.Message 
                                             + (a.y.akk() 
                                             + (this._taskSettings.Metadata.FolderCreatedDate + a.y.yt())))));
-                                this.qPBhn = System.DateTime.Now;
+                                this._folderTimeCreated = System.DateTime.Now;
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FromColumn:
-                            // With no matched row, qPBhn stays MinValue. Later this writes
+                            // With no matched row, _folderTimeCreated stays MinValue. Later this writes
                             // MinValue as the created date.
-                            this.qPBhn = System.DateTime.MinValue;
+                            this._folderTimeCreated = System.DateTime.MinValue;
                             if ((null != this.en))
                             {
                                 if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderCreatedDate))
@@ -691,11 +691,11 @@ namespace ListUpdaterEngine
                                 {
                                     if ((createdFormat.Trim() == string.Empty))
                                     {
-                                        this.qPBhn = System.DateTime.Parse(createdValue, System.Globalization.CultureInfo.CurrentCulture);
+                                        this._folderTimeCreated = System.DateTime.Parse(createdValue, System.Globalization.CultureInfo.CurrentCulture);
                                     }
                                     else
                                     {
-                                        this.qPBhn = System.DateTime.ParseExact(createdValue, createdFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
+                                        this._folderTimeCreated = System.DateTime.ParseExact(createdValue, createdFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
                                     }
                                 }
                                 catch (System.Exception ex)
@@ -706,7 +706,7 @@ namespace ListUpdaterEngine
                                                 + (ex.Message 
                                                 + (a.y.zd() 
                                                 + Pelvera.Windows.Application.Text.StringFormat.Quotes(createdValue)))))));
-                                    this.qPBhn = System.DateTime.Now;
+                                    this._folderTimeCreated = System.DateTime.Now;
                                 }
                             }
                             break;
@@ -740,15 +740,15 @@ namespace ListUpdaterEngine
                     {
                         if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderCreatedDate, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
                         {
-                            this.qPBhn = System.DateTime.MinValue;
+                            this._folderTimeCreated = System.DateTime.MinValue;
                             try
                             {
-                                this.qPBhn = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this._folderTimeCreated = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
                                 createdError = string.Empty;
                             }
                             catch (System.Exception ex)
                             {
-                                this.qPBhn = System.DateTime.MinValue;
+                                this._folderTimeCreated = System.DateTime.MinValue;
                                 createdError = ((a.y.akj() 
                                             + (ex.Message 
                                             + (a.y.akk() 
@@ -790,7 +790,7 @@ namespace ListUpdaterEngine
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
-                            e.GetListItems().StageMetadataValue(createdColumn, this.qPBhn.ToString(a.y.akq()));
+                            e.GetListItems().StageMetadataValue(createdColumn, this._folderTimeCreated.ToString(a.y.akq()));
                             this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else

@@ -725,7 +725,7 @@ namespace ListUpdaterEngine
             this.ej = "";
             // The two timestamp pairs start at the current UTC time and at MinValue. MinValue is
             // used as the "not set" marker.
-            qPBhn = System.DateTime.UtcNow;
+            _folderTimeCreated = System.DateTime.UtcNow;
             this.dn = System.DateTime.MinValue;
             this.dp = System.DateTime.UtcNow;
             this.dq = System.DateTime.MinValue;
