@@ -717,7 +717,7 @@ namespace ListUpdaterEngine
                             System.String createdFieldText = "";
                             try
                             {
-                                this.dn = e.GetTimeCreated();
+                                this._folderTimeCreatedUtc = e.GetTimeCreated();
                             }
                             catch (System.Exception ex)
                             {
@@ -725,7 +725,7 @@ namespace ListUpdaterEngine
                                             + (ex.Message 
                                             + (a.y.akk() 
                                             + (createdFieldText + a.y.yt())))));
-                                this.dn = System.DateTime.MinValue;
+                                this._folderTimeCreatedUtc = System.DateTime.MinValue;
                             }
                             break;
                         default:
@@ -782,12 +782,12 @@ namespace ListUpdaterEngine
                             this.dg = true;
                         }
                     }
-                    // When dn is MinValue the created value is written as Unspecified and the kind
+                    // When _folderTimeCreatedUtc is MinValue the created value is written as Unspecified and the kind
                     // is then reset to Utc. A field value is written as Utc.
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
                         RemoteSiteModel.RemoteListField createdColumn = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
-                        if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
+                        if ((this._folderTimeCreatedUtc.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
                             e.GetListItems().StageMetadataValue(createdColumn, this._folderTimeCreated.ToString(a.y.akq()));
@@ -796,7 +796,7 @@ namespace ListUpdaterEngine
                         else
                         {
                             this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
-                            e.GetListItems().StageMetadataValue(createdColumn, this.dn.ToString(a.y.akq()));
+                            e.GetListItems().StageMetadataValue(createdColumn, this._folderTimeCreatedUtc.ToString(a.y.akq()));
                         }
                     }
                 }

@@ -726,7 +726,7 @@ namespace ListUpdaterEngine
             // The two timestamp pairs start at the current UTC time and at MinValue. MinValue is
             // used as the "not set" marker.
             _folderTimeCreated = System.DateTime.UtcNow;
-            this.dn = System.DateTime.MinValue;
+            this._folderTimeCreatedUtc = System.DateTime.MinValue;
             this.dp = System.DateTime.UtcNow;
             this.dq = System.DateTime.MinValue;
             this.ee = a.y.afd();
