@@ -819,13 +819,13 @@ namespace ListUpdaterEngine
                     switch (this._taskSettings.Metadata.FolderModifiedDateOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Now:
-                            this.dp = System.DateTime.Now;
+                            this._folderTimeLastModified = System.DateTime.Now;
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Manual:
-                            this.dp = System.DateTime.MinValue;
+                            this._folderTimeLastModified = System.DateTime.MinValue;
                             try
                             {
-                                this.dp = System.DateTime.Parse(this._taskSettings.Metadata.FolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this._folderTimeLastModified = System.DateTime.Parse(this._taskSettings.Metadata.FolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
                             }
                             catch (System.Exception ex)
                             {
@@ -833,13 +833,13 @@ namespace ListUpdaterEngine
                                             + (ex.Message 
                                             + (a.y.akk() 
                                             + (this._taskSettings.Metadata.FolderModifiedDate + a.y.yt())))));
-                                this.dp = System.DateTime.Now;
+                                this._folderTimeLastModified = System.DateTime.Now;
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FromColumn:
                             // Unlike the created date, a missing row leaves the modified date at
                             // Now; a parse failure also falls back to Now.
-                            this.dp = System.DateTime.Now;
+                            this._folderTimeLastModified = System.DateTime.Now;
                             if ((null != this.en))
                             {
                                 if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderModifiedDate))
@@ -859,11 +859,11 @@ namespace ListUpdaterEngine
                                 {
                                     if ((modifiedFormat.Trim() == string.Empty))
                                     {
-                                        this.dp = System.DateTime.Parse(modifiedValue, System.Globalization.CultureInfo.CurrentCulture);
+                                        this._folderTimeLastModified = System.DateTime.Parse(modifiedValue, System.Globalization.CultureInfo.CurrentCulture);
                                     }
                                     else
                                     {
-                                        this.dp = System.DateTime.ParseExact(modifiedValue, modifiedFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
+                                        this._folderTimeLastModified = System.DateTime.ParseExact(modifiedValue, modifiedFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
                                     }
                                 }
                                 catch (System.Exception ex)
@@ -874,7 +874,7 @@ namespace ListUpdaterEngine
                                                 + (ex.Message 
                                                 + (a.y.zd() 
                                                 + Pelvera.Windows.Application.Text.StringFormat.Quotes(modifiedValue)))))));
-                                    this.dp = System.DateTime.Now;
+                                    this._folderTimeLastModified = System.DateTime.Now;
                                 }
                             }
                             break;
@@ -905,15 +905,15 @@ namespace ListUpdaterEngine
                     {
                         if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderModifiedDate, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
                         {
-                            this.dp = System.DateTime.MinValue;
+                            this._folderTimeLastModified = System.DateTime.MinValue;
                             try
                             {
-                                this.dp = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this._folderTimeLastModified = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
                                 modifiedError = string.Empty;
                             }
                             catch (System.Exception ex)
                             {
-                                this.dp = System.DateTime.MinValue;
+                                this._folderTimeLastModified = System.DateTime.MinValue;
                                 modifiedError = ((a.y.akj() 
                                             + (ex.Message 
                                             + (a.y.akk() 
@@ -951,7 +951,7 @@ namespace ListUpdaterEngine
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
-                            e.GetListItems().StageMetadataValue(modifiedColumn, this.dp.ToString(a.y.akq()));
+                            e.GetListItems().StageMetadataValue(modifiedColumn, this._folderTimeLastModified.ToString(a.y.akq()));
                             this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else

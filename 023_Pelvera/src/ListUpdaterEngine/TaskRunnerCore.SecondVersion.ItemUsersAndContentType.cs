@@ -727,7 +727,7 @@ namespace ListUpdaterEngine
             // used as the "not set" marker.
             _folderTimeCreated = System.DateTime.UtcNow;
             this._folderTimeCreatedUtc = System.DateTime.MinValue;
-            this.dp = System.DateTime.UtcNow;
+            this._folderTimeLastModified = System.DateTime.UtcNow;
             this.dq = System.DateTime.MinValue;
             this.ee = a.y.afd();
             this.eg = string.Empty;
