@@ -883,7 +883,7 @@ namespace ListUpdaterEngine
                             System.String modifiedFieldText = "";
                             try
                             {
-                                this.dq = e.GetTimeModified();
+                                this._folderTimeLastModifiedUtc = e.GetTimeModified();
                             }
                             catch (System.Exception ex)
                             {
@@ -891,7 +891,7 @@ namespace ListUpdaterEngine
                                             + (ex.Message 
                                             + (a.y.akk() 
                                             + (modifiedFieldText + a.y.yt())))));
-                                this.dq = System.DateTime.MinValue;
+                                this._folderTimeLastModifiedUtc = System.DateTime.MinValue;
                             }
                             break;
                         default:
@@ -948,7 +948,7 @@ namespace ListUpdaterEngine
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
                         RemoteSiteModel.RemoteListField modifiedColumn = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ua());
-                        if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
+                        if ((this._folderTimeLastModifiedUtc.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
                             e.GetListItems().StageMetadataValue(modifiedColumn, this._folderTimeLastModified.ToString(a.y.akq()));
@@ -957,7 +957,7 @@ namespace ListUpdaterEngine
                         else
                         {
                             this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
-                            e.GetListItems().StageMetadataValue(modifiedColumn, this.dq.ToString(a.y.akq()));
+                            e.GetListItems().StageMetadataValue(modifiedColumn, this._folderTimeLastModifiedUtc.ToString(a.y.akq()));
                         }
                     }
                 }

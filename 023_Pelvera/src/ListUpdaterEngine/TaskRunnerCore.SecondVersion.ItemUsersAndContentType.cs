@@ -728,7 +728,7 @@ namespace ListUpdaterEngine
             _folderTimeCreated = System.DateTime.UtcNow;
             this._folderTimeCreatedUtc = System.DateTime.MinValue;
             this._folderTimeLastModified = System.DateTime.UtcNow;
-            this.dq = System.DateTime.MinValue;
+            this._folderTimeLastModifiedUtc = System.DateTime.MinValue;
             this.ee = a.y.afd();
             this.eg = string.Empty;
             this.ef = a.y.afd();
