@@ -326,7 +326,7 @@ namespace DocumentImport
                             // here is only logged.
                             success = true;
                             try {
-                                if (targetSource.__n1fd7df15d30aa2581820c364()!= null && targetSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
+                                if (targetSource.GetContentType()!= null && targetSource.GetContentType().Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
                                     vy = targetSource;
                                 }
                                 // Approval runs only on a forced template create into a list that

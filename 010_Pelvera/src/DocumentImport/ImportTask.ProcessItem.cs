@@ -417,7 +417,7 @@ namespace DocumentImport
                                         // when its Id does not start with the bqf prefix.
                                         // Otherwise later segments and the folder are placed under
                                         // the previous target.
-                                        if (IncludeHeaders || (object)segmentSource.__n1fd7df15d30aa2581820c364() == null || (object)segmentSource.__n1fd7df15d30aa2581820c364() != null && !segmentSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (IncludeHeaders || (object)segmentSource.GetContentType() == null || (object)segmentSource.GetContentType() != null && !segmentSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             parentSource = segmentSource;
                                             targetUrl = segmentSource.RelativeUrl;
@@ -636,7 +636,7 @@ namespace DocumentImport
                                     {
                                         if (createFolder)
                                         {
-                                            if ((object)folderSource.__n1fd7df15d30aa2581820c364() == null)
+                                            if ((object)folderSource.GetContentType() == null)
                                             {
                                                 if ((object)vx == null)
                                                 {
@@ -656,7 +656,7 @@ namespace DocumentImport
                                             }
                                             else
                                             {
-                                                if (!folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                                if (!folderSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                                 {
                                                     subTargetUrl = folderSource.RelativeUrl;
                                                 }
@@ -666,7 +666,7 @@ namespace DocumentImport
                                                     // under a bqf-prefixed target still go inside the
                                                     // new folder. In that case inheritFlag is cleared,
                                                     // so subfolders get dnu = false.
-                                                    if (folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
+                                                    if (folderSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                         inheritFlag = false;

@@ -308,9 +308,9 @@ namespace ListExport
                     result = true;
                 }
 
-                if (folderProperty.__n1fd7df15d30aa2581820c364() != null)
+                if (folderProperty.GetContentType() != null)
                 {
-                    FolderPath = folderProperty.__n1fd7df15d30aa2581820c364().Id;
+                    FolderPath = folderProperty.GetContentType().Id;
                 }
                 // The target folder is named after the folder itself, under the path where the
                 // generated XML is written.

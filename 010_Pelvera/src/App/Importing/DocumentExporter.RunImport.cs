@@ -582,11 +582,11 @@ namespace App.Importing
                                       return;
                                   }
                                   // The parent only moves down into the new folder when Iok3gZ is
-                                  // set, or when the folder has no __n1fd7df15d30aa2581820c364
+                                  // set, or when the folder has no GetContentType
                                   // value, or that value's Id does not start with bpe.
                                   // Otherwise later segments and the folder itself stay under the
                                   // previous parent.
-                                  if (this.Iok3gZ || (functionMM.__n1fd7df15d30aa2581820c364() == null) || !functionMM.__n1fd7df15d30aa2581820c364().Id.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+                                  if (this.Iok3gZ || (functionMM.GetContentType() == null) || !functionMM.GetContentType().Id.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
                                   {
                                       e = functionMM;
                                       directoryRelativeUrl = functionMM.RelativeUrl;
@@ -711,11 +711,11 @@ namespace App.Importing
                                   {
                                       // The same bpe test as in the segment loop: when it matches,
                                       // subfolders go into the parent, not into the new folder.
-                                      if (functionMinFile.__n1fd7df15d30aa2581820c364() == null)
+                                      if (functionMinFile.GetContentType() == null)
                                       {
                                           directoryUrl = functionMinFile.RelativeUrl;
                                       }
-                                      else if (!functionMinFile.__n1fd7df15d30aa2581820c364().Id.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+                                      else if (!functionMinFile.GetContentType().Id.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
                                       {
                                           directoryUrl = functionMinFile.RelativeUrl;
                                       }

@@ -129,8 +129,8 @@ namespace Pelvera.SPListX.Exporting {
                         try {
                             folderCreated = false;
                             contentTypeName = string.Empty;
-                            if (entry.Value.__n1fd7df15d30aa2581820c364() != null) {
-                                contentTypeName = entry.Value.__n1fd7df15d30aa2581820c364().Id;
+                            if (entry.Value.GetContentType() != null) {
+                                contentTypeName = entry.Value.GetContentType().Id;
                             }
                             // Folders whose content type name starts with the bg.apd() prefix get
                             // the extra document-set handling: an optional package folder and a
@@ -198,8 +198,8 @@ namespace Pelvera.SPListX.Exporting {
                         try {
                             pendingCreated = false;
                             pendingContentType = string.Empty;
-                            if (pendingEntry.Value.__n1fd7df15d30aa2581820c364() != null) {
-                                pendingContentType = pendingEntry.Value.__n1fd7df15d30aa2581820c364().Id;
+                            if (pendingEntry.Value.GetContentType() != null) {
+                                pendingContentType = pendingEntry.Value.GetContentType().Id;
                             }
                             if (pendingContentType.StartsWith(bg.apd(), System.StringComparison.InvariantCultureIgnoreCase) && hw.Metadata.CreateMetadataFile) {
                                 ob(pendingEntry.Value, listId, pendingEntry.Key);

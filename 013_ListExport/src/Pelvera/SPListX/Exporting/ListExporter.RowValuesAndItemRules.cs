@@ -773,9 +773,9 @@ namespace Pelvera.SPListX.Exporting
                 }
                 // The content type id is kept from the previous folder when this folder reports
                 // none.
-                if (folder.__n1fd7df15d30aa2581820c364() != null)
+                if (folder.GetContentType() != null)
                 {
-                    iy = folder.__n1fd7df15d30aa2581820c364().Id;
+                    iy = folder.GetContentType().Id;
                 }
                 var folderPath = System.IO.Path.Combine(targetFolder, gp);
                 // This block runs whatever the rule decided, so the packaging folder and metadata
