@@ -125,14 +125,14 @@ namespace DocumentImport
                                 if (createdUtc.CompareTo(DateTime.MinValue) == 0) {
                                     if (createdLocal.CompareTo(DateTime.MinValue) > 0)
                                     {
-                                        targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqa(), createdLocal.ToString());
+                                        targetSource.SetPropertyValue(Resources.Messages.bqa(), createdLocal.ToString());
                                         // The DateTimeKind is stored next to each date so the
                                         // target knows whether the text is local or UTC time.
                                         targetSource.SetSpecialFieldValue(Resources.Messages.bqa(), DateTimeKind.Local);
                                     }
                                 }
                                 else {
-                                    targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqa(), createdUtc.ToString());
+                                    targetSource.SetPropertyValue(Resources.Messages.bqa(), createdUtc.ToString());
                                     targetSource.SetSpecialFieldValue(Resources.Messages.bqa(), DateTimeKind.Utc);
                                 }
                             }
@@ -140,12 +140,12 @@ namespace DocumentImport
                                 if (modifiedUtc.CompareTo(DateTime.MinValue) == 0) {
                                     if(modifiedLocal.CompareTo(DateTime.MinValue)>0)
                                     {
-                                        targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqb(), modifiedLocal.ToString());
+                                        targetSource.SetPropertyValue(Resources.Messages.bqb(), modifiedLocal.ToString());
                                         targetSource.SetSpecialFieldValue(Resources.Messages.bqb(), DateTimeKind.Local);
                                     }
                                 }
                                 else {
-                                    targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqb(),modifiedUtc.ToString());
+                                    targetSource.SetPropertyValue(Resources.Messages.bqb(),modifiedUtc.ToString());
                                     targetSource.SetSpecialFieldValue(Resources.Messages.bqb(),DateTimeKind.Utc);
                                 }
                             }
@@ -153,20 +153,20 @@ namespace DocumentImport
                             // placeholder, the user resolved from vf is written instead, so the
                             // field is always set.
                             if (xl != null && xl.MetadataSettings.ImportFileCreatedBy && createdBy != Resources.Messages.doy()) {
-                                targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqc(), createdBy);
+                                targetSource.SetPropertyValue(Resources.Messages.bqc(), createdBy);
                             }
                             else {
                                 string createdUserId = string.Empty;
                                 string createdUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
-                                targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqc(), createdUserName);
+                                targetSource.SetPropertyValue(Resources.Messages.bqc(), createdUserName);
                             }
                             if (xl != null && xl.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
-                                targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqd(),modifiedBy);
+                                targetSource.SetPropertyValue(Resources.Messages.bqd(),modifiedBy);
                             }
                             else {
                                 string modifiedUserId = string.Empty;
                                 string modifiedUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
-                                targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqd(), modifiedUserName);
+                                targetSource.SetPropertyValue(Resources.Messages.bqd(), modifiedUserName);
                             }
                         }
                         catch (Exception metadataEx)

@@ -506,7 +506,7 @@ namespace ListUpdaterEngine
 						result += b.y.aga();
 					}
 					text = b.y.agb() + by;
-					e.__n1c6492379ec0332392778fe9(h.GetInternalName(), text);
+					e.SetPropertyValue(h.GetInternalName(), text);
 				}
 				else
 				{

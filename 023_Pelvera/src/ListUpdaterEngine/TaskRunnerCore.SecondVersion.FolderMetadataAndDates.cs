@@ -592,7 +592,7 @@ namespace ListUpdaterEngine
                                 result = (result + a.y.aky());
                             }
                             columnTypeText = (a.y.akz() + importedColumnType);
-                            e.__n1c6492379ec0332392778fe9(column.GetInternalName(), columnTypeText);
+                            e.SetPropertyValue(column.GetInternalName(), columnTypeText);
                         }
                         else
                         {
