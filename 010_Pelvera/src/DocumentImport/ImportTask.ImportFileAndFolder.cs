@@ -109,9 +109,9 @@ namespace DocumentImport
                         // that slot holds null.
                         outcome.dmv[2].wcGBFZ.ToString();
                         DateTime createdLocal = (DateTime)outcome.dmv[3].wcGBFZ;
-                        DateTime createdUtc = (DateTime)outcome.dmv[3].__n177e6b117fd93ebea0765df1;
+                        DateTime createdUtc = (DateTime)outcome.dmv[3].DestinationDateLocal;
                         DateTime modifiedLocal = (DateTime)outcome.dmv[4].wcGBFZ;
-                        DateTime modifiedUtc = (DateTime)outcome.dmv[4].__n177e6b117fd93ebea0765df1;
+                        DateTime modifiedUtc = (DateTime)outcome.dmv[4].DestinationDateLocal;
                         string createdBy = outcome.dmv[5].wcGBFZ.ToString();
                         string modifiedBy = outcome.dmv[6].wcGBFZ.ToString();
                         // Metadata failures are logged and swallowed so a bad date or user never

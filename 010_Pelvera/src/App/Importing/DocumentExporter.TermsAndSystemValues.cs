@@ -547,7 +547,7 @@ namespace App.Importing
         }
         /// <summary>
         /// This works out the created date for one file. wcGBFZ carries the date to set, and
-        /// MinValue there means none was chosen. __n177e6b117fd93ebea0765df1 carries an existing
+        /// MinValue there means none was chosen. DestinationDateLocal carries an existing
         /// file date in UTC, and only the existing-date option sets it.
         /// </summary>
         private ImportFileMetadata BuildCreatedDateValue(Dictionary<string, object> properties, string filePath)
@@ -777,7 +777,7 @@ namespace App.Importing
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cig(), ex.Message);
             }
             fileCreatedMetadata.wcGBFZ = createdDate;
-            fileCreatedMetadata.__n177e6b117fd93ebea0765df1 = systemCreatedDate;
+            fileCreatedMetadata.DestinationDateLocal = systemCreatedDate;
             return fileCreatedMetadata;
         }
     }
