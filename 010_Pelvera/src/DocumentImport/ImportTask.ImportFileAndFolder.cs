@@ -191,7 +191,7 @@ namespace DocumentImport
                                         success = targetSource.SaveMetadata();
                                     }
                                     else {
-                                        success = targetSource.__n7bf6b133ee96f69c07841dbc(contentType.Id);
+                                        success = targetSource.CreateRemoteDocumentSet(contentType.Id);
                                     }
                                 }
                                 catch (Exception assignEx) {

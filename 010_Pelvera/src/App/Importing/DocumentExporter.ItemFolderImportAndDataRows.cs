@@ -111,7 +111,7 @@ namespace App.Importing
 									}
 									else
 									{
-										isImported = spTargetItem.__n7bf6b133ee96f69c07841dbc(fileSystemInfo.Id);
+										isImported = spTargetItem.CreateRemoteDocumentSet(fileSystemInfo.Id);
 									}
 								}
 								catch (Exception docSetError)
