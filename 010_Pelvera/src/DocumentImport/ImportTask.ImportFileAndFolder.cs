@@ -239,7 +239,7 @@ namespace DocumentImport
                                     // server-version step and the prefix re-check below.
                                     if (forceCreate) {
                                         try {
-                                        success = targetSource.__n99518296cf579e4019b8e3b2(contentTypeId);
+                                        success = targetSource.CreateRemoteFolder(contentTypeId);
                                         }
                                         catch(Exception createEx)
                                         {
@@ -259,7 +259,7 @@ namespace DocumentImport
                                         { 
                                             try
                                             {
-                                                success = targetSource.__n99518296cf579e4019b8e3b2(contentTypeId);
+                                                success = targetSource.CreateRemoteFolder(contentTypeId);
                                                 // Clearing the record's messages after a successful
                                                 // create drops text left over from an earlier
                                                 // attempt at the same item.
@@ -276,7 +276,7 @@ namespace DocumentImport
                                         {
                                             try
                                             {
-                                                success = targetSource.__n99518296cf579e4019b8e3b2(Resources.Messages.bqg());
+                                                success = targetSource.CreateRemoteFolder(Resources.Messages.bqg());
                                                 record.fpE = string.Empty;
                                                 record.dmp = string.Empty;
                                             }

@@ -158,7 +158,7 @@ namespace App.Importing
 									{
 										try
 										{
-											isImported = spTargetItem.__n99518296cf579e4019b8e3b2(startImportPath);
+											isImported = spTargetItem.CreateRemoteFolder(startImportPath);
 										}
 										catch (Exception levelError)
 										{
@@ -178,7 +178,7 @@ namespace App.Importing
 										{
 											try
 											{
-												isImported = spTargetItem.__n99518296cf579e4019b8e3b2(startImportPath);
+												isImported = spTargetItem.CreateRemoteFolder(startImportPath);
 												logInfo.Label = string.Empty;
 												logInfo.Category = string.Empty;
 											}
@@ -192,7 +192,7 @@ namespace App.Importing
 										{
 											try
 											{
-												isImported = spTargetItem.__n99518296cf579e4019b8e3b2(Export.Data.ImportMessages.bpf());
+												isImported = spTargetItem.CreateRemoteFolder(Export.Data.ImportMessages.bpf());
 												logInfo.Label = string.Empty;
 												logInfo.Category = string.Empty;
 											}
