@@ -251,7 +251,7 @@ namespace DocumentImport
                                         // The extra preparation call is made only when the request
                                         // manager reports level 2 or higher.
                                         if ((int)parentSet.GetWeb().RequestManager.xFLKoZ()>=2) {
-                                            targetSource.__nbcc0a91c7bd58cc4d081c7cc();
+                                            targetSource.AddDefaultProperties();
                                         }
                                         // A bqf-prefixed type is never used on this path; it is
                                         // always created with the bqg default instead.

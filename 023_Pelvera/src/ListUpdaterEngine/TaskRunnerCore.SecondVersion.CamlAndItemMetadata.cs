@@ -506,7 +506,7 @@ namespace ListUpdaterEngine
 			rows = this.GetMetadataRows(itemKey);
 			if (item.ObjectExists())
 			{
-				item.__nbcc0a91c7bd58cc4d081c7cc();
+				item.AddDefaultProperties();
 			}
 			// In the um mode, the row is also passed to CopySourceRow before hq runs. The other two modes
 			// only record the row.

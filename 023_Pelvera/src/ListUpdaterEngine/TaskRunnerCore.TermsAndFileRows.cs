@@ -754,7 +754,7 @@ namespace ListUpdaterEngine
 
 			if (spFile.ObjectExists())
 			{
-				spFile.__nbcc0a91c7bd58cc4d081c7cc();
+				spFile.AddDefaultProperties();
 			}
 
 			if (_taskType == b.y.aec())

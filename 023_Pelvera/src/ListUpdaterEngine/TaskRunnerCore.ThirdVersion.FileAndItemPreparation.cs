@@ -32,7 +32,7 @@ namespace ListUpdaterEngine
                 if (_taskSettings.FileOptions.Option == ExistingFileSettingsOptions.Overwrite ||
                     _taskSettings.FileOptions.UserCheckedOutAction == CheckedOutUserOptions.Overwrite)
                 {
-                    file.__nbcc0a91c7bd58cc4d081c7cc();
+                    file.AddDefaultProperties();
                 }
             }
 
@@ -276,7 +276,7 @@ namespace ListUpdaterEngine
             // No overwrite option is checked here.
             if (item.ObjectExists() && !ee)
             {
-                item.__nbcc0a91c7bd58cc4d081c7cc();
+                item.AddDefaultProperties();
             }
 
             if (_taskType == u.ua())

@@ -172,7 +172,7 @@ namespace App.Importing
 										// manager's level, cast to int, is at least 2.
 										if ((int) spIdentity.GetWeb().RequestManager.xFLKoZ() >= 2)
 										{
-											spTargetItem.__nbcc0a91c7bd58cc4d081c7cc();
+											spTargetItem.AddDefaultProperties();
 										}
 										if (fileSystemInfo != null && !fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
 										{

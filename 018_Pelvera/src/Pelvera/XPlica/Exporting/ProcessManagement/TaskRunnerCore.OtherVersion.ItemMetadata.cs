@@ -298,13 +298,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             System.Data.DataRow[] rows = null;
             rowAttachment = "";
             rows = jq(key);
-            // An existing entry is handled with __nbcc0a91c7bd58cc4d081c7cc only when either
+            // An existing entry is handled with AddDefaultProperties only when either
             // overwrite option is chosen, and never when fc is set.
             if (listItem.ObjectExists() && !fc)
             {
                 if (dr.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.Overwrite || dr.FileOptions.UserCheckedOutAction == Pelvera.XPlica.Exporting.Model.FileOptions.CheckedOutUserOptions.Overwrite)
                 {
-                    listItem.__nbcc0a91c7bd58cc4d081c7cc();
+                    listItem.AddDefaultProperties();
                 }
             }
 
