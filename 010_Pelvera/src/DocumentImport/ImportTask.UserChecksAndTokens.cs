@@ -69,7 +69,7 @@ namespace DocumentImport
             {
                 // The call runs inside the try, so a SOAP fault or any other exception leaves
                 // isCheckedOut false and gets reported as a failed check-out.
-                isCheckedOut = fileItem.__nf22d5e8c1c3e0d020680362b();
+                isCheckedOut = fileItem.CheckOut();
             }
             catch (System.Web.Services.Protocols.SoapException e)
             {

@@ -713,7 +713,7 @@ namespace ListUpdaterEngine
 
             try
             {
-                boolVal = colItem.__nf22d5e8c1c3e0d020680362b();
+                boolVal = colItem.CheckOut();
             }
             catch (Exception ex)
             {
