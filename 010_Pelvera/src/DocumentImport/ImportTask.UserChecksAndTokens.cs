@@ -106,7 +106,7 @@ namespace DocumentImport
             string underlyingMessage = string.Empty;
             try
             {
-                retValue = fileItem.__nb35b0913b14336cc9dd2c929();
+                retValue = fileItem.UndoCheckOut();
             }
             catch (System.Web.Services.Protocols.SoapException e)
             {

@@ -746,7 +746,7 @@ namespace ListUpdaterEngine
 
             try
             {
-                boolVal = colItem.__nb35b0913b14336cc9dd2c929();
+                boolVal = colItem.UndoCheckOut();
             }
             catch (System.Web.Services.Protocols.SoapException soapEx)
             {
