@@ -151,7 +151,7 @@ namespace DocumentImport
                 // Expansion runs with getFileFolderName false, so separators are not rewritten and
                 // the folder token is replaced with vf as it stands.
                 convertedPassword = ExpandPlaceholders(error_messgae, false);
-                retValue = fileItem.__n36ae2ca89cc5856aeffc43a5(convertedPassword);
+                retValue = fileItem.CheckIn(convertedPassword);
             }
             catch (System.Web.Services.Protocols.SoapException e)
             {

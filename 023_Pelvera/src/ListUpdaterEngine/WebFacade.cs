@@ -791,7 +791,7 @@ namespace ListUpdaterEngine
                     _xmlMetadata = GeneratePropertiesXml(_UpdatedModifiedByUserID, true);
                 }
 
-                colItem.__n36ae2ca89cc5856aeffc43a5(_xmlMetadata, true);
+                colItem.CheckIn(_xmlMetadata, true);
             }
             catch (Exception ex)
             {
@@ -801,7 +801,7 @@ namespace ListUpdaterEngine
                 _xmlMetadata = GeneratePropertiesXml(_UpdatedModifiedByUserID, false);
                 try
                 {
-                    colItem.__n36ae2ca89cc5856aeffc43a5(_xmlMetadata, false);
+                    colItem.CheckIn(_xmlMetadata, false);
                     boolVal = true;
                 }
                 catch (Exception)

@@ -616,9 +616,9 @@ namespace App.Migration
                                     if (targetFile.__n3a58cf484cbab43c1b6169c8())
                                     {
                                         if (isPublished)
-                                            targetFile.__n36ae2ca89cc5856aeffc43a5("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
+                                            targetFile.CheckIn("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
                                         else
-                                            targetFile.__n36ae2ca89cc5856aeffc43a5("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.OverwriteCheckIn);
+                                            targetFile.CheckIn("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.OverwriteCheckIn);
                                     }
                                 }
                                 catch (System.Exception ex)
@@ -711,7 +711,7 @@ namespace App.Migration
                         {
                             targetFile.ResetStatus();
                             if (targetFile.__n3a58cf484cbab43c1b6169c8())
-                                targetFile.__n36ae2ca89cc5856aeffc43a5("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
+                                targetFile.CheckIn("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
                         }
 
                         if (succeeded && targetFile.ObjectExists())
