@@ -188,7 +188,7 @@ namespace DocumentImport
             try
             {
                 convertedPassword = ExpandPlaceholders(error_messgae, false);
-                retValue = fileItem.__n778109c20e81a12f59e8cadf(convertedPassword);
+                retValue = fileItem.OverwriteCheckIn(convertedPassword);
             }
             catch (System.Web.Services.Protocols.SoapException e)
             {

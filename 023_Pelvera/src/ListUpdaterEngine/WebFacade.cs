@@ -840,7 +840,7 @@ namespace ListUpdaterEngine
                     _xmlMetadata = GeneratePropertiesXml(_UpdatedModifiedByUserID, false);
                 }
 
-                colItem.__n778109c20e81a12f59e8cadf(_xmlMetadata);
+                colItem.OverwriteCheckIn(_xmlMetadata);
             }
             catch (Exception ex)
             {
