@@ -447,7 +447,7 @@ namespace DocumentImport
                     // check also uses it to pick its message.
                     if ((false ==
                          IsValidFileName(item.GetFullUrl(),
-                             item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())))
+                             item.GetWeb().RequestManager.IsOffice365Site())))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
                         {
@@ -481,7 +481,7 @@ namespace DocumentImport
 
                     if ((false ==
                          IsWithinLengthLimits(item.GetFullUrl(),
-                             item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())))
+                             item.GetWeb().RequestManager.IsOffice365Site())))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
                         {
@@ -500,7 +500,7 @@ namespace DocumentImport
                             record.dmq = Resources.Messages.bpw();
                         }
 
-                        if (item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())
+                        if (item.GetWeb().RequestManager.IsOffice365Site())
                         {
                             record.dmp = Resources.Messages.bye();
                         }

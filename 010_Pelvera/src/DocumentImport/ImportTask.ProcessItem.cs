@@ -232,7 +232,7 @@ namespace DocumentImport
                                 extension = shortName.Substring(shortName.LastIndexOf(Messages.bkq()));
                                 baseName = shortName.Substring(0, shortName.LastIndexOf(Messages.bkq()));
                             }
-                            if (ResultStream.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())
+                            if (ResultStream.GetWeb().RequestManager.IsOffice365Site())
                             {
                                 // Remote paths are capped at 250 characters here and 260
                                 // otherwise; the base name is cut so that parent path plus name
