@@ -382,7 +382,7 @@ namespace DocumentImport
                                 // duplicateBytes is multiplied by 1024 and then the file's size is
                                 // added. For example, 10 × 1024 + 500 gives 10740.
                                 var requiredBytes = ((duplicateBytes * 1024d) + fileSize);
-                                var quotaExceeded = QuotaController.__ne098a1216997c420b21449fe(requiredBytes, true);
+                                var quotaExceeded = QuotaController.MaximumFileUploadLimitViolated(requiredBytes, true);
                                 if (quotaExceeded)
                                 {
                                     record.IivpQ = -2;
