@@ -637,7 +637,7 @@ namespace DocumentImport
                         // With UpdateTopFolderOnly, a target that resolves to the library root
                         // cannot be created. The request is recorded as a failed location with
                         // status -200 and stops here.
-                        if (string.Equals(resultSet.__nd6920f26fbc576f9aa67dc63(), relativePath, StringComparison.InvariantCultureIgnoreCase) && request.dob == ImportTask.FolderOption.UpdateTopFolderOnly)
+                        if (string.Equals(resultSet.GetRootFolder(), relativePath, StringComparison.InvariantCultureIgnoreCase) && request.dob == ImportTask.FolderOption.UpdateTopFolderOnly)
                         {
                             ActivityRecord record = new ActivityRecord();
                             record.dmo = DateTime.Now;

@@ -845,7 +845,7 @@ namespace ListUpdaterEngine
                             else
                             {
                                 _destinationList.GetFullUrl();
-                                tmpFileDirectory = _destinationList.__nd6920f26fbc576f9aa67dc63() + _destinationPath.Substring(_destinationList.GetFullUrl().Length);
+                                tmpFileDirectory = _destinationList.GetRootFolder() + _destinationPath.Substring(_destinationList.GetFullUrl().Length);
                             }
                             // A trailing separator is cut off at its last occurrence, so a path
                             // ending in µ loses only that final separator.

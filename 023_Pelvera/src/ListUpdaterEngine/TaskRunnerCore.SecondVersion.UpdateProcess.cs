@@ -622,7 +622,7 @@ namespace ListUpdaterEngine
                                 }
                                 else
                                 {
-                                    folderUrl =  _destinationList.__nd6920f26fbc576f9aa67dc63() + _destinationPath.Substring(_destinationList.GetFullUrl().Length);
+                                    folderUrl =  _destinationList.GetRootFolder() + _destinationPath.Substring(_destinationList.GetFullUrl().Length);
                                 }
                                 // One trailing slash is removed so the folder lookup gets a URL
                                 // with no empty last segment.

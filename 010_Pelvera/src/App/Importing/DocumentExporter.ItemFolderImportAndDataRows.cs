@@ -544,7 +544,7 @@ namespace App.Importing
 						// When the path is the list root and only the top folder is to be updated,
 						// a priority-0 entry is written and the method stops without processing
 						// the list.
-						if (string.Equals(identity.__nd6920f26fbc576f9aa67dc63(), nwCurPath, StringComparison.InvariantCultureIgnoreCase) && llCtxObj.FolderMode == FolderOption.UpdateTopFolderOnly)
+						if (string.Equals(identity.GetRootFolder(), nwCurPath, StringComparison.InvariantCultureIgnoreCase) && llCtxObj.FolderMode == FolderOption.UpdateTopFolderOnly)
 						{
 							ItemInfo errorLog = new ItemInfo();
 							errorLog.Modified = DateTime.Now;

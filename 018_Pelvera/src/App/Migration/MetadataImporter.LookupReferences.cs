@@ -90,7 +90,7 @@ namespace App.Migration
                     // list.
                     if (mappedList1 != null && AssociationNode.Attributes[Strings.clu()] != null)
                     {
-                        string assoLibDocLoc1 = string.Concat(mappedList1.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), srcWfFullName);
+                        string assoLibDocLoc1 = string.Concat(mappedList1.GetRootFolder(), Strings.bme(), srcWfFullName);
 
                         DocumentFile assoXpcDoc1 = mappedList1.r0cFN(associationTypeName, string.Concat(assoLibDocLoc1, Strings.bme(), associationTypeName));
 
@@ -99,7 +99,7 @@ namespace App.Migration
 
                     if (mappedList1 != null && AssociationNode.Attributes[Strings.clv()] != null)
                     {
-                        string assoLibDocLoc2 = string.Concat(mappedList1.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), srcWfFullName);
+                        string assoLibDocLoc2 = string.Concat(mappedList1.GetRootFolder(), Strings.bme(), srcWfFullName);
                         // This is the same lookup as above, with the clw suffix added to both the
                         // file name and the path.
                         DocumentFile assoXpcDoc2 = mappedList1.r0cFN(string.Concat(associationTypeName, Strings.clw()), string.Concat(assoLibDocLoc2, Strings.bme(), associationTypeName, Strings.clw()));
@@ -226,7 +226,7 @@ namespace App.Migration
                 XmlDocument srcAssoXmlDoc = new XmlDocument();
 
                 string assoDocLoc = string.Concat(SrcWfName, Strings.cla());
-                string assoLibDocLoc = string.Concat(ControlFlowList.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), SrcWfName);
+                string assoLibDocLoc = string.Concat(ControlFlowList.GetRootFolder(), Strings.bme(), SrcWfName);
                 // The file path is the library path, then the workflow name, then the file name,
                 // which is the workflow name plus the suffix.
                 DocumentFile assoXpcDoc = ControlFlowList.r0cFN(assoDocLoc, string.Concat(assoLibDocLoc, Strings.bme(), assoDocLoc));
@@ -270,7 +270,7 @@ namespace App.Migration
                 string srcAssoListXmlOLD = srcAssoXmlDoc.OuterXml;
 
                 string hisDocLoc = string.Concat(SrcWfName, Strings.cld());
-                string hisLibDocLoc = string.Concat(ControlFlowList.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), SrcWfName);
+                string hisLibDocLoc = string.Concat(ControlFlowList.GetRootFolder(), Strings.bme(), SrcWfName);
 
                 DocumentFile hisXpcDoc = ControlFlowList.r0cFN(hisDocLoc, string.Concat(hisLibDocLoc, Strings.bme(), hisDocLoc));
 
@@ -319,7 +319,7 @@ namespace App.Migration
                 }
 
                 string wfDocumentLocation = string.Concat(SrcWfName, Strings.clf());
-                string wfLibDocumentLocation = string.Concat(ControlFlowList.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), SrcWfName);
+                string wfLibDocumentLocation = string.Concat(ControlFlowList.GetRootFolder(), Strings.bme(), SrcWfName);
 
                 DocumentFile wfXpcDoc = ControlFlowList.r0cFN(wfDocumentLocation, string.Concat(wfLibDocumentLocation, Strings.bme(), wfDocumentLocation));
                 if (!wfXpcDoc.ObjectExists())
@@ -415,7 +415,7 @@ namespace App.Migration
             try
             {
                 string wfConfigDocLoc = string.Concat(SrcWfName, Strings.ckx());
-                string wfConfitLibDocLoc = string.Concat(ControlFlowList.__nd6920f26fbc576f9aa67dc63(), Strings.bme(), SrcWfName);
+                string wfConfitLibDocLoc = string.Concat(ControlFlowList.GetRootFolder(), Strings.bme(), SrcWfName);
 
                 DocumentFile wfConfigXpcDoc = ControlFlowList.r0cFN(wfConfigDocLoc, string.Concat(wfConfitLibDocLoc, Strings.bme(), wfConfigDocLoc));
                 if (wfConfigXpcDoc.ObjectExists())
