@@ -167,7 +167,7 @@ namespace DocumentImport
 				this.task = task;
 				this.info = info;
 				this.option = option;
-				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
+				this.relativeUrl = info.GetRelativeUrl();
 				this.webUrl = info.GetWeb().GetObjectUrl();
 				this._listGuid = info.GetList().GetObjectId();
 				this.index = absoluteIndex;
@@ -347,7 +347,7 @@ namespace DocumentImport
 				this.task = task;
 				this.info = info;
 				this.option = option;
-				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
+				this.relativeUrl = info.GetRelativeUrl();
 				this.webUrl = info.GetWeb().GetObjectUrl();
 				this._listGuid = info.GetList().GetObjectId();
 				this.subItemIndex = index;

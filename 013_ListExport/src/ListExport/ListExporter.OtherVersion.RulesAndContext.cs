@@ -640,7 +640,7 @@ namespace ListExport
                 ParentItemId = folderProperty.GetList().BYp5WZ();
                 RelativeUrl2 = folderProperty.GetList().GetServerRelativePath();
                 FolderDepth = CountPathDepth(RelativePath);
-                RelativePath = folderProperty.__n67ac09b0dd1dbc46bcbe3dee();
+                RelativePath = folderProperty.GetRelativeUrl();
                 FolderContentType = folderProperty.wnHs5Z();
                 FolderDescription = folderProperty.__nfbb4381c5839b645d20d1643();
             }

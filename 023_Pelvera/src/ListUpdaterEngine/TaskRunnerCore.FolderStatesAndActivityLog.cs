@@ -415,7 +415,7 @@ namespace ListUpdaterEngine
                         // A separate client context is built for the folder's site, so the loads
                         // and the ExecuteQuery below go to that site.
                         ClientContext folderClientContext = exportSource.GetWeb().RequestManager.GetNewClientContext(exportSource.GetWeb().GetObjectUrl());
-                        string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
+                        string _sServerURL = exportSource.GetRelativeUrl();
                         // The folder is reached through GetFolderByServerRelativeUrl and its
                         // ListItemAllFields, using the server URL from the export source.
                         Microsoft.SharePoint.Client.Folder file = folderClientContext.Web.GetFolderByServerRelativeUrl(_sServerURL);

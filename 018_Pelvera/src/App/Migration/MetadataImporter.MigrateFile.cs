@@ -172,7 +172,7 @@ namespace App.Migration
                 else
                     fileName = km;
 
-                RemoteSiteModel.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.__n67ac09b0dd1dbc46bcbe3dee() + Strings.bme() + fileName);
+                RemoteSiteModel.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.GetRelativeUrl() + Strings.bme() + fileName);
 
                 targetName = fileName;
 
@@ -501,8 +501,8 @@ namespace App.Migration
                                     MigrationRecord record = new MigrationRecord();
                                     record.dwo = documentFile.RpBinZ();
                                     record.EakBAZ = targetFile.RpBinZ();
-                                    record.dwp = documentFile.__nd8854e557838932bfe799d76().__n67ac09b0dd1dbc46bcbe3dee();
-                                    record.JS7vYZ = targetFile.__nd8854e557838932bfe799d76().__n67ac09b0dd1dbc46bcbe3dee();
+                                    record.dwp = documentFile.__nd8854e557838932bfe799d76().GetRelativeUrl();
+                                    record.JS7vYZ = targetFile.__nd8854e557838932bfe799d76().GetRelativeUrl();
                                     record.dwq = approvalStatus;
                                     record.IQWmi = approvalAuthor;
                                     record.SbgasZ = itemStatus;

@@ -202,7 +202,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         {
                                             // fr is set by la when the field named Ι is assigned,
                                             // so this path depends on that assignment having run.
-                                            targetFolder = dv.Ifpm9(sourceFolder.__n67ac09b0dd1dbc46bcbe3dee() + s8MOg.p.wv() + fr);
+                                            targetFolder = dv.Ifpm9(sourceFolder.GetRelativeUrl() + s8MOg.p.wv() + fr);
                                         }
 
                                         cn = s8MOg.p.afi();

@@ -740,7 +740,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         // The name is changed before the target lookup, so the existence and date
                         // checks run against the name that will actually be written.
                         item_Name = sanitizeitemname_withversion(item_Name);
-                        r61hVZ.__n39ffb7a14bf91d51421f087a spftp_currentserveritem = sTargetList.r0cFN(item_Name, itemsettings.__n67ac09b0dd1dbc46bcbe3dee() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + item_Name);
+                        r61hVZ.__n39ffb7a14bf91d51421f087a spftp_currentserveritem = sTargetList.r0cFN(item_Name, itemsettings.GetRelativeUrl() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + item_Name);
                         // With NewVersions, an existing target file is overwritten only when the
                         // source is strictly newer. Equal times skip it.
                         if (spftp_currentserveritem.ObjectExists() && sMigrationSettings.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions) {
