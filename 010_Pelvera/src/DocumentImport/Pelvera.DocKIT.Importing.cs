@@ -241,7 +241,7 @@ namespace DocumentImport
 			
 			public void OnCollect(TaskModels.__nac89c6f4c3baaaebcfa10cd7 serverResult)
 			{
-				var list = (TaskModels.__nd9172e51a80f0712c934a77b)serverResult;
+				var list = (TaskModels.ListItemResult)serverResult;
 				bool recoverCounter = true;
 				RemoteSiteModel.FileItem item = null;
 				try
@@ -420,7 +420,7 @@ namespace DocumentImport
 			public void OnCollect(TaskModels.__nac89c6f4c3baaaebcfa10cd7 serverResult)
 			{
 				bool recoverCounter = true;
-				var list = (TaskModels.__nd9172e51a80f0712c934a77b)serverResult;
+				var list = (TaskModels.ListItemResult)serverResult;
 
 				// Proceeds only when this check is true. FolderUploadRequest.OnCollect proceeds
 				// only when it is false.

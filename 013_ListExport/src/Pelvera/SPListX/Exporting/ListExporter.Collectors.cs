@@ -308,7 +308,7 @@ namespace Pelvera.SPListX.Exporting
             #region __nf0dd661e32956137fd58a1ea interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
-                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                ListItemResult collectResult = (ListItemResult)serverResult;
                 Boolean resultsPersisted = true;
                 
                 try
@@ -656,7 +656,7 @@ namespace Pelvera.SPListX.Exporting
             #region __nf0dd661e32956137fd58a1ea interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
-                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                ListItemResult collectResult = (ListItemResult)serverResult;
                 Boolean resultsPersisted = true;
 
                 LibraryFolder persistedViews = null;
@@ -1114,7 +1114,7 @@ namespace Pelvera.SPListX.Exporting
             #region __nf0dd661e32956137fd58a1ea interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
-                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                ListItemResult collectResult = (ListItemResult)serverResult;
                 Boolean resultsPersisted = true;
 
                 try

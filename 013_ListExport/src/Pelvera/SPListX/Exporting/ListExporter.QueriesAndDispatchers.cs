@@ -355,7 +355,7 @@ namespace Pelvera.SPListX.Exporting
             /// </summary>
             ///
             /// <param name="itemResult"> The item result.</param>
-            public void Export(RemoteConnection.__nd9172e51a80f0712c934a77b itemResult)
+            public void Export(RemoteConnection.ListItemResult itemResult)
             {
                 // Items flagged this way are skipped before any bookkeeping. The same check is
                 // repeated after the first-item setup and the continue check.

@@ -140,7 +140,7 @@ namespace Pelvera.SPListX.Exporting
 			///   Export files stream data and write into packages / files in the disk.
 			/// </summary>
 			/// <param name="itemResult">The item result.</param>
-			public void Export(__nd9172e51a80f0712c934a77b itemResult)
+			public void Export(ListItemResult itemResult)
 			{
 				// This handler returns at once for items the check flags, which the folder handler
 				// keeps instead.
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
 			///   Export files stream data and write into packages / files in the disk.
 			/// </summary>
 			/// <param name="itemResult">The item result.</param>
-			public void Export(__nd9172e51a80f0712c934a77b itemResult)
+			public void Export(ListItemResult itemResult)
 			{
 				bool success = true;
 				LibraryFolder foldeListItemr = null;
