@@ -17,14 +17,14 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Case StringResources.cqe()
                 ' CType throws InvalidCastException if the payload is not this type. This handler
                 ' has no Catch, so the exception leaves the event.
-                StartExport(CType(e.Argument, TreeGridControls.__n6dba1da4e26fd197616d7f1f))
+                StartExport(CType(e.Argument, TreeGridControls.GridRow))
             Case StringResources.cqf()
                 processStatusUpdater1.SetMarqueeStyle(True)
                 processStatusUpdater1.ShowStatusText(StringResources.cqd(), 100)
         End Select
     End Sub
 
-    Private Sub StartExport(ByVal _solution As TreeGridControls.__n6dba1da4e26fd197616d7f1f)
+    Private Sub StartExport(ByVal _solution As TreeGridControls.GridRow)
         ' The five-argument overload stores only the sourceTree target, so this writer routes root
         ' rows only.
         Dim pageProcessor = New GridRowWriter(Me, _solution, StringResources.cqd(), True, True)
@@ -406,7 +406,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         ''' This overload sets only solution, sourceTree and the process text; grid and gridTree
         ''' stay Nothing. AddRow and AddTreeRootRow need an instance built by another constructor.
         ''' </summary>
-        Public Sub New(ByVal _solution As ActivityLogView, ByVal treeGridSolution As TreeGridControls.__n6dba1da4e26fd197616d7f1f, ByVal _processText As String, ByVal isTree As Boolean, ByVal istree1 As Boolean)
+        Public Sub New(ByVal _solution As ActivityLogView, ByVal treeGridSolution As TreeGridControls.GridRow, ByVal _processText As String, ByVal isTree As Boolean, ByVal istree1 As Boolean)
             Me.solution = _solution
             Me.sourceTree = treeGridSolution
             Me.mProcessText = _processText
@@ -421,7 +421,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         Private gridTree As TreeGridControls.__ne74484febcf386fcc59cd9a1 = Nothing
 
         'Treegrid variable
-        Private sourceTree As TreeGridControls.__n6dba1da4e26fd197616d7f1f = Nothing
+        Private sourceTree As TreeGridControls.GridRow = Nothing
 
         Private rowCount As Long
 #End Region
