@@ -394,7 +394,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Me.mProcessText = _processText
         End Sub
 
-        Public Sub New(ByVal _solution As ActivityLogView, ByVal processTreeGrid As TreeGridControls.__ne74484febcf386fcc59cd9a1, ByVal _processText As String, ByVal isTreeView As Boolean)
+        Public Sub New(ByVal _solution As ActivityLogView, ByVal processTreeGrid As TreeGridControls.ContentTree, ByVal _processText As String, ByVal isTreeView As Boolean)
             Me.solution = _solution
             Me.gridTree = processTreeGrid
             ' With autosizing off, the grid does not re-measure row heights as rows are added.
@@ -418,7 +418,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         Private grid As DataGridView = Nothing
 
         'Export treeview
-        Private gridTree As TreeGridControls.__ne74484febcf386fcc59cd9a1 = Nothing
+        Private gridTree As TreeGridControls.ContentTree = Nothing
 
         'Treegrid variable
         Private sourceTree As TreeGridControls.GridRow = Nothing
