@@ -9,7 +9,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
     Private activityFileHtml As StringBuilder
 
 #Region "Import Progress Updation"
-    Private Sub OnStatusUpdated(ByVal sender As Object, ByVal e As WizardViews.ProcessStatusArgs) Handles processStatusUpdater1.__na510923f81d48a3387b7df243
+    Private Sub OnStatusUpdated(ByVal sender As Object, ByVal e As WizardViews.ProcessStatusArgs) Handles processStatusUpdater1.TaskCompleted
         processStatusUpdater1.__nf0af8cc65dc0498c2851cd99(False)
         ' The status text is compared against two resource strings. A value matching neither
         ' leaves only the call above in effect.
