@@ -7,7 +7,7 @@ namespace  App.Serialization
     {
         public static System.Collections.Generic.List<string> ListSheets(string filePath)
         {
-            return ImportLibrary.ExcelImporter.__n6978707d7bc282bc32b8f424(filePath);
+            return ImportLibrary.ExcelImporter.Getsheets(filePath);
         }
         /// <summary>
         /// Returns ASCII when the file cannot be opened. StreamReader only reports a detected
