@@ -103,17 +103,17 @@ namespace DocumentImport
                         // The outcome values are read by fixed position: 0 content type, 1
                         // approval status, 3 created, 4 modified, 5 created by, 6 modified by.
                         // Changing that order in ProcessCheckIn breaks every cast below.
-                        contentType = (ColumnDefinition)outcome.dmv[0].wcGBFZ;
-                        Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)outcome.dmv[1].wcGBFZ;
+                        contentType = (ColumnDefinition)outcome.dmv[0].FieldValue;
+                        Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)outcome.dmv[1].FieldValue;
                         // Index 2 is only converted to a string and discarded; it still throws if
                         // that slot holds null.
-                        outcome.dmv[2].wcGBFZ.ToString();
-                        DateTime createdLocal = (DateTime)outcome.dmv[3].wcGBFZ;
+                        outcome.dmv[2].FieldValue.ToString();
+                        DateTime createdLocal = (DateTime)outcome.dmv[3].FieldValue;
                         DateTime createdUtc = (DateTime)outcome.dmv[3].DestinationDateLocal;
-                        DateTime modifiedLocal = (DateTime)outcome.dmv[4].wcGBFZ;
+                        DateTime modifiedLocal = (DateTime)outcome.dmv[4].FieldValue;
                         DateTime modifiedUtc = (DateTime)outcome.dmv[4].DestinationDateLocal;
-                        string createdBy = outcome.dmv[5].wcGBFZ.ToString();
-                        string modifiedBy = outcome.dmv[6].wcGBFZ.ToString();
+                        string createdBy = outcome.dmv[5].FieldValue.ToString();
+                        string modifiedBy = outcome.dmv[6].FieldValue.ToString();
                         // Metadata failures are logged and swallowed so a bad date or user never
                         // stops the folder from being created.
                         try

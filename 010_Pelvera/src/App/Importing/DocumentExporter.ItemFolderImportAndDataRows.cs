@@ -91,7 +91,7 @@ namespace App.Importing
 					}
 					try
 					{
-						fileSystemInfo = (RemoteSiteModel.ContentTypeId) retCtxObject.Sources[0].wcGBFZ;
+						fileSystemInfo = (RemoteSiteModel.ContentTypeId) retCtxObject.Sources[0].FieldValue;
 						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bpc(), Export.Data.ImportMessages.bpd());
 						if (!spTargetItem.ObjectExists())
 						{
@@ -725,7 +725,7 @@ namespace App.Importing
 					strVl = Export.Data.ImportMessages.bog();
 					// Column index 7 of the source rows is read directly. If the array has fewer
 					// than 8 entries, this throws and the outer catch sets priority -15.
-					errMsg = fbrTblRow[7].wcGBFZ.ToString();
+					errMsg = fbrTblRow[7].FieldValue.ToString();
 					try
 					{
 						// The && operators bind tighter than ||. The document is checked out when

@@ -363,7 +363,7 @@ namespace App.Importing
             // Set outside the try block, so even after an exception the id found so far is
             // returned. contentTypeMetadata is created first so it is not null here unless that
             // constructor threw.
-            contentTypeMetadata.wcGBFZ = contentTypeId;
+            contentTypeMetadata.FieldValue = contentTypeId;
             return contentTypeMetadata;
         }
         /// <summary>
@@ -490,7 +490,7 @@ namespace App.Importing
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cii(), ex.Message);
             }
-            contentApprovalStatusMetadata.wcGBFZ = approvalStatusType;
+            contentApprovalStatusMetadata.FieldValue = approvalStatusType;
             return contentApprovalStatusMetadata;
         }
         /// <summary>
@@ -542,11 +542,11 @@ namespace App.Importing
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cii(), ex.Message);
             }
 
-            approverCommentMetadata.wcGBFZ = approverComment;
+            approverCommentMetadata.FieldValue = approverComment;
             return approverCommentMetadata;
         }
         /// <summary>
-        /// This works out the created date for one file. wcGBFZ carries the date to set, and
+        /// This works out the created date for one file. FieldValue carries the date to set, and
         /// MinValue there means none was chosen. DestinationDateLocal carries an existing
         /// file date in UTC, and only the existing-date option sets it.
         /// </summary>
@@ -776,7 +776,7 @@ namespace App.Importing
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cig(), ex.Message);
             }
-            fileCreatedMetadata.wcGBFZ = createdDate;
+            fileCreatedMetadata.FieldValue = createdDate;
             fileCreatedMetadata.DestinationDateLocal = systemCreatedDate;
             return fileCreatedMetadata;
         }
