@@ -321,7 +321,7 @@ namespace App.Importing
                             if (string.IsNullOrEmpty(errorMessage))
                             {
                                 // When the alternate resolves, isErrorMessage marks the text as a
-                                // note about the substitute value. It is stored in hq89AZ, not in
+                                // note about the substitute value. It is stored in Warning, not in
                                 // the error field.
                                 isErrorMessage = true;
                                 errorMessage = ImportMessages.che() + ef.MetadataSettings.AlternateFileContentType + ImportMessages.ciq();
@@ -345,7 +345,7 @@ namespace App.Importing
                         }
                         else
                         {
-                            contentTypeMetadata.hq89AZ = errorMessage;
+                            contentTypeMetadata.Warning = errorMessage;
                         }
                     }
                 }
@@ -476,7 +476,7 @@ namespace App.Importing
                             }
                             else
                             {
-                                contentApprovalStatusMetadata.hq89AZ = errorMessage;
+                                contentApprovalStatusMetadata.Warning = errorMessage;
                             }
                         }
                     }
@@ -754,7 +754,7 @@ namespace App.Importing
                             {
                                 if (isErrorMessage)
                                 {
-                                    fileCreatedMetadata.hq89AZ = errorMessage;
+                                    fileCreatedMetadata.Warning = errorMessage;
                                 }
                                 else
                                 {
