@@ -245,9 +245,9 @@ namespace DocumentImport {
                             {
                                 isUpdated = true;
                             }
-                            // cCiCT is set when the folder was either updated or locked, and is
+                            // _isNewFolderCreated is set when the folder was either updated or locked, and is
                             // used outside this method.
-                            cCiCT = (isUpdated || isLocked);
+                            _isNewFolderCreated = (isUpdated || isLocked);
                             SaveRecord(folderItem.DisplayUrl, ObjectUrl, fc, ei);
                         }
                     }

@@ -314,9 +314,9 @@ namespace DocumentImport
                                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bqh(), new object[] { Resources.Messages.bqj(), statisticsEx.Message });
                                 }
                             }
-                            // cCiCT is true when the folder was created or a content type was
+                            // _isNewFolderCreated is true when the folder was created or a content type was
                             // assigned.
-                            cCiCT = folderCreated == true ? true : assigned;
+                            _isNewFolderCreated = folderCreated == true ? true : assigned;
                             UpsertRecord(targetSource.GetFullUrl(), sourcePath,StartTime, ExportFolder);
                             ReportProgress(Resources.Messages.bpy(),0,updateState);
                         }

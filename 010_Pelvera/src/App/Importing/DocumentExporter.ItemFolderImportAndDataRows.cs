@@ -233,9 +233,9 @@ namespace App.Importing
 									});
 								}
 							}
-							// cCiCT becomes true if either flag is set. It is written before the
+							// _isNewFolderCreated becomes true if either flag is set. It is written before the
 							// call to le and the progress report that follow.
-							cCiCT = isProcessed ? true : isUnderLimitLevel;
+							_isNewFolderCreated = isProcessed ? true : isUnderLimitLevel;
 							le(spTargetItem.GetFullUrl(), parentPath, fv, fu);
 							ReportProgress(Export.Data.ImportMessages.bpb(), 0L, updateStateAtStart);
 						}
