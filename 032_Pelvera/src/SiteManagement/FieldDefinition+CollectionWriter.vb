@@ -593,7 +593,7 @@ Namespace SiteManagement
                         itemStarted = True
                         ' write the id
                         _ownerScope._pageXmlWriter.WriteStartElement(ResourceStrings.eof())
-                        _ownerScope._pageXmlWriter.WriteValue(resultData.ovUPTZ)
+                        _ownerScope._pageXmlWriter.WriteValue(resultData.ItemUrl)
                         _ownerScope._pageXmlWriter.WriteEndElement()
                         ' write the fileref
                         _ownerScope._pageXmlWriter.WriteStartElement(ResourceStrings.ebn())

@@ -298,7 +298,7 @@ Namespace App.Export
                                     ' report and the descent for this folder.
                                     columnValues.Add(data.XSqnWZ.Rows(0)(fieldName))
                                 Next
-                                folder = ownerCollector.currentList.asd(data.eto, data.ovUPTZ)
+                                folder = ownerCollector.currentList.asd(data.eto, data.ItemUrl)
 
                                 If ownerCollector.requestSettings.Export = ExportOptions.AbsoluteURL Then
                                     ownerCollector.ItemCollected.Invoke(folder.ezl, columnValues)
@@ -313,9 +313,9 @@ Namespace App.Export
                                 End If
                             End If
                             If ownerCollector.requestSettings.Traversal <> TraversalOptions.CurrentLevel Then
-                                ' The folder's ovUPTZ becomes the relative path of the next level
+                                ' The folder's ItemUrl becomes the relative path of the next level
                                 ' down.
-                                ownerCollector.CollectContent(data.ovUPTZ)
+                                ownerCollector.CollectContent(data.ItemUrl)
                             End If
                         End If
                     Else
@@ -441,7 +441,7 @@ Namespace App.Export
                     If ownerCollector.collectFoldersValue And ownerCollector.requestSettings.Traversal <> TraversalOptions.AllFolders Then
                         ' vqXKL must convert to Integer. If it does not, the cast throws and this
                         ' file is only logged.
-                        fileItem = ownerCollector.currentList.ase(data.eto, data.ovUPTZ, CType(data.vqXKL, Integer))
+                        fileItem = ownerCollector.currentList.ase(data.eto, data.ItemUrl, CType(data.vqXKL, Integer))
 
                         For Each fieldName As String In ownerCollector.requestSettings.Files
                             columnValues.Add(data.XSqnWZ.Rows(0)(fieldName))
