@@ -597,7 +597,7 @@ Namespace SiteManagement
                         _ownerScope._pageXmlWriter.WriteEndElement()
                         ' write the fileref
                         _ownerScope._pageXmlWriter.WriteStartElement(ResourceStrings.ebn())
-                        _ownerScope._pageXmlWriter.WriteValue(resultData.vqXKL)
+                        _ownerScope._pageXmlWriter.WriteValue(resultData.ItemID)
                         _ownerScope._pageXmlWriter.WriteEndElement()
 
                         ' write the folder
@@ -627,7 +627,7 @@ Namespace SiteManagement
                         ' match overwrites the folder key and the request id.
                         If (Not _ownerScope._requestManager.IsCorrelationPending) Then
                             If (String.Compare(fieldValue, _ownerScope._targetFolderTitle, True, Globalization.CultureInfo.InvariantCulture) = 0) Then
-                                _ownerScope._folderKey = resultData.vqXKL
+                                _ownerScope._folderKey = resultData.ItemID
                                 _ownerScope._isCollected = True
                                 _ownerScope._collectRequestId = _ownerScope._requestManager.CreateRequestId(RequestType.CollectFolderContent)
                             End If

@@ -439,9 +439,9 @@ Namespace App.Export
                     ' When Traversal is AllFolders, the first result takes the same path to ZYKeJ
                     ' as a stop request.
                     If ownerCollector.collectFoldersValue And ownerCollector.requestSettings.Traversal <> TraversalOptions.AllFolders Then
-                        ' vqXKL must convert to Integer. If it does not, the cast throws and this
+                        ' ItemID must convert to Integer. If it does not, the cast throws and this
                         ' file is only logged.
-                        fileItem = ownerCollector.currentList.ase(data.eto, data.ItemUrl, CType(data.vqXKL, Integer))
+                        fileItem = ownerCollector.currentList.ase(data.eto, data.ItemUrl, CType(data.ItemID, Integer))
 
                         For Each fieldName As String In ownerCollector.requestSettings.Files
                             columnValues.Add(data.XSqnWZ.Rows(0)(fieldName))
