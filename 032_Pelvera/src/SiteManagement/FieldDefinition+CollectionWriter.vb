@@ -564,7 +564,7 @@ Namespace SiteManagement
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.hnl(), ResourceStrings.hnm(), ResourceStrings.hnn())
                             End Try
                         Else
-                            fieldValue = CType(resultData.XSqnWZ.Rows(0).Item(_ownerScope._owner.Name), String)
+                            fieldValue = CType(resultData.MetadataTable.Rows(0).Item(_ownerScope._owner.Name), String)
                         End If
 
 

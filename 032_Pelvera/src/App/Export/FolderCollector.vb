@@ -296,7 +296,7 @@ Namespace App.Export
                                     ' Only the first row is read. A column name that is missing
                                     ' from the row throws, and the catch then skips both the
                                     ' report and the descent for this folder.
-                                    columnValues.Add(data.XSqnWZ.Rows(0)(fieldName))
+                                    columnValues.Add(data.MetadataTable.Rows(0)(fieldName))
                                 Next
                                 folder = ownerCollector.currentList.asd(data.eto, data.ItemUrl)
 
@@ -444,7 +444,7 @@ Namespace App.Export
                         fileItem = ownerCollector.currentList.ase(data.eto, data.ItemUrl, CType(data.ItemID, Integer))
 
                         For Each fieldName As String In ownerCollector.requestSettings.Files
-                            columnValues.Add(data.XSqnWZ.Rows(0)(fieldName))
+                            columnValues.Add(data.MetadataTable.Rows(0)(fieldName))
                         Next
 
                         If ownerCollector.requestSettings.Export = ExportOptions.AbsoluteURL Then
