@@ -76,7 +76,7 @@ Namespace App.Export
                         Me.currentFolder = currentList.RootFolder
                     Case RemoteObjectType.Folder
                         currentFolder = CType(remoteItem, f.FolderInfo)
-                        Me.currentList = currentFolder.EHXAcZ
+                        Me.currentList = currentFolder.ContainingList
                     Case Else
                         currentFolder = Nothing
                         currentList = Nothing
