@@ -17,7 +17,7 @@ namespace DocumentImport
                 {
                     // Returns null when ItemLocator or the source is null, or when the lookup
                     // throws. Callers then treat every field as missing.
-                    DocKITListItem = ItemLocator.FFk8VZ(SourceFileData.FullUrl);
+                    DocKITListItem = ItemLocator.GetFile(SourceFileData.FullUrl);
                 }
             }
             catch (System.Exception Ex)

@@ -548,7 +548,7 @@ namespace DocumentImport {
                             string targetFilePath = string.Concat(targetFolderPath, Resources.ResourceStrings.Ρ(), fileName);
                             try
                             {
-                                remoteFile = AppConfig.UserResolver.FFk8VZ(targetFilePath);
+                                remoteFile = AppConfig.UserResolver.GetFile(targetFilePath);
                                 // Clash handling only runs in the CreateNewFile mode. In other
                                 // modes the existing file goes to ImportFile.
                                 if (remoteFile.Exists && AppConfig2.CheckInSettings.czp == Resources.ImportOptions.ExistingFileSettingsOptions.CreateNewFile)
@@ -566,7 +566,7 @@ namespace DocumentImport {
                                             fileName = string.Format(Resources.ResourceStrings.cek(), AppConfig2.CheckInSettings.czv.Replace(Resources.ResourceStrings.bww(), counter.ToString()), fileName.Substring(0, fileName.LastIndexOf('.')), AppConfig2.CheckInSettings.czw.Replace(Resources.ResourceStrings.bww(), counter.ToString()));
                                             fileName += extension;
                                             targetFilePath = string.Concat(targetFolderPath, Resources.ResourceStrings.Ρ(), fileName);
-                                            remoteFile = AppConfig.UserResolver.FFk8VZ(targetFilePath);
+                                            remoteFile = AppConfig.UserResolver.GetFile(targetFilePath);
                                             if (remoteFile.Exists)
                                             {
                                                 fileName = baseName;
@@ -593,7 +593,7 @@ namespace DocumentImport {
                                             fileName += extension;
                                             baseName = fileName;
                                             targetFilePath = string.Concat(targetFolderPath, Resources.ResourceStrings.Ρ(), fileName);
-                                            remoteFile = AppConfig.UserResolver.FFk8VZ(targetFilePath);
+                                            remoteFile = AppConfig.UserResolver.GetFile(targetFilePath);
                                             if (remoteFile.Exists)
                                             {
                                                 fileName = baseName;

@@ -628,7 +628,7 @@ namespace DocumentImport
                 folderPath = request.dnr;
                 relativePath = GetRelativeFolderPath(resultSet,folderPath);
                 properties = FindRecordFields(folderPath,folderPath,request.dnx,true);
-                existingItem = resultSet.FFk8VZ(relativePath);
+                existingItem = resultSet.GetFile(relativePath);
                 // A folder is created when the lookup finds nothing; an existing one is updated in
                 // place.
                 if (!existingItem.ObjectExists()) {

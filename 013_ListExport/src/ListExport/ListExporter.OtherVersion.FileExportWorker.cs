@@ -1019,7 +1019,7 @@ namespace ListExport
                                 // servers deliver separate fields and a property dictionary.
                                 if ((int)ExportConfig.GetWeb().GetObjectVersion().GetServerFamily() < (int)ServerVersion.SPServerVersion2010)
                                 {
-                                    exportItem = ExportConfig.FFk8VZ((XmlNode)itemResult.yOvfbZ());
+                                    exportItem = ExportConfig.GetFile((XmlNode)itemResult.yOvfbZ());
                                 }
                                 else
                                 {

@@ -535,7 +535,7 @@ namespace App.Importing
 				exErrorMsg = llCtxObj.Folder;
 				nwCurPath = GetRelativePath(identity, exErrorMsg);
 				llItemProps = GetDataRowValues(exErrorMsg, exErrorMsg, llCtxObj.MaxItems, true);
-				wbObj = identity.FFk8VZ(nwCurPath);
+				wbObj = identity.GetFile(nwCurPath);
 				if (!wbObj.ObjectExists())
 				{
 					try

@@ -1144,7 +1144,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Unlike class j, empty data (the check returning false) is logged and not
                         // exported.
-                        persistedViews = currentList.FFk8VZ(collectResult.yOvfbZ());
+                        persistedViews = currentList.GetFile(collectResult.yOvfbZ());
 
                         if (persistedViews != null && persistedViews.ObjectExists())
                         {

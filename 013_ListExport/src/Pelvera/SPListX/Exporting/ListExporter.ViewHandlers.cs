@@ -178,7 +178,7 @@ namespace Pelvera.SPListX.Exporting
 						// Get spListItem
 						if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
 						{
-							listItem = currentList.FFk8VZ(itemResult.yOvfbZ());
+							listItem = currentList.GetFile(itemResult.yOvfbZ());
 						}
 						else
 						{
