@@ -52,7 +52,7 @@ namespace DocumentImport
                 targetSource = e.dno;
                   isRetry = e.dnj;
                   useTemplate = e.dni;
-                  forceCreate = e.HVsjLZ;
+                  forceCreate = e.IsUpdateMetadata;
                 isTopLevel = e.dnn;
                 context.dna = sourcePath;
                 context.dnc = targetName;

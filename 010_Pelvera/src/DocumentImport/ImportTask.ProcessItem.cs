@@ -179,7 +179,7 @@ namespace DocumentImport
                                         segmentRequest.dnm = jobIndex;
                                         segmentRequest.dni = isLast;
                                         segmentRequest.dnj = true;
-                                        segmentRequest.HVsjLZ = false;
+                                        segmentRequest.IsUpdateMetadata = false;
                                         // If any segment cannot be created, the file is recorded
                                         // as rejected with -31 and not uploaded. Segments already
                                         // created stay on the target.
@@ -393,7 +393,7 @@ namespace DocumentImport
                                         segmentRequest.dnm = jobIndex;
                                         segmentRequest.dni = false;
                                         segmentRequest.dnj = true;
-                                        segmentRequest.HVsjLZ = false;
+                                        segmentRequest.IsUpdateMetadata = false;
                                         // A folder whose extra segments fail is recorded with -32
                                         // and its contents are not imported.
                                         if (!ImportFile(segmentRequest))
@@ -469,7 +469,7 @@ namespace DocumentImport
                                             folderRequest.dni = true;
                                         }
                                         folderRequest.dnj = false;
-                                        folderRequest.HVsjLZ = true;
+                                        folderRequest.IsUpdateMetadata = true;
                                         folderRequest.rDkQt = fields;
                                         folderRequest.dnn = isRootItem;
                                         if (!ImportFile(folderRequest))
@@ -776,7 +776,7 @@ namespace DocumentImport
                                     segmentRequest.dnm = jobIndex;
                                     segmentRequest.dni = isLast;
                                     segmentRequest.dnj = true;
-                                    segmentRequest.HVsjLZ = hasSegment;
+                                    segmentRequest.IsUpdateMetadata = hasSegment;
                                     segmentRequest.rDkQt = fields;
                                     if (!ImportFile(segmentRequest))
                                     {
