@@ -48,7 +48,7 @@ namespace DocumentImport
                   properties = e.rDkQt;
                 itemId = e.dnm;
                   parentSet = e.dnp;
-                parentSource = e.mmwsJZ;
+                parentSource = e.ParentFolder;
                 targetSource = e.dno;
                   isRetry = e.dnj;
                   useTemplate = e.dni;
@@ -59,7 +59,7 @@ namespace DocumentImport
                 context.Vw6CRZ = properties;
                 context.dne = itemId;
                 context.SPBD7 = targetSource;
-                context.mmwsJZ = parentSource;
+                context.ParentFolder = parentSource;
                 context.dnf = isAsync;
                 context.dnh = isTopLevel;
                 // Everything below depends on this check-in outcome; when LV1Y6 is false nothing

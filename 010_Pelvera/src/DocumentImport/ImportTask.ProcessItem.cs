@@ -58,7 +58,7 @@ namespace DocumentImport
                 targetUrl = request.dnt;
                 traversal = request.doa;
                 isRootItem = request.dnz;
-                parentSource = request.mmwsJZ;
+                parentSource = request.ParentFolder;
                 renamePattern = request.CtGyF;
                 extraFolders = request.dnv;
                 nameArgument = request.dnw;
@@ -173,7 +173,7 @@ namespace DocumentImport
                                         FileImportRequest segmentRequest = new FileImportRequest();
                                         segmentRequest.dnk = itemPath;
                                         segmentRequest.dnl = sourceRoot;
-                                        segmentRequest.mmwsJZ = parentSource;
+                                        segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.dnp = ResultStream;
                                         segmentRequest.dno = segmentSource;
                                         segmentRequest.dnm = jobIndex;
@@ -277,7 +277,7 @@ namespace DocumentImport
                         context.FileSizeKb = fileSizeKb;
                         context.Vw6CRZ = fields;
                         context.dnf = isAsync;
-                        context.mmwsJZ = parentSource;
+                        context.ParentFolder = parentSource;
                         context.dnh = isRootItem;
                         context.bLn39 = itemTag;
                     }
@@ -387,7 +387,7 @@ namespace DocumentImport
                                         FileImportRequest segmentRequest = new FileImportRequest();
                                         segmentRequest.dnk = itemPath;
                                         segmentRequest.dnl = sourceRoot;
-                                        segmentRequest.mmwsJZ = parentSource;
+                                        segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.dnp = ResultStream;
                                         segmentRequest.dno = segmentSource;
                                         segmentRequest.dnm = jobIndex;
@@ -453,7 +453,7 @@ namespace DocumentImport
                                         FileImportRequest folderRequest = new FileImportRequest();
                                         folderRequest.dnk = itemPath;
                                         folderRequest.dnl = sourceRoot;
-                                        folderRequest.mmwsJZ = parentSource;
+                                        folderRequest.ParentFolder = parentSource;
                                         folderRequest.dnp = ResultStream;
                                         folderRequest.dno = folderSource;
                                         folderRequest.dnm = jobIndex;
@@ -544,7 +544,7 @@ namespace DocumentImport
                                         childRequest.dnx = jobIndex;
                                         childRequest.dnt = childTargetUrl;
                                         childRequest.doa = traversal;
-                                        childRequest.mmwsJZ = parentSource;
+                                        childRequest.ParentFolder = parentSource;
                                         childRequest.dnz = false;
                                         ProcessItem(childRequest, isAtLevel);
                                         // ClearProperties runs after each child because
@@ -575,7 +575,7 @@ namespace DocumentImport
                                                 pendingRequest.dnx = jobIndex;
                                                 pendingRequest.dnt = childTargetUrl;
                                                 pendingRequest.doa = traversal;
-                                                pendingRequest.mmwsJZ = parentSource;
+                                                pendingRequest.ParentFolder = parentSource;
                                                 pendingRequest.dnz = false;
                                                 ProcessItem(pendingRequest, isAtLevel);
                                                 ClearProperties();
@@ -711,7 +711,7 @@ namespace DocumentImport
                                         // inheritFlag is cleared.
                                         subRequest.dnu = item.dnu && inheritFlag;
                                         subRequest.doa = traversal;
-                                        subRequest.mmwsJZ = parentSource;
+                                        subRequest.ParentFolder = parentSource;
                                         subRequest.dnz = false;
                                         ProcessItem(subRequest, isAtLevel);
                                         ClearProperties();
@@ -770,7 +770,7 @@ namespace DocumentImport
                                     FileImportRequest segmentRequest = new FileImportRequest();
                                     segmentRequest.dnk = itemPath;
                                     segmentRequest.dnl = sourceRoot;
-                                    segmentRequest.mmwsJZ = parentSource;
+                                    segmentRequest.ParentFolder = parentSource;
                                     segmentRequest.dnp = ResultStream;
                                     segmentRequest.dno = segmentSource;
                                     segmentRequest.dnm = jobIndex;

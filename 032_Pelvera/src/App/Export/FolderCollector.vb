@@ -450,9 +450,9 @@ Namespace App.Export
                         If ownerCollector.requestSettings.Export = ExportOptions.AbsoluteURL Then
                             ownerCollector.ItemCollected.Invoke(fileItem.fbl, columnValues)
                         ElseIf ownerCollector.requestSettings.Export = ExportOptions.BaseURL Then
-                            ' For a file, the base address is taken from mmwsJZ.ezl rather than
+                            ' For a file, the base address is taken from ParentFolder.ezl rather than
                             ' cut from the file's own address.
-                            ownerCollector.ItemCollected.Invoke(fileItem.mmwsJZ.ezl, columnValues)
+                            ownerCollector.ItemCollected.Invoke(fileItem.ParentFolder.ezl, columnValues)
                         End If
                     Else
                         ownerCollector.manager.ZYKeJ(RequestType.CollectFilesOnly)
