@@ -114,7 +114,7 @@ Namespace App.SharePointSync
                             End If
 
 
-                            If request.ViewQuery.nvpYaZ Then
+                            If request.ViewQuery.IncludeMandatoryColumns Then
 
                                 _closingTag &= SharePointDefinition.ResourceStrings.hgb()
 

@@ -117,7 +117,7 @@ Partial Public Class ListCollector
                                 _closingTag &= ResourceStrings.LogMessages.ihx
                             End If
                         End If
-                        If listener.ViewQuery.nvpYaZ Then
+                        If listener.ViewQuery.IncludeMandatoryColumns Then
                             _closingTag &= ResourceStrings.LogMessages.hgb
                         Else
                             _closingTag &= ResourceStrings.LogMessages.hgb
