@@ -614,7 +614,7 @@ namespace DocumentImport
 			hg = "";
 			
 			hj = FolderOption.UpdateTopFolderOnly;
-			Iok3gZ = optionA;
+			_isTaskValidationRun = optionA;
 			bOaGt = optionB;
 			u8iPj = extraValue;
 

@@ -347,7 +347,7 @@ namespace DocumentImport
                     }
                 }
 
-                if (this.Iok3gZ || AppConfig2.CheckInSettings.czs)
+                if (this._isTaskValidationRun || AppConfig2.CheckInSettings.czs)
                 {
                     if (!IsValidFileName(SourceFileData.FullUrl))
                     {
@@ -367,7 +367,7 @@ namespace DocumentImport
 
                 // Any failed check stops the import here. The file is logged, counted in progress
                 // and false is returned, so ImportFile does nothing more.
-                if (((this.cp == false) || (this.U8PaWZ == false) || (this.cq == true) || (this.Iok3gZ == true) || (!HasNoPendingActions)))
+                if (((this.cp == false) || (this.U8PaWZ == false) || (this.cq == true) || (this._isTaskValidationRun == true) || (!HasNoPendingActions)))
                 {
                     if (this.ubryP)
                     {
@@ -404,7 +404,7 @@ namespace DocumentImport
                         this.ResultRemarks = CombinePath(ResultRemarks, this.ds);
                     }
 
-                    if (Iok3gZ)
+                    if (_isTaskValidationRun)
                     {
                         System.Net.NetworkCredential NetworkCredential = (System.Net.NetworkCredential)this.bo;
 
@@ -442,10 +442,10 @@ namespace DocumentImport
 
                 this.DecrementRetries();
 
-                // When Iok3gZ is set the method returns false even after all checks pass. The
-                // failure block above also returns false, since it is entered whenever Iok3gZ is
+                // When _isTaskValidationRun is set the method returns false even after all checks pass. The
+                // failure block above also returns false, since it is entered whenever _isTaskValidationRun is
                 // true.
-                if (this.Iok3gZ)
+                if (this._isTaskValidationRun)
                 {
                     return false;
                 }

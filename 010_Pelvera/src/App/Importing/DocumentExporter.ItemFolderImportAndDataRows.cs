@@ -68,7 +68,7 @@ namespace App.Importing
 				logInfo = retCtxObject.Result;
 				if (retCtxObject.ShowProgress)
 				{
-					if (Iok3gZ)
+					if (_isTaskValidationRun)
 					{
 						if (spTargetItem.ObjectExists())
 						{
@@ -459,7 +459,7 @@ namespace App.Importing
 				retCtxObject = SaveFile(spCtxObject);
 				if (retCtxObject.ShowProgress)
 				{
-					if (!Iok3gZ)
+					if (!_isTaskValidationRun)
 					{
 						retCtxObject = ProcessImportItem(retCtxObject);
 						RunItemImport(retCtxObject);
@@ -479,7 +479,7 @@ namespace App.Importing
 				errorLog.Name = context.Title;
 				errorLog.Description = context.Source;
 				errorLog.Priority = -10;
-				if (Iok3gZ)
+				if (_isTaskValidationRun)
 				{
 					errorLog.Tag = Export.Data.ImportMessages.boy();
 				}
@@ -493,7 +493,7 @@ namespace App.Importing
 				// In that case the file item is counted without a name.
 				CountFileItem(folderLibIDAsFlId, identity != null ? identity.GetFullUrl() : null, timeUsed);
 			}
-			if (Iok3gZ)
+			if (_isTaskValidationRun)
 			{
 				ReportProgress(Export.Data.ImportMessages.bpa(), spCtxObject.Count, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 			}
@@ -624,7 +624,7 @@ namespace App.Importing
 						webObj = entry as RemoteSiteModel.ContentFile;
 						if (retObj.ShowProgress && ProcessFile(webObj, string.Empty, "", itemId))
 						{
-							if (Iok3gZ)
+							if (_isTaskValidationRun)
 							{
 								WriteEntryLine(retObj.Result);
 								CountMigratedItem(itemId, webObj.GetList().GetFullUrl(), 0);
@@ -642,7 +642,7 @@ namespace App.Importing
 						lstObj = entry as RemoteSiteModel.ContentItem;
 						if (retObj.ShowProgress && ProcessFolderItem(lstObj, Export.Data.ImportMessages.beb(), "", itemId, true))
 						{
-							if (Iok3gZ)
+							if (_isTaskValidationRun)
 							{
 								WriteEntryLine(retObj.Result);
 								CountFailedItem(itemId, lstObj.GetList().GetFullUrl(), false);

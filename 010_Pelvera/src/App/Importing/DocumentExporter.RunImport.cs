@@ -48,11 +48,11 @@ namespace App.Importing
                   FormatSource.UtKj0Z = new StreamReader(FormatSource.cww);
               }
               // When bOaGt is set, the lookup data used later in the row loop (Aq6Ff and aju) is
-              // loaded once here from a source name chosen by Iok3gZ, before any row is read.
+              // loaded once here from a source name chosen by _isTaskValidationRun, before any row is read.
               if (this.bOaGt)
               {
                   string sourceName = string.Empty;
-                  if (this.Iok3gZ)
+                  if (this._isTaskValidationRun)
                   {
                       sourceName = FormatSource.bhgXsZ;
                   }
@@ -135,7 +135,7 @@ namespace App.Importing
                                       if (!useAuthor)
                                       {
                                           ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.bsy(), ImportMessages.brr() + i + ImportMessages.brs());
-                                          if (this.Iok3gZ)
+                                          if (this._isTaskValidationRun)
                                           {
                                               this.ReportProgress(ImportMessages.bpa(), 0L, UIUpdateState.Migration);
                                           }
@@ -178,7 +178,7 @@ namespace App.Importing
                               // value. Otherwise the call passes 0 with the Migration state.
                               if (FormatSource.GetTaskType() == ImportMessages.һ())
                               {
-                                  if (this.Iok3gZ)
+                                  if (this._isTaskValidationRun)
                                   {
                                       this.ReportProgress(ImportMessages.bpa(), (long) i, UIUpdateState.Updating);
                                   }
@@ -187,7 +187,7 @@ namespace App.Importing
                                       this.ReportProgress(ImportMessages.bta(), (long) i, UIUpdateState.Updating);
                                   }
                               }
-                              else if (this.Iok3gZ)
+                              else if (this._isTaskValidationRun)
                               {
                                   this.ReportProgress(ImportMessages.bpa(), 0L, UIUpdateState.Migration);
                               }
@@ -366,7 +366,7 @@ namespace App.Importing
                       if (!nameValid)
                       {
                           entry.Priority = -41;
-                          if (this.Iok3gZ)
+                          if (this._isTaskValidationRun)
                           {
                               entry.Tag = ImportMessages.boy();
                           }
@@ -421,7 +421,7 @@ namespace App.Importing
                                   {
                                       entry.Priority = -31;
                                       entry.Category = ImportMessages.bsf();
-                                      if (this.Iok3gZ)
+                                      if (this._isTaskValidationRun)
                                       {
                                           entry.Tag = ImportMessages.boy();
                                       }
@@ -569,7 +569,7 @@ namespace App.Importing
                                   {
                                       entry.Priority = -32;
                                       entry.Category = ImportMessages.bsf();
-                                      if (this.Iok3gZ)
+                                      if (this._isTaskValidationRun)
                                       {
                                           entry.Tag = ImportMessages.bsn();
                                       }
@@ -581,12 +581,12 @@ namespace App.Importing
                                       this.WriteEntryLine(entry);
                                       return;
                                   }
-                                  // The parent only moves down into the new folder when Iok3gZ is
+                                  // The parent only moves down into the new folder when _isTaskValidationRun is
                                   // set, or when the folder has no GetContentType
                                   // value, or that value's Id does not start with bpe.
                                   // Otherwise later segments and the folder itself stay under the
                                   // previous parent.
-                                  if (this.Iok3gZ || (functionMM.GetContentType() == null) || !functionMM.GetContentType().Id.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+                                  if (this._isTaskValidationRun || (functionMM.GetContentType() == null) || !functionMM.GetContentType().Id.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
                                   {
                                       e = functionMM;
                                       directoryRelativeUrl = functionMM.RelativeUrl;
@@ -696,7 +696,7 @@ namespace App.Importing
                               {
                                   directoryUrl = string.Empty;
                                   directories = folder.GetDirectories();
-                                  if (this.Iok3gZ)
+                                  if (this._isTaskValidationRun)
                                   {
                                       if (createFoldersRecursive)
                                       {
@@ -825,7 +825,7 @@ namespace App.Importing
                   // A path that is neither a file, a directory nor empty is recorded with code
                   // -100, and fg is incremented for it.
                   entry.Priority = -100;
-                  if (this.Iok3gZ)
+                  if (this._isTaskValidationRun)
                   {
                       str50 = ImportMessages.bsv();
                       str51 = ImportMessages.bsw();
