@@ -569,7 +569,7 @@ namespace DocumentImport
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
                 record.dmi = e.dna;
-                record.dmk= e.dnb;
+                record.DestinationPath= e.dnb;
                 record.IivpQ = -10;
                 if(IncludeHeaders)
                 {
@@ -641,7 +641,7 @@ namespace DocumentImport
                         {
                             ActivityRecord record = new ActivityRecord();
                             record.dmo = DateTime.Now;
-                            record.dmk = request.dnr;
+                            record.DestinationPath = request.dnr;
                             record.dmn = request.dnx;
                             record.dmp = "";
                             record.IivpQ = -200;

@@ -32,7 +32,7 @@ namespace DocumentImport
                 item = fileItem;
                 record = new ActivityRecord();
                 record.dmi = filePath;
-                record.dmk = item.GetFullUrl();
+                record.DestinationPath = item.GetFullUrl();
                 record.dmn = id;
                 // The change-window filter runs only when IncludeAdded is on and the task type is
                 // neither bfo nor bfw. If it selects anything other than exactly one row, the file

@@ -66,7 +66,7 @@ namespace DocumentImport
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
                 record.dmi = itemPath;
-                record.dmk = targetName;
+                record.DestinationPath = targetName;
                 record.dmn = jobIndex;
                 record.dmu = isRootItem;
                 fields = new Dictionary<string, object>();
@@ -796,7 +796,7 @@ namespace DocumentImport
                     // rejected with -100 and logged with a fixed reason.
                     record.dmn = jobIndex;
                     record.dmi = itemPath;
-                    record.dmk = targetName;
+                    record.DestinationPath = targetName;
                     record.IivpQ = -100;
                     if (IncludeHeaders)
                     {
