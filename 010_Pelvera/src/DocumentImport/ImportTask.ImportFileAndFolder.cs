@@ -642,7 +642,7 @@ namespace DocumentImport
                             ActivityRecord record = new ActivityRecord();
                             record.dmo = DateTime.Now;
                             record.DestinationPath = request.dnr;
-                            record.dmn = request.dnx;
+                            record.EntryIndex = request.dnx;
                             record.dmp = "";
                             record.IivpQ = -200;
                             record.dmq = Resources.Messages.bpp();

@@ -33,7 +33,7 @@ namespace DocumentImport
                 record = new ActivityRecord();
                 record.dmi = filePath;
                 record.DestinationPath = item.GetFullUrl();
-                record.dmn = id;
+                record.EntryIndex = id;
                 // The change-window filter runs only when IncludeAdded is on and the task type is
                 // neither bfo nor bfw. If it selects anything other than exactly one row, the file
                 // is skipped.

@@ -67,7 +67,7 @@ namespace DocumentImport
                 record.dmo = DateTime.Now;
                 record.dmi = itemPath;
                 record.DestinationPath = targetName;
-                record.dmn = jobIndex;
+                record.EntryIndex = jobIndex;
                 record.dmu = isRootItem;
                 fields = new Dictionary<string, object>();
                 StartTime = System.DateTime.Now;
@@ -794,7 +794,7 @@ namespace DocumentImport
                 {
                     // A path that is neither a file, nor a folder, nor blank is counted as
                     // rejected with -100 and logged with a fixed reason.
-                    record.dmn = jobIndex;
+                    record.EntryIndex = jobIndex;
                     record.dmi = itemPath;
                     record.DestinationPath = targetName;
                     record.IivpQ = -100;
