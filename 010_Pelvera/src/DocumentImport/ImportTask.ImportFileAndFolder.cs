@@ -83,7 +83,7 @@ namespace DocumentImport
                                 record.IivpQ = 20;
                                 if (IncludeHeaders)
                                 {
-                                    record.dmp = record.dmq;
+                                    record.Remarks = record.dmq;
                                     record.IivpQ = 8;
                                 }
                                 WriteMainEntry(record);
@@ -196,7 +196,7 @@ namespace DocumentImport
                                 }
                                 catch (Exception assignEx) {
                                     success = false;
-                                    record.dmp = assignEx.Message;
+                                    record.Remarks = assignEx.Message;
                                 }
                                 if (success)
                                 {
@@ -244,7 +244,7 @@ namespace DocumentImport
                                         catch(Exception createEx)
                                         {
                                             success = false;
-                                            record.dmp = createEx.Message;
+                                            record.Remarks = createEx.Message;
                                         }
                                     }
                                     else {
@@ -264,12 +264,12 @@ namespace DocumentImport
                                                 // create drops text left over from an earlier
                                                 // attempt at the same item.
                                                 record.fpE = string.Empty;
-                                                record.dmp = string.Empty;
+                                                record.Remarks = string.Empty;
                                             }
                                             catch (Exception createEx)
                                             {
                                                 success = false;
-                                                record.dmp = createEx.Message;
+                                                record.Remarks = createEx.Message;
                                             }
                                         }
                                         else
@@ -278,12 +278,12 @@ namespace DocumentImport
                                             {
                                                 success = targetSource.CreateRemoteFolder(Resources.Messages.bqg());
                                                 record.fpE = string.Empty;
-                                                record.dmp = string.Empty;
+                                                record.Remarks = string.Empty;
                                             }
                                             catch (Exception createEx)
                                             {
                                                 success = false;
-                                                record.dmp = createEx.Message;
+                                                record.Remarks = createEx.Message;
                                             
                                             }
                                         }
@@ -384,7 +384,7 @@ namespace DocumentImport
                             }
                             else {
                                 record.dmq = Resources.Messages.bqm();
-                                record.dmp = string.Empty;
+                                record.Remarks = string.Empty;
                                 record.fpE = string.Empty;
                                 record.IivpQ = 20;
                             }
@@ -395,7 +395,7 @@ namespace DocumentImport
                         }
                         else {
                             record.dmq = Resources.Messages.bpz();
-                            record.dmp = string.Empty;
+                            record.Remarks = string.Empty;
                             record.fpE = string.Empty;
                             record.IivpQ = 20;
                         }
@@ -432,7 +432,7 @@ namespace DocumentImport
                         record.IivpQ = -1;
                         record.dmq = Resources.Messages.bqq();
                         if (errorText!=string.Empty) {
-                            record.dmp = CombinePath(errorText, FilterExpression);
+                            record.Remarks = CombinePath(errorText, FilterExpression);
                         }
                         if (isRetry) {
                             ScanFolderWithFilter(itemId, ResultStream.GetFullUrl(),"","","");
@@ -579,7 +579,7 @@ namespace DocumentImport
                 {
                     record.dmq = Resources.Messages.bpw();
                 }
-                record.dmp = ex.Message;
+                record.Remarks = ex.Message;
                 WriteMainEntry(record);
                 // parentSet is null if the failure happened before it was assigned; this call then
                 // throws out of the catch block.
@@ -643,13 +643,13 @@ namespace DocumentImport
                             record.dmo = DateTime.Now;
                             record.DestinationPath = request.dnr;
                             record.EntryIndex = request.dnx;
-                            record.dmp = "";
+                            record.Remarks = "";
                             record.IivpQ = -200;
                             record.dmq = Resources.Messages.bpp();
                             if (IncludeHeaders)
                             {
                                 record.dmq = Resources.Messages.bpp();
-                                record.dmp = Resources.Messages.bpp(); 
+                                record.Remarks = Resources.Messages.bpp(); 
                             }
                             else
                             {

@@ -313,7 +313,7 @@ namespace DocumentImport
                                     }).Count() > 0)
                                 {
                                     // Code -2 is shared by the extension, size and quota skips.
-                                    // Only dmp tells the three apart.
+                                    // Only Remarks tells the three apart.
                                     record.IivpQ = -2;
                                     if (IncludeHeaders)
                                     {
@@ -324,7 +324,7 @@ namespace DocumentImport
                                         record.dmq = Resources.Messages.bpw();
                                     }
 
-                                    record.dmp = Resources.Messages.bxv();
+                                    record.Remarks = Resources.Messages.bxv();
                                     RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                     WriteMainEntry(record);
                                     return false;
@@ -359,7 +359,7 @@ namespace DocumentImport
                                             record.dmq = Resources.Messages.bpw();
                                         }
 
-                                        record.dmp = Resources.Messages.bxx();
+                                        record.Remarks = Resources.Messages.bxx();
                                         RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                         WriteMainEntry(record);
                                         return false;
@@ -395,7 +395,7 @@ namespace DocumentImport
                                         record.dmq = Resources.Messages.bpw();
                                     }
 
-                                    record.dmp = Resources.Messages.bxz();
+                                    record.Remarks = Resources.Messages.bxz();
                                     RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                     WriteMainEntry(record);
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bto(), Resources.Messages.btr(),
@@ -433,7 +433,7 @@ namespace DocumentImport
                         record.dmq = Resources.Messages.byc();
                         if (IncludeHeaders)
                         {
-                            record.dmp = record.dmq;
+                            record.Remarks = record.dmq;
                             record.IivpQ = 8;
                         }
 
@@ -464,7 +464,7 @@ namespace DocumentImport
 
                         record.dmo = System.DateTime.Now;
                         record.IivpQ = -7;
-                        record.dmp = Resources.Messages.bwj();
+                        record.Remarks = Resources.Messages.bwj();
                         if (IncludeHeaders)
                         {
                             record.dmq = Resources.Messages.bfq();
@@ -502,11 +502,11 @@ namespace DocumentImport
 
                         if (item.GetWeb().RequestManager.IsOffice365Site())
                         {
-                            record.dmp = Resources.Messages.bye();
+                            record.Remarks = Resources.Messages.bye();
                         }
                         else
                         {
-                            record.dmp = Resources.Messages.dpa();
+                            record.Remarks = Resources.Messages.dpa();
                         }
 
                         WriteMainEntry(record);
@@ -619,7 +619,7 @@ namespace DocumentImport
 
                                 record.IivpQ = -704;
                                 record.dmq = Resources.Messages.bxt();
-                                record.dmp = ruleMessage;
+                                record.Remarks = ruleMessage;
                                 record.dmo = System.DateTime.Now;
 
                                 RecordFileWithSize(id, item.GetList().GetFullUrl(), sizeKb);
@@ -638,7 +638,7 @@ namespace DocumentImport
                                     record.dmq = Resources.Messages.bfn();
                                     if (IncludeHeaders)
                                     {
-                                        record.dmp = record.dmq;
+                                        record.Remarks = record.dmq;
                                     }
                                 }
                                 else
@@ -646,7 +646,7 @@ namespace DocumentImport
                                     record.dmq = Resources.Messages.bfn();
                                     if (IncludeHeaders)
                                     {
-                                        record.dmp = record.dmq;
+                                        record.Remarks = record.dmq;
                                     }
                                 }
 

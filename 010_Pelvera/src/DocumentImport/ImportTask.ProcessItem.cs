@@ -134,7 +134,7 @@ namespace DocumentImport
                             {
                                 record.dmq = Messages.bpw();
                             }
-                            record.dmp = rejectReason;
+                            record.Remarks = rejectReason;
                             RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
                             WriteMainEntry(record);
                             return;
@@ -186,7 +186,7 @@ namespace DocumentImport
                                         if (!ImportFile(segmentRequest))
                                         {
                                             record.IivpQ = -31;
-                                            record.dmp = Messages.btt();
+                                            record.Remarks = Messages.btt();
                                             if (IncludeHeaders)
                                             {
                                                 record.dmq = Messages.bfq();
@@ -399,7 +399,7 @@ namespace DocumentImport
                                         if (!ImportFile(segmentRequest))
                                         {
                                             record.IivpQ = -32;
-                                            record.dmp = Messages.btt();
+                                            record.Remarks = Messages.btt();
                                             if (IncludeHeaders)
                                             {
                                                 record.dmq = Messages.bfr();
@@ -809,7 +809,7 @@ namespace DocumentImport
                         detailMessage = Messages.bup();
                     }
                     record.dmq = statusMessage;
-                    record.dmp = detailMessage;
+                    record.Remarks = detailMessage;
                     record.dmo = DateTime.Now;
                     RejectedCount++;
                     WriteMainEntry(record);
