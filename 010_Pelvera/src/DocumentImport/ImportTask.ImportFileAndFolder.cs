@@ -44,7 +44,7 @@ namespace DocumentImport
                   // never carry over.
                   ColumnMappings = new Dictionary<string, string>();
                   sourcePath = e.dnk;
-                targetName = e.dnl;
+                targetName = e.EntryPath;
                   properties = e.rDkQt;
                 itemId = e.dnm;
                   parentSet = e.dnp;

@@ -172,7 +172,7 @@ namespace DocumentImport
                                         DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
                                         segmentRequest.dnk = itemPath;
-                                        segmentRequest.dnl = sourceRoot;
+                                        segmentRequest.EntryPath = sourceRoot;
                                         segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.dnp = ResultStream;
                                         segmentRequest.dno = segmentSource;
@@ -386,7 +386,7 @@ namespace DocumentImport
                                         DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, targetFolderPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
                                         segmentRequest.dnk = itemPath;
-                                        segmentRequest.dnl = sourceRoot;
+                                        segmentRequest.EntryPath = sourceRoot;
                                         segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.dnp = ResultStream;
                                         segmentRequest.dno = segmentSource;
@@ -452,7 +452,7 @@ namespace DocumentImport
                                     {
                                         FileImportRequest folderRequest = new FileImportRequest();
                                         folderRequest.dnk = itemPath;
-                                        folderRequest.dnl = sourceRoot;
+                                        folderRequest.EntryPath = sourceRoot;
                                         folderRequest.ParentFolder = parentSource;
                                         folderRequest.dnp = ResultStream;
                                         folderRequest.dno = folderSource;
@@ -769,7 +769,7 @@ namespace DocumentImport
                                     fields = FindRecordFields(itemPath, sourceRoot, jobIndex, true);
                                     FileImportRequest segmentRequest = new FileImportRequest();
                                     segmentRequest.dnk = itemPath;
-                                    segmentRequest.dnl = sourceRoot;
+                                    segmentRequest.EntryPath = sourceRoot;
                                     segmentRequest.ParentFolder = parentSource;
                                     segmentRequest.dnp = ResultStream;
                                     segmentRequest.dno = segmentSource;
