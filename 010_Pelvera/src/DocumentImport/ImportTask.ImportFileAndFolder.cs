@@ -47,7 +47,7 @@ namespace DocumentImport
                 targetName = e.EntryPath;
                   properties = e.rDkQt;
                 itemId = e.dnm;
-                  parentSet = e.dnp;
+                  parentSet = e.ParentList;
                 parentSource = e.ParentFolder;
                 targetSource = e.dno;
                   isRetry = e.dnj;

@@ -174,7 +174,7 @@ namespace DocumentImport
                                         segmentRequest.dnk = itemPath;
                                         segmentRequest.EntryPath = sourceRoot;
                                         segmentRequest.ParentFolder = parentSource;
-                                        segmentRequest.dnp = ResultStream;
+                                        segmentRequest.ParentList = ResultStream;
                                         segmentRequest.dno = segmentSource;
                                         segmentRequest.dnm = jobIndex;
                                         segmentRequest.dni = isLast;
@@ -388,7 +388,7 @@ namespace DocumentImport
                                         segmentRequest.dnk = itemPath;
                                         segmentRequest.EntryPath = sourceRoot;
                                         segmentRequest.ParentFolder = parentSource;
-                                        segmentRequest.dnp = ResultStream;
+                                        segmentRequest.ParentList = ResultStream;
                                         segmentRequest.dno = segmentSource;
                                         segmentRequest.dnm = jobIndex;
                                         segmentRequest.dni = false;
@@ -454,7 +454,7 @@ namespace DocumentImport
                                         folderRequest.dnk = itemPath;
                                         folderRequest.EntryPath = sourceRoot;
                                         folderRequest.ParentFolder = parentSource;
-                                        folderRequest.dnp = ResultStream;
+                                        folderRequest.ParentList = ResultStream;
                                         folderRequest.dno = folderSource;
                                         folderRequest.dnm = jobIndex;
                                         // When the value reported by this remote object is above
@@ -771,7 +771,7 @@ namespace DocumentImport
                                     segmentRequest.dnk = itemPath;
                                     segmentRequest.EntryPath = sourceRoot;
                                     segmentRequest.ParentFolder = parentSource;
-                                    segmentRequest.dnp = ResultStream;
+                                    segmentRequest.ParentList = ResultStream;
                                     segmentRequest.dno = segmentSource;
                                     segmentRequest.dnm = jobIndex;
                                     segmentRequest.dni = isLast;
