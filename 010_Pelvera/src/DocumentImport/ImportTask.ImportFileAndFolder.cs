@@ -51,7 +51,7 @@ namespace DocumentImport
                 parentSource = e.ParentFolder;
                 targetSource = e.dno;
                   isRetry = e.dnj;
-                  useTemplate = e.dni;
+                  useTemplate = e.IsCreateAsDocumentSet;
                   forceCreate = e.IsUpdateMetadata;
                 isTopLevel = e.dnn;
                 context.dna = sourcePath;

@@ -177,7 +177,7 @@ namespace DocumentImport
                                         segmentRequest.ParentList = ResultStream;
                                         segmentRequest.dno = segmentSource;
                                         segmentRequest.dnm = jobIndex;
-                                        segmentRequest.dni = isLast;
+                                        segmentRequest.IsCreateAsDocumentSet = isLast;
                                         segmentRequest.dnj = true;
                                         segmentRequest.IsUpdateMetadata = false;
                                         // If any segment cannot be created, the file is recorded
@@ -391,7 +391,7 @@ namespace DocumentImport
                                         segmentRequest.ParentList = ResultStream;
                                         segmentRequest.dno = segmentSource;
                                         segmentRequest.dnm = jobIndex;
-                                        segmentRequest.dni = false;
+                                        segmentRequest.IsCreateAsDocumentSet = false;
                                         segmentRequest.dnj = true;
                                         segmentRequest.IsUpdateMetadata = false;
                                         // A folder whose extra segments fail is recorded with -32
@@ -458,15 +458,15 @@ namespace DocumentImport
                                         folderRequest.dno = folderSource;
                                         folderRequest.dnm = jobIndex;
                                         // When the value reported by this remote object is above
-                                        // 2, the folder inherits dni from the request. At 2 or
-                                        // below, dni is always set to true.
+                                        // 2, the folder inherits IsCreateAsDocumentSet from the request. At 2 or
+                                        // below, IsCreateAsDocumentSet is always set to true.
                                         if ((int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                         {
-                                            folderRequest.dni = request.dnu;
+                                            folderRequest.IsCreateAsDocumentSet = request.dnu;
                                         }
                                         else
                                         {
-                                            folderRequest.dni = true;
+                                            folderRequest.IsCreateAsDocumentSet = true;
                                         }
                                         folderRequest.dnj = false;
                                         folderRequest.IsUpdateMetadata = true;
@@ -774,7 +774,7 @@ namespace DocumentImport
                                     segmentRequest.ParentList = ResultStream;
                                     segmentRequest.dno = segmentSource;
                                     segmentRequest.dnm = jobIndex;
-                                    segmentRequest.dni = isLast;
+                                    segmentRequest.IsCreateAsDocumentSet = isLast;
                                     segmentRequest.dnj = true;
                                     segmentRequest.IsUpdateMetadata = hasSegment;
                                     segmentRequest.rDkQt = fields;
