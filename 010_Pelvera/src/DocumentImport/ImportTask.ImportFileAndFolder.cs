@@ -50,7 +50,7 @@ namespace DocumentImport
                   parentSet = e.ParentList;
                 parentSource = e.ParentFolder;
                 targetSource = e.dno;
-                  isRetry = e.dnj;
+                  isRetry = e.IsNewFolder;
                   useTemplate = e.IsCreateAsDocumentSet;
                   forceCreate = e.IsUpdateMetadata;
                 isTopLevel = e.dnn;

@@ -178,7 +178,7 @@ namespace DocumentImport
                                         segmentRequest.dno = segmentSource;
                                         segmentRequest.dnm = jobIndex;
                                         segmentRequest.IsCreateAsDocumentSet = isLast;
-                                        segmentRequest.dnj = true;
+                                        segmentRequest.IsNewFolder = true;
                                         segmentRequest.IsUpdateMetadata = false;
                                         // If any segment cannot be created, the file is recorded
                                         // as rejected with -31 and not uploaded. Segments already
@@ -392,7 +392,7 @@ namespace DocumentImport
                                         segmentRequest.dno = segmentSource;
                                         segmentRequest.dnm = jobIndex;
                                         segmentRequest.IsCreateAsDocumentSet = false;
-                                        segmentRequest.dnj = true;
+                                        segmentRequest.IsNewFolder = true;
                                         segmentRequest.IsUpdateMetadata = false;
                                         // A folder whose extra segments fail is recorded with -32
                                         // and its contents are not imported.
@@ -468,7 +468,7 @@ namespace DocumentImport
                                         {
                                             folderRequest.IsCreateAsDocumentSet = true;
                                         }
-                                        folderRequest.dnj = false;
+                                        folderRequest.IsNewFolder = false;
                                         folderRequest.IsUpdateMetadata = true;
                                         folderRequest.rDkQt = fields;
                                         folderRequest.dnn = isRootItem;
@@ -775,7 +775,7 @@ namespace DocumentImport
                                     segmentRequest.dno = segmentSource;
                                     segmentRequest.dnm = jobIndex;
                                     segmentRequest.IsCreateAsDocumentSet = isLast;
-                                    segmentRequest.dnj = true;
+                                    segmentRequest.IsNewFolder = true;
                                     segmentRequest.IsUpdateMetadata = hasSegment;
                                     segmentRequest.rDkQt = fields;
                                     if (!ImportFile(segmentRequest))
