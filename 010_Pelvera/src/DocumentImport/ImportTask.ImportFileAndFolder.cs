@@ -53,7 +53,7 @@ namespace DocumentImport
                   isRetry = e.IsNewFolder;
                   useTemplate = e.IsCreateAsDocumentSet;
                   forceCreate = e.IsUpdateMetadata;
-                isTopLevel = e.dnn;
+                isTopLevel = e.IsEntry;
                 context.dna = sourcePath;
                 context.dnc = targetName;
                 context.Vw6CRZ = properties;
@@ -404,12 +404,12 @@ namespace DocumentImport
                         if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.GetWeb().GetObjectVersion().GetServerFamily() > 1) {
                             if (wa) {
                                 if (!isRetry) {
-                                    if(e.dnn){
+                                    if(e.IsEntry){
                                         // For top-level entries the log path points at the target
                                         // folder.
                                         LogFilePath=targetSource.RelativeUrl;
                                     }
-                                    assignmentResult = ResolveAssignments(targetSource,sourcePath,e.dnn);
+                                    assignmentResult = ResolveAssignments(targetSource,sourcePath,e.IsEntry);
                                     if (!string.IsNullOrEmpty (assignmentResult)) {
                                         record.fpE = CombinePath(record.fpE, assignmentResult);
                                     }

@@ -471,7 +471,7 @@ namespace DocumentImport
                                         folderRequest.IsNewFolder = false;
                                         folderRequest.IsUpdateMetadata = true;
                                         folderRequest.rDkQt = fields;
-                                        folderRequest.dnn = isRootItem;
+                                        folderRequest.IsEntry = isRootItem;
                                         if (!ImportFile(folderRequest))
                                         {
                                             return;
