@@ -462,7 +462,7 @@ namespace DocumentImport
                                         // below, IsCreateAsDocumentSet is always set to true.
                                         if ((int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                         {
-                                            folderRequest.IsCreateAsDocumentSet = request.dnu;
+                                            folderRequest.IsCreateAsDocumentSet = request.CanAllowDocumentSet;
                                         }
                                         else
                                         {
@@ -665,7 +665,7 @@ namespace DocumentImport
                                                     // The same above-2 check decides whether folders
                                                     // under a bqf-prefixed target still go inside the
                                                     // new folder. In that case inheritFlag is cleared,
-                                                    // so subfolders get dnu = false.
+                                                    // so subfolders get CanAllowDocumentSet = false.
                                                     if (folderSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
@@ -706,10 +706,10 @@ namespace DocumentImport
                                         subRequest.dny = !(traversal == FolderTraversalOption.FilesOnly);
                                         subRequest.dnx = jobIndex;
                                         subRequest.dnt = subTargetUrl;
-                                        // dnu only stays true down the tree while every ancestor
+                                        // CanAllowDocumentSet only stays true down the tree while every ancestor
                                         // passed it on, and it is turned off permanently once
                                         // inheritFlag is cleared.
-                                        subRequest.dnu = item.dnu && inheritFlag;
+                                        subRequest.CanAllowDocumentSet = item.CanAllowDocumentSet && inheritFlag;
                                         subRequest.doa = traversal;
                                         subRequest.ParentFolder = parentSource;
                                         subRequest.dnz = false;
