@@ -53,7 +53,7 @@ namespace DocumentImport
                 sourceRoot = request.dns;
                 itemPath = request.dnq;
                 targetName = request.dnr;
-                createFolder = request.dny;
+                createFolder = request.IsCreateTopLevelFolder;
                 jobIndex = request.dnx;
                 targetUrl = request.dnt;
                 traversal = request.doa;
@@ -540,7 +540,7 @@ namespace DocumentImport
                                         // FilesOnly passes createFolder = false to every
                                         // descendant, so all files in the tree land in one target
                                         // folder while subfolders are still walked.
-                                        childRequest.dny = !(traversal == FolderTraversalOption.FilesOnly);
+                                        childRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                         childRequest.dnx = jobIndex;
                                         childRequest.dnt = childTargetUrl;
                                         childRequest.doa = traversal;
@@ -571,7 +571,7 @@ namespace DocumentImport
                                                 pendingRequest.dnq = pendingPath;
                                                 pendingRequest.dnr = targetName;
                                                 pendingRequest.dns = sourceRoot;
-                                                pendingRequest.dny = !(traversal == FolderTraversalOption.FilesOnly);
+                                                pendingRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                                 pendingRequest.dnx = jobIndex;
                                                 pendingRequest.dnt = childTargetUrl;
                                                 pendingRequest.doa = traversal;
@@ -703,7 +703,7 @@ namespace DocumentImport
                                         subRequest.dnq = subFolder;
                                         subRequest.dnr = targetName;
                                         subRequest.dns = sourceRoot;
-                                        subRequest.dny = !(traversal == FolderTraversalOption.FilesOnly);
+                                        subRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                         subRequest.dnx = jobIndex;
                                         subRequest.dnt = subTargetUrl;
                                         // CanAllowDocumentSet only stays true down the tree while every ancestor
