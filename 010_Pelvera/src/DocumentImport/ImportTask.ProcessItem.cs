@@ -55,7 +55,7 @@ namespace DocumentImport
                 targetName = request.dnr;
                 createFolder = request.IsCreateTopLevelFolder;
                 jobIndex = request.dnx;
-                targetUrl = request.dnt;
+                targetUrl = request.RelativePath;
                 traversal = request.doa;
                 isRootItem = request.dnz;
                 parentSource = request.ParentFolder;
@@ -542,7 +542,7 @@ namespace DocumentImport
                                         // folder while subfolders are still walked.
                                         childRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                         childRequest.dnx = jobIndex;
-                                        childRequest.dnt = childTargetUrl;
+                                        childRequest.RelativePath = childTargetUrl;
                                         childRequest.doa = traversal;
                                         childRequest.ParentFolder = parentSource;
                                         childRequest.dnz = false;
@@ -573,7 +573,7 @@ namespace DocumentImport
                                                 pendingRequest.dns = sourceRoot;
                                                 pendingRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                                 pendingRequest.dnx = jobIndex;
-                                                pendingRequest.dnt = childTargetUrl;
+                                                pendingRequest.RelativePath = childTargetUrl;
                                                 pendingRequest.doa = traversal;
                                                 pendingRequest.ParentFolder = parentSource;
                                                 pendingRequest.dnz = false;
@@ -705,7 +705,7 @@ namespace DocumentImport
                                         subRequest.dns = sourceRoot;
                                         subRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                         subRequest.dnx = jobIndex;
-                                        subRequest.dnt = subTargetUrl;
+                                        subRequest.RelativePath = subTargetUrl;
                                         // CanAllowDocumentSet only stays true down the tree while every ancestor
                                         // passed it on, and it is turned off permanently once
                                         // inheritFlag is cleared.
