@@ -56,7 +56,7 @@ namespace DocumentImport
                 createFolder = request.IsCreateTopLevelFolder;
                 jobIndex = request.dnx;
                 targetUrl = request.RelativePath;
-                traversal = request.doa;
+                traversal = request.FolderImportOption;
                 isRootItem = request.dnz;
                 parentSource = request.ParentFolder;
                 renamePattern = request.CtGyF;
@@ -543,7 +543,7 @@ namespace DocumentImport
                                         childRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                         childRequest.dnx = jobIndex;
                                         childRequest.RelativePath = childTargetUrl;
-                                        childRequest.doa = traversal;
+                                        childRequest.FolderImportOption = traversal;
                                         childRequest.ParentFolder = parentSource;
                                         childRequest.dnz = false;
                                         ProcessItem(childRequest, isAtLevel);
@@ -574,7 +574,7 @@ namespace DocumentImport
                                                 pendingRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                                 pendingRequest.dnx = jobIndex;
                                                 pendingRequest.RelativePath = childTargetUrl;
-                                                pendingRequest.doa = traversal;
+                                                pendingRequest.FolderImportOption = traversal;
                                                 pendingRequest.ParentFolder = parentSource;
                                                 pendingRequest.dnz = false;
                                                 ProcessItem(pendingRequest, isAtLevel);
@@ -710,7 +710,7 @@ namespace DocumentImport
                                         // passed it on, and it is turned off permanently once
                                         // inheritFlag is cleared.
                                         subRequest.CanAllowDocumentSet = item.CanAllowDocumentSet && inheritFlag;
-                                        subRequest.doa = traversal;
+                                        subRequest.FolderImportOption = traversal;
                                         subRequest.ParentFolder = parentSource;
                                         subRequest.dnz = false;
                                         ProcessItem(subRequest, isAtLevel);
