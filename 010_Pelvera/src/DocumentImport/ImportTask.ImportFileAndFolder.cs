@@ -623,7 +623,7 @@ namespace DocumentImport
               Dictionary<string, object> properties = null;
             try {
                 request = e;
-                quoteValue = request.CtGyF;
+                quoteValue = request.NewName;
                 resultSet = ResultStream;
                 folderPath = request.dnr;
                 relativePath = GetRelativeFolderPath(resultSet,folderPath);

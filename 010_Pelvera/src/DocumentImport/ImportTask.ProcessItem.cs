@@ -59,7 +59,7 @@ namespace DocumentImport
                 traversal = request.FolderImportOption;
                 isRootItem = request.dnz;
                 parentSource = request.ParentFolder;
-                renamePattern = request.CtGyF;
+                renamePattern = request.NewName;
                 extraFolders = request.dnv;
                 nameArgument = request.dnw;
                 itemTag = request.bLn39;
