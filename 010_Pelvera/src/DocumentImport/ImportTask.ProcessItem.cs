@@ -60,7 +60,7 @@ namespace DocumentImport
                 isRootItem = request.dnz;
                 parentSource = request.ParentFolder;
                 renamePattern = request.NewName;
-                extraFolders = request.dnv;
+                extraFolders = request.NewFolder;
                 nameArgument = request.dnw;
                 itemTag = request.bLn39;
                 record = new ActivityRecord();
