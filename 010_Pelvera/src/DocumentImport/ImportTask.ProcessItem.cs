@@ -61,7 +61,7 @@ namespace DocumentImport
                 parentSource = request.ParentFolder;
                 renamePattern = request.NewName;
                 extraFolders = request.NewFolder;
-                nameArgument = request.dnw;
+                nameArgument = request.LinkName;
                 itemTag = request.bLn39;
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
