@@ -62,7 +62,7 @@ namespace DocumentImport
                 renamePattern = request.NewName;
                 extraFolders = request.NewFolder;
                 nameArgument = request.LinkName;
-                itemTag = request.bLn39;
+                itemTag = request.DocumentVersion;
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
                 record.dmi = itemPath;
@@ -279,7 +279,7 @@ namespace DocumentImport
                         context.dnf = isAsync;
                         context.ParentFolder = parentSource;
                         context.dnh = isRootItem;
-                        context.bLn39 = itemTag;
+                        context.DocumentVersion = itemTag;
                     }
                     catch (System.Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.btw(), itemPath, ex.Message); }
                     try
