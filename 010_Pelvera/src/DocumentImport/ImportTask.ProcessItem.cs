@@ -50,7 +50,7 @@ namespace DocumentImport
             try
             {
                 request = item;
-                sourceRoot = request.dns;
+                sourceRoot = request.EntryPath;
                 itemPath = request.dnq;
                 targetName = request.dnr;
                 createFolder = request.IsCreateTopLevelFolder;
@@ -440,7 +440,7 @@ namespace DocumentImport
                         // replaced with the result computed from the source root and this path.
                         if (!ImportSettings.dkw.dgc)
                         {
-                            isAtLevel = IsFolderAtLevel(request.dns, request.dnq, ImportSettings.dkw.dgd);
+                            isAtLevel = IsFolderAtLevel(request.EntryPath, request.dnq, ImportSettings.dkw.dgd);
                         }
                         if (ProcessFolderEntry(folderSource, itemPath, sourceRoot, jobIndex, isNewItem, request.dnz, isAtLevel))
                         {
@@ -536,7 +536,7 @@ namespace DocumentImport
                                         FolderImportRequest childRequest = new FolderImportRequest();
                                         childRequest.dnq = file;
                                         childRequest.dnr = targetName;
-                                        childRequest.dns = sourceRoot;
+                                        childRequest.EntryPath = sourceRoot;
                                         // FilesOnly passes createFolder = false to every
                                         // descendant, so all files in the tree land in one target
                                         // folder while subfolders are still walked.
@@ -570,7 +570,7 @@ namespace DocumentImport
                                                 FolderImportRequest pendingRequest = new FolderImportRequest();
                                                 pendingRequest.dnq = pendingPath;
                                                 pendingRequest.dnr = targetName;
-                                                pendingRequest.dns = sourceRoot;
+                                                pendingRequest.EntryPath = sourceRoot;
                                                 pendingRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                                 pendingRequest.dnx = jobIndex;
                                                 pendingRequest.RelativePath = childTargetUrl;
@@ -702,7 +702,7 @@ namespace DocumentImport
                                         FolderImportRequest subRequest = new FolderImportRequest();
                                         subRequest.dnq = subFolder;
                                         subRequest.dnr = targetName;
-                                        subRequest.dns = sourceRoot;
+                                        subRequest.EntryPath = sourceRoot;
                                         subRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                         subRequest.dnx = jobIndex;
                                         subRequest.RelativePath = subTargetUrl;
