@@ -51,7 +51,7 @@ namespace DocumentImport
             {
                 request = item;
                 sourceRoot = request.EntryPath;
-                itemPath = request.dnq;
+                itemPath = request.SourcePath;
                 targetName = request.dnr;
                 createFolder = request.IsCreateTopLevelFolder;
                 jobIndex = request.dnx;
@@ -440,7 +440,7 @@ namespace DocumentImport
                         // replaced with the result computed from the source root and this path.
                         if (!ImportSettings.dkw.dgc)
                         {
-                            isAtLevel = IsFolderAtLevel(request.EntryPath, request.dnq, ImportSettings.dkw.dgd);
+                            isAtLevel = IsFolderAtLevel(request.EntryPath, request.SourcePath, ImportSettings.dkw.dgd);
                         }
                         if (ProcessFolderEntry(folderSource, itemPath, sourceRoot, jobIndex, isNewItem, request.dnz, isAtLevel))
                         {
@@ -534,7 +534,7 @@ namespace DocumentImport
                                     foreach (string file in files)
                                     {
                                         FolderImportRequest childRequest = new FolderImportRequest();
-                                        childRequest.dnq = file;
+                                        childRequest.SourcePath = file;
                                         childRequest.dnr = targetName;
                                         childRequest.EntryPath = sourceRoot;
                                         // FilesOnly passes createFolder = false to every
@@ -568,7 +568,7 @@ namespace DocumentImport
                                             foreach (string pendingPath in pending)
                                             {
                                                 FolderImportRequest pendingRequest = new FolderImportRequest();
-                                                pendingRequest.dnq = pendingPath;
+                                                pendingRequest.SourcePath = pendingPath;
                                                 pendingRequest.dnr = targetName;
                                                 pendingRequest.EntryPath = sourceRoot;
                                                 pendingRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
@@ -700,7 +700,7 @@ namespace DocumentImport
                                             continue;
                                         }
                                         FolderImportRequest subRequest = new FolderImportRequest();
-                                        subRequest.dnq = subFolder;
+                                        subRequest.SourcePath = subFolder;
                                         subRequest.dnr = targetName;
                                         subRequest.EntryPath = sourceRoot;
                                         subRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
