@@ -625,7 +625,7 @@ namespace DocumentImport
                 request = e;
                 quoteValue = request.NewName;
                 resultSet = ResultStream;
-                folderPath = request.dnr;
+                folderPath = request.DestinationPath;
                 relativePath = GetRelativeFolderPath(resultSet,folderPath);
                 properties = FindRecordFields(folderPath,folderPath,request.dnx,true);
                 existingItem = resultSet.GetFile(relativePath);
@@ -641,7 +641,7 @@ namespace DocumentImport
                         {
                             ActivityRecord record = new ActivityRecord();
                             record.dmo = DateTime.Now;
-                            record.DestinationPath = request.dnr;
+                            record.DestinationPath = request.DestinationPath;
                             record.EntryIndex = request.dnx;
                             record.Remarks = "";
                             record.IivpQ = -200;

@@ -52,7 +52,7 @@ namespace DocumentImport
                 request = item;
                 sourceRoot = request.EntryPath;
                 itemPath = request.SourcePath;
-                targetName = request.dnr;
+                targetName = request.DestinationPath;
                 createFolder = request.IsCreateTopLevelFolder;
                 jobIndex = request.dnx;
                 targetUrl = request.RelativePath;
@@ -535,7 +535,7 @@ namespace DocumentImport
                                     {
                                         FolderImportRequest childRequest = new FolderImportRequest();
                                         childRequest.SourcePath = file;
-                                        childRequest.dnr = targetName;
+                                        childRequest.DestinationPath = targetName;
                                         childRequest.EntryPath = sourceRoot;
                                         // FilesOnly passes createFolder = false to every
                                         // descendant, so all files in the tree land in one target
@@ -569,7 +569,7 @@ namespace DocumentImport
                                             {
                                                 FolderImportRequest pendingRequest = new FolderImportRequest();
                                                 pendingRequest.SourcePath = pendingPath;
-                                                pendingRequest.dnr = targetName;
+                                                pendingRequest.DestinationPath = targetName;
                                                 pendingRequest.EntryPath = sourceRoot;
                                                 pendingRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                                 pendingRequest.dnx = jobIndex;
@@ -701,7 +701,7 @@ namespace DocumentImport
                                         }
                                         FolderImportRequest subRequest = new FolderImportRequest();
                                         subRequest.SourcePath = subFolder;
-                                        subRequest.dnr = targetName;
+                                        subRequest.DestinationPath = targetName;
                                         subRequest.EntryPath = sourceRoot;
                                         subRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
                                         subRequest.dnx = jobIndex;
