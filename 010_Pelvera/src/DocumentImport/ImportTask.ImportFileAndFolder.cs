@@ -627,7 +627,7 @@ namespace DocumentImport
                 resultSet = ResultStream;
                 folderPath = request.DestinationPath;
                 relativePath = GetRelativeFolderPath(resultSet,folderPath);
-                properties = FindRecordFields(folderPath,folderPath,request.dnx,true);
+                properties = FindRecordFields(folderPath,folderPath,request.EntryIndex,true);
                 existingItem = resultSet.GetFile(relativePath);
                 // A folder is created when the lookup finds nothing; an existing one is updated in
                 // place.
@@ -642,7 +642,7 @@ namespace DocumentImport
                             ActivityRecord record = new ActivityRecord();
                             record.dmo = DateTime.Now;
                             record.DestinationPath = request.DestinationPath;
-                            record.EntryIndex = request.dnx;
+                            record.EntryIndex = request.EntryIndex;
                             record.Remarks = "";
                             record.IivpQ = -200;
                             record.dmq = Resources.Messages.bpp();
@@ -657,10 +657,10 @@ namespace DocumentImport
                             }
                             UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.GetFullUrl(), InputPath);
                             WriteMainEntry(record);
-                            ScanFolderWithFilter(e.dnx, resultSet.GetFullUrl(), "", folderSource.GetFullUrl(), "");
+                            ScanFolderWithFilter(e.EntryIndex, resultSet.GetFullUrl(), "", folderSource.GetFullUrl(), "");
                             return;
                         }
-                        ImportFolderItems(folderSource, request.dnx, properties, quoteValue, request.dob);  
+                        ImportFolderItems(folderSource, request.EntryIndex, properties, quoteValue, request.dob);  
                     } 
                     catch (Exception createEx) {
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bpq(), new object[] { folderPath, createEx.Message });
@@ -668,7 +668,7 @@ namespace DocumentImport
                 }
                 else {
                     try {
-                       ImportFolderItems(existingItem, request.dnx, properties, quoteValue,request.dob);
+                       ImportFolderItems(existingItem, request.EntryIndex, properties, quoteValue,request.dob);
                     }
                     catch (Exception existingEx) {
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bpr(), new object[] { folderPath, existingEx.Message });

@@ -54,7 +54,7 @@ namespace DocumentImport
                 itemPath = request.SourcePath;
                 targetName = request.DestinationPath;
                 createFolder = request.IsCreateTopLevelFolder;
-                jobIndex = request.dnx;
+                jobIndex = request.EntryIndex;
                 targetUrl = request.RelativePath;
                 traversal = request.FolderImportOption;
                 isRootItem = request.dnz;
@@ -541,7 +541,7 @@ namespace DocumentImport
                                         // descendant, so all files in the tree land in one target
                                         // folder while subfolders are still walked.
                                         childRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
-                                        childRequest.dnx = jobIndex;
+                                        childRequest.EntryIndex = jobIndex;
                                         childRequest.RelativePath = childTargetUrl;
                                         childRequest.FolderImportOption = traversal;
                                         childRequest.ParentFolder = parentSource;
@@ -572,7 +572,7 @@ namespace DocumentImport
                                                 pendingRequest.DestinationPath = targetName;
                                                 pendingRequest.EntryPath = sourceRoot;
                                                 pendingRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
-                                                pendingRequest.dnx = jobIndex;
+                                                pendingRequest.EntryIndex = jobIndex;
                                                 pendingRequest.RelativePath = childTargetUrl;
                                                 pendingRequest.FolderImportOption = traversal;
                                                 pendingRequest.ParentFolder = parentSource;
@@ -704,7 +704,7 @@ namespace DocumentImport
                                         subRequest.DestinationPath = targetName;
                                         subRequest.EntryPath = sourceRoot;
                                         subRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
-                                        subRequest.dnx = jobIndex;
+                                        subRequest.EntryIndex = jobIndex;
                                         subRequest.RelativePath = subTargetUrl;
                                         // CanAllowDocumentSet only stays true down the tree while every ancestor
                                         // passed it on, and it is turned off permanently once
