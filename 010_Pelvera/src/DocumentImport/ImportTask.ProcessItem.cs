@@ -57,7 +57,7 @@ namespace DocumentImport
                 jobIndex = request.EntryIndex;
                 targetUrl = request.RelativePath;
                 traversal = request.FolderImportOption;
-                isRootItem = request.dnz;
+                isRootItem = request.IsEntry;
                 parentSource = request.ParentFolder;
                 renamePattern = request.NewName;
                 extraFolders = request.NewFolder;
@@ -442,7 +442,7 @@ namespace DocumentImport
                         {
                             isAtLevel = IsFolderAtLevel(request.EntryPath, request.SourcePath, ImportSettings.dkw.dgd);
                         }
-                        if (ProcessFolderEntry(folderSource, itemPath, sourceRoot, jobIndex, isNewItem, request.dnz, isAtLevel))
+                        if (ProcessFolderEntry(folderSource, itemPath, sourceRoot, jobIndex, isNewItem, request.IsEntry, isAtLevel))
                         {
                             try
                             {
@@ -545,7 +545,7 @@ namespace DocumentImport
                                         childRequest.RelativePath = childTargetUrl;
                                         childRequest.FolderImportOption = traversal;
                                         childRequest.ParentFolder = parentSource;
-                                        childRequest.dnz = false;
+                                        childRequest.IsEntry = false;
                                         ProcessItem(childRequest, isAtLevel);
                                         // ClearProperties runs after each child because
                                         // LoadFileProperties keeps per-file state on this
@@ -576,7 +576,7 @@ namespace DocumentImport
                                                 pendingRequest.RelativePath = childTargetUrl;
                                                 pendingRequest.FolderImportOption = traversal;
                                                 pendingRequest.ParentFolder = parentSource;
-                                                pendingRequest.dnz = false;
+                                                pendingRequest.IsEntry = false;
                                                 ProcessItem(pendingRequest, isAtLevel);
                                                 ClearProperties();
                                             }
@@ -686,7 +686,7 @@ namespace DocumentImport
                                     // isAtLevel is only reset for non-root folders, so the root's
                                     // direct subfolders see the value computed for it and deeper
                                     // levels see false.
-                                    if (!request.dnz)
+                                    if (!request.IsEntry)
                                     {
                                         if (isAtLevel)
                                         {
@@ -712,7 +712,7 @@ namespace DocumentImport
                                         subRequest.CanAllowDocumentSet = item.CanAllowDocumentSet && inheritFlag;
                                         subRequest.FolderImportOption = traversal;
                                         subRequest.ParentFolder = parentSource;
-                                        subRequest.dnz = false;
+                                        subRequest.IsEntry = false;
                                         ProcessItem(subRequest, isAtLevel);
                                         ClearProperties();
                                     }
