@@ -43,7 +43,7 @@ namespace DocumentImport
                   // Column mappings are reset for every call, so mappings from a previous item
                   // never carry over.
                   ColumnMappings = new Dictionary<string, string>();
-                  sourcePath = e.dnk;
+                  sourcePath = e.SourcePath;
                 targetName = e.EntryPath;
                   properties = e.rDkQt;
                 itemId = e.dnm;

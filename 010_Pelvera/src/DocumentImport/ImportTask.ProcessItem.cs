@@ -171,7 +171,7 @@ namespace DocumentImport
                                         string segmentPath = targetUrl + Messages.Й() + segmentName;
                                         DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
-                                        segmentRequest.dnk = itemPath;
+                                        segmentRequest.SourcePath = itemPath;
                                         segmentRequest.EntryPath = sourceRoot;
                                         segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.ParentList = ResultStream;
@@ -385,7 +385,7 @@ namespace DocumentImport
                                         targetFolderPath = targetUrl + Messages.Й() + segmentName;
                                         DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, targetFolderPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
-                                        segmentRequest.dnk = itemPath;
+                                        segmentRequest.SourcePath = itemPath;
                                         segmentRequest.EntryPath = sourceRoot;
                                         segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.ParentList = ResultStream;
@@ -451,7 +451,7 @@ namespace DocumentImport
                                     if (createFolder)
                                     {
                                         FileImportRequest folderRequest = new FileImportRequest();
-                                        folderRequest.dnk = itemPath;
+                                        folderRequest.SourcePath = itemPath;
                                         folderRequest.EntryPath = sourceRoot;
                                         folderRequest.ParentFolder = parentSource;
                                         folderRequest.ParentList = ResultStream;
@@ -768,7 +768,7 @@ namespace DocumentImport
                                     DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                     fields = FindRecordFields(itemPath, sourceRoot, jobIndex, true);
                                     FileImportRequest segmentRequest = new FileImportRequest();
-                                    segmentRequest.dnk = itemPath;
+                                    segmentRequest.SourcePath = itemPath;
                                     segmentRequest.EntryPath = sourceRoot;
                                     segmentRequest.ParentFolder = parentSource;
                                     segmentRequest.ParentList = ResultStream;
