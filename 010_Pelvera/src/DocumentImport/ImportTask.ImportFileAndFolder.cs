@@ -46,7 +46,7 @@ namespace DocumentImport
                   sourcePath = e.SourcePath;
                 targetName = e.EntryPath;
                   properties = e.rDkQt;
-                itemId = e.dnm;
+                itemId = e.EntryIndex;
                   parentSet = e.ParentList;
                 parentSource = e.ParentFolder;
                 targetSource = e.dno;

@@ -176,7 +176,7 @@ namespace DocumentImport
                                         segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.ParentList = ResultStream;
                                         segmentRequest.dno = segmentSource;
-                                        segmentRequest.dnm = jobIndex;
+                                        segmentRequest.EntryIndex = jobIndex;
                                         segmentRequest.IsCreateAsDocumentSet = isLast;
                                         segmentRequest.IsNewFolder = true;
                                         segmentRequest.IsUpdateMetadata = false;
@@ -390,7 +390,7 @@ namespace DocumentImport
                                         segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.ParentList = ResultStream;
                                         segmentRequest.dno = segmentSource;
-                                        segmentRequest.dnm = jobIndex;
+                                        segmentRequest.EntryIndex = jobIndex;
                                         segmentRequest.IsCreateAsDocumentSet = false;
                                         segmentRequest.IsNewFolder = true;
                                         segmentRequest.IsUpdateMetadata = false;
@@ -456,7 +456,7 @@ namespace DocumentImport
                                         folderRequest.ParentFolder = parentSource;
                                         folderRequest.ParentList = ResultStream;
                                         folderRequest.dno = folderSource;
-                                        folderRequest.dnm = jobIndex;
+                                        folderRequest.EntryIndex = jobIndex;
                                         // When the value reported by this remote object is above
                                         // 2, the folder inherits IsCreateAsDocumentSet from the request. At 2 or
                                         // below, IsCreateAsDocumentSet is always set to true.
@@ -773,7 +773,7 @@ namespace DocumentImport
                                     segmentRequest.ParentFolder = parentSource;
                                     segmentRequest.ParentList = ResultStream;
                                     segmentRequest.dno = segmentSource;
-                                    segmentRequest.dnm = jobIndex;
+                                    segmentRequest.EntryIndex = jobIndex;
                                     segmentRequest.IsCreateAsDocumentSet = isLast;
                                     segmentRequest.IsNewFolder = true;
                                     segmentRequest.IsUpdateMetadata = hasSegment;
