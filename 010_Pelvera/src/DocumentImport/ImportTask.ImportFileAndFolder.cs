@@ -49,7 +49,7 @@ namespace DocumentImport
                 itemId = e.EntryIndex;
                   parentSet = e.ParentList;
                 parentSource = e.ParentFolder;
-                targetSource = e.dno;
+                targetSource = e.Folder;
                   isRetry = e.IsNewFolder;
                   useTemplate = e.IsCreateAsDocumentSet;
                   forceCreate = e.IsUpdateMetadata;

@@ -175,7 +175,7 @@ namespace DocumentImport
                                         segmentRequest.EntryPath = sourceRoot;
                                         segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.ParentList = ResultStream;
-                                        segmentRequest.dno = segmentSource;
+                                        segmentRequest.Folder = segmentSource;
                                         segmentRequest.EntryIndex = jobIndex;
                                         segmentRequest.IsCreateAsDocumentSet = isLast;
                                         segmentRequest.IsNewFolder = true;
@@ -389,7 +389,7 @@ namespace DocumentImport
                                         segmentRequest.EntryPath = sourceRoot;
                                         segmentRequest.ParentFolder = parentSource;
                                         segmentRequest.ParentList = ResultStream;
-                                        segmentRequest.dno = segmentSource;
+                                        segmentRequest.Folder = segmentSource;
                                         segmentRequest.EntryIndex = jobIndex;
                                         segmentRequest.IsCreateAsDocumentSet = false;
                                         segmentRequest.IsNewFolder = true;
@@ -455,7 +455,7 @@ namespace DocumentImport
                                         folderRequest.EntryPath = sourceRoot;
                                         folderRequest.ParentFolder = parentSource;
                                         folderRequest.ParentList = ResultStream;
-                                        folderRequest.dno = folderSource;
+                                        folderRequest.Folder = folderSource;
                                         folderRequest.EntryIndex = jobIndex;
                                         // When the value reported by this remote object is above
                                         // 2, the folder inherits IsCreateAsDocumentSet from the request. At 2 or
@@ -772,7 +772,7 @@ namespace DocumentImport
                                     segmentRequest.EntryPath = sourceRoot;
                                     segmentRequest.ParentFolder = parentSource;
                                     segmentRequest.ParentList = ResultStream;
-                                    segmentRequest.dno = segmentSource;
+                                    segmentRequest.Folder = segmentSource;
                                     segmentRequest.EntryIndex = jobIndex;
                                     segmentRequest.IsCreateAsDocumentSet = isLast;
                                     segmentRequest.IsNewFolder = true;
