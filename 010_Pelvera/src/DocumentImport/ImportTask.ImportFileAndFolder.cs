@@ -80,17 +80,17 @@ namespace DocumentImport
                                 record.dmq = Resources.Messages.bpz();
                                 // The status is set to 20 and then overwritten with 8 because
                                 // IncludeHeaders is already known to be true here.
-                                record.IivpQ = 20;
+                                record.Result = 20;
                                 if (IncludeHeaders)
                                 {
                                     record.Remarks = record.dmq;
-                                    record.IivpQ = 8;
+                                    record.Result = 8;
                                 }
                                 WriteMainEntry(record);
                             }
                         }
                         else {
-                            record.IivpQ = 1;
+                            record.Result = 1;
                             RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                             WriteMainEntry(record);
                         }
@@ -380,24 +380,24 @@ namespace DocumentImport
                         if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && useTemplate != false) {
                               if (assigned) {
                                   record.dmq = Resources.Messages.bql();
-                                record.IivpQ = 1;
+                                record.Result = 1;
                             }
                             else {
                                 record.dmq = Resources.Messages.bqm();
                                 record.Remarks = string.Empty;
                                 record.fpE = string.Empty;
-                                record.IivpQ = 20;
+                                record.Result = 20;
                             }
                         }
                         else if (folderCreated) {
                             record.dmq = Resources.Messages.bqn();
-                              record.IivpQ = 1;
+                              record.Result = 1;
                         }
                         else {
                             record.dmq = Resources.Messages.bpz();
                             record.Remarks = string.Empty;
                             record.fpE = string.Empty;
-                            record.IivpQ = 20;
+                            record.Result = 20;
                         }
                         // Permissions are mapped from NTFS only on server versions above 1. A
                         // retry skips it so permissions are not applied twice.
@@ -429,7 +429,7 @@ namespace DocumentImport
                     else {
                         // A failure is recorded with status -1. A retry is rescanned without a
                         // path or error, so it is not logged twice as the same failure.
-                        record.IivpQ = -1;
+                        record.Result = -1;
                         record.dmq = Resources.Messages.bqq();
                         if (errorText!=string.Empty) {
                             record.Remarks = CombinePath(errorText, FilterExpression);
@@ -570,7 +570,7 @@ namespace DocumentImport
                 record.dmo = DateTime.Now;
                 record.dmi = e.dna;
                 record.DestinationPath= e.dnb;
-                record.IivpQ = -10;
+                record.Result = -10;
                 if(IncludeHeaders)
                 {
                     record.dmq = Resources.Messages.bfq();
@@ -644,7 +644,7 @@ namespace DocumentImport
                             record.DestinationPath = request.DestinationPath;
                             record.EntryIndex = request.EntryIndex;
                             record.Remarks = "";
-                            record.IivpQ = -200;
+                            record.Result = -200;
                             record.dmq = Resources.Messages.bpp();
                             if (IncludeHeaders)
                             {

@@ -314,7 +314,7 @@ namespace DocumentImport
                                 {
                                     // Code -2 is shared by the extension, size and quota skips.
                                     // Only Remarks tells the three apart.
-                                    record.IivpQ = -2;
+                                    record.Result = -2;
                                     if (IncludeHeaders)
                                     {
                                         record.dmq = Resources.Messages.bfq();
@@ -349,7 +349,7 @@ namespace DocumentImport
                                 {
                                     if ((maxSizeMb * 1024) < sizeKb)
                                     {
-                                        record.IivpQ = -2;
+                                        record.Result = -2;
                                         if (IncludeHeaders)
                                         {
                                             record.dmq = Resources.Messages.bfq();
@@ -385,7 +385,7 @@ namespace DocumentImport
                                 var quotaExceeded = QuotaController.MaximumFileUploadLimitViolated(requiredBytes, true);
                                 if (quotaExceeded)
                                 {
-                                    record.IivpQ = -2;
+                                    record.Result = -2;
                                     if (IncludeHeaders)
                                     {
                                         record.dmq = Resources.Messages.bfq();
@@ -429,12 +429,12 @@ namespace DocumentImport
                             }
                         }
 
-                        record.IivpQ = 20;
+                        record.Result = 20;
                         record.dmq = Resources.Messages.byc();
                         if (IncludeHeaders)
                         {
                             record.Remarks = record.dmq;
-                            record.IivpQ = 8;
+                            record.Result = 8;
                         }
 
                         record.dmo = System.DateTime.Now;
@@ -463,7 +463,7 @@ namespace DocumentImport
                         }
 
                         record.dmo = System.DateTime.Now;
-                        record.IivpQ = -7;
+                        record.Result = -7;
                         record.Remarks = Resources.Messages.bwj();
                         if (IncludeHeaders)
                         {
@@ -488,7 +488,7 @@ namespace DocumentImport
                             sizeKb = BytesToKilobytes((FileHelper.GetFileSize(path)));
                         }
 
-                        record.IivpQ = -8;
+                        record.Result = -8;
                         record.dmo = System.DateTime.Now;
 
                         if (IncludeHeaders)
@@ -617,7 +617,7 @@ namespace DocumentImport
                                     sizeKb = BytesToKilobytes((FileHelper.GetFileSize(path)));
                                 }
 
-                                record.IivpQ = -704;
+                                record.Result = -704;
                                 record.dmq = Resources.Messages.bxt();
                                 record.Remarks = ruleMessage;
                                 record.dmo = System.DateTime.Now;
@@ -631,7 +631,7 @@ namespace DocumentImport
                                     sizeKb = BytesToKilobytes((FileHelper.GetFileSize(path)));
                                 }
 
-                                record.IivpQ = 20;
+                                record.Result = 20;
                                 record.dmo = System.DateTime.Now;
                                 if ((ImportSettings.dkv.dih))
                                 {

@@ -125,7 +125,7 @@ namespace DocumentImport
                         targetFileName = BuildFileName(itemPath, fileName, renamePattern, nameArgument, fields, ref isValidName, ref rejectReason);
                         if (!isValidName)
                         {
-                            record.IivpQ = -41;
+                            record.Result = -41;
                             if (IncludeHeaders)
                             {
                                 record.dmq = Messages.bfq();
@@ -185,7 +185,7 @@ namespace DocumentImport
                                         // created stay on the target.
                                         if (!ImportFile(segmentRequest))
                                         {
-                                            record.IivpQ = -31;
+                                            record.Result = -31;
                                             record.Remarks = Messages.btt();
                                             if (IncludeHeaders)
                                             {
@@ -398,7 +398,7 @@ namespace DocumentImport
                                         // and its contents are not imported.
                                         if (!ImportFile(segmentRequest))
                                         {
-                                            record.IivpQ = -32;
+                                            record.Result = -32;
                                             record.Remarks = Messages.btt();
                                             if (IncludeHeaders)
                                             {
@@ -797,7 +797,7 @@ namespace DocumentImport
                     record.EntryIndex = jobIndex;
                     record.dmi = itemPath;
                     record.DestinationPath = targetName;
-                    record.IivpQ = -100;
+                    record.Result = -100;
                     if (IncludeHeaders)
                     {
                         statusMessage = Messages.buo();
