@@ -77,13 +77,13 @@ namespace DocumentImport
                             // is not listed twice.
                             if (!isRetry) {
                                 ScanFolderWithDepth(itemId,parentSet.GetFullUrl(),"","","");
-                                record.dmq = Resources.Messages.bpz();
+                                record.Status = Resources.Messages.bpz();
                                 // The status is set to 20 and then overwritten with 8 because
                                 // IncludeHeaders is already known to be true here.
                                 record.Result = 20;
                                 if (IncludeHeaders)
                                 {
-                                    record.Remarks = record.dmq;
+                                    record.Remarks = record.Status;
                                     record.Result = 8;
                                 }
                                 WriteMainEntry(record);
@@ -379,22 +379,22 @@ namespace DocumentImport
                         // gives 20 and clears messages, created gives 1, otherwise 20.
                         if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && useTemplate != false) {
                               if (assigned) {
-                                  record.dmq = Resources.Messages.bql();
+                                  record.Status = Resources.Messages.bql();
                                 record.Result = 1;
                             }
                             else {
-                                record.dmq = Resources.Messages.bqm();
+                                record.Status = Resources.Messages.bqm();
                                 record.Remarks = string.Empty;
                                 record.fpE = string.Empty;
                                 record.Result = 20;
                             }
                         }
                         else if (folderCreated) {
-                            record.dmq = Resources.Messages.bqn();
+                            record.Status = Resources.Messages.bqn();
                               record.Result = 1;
                         }
                         else {
-                            record.dmq = Resources.Messages.bpz();
+                            record.Status = Resources.Messages.bpz();
                             record.Remarks = string.Empty;
                             record.fpE = string.Empty;
                             record.Result = 20;
@@ -430,7 +430,7 @@ namespace DocumentImport
                         // A failure is recorded with status -1. A retry is rescanned without a
                         // path or error, so it is not logged twice as the same failure.
                         record.Result = -1;
-                        record.dmq = Resources.Messages.bqq();
+                        record.Status = Resources.Messages.bqq();
                         if (errorText!=string.Empty) {
                             record.Remarks = CombinePath(errorText, FilterExpression);
                         }
@@ -573,11 +573,11 @@ namespace DocumentImport
                 record.Result = -10;
                 if(IncludeHeaders)
                 {
-                    record.dmq = Resources.Messages.bfq();
+                    record.Status = Resources.Messages.bfq();
                 }
                 else
                 {
-                    record.dmq = Resources.Messages.bpw();
+                    record.Status = Resources.Messages.bpw();
                 }
                 record.Remarks = ex.Message;
                 WriteMainEntry(record);
@@ -645,15 +645,15 @@ namespace DocumentImport
                             record.EntryIndex = request.EntryIndex;
                             record.Remarks = "";
                             record.Result = -200;
-                            record.dmq = Resources.Messages.bpp();
+                            record.Status = Resources.Messages.bpp();
                             if (IncludeHeaders)
                             {
-                                record.dmq = Resources.Messages.bpp();
+                                record.Status = Resources.Messages.bpp();
                                 record.Remarks = Resources.Messages.bpp(); 
                             }
                             else
                             {
-                                record.dmq = Resources.Messages.bpp();
+                                record.Status = Resources.Messages.bpp();
                             }
                             UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.GetFullUrl(), InputPath);
                             WriteMainEntry(record);

@@ -317,11 +317,11 @@ namespace DocumentImport
                                     record.Result = -2;
                                     if (IncludeHeaders)
                                     {
-                                        record.dmq = Resources.Messages.bfq();
+                                        record.Status = Resources.Messages.bfq();
                                     }
                                     else
                                     {
-                                        record.dmq = Resources.Messages.bpw();
+                                        record.Status = Resources.Messages.bpw();
                                     }
 
                                     record.Remarks = Resources.Messages.bxv();
@@ -352,11 +352,11 @@ namespace DocumentImport
                                         record.Result = -2;
                                         if (IncludeHeaders)
                                         {
-                                            record.dmq = Resources.Messages.bfq();
+                                            record.Status = Resources.Messages.bfq();
                                         }
                                         else
                                         {
-                                            record.dmq = Resources.Messages.bpw();
+                                            record.Status = Resources.Messages.bpw();
                                         }
 
                                         record.Remarks = Resources.Messages.bxx();
@@ -388,11 +388,11 @@ namespace DocumentImport
                                     record.Result = -2;
                                     if (IncludeHeaders)
                                     {
-                                        record.dmq = Resources.Messages.bfq();
+                                        record.Status = Resources.Messages.bfq();
                                     }
                                     else
                                     {
-                                        record.dmq = Resources.Messages.bpw();
+                                        record.Status = Resources.Messages.bpw();
                                     }
 
                                     record.Remarks = Resources.Messages.bxz();
@@ -430,10 +430,10 @@ namespace DocumentImport
                         }
 
                         record.Result = 20;
-                        record.dmq = Resources.Messages.byc();
+                        record.Status = Resources.Messages.byc();
                         if (IncludeHeaders)
                         {
-                            record.Remarks = record.dmq;
+                            record.Remarks = record.Status;
                             record.Result = 8;
                         }
 
@@ -467,11 +467,11 @@ namespace DocumentImport
                         record.Remarks = Resources.Messages.bwj();
                         if (IncludeHeaders)
                         {
-                            record.dmq = Resources.Messages.bfq();
+                            record.Status = Resources.Messages.bfq();
                         }
                         else
                         {
-                            record.dmq = Resources.Messages.bpw();
+                            record.Status = Resources.Messages.bpw();
                         }
 
                         WriteMainEntry(record);
@@ -493,11 +493,11 @@ namespace DocumentImport
 
                         if (IncludeHeaders)
                         {
-                            record.dmq = Resources.Messages.byd();
+                            record.Status = Resources.Messages.byd();
                         }
                         else
                         {
-                            record.dmq = Resources.Messages.bpw();
+                            record.Status = Resources.Messages.bpw();
                         }
 
                         if (item.GetWeb().RequestManager.IsOffice365Site())
@@ -618,7 +618,7 @@ namespace DocumentImport
                                 }
 
                                 record.Result = -704;
-                                record.dmq = Resources.Messages.bxt();
+                                record.Status = Resources.Messages.bxt();
                                 record.Remarks = ruleMessage;
                                 record.dmo = System.DateTime.Now;
 
@@ -635,18 +635,18 @@ namespace DocumentImport
                                 record.dmo = System.DateTime.Now;
                                 if ((ImportSettings.dkv.dih))
                                 {
-                                    record.dmq = Resources.Messages.bfn();
+                                    record.Status = Resources.Messages.bfn();
                                     if (IncludeHeaders)
                                     {
-                                        record.Remarks = record.dmq;
+                                        record.Remarks = record.Status;
                                     }
                                 }
                                 else
                                 {
-                                    record.dmq = Resources.Messages.bfn();
+                                    record.Status = Resources.Messages.bfn();
                                     if (IncludeHeaders)
                                     {
-                                        record.Remarks = record.dmq;
+                                        record.Remarks = record.Status;
                                     }
                                 }
 

@@ -128,11 +128,11 @@ namespace DocumentImport
                             record.Result = -41;
                             if (IncludeHeaders)
                             {
-                                record.dmq = Messages.bfq();
+                                record.Status = Messages.bfq();
                             }
                             else
                             {
-                                record.dmq = Messages.bpw();
+                                record.Status = Messages.bpw();
                             }
                             record.Remarks = rejectReason;
                             RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
@@ -189,11 +189,11 @@ namespace DocumentImport
                                             record.Remarks = Messages.btt();
                                             if (IncludeHeaders)
                                             {
-                                                record.dmq = Messages.bfq();
+                                                record.Status = Messages.bfq();
                                             }
                                             else
                                             {
-                                                record.dmq = Messages.bpw();
+                                                record.Status = Messages.bpw();
                                             }
                                             RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
                                             WriteMainEntry(record);
@@ -402,11 +402,11 @@ namespace DocumentImport
                                             record.Remarks = Messages.btt();
                                             if (IncludeHeaders)
                                             {
-                                                record.dmq = Messages.bfr();
+                                                record.Status = Messages.bfr();
                                             }
                                             else
                                             {
-                                                record.dmq = Messages.bud();
+                                                record.Status = Messages.bud();
                                             }
                                             ScanFolderWithFilter(jobIndex, ResultStream.GetFullUrl(), itemPath, segmentSource.GetFullUrl(), "");
                                             WriteMainEntry(record);
@@ -808,7 +808,7 @@ namespace DocumentImport
                         statusMessage = Messages.buq();
                         detailMessage = Messages.bup();
                     }
-                    record.dmq = statusMessage;
+                    record.Status = statusMessage;
                     record.Remarks = detailMessage;
                     record.dmo = DateTime.Now;
                     RejectedCount++;
