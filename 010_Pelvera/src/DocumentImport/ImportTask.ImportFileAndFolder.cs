@@ -568,7 +568,7 @@ namespace DocumentImport
                 // report.
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
-                record.dmi = e.dna;
+                record.SourcePath = e.dna;
                 record.DestinationPath= e.dnb;
                 record.Result = -10;
                 if(IncludeHeaders)

@@ -31,7 +31,7 @@ namespace DocumentImport
             {
                 item = fileItem;
                 record = new ActivityRecord();
-                record.dmi = filePath;
+                record.SourcePath = filePath;
                 record.DestinationPath = item.GetFullUrl();
                 record.EntryIndex = id;
                 // The change-window filter runs only when IncludeAdded is on and the task type is

@@ -65,7 +65,7 @@ namespace DocumentImport
                 itemTag = request.DocumentVersion;
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
-                record.dmi = itemPath;
+                record.SourcePath = itemPath;
                 record.DestinationPath = targetName;
                 record.EntryIndex = jobIndex;
                 record.dmu = isRootItem;
@@ -795,7 +795,7 @@ namespace DocumentImport
                     // A path that is neither a file, nor a folder, nor blank is counted as
                     // rejected with -100 and logged with a fixed reason.
                     record.EntryIndex = jobIndex;
-                    record.dmi = itemPath;
+                    record.SourcePath = itemPath;
                     record.DestinationPath = targetName;
                     record.Result = -100;
                     if (IncludeHeaders)
