@@ -54,7 +54,7 @@ namespace DocumentImport
                   useTemplate = e.IsCreateAsDocumentSet;
                   forceCreate = e.IsUpdateMetadata;
                 isTopLevel = e.IsEntry;
-                context.dna = sourcePath;
+                context.SourcePath = sourcePath;
                 context.dnc = targetName;
                 context.Vw6CRZ = properties;
                 context.dne = itemId;
@@ -486,7 +486,7 @@ namespace DocumentImport
                 itemId = context.dne;
                 session = context.SPBD7;
                 fileSize = context.FileSizeKb;
-                itemName = context.dna;
+                itemName = context.SourcePath;
                 filePath = context.dnd;
                 fileItem = session as FileItem;
                 parentSet = fileItem.GetList();
@@ -568,7 +568,7 @@ namespace DocumentImport
                 // report.
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
-                record.SourcePath = e.dna;
+                record.SourcePath = e.SourcePath;
                 record.DestinationPath= e.dnb;
                 record.Result = -10;
                 if(IncludeHeaders)

@@ -267,7 +267,7 @@ namespace DocumentImport
                         // BuildFileName.
                         targetFilePath = targetUrl + Messages.Й() + targetFileName;
                         fileItem = ResultStream.r0cFN(targetFileName, targetFilePath);
-                        context.dna = itemPath;
+                        context.SourcePath = itemPath;
                         context.dnb = targetName;
                         context.dnd = targetFilePath;
                         context.dnc = sourceRoot;
