@@ -569,7 +569,7 @@ namespace DocumentImport
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
                 record.SourcePath = e.SourcePath;
-                record.DestinationPath= e.dnb;
+                record.DestinationPath= e.DestinationPath;
                 record.Result = -10;
                 if(IncludeHeaders)
                 {

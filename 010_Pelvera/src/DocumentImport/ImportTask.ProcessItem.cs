@@ -268,7 +268,7 @@ namespace DocumentImport
                         targetFilePath = targetUrl + Messages.Й() + targetFileName;
                         fileItem = ResultStream.r0cFN(targetFileName, targetFilePath);
                         context.SourcePath = itemPath;
-                        context.dnb = targetName;
+                        context.DestinationPath = targetName;
                         context.dnd = targetFilePath;
                         context.dnc = sourceRoot;
                         context.dne = jobIndex;
