@@ -487,7 +487,7 @@ namespace DocumentImport
                 session = context.SPBD7;
                 fileSize = context.FileSizeKb;
                 itemName = context.SourcePath;
-                filePath = context.dnd;
+                filePath = context.RelativePath;
                 fileItem = session as FileItem;
                 parentSet = fileItem.GetList();
                 // When the file limit is reached, the item is logged and skipped, and

@@ -269,7 +269,7 @@ namespace DocumentImport
                         fileItem = ResultStream.r0cFN(targetFileName, targetFilePath);
                         context.SourcePath = itemPath;
                         context.DestinationPath = targetName;
-                        context.dnd = targetFilePath;
+                        context.RelativePath = targetFilePath;
                         context.dnc = sourceRoot;
                         context.dne = jobIndex;
                         context.SPBD7 = fileItem;
