@@ -55,7 +55,7 @@ namespace DocumentImport
                   forceCreate = e.IsUpdateMetadata;
                 isTopLevel = e.IsEntry;
                 context.SourcePath = sourcePath;
-                context.dnc = targetName;
+                context.EntryPath = targetName;
                 context.Vw6CRZ = properties;
                 context.dne = itemId;
                 context.SPBD7 = targetSource;

@@ -270,7 +270,7 @@ namespace DocumentImport
                         context.SourcePath = itemPath;
                         context.DestinationPath = targetName;
                         context.RelativePath = targetFilePath;
-                        context.dnc = sourceRoot;
+                        context.EntryPath = sourceRoot;
                         context.dne = jobIndex;
                         context.SPBD7 = fileItem;
                         context.dng = record;
