@@ -57,7 +57,7 @@ namespace DocumentImport
                 context.SourcePath = sourcePath;
                 context.EntryPath = targetName;
                 context.Vw6CRZ = properties;
-                context.dne = itemId;
+                context.EntryIndex = itemId;
                 context.SPBD7 = targetSource;
                 context.ParentFolder = parentSource;
                 context.dnf = isAsync;
@@ -483,7 +483,7 @@ namespace DocumentImport
             try
             {
                 context = e;
-                itemId = context.dne;
+                itemId = context.EntryIndex;
                 session = context.SPBD7;
                 fileSize = context.FileSizeKb;
                 itemName = context.SourcePath;
@@ -587,7 +587,7 @@ namespace DocumentImport
             }
             if(IncludeHeaders)
             {
-                ReportProgress(Resources.Messages.bpx(), context.dne, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
+                ReportProgress(Resources.Messages.bpx(), context.EntryIndex, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 
             }
             else
@@ -705,7 +705,7 @@ namespace DocumentImport
                 properties = fields;
                 if (CanImportFiles) {
                     ImportContext context = new ImportContext();
-                    context.dne = itemId;
+                    context.EntryIndex = itemId;
                     context.SPBD7 = session;
                     context.Vw6CRZ = properties;
                     context.dnf = isAsync;

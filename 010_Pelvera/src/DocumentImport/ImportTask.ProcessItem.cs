@@ -271,7 +271,7 @@ namespace DocumentImport
                         context.DestinationPath = targetName;
                         context.RelativePath = targetFilePath;
                         context.EntryPath = sourceRoot;
-                        context.dne = jobIndex;
+                        context.EntryIndex = jobIndex;
                         context.SPBD7 = fileItem;
                         context.dng = record;
                         context.FileSizeKb = fileSizeKb;
