@@ -58,7 +58,7 @@ namespace DocumentImport
                 context.EntryPath = targetName;
                 context.Vw6CRZ = properties;
                 context.EntryIndex = itemId;
-                context.SPBD7 = targetSource;
+                context.RemoteObject = targetSource;
                 context.ParentFolder = parentSource;
                 context.dnf = isAsync;
                 context.dnh = isTopLevel;
@@ -484,7 +484,7 @@ namespace DocumentImport
             {
                 context = e;
                 itemId = context.EntryIndex;
-                session = context.SPBD7;
+                session = context.RemoteObject;
                 fileSize = context.FileSizeKb;
                 itemName = context.SourcePath;
                 filePath = context.RelativePath;
@@ -546,7 +546,7 @@ namespace DocumentImport
                 }
                 // The context points at the renamed item so the check-in and the upload target the
                 // free name.
-                context.SPBD7 = fileItem;
+                context.RemoteObject = fileItem;
                 outcome = ProcessCheckIn(context); 
                 if (outcome.LV1Y6)
                 {
@@ -706,7 +706,7 @@ namespace DocumentImport
                 if (CanImportFiles) {
                     ImportContext context = new ImportContext();
                     context.EntryIndex = itemId;
-                    context.SPBD7 = session;
+                    context.RemoteObject = session;
                     context.Vw6CRZ = properties;
                     context.dnf = isAsync;
                     ImportOutcome outcome = ProcessCheckIn(context);

@@ -272,7 +272,7 @@ namespace DocumentImport
                         context.RelativePath = targetFilePath;
                         context.EntryPath = sourceRoot;
                         context.EntryIndex = jobIndex;
-                        context.SPBD7 = fileItem;
+                        context.RemoteObject = fileItem;
                         context.dng = record;
                         context.FileSizeKb = fileSizeKb;
                         context.Vw6CRZ = fields;
