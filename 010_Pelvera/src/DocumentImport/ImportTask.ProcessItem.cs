@@ -273,7 +273,7 @@ namespace DocumentImport
                         context.EntryPath = sourceRoot;
                         context.EntryIndex = jobIndex;
                         context.RemoteObject = fileItem;
-                        context.dng = record;
+                        context.Tracker = record;
                         context.FileSizeKb = fileSizeKb;
                         context.Vw6CRZ = fields;
                         context.dnf = isAsync;
