@@ -56,7 +56,7 @@ namespace DocumentImport
                 isTopLevel = e.IsEntry;
                 context.SourcePath = sourcePath;
                 context.EntryPath = targetName;
-                context.Vw6CRZ = properties;
+                context.Values = properties;
                 context.EntryIndex = itemId;
                 context.RemoteObject = targetSource;
                 context.ParentFolder = parentSource;
@@ -707,7 +707,7 @@ namespace DocumentImport
                     ImportContext context = new ImportContext();
                     context.EntryIndex = itemId;
                     context.RemoteObject = session;
-                    context.Vw6CRZ = properties;
+                    context.Values = properties;
                     context.dnf = isAsync;
                     ImportOutcome outcome = ProcessCheckIn(context);
                     // An exact type match is used, so subclasses of FileItem or DocumentSource

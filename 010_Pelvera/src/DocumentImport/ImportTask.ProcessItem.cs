@@ -275,7 +275,7 @@ namespace DocumentImport
                         context.RemoteObject = fileItem;
                         context.Tracker = record;
                         context.FileSizeKb = fileSizeKb;
-                        context.Vw6CRZ = fields;
+                        context.Values = fields;
                         context.dnf = isAsync;
                         context.ParentFolder = parentSource;
                         context.dnh = isRootItem;
