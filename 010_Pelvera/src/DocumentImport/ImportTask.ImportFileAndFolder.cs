@@ -60,7 +60,7 @@ namespace DocumentImport
                 context.EntryIndex = itemId;
                 context.RemoteObject = targetSource;
                 context.ParentFolder = parentSource;
-                context.dnf = isAsync;
+                context.DoNotImportWithErrors = isAsync;
                 context.dnh = isTopLevel;
                 // Everything below depends on this check-in outcome; when LV1Y6 is false nothing
                 // is written and success stays false.
@@ -708,7 +708,7 @@ namespace DocumentImport
                     context.EntryIndex = itemId;
                     context.RemoteObject = session;
                     context.Values = properties;
-                    context.dnf = isAsync;
+                    context.DoNotImportWithErrors = isAsync;
                     ImportOutcome outcome = ProcessCheckIn(context);
                     // An exact type match is used, so subclasses of FileItem or DocumentSource
                     // fall through and are not processed.

@@ -276,7 +276,7 @@ namespace DocumentImport
                         context.Tracker = record;
                         context.FileSizeKb = fileSizeKb;
                         context.Values = fields;
-                        context.dnf = isAsync;
+                        context.DoNotImportWithErrors = isAsync;
                         context.ParentFolder = parentSource;
                         context.dnh = isRootItem;
                         context.DocumentVersion = itemTag;
