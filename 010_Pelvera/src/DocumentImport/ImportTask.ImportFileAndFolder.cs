@@ -61,7 +61,7 @@ namespace DocumentImport
                 context.RemoteObject = targetSource;
                 context.ParentFolder = parentSource;
                 context.DoNotImportWithErrors = isAsync;
-                context.dnh = isTopLevel;
+                context.IsEntry = isTopLevel;
                 // Everything below depends on this check-in outcome; when LV1Y6 is false nothing
                 // is written and success stays false.
                 outcome = ProcessCheckIn(context);

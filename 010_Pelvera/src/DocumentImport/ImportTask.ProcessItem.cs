@@ -278,7 +278,7 @@ namespace DocumentImport
                         context.Values = fields;
                         context.DoNotImportWithErrors = isAsync;
                         context.ParentFolder = parentSource;
-                        context.dnh = isRootItem;
+                        context.IsEntry = isRootItem;
                         context.DocumentVersion = itemTag;
                     }
                     catch (System.Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.btw(), itemPath, ex.Message); }
