@@ -65,7 +65,7 @@ namespace DocumentImport
                 // Everything below depends on this check-in outcome; when LV1Y6 is false nothing
                 // is written and success stays false.
                 outcome = ProcessCheckIn(context);
-                record = outcome.dmw;
+                record = outcome.Tracker;
                 // vy is cleared per item so it only holds a target set during this call.
                 vy = null;
                 if (outcome.LV1Y6) {
@@ -557,7 +557,7 @@ namespace DocumentImport
                     }
                     else
                     {
-                        WriteMainEntry(outcome.dmw);
+                        WriteMainEntry(outcome.Tracker);
                         RecordItemWithSize(itemId, parentSet.GetFullUrl(),e.FileSizeKb); 
                     }
                 }
@@ -716,7 +716,7 @@ namespace DocumentImport
                         fileItem = session as FileItem;
                         if (outcome.LV1Y6 == true && IndexFile(fileItem,string.Empty, "", itemId)) {
                             if (IncludeHeaders) {
-                                WriteMainEntry(outcome.dmw);
+                                WriteMainEntry(outcome.Tracker);
                                 RecordItemWithSize(itemId, fileItem.GetList().GetFullUrl(), 0);
                             }
                             else {
@@ -730,7 +730,7 @@ namespace DocumentImport
                         folderSource = session as DocumentSource;
                         if (outcome.LV1Y6 == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
                             if (IncludeHeaders) {
-                                WriteMainEntry(outcome.dmw);
+                                WriteMainEntry(outcome.Tracker);
                                 RecordMissingItem(itemId, folderSource.GetList().GetFullUrl(), false);
                             }
                             else {
