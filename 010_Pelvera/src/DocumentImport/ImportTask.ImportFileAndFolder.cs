@@ -62,13 +62,13 @@ namespace DocumentImport
                 context.ParentFolder = parentSource;
                 context.DoNotImportWithErrors = isAsync;
                 context.IsEntry = isTopLevel;
-                // Everything below depends on this check-in outcome; when LV1Y6 is false nothing
+                // Everything below depends on this check-in outcome; when SUCCESS is false nothing
                 // is written and success stays false.
                 outcome = ProcessCheckIn(context);
                 record = outcome.Tracker;
                 // vy is cleared per item so it only holds a target set during this call.
                 vy = null;
-                if (outcome.LV1Y6) {
+                if (outcome.SUCCESS) {
                     // In header mode no folder is created or changed; only the record and the
                     // progress count are written, and the method returns true early.
                     if (IncludeHeaders) {
@@ -548,7 +548,7 @@ namespace DocumentImport
                 // free name.
                 context.RemoteObject = fileItem;
                 outcome = ProcessCheckIn(context); 
-                if (outcome.LV1Y6)
+                if (outcome.SUCCESS)
                 {
                     if (!IncludeHeaders)
                     {
@@ -714,7 +714,7 @@ namespace DocumentImport
                     // fall through and are not processed.
                     if (typeof(FileItem).Equals(session.GetType())) {
                         fileItem = session as FileItem;
-                        if (outcome.LV1Y6 == true && IndexFile(fileItem,string.Empty, "", itemId)) {
+                        if (outcome.SUCCESS == true && IndexFile(fileItem,string.Empty, "", itemId)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.Tracker);
                                 RecordItemWithSize(itemId, fileItem.GetList().GetFullUrl(), 0);
@@ -728,7 +728,7 @@ namespace DocumentImport
                     }
                     else if (typeof(DocumentSource).Equals(session.GetType())) {
                         folderSource = session as DocumentSource;
-                        if (outcome.LV1Y6 == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
+                        if (outcome.SUCCESS == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.Tracker);
                                 RecordMissingItem(itemId, folderSource.GetList().GetFullUrl(), false);
