@@ -103,17 +103,17 @@ namespace DocumentImport
                         // The outcome values are read by fixed position: 0 content type, 1
                         // approval status, 3 created, 4 modified, 5 created by, 6 modified by.
                         // Changing that order in ProcessCheckIn breaks every cast below.
-                        contentType = (ColumnDefinition)outcome.dmv[0].FieldValue;
-                        Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)outcome.dmv[1].FieldValue;
+                        contentType = (ColumnDefinition)outcome.DefaultFields[0].FieldValue;
+                        Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)outcome.DefaultFields[1].FieldValue;
                         // Index 2 is only converted to a string and discarded; it still throws if
                         // that slot holds null.
-                        outcome.dmv[2].FieldValue.ToString();
-                        DateTime createdLocal = (DateTime)outcome.dmv[3].FieldValue;
-                        DateTime createdUtc = (DateTime)outcome.dmv[3].DestinationDateLocal;
-                        DateTime modifiedLocal = (DateTime)outcome.dmv[4].FieldValue;
-                        DateTime modifiedUtc = (DateTime)outcome.dmv[4].DestinationDateLocal;
-                        string createdBy = outcome.dmv[5].FieldValue.ToString();
-                        string modifiedBy = outcome.dmv[6].FieldValue.ToString();
+                        outcome.DefaultFields[2].FieldValue.ToString();
+                        DateTime createdLocal = (DateTime)outcome.DefaultFields[3].FieldValue;
+                        DateTime createdUtc = (DateTime)outcome.DefaultFields[3].DestinationDateLocal;
+                        DateTime modifiedLocal = (DateTime)outcome.DefaultFields[4].FieldValue;
+                        DateTime modifiedUtc = (DateTime)outcome.DefaultFields[4].DestinationDateLocal;
+                        string createdBy = outcome.DefaultFields[5].FieldValue.ToString();
+                        string modifiedBy = outcome.DefaultFields[6].FieldValue.ToString();
                         // Metadata failures are logged and swallowed so a bad date or user never
                         // stops the folder from being created.
                         try
@@ -423,7 +423,7 @@ namespace DocumentImport
                         // Online, or whenever folder approval is set to something other than
                         // DoNotChange.
                         if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().GetObjectVersion().GetServerFamily()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
-                            adc(parentSet, targetSource, outcome.dmv);
+                            adc(parentSet, targetSource, outcome.DefaultFields);
                         }
                     }
                     else {
