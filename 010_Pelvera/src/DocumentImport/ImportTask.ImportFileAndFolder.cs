@@ -66,8 +66,8 @@ namespace DocumentImport
                 // is written and success stays false.
                 outcome = ProcessCheckIn(context);
                 record = outcome.Tracker;
-                // vy is cleared per item so it only holds a target set during this call.
-                vy = null;
+                // _docSetFolder is cleared per item so it only holds a target set during this call.
+                _docSetFolder = null;
                 if (outcome.SUCCESS) {
                     // In header mode no folder is created or changed; only the record and the
                     // progress count are written, and the method returns true early.
@@ -201,13 +201,13 @@ namespace DocumentImport
                                 if (success)
                                 {
                                     assigned = true;
-                                    // vy is set only when the parent has the rlHaW or
+                                    // _docSetFolder is set only when the parent has the rlHaW or
                                     // content-approval flag, so later approval handling runs only
                                     // on lists that need it.
                                     if (targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
                                         if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
-                                            vy = targetSource;
+                                            _docSetFolder = targetSource;
                                         }
                                     }
                                 }
@@ -327,7 +327,7 @@ namespace DocumentImport
                             success = true;
                             try {
                                 if (targetSource.GetContentType()!= null && targetSource.GetContentType().Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
-                                    vy = targetSource;
+                                    _docSetFolder = targetSource;
                                 }
                                 // Approval runs only on a forced template create into a list that
                                 // needs approval. Approval status 0 approves the item; any other

@@ -294,19 +294,19 @@ namespace DocumentImport
                     catch (System.Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.btx(), itemPath, ex.Message); }
                     try
                     {
-                        if (vy != null)
+                        if (_docSetFolder != null)
                         {
                             // The file-level exclusion keeps permissions unless the second
                             // condition holds.
-                            if (vy.GetList().rlHaW() || vy.GetList().__n1c5b1d8e326d96069b1abf1a())
+                            if (_docSetFolder.GetList().rlHaW() || _docSetFolder.GetList().__n1c5b1d8e326d96069b1abf1a())
                             {
                                 bool keepPermissions = true;
-                                if (vy.GetList().__n1c5b1d8e326d96069b1abf1a())
+                                if (_docSetFolder.GetList().__n1c5b1d8e326d96069b1abf1a())
                                 {
                                     keepPermissions = false;
                                 }
-                                ExclusionRules.auy(vy.GetList(), vy.GetList().GetObjectId(), vy.RelativeUrl, keepPermissions, "");
-                                ErrorMessage = vy.RelativeUrl;
+                                ExclusionRules.auy(_docSetFolder.GetList(), _docSetFolder.GetList().GetObjectId(), _docSetFolder.RelativeUrl, keepPermissions, "");
+                                ErrorMessage = _docSetFolder.RelativeUrl;
                             }
                         }
                     }
