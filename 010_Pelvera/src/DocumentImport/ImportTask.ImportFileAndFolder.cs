@@ -173,9 +173,9 @@ namespace DocumentImport
                         {
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bqe(), metadataEx.Message);
                         }
-                        // vx keeps the content type of the last folder handled, for use elsewhere
+                        // _folderCType keeps the content type of the last folder handled, for use elsewhere
                         // in the class.
-                        vx = contentType;
+                        _folderCType = contentType;
                         // The folder does not exist yet, so it is created here. The else branch
                         // handles a folder that already exists.
                         if (!targetSource.ObjectExists()) {

@@ -638,13 +638,13 @@ namespace DocumentImport
                                         {
                                             if ((object)folderSource.GetContentType() == null)
                                             {
-                                                if ((object)vx == null)
+                                                if ((object)_folderCType == null)
                                                 {
                                                     subTargetUrl = folderSource.RelativeUrl;
                                                 }
                                                 else
                                                 {
-                                                    if (!vx.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                                    if (!_folderCType.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                     }
@@ -724,7 +724,7 @@ namespace DocumentImport
                                 // This runs after all children are done, so the exclusion applies
                                 // to the finished folder. keepPermissions is the negation of the
                                 // second check, as in the file branch.
-                                if (vx != null && vx.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (_folderCType != null && _folderCType.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
