@@ -118,7 +118,7 @@ namespace DocumentImport
                         // stops the folder from being created.
                         try
                         {
-                            if (xl != null && xl.MetadataSettings.ImportFileCreatedDate) {
+                            if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileCreatedDate) {
                                 // The UTC value wins. The local value is used only when UTC is
                                 // DateTime.MinValue and local is later than it, so an entry with
                                 // neither date gets no created date at all.
@@ -136,7 +136,7 @@ namespace DocumentImport
                                     targetSource.SetSpecialFieldValue(Resources.Messages.bqa(), DateTimeKind.Utc);
                                 }
                             }
-                            if (xl != null && xl.MetadataSettings.ImportFileModifiedDate) {
+                            if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileModifiedDate) {
                                 if (modifiedUtc.CompareTo(DateTime.MinValue) == 0) {
                                     if(modifiedLocal.CompareTo(DateTime.MinValue)>0)
                                     {
@@ -152,7 +152,7 @@ namespace DocumentImport
                             // When the author option is off or the author equals the doy
                             // placeholder, the user resolved from vf is written instead, so the
                             // field is always set.
-                            if (xl != null && xl.MetadataSettings.ImportFileCreatedBy && createdBy != Resources.Messages.doy()) {
+                            if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileCreatedBy && createdBy != Resources.Messages.doy()) {
                                 targetSource.SetPropertyValue(Resources.Messages.bqc(), createdBy);
                             }
                             else {
@@ -160,7 +160,7 @@ namespace DocumentImport
                                 string createdUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
                                 targetSource.SetPropertyValue(Resources.Messages.bqc(), createdUserName);
                             }
-                            if (xl != null && xl.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
+                            if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
                                 targetSource.SetPropertyValue(Resources.Messages.bqd(),modifiedBy);
                             }
                             else {
@@ -422,7 +422,7 @@ namespace DocumentImport
                         // Content approval is applied for the two named task types, on SharePoint
                         // Online, or whenever folder approval is set to something other than
                         // DoNotChange.
-                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().GetObjectVersion().GetServerFamily()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
+                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().GetObjectVersion().GetServerFamily()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (_mappingSettings!=null&&_mappingSettings.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
                             adc(parentSet, targetSource, outcome.DefaultFields);
                         }
                     }

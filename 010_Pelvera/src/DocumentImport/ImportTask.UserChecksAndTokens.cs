@@ -422,7 +422,7 @@ namespace DocumentImport
         }
 
         /// <summary>
-        /// Sends a created-by and modified-by update only when xw.dor is set and xl is not null. It
+        /// Sends a created-by and modified-by update only when xw.dor is set and _mappingSettings is not null. It
         /// always returns true, whether or not an update was sent.
         /// </summary>
         private bool UpdateSystemUsers(FileItem fileItem, string createdBy, string modifiedBy)
@@ -434,17 +434,17 @@ namespace DocumentImport
                 // resource value.
                 if ((!string.Equals(createdBy, Resources.Messages.doy(), StringComparison.InvariantCultureIgnoreCase) && !string.IsNullOrEmpty(createdBy)) || (!string.Equals(modifiedBy, Resources.Messages.doy(), StringComparison.InvariantCultureIgnoreCase) && !string.IsNullOrEmpty(modifiedBy)))
                 {
-                    if (xl != null)
+                    if (_mappingSettings != null)
                     {
                         sl.SPMetadataUpdateDetails updateDetails = new sl.SPMetadataUpdateDetails();
                         updateDetails.UpdateType = sl.SPMetadataUpdateType.UpdateSystemUsers;
                         // When neither import flag is set, the update still falls back to
                         // last-modified only.
-                        if (xl.MetadataSettings.ImportFileCreatedBy && xl.MetadataSettings.ImportFileModifiedBy)
+                        if (_mappingSettings.MetadataSettings.ImportFileCreatedBy && _mappingSettings.MetadataSettings.ImportFileModifiedBy)
                         {
                             updateDetails.SystemUserUpdateType = sl.SPSystemUserUpdateType.UpdateCreatedBy | sl.SPSystemUserUpdateType.UpdateLastModifiedBy;
                         }
-                        else if (xl.MetadataSettings.ImportFileCreatedBy)
+                        else if (_mappingSettings.MetadataSettings.ImportFileCreatedBy)
                         {
                             updateDetails.SystemUserUpdateType = sl.SPSystemUserUpdateType.UpdateCreatedBy;
                         }
@@ -901,11 +901,11 @@ namespace DocumentImport
                 iFiles = IsFiles;
                 isAccnt = isSystemAccount;
 
-                if (xl != null)
+                if (_mappingSettings != null)
                 {
                     if (iFiles)
                     {
-                        if (xl.MetadataSettings.ImportFileCreatedDate || xl.MetadataSettings.ImportFileModifiedDate)
+                        if (_mappingSettings.MetadataSettings.ImportFileCreatedDate || _mappingSettings.MetadataSettings.ImportFileModifiedDate)
                         {
                             if (xw == null || (!xw.dor && !xw.dos))
                             {
@@ -932,7 +932,7 @@ namespace DocumentImport
                     }
                     else
                     {
-                        if (xl.MetadataSettings.ImportFolderCreatedDate || xl.MetadataSettings.ImportFolderModifiedDate)
+                        if (_mappingSettings.MetadataSettings.ImportFolderCreatedDate || _mappingSettings.MetadataSettings.ImportFolderModifiedDate)
                         {
                             if (xw == null || (!xw.dor && !xw.dos))
                             {
@@ -988,11 +988,11 @@ namespace DocumentImport
                 iFiles = IsFiles;
                 isAccnt = isSystemAccount;
 
-                if (xl != null)
+                if (_mappingSettings != null)
                 {
                     if (iFiles)
                     {
-                        if (xl.MetadataSettings.ImportFileCreatedBy || xl.MetadataSettings.ImportFileModifiedBy)
+                        if (_mappingSettings.MetadataSettings.ImportFileCreatedBy || _mappingSettings.MetadataSettings.ImportFileModifiedBy)
                         {
                             if (xw == null || (!xw.dor && !xw.dos))
                             {
@@ -1017,7 +1017,7 @@ namespace DocumentImport
                     }
                     else
                     {
-                        if (xl.MetadataSettings.ImportFolderCreatedBy || xl.MetadataSettings.ImportFolderModifiedBy)
+                        if (_mappingSettings.MetadataSettings.ImportFolderCreatedBy || _mappingSettings.MetadataSettings.ImportFolderModifiedBy)
                         {
                             if (xw == null || (!xw.dor && !xw.dos))
                             {
@@ -1075,7 +1075,7 @@ namespace DocumentImport
                 iFiles = IsFiles;
                 if (iFiles)
                 {
-                    if (xl != null && xl.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
+                    if (_mappingSettings != null && _mappingSettings.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
                     {
                         // When the first condition is false, the flag is known to be true inside
                         // this branch. The inner test that follows then only separates the two
@@ -1109,7 +1109,7 @@ namespace DocumentImport
                 }
                 else
                 {
-                    if (xl != null && xl.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
+                    if (_mappingSettings != null && _mappingSettings.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
                     {
                         if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (xw == null || (!xw.dor && !xw.dos)))
                         {
