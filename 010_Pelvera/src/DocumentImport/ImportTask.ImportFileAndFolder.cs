@@ -150,14 +150,14 @@ namespace DocumentImport
                                 }
                             }
                             // When the author option is off or the author equals the doy
-                            // placeholder, the user resolved from vf is written instead, so the
+                            // placeholder, the user resolved from _userName is written instead, so the
                             // field is always set.
                             if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileCreatedBy && createdBy != Resources.Messages.doy()) {
                                 targetSource.SetPropertyValue(Resources.Messages.bqc(), createdBy);
                             }
                             else {
                                 string createdUserId = string.Empty;
-                                string createdUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
+                                string createdUserName = parentSet.GetWeb().FindUserId(_userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
                                 targetSource.SetPropertyValue(Resources.Messages.bqc(), createdUserName);
                             }
                             if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
@@ -165,7 +165,7 @@ namespace DocumentImport
                             }
                             else {
                                 string modifiedUserId = string.Empty;
-                                string modifiedUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
+                                string modifiedUserName = parentSet.GetWeb().FindUserId(_userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
                                 targetSource.SetPropertyValue(Resources.Messages.bqd(), modifiedUserName);
                             }
                         }
@@ -416,7 +416,7 @@ namespace DocumentImport
                                 }
                             }
                             else {
-                                record.fpE = CombinePath(record.fpE, string.Concat(Resources.Messages.bqo(),vf,Resources.Messages.bqp()));
+                                record.fpE = CombinePath(record.fpE, string.Concat(Resources.Messages.bqo(),_userName,Resources.Messages.bqp()));
                             }
                         }
                         // Content approval is applied for the two named task types, on SharePoint

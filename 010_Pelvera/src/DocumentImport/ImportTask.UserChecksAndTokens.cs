@@ -149,7 +149,7 @@ namespace DocumentImport
             try
             {
                 // Expansion runs with getFileFolderName false, so separators are not rewritten and
-                // the folder token is replaced with vf as it stands.
+                // the folder token is replaced with _userName as it stands.
                 convertedPassword = ExpandPlaceholders(error_messgae, false);
                 retValue = fileItem.CheckIn(convertedPassword);
             }
@@ -252,7 +252,7 @@ namespace DocumentImport
 
         /// <summary>
         /// Replaces the run's path tokens in a URL template. When getFileFolderName is true, the
-        /// separator in bfd is first turned into the one in bop. The folder value vf is then
+        /// separator in bfd is first turned into the one in bop. The folder value _userName is then
         /// converted in the same way unless it already contains bop, so the whole result uses one
         /// separator style. Returns "" if any step throws, so callers cannot tell a failure from an
         /// empty template.
@@ -273,19 +273,19 @@ namespace DocumentImport
                     // text. The format follows the current culture.
                     retValue = retValue.Replace(Resources.Messages.cjp(), StartTime.ToString());
                     retValue = retValue.Replace(Resources.Messages.cjq(), StartTime.ToString());
-                    if (vf.Contains(Resources.Messages.bop()))
+                    if (_userName.Contains(Resources.Messages.bop()))
                     {
-                        retValue = retValue.Replace(Resources.Messages.cjn(), vf);
+                        retValue = retValue.Replace(Resources.Messages.cjn(), _userName);
                     }
                     else
                     {
-                        retValue = retValue.Replace(Resources.Messages.cjn(), vf.Replace(Resources.Messages.bfd(), Resources.Messages.bop()));
+                        retValue = retValue.Replace(Resources.Messages.cjn(), _userName.Replace(Resources.Messages.bfd(), Resources.Messages.bop()));
                     }
                 }
                 else
                 {
                     retValue = retValue.Replace(Resources.Messages.cjm(), ExportSubFolder);
-                    retValue = retValue.Replace(Resources.Messages.cjn(), vf);
+                    retValue = retValue.Replace(Resources.Messages.cjn(), _userName);
                     retValue = retValue.Replace(Resources.Messages.cjp(), StartTime.ToString());
                     retValue = retValue.Replace(Resources.Messages.cjq(), StartTime.ToString());
                 }
@@ -312,7 +312,7 @@ namespace DocumentImport
                 // expanded by the later Replace calls.
                 retValue = retValue.Replace(Resources.Messages.cjl(), psSource);
                 retValue = retValue.Replace(Resources.Messages.cjm(), ExportSubFolder);
-                retValue = retValue.Replace(Resources.Messages.cjn(), vf);
+                retValue = retValue.Replace(Resources.Messages.cjn(), _userName);
                 retValue = retValue.Replace(Resources.Messages.cjo(), StartTime.ToString());
                 retValue = retValue.Replace(Resources.Messages.cjp(), StartTime.ToString());
                 retValue = retValue.Replace(Resources.Messages.cjq(), StartTime.ToString());
