@@ -179,15 +179,15 @@ namespace DocumentImport
                         // The folder does not exist yet, so it is created here. The else branch
                         // handles a folder that already exists.
                         if (!targetSource.ObjectExists()) {
-                            // Template path: the content type starts with the bqf prefix, xw
+                            // Template path: the content type starts with the bqf prefix, _x64updater
                             // allows templates (dos), and the request asks for one.
-                            if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
+                            if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.dos && useTemplate != false) {
                                 try {
                                     // On SP2010 with dor set, the content type is applied through
-                                    // xw and the folder is then updated; success reflects only the
+                                    // _x64updater and the folder is then updated; success reflects only the
                                     // final SaveMetadata call.
-                                    if (xw != null && xw.dor && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
-                                        success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
+                                    if (_x64updater != null && _x64updater.dor && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
+                                        success = _x64updater.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
                                         success = targetSource.SaveMetadata();
                                     }
                                     else {
@@ -206,7 +206,7 @@ namespace DocumentImport
                                     // on lists that need it.
                                     if (targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
+                                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.dos && useTemplate != false) {
                                             _docSetFolder = targetSource;
                                         }
                                     }
@@ -333,7 +333,7 @@ namespace DocumentImport
                                 // needs approval. Approval status 0 approves the item; any other
                                 // status leaves it unapproved.
                                 if ((targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
-                                    && contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&xw!=null&&xw.dos
+                                    && contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&_x64updater!=null&&_x64updater.dos
                                     && useTemplate && forceCreate) {
                                     bool approveItem = true;
                                     if (targetSource.GetList().__n1c5b1d8e326d96069b1abf1a()) {
@@ -351,10 +351,10 @@ namespace DocumentImport
                                     // ErrorMessage then holds the URL, so the earlier call is
                                     // skipped for later items.
                                     if (string.IsNullOrEmpty(ErrorMessage)) {
-                                        xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
+                                        _x64updater.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     }
                                     targetSource.SaveMetadata();
-                                    xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
+                                    _x64updater.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
                                     RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                                     UpsertRecord(targetSource.GetFullUrl(),sourcePath, StartTime, ExportFolder);

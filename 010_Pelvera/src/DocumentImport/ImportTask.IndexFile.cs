@@ -297,7 +297,7 @@ namespace DocumentImport
 
                         try
                         {
-                            if ((xw != null && xw.dor))
+                            if ((_x64updater != null && _x64updater.dor))
                             {
                                 var extensionFilter = new ExtensionFilter();
                                 extensionFilter.bap = System.IO.Path.GetExtension(path);
@@ -306,7 +306,7 @@ namespace DocumentImport
                                 extensionFilter.bap = extensionFilter.bap.StartsWith(Resources.Messages.bkq()) ? extensionFilter.bap.Remove(0, 1) : extensionFilter.bap;
                                 // The Select step passes each value through unchanged. The test is
                                 // only whether any blocked extension matches.
-                                if (xw.auz().Where(extensionFilter.baq)
+                                if (_x64updater.auz().Where(extensionFilter.baq)
                                     .Select(delegate(string extension)
                                     {
                                         return extension;
@@ -340,9 +340,9 @@ namespace DocumentImport
 
                         try
                         {
-                            if ((xw != null && xw.dor))
+                            if ((_x64updater != null && _x64updater.dor))
                             {
-                                var maxSizeMb = xw.doq;
+                                var maxSizeMb = _x64updater.doq;
                                 // A limit of 0 turns the size check off. The limit is in MB and is
                                 // compared in KB, so a limit of 5 rejects files above 5120 KB.
                                 if (maxSizeMb != 0)
