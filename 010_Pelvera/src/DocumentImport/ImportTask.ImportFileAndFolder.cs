@@ -183,10 +183,10 @@ namespace DocumentImport
                             // allows templates (dos), and the request asks for one.
                             if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.dos && useTemplate != false) {
                                 try {
-                                    // On SP2010 with dor set, the content type is applied through
+                                    // On SP2010 with CanUpdateSystemMetadata set, the content type is applied through
                                     // _x64updater and the folder is then updated; success reflects only the
                                     // final SaveMetadata call.
-                                    if (_x64updater != null && _x64updater.dor && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
+                                    if (_x64updater != null && _x64updater.CanUpdateSystemMetadata && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
                                         success = _x64updater.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
                                         success = targetSource.SaveMetadata();
                                     }

@@ -297,7 +297,7 @@ namespace DocumentImport
 
                         try
                         {
-                            if ((_x64updater != null && _x64updater.dor))
+                            if ((_x64updater != null && _x64updater.CanUpdateSystemMetadata))
                             {
                                 var extensionFilter = new ExtensionFilter();
                                 extensionFilter.bap = System.IO.Path.GetExtension(path);
@@ -340,7 +340,7 @@ namespace DocumentImport
 
                         try
                         {
-                            if ((_x64updater != null && _x64updater.dor))
+                            if ((_x64updater != null && _x64updater.CanUpdateSystemMetadata))
                             {
                                 var maxSizeMb = _x64updater.doq;
                                 // A limit of 0 turns the size check off. The limit is in MB and is

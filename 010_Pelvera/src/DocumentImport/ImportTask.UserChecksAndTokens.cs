@@ -225,13 +225,13 @@ namespace DocumentImport
         }
 
         /// <summary>
-        /// Returns false without any call when _x64updater is null or _x64updater.dor is false. An exception from the
+        /// Returns false without any call when _x64updater is null or _x64updater.CanUpdateSystemMetadata is false. An exception from the
         /// recovery call is logged and treated as failure rather than passed to the caller.
         /// </summary>
         private bool TryRecoverName(FileItem fileItem, string convertedPassword, ref string strMessage)
         {
             bool returnValue = false;
-            if (_x64updater != null && _x64updater.dor)
+            if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
             {
                 try
                 {
@@ -422,13 +422,13 @@ namespace DocumentImport
         }
 
         /// <summary>
-        /// Sends a created-by and modified-by update only when _x64updater.dor is set and _mappingSettings is not null. It
+        /// Sends a created-by and modified-by update only when _x64updater.CanUpdateSystemMetadata is set and _mappingSettings is not null. It
         /// always returns true, whether or not an update was sent.
         /// </summary>
         private bool UpdateSystemUsers(FileItem fileItem, string createdBy, string modifiedBy)
         {
             bool retValue = true;
-            if (_x64updater != null && _x64updater.dor)
+            if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
             {
                 // This gate passes when at least one name is non-empty and differs from the doy
                 // resource value.
@@ -886,7 +886,7 @@ namespace DocumentImport
 
         /// <summary>
         /// Returns the note for imported created and modified dates. It is added only when date
-        /// import is enabled for this item kind and _x64updater is absent or has neither dor nor dos set.
+        /// import is enabled for this item kind and _x64updater is absent or has neither CanUpdateSystemMetadata nor dos set.
         /// Otherwise it returns "". Whether the item runs under the system account chooses between
         /// chi and chj, and IncludeHeaders chooses the ending.
         /// </summary>
@@ -907,7 +907,7 @@ namespace DocumentImport
                     {
                         if (_mappingSettings.MetadataSettings.ImportFileCreatedDate || _mappingSettings.MetadataSettings.ImportFileModifiedDate)
                         {
-                            if (_x64updater == null || (!_x64updater.dor && !_x64updater.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos))
                             {
                                 if (isAccnt)
                                 {
@@ -934,7 +934,7 @@ namespace DocumentImport
                     {
                         if (_mappingSettings.MetadataSettings.ImportFolderCreatedDate || _mappingSettings.MetadataSettings.ImportFolderModifiedDate)
                         {
-                            if (_x64updater == null || (!_x64updater.dor && !_x64updater.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos))
                             {
                                 if (isAccnt)
                                 {
@@ -994,7 +994,7 @@ namespace DocumentImport
                     {
                         if (_mappingSettings.MetadataSettings.ImportFileCreatedBy || _mappingSettings.MetadataSettings.ImportFileModifiedBy)
                         {
-                            if (_x64updater == null || (!_x64updater.dor && !_x64updater.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos))
                             {
                                 if (isAccnt)
                                 {
@@ -1019,7 +1019,7 @@ namespace DocumentImport
                     {
                         if (_mappingSettings.MetadataSettings.ImportFolderCreatedBy || _mappingSettings.MetadataSettings.ImportFolderModifiedBy)
                         {
-                            if (_x64updater == null || (!_x64updater.dor && !_x64updater.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos))
                             {
                                 if (isAccnt)
                                 {
@@ -1059,7 +1059,7 @@ namespace DocumentImport
 
         /// <summary>
         /// Returns the approval-status note when the setting is not Unspecified. If the flag from
-        /// connInfo is true, the note is added only when _x64updater is absent or has neither dor nor dos
+        /// connInfo is true, the note is added only when _x64updater is absent or has neither CanUpdateSystemMetadata nor dos
         /// set. If that flag is false, the note is always added. connInfo must not be null, or the
         /// catch returns the chb or chc fallback.
         /// </summary>
@@ -1080,7 +1080,7 @@ namespace DocumentImport
                         // When the first condition is false, the flag is known to be true inside
                         // this branch. The inner test that follows then only separates the two
                         // cases the outer OR allowed.
-                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.dor && !_x64updater.dos)))
+                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos)))
                         {
                             if (connInfoTemp.__ne8c9393ff2519c6b3e0ef511())
                             {
@@ -1111,7 +1111,7 @@ namespace DocumentImport
                 {
                     if (_mappingSettings != null && _mappingSettings.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
                     {
-                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.dor && !_x64updater.dos)))
+                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos)))
                         {
                             if (connInfoTemp.__ne8c9393ff2519c6b3e0ef511())
                             {
