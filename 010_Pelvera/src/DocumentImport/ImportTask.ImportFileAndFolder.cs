@@ -180,8 +180,8 @@ namespace DocumentImport
                         // handles a folder that already exists.
                         if (!targetSource.ObjectExists()) {
                             // Template path: the content type starts with the bqf prefix, _x64updater
-                            // allows templates (dos), and the request asks for one.
-                            if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.dos && useTemplate != false) {
+                            // allows templates (CanUpdateSystemMetadataByCsom), and the request asks for one.
+                            if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.CanUpdateSystemMetadataByCsom && useTemplate != false) {
                                 try {
                                     // On SP2010 with CanUpdateSystemMetadata set, the content type is applied through
                                     // _x64updater and the folder is then updated; success reflects only the
@@ -206,7 +206,7 @@ namespace DocumentImport
                                     // on lists that need it.
                                     if (targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.dos && useTemplate != false) {
+                                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.CanUpdateSystemMetadataByCsom && useTemplate != false) {
                                             _docSetFolder = targetSource;
                                         }
                                     }
@@ -333,7 +333,7 @@ namespace DocumentImport
                                 // needs approval. Approval status 0 approves the item; any other
                                 // status leaves it unapproved.
                                 if ((targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
-                                    && contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&_x64updater!=null&&_x64updater.dos
+                                    && contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&_x64updater!=null&&_x64updater.CanUpdateSystemMetadataByCsom
                                     && useTemplate && forceCreate) {
                                     bool approveItem = true;
                                     if (targetSource.GetList().__n1c5b1d8e326d96069b1abf1a()) {

@@ -886,7 +886,7 @@ namespace DocumentImport
 
         /// <summary>
         /// Returns the note for imported created and modified dates. It is added only when date
-        /// import is enabled for this item kind and _x64updater is absent or has neither CanUpdateSystemMetadata nor dos set.
+        /// import is enabled for this item kind and _x64updater is absent or has neither CanUpdateSystemMetadata nor CanUpdateSystemMetadataByCsom set.
         /// Otherwise it returns "". Whether the item runs under the system account chooses between
         /// chi and chj, and IncludeHeaders chooses the ending.
         /// </summary>
@@ -907,7 +907,7 @@ namespace DocumentImport
                     {
                         if (_mappingSettings.MetadataSettings.ImportFileCreatedDate || _mappingSettings.MetadataSettings.ImportFileModifiedDate)
                         {
-                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom))
                             {
                                 if (isAccnt)
                                 {
@@ -934,7 +934,7 @@ namespace DocumentImport
                     {
                         if (_mappingSettings.MetadataSettings.ImportFolderCreatedDate || _mappingSettings.MetadataSettings.ImportFolderModifiedDate)
                         {
-                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom))
                             {
                                 if (isAccnt)
                                 {
@@ -994,7 +994,7 @@ namespace DocumentImport
                     {
                         if (_mappingSettings.MetadataSettings.ImportFileCreatedBy || _mappingSettings.MetadataSettings.ImportFileModifiedBy)
                         {
-                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom))
                             {
                                 if (isAccnt)
                                 {
@@ -1019,7 +1019,7 @@ namespace DocumentImport
                     {
                         if (_mappingSettings.MetadataSettings.ImportFolderCreatedBy || _mappingSettings.MetadataSettings.ImportFolderModifiedBy)
                         {
-                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom))
                             {
                                 if (isAccnt)
                                 {
@@ -1059,7 +1059,7 @@ namespace DocumentImport
 
         /// <summary>
         /// Returns the approval-status note when the setting is not Unspecified. If the flag from
-        /// connInfo is true, the note is added only when _x64updater is absent or has neither CanUpdateSystemMetadata nor dos
+        /// connInfo is true, the note is added only when _x64updater is absent or has neither CanUpdateSystemMetadata nor CanUpdateSystemMetadataByCsom
         /// set. If that flag is false, the note is always added. connInfo must not be null, or the
         /// catch returns the chb or chc fallback.
         /// </summary>
@@ -1080,7 +1080,7 @@ namespace DocumentImport
                         // When the first condition is false, the flag is known to be true inside
                         // this branch. The inner test that follows then only separates the two
                         // cases the outer OR allowed.
-                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos)))
+                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom)))
                         {
                             if (connInfoTemp.__ne8c9393ff2519c6b3e0ef511())
                             {
@@ -1111,7 +1111,7 @@ namespace DocumentImport
                 {
                     if (_mappingSettings != null && _mappingSettings.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
                     {
-                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.dos)))
+                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom)))
                         {
                             if (connInfoTemp.__ne8c9393ff2519c6b3e0ef511())
                             {
