@@ -187,7 +187,7 @@ namespace DocumentImport
                                     // _x64updater and the folder is then updated; success reflects only the
                                     // final SaveMetadata call.
                                     if (_x64updater != null && _x64updater.CanUpdateSystemMetadata && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
-                                        success = _x64updater.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
+                                        success = _x64updater.CreateDocumentSet(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
                                         success = targetSource.SaveMetadata();
                                     }
                                     else {
