@@ -306,7 +306,7 @@ namespace DocumentImport
                                 extensionFilter.bap = extensionFilter.bap.StartsWith(Resources.Messages.bkq()) ? extensionFilter.bap.Remove(0, 1) : extensionFilter.bap;
                                 // The Select step passes each value through unchanged. The test is
                                 // only whether any blocked extension matches.
-                                if (_x64updater.auz().Where(extensionFilter.baq)
+                                if (_x64updater.BlockedFileTypeList().Where(extensionFilter.baq)
                                     .Select(delegate(string extension)
                                     {
                                         return extension;
