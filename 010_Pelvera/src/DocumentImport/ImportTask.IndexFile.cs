@@ -342,7 +342,7 @@ namespace DocumentImport
                         {
                             if ((_x64updater != null && _x64updater.CanUpdateSystemMetadata))
                             {
-                                var maxSizeMb = _x64updater.doq;
+                                var maxSizeMb = _x64updater.MaximumFileUploadLimit;
                                 // A limit of 0 turns the size check off. The limit is in MB and is
                                 // compared in KB, so a limit of 5 rejects files above 5120 KB.
                                 if (maxSizeMb != 0)
