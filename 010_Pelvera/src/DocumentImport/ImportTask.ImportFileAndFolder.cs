@@ -346,15 +346,15 @@ namespace DocumentImport
                                             approveItem = false;
                                         }
                                     }
-                                    // auy is called before the update only while ErrorMessage is
+                                    // CaptureDocumentSetVersion is called before the update only while ErrorMessage is
                                     // empty. It is always called again after SaveMetadata, and
                                     // ErrorMessage then holds the URL, so the earlier call is
                                     // skipped for later items.
                                     if (string.IsNullOrEmpty(ErrorMessage)) {
-                                        _x64updater.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
+                                        _x64updater.CaptureDocumentSetVersion(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     }
                                     targetSource.SaveMetadata();
-                                    _x64updater.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
+                                    _x64updater.CaptureDocumentSetVersion(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
                                     RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                                     UpsertRecord(targetSource.GetFullUrl(),sourcePath, StartTime, ExportFolder);
