@@ -27,7 +27,7 @@ namespace a {
                 // Every field of the list goes into ViewFields, so each collected item carries all
                 // of its values.
                 foreach (SPField field in currentList.Fields) {
-                    viewFields.Append(string.Concat(bo.ұ(), TextUtilities.__nf9f807550aebec68990221df.Quotes(field.InternalName), bo.Ҳ()));
+                    viewFields.Append(string.Concat(bo.ұ(), TextUtilities.FilterQuoter.Quotes(field.InternalName), bo.Ҳ()));
                 }
                 vi.ViewFields = viewFields.ToString();
                 // Allowed on the request manager before the query is issued, so the collect run

@@ -58,7 +58,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         qPBhn = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -105,7 +105,7 @@ namespace a
                                 // On a failed parse the date falls back to MinValue and message is
                                 // set. That non-empty message is what triggers the alternate-date
                                 // step below.
-                                message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                 qPBhn = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -141,7 +141,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         // Unlike the other parse failures, alternateApplied is not
                                         // reset here. It is still false from the method start,
                                         // because the created block runs first.
@@ -248,7 +248,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         hd = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -281,7 +281,7 @@ namespace a
                             }
                             catch (System.Exception ex)
                             {
-                                message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                 hd = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -310,7 +310,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         hd = System.DateTime.MinValue;
                                         // Here alternateApplied is reset on failure, unlike the
                                         // created column-mapping path.
@@ -460,7 +460,7 @@ namespace a
                             }
                             catch (System.Exception ex)
                             {
-                                message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                 hg = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -490,7 +490,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         hg = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -638,7 +638,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         hg = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -747,7 +747,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         createdDate = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -777,7 +777,7 @@ namespace a
                             }
                             catch (System.Exception ex)
                             {
-                                message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                 createdDate = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -806,7 +806,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         createdDate = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -909,7 +909,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         ha = System.DateTime.MinValue;
                                         alternateApplied = false;
 
@@ -939,7 +939,7 @@ namespace a
                             }
                             catch (System.Exception ex)
                             {
-                                message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                 ha = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -968,7 +968,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.FilterQuoter.Quotes(dateText);
                                         ha = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }

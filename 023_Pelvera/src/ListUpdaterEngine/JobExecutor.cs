@@ -69,7 +69,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ey);
                             if (userID <= 0)
                             {
-                                errorMessage = u.ajv() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.fa);
+                                errorMessage = u.ajv() + TextUtilities.FilterQuoter.Quotes((object)this.fa);
                                 break;
                             }
                             break;
@@ -91,7 +91,7 @@ namespace ListUpdaterEngine
                                 userID = Convert.ToInt32(this.ey);
                                 if (userID <= 0)
                                 {
-                                    errorMessage = u.ajv() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.fa);
+                                    errorMessage = u.ajv() + TextUtilities.FilterQuoter.Quotes((object)this.fa);
                                     break;
                                 }
                                 break;
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ey);
                             if (userID <= 0)
                             {
-                                alternateUserError = u.ajy() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.dv.MetadataSettings.AlternateFolderCreatedBy);
+                                alternateUserError = u.ajy() + TextUtilities.FilterQuoter.Quotes((object)this.dv.MetadataSettings.AlternateFolderCreatedBy);
                             }
                             // When the alternate account resolves, eg is set so the user and
                             // domain mappings are skipped. The original error text is kept, with
@@ -251,7 +251,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
+                                errorMessage = u.akc() + TextUtilities.FilterQuoter.Quotes((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -270,7 +270,7 @@ namespace ListUpdaterEngine
                                 userID = Convert.ToInt32(this.ez);
                                 if (userID <= 0)
                                 {
-                                    errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
+                                    errorMessage = u.akc() + TextUtilities.FilterQuoter.Quotes((object)this.modifiedByAccount);
                                     break;
                                 }
                                 break;
@@ -282,7 +282,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
+                                errorMessage = u.akc() + TextUtilities.FilterQuoter.Quotes((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -299,7 +299,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                alternateUserError = u.ake() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.dv.MetadataSettings.AlternateFolderModifiedBy);
+                                alternateUserError = u.ake() + TextUtilities.FilterQuoter.Quotes((object)this.dv.MetadataSettings.AlternateFolderModifiedBy);
                             }
                             if (string.IsNullOrEmpty(alternateUserError))
                             {

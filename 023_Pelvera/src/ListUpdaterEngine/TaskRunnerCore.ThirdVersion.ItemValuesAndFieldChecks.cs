@@ -488,7 +488,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    createdDateError = u.zh() + _taskSettings.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(createdDateValue);
+                                    createdDateError = u.zh() + _taskSettings.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.FilterQuoter.Quotes(createdDateValue);
                                     createdDate = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
@@ -608,7 +608,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    modifiedDateError = u.zh() + _taskSettings.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(modifiedDateValue);
+                                    modifiedDateError = u.zh() + _taskSettings.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.FilterQuoter.Quotes(modifiedDateValue);
                                     ei = DateTime.MinValue;
                                     
                                     MetadataValidationMessage = kp(MetadataValidationMessage, modifiedDateError);

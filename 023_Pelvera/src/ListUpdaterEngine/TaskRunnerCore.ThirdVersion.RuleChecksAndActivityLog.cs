@@ -394,13 +394,13 @@ namespace ListUpdaterEngine
                 // The file is overwritten, not appended, and written as UTF-16. The header has
                 // eight columns, in the same order as the values written in WriteItemResult and WriteFailureFileRow.
                 gj = new StreamWriter(taskLogFolder + u.wx(), false, Encoding.Unicode);
-                gj.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
-                            + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
+                gj.WriteLine((TextUtilities.FilterQuoter.sfiqp(u.wy()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.О()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.wz()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xa())
+                            + delimiter + TextUtilities.FilterQuoter.sfiqp(u.Ы()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xb()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.ts()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xc())));
                 gj.Flush();
 
                 gk = new StreamWriter(taskLogFolder + u.xd(), false, Encoding.Unicode);
-                gk.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
-                               + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
+                gk.WriteLine((TextUtilities.FilterQuoter.sfiqp(u.wy()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.О()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.wz()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xa())
+                               + delimiter + TextUtilities.FilterQuoter.sfiqp(u.Ы()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xb()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.ts()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xc())));
                 gk.Flush();
 
                 // The problematic items file gets no header here. Its header depends on the row's
@@ -589,9 +589,9 @@ namespace ListUpdaterEngine
 
                 if (gj != null)
                 {
-                    gj.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(_actionDestination),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),  
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
+                    gj.WriteLine(u.wq(), Delimiter, TextUtilities.FilterQuoter.sfiqp(hb), TextUtilities.FilterQuoter.sfiqp(_actionDestination),
+                        TextUtilities.FilterQuoter.sfiqp(hd), TextUtilities.FilterQuoter.sfiqp(ResultNumber), TextUtilities.FilterQuoter.sfiqp(ResultRemarks),  
+                        TextUtilities.FilterQuoter.sfiqp(ha), TextUtilities.FilterQuoter.sfiqp(he), TextUtilities.FilterQuoter.sfiqp(hf));
                     gj.Flush();
 
                     // A negative result code or any message text counts as a failure. Such an item
@@ -641,9 +641,9 @@ namespace ListUpdaterEngine
 
                 if (gk != null)
                 {
-                    gk.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(_actionDestination),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), 
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
+                    gk.WriteLine(u.wq(), Delimiter, TextUtilities.FilterQuoter.sfiqp(hb), TextUtilities.FilterQuoter.sfiqp(_actionDestination),
+                        TextUtilities.FilterQuoter.sfiqp(hd), TextUtilities.FilterQuoter.sfiqp(ResultNumber), TextUtilities.FilterQuoter.sfiqp(ResultRemarks), 
+                        TextUtilities.FilterQuoter.sfiqp(ha), TextUtilities.FilterQuoter.sfiqp(he), TextUtilities.FilterQuoter.sfiqp(hf));
                     gk.Flush();
                 }
             }
@@ -677,20 +677,20 @@ namespace ListUpdaterEngine
                     {
                         foreach (DataColumn dc in dr.Table.Columns)
                         {
-                            gl.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(dc.ColumnName) + Delimiter);
+                            gl.Write(TextUtilities.FilterQuoter.sfiqp(dc.ColumnName) + Delimiter);
                         }
-                        gl.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()));
+                        gl.WriteLine(TextUtilities.FilterQuoter.sfiqp(u.Ы()));
 
                         gn = false;
                     }
 
                     foreach (DataColumn dc in dr.Table.Columns)
                     {
-                        gl.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(dr[dc]) + Delimiter);
+                        gl.Write(TextUtilities.FilterQuoter.sfiqp(dr[dc]) + Delimiter);
                     }
 
                     // The exception message fills the last column, under the u.Ы() header.
-                    gl.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(exceptionMsg));
+                    gl.WriteLine(TextUtilities.FilterQuoter.sfiqp(exceptionMsg));
                     gl.Flush();
                 }
             }
@@ -903,7 +903,7 @@ namespace ListUpdaterEngine
                                 // escaped, so the update keeps the current definition and only
                                 // changes the listed values.
                                 batch.Append((attribute.Name + u.vy()
-                                    + TextUtilities.__nf9f807550aebec68990221df.Quotes(attribute.Value) + u.vz()));
+                                    + TextUtilities.FilterQuoter.Quotes(attribute.Value) + u.vz()));
                             }
 
                             batch.Append(u.wa());

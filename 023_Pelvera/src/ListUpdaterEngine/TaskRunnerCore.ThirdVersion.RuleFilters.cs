@@ -133,7 +133,7 @@ namespace ListUpdaterEngine
                         }
                         // The built expression is written back onto the rule object, so later
                         // passes see a filled InternalRule and take the first branch instead.
-                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                         filter.Append(updateRules.InternalRule + u.vz());
                     }
 
@@ -265,22 +265,22 @@ namespace ListUpdaterEngine
                                             // the start, or at both ends, depending on the
                                             // operator. All three use the same comparison text,
                                             // u.zk().
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value + u.to());
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(subRules.Value + u.to());
                                         }
                                         else if (subRules.Operator == u.zl())
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value);
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(u.to() + subRules.Value);
                                         }
                                         else if (subRules.Operator == u.zm())
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value + u.to());
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(u.to() + subRules.Value + u.to());
                                         }
                                         else if (subRules.Operator == u.zn())
                                         {
                                             // This builds three alternatives in one group, each
                                             // testing the same column against a differently
                                             // wrapped value.
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value + u.to()) + u.zt();
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + TextUtilities.FilterQuoter.Quotes(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(u.to() + subRules.Value + u.to()) + u.zt();
                                         }
                                         else if (field.GetFieldTypeName() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
                                         {
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                                         }
                                         else
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + TextUtilities.FilterQuoter.Quotes(subRules.Value);
                                         }
                                     }
                                     else
@@ -523,7 +523,7 @@ namespace ListUpdaterEngine
                     {
                         if (dateRule.nq)
                         {
-                            string createdToken = u.yr() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateRule.np);
+                            string createdToken = u.yr() + TextUtilities.FilterQuoter.Quotes(dateRule.np);
                             if (expression.Contains(createdToken))
                             {
                                 DateTime CreatedDate = DateTime.Now;
@@ -543,7 +543,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            string modifiedToken = u.yt() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateRule.np);
+                            string modifiedToken = u.yt() + TextUtilities.FilterQuoter.Quotes(dateRule.np);
                             if (expression.Contains(modifiedToken))
                             {
                                 DateTime ModifiedDate = DateTime.Now;

@@ -42,7 +42,7 @@ namespace ListUpdaterEngine {
                             this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.er == u.ahc())) {
                                 createdByError = (u.ajv() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
+                                            + TextUtilities.FilterQuoter.Quotes(this.eKgRG));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
@@ -62,7 +62,7 @@ namespace ListUpdaterEngine {
                                 this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
+                                                + TextUtilities.FilterQuoter.Quotes(this.eKgRG));
                                 }
                             }
                             break;
@@ -86,7 +86,7 @@ namespace ListUpdaterEngine {
                             this.er = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.er == u.ahc())) {
                                 createdByError = (u.ajy() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
+                                            + TextUtilities.FilterQuoter.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
                             }
                             // When the alternate user resolves, the error becomes an informational
                             // note naming that user. Setting eg to true keeps both mappings from
@@ -120,7 +120,7 @@ namespace ListUpdaterEngine {
                                 this.er = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(destinationUserName));
+                                                + TextUtilities.FilterQuoter.Quotes(destinationUserName));
                                 }
                                 else {
                                     createdByError = "";
@@ -166,7 +166,7 @@ namespace ListUpdaterEngine {
                                 this.er = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(DestinationDomain));
+                                                + TextUtilities.FilterQuoter.Quotes(DestinationDomain));
                                 }
                             }
                         }
@@ -188,7 +188,7 @@ namespace ListUpdaterEngine {
                             this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                            + TextUtilities.FilterQuoter.Quotes(this.et));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
@@ -203,7 +203,7 @@ namespace ListUpdaterEngine {
                                 this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.es == u.ahc())) {
                                     modifiedByError = (u.akc() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                                + TextUtilities.FilterQuoter.Quotes(this.et));
                                 }
                             }
                             break;
@@ -214,7 +214,7 @@ namespace ListUpdaterEngine {
                             this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                            + TextUtilities.FilterQuoter.Quotes(this.et));
                             }
                             break;
                         default:
@@ -230,7 +230,7 @@ namespace ListUpdaterEngine {
                             this.es = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
+                                            + TextUtilities.FilterQuoter.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
                             }
                             if ((this.es != u.ahc())) {
                                 modifiedByError = (modifiedByError 
@@ -262,7 +262,7 @@ namespace ListUpdaterEngine {
                             // still holds the result of the previous lookup.
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(destinationUserName));
+                                            + TextUtilities.FilterQuoter.Quotes(destinationUserName));
                             }
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
@@ -292,7 +292,7 @@ namespace ListUpdaterEngine {
                             }
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(DestinationDomain));
+                                            + TextUtilities.FilterQuoter.Quotes(DestinationDomain));
                                 // Returning here ends the method. It is the last step of this
                                 // overload, so nothing after it is skipped.
                                 return;
@@ -343,7 +343,7 @@ namespace ListUpdaterEngine {
                             createdByUserId = Convert.ToInt32(this.er);
                             if ((createdByUserId <= 0)) {
                                 createdByError = (u.ajv() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
+                                            + TextUtilities.FilterQuoter.Quotes(this.eKgRG));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
@@ -359,7 +359,7 @@ namespace ListUpdaterEngine {
                                 createdByUserId = Convert.ToInt32(this.er);
                                 if ((createdByUserId <= 0)) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
+                                                + TextUtilities.FilterQuoter.Quotes(this.eKgRG));
                                 }
                             }
                             break;
@@ -380,7 +380,7 @@ namespace ListUpdaterEngine {
                             // success on the next line.
                             if ((createdByUserId <= 0)) {
                                 alternateError = (u.akh() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
+                                            + TextUtilities.FilterQuoter.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
                             }
                             // On success, the note naming the alternate user is appended to the
                             // existing error. Setting eg to true stops the mapping fallbacks.
@@ -513,7 +513,7 @@ namespace ListUpdaterEngine {
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                            + TextUtilities.FilterQuoter.Quotes(this.et));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
@@ -531,7 +531,7 @@ namespace ListUpdaterEngine {
                                 modifiedByUserId = Convert.ToInt32(this.es);
                                 if ((modifiedByUserId <= 0)) {
                                     modifiedByError = (u.akc() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                                + TextUtilities.FilterQuoter.Quotes(this.et));
                                 }
                             }
                             break;
@@ -543,7 +543,7 @@ namespace ListUpdaterEngine {
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                            + TextUtilities.FilterQuoter.Quotes(this.et));
                             }
                             break;
                         default:
@@ -560,7 +560,7 @@ namespace ListUpdaterEngine {
                             // mappings are still tried.
                             if ((modifiedByUserId <= 0)) {
                                 alternateModifiedError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
+                                            + TextUtilities.FilterQuoter.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
                             }
                             // A resolved alternate sets eg and skips both mappings, leaving only
                             // an informational note.

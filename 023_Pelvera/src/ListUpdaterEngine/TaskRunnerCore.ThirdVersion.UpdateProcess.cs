@@ -193,7 +193,7 @@ namespace ListUpdaterEngine
                             // the check on the lower-cased URLs against the connected URL plus the
                             // suffix from u.agl() also fails. Rows that pass that check reuse the
                             // current connection.
-                            if (connectedSiteUrl == string.Empty || string.Compare(connectedSiteUrl, this.contextUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !TextUtilities.__nf9f807550aebec68990221df.StartsWithOrdinal(this.contextUrl.ToLower(), string.Concat(connectedSiteUrl.ToLower(), u.agl())))
+                            if (connectedSiteUrl == string.Empty || string.Compare(connectedSiteUrl, this.contextUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !TextUtilities.FilterQuoter.StartsWithOrdinal(this.contextUrl.ToLower(), string.Concat(connectedSiteUrl.ToLower(), u.agl())))
                             {
                                 siteConnectionRequired = true;
                                 if (this.progressDocKITAPI != null)

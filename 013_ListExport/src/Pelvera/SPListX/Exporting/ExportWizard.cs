@@ -406,7 +406,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     query.Append(b.ar.Ϊ() +
-                                 TextUtilities.__nf9f807550aebec68990221df.Quotes(searchRule.AllKeywords) + b.ar.Ϋ());
+                                 TextUtilities.FilterQuoter.Quotes(searchRule.AllKeywords) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrEmpty(searchRule.ExactPhrase))
@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting
                     // The exact phrase is passed through two helpers, the inner sfiqp first and
                     // then the outer one, in that order.
                     query.Append(b.ar.ά() +
-                             TextUtilities.__nf9f807550aebec68990221df.Quotes(TextUtilities.__nf9f807550aebec68990221df.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
+                             TextUtilities.FilterQuoter.Quotes(TextUtilities.FilterQuoter.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrWhiteSpace(searchRule.AnyKeyword))
@@ -471,7 +471,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     query.Append(b.ar.α() +
-                                 TextUtilities.__nf9f807550aebec68990221df.Quotes(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
+                                 TextUtilities.FilterQuoter.Quotes(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
                 }
 
                 //// Construction of Refine by site property and DocumentType
@@ -492,8 +492,8 @@ namespace Pelvera.SPListX.Exporting
                 //// Construction of Scope
                 if (!string.IsNullOrEmpty(searchRule.scope) && ValidateSearchScope())
                 {
-                    query.Append(b.ar.β() + TextUtilities.__nf9f807550aebec68990221df.sfiqp(b.ar.γ()) +
-                                 b.ar.δ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(selectedScope) +
+                    query.Append(b.ar.β() + TextUtilities.FilterQuoter.sfiqp(b.ar.γ()) +
+                                 b.ar.δ() + TextUtilities.FilterQuoter.Quotes(selectedScope) +
                                  b.ar.Ϋ());
                 }
             } catch (System.Exception whileConstructingQueryError)
@@ -736,11 +736,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (string.IsNullOrWhiteSpace(qurey))
                             {
-                                qurey = b.ar.Δ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey = b.ar.Δ() + TextUtilities.FilterQuoter.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                             else
                             {
-                                qurey += b.ar.Ε() + TextUtilities.__nf9f807550aebec68990221df.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey += b.ar.Ε() + TextUtilities.FilterQuoter.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                         }
 
@@ -789,7 +789,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (allScopes.SearchRuleSettings.SearchScopeLevel != SearchRuleSettings.SearchScopeLevels.Tenant)
                             {
-                                qurey = query.ToString() + b.ar.Ι() + TextUtilities.__nf9f807550aebec68990221df.sfiqp(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey = query.ToString() + b.ar.Ι() + TextUtilities.FilterQuoter.sfiqp(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                             else
                             {
@@ -909,8 +909,8 @@ namespace Pelvera.SPListX.Exporting
 
             try
             {
-                taskLogWriter.WriteLine(b.ar.vk(), contextInfoString, TextUtilities.__nf9f807550aebec68990221df.sfiqp(taskVariableType),
-                                                 TextUtilities.__nf9f807550aebec68990221df.sfiqp(variableType), TextUtilities.__nf9f807550aebec68990221df.sfiqp(rowLimit), TextUtilities.__nf9f807550aebec68990221df.sfiqp(authenticationMode));
+                taskLogWriter.WriteLine(b.ar.vk(), contextInfoString, TextUtilities.FilterQuoter.sfiqp(taskVariableType),
+                                                 TextUtilities.FilterQuoter.sfiqp(variableType), TextUtilities.FilterQuoter.sfiqp(rowLimit), TextUtilities.FilterQuoter.sfiqp(authenticationMode));
                 // The writer is flushed after every line so that entries survive a crash. A write
                 // failure is logged but does not stop the task.
                 taskLogWriter.Flush();

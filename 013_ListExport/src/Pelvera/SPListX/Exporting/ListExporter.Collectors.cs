@@ -62,7 +62,7 @@ namespace Pelvera.SPListX.Exporting
                 // b.ar.ux(). The built text is set on the query whatever branch follows.
                 foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + FilterQuoter.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 mn.p2oXJZ(fieldRefBuilder.ToString());
@@ -442,7 +442,7 @@ namespace Pelvera.SPListX.Exporting
 
                 foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + FilterQuoter.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 mv.p2oXJZ(fieldRefBuilder.ToString());
@@ -907,7 +907,7 @@ namespace Pelvera.SPListX.Exporting
 
                 foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + FilterQuoter.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 ni.p2oXJZ(fieldRefBuilder.ToString());

@@ -88,11 +88,11 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (subRules.Operator == b.ar.т())
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value + b.ar.ф());
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(subRules.Value + b.ar.ф());
                                 }
                                 else if (subRules.Operator == b.ar.ч())
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(b.ar.ф() + subRules.Value);
                                 }
                                 else if (subRules.Operator == b.ar.ц())
                                 {
@@ -112,7 +112,7 @@ namespace Pelvera.SPListX.Exporting
                                             {
                                                 if (!string.IsNullOrEmpty(choice))
                                                 {
-                                                    condition = condition + relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + choice + b.ar.ф()) + b.ar.ш();
+                                                    condition = condition + relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(b.ar.ф() + choice + b.ar.ф()) + b.ar.ш();
                                                 }
                                             }
                                         }
@@ -124,12 +124,12 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + subRules.Value + b.ar.ф());
+                                        condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(b.ar.ф() + subRules.Value + b.ar.ф());
                                     }
                                 }
                                 else if (subRules.Operator == b.ar.щ())
                                 {
-                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ы() + subRules.Value + b.ar.ь());
+                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(b.ar.ы() + subRules.Value + b.ar.ь());
                                 }
                                 else if (subRules.Type == b.ar.Έ())
                                 {
@@ -157,11 +157,11 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         subRules.Value = subRules.Value + b.ar.ђ();
                                     }
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.FilterQuoter.Quotes(subRules.Value);
                                 }
                                 else
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.FilterQuoter.Quotes(subRules.Value);
                                 }
                                 // Skips a condition that InternalRule already contains. This keeps
                                 // repeated runs over the same rule objects from stacking
@@ -285,11 +285,11 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (subRules.Operator == b.ar.т())
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value + b.ar.ф());
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(subRules.Value + b.ar.ф());
                                 }
                                 else if (subRules.Operator == b.ar.ч())
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(b.ar.ф() + subRules.Value);
                                 }
                                 else if (subRules.Operator == b.ar.ц())
                                 {
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
                                             {
                                                 if (!string.IsNullOrEmpty(choice))
                                                 {
-                                                    condition = condition + relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + choice + b.ar.ф()) + b.ar.ш();
+                                                    condition = condition + relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(b.ar.ф() + choice + b.ar.ф()) + b.ar.ш();
                                                 }
                                             }
                                         }
@@ -313,7 +313,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ф() + subRules.Value + b.ar.ф());
+                                        condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(b.ar.ф() + subRules.Value + b.ar.ф());
                                     }
                                 }
                                 else if (subRules.Operator == b.ar.щ())
@@ -321,7 +321,7 @@ namespace Pelvera.SPListX.Exporting
                                     // This operator produces two conditions on the same column.
                                     // The second uses the raw value, and the and-not marker is
                                     // appended at the end.
-                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + TextUtilities.__nf9f807550aebec68990221df.Quotes(b.ar.ы() + subRules.Value + b.ar.ь()) + b.ar.э() + subRules.InternalName + b.ar.ю() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value) + b.ar.Ϋ();
+                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + TextUtilities.FilterQuoter.Quotes(b.ar.ы() + subRules.Value + b.ar.ь()) + b.ar.э() + subRules.InternalName + b.ar.ю() + TextUtilities.FilterQuoter.Quotes(subRules.Value) + b.ar.Ϋ();
                                 }
                                 else if (subRules.Type == b.ar.Έ())
                                 {
@@ -344,7 +344,7 @@ namespace Pelvera.SPListX.Exporting
                                     // currentWeb resolves the value as a login name before it is
                                     // quoted. The lookup's result goes into the filter, not the
                                     // user's text.
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(currentWeb.ResolveUserName(subRules.Value, UserNameQueryType.LoginName));
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.FilterQuoter.Quotes(currentWeb.ResolveUserName(subRules.Value, UserNameQueryType.LoginName));
                                 }
                                 else if (subRules.Type == b.ar.vo())
                                 {
@@ -354,7 +354,7 @@ namespace Pelvera.SPListX.Exporting
                                     string approvalStatus = this.MapApprovalStatus(subRules.Value);
                                     // This branch uses relation, so the or marker is added here
                                     // as in the other branches.
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(approvalStatus);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.FilterQuoter.Quotes(approvalStatus);
                                 }
                                 else if ((subRules.DisplayName.ToLower() == b.ar.ё()) && (subRules.Type == b.ar.vn()))
                                 {
@@ -363,11 +363,11 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         subRules.Value = subRules.Value + b.ar.ђ();
                                     }
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.FilterQuoter.Quotes(subRules.Value);
                                 }
                                 else
                                 {
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.FilterQuoter.Quotes(subRules.Value);
                                 }
                                 if (!rules.InternalRule.Contains(condition))
                                 {
@@ -568,7 +568,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Looks up this list's row in fr by the value from e. Only a single match
                         // is used; none or several fall back to MinValue.
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.FilterQuoter.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -610,7 +610,7 @@ namespace Pelvera.SPListX.Exporting
                     this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.FilterQuoter.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -676,7 +676,7 @@ namespace Pelvera.SPListX.Exporting
                     e.ResetStatus();
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.FilterQuoter.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -714,7 +714,7 @@ namespace Pelvera.SPListX.Exporting
                     this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.FilterQuoter.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -779,7 +779,7 @@ namespace Pelvera.SPListX.Exporting
                     e.ResetStatus();
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.FilterQuoter.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;
@@ -817,7 +817,7 @@ namespace Pelvera.SPListX.Exporting
                     this.hasDatePlaceholders = true;
                     if (e.ObjectExists())
                     {
-                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.__nf9f807550aebec68990221df.Quotes(e.GetFullUrl()));
+                        rows = this.fr.Select(b.ar.Ы() + TextUtilities.FilterQuoter.Quotes(e.GetFullUrl()));
                         if ((rows != null) && (rows.Length == 1))
                         {
                             object[] itemArray = rows[0].ItemArray;

@@ -51,8 +51,8 @@ namespace Pelvera.SPListX.Exporting
                     // the format string of bg.akk() in this exact order.
                     jy.WriteLine(
                         bg.akk(), IpAddress,
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq), TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx), TextUtilities.__nf9f807550aebec68990221df.sfiqp(OOkLy));
+                        TextUtilities.FilterQuoter.sfiqp(la), TextUtilities.FilterQuoter.sfiqp(kq), TextUtilities.FilterQuoter.sfiqp(LoggedObjectPath), TextUtilities.FilterQuoter.sfiqp(kt), TextUtilities.FilterQuoter.sfiqp(lf), TextUtilities.FilterQuoter.sfiqp(ku), TextUtilities.FilterQuoter.sfiqp(ld),
+                        TextUtilities.FilterQuoter.sfiqp(lc), TextUtilities.FilterQuoter.sfiqp(ResultNumber), TextUtilities.FilterQuoter.sfiqp(ResultRemarks), TextUtilities.FilterQuoter.sfiqp(lj), TextUtilities.FilterQuoter.sfiqp(kx), TextUtilities.FilterQuoter.sfiqp(OOkLy));
 
                     jy.Flush();
                     // A negative ResultNumber or a non-empty ResultRemarks marks the list as failed. That bumps
@@ -98,11 +98,11 @@ namespace Pelvera.SPListX.Exporting
                 if (jz != null)
                 {
                     jz.WriteLine(bg.akh(),
-                    IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld.Replace(bg.aki(), "")),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx));
+                    IpAddress, TextUtilities.FilterQuoter.sfiqp(la), TextUtilities.FilterQuoter.sfiqp(kq),
+                    TextUtilities.FilterQuoter.sfiqp(LoggedObjectPath), TextUtilities.FilterQuoter.sfiqp(kt), TextUtilities.FilterQuoter.sfiqp(lf),
+                    TextUtilities.FilterQuoter.sfiqp(ku), TextUtilities.FilterQuoter.sfiqp(ld.Replace(bg.aki(), "")),
+                    TextUtilities.FilterQuoter.sfiqp(lc), TextUtilities.FilterQuoter.sfiqp(ResultNumber), TextUtilities.FilterQuoter.sfiqp(ResultRemarks),
+                    TextUtilities.FilterQuoter.sfiqp(lj), TextUtilities.FilterQuoter.sfiqp(kx));
                     jz.Flush();
                 }
             }
@@ -136,9 +136,9 @@ namespace Pelvera.SPListX.Exporting
                             // Each name and value is followed by the IpAddress string, and the
                             // line ends with a final field (bg.aip() for the header, the file for
                             // data rows).
-                            ka.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(col.ColumnName) + IpAddress);
+                            ka.Write(TextUtilities.FilterQuoter.sfiqp(col.ColumnName) + IpAddress);
                         }
-                        ka.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(bg.aip()));
+                        ka.WriteLine(TextUtilities.FilterQuoter.sfiqp(bg.aip()));
                         kd = false;
                     }
 
@@ -146,9 +146,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Values are taken in the table's column order, so they line up with the
                         // header written from the same table.
-                        ka.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(row[col]) + IpAddress);
+                        ka.Write(TextUtilities.FilterQuoter.sfiqp(row[col]) + IpAddress);
                     }
-                    ka.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(file));
+                    ka.WriteLine(TextUtilities.FilterQuoter.sfiqp(file));
                     ka.Flush();
                 }
             }
@@ -174,9 +174,9 @@ namespace Pelvera.SPListX.Exporting
                 if (YPqf0Z != null)
                 {
                     YPqf0Z.WriteLine(bg.ake(),
-                        IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(QHQfc),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lk));
+                        IpAddress, TextUtilities.FilterQuoter.sfiqp(la), TextUtilities.FilterQuoter.sfiqp(QHQfc),
+                        TextUtilities.FilterQuoter.sfiqp(LoggedObjectPath), TextUtilities.FilterQuoter.sfiqp(kt),
+                        TextUtilities.FilterQuoter.sfiqp(ku), TextUtilities.FilterQuoter.sfiqp(lk));
                     YPqf0Z.Flush();
                 }
             }

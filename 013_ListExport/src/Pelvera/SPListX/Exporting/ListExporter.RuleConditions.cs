@@ -95,11 +95,11 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else if (subRule.Operator == bg.bgr())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value + bg.adj());
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(subRule.Value + bg.adj());
                                     }
                                     else if (subRule.Operator == bg.bgt())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + subRule.Value);
                                     }
                                     else if (subRule.Operator == bg.bgu())
                                     {
@@ -119,7 +119,7 @@ namespace Pelvera.SPListX.Exporting
                                                     // every item is empty, the condition stays empty.
                                                     if (!string.IsNullOrEmpty(value))
                                                     {
-                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
+                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
                                                     }
                                                 }
                                             }
@@ -130,12 +130,12 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value + bg.adj());
+                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + subRule.Value + bg.adj());
                                         }
                                     }
                                     else if (subRule.Operator == bg.bgx())
                                     {
-                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value) + bg.Ќ();
+                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.FilterQuoter.Quotes(subRule.Value) + bg.Ќ();
                                     }
                                     else if (subRule.Type == bg.alj())
                                     {
@@ -162,11 +162,11 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value + bg.bhe();
                                         }
 
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     // The rule objects are changed in place, so running this
                                     // method again on the same rules would find the condition
@@ -311,11 +311,11 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else if (subRule.Operator == bg.bgr())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value + bg.adj());
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(subRule.Value + bg.adj());
                                     }
                                     else if (subRule.Operator == bg.bgt())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + subRule.Value);
                                     }
                                     else if (subRule.Operator == bg.bgu())
                                     {
@@ -329,7 +329,7 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     if (!string.IsNullOrEmpty(value))
                                                     {
-                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
+                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
                                                     }
                                                 }
                                             }
@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value + bg.adj());
+                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + subRule.Value + bg.adj());
                                         }
                                     }
                                     else if (subRule.Operator == bg.bgx())
@@ -345,7 +345,7 @@ namespace Pelvera.SPListX.Exporting
                                         // Produces a compound condition on the same field. One
                                         // part wraps the value with bg.bgz()/bg.bha(), and the
                                         // other uses the raw value, closed by bg.Ќ().
-                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value) + bg.Ќ();
+                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.FilterQuoter.Quotes(subRule.Value) + bg.Ќ();
                                     }
                                     else if (subRule.Type == bg.alj())
                                     {
@@ -367,7 +367,7 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value.Substring(subRule.Value.IndexOf(bg.acq()) + 1);
 
                                         }
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     else if (subRule.Type == bg.ali())
                                     {
@@ -375,7 +375,7 @@ namespace Pelvera.SPListX.Exporting
                                         // recognise, so an unknown value still produces a
                                         // condition, with an empty value.
                                         string mappedValue = np(subRule.Value);
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(mappedValue);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(mappedValue);
                                     }
                                     else if (subRule.DisplayName.ToLower() == bg.ava() && subRule.Type == bg.з())
                                     {
@@ -385,11 +385,11 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value + bg.bhe();
                                         }
 
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     if (rule.InternalRule.Contains(condition))
                                     {
@@ -616,7 +616,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         // The previous export is used only when exactly one row matches this
                         // list's name. Zero rows or several rows fall back to DateTime.MinValue.
                         if (matchingRows != null && matchingRows.Length == 1)
@@ -675,7 +675,7 @@ namespace Pelvera.SPListX.Exporting
                     string lastValue;
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -743,7 +743,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -790,7 +790,7 @@ namespace Pelvera.SPListX.Exporting
 
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -860,7 +860,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -897,7 +897,7 @@ namespace Pelvera.SPListX.Exporting
                     hasDatePlaceholders = true;
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;

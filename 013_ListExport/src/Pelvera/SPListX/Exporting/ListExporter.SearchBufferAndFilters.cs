@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
                                 // loaded already.
                                 if (listName == string.Empty || (((string.Compare(listName, ObjectUrl, true,
                                     CultureInfo.InvariantCulture) != 0) &&
-                                    !TextUtilities.__nf9f807550aebec68990221df.StartsWithOrdinal(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
+                                    !TextUtilities.FilterQuoter.StartsWithOrdinal(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
                                 {
                                     TaskRunnerEventSource.ShowServerBusy(true);
                                     dw = b.ar.ais();

@@ -567,7 +567,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.ang() + TextUtilities.__nf9f807550aebec68990221df.Quotes(rule.AllKeywords) + bg.Ќ());
+                    ib.Append(bg.ang() + TextUtilities.FilterQuoter.Quotes(rule.AllKeywords) + bg.Ќ());
                 }
                 if (!string.IsNullOrEmpty(rule.ExactPhrase))
                 {
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.anh() + TextUtilities.__nf9f807550aebec68990221df.Quotes(TextUtilities.__nf9f807550aebec68990221df.sfiqp(rule.ExactPhrase)) + bg.Ќ());
+                    ib.Append(bg.anh() + TextUtilities.FilterQuoter.Quotes(TextUtilities.FilterQuoter.sfiqp(rule.ExactPhrase)) + bg.Ќ());
                 }
                 if (!string.IsNullOrWhiteSpace(rule.AnyKeyword))
                 {
@@ -614,7 +614,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.anm() + TextUtilities.__nf9f807550aebec68990221df.Quotes(rule.NoneOfTheseWords) + bg.Ќ());
+                    ib.Append(bg.anm() + TextUtilities.FilterQuoter.Quotes(rule.NoneOfTheseWords) + bg.Ќ());
                 }
                 if (rule.Rules.Count > 0)
                 {
@@ -634,7 +634,7 @@ namespace Pelvera.SPListX.Exporting
                 if (!string.IsNullOrEmpty(rule.Scope) && IsActiveScope())
                 {
                     ib.Append(bg.ann()
-                        + TextUtilities.__nf9f807550aebec68990221df.sfiqp(bg.ano()) + bg.anp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.jt) + bg.Ќ());
+                        + TextUtilities.FilterQuoter.sfiqp(bg.ano()) + bg.anp() + TextUtilities.FilterQuoter.Quotes(this.jt) + bg.Ќ());
                 }
             }
             catch (Exception ex)
