@@ -10,7 +10,7 @@ namespace ListUpdaterEngine
     /// </summary>
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
-        private string BuildFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildFieldValues(RemoteSiteModel.DocumentRecord item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
@@ -220,7 +220,7 @@ namespace ListUpdaterEngine
         /// Writes each mapped field using the mapping's Source text itself as the value, not a cell
         /// from the row. There is no default, user or domain fallback here.
         /// </summary>
-        private string BuildFieldValuesFromMappingSource(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildFieldValuesFromMappingSource(RemoteSiteModel.DocumentRecord item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
         /// Handles only the columns named in HCi25, taking each value from ku. The default, user
         /// and domain fallbacks then run as in BuildFieldValues.
         /// </summary>
-        private string BuildModifiedFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildModifiedFieldValues(RemoteSiteModel.DocumentRecord item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
@@ -439,10 +439,10 @@ namespace ListUpdaterEngine
             outputValue = null;
             try
             {
-                if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
+                if (typeof(RemoteSiteModel.DocumentRecord).Equals(item.GetType()))
                 {
-                    RemoteSiteModel.__n39ffb7a14bf91d51421f087a typedItem = null;
-                    typedItem = item as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+                    RemoteSiteModel.DocumentRecord typedItem = null;
+                    typedItem = item as RemoteSiteModel.DocumentRecord;
                     // The error string returned by ApplyFieldValue is not passed back to the
                     // caller. Only outputValue reaches the caller, and failures inside the call
                     // are logged only.
@@ -474,7 +474,7 @@ namespace ListUpdaterEngine
         /// conversion error, or the exception message if writing throws. The empty string means
         /// success.
         /// </summary>
-        private string ApplyFieldValue(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.DocumentRecord item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;

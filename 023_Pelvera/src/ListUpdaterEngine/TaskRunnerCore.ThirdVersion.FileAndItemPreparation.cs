@@ -16,7 +16,7 @@ namespace ListUpdaterEngine
         /// authors, approval status, check-in comment, mapped columns, lookup columns. A Delete
         /// action stops after the first stage and applies none of the later steps.
         /// </summary>
-        private void ApplyMetadata(__n39ffb7a14bf91d51421f087a file, string key)
+        private void ApplyMetadata(DocumentRecord file, string key)
         {
             // The rows may be null or empty when the key has no match in the source. Every read of
             // rows[0] below is guarded by a length check or by eb and fe.
@@ -556,7 +556,7 @@ namespace ListUpdaterEngine
         /// skipped, after recording the status code, message and progress; returns true when
         /// processing continues.
         /// </summary>
-        private bool PrepareFile(__n39ffb7a14bf91d51421f087a file, string key, double progress)
+        private bool PrepareFile(DocumentRecord file, string key, double progress)
         {
             // The start time and reset state are set first, so each file's timings and messages
             // start fresh.
@@ -955,7 +955,7 @@ namespace ListUpdaterEngine
         /// must be skipped because of a failed action, with the status and progress recorded. A
         /// file that does not exist gets status 1 and goes ahead.
         /// </summary>
-        private bool HandleExistingFile(__n39ffb7a14bf91d51421f087a file, double progress)
+        private bool HandleExistingFile(DocumentRecord file, double progress)
         {
             if (!file.ObjectExists())
             {

@@ -14,7 +14,7 @@ namespace ListUpdaterEngine {
         /// lacks the named column. Errors are only logged, so ev may keep the previous item's
         /// comment.
         /// </summary>
-        private void SetCheckInComment(RemoteSiteModel.__n39ffb7a14bf91d51421f087a document)
+        private void SetCheckInComment(RemoteSiteModel.DocumentRecord document)
         {
             try
             {
@@ -922,7 +922,7 @@ namespace ListUpdaterEngine {
         /// Returns an empty string on success or when the name is null, and a formatted message
         /// otherwise. Exceptions are logged and also return an empty string.
         /// </summary>
-        private string SetContentType(RemoteSiteModel.__n39ffb7a14bf91d51421f087a document, string contentTypeName)
+        private string SetContentType(RemoteSiteModel.DocumentRecord document, string contentTypeName)
         {
             string message = "";
             string fieldName = "";

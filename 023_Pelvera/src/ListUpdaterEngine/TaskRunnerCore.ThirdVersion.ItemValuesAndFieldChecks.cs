@@ -411,7 +411,7 @@ namespace ListUpdaterEngine
         /// options. Problems go into MetadataValidationMessage through kp, and ubryP is set when any error text has
         /// built up.
         /// </summary>
-        private void jp(RemoteSiteModel.__n39ffb7a14bf91d51421f087a sourceFile)
+        private void jp(RemoteSiteModel.DocumentRecord sourceFile)
         {
             string validationError = "";
             // Validation runs first. Dates are worked out only when it returns an empty string.

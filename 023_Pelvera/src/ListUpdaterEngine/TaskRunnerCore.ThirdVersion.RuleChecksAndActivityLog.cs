@@ -793,9 +793,9 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    else if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(e.GetType()))
+                    else if (typeof(RemoteSiteModel.DocumentRecord).Equals(e.GetType()))
                     {
-                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a ditem = e as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+                        RemoteSiteModel.DocumentRecord ditem = e as RemoteSiteModel.DocumentRecord;
 
                         he = ditem.__nd8854e557838932bfe799d76().GetFullUrl();
 

@@ -670,7 +670,7 @@ namespace ListUpdaterEngine
         /// column types chosen in AddCustomFieldColumns. This overload and the one below hold the
         /// same logic for two item types.
         /// </summary>
-        private void SetFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
+        private void SetFieldValues(RemoteSiteModel.DocumentRecord item)
         {
             DateTime dateTime = DateTime.MinValue;
 

@@ -17,7 +17,7 @@ namespace ListUpdaterEngine {
         /// nothing to the item and does not log the created-by or modified-by error text. The
         /// overload below is the one that sets the fields.
         /// </summary>
-        private void UpdateSystemUsers(RemoteSiteModel.__n39ffb7a14bf91d51421f087a e) {
+        private void UpdateSystemUsers(RemoteSiteModel.DocumentRecord e) {
             string preCheckMessage = "";
             // Any text from jv(true) means the pre-check failed. In that case no user is resolved,
             // and the message is logged in the else branch instead.

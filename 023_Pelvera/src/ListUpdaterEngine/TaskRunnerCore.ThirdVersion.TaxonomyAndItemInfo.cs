@@ -482,7 +482,7 @@ namespace ListUpdaterEngine {
         /// Defaults keep the log fields usable when the file is not loaded: size 0, both times set
         /// to now, and empty strings.
         /// </summary>
-        private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a file) {
+        private void MtVniZ(RemoteSiteModel.DocumentRecord file) {
             y0wycZ = "";
             eh = 0d;
             createdDate = System.DateTime.Now;

@@ -971,7 +971,7 @@ namespace ListUpdaterEngine
         private bool ProcessTarget(RemoteSiteModel.LibraryFolder folderObject, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType, object targetPathInstance, bool isTopLevelItemsOnly)
         {
             bool fileProcessStatus = true;
-            RemoteSiteModel.__n39ffb7a14bf91d51421f087a retrievedFolder = null;
+            RemoteSiteModel.DocumentRecord retrievedFolder = null;
             RemoteSiteModel.__n5b65c8d2f999be42dfda165b retrievedSite = null;
             try
             {
@@ -1000,7 +1000,7 @@ namespace ListUpdaterEngine
                     // Single-item targets restart per-item progress at zero of one step.
                     trackElementProgress = 1;
                     currentProgressValue = 0;
-                    retrievedFolder = targetPathInstance as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+                    retrievedFolder = targetPathInstance as RemoteSiteModel.DocumentRecord;
                     ProcessRetrievedFolder(this.itemActionOptions, retrievedFolder);
                     if (!this.processInProgress)
                     { this.updateResult = UpdateResult.CouldntContinue; }

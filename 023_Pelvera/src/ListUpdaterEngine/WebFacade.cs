@@ -706,7 +706,7 @@ namespace ListUpdaterEngine
         /// Loads the item form through the call on colItem; on failure or an exception it returns
         /// false and sets _exceptionMessage, adding the error text when there is any.
         /// </summary>
-        private bool SharepointMetadataInitializeUpdateFile(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SharepointMetadataInitializeUpdateFile(RemoteSiteModel.DocumentRecord colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -739,7 +739,7 @@ namespace ListUpdaterEngine
         /// Undoes a loaded form. For a SOAP fault, the detail text is used instead of the exception
         /// message.
         /// </summary>
-        private bool SharepointMetadataRevertUpdateFile(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SharepointMetadataRevertUpdateFile(RemoteSiteModel.DocumentRecord colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -778,7 +778,7 @@ namespace ListUpdaterEngine
         /// with false and tries once more; the first error text is kept only when the retry fails
         /// too.
         /// </summary>
-        private bool SetUpdatedMetadata(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SetUpdatedMetadata(RemoteSiteModel.DocumentRecord colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -828,7 +828,7 @@ namespace ListUpdaterEngine
         /// A single attempt with the false-flag XML; a failure is both logged and stored in
         /// _exceptionMessage.
         /// </summary>
-        private bool SetUpdatedMetadataProperties(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SetUpdatedMetadataProperties(RemoteSiteModel.DocumentRecord colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -871,7 +871,7 @@ namespace ListUpdaterEngine
         /// Resets the item status and runs JDuol; success adds to _successRecords, while failure
         /// sets a no-permission message with the error text.
         /// </summary>
-        private bool PrepareUpdateItem(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool PrepareUpdateItem(RemoteSiteModel.DocumentRecord colItem)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -920,7 +920,7 @@ namespace ListUpdaterEngine
         /// was loaded is reverted if the update fails, or gets its user info written if it
         /// succeeds.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem, out string _UpdateSuccessMsg, out string _exceptionMsg)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.DocumentRecord colItem, out string _UpdateSuccessMsg, out string _exceptionMsg)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1358,7 +1358,7 @@ namespace ListUpdaterEngine
         /// and any other action gives true. A null column, a different name or an exception gives
         /// false.
         /// </summary>
-        private bool ValidateMetadataRule(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem, RemoteSiteModel.RemoteListField _MappingColumn)
+        private bool ValidateMetadataRule(RemoteSiteModel.DocumentRecord colItem, RemoteSiteModel.RemoteListField _MappingColumn)
         {
             try
             {

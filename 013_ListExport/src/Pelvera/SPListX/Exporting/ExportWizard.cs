@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the document metadata.
         /// </summary>
         /// <param name="listMetadataDocument">The list metadata document.</param>
-        private void UpdateDocumentMetadata(RemoteSiteModel.__n39ffb7a14bf91d51421f087a listMetadataDocument)
+        private void UpdateDocumentMetadata(RemoteSiteModel.DocumentRecord listMetadataDocument)
         {
             // Every output field is reset before the try block. If the document fails the check
             // below or a getter throws, the fields hold these defaults and not values left over

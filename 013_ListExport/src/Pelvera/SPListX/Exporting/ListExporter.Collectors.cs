@@ -1138,7 +1138,7 @@ namespace Pelvera.SPListX.Exporting
 
                     String viewFilesPath = Path.Combine(nd, collectResult.GetResultPath());
 
-                    __n39ffb7a14bf91d51421f087a persistedViews = null;
+                    DocumentRecord persistedViews = null;
 
                     try
                     {

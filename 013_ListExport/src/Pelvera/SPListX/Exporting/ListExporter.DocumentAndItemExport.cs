@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                     string packagePath;
                     string versionKey;
                     string folderName;
-                    RemoteSiteModel.__n39ffb7a14bf91d51421f087a file = null;
+                    RemoteSiteModel.DocumentRecord file = null;
 
                     // Placeholders only. Real dates are taken from each version or from the file
                     // just before it is written.
@@ -87,7 +87,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // The caller must pass this document type. Any other object throws
                             // here, and the outer catch logs it as a failure with code -7.
-                            file = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;   
+                            file = (RemoteSiteModel.DocumentRecord)remoteObject;   
 
                             handledItemCount++;  
                             lq++;  
@@ -1046,7 +1046,7 @@ namespace Pelvera.SPListX.Exporting
                 bool isWritten = false;
                 bool alreadyExists = false;
 
-                RemoteSiteModel.__n39ffb7a14bf91d51421f087a attachment = null;
+                RemoteSiteModel.DocumentRecord attachment = null;
 
                 ac writer = null;
                 

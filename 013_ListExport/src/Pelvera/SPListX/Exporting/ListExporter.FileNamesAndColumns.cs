@@ -18,7 +18,7 @@ namespace Pelvera.SPListX.Exporting
 		/// file name template by replacing placeholders. Returns an empty string when no template
 		/// is configured or when any step throws, so callers must handle an empty name.
 		/// </summary>
-		private string GetVersionFileName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, RemoteSiteModel.__n756cad307ad31af100b55407 version)
+		private string GetVersionFileName(RemoteSiteModel.DocumentRecord item, RemoteSiteModel.__n756cad307ad31af100b55407 version)
 		{
 			string configOutFname = string.Empty;
 			try
@@ -242,7 +242,7 @@ namespace Pelvera.SPListX.Exporting
 		/// version type. A null template throws at the first Replace, which is logged, and an empty
 		/// string is returned.
 		/// </summary>
-		private string GetVersionFolderName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, string versionIdentifier)
+		private string GetVersionFolderName(RemoteSiteModel.DocumentRecord item, string versionIdentifier)
 		{
 			string strValue = string.Empty;
 			try
@@ -286,7 +286,7 @@ namespace Pelvera.SPListX.Exporting
 			DateTime createdDate = DateTime.Now;
 			DateTime modifiedDate = DateTime.Now;
 			string fileURL = string.Empty;
-			RemoteSiteModel.__n39ffb7a14bf91d51421f087a streamExport = null;
+			RemoteSiteModel.DocumentRecord streamExport = null;
 			RemoteSiteModel.__n756cad307ad31af100b55407 streamVersionExport = null;
 			// Reset before every call. It ends up true only when writing the content failed.
 			exportFailed = false;
@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
 				{
 					// The exact runtime type is compared, so subclasses of either type fall to the
 					// final branch and are not written.
-					if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(version.GetType()))
+					if (typeof(RemoteSiteModel.DocumentRecord).Equals(version.GetType()))
 					{
-						streamExport = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)version;
+						streamExport = (RemoteSiteModel.DocumentRecord)version;
 
 						fileURL = streamExport.GetFullUrl();
 						dq = fileName;

@@ -23,15 +23,15 @@ namespace Pelvera.SPListX.Exporting
             DateTime sourceCreatedDate = DateTime.Now;
             DateTime sourceModifiedDate = DateTime.Now;
             string sourceUrl = string.Empty;
-            RemoteSiteModel.__n39ffb7a14bf91d51421f087a fileItem = null;
+            RemoteSiteModel.DocumentRecord fileItem = null;
             RemoteSiteModel.__n756cad307ad31af100b55407 versionItem = null;
             try
             {
                 if (sourceFile != null)
                 {
-                    if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(sourceFile.GetType()))
+                    if (typeof(RemoteSiteModel.DocumentRecord).Equals(sourceFile.GetType()))
                     {
-                        fileItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)sourceFile;
+                        fileItem = (RemoteSiteModel.DocumentRecord)sourceFile;
                         sourceUrl = fileItem.GetFullUrl();
                         dz = targetPath;
                         ei = (string)fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acg()];

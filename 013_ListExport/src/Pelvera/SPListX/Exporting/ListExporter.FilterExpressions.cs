@@ -520,7 +520,7 @@ namespace Pelvera.SPListX.Exporting
         /// Copies hw into hz, then replaces each date placeholder with a value from the last run.
         /// hasDatePlaceholders is set whenever any placeholder is found, which marks the export as incremental.
         /// </summary>
-        private void PrepareFilter(RemoteSiteModel.__n39ffb7a14bf91d51421f087a e)
+        private void PrepareFilter(RemoteSiteModel.DocumentRecord e)
         {
             try
             {

@@ -16,7 +16,7 @@ namespace Pelvera.SPListX.Exporting {
         /// that an item exported before its folders still lands in a full local tree. Folder paths
         /// already written are kept in jq, so each folder is exported at most once per run.
         /// </summary>
-        private void ExportParentFolders(RemoteSiteModel.__n39ffb7a14bf91d51421f087a listItem, string folderPath, string relativeUrl, System.Guid listId) {
+        private void ExportParentFolders(RemoteSiteModel.DocumentRecord listItem, string folderPath, string relativeUrl, System.Guid listId) {
             OOkLy = 1;
             // Runs only when empty top-level folders are not being made up front and the list type
             // check returns 1. In any other case the folders are expected to come from the normal

@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
 						// the user's full name. Values without it are written unchanged.
 						if (secondUser.Contains(bg.awd()))
 						{
-							string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(secondUser);
+							string loginName = DocumentRecord.C5vhlZ(secondUser);
 							secondUser = currentList.GetWeb().ResolveUserName(loginName, UserNameQueryType.FullName);
 						}
 					}
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting
 						firstUser = ((values[bg.О()] != null) ? values[bg.О()].ToString() : "");
 						if (firstUser.Contains(bg.awd()))
 						{
-							string loginName2 = __n39ffb7a14bf91d51421f087a.C5vhlZ(firstUser);
+							string loginName2 = DocumentRecord.C5vhlZ(firstUser);
 							firstUser = currentList.GetWeb().ResolveUserName(loginName2, UserNameQueryType.FullName);
 						}
 					}
@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
 								{
 									if (obj.ToString().Contains(bg.awd()))
 									{
-										string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(obj.ToString());
+										string loginName = DocumentRecord.C5vhlZ(obj.ToString());
 										column.wu = currentList.GetWeb().ResolveUserName(loginName, UserNameQueryType.FullName);
 									}
 								}

@@ -90,7 +90,7 @@ namespace Pelvera.SPListX.Exporting
         /// name and converted by column type. A failure is logged and stops filling the remaining
         /// fields.
         /// </summary>
-        private void ns(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
+        private void ns(RemoteSiteModel.DocumentRecord item)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -566,7 +566,7 @@ namespace Pelvera.SPListX.Exporting
         /// set, the item is exported. When hl is non-empty, no rule is evaluated and the item is
         /// not exported.
         /// </summary>
-        public bool nu(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, string targetPath, string fileName, double fileSize)
+        public bool nu(RemoteSiteModel.DocumentRecord item, string targetPath, string fileName, double fileSize)
         {
             bool export = false;
             MtVniZ(item);
@@ -1018,7 +1018,7 @@ namespace Pelvera.SPListX.Exporting
         /// Reads the item's properties into the fields used by nr. The date fields default to now,
         /// and they are only set from the item when item.ObjectExists() is true.
         /// </summary>
-        private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
+        private void MtVniZ(RemoteSiteModel.DocumentRecord item)
         {
             y0wycZ = string.Empty;
             WHr13Z = System.DateTime.Now;

@@ -7,7 +7,7 @@ using System.Threading.Tasks;
 using Model = Pelvera.SPListX.Exporting.Model;
 using Log = LogAccess.ErrorLogAccess;
 using ExportList = RemoteSiteModel.SiteList;
-using ExportItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+using ExportItem = RemoteSiteModel.DocumentRecord;
 using ItemVersion = RemoteSiteModel.__n756cad307ad31af100b55407;
 using VersionCollection = RemoteSiteModel.M6cBz;
 using ListField = RemoteSiteModel.RemoteListField;

@@ -569,7 +569,7 @@ namespace Pelvera.SPListX.Exporting
         /// previous export. qFzLeZ and RuleConditionTable are cleared first so no earlier result is mixed with
         /// the new one. hasDatePlaceholders is set when any placeholder was present.
         /// </summary>
-        private void pXiaR(RemoteSiteModel.__n39ffb7a14bf91d51421f087a source)
+        private void pXiaR(RemoteSiteModel.DocumentRecord source)
         {            
             LEjUr = string.Empty;
             

@@ -892,7 +892,7 @@ namespace Pelvera.SPListX.Exporting
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
-                                                RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
+                                                RemoteSiteModel.DocumentRecord folder = (RemoteSiteModel.DocumentRecord)remoteObject;
                                                 currentList = folder.GetList();
                                                 currentWeb = currentList.GetWeb();
                                             }
@@ -1074,7 +1074,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (remoteObjectType == RemoteObjectType.Folder)
                     {
-                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remotelist;
+                        RemoteSiteModel.DocumentRecord folder = (RemoteSiteModel.DocumentRecord)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), folder.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), folder.GetWeb().BYp5WZ());

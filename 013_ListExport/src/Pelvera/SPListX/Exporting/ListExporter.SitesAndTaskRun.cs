@@ -234,7 +234,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPFolder)
                     {
                         // Processing Folder
-                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        RemoteSiteModel.DocumentRecord folder = (RemoteSiteModel.DocumentRecord)remoteObject;
                         ObjectUrl = folder.GetFullUrl();
                         lg = true;
                         lo = true;
@@ -497,7 +497,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPFolder)
                     {
                         lk = bg.afv();
-                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        RemoteSiteModel.DocumentRecord folder = (RemoteSiteModel.DocumentRecord)remoteObject;
                         ObjectUrl = folder.GetFullUrl();
                         lo = true;
                         string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);

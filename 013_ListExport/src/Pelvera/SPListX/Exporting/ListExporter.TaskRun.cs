@@ -176,7 +176,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == (RemoteObjectType)4)
                     {
                         ep = b.ar.ahl();
-                        var folderListItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)requestObject;
+                        var folderListItem = (RemoteSiteModel.DocumentRecord)requestObject;
                         ObjectUrl = folderListItem.GetFullUrl();
 
                         et = true;

@@ -150,7 +150,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 
 				bool success = true;
-				__n39ffb7a14bf91d51421f087a listItem = null;
+				DocumentRecord listItem = null;
 
 				try
 				{

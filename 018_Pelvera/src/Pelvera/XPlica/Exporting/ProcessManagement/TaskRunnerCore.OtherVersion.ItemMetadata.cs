@@ -401,7 +401,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// tests for, it is checked out first; only a check-out made by this call is undone (kj) on
         /// failure or completed (kk) on success.
         /// </summary>
-        private bool ky(r61hVZ.__n39ffb7a14bf91d51421f087a file, out string itemStatus, out string itemVersion)
+        private bool ky(r61hVZ.DocumentRecord file, out string itemStatus, out string itemVersion)
         {
             bool succeeded = true;
             string errorMessage = string.Empty;
@@ -693,7 +693,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Applies one lookup row to a file and returns the change summary, or an empty string when
         /// nothing was recorded. Fields that are null or match acz, ada or adb are skipped.
         /// </summary>
-        private string ApplyLookupRow(r61hVZ.__n39ffb7a14bf91d51421f087a file, System.Data.DataRow row, out bool hasChanges)
+        private string ApplyLookupRow(r61hVZ.DocumentRecord file, System.Data.DataRow row, out bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
 
@@ -801,10 +801,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             AssignMetadataFrom source = AssignMetadataFrom.SharePoint;
             try
             {
-                if (typeof(r61hVZ.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
+                if (typeof(r61hVZ.DocumentRecord).Equals(item.GetType()))
                 {
-                    r61hVZ.__n39ffb7a14bf91d51421f087a file = null;
-                    file = item as r61hVZ.__n39ffb7a14bf91d51421f087a;
+                    r61hVZ.DocumentRecord file = null;
+                    file = item as r61hVZ.DocumentRecord;
                     la(file, field, value, out assignedValue, source);
                     file = null;
                 }
@@ -834,7 +834,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// and for types aek and ael the value is set by the helper; every other type stores
         /// storedValue.
         /// </summary>
-        private string la(r61hVZ.__n39ffb7a14bf91d51421f087a file, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.DocumentRecord file, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -1125,7 +1125,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <summary>
         /// Copies source-library column values onto a file and returns the change summary.
         /// </summary>
-        private string lc(r61hVZ.__n39ffb7a14bf91d51421f087a file, ref bool hasChanges)
+        private string lc(r61hVZ.DocumentRecord file, ref bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
             System.Globalization.CultureInfo culture;

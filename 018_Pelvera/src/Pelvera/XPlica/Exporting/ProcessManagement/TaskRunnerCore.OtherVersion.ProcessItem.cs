@@ -576,7 +576,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// Same resolution as the overload above, for the other item type. The two bodies must be
         /// kept in step.
         /// </summary>
-        void ResolveColumnValue(r61hVZ.__n39ffb7a14bf91d51421f087a s_spitemad, string sColumnName) {
+        void ResolveColumnValue(r61hVZ.DocumentRecord s_spitemad, string sColumnName) {
             sColumnValue = "";
             string hResolvedUserLoginName = string.Empty;
             try {
@@ -668,7 +668,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string item_Name = "";
             string item_Path = "";
             bool bskip_sharepoint_attachments = false;
-            r61hVZ.__n39ffb7a14bf91d51421f087a spfile = null;
+            r61hVZ.DocumentRecord spfile = null;
             r61hVZ.__n756cad307ad31af100b55407 spversion_f = null;
             try {
                 if (spitemad != null) {
@@ -676,8 +676,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     sVersionModifiedTime = System.DateTime.MinValue;
                     // The check is on the exact runtime type, so subclasses of either type fall to
                     // the else branch and no content is copied.
-                    if (typeof(r61hVZ.__n39ffb7a14bf91d51421f087a).Equals(spitemad.GetType())) {
-                        spfile = spitemad as r61hVZ.__n39ffb7a14bf91d51421f087a;
+                    if (typeof(r61hVZ.DocumentRecord).Equals(spitemad.GetType())) {
+                        spfile = spitemad as r61hVZ.DocumentRecord;
                         item_Name = spfile.RpBinZ();
                         item_Path = spfile.GetFullUrl();
                         sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwxbZ;
@@ -740,7 +740,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         // The name is changed before the target lookup, so the existence and date
                         // checks run against the name that will actually be written.
                         item_Name = sanitizeitemname_withversion(item_Name);
-                        r61hVZ.__n39ffb7a14bf91d51421f087a spftp_currentserveritem = sTargetList.r0cFN(item_Name, itemsettings.GetRelativeUrl() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + item_Name);
+                        r61hVZ.DocumentRecord spftp_currentserveritem = sTargetList.r0cFN(item_Name, itemsettings.GetRelativeUrl() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + item_Name);
                         // With NewVersions, an existing target file is overwritten only when the
                         // source is strictly newer. Equal times skip it.
                         if (spftp_currentserveritem.ObjectExists() && sMigrationSettings.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions) {
@@ -786,7 +786,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// Gets the destination path, following the routing rules of the target list when they apply.
         /// </summary>
         string GetRoutedDestinationPath(string s_designated_path, string nonascii_char_path) {
-            r61hVZ.__n39ffb7a14bf91d51421f087a spfilead = null;
+            r61hVZ.DocumentRecord spfilead = null;
             string dest_path = nonascii_char_path;
             string ssite_url = string.Empty;
             string srelative_url = string.Empty;
