@@ -14,7 +14,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This builds the full local path for one file, or one version of it, and stores it in
             /// to.ku. On any error it logs and returns an empty string.
             /// </summary>
-            public string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.__n756cad307ad31af100b55407 version, bool CreateVersionFolder)
+            public string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion version, bool CreateVersionFolder)
             {
                 string result = string.Empty;
                 try
@@ -209,7 +209,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This expands the user's tag pattern. An empty pattern returns an empty string, which
             /// leaves a masked name that is only the extension.
             /// </summary>
-            public string GetTagName(RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.__n756cad307ad31af100b55407 fileVersion, string fileName, string versionFolderName)
+            public string GetTagName(RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion fileVersion, string fileName, string versionFolderName)
             {
                 string result = string.Empty;
 
@@ -373,7 +373,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This returns the package path, not the entry path. The entry name is kept in
             /// entryName for the WriteStream call that follows.
             /// </summary>
-            public string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.__n756cad307ad31af100b55407 version, bool CreateVersionFolder)
+            public string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion version, bool CreateVersionFolder)
             {
                 string result = string.Empty;
                 try
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This is the package version of the tag expansion, and here uniqueness is checked
             /// against archive entries instead of files on disk. It also supports $MinorVersion.
             /// </summary>
-            public string GetTagName(RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.__n756cad307ad31af100b55407 fileVersion, string fileName, string versionFolderName)
+            public string GetTagName(RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion fileVersion, string fileName, string versionFolderName)
             {
                 string tagToReplace = string.Empty;
 

@@ -204,7 +204,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     using (RemoteSiteModel.M6cBz versions = file.__nc5d083ef33fc02f11b0e801c())
                                     {
-                                        foreach (RemoteSiteModel.__n756cad307ad31af100b55407 version in versions)
+                                        foreach (RemoteSiteModel.ExportFileVersion version in versions)
                                         {
 
                                             try

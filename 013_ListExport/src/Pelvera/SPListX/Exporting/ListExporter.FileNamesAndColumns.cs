@@ -18,7 +18,7 @@ namespace Pelvera.SPListX.Exporting
 		/// file name template by replacing placeholders. Returns an empty string when no template
 		/// is configured or when any step throws, so callers must handle an empty name.
 		/// </summary>
-		private string GetVersionFileName(RemoteSiteModel.DocumentRecord item, RemoteSiteModel.__n756cad307ad31af100b55407 version)
+		private string GetVersionFileName(RemoteSiteModel.DocumentRecord item, RemoteSiteModel.ExportFileVersion version)
 		{
 			string configOutFname = string.Empty;
 			try
@@ -287,7 +287,7 @@ namespace Pelvera.SPListX.Exporting
 			DateTime modifiedDate = DateTime.Now;
 			string fileURL = string.Empty;
 			RemoteSiteModel.DocumentRecord streamExport = null;
-			RemoteSiteModel.__n756cad307ad31af100b55407 streamVersionExport = null;
+			RemoteSiteModel.ExportFileVersion streamVersionExport = null;
 			// Reset before every call. It ends up true only when writing the content failed.
 			exportFailed = false;
 
@@ -335,9 +335,9 @@ namespace Pelvera.SPListX.Exporting
 									be.ajd(), be.bae(), new object[] { sourceEx.Message, fileURL });
 						}
 					}
-					else if (typeof(RemoteSiteModel.__n756cad307ad31af100b55407).Equals(version.GetType()))
+					else if (typeof(RemoteSiteModel.ExportFileVersion).Equals(version.GetType()))
 					{
-						streamVersionExport = (RemoteSiteModel.__n756cad307ad31af100b55407)version;
+						streamVersionExport = (RemoteSiteModel.ExportFileVersion)version;
 						isVersionItem = true;
 						fileURL = streamVersionExport.GetObjectUrl();
 						dq = fileName;

@@ -24,7 +24,7 @@ namespace Pelvera.SPListX.Exporting
             DateTime sourceModifiedDate = DateTime.Now;
             string sourceUrl = string.Empty;
             RemoteSiteModel.DocumentRecord fileItem = null;
-            RemoteSiteModel.__n756cad307ad31af100b55407 versionItem = null;
+            RemoteSiteModel.ExportFileVersion versionItem = null;
             try
             {
                 if (sourceFile != null)
@@ -58,9 +58,9 @@ namespace Pelvera.SPListX.Exporting
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
                         }
                     }
-                    else if (typeof(RemoteSiteModel.__n756cad307ad31af100b55407).Equals(sourceFile.GetType()))
+                    else if (typeof(RemoteSiteModel.ExportFileVersion).Equals(sourceFile.GetType()))
                     {
-                        versionItem = (RemoteSiteModel.__n756cad307ad31af100b55407)sourceFile;
+                        versionItem = (RemoteSiteModel.ExportFileVersion)sourceFile;
                         isVersion = true;
                         sourceUrl = versionItem.GetObjectUrl();
                         dz = targetPath;

@@ -669,7 +669,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string item_Path = "";
             bool bskip_sharepoint_attachments = false;
             r61hVZ.DocumentRecord spfile = null;
-            r61hVZ.__n756cad307ad31af100b55407 spversion_f = null;
+            r61hVZ.ExportFileVersion spversion_f = null;
             try {
                 if (spitemad != null) {
                     sVersionCreatedTime = System.DateTime.MinValue;
@@ -700,8 +700,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             bskip_sharepoint_attachments = true;
                             ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
                         }
-                    } else if (typeof(r61hVZ.__n756cad307ad31af100b55407).Equals(spitemad.GetType())) {
-                        spversion_f = spitemad as r61hVZ.__n756cad307ad31af100b55407;
+                    } else if (typeof(r61hVZ.ExportFileVersion).Equals(spitemad.GetType())) {
+                        spversion_f = spitemad as r61hVZ.ExportFileVersion;
                         item_Name = spversion_f.zer9I().RpBinZ();
                         item_Path = spversion_f.zer9I().GetFullUrl();
                         sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ + spversion_f.GetObjectId().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxabZ;
