@@ -13,7 +13,7 @@ namespace ListUpdaterEngine
     using FolderItem = RemoteSiteModel.LibraryFolder;
     using FieldDefinition = RemoteSiteModel.RemoteListField;
     using DocumentItem = RemoteSiteModel.DocumentRecord;
-    using ContentItem = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+    using ContentItem = RemoteSiteModel.ExportItem;
     using ContentTypeDefinition = RemoteSiteModel.ContentTypeInfo;
     using LoginNameParser = __nd696e69bc17857f94b8e2375.NTFSAttributeReader;
     using JobExecutorAllList = d;

@@ -1034,7 +1034,7 @@ namespace ListUpdaterEngine
                     _actionBaseUrl = string.Empty;  // reset server file url
                     _actionReferenceValue = string.Empty;  // reset export URL
                     RemoteSiteModel.LibraryFolder _exportFile;
-                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b _exportFolder;
+                    RemoteSiteModel.ExportItem _exportFolder;
 
                     // The exact type is compared, so a subclass of either type matches neither
                     // branch and both URLs stay empty.
@@ -1065,9 +1065,9 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    else if(typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
+                    else if(typeof(RemoteSiteModel.ExportItem).Equals(exportObject.GetType()))
                     {
-                        _exportFolder = exportObject as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                        _exportFolder = exportObject as RemoteSiteModel.ExportItem;
                         _actionBaseUrl = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
                         if (string.IsNullOrEmpty(_referenceColumnInternalName.Trim()) == false)
                         {

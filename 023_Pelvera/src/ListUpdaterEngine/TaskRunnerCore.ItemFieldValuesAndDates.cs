@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// bbj by useSecondaryColumns. It returns an empty string when nothing was produced or when
         /// the whole pass failed, and hasErrors reports field errors collected by CheckRequiredValue.
         /// </summary>
-        private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildFieldValues(RemoteSiteModel.ExportItem item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             StringBuilder values = new StringBuilder();
 
@@ -139,7 +139,7 @@ namespace ListUpdaterEngine
         /// ';'-separated name through the user template and then, when the lookup fails, through
         /// the domain template.
         /// </summary>
-        private string BuildUserFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildUserFieldValues(RemoteSiteModel.ExportItem item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             StringBuilder values = new StringBuilder();
             hasErrors = false;
@@ -343,7 +343,7 @@ namespace ListUpdaterEngine
         /// Errors and fallback notes go to RHTEP/hk for created and ir/hl for modified. hn is
         /// cleared before each part.
         /// </summary>
-        private void UpdateSystemDates(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+        private void UpdateSystemDates(RemoteSiteModel.ExportItem item)
         {
             if (_taskSettings.Metadata.ImportFileCreatedDate)
             {

@@ -832,7 +832,7 @@ namespace ListUpdaterEngine
             #endregion Fill Row
         }
 
-        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b liveRow)
+        private void FillRuleRow(RemoteSiteModel.ExportItem liveRow)
         {
             DateTime dtVal = DateTime.MinValue;
 

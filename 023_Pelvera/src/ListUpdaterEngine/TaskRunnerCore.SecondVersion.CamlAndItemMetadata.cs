@@ -425,7 +425,7 @@ namespace ListUpdaterEngine
 		/// fails the check below, or an exception part way through, still leaves defined values
 		/// (for example, dates set to now and empty strings).
 		/// </summary>
-		private void LoadFileProperties(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private void LoadFileProperties(RemoteSiteModel.ExportItem item)
 		{
 			this.y0wycZ = string.Empty;
 			this.dk = 0.0;
@@ -497,7 +497,7 @@ namespace ListUpdaterEngine
 		/// Messages from each step are appended to MetadataValidationMessage, and ubryP latches true once any message
 		/// exists.
 		/// </summary>
-		private void ApplyItemMetadata(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string itemKey)
+		private void ApplyItemMetadata(RemoteSiteModel.ExportItem item, string itemKey)
 		{
 			DataRow[] rows = null;
 			string extraColumnsResult = string.Empty;
@@ -762,7 +762,7 @@ namespace ListUpdaterEngine
 		/// field to MetadataValidationMessage and setting dd. Fields are skipped when they fail q4CKF, when their name
 		/// is not in gs's set, when GetDefaultValue is non-empty, or when they are already mapped in _listCache.ayi.
 		/// </summary>
-		private void CheckRequiredFields(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private void CheckRequiredFields(RemoteSiteModel.ExportItem item)
 		{
 			// The existing message is terminated with aag before any required-field messages are
 			// appended after it.
@@ -805,7 +805,7 @@ namespace ListUpdaterEngine
 		/// Treats null, an empty string, and any failure to read the value as empty. A read error
 		/// therefore makes the field count as missing instead of aborting the check.
 		/// </summary>
-		private bool IsFieldValueEmpty(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string fieldName)
+		private bool IsFieldValueEmpty(RemoteSiteModel.ExportItem item, string fieldName)
 		{
 			bool isEmpty = true;
 			try

@@ -10,7 +10,7 @@ namespace ListUpdaterEngine
         /// user mapping, then a domain mapping. Each later step runs only while an error is still
         /// pending and no fallback has been accepted.
         /// </summary>
-        private void UpdateSystemUsers(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate)
+        private void UpdateSystemUsers(RemoteSiteModel.ExportItem itemUpdate)
         {
             // The creator and modifier blocks are independent. Either can run without the other,
             // and each resets its own flags and messages before it starts.
@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
         /// and df marks a failure. Exceptions are logged and swallowed, which leaves el as it
         /// stood.
         /// </summary>
-        private void UpdateContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate, bool isFolder)
+        private void UpdateContentType(RemoteSiteModel.ExportItem itemUpdate, bool isFolder)
         {
             string contentTypeName = "";
             this.dj = false;
@@ -578,7 +578,7 @@ namespace ListUpdaterEngine
         /// writes its identifying values to the item. Returns an error message, or an empty string
         /// on success, when the name is null, or after an exception.
         /// </summary>
-        private string ApplyContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate, string contentTypeName, bool isFolder)
+        private string ApplyContentType(RemoteSiteModel.ExportItem itemUpdate, string contentTypeName, bool isFolder)
         {
             string error = "";
             string firstValue = "";

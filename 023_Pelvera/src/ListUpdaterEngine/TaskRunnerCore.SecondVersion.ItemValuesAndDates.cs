@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// messages, or an empty string when there are none or the whole pass fails. The row
         /// argument is not read here; each value comes from the mapping's source name passed to ii.
         /// </summary>
-        private string BuildMappedValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string BuildMappedValues(RemoteSiteModel.ExportItem item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
         /// Variant of the field pass that reads values from the row through jy and maps user-type
         /// fields to site accounts. Only columns listed in HCi25 are processed.
         /// </summary>
-        private string ik(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string ik(RemoteSiteModel.ExportItem item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
@@ -326,7 +326,7 @@ namespace ListUpdaterEngine
         /// check with CheckServiceStatusForSystemDate, pick a value by option, fall back to an alternate on error, record
         /// the error, then write it when the item's check passes.
         /// </summary>
-        private void il(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+        private void il(RemoteSiteModel.ExportItem item)
         {
             string createdText;
             string createdError;

@@ -893,7 +893,7 @@ namespace ListUpdaterEngine
 					}	
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
-						RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;	
+						RemoteSiteModel.ExportItem item = targetResult as RemoteSiteModel.ExportItem;	
 						folder = item.GetList().RootFolder();					
 					    _actionBaseUrl = folder.GetFullUrl();
             }
@@ -981,7 +981,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void ApplyUpdateProcess(Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType, object targetResult)
         {
-			RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = null;
+			RemoteSiteModel.ExportItem item = null;
 		
             try
             {
@@ -999,7 +999,7 @@ namespace ListUpdaterEngine
                 }
                 else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem) 
                 {
-                    item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                    item = targetResult as RemoteSiteModel.ExportItem;
                     SLnl6Z(_action,item,_destinationPath);                                              
                     
                     if (item != null)

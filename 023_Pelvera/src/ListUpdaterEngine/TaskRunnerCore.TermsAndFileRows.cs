@@ -673,7 +673,7 @@ namespace ListUpdaterEngine
 		/// Loads dates, names and authors from the stored file. If the file check fails or reading
 		/// throws, the dates stay at DateTime.Now and the text fields stay empty.
 		/// </summary>
-		private void ZOFov(RemoteSiteModel.__n5b65c8d2f999be42dfda165b spFile)
+		private void ZOFov(RemoteSiteModel.ExportItem spFile)
 		{
 			y0wycZ = string.Empty;
 			ho = 0;
@@ -744,7 +744,7 @@ namespace ListUpdaterEngine
 		/// authors, approval, managed metadata, then dependent lists. Each result is merged into
 		/// MetadataValidationMessage, and ubryP records whether any step reported something.
 		/// </summary>
-		private void mg(RemoteSiteModel.__n5b65c8d2f999be42dfda165b spFile, string filePath)
+		private void mg(RemoteSiteModel.ExportItem spFile, string filePath)
 		{
 			DataRow[] rows = null;
 			string dependentListResult = string.Empty;

@@ -456,10 +456,10 @@ namespace ListUpdaterEngine
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
-                else if (typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
+                else if (typeof(RemoteSiteModel.ExportItem).Equals(item.GetType()))
                 {
-                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b typedItem = null;
-                    typedItem = item as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                    RemoteSiteModel.ExportItem typedItem = null;
+                    typedItem = item as RemoteSiteModel.ExportItem;
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             return error;
         }
 
-        private string ApplyFieldValue(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.ExportItem item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -636,7 +636,7 @@ namespace ListUpdaterEngine
         /// Returns true only for the reference column, and only when the current action says it
         /// must not be written. Every other field returns false and is processed.
         /// </summary>
-        private bool jl(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, RemoteSiteModel.RemoteListField field)
+        private bool jl(RemoteSiteModel.ExportItem item, RemoteSiteModel.RemoteListField field)
         {
             try
             {
@@ -677,7 +677,7 @@ namespace ListUpdaterEngine
         /// Same flow as the BuildFieldValues above, for this item type. useSecondaryColumns selects
         /// _listCache.awc instead of _listCache.awb.
         /// </summary>
-        private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildFieldValues(RemoteSiteModel.ExportItem item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;

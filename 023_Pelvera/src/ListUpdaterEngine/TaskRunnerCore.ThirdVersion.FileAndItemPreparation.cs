@@ -265,7 +265,7 @@ namespace ListUpdaterEngine
         /// of overwriting them. On SharePoint Online with a dv, it also writes the approval fields
         /// directly onto the item.
         /// </summary>
-        private void ApplyMetadata(__n5b65c8d2f999be42dfda165b item, string key)
+        private void ApplyMetadata(ExportItem item, string key)
         {
             string lookupResult = string.Empty;
             string mappedResult = string.Empty;
@@ -482,7 +482,7 @@ namespace ListUpdaterEngine
         /// is applied, and sets ea when any are found. Errors are logged rather than thrown, so a
         /// failure here never stops the item.
         /// </summary>
-        private void ReportEmptyRequiredFields(__n5b65c8d2f999be42dfda165b item)
+        private void ReportEmptyRequiredFields(ExportItem item)
         {
             // This makes sure the existing text ends with the separator before more text is added.
             // That way every field message starts on its own entry.
@@ -536,7 +536,7 @@ namespace ListUpdaterEngine
         /// missing field) as empty. A failed read is therefore reported as a missing required
         /// value.
         /// </summary>
-        private bool IsFieldValueEmpty(__n5b65c8d2f999be42dfda165b item, string fieldName)
+        private bool IsFieldValueEmpty(ExportItem item, string fieldName)
         {
             bool isEmpty = true;
             try
@@ -764,7 +764,7 @@ namespace ListUpdaterEngine
         /// Mirrors PrepareFile for list items. It uses ZOFov instead of MtVniZ, passes the item
         /// itself to the required-field check, and uses different delete-rule error messages.
         /// </summary>
-        private bool PrepareListItem(__n5b65c8d2f999be42dfda165b item, string key, double progress)
+        private bool PrepareListItem(ExportItem item, string key, double progress)
         {
             hb = DateTime.Now;
             ih();
@@ -1084,7 +1084,7 @@ namespace ListUpdaterEngine
         /// List items have no overwrite options. A missing item is recorded as status 1, and this
         /// method always returns true.
         /// </summary>
-        private bool HandleExistingListItem(__n5b65c8d2f999be42dfda165b item, double progress)
+        private bool HandleExistingListItem(ExportItem item, double progress)
         {
             if (!item.ObjectExists())
             {

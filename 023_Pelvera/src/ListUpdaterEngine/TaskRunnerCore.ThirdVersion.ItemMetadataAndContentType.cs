@@ -64,7 +64,7 @@ namespace ListUpdaterEngine {
             bool success = true;
             string errorMessage;
             string itemUrl = item.GetFullUrl();
-            RemoteSiteModel.__n5b65c8d2f999be42dfda165b file = null;
+            RemoteSiteModel.ExportItem file = null;
             this._actionName = u.aiy();
             this._actionDestination = item.GetFullUrl();
             this.ResultNumber = 0;
@@ -972,7 +972,7 @@ namespace ListUpdaterEngine {
         /// For folders, only content types whose Id starts with aij are applied. For files,
         /// only those that do not start with it. A name match of the other kind gives ain or aio.
         /// </summary>
-        private string SetContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
+        private string SetContentType(RemoteSiteModel.ExportItem file, string contentTypeName, bool isFolder)
         {
             string message = "";
             string fieldName = "";

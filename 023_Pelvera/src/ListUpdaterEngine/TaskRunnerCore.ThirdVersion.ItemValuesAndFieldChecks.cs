@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// than from the row, and returns the collected messages, or an empty string when there are
         /// none. Errors per column are logged and skipped, so one bad column never stops the rest.
         /// </summary>
-        private string BuildMappedValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string BuildMappedValues(RemoteSiteModel.ExportItem target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
@@ -121,7 +121,7 @@ namespace ListUpdaterEngine
         /// value is retried first through the user mapping template and then through the domain
         /// mapping template. Only columns named in HCi25 are processed.
         /// </summary>
-        private string jm(RemoteSiteModel.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string jm(RemoteSiteModel.ExportItem target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             

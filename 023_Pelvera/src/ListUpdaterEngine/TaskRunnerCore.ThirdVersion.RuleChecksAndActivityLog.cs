@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Copies the field values of the item into the row used for rule evaluation
         /// </summary>
-        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e)
+        private void FillRuleRow(RemoteSiteModel.ExportItem e)
         {
             // Parsed date value; it stays DateTime.MinValue until a date field parses.
             DateTime tempDate = DateTime.MinValue;
@@ -810,9 +810,9 @@ namespace ListUpdaterEngine
                         }
 
                     }
-                    else if (typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(e.GetType()))
+                    else if (typeof(RemoteSiteModel.ExportItem).Equals(e.GetType()))
                     {
-                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b oitem = e as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                        RemoteSiteModel.ExportItem oitem = e as RemoteSiteModel.ExportItem;
 
                         he = oitem.__nd8854e557838932bfe799d76().GetFullUrl();
 

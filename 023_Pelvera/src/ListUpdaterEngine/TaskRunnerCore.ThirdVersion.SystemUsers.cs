@@ -319,7 +319,7 @@ namespace ListUpdaterEngine {
         /// greater than zero. It logs each error and writes the resolved user onto the item's
         /// field.
         /// </summary>
-        private void UpdateSystemUsers(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e) {
+        private void UpdateSystemUsers(RemoteSiteModel.ExportItem e) {
             string preCheckMessage = "";
             preCheckMessage = jv(true);
             if ((preCheckMessage == "")) {

@@ -515,7 +515,7 @@ namespace ListUpdaterEngine {
         /// Same as MtVniZ, but for a list item. The size is always 0 here because it is never read
         /// from the item.
         /// </summary>
-        private void ZOFov(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item) {
+        private void ZOFov(RemoteSiteModel.ExportItem item) {
             y0wycZ = "";
             eh = 0d;
             createdDate = System.DateTime.Now;
@@ -555,7 +555,7 @@ namespace ListUpdaterEngine {
             eo = string.Empty;
             Rvpqe = string.Empty;
             eq = string.Empty;
-            RemoteSiteModel.__n5b65c8d2f999be42dfda165b listItem = null;
+            RemoteSiteModel.ExportItem listItem = null;
             try {
                 if (useListItem) {
                     listItem = source.GetListItems();

@@ -972,7 +972,7 @@ namespace ListUpdaterEngine
         {
             bool fileProcessStatus = true;
             RemoteSiteModel.DocumentRecord retrievedFolder = null;
-            RemoteSiteModel.__n5b65c8d2f999be42dfda165b retrievedSite = null;
+            RemoteSiteModel.ExportItem retrievedSite = null;
             try
             {
                 if (sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Folder || sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Site)
@@ -1017,7 +1017,7 @@ namespace ListUpdaterEngine
                 {
                     trackElementProgress = 1;
                     currentProgressValue = 0;
-                    retrievedSite = targetPathInstance as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                    retrievedSite = targetPathInstance as RemoteSiteModel.ExportItem;
                     ProcessRetrievedSite(this.itemActionOptions, retrievedSite);
                     if (!this.processInProgress)
                     { this.updateResult = UpdateResult.CouldntContinue; }

@@ -1014,7 +1014,7 @@ namespace ListUpdaterEngine
         /// manager when it was updated recently and _supportSPO is set; older sites take the qu
         /// path for recent updates and also write a version log.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File, out string _UpdateSuccessMsg, out string _exceptionMsg)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.ExportItem File, out string _UpdateSuccessMsg, out string _exceptionMsg)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1145,7 +1145,7 @@ namespace ListUpdaterEngine
         /// titles, or from all version fields when none are given. Any lines produced are appended
         /// to _exceptionMessage.
         /// </summary>
-        private void WriteLogMessage(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File)
+        private void WriteLogMessage(RemoteSiteModel.ExportItem File)
         {
             string _retLogMsg = string.Empty;
             StringBuilder _sbLog = new StringBuilder();
@@ -1250,7 +1250,7 @@ namespace ListUpdaterEngine
         /// Resets the status and saves system properties; success adds to _successRecords and
         /// clears the messages.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.ExportItem File)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;

@@ -102,7 +102,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the list item metadata.
         /// </summary>
         /// <param name="listMetadataDocument">The list metadata document.</param>
-        private void UpdateListItemMetadata(RemoteSiteModel.__n5b65c8d2f999be42dfda165b listMetadataDocument)
+        private void UpdateListItemMetadata(RemoteSiteModel.ExportItem listMetadataDocument)
         {
             // This resets fileTitle but not listTemplateId or listBaseType, which is the opposite
             // of the document variant. Fields that are not reset keep values from the previous

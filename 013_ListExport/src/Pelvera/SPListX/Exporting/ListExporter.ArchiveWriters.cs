@@ -526,7 +526,7 @@ namespace Pelvera.SPListX.Exporting {
                 return this.packagePath;
             }
 
-            public string PrepareAttachmentExport(string absoluteDestinationPath, RemoteSiteModel.__n5b65c8d2f999be42dfda165b sourceItemInstance, string filePath)
+            public string PrepareAttachmentExport(string absoluteDestinationPath, RemoteSiteModel.ExportItem sourceItemInstance, string filePath)
             {
                 try
                 {
@@ -1023,7 +1023,7 @@ namespace Pelvera.SPListX.Exporting {
             /// This expands the attachment tag pattern. It adds $ParentItemId, formats dates with
             /// the bg.aby() format and numbers collisions against entries at the package root.
             /// </summary>
-            private string GetTagName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b sourceAttachmentInstance, string fileName)
+            private string GetTagName(RemoteSiteModel.ExportItem sourceAttachmentInstance, string fileName)
             {
                 string tagToReplace = string.Empty;
 

@@ -339,7 +339,7 @@ namespace Pelvera.SPListX.Exporting
 
                     String viewFilesPath = Path.Combine(mi, collectResult.GetResultPath());
 
-                    __n5b65c8d2f999be42dfda165b persistedViews = null;
+                    ExportItem persistedViews = null;
 
                     try
                     {

@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting
                 bool isSkipped = true;
                 // The caller must pass a list item. A wrong type throws before the try block and
                 // is not logged.
-                RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                RemoteSiteModel.ExportItem item = (RemoteSiteModel.ExportItem)remoteObject;
                 Task<string> permissionTask = null;
                 int attachmentCount = 0;
 
@@ -1040,7 +1040,7 @@ namespace Pelvera.SPListX.Exporting
             /// adk suffix. Returns ku from the last written attachment, or an empty string when
             /// none were written. attachmentCount rises once per written file.
             /// </summary>
-            private string L65ZJ(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string folderPath, ref int attachmentCount)
+            private string L65ZJ(RemoteSiteModel.ExportItem item, string folderPath, ref int attachmentCount)
             {
                 string exportedPath = string.Empty;
                 bool isWritten = false;

@@ -46,7 +46,7 @@ namespace Pelvera.SPListX.Exporting
 			/// <param name="sourceItemInstance">Item from which the attachment has to be exported.</param>
 			/// <param name="fileName">file Name</param>
 			/// <returns>An empty string.</returns>
-			public string PrepareAttachmentExport(string absoluteDestinationPath, __n5b65c8d2f999be42dfda165b sourceItemInstance, string fileName)
+			public string PrepareAttachmentExport(string absoluteDestinationPath, ExportItem sourceItemInstance, string fileName)
 			{
 				return string.Empty;
 			}

@@ -165,7 +165,7 @@ namespace Pelvera.SPListX.Exporting
 		/// template is set or the item check fails. An empty template is not null, so it still
 		/// passes this guard.
 		/// </summary>
-		private string GetAttachmentFolderName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private string GetAttachmentFolderName(RemoteSiteModel.ExportItem item)
 		{
 			string strValue = string.Empty;
 			try
@@ -823,7 +823,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Here the lookup order is the reverse of the overload above, and the value is cast to
 		/// string. A value that is not a string throws, and the catch then returns an empty string.
 		/// </summary>
-		private string GetVersionNumber(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private string GetVersionNumber(RemoteSiteModel.ExportItem item)
 		{
 			string versionNumber = string.Empty;
 
@@ -861,7 +861,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Tries three property sources in order and returns the first one found, or an empty
 		/// string if none is found.
 		/// </summary>
-		private string GetUserFolderRelativePath(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private string GetUserFolderRelativePath(RemoteSiteModel.ExportItem item)
 		{
 			string userFileFolderRelativePath = string.Empty;
 

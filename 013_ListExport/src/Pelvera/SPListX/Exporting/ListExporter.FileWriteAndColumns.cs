@@ -515,7 +515,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// The check order is the reverse of the Hashtable overload: acg first, then ach.
         /// </summary>
-        string GetFileReference(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+        string GetFileReference(RemoteSiteModel.ExportItem item)
         {
             string result = string.Empty;
             try
@@ -551,7 +551,7 @@ namespace Pelvera.SPListX.Exporting
         /// Tries two keys in GetListItemProperties first, then one key in the field values. It returns an empty
         /// string if none is found, or if any lookup throws.
         /// </summary>
-        string GetItemName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+        string GetItemName(RemoteSiteModel.ExportItem item)
         {
             string result = string.Empty;
             try

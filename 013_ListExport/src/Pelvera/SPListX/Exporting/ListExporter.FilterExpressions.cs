@@ -639,7 +639,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same steps as the overload above, for another source type. This one uses the b.ar.Э()
         /// prefix for every placeholder after the first two.
         /// </summary>
-        private void PrepareFilter(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e)
+        private void PrepareFilter(RemoteSiteModel.ExportItem e)
         {
             try
             {

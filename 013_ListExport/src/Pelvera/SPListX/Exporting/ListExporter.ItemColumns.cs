@@ -214,7 +214,7 @@ namespace Pelvera.SPListX.Exporting
 				values = null;
 			}
 		}
-		private string GetTitle(__n5b65c8d2f999be42dfda165b listItem)
+		private string GetTitle(ExportItem listItem)
 		{
 			string result = string.Empty;
 			try
@@ -249,7 +249,7 @@ namespace Pelvera.SPListX.Exporting
 				listItem = null;
 			}
 		}
-		private string GetItemPath(__n5b65c8d2f999be42dfda165b listItem)
+		private string GetItemPath(ExportItem listItem)
 		{
 			string result = string.Empty;
 			try
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							string text3 = string.Empty;
 							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avv(), field.GetDisplayName());
-							text3 = field.rQfWqZ(listItem as __n5b65c8d2f999be42dfda165b);
+							text3 = field.rQfWqZ(listItem as ExportItem);
 							// For list rows (IsList), rich text is HTML-decoded before writing.
 							// Document rows keep the text as stored.
 							if (MetadataFileWriter.IsList)

@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting
                               itemResult.GetResultPath()
                           );
 
-                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b xmlNode = null;
+                    RemoteSiteModel.ExportItem xmlNode = null;
 
                     try
                     {

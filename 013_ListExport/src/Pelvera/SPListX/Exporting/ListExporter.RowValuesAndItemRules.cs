@@ -368,7 +368,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same conversion as for list items, but it reads from the file and takes lookup values
         /// from the file's XML element.
         /// </summary>
-        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file)
+        private void FillRuleRow(RemoteSiteModel.ExportItem file)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -630,7 +630,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Decides whether a file is exported. forceExport skips every rule check.
         /// </summary>
-        public bool s5Kdi(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file, string targetPath, string fileName, double fileSize, bool forceExport)
+        public bool s5Kdi(RemoteSiteModel.ExportItem file, string targetPath, string fileName, double fileSize, bool forceExport)
         {
             bool export = false;
             ZOFov(file);

@@ -704,7 +704,7 @@ namespace Pelvera.SPListX.Exporting
         /// Works like the overload above for this source type, but uses the bg.bfm(), bg.bfs() and
         /// bg.bfn()/bg.bfr() variants. Here LEjUr stays empty when no single row matches.
         /// </summary>
-        private void pXiaR(RemoteSiteModel.__n5b65c8d2f999be42dfda165b source)
+        private void pXiaR(RemoteSiteModel.ExportItem source)
         {
             LEjUr = string.Empty;
             try

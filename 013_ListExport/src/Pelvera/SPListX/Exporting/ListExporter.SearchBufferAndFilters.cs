@@ -904,7 +904,7 @@ namespace Pelvera.SPListX.Exporting
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
-                                                RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                                                RemoteSiteModel.ExportItem documentSetVersion = (RemoteSiteModel.ExportItem)remoteObject;
                                                 currentList = documentSetVersion.GetList();
                                                 currentWeb = currentList.GetWeb();
                                             }
@@ -1060,7 +1060,7 @@ namespace Pelvera.SPListX.Exporting
 
                     if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                     {
-                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remotelist;
+                        RemoteSiteModel.ExportItem documentSetVersion = (RemoteSiteModel.ExportItem)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.GetWeb().BYp5WZ());

@@ -290,7 +290,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPListItem)
                     {
                         // Establish Item for Processing
-                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        RemoteSiteModel.ExportItem item = (RemoteSiteModel.ExportItem)remoteObject;
                         ObjectUrl = item.GetFullUrl();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
@@ -547,7 +547,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         lk = bg.afv();
                         // Establish Item for Processing
-                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        RemoteSiteModel.ExportItem item = (RemoteSiteModel.ExportItem)remoteObject;
                         ObjectUrl = item.GetFullUrl();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);

@@ -228,7 +228,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == (RemoteObjectType)5)
                     {
                         ep = b.ar.ahl();
-                        var fileListItem = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)requestObject;
+                        var fileListItem = (RemoteSiteModel.ExportItem)requestObject;
                         ObjectUrl = fileListItem.GetFullUrl();
 
                         et = true;

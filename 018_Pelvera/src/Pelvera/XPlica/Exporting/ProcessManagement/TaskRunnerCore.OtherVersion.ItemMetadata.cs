@@ -10,7 +10,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// status text, ResultRemarks the message, and cs and NNjy9 the running totals. If kr rejects the
         /// item, only fd is set; progress is not advanced and nothing is reported.
         /// </summary>
-        private void kx(string sourceName, double progressStep, bool useUpdatedMessage, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem)
+        private void kx(string sourceName, double progressStep, bool useUpdatedMessage, ref r61hVZ.ExportItem listItem)
         {
             bool succeeded = false;
             if (kr(listItem, sourceName, progressStep))
@@ -165,7 +165,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// and the remote service is reachable, targetFolder is reassigned to the path of
         /// sourceFolder joined with fr.
         /// </summary>
-        private void G6XRp(string sourceName, r61hVZ.LibraryFolder sourceFolder, double progressStep, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem, ref r61hVZ.LibraryFolder targetFolder)
+        private void G6XRp(string sourceName, r61hVZ.LibraryFolder sourceFolder, double progressStep, ref r61hVZ.ExportItem listItem, ref r61hVZ.LibraryFolder targetFolder)
         {
             bool succeeded = false;
             if (kr(listItem, sourceName, progressStep))
@@ -293,7 +293,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Prepares metadata for one item before it is written: picks the lookup row for key,
         /// applies lookup and source-library values, and then decides the content-approval status.
         /// </summary>
-        private void jr(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, string key)
+        private void jr(r61hVZ.ExportItem listItem, string key)
         {
             System.Data.DataRow[] rows = null;
             rowAttachment = "";
@@ -477,7 +477,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// SaveMetadata. Failure sets status -800 and adds the error to the existing message without
         /// replacing it.
         /// </summary>
-        private bool ky(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, out string itemStatus, out string itemVersion)
+        private bool ky(r61hVZ.ExportItem listItem, out string itemStatus, out string itemVersion)
         {
             bool succeeded = true;
             string errorMessage = string.Empty;
@@ -620,7 +620,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// first. When UUlxKZ is not set, a new item is saved locally with Һ taken from
         /// __n99d790ba6c131d657552087c instead.
         /// </summary>
-        private bool kz(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, out string itemStatus, out string itemVersion)
+        private bool kz(r61hVZ.ExportItem listItem, out string itemStatus, out string itemVersion)
         {
             bool succeeded = true;
             string errorMessage = string.Empty;
@@ -742,7 +742,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return string.Empty;
         }
 
-        private string ApplyLookupRow(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, System.Data.DataRow row, out bool hasChanges)
+        private string ApplyLookupRow(r61hVZ.ExportItem listItem, System.Data.DataRow row, out bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
 
@@ -815,10 +815,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     la(folder, field, value, out assignedValue, source);
                     folder = null;
                 }
-                else if (typeof(r61hVZ.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
+                else if (typeof(r61hVZ.ExportItem).Equals(item.GetType()))
                 {
-                    r61hVZ.__n5b65c8d2f999be42dfda165b listItem = null;
-                    listItem = item as r61hVZ.__n5b65c8d2f999be42dfda165b;
+                    r61hVZ.ExportItem listItem = null;
+                    listItem = item as r61hVZ.ExportItem;
                     la(listItem, field, value, out assignedValue, source);
                     listItem = null;
                 }
@@ -955,7 +955,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return message;
         }
 
-        private string la(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.ExportItem listItem, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -1107,7 +1107,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return result;
         }
 
-        private void AkzZAZ(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, string value)
+        private void AkzZAZ(r61hVZ.ExportItem listItem, string value)
         {
             try
             {

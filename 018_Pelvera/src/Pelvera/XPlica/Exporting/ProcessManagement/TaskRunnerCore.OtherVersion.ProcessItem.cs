@@ -15,7 +15,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// and may be redirected by checkwhethercanimport or ProceedCopyingItem. If iscurrent is
         /// false, nothing is copied and the item counts as handled.
         /// </summary>
-        void ProcessItem(r61hVZ.LibraryFolder s_source, r61hVZ.__n5b65c8d2f999be42dfda165b s_list, r61hVZ.LibraryFolder s_root_dest, bool iscurrent, double total, out r61hVZ.LibraryFolder s_out_dest) {
+        void ProcessItem(r61hVZ.LibraryFolder s_source, r61hVZ.ExportItem s_list, r61hVZ.LibraryFolder s_root_dest, bool iscurrent, double total, out r61hVZ.LibraryFolder s_out_dest) {
             bool result = false;
             bool is_error = false;
             bool is_folder_import_error = false;
@@ -356,7 +356,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// <summary>
         /// Handle attachments if any.
         /// </summary>
-        void HandleAttachmentsIfAny(r61hVZ.__n5b65c8d2f999be42dfda165b s_spitemad) {
+        void HandleAttachmentsIfAny(r61hVZ.ExportItem s_spitemad) {
             try {
                 if (sMigrationSettings.AttachmentSettings.AttachmentOption == Pelvera.XPlica.Exporting.Model.MigrateAttachmentOptions.Both) {
                     if (sMigrationSettings.AttachmentSettings.MigrationOrder == Pelvera.XPlica.Exporting.Model.AttachmentSettings.AttachmentsMigrationOrder.AttachmentsBeforeMetadataFile) {
@@ -516,7 +516,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// <summary>
         /// Resolve the value of the given column.
         /// </summary>
-        void ResolveColumnValue(r61hVZ.__n5b65c8d2f999be42dfda165b s_spitemad, string sColumnName) {
+        void ResolveColumnValue(r61hVZ.ExportItem s_spitemad, string sColumnName) {
             sColumnValue = "";
             string hResolvedUserLoginName = string.Empty;
             try {
