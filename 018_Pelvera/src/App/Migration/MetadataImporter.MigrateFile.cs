@@ -65,7 +65,7 @@ namespace App.Migration
                         itemOwner = documentFile.__na9ab47c819acd40444456dc7();
                         itemDescription = documentFile.__n4c7869d08b6753c8fb8f4e0c();
                         t8jNQZ = documentFile.__n0d3891ea263c6e4fd46ec63c();
-                        itemPropertyValues = documentFile.__n90d944290d5a871ef9c998ce();
+                        itemPropertyValues = documentFile.GetItemProperties();
                         // A file counts as large only when it exceeds dvw and gnRTuZ is false.
                         // Large files are fetched as an HTTP response instead of a stream, except
                         // on SharePoint 2010 and later, where a stream is always used.
@@ -107,7 +107,7 @@ namespace App.Migration
                         itemModified = listItem.GetCreated();
                         itemTitle = listItem.zer9I().nQbPw();
                         itemDisplayName = listItem.__n0d26c979d233b36a5ede87a3();
-                        itemPropertyValues = listItem.__n90d944290d5a871ef9c998ce();
+                        itemPropertyValues = listItem.GetItemProperties();
                         itemVersion = listItem.zer9I().PFGFDZ();
                         string userName = string.Empty;
                         isPublished = listItem.lgpjUZ();
@@ -307,13 +307,13 @@ namespace App.Migration
                     {
                         if ((object)listItem != null)
                         {
-                            if (listItem.__n90d944290d5a871ef9c998ce().ContainsKey(Strings.cgq()) && listItem.__n90d944290d5a871ef9c998ce()[Strings.cgq()] != null)
-                                fieldValue = listItem.__n90d944290d5a871ef9c998ce()[Strings.cgq()].ToString();
+                            if (listItem.GetItemProperties().ContainsKey(Strings.cgq()) && listItem.GetItemProperties()[Strings.cgq()] != null)
+                                fieldValue = listItem.GetItemProperties()[Strings.cgq()].ToString();
                         }
                         else if ((object)documentFile != null &&
-                            documentFile.__n90d944290d5a871ef9c998ce().ContainsKey(Strings.cgq()) &&
-                            documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()] != null)
-                            fieldValue = documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()].ToString();
+                            documentFile.GetItemProperties().ContainsKey(Strings.cgq()) &&
+                            documentFile.GetItemProperties()[Strings.cgq()] != null)
+                            fieldValue = documentFile.GetItemProperties()[Strings.cgq()].ToString();
 
                         using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.GetNewClientContext(SiteSettings.GetWeb().GetObjectUrl()))
                         {

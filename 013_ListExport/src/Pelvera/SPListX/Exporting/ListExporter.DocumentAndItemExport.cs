@@ -280,7 +280,7 @@ namespace Pelvera.SPListX.Exporting
                                                             // land in different folders.
                                                             if (!string.IsNullOrEmpty(hz.Trim()))
                                                             {
-                                                                string versionFolderName = qEIljZ(version.__n90d944290d5a871ef9c998ce(), hz.Trim());
+                                                                string versionFolderName = qEIljZ(version.GetItemProperties(), hz.Trim());
                                                                 // Rebuilt from originalFolderPath, not appended to
                                                                 // folderPath, so the folders do not compound from
                                                                 // one version to the next.
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 jh = permissionTask.Result;
 
                                                             jf += pl(version.zer9I().GetList(), version.zer9I().GetListItemProperties(),
-                                                                    version.__n90d944290d5a871ef9c998ce(), file.GetFullUrl(),
+                                                                    version.GetItemProperties(), file.GetFullUrl(),
                                                                     versionPath, jobId, false, null);
                                                         }
                                                     }
@@ -377,8 +377,8 @@ namespace Pelvera.SPListX.Exporting
                                 // Reads the version label and size from the item fields. The size
                                 // is converted with Convert.ToInt64, so a non-numeric value throws
                                 // into the catch that records -7.
-                                ld = (string)file.__n90d944290d5a871ef9c998ce()[bg.б()];
-                                jc = ot(System.Convert.ToInt64(file.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
+                                ld = (string)file.GetItemProperties()[bg.б()];
+                                jc = ot(System.Convert.ToInt64(file.GetItemProperties()[bg.Щ()]));
                                 double versionNumber = 0;
 
                                 // If parsing fails, versionNumber stays 0.
@@ -474,7 +474,7 @@ namespace Pelvera.SPListX.Exporting
                                                         jh = permissionTask.Result;
 
                                                 jf+= pl(file.GetList(), file.GetListItemProperties(),
-                                                            file.__n90d944290d5a871ef9c998ce(), file.GetFullUrl(), latestPath, jobId, true, null);
+                                                            file.GetItemProperties(), file.GetFullUrl(), latestPath, jobId, true, null);
 
                                                       if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                                                       {
@@ -778,8 +778,8 @@ namespace Pelvera.SPListX.Exporting
                                                 if (permissionTask != null)
                                                     jh = permissionTask.Result;
 
-                                                jf += pl(version.GetByInternalNameOrTitle().GetList(), version.__n90d944290d5a871ef9c998ce(),
-                                                        version.__n90d944290d5a871ef9c998ce(), item.GetFullUrl(),
+                                                jf += pl(version.GetByInternalNameOrTitle().GetList(), version.GetItemProperties(),
+                                                        version.GetItemProperties(), item.GetFullUrl(),
                                                         "", jobId, false, null);
                                             }
 
@@ -895,7 +895,7 @@ namespace Pelvera.SPListX.Exporting
 
 
                                     jf += pl(item.GetList(), item.GetListItemProperties(),
-                                            item.__n90d944290d5a871ef9c998ce(), item.GetFullUrl(), exportedPath, jobId, true, item);
+                                            item.GetItemProperties(), item.GetFullUrl(), exportedPath, jobId, true, item);
 
                                     if (MetadataFileWriter != null)
                                         ku = MetadataFileWriter.FileName;
@@ -1083,7 +1083,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (!string.IsNullOrEmpty(hz.Trim()))
                         {
-                            string folderName = qEIljZ(item.__n90d944290d5a871ef9c998ce(), hz.Trim());
+                            string folderName = qEIljZ(item.GetItemProperties(), hz.Trim());
                             folderPath = folderPath + bg.acq() + folderName;
                             if (!a.l.dt(folderPath))
                                 a.l.lDpGfZ(folderPath);
@@ -1106,7 +1106,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 attachment = item.GetAttachmentList().QmDoL(attachmentName);
                                 LoggedObjectPath = attachment.GetFullUrl();
-                                jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
+                                jc = ot(System.Convert.ToInt64(attachment.GetItemProperties()[bg.Щ()]));
                                 lc = jc.ToString();
 
                                 totalSize += jc;
@@ -1147,7 +1147,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     // The written-bytes total uses the stored size field, not the
                                     // stream length.
-                                    jf += System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]);
+                                    jf += System.Convert.ToInt64(attachment.GetItemProperties()[bg.Щ()]);
                                     exportedPath = ku;
                                     attachmentCount += 1;
                                 }

@@ -304,8 +304,8 @@ namespace Pelvera.SPListX.Exporting
 
 						fileURL = streamExport.GetFullUrl();
 						dq = fileName;
-						dz = (string)streamExport.__n90d944290d5a871ef9c998ce()[be.adk()];
-						ge = mq(Convert.ToInt64(streamExport.__n90d944290d5a871ef9c998ce()[be.adb()]));
+						dz = (string)streamExport.GetItemProperties()[be.adk()];
+						ge = mq(Convert.ToInt64(streamExport.GetItemProperties()[be.adb()]));
 						dy = ge.ToString();
 
 						// The item's own dates are used only in this mode. Otherwise the current
@@ -829,15 +829,15 @@ namespace Pelvera.SPListX.Exporting
 
 			try
 			{
-				if (item != null && item.__n90d944290d5a871ef9c998ce() != null)
+				if (item != null && item.GetItemProperties() != null)
 				{
-					if (item.__n90d944290d5a871ef9c998ce().Contains(be.adk()))
+					if (item.GetItemProperties().Contains(be.adk()))
 					{
-						versionNumber = (string)item.__n90d944290d5a871ef9c998ce()[be.adk()];
+						versionNumber = (string)item.GetItemProperties()[be.adk()];
 					}
-					else if (item.__n90d944290d5a871ef9c998ce().ContainsKey(be.adj()))
+					else if (item.GetItemProperties().ContainsKey(be.adj()))
 					{
-						versionNumber = (string)item.__n90d944290d5a871ef9c998ce()[be.adj()];
+						versionNumber = (string)item.GetItemProperties()[be.adj()];
 					}
 					else
 					{
@@ -875,9 +875,9 @@ namespace Pelvera.SPListX.Exporting
 				{
 					userFileFolderRelativePath = item.GetListItemProperties()[be.Ћ()].ToString();
 				}
-				else if (item.__n90d944290d5a871ef9c998ce().Contains(be.azt()))
+				else if (item.GetItemProperties().Contains(be.azt()))
 				{
-					userFileFolderRelativePath = item.__n90d944290d5a871ef9c998ce()[be.azt()].ToString();
+					userFileFolderRelativePath = item.GetItemProperties()[be.azt()].ToString();
 				}
 			}
 			catch (Exception ex)

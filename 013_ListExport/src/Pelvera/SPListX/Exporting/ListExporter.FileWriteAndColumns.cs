@@ -34,8 +34,8 @@ namespace Pelvera.SPListX.Exporting
                         fileItem = (RemoteSiteModel.DocumentRecord)sourceFile;
                         sourceUrl = fileItem.GetFullUrl();
                         dz = targetPath;
-                        ei = (string)fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
-                        gr = jq(System.Convert.ToInt64(fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acu()]));
+                        ei = (string)fileItem.GetItemProperties()[b.ar.acg()];
+                        gr = jq(System.Convert.ToInt64(fileItem.GetItemProperties()[b.ar.acu()]));
                         eh = gr.ToString();
                         // Only type 1 reads the created and modified dates from the file item. For
                         // other types the caller's createdDate and modifiedDate are used later.
@@ -520,15 +520,15 @@ namespace Pelvera.SPListX.Exporting
             string result = string.Empty;
             try
             {
-                if ((item != null) && (item.__n90d944290d5a871ef9c998ce() != null))
+                if ((item != null) && (item.GetItemProperties() != null))
                 {
-                    if (item.__n90d944290d5a871ef9c998ce().Contains(b.ar.acg()))
+                    if (item.GetItemProperties().Contains(b.ar.acg()))
                     {
-                        result = (string)item.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
+                        result = (string)item.GetItemProperties()[b.ar.acg()];
                     }
-                    else if (item.__n90d944290d5a871ef9c998ce().ContainsKey(b.ar.ach()))
+                    else if (item.GetItemProperties().ContainsKey(b.ar.ach()))
                     {
-                        result = (string)item.__n90d944290d5a871ef9c998ce()[b.ar.ach()];
+                        result = (string)item.GetItemProperties()[b.ar.ach()];
                     }
                     else
                     {
@@ -564,9 +564,9 @@ namespace Pelvera.SPListX.Exporting
                 {
                     result = item.GetListItemProperties()[b.ar.abp()].ToString();
                 }
-                else if (item.__n90d944290d5a871ef9c998ce().Contains(b.ar.ace()))
+                else if (item.GetItemProperties().Contains(b.ar.ace()))
                 {
-                    result = item.__n90d944290d5a871ef9c998ce()[b.ar.ace()].ToString();
+                    result = item.GetItemProperties()[b.ar.ace()].ToString();
                 }
             }
             catch (System.Exception ex)

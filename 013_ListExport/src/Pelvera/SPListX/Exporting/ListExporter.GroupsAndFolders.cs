@@ -338,7 +338,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (fz.Metadata.CreateMetadataFile)
                                         {
                                             if (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
-                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.GetFullUrl(), targetPath, itemId, true);
+                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.GetItemProperties(), folder.GetFullUrl(), targetPath, itemId, true);
                                         }
                                         kj(folder.GetFullUrl(), ef, df);
                                     }

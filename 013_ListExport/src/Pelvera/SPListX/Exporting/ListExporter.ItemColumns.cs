@@ -219,18 +219,18 @@ namespace Pelvera.SPListX.Exporting
 			string result = string.Empty;
 			try
 			{
-				if (listItem != null && listItem.__n90d944290d5a871ef9c998ce() != null)
+				if (listItem != null && listItem.GetItemProperties() != null)
 				{
 					// This overload checks the keys in the opposite order to the Hashtable version
 					// and casts the value to string, so a value that is not a string throws and
 					// empty is returned.
-					if (listItem.__n90d944290d5a871ef9c998ce().Contains(bg.б()))
+					if (listItem.GetItemProperties().Contains(bg.б()))
 					{
-						result = (string)listItem.__n90d944290d5a871ef9c998ce()[bg.б()];
+						result = (string)listItem.GetItemProperties()[bg.б()];
 					}
-					else if (listItem.__n90d944290d5a871ef9c998ce().ContainsKey(bg.а()))
+					else if (listItem.GetItemProperties().ContainsKey(bg.а()))
 					{
-						result = (string)listItem.__n90d944290d5a871ef9c998ce()[bg.а()];
+						result = (string)listItem.GetItemProperties()[bg.а()];
 					}
 					else
 					{
@@ -264,9 +264,9 @@ namespace Pelvera.SPListX.Exporting
 				{
 					result = listItem.GetListItemProperties()[bg.Г()].ToString();
 				}
-				else if (listItem.__n90d944290d5a871ef9c998ce().Contains(bg.awf()))
+				else if (listItem.GetItemProperties().Contains(bg.awf()))
 				{
-					result = listItem.__n90d944290d5a871ef9c998ce()[bg.awf()].ToString();
+					result = listItem.GetItemProperties()[bg.awf()].ToString();
 				}
 				return result;
 			}

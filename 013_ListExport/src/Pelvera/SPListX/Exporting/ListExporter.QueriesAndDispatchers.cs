@@ -947,7 +947,7 @@ namespace Pelvera.SPListX.Exporting
                 // entry is null.
                 return parentExporter.qb(
                     parentExporter.currentList,
-                    folder.__n90d944290d5a871ef9c998ce()[bg.aac()].ToString()
+                    folder.GetItemProperties()[bg.aac()].ToString()
                 );
             }
         }

@@ -710,7 +710,7 @@ namespace Pelvera.SPListX.Exporting
                                                         // gv holds its value before kh writes the row.
                                                         this.gv = permTask.Result;
                                                     }
-                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.GetFullUrl(), versionFilePath, p_uniqueId, false);
+                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.GetItemProperties(), t_ItemSPListX.GetFullUrl(), versionFilePath, p_uniqueId, false);
                                                 }
                                             }
                                         }
@@ -754,10 +754,10 @@ namespace Pelvera.SPListX.Exporting
                         this.ei = b.ar.Ѕ();
                         this.ef = DateTime.Now;
                         this.gu = false;
-                        this.ei = (string)t_ItemSPListX.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
+                        this.ei = (string)t_ItemSPListX.GetItemProperties()[b.ar.acg()];
                         // Convert.ToInt64 turns a null field into 0, giving gr 0. A non-numeric
                         // value throws and is caught below with status -7.
-                        this.gr = jq(Convert.ToInt64(t_ItemSPListX.__n90d944290d5a871ef9c998ce()[b.ar.acu()]));
+                        this.gr = jq(Convert.ToInt64(t_ItemSPListX.GetItemProperties()[b.ar.acu()]));
                         exportedFileName = t_ItemSPListX.BYp5WZ();
                         double versionNumber = 0;
                         double.TryParse(this.ei.Replace(b.ar.acj(), ""), out versionNumber);
@@ -825,7 +825,7 @@ namespace Pelvera.SPListX.Exporting
                                         // The path given to kh mirrors the one jw builds below. A
                                         // change to a folder or naming rule in one place needs the
                                         // same change in the other.
-                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.GetFullUrl(), latestFilePath, p_uniqueId, true);
+                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.GetItemProperties(), t_ItemSPListX.GetFullUrl(), latestFilePath, p_uniqueId, true);
                                         // kj runs only when kh leaves ResultNumber at 1.
                                         if (this.ResultNumber == 1)
                                             this.kj(t_ItemSPListX.GetFullUrl(), this.ef, this.df);

@@ -208,7 +208,7 @@ namespace Pelvera.SPListX.Exporting
                                         {
                                             if (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                             {
-                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.GetFullUrl(), saveDirectory, id, true);
+                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.GetItemProperties(), listItem.GetFullUrl(), saveDirectory, id, true);
                                             }
                                         }
 

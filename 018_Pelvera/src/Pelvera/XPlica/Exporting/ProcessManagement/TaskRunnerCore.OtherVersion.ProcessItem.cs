@@ -123,7 +123,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                                 // The version is put on the ignore list before it is
                                                 // copied, so the copy is not picked up again as new
                                                 // source content.
-                                                AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), version.__n90d944290d5a871ef9c998ce());
+                                                AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), version.GetItemProperties());
                                                 result = ProceedCopyingItem(s_root_dest, version, ref sTargetItem, ref s_out_dest);
                                                 is_folder_import_error = false;
                                             }
@@ -161,7 +161,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                     if (CanProceed && !forcesuspendreqqueted) {
                                         processedprogress += currentimportingitemid;
                                         sIsCurrentVersion = true;
-                                        AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), s_list.__n90d944290d5a871ef9c998ce());
+                                        AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), s_list.GetItemProperties());
                                         result = ProceedCopyingItem(s_root_dest, s_list, ref sTargetItem, ref s_out_dest);
                                         is_folder_import_error = false;
                                         // Attachments are handled only after a successful copy,
