@@ -40,7 +40,7 @@ namespace ListExport
             {
                 // The list's culture drives every date parse and print below. An unknown culture
                 // name throws here and aborts the whole loop through the outer catch.
-                culture = new CultureInfo(list.__n1d5807abc8184973b577bed1(), false);
+                culture = new CultureInfo(list.GetLocaleId(), false);
                 foreach (RemoteSiteModel.FieldMapping field in columnMappings.bwq)
                 {
                     // ColumnEntry is assigned by value from the table, so every change must be
@@ -352,7 +352,7 @@ namespace ListExport
                 {
                     // Number output uses the culture of the field's parent list, not the thread
                     // culture.
-                    CultureInfo culture = new CultureInfo(field.GetOwnerList().__n1d5807abc8184973b577bed1(), false);
+                    CultureInfo culture = new CultureInfo(field.GetOwnerList().GetLocaleId(), false);
 
                     // Percentage fields store fractions. Example: 0.25 becomes 25 before
                     // formatting. Integer text is tried first, so 1 gives 100.

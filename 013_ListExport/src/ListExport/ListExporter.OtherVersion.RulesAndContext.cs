@@ -861,7 +861,7 @@ namespace ListExport
                     + ExportStrings.bpq()
                     + dtVal.ToString(ExportStrings.bps())
                     + ExportStrings.bpt();
-                CultureInfo CI = new CultureInfo(listitemProperties.GetList().__n1d5807abc8184973b577bed1(), false);
+                CultureInfo CI = new CultureInfo(listitemProperties.GetList().GetLocaleId(), false);
                 // When the rebuilt text does not parse, dtVal keeps the first parse.
                 DateTime dtParsed;
                 if (DateTime.TryParse(strDateTime, CI, DateTimeStyles.AssumeUniversal, out dtParsed))

@@ -910,7 +910,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// An unknown culture name throws before the loop, so no column is filled and only
 				// the outer log records the failure.
-				listCulture = new CultureInfo(item.__n1d5807abc8184973b577bed1(), false);
+				listCulture = new CultureInfo(item.GetLocaleId(), false);
 				foreach (RemoteSiteModel.RemoteListField enmDCol in ColumnSet.bns)
 				{
 					dataColumn = default(aa);

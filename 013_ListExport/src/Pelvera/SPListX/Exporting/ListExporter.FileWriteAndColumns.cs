@@ -598,7 +598,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The list's locale is used, so day and month order in date strings is read the
                 // way the site formats them.
-                culture = new System.Globalization.CultureInfo(listInfo.__n1d5807abc8184973b577bed1(), false);
+                culture = new System.Globalization.CultureInfo(listInfo.GetLocaleId(), false);
                 foreach (RemoteSiteModel.RemoteListField column in ColumnSet.azk)
                 {
                     field = new ac();

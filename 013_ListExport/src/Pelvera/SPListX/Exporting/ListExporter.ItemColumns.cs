@@ -125,7 +125,7 @@ namespace Pelvera.SPListX.Exporting
 		{
 			try
 			{
-				CultureInfo provider = new CultureInfo(context.__n1d5807abc8184973b577bed1(), false);
+				CultureInfo provider = new CultureInfo(context.GetLocaleId(), false);
 				if (values != null)
 				{
 					if (values.ContainsKey(bg.Й()))
@@ -289,7 +289,7 @@ namespace Pelvera.SPListX.Exporting
 			CultureInfo cultureInfo = CultureInfo.InvariantCulture;
 			try
 			{
-				cultureInfo = new CultureInfo(context.__n1d5807abc8184973b577bed1(), false);
+				cultureInfo = new CultureInfo(context.GetLocaleId(), false);
 				foreach (RemoteListField item in ColumnSet.bqy)
 				{
 					// The column struct is copied out of hy, changed, and stored back under the

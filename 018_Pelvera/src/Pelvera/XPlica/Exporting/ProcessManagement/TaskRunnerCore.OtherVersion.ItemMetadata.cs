@@ -1137,7 +1137,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // The date format and user-ID query type are switched to the source culture
                     // only while reading the values; the finally block restores the lookup
                     // settings even when the method returns normally.
-                    culture = new System.Globalization.CultureInfo(currentList.__n1d5807abc8184973b577bed1(), false);
+                    culture = new System.Globalization.CultureInfo(currentList.GetLocaleId(), false);
                     dv.__n9d60999e0873437f81ae32ae(culture.DateTimeFormat.ShortDatePattern + s8MOg.p.acx() + culture.DateTimeFormat.LongTimePattern);
                     dv.__n4390fbaffb518faa00719c01(default(Pelvera.Office.SharePoint.Remoting.RequestManagement.UserIDQueryType));
 
