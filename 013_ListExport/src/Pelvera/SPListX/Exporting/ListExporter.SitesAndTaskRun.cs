@@ -742,7 +742,7 @@ namespace Pelvera.SPListX.Exporting
                 // File.Copy without overwrite throws if the target already exists or the source is
                 // missing. That exception lands in the catch, and the run reports Incomplete. Only
                 // the second copy is guarded by a File.Exists check.
-                File.Copy(hw.__nf3b3e284c7396f679a235f15(), gd + bg.bac());
+                File.Copy(hw.GetTaskFilePath(), gd + bg.bac());
                 if (File.Exists(hw.__n935c461d61014fb1406ceab9()))
                 {
                     File.Copy(hw.__n935c461d61014fb1406ceab9(), gd + bg.bad());

@@ -450,7 +450,7 @@ namespace Pelvera.SPListX.Exporting
                 // File.Copy without overwrite throws IOException when the destination already
                 // exists. The exception is caught below and the result stays
                 // InCompleteByException.
-                System.IO.File.Copy(fz.__nf3b3e284c7396f679a235f15(), cx + b.ar.ahc());
+                System.IO.File.Copy(fz.GetTaskFilePath(), cx + b.ar.ahc());
                 // The second file is optional and is copied only when it exists.
                 if (System.IO.File.Exists(fz.__n935c461d61014fb1406ceab9()))
                     System.IO.File.Copy(fz.__n935c461d61014fb1406ceab9(), cx + b.ar.ahd());
