@@ -743,9 +743,9 @@ namespace Pelvera.SPListX.Exporting
                 // missing. That exception lands in the catch, and the run reports Incomplete. Only
                 // the second copy is guarded by a File.Exists check.
                 File.Copy(hw.GetTaskFilePath(), gd + bg.bac());
-                if (File.Exists(hw.__n935c461d61014fb1406ceab9()))
+                if (File.Exists(hw.GetOptionsFilePath()))
                 {
-                    File.Copy(hw.__n935c461d61014fb1406ceab9(), gd + bg.bad());
+                    File.Copy(hw.GetOptionsFilePath(), gd + bg.bad());
                 }
                 iv = hw.FileOptions.MaxAllowedFileNameLength;
                 // A configured length of zero or less disables file name truncation. The folder

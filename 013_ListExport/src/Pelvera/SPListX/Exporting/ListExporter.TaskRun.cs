@@ -452,8 +452,8 @@ namespace Pelvera.SPListX.Exporting
                 // InCompleteByException.
                 System.IO.File.Copy(fz.GetTaskFilePath(), cx + b.ar.ahc());
                 // The second file is optional and is copied only when it exists.
-                if (System.IO.File.Exists(fz.__n935c461d61014fb1406ceab9()))
-                    System.IO.File.Copy(fz.__n935c461d61014fb1406ceab9(), cx + b.ar.ahd());
+                if (System.IO.File.Exists(fz.GetOptionsFilePath()))
+                    System.IO.File.Copy(fz.GetOptionsFilePath(), cx + b.ar.ahd());
                 #endregion
 
                 #region Set Output File Name/Directory/Directory Name Convention
