@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
         /// goes either to search export or to list, library, folder or file export, with its
         /// outcome recorded in tracking.
         /// </summary>
-        internal override void __n4298f007b9e97f2cb81a2057()
+        internal override void beginExport()
         {
             String listName = string.Empty;
             String url = string.Empty;

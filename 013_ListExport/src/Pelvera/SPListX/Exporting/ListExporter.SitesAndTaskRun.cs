@@ -753,7 +753,7 @@ namespace Pelvera.SPListX.Exporting
                 iu = iv > 0;
                 ix = hw.FolderOptions.MaxAllowedFolderNameLength;
                 iw = ix > 0;
-                __n4298f007b9e97f2cb81a2057();
+                beginExport();
                 jn.Clear();
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
                 if (mh == ExportResult.Complete)

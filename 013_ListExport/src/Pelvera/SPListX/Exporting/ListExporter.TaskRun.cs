@@ -466,7 +466,7 @@ namespace Pelvera.SPListX.Exporting
                 gp = gq > 0;
 
                 #endregion
-                __n4298f007b9e97f2cb81a2057();
+                beginExport();
                 hb.Clear();
 
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), fl.ToString());
