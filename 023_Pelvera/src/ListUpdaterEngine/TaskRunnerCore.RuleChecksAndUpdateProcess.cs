@@ -258,7 +258,7 @@ namespace ListUpdaterEngine
             ProductStatisticsManager.CreateInstance();
         }
 
-        internal override void __nbb30a77463b4d9f9b2dba59f()
+        internal override void OnBeforeExport()
         {
         }
 

@@ -255,7 +255,7 @@ namespace Pelvera.SPListX.Exporting
 
         #region Protected Member Functions
 
-        internal override void __nbb30a77463b4d9f9b2dba59f()
+        internal override void OnBeforeExport()
         {
         }
         /// <summary>
