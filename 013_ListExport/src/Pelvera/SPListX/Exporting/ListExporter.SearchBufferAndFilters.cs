@@ -262,7 +262,7 @@ namespace Pelvera.SPListX.Exporting
         /// First preparation step of an export run. The per-item counter taskErrorCount is reset before the
         /// first tracking row is written.
         /// </summary>
-        internal override bool __n92d49c1e3ff8a0b7422cdc8d()
+        internal override bool PrepareExport2()
         {
             taskErrorCount = 0;
 
@@ -401,7 +401,7 @@ namespace Pelvera.SPListX.Exporting
 
             // Short-circuit evaluation means the second preparation step is skipped if the first
             // returns false, though both currently always return true.
-            if (__n92d49c1e3ff8a0b7422cdc8d() && __nea064646647e5a532acb3855())
+            if (PrepareExport2() && __nea064646647e5a532acb3855())
             {
                 // iExportCounter counts items actually processed, and iResultIndex is the source
                 // row read. They split only when an empty path decrements the counter, so skipped
