@@ -277,7 +277,7 @@ namespace Pelvera.SPListX.Exporting
         /// Second preparation step. It resolves the batch or search input, writes an initial
         /// tracking row, counts the items to export, and prepares the temp folders and rules.
         /// </summary>
-        internal override bool __nea064646647e5a532acb3855()
+        internal override bool InitializeExport()
         {
             // Because && binds tighter than ||, this branch runs whenever a batch sheet name is
             // set, whatever the export type. The first part applies only when the type is the aaq
@@ -401,7 +401,7 @@ namespace Pelvera.SPListX.Exporting
 
             // Short-circuit evaluation means the second preparation step is skipped if the first
             // returns false, though both currently always return true.
-            if (PrepareExport2() && __nea064646647e5a532acb3855())
+            if (PrepareExport2() && InitializeExport())
             {
                 // iExportCounter counts items actually processed, and iResultIndex is the source
                 // row read. They split only when an empty path decrements the counter, so skipped
