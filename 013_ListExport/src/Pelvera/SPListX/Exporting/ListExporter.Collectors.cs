@@ -800,7 +800,7 @@ namespace Pelvera.SPListX.Exporting
                         // The argument order must stay title, path, created date, modified date,
                         // matching DispatchSearchResult.
                         na.DispatchSearchResult(collectResult.BYp5WZ(), 
-                            collectResult.__n96721c4975aac70a023ed9e8(),
+                            collectResult.Path(),
                             collectResult.__nc946250ae964604b0d3a5acf().ToString(), 
                             collectResult.Modified().ToString()
                             );

@@ -675,14 +675,14 @@ namespace Pelvera.SPListX.Exporting
                                                         new object[]
                                                         {
                                                             searchData.BYp5WZ(),
-                                                            searchData.__n96721c4975aac70a023ed9e8(),
+                                                            searchData.Path(),
                                                             searchData.__nc946250ae964604b0d3a5acf().ToString(),
                                                             searchData.Modified().ToString()
                                                         });
 
                         ue.DispatchSearchResult(
                             searchData.BYp5WZ(),
-                            searchData.__n96721c4975aac70a023ed9e8(),
+                            searchData.Path(),
                             searchData.__nc946250ae964604b0d3a5acf().ToString(),
                             searchData.Modified().ToString()
                         );
