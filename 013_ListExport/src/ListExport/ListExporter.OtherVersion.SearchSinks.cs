@@ -109,8 +109,8 @@ namespace ListExport
                     // for the AutoQuery request type.
                     if (owner.IsBufferingEnabled)
                     {
-                        Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.acf(), a.ExportStrings.acg(), searchResult.BYp5WZ(), searchResult.Path(), searchResult.__nc946250ae964604b0d3a5acf().ToString(), searchResult.Modified().ToString());
-                        sink.DispatchSearchResult(searchResult.BYp5WZ(), searchResult.Path(), searchResult.__nc946250ae964604b0d3a5acf().ToString(), searchResult.Modified().ToString());
+                        Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.acf(), a.ExportStrings.acg(), searchResult.BYp5WZ(), searchResult.Path(), searchResult.Created().ToString(), searchResult.Modified().ToString());
+                        sink.DispatchSearchResult(searchResult.BYp5WZ(), searchResult.Path(), searchResult.Created().ToString(), searchResult.Modified().ToString());
                     }
                     else
                     {

@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                         // matching DispatchSearchResult.
                         na.DispatchSearchResult(collectResult.BYp5WZ(), 
                             collectResult.Path(),
-                            collectResult.__nc946250ae964604b0d3a5acf().ToString(), 
+                            collectResult.Created().ToString(), 
                             collectResult.Modified().ToString()
                             );
                     }

@@ -676,14 +676,14 @@ namespace Pelvera.SPListX.Exporting
                                                         {
                                                             searchData.BYp5WZ(),
                                                             searchData.Path(),
-                                                            searchData.__nc946250ae964604b0d3a5acf().ToString(),
+                                                            searchData.Created().ToString(),
                                                             searchData.Modified().ToString()
                                                         });
 
                         ue.DispatchSearchResult(
                             searchData.BYp5WZ(),
                             searchData.Path(),
-                            searchData.__nc946250ae964604b0d3a5acf().ToString(),
+                            searchData.Created().ToString(),
                             searchData.Modified().ToString()
                         );
                     }
