@@ -989,7 +989,7 @@ namespace ListUpdaterEngine
                             string checkedOutMessage = "";
                             // The checked-out note is built before jh runs. It is used only if jh
                             // fails, and is then put in front of the existing details.
-                            if (file.__n3a58cf484cbab43c1b6169c8() && file.__nc5d083ef33fc02f11b0e801c().Count > 0 && !je(file))
+                            if (file.__n3a58cf484cbab43c1b6169c8() && file.GetVersions().Count > 0 && !je(file))
                             {
                                 checkedOutMessage = string.Concat(ResultRemarks, string.Format(u.aom(), file.__n9c8149752d0f8225007932f0()));
                             }

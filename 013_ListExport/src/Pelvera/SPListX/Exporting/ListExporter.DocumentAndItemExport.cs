@@ -202,7 +202,7 @@ namespace Pelvera.SPListX.Exporting
                                     if (!string.IsNullOrEmpty(hj))
                                         je = NgjRL();
 
-                                    using (RemoteSiteModel.M6cBz versions = file.__nc5d083ef33fc02f11b0e801c())
+                                    using (RemoteSiteModel.M6cBz versions = file.GetVersions())
                                     {
                                         foreach (RemoteSiteModel.ExportFileVersion version in versions)
                                         {

@@ -597,7 +597,7 @@ namespace Pelvera.SPListX.Exporting
                                 this.gt = NgjRL();
                             }
 
-                            using (VersionCollection t_versionCollection = t_ItemSPListX.__nc5d083ef33fc02f11b0e801c())
+                            using (VersionCollection t_versionCollection = t_ItemSPListX.GetVersions())
                             {
                                 // Elements come back as object through CollectionBase, and the
                                 // foreach casts each one to ItemVersion.
