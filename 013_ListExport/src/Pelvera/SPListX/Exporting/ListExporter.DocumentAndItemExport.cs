@@ -727,7 +727,7 @@ namespace Pelvera.SPListX.Exporting
                             
                                 using (RemoteSiteModel.pFFjOZ versions = item.SLiTX())
                                 {
-                                    foreach (RemoteSiteModel.__nfa028a25f99557938dbefef6 version in versions)
+                                    foreach (RemoteSiteModel.ExportItemVersion version in versions)
                                     {
                                         try
                                         {   

@@ -84,7 +84,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                         startindex = startindex - sMigrationSettings.FileOptions.VersionNRange;
                                         startindex = startindex + 1;
                                     }
-                                    foreach (r61hVZ.__nfa028a25f99557938dbefef6 version in versions) {
+                                    foreach (r61hVZ.ExportItemVersion version in versions) {
                                         try {
                                             // Cancellation and a forced suspend are checked before
                                             // each version, so a stop request takes effect between
