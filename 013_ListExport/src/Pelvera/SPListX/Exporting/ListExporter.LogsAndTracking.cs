@@ -666,8 +666,8 @@ namespace Pelvera.SPListX.Exporting
 
         public string bqu
         {
-            get { return NAS0d; }
-            set { NAS0d = value; }
+            get { return listsettingspagelink_pp; }
+            set { listsettingspagelink_pp = value; }
         }
         #endregion
 

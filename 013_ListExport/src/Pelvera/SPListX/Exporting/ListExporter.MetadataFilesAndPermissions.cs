@@ -391,14 +391,14 @@ namespace Pelvera.SPListX.Exporting
                                                 ph(list);
                                                 var relativePath = null as string;
                                                 lh = MetadataFileWriter.FileName;
-                                                if (!string.IsNullOrEmpty(NAS0d))
+                                                if (!string.IsNullOrEmpty(listsettingspagelink_pp))
                                                 {
                                                     {
                                                         // Keeps the part after the first separator and then
                                                         // cuts at the last occurrence of the second marker.
                                                         // When the first separator is absent, IndexOf
                                                         // returns -1 and the whole string is kept.
-                                                        relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                        relativePath = listsettingspagelink_pp.Substring(listsettingspagelink_pp.IndexOf(bg.adl()) + 1);
                                                         var index = relativePath.LastIndexOf(bg.azj());
                                                         if (index > -1)
                                                         {
@@ -655,10 +655,10 @@ namespace Pelvera.SPListX.Exporting
                                                         }
                                                         var relativePath = null as string;
                                                         lh = MetadataFileWriter.FileName;
-                                                        if (!string.IsNullOrEmpty(NAS0d))
+                                                        if (!string.IsNullOrEmpty(listsettingspagelink_pp))
                                                         {
                                                             {
-                                                                relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                                relativePath = listsettingspagelink_pp.Substring(listsettingspagelink_pp.IndexOf(bg.adl()) + 1);
                                                                 var index = relativePath.LastIndexOf(bg.azj());
                                                                 if (index > -1)
                                                                 {
@@ -686,10 +686,10 @@ namespace Pelvera.SPListX.Exporting
                                                         ph(list);
                                                         var relativePath = null as string;
                                                         lh = MetadataFileWriter.FileName;
-                                                        if (!string.IsNullOrEmpty(NAS0d))
+                                                        if (!string.IsNullOrEmpty(listsettingspagelink_pp))
                                                         {
                                                             {
-                                                                relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                                relativePath = listsettingspagelink_pp.Substring(listsettingspagelink_pp.IndexOf(bg.adl()) + 1);
                                                                 var index = relativePath.LastIndexOf(bg.azj());
                                                                 if (index > -1)
                                                                 {

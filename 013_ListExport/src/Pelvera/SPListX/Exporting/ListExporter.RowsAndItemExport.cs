@@ -129,16 +129,16 @@ namespace Pelvera.SPListX.Exporting
                                     this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.taskMode);
                                     this.ke(p_list);
                                 }
-                                // sourceName keeps the part of NAS0d after the first b.ar.м() and
+                                // sourceName keeps the part of listsettingspagelink_pp after the first b.ar.м() and
                                 // before the last b.ar.agn() of what remains. When the first
                                 // marker is absent, IndexOf gives -1 and the +1 starts the
                                 // substring at 0, so the whole string is kept. When the second is
                                 // absent, nothing is cut.
                                 String sourceName = null;
                                 this.em = this.MetadataFileWriter.FileName;
-                                if (!String.IsNullOrEmpty(this.NAS0d))
+                                if (!String.IsNullOrEmpty(this.listsettingspagelink_pp))
                                 {
-                                    sourceName = this.NAS0d.Substring(this.NAS0d.IndexOf(b.ar.м()) + 1);
+                                    sourceName = this.listsettingspagelink_pp.Substring(this.listsettingspagelink_pp.IndexOf(b.ar.м()) + 1);
                                     int separatorIndex = sourceName.LastIndexOf(b.ar.agn());
                                     if (separatorIndex > -1)
                                     {
@@ -159,9 +159,9 @@ namespace Pelvera.SPListX.Exporting
                                 this.ke(p_list);
                                 String newSourceName = null;
                                 this.em = this.MetadataFileWriter.FileName;
-                                if (!String.IsNullOrEmpty(this.NAS0d))
+                                if (!String.IsNullOrEmpty(this.listsettingspagelink_pp))
                                 {
-                                    newSourceName = this.NAS0d.Substring(this.NAS0d.IndexOf(b.ar.м()) + 1);
+                                    newSourceName = this.listsettingspagelink_pp.Substring(this.listsettingspagelink_pp.IndexOf(b.ar.м()) + 1);
                                     int separatorIndex = newSourceName.LastIndexOf(b.ar.agn());
                                     if (separatorIndex > -1)
                                     {

@@ -117,7 +117,7 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         /// <value>fetch metadata</value>
         /// <returns>status to be used</returns>
-        public string azx { get { return NAS0d; } set { NAS0d = value; } }
+        public string azx { get { return listsettingspagelink_pp; } set { listsettingspagelink_pp = value; } }
 
         public void TrackMetadata()
         {

@@ -817,12 +817,12 @@ namespace Pelvera.SPListX.Exporting
                                 ke(eListManager);
                                 string metadataFileTitle = null;
                                 em = MetadataFileWriter.FileName;
-                                if (!string.IsNullOrEmpty(NAS0d))
+                                if (!string.IsNullOrEmpty(listsettingspagelink_pp))
                                 {
                                     // When the м separator is absent, IndexOf gives -1 and the +1
-                                    // keeps the whole NAS0d string. The part from the last agn
+                                    // keeps the whole listsettingspagelink_pp string. The part from the last agn
                                     // occurrence onward is then removed.
-                                    metadataFileTitle = NAS0d.Substring(NAS0d.IndexOf(b.ar.м()) + 1);
+                                    metadataFileTitle = listsettingspagelink_pp.Substring(listsettingspagelink_pp.IndexOf(b.ar.м()) + 1);
                                     var indexOfExtension = metadataFileTitle.LastIndexOf(b.ar.agn());
                                     if (indexOfExtension > -1)
                                     {
