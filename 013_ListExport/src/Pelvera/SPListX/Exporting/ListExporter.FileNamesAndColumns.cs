@@ -754,7 +754,7 @@ namespace Pelvera.SPListX.Exporting
 
 						if (hc.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = MetadataFileWriter.AddColumn(be.ayy(), be.adm(), false);
+							inheritedPermissionColumn = MetadataFileWriter.AddColumn(be.ayy(), be.adm(), false);
 						}
 					}
 

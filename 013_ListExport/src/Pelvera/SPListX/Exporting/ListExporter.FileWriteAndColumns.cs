@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting
                         gf = MetadataFileWriter.AddColumn(b.ar.acq(), b.ar.vn(), false);
                         if (fz.PermissionOptions.CreateInheritedColumn)
                         {
-                            E9JvAZ = MetadataFileWriter.AddColumn(b.ar.acr(), b.ar.vn(), false);
+                            inheritedPermissionColumn = MetadataFileWriter.AddColumn(b.ar.acr(), b.ar.vn(), false);
                         }
                     }
 
@@ -741,11 +741,11 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (uniqueRoleAssignment)
                         {
-                            MetadataFileWriter.SetValue(E9JvAZ, b.ar.abm());
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, b.ar.abm());
                         }
                         else
                         {
-                            MetadataFileWriter.SetValue(E9JvAZ, b.ar.abn());
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, b.ar.abn());
                         }
                     }
                 }

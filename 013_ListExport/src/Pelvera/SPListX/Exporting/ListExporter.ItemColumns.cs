@@ -64,7 +64,7 @@ namespace Pelvera.SPListX.Exporting
 						id = MetadataFileWriter.AddColumn(bg.auv(), bg.з(), false);
 						if (hw.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = MetadataFileWriter.AddColumn(bg.auw(), bg.з(), false);
+							inheritedPermissionColumn = MetadataFileWriter.AddColumn(bg.auw(), bg.з(), false);
 						}
 					}
 					MetadataFileWriter.AddColumnHeaders(ColumnSet.bqy.GetEnumerator());
@@ -647,11 +647,11 @@ namespace Pelvera.SPListX.Exporting
 					{
 						if (itemUniqueRoleAssignment)
 						{
-							MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
+							MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.aux());
 						}
 						else
 						{
-							MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
+							MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.auy());
 						}
 					}
 				}

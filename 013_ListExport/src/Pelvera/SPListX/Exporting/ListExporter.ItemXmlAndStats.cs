@@ -33,11 +33,11 @@ namespace Pelvera.SPListX.Exporting
 
                         if (itemUniqueRoleAssignment)
                         {
-                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.aux());
                         }
                         else
                         {
-                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.auy());
                         }
                      }
                 }

@@ -769,7 +769,7 @@ namespace Pelvera.SPListX.Exporting
 
         /// <summary>
         /// Writes up to two permission rows: one for the site and one for the list. The id and
-        /// E9JvAZ columns are cleared after each row so their values do not carry over into the
+        /// inheritedPermissionColumn columns are cleared after each row so their values do not carry over into the
         /// next data row. Errors are logged and never rethrown.
         /// </summary>
         private void op(RemoteSiteModel.SiteList list)
@@ -789,13 +789,13 @@ namespace Pelvera.SPListX.Exporting
                                     if (siteandlistuniqueRoleAssignment)
                                     {
                                         {
-                                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
+                                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.aux());
                                         }
                                     }
                                     else
                                     {
                                         {
-                                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
+                                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.auy());
                                         }
                                     }
                                 }
@@ -805,7 +805,7 @@ namespace Pelvera.SPListX.Exporting
                             MetadataFileWriter.__na6d1418037554e03621158fd();
                             MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
-                            MetadataFileWriter.SetValue(E9JvAZ, "");
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, "");
                         }
                     }
                     if (hw.PermissionOptions.ExportListPermissions)
@@ -820,13 +820,13 @@ namespace Pelvera.SPListX.Exporting
                                     if (siteandlistuniqueRoleAssignment)
                                     {
                                         {
-                                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
+                                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.aux());
                                         }
                                     }
                                     else
                                     {
                                         {
-                                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
+                                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.auy());
                                         }
                                     }
                                 }
@@ -834,7 +834,7 @@ namespace Pelvera.SPListX.Exporting
                             MetadataFileWriter.__na6d1418037554e03621158fd();
                             MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
-                            MetadataFileWriter.SetValue(E9JvAZ, "");
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, "");
                         }
                     }
                 }

@@ -236,17 +236,17 @@ namespace Pelvera.SPListX.Exporting
                    {
                        // uniqueRoleAssignment is read after kv has run for this scope.
                        if (uniqueRoleAssignment)
-                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abm());
+                           this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abm());
                        else
-                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
+                           this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abn());
                    }
                    this.MetadataFileWriter.__na6d1418037554e03621158fd();
                    this.MetadataFileWriter.SaveMetadata();
-                   // gf and E9JvAZ are cleared after the row so later rows written through MetadataFileWriter
+                   // gf and inheritedPermissionColumn are cleared after the row so later rows written through MetadataFileWriter
                    // do not carry this row's permission text. ge and gg are overwritten by the
                    // next row instead.
                    this.MetadataFileWriter.SetValue(this.gf, "");
-                   this.MetadataFileWriter.SetValue(this.E9JvAZ, "");
+                   this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, "");
                }
                if (this.fz.PermissionOptions.ExportListPermissions)
                {
@@ -256,14 +256,14 @@ namespace Pelvera.SPListX.Exporting
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
                    {
                        if (uniqueRoleAssignment)
-                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abm());
+                           this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abm());
                        else
-                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
+                           this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abn());
                    }
                    this.MetadataFileWriter.__na6d1418037554e03621158fd();
                    this.MetadataFileWriter.SaveMetadata();
                    this.MetadataFileWriter.SetValue(this.gf, "");
-                   this.MetadataFileWriter.SetValue(this.E9JvAZ, "");
+                   this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, "");
 
                }
            }
