@@ -712,7 +712,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
 
-                    if (s5Kdi(item, folderPath, fileName, 1.0, isNested))
+                    if (ShouldExportFile(item, folderPath, fileName, 1.0, isNested))
                     {
 
                         // Version metadata is only written when the server version code is 1 or

@@ -630,7 +630,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Decides whether a file is exported. forceExport skips every rule check.
         /// </summary>
-        public bool s5Kdi(RemoteSiteModel.ExportItem file, string targetPath, string fileName, double fileSize, bool forceExport)
+        public bool ShouldExportFile(RemoteSiteModel.ExportItem file, string targetPath, string fileName, double fileSize, bool forceExport)
         {
             bool export = false;
             ZOFov(file);
