@@ -864,7 +864,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableAttachmentPackaging)
                                     {
-                                        exportedPath = L65ZJ(item, folderPath, ref attachmentCount);
+                                        exportedPath = ExportAttachments(item, folderPath, ref attachmentCount);
                                     }
                                     else
                                     {
@@ -1040,7 +1040,7 @@ namespace Pelvera.SPListX.Exporting
             /// adk suffix. Returns ku from the last written attachment, or an empty string when
             /// none were written. attachmentCount rises once per written file.
             /// </summary>
-            private string L65ZJ(RemoteSiteModel.ExportItem item, string folderPath, ref int attachmentCount)
+            private string ExportAttachments(RemoteSiteModel.ExportItem item, string folderPath, ref int attachmentCount)
             {
                 string exportedPath = string.Empty;
                 bool isWritten = false;
