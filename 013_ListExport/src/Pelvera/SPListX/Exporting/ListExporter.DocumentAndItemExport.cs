@@ -116,9 +116,9 @@ namespace Pelvera.SPListX.Exporting
                             versionKey = "";
 
                             
-                            // When nu returns false, the item is filtered out. It then goes to the
+                            // When ShouldExportItem returns false, the item is filtered out. It then goes to the
                             // else branch below, which counts it in mc and records why.
-                            if (nu(file, folderPath, fileName, 1.0))
+                            if (ShouldExportItem(file, folderPath, fileName, 1.0))
                             {
 
 

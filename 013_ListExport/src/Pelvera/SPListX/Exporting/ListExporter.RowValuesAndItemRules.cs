@@ -566,7 +566,7 @@ namespace Pelvera.SPListX.Exporting
         /// set, the item is exported. When hl is non-empty, no rule is evaluated and the item is
         /// not exported.
         /// </summary>
-        public bool nu(RemoteSiteModel.DocumentRecord item, string targetPath, string fileName, double fileSize)
+        public bool ShouldExportItem(RemoteSiteModel.DocumentRecord item, string targetPath, string fileName, double fileSize)
         {
             bool export = false;
             MtVniZ(item);
