@@ -242,14 +242,14 @@ namespace Pelvera.SPListX.Exporting
                                                     la = System.DateTime.Now;
                                                     jg = false;
 
-                                                    // The parentheses put the ql date and version filter
+                                                    // The parentheses put the IsVersionIncluded date and version filter
                                                     // over every listed type, including type 0.
                                                     if (((int)hw.FileOptions.VersionType == 0 ||
                                                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||    
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                          ql(-1, version.GetObjectId(), version.GetCreated()))
+                                                          IsVersionIncluded(-1, version.GetObjectId(), version.GetCreated()))
                                                     {
                                                         ld = version.GetObjectId().ToString();
                                                         jc = ot(version.GetObjectSize());
@@ -390,7 +390,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Unlike the history loop, LatestVersion is also accepted here, so
                                 // the current copy is exported in every listed mode that passes
-                                // ql.
+                                // IsVersionIncluded.
                                 if (hw.FileOptions.VersionType == ExportVersionType.LatestVersion ||
                                     (int)hw.FileOptions.VersionType == 0 || 
                                     hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||     
@@ -400,7 +400,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     // latestHandled is set only when the filter passes. A file
                                     // that fails it can still be marked skipped below.
-                                    if (ql(-1, file.GetObjectVersion(), file.GetTimeModified()))
+                                    if (IsVersionIncluded(-1, file.GetObjectVersion(), file.GetTimeModified()))
                                     {
                                         latestHandled = true;
 
@@ -752,14 +752,14 @@ namespace Pelvera.SPListX.Exporting
 
 
                                             // By C# precedence, && binds before ||. Type 0
-                                            // therefore passes without the ql filter, and only the
-                                            // grouped types are filtered by ql.
+                                            // therefore passes without the IsVersionIncluded filter, and only the
+                                            // grouped types are filtered by IsVersionIncluded.
                                             if ((int)hw.FileOptions.VersionType == 0 ||
                                                     (hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||   
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||    
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                ql(-1, version.GetObjectId(), version.GetCreated()))
+                                                IsVersionIncluded(-1, version.GetObjectId(), version.GetCreated()))
                                             {
 
                                                 isSkipped = false;
@@ -827,7 +827,7 @@ namespace Pelvera.SPListX.Exporting
                         string exportedPath = folderPath;
 
 
-                        // The same precedence applies: LatestVersion and type 0 bypass ql, and
+                        // The same precedence applies: LatestVersion and type 0 bypass IsVersionIncluded, and
                         // only the grouped types must pass it.
                         if (hw.FileOptions.VersionType ==
                                 ExportVersionType.LatestVersion ||
@@ -836,7 +836,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                            ql(-1, item.GetObjectVersion(), item.GetTimeModified())) 
+                            IsVersionIncluded(-1, item.GetObjectVersion(), item.GetTimeModified())) 
                         {
 
                                 isSkipped = false;

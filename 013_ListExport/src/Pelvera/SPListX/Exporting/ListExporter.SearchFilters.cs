@@ -266,7 +266,7 @@ namespace Pelvera.SPListX.Exporting
         /// when it is no newer than je and its number is no higher than the stored app version
         /// LEjUr. Otherwise the export version setting applies. An unknown setting returns false.
         /// </summary>
-        internal bool ql(int ItemType, System.Version vn, DateTime dt)
+        internal bool IsVersionIncluded(int ItemType, System.Version vn, DateTime dt)
         {
             bool bProceed = true;
             if (hg.Contains(bg.anz()))
