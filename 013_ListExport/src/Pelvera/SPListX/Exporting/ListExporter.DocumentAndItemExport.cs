@@ -37,7 +37,7 @@ namespace Pelvera.SPListX.Exporting
 
             /// <summary>
             /// Exports one document, and its versions when the version option asks for them, into
-            /// folderPath. The per-item status fields set here are read by rb and pq when the
+            /// folderPath. The per-item status fields set here are read by rb and AddOrUpdateItemRow when the
             /// result row is logged. Failures are caught and recorded in those fields rather than
             /// thrown to the caller.
             /// </summary>
@@ -351,7 +351,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (jg)
                                                 {
                                                     rb();
-                                                    pq(file.GetFullUrl() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
+                                                    AddOrUpdateItemRow(file.GetFullUrl() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
                                                 }
 
                                             }
@@ -610,7 +610,7 @@ namespace Pelvera.SPListX.Exporting
                         if (jg)
                         { 
                             rb();
-                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
                         Lrplb();
 
@@ -804,7 +804,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // Version rows pass zeros for the last four
                                                 // counters, so they are logged without adding file
                                                 // counts.
-                                                pq(LoggedObjectPath + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
+                                                AddOrUpdateItemRow(LoggedObjectPath + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
                                             }
                                         }
                                     }
@@ -818,7 +818,7 @@ namespace Pelvera.SPListX.Exporting
                                 if ( item.GetList().GetWeb().GetObjectVersion().GetServerFamily()==SPVersionFamily.SP2013)
                                 {
                                    rb();
-                                 pq(LoggedObjectPath, ku, 1, 1, 0, 0);   
+                                 AddOrUpdateItemRow(LoggedObjectPath, ku, 1, 1, 0, 0);   
                                 }
                             }
                         }
@@ -1014,7 +1014,7 @@ namespace Pelvera.SPListX.Exporting
                             lt = 0;
 
                             rb();
-                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
 
                         Lrplb();
@@ -1167,11 +1167,11 @@ namespace Pelvera.SPListX.Exporting
                                 rb();
                                 if (alreadyExists == true && isWritten == false)
                                 {
-                                    pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                    AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                                 }
                                 else
                                 {
-                                    pq(LoggedObjectPath, ku, 0, 0, 1, 1);
+                                    AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 1, 1);
                                 }
                             }
                         }
@@ -1186,7 +1186,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             kx = bg.axv();
                             rb();
-                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
                     }
                 }

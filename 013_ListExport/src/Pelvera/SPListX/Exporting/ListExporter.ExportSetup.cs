@@ -214,7 +214,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         OOkLy = 0;
                                         kx = bg.adg();
-                                        pq(location.GetFullUrl(), ku, 0, 0, 0, 0);
+                                        AddOrUpdateItemRow(location.GetFullUrl(), ku, 0, 0, 0, 0);
                                     }
                                     else
                                     {

@@ -469,7 +469,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        public void pq(string webUrl, string itemUrl, double fileSize, double lItemContentId, double lItemRestartLength, double lItemFileStreamLength)
+        public void AddOrUpdateItemRow(string webUrl, string itemUrl, double fileSize, double lItemContentId, double lItemRestartLength, double lItemFileStreamLength)
         {
             DataRow dtRow =null;
             try

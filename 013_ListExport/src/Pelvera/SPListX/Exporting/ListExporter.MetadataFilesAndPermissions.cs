@@ -1013,7 +1013,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // This is in finally so that a non-empty Eeava message is recorded even if
                         // building the map failed. ResultRemarks is set again after rb, so the same text
-                        // reaches pq.
+                        // reaches AddOrUpdateItemRow.
                         if (!string.IsNullOrEmpty(le))
                         {
                             {
@@ -1026,7 +1026,7 @@ namespace Pelvera.SPListX.Exporting
                                 lj = string.Concat(bg.azd(), list.GetFullUrl(), bg.ο());
                                 rb();
                                 ResultRemarks = le;
-                                pq(LoggedObjectPath, ku, 0.0, 0.0, 0.0, 0.0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0.0, 0.0, 0.0, 0.0);
                             }
                         }
                     }

@@ -79,7 +79,7 @@ namespace Pelvera.SPListX.Exporting
 							tc.lw++;
 							tc.ResultNumber = 1;
 							tc.rb();
-							tc.pq(tc.LoggedObjectPath, tc.ku, 1d, 1d, 0d, 0d);
+							tc.AddOrUpdateItemRow(tc.LoggedObjectPath, tc.ku, 1d, 1d, 0d, 0d);
 
 							// The size of the written file feeds the limit tracker before the
 							// result is chosen.
@@ -115,7 +115,7 @@ namespace Pelvera.SPListX.Exporting
 						tc.OOkLy = 0;
 						tc.kx = bg.adh();
 						tc.rb();
-						tc.pq(fileUrl, tc.ku, 0d, 0d, 0d, 0d);
+						tc.AddOrUpdateItemRow(fileUrl, tc.ku, 0d, 0d, 0d, 0d);
 						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aeo(), caught.Message);
 					}
 				}

@@ -114,7 +114,7 @@ namespace Pelvera.SPListX.Exporting
                                 kx = bg.agj();
                                 lj = bg.agl();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                                 ri();
                                 kx = bg.bar();
                                 rj();
@@ -183,7 +183,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         // The order of these checks sets priority: a false bqm outranks
                         // cancellation, and cancellation outranks the evaluation check. Only one
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         if (bqm == false)
                         { mh = ExportResult.CouldntContinue; }
@@ -273,7 +273,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         // The local reference is dropped once the folder has been handled.
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -342,7 +342,7 @@ namespace Pelvera.SPListX.Exporting
                         ResultNumber = -3;
                         kx = bg.bao();
                         rb();
-                        pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                        AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                     }
                 }
                 TaskRunnerEventSource.ShowServerBusy(false);
@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
                             kx = bg.agf();
                             ResultRemarks = bg.agg();
                             rb();
-                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             ri();
                             rj();
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), ObjectUrl);
@@ -454,7 +454,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         if (bqm == false)
                         { mh = ExportResult.CouldntContinue; }
@@ -530,7 +530,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
