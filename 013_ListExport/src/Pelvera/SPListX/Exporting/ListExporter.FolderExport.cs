@@ -514,7 +514,7 @@ namespace Pelvera.SPListX.Exporting {
         }
         /// <summary>
         /// Sends the item request for one folder, and then the subfolder request. Each request
-        /// reports its own counters through pp(), or through the folder request handler. It returns
+        /// reports its own counters through UpdateItemRow(), or through the folder request handler. It returns
         /// false when content import is turned off or limited to the top level, and true otherwise.
         /// </summary>
         private bool ExportListContents(RemoteSiteModel.LibraryFolder folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, RemoteSiteModel.ListViewInfo list, double progressShare, ListExporter.ah location) {
@@ -561,12 +561,12 @@ namespace Pelvera.SPListX.Exporting {
                     }
                 } finally {
                     // Filter state is cleared after every request so it cannot leak into the next
-                    // folder's query. pp() reports the item counts even if the request failed.
+                    // folder's query. UpdateItemRow() reports the item counts even if the request failed.
                     itemRequest = null;
                     clImz = string.Empty;
                     lg = false;
                     hi = false;
-                    pp(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
+                    UpdateItemRow(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
                     lq = 0;
                     lr = 0;
                 }
@@ -608,7 +608,7 @@ namespace Pelvera.SPListX.Exporting {
                         clImz = string.Empty;
                         lg = false;
                         hi = false;
-                        pp(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
+                        UpdateItemRow(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
                         lq = 0;
                         lr = 0;
                     }

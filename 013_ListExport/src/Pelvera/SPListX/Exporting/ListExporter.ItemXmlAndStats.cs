@@ -417,7 +417,7 @@ namespace Pelvera.SPListX.Exporting
             return dtRow;
         }
 
-        public void pp(string webUrl, string itemUrl, double fileSize, double lItemContentId, double lItemRestartLength, double lItemFileStreamLength)
+        public void UpdateItemRow(string webUrl, string itemUrl, double fileSize, double lItemContentId, double lItemRestartLength, double lItemFileStreamLength)
         {
             DataRow dtRow = null;
             try
@@ -541,7 +541,7 @@ namespace Pelvera.SPListX.Exporting
                             ? 0
                             : Convert.ToDouble(lc);
                     }
-                    pp(webUrl, itemUrl, fileSize, lItemContentId, lItemRestartLength,
+                    UpdateItemRow(webUrl, itemUrl, fileSize, lItemContentId, lItemRestartLength,
                         lItemFileStreamLength);
                 }
             }
