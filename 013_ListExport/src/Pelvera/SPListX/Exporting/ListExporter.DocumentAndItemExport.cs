@@ -484,11 +484,11 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                                 
 
-                                                // po runs only when the status code is 1 at this
+                                                // UpsertFileRow runs only when the status code is 1 at this
                                                 // point, which depends on what the writers set.
                                                 if (ResultNumber == 1)
                                                 {
-                                                    po(file.GetFullUrl(), la, kb, file.GetObjectVersion().ToString());
+                                                    UpsertFileRow(file.GetFullUrl(), la, kb, file.GetObjectVersion().ToString());
                                                 }
 
 
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
 
-                                po(item.GetFullUrl(), la, kb, item.GetObjectVersion().ToString());
+                                UpsertFileRow(item.GetFullUrl(), la, kb, item.GetObjectVersion().ToString());
 
 
                                 lr += 1;

@@ -246,7 +246,7 @@ namespace Pelvera.SPListX.Exporting {
                                 a.l.lDpGfZ(folderPath, folderName);
                                 folderCreated = true;
                                 pendingReport = true;
-                                po(folder.GetFullUrl(), la, kb, bg.aps());
+                                UpsertFileRow(folder.GetFullUrl(), la, kb, bg.aps());
                                 succeeded = true;
                             }
                         } catch (System.Exception ex) {
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting {
                             kx = "";
                             lc = bg.aek();
                             ld = bg.aek();
-                            // la is the start time for this folder's row. po() uses it later for
+                            // la is the start time for this folder's row. UpsertFileRow() uses it later for
                             // the child folders and items.
                             la = System.DateTime.Now;
                             oy();
@@ -496,7 +496,7 @@ namespace Pelvera.SPListX.Exporting {
                                 if (hw.Metadata.CreateMetadataFile) {
                                     pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.GetItemProperties(), closure.folder.GetFullUrl(), folderPath, listId, true, (RemoteConnection.__n9d3725be7786878e408922eb)null);
                                 }
-                                po(closure.folder.GetFullUrl(), la, kb, bg.aps());
+                                UpsertFileRow(closure.folder.GetFullUrl(), la, kb, bg.aps());
                             }
                         }
                     }

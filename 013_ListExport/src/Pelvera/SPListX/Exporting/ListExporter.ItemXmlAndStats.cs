@@ -267,7 +267,7 @@ namespace Pelvera.SPListX.Exporting
                 ho.Columns.Add(new DataColumn(bg.auc(), typeof(string)));
                 ho.Columns.Add(new DataColumn(bg.aud(), typeof(string)));
                 ho.Columns.Add(new DataColumn(bg.aku(), typeof(string)));
-                // Rows.Find on this table needs this primary key. Rows are unique per URL, so po
+                // Rows.Find on this table needs this primary key. Rows are unique per URL, so UpsertFileRow
                 // updates in place instead of adding duplicates.
                 ho.PrimaryKey = new DataColumn[]{ ho.Columns[bg.atl()]};
             }
@@ -347,7 +347,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="lModified"></param>
         /// <param name="sModifiedBy"></param>
         /// <param name="sCreatedBy"></param>
-        public void po(string webURL, DateTime lModified, string sModifiedBy, string sCreatedBy)
+        public void UpsertFileRow(string webURL, DateTime lModified, string sModifiedBy, string sCreatedBy)
         {
             DataRow dtRow = null;
             try
@@ -749,7 +749,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     dataAdapter = new System.Data.OleDb.OleDbDataAdapter(string.Format(bg.aui(), sheetName), connString);
                     // Filling into ho merges rows by its primary key, so loaded rows can be
-                    // updated later by po.
+                    // updated later by UpsertFileRow.
                     dataAdapter.Fill(ho);
                     ho.AcceptChanges();
                 }
