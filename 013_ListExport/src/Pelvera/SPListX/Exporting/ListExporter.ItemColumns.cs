@@ -713,7 +713,7 @@ namespace Pelvera.SPListX.Exporting
 							// repeated.
 							if (MetadataFileWriter.ZPW2Q)
 							{
-								pw(currentList.GetFullUrl(), MetadataFileWriter.bqx);
+								UpdateResultRowCount(currentList.GetFullUrl(), MetadataFileWriter.bqx);
 								MetadataFileWriter.ZPW2Q = false;
 							}
 							FillColumnValues(context, useFieldValues, fieldValues, properties);

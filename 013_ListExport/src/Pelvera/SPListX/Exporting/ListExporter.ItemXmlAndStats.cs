@@ -962,7 +962,7 @@ namespace Pelvera.SPListX.Exporting
                         ji[bg.atf()] = gItemId;
                         ji[bg.atg()] = sListURL;
                         // New rows start with a folder-content count of 1. Existing rows keep
-                        // their count, which pw sets.
+                        // their count, which UpdateResultRowCount sets.
                         ji[bg.ata()] = 1;
                         zTROh.Rows.Add(ji);
                         zTROh.AcceptChanges();
@@ -1001,7 +1001,7 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         /// <param name="sURL"></param>
         /// <param name="iFolderContent">Holds the total number of Folders below tree</param>
-        public void pw(string sURL, int iFolderContent)
+        public void UpdateResultRowCount(string sURL, int iFolderContent)
         {
             DataRow drRow = null;
             try
