@@ -111,7 +111,7 @@ namespace Pelvera.SPListX.Exporting
                             ld = bg.aek();
                             la = System.DateTime.Now;
                             kv = "";
-                            lt = ot(file.GetObjectSize());
+                            lt = ToKilobyteCount(file.GetObjectSize());
                             
                             versionKey = "";
 
@@ -252,7 +252,7 @@ namespace Pelvera.SPListX.Exporting
                                                           IsVersionIncluded(-1, version.GetObjectId(), version.GetCreated()))
                                                     {
                                                         ld = version.GetObjectId().ToString();
-                                                        jc = ot(version.GetObjectSize());
+                                                        jc = ToKilobyteCount(version.GetObjectSize());
                                                         lc = jc.ToString();
 
                                                         // Counts and sizes are raised only for versions that
@@ -378,7 +378,7 @@ namespace Pelvera.SPListX.Exporting
                                 // is converted with Convert.ToInt64, so a non-numeric value throws
                                 // into the catch that records -7.
                                 ld = (string)file.GetItemProperties()[bg.б()];
-                                jc = ot(System.Convert.ToInt64(file.GetItemProperties()[bg.Щ()]));
+                                jc = ToKilobyteCount(System.Convert.ToInt64(file.GetItemProperties()[bg.Щ()]));
                                 double versionNumber = 0;
 
                                 // If parsing fails, versionNumber stays 0.
@@ -1106,7 +1106,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 attachment = item.GetAttachmentList().QmDoL(attachmentName);
                                 LoggedObjectPath = attachment.GetFullUrl();
-                                jc = ot(System.Convert.ToInt64(attachment.GetItemProperties()[bg.Щ()]));
+                                jc = ToKilobyteCount(System.Convert.ToInt64(attachment.GetItemProperties()[bg.Щ()]));
                                 lc = jc.ToString();
 
                                 totalSize += jc;

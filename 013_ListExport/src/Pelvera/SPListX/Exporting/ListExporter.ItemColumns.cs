@@ -492,7 +492,7 @@ namespace Pelvera.SPListX.Exporting
 					// If the value does not parse, 0 is written, not the original text.
 					if (double.TryParse(column.wu.ToString(), out num))
 					{
-						num = ot(num);
+						num = ToKilobyteCount(num);
 					}
 					MetadataFileWriter.ButXn(num.ToString());
 				}

@@ -1047,7 +1047,7 @@ namespace Pelvera.SPListX.Exporting
         /// less gives 0, 500 gives 1, 1024 gives 1, 1536 gives 2 (1.5 rounds to even), 2560 gives
         /// 2, 3584 gives 4.
         /// </summary>
-        private double ot(double size)
+        private double ToKilobyteCount(double size)
         {
             double result;
             if (size <= 0.0)
