@@ -35,7 +35,7 @@ namespace Pelvera.SPListX.Exporting
                         sourceUrl = fileItem.GetFullUrl();
                         dz = targetPath;
                         ei = (string)fileItem.GetItemProperties()[b.ar.acg()];
-                        gr = jq(System.Convert.ToInt64(fileItem.GetItemProperties()[b.ar.acu()]));
+                        gr = ToKilobyteCount(System.Convert.ToInt64(fileItem.GetItemProperties()[b.ar.acu()]));
                         eh = gr.ToString();
                         // Only type 1 reads the created and modified dates from the file item. For
                         // other types the caller's createdDate and modifiedDate are used later.
@@ -65,7 +65,7 @@ namespace Pelvera.SPListX.Exporting
                         sourceUrl = versionItem.GetObjectUrl();
                         dz = targetPath;
                         ei = versionItem.GetObjectId().ToString();
-                        gr = jq(versionItem.GetObjectSize());
+                        gr = ToKilobyteCount(versionItem.GetObjectSize());
                         eh = gr.ToString();
                         // A version's created date comes from its parent file, while its modified
                         // date is the version's own.
@@ -817,14 +817,14 @@ namespace Pelvera.SPListX.Exporting
                                         field = (ac)gb[column.GetInternalName()];
                                         if (field.te != null)
                                         {
-                                            // Size fields are scaled through jq. If the text does
+                                            // Size fields are scaled through ToKilobyteCount. If the text does
                                             // not parse, 0 is written.
                                             if ((string.Equals(field.V5SPPZ, b.ar.abq()) == true) || (string.Equals(field.V5SPPZ, b.ar.abr()) == true))
                                             {
                                                 double size = 0d;
                                                 if (double.TryParse(field.te.ToString(), out size) == true)
                                                 {
-                                                    size = jq(size);
+                                                    size = ToKilobyteCount(size);
                                                 }
                                                 MetadataFileWriter.ButXn(size.ToString());
                                             }

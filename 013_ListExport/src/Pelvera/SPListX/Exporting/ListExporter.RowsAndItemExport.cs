@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
        /// and 1024 both give 1 and 1536 gives 2. Math.Round rounds halves to even, so 2560 (2.5)
        /// gives 2.
        /// </summary>
-       private double jq(double e)
+       private double ToKilobyteCount(double e)
        {
            if (e <= 0)
            {
@@ -655,7 +655,7 @@ namespace Pelvera.SPListX.Exporting
                                                     versionExportPath = p_itemExportPath;
                                                 }
                                                 this.ei = t_versionItemSPListX.GetObjectId().ToString();
-                                                this.gr = jq(t_versionItemSPListX.GetObjectSize());
+                                                this.gr = ToKilobyteCount(t_versionItemSPListX.GetObjectSize());
                                                 this.eh = this.gr.ToString();
                                                 fd++;
                                                 this.totalSize = this.totalSize + this.gr;
@@ -757,7 +757,7 @@ namespace Pelvera.SPListX.Exporting
                         this.ei = (string)t_ItemSPListX.GetItemProperties()[b.ar.acg()];
                         // Convert.ToInt64 turns a null field into 0, giving gr 0. A non-numeric
                         // value throws and is caught below with status -7.
-                        this.gr = jq(Convert.ToInt64(t_ItemSPListX.GetItemProperties()[b.ar.acu()]));
+                        this.gr = ToKilobyteCount(Convert.ToInt64(t_ItemSPListX.GetItemProperties()[b.ar.acu()]));
                         exportedFileName = t_ItemSPListX.BYp5WZ();
                         double versionNumber = 0;
                         double.TryParse(this.ei.Replace(b.ar.acj(), ""), out versionNumber);
