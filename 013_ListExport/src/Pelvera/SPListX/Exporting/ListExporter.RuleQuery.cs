@@ -1096,7 +1096,7 @@ namespace Pelvera.SPListX.Exporting
         /// shift falls outside the DateTime range, the exception is logged and DateTime.MinValue is
         /// returned.
         /// </summary>
-        private DateTime lz(DateTime value)
+        private DateTime ConvertToLocalDate(DateTime value)
         {
             try
             {
