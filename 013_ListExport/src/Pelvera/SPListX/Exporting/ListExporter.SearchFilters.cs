@@ -243,7 +243,7 @@ namespace Pelvera.SPListX.Exporting
             // If an exception occurs, this holds only the rules added before it.
             return returnRules;
         }
-        private DateTime qk(DateTime date)
+        private DateTime ConvertToLocalDate(DateTime date)
         {
             System.DateTime localDate;
             try
@@ -304,13 +304,13 @@ namespace Pelvera.SPListX.Exporting
             {
                 if (hw.FileOptions.ExportVersionWithEndDate)
                 {
-                    qk(hw.FileOptions.VersionEndDate);
+                    ConvertToLocalDate(hw.FileOptions.VersionEndDate);
 
-                    // Compares whole days. Both bounds are shifted by the offset in qk before the
+                    // Compares whole days. Both bounds are shifted by the offset in ConvertToLocalDate before the
                     // comparison.
-                    return (dt.Date >= qk(hw.FileOptions.VersionStartDate) && dt.Date <= qk(hw.FileOptions.VersionEndDate));
+                    return (dt.Date >= ConvertToLocalDate(hw.FileOptions.VersionStartDate) && dt.Date <= ConvertToLocalDate(hw.FileOptions.VersionEndDate));
                 }
-                return dt.Date >= qk(hw.FileOptions.VersionStartDate);
+                return dt.Date >= ConvertToLocalDate(hw.FileOptions.VersionStartDate);
             }
             else if (bProceed && hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions)
             {
