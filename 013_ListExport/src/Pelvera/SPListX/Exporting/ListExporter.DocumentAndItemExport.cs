@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion)
                                 {
                                     if (!string.IsNullOrEmpty(hj))
-                                        je = NgjRL();
+                                        je = ParseExportDate();
 
                                     using (RemoteSiteModel.M6cBz versions = file.GetVersions())
                                     {

@@ -594,7 +594,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (!String.IsNullOrEmpty(this.hz))
                             {
-                                this.gt = NgjRL();
+                                this.gt = ParseExportDate();
                             }
 
                             using (VersionCollection t_versionCollection = t_ItemSPListX.GetVersions())

@@ -332,7 +332,7 @@ namespace Pelvera.SPListX.Exporting
         /// Reads the date that hj holds between its first and last '#', parsed with the invariant
         /// culture. If the marker is missing or the parse fails, today's date is returned.
         /// </summary>
-        private DateTime NgjRL()
+        private DateTime ParseExportDate()
         {
             DateTime exportEndDate = System.DateTime.Today;
             CultureInfo provider = CultureInfo.InvariantCulture;
