@@ -813,7 +813,7 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         /// <param name="folderPath"></param>
         /// <param name="filePath"></param>
-        public void M9kQz(string folderPath, string filePath)
+        public void ExportFileList(string folderPath, string filePath)
         {
 
             __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f encObj = null;

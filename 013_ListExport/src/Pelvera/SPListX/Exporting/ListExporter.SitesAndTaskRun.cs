@@ -677,7 +677,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (ho != null)
                 {
-                    M9kQz(hm, hn);
+                    ExportFileList(hm, hn);
                 }
                 if (hp != null)
                 {

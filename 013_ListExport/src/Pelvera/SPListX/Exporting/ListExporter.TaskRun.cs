@@ -375,7 +375,7 @@ namespace Pelvera.SPListX.Exporting
 
                 if (fr != null)
                 {
-                    M9kQz(fp, fq);
+                    ExportFileList(fp, fq);
                 }
 
                 if (fs != null)
