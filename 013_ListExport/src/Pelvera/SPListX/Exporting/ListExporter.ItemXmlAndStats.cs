@@ -816,7 +816,7 @@ namespace Pelvera.SPListX.Exporting
         public void ExportFileList(string folderPath, string filePath)
         {
 
-            __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f encObj = null;
+            __na963f81adc3205f5338c655e.ExportClient encObj = null;
             try
             {
 
@@ -832,7 +832,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     Directory.CreateDirectory(folderPath);
                 }
-                encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
+                encObj = new __na963f81adc3205f5338c655e.ExportClient();
                 string delimitChar = encObj.GetListDelimiter();
                 // An empty delimiter from the settings object falls back to bg.Τ().
                 if (delimitChar == string.Empty)
@@ -874,14 +874,14 @@ namespace Pelvera.SPListX.Exporting
         public void pu()
         {
 
-            __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f encObj = null;
+            __na963f81adc3205f5338c655e.ExportClient encObj = null;
             try
             {
                 if (!Directory.Exists(taskLogFolder))
                 {
                     Directory.CreateDirectory(taskLogFolder);
                 }
-                encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
+                encObj = new __na963f81adc3205f5338c655e.ExportClient();
                 string delimitChar = encObj.GetListDelimiter();
                 if (delimitChar == string.Empty)
                 {
