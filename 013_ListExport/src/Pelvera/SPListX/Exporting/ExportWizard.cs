@@ -899,7 +899,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="authenticationMode">The authentication mode.</param>
         private void WriteToTaskLog(string taskVariableType, string variableType, string rowLimit, string authenticationMode)
         {
-            string contextInfoString = OvKoI.GetListDelimiter();
+            string contextInfoString = exportClient.GetListDelimiter();
 
             // An empty context string is replaced by a default, so the log column is never blank.
             if (contextInfoString == string.Empty)

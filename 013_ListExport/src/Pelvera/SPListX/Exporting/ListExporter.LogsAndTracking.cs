@@ -30,7 +30,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // Only an empty string triggers the fallback; a null result is passed through to
                 // the log line unchanged.
-                string IpAddress = OvKoI.GetListDelimiter();
+                string IpAddress = exportClient.GetListDelimiter();
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -91,7 +91,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
 
-                string IpAddress = OvKoI.GetListDelimiter();
+                string IpAddress = exportClient.GetListDelimiter();
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -121,7 +121,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
 
-                string IpAddress = OvKoI.GetListDelimiter(); ;
+                string IpAddress = exportClient.GetListDelimiter(); ;
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -167,7 +167,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The summary line carries fewer fields than the list event line, with QHQfc and
                 // lk in place of the error fields.
-                string IpAddress = OvKoI.GetListDelimiter(); ;
+                string IpAddress = exportClient.GetListDelimiter(); ;
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 

@@ -246,7 +246,7 @@ namespace Pelvera.SPListX.Exporting
             // This overwrites the default given to u8iPj a few lines above, so the caller's folder
             // URL wins.
             u8iPj = folderRelativeURL;
-            OvKoI = new __na963f81adc3205f5338c655e.ExportClient();
+            exportClient = new __na963f81adc3205f5338c655e.ExportClient();
             // ix and iz run last so they see every field set above, including the constructor
             // arguments.
             ix();
