@@ -198,7 +198,7 @@ namespace Pelvera.SPListX.Exporting
                                     filterFailed = true;
                                     ResultNumber = -4;
                                     kx = bg.aoz();
-                                    ResultRemarks = ou(bg.apa(), hl);
+                                    ResultRemarks = JoinPath(bg.apa(), hl);
                                     this.lj = string.Concat(bg.apb(), location.GetList().GetFullUrl(), bg.apc());
                                     lw = 0;
                                 }

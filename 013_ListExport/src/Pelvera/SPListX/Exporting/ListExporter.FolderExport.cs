@@ -427,11 +427,11 @@ namespace Pelvera.SPListX.Exporting {
                     }
                 } else {
                     // ResultNumber of -1 marks a failed row. The error text is merged into ResultRemarks through
-                    // ou() and does not overwrite it.
+                    // JoinPath() and does not overwrite it.
                     ResultNumber = -1;
                     kx = bg.apw();
                     if (errorMessage != string.Empty) {
-                        ResultRemarks = ou(errorMessage, ResultRemarks);
+                        ResultRemarks = JoinPath(errorMessage, ResultRemarks);
                     }
                 }
             }

@@ -450,7 +450,7 @@ namespace Pelvera.SPListX.Exporting
 					// kw. This relies on every append ending that way, and a shorter buffer would
 					// throw here.
 					stringBuilder.Remove(stringBuilder.Length - 2, 2);
-					kw = ou(stringBuilder.ToString(), kw);
+					kw = JoinPath(stringBuilder.ToString(), kw);
 				}
 			}
 		}
@@ -803,7 +803,7 @@ namespace Pelvera.SPListX.Exporting
 				if (kw != string.Empty)
 				{
 					kx = bg.avi();
-					ResultRemarks = ou(ResultRemarks, bg.avl() + kw);
+					ResultRemarks = JoinPath(ResultRemarks, bg.avl() + kw);
 				}
 			}
 			return result;

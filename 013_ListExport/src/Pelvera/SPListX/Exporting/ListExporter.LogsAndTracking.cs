@@ -677,9 +677,9 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         public void TrackMetadata()
         {
-            // The metadata text is built from km and kn and passed to ou together with the current
+            // The metadata text is built from km and kn and passed to JoinPath together with the current
             // kw.
-            kw = ou(kw, km + bg.ahj() + kn + bg.ү());
+            kw = JoinPath(kw, km + bg.ahj() + kn + bg.ү());
         }
 
         /// <summary>

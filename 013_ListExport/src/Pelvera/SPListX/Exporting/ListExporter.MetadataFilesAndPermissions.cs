@@ -1083,7 +1083,7 @@ namespace Pelvera.SPListX.Exporting
         /// with one. For example, a base of "a" becomes "a" followed by the separator and then the
         /// name.
         /// </summary>
-        private string ou(string basePath, string name)
+        private string JoinPath(string basePath, string name)
         {
             var text = basePath;
             if (text != string.Empty && !text.EndsWith(bg.ү()))

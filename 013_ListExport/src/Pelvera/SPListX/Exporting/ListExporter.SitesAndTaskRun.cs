@@ -659,7 +659,7 @@ namespace Pelvera.SPListX.Exporting
                     catch (Exception ex)
                     {
                         isClosed = false;
-                        iq = ou(iq, bg.bae() + ex.Message);
+                        iq = JoinPath(iq, bg.bae() + ex.Message);
                         // Each close failure is counted, which later downgrades a Complete result.
                         taskErrorCount++;
                         LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.baf(), ex.Message);
