@@ -715,7 +715,7 @@ namespace Pelvera.SPListX.Exporting
                     // Removes the two characters left after the last appended entry. This relies
                     // on the aca format ending in a two-character separator.
                     errors.Remove(errors.Length - 2, 2);
-                    eb = jr(errors.ToString(), eb);
+                    eb = JoinPath(errors.ToString(), eb);
                 }
             }
         }
@@ -896,7 +896,7 @@ namespace Pelvera.SPListX.Exporting
                 if (eb != string.Empty)
                 {
                     ec = b.ar.abw();
-                    ResultRemarks = jr(ResultRemarks, b.ar.abz() + eb);
+                    ResultRemarks = JoinPath(ResultRemarks, b.ar.abz() + eb);
                 }
             }
         }

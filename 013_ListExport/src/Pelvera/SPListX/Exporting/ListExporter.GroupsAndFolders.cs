@@ -548,7 +548,7 @@ namespace Pelvera.SPListX.Exporting
                                         ec = b.ar.wd();
                                         if (errorMessage != string.Empty)
                                         {
-                                            ResultRemarks = jr(errorMessage, ResultRemarks);
+                                            ResultRemarks = JoinPath(errorMessage, ResultRemarks);
                                         }
                                     }
                                 }
@@ -559,7 +559,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     folderProcessed = true;
                                     ec = b.ar.we();
-                                    ResultRemarks = jr(b.ar.wf(), ib);
+                                    ResultRemarks = JoinPath(b.ar.wf(), ib);
                                     ResultNumber = -4;
                                     eo = b.ar.wg() + folder.GetList().GetFullUrl() + b.ar.wh();
                                     fb = 0;

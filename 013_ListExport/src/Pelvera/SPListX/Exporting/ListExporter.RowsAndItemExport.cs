@@ -453,7 +453,7 @@ namespace Pelvera.SPListX.Exporting
        /// <summary>
        /// Construct sub folder relative path string
        /// </summary>
-        private string jr(string p_RootFolder, string p_SubFolder)
+        private string JoinPath(string p_RootFolder, string p_SubFolder)
         {
 
             // p_RootFolder must not be null, because only the empty string is checked and EndsWith

@@ -123,7 +123,7 @@ namespace Pelvera.SPListX.Exporting
         {
             // Appends the site and web names, joined with fixed separators, to the metadata
             // tracking string held in eb.
-            eb = jr(eb, dr + b.ar.aka() + ds + b.ar.agd());
+            eb = JoinPath(eb, dr + b.ar.aka() + ds + b.ar.agd());
         }
 
         /// <summary>

@@ -357,7 +357,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception ex)
                     {
-                        gl = jr(gl, b.ar.ahf() + ex.Message);
+                        gl = JoinPath(gl, b.ar.ahf() + ex.Message);
                         taskErrorCount++;
                         LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
                     }
