@@ -1128,7 +1128,7 @@ namespace Pelvera.SPListX.Exporting
         /// back to form-style decoding, in which "+" also becomes a space. If that fails too, it
         /// returns an empty string.
         /// </summary>
-        private string ov(string value)
+        private string UnescapeValue(string value)
         {
             string result = string.Empty;
             try
