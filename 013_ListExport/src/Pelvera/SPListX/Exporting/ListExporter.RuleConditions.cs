@@ -17,7 +17,7 @@ namespace Pelvera.SPListX.Exporting
         /// the call. Any exception is logged and swallowed, which leaves hf holding whatever had
         /// been built so far.
         /// </summary>
-        private void nn(List<ExportRules> rules)
+        private void BuildCamlFilter(List<ExportRules> rules)
         {
             hg = "";
             hf = "";
@@ -244,8 +244,8 @@ namespace Pelvera.SPListX.Exporting
             }
         }
         /// <summary>
-        /// Does the same work as nn but writes to hg and logs under bg.bhh(). It also has extra
-        /// branches for the types bg.aoe() and bg.ali(). Like nn, it starts each condition with
+        /// Does the same work as BuildCamlFilter but writes to hg and logs under bg.bhh(). It also has extra
+        /// branches for the types bg.aoe() and bg.ali(). Like BuildCamlFilter, it starts each condition with
         /// relation, which carries the open bracket.
         /// </summary>
         private void no(List<ExportRules> rules)
@@ -817,7 +817,7 @@ namespace Pelvera.SPListX.Exporting
         }
 
         /// <summary>
-        /// Fills the placeholders in hf, which nn builds, and writes the result into hk. It does
+        /// Fills the placeholders in hf, which BuildCamlFilter builds, and writes the result into hk. It does
         /// not touch LEjUr and adds no extra column-3 value.
         /// </summary>
         private void pXiaR(RemoteSiteModel.LibraryFolder source)

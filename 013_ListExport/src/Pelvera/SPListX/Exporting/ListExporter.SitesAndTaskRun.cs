@@ -78,7 +78,7 @@ namespace Pelvera.SPListX.Exporting
                                     else if (hw.appendCustomCamlQuery == false && listInfo.GetListTemplateId() != 101)
                                         of();
                                 }
-                                nn(hw.FolderMetadataRules);
+                                BuildCamlFilter(hw.FolderMetadataRules);
                                 no(hw.ItemMetadataRules);
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
