@@ -79,7 +79,7 @@ namespace Pelvera.SPListX.Exporting
                                         of();
                                 }
                                 BuildCamlFilter(hw.FolderMetadataRules);
-                                no(hw.ItemMetadataRules);
+                                BuildCamlFilterDisplay(hw.ItemMetadataRules);
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
                                 CwoPMZ(listInfo, ref ColumnSet, true);
