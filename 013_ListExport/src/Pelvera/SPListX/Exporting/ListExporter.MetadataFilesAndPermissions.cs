@@ -150,7 +150,7 @@ namespace Pelvera.SPListX.Exporting
                     // Rebuilding the column set here also closes any open writer and disposes the
                     // previous column set. For that reason it must run before the writer is
                     // created below.
-                    CwoPMZ(currentList, ref ColumnSet, false);
+                    InitializeExport(currentList, ref ColumnSet, false);
                     hy = new Hashtable();
                     foreach (RemoteSiteModel.RemoteListField column in ColumnSet.bqy)
                     {
@@ -926,7 +926,7 @@ namespace Pelvera.SPListX.Exporting
         /// column set. reset also runs re first. columnSet is passed by ref so that the caller's
         /// field is replaced.
         /// </summary>
-        private void CwoPMZ(RemoteSiteModel.SiteList list, ref eVnf1Z columnSet, bool reset)
+        private void InitializeExport(RemoteSiteModel.SiteList list, ref eVnf1Z columnSet, bool reset)
         {
             if (reset)
             {

@@ -328,7 +328,7 @@ namespace Pelvera.SPListX.Exporting
        /// Resets per-list state before a list is exported. p_listSchema is passed by ref, so the
        /// caller's schema is disposed and replaced.
        /// </summary>
-       private void CwoPMZ(ExportList p_list, ref eVnf1Z p_listSchema, Boolean p_flush)
+       private void InitializeExport(ExportList p_list, ref eVnf1Z p_listSchema, Boolean p_flush)
        {
            if (p_flush)
            {

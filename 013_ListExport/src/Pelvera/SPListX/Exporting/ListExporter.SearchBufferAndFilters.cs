@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
                                             // and the item is skipped.
                                             if (currentList != null)
                                             {
-                                                CwoPMZ(currentList, ref ColumnSet, true);
+                                                InitializeExport(currentList, ref ColumnSet, true);
                                                 listName = currentList.GetFullUrl();
 
                                                 if (fz.ListRuleSettings.ApplyExportCondition ||

@@ -82,7 +82,7 @@ namespace Pelvera.SPListX.Exporting
                                 BuildCamlFilterDisplay(hw.ItemMetadataRules);
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
-                                CwoPMZ(listInfo, ref ColumnSet, true);
+                                InitializeExport(listInfo, ref ColumnSet, true);
                                 ObjectUrl = listInfo.GetFullUrl();
                                 currentUrl = listInfo.GetFullUrl();
                                 LoggedObjectPath = listInfo.GetFullUrl();

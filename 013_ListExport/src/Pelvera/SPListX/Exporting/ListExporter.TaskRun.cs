@@ -717,7 +717,7 @@ namespace Pelvera.SPListX.Exporting
             else
             {
                 // With no view, ColumnSet is refreshed from currentList before its fields are read.
-                CwoPMZ(currentList, ref ColumnSet, false);
+                InitializeExport(currentList, ref ColumnSet, false);
 
                 gb = new Hashtable();
                 foreach (RemoteSiteModel.RemoteListField field in ColumnSet.azk)
