@@ -117,7 +117,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             // The column set is replaced with one limited to exactly the view's
                             // columns, so later writers see the same columns as metadataColumns.
-                            ColumnSet = new eVnf1Z(list, viewColumns.AsReadOnly());
+                            ColumnSet = new ColumnCollectionView(list, viewColumns.AsReadOnly());
                         }
                     }
                     else
@@ -926,7 +926,7 @@ namespace Pelvera.SPListX.Exporting
         /// column set. reset also runs re first. columnSet is passed by ref so that the caller's
         /// field is replaced.
         /// </summary>
-        private void InitializeExport(RemoteSiteModel.SiteList list, ref eVnf1Z columnSet, bool reset)
+        private void InitializeExport(RemoteSiteModel.SiteList list, ref ColumnCollectionView columnSet, bool reset)
         {
             if (reset)
             {
@@ -960,13 +960,13 @@ namespace Pelvera.SPListX.Exporting
             if (hw.Metadata.MetadataType == MetadataOptions.ExportMetadataType.View || (hw.FileOptions.ExportPhysicalFile && !hw.Metadata.CreateMetadataFile && hw.ViewOptions.ViewOptionType != 0))
             {
                 {
-                    columnSet = new eVnf1Z(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, true);
+                    columnSet = new ColumnCollectionView(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, true);
                 }
             }
             else
             {
                 {
-                    columnSet = new eVnf1Z(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, false);
+                    columnSet = new ColumnCollectionView(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, false);
                 }
             }
             le = columnSet.Eeava;

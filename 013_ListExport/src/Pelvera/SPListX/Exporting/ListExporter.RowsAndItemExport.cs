@@ -328,7 +328,7 @@ namespace Pelvera.SPListX.Exporting
        /// Resets per-list state before a list is exported. p_listSchema is passed by ref, so the
        /// caller's schema is disposed and replaced.
        /// </summary>
-       private void InitializeExport(ExportList p_list, ref eVnf1Z p_listSchema, Boolean p_flush)
+       private void InitializeExport(ExportList p_list, ref ColumnCollectionView p_listSchema, Boolean p_flush)
        {
            if (p_flush)
            {
@@ -359,11 +359,11 @@ namespace Pelvera.SPListX.Exporting
            if (this.fz.Metadata.MetadataType == Model.MetadataOptions.ExportMetadataType.View
                    || (this.fz.FileOptions.ExportPhysicalFile && !this.fz.Metadata.CreateMetadataFile && this.fz.ViewOptions.ViewOptionType != Model.ViewOptions.ExportViewOptionType.GenerateAllListColumns))
            {
-               p_listSchema = new eVnf1Z(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, true);
+               p_listSchema = new ColumnCollectionView(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, true);
            }
            else
            {
-               p_listSchema = new eVnf1Z(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, false);
+               p_listSchema = new ColumnCollectionView(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, false);
            }
            this.ej = p_listSchema.Eeava;
            // gb is built only when read-only columns are excluded. It is keyed by GetInternalName(), and

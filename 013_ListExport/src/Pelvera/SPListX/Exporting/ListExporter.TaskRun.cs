@@ -694,7 +694,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         availableColumnsList.Add(new MetadataColumn(field));
                     }
-                    ColumnSet = new eVnf1Z(eListManager, viewFields.AsReadOnly());
+                    ColumnSet = new ColumnCollectionView(eListManager, viewFields.AsReadOnly());
                 }
                 else
                 {
