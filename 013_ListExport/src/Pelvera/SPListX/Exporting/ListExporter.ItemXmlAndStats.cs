@@ -917,18 +917,18 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                zTROh = new DataTable();
-                zTROh.Columns.Add(new DataColumn(bg.atc(), typeof(string)));
-                zTROh.Columns.Add(new DataColumn(bg.atd(), typeof(string)));
-                zTROh.Columns.Add(new DataColumn(bg.ate(), typeof(string)));
-                zTROh.Columns.Add(new DataColumn(bg.atg(), typeof(string)));
-                zTROh.Columns.Add(new DataColumn(bg.ata(), typeof(int)));
-                zTROh.Columns.Add(new DataColumn(bg.atf(), typeof(System.Guid)));
+                attachmentTable = new DataTable();
+                attachmentTable.Columns.Add(new DataColumn(bg.atc(), typeof(string)));
+                attachmentTable.Columns.Add(new DataColumn(bg.atd(), typeof(string)));
+                attachmentTable.Columns.Add(new DataColumn(bg.ate(), typeof(string)));
+                attachmentTable.Columns.Add(new DataColumn(bg.atg(), typeof(string)));
+                attachmentTable.Columns.Add(new DataColumn(bg.ata(), typeof(int)));
+                attachmentTable.Columns.Add(new DataColumn(bg.atf(), typeof(System.Guid)));
                 // Key order is (atc, atf, atd). The Find below passes URL, item Guid and name in
                 // that order.
-                zTROh.PrimaryKey = new DataColumn[]
-                {zTROh.Columns[bg.atc()], zTROh.Columns[bg.atf()],
-                    zTROh.Columns[bg.atd()]};
+                attachmentTable.PrimaryKey = new DataColumn[]
+                {attachmentTable.Columns[bg.atc()], attachmentTable.Columns[bg.atf()],
+                    attachmentTable.Columns[bg.atd()]};
             }
             catch (Exception ex)
             {
@@ -950,12 +950,12 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // An empty table is handled like a row that was not found: a new row is added.
-                if (zTROh.Rows.Count > 0)
+                if (attachmentTable.Rows.Count > 0)
                 {
-                    drRow = zTROh.Rows.Find(new object[] { sURL, (object)gItemId, sCTName });
+                    drRow = attachmentTable.Rows.Find(new object[] { sURL, (object)gItemId, sCTName });
                     if (drRow == null)
                     {
-                        ji = zTROh.NewRow();
+                        ji = attachmentTable.NewRow();
                         ji[bg.atc()] = sURL;
                         ji[bg.atd()] = sCTName;
                         ji[bg.ate()] = sCTID;
@@ -964,8 +964,8 @@ namespace Pelvera.SPListX.Exporting
                         // New rows start with a folder-content count of 1. Existing rows keep
                         // their count, which UpdateResultRowCount sets.
                         ji[bg.ata()] = 1;
-                        zTROh.Rows.Add(ji);
-                        zTROh.AcceptChanges();
+                        attachmentTable.Rows.Add(ji);
+                        attachmentTable.AcceptChanges();
                     }
                     else
                     {
@@ -974,20 +974,20 @@ namespace Pelvera.SPListX.Exporting
                         ji[bg.ate()] = sCTID;
                         ji[bg.atf()] = gItemId;
                         ji[bg.atg()] = sListURL;
-                        zTROh.AcceptChanges();
+                        attachmentTable.AcceptChanges();
                     }
                 }
                 else
                 {
-                    ji = zTROh.NewRow();
+                    ji = attachmentTable.NewRow();
                     ji[bg.atc()] = sURL;
                     ji[bg.atd()] = sCTName;
                     ji[bg.ate()] = sCTID;
                     ji[bg.atf()] = gItemId;
                     ji[bg.atg()] = sListURL;
                     ji[bg.ata()] = 1;
-                    zTROh.Rows.Add(ji);
-                    zTROh.AcceptChanges();
+                    attachmentTable.Rows.Add(ji);
+                    attachmentTable.AcceptChanges();
                 }
             }
             catch (Exception ex)
@@ -1006,11 +1006,11 @@ namespace Pelvera.SPListX.Exporting
             DataRow drRow = null;
             try
             {
-                if (zTROh.Rows.Count > 0)
+                if (attachmentTable.Rows.Count > 0)
                 {
                     // Linear scan that stops at the first row whose URL matches exactly, with case
                     // counting. Only that row is updated, even if other rows share the URL.
-                    foreach (DataRow row in zTROh.Rows)
+                    foreach (DataRow row in attachmentTable.Rows)
                     {
                         if (object.Equals(row[bg.atc()], sURL))
                         {
@@ -1022,7 +1022,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ji = drRow;
                         ji[bg.ata()] = iFolderContent;
-                        zTROh.AcceptChanges();
+                        attachmentTable.AcceptChanges();
                     }
                 }
             }

@@ -858,10 +858,10 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 {
-                    if (zTROh.Rows.Count > 0)
+                    if (attachmentTable.Rows.Count > 0)
                     {
                         {
-                            var dataRow = zTROh.Rows.Find(new object[]
+                            var dataRow = attachmentTable.Rows.Find(new object[]
                             {
                                 listName,
                                 viewId,

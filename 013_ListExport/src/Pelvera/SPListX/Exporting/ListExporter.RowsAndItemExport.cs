@@ -277,16 +277,16 @@ namespace Pelvera.SPListX.Exporting
        //loadOffsetMetaInformation
        private Boolean jo(ExportList p_list, Guid p_guid, String p_filePath)
         {
-            // Returns true when zTROh holds a row keyed by list name, p_guid and file path, after
+            // Returns true when attachmentTable holds a row keyed by list name, p_guid and file path, after
             // copying fv, QjnIy and resumeRowNumber from it. Returns false when the table is empty, no row
             // matches, or the lookup throws. Rows.Find needs a three-column primary key in that
             // order.
             Boolean result = false;
             try
             {
-                if (this.zTROh.Rows.Count > 0 )
+                if (this.attachmentTable.Rows.Count > 0 )
                 {
-                    DataRow dr = this.zTROh.Rows.Find(new object[] { p_list.GetFullUrl(), p_guid, p_filePath });
+                    DataRow dr = this.attachmentTable.Rows.Find(new object[] { p_list.GetFullUrl(), p_guid, p_filePath });
                     if (dr != null) 
                     {
                         this.fv = dr[b.ar.zl()].ToString();

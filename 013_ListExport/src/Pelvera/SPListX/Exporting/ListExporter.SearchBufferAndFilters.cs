@@ -378,8 +378,8 @@ namespace Pelvera.SPListX.Exporting
 
         internal void je()
         {
-            // kq runs only once, while zTROh is still null.
-            if (zTROh == null)
+            // kq runs only once, while attachmentTable is still null.
+            if (attachmentTable == null)
             {
                 kq();
             }
