@@ -944,7 +944,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="sCTID"></param>
         /// <param name="gItemId"></param>
         /// <param name="sListURL"></param>
-        public void oENLoZ(string sURL, string sCTName, string sCTID, Guid gItemId, string sListURL)
+        public void UpsertResultRow(string sURL, string sCTName, string sCTID, Guid gItemId, string sListURL)
         {
             DataRow drRow = null;
             try

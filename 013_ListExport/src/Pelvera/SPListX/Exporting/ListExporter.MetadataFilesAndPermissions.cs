@@ -361,7 +361,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         metadataFilePath = string.Format(bg.aez(), hw.Metadata.MetadataFileExportPath, metadataFileName, hw.Metadata.MetadataFileFormat);
                                         // Append mode reopens an existing file without resetting
-                                        // counters or recording the file through oENLoZ. Only a
+                                        // counters or recording the file through UpsertResultRow. Only a
                                         // newly created file gets those.
                                         if (hw.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFilePath))
                                         {
@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
                                                         }
                                                     }
                                                 }
-                                                oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
+                                                UpsertResultRow(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
                                                     {
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        UpsertResultRow(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
@@ -699,7 +699,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        UpsertResultRow(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {

@@ -112,7 +112,7 @@ namespace Pelvera.SPListX.Exporting
                             if (File.Exists(metadataFilePath) && this.jo(p_list, Guid.Empty, metadataFilePath))
                             {
                                 // Unlike the two branches below, this branch does not set em, call
-                                // oENLoZ or write the field definition file.
+                                // UpsertResultRow or write the field definition file.
                                 this.MetadataFileWriter.azn = this.resumeRowNumber;
                                 this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, this.fv, p_list.BYp5WZ(), FileMode.Open, true, this.QjnIy);
                                 this.ke(p_list);
@@ -145,7 +145,7 @@ namespace Pelvera.SPListX.Exporting
                                         sourceName = sourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
+                                this.UpsertResultRow(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
@@ -168,7 +168,7 @@ namespace Pelvera.SPListX.Exporting
                                         newSourceName = newSourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
+                                this.UpsertResultRow(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
