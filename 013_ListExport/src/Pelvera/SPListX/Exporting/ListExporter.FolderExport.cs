@@ -536,7 +536,7 @@ namespace Pelvera.SPListX.Exporting {
                     hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
                 }
                 if (hw.ItemRuleSettings.ApplyExportCondition && hw.ItemMetadataRules.Count > 0 && hw.ItemRuleSettings.ExportIfRuleSatisfied) {
-                    wknLd(hw.ItemMetadataRules, hg, false);
+                    ApplyFilterRules(hw.ItemMetadataRules, hg, false);
                     // io set means the rules produced no usable filter, so the query filter is
                     // cleared. hi then shows whether a filter is active.
                     if (io) {
@@ -582,7 +582,7 @@ namespace Pelvera.SPListX.Exporting {
                         hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
                     }
                     if (hw.ItemRuleSettings.ApplyExportCondition && hw.ItemMetadataRules.Count > 0 && hw.ItemRuleSettings.ExportIfRuleSatisfied) {
-                        wknLd(hw.ItemMetadataRules, hg, false);
+                        ApplyFilterRules(hw.ItemMetadataRules, hg, false);
                         if (io) {
                             clImz = string.Empty;
                         }
@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting {
                     hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                 }
                 if (hw.FolderRuleSettings.ApplyExportCondition && hw.FolderMetadataRules.Count > 0 && hw.FolderRuleSettings.ExportIfRuleSatisfied) {
-                    wknLd(hw.FolderMetadataRules, hf, true);
+                    ApplyFilterRules(hw.FolderMetadataRules, hf, true);
                     if (io) {
                         clImz = string.Empty;
                     }

@@ -599,7 +599,7 @@ namespace Pelvera.SPListX.Exporting
                             Lrplb();
                             if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
                             {
-                                wknLd(fz.ItemMetadataRules, hw);
+                                ApplyFilterRules(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
                                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wl(), clImz);
                             }
@@ -638,7 +638,7 @@ namespace Pelvera.SPListX.Exporting
                             Lrplb();
                             if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
                             {
-                                wknLd(fz.ItemMetadataRules, hw);
+                                ApplyFilterRules(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
                                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wp(), clImz);
                             }
@@ -683,7 +683,7 @@ namespace Pelvera.SPListX.Exporting
                         Lrplb();
                         if (fz.FolderRuleSettings.ApplyExportCondition && fz.FolderMetadataRules.Count > 0 && fz.FolderRuleSettings.ExportIfRuleSatisfied)
                         {
-                            wknLd(fz.FolderMetadataRules, hv);
+                            ApplyFilterRules(fz.FolderMetadataRules, hv);
                             hx = !string.IsNullOrEmpty(clImz);
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wt(), clImz);
                         }

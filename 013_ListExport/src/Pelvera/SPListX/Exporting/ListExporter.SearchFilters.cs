@@ -21,7 +21,7 @@ namespace Pelvera.SPListX.Exporting
         /// expressions. Otherwise the saved query text is used, with display field names replaced
         /// by internal names.
         /// </summary>
-        private void wknLd(System.Collections.Generic.List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, string filterQuery, bool isFolderFilter)
+        private void ApplyFilterRules(System.Collections.Generic.List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, string filterQuery, bool isFolderFilter)
         {
             try
             {
