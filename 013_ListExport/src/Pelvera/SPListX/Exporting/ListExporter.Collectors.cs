@@ -433,7 +433,7 @@ namespace Pelvera.SPListX.Exporting
                 mv = new ItemRequestQuery();
                 if (viewInformation != null)
                 {
-                    // The view object is kept so OnCollect can pass it on to mBsTm.
+                    // The view object is kept so OnCollect can pass it on to ExportListItem.
                     viewGuid = viewInformation.GetObjectId();
                     listView = viewInformation;
                 }
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // A false return counts as one more failure on mr.azs and triggers
                             // mr.Lrplb().
-                            if (!mr.mBsTm(collectResult.GetResultListId(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, listView,
+                            if (!mr.ExportListItem(collectResult.GetResultListId(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, listView,
                                 new i(message)))
                             {
                                 mr.azs += 1;

@@ -16,7 +16,7 @@ namespace Pelvera.SPListX.Exporting
         /// on to the next one. Returns true in every other case, including when a step throws,
         /// because each try block only logs the exception.
         /// </summary>
-        private bool mBsTm(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, RemoteSiteModel.ListViewInfo parentItem, ListExporter.ah context)
+        private bool ExportListItem(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, RemoteSiteModel.ListViewInfo parentItem, ListExporter.ah context)
         {
             bool filterFailed = false;
             bool folderCreated = false;

@@ -1039,7 +1039,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
 
-                // Depending on the view options, metadata is either exported once through mBsTm,
+                // Depending on the view options, metadata is either exported once through ExportListItem,
                 // or once per column set returned by px.
                 if (!hw.ViewOptions.IsViewOnly)
                 {
@@ -1049,7 +1049,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else
                     {
-                        blnReturn = this.mBsTm(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, null, new ah(gContentId));
+                        blnReturn = this.ExportListItem(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, null, new ah(gContentId));
                     }
                 }
                 else if (hw.ViewOptions.IsViewOnly && hw.ViewOptions.ViewOptionType != Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataViewColumnType.ExportSchemaOnly)
@@ -1058,7 +1058,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else
                 {
-                    blnReturn = this.mBsTm(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, null, new ah(gContentId));
+                    blnReturn = this.ExportListItem(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, null, new ah(gContentId));
                 }
                 if (SPDFolderListofListCol.Count > 0)
                 {
@@ -1066,7 +1066,7 @@ namespace Pelvera.SPListX.Exporting
                     foreach (RemoteSiteModel.ListViewInfo columns in SPDFolderListofListCol)
                     {
                         // Before each view, XewKZ is reset and the writer is closed and cleared,
-                        // so mBsTm opens a fresh writer for that view.
+                        // so ExportListItem opens a fresh writer for that view.
                         XewKZ = 0;
                         if (MetadataFileWriter != null)
                         {
@@ -1076,7 +1076,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // View numbers start at 1. The result returned is that of the last view
                         // written.
-                        blnReturn = this.mBsTm(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, columns, new ah(++viewNumber, gContentId));
+                        blnReturn = this.ExportListItem(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, columns, new ah(++viewNumber, gContentId));
 
                         if (MetadataFileWriter != null)
                         {

@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
         /// ImportTopLevelOnly is set, or when the folder-structure flag blocks a non-view export.
         /// It returns true otherwise, including when the outer catch has swallowed an exception.
         /// </summary>
-        private bool mBsTm(string folderUrl, string exportDirectory, bool createItemFolder, double folderLevel, object obj, RemoteSiteModel.ListViewInfo listItemHasFolderStructureInformationFlag, l createFolderStructureAction)
+        private bool ExportListItem(string folderUrl, string exportDirectory, bool createItemFolder, double folderLevel, object obj, RemoteSiteModel.ListViewInfo listItemHasFolderStructureInformationFlag, l createFolderStructureAction)
         {
             bool status = true;
             bool isFileExceptionOccurred = false;

@@ -570,9 +570,9 @@ namespace Pelvera.SPListX.Exporting
 							// tl is never reset, so numbers stay unique within this handler.
 							string currentENodePath = string.Format(bg.Ҹ(), parentEntryPath, tl += 1);
 
-							// When mBsTm returns false, bqp is increased here so the processed
+							// When ExportListItem returns false, bqp is increased here so the processed
 							// count still moves on.
-							if (!tj.mBsTm(itemResult.GetResultListId(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, listView, new ah(currentENodePath)))
+							if (!tj.ExportListItem(itemResult.GetResultListId(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, listView, new ah(currentENodePath)))
 							{
 								tj.bqp++;
 								tj.Lrplb();
