@@ -372,7 +372,7 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     {
                                                         var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
-                                                        xmlFileWriter.vLxPR();
+                                                        xmlFileWriter.ExportAll();
                                                         xmlFileWriter.SaveDocument();
                                                     }
                                                 }
@@ -413,7 +413,7 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     {
                                                         var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
-                                                        xmlFileWriter.vLxPR();
+                                                        xmlFileWriter.ExportAll();
                                                         xmlFileWriter.SaveDocument();
                                                     }
                                                 }
@@ -673,7 +673,7 @@ namespace Pelvera.SPListX.Exporting
                                                         {
                                                             {
                                                                 var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
-                                                                xmlFileWriter.vLxPR();
+                                                                xmlFileWriter.ExportAll();
                                                                 xmlFileWriter.SaveDocument();
                                                             }
                                                         }
@@ -704,7 +704,7 @@ namespace Pelvera.SPListX.Exporting
                                                         {
                                                             {
                                                                 var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
-                                                                xmlFileWriter.vLxPR();
+                                                                xmlFileWriter.ExportAll();
                                                                 xmlFileWriter.SaveDocument();
                                                             }
                                                         }

@@ -149,7 +149,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
-                                    definitionWriter.vLxPR();
+                                    definitionWriter.ExportAll();
                                     definitionWriter.SaveDocument();
                                 }
                             }
@@ -172,7 +172,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
-                                    definitionWriter.vLxPR();
+                                    definitionWriter.ExportAll();
                                     definitionWriter.SaveDocument();
                                 }
 

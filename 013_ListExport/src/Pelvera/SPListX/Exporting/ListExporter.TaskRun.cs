@@ -805,7 +805,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (fz.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML)
                                 {
                                     d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
-                                    xmlMgr.vLxPR();
+                                    xmlMgr.ExportAll();
                                     xmlMgr.SaveDocument();
                                 }
                             }
@@ -833,7 +833,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
-                                    xmlMgr.vLxPR();
+                                    xmlMgr.ExportAll();
                                     xmlMgr.SaveDocument();
                                 }
 
