@@ -1197,7 +1197,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     // No explicit version settings given, so add all version fields to User defined log message
-                    _colItem = File.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f();
+                    _colItem = File.GetAttachmentList().GetNames();
                     // This branch always reads the fields through the file, even when
                     // _UpdatedRecently is set.
                     foreach (string _val in _colItem)

@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && currentList.__n44743630dc4ac83e8f128480() != 1)    
                          {
 
-                            if (item.GetAttachmentList() != null && item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && ResultNumber == 1)
+                            if (item.GetAttachmentList() != null && item.GetAttachmentList().GetNames().Count == 0 && ResultNumber == 1)
                             {
                              
                                 if (isNested == false)
@@ -1064,7 +1064,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // With no attachments, nothing is packed. The skip reason is logged only when
                     // metadata is off, because otherwise the metadata row covers the item.
-                    if (item.GetAttachmentList() != null && item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
+                    if (item.GetAttachmentList() != null && item.GetAttachmentList().GetNames().Count > 0)
                     {
                         createdDate = item.GetTimeCreated();
                         modifiedDate = item.GetTimeModified();
@@ -1098,7 +1098,7 @@ namespace Pelvera.SPListX.Exporting
                         string stagingPath = folderPath + bg.axw();
 
 
-                        foreach (string attachmentName in item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f())
+                        foreach (string attachmentName in item.GetAttachmentList().GetNames())
                         {
 
                             try
