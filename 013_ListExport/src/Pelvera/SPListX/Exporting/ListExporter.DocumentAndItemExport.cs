@@ -1104,7 +1104,7 @@ namespace Pelvera.SPListX.Exporting
                             try
                             {
 
-                                attachment = item.GetAttachmentList().QmDoL(attachmentName);
+                                attachment = item.GetAttachmentList().GetAttachment(attachmentName);
                                 LoggedObjectPath = attachment.GetFullUrl();
                                 jc = ToKilobyteCount(System.Convert.ToInt64(attachment.GetItemProperties()[bg.Щ()]));
                                 lc = jc.ToString();
