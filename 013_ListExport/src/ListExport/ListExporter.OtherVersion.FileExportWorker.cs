@@ -633,7 +633,7 @@ namespace ListExport
 
                             // The header column order set here must match the order in which
                             // WriteMetadataEntry writes its values.
-                            xe.MetadataFileWriter.FBTW2Z = columnNames;
+                            xe.MetadataFileWriter.ColumnList = columnNames;
                             xe.MetadataFileWriter.AddColumnHeaders(null);
                         }
                     }

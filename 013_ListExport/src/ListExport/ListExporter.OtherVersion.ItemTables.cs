@@ -28,16 +28,16 @@ namespace ListExport
                 if (ExportSettings.PermissionOptions.ExportPermission &&
                     ExportSettings.PermissionOptions.ExportItemPermissions && ExportLicense.__n3bb7b983834f2523ff7a01f9())
                 {
-                    // Permission columns are written here explicitly and then removed from FBTW2Z.
+                    // Permission columns are written here explicitly and then removed from ColumnList.
                     // That keeps the column loop further down from writing them a second time with
                     // values from the values dictionary.
                     metadataWriter.SetValue(permissionsColumn, GetItemPermissions(entry, properties[a.ExportStrings.abl()].ToString()));
-                    metadataWriter.FBTW2Z.Remove(a.ExportStrings.bfr());
+                    metadataWriter.ColumnList.Remove(a.ExportStrings.bfr());
                     // The inherited column is only touched when that option is on. Otherwise its
-                    // name stays in FBTW2Z and the generic loop fills it.
+                    // name stays in ColumnList and the generic loop fills it.
                     if (ExportSettings.PermissionOptions.CreateInheritedColumn)
                     {
-                        metadataWriter.FBTW2Z.Remove(a.ExportStrings.bfs());
+                        metadataWriter.ColumnList.Remove(a.ExportStrings.bfs());
                         // itemUniqueRoleAssignment selects which of the two fixed texts goes into
                         // the inherited column for this item.
                         if (itemUniqueRoleAssignment)
@@ -102,14 +102,14 @@ namespace ListExport
                 if (metadataWriter.IsSuccessful ==
                     true)
                 {
-                    // Excluded names are removed from FBTW2Z before the loop over FBTW2Z further
+                    // Excluded names are removed from ColumnList before the loop over ColumnList further
                     // down. Removing them during that loop would change the collection while it is
                     // being enumerated.
                     foreach (string excludedColumn in metadataWriter.bws)
                     {
-                        if (metadataWriter.FBTW2Z.Contains(excludedColumn))
+                        if (metadataWriter.ColumnList.Contains(excludedColumn))
                         {
-                            metadataWriter.FBTW2Z.Remove(
+                            metadataWriter.ColumnList.Remove(
                                 excludedColumn);
                         }
                     }
@@ -282,10 +282,10 @@ namespace ListExport
                     metadataWriter.__na6d1418037554e03621158fd(
                         configValue,
                         ExportSettings.FileOptions.ExportPhysicalFile == false);
-                    // FBTW2Z sets the column order of the row: one value is written per remaining
+                    // ColumnList sets the column order of the row: one value is written per remaining
                     // name, in order. Names that are missing from values still get the default
                     // text, so the count of written values always equals the count of names.
-                    foreach (string columnName in metadataWriter.FBTW2Z)
+                    foreach (string columnName in metadataWriter.ColumnList)
                     {
                         if (Enumerable.Contains(values.Keys, columnName))
                         {

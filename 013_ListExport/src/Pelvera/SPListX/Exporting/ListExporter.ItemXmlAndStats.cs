@@ -21,15 +21,15 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // Item permissions are written only when both permission options are on and the
-                // check on currentWeb passes; the permission column is then taken out of FBTW2Z so the
+                // check on currentWeb passes; the permission column is then taken out of ColumnList so the
                 // generic column loop below does not write it a second time.
                 if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                 {
                     MetadataFileWriter.SetValue(id, qb(provider, htItemValues[bg.aac()].ToString()));
-                    MetadataFileWriter.FBTW2Z.Remove(bg.auv());
+                    MetadataFileWriter.ColumnList.Remove(bg.auv());
                     if (hw.PermissionOptions.CreateInheritedColumn)
                     {
-                        MetadataFileWriter.FBTW2Z.Remove(bg.auw());
+                        MetadataFileWriter.ColumnList.Remove(bg.auw());
 
                         if (itemUniqueRoleAssignment)
                         {
@@ -87,13 +87,13 @@ namespace Pelvera.SPListX.Exporting
                 if (MetadataFileWriter.IsSuccessful)
                 {
                     // Columns in bqw have already been written as fixed fields above, so they are
-                    // dropped from FBTW2Z. This keeps them out of the per-column loop and stops
+                    // dropped from ColumnList. This keeps them out of the per-column loop and stops
                     // duplicate values.
                     foreach (string item in MetadataFileWriter.bqw)
                     {
-                        if (MetadataFileWriter.FBTW2Z.Contains(item))
+                        if (MetadataFileWriter.ColumnList.Contains(item))
                         {
-                            MetadataFileWriter.FBTW2Z.Remove(item);
+                            MetadataFileWriter.ColumnList.Remove(item);
                         }
                     }
 
@@ -177,10 +177,10 @@ namespace Pelvera.SPListX.Exporting
 
                     MetadataFileWriter.__na6d1418037554e03621158fd();
 
-                    // Exactly one value is written per column in FBTW2Z, in its order. Columns
+                    // Exactly one value is written per column in ColumnList, in its order. Columns
                     // absent from customValues get the bg.Ұ() default, so every row has the same
                     // column count as the header.
-                    foreach (string itemCol in MetadataFileWriter.FBTW2Z)
+                    foreach (string itemCol in MetadataFileWriter.ColumnList)
                     {
                         if (customValues.Keys.Contains(itemCol))
                         {

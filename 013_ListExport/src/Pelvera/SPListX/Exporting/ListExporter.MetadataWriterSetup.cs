@@ -85,7 +85,7 @@ namespace Pelvera.SPListX.Exporting
 								lstMetadataHeaders.Insert(1, bg.afe());
 								st.TargetPathColumn = st.MetadataFileWriter.AddColumn(bg.afe(), bg.afd(), true);
 							}
-							st.MetadataFileWriter.FBTW2Z = lstMetadataHeaders;
+							st.MetadataFileWriter.ColumnList = lstMetadataHeaders;
 							st.MetadataFileWriter.AddColumnHeaders(null);
 						}
 					}
