@@ -701,7 +701,7 @@ namespace ListExport
                         {
                             string count = ExportConfig.__n44743630dc4ac83e8f128480().ToString();
 
-                            metadataWriter.__na6d1418037554e03621158fd(count, !ExportSettings.FileOptions.ExportPhysicalFile);
+                            metadataWriter.UpdateStartTag(count, !ExportSettings.FileOptions.ExportPhysicalFile);
 
                             // ZPW2Q signals a pending status refresh, and it is cleared after the
                             // single update.

@@ -659,7 +659,7 @@ namespace ListExport
                     // date, modified date. Then the row is committed.
                     xe.MetadataFileWriter.SetValue(xe.SourcePathColumn, sourcePath);
                     xe.MetadataFileWriter.SetValue(xe.TargetPathColumn, targetPath);
-                    xe.MetadataFileWriter.__na6d1418037554e03621158fd(null, false);
+                    xe.MetadataFileWriter.UpdateStartTag(null, false);
                     xe.MetadataFileWriter.ButXn(createdDate, false);
                     xe.MetadataFileWriter.ButXn(modifiedDate, false);
 

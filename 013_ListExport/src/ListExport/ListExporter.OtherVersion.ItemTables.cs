@@ -279,7 +279,7 @@ namespace ListExport
 
                     // The second argument is true only when physical files are not exported.
                     string configValue = ExportConfig.__n44743630dc4ac83e8f128480().ToString();
-                    metadataWriter.__na6d1418037554e03621158fd(
+                    metadataWriter.UpdateStartTag(
                         configValue,
                         ExportSettings.FileOptions.ExportPhysicalFile == false);
                     // ColumnList sets the column order of the row: one value is written per remaining

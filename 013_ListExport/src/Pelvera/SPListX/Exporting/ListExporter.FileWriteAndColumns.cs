@@ -796,7 +796,7 @@ namespace Pelvera.SPListX.Exporting
                         MetadataFileWriter.SetValue(gh, fileReference);
                         if (MetadataFileWriter.IsSuccessful)
                         {
-                            MetadataFileWriter.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.UpdateStartTag();
                             // ZPW2Q requests a one-off call to kr. The flag is reset right away so
                             // kr runs once per request.
                             if (MetadataFileWriter.ZPW2Q)

@@ -708,7 +708,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						if (MetadataFileWriter.IsSuccessful)
 						{
-							MetadataFileWriter.__na6d1418037554e03621158fd();
+							MetadataFileWriter.UpdateStartTag();
 							// The header row is written once, and the flag is cleared so it is not
 							// repeated.
 							if (MetadataFileWriter.ZPW2Q)

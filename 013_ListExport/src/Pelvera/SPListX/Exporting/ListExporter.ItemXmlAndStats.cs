@@ -175,7 +175,7 @@ namespace Pelvera.SPListX.Exporting
                         MetadataFileWriter.SetValue(im, customReadFormat);
                     }
 
-                    MetadataFileWriter.__na6d1418037554e03621158fd();
+                    MetadataFileWriter.UpdateStartTag();
 
                     // Exactly one value is written per column in ColumnList, in its order. Columns
                     // absent from customValues get the bg.Ұ() default, so every row has the same

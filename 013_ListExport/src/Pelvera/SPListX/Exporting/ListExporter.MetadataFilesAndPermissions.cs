@@ -802,7 +802,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             // The values must be set before the row is committed by these two
                             // calls. The fields are cleared only after the commit.
-                            MetadataFileWriter.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.UpdateStartTag();
                             MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
                             MetadataFileWriter.SetValue(inheritedPermissionColumn, "");
@@ -831,7 +831,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                 }
                             }
-                            MetadataFileWriter.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.UpdateStartTag();
                             MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
                             MetadataFileWriter.SetValue(inheritedPermissionColumn, "");

@@ -113,7 +113,7 @@ namespace Pelvera.SPListX.Exporting
 					// only set when physical files are exported.
 					st.MetadataFileWriter.SetValue(st.SourcePathColumn, numParam1);
 					st.MetadataFileWriter.SetValue(st.TargetPathColumn, numParam2);
-					st.MetadataFileWriter.__na6d1418037554e03621158fd();
+					st.MetadataFileWriter.UpdateStartTag();
 					st.MetadataFileWriter.ButXn(strParam1);
 					st.MetadataFileWriter.ButXn(strParam2);
 					st.MetadataFileWriter.SaveMetadata();

@@ -240,7 +240,7 @@ namespace Pelvera.SPListX.Exporting
                        else
                            this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abn());
                    }
-                   this.MetadataFileWriter.__na6d1418037554e03621158fd();
+                   this.MetadataFileWriter.UpdateStartTag();
                    this.MetadataFileWriter.SaveMetadata();
                    // gf and inheritedPermissionColumn are cleared after the row so later rows written through MetadataFileWriter
                    // do not carry this row's permission text. ge and gg are overwritten by the
@@ -260,7 +260,7 @@ namespace Pelvera.SPListX.Exporting
                        else
                            this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abn());
                    }
-                   this.MetadataFileWriter.__na6d1418037554e03621158fd();
+                   this.MetadataFileWriter.UpdateStartTag();
                    this.MetadataFileWriter.SaveMetadata();
                    this.MetadataFileWriter.SetValue(this.gf, "");
                    this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, "");
