@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (currentWeb != null)
                                 {
-                                    RemoteSiteModel.__na19a8af2e4d59f1f55aa12f5 documentSetProperties = currentWeb.B6Xkh();
+                                    RemoteSiteModel.FolderNode documentSetProperties = currentWeb.B6Xkh();
 
                                     if (documentSetProperties != null && !Guid.Equals(documentSetProperties.gXBce(), Guid.Empty))
                                     {

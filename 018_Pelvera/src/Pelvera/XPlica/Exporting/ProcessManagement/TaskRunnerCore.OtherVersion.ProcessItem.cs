@@ -249,10 +249,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// Same lookup as FindMatchingItem, but compares with GetName. The first match wins, and the
         /// result is null on no match or on error.
         /// </summary>
-        r61hVZ.__na19a8af2e4d59f1f55aa12f5 FindMatchingListItem(r61hVZ.__na19a8af2e4d59f1f55aa12f5 s_current_this_list_item, r61hVZ.__na19a8af2e4d59f1f55aa12f5 s_selected_list_item) {
-            r61hVZ.__na19a8af2e4d59f1f55aa12f5 arg_settings = null;
+        r61hVZ.FolderNode FindMatchingListItem(r61hVZ.FolderNode s_current_this_list_item, r61hVZ.FolderNode s_selected_list_item) {
+            r61hVZ.FolderNode arg_settings = null;
             try {
-                foreach (r61hVZ.__na19a8af2e4d59f1f55aa12f5 item in s_selected_list_item.GetSubFolderNodes()) {
+                foreach (r61hVZ.FolderNode item in s_selected_list_item.GetSubFolderNodes()) {
                     if (string.Equals(item.GetName(), s_current_this_list_item.GetName(), StringComparison.InvariantCultureIgnoreCase)) {
                         arg_settings = item;
                         break;
