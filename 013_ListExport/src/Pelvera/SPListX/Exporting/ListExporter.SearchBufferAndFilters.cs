@@ -971,7 +971,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     if (documentSetProperties != null && !Guid.Equals(documentSetProperties.gXBce(), Guid.Empty))
                                     {
-                                        arbOG(documentSetProperties, gc, ref url, ref listName, filterParam);
+                                        ExportFolderNode(documentSetProperties, gc, ref url, ref listName, filterParam);
                                     }
                                     else
                                     {
