@@ -654,7 +654,7 @@ namespace ListExport
                                 listColumns = currentList.GetListFields();
                                 // These static fields on NameNormalizer are overwritten for each
                                 // list, so they always refer to the list currently being exported.
-                                c.NameNormalizer.jYmgP = currentList.b3xyB();
+                                c.NameNormalizer.TimeOffsetMinutes = currentList.b3xyB();
                                 c.NameNormalizer.bwv = currentList.__n44743630dc4ac83e8f128480();
                                 // This sets a shared option to true while each list is exported.
                                 // The previous value is restored afterwards, so sites visited

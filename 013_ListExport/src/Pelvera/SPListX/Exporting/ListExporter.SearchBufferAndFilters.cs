@@ -957,7 +957,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     PrepareCustomMetadataRuleTableStructure();
                                     listColumns = currentList.GetListFields();
-                                    b.x.jYmgP = currentList.b3xyB();
+                                    b.x.TimeOffsetMinutes = currentList.b3xyB();
                                     b.x.baf = currentList.__n44743630dc4ac83e8f128480();
                                     b.x.bae = currentList.GetWeb();
                                     if (jk(filterParam) == ProcessState.Break)

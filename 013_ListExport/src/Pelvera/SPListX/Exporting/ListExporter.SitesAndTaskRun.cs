@@ -87,7 +87,7 @@ namespace Pelvera.SPListX.Exporting
                                 currentUrl = listInfo.GetFullUrl();
                                 LoggedObjectPath = listInfo.GetFullUrl();
                                 listColumns = listInfo.GetListFields();
-                                b.f.jYmgP = listInfo.b3xyB();
+                                b.f.TimeOffsetMinutes = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
                                 // Root folder creation is forced on while this site is exported;
                                 // the task setting is restored afterwards for the later entries.
