@@ -132,7 +132,7 @@ namespace ListExport
                         {
                             if (ruleField == a.ExportStrings.ags())
                             {
-                                if (string.Equals(c.u.JxbTfZ(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(c.u.ParseRule(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
@@ -198,9 +198,9 @@ namespace ListExport
                             }
                             continue;
                         }
-                        // When JxbTfZ returns the ahk value, the comparison is negated. Otherwise
+                        // When ParseRule returns the ahk value, the comparison is negated. Otherwise
                         // a plain equality test on BYp5WZ decides the rule.
-                        if (string.Equals(c.u.JxbTfZ(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
+                        if (string.Equals(c.u.ParseRule(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
                             if (string.Equals(ruleOperator, a.ExportStrings.Ι(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                             {
@@ -410,7 +410,7 @@ namespace ListExport
                         {
                             if (ruleField == a.ExportStrings.ags())
                             {
-                                if (string.Equals(c.u.JxbTfZ(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(c.u.ParseRule(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
@@ -470,7 +470,7 @@ namespace ListExport
                             }
                             continue;
                         }
-                        if (string.Equals(c.u.JxbTfZ(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
+                        if (string.Equals(c.u.ParseRule(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
                             if (string.Equals(ruleOperator, a.ExportStrings.Ι(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                             {
