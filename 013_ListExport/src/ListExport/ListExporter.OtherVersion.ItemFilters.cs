@@ -480,7 +480,7 @@ namespace ListExport
                                 }
                                 else
                                 {
-                                    folderConditionValue = c.aa.xTt9XZ(new c.w[] { ge.First(), condition });
+                                    folderConditionValue = c.aa.JoinOr(new c.w[] { ge.First(), condition });
                                 }
                                 ListUrl = a.ExportStrings.akk() + folderConditionValue.ToCaml() + a.ExportStrings.akl();
                                 folderConditionValue = null;

@@ -117,14 +117,14 @@ namespace Pelvera.SPListX.Exporting
                     else
                     {
                         // With a single stored part, it is joined with the rule still pending from
-                        // the loop. The same INMlK test chooses between ol and xTt9XZ.
+                        // the loop. The same INMlK test chooses between ol and JoinOr.
                         if (string.Equals(b.x.INMlK, b.ar.Ә()))
                         {
                             currentGroup = b.q.ol(new b.o[] {he[0], currentRule});
                         }
                         else
                         {
-                            currentGroup = b.q.xTt9XZ(new b.o[] {he[0], currentRule});
+                            currentGroup = b.q.JoinOr(new b.o[] {he[0], currentRule});
                         }
                         clImz = b.ar.ә() + currentGroup.ToCaml() + b.ar.Ө();
                         // Both are reset after the final join so that no state reaches a later

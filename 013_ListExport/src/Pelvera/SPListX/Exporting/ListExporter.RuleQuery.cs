@@ -922,7 +922,7 @@ namespace Pelvera.SPListX.Exporting
                                 gr.Add(joinOperater);
                             }
                             // Only gr[0] and gr[1] are joined. b.ae.INMlK compared with be.Ш()
-                            // picks bm over bl, and bz over xTt9XZ in the single-group case.
+                            // picks bm over bl, and bz over JoinOr in the single-group case.
                             if (gr.Count > 1)
                             {
                                 if (string.Equals(b.ae.INMlK, be.Ш()))
@@ -946,7 +946,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    joinOperater = b.g.xTt9XZ(new b.f[] { gr[0], andOperater });
+                                    joinOperater = b.g.JoinOr(new b.f[] { gr[0], andOperater });
                                 }
 
                                 clImz = be.abo() + joinOperater.ToCaml() + be.abp();

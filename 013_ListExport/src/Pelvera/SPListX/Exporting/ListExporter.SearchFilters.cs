@@ -121,7 +121,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                booleanExpression = b.r.xTt9XZ(new b.i[] { jr[0], parserTree });
+                                booleanExpression = b.r.JoinOr(new b.i[] { jr[0], parserTree });
                             }
                             this.clImz = bg.aoq() + booleanExpression.ToCaml() + bg.aor();
                             booleanExpression = null;
