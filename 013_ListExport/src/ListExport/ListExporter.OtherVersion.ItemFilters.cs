@@ -452,13 +452,13 @@ namespace ListExport
                             }
 
                             // All collected conditions are combined in order. Whether they are
-                            // joined with tt or ts depends on whether INMlK equals aga.
+                            // joined with tt or ts depends on whether TrimmedMatch equals aga.
                             if (ge.Count > 1)
                             {
                                 folderConditionValue = ge[0];
                                 for (int k = 1; k < ge.Count; k++)
                                 {
-                                    if (string.Equals(c.NameNormalizer.INMlK, a.ExportStrings.aga()))
+                                    if (string.Equals(c.NameNormalizer.TrimmedMatch, a.ExportStrings.aga()))
                                     {
                                         folderConditionValue = c.w.tt(folderConditionValue, ge[k]);
                                     }
@@ -474,7 +474,7 @@ namespace ListExport
                                 // With one collected group, that group is combined with the
                                 // still-open condition. ge.First() throws on an empty list, and
                                 // that exception is caught and logged below.
-                                if (string.Equals(c.NameNormalizer.INMlK, a.ExportStrings.aga()))
+                                if (string.Equals(c.NameNormalizer.TrimmedMatch, a.ExportStrings.aga()))
                                 {
                                     folderConditionValue = c.aa.uo(new c.w[] { ge.First(), condition });
                                 }

@@ -88,13 +88,13 @@ namespace Pelvera.SPListX.Exporting
                         he.Add((b.o)currentRule);
                     }
 
-                    // With two or more stored parts, all of them are joined in order. INMlK decides the
+                    // With two or more stored parts, all of them are joined in order. TrimmedMatch decides the
                     // method: nq when it matches Ә, np otherwise.
                     if (he.Count > 1)
                     {
                         currentGroup = null;
 
-                        if (string.Equals(b.x.INMlK, b.ar.Ә()))
+                        if (string.Equals(b.x.TrimmedMatch, b.ar.Ә()))
                         {
                             currentGroup = b.o.nq(he[0], he[1]);
                             for (int i = 2; i < he.Count; i++)
@@ -117,8 +117,8 @@ namespace Pelvera.SPListX.Exporting
                     else
                     {
                         // With a single stored part, it is joined with the rule still pending from
-                        // the loop. The same INMlK test chooses between ol and JoinOr.
-                        if (string.Equals(b.x.INMlK, b.ar.Ә()))
+                        // the loop. The same TrimmedMatch test chooses between ol and JoinOr.
+                        if (string.Equals(b.x.TrimmedMatch, b.ar.Ә()))
                         {
                             currentGroup = b.q.ol(new b.o[] {he[0], currentRule});
                         }

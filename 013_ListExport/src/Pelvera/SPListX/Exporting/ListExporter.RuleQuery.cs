@@ -921,11 +921,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 gr.Add(joinOperater);
                             }
-                            // Only gr[0] and gr[1] are joined. b.ae.INMlK compared with be.Ш()
+                            // Only gr[0] and gr[1] are joined. b.ae.TrimmedMatch compared with be.Ш()
                             // picks bm over bl, and bz over JoinOr in the single-group case.
                             if (gr.Count > 1)
                             {
-                                if (string.Equals(b.ae.INMlK, be.Ш()))
+                                if (string.Equals(b.ae.TrimmedMatch, be.Ш()))
                                 {
                                     joinOperater = b.f.bm(gr[0], gr[1]);
                                 }
@@ -940,7 +940,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // With a single group, gr[0] is combined with the pending
                                 // andOperater, which may still be null if no rule set one.
-                                if (string.Equals(b.ae.INMlK, be.Ш()))
+                                if (string.Equals(b.ae.TrimmedMatch, be.Ш()))
                                 {
                                     joinOperater = b.g.bz(new b.f[] { gr[0], andOperater });
                                 }

@@ -94,13 +94,13 @@ namespace Pelvera.SPListX.Exporting
                             this.jr.Add(parserTree);
                         }
                         // When there are two or more groups, they are joined in order with the
-                        // operator chosen in INMlK, either cp or co.
+                        // operator chosen in TrimmedMatch, either cp or co.
                         if (this.jr.Count > 1)
                         {
                             booleanExpression = this.jr[0];
                             for (int k = 1; k < this.jr.Count; k++)
                             {
-                                if (string.Equals(b.f.INMlK, bg.aop()))
+                                if (string.Equals(b.f.TrimmedMatch, bg.aop()))
                                 {
                                     booleanExpression = b.i.cp(booleanExpression, this.jr[k]);
                                 }
@@ -115,7 +115,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // With a single stored group, it is combined with the tree that is
                             // still open after the loop.
-                            if (string.Equals(b.f.INMlK, bg.aop()))
+                            if (string.Equals(b.f.TrimmedMatch, bg.aop()))
                             {
                                 booleanExpression = b.r.fp(new b.i[] { jr[0], parserTree });
                             }
