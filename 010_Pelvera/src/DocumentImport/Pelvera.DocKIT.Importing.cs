@@ -155,7 +155,7 @@ namespace DocumentImport
 			}
 		}
 		
-		private partial class FolderUploadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.__nf0dd661e32956137fd58a1ea, TaskModels.IRequestCallback
+		private partial class FolderUploadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.IResultCollector, TaskModels.IRequestCallback
 		{
 			internal FolderUploadRequest(
 				ImportTask task,
@@ -335,7 +335,7 @@ namespace DocumentImport
 			}
 		}
 				
-		private partial class FolderDownloadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.__nf0dd661e32956137fd58a1ea, TaskModels.IRequestCallback
+		private partial class FolderDownloadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.IResultCollector, TaskModels.IRequestCallback
 		{
 			internal FolderDownloadRequest(
 				ImportTask task,

@@ -58,7 +58,7 @@ namespace ListExport
         }
 
         private class SearchCollector : __nb4d7df16034c50d179745818.IIPHnZ, ExportRequests.dgJFgZ, 
-            ExportRequests.__nf0dd661e32956137fd58a1ea, ExportRequests.IRequestCallback
+            ExportRequests.IResultCollector, ExportRequests.IRequestCallback
         {
             private ListExporter owner;
             private string url;

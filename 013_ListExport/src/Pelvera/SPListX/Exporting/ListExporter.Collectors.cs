@@ -25,7 +25,7 @@ namespace Pelvera.SPListX.Exporting
 
     public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
-        private partial class j : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        private partial class j : NXEyb, uA5kPZ, dgJFgZ, IResultCollector, weXdf
         {            
             #region Internal constructor
             internal j(ListExporter collector, string url, string relativeUrl, 
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region __nf0dd661e32956137fd58a1ea interface members
+            #region IResultCollector interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
                 ListItemResult collectResult = (ListItemResult)serverResult;
@@ -407,7 +407,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class k : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        private partial class k : NXEyb, uA5kPZ, dgJFgZ, IResultCollector, weXdf
         {
             #region Internal constructor
             internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount, String exportlistName)
@@ -653,7 +653,7 @@ namespace Pelvera.SPListX.Exporting
                 get { return K9P64Z; }
             }
 
-            #region __nf0dd661e32956137fd58a1ea interface members
+            #region IResultCollector interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
                 ListItemResult collectResult = (ListItemResult)serverResult;
@@ -747,7 +747,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class l : IIPHnZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        private partial class l : IIPHnZ, dgJFgZ, IResultCollector, weXdf
         {            
             #region Internal constructor
             /// <summary>
@@ -785,7 +785,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region __nf0dd661e32956137fd58a1ea interface members
+            #region IResultCollector interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 result)
             {
                 SearchResultParameters collectResult = (SearchResultParameters)result;
@@ -869,7 +869,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class n : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        private partial class n : NXEyb, uA5kPZ, dgJFgZ, IResultCollector, weXdf
         {
             #region Internal constructor
             /// <summary>
@@ -1111,7 +1111,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region __nf0dd661e32956137fd58a1ea interface members
+            #region IResultCollector interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
                 ListItemResult collectResult = (ListItemResult)serverResult;

@@ -606,7 +606,7 @@ namespace Pelvera.SPListX.Exporting
         }
 
         private partial class ag : __nb4d7df16034c50d179745818.IIPHnZ, RemoteConnection.dgJFgZ,
-                           RemoteConnection.__nf0dd661e32956137fd58a1ea, RemoteConnection.weXdf
+                           RemoteConnection.IResultCollector, RemoteConnection.weXdf
         {
             internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.TT5nA query,
                         Pelvera.SharePoint.Remoting.Search.SearchServiceType serviceType)
