@@ -25,7 +25,7 @@ namespace Pelvera.SPListX.Exporting
 
     public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
-        private partial class j : NXEyb, uA5kPZ, dgJFgZ, IResultCollector, weXdf
+        private partial class j : NXEyb, uA5kPZ, IUrlRequest, IResultCollector, weXdf
         {            
             #region Internal constructor
             internal j(ListExporter collector, string url, string relativeUrl, 
@@ -298,8 +298,8 @@ namespace Pelvera.SPListX.Exporting
 
             #endregion
 
-            #region dgJFgZ interface members
-            String dgJFgZ.Url
+            #region IUrlRequest interface members
+            String IUrlRequest.Url
             {
                 get { return webUrl; }
             }
@@ -407,7 +407,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class k : NXEyb, uA5kPZ, dgJFgZ, IResultCollector, weXdf
+        private partial class k : NXEyb, uA5kPZ, IUrlRequest, IResultCollector, weXdf
         {
             #region Internal constructor
             internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount, String exportlistName)
@@ -641,7 +641,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region dgJFgZ interface members
+            #region IUrlRequest interface members
             public String Url
             {
                 get { return webUrl; }
@@ -747,7 +747,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class l : IIPHnZ, dgJFgZ, IResultCollector, weXdf
+        private partial class l : IIPHnZ, IUrlRequest, IResultCollector, weXdf
         {            
             #region Internal constructor
             /// <summary>
@@ -869,7 +869,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class n : NXEyb, uA5kPZ, dgJFgZ, IResultCollector, weXdf
+        private partial class n : NXEyb, uA5kPZ, IUrlRequest, IResultCollector, weXdf
         {
             #region Internal constructor
             /// <summary>
@@ -1104,7 +1104,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region dgJFgZ interface members
+            #region IUrlRequest interface members
             public String Url
             {
                 get { return webUrl; }
