@@ -57,7 +57,7 @@ namespace ListExport
             }
         }
 
-        private class SearchCollector : __nb4d7df16034c50d179745818.IIPHnZ, ExportRequests.IUrlRequest, 
+        private class SearchCollector : __nb4d7df16034c50d179745818.ISearchRequest, ExportRequests.IUrlRequest, 
             ExportRequests.IResultCollector, ExportRequests.IRequestCallback
         {
             private ListExporter owner;

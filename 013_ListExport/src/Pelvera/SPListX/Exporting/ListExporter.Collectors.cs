@@ -747,7 +747,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class l : IIPHnZ, IUrlRequest, IResultCollector, weXdf
+        private partial class l : ISearchRequest, IUrlRequest, IResultCollector, weXdf
         {            
             #region Internal constructor
             /// <summary>
@@ -772,7 +772,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region IIPHnZ Members
+            #region ISearchRequest Members
 
             public TT5nA SearchQuery
             {

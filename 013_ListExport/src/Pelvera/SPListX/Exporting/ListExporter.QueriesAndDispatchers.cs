@@ -605,7 +605,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private partial class ag : __nb4d7df16034c50d179745818.IIPHnZ, RemoteConnection.IUrlRequest,
+        private partial class ag : __nb4d7df16034c50d179745818.ISearchRequest, RemoteConnection.IUrlRequest,
                            RemoteConnection.IResultCollector, RemoteConnection.weXdf
         {
             internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.TT5nA query,
