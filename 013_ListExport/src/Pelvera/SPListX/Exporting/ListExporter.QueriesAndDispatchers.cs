@@ -606,7 +606,7 @@ namespace Pelvera.SPListX.Exporting
         }
 
         private partial class ag : __nb4d7df16034c50d179745818.ISearchRequest, RemoteConnection.IUrlRequest,
-                           RemoteConnection.IResultCollector, RemoteConnection.weXdf
+                           RemoteConnection.IResultCollector, RemoteConnection.IExportRequest
         {
             internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.TT5nA query,
                         Pelvera.SharePoint.Remoting.Search.SearchServiceType serviceType)
