@@ -722,7 +722,7 @@ namespace Pelvera.SPListX.Exporting
                     // Get the search results from OSS search
                     if (urlString == SearchServiceType.OSSSearch)
                     {
-                        __nb4d7df16034c50d179745818.TT5nA ossQuery = new __nb4d7df16034c50d179745818.__n1e4b572e26f5558513a053f3(siteConnection, siteConnection.GetSearchService());
+                        __nb4d7df16034c50d179745818.ISearchQuery ossQuery = new __nb4d7df16034c50d179745818.__n1e4b572e26f5558513a053f3(siteConnection, siteConnection.GetSearchService());
                         ossQuery.__n67b6264f96358a36a1900d4c(rowLimit);
                         // The page size here is fixed at 100. The page count and the remainder
                         // check below both use the configured RowLimit.
@@ -774,7 +774,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (urlString == SearchServiceType.FASTSearch)
                     {
-                        __nb4d7df16034c50d179745818.TT5nA fastQuery = new __nb4d7df16034c50d179745818.ix77hZ(siteConnection, siteConnection.GetSearchService());
+                        __nb4d7df16034c50d179745818.ISearchQuery fastQuery = new __nb4d7df16034c50d179745818.ix77hZ(siteConnection, siteConnection.GetSearchService());
                         fastQuery.__n67b6264f96358a36a1900d4c(rowLimit);
                         fastQuery.UI6UZ(100);
                         fastQuery.EIYs4(GetSearchResultType());

@@ -754,7 +754,7 @@ namespace Pelvera.SPListX.Exporting
             /// Picks how search hits are handled: with buffering on they become rows in the
             /// collector's table, otherwise they go straight to processing.
             /// </summary>
-            internal l(ListExporter collectorObject, String url, TT5nA searchQuery, SearchServiceType searchServiceType)
+            internal l(ListExporter collectorObject, String url, ISearchQuery searchQuery, SearchServiceType searchServiceType)
             {                
                 mz = collectorObject;
                 webUrl = url;                
@@ -774,7 +774,7 @@ namespace Pelvera.SPListX.Exporting
 
             #region ISearchRequest Members
 
-            public TT5nA SearchQuery
+            public ISearchQuery SearchQuery
             {
                 get { return my; }
             }

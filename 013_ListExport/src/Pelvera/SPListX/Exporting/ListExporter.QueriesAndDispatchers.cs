@@ -608,7 +608,7 @@ namespace Pelvera.SPListX.Exporting
         private partial class ag : __nb4d7df16034c50d179745818.ISearchRequest, RemoteConnection.IUrlRequest,
                            RemoteConnection.IResultCollector, RemoteConnection.IExportRequest
         {
-            internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.TT5nA query,
+            internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.ISearchQuery query,
                         Pelvera.SharePoint.Remoting.Search.SearchServiceType serviceType)
             {
                 ud = core;
@@ -635,7 +635,7 @@ namespace Pelvera.SPListX.Exporting
             /// </summary>
             ///
             /// <value> The search query.</value>
-            public __nb4d7df16034c50d179745818.TT5nA SearchQuery
+            public __nb4d7df16034c50d179745818.ISearchQuery SearchQuery
             {
                 get { return uc; }
             }
