@@ -25,7 +25,7 @@ namespace Pelvera.SPListX.Exporting
 
     public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
-        private partial class j : NXEyb, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
+        private partial class j : IListViewRequest, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
         {            
             #region Internal constructor
             internal j(ListExporter collector, string url, string relativeUrl, 
@@ -407,7 +407,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class k : NXEyb, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
+        private partial class k : IListViewRequest, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
         {
             #region Internal constructor
             internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount, String exportlistName)
@@ -869,7 +869,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class n : NXEyb, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
+        private partial class n : IListViewRequest, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
         {
             #region Internal constructor
             /// <summary>
