@@ -25,7 +25,7 @@ namespace Pelvera.SPListX.Exporting
 
     public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
-        private partial class j : IListViewRequest, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
+        private partial class j : IListViewRequest, IListItemCollector, IUrlRequest, IResultCollector, IExportRequest
         {            
             #region Internal constructor
             internal j(ListExporter collector, string url, string relativeUrl, 
@@ -253,7 +253,7 @@ namespace Pelvera.SPListX.Exporting
 
             #endregion
 
-            #region uA5kPZ interface members
+            #region IListItemCollector interface members
             /// <summary>
             /// Item collector: asks for items rather than folders only.
             /// </summary>
@@ -291,7 +291,7 @@ namespace Pelvera.SPListX.Exporting
                 get { return RequestResultType.DataTable; }
             }
 
-            Guid uA5kPZ.ListGuid
+            Guid IListItemCollector.ListGuid
             {
                 get { return _listGuid; }
             }
@@ -407,7 +407,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class k : IListViewRequest, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
+        private partial class k : IListViewRequest, IListItemCollector, IUrlRequest, IResultCollector, IExportRequest
         {
             #region Internal constructor
             internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount, String exportlistName)
@@ -600,7 +600,7 @@ namespace Pelvera.SPListX.Exporting
 
             #endregion
 
-            #region uA5kPZ interface members
+            #region IListItemCollector interface members
             /// <summary>
             /// Folder collector: asks for folders only.
             /// </summary>
@@ -869,7 +869,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class n : IListViewRequest, uA5kPZ, IUrlRequest, IResultCollector, IExportRequest
+        private partial class n : IListViewRequest, IListItemCollector, IUrlRequest, IResultCollector, IExportRequest
         {
             #region Internal constructor
             /// <summary>
@@ -1065,7 +1065,7 @@ namespace Pelvera.SPListX.Exporting
 
             #endregion
 
-            #region uA5kPZ interface members
+            #region IListItemCollector interface members
             public Boolean CollectFolderOnly
             {
                 get { return false; }
