@@ -414,11 +414,11 @@ namespace Pelvera.SPListX.Exporting
 						{
 							if (streamExport != null)
 							{
-								streamExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
+								streamExport.Export(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 							}
 							else if (streamVersionExport != null)
 							{
-								streamVersionExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
+								streamVersionExport.Export(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 							}
 							exportFailed = false;
 							writeSuccessful = true;
@@ -441,11 +441,11 @@ namespace Pelvera.SPListX.Exporting
 								{
 									if (streamExport != null)
 									{
-										streamExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
+										streamExport.Export(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 									}
 									else if (streamVersionExport != null)
 									{
-										streamVersionExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
+										streamVersionExport.Export(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 									}
 									exportFailed = false;
 									writeSuccessful = true;

@@ -122,11 +122,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // The first attempt uses the Rest protocol. Soap is tried only in
                                 // the catch below.
-                                fileItem.__nc32e9de7ff69716fc541cbc5(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Rest);
+                                fileItem.Export(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Rest);
                             }
                             else if (versionItem != null)
                             {
-                                versionItem.__nc32e9de7ff69716fc541cbc5(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Rest);
+                                versionItem.Export(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Rest);
                             }
                             // The file is kept only once a protocol has written it completely.
                             deleteOnFailure = false;
@@ -147,11 +147,11 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     if (fileItem != null)
                                     {
-                                        fileItem.__nc32e9de7ff69716fc541cbc5(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Soap);
+                                        fileItem.Export(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Soap);
                                     }
                                     else if (versionItem != null)
                                     {
-                                        versionItem.__nc32e9de7ff69716fc541cbc5(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Soap);
+                                        versionItem.Export(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Soap);
                                     }
                                     deleteOnFailure = false;
                                     isSaved = true;
