@@ -42,7 +42,7 @@ namespace Pelvera.SPListX.Exporting
         /// Any exception is logged and the method returns None, with fl left at whatever it held
         /// when the exception was thrown.
         /// </summary>
-        internal ProcessState EB7MJZ(string RootFolder)
+        internal ProcessState ExportRemoteObject(string RootFolder)
         {
             try
             {
