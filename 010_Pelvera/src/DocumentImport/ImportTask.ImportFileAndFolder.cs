@@ -43,32 +43,32 @@ namespace DocumentImport
                   // Column mappings are reset for every call, so mappings from a previous item
                   // never carry over.
                   ColumnMappings = new Dictionary<string, string>();
-                  sourcePath = e.dnk;
-                targetName = e.dnl;
+                  sourcePath = e.SourcePath;
+                targetName = e.EntryPath;
                   properties = e.rDkQt;
-                itemId = e.dnm;
-                  parentSet = e.dnp;
-                parentSource = e.mmwsJZ;
-                targetSource = e.dno;
-                  isRetry = e.dnj;
-                  useTemplate = e.dni;
-                  forceCreate = e.HVsjLZ;
-                isTopLevel = e.dnn;
-                context.dna = sourcePath;
-                context.dnc = targetName;
-                context.Vw6CRZ = properties;
-                context.dne = itemId;
-                context.SPBD7 = targetSource;
-                context.mmwsJZ = parentSource;
-                context.dnf = isAsync;
-                context.dnh = isTopLevel;
-                // Everything below depends on this check-in outcome; when LV1Y6 is false nothing
+                itemId = e.EntryIndex;
+                  parentSet = e.ParentList;
+                parentSource = e.ParentFolder;
+                targetSource = e.Folder;
+                  isRetry = e.IsNewFolder;
+                  useTemplate = e.IsCreateAsDocumentSet;
+                  forceCreate = e.IsUpdateMetadata;
+                isTopLevel = e.IsEntry;
+                context.SourcePath = sourcePath;
+                context.EntryPath = targetName;
+                context.Values = properties;
+                context.EntryIndex = itemId;
+                context.RemoteObject = targetSource;
+                context.ParentFolder = parentSource;
+                context.DoNotImportWithErrors = isAsync;
+                context.IsEntry = isTopLevel;
+                // Everything below depends on this check-in outcome; when SUCCESS is false nothing
                 // is written and success stays false.
                 outcome = ProcessCheckIn(context);
-                record = outcome.dmw;
-                // vy is cleared per item so it only holds a target set during this call.
-                vy = null;
-                if (outcome.LV1Y6) {
+                record = outcome.Tracker;
+                // _docSetFolder is cleared per item so it only holds a target set during this call.
+                _docSetFolder = null;
+                if (outcome.SUCCESS) {
                     // In header mode no folder is created or changed; only the record and the
                     // progress count are written, and the method returns true early.
                     if (IncludeHeaders) {
@@ -77,20 +77,20 @@ namespace DocumentImport
                             // is not listed twice.
                             if (!isRetry) {
                                 ScanFolderWithDepth(itemId,parentSet.GetFullUrl(),"","","");
-                                record.dmq = Resources.Messages.bpz();
+                                record.Status = Resources.Messages.bpz();
                                 // The status is set to 20 and then overwritten with 8 because
                                 // IncludeHeaders is already known to be true here.
-                                record.IivpQ = 20;
+                                record.Result = 20;
                                 if (IncludeHeaders)
                                 {
-                                    record.dmp = record.dmq;
-                                    record.IivpQ = 8;
+                                    record.Remarks = record.Status;
+                                    record.Result = 8;
                                 }
                                 WriteMainEntry(record);
                             }
                         }
                         else {
-                            record.IivpQ = 1;
+                            record.Result = 1;
                             RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                             WriteMainEntry(record);
                         }
@@ -103,111 +103,111 @@ namespace DocumentImport
                         // The outcome values are read by fixed position: 0 content type, 1
                         // approval status, 3 created, 4 modified, 5 created by, 6 modified by.
                         // Changing that order in ProcessCheckIn breaks every cast below.
-                        contentType = (ColumnDefinition)outcome.dmv[0].wcGBFZ;
-                        Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)outcome.dmv[1].wcGBFZ;
+                        contentType = (ColumnDefinition)outcome.DefaultFields[0].FieldValue;
+                        Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)outcome.DefaultFields[1].FieldValue;
                         // Index 2 is only converted to a string and discarded; it still throws if
                         // that slot holds null.
-                        outcome.dmv[2].wcGBFZ.ToString();
-                        DateTime createdLocal = (DateTime)outcome.dmv[3].wcGBFZ;
-                        DateTime createdUtc = (DateTime)outcome.dmv[3].__n177e6b117fd93ebea0765df1;
-                        DateTime modifiedLocal = (DateTime)outcome.dmv[4].wcGBFZ;
-                        DateTime modifiedUtc = (DateTime)outcome.dmv[4].__n177e6b117fd93ebea0765df1;
-                        string createdBy = outcome.dmv[5].wcGBFZ.ToString();
-                        string modifiedBy = outcome.dmv[6].wcGBFZ.ToString();
+                        outcome.DefaultFields[2].FieldValue.ToString();
+                        DateTime createdLocal = (DateTime)outcome.DefaultFields[3].FieldValue;
+                        DateTime createdUtc = (DateTime)outcome.DefaultFields[3].DestinationDateLocal;
+                        DateTime modifiedLocal = (DateTime)outcome.DefaultFields[4].FieldValue;
+                        DateTime modifiedUtc = (DateTime)outcome.DefaultFields[4].DestinationDateLocal;
+                        string createdBy = outcome.DefaultFields[5].FieldValue.ToString();
+                        string modifiedBy = outcome.DefaultFields[6].FieldValue.ToString();
                         // Metadata failures are logged and swallowed so a bad date or user never
                         // stops the folder from being created.
                         try
                         {
-                            if (xl != null && xl.MetadataSettings.ImportFileCreatedDate) {
+                            if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileCreatedDate) {
                                 // The UTC value wins. The local value is used only when UTC is
                                 // DateTime.MinValue and local is later than it, so an entry with
                                 // neither date gets no created date at all.
                                 if (createdUtc.CompareTo(DateTime.MinValue) == 0) {
                                     if (createdLocal.CompareTo(DateTime.MinValue) > 0)
                                     {
-                                        targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqa(), createdLocal.ToString());
+                                        targetSource.SetPropertyValue(Resources.Messages.bqa(), createdLocal.ToString());
                                         // The DateTimeKind is stored next to each date so the
                                         // target knows whether the text is local or UTC time.
-                                        targetSource.__na8e3d726f580eb7071e9ef5a(Resources.Messages.bqa(), DateTimeKind.Local);
+                                        targetSource.SetSpecialFieldValue(Resources.Messages.bqa(), DateTimeKind.Local);
                                     }
                                 }
                                 else {
-                                    targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqa(), createdUtc.ToString());
-                                    targetSource.__na8e3d726f580eb7071e9ef5a(Resources.Messages.bqa(), DateTimeKind.Utc);
+                                    targetSource.SetPropertyValue(Resources.Messages.bqa(), createdUtc.ToString());
+                                    targetSource.SetSpecialFieldValue(Resources.Messages.bqa(), DateTimeKind.Utc);
                                 }
                             }
-                            if (xl != null && xl.MetadataSettings.ImportFileModifiedDate) {
+                            if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileModifiedDate) {
                                 if (modifiedUtc.CompareTo(DateTime.MinValue) == 0) {
                                     if(modifiedLocal.CompareTo(DateTime.MinValue)>0)
                                     {
-                                        targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqb(), modifiedLocal.ToString());
-                                        targetSource.__na8e3d726f580eb7071e9ef5a(Resources.Messages.bqb(), DateTimeKind.Local);
+                                        targetSource.SetPropertyValue(Resources.Messages.bqb(), modifiedLocal.ToString());
+                                        targetSource.SetSpecialFieldValue(Resources.Messages.bqb(), DateTimeKind.Local);
                                     }
                                 }
                                 else {
-                                    targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqb(),modifiedUtc.ToString());
-                                    targetSource.__na8e3d726f580eb7071e9ef5a(Resources.Messages.bqb(),DateTimeKind.Utc);
+                                    targetSource.SetPropertyValue(Resources.Messages.bqb(),modifiedUtc.ToString());
+                                    targetSource.SetSpecialFieldValue(Resources.Messages.bqb(),DateTimeKind.Utc);
                                 }
                             }
                             // When the author option is off or the author equals the doy
-                            // placeholder, the user resolved from vf is written instead, so the
+                            // placeholder, the user resolved from _userName is written instead, so the
                             // field is always set.
-                            if (xl != null && xl.MetadataSettings.ImportFileCreatedBy && createdBy != Resources.Messages.doy()) {
-                                targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqc(), createdBy);
+                            if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileCreatedBy && createdBy != Resources.Messages.doy()) {
+                                targetSource.SetPropertyValue(Resources.Messages.bqc(), createdBy);
                             }
                             else {
                                 string createdUserId = string.Empty;
-                                string createdUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
-                                targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqc(), createdUserName);
+                                string createdUserName = parentSet.GetWeb().FindUserId(_userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
+                                targetSource.SetPropertyValue(Resources.Messages.bqc(), createdUserName);
                             }
-                            if (xl != null && xl.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
-                                targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqd(),modifiedBy);
+                            if (_mappingSettings != null && _mappingSettings.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
+                                targetSource.SetPropertyValue(Resources.Messages.bqd(),modifiedBy);
                             }
                             else {
                                 string modifiedUserId = string.Empty;
-                                string modifiedUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
-                                targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqd(), modifiedUserName);
+                                string modifiedUserName = parentSet.GetWeb().FindUserId(_userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
+                                targetSource.SetPropertyValue(Resources.Messages.bqd(), modifiedUserName);
                             }
                         }
                         catch (Exception metadataEx)
                         {
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bqe(), metadataEx.Message);
                         }
-                        // vx keeps the content type of the last folder handled, for use elsewhere
+                        // _folderCType keeps the content type of the last folder handled, for use elsewhere
                         // in the class.
-                        vx = contentType;
+                        _folderCType = contentType;
                         // The folder does not exist yet, so it is created here. The else branch
                         // handles a folder that already exists.
                         if (!targetSource.ObjectExists()) {
-                            // Template path: the content type starts with the bqf prefix, xw
-                            // allows templates (dos), and the request asks for one.
-                            if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
+                            // Template path: the content type starts with the bqf prefix, _x64updater
+                            // allows templates (CanUpdateSystemMetadataByCsom), and the request asks for one.
+                            if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.CanUpdateSystemMetadataByCsom && useTemplate != false) {
                                 try {
-                                    // On SP2010 with dor set, the content type is applied through
-                                    // xw and the folder is then updated; success reflects only the
+                                    // On SP2010 with CanUpdateSystemMetadata set, the content type is applied through
+                                    // _x64updater and the folder is then updated; success reflects only the
                                     // final SaveMetadata call.
-                                    if (xw != null && xw.dor && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
-                                        success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
+                                    if (_x64updater != null && _x64updater.CanUpdateSystemMetadata && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
+                                        success = _x64updater.CreateDocumentSet(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
                                         success = targetSource.SaveMetadata();
                                     }
                                     else {
-                                        success = targetSource.__n7bf6b133ee96f69c07841dbc(contentType.Id);
+                                        success = targetSource.CreateRemoteDocumentSet(contentType.Id);
                                     }
                                 }
                                 catch (Exception assignEx) {
                                     success = false;
-                                    record.dmp = assignEx.Message;
+                                    record.Remarks = assignEx.Message;
                                 }
                                 if (success)
                                 {
                                     assigned = true;
-                                    // vy is set only when the parent has the rlHaW or
+                                    // _docSetFolder is set only when the parent has the rlHaW or
                                     // content-approval flag, so later approval handling runs only
                                     // on lists that need it.
                                     if (targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
-                                            vy = targetSource;
+                                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && _x64updater != null && _x64updater.CanUpdateSystemMetadataByCsom && useTemplate != false) {
+                                            _docSetFolder = targetSource;
                                         }
                                     }
                                 }
@@ -239,19 +239,19 @@ namespace DocumentImport
                                     // server-version step and the prefix re-check below.
                                     if (forceCreate) {
                                         try {
-                                        success = targetSource.__n99518296cf579e4019b8e3b2(contentTypeId);
+                                        success = targetSource.CreateRemoteFolder(contentTypeId);
                                         }
                                         catch(Exception createEx)
                                         {
                                             success = false;
-                                            record.dmp = createEx.Message;
+                                            record.Remarks = createEx.Message;
                                         }
                                     }
                                     else {
                                         // The extra preparation call is made only when the request
                                         // manager reports level 2 or higher.
                                         if ((int)parentSet.GetWeb().RequestManager.xFLKoZ()>=2) {
-                                            targetSource.__nbcc0a91c7bd58cc4d081c7cc();
+                                            targetSource.AddDefaultProperties();
                                         }
                                         // A bqf-prefixed type is never used on this path; it is
                                         // always created with the bqg default instead.
@@ -259,31 +259,31 @@ namespace DocumentImport
                                         { 
                                             try
                                             {
-                                                success = targetSource.__n99518296cf579e4019b8e3b2(contentTypeId);
+                                                success = targetSource.CreateRemoteFolder(contentTypeId);
                                                 // Clearing the record's messages after a successful
                                                 // create drops text left over from an earlier
                                                 // attempt at the same item.
                                                 record.fpE = string.Empty;
-                                                record.dmp = string.Empty;
+                                                record.Remarks = string.Empty;
                                             }
                                             catch (Exception createEx)
                                             {
                                                 success = false;
-                                                record.dmp = createEx.Message;
+                                                record.Remarks = createEx.Message;
                                             }
                                         }
                                         else
                                         {
                                             try
                                             {
-                                                success = targetSource.__n99518296cf579e4019b8e3b2(Resources.Messages.bqg());
+                                                success = targetSource.CreateRemoteFolder(Resources.Messages.bqg());
                                                 record.fpE = string.Empty;
-                                                record.dmp = string.Empty;
+                                                record.Remarks = string.Empty;
                                             }
                                             catch (Exception createEx)
                                             {
                                                 success = false;
-                                                record.dmp = createEx.Message;
+                                                record.Remarks = createEx.Message;
                                             
                                             }
                                         }
@@ -314,9 +314,9 @@ namespace DocumentImport
                                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bqh(), new object[] { Resources.Messages.bqj(), statisticsEx.Message });
                                 }
                             }
-                            // cCiCT is true when the folder was created or a content type was
+                            // _isNewFolderCreated is true when the folder was created or a content type was
                             // assigned.
-                            cCiCT = folderCreated == true ? true : assigned;
+                            _isNewFolderCreated = folderCreated == true ? true : assigned;
                             UpsertRecord(targetSource.GetFullUrl(), sourcePath,StartTime, ExportFolder);
                             ReportProgress(Resources.Messages.bpy(),0,updateState);
                         }
@@ -326,14 +326,14 @@ namespace DocumentImport
                             // here is only logged.
                             success = true;
                             try {
-                                if (targetSource.__n1fd7df15d30aa2581820c364()!= null && targetSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
-                                    vy = targetSource;
+                                if (targetSource.GetContentType()!= null && targetSource.GetContentType().Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
+                                    _docSetFolder = targetSource;
                                 }
                                 // Approval runs only on a forced template create into a list that
                                 // needs approval. Approval status 0 approves the item; any other
                                 // status leaves it unapproved.
                                 if ((targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
-                                    && contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&xw!=null&&xw.dos
+                                    && contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&_x64updater!=null&&_x64updater.CanUpdateSystemMetadataByCsom
                                     && useTemplate && forceCreate) {
                                     bool approveItem = true;
                                     if (targetSource.GetList().__n1c5b1d8e326d96069b1abf1a()) {
@@ -346,15 +346,15 @@ namespace DocumentImport
                                             approveItem = false;
                                         }
                                     }
-                                    // auy is called before the update only while ErrorMessage is
+                                    // CaptureDocumentSetVersion is called before the update only while ErrorMessage is
                                     // empty. It is always called again after SaveMetadata, and
                                     // ErrorMessage then holds the URL, so the earlier call is
                                     // skipped for later items.
                                     if (string.IsNullOrEmpty(ErrorMessage)) {
-                                        xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
+                                        _x64updater.CaptureDocumentSetVersion(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     }
                                     targetSource.SaveMetadata();
-                                    xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
+                                    _x64updater.CaptureDocumentSetVersion(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
                                     RecordMissingItem(itemId, parentSet.GetFullUrl(), isRetry);
                                     UpsertRecord(targetSource.GetFullUrl(),sourcePath, StartTime, ExportFolder);
@@ -379,60 +379,60 @@ namespace DocumentImport
                         // gives 20 and clears messages, created gives 1, otherwise 20.
                         if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && useTemplate != false) {
                               if (assigned) {
-                                  record.dmq = Resources.Messages.bql();
-                                record.IivpQ = 1;
+                                  record.Status = Resources.Messages.bql();
+                                record.Result = 1;
                             }
                             else {
-                                record.dmq = Resources.Messages.bqm();
-                                record.dmp = string.Empty;
+                                record.Status = Resources.Messages.bqm();
+                                record.Remarks = string.Empty;
                                 record.fpE = string.Empty;
-                                record.IivpQ = 20;
+                                record.Result = 20;
                             }
                         }
                         else if (folderCreated) {
-                            record.dmq = Resources.Messages.bqn();
-                              record.IivpQ = 1;
+                            record.Status = Resources.Messages.bqn();
+                              record.Result = 1;
                         }
                         else {
-                            record.dmq = Resources.Messages.bpz();
-                            record.dmp = string.Empty;
+                            record.Status = Resources.Messages.bpz();
+                            record.Remarks = string.Empty;
                             record.fpE = string.Empty;
-                            record.IivpQ = 20;
+                            record.Result = 20;
                         }
                         // Permissions are mapped from NTFS only on server versions above 1. A
                         // retry skips it so permissions are not applied twice.
                         if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.GetWeb().GetObjectVersion().GetServerFamily() > 1) {
                             if (wa) {
                                 if (!isRetry) {
-                                    if(e.dnn){
+                                    if(e.IsEntry){
                                         // For top-level entries the log path points at the target
                                         // folder.
                                         LogFilePath=targetSource.RelativeUrl;
                                     }
-                                    assignmentResult = ResolveAssignments(targetSource,sourcePath,e.dnn);
+                                    assignmentResult = ResolveAssignments(targetSource,sourcePath,e.IsEntry);
                                     if (!string.IsNullOrEmpty (assignmentResult)) {
                                         record.fpE = CombinePath(record.fpE, assignmentResult);
                                     }
                                 }
                             }
                             else {
-                                record.fpE = CombinePath(record.fpE, string.Concat(Resources.Messages.bqo(),vf,Resources.Messages.bqp()));
+                                record.fpE = CombinePath(record.fpE, string.Concat(Resources.Messages.bqo(),_userName,Resources.Messages.bqp()));
                             }
                         }
                         // Content approval is applied for the two named task types, on SharePoint
                         // Online, or whenever folder approval is set to something other than
                         // DoNotChange.
-                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().GetObjectVersion().GetServerFamily()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
-                            adc(parentSet, targetSource, outcome.dmv);
+                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().GetObjectVersion().GetServerFamily()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (_mappingSettings!=null&&_mappingSettings.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
+                            adc(parentSet, targetSource, outcome.DefaultFields);
                         }
                     }
                     else {
                         // A failure is recorded with status -1. A retry is rescanned without a
                         // path or error, so it is not logged twice as the same failure.
-                        record.IivpQ = -1;
-                        record.dmq = Resources.Messages.bqq();
+                        record.Result = -1;
+                        record.Status = Resources.Messages.bqq();
                         if (errorText!=string.Empty) {
-                            record.dmp = CombinePath(errorText, FilterExpression);
+                            record.Remarks = CombinePath(errorText, FilterExpression);
                         }
                         if (isRetry) {
                             ScanFolderWithFilter(itemId, ResultStream.GetFullUrl(),"","","");
@@ -483,11 +483,11 @@ namespace DocumentImport
             try
             {
                 context = e;
-                itemId = context.dne;
-                session = context.SPBD7;
+                itemId = context.EntryIndex;
+                session = context.RemoteObject;
                 fileSize = context.FileSizeKb;
-                itemName = context.dna;
-                filePath = context.dnd;
+                itemName = context.SourcePath;
+                filePath = context.RelativePath;
                 fileItem = session as FileItem;
                 parentSet = fileItem.GetList();
                 // When the file limit is reached, the item is logged and skipped, and
@@ -546,9 +546,9 @@ namespace DocumentImport
                 }
                 // The context points at the renamed item so the check-in and the upload target the
                 // free name.
-                context.SPBD7 = fileItem;
+                context.RemoteObject = fileItem;
                 outcome = ProcessCheckIn(context); 
-                if (outcome.LV1Y6)
+                if (outcome.SUCCESS)
                 {
                     if (!IncludeHeaders)
                     {
@@ -557,7 +557,7 @@ namespace DocumentImport
                     }
                     else
                     {
-                        WriteMainEntry(outcome.dmw);
+                        WriteMainEntry(outcome.Tracker);
                         RecordItemWithSize(itemId, parentSet.GetFullUrl(),e.FileSizeKb); 
                     }
                 }
@@ -568,18 +568,18 @@ namespace DocumentImport
                 // report.
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
-                record.dmi = e.dna;
-                record.dmk= e.dnb;
-                record.IivpQ = -10;
+                record.SourcePath = e.SourcePath;
+                record.DestinationPath= e.DestinationPath;
+                record.Result = -10;
                 if(IncludeHeaders)
                 {
-                    record.dmq = Resources.Messages.bfq();
+                    record.Status = Resources.Messages.bfq();
                 }
                 else
                 {
-                    record.dmq = Resources.Messages.bpw();
+                    record.Status = Resources.Messages.bpw();
                 }
-                record.dmp = ex.Message;
+                record.Remarks = ex.Message;
                 WriteMainEntry(record);
                 // parentSet is null if the failure happened before it was assigned; this call then
                 // throws out of the catch block.
@@ -587,7 +587,7 @@ namespace DocumentImport
             }
             if(IncludeHeaders)
             {
-                ReportProgress(Resources.Messages.bpx(), context.dne, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
+                ReportProgress(Resources.Messages.bpx(), context.EntryIndex, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 
             }
             else
@@ -623,12 +623,12 @@ namespace DocumentImport
               Dictionary<string, object> properties = null;
             try {
                 request = e;
-                quoteValue = request.CtGyF;
+                quoteValue = request.NewName;
                 resultSet = ResultStream;
-                folderPath = request.dnr;
+                folderPath = request.DestinationPath;
                 relativePath = GetRelativeFolderPath(resultSet,folderPath);
-                properties = FindRecordFields(folderPath,folderPath,request.dnx,true);
-                existingItem = resultSet.FFk8VZ(relativePath);
+                properties = FindRecordFields(folderPath,folderPath,request.EntryIndex,true);
+                existingItem = resultSet.GetFile(relativePath);
                 // A folder is created when the lookup finds nothing; an existing one is updated in
                 // place.
                 if (!existingItem.ObjectExists()) {
@@ -637,30 +637,30 @@ namespace DocumentImport
                         // With UpdateTopFolderOnly, a target that resolves to the library root
                         // cannot be created. The request is recorded as a failed location with
                         // status -200 and stops here.
-                        if (string.Equals(resultSet.__nd6920f26fbc576f9aa67dc63(), relativePath, StringComparison.InvariantCultureIgnoreCase) && request.dob == ImportTask.FolderOption.UpdateTopFolderOnly)
+                        if (string.Equals(resultSet.GetRootFolder(), relativePath, StringComparison.InvariantCultureIgnoreCase) && request.dob == ImportTask.FolderOption.UpdateTopFolderOnly)
                         {
                             ActivityRecord record = new ActivityRecord();
                             record.dmo = DateTime.Now;
-                            record.dmk = request.dnr;
-                            record.dmn = request.dnx;
-                            record.dmp = "";
-                            record.IivpQ = -200;
-                            record.dmq = Resources.Messages.bpp();
+                            record.DestinationPath = request.DestinationPath;
+                            record.EntryIndex = request.EntryIndex;
+                            record.Remarks = "";
+                            record.Result = -200;
+                            record.Status = Resources.Messages.bpp();
                             if (IncludeHeaders)
                             {
-                                record.dmq = Resources.Messages.bpp();
-                                record.dmp = Resources.Messages.bpp(); 
+                                record.Status = Resources.Messages.bpp();
+                                record.Remarks = Resources.Messages.bpp(); 
                             }
                             else
                             {
-                                record.dmq = Resources.Messages.bpp();
+                                record.Status = Resources.Messages.bpp();
                             }
                             UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.GetFullUrl(), InputPath);
                             WriteMainEntry(record);
-                            ScanFolderWithFilter(e.dnx, resultSet.GetFullUrl(), "", folderSource.GetFullUrl(), "");
+                            ScanFolderWithFilter(e.EntryIndex, resultSet.GetFullUrl(), "", folderSource.GetFullUrl(), "");
                             return;
                         }
-                        ImportFolderItems(folderSource, request.dnx, properties, quoteValue, request.dob);  
+                        ImportFolderItems(folderSource, request.EntryIndex, properties, quoteValue, request.dob);  
                     } 
                     catch (Exception createEx) {
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bpq(), new object[] { folderPath, createEx.Message });
@@ -668,7 +668,7 @@ namespace DocumentImport
                 }
                 else {
                     try {
-                       ImportFolderItems(existingItem, request.dnx, properties, quoteValue,request.dob);
+                       ImportFolderItems(existingItem, request.EntryIndex, properties, quoteValue,request.dob);
                     }
                     catch (Exception existingEx) {
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bpr(), new object[] { folderPath, existingEx.Message });
@@ -705,18 +705,18 @@ namespace DocumentImport
                 properties = fields;
                 if (CanImportFiles) {
                     ImportContext context = new ImportContext();
-                    context.dne = itemId;
-                    context.SPBD7 = session;
-                    context.Vw6CRZ = properties;
-                    context.dnf = isAsync;
+                    context.EntryIndex = itemId;
+                    context.RemoteObject = session;
+                    context.Values = properties;
+                    context.DoNotImportWithErrors = isAsync;
                     ImportOutcome outcome = ProcessCheckIn(context);
                     // An exact type match is used, so subclasses of FileItem or DocumentSource
                     // fall through and are not processed.
                     if (typeof(FileItem).Equals(session.GetType())) {
                         fileItem = session as FileItem;
-                        if (outcome.LV1Y6 == true && IndexFile(fileItem,string.Empty, "", itemId)) {
+                        if (outcome.SUCCESS == true && IndexFile(fileItem,string.Empty, "", itemId)) {
                             if (IncludeHeaders) {
-                                WriteMainEntry(outcome.dmw);
+                                WriteMainEntry(outcome.Tracker);
                                 RecordItemWithSize(itemId, fileItem.GetList().GetFullUrl(), 0);
                             }
                             else {
@@ -728,9 +728,9 @@ namespace DocumentImport
                     }
                     else if (typeof(DocumentSource).Equals(session.GetType())) {
                         folderSource = session as DocumentSource;
-                        if (outcome.LV1Y6 == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
+                        if (outcome.SUCCESS == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
                             if (IncludeHeaders) {
-                                WriteMainEntry(outcome.dmw);
+                                WriteMainEntry(outcome.Tracker);
                                 RecordMissingItem(itemId, folderSource.GetList().GetFullUrl(), false);
                             }
                             else {

@@ -31,9 +31,9 @@ namespace DocumentImport
             {
                 item = fileItem;
                 record = new ActivityRecord();
-                record.dmi = filePath;
-                record.dmk = item.GetFullUrl();
-                record.dmn = id;
+                record.SourcePath = filePath;
+                record.DestinationPath = item.GetFullUrl();
+                record.EntryIndex = id;
                 // The change-window filter runs only when IncludeAdded is on and the task type is
                 // neither bfo nor bfw. If it selects anything other than exactly one row, the file
                 // is skipped.
@@ -297,7 +297,7 @@ namespace DocumentImport
 
                         try
                         {
-                            if ((xw != null && xw.dor))
+                            if ((_x64updater != null && _x64updater.CanUpdateSystemMetadata))
                             {
                                 var extensionFilter = new ExtensionFilter();
                                 extensionFilter.bap = System.IO.Path.GetExtension(path);
@@ -306,25 +306,25 @@ namespace DocumentImport
                                 extensionFilter.bap = extensionFilter.bap.StartsWith(Resources.Messages.bkq()) ? extensionFilter.bap.Remove(0, 1) : extensionFilter.bap;
                                 // The Select step passes each value through unchanged. The test is
                                 // only whether any blocked extension matches.
-                                if (xw.auz().Where(extensionFilter.baq)
+                                if (_x64updater.BlockedFileTypeList().Where(extensionFilter.baq)
                                     .Select(delegate(string extension)
                                     {
                                         return extension;
                                     }).Count() > 0)
                                 {
                                     // Code -2 is shared by the extension, size and quota skips.
-                                    // Only dmp tells the three apart.
-                                    record.IivpQ = -2;
+                                    // Only Remarks tells the three apart.
+                                    record.Result = -2;
                                     if (IncludeHeaders)
                                     {
-                                        record.dmq = Resources.Messages.bfq();
+                                        record.Status = Resources.Messages.bfq();
                                     }
                                     else
                                     {
-                                        record.dmq = Resources.Messages.bpw();
+                                        record.Status = Resources.Messages.bpw();
                                     }
 
-                                    record.dmp = Resources.Messages.bxv();
+                                    record.Remarks = Resources.Messages.bxv();
                                     RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                     WriteMainEntry(record);
                                     return false;
@@ -340,26 +340,26 @@ namespace DocumentImport
 
                         try
                         {
-                            if ((xw != null && xw.dor))
+                            if ((_x64updater != null && _x64updater.CanUpdateSystemMetadata))
                             {
-                                var maxSizeMb = xw.doq;
+                                var maxSizeMb = _x64updater.MaximumFileUploadLimit;
                                 // A limit of 0 turns the size check off. The limit is in MB and is
                                 // compared in KB, so a limit of 5 rejects files above 5120 KB.
                                 if (maxSizeMb != 0)
                                 {
                                     if ((maxSizeMb * 1024) < sizeKb)
                                     {
-                                        record.IivpQ = -2;
+                                        record.Result = -2;
                                         if (IncludeHeaders)
                                         {
-                                            record.dmq = Resources.Messages.bfq();
+                                            record.Status = Resources.Messages.bfq();
                                         }
                                         else
                                         {
-                                            record.dmq = Resources.Messages.bpw();
+                                            record.Status = Resources.Messages.bpw();
                                         }
 
-                                        record.dmp = Resources.Messages.bxx();
+                                        record.Remarks = Resources.Messages.bxx();
                                         RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                         WriteMainEntry(record);
                                         return false;
@@ -382,20 +382,20 @@ namespace DocumentImport
                                 // duplicateBytes is multiplied by 1024 and then the file's size is
                                 // added. For example, 10 × 1024 + 500 gives 10740.
                                 var requiredBytes = ((duplicateBytes * 1024d) + fileSize);
-                                var quotaExceeded = QuotaController.__ne098a1216997c420b21449fe(requiredBytes, true);
+                                var quotaExceeded = QuotaController.MaximumFileUploadLimitViolated(requiredBytes, true);
                                 if (quotaExceeded)
                                 {
-                                    record.IivpQ = -2;
+                                    record.Result = -2;
                                     if (IncludeHeaders)
                                     {
-                                        record.dmq = Resources.Messages.bfq();
+                                        record.Status = Resources.Messages.bfq();
                                     }
                                     else
                                     {
-                                        record.dmq = Resources.Messages.bpw();
+                                        record.Status = Resources.Messages.bpw();
                                     }
 
-                                    record.dmp = Resources.Messages.bxz();
+                                    record.Remarks = Resources.Messages.bxz();
                                     RecordFileWithSize(id, ResultStream.GetFullUrl(), sizeKb);
                                     WriteMainEntry(record);
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.bto(), Resources.Messages.btr(),
@@ -429,12 +429,12 @@ namespace DocumentImport
                             }
                         }
 
-                        record.IivpQ = 20;
-                        record.dmq = Resources.Messages.byc();
+                        record.Result = 20;
+                        record.Status = Resources.Messages.byc();
                         if (IncludeHeaders)
                         {
-                            record.dmp = record.dmq;
-                            record.IivpQ = 8;
+                            record.Remarks = record.Status;
+                            record.Result = 8;
                         }
 
                         record.dmo = System.DateTime.Now;
@@ -447,7 +447,7 @@ namespace DocumentImport
                     // check also uses it to pick its message.
                     if ((false ==
                          IsValidFileName(item.GetFullUrl(),
-                             item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())))
+                             item.GetWeb().RequestManager.IsOffice365Site())))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
                         {
@@ -463,15 +463,15 @@ namespace DocumentImport
                         }
 
                         record.dmo = System.DateTime.Now;
-                        record.IivpQ = -7;
-                        record.dmp = Resources.Messages.bwj();
+                        record.Result = -7;
+                        record.Remarks = Resources.Messages.bwj();
                         if (IncludeHeaders)
                         {
-                            record.dmq = Resources.Messages.bfq();
+                            record.Status = Resources.Messages.bfq();
                         }
                         else
                         {
-                            record.dmq = Resources.Messages.bpw();
+                            record.Status = Resources.Messages.bpw();
                         }
 
                         WriteMainEntry(record);
@@ -481,32 +481,32 @@ namespace DocumentImport
 
                     if ((false ==
                          IsWithinLengthLimits(item.GetFullUrl(),
-                             item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())))
+                             item.GetWeb().RequestManager.IsOffice365Site())))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
                         {
                             sizeKb = BytesToKilobytes((FileHelper.GetFileSize(path)));
                         }
 
-                        record.IivpQ = -8;
+                        record.Result = -8;
                         record.dmo = System.DateTime.Now;
 
                         if (IncludeHeaders)
                         {
-                            record.dmq = Resources.Messages.byd();
+                            record.Status = Resources.Messages.byd();
                         }
                         else
                         {
-                            record.dmq = Resources.Messages.bpw();
+                            record.Status = Resources.Messages.bpw();
                         }
 
-                        if (item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())
+                        if (item.GetWeb().RequestManager.IsOffice365Site())
                         {
-                            record.dmp = Resources.Messages.bye();
+                            record.Remarks = Resources.Messages.bye();
                         }
                         else
                         {
-                            record.dmp = Resources.Messages.dpa();
+                            record.Remarks = Resources.Messages.dpa();
                         }
 
                         WriteMainEntry(record);
@@ -617,9 +617,9 @@ namespace DocumentImport
                                     sizeKb = BytesToKilobytes((FileHelper.GetFileSize(path)));
                                 }
 
-                                record.IivpQ = -704;
-                                record.dmq = Resources.Messages.bxt();
-                                record.dmp = ruleMessage;
+                                record.Result = -704;
+                                record.Status = Resources.Messages.bxt();
+                                record.Remarks = ruleMessage;
                                 record.dmo = System.DateTime.Now;
 
                                 RecordFileWithSize(id, item.GetList().GetFullUrl(), sizeKb);
@@ -631,22 +631,22 @@ namespace DocumentImport
                                     sizeKb = BytesToKilobytes((FileHelper.GetFileSize(path)));
                                 }
 
-                                record.IivpQ = 20;
+                                record.Result = 20;
                                 record.dmo = System.DateTime.Now;
                                 if ((ImportSettings.dkv.dih))
                                 {
-                                    record.dmq = Resources.Messages.bfn();
+                                    record.Status = Resources.Messages.bfn();
                                     if (IncludeHeaders)
                                     {
-                                        record.dmp = record.dmq;
+                                        record.Remarks = record.Status;
                                     }
                                 }
                                 else
                                 {
-                                    record.dmq = Resources.Messages.bfn();
+                                    record.Status = Resources.Messages.bfn();
                                     if (IncludeHeaders)
                                     {
-                                        record.dmp = record.dmq;
+                                        record.Remarks = record.Status;
                                     }
                                 }
 

@@ -50,24 +50,24 @@ namespace DocumentImport
             try
             {
                 request = item;
-                sourceRoot = request.dns;
-                itemPath = request.dnq;
-                targetName = request.dnr;
-                createFolder = request.dny;
-                jobIndex = request.dnx;
-                targetUrl = request.dnt;
-                traversal = request.doa;
-                isRootItem = request.dnz;
-                parentSource = request.mmwsJZ;
-                renamePattern = request.CtGyF;
-                extraFolders = request.dnv;
-                nameArgument = request.dnw;
-                itemTag = request.bLn39;
+                sourceRoot = request.EntryPath;
+                itemPath = request.SourcePath;
+                targetName = request.DestinationPath;
+                createFolder = request.IsCreateTopLevelFolder;
+                jobIndex = request.EntryIndex;
+                targetUrl = request.RelativePath;
+                traversal = request.FolderImportOption;
+                isRootItem = request.IsEntry;
+                parentSource = request.ParentFolder;
+                renamePattern = request.NewName;
+                extraFolders = request.NewFolder;
+                nameArgument = request.LinkName;
+                itemTag = request.DocumentVersion;
                 record = new ActivityRecord();
                 record.dmo = DateTime.Now;
-                record.dmi = itemPath;
-                record.dmk = targetName;
-                record.dmn = jobIndex;
+                record.SourcePath = itemPath;
+                record.DestinationPath = targetName;
+                record.EntryIndex = jobIndex;
                 record.dmu = isRootItem;
                 fields = new Dictionary<string, object>();
                 StartTime = System.DateTime.Now;
@@ -125,16 +125,16 @@ namespace DocumentImport
                         targetFileName = BuildFileName(itemPath, fileName, renamePattern, nameArgument, fields, ref isValidName, ref rejectReason);
                         if (!isValidName)
                         {
-                            record.IivpQ = -41;
+                            record.Result = -41;
                             if (IncludeHeaders)
                             {
-                                record.dmq = Messages.bfq();
+                                record.Status = Messages.bfq();
                             }
                             else
                             {
-                                record.dmq = Messages.bpw();
+                                record.Status = Messages.bpw();
                             }
-                            record.dmp = rejectReason;
+                            record.Remarks = rejectReason;
                             RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
                             WriteMainEntry(record);
                             return;
@@ -171,29 +171,29 @@ namespace DocumentImport
                                         string segmentPath = targetUrl + Messages.Й() + segmentName;
                                         DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
-                                        segmentRequest.dnk = itemPath;
-                                        segmentRequest.dnl = sourceRoot;
-                                        segmentRequest.mmwsJZ = parentSource;
-                                        segmentRequest.dnp = ResultStream;
-                                        segmentRequest.dno = segmentSource;
-                                        segmentRequest.dnm = jobIndex;
-                                        segmentRequest.dni = isLast;
-                                        segmentRequest.dnj = true;
-                                        segmentRequest.HVsjLZ = false;
+                                        segmentRequest.SourcePath = itemPath;
+                                        segmentRequest.EntryPath = sourceRoot;
+                                        segmentRequest.ParentFolder = parentSource;
+                                        segmentRequest.ParentList = ResultStream;
+                                        segmentRequest.Folder = segmentSource;
+                                        segmentRequest.EntryIndex = jobIndex;
+                                        segmentRequest.IsCreateAsDocumentSet = isLast;
+                                        segmentRequest.IsNewFolder = true;
+                                        segmentRequest.IsUpdateMetadata = false;
                                         // If any segment cannot be created, the file is recorded
                                         // as rejected with -31 and not uploaded. Segments already
                                         // created stay on the target.
                                         if (!ImportFile(segmentRequest))
                                         {
-                                            record.IivpQ = -31;
-                                            record.dmp = Messages.btt();
+                                            record.Result = -31;
+                                            record.Remarks = Messages.btt();
                                             if (IncludeHeaders)
                                             {
-                                                record.dmq = Messages.bfq();
+                                                record.Status = Messages.bfq();
                                             }
                                             else
                                             {
-                                                record.dmq = Messages.bpw();
+                                                record.Status = Messages.bpw();
                                             }
                                             RecordFileWithSize(jobIndex, ResultStream.GetFullUrl(), fileSizeKb);
                                             WriteMainEntry(record);
@@ -232,7 +232,7 @@ namespace DocumentImport
                                 extension = shortName.Substring(shortName.LastIndexOf(Messages.bkq()));
                                 baseName = shortName.Substring(0, shortName.LastIndexOf(Messages.bkq()));
                             }
-                            if (ResultStream.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())
+                            if (ResultStream.GetWeb().RequestManager.IsOffice365Site())
                             {
                                 // Remote paths are capped at 250 characters here and 260
                                 // otherwise; the base name is cut so that parent path plus name
@@ -267,19 +267,19 @@ namespace DocumentImport
                         // BuildFileName.
                         targetFilePath = targetUrl + Messages.Й() + targetFileName;
                         fileItem = ResultStream.r0cFN(targetFileName, targetFilePath);
-                        context.dna = itemPath;
-                        context.dnb = targetName;
-                        context.dnd = targetFilePath;
-                        context.dnc = sourceRoot;
-                        context.dne = jobIndex;
-                        context.SPBD7 = fileItem;
-                        context.dng = record;
+                        context.SourcePath = itemPath;
+                        context.DestinationPath = targetName;
+                        context.RelativePath = targetFilePath;
+                        context.EntryPath = sourceRoot;
+                        context.EntryIndex = jobIndex;
+                        context.RemoteObject = fileItem;
+                        context.Tracker = record;
                         context.FileSizeKb = fileSizeKb;
-                        context.Vw6CRZ = fields;
-                        context.dnf = isAsync;
-                        context.mmwsJZ = parentSource;
-                        context.dnh = isRootItem;
-                        context.bLn39 = itemTag;
+                        context.Values = fields;
+                        context.DoNotImportWithErrors = isAsync;
+                        context.ParentFolder = parentSource;
+                        context.IsEntry = isRootItem;
+                        context.DocumentVersion = itemTag;
                     }
                     catch (System.Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.btw(), itemPath, ex.Message); }
                     try
@@ -294,19 +294,19 @@ namespace DocumentImport
                     catch (System.Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.btx(), itemPath, ex.Message); }
                     try
                     {
-                        if (vy != null)
+                        if (_docSetFolder != null)
                         {
                             // The file-level exclusion keeps permissions unless the second
                             // condition holds.
-                            if (vy.GetList().rlHaW() || vy.GetList().__n1c5b1d8e326d96069b1abf1a())
+                            if (_docSetFolder.GetList().rlHaW() || _docSetFolder.GetList().__n1c5b1d8e326d96069b1abf1a())
                             {
                                 bool keepPermissions = true;
-                                if (vy.GetList().__n1c5b1d8e326d96069b1abf1a())
+                                if (_docSetFolder.GetList().__n1c5b1d8e326d96069b1abf1a())
                                 {
                                     keepPermissions = false;
                                 }
-                                ExclusionRules.auy(vy.GetList(), vy.GetList().GetObjectId(), vy.RelativeUrl, keepPermissions, "");
-                                ErrorMessage = vy.RelativeUrl;
+                                ExclusionRules.CaptureDocumentSetVersion(_docSetFolder.GetList(), _docSetFolder.GetList().GetObjectId(), _docSetFolder.RelativeUrl, keepPermissions, "");
+                                ErrorMessage = _docSetFolder.RelativeUrl;
                             }
                         }
                     }
@@ -385,28 +385,28 @@ namespace DocumentImport
                                         targetFolderPath = targetUrl + Messages.Й() + segmentName;
                                         DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, targetFolderPath);
                                         FileImportRequest segmentRequest = new FileImportRequest();
-                                        segmentRequest.dnk = itemPath;
-                                        segmentRequest.dnl = sourceRoot;
-                                        segmentRequest.mmwsJZ = parentSource;
-                                        segmentRequest.dnp = ResultStream;
-                                        segmentRequest.dno = segmentSource;
-                                        segmentRequest.dnm = jobIndex;
-                                        segmentRequest.dni = false;
-                                        segmentRequest.dnj = true;
-                                        segmentRequest.HVsjLZ = false;
+                                        segmentRequest.SourcePath = itemPath;
+                                        segmentRequest.EntryPath = sourceRoot;
+                                        segmentRequest.ParentFolder = parentSource;
+                                        segmentRequest.ParentList = ResultStream;
+                                        segmentRequest.Folder = segmentSource;
+                                        segmentRequest.EntryIndex = jobIndex;
+                                        segmentRequest.IsCreateAsDocumentSet = false;
+                                        segmentRequest.IsNewFolder = true;
+                                        segmentRequest.IsUpdateMetadata = false;
                                         // A folder whose extra segments fail is recorded with -32
                                         // and its contents are not imported.
                                         if (!ImportFile(segmentRequest))
                                         {
-                                            record.IivpQ = -32;
-                                            record.dmp = Messages.btt();
+                                            record.Result = -32;
+                                            record.Remarks = Messages.btt();
                                             if (IncludeHeaders)
                                             {
-                                                record.dmq = Messages.bfr();
+                                                record.Status = Messages.bfr();
                                             }
                                             else
                                             {
-                                                record.dmq = Messages.bud();
+                                                record.Status = Messages.bud();
                                             }
                                             ScanFolderWithFilter(jobIndex, ResultStream.GetFullUrl(), itemPath, segmentSource.GetFullUrl(), "");
                                             WriteMainEntry(record);
@@ -417,7 +417,7 @@ namespace DocumentImport
                                         // when its Id does not start with the bqf prefix.
                                         // Otherwise later segments and the folder are placed under
                                         // the previous target.
-                                        if (IncludeHeaders || (object)segmentSource.__n1fd7df15d30aa2581820c364() == null || (object)segmentSource.__n1fd7df15d30aa2581820c364() != null && !segmentSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (IncludeHeaders || (object)segmentSource.GetContentType() == null || (object)segmentSource.GetContentType() != null && !segmentSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             parentSource = segmentSource;
                                             targetUrl = segmentSource.RelativeUrl;
@@ -440,9 +440,9 @@ namespace DocumentImport
                         // replaced with the result computed from the source root and this path.
                         if (!ImportSettings.dkw.dgc)
                         {
-                            isAtLevel = IsFolderAtLevel(request.dns, request.dnq, ImportSettings.dkw.dgd);
+                            isAtLevel = IsFolderAtLevel(request.EntryPath, request.SourcePath, ImportSettings.dkw.dgd);
                         }
-                        if (ProcessFolderEntry(folderSource, itemPath, sourceRoot, jobIndex, isNewItem, request.dnz, isAtLevel))
+                        if (ProcessFolderEntry(folderSource, itemPath, sourceRoot, jobIndex, isNewItem, request.IsEntry, isAtLevel))
                         {
                             try
                             {
@@ -451,27 +451,27 @@ namespace DocumentImport
                                     if (createFolder)
                                     {
                                         FileImportRequest folderRequest = new FileImportRequest();
-                                        folderRequest.dnk = itemPath;
-                                        folderRequest.dnl = sourceRoot;
-                                        folderRequest.mmwsJZ = parentSource;
-                                        folderRequest.dnp = ResultStream;
-                                        folderRequest.dno = folderSource;
-                                        folderRequest.dnm = jobIndex;
+                                        folderRequest.SourcePath = itemPath;
+                                        folderRequest.EntryPath = sourceRoot;
+                                        folderRequest.ParentFolder = parentSource;
+                                        folderRequest.ParentList = ResultStream;
+                                        folderRequest.Folder = folderSource;
+                                        folderRequest.EntryIndex = jobIndex;
                                         // When the value reported by this remote object is above
-                                        // 2, the folder inherits dni from the request. At 2 or
-                                        // below, dni is always set to true.
+                                        // 2, the folder inherits IsCreateAsDocumentSet from the request. At 2 or
+                                        // below, IsCreateAsDocumentSet is always set to true.
                                         if ((int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                         {
-                                            folderRequest.dni = request.dnu;
+                                            folderRequest.IsCreateAsDocumentSet = request.CanAllowDocumentSet;
                                         }
                                         else
                                         {
-                                            folderRequest.dni = true;
+                                            folderRequest.IsCreateAsDocumentSet = true;
                                         }
-                                        folderRequest.dnj = false;
-                                        folderRequest.HVsjLZ = true;
+                                        folderRequest.IsNewFolder = false;
+                                        folderRequest.IsUpdateMetadata = true;
                                         folderRequest.rDkQt = fields;
-                                        folderRequest.dnn = isRootItem;
+                                        folderRequest.IsEntry = isRootItem;
                                         if (!ImportFile(folderRequest))
                                         {
                                             return;
@@ -534,18 +534,18 @@ namespace DocumentImport
                                     foreach (string file in files)
                                     {
                                         FolderImportRequest childRequest = new FolderImportRequest();
-                                        childRequest.dnq = file;
-                                        childRequest.dnr = targetName;
-                                        childRequest.dns = sourceRoot;
+                                        childRequest.SourcePath = file;
+                                        childRequest.DestinationPath = targetName;
+                                        childRequest.EntryPath = sourceRoot;
                                         // FilesOnly passes createFolder = false to every
                                         // descendant, so all files in the tree land in one target
                                         // folder while subfolders are still walked.
-                                        childRequest.dny = !(traversal == FolderTraversalOption.FilesOnly);
-                                        childRequest.dnx = jobIndex;
-                                        childRequest.dnt = childTargetUrl;
-                                        childRequest.doa = traversal;
-                                        childRequest.mmwsJZ = parentSource;
-                                        childRequest.dnz = false;
+                                        childRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
+                                        childRequest.EntryIndex = jobIndex;
+                                        childRequest.RelativePath = childTargetUrl;
+                                        childRequest.FolderImportOption = traversal;
+                                        childRequest.ParentFolder = parentSource;
+                                        childRequest.IsEntry = false;
                                         ProcessItem(childRequest, isAtLevel);
                                         // ClearProperties runs after each child because
                                         // LoadFileProperties keeps per-file state on this
@@ -568,15 +568,15 @@ namespace DocumentImport
                                             foreach (string pendingPath in pending)
                                             {
                                                 FolderImportRequest pendingRequest = new FolderImportRequest();
-                                                pendingRequest.dnq = pendingPath;
-                                                pendingRequest.dnr = targetName;
-                                                pendingRequest.dns = sourceRoot;
-                                                pendingRequest.dny = !(traversal == FolderTraversalOption.FilesOnly);
-                                                pendingRequest.dnx = jobIndex;
-                                                pendingRequest.dnt = childTargetUrl;
-                                                pendingRequest.doa = traversal;
-                                                pendingRequest.mmwsJZ = parentSource;
-                                                pendingRequest.dnz = false;
+                                                pendingRequest.SourcePath = pendingPath;
+                                                pendingRequest.DestinationPath = targetName;
+                                                pendingRequest.EntryPath = sourceRoot;
+                                                pendingRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
+                                                pendingRequest.EntryIndex = jobIndex;
+                                                pendingRequest.RelativePath = childTargetUrl;
+                                                pendingRequest.FolderImportOption = traversal;
+                                                pendingRequest.ParentFolder = parentSource;
+                                                pendingRequest.IsEntry = false;
                                                 ProcessItem(pendingRequest, isAtLevel);
                                                 ClearProperties();
                                             }
@@ -636,15 +636,15 @@ namespace DocumentImport
                                     {
                                         if (createFolder)
                                         {
-                                            if ((object)folderSource.__n1fd7df15d30aa2581820c364() == null)
+                                            if ((object)folderSource.GetContentType() == null)
                                             {
-                                                if ((object)vx == null)
+                                                if ((object)_folderCType == null)
                                                 {
                                                     subTargetUrl = folderSource.RelativeUrl;
                                                 }
                                                 else
                                                 {
-                                                    if (!vx.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                                    if (!_folderCType.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                     }
@@ -656,7 +656,7 @@ namespace DocumentImport
                                             }
                                             else
                                             {
-                                                if (!folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                                if (!folderSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                                 {
                                                     subTargetUrl = folderSource.RelativeUrl;
                                                 }
@@ -665,8 +665,8 @@ namespace DocumentImport
                                                     // The same above-2 check decides whether folders
                                                     // under a bqf-prefixed target still go inside the
                                                     // new folder. In that case inheritFlag is cleared,
-                                                    // so subfolders get dnu = false.
-                                                    if (folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
+                                                    // so subfolders get CanAllowDocumentSet = false.
+                                                    if (folderSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                         inheritFlag = false;
@@ -686,7 +686,7 @@ namespace DocumentImport
                                     // isAtLevel is only reset for non-root folders, so the root's
                                     // direct subfolders see the value computed for it and deeper
                                     // levels see false.
-                                    if (!request.dnz)
+                                    if (!request.IsEntry)
                                     {
                                         if (isAtLevel)
                                         {
@@ -700,19 +700,19 @@ namespace DocumentImport
                                             continue;
                                         }
                                         FolderImportRequest subRequest = new FolderImportRequest();
-                                        subRequest.dnq = subFolder;
-                                        subRequest.dnr = targetName;
-                                        subRequest.dns = sourceRoot;
-                                        subRequest.dny = !(traversal == FolderTraversalOption.FilesOnly);
-                                        subRequest.dnx = jobIndex;
-                                        subRequest.dnt = subTargetUrl;
-                                        // dnu only stays true down the tree while every ancestor
+                                        subRequest.SourcePath = subFolder;
+                                        subRequest.DestinationPath = targetName;
+                                        subRequest.EntryPath = sourceRoot;
+                                        subRequest.IsCreateTopLevelFolder = !(traversal == FolderTraversalOption.FilesOnly);
+                                        subRequest.EntryIndex = jobIndex;
+                                        subRequest.RelativePath = subTargetUrl;
+                                        // CanAllowDocumentSet only stays true down the tree while every ancestor
                                         // passed it on, and it is turned off permanently once
                                         // inheritFlag is cleared.
-                                        subRequest.dnu = item.dnu && inheritFlag;
-                                        subRequest.doa = traversal;
-                                        subRequest.mmwsJZ = parentSource;
-                                        subRequest.dnz = false;
+                                        subRequest.CanAllowDocumentSet = item.CanAllowDocumentSet && inheritFlag;
+                                        subRequest.FolderImportOption = traversal;
+                                        subRequest.ParentFolder = parentSource;
+                                        subRequest.IsEntry = false;
                                         ProcessItem(subRequest, isAtLevel);
                                         ClearProperties();
                                     }
@@ -724,11 +724,11 @@ namespace DocumentImport
                                 // This runs after all children are done, so the exclusion applies
                                 // to the finished folder. keepPermissions is the negation of the
                                 // second check, as in the file branch.
-                                if (vx != null && vx.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (_folderCType != null && _folderCType.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        ExclusionRules.auy(folderSource.GetList(), folderSource.GetList().GetObjectId(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
+                                        ExclusionRules.CaptureDocumentSetVersion(folderSource.GetList(), folderSource.GetList().GetObjectId(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
                                         ErrorMessage = folderSource.RelativeUrl;
                                     }
                                 }
@@ -768,15 +768,15 @@ namespace DocumentImport
                                     DocumentSource segmentSource = ResultStream.GetItemAtUrl(segmentName, segmentPath);
                                     fields = FindRecordFields(itemPath, sourceRoot, jobIndex, true);
                                     FileImportRequest segmentRequest = new FileImportRequest();
-                                    segmentRequest.dnk = itemPath;
-                                    segmentRequest.dnl = sourceRoot;
-                                    segmentRequest.mmwsJZ = parentSource;
-                                    segmentRequest.dnp = ResultStream;
-                                    segmentRequest.dno = segmentSource;
-                                    segmentRequest.dnm = jobIndex;
-                                    segmentRequest.dni = isLast;
-                                    segmentRequest.dnj = true;
-                                    segmentRequest.HVsjLZ = hasSegment;
+                                    segmentRequest.SourcePath = itemPath;
+                                    segmentRequest.EntryPath = sourceRoot;
+                                    segmentRequest.ParentFolder = parentSource;
+                                    segmentRequest.ParentList = ResultStream;
+                                    segmentRequest.Folder = segmentSource;
+                                    segmentRequest.EntryIndex = jobIndex;
+                                    segmentRequest.IsCreateAsDocumentSet = isLast;
+                                    segmentRequest.IsNewFolder = true;
+                                    segmentRequest.IsUpdateMetadata = hasSegment;
                                     segmentRequest.rDkQt = fields;
                                     if (!ImportFile(segmentRequest))
                                     {
@@ -794,10 +794,10 @@ namespace DocumentImport
                 {
                     // A path that is neither a file, nor a folder, nor blank is counted as
                     // rejected with -100 and logged with a fixed reason.
-                    record.dmn = jobIndex;
-                    record.dmi = itemPath;
-                    record.dmk = targetName;
-                    record.IivpQ = -100;
+                    record.EntryIndex = jobIndex;
+                    record.SourcePath = itemPath;
+                    record.DestinationPath = targetName;
+                    record.Result = -100;
                     if (IncludeHeaders)
                     {
                         statusMessage = Messages.buo();
@@ -808,8 +808,8 @@ namespace DocumentImport
                         statusMessage = Messages.buq();
                         detailMessage = Messages.bup();
                     }
-                    record.dmq = statusMessage;
-                    record.dmp = detailMessage;
+                    record.Status = statusMessage;
+                    record.Remarks = detailMessage;
                     record.dmo = DateTime.Now;
                     RejectedCount++;
                     WriteMainEntry(record);

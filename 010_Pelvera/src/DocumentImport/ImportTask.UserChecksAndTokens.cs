@@ -69,7 +69,7 @@ namespace DocumentImport
             {
                 // The call runs inside the try, so a SOAP fault or any other exception leaves
                 // isCheckedOut false and gets reported as a failed check-out.
-                isCheckedOut = fileItem.__nf22d5e8c1c3e0d020680362b();
+                isCheckedOut = fileItem.CheckOut();
             }
             catch (System.Web.Services.Protocols.SoapException e)
             {
@@ -106,7 +106,7 @@ namespace DocumentImport
             string underlyingMessage = string.Empty;
             try
             {
-                retValue = fileItem.__nb35b0913b14336cc9dd2c929();
+                retValue = fileItem.UndoCheckOut();
             }
             catch (System.Web.Services.Protocols.SoapException e)
             {
@@ -149,9 +149,9 @@ namespace DocumentImport
             try
             {
                 // Expansion runs with getFileFolderName false, so separators are not rewritten and
-                // the folder token is replaced with vf as it stands.
+                // the folder token is replaced with _userName as it stands.
                 convertedPassword = ExpandPlaceholders(error_messgae, false);
-                retValue = fileItem.__n36ae2ca89cc5856aeffc43a5(convertedPassword);
+                retValue = fileItem.CheckIn(convertedPassword);
             }
             catch (System.Web.Services.Protocols.SoapException e)
             {
@@ -188,7 +188,7 @@ namespace DocumentImport
             try
             {
                 convertedPassword = ExpandPlaceholders(error_messgae, false);
-                retValue = fileItem.__n778109c20e81a12f59e8cadf(convertedPassword);
+                retValue = fileItem.OverwriteCheckIn(convertedPassword);
             }
             catch (System.Web.Services.Protocols.SoapException e)
             {
@@ -225,17 +225,17 @@ namespace DocumentImport
         }
 
         /// <summary>
-        /// Returns false without any call when xw is null or xw.dor is false. An exception from the
+        /// Returns false without any call when _x64updater is null or _x64updater.CanUpdateSystemMetadata is false. An exception from the
         /// recovery call is logged and treated as failure rather than passed to the caller.
         /// </summary>
         private bool TryRecoverName(FileItem fileItem, string convertedPassword, ref string strMessage)
         {
             bool returnValue = false;
-            if (xw != null && xw.dor)
+            if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
             {
                 try
                 {
-                    returnValue = xw.avi(fileItem.GetFullUrl(), convertedPassword, ref strMessage);
+                    returnValue = _x64updater.avi(fileItem.GetFullUrl(), convertedPassword, ref strMessage);
                 }
                 catch (Exception ex)
                 {
@@ -252,7 +252,7 @@ namespace DocumentImport
 
         /// <summary>
         /// Replaces the run's path tokens in a URL template. When getFileFolderName is true, the
-        /// separator in bfd is first turned into the one in bop. The folder value vf is then
+        /// separator in bfd is first turned into the one in bop. The folder value _userName is then
         /// converted in the same way unless it already contains bop, so the whole result uses one
         /// separator style. Returns "" if any step throws, so callers cannot tell a failure from an
         /// empty template.
@@ -273,19 +273,19 @@ namespace DocumentImport
                     // text. The format follows the current culture.
                     retValue = retValue.Replace(Resources.Messages.cjp(), StartTime.ToString());
                     retValue = retValue.Replace(Resources.Messages.cjq(), StartTime.ToString());
-                    if (vf.Contains(Resources.Messages.bop()))
+                    if (_userName.Contains(Resources.Messages.bop()))
                     {
-                        retValue = retValue.Replace(Resources.Messages.cjn(), vf);
+                        retValue = retValue.Replace(Resources.Messages.cjn(), _userName);
                     }
                     else
                     {
-                        retValue = retValue.Replace(Resources.Messages.cjn(), vf.Replace(Resources.Messages.bfd(), Resources.Messages.bop()));
+                        retValue = retValue.Replace(Resources.Messages.cjn(), _userName.Replace(Resources.Messages.bfd(), Resources.Messages.bop()));
                     }
                 }
                 else
                 {
                     retValue = retValue.Replace(Resources.Messages.cjm(), ExportSubFolder);
-                    retValue = retValue.Replace(Resources.Messages.cjn(), vf);
+                    retValue = retValue.Replace(Resources.Messages.cjn(), _userName);
                     retValue = retValue.Replace(Resources.Messages.cjp(), StartTime.ToString());
                     retValue = retValue.Replace(Resources.Messages.cjq(), StartTime.ToString());
                 }
@@ -312,7 +312,7 @@ namespace DocumentImport
                 // expanded by the later Replace calls.
                 retValue = retValue.Replace(Resources.Messages.cjl(), psSource);
                 retValue = retValue.Replace(Resources.Messages.cjm(), ExportSubFolder);
-                retValue = retValue.Replace(Resources.Messages.cjn(), vf);
+                retValue = retValue.Replace(Resources.Messages.cjn(), _userName);
                 retValue = retValue.Replace(Resources.Messages.cjo(), StartTime.ToString());
                 retValue = retValue.Replace(Resources.Messages.cjp(), StartTime.ToString());
                 retValue = retValue.Replace(Resources.Messages.cjq(), StartTime.ToString());
@@ -422,29 +422,29 @@ namespace DocumentImport
         }
 
         /// <summary>
-        /// Sends a created-by and modified-by update only when xw.dor is set and xl is not null. It
+        /// Sends a created-by and modified-by update only when _x64updater.CanUpdateSystemMetadata is set and _mappingSettings is not null. It
         /// always returns true, whether or not an update was sent.
         /// </summary>
         private bool UpdateSystemUsers(FileItem fileItem, string createdBy, string modifiedBy)
         {
             bool retValue = true;
-            if (xw != null && xw.dor)
+            if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
             {
                 // This gate passes when at least one name is non-empty and differs from the doy
                 // resource value.
                 if ((!string.Equals(createdBy, Resources.Messages.doy(), StringComparison.InvariantCultureIgnoreCase) && !string.IsNullOrEmpty(createdBy)) || (!string.Equals(modifiedBy, Resources.Messages.doy(), StringComparison.InvariantCultureIgnoreCase) && !string.IsNullOrEmpty(modifiedBy)))
                 {
-                    if (xl != null)
+                    if (_mappingSettings != null)
                     {
                         sl.SPMetadataUpdateDetails updateDetails = new sl.SPMetadataUpdateDetails();
                         updateDetails.UpdateType = sl.SPMetadataUpdateType.UpdateSystemUsers;
                         // When neither import flag is set, the update still falls back to
                         // last-modified only.
-                        if (xl.MetadataSettings.ImportFileCreatedBy && xl.MetadataSettings.ImportFileModifiedBy)
+                        if (_mappingSettings.MetadataSettings.ImportFileCreatedBy && _mappingSettings.MetadataSettings.ImportFileModifiedBy)
                         {
                             updateDetails.SystemUserUpdateType = sl.SPSystemUserUpdateType.UpdateCreatedBy | sl.SPSystemUserUpdateType.UpdateLastModifiedBy;
                         }
-                        else if (xl.MetadataSettings.ImportFileCreatedBy)
+                        else if (_mappingSettings.MetadataSettings.ImportFileCreatedBy)
                         {
                             updateDetails.SystemUserUpdateType = sl.SPSystemUserUpdateType.UpdateCreatedBy;
                         }
@@ -454,7 +454,7 @@ namespace DocumentImport
                         }
                         updateDetails.CreatedBy = createdBy;
                         updateDetails.ModifiedBy = modifiedBy;
-                        xw.uc8pi(fileItem.GetFullUrl(), updateDetails, xw.doo);
+                        _x64updater.uc8pi(fileItem.GetFullUrl(), updateDetails, _x64updater.doo);
                     }
                 }
             }
@@ -886,7 +886,7 @@ namespace DocumentImport
 
         /// <summary>
         /// Returns the note for imported created and modified dates. It is added only when date
-        /// import is enabled for this item kind and xw is absent or has neither dor nor dos set.
+        /// import is enabled for this item kind and _x64updater is absent or has neither CanUpdateSystemMetadata nor CanUpdateSystemMetadataByCsom set.
         /// Otherwise it returns "". Whether the item runs under the system account chooses between
         /// chi and chj, and IncludeHeaders chooses the ending.
         /// </summary>
@@ -901,13 +901,13 @@ namespace DocumentImport
                 iFiles = IsFiles;
                 isAccnt = isSystemAccount;
 
-                if (xl != null)
+                if (_mappingSettings != null)
                 {
                     if (iFiles)
                     {
-                        if (xl.MetadataSettings.ImportFileCreatedDate || xl.MetadataSettings.ImportFileModifiedDate)
+                        if (_mappingSettings.MetadataSettings.ImportFileCreatedDate || _mappingSettings.MetadataSettings.ImportFileModifiedDate)
                         {
-                            if (xw == null || (!xw.dor && !xw.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom))
                             {
                                 if (isAccnt)
                                 {
@@ -932,9 +932,9 @@ namespace DocumentImport
                     }
                     else
                     {
-                        if (xl.MetadataSettings.ImportFolderCreatedDate || xl.MetadataSettings.ImportFolderModifiedDate)
+                        if (_mappingSettings.MetadataSettings.ImportFolderCreatedDate || _mappingSettings.MetadataSettings.ImportFolderModifiedDate)
                         {
-                            if (xw == null || (!xw.dor && !xw.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom))
                             {
                                 if (isAccnt)
                                 {
@@ -988,13 +988,13 @@ namespace DocumentImport
                 iFiles = IsFiles;
                 isAccnt = isSystemAccount;
 
-                if (xl != null)
+                if (_mappingSettings != null)
                 {
                     if (iFiles)
                     {
-                        if (xl.MetadataSettings.ImportFileCreatedBy || xl.MetadataSettings.ImportFileModifiedBy)
+                        if (_mappingSettings.MetadataSettings.ImportFileCreatedBy || _mappingSettings.MetadataSettings.ImportFileModifiedBy)
                         {
-                            if (xw == null || (!xw.dor && !xw.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom))
                             {
                                 if (isAccnt)
                                 {
@@ -1017,9 +1017,9 @@ namespace DocumentImport
                     }
                     else
                     {
-                        if (xl.MetadataSettings.ImportFolderCreatedBy || xl.MetadataSettings.ImportFolderModifiedBy)
+                        if (_mappingSettings.MetadataSettings.ImportFolderCreatedBy || _mappingSettings.MetadataSettings.ImportFolderModifiedBy)
                         {
-                            if (xw == null || (!xw.dor && !xw.dos))
+                            if (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom))
                             {
                                 if (isAccnt)
                                 {
@@ -1059,7 +1059,7 @@ namespace DocumentImport
 
         /// <summary>
         /// Returns the approval-status note when the setting is not Unspecified. If the flag from
-        /// connInfo is true, the note is added only when xw is absent or has neither dor nor dos
+        /// connInfo is true, the note is added only when _x64updater is absent or has neither CanUpdateSystemMetadata nor CanUpdateSystemMetadataByCsom
         /// set. If that flag is false, the note is always added. connInfo must not be null, or the
         /// catch returns the chb or chc fallback.
         /// </summary>
@@ -1075,12 +1075,12 @@ namespace DocumentImport
                 iFiles = IsFiles;
                 if (iFiles)
                 {
-                    if (xl != null && xl.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
+                    if (_mappingSettings != null && _mappingSettings.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
                     {
                         // When the first condition is false, the flag is known to be true inside
                         // this branch. The inner test that follows then only separates the two
                         // cases the outer OR allowed.
-                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (xw == null || (!xw.dor && !xw.dos)))
+                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom)))
                         {
                             if (connInfoTemp.__ne8c9393ff2519c6b3e0ef511())
                             {
@@ -1109,9 +1109,9 @@ namespace DocumentImport
                 }
                 else
                 {
-                    if (xl != null && xl.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
+                    if (_mappingSettings != null && _mappingSettings.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Unspecified)
                     {
-                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (xw == null || (!xw.dor && !xw.dos)))
+                        if (!connInfoTemp.__ne8c9393ff2519c6b3e0ef511() || (_x64updater == null || (!_x64updater.CanUpdateSystemMetadata && !_x64updater.CanUpdateSystemMetadataByCsom)))
                         {
                             if (connInfoTemp.__ne8c9393ff2519c6b3e0ef511())
                             {

@@ -155,7 +155,7 @@ namespace DocumentImport
 			}
 		}
 		
-		private partial class FolderUploadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.__nf0dd661e32956137fd58a1ea, TaskModels.IRequestCallback
+		private partial class FolderUploadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.IResultCollector, TaskModels.IRequestCallback
 		{
 			internal FolderUploadRequest(
 				ImportTask task,
@@ -167,7 +167,7 @@ namespace DocumentImport
 				this.task = task;
 				this.info = info;
 				this.option = option;
-				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
+				this.relativeUrl = info.GetRelativeUrl();
 				this.webUrl = info.GetWeb().GetObjectUrl();
 				this._listGuid = info.GetList().GetObjectId();
 				this.index = absoluteIndex;
@@ -241,7 +241,7 @@ namespace DocumentImport
 			
 			public void OnCollect(TaskModels.__nac89c6f4c3baaaebcfa10cd7 serverResult)
 			{
-				var list = (TaskModels.__nd9172e51a80f0712c934a77b)serverResult;
+				var list = (TaskModels.ListItemResult)serverResult;
 				bool recoverCounter = true;
 				RemoteSiteModel.FileItem item = null;
 				try
@@ -335,7 +335,7 @@ namespace DocumentImport
 			}
 		}
 				
-		private partial class FolderDownloadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.__nf0dd661e32956137fd58a1ea, TaskModels.IRequestCallback
+		private partial class FolderDownloadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.IResultCollector, TaskModels.IRequestCallback
 		{
 			internal FolderDownloadRequest(
 				ImportTask task,
@@ -347,7 +347,7 @@ namespace DocumentImport
 				this.task = task;
 				this.info = info;
 				this.option = option;
-				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
+				this.relativeUrl = info.GetRelativeUrl();
 				this.webUrl = info.GetWeb().GetObjectUrl();
 				this._listGuid = info.GetList().GetObjectId();
 				this.subItemIndex = index;
@@ -420,7 +420,7 @@ namespace DocumentImport
 			public void OnCollect(TaskModels.__nac89c6f4c3baaaebcfa10cd7 serverResult)
 			{
 				bool recoverCounter = true;
-				var list = (TaskModels.__nd9172e51a80f0712c934a77b)serverResult;
+				var list = (TaskModels.ListItemResult)serverResult;
 
 				// Proceeds only when this check is true. FolderUploadRequest.OnCollect proceeds
 				// only when it is false.

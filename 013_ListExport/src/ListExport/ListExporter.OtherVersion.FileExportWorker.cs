@@ -633,7 +633,7 @@ namespace ListExport
 
                             // The header column order set here must match the order in which
                             // WriteMetadataEntry writes its values.
-                            xe.MetadataFileWriter.FBTW2Z = columnNames;
+                            xe.MetadataFileWriter.ColumnList = columnNames;
                             xe.MetadataFileWriter.AddColumnHeaders(null);
                         }
                     }
@@ -659,7 +659,7 @@ namespace ListExport
                     // date, modified date. Then the row is committed.
                     xe.MetadataFileWriter.SetValue(xe.SourcePathColumn, sourcePath);
                     xe.MetadataFileWriter.SetValue(xe.TargetPathColumn, targetPath);
-                    xe.MetadataFileWriter.__na6d1418037554e03621158fd(null, false);
+                    xe.MetadataFileWriter.UpdateStartTag(null, false);
                     xe.MetadataFileWriter.ButXn(createdDate, false);
                     xe.MetadataFileWriter.ButXn(modifiedDate, false);
 
@@ -1019,7 +1019,7 @@ namespace ListExport
                                 // servers deliver separate fields and a property dictionary.
                                 if ((int)ExportConfig.GetWeb().GetObjectVersion().GetServerFamily() < (int)ServerVersion.SPServerVersion2010)
                                 {
-                                    exportItem = ExportConfig.FFk8VZ((XmlNode)itemResult.yOvfbZ());
+                                    exportItem = ExportConfig.GetFile((XmlNode)itemResult.yOvfbZ());
                                 }
                                 else
                                 {

@@ -308,9 +308,9 @@ namespace ListExport
                     result = true;
                 }
 
-                if (folderProperty.__n1fd7df15d30aa2581820c364() != null)
+                if (folderProperty.GetContentType() != null)
                 {
-                    FolderPath = folderProperty.__n1fd7df15d30aa2581820c364().Id;
+                    FolderPath = folderProperty.GetContentType().Id;
                 }
                 // The target folder is named after the folder itself, under the path where the
                 // generated XML is written.
@@ -640,7 +640,7 @@ namespace ListExport
                 ParentItemId = folderProperty.GetList().BYp5WZ();
                 RelativeUrl2 = folderProperty.GetList().GetServerRelativePath();
                 FolderDepth = CountPathDepth(RelativePath);
-                RelativePath = folderProperty.__n67ac09b0dd1dbc46bcbe3dee();
+                RelativePath = folderProperty.GetRelativeUrl();
                 FolderContentType = folderProperty.wnHs5Z();
                 FolderDescription = folderProperty.__nfbb4381c5839b645d20d1643();
             }
@@ -861,7 +861,7 @@ namespace ListExport
                     + ExportStrings.bpq()
                     + dtVal.ToString(ExportStrings.bps())
                     + ExportStrings.bpt();
-                CultureInfo CI = new CultureInfo(listitemProperties.GetList().__n1d5807abc8184973b577bed1(), false);
+                CultureInfo CI = new CultureInfo(listitemProperties.GetList().GetLocaleId(), false);
                 // When the rebuilt text does not parse, dtVal keeps the first parse.
                 DateTime dtParsed;
                 if (DateTime.TryParse(strDateTime, CI, DateTimeStyles.AssumeUniversal, out dtParsed))

@@ -57,8 +57,8 @@ namespace ListExport
             }
         }
 
-        private class SearchCollector : __nb4d7df16034c50d179745818.IIPHnZ, ExportRequests.dgJFgZ, 
-            ExportRequests.__nf0dd661e32956137fd58a1ea, ExportRequests.IRequestCallback
+        private class SearchCollector : __nb4d7df16034c50d179745818.ISearchRequest, ExportRequests.IUrlRequest, 
+            ExportRequests.IResultCollector, ExportRequests.IRequestCallback
         {
             private ListExporter owner;
             private string url;
@@ -109,8 +109,8 @@ namespace ListExport
                     // for the AutoQuery request type.
                     if (owner.IsBufferingEnabled)
                     {
-                        Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.acf(), a.ExportStrings.acg(), searchResult.BYp5WZ(), searchResult.__n96721c4975aac70a023ed9e8(), searchResult.__nc946250ae964604b0d3a5acf().ToString(), searchResult.Modified().ToString());
-                        sink.DispatchSearchResult(searchResult.BYp5WZ(), searchResult.__n96721c4975aac70a023ed9e8(), searchResult.__nc946250ae964604b0d3a5acf().ToString(), searchResult.Modified().ToString());
+                        Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.acf(), a.ExportStrings.acg(), searchResult.BYp5WZ(), searchResult.Path(), searchResult.Created().ToString(), searchResult.Modified().ToString());
+                        sink.DispatchSearchResult(searchResult.BYp5WZ(), searchResult.Path(), searchResult.Created().ToString(), searchResult.Modified().ToString());
                     }
                     else
                     {

@@ -132,7 +132,7 @@ namespace ListExport
                         {
                             if (ruleField == a.ExportStrings.ags())
                             {
-                                if (string.Equals(c.u.JxbTfZ(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(c.u.ParseRule(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
@@ -198,9 +198,9 @@ namespace ListExport
                             }
                             continue;
                         }
-                        // When JxbTfZ returns the ahk value, the comparison is negated. Otherwise
+                        // When ParseRule returns the ahk value, the comparison is negated. Otherwise
                         // a plain equality test on BYp5WZ decides the rule.
-                        if (string.Equals(c.u.JxbTfZ(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
+                        if (string.Equals(c.u.ParseRule(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
                             if (string.Equals(ruleOperator, a.ExportStrings.Ι(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                             {
@@ -410,7 +410,7 @@ namespace ListExport
                         {
                             if (ruleField == a.ExportStrings.ags())
                             {
-                                if (string.Equals(c.u.JxbTfZ(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(c.u.ParseRule(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
@@ -470,7 +470,7 @@ namespace ListExport
                             }
                             continue;
                         }
-                        if (string.Equals(c.u.JxbTfZ(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
+                        if (string.Equals(c.u.ParseRule(ref displayRule, closeIndex, openIndex, ref ruleValue, ref ruleOperator, ref ruleCondition), a.ExportStrings.ahk(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
                             if (string.Equals(ruleOperator, a.ExportStrings.Ι(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                             {
@@ -654,7 +654,7 @@ namespace ListExport
                                 listColumns = currentList.GetListFields();
                                 // These static fields on NameNormalizer are overwritten for each
                                 // list, so they always refer to the list currently being exported.
-                                c.NameNormalizer.jYmgP = currentList.b3xyB();
+                                c.NameNormalizer.TimeOffsetMinutes = currentList.b3xyB();
                                 c.NameNormalizer.bwv = currentList.__n44743630dc4ac83e8f128480();
                                 // This sets a shared option to true while each list is exported.
                                 // The previous value is restored afterwards, so sites visited

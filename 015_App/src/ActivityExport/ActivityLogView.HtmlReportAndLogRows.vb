@@ -9,7 +9,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
     Private activityFileHtml As StringBuilder
 
 #Region "Import Progress Updation"
-    Private Sub OnStatusUpdated(ByVal sender As Object, ByVal e As WizardViews.ProcessStatusArgs) Handles processStatusUpdater1.__na510923f81d48a3387b7df243
+    Private Sub OnStatusUpdated(ByVal sender As Object, ByVal e As WizardViews.ProcessStatusArgs) Handles processStatusUpdater1.TaskCompleted
         processStatusUpdater1.__nf0af8cc65dc0498c2851cd99(False)
         ' The status text is compared against two resource strings. A value matching neither
         ' leaves only the call above in effect.
@@ -17,14 +17,14 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Case StringResources.cqe()
                 ' CType throws InvalidCastException if the payload is not this type. This handler
                 ' has no Catch, so the exception leaves the event.
-                StartExport(CType(e.Argument, TreeGridControls.__n6dba1da4e26fd197616d7f1f))
+                StartExport(CType(e.Argument, TreeGridControls.GridRow))
             Case StringResources.cqf()
                 processStatusUpdater1.SetMarqueeStyle(True)
                 processStatusUpdater1.ShowStatusText(StringResources.cqd(), 100)
         End Select
     End Sub
 
-    Private Sub StartExport(ByVal _solution As TreeGridControls.__n6dba1da4e26fd197616d7f1f)
+    Private Sub StartExport(ByVal _solution As TreeGridControls.GridRow)
         ' The five-argument overload stores only the sourceTree target, so this writer routes root
         ' rows only.
         Dim pageProcessor = New GridRowWriter(Me, _solution, StringResources.cqd(), True, True)
@@ -394,7 +394,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Me.mProcessText = _processText
         End Sub
 
-        Public Sub New(ByVal _solution As ActivityLogView, ByVal processTreeGrid As TreeGridControls.__ne74484febcf386fcc59cd9a1, ByVal _processText As String, ByVal isTreeView As Boolean)
+        Public Sub New(ByVal _solution As ActivityLogView, ByVal processTreeGrid As TreeGridControls.ContentTree, ByVal _processText As String, ByVal isTreeView As Boolean)
             Me.solution = _solution
             Me.gridTree = processTreeGrid
             ' With autosizing off, the grid does not re-measure row heights as rows are added.
@@ -406,7 +406,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         ''' This overload sets only solution, sourceTree and the process text; grid and gridTree
         ''' stay Nothing. AddRow and AddTreeRootRow need an instance built by another constructor.
         ''' </summary>
-        Public Sub New(ByVal _solution As ActivityLogView, ByVal treeGridSolution As TreeGridControls.__n6dba1da4e26fd197616d7f1f, ByVal _processText As String, ByVal isTree As Boolean, ByVal istree1 As Boolean)
+        Public Sub New(ByVal _solution As ActivityLogView, ByVal treeGridSolution As TreeGridControls.GridRow, ByVal _processText As String, ByVal isTree As Boolean, ByVal istree1 As Boolean)
             Me.solution = _solution
             Me.sourceTree = treeGridSolution
             Me.mProcessText = _processText
@@ -418,10 +418,10 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         Private grid As DataGridView = Nothing
 
         'Export treeview
-        Private gridTree As TreeGridControls.__ne74484febcf386fcc59cd9a1 = Nothing
+        Private gridTree As TreeGridControls.ContentTree = Nothing
 
         'Treegrid variable
-        Private sourceTree As TreeGridControls.__n6dba1da4e26fd197616d7f1f = Nothing
+        Private sourceTree As TreeGridControls.GridRow = Nothing
 
         Private rowCount As Long
 #End Region

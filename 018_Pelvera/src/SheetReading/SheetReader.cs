@@ -35,7 +35,7 @@ namespace SheetReading {
 					}
 					System.Data.DataTable tempDataTable = fieldContent.ContentTable;
 					Contracts.ReaderOptions reader = new Contracts.ReaderOptions();
-					SheetReaders.TableFileReader.XufqjZ(fieldContent.FileName, reader.GetListDelimiter(), ref tempDataTable, ref strMessage);
+					SheetReaders.TableFileReader.GetCSVMetadataTable(fieldContent.FileName, reader.GetListDelimiter(), ref tempDataTable, ref strMessage);
 					fieldContent.ContentTable = tempDataTable;
 					// Accepting changes marks the loaded rows Unchanged, so a later delete leaves
 					// an original version that AddRow can read.
@@ -44,7 +44,7 @@ namespace SheetReading {
 						fieldContent.ContentTable.Columns[App.Migration.Strings.ªњ()].AutoIncrement = false;
 					}
 				} else {
-					fieldContent.ContentTable = SheetReaders.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, sheetName, ref strMessage);
+					fieldContent.ContentTable = SheetReaders.WorkbookReader.GetExtractedMetadataTable(fieldContent.FileName, sheetName, ref strMessage);
 				}
 				isError = true;
 			} catch(System.Exception exp) {
@@ -81,7 +81,7 @@ namespace SheetReading {
 					if(startIndex == 0) {
 						count++;
 					}
-					fieldContent.ContentTable = SheetReaders.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, fieldContent.SheetName, startIndex + 1, count, ref strMessage);
+					fieldContent.ContentTable = SheetReaders.WorkbookReader.GetExtractedMetadataTable(fieldContent.FileName, fieldContent.SheetName, startIndex + 1, count, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 					isError = true;
@@ -89,7 +89,7 @@ namespace SheetReading {
 			} else {
 				try {
 					string fileNameTemp = fieldContent.FileName;
-                    fieldContent.ContentTable = SheetReaders.TableFileReader.XufqjZ(fileNameTemp, reader.GetListDelimiter(), startIndex + 1, count, ref strMessage);
+                    fieldContent.ContentTable = SheetReaders.TableFileReader.GetCSVMetadataTable(fileNameTemp, reader.GetListDelimiter(), startIndex + 1, count, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
 					isError = true;
@@ -117,7 +117,7 @@ namespace SheetReading {
 					isError = true;
 				} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 					try {
-						fieldContent.ContentTable = fieldContent.OpenXMLReader.__na6ef1e51e6f1236497c60285(1);
+						fieldContent.ContentTable = fieldContent.OpenXMLReader.GetExtractedMetadataTable(1);
 					} catch(System.Exception exp) {
 						Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 						isError = true;
@@ -125,7 +125,7 @@ namespace SheetReading {
 				} else {
 					try {
 						string fileNameTemp = fieldContent.FileName;
-						fieldContent.ContentTable = fieldContent.Reader.XufqjZ(fileNameTemp,reader.GetListDelimiter(), 0, ref strMessage);
+						fieldContent.ContentTable = fieldContent.Reader.GetCSVMetadataTable(fileNameTemp,reader.GetListDelimiter(), 0, ref strMessage);
 					} catch(System.Exception exp) {
 						Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
 						isError = true;
@@ -137,10 +137,10 @@ namespace SheetReading {
 			// type must be set.
 			if(fieldContent.FileName.EndsWith(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 				fieldContent.ContentTable.Rows.Clear();
-				fieldContent.ContentTable = fieldContent.OpenXMLReader.__na6ef1e51e6f1236497c60285(startIndex + 1);
+				fieldContent.ContentTable = fieldContent.OpenXMLReader.GetExtractedMetadataTable(startIndex + 1);
 			} else {
 				fieldContent.ContentTable.Rows.Clear();
-				fieldContent.ContentTable = fieldContent.Reader.XufqjZ(fieldContent.FileName,reader.GetListDelimiter(), startIndex + 1, ref strMessage);
+				fieldContent.ContentTable = fieldContent.Reader.GetCSVMetadataTable(fieldContent.FileName,reader.GetListDelimiter(), startIndex + 1, ref strMessage);
 			}
 			if(isError) {
 				throw new System.Exception(strMessage);
@@ -169,7 +169,7 @@ namespace SheetReading {
 				}
 			} else {
 				try {
-					count = SheetReaders.TableFileReader.__n8810e84ff28171d30e6db192(fieldContent.FileName, ref strMessage);
+					count = SheetReaders.TableFileReader.GetFileLinesCount(fieldContent.FileName, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªғ(), exp.Message);
 					isError = true;

@@ -306,36 +306,36 @@ Partial Public Class ActivityLogExporter
 
             Case ResourceStrings.PendingRecommendations()
 
-                Dim bnl As New GridLoader(Me, _
+                Dim loader As New GridLoader(Me, _
                     CType(bnlPendingRecommendation.ContentView, DataGridView), _
                     ResourceStrings.PendingRecommendationsFilter())
-                RunExport(bnl)
+                RunExport(loader)
 
             Case ResourceStrings.AuditedResults()
 
-                Dim bnl As New GridLoader(Me, _
+                Dim loader As New GridLoader(Me, _
                     CType(bnlAuditedResult.ContentView, DataGridView), _
                     ResourceStrings.AuditedResultsFilter())
                 ' Flags go in the order errors, warnings, ignored, success, which is not the order
                 ' the buttons are declared in. Keep this call in step with the WriteDataRows
                 ' parameter order.
-                WriteDataRows(bnl, btnShowErrors.Checked, btnShowWarnings.Checked, btnShowIgnored.Checked, btnShowSuccess.Checked)
+                WriteDataRows(loader, btnShowErrors.Checked, btnShowWarnings.Checked, btnShowIgnored.Checked, btnShowSuccess.Checked)
 
             Case ResourceStrings.Files()
 
-                Dim bnl As New GridLoader(Me, _
+                Dim loader As New GridLoader(Me, _
                     CType(bnlFiles.ContentView, DataGridView), _
                     ResourceStrings.FilesFilter())
                 ' Only the warnings and errors buttons are read, and warnings comes first here,
                 ' the reverse of the WriteDataRows call above.
-                FillFilteredReport(bnl, btnShowWarningsFiles.Checked, btnShowErrorsFiles.Checked)
+                FillFilteredReport(loader, btnShowWarningsFiles.Checked, btnShowErrorsFiles.Checked)
 
             Case ResourceStrings.Result()
 
-                Dim bnl As New GridLoader(Me, _
+                Dim loader As New GridLoader(Me, _
                     CType(bnlResultFilter.ContentView, DataGridView), _
                     ResourceStrings.ResultFilter())
-                FillRecentReport(bnl)
+                FillRecentReport(loader)
 
             Case ResourceStrings.Details()
                 LoadLog()
@@ -373,8 +373,8 @@ Partial Public Class ActivityLogExporter
         UpdateHost.OnProcessStatusUpdate(ResourceStrings.LoadingConsoleLog(), 0)
         ' The path is joined by plain concatenation, so ActivityLogPath and the resource name
         ' between them must supply the directory separator.
-        Dim bln As New TaskReportRenderer(TaskName, TaskType, CType(bnlDetails.ContentView, WebBrowser), ActivityLogPath & ResourceStrings.AuditedResultsDetailsXML())
-        bln.Load()
+        Dim taskSummary As New TaskReportRenderer(TaskName, TaskType, CType(bnlDetails.ContentView, WebBrowser), ActivityLogPath & ResourceStrings.AuditedResultsDetailsXML())
+        taskSummary.Load()
         UpdateHost.OnProcessStatusUpdate(ResourceStrings.LoadingConsoleLog(), 100)
     End Sub
 

@@ -12,10 +12,10 @@ namespace ListUpdaterEngine
 {
     using FolderItem = RemoteSiteModel.LibraryFolder;
     using FieldDefinition = RemoteSiteModel.RemoteListField;
-    using DocumentItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
-    using ContentItem = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
-    using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
-    using LoginNameParser = __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca;
+    using DocumentItem = RemoteSiteModel.DocumentRecord;
+    using ContentItem = RemoteSiteModel.ExportItem;
+    using ContentTypeDefinition = RemoteSiteModel.ContentTypeInfo;
+    using LoginNameParser = __nd696e69bc17857f94b8e2375.NTFSAttributeReader;
     using JobExecutorAllList = d;
     using IJobExecution = __nd696e69bc17857f94b8e2375.C0mct;
 
@@ -69,7 +69,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ey);
                             if (userID <= 0)
                             {
-                                errorMessage = u.ajv() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.fa);
+                                errorMessage = u.ajv() + TextUtilities.FilterQuoter.Quotes((object)this.fa);
                                 break;
                             }
                             break;
@@ -91,7 +91,7 @@ namespace ListUpdaterEngine
                                 userID = Convert.ToInt32(this.ey);
                                 if (userID <= 0)
                                 {
-                                    errorMessage = u.ajv() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.fa);
+                                    errorMessage = u.ajv() + TextUtilities.FilterQuoter.Quotes((object)this.fa);
                                     break;
                                 }
                                 break;
@@ -104,9 +104,9 @@ namespace ListUpdaterEngine
                     // The account captured here, before any fallback, is the one the user and
                     // domain mappings below match against.
                     sourceUser = this.fa;
-                    // Fallbacks run only when there is an error, dv exists, and ZLQ3L equals
+                    // Fallbacks run only when there is an error, dv exists, and _taskType equals
                     // u.ua(). If any of these fails, the error stays as it is.
-                    if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this.ZLQ3L != u.ua()))
+                    if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this._taskType != u.ua()))
                     {
                         // Comparing against u.aiv() is treated as "no alternate configured". In
                         // that case only the u.ajl() note is appended, errorMessage stays
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ey);
                             if (userID <= 0)
                             {
-                                alternateUserError = u.ajy() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.dv.MetadataSettings.AlternateFolderCreatedBy);
+                                alternateUserError = u.ajy() + TextUtilities.FilterQuoter.Quotes((object)this.dv.MetadataSettings.AlternateFolderCreatedBy);
                             }
                             // When the alternate account resolves, eg is set so the user and
                             // domain mappings are skipped. The original error text is kept, with
@@ -227,7 +227,7 @@ namespace ListUpdaterEngine
                         {
                             // The value written is er, not ey or userID. The resolved ID is used
                             // only to decide whether to write.
-                            folder.__n0e1977c003de40bf4804af25().StageMetadataValue(createdByField, this.er);
+                            folder.GetListItems().StageMetadataValue(createdByField, this.er);
                         }
                     }
                 }
@@ -251,7 +251,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
+                                errorMessage = u.akc() + TextUtilities.FilterQuoter.Quotes((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -270,7 +270,7 @@ namespace ListUpdaterEngine
                                 userID = Convert.ToInt32(this.ez);
                                 if (userID <= 0)
                                 {
-                                    errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
+                                    errorMessage = u.akc() + TextUtilities.FilterQuoter.Quotes((object)this.modifiedByAccount);
                                     break;
                                 }
                                 break;
@@ -282,7 +282,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.modifiedByAccount);
+                                errorMessage = u.akc() + TextUtilities.FilterQuoter.Quotes((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -291,7 +291,7 @@ namespace ListUpdaterEngine
                             break;
                     }
                     sourceUser = this.modifiedByAccount;
-                    if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this.ZLQ3L != u.ua()))
+                    if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this._taskType != u.ua()))
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -299,7 +299,7 @@ namespace ListUpdaterEngine
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                alternateUserError = u.ake() + TextUtilities.__nf9f807550aebec68990221df.Quotes((object)this.dv.MetadataSettings.AlternateFolderModifiedBy);
+                                alternateUserError = u.ake() + TextUtilities.FilterQuoter.Quotes((object)this.dv.MetadataSettings.AlternateFolderModifiedBy);
                             }
                             if (string.IsNullOrEmpty(alternateUserError))
                             {
@@ -381,7 +381,7 @@ namespace ListUpdaterEngine
                         {
                             // Writes es, then returns. This is the last step, so the return only
                             // skips the end of the method.
-                            folder.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedByField, this.es);
+                            folder.GetListItems().StageMetadataValue(modifiedByField, this.es);
                             return;
                         }
                     }
@@ -415,7 +415,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    isContentTypeField = this.fw.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName());
+                    isContentTypeField = this.fw.FieldNames.Contains(field.GetInternalName());
                 }
                 bool choiceValuesHandled = false;
                 // For choice-type fields already tracked in fp.awe, each new non-blank value from
@@ -426,7 +426,7 @@ namespace ListUpdaterEngine
                     if (this.fp.awe.ContainsKey(field))
                     {
                         StringCollection knownValues = this.fp.awe[field];
-                        foreach (string value in TextUtilities.__n66bd94bb5555c071efd6c080.disuv(choiceValues))
+                        foreach (string value in TextUtilities.FieldNameEncoder.disuv(choiceValues))
                         {
                             if (!(string.IsNullOrEmpty(value.Trim()) || this.ContainsIgnoringCase(knownValues, value)))
                             {
@@ -645,7 +645,7 @@ namespace ListUpdaterEngine
                 }
                 // Fallback to the alternate content type, under the same conditions as the user
                 // fallback.
-                if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this.ZLQ3L != u.ua()))
+                if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this._taskType != u.ua()))
                 {
                     if (!string.Equals(this.dv.MetadataSettings.AlternateFileContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                     {
@@ -731,7 +731,7 @@ namespace ListUpdaterEngine
                             this.fd = u.ajh() + this.fl.Metadata.FolderContentTypeOption.ToString() + u.aji();
                             break;
                     }
-                    if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this.ZLQ3L != u.ua()))
+                    if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this._taskType != u.ua()))
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -792,7 +792,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                     }
-                    if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this.ZLQ3L != u.ua()))
+                    if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this._taskType != u.ua()))
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFileContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -871,7 +871,7 @@ namespace ListUpdaterEngine
                         this.fd = u.ajh() + this.fl.Metadata.FolderContentTypeOption.ToString() + u.aji();
                         break;
                 }
-                if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this.ZLQ3L != u.ua()))
+                if (!(string.IsNullOrEmpty(this.fd) || this.dv == null || this._taskType != u.ua()))
                 {
                     if (!string.Equals(this.dv.MetadataSettings.AlternateFolderContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                     {

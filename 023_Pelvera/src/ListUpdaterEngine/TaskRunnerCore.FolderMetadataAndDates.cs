@@ -25,7 +25,7 @@ namespace ListUpdaterEngine
 			array = AfjeB(e.GetFullUrl());
 			// Both branches pick the row the same way; only this branch also passes the row to
 			// CopySourceRow before kp runs.
-			if (ZLQ3L == b.y.aec())
+			if (_taskType == b.y.aec())
 			{
 				if (array != null && array.Length != 0)
 				{
@@ -57,16 +57,16 @@ namespace ListUpdaterEngine
 			kq(e);
 			// For a delete action none of the metadata is applied; only the row lookup, kp and kq
 			// run.
-			if (gz != ItemActionOptions.Delete)
+			if (_action != ItemActionOptions.Delete)
 			{
-				if (gn.GetTaskType() == b.y.Ћ())
+				if (_taskSettings.GetTaskType() == b.y.Ћ())
 				{
 					Hd6Am(e);
 				}
 				else if (hd != null)
 				{
-					gn.Metadata.FolderContentTypeOption = hd.MetadataSettings.FolderContentTypeOption;
-					gn.Metadata.FolderContentType = hd.MetadataSettings.FolderContentType;
+					_taskSettings.Metadata.FolderContentTypeOption = hd.MetadataSettings.FolderContentTypeOption;
+					_taskSettings.Metadata.FolderContentType = hd.MetadataSettings.FolderContentType;
 					Hd6Am(e);
 				}
 				if (hi && it != null)
@@ -76,34 +76,34 @@ namespace ListUpdaterEngine
 					MetadataValidationMessage = lf(MetadataValidationMessage, value);
 					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					ApplyFolderDateMetadata(e);
 				}
 				else if (hd != null)
 				{
-					gn.Metadata.ImportFolderCreatedDate = hd.MetadataSettings.ImportFolderCreatedDate;
-					gn.Metadata.FolderCreatedDateOptions = hd.MetadataSettings.FolderCreatedDateOptions;
-					gn.Metadata.FolderCreatedDate = hd.MetadataSettings.FolderCreatedDate;
-					gn.Metadata.ImportFolderModifiedDate = hd.MetadataSettings.ImportFolderModifiedDate;
-					gn.Metadata.FolderModifiedDateOptions = hd.MetadataSettings.FolderModifiedDateOptions;
-					gn.Metadata.FolderModifiedDate = hd.MetadataSettings.FolderModifiedDate;
+					_taskSettings.Metadata.ImportFolderCreatedDate = hd.MetadataSettings.ImportFolderCreatedDate;
+					_taskSettings.Metadata.FolderCreatedDateOptions = hd.MetadataSettings.FolderCreatedDateOptions;
+					_taskSettings.Metadata.FolderCreatedDate = hd.MetadataSettings.FolderCreatedDate;
+					_taskSettings.Metadata.ImportFolderModifiedDate = hd.MetadataSettings.ImportFolderModifiedDate;
+					_taskSettings.Metadata.FolderModifiedDateOptions = hd.MetadataSettings.FolderModifiedDateOptions;
+					_taskSettings.Metadata.FolderModifiedDate = hd.MetadataSettings.FolderModifiedDate;
 					ApplyFolderDateMetadata(e);
 				}
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					mq(e);
 				}
 				else if (hd != null)
 				{
-					gn.Metadata.ImportFolderCreatedBy = hd.MetadataSettings.ImportFolderCreatedBy;
-					gn.Metadata.FolderCreatedByOptions = hd.MetadataSettings.FolderCreatedByOptions;
-					gn.Metadata.FolderCreatedBy = hd.MetadataSettings.FolderCreatedBy;
+					_taskSettings.Metadata.ImportFolderCreatedBy = hd.MetadataSettings.ImportFolderCreatedBy;
+					_taskSettings.Metadata.FolderCreatedByOptions = hd.MetadataSettings.FolderCreatedByOptions;
+					_taskSettings.Metadata.FolderCreatedBy = hd.MetadataSettings.FolderCreatedBy;
 					// The folder modified-by import flag is taken from the folder setting
 					// ImportFolderModifiedBy.
-					gn.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFolderModifiedBy;
-					gn.Metadata.FolderModifiedByOptions = hd.MetadataSettings.FolderModifiedByOptions;
-					gn.Metadata.FolderModifiedBy = hd.MetadataSettings.FolderModifiedBy;
+					_taskSettings.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFolderModifiedBy;
+					_taskSettings.Metadata.FolderModifiedByOptions = hd.MetadataSettings.FolderModifiedByOptions;
+					_taskSettings.Metadata.FolderModifiedBy = hd.MetadataSettings.FolderModifiedBy;
 					mq(e);
 				}
 				// Approval state is reset per item so a message or warning from the previous item
@@ -111,17 +111,17 @@ namespace ListUpdaterEngine
 				approvalStatusError = "";
 				hn = false;
 				qsvqbZ = false;
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
-					approvalStatusError = na(true, gr);
+					approvalStatusError = na(true, _destinationList);
 				}
 				else if (hd != null)
 				{
-					approvalStatusError = na(true, gr);
-					gn.Metadata.FolderContentApprovalStatus = hd.MetadataSettings.FolderContentApprovalStatus;
-					gn.Metadata.FolderContentApprovalStatusColumnName = hd.MetadataSettings.FolderContentApprovalStatusColumnName;
-					gn.Metadata.FolderApproverCommentsOption = hd.MetadataSettings.FolderApproverCommentsOption;
-					gn.Metadata.FolderContentApprovalStatusComment = hd.MetadataSettings.FolderContentApprovalStatusComment;
+					approvalStatusError = na(true, _destinationList);
+					_taskSettings.Metadata.FolderContentApprovalStatus = hd.MetadataSettings.FolderContentApprovalStatus;
+					_taskSettings.Metadata.FolderContentApprovalStatusColumnName = hd.MetadataSettings.FolderContentApprovalStatusColumnName;
+					_taskSettings.Metadata.FolderApproverCommentsOption = hd.MetadataSettings.FolderApproverCommentsOption;
+					_taskSettings.Metadata.FolderContentApprovalStatusComment = hd.MetadataSettings.FolderContentApprovalStatusComment;
 				}
 				try
 				{
@@ -129,7 +129,7 @@ namespace ListUpdaterEngine
 					// reported as a warning and the status switch is skipped.
 					if (approvalStatusError == "")
 					{
-						switch (gn.Metadata.FolderContentApprovalStatus)
+						switch (_taskSettings.Metadata.FolderContentApprovalStatus)
 						{
 						case MetadataContentApprovalStatusOptions.Pending:
 							approvalStatusError = "";
@@ -141,40 +141,40 @@ namespace ListUpdaterEngine
 						case MetadataContentApprovalStatusOptions.MatchingValues:
 							if (array != null && array.Length != 0)
 							{
-								if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderContentApprovalStatusColumnName))
+								if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderContentApprovalStatusColumnName))
 								{
-									approvalStatusError = mv(array[0][gn.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
+									approvalStatusError = mv(array[0][_taskSettings.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
 								}
 								else
 								{
-									approvalStatusError = b.y.aek() + gn.Metadata.FolderContentApprovalStatusColumnName + b.y.ael();
+									approvalStatusError = b.y.aek() + _taskSettings.Metadata.FolderContentApprovalStatusColumnName + b.y.ael();
 								}
 								iv = "";
 							}
 							break;
 						default:
 							approvalStatusError = "";
-							iu = gn.Metadata.FolderContentApprovalStatus;
+							iu = _taskSettings.Metadata.FolderContentApprovalStatus;
 							iv = "";
 							break;
 						}
 						// Comments are only set for non-pending statuses; Pending has already
 						// cleared iv.
-						if (gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Pending)
+						if (_taskSettings.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Pending)
 						{
-							switch (gn.Metadata.FolderApproverCommentsOption)
+							switch (_taskSettings.Metadata.FolderApproverCommentsOption)
 							{
 							case MetadataApproverCommentOptions.DoNotUpdate:
 								iv = "";
 								break;
 							case MetadataApproverCommentOptions.MatchingColumn:
-								if (array != null && array.Length != 0 && ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderContentApprovalStatusComment))
+								if (array != null && array.Length != 0 && ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderContentApprovalStatusComment))
 								{
-									iv = array[0][gn.Metadata.FolderContentApprovalStatusComment].ToString();
+									iv = array[0][_taskSettings.Metadata.FolderContentApprovalStatusComment].ToString();
 								}
 								break;
 							default:
-								iv = nb(gn.Metadata.FolderContentApprovalStatusComment, true);
+								iv = nb(_taskSettings.Metadata.FolderContentApprovalStatusComment, true);
 								break;
 							}
 						}
@@ -197,7 +197,7 @@ namespace ListUpdaterEngine
 							else
 							{
 								hn = true;
-								if (gr.__n1c5b1d8e326d96069b1abf1a())
+								if (_destinationList.__n1c5b1d8e326d96069b1abf1a())
 								{
 									approvalStatusError = b.y.agu();
 								}
@@ -286,13 +286,13 @@ namespace ListUpdaterEngine
 			{
 				if (gu != null)
 				{
-					foreach (RemoteSiteModel.RemoteListField value in (CollectionBase)gr.GetListFields())
+					foreach (RemoteSiteModel.RemoteListField value in (CollectionBase)_destinationList.GetListFields())
 					{
 						// An attribute counts as missing only if it is required, belongs to gu's
-						// set, has no default, is not already mapped in gs.bbn and its value on
+						// set, has no default, is not already mapped in _listCache.bbn and its value on
 						// the item is empty. Each missing attribute sets hh, which makes mt reject
 						// the item.
-						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.GetInternalName()) && value.GetDefaultValue() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.GetInternalName()))
+						if (value != null && value.q4CKF() && gu.FieldNames.Contains(value.GetInternalName()) && value.GetDefaultValue() == string.Empty && !_listCache.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.GetInternalName()))
 						{
 							hh = true;
 							if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))
@@ -356,10 +356,10 @@ namespace ListUpdaterEngine
 			{
 				if (umLokZ)
 				{
-					metadataRuleValidationResult = kr(out text);
+					metadataRuleValidationResult = ValidateMetadataRule(out text);
 					if (metadataRuleValidationResult == MetadataRuleValidationResult.Satisfied)
 					{
-						if ((ZLQ3L == b.y.Ћ() && gz == ItemActionOptions.Delete) ? gn.DeleteRuleSettings.ImportIfRuleSatisfied : gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+						if ((_taskType == b.y.Ћ() && _action == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
 						{
 							hf = true;
 						}
@@ -368,21 +368,21 @@ namespace ListUpdaterEngine
 					{
 						// In this mode a failed delete rule is judged by the delete settings; in
 						// every other case the update settings decide.
-						if (ZLQ3L == b.y.Ћ())
+						if (_taskType == b.y.Ћ())
 						{
-							if (gz == ItemActionOptions.Delete)
+							if (_action == ItemActionOptions.Delete)
 							{
-								if (!gn.DeleteRuleSettings.ImportIfRuleSatisfied)
+								if (!_taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
 								{
 									hf = true;
 								}
 							}
-							else if (!gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+							else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
 							{
 								hf = true;
 							}
 						}
-						else if (!gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+						else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
 						{
 							hf = true;
 						}
@@ -408,20 +408,20 @@ namespace ListUpdaterEngine
 					// -704 marks an error while evaluating the rule; 20 marks an item skipped
 					// because its rule was not met, and that case increments jw.
 					ResultNumber = -704;
-					jl = b.y.agh();
+					_actionStatus = b.y.agh();
 					if (umLokZ)
 					{
 						ResultRemarks = text;
 					}
 					else
 					{
-						ResultRemarks = gv;
+						ResultRemarks = _prepareInternalRuleError;
 					}
 				}
 				else
 				{
 					ResultNumber = 20;
-					jl = b.y.agi();
+					_actionStatus = b.y.agi();
 					jw++;
 				}
 			}
@@ -464,20 +464,20 @@ namespace ListUpdaterEngine
 			if (!hf || HasBlockingWarnings)
 			{
 				WriteItemResult();
-				eaBt();
+				UpdateImportProcessUI();
 				return false;
 			}
-			// A missing required value overrides any earlier status with -800, increments ju and
+			// A missing required value overrides any earlier status with -800, increments _fileErrors and
 			// clears errorDetails.
 			if (hh)
 			{
-				ju++;
+				_fileErrors++;
 				ResultNumber = -800;
-				jl = b.y.agm();
+				_actionStatus = b.y.agm();
 				ResultRemarks = b.y.agn();
 				errorDetails = string.Empty;
 				WriteItemResult();
-				eaBt();
+				UpdateImportProcessUI();
 				return false;
 			}
 			return true;
@@ -506,7 +506,7 @@ namespace ListUpdaterEngine
 						result += b.y.aga();
 					}
 					text = b.y.agb() + by;
-					e.__n1c6492379ec0332392778fe9(h.GetInternalName(), text);
+					e.SetPropertyValue(h.GetInternalName(), text);
 				}
 				else
 				{
@@ -516,7 +516,7 @@ namespace ListUpdaterEngine
 						// For the listed types the date kind is marked Local before conversion.
 						if (arg == b.y.agc() || arg == b.y.agd() || arg == b.y.age())
 						{
-							e.__na8e3d726f580eb7071e9ef5a(h.GetInternalName(), DateTimeKind.Local);
+							e.SetSpecialFieldValue(h.GetInternalName(), DateTimeKind.Local);
 						}
 						else if (arg == b.y.agf())
 						{
@@ -542,7 +542,7 @@ namespace ListUpdaterEngine
 		/// </summary>
 		private void ApplyFolderDateMetadata(RemoteSiteModel.LibraryFolder e)
 		{
-			if (gn.Metadata.ImportFolderCreatedDate)
+			if (_taskSettings.Metadata.ImportFolderCreatedDate)
 			{
 				string text = "";
 				string text2 = "";
@@ -552,16 +552,16 @@ namespace ListUpdaterEngine
 				text2 = CheckServiceStatusForSystemDate(false, true);
 				if (string.IsNullOrEmpty(text2))
 				{
-					switch (gn.Metadata.FolderCreatedDateOptions)
+					switch (_taskSettings.Metadata.FolderCreatedDateOptions)
 					{
 					case MetadataSystemDateUpdateOptions.CurrentDate:
-						qPBhn = DateTime.Now;
+						_folderTimeCreated = DateTime.Now;
 						break;
 					case MetadataSystemDateUpdateOptions.SpecifyDateValue:
-						qPBhn = DateTime.MinValue;
+						_folderTimeCreated = DateTime.MinValue;
 						try
 						{
-							qPBhn = DateTime.Parse(gn.Metadata.FolderCreatedDate, CultureInfo.CurrentCulture);
+							_folderTimeCreated = DateTime.Parse(_taskSettings.Metadata.FolderCreatedDate, CultureInfo.CurrentCulture);
 						}
 						catch (Exception ex)
 						{
@@ -570,41 +570,41 @@ namespace ListUpdaterEngine
 								b.y.afk(),
 								ex.Message,
 								b.y.afl(),
-								gn.Metadata.FolderCreatedDate,
+								_taskSettings.Metadata.FolderCreatedDate,
 								b.y.afm()
 							});
-							qPBhn = DateTime.Now;
+							_folderTimeCreated = DateTime.Now;
 						}
 						break;
 					case MetadataSystemDateUpdateOptions.MatchingColumn:
-						qPBhn = DateTime.MinValue;
+						_folderTimeCreated = DateTime.MinValue;
 						if (it != null)
 						{
-							if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderCreatedDate))
+							if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderCreatedDate))
 							{
-								text = it[gn.Metadata.FolderCreatedDate].ToString();
+								text = it[_taskSettings.Metadata.FolderCreatedDate].ToString();
 							}
 							else
 							{
 								// A missing column still yields a parseable "now" value, so
 								// parsing succeeds and only the column error is reported.
 								text = DateTime.Now.ToString();
-								text2 = b.y.aek() + gn.Metadata.FolderCreatedDate + b.y.ael();
+								text2 = b.y.aek() + _taskSettings.Metadata.FolderCreatedDate + b.y.ael();
 							}
 							// Uses an exact parse when a date or time format is configured. For
 							// example, "dd/MM/yyyy" plus the separator plus "HH:mm" must match the
 							// cell text exactly, independent of the machine culture; with both
 							// formats blank, the current culture is used.
-							string str = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+							string str = _taskSettings.Lookup.DateFormat + b.y.aam() + _taskSettings.Lookup.TimeFormat;
 							try
 							{
 								if (str.Trim() == "")
 								{
-									qPBhn = DateTime.Parse(text, CultureInfo.CurrentCulture);
+									_folderTimeCreated = DateTime.Parse(text, CultureInfo.CurrentCulture);
 								}
 								else
 								{
-									qPBhn = DateTime.ParseExact(text, str.Trim(), CultureInfo.InvariantCulture);
+									_folderTimeCreated = DateTime.ParseExact(text, str.Trim(), CultureInfo.InvariantCulture);
 								}
 							}
 							catch (Exception ex2)
@@ -612,25 +612,25 @@ namespace ListUpdaterEngine
 								text2 = string.Concat(new string[]
 								{
 									b.y.adk(),
-									gn.Metadata.FolderCreatedDate,
+									_taskSettings.Metadata.FolderCreatedDate,
 									b.y.afn(),
 									ex2.Message,
 									b.y.aam(),
 									StringFormat.Quotes(text)
 								});
-								qPBhn = DateTime.Now;
+								_folderTimeCreated = DateTime.Now;
 							}
 						}
 						break;
-					// Rule-based options take the item's own date into hr; when hr is still
-					// MinValue the chosen qPBhn value is written instead.
+					// Rule-based options take the item's own date into _folderTimeCreatedUtc; when _folderTimeCreatedUtc is still
+					// MinValue the chosen _folderTimeCreated value is written instead.
 					case MetadataSystemDateUpdateOptions.RuleAuthorModifiedDate:
 					case MetadataSystemDateUpdateOptions.RuleAuthorCreatedDate:
 					{
 						string text4 = "";
 						try
 						{
-							hr = e.GetTimeCreated();
+							_folderTimeCreatedUtc = e.GetTimeCreated();
 						}
 						catch (Exception ex3)
 						{
@@ -642,12 +642,12 @@ namespace ListUpdaterEngine
 								text4,
 								b.y.afm()
 							});
-							hr = DateTime.MinValue;
+							_folderTimeCreatedUtc = DateTime.MinValue;
 						}
 						break;
 					}
 					default:
-						text2 = b.y.aeu() + gn.Metadata.FolderCreatedDateOptions.ToString() + b.y.afo();
+						text2 = b.y.aeu() + _taskSettings.Metadata.FolderCreatedDateOptions.ToString() + b.y.afo();
 						break;
 					}
 					if (!string.IsNullOrEmpty(text2))
@@ -656,19 +656,19 @@ namespace ListUpdaterEngine
 						{
 							// The alternate created date is used only in this mode; a successful
 							// fallback is recorded through hn and is not raised as a warning.
-							if (ZLQ3L == b.y.aec())
+							if (_taskType == b.y.aec())
 							{
 								if (!string.Equals(hd.MetadataSettings.AlternateFolderCreatedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									qPBhn = DateTime.MinValue;
+									_folderTimeCreated = DateTime.MinValue;
 									try
 									{
-										qPBhn = DateTime.Parse(hd.MetadataSettings.AlternateFolderCreatedDate, CultureInfo.CurrentCulture);
+										_folderTimeCreated = DateTime.Parse(hd.MetadataSettings.AlternateFolderCreatedDate, CultureInfo.CurrentCulture);
 										text2 = string.Empty;
 									}
 									catch (Exception ex4)
 									{
-										qPBhn = DateTime.MinValue;
+										_folderTimeCreated = DateTime.MinValue;
 										text2 = string.Concat(new string[]
 										{
 											b.y.afk(),
@@ -705,22 +705,22 @@ namespace ListUpdaterEngine
 						}
 					}
 					// Attribute-kind toggling around the write means an explicit value is stored
-					// as Unspecified and a rule date as Utc; gr is always left in Utc.
+					// as Unspecified and a rule date as Utc; _destinationList is always left in Utc.
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						RemoteSiteModel.RemoteListField attribute = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
-						if (hr.CompareTo(DateTime.MinValue) == 0)
+						RemoteSiteModel.RemoteListField attribute = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.acb());
+						if (_folderTimeCreatedUtc.CompareTo(DateTime.MinValue) == 0)
 						{
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
-							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+							_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
+							e.GetListItems().StageMetadataValue(attribute, _folderTimeCreated.ToString(b.y.afs()));
+							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Unspecified);
+							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 						}
 						else
 						{
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
-							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
+							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
+							e.GetListItems().StageMetadataValue(attribute, _folderTimeCreatedUtc.ToString(b.y.afs()));
+							e.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Utc);
 						}
 					}
 				}
@@ -730,7 +730,7 @@ namespace ListUpdaterEngine
 					hk = true;
 				}
 			}
-			if (gn.Metadata.ImportFolderModifiedDate)
+			if (_taskSettings.Metadata.ImportFolderModifiedDate)
 			{
 				string text5 = "";
 				string text6 = "";
@@ -740,16 +740,16 @@ namespace ListUpdaterEngine
 				text6 = CheckServiceStatusForSystemDate(false, false);
 				if (string.IsNullOrEmpty(text6))
 				{
-					switch (gn.Metadata.FolderModifiedDateOptions)
+					switch (_taskSettings.Metadata.FolderModifiedDateOptions)
 					{
 					case MetadataSystemDateUpdateOptions.CurrentDate:
-						hs = DateTime.Now;
+						_folderTimeLastModified = DateTime.Now;
 						break;
 					case MetadataSystemDateUpdateOptions.SpecifyDateValue:
-						hs = DateTime.MinValue;
+						_folderTimeLastModified = DateTime.MinValue;
 						try
 						{
-							hs = DateTime.Parse(gn.Metadata.FolderModifiedDate, CultureInfo.CurrentCulture);
+							_folderTimeLastModified = DateTime.Parse(_taskSettings.Metadata.FolderModifiedDate, CultureInfo.CurrentCulture);
 						}
 						catch (Exception ex5)
 						{
@@ -758,37 +758,37 @@ namespace ListUpdaterEngine
 								b.y.afk(),
 								ex5.Message,
 								b.y.afl(),
-								gn.Metadata.FolderModifiedDate,
+								_taskSettings.Metadata.FolderModifiedDate,
 								b.y.afm()
 							});
-							hs = DateTime.Now;
+							_folderTimeLastModified = DateTime.Now;
 						}
 						break;
 					case MetadataSystemDateUpdateOptions.MatchingColumn:
 						// Unlike created, an unmatched modified date defaults to now, but a parse
 						// failure yields MinValue.
-						hs = DateTime.Now;
+						_folderTimeLastModified = DateTime.Now;
 						if (it != null)
 						{
-							if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderModifiedDate))
+							if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FolderModifiedDate))
 							{
-								text5 = it[gn.Metadata.FolderModifiedDate].ToString();
+								text5 = it[_taskSettings.Metadata.FolderModifiedDate].ToString();
 							}
 							else
 							{
 								text5 = DateTime.Now.ToString();
-								text6 = b.y.aek() + gn.Metadata.FolderModifiedDate + b.y.ael();
+								text6 = b.y.aek() + _taskSettings.Metadata.FolderModifiedDate + b.y.ael();
 							}
-							string str = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+							string str = _taskSettings.Lookup.DateFormat + b.y.aam() + _taskSettings.Lookup.TimeFormat;
 							try
 							{
 								if (str.Trim() == "")
 								{
-									hs = DateTime.Parse(text5, CultureInfo.CurrentCulture);
+									_folderTimeLastModified = DateTime.Parse(text5, CultureInfo.CurrentCulture);
 								}
 								else
 								{
-									hs = DateTime.ParseExact(text5, str.Trim(), CultureInfo.InvariantCulture);
+									_folderTimeLastModified = DateTime.ParseExact(text5, str.Trim(), CultureInfo.InvariantCulture);
 								}
 							}
 							catch (Exception ex6)
@@ -796,13 +796,13 @@ namespace ListUpdaterEngine
 								text6 = string.Concat(new string[]
 								{
 									b.y.adk(),
-									gn.Metadata.FolderModifiedDate,
+									_taskSettings.Metadata.FolderModifiedDate,
 									b.y.afn(),
 									ex6.Message,
 									b.y.aam(),
 									StringFormat.Quotes(text5)
 								});
-								hs = DateTime.MinValue;
+								_folderTimeLastModified = DateTime.MinValue;
 							}
 						}
 						break;
@@ -812,7 +812,7 @@ namespace ListUpdaterEngine
 						string text8 = "";
 						try
 						{
-							ht = e.GetTimeModified();
+							_folderTimeLastModifiedUtc = e.GetTimeModified();
 						}
 						catch (Exception ex7)
 						{
@@ -824,31 +824,31 @@ namespace ListUpdaterEngine
 								text8,
 								b.y.afm()
 							});
-							ht = DateTime.MinValue;
+							_folderTimeLastModifiedUtc = DateTime.MinValue;
 						}
 						break;
 					}
 					default:
-						text6 = b.y.aeu() + gn.Metadata.FolderModifiedDateOptions.ToString() + b.y.aft();
+						text6 = b.y.aeu() + _taskSettings.Metadata.FolderModifiedDateOptions.ToString() + b.y.aft();
 						break;
 					}
 					if (!string.IsNullOrEmpty(text6))
 					{
 						if (hd != null)
 						{
-							if (ZLQ3L == b.y.aec())
+							if (_taskType == b.y.aec())
 							{
 								if (!string.Equals(hd.MetadataSettings.AlternateFolderModifiedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									hs = DateTime.MinValue;
+									_folderTimeLastModified = DateTime.MinValue;
 									try
 									{
-										hs = DateTime.Parse(hd.MetadataSettings.AlternateFolderModifiedDate, CultureInfo.CurrentCulture);
+										_folderTimeLastModified = DateTime.Parse(hd.MetadataSettings.AlternateFolderModifiedDate, CultureInfo.CurrentCulture);
 										text6 = string.Empty;
 									}
 									catch (Exception ex8)
 									{
-										hs = DateTime.MinValue;
+										_folderTimeLastModified = DateTime.MinValue;
 										text6 = string.Concat(new string[]
 										{
 											b.y.afk(),
@@ -886,20 +886,20 @@ namespace ListUpdaterEngine
 					}
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						RemoteSiteModel.RemoteListField attribute2 = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
-						if (ht.CompareTo(DateTime.MinValue) == 0)
+						RemoteSiteModel.RemoteListField attribute2 = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.Р());
+						if (_folderTimeLastModifiedUtc.CompareTo(DateTime.MinValue) == 0)
 						{
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
-							e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
-							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+							_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
+							e.GetListItems().StageMetadataValue(attribute2, _folderTimeLastModified.ToString(b.y.afs()));
+							e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Unspecified);
+							_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 							// Returning here ends the method after the modified date, which is the
 							// last step.
 							return;
 						}
-						gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-						e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
-						e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
+						_destinationList.SetDateTimeKind(DateTimeKind.Utc);
+						e.GetListItems().StageMetadataValue(attribute2, _folderTimeLastModifiedUtc.ToString(b.y.afs()));
+						e.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Utc);
 						return;
 					}
 				}

@@ -38,57 +38,57 @@ namespace ListUpdaterEngine
             // The return value is always true on every path here; callers treat it as "proceed
             // with the default update".
             bool _bDoDefaultOperation = true;
-            // When gt is present with bbs set, the update is handed to gt as one
+            // When _x64updater is present with bbs set, the update is handed to _x64updater as one
             // SPMetadataUpdateDetails request; otherwise the folder item is edited directly
             // through the client object model.
-            if (gt != null && gt.bbs)
+            if (_x64updater != null && _x64updater.bbs)
             {
                 SPMetadataUpdateDetails spUpdateDetails = new SPMetadataUpdateDetails();
                 // Starts with no update flags; each section below ORs in its own flag, so the
                 // request is sent only if at least one section applied.
                 spUpdateDetails.UpdateType = SPMetadataUpdateType.UpdateNone;
                 spUpdateDetails.IsFolder = true;
-                spUpdateDetails.AllowUnsafeUpdates = this.gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+                spUpdateDetails.AllowUnsafeUpdates = this._taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
-                if (this.gr.__ne8c9393ff2519c6b3e0ef511() && this.gn.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)
+                if (this._destinationList.__ne8c9393ff2519c6b3e0ef511() && this._taskSettings.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)
                 {
                     spUpdateDetails.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
                     spUpdateDetails.ApprovalStatusType = this.iu;
                     spUpdateDetails.Comment = this.iv;
                 }
-                if (this.gn.Metadata.ImportFolderCreatedDate || this.gn.Metadata.ImportFolderModifiedDate)
+                if (this._taskSettings.Metadata.ImportFolderCreatedDate || this._taskSettings.Metadata.ImportFolderModifiedDate)
                 {
                     spUpdateDetails.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
-                    if (this.gn.Metadata.ImportFolderCreatedDate)
+                    if (this._taskSettings.Metadata.ImportFolderCreatedDate)
                     {
                         spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
-                        // DateTime.MinValue in hr means no UTC created date was captured, so the
-                        // local value in qPBhn is sent and tagged Local instead.
-                        if (hr.CompareTo(DateTime.MinValue) == 0)
+                        // DateTime.MinValue in _folderTimeCreatedUtc means no UTC created date was captured, so the
+                        // local value in _folderTimeCreated is sent and tagged Local instead.
+                        if (_folderTimeCreatedUtc.CompareTo(DateTime.MinValue) == 0)
                         {
                             spUpdateDetails.CreatedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Local;
-                            spUpdateDetails.Created = qPBhn;
+                            spUpdateDetails.Created = _folderTimeCreated;
                         }
                         else
                         {
                             spUpdateDetails.CreatedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Utc;
-                            spUpdateDetails.Created = hr;
+                            spUpdateDetails.Created = _folderTimeCreatedUtc;
                         }
                     }
-                    if (this.gn.Metadata.ImportFolderModifiedDate)
+                    if (this._taskSettings.Metadata.ImportFolderModifiedDate)
                     {
                         spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
-                        // Same fallback as the created date: ht at DateTime.MinValue selects the
-                        // local hs value and the Local kind.
-                        if (ht.CompareTo(DateTime.MinValue) == 0)
+                        // Same fallback as the created date: _folderTimeLastModifiedUtc at DateTime.MinValue selects the
+                        // local _folderTimeLastModified value and the Local kind.
+                        if (_folderTimeLastModifiedUtc.CompareTo(DateTime.MinValue) == 0)
                         {
                             spUpdateDetails.ModifiedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Local;
-                            spUpdateDetails.Modified = hs;
+                            spUpdateDetails.Modified = _folderTimeLastModified;
                         }
                         else
                         {
                             spUpdateDetails.ModifiedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Utc;
-                            spUpdateDetails.Modified = ht;
+                            spUpdateDetails.Modified = _folderTimeLastModifiedUtc;
                         }
                     }
                 }
@@ -101,11 +101,11 @@ namespace ListUpdaterEngine
                     // When neither the created-by nor the modified-by option is set, the final
                     // else still selects UpdateLastModifiedBy, so a user value alone is enough to
                     // change the editor.
-                    if (gn.Metadata.ImportFolderCreatedBy && gn.Metadata.ImportFolderModifiedBy)
+                    if (_taskSettings.Metadata.ImportFolderCreatedBy && _taskSettings.Metadata.ImportFolderModifiedBy)
                     {
                         spUpdateDetails.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
                     }
-                    else if (gn.Metadata.ImportFolderCreatedBy)
+                    else if (_taskSettings.Metadata.ImportFolderCreatedBy)
                     {
                         spUpdateDetails.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
                     }
@@ -122,7 +122,7 @@ namespace ListUpdaterEngine
                 // costs no request.
                 if (spUpdateDetails.UpdateType != SPMetadataUpdateType.UpdateNone) 
                 {
-                    this.gt.qRNq2Z(exportSource.GetFullUrl(), spUpdateDetails);
+                    this._x64updater.qRNq2Z(exportSource.GetFullUrl(), spUpdateDetails);
                 }
             }
             else
@@ -147,7 +147,7 @@ namespace ListUpdaterEngine
         private string GetImportFileDateState(bool bExportSuccessful, bool bNative)
         {
             // Returns "FILE|1" or "META|1" for a successful export, "FILE|0" or "META|0" for the
-            // folder case, or an empty string when no date import applies or gt has bbs or bbt
+            // folder case, or an empty string when no date import applies or _x64updater has bbs or bbt
             // set.
             string _sResult = string.Empty;
             bool _bExportSuccessful = false;
@@ -156,15 +156,15 @@ namespace ListUpdaterEngine
             {
                 _bExportSuccessful = bExportSuccessful;
                 _bNative = bNative;
-                if (this.gn.Metadata != null)
+                if (this._taskSettings.Metadata != null)
                 {
                     if (_bExportSuccessful)
                     {
 
-                        // File dates are only reported when the options ask for them and gt will
-                        // not do the update itself (gt null, or neither bbs nor bbt set).
-                        if ((this.gn.Metadata.ImportFileCreatedDate || this.gn.Metadata.ImportFileModifiedDate) &&
-                            (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                        // File dates are only reported when the options ask for them and _x64updater will
+                        // not do the update itself (_x64updater null, or neither bbs nor bbt set).
+                        if ((this._taskSettings.Metadata.ImportFileCreatedDate || this._taskSettings.Metadata.ImportFileModifiedDate) &&
+                            (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt)))
                         {
                             
                             if (_bNative)
@@ -183,9 +183,9 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        if (this.gn.Metadata.ImportFolderCreatedDate || this.gn.Metadata.ImportFolderModifiedDate)
+                        if (this._taskSettings.Metadata.ImportFolderCreatedDate || this._taskSettings.Metadata.ImportFolderModifiedDate)
                         {
-                            if ((gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                            if ((_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt)))
                             {
                                 if (_bNative)
                                 {
@@ -219,7 +219,7 @@ namespace ListUpdaterEngine
         /// <returns></returns>
         private string GetImportFileUserState(bool bExportSuccessful, bool bNative)
         {
-            // Returns "FILE|0" or "META|0" when a user import applies and gt will not handle it,
+            // Returns "FILE|0" or "META|0" when a user import applies and _x64updater will not handle it,
             // otherwise an empty string; unlike the date state, both branches append "|0".
             string _sResult = string.Empty;
             bool _bExportSuccessful = false;
@@ -228,13 +228,13 @@ namespace ListUpdaterEngine
             {
                 _bExportSuccessful = bExportSuccessful;
                 _bNative = bNative;
-                if (this.gn.Metadata != null)
+                if (this._taskSettings.Metadata != null)
                 {
                     if (_bExportSuccessful)
                     {
 
-                        if ((this.gn.Metadata.ImportFileCreatedBy || this.gn.Metadata.ImportFileModifiedBy) &&
-                            (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                        if ((this._taskSettings.Metadata.ImportFileCreatedBy || this._taskSettings.Metadata.ImportFileModifiedBy) &&
+                            (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt)))
                         {
                             
                             if(_bNative)
@@ -251,9 +251,9 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        if (this.gn.Metadata.ImportFolderCreatedBy || this.gn.Metadata.ImportFolderModifiedBy)
+                        if (this._taskSettings.Metadata.ImportFolderCreatedBy || this._taskSettings.Metadata.ImportFolderModifiedBy)
                         {
-                            if (gt == null || (!this.gt.bbs && !this.gt.bbt))
+                            if (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt))
                             {
                                 
                                 if (_bNative)
@@ -299,8 +299,8 @@ namespace ListUpdaterEngine
                 {
                     // For a successful export the file approval option is checked; for the other
                     // case the folder approval option is used.
-                    if (gn.Metadata != null && gn.Metadata.FileContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None &&
-                        (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                    if (_taskSettings.Metadata != null && _taskSettings.Metadata.FileContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None &&
+                        (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt)))
                     {
                         // The export source's own check chooses between the two status words; it
                         // is called the same way in both branches.
@@ -316,9 +316,9 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    if (gn.Metadata != null && gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)
+                    if (_taskSettings.Metadata != null && _taskSettings.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)
                     {
-                        if (gt == null || (!this.gt.bbs && !this.gt.bbt))
+                        if (_x64updater == null || (!this._x64updater.bbs && !this._x64updater.bbt))
                         {
                             if (_exportFile.__ne8c9393ff2519c6b3e0ef511())
                             {
@@ -410,12 +410,12 @@ namespace ListUpdaterEngine
                 // option is enabled.
                 if (hd != null)
                 {
-                    if (gn.Metadata.ImportFolderCreatedDate || gn.Metadata.ImportFolderModifiedDate || gn.Metadata.ImportFolderCreatedBy || gn.Metadata.ImportFolderModifiedBy || gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)                                                                                                            
+                    if (_taskSettings.Metadata.ImportFolderCreatedDate || _taskSettings.Metadata.ImportFolderModifiedDate || _taskSettings.Metadata.ImportFolderCreatedBy || _taskSettings.Metadata.ImportFolderModifiedBy || _taskSettings.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)                                                                                                            
                     {
                         // A separate client context is built for the folder's site, so the loads
                         // and the ExecuteQuery below go to that site.
-                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.GetWeb().GetObjectUrl());
-                        string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
+                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.GetNewClientContext(exportSource.GetWeb().GetObjectUrl());
+                        string _sServerURL = exportSource.GetRelativeUrl();
                         // The folder is reached through GetFolderByServerRelativeUrl and its
                         // ListItemAllFields, using the server URL from the export source.
                         Microsoft.SharePoint.Client.Folder file = folderClientContext.Web.GetFolderByServerRelativeUrl(_sServerURL);
@@ -433,7 +433,7 @@ namespace ListUpdaterEngine
                         // The library settings and the live list settings are captured as SPListSettings
                         // snapshots before any change; updates go ahead only when ol reports they
                         // match.
-                        SPListSettings fLibrarySettings = new SPListSettings(gr);
+                        SPListSettings fLibrarySettings = new SPListSettings(_destinationList);
                         SPListSettings fListSeettings = new SPListSettings(folderList);
                         if (fLibrarySettings.ol(fListSeettings))
                         {
@@ -443,7 +443,7 @@ namespace ListUpdaterEngine
                             bool _bDone = true;
                             if (_bDone)
                             {                                                                                                       // Update of Itemwise Created, Modified SystemDates and Users  
-                                if (gn.Metadata.ImportFolderCreatedDate || gn.Metadata.ImportFolderModifiedDate || gn.Metadata.ImportFolderCreatedBy || gn.Metadata.ImportFolderModifiedBy)
+                                if (_taskSettings.Metadata.ImportFolderCreatedDate || _taskSettings.Metadata.ImportFolderModifiedDate || _taskSettings.Metadata.ImportFolderCreatedBy || _taskSettings.Metadata.ImportFolderModifiedBy)
                                 {
                                     // The try/finally runs on the server in one batch; the finally
                                     // part restores the list settings even if an item update in
@@ -456,16 +456,16 @@ namespace ListUpdaterEngine
                                             // For an approved status the approval fields are
                                             // written and the item updated first, before the list
                                             // settings change.
-                                            if (gr.__ne8c9393ff2519c6b3e0ef511() && iu == SPContentApprovalStatusType.Approved)
+                                            if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && iu == SPContentApprovalStatusType.Approved)
                                             {
                                                 liFolderItem[kj.Content_Approval_Status] = (int)this.iu;
                                                 liFolderItem[kj.ContentApprovalStatus] = this.iv;
                                                 liFolderItem.Update();
                                                 _bContentApprovalUpdateCompletedViaItemInsert = true;
                                             }
-                                            else if (gr.__ne8c9393ff2519c6b3e0ef511() == false && gr.__n1c5b1d8e326d96069b1abf1a())
+                                            else if (_destinationList.__ne8c9393ff2519c6b3e0ef511() == false && _destinationList.__n1c5b1d8e326d96069b1abf1a())
                                             {
-                                                // Moderation is switched on only when gr reports the
+                                                // Moderation is switched on only when _destinationList reports the
                                                 // first condition false and the second true; the
                                                 // finally block sets it back to the snapshot value.
                                                 folderList.EnableModeration = true;
@@ -479,32 +479,32 @@ namespace ListUpdaterEngine
                                             // snapshot.
                                             folderList.Update();
 
-                                            if (gn.Metadata.ImportFolderCreatedDate)
+                                            if (_taskSettings.Metadata.ImportFolderCreatedDate)
                                             {
-                                                // Same MinValue fallback as in the gt path: no UTC
-                                                // created date means the local qPBhn value is used.
-                                                if (hr.CompareTo(DateTime.MinValue) == 0)
+                                                // Same MinValue fallback as in the _x64updater path: no UTC
+                                                // created date means the local _folderTimeCreated value is used.
+                                                if (_folderTimeCreatedUtc.CompareTo(DateTime.MinValue) == 0)
                                                 {
-                                                    liFolderItem[kj.Created] = qPBhn;
+                                                    liFolderItem[kj.Created] = _folderTimeCreated;
                                                 }
                                                 else
                                                 {
-                                                    liFolderItem[kj.Created] = hr;
+                                                    liFolderItem[kj.Created] = _folderTimeCreatedUtc;
                                                 }
                                             }
-                                            if (gn.Metadata.ImportFolderModifiedDate)
+                                            if (_taskSettings.Metadata.ImportFolderModifiedDate)
                                             {
-                                                if (ht.CompareTo(DateTime.MinValue) == 0)
+                                                if (_folderTimeLastModifiedUtc.CompareTo(DateTime.MinValue) == 0)
                                                 {
-                                                    liFolderItem[kj.Modified] = hs;
+                                                    liFolderItem[kj.Modified] = _folderTimeLastModified;
                                                 }
                                                 else
                                                 {
-                                                    liFolderItem[kj.Modified] = ht;
+                                                    liFolderItem[kj.Modified] = _folderTimeLastModifiedUtc;
                                                 }
                                             }
 
-                                            if (this.gn.Metadata.ImportFolderCreatedBy)
+                                            if (this._taskSettings.Metadata.ImportFolderCreatedBy)
                                             {
                                                 if (ii == "@@")
                                                 {
@@ -525,7 +525,7 @@ namespace ListUpdaterEngine
                                                 // same rule.
                                                 liFolderItem[kj.Author] = folderClientContext.Web.CurrentUser.Id;
                                             }
-                                            if (this.gn.Metadata.ImportFolderModifiedBy)
+                                            if (this._taskSettings.Metadata.ImportFolderModifiedBy)
                                             {
                                                 if (ij == "@@")
                                                 {
@@ -545,7 +545,7 @@ namespace ListUpdaterEngine
                                             // status is written again so the server accepts it;
                                             // the finally block restores moderation. Pending is
                                             // treated as already done.
-                                            if (gr.__ne8c9393ff2519c6b3e0ef511())
+                                            if (_destinationList.__ne8c9393ff2519c6b3e0ef511())
                                             {
                                                 if (iu == SPContentApprovalStatusType.Approved)
                                                 {
@@ -585,7 +585,7 @@ namespace ListUpdaterEngine
                             }
                             // Approval is written as its own request only when the item path did
                             // not already write it and a folder approval option is set.
-                            if (gr.__ne8c9393ff2519c6b3e0ef511() && _bContentApprovalUpdateCompletedViaItemInsert == false && gn.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)           // content approval status update
+                            if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && _bContentApprovalUpdateCompletedViaItemInsert == false && _taskSettings.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)           // content approval status update
                             {
                                     liFolderItem[kj.Content_Approval_Status] = (int)this.iu;
                                     liFolderItem[kj.ContentApprovalStatus] = this.iv;
@@ -651,8 +651,8 @@ namespace ListUpdaterEngine
                 // activityLogPath is joined to the subpath by plain string concatenation, so it
                 // must already end with a path separator if the subpath does not begin with one.
                 this.taskLogFolder = activityLogPath + Pelvera.DocKIT.CollectorRuntimes.ErrorLogPath;
-                // ft is set here but is not used anywhere else in this method.
-                ft =activityLogPath + Pelvera.DocKIT.CollectorRuntimes.TaskLogPath;
+                // _taskRunUpdationPath is set here but is not used anywhere else in this method.
+                _taskRunUpdationPath =activityLogPath + Pelvera.DocKIT.CollectorRuntimes.TaskLogPath;
                 if (!System.IO.Directory.Exists(this.taskLogFolder))
                 {
                     System.IO.Directory.CreateDirectory(this.taskLogFolder);
@@ -775,9 +775,9 @@ namespace ListUpdaterEngine
             try
             {
                 // Checking whether the specific actual error needs to be counted as errors or not
-                if (gn.ErrorNumbers.Contains(this.ResultNumber))
+                if (_taskSettings.ErrorNumbers.Contains(this.ResultNumber))
                 {
-                    if (this.jd == ResultNumber && this.gn.Metadata.CountAsError)
+                    if (this.jd == ResultNumber && this._taskSettings.Metadata.CountAsError)
                     {
                         sameErrorCount++;
                     }
@@ -831,13 +831,13 @@ namespace ListUpdaterEngine
                     iw.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}"
                         , sTxtEnclosure
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jn)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestination)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestinationFileVersion)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionStatus)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionBaseUrl)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionReferenceValue)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails)
                         );
                     iw.Flush();
@@ -854,12 +854,12 @@ namespace ListUpdaterEngine
                         // increment error counter for resumption control
                         this.IncrementErrorCount();
                     }
-                    // Status "1300" is reported through nk, then the error columns are cleared so
+                    // Status "1300" is reported through TrackListItemProcessCount, then the error columns are cleared so
                     // the next record does not carry this row's errors.
                     updateResult = UpdateResult.Incomplete;
-                    jl = "1300";
-                    this.nk();
-                    jl = string.Empty;
+                    _actionStatus = "1300";
+                    this.TrackListItemProcessCount();
+                    _actionStatus = string.Empty;
                     ResultRemarks = string.Empty;
                     errorDetails = string.Empty;
                 }
@@ -889,13 +889,13 @@ namespace ListUpdaterEngine
                     ix.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}"
                     , sTxtEnclosure
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jn)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestination)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionDestinationFileVersion)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionStatus)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionBaseUrl)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this._actionReferenceValue)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails));
                     ix.Flush();
                 }
@@ -981,7 +981,7 @@ namespace ListUpdaterEngine
             // reset error log columns
             ResultRemarks = string.Empty;
             errorDetails = string.Empty;
-            jl = string.Empty;
+            _actionStatus = string.Empty;
             this.jm = System.DateTime.Now;
         }
 
@@ -994,24 +994,24 @@ namespace ListUpdaterEngine
             {
                 // Calculate progress percentage in current batch
 
-                if (this.kg)
+                if (this._canIncludeInOverallProgress)
                 {
                     // Progress is the current batch index ke times percentPerStep plus the share of currentStepPercent
-                    // over kf. kf of 0 gives infinity or NaN, and the (int) cast below then gives
+                    // over _importSourceCount. _importSourceCount of 0 gives infinity or NaN, and the (int) cast below then gives
                     // an undefined value.
-                    this.progressPercentage = (Convert.ToDouble(this.percentPerStep) * this.ke) + ((double)this.currentStepPercent / (double)this.kf);
+                    this.progressPercentage = (Convert.ToDouble(this.percentPerStep) * this.ke) + ((double)this.currentStepPercent / (double)this._importSourceCount);
                 }
 
-                string nextPercentage = this.kf.ToString();
+                string nextPercentage = this._importSourceCount.ToString();
 
                 // The batch number is shown as ke + 1, so the first batch (ke = 0) reads as 1.
-                string percentageStatus = String.Format(Queries.BatchStatus, (this.ke + 1).ToString(), this.kf.ToString());
+                string percentageStatus = String.Format(Queries.BatchStatus, (this.ke + 1).ToString(), this._importSourceCount.ToString());
 
                 string successTextInfo = String.Format(Queries.ExportTraceText, handledItemCount.ToString(), jz.ToString());
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
-                string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
+                string errorTextInfo = String.Format(Queries.ExportTraceText, _fileErrors.ToString(), jt.ToString());
 
-                this._eventSource.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.progressPercentage, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
+                this._eventSource.OnTaskRunnerStatusUpdate(this._actionName, (int)this.progressPercentage, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
             }
             catch (Exception e)
             {
@@ -1031,65 +1031,65 @@ namespace ListUpdaterEngine
                 {
                     // Both URLs are cleared first so a failure below cannot leave values from the
                     // previous item.
-                    jo = string.Empty;  // reset server file url
-                    jp = string.Empty;  // reset export URL
+                    _actionBaseUrl = string.Empty;  // reset server file url
+                    _actionReferenceValue = string.Empty;  // reset export URL
                     RemoteSiteModel.LibraryFolder _exportFile;
-                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b _exportFolder;
+                    RemoteSiteModel.ExportItem _exportFolder;
 
                     // The exact type is compared, so a subclass of either type matches neither
                     // branch and both URLs stay empty.
                     if (typeof(RemoteSiteModel.LibraryFolder).Equals(exportObject.GetType()))
                     {
                         _exportFile = exportObject as RemoteSiteModel.LibraryFolder;
-                        // When the file equals gr's own item, the values come from gr, and jn is
+                        // When the file equals _destinationList's own item, the values come from _destinationList, and _actionDestinationFileVersion is
                         // set only in this branch.
-                        if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
+                        if (_exportFile.Equals(_destinationList.RootFolder()))        // sharepoint model
                         {
-                            jo = this.gr.GetWeb().GetObjectUrl();
-                            jp = this.gr.BYp5WZ();
-                            jn = this.gr.GetObjectVersion().ToString();
+                            _actionBaseUrl = this._destinationList.GetWeb().GetObjectUrl();
+                            _actionReferenceValue = this._destinationList.BYp5WZ();
+                            _actionDestinationFileVersion = this._destinationList.GetObjectVersion().ToString();
                         }
                         else
                         {
-                            jo = _exportFile.__nd8854e557838932bfe799d76().GetFullUrl(); 
-                            // A non-empty gy names a property whose value is used as the export
-                            // URL; an empty result falls back to RpBinZ. gy must not be null,
+                            _actionBaseUrl = _exportFile.__nd8854e557838932bfe799d76().GetFullUrl(); 
+                            // A non-empty _referenceColumnInternalName names a property whose value is used as the export
+                            // URL; an empty result falls back to RpBinZ. _referenceColumnInternalName must not be null,
                             // because Trim is called on it.
-                            if (string.IsNullOrEmpty(gy.Trim()) == false)
+                            if (string.IsNullOrEmpty(_referenceColumnInternalName.Trim()) == false)
                             {
-                                jp = (_exportFile.GetListItemProperties() != null) ? _exportFile.GetListItemProperties()[gy].ToString() : string.Empty;                                
+                                _actionReferenceValue = (_exportFile.GetListItemProperties() != null) ? _exportFile.GetListItemProperties()[_referenceColumnInternalName].ToString() : string.Empty;                                
                             }
-                            if(string.IsNullOrEmpty(jp))
+                            if(string.IsNullOrEmpty(_actionReferenceValue))
                             {
-                                jp = _exportFile.RpBinZ();
+                                _actionReferenceValue = _exportFile.RpBinZ();
                             }
                         }
                     }
-                    else if(typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
+                    else if(typeof(RemoteSiteModel.ExportItem).Equals(exportObject.GetType()))
                     {
-                        _exportFolder = exportObject as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
-                        jo = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
-                        if (string.IsNullOrEmpty(gy.Trim()) == false)
+                        _exportFolder = exportObject as RemoteSiteModel.ExportItem;
+                        _actionBaseUrl = _exportFolder.__nd8854e557838932bfe799d76().GetFullUrl(); 
+                        if (string.IsNullOrEmpty(_referenceColumnInternalName.Trim()) == false)
                         {
-                            jp = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;
+                            _actionReferenceValue = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[_referenceColumnInternalName].ToString() : string.Empty;
                         }
-                        if (string.IsNullOrEmpty(jp))
+                        if (string.IsNullOrEmpty(_actionReferenceValue))
                         {
-                            // For folders the fallback is gx when set, otherwise RpBinZ.
-                            jp = (string.IsNullOrEmpty(gx)) ? _exportFolder.RpBinZ() : gx;
+                            // For folders the fallback is _referenceValue when set, otherwise RpBinZ.
+                            _actionReferenceValue = (string.IsNullOrEmpty(_referenceValue)) ? _exportFolder.RpBinZ() : _referenceValue;
                         }
                     }
                 }
                 catch (Exception e)
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", e.Message, this.gy);
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", e.Message, this._referenceColumnInternalName);
                 }
             }
             else
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", "NA, export object is null");
-                jo = string.Empty;
-                jp = string.Empty;
+                _actionBaseUrl = string.Empty;
+                _actionReferenceValue = string.Empty;
             }            
         }
 

@@ -6,11 +6,11 @@ using System.Globalization;
 using System.Text;
 using Pelvera.DocKIT.Controls;
 using Pelvera.Windows.Application.Text;
-using AccountNameParser = __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26;
-using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
+using AccountNameParser = __nd696e69bc17857f94b8e2375.NTFSAttributeReader;
+using ContentTypeDefinition = RemoteSiteModel.ContentTypeInfo;
 using ContentTypeSource = Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource;
 using DocKITListManagement12 = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
-using DocumentItemData = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+using DocumentItemData = RemoteSiteModel.ExportItem;
 using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 using FieldDefinition = RemoteSiteModel.RemoteListField;
 using ItemDataBase = RemoteConnection.__n9d3725be7786878e408922eb;
@@ -37,8 +37,8 @@ namespace ListUpdaterEngine
 				// The date kind is switched to Unspecified only while values are converted; the
 				// finally block always puts it back to Utc, even when an exception ends the loop
 				// early.
-				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-				foreach (DataColumn column in gs.bbk)
+				_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
+				foreach (DataColumn column in _listCache.bbk)
 				{
 					// A failure on one column is logged and the loop moves to the next column, so
 					// one bad field never stops the others from being validated.
@@ -49,7 +49,7 @@ namespace ListUpdaterEngine
 						// system names, when already handled for this item, or when mn reports
 						// them as excluded; processedFields keeps a field that several columns map
 						// to from being validated twice.
-						field = gs.FieldsByColumn[column];
+						field = _listCache.FieldsByColumn[column];
 						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
@@ -61,7 +61,7 @@ namespace ListUpdaterEngine
 							|| string.Compare(b.y.adv(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.adw(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.в(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
-							|| processedFields.Contains(field) || mn(item, field) || (ZLQ3L == b.y.aec()
+							|| processedFields.Contains(field) || mn(item, field) || (_taskType == b.y.aec()
 								&& !gp.Contains(column.ColumnName)))
 						{
 							continue;
@@ -109,7 +109,7 @@ namespace ListUpdaterEngine
 			}
 			finally
 			{
-				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+				_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 			}
 
 			// Reached only when the outer catch fires, so a caller cannot tell a logged failure
@@ -128,14 +128,14 @@ namespace ListUpdaterEngine
 
 			try
 			{
-				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+				_destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
 
-				foreach (DataColumn column in gs.bbk)
+				foreach (DataColumn column in _listCache.bbk)
 				{
 					try
 					{
 						field = null;
-						field = gs.FieldsByColumn[column];
+						field = _listCache.FieldsByColumn[column];
 
 						// Same skip rules as PreProcessData, except that a column must always be listed in
 						// HCi25 to be processed here.
@@ -242,7 +242,7 @@ namespace ListUpdaterEngine
 						{
 							// he is replaced by the domain template's settings, so later items see
 							// this object in the user-mapping step.
-							he = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.DomainTemplateName, false, true);
+							he = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
 
 							if (he != null && he.PermissionsMapping.DomainsList.Count > 0)
 							{
@@ -304,7 +304,7 @@ namespace ListUpdaterEngine
 			}
 			finally
 			{
-				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+				_destinationList.SetDateTimeKind(DateTimeKind.Utc);
 			}
 
 			return string.Empty;
@@ -323,7 +323,7 @@ namespace ListUpdaterEngine
 
 				if (contentTypeName != null)
 				{
-					foreach (ContentTypeDefinition contentType in gr.GetContentTypes())
+					foreach (ContentTypeDefinition contentType in _destinationList.GetContentTypes())
 					{
 						if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, CultureInfo.InvariantCulture) == 0)
 						{
@@ -333,13 +333,13 @@ namespace ListUpdaterEngine
 							// is returned.
 							if (gu.Id.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								gs.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+								_listCache.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
-								item.StageMetadataValue(gs.bbi.GetInternalName(), fieldValue);
+								item.StageMetadataValue(_listCache.bbi.GetInternalName(), fieldValue);
 
-								gs.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldValue, ref fieldText, false);
+								_listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldValue, ref fieldText, false);
 
-								item.StageMetadataValue(gs.BtwH3Z.GetInternalName(), fieldValue);
+								item.StageMetadataValue(_listCache.BtwH3Z.GetInternalName(), fieldValue);
 								break;
 							}
 							else
@@ -368,7 +368,7 @@ namespace ListUpdaterEngine
 			return "";
 		}
 
-		private void mu(ItemReference reference)
+		private void GatherDestinationListInformation(ItemReference reference)
 		{
 			listTemplateId = string.Empty;
 			listBaseType = string.Empty;
@@ -430,15 +430,15 @@ namespace ListUpdaterEngine
 				}
 				else
 				{
-					isContentTypeField = gu.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName());
+					isContentTypeField = gu.FieldNames.Contains(field.GetInternalName());
 				}
 
 				// For these two field types, the values are split as multi-values and merged into
-				// gs.bbm without duplicates, trimmed and compared case-insensitively; the empty
+				// _listCache.bbm without duplicates, trimmed and compared case-insensitively; the empty
 				// check first removes the separator text from the converted value.
-				if ((field.GetFieldTypeName() == b.y.Є() || field.GetFieldTypeName() == b.y.Ѕ()) && gs.bbm.ContainsKey(field))
+				if ((field.GetFieldTypeName() == b.y.Є() || field.GetFieldTypeName() == b.y.Ѕ()) && _listCache.bbm.ContainsKey(field))
 				{
-					StringCollection existingValues = gs.bbm[field];
+					StringCollection existingValues = _listCache.bbm[field];
 
 					string[] values = RpcText.SplitRpcMultiValueString(sourceValue);
 
@@ -504,9 +504,9 @@ namespace ListUpdaterEngine
 
 		private void AddContentTypeSource(string contentTypeKey, ContentTypeSource source)
 		{
-			if (!gs.ContentTypeSources.ContainsKey(contentTypeKey))
+			if (!_listCache.ContentTypeSources.ContainsKey(contentTypeKey))
 			{
-				gs.ContentTypeSources.Add(contentTypeKey, source);
+				_listCache.ContentTypeSources.Add(contentTypeKey, source);
 			}
 		}
 
@@ -536,7 +536,7 @@ namespace ListUpdaterEngine
 				// recognised status overrides both, and an unrecognised one keeps the default and
 				// returns a message.
 				iu = SPContentApprovalStatusType.Pending;
-				if (!ignoreDraft && gr.__n1c5b1d8e326d96069b1abf1a())
+				if (!ignoreDraft && _destinationList.__n1c5b1d8e326d96069b1abf1a())
 				{
 					iu = SPContentApprovalStatusType.Draft;
 				}
@@ -582,7 +582,7 @@ namespace ListUpdaterEngine
 			get
 			{
 				// True only when warnings must not be ignored and ubryP is set.
-				if (!gn.Metadata.DoesContinueWithWarnings)
+				if (!_taskSettings.Metadata.DoesContinueWithWarnings)
 				{
 					if (ubryP)
 					{
@@ -603,25 +603,25 @@ namespace ListUpdaterEngine
 				details = new SPMetadataUpdateDetails();
 
 				details.UpdateType = SPMetadataUpdateType.UpdateNone;
-				details.SuppressVersion = gn.FileOptions.VersionSuppressRequired;
-				details.AllowUnsafeUpdates = gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+				details.SuppressVersion = _taskSettings.FileOptions.VersionSuppressRequired;
+				details.AllowUnsafeUpdates = _taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
-				if (gt != null && gt.bbs)
+				if (_x64updater != null && _x64updater.bbs)
 				{
 					// Status option 5 turns off the approval update even when the list supports
 					// it.
-					if (gr.__ne8c9393ff2519c6b3e0ef511() && gn.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
+					if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
 						details.ApprovalStatusType = iu;
 						details.Comment = iv;
 					}
 
-					if (gn.Metadata.ImportFileCreatedDate || gn.Metadata.ImportFileModifiedDate)
+					if (_taskSettings.Metadata.ImportFileCreatedDate || _taskSettings.Metadata.ImportFileModifiedDate)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
 
-						if (gn.Metadata.ImportFileCreatedDate)
+						if (_taskSettings.Metadata.ImportFileCreatedDate)
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
 
@@ -639,7 +639,7 @@ namespace ListUpdaterEngine
 							}
 						}
 
-						if (gn.Metadata.ImportFileModifiedDate)
+						if (_taskSettings.Metadata.ImportFileModifiedDate)
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
 
@@ -663,11 +663,11 @@ namespace ListUpdaterEngine
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateSystemUsers;
 
-						if (gn.Metadata.ImportFileCreatedBy && gn.Metadata.ImportFileModifiedBy)
+						if (_taskSettings.Metadata.ImportFileCreatedBy && _taskSettings.Metadata.ImportFileModifiedBy)
 						{
 							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
 						}
-						else if (gn.Metadata.ImportFileCreatedBy)
+						else if (_taskSettings.Metadata.ImportFileCreatedBy)
 						{
 							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
 						}
@@ -704,22 +704,22 @@ namespace ListUpdaterEngine
 				details.UpdateType = SPMetadataUpdateType.UpdateNone;
 				// Unlike mx, the version is always suppressed here, whatever the file options say.
 				details.SuppressVersion = true;
-				details.AllowUnsafeUpdates = gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+				details.AllowUnsafeUpdates = _taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
-				if (gt != null && gt.bbs)
+				if (_x64updater != null && _x64updater.bbs)
 				{
-					if (gr.__ne8c9393ff2519c6b3e0ef511() && gn.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
+					if (_destinationList.__ne8c9393ff2519c6b3e0ef511() && _taskSettings.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
 						details.ApprovalStatusType = iu;
 						details.Comment = iv;
 					}
 
-					if (gn.Metadata.ImportFileCreatedDate || gn.Metadata.ImportFileModifiedDate)
+					if (_taskSettings.Metadata.ImportFileCreatedDate || _taskSettings.Metadata.ImportFileModifiedDate)
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
 
-						if (gn.Metadata.ImportFileCreatedDate)
+						if (_taskSettings.Metadata.ImportFileCreatedDate)
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
 
@@ -735,7 +735,7 @@ namespace ListUpdaterEngine
 							}
 						}
 
-						if (gn.Metadata.ImportFileModifiedDate)
+						if (_taskSettings.Metadata.ImportFileModifiedDate)
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
 
@@ -755,11 +755,11 @@ namespace ListUpdaterEngine
 					if (hy != b.y.acc() || hz != b.y.acc())
 					{
 						details.UpdateType |= SPMetadataUpdateType.UpdateSystemUsers;
-						if (gn.Metadata.ImportFileCreatedBy && gn.Metadata.ImportFileModifiedBy)
+						if (_taskSettings.Metadata.ImportFileCreatedBy && _taskSettings.Metadata.ImportFileModifiedBy)
 						{
 							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
 						}
-						else if (gn.Metadata.ImportFileCreatedBy)
+						else if (_taskSettings.Metadata.ImportFileCreatedBy)
 						{
 							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
 						}
@@ -775,9 +775,9 @@ namespace ListUpdaterEngine
 					if (details.UpdateType != SPMetadataUpdateType.UpdateNone)
 					{
 						// Nothing is sent when no update was requested, and the method then
-						// returns true; it returns false only when gt.LoCwbZ fails or an exception
+						// returns true; it returns false only when _x64updater.LoCwbZ fails or an exception
 						// is caught.
-						updated = gt.LoCwbZ(item, details);
+						updated = _x64updater.LoCwbZ(item, details);
 					}
 				}
 			}

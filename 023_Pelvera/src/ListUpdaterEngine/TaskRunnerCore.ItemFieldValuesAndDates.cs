@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// bbj by useSecondaryColumns. It returns an empty string when nothing was produced or when
         /// the whole pass failed, and hasErrors reports field errors collected by CheckRequiredValue.
         /// </summary>
-        private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildFieldValues(RemoteSiteModel.ExportItem item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             StringBuilder values = new StringBuilder();
 
@@ -25,20 +25,20 @@ namespace ListUpdaterEngine
 
             try
             {
-                // Field values in this pass are built with gr set to Local. The finally block
+                // Field values in this pass are built with _destinationList set to Local. The finally block
                 // switches it back.
-                gr.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(System.DateTimeKind.Local);
 
                 // UUlxKZ is cleared at the start of every build.
                 UUlxKZ = false;
                 List<DataColumn> columns = null;
                 if (useSecondaryColumns)
                 {
-                    columns = gs.bbk;
+                    columns = _listCache.bbk;
                 }
                 else
                 {
-                    columns = gs.bbj;
+                    columns = _listCache.bbj;
                 }
                 foreach (DataColumn column in columns)
                 {
@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                     // columns are still processed.
                     try
                     {
-                        field = gs.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         if (field == null)
                         {
                             continue;
@@ -77,8 +77,8 @@ namespace ListUpdaterEngine
                         {
                             continue;
                         }
-                        // When ZLQ3L equals aec, only columns named in gp are processed.
-                        if (ZLQ3L == b.y.aec() && !gp.Contains(column.ColumnName))
+                        // When _taskType equals aec, only columns named in gp are processed.
+                        if (_taskType == b.y.aec() && !gp.Contains(column.ColumnName))
                         {
                             continue;
                         }
@@ -128,8 +128,8 @@ namespace ListUpdaterEngine
             finally
             {
                 // This runs on normal return and after a logged exception alike. It restores the
-                // Utc kind set at the top, so later calls through gr do not inherit Local.
-                gr.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                // Utc kind set at the top, so later calls through _destinationList do not inherit Local.
+                _destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
             
@@ -139,7 +139,7 @@ namespace ListUpdaterEngine
         /// ';'-separated name through the user template and then, when the lookup fails, through
         /// the domain template.
         /// </summary>
-        private string BuildUserFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildUserFieldValues(RemoteSiteModel.ExportItem item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             StringBuilder values = new StringBuilder();
             hasErrors = false;
@@ -148,23 +148,23 @@ namespace ListUpdaterEngine
             try
             {
                 // Same Local setting as in BuildFieldValues. Here no finally block restores Utc.
-                gr.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(System.DateTimeKind.Local);
 
                 UUlxKZ = false;
                 List<DataColumn> columns = new List<DataColumn>();
                     if (useSecondaryColumns)
                     {
-                        columns = gs.bbk;
+                        columns = _listCache.bbk;
                     }
                     else
                     {
-                        columns = gs.bbj;
+                        columns = _listCache.bbj;
                     }
                 foreach (DataColumn column in columns)
                 {
                     try
                     {
-                        field = gs.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         if (field == null)
                         {
                             continue;
@@ -223,7 +223,7 @@ namespace ListUpdaterEngine
                         {
                             if ((field.GetFieldTypeName() == b.y.aee()) || (field.GetFieldTypeName() == b.y.aef()))
                             {
-                                he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.UserTemplateName, true, false);
+                                he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                                 // User and domain mapping only run for fields of type aee or aef,
                                 // with a non-empty value and at least one user mapping. Otherwise
                                 // the value from the first mm call is used.
@@ -257,17 +257,17 @@ namespace ListUpdaterEngine
                                                 }
                                             }
                                         }
-                                        lookupResult = gr.GetWeb().FindUserId(mappedName, UserIDQueryType.UserName, ref userId);
+                                        lookupResult = _destinationList.GetWeb().FindUserId(mappedName, UserIDQueryType.UserName, ref userId);
                                         // The domain fallback runs when the lookup still returns
                                         // the initial acc value or returns aeg. Otherwise the
                                         // user-mapped or raw name is kept.
                                         if (lookupResult == b.y.acc() || lookupResult == b.y.aeg())
                                         {
-                                            he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.DomainTemplateName, false, true);
+                                            he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                                             if ((he != null) && !string.IsNullOrEmpty(sourceValue))
                                             {
                                                 List<Pelvera.DocKIT.Controls.MappingDomains> domainMappings = he.PermissionsMapping.DomainsList;
-                                                __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
+                                                __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                                 string domainName = accountParser.GetDomainName(userName);
                                                 string accountName = accountParser.umsqI(userName);
                                                 mappedName = userName;
@@ -343,9 +343,9 @@ namespace ListUpdaterEngine
         /// Errors and fallback notes go to RHTEP/hk for created and ir/hl for modified. hn is
         /// cleared before each part.
         /// </summary>
-        private void UpdateSystemDates(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+        private void UpdateSystemDates(RemoteSiteModel.ExportItem item)
         {
-            if (gn.Metadata.ImportFileCreatedDate)
+            if (_taskSettings.Metadata.ImportFileCreatedDate)
             {
                 string createdError = "";
                 createdError = "";
@@ -365,7 +365,7 @@ namespace ListUpdaterEngine
                     // that.
                     createdDateUtc = baseDate;
 
-                    Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions options = gn.Metadata.FileCreatedDateOptions;
+                    Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions options = _taskSettings.Metadata.FileCreatedDateOptions;
                     switch (options)
                     {
                         case Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions.CurrentClientDateTime:
@@ -379,11 +379,11 @@ namespace ListUpdaterEngine
                                     // A SpecificDate that cannot be parsed in the current culture
                                     // falls back to the current local time. The parse error is
                                     // kept so that the fallback and flag logic below still see it.
-                                    createdDate = DateTime.Parse(gn.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                    createdDate = DateTime.Parse(_taskSettings.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                                 }
                                 catch (Exception ex)
                                 {
-                                    createdError = b.y.afk() + ex.Message + b.y.afl() + gn.Metadata.FileCreatedDate + b.y.afm();
+                                    createdError = b.y.afk() + ex.Message + b.y.afl() + _taskSettings.Metadata.FileCreatedDate + b.y.afm();
                                     createdDate = DateTime.Now;
                                 }
                                 break;
@@ -393,9 +393,9 @@ namespace ListUpdaterEngine
                                 createdDate = DateTime.Now;
                                 if (it != null)
                                 {
-                                    if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FileCreatedDate))
+                                    if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileCreatedDate))
                                     {
-                                        createdText = it[gn.Metadata.FileCreatedDate].ToString();
+                                        createdText = it[_taskSettings.Metadata.FileCreatedDate].ToString();
                                     }
                                     else
                                     {
@@ -404,9 +404,9 @@ namespace ListUpdaterEngine
                                         // that text does not fit the exact format, the parse error
                                         // replaces the missing-column error.
                                         createdText = DateTime.Now.ToString();
-                                        createdError = b.y.aek() + gn.Metadata.FileCreatedDate + b.y.ael();
+                                        createdError = b.y.aek() + _taskSettings.Metadata.FileCreatedDate + b.y.ael();
                                     }
-                                    string dateFormat = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+                                    string dateFormat = _taskSettings.Lookup.DateFormat + b.y.aam() + _taskSettings.Lookup.TimeFormat;
                                     try
                                     {
                                         // A format that is blank after trimming means free parsing
@@ -423,7 +423,7 @@ namespace ListUpdaterEngine
                                     }
                                     catch (Exception ex)
                                     {
-                                        createdError = b.y.adk() + gn.Metadata.FileCreatedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(createdText);
+                                        createdError = b.y.adk() + _taskSettings.Metadata.FileCreatedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(createdText);
                                         createdDate = DateTime.Now;
                                     }
                                 }
@@ -451,13 +451,13 @@ namespace ListUpdaterEngine
                             {
                                 // An option not handled above leaves createdDate unchanged and only
                                 // reports the option name as an error.
-                                createdError = b.y.aeu() + gn.Metadata.FileCreatedDateOptions.ToString() + b.y.afo();
+                                createdError = b.y.aeu() + _taskSettings.Metadata.FileCreatedDateOptions.ToString() + b.y.afo();
                                 break;
                             }
                     }
-                    // The alternate created date applies only when ZLQ3L equals aec and hd is set.
+                    // The alternate created date applies only when _taskType equals aec and hd is set.
                     // It is tried after any error from the chosen option.
-                    if ((!string.IsNullOrEmpty(createdError) && hd != null) && (ZLQ3L == b.y.aec()))
+                    if ((!string.IsNullOrEmpty(createdError) && hd != null) && (_taskType == b.y.aec()))
                     {
                         if (!string.Equals(hd.MetadataSettings.AlternateFileCreatedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -511,26 +511,26 @@ namespace ListUpdaterEngine
                     // and flags set above are recorded either way.
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField createdField = gr.GetListFields().GetByInternalNameOrTitle(b.y.acb());
+                        RemoteSiteModel.RemoteListField createdField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.acb());
                         // Equality with DateTime.MinValue is what picks the branch. When createdDateUtc
                         // still holds the value derived from baseDate, the computed createdDate is
                         // written with Unspecified kind. When it holds the item's own value from
                         // the Original cases, that value is written as UTC.
                         if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
-                            // The kind on gr is switched only for this one write and put back to
-                            // Utc right after. Later writes through gr therefore keep assuming
+                            // The kind on _destinationList is switched only for this one write and put back to
+                            // Utc right after. Later writes through _destinationList therefore keep assuming
                             // UTC.
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(createdField, createdDate.ToString(b.y.afs()));
-                            item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            item.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(createdField, createdDateUtc.ToString(b.y.afs()));
-                            item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
+                            item.SetSpecialFieldValue(b.y.acb(), DateTimeKind.Utc);
                         }
                     }
                 }
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
                     RHTEP = lf(b.y.afr(), createdError);
                 }
             }
-            if (gn.Metadata.ImportFileModifiedDate)
+            if (_taskSettings.Metadata.ImportFileModifiedDate)
             {
                 string modifiedText = "";
                 string modifiedError = "";
@@ -555,7 +555,7 @@ namespace ListUpdaterEngine
                 modifiedError = this.CheckServiceStatusForSystemDate(true, false);
                 if (string.IsNullOrEmpty(modifiedError))
                 {
-                    switch (gn.Metadata.FileModifiedDateOptions)
+                    switch (_taskSettings.Metadata.FileModifiedDateOptions)
                     {
                         case Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions.CurrentClientDateTime:
                             hp = DateTime.Now;
@@ -565,11 +565,11 @@ namespace ListUpdaterEngine
                                 hp = DateTime.MinValue;
                                 try
                                 {
-                                    hp = DateTime.Parse(gn.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
+                                    hp = DateTime.Parse(_taskSettings.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
                                 }
                                 catch (Exception ex)
                                 {
-                                    modifiedError = b.y.afk() + ex.Message + b.y.afl() + gn.Metadata.FileModifiedDate + b.y.afm();
+                                    modifiedError = b.y.afk() + ex.Message + b.y.afl() + _taskSettings.Metadata.FileModifiedDate + b.y.afm();
                                     hp = DateTime.Now;
                                 }
                                 break;
@@ -579,16 +579,16 @@ namespace ListUpdaterEngine
                                 hp = DateTime.Now;
                                 if (it != null)
                                 {
-                                    if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FileModifiedDate))
+                                    if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileModifiedDate))
                                     {
-                                        modifiedText = it[gn.Metadata.FileModifiedDate].ToString();
+                                        modifiedText = it[_taskSettings.Metadata.FileModifiedDate].ToString();
                                     }
                                     else
                                     {
                                         modifiedText = DateTime.Now.ToString();
-                                        modifiedError = b.y.aek() + gn.Metadata.FileModifiedDate + b.y.ael();
+                                        modifiedError = b.y.aek() + _taskSettings.Metadata.FileModifiedDate + b.y.ael();
                                     }
-                                    string dateFormat = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+                                    string dateFormat = _taskSettings.Lookup.DateFormat + b.y.aam() + _taskSettings.Lookup.TimeFormat;
                                     try
                                     {
                                         if (dateFormat.Trim() == "")
@@ -602,7 +602,7 @@ namespace ListUpdaterEngine
                                     }
                                     catch (Exception ex)
                                     {
-                                        modifiedError = b.y.adk() + gn.Metadata.FileModifiedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(modifiedText);
+                                        modifiedError = b.y.adk() + _taskSettings.Metadata.FileModifiedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(modifiedText);
                                         hp = DateTime.Now;
                                     }
                                 }
@@ -627,13 +627,13 @@ namespace ListUpdaterEngine
                             }
                         default:
                             {
-                                modifiedError = b.y.aeu() + gn.Metadata.FileModifiedDateOptions.ToString() + b.y.aft();
+                                modifiedError = b.y.aeu() + _taskSettings.Metadata.FileModifiedDateOptions.ToString() + b.y.aft();
                                 break;
                             }
                     }
                     // Same fallback rules as for the created date, using AlternateFileModifiedDate
                     // and the afu suffix.
-                    if ((!string.IsNullOrEmpty(modifiedError) && hd != null)  && (ZLQ3L == b.y.aec()))
+                    if ((!string.IsNullOrEmpty(modifiedError) && hd != null)  && (_taskType == b.y.aec()))
                     {
                         if (!string.Equals(hd.MetadataSettings.AlternateFileModifiedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -677,21 +677,21 @@ namespace ListUpdaterEngine
 
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField modifiedField = gr.GetListFields().GetByInternalNameOrTitle(b.y.Р());
+                        RemoteSiteModel.RemoteListField modifiedField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.Р());
                         // hq equal to MinValue writes the computed hp with Unspecified kind.
                         // Otherwise the item's own modified date is written as UTC.
                         if (hq.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(modifiedField, hp.ToString(b.y.afs()));
-                            item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            item.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(modifiedField, hq.ToString(b.y.afs()));
-                            item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
+                            item.SetSpecialFieldValue(b.y.Р(), DateTimeKind.Utc);
                         }
                     }
                 }

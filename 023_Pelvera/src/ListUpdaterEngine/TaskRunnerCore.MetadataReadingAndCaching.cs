@@ -10,15 +10,15 @@ namespace ListUpdaterEngine
         {
             try
             {
-                if (gn.Lookup.ef(gn.Lookup.MetadataFile, gn.Lookup.MetadataSheet))
+                if (_taskSettings.Lookup.ef(_taskSettings.Lookup.MetadataFile, _taskSettings.Lookup.MetadataSheet))
                 {
                     metadataFileStatus = b.y.anu();
-                    ImportedMetadataTable = gn.Lookup.bam;
+                    ImportedMetadataTable = _taskSettings.Lookup.bam;
                     go = new System.Collections.Generic.List<System.Data.DataColumn>();
                     // && binds tighter than ||, so UseModel alone takes every sheet column, while
                     // UseTemplate takes every column only when the template name matches and
                     // MetadataOption is ImportAll. Every other case goes to the mapping switch.
-                    if (gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && gn.Lookup.TemplateName == b.y.anv() && gn.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
+                    if (_taskSettings.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || _taskSettings.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && _taskSettings.Lookup.TemplateName == b.y.anv() && _taskSettings.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
                     {
                         foreach (System.Data.DataColumn dataColumn in ImportedMetadataTable.Columns)
                         {
@@ -29,7 +29,7 @@ namespace ListUpdaterEngine
                     {
                         System.Collections.Generic.List<string> sourceColumns = new System.Collections.Generic.List<string>();
                         System.Collections.Generic.List<string> destinationColumns = new System.Collections.Generic.List<string>();
-                        switch (gn.Lookup.MetadataOption)
+                        switch (_taskSettings.Lookup.MetadataOption)
                         {
                             case Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll:
                                 // Only mappings whose type equals aed add a column, and it is
@@ -74,7 +74,7 @@ namespace ListUpdaterEngine
                 taskErrorCount++;
                 // The user message depends on whether the metadata file exists: a missing file
                 // gets a fixed message, otherwise the exception text is shown.
-                if (!System.IO.File.Exists(gn.Lookup.MetadataFile))
+                if (!System.IO.File.Exists(_taskSettings.Lookup.MetadataFile))
                 {
                     metadataFileStatus = b.y.anx();
                 }
@@ -92,17 +92,17 @@ namespace ListUpdaterEngine
             rowsCount = 0;
             // Paginate is set before loading and stays true even if loading fails. rowsCount stays
             // 0 unless ef sets it.
-            gn.Paginate = true;
+            _taskSettings.Paginate = true;
             try
             {
-                if (gn.Lookup.ef(gn.Lookup.MetadataFile, gn.Lookup.MetadataSheet, out rowsCount))
+                if (_taskSettings.Lookup.ef(_taskSettings.Lookup.MetadataFile, _taskSettings.Lookup.MetadataSheet, out rowsCount))
                 {
                     metadataFileStatus = b.y.anu();
-                    ImportedMetadataTable = gn.Lookup.bam;
+                    ImportedMetadataTable = _taskSettings.Lookup.bam;
                     go = new System.Collections.Generic.List<System.Data.DataColumn>();
                     // Same precedence as in la: the ImportAll and template-name tests apply only
                     // to the UseTemplate half of the ||.
-                    if (gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && gn.Lookup.TemplateName == b.y.anv() && gn.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
+                    if (_taskSettings.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || _taskSettings.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && _taskSettings.Lookup.TemplateName == b.y.anv() && _taskSettings.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
                     {
                         foreach (System.Data.DataColumn dataColumn in ImportedMetadataTable.Columns)
                         {
@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
                     {
                         System.Collections.Generic.List<string> sourceColumns = new System.Collections.Generic.List<string>();
                         System.Collections.Generic.List<string> destinationColumns = new System.Collections.Generic.List<string>();
-                        switch (gn.Lookup.MetadataOption)
+                        switch (_taskSettings.Lookup.MetadataOption)
                         {
                             case Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll:
                                 foreach (Pelvera.DocKIT.Controls.MappingColumns Mappingcolumn in hd.ColumnMapping.Columns)
@@ -148,7 +148,7 @@ namespace ListUpdaterEngine
             {
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anw(), ex.Message);
                 taskErrorCount++;
-                if (!System.IO.File.Exists(gn.Lookup.MetadataFile))
+                if (!System.IO.File.Exists(_taskSettings.Lookup.MetadataFile))
                 {
                     metadataFileStatus = b.y.anx();
                 }
@@ -173,7 +173,7 @@ namespace ListUpdaterEngine
                 // only if at least one column exists, so an empty list gives a table with no rows.
                 System.Data.DataRow dr = _folderMetadataTable.NewRow();
 
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata FolderMetadata in gn.FolderMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata FolderMetadata in _taskSettings.FolderMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = FolderMetadata.ColumnName;
@@ -182,19 +182,19 @@ namespace ListUpdaterEngine
                     _folderMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = FolderMetadata.Value;
                 }
-                if (gn.FolderMetadataColumns != null && gn.FolderMetadataColumns.Count > 0)
+                if (_taskSettings.FolderMetadataColumns != null && _taskSettings.FolderMetadataColumns.Count > 0)
                 {
                     _folderMetadataTable.Rows.Add(dr);
                 }
                 dr = _fileMetadataTable.NewRow();
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata FileMetadata in gn.FileMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata FileMetadata in _taskSettings.FileMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = FileMetadata.ColumnName;
                     _fileMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = FileMetadata.Value;
                 }
-                if (gn.FileMetadataColumns != null && gn.FileMetadataColumns.Count > 0)
+                if (_taskSettings.FileMetadataColumns != null && _taskSettings.FileMetadataColumns.Count > 0)
                 {
                     _fileMetadataTable.Rows.Add(dr);
                 }
@@ -219,13 +219,13 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Reads false while gt is null.
+        /// Reads false while _x64updater is null.
         /// </summary>
-        private bool bau { get { return gt == null ? false : gt.bbs; } }
+        private bool bau { get { return _x64updater == null ? false : _x64updater.bbs; } }
 
         private bool bav { get { return false; } }
 
-        private RemoteSiteModel.SiteList wcqjtZ(string fileName, RemoteConnection.WebConnection connection, ref string errormessage)
+        private RemoteSiteModel.SiteList GetList(string fileName, RemoteConnection.WebConnection connection, ref string errormessage)
         {
             RemoteSiteModel.ConnectedSiteInfo reader = null;
             RemoteSiteModel.SiteList document = null;
@@ -233,56 +233,56 @@ namespace ListUpdaterEngine
             try
             {
                 reader = connection.ConnectToWeb(fileName, ref error, null);
-                reader.xv51Z(gn.Metadata.AllowFillInSettings);
+                reader.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
 
-                document = reader.wcqjtZ(fileName);
+                document = reader.GetList(fileName);
                 if (document != null)
                 {
                     try
                     {
                         // Settings are applied to the document before it is returned. If any step
-                        // throws, the conversion value falls back to 100 and bay is forced true.
-                        document.xv51Z(gn.Metadata.AllowFillInSettings);
-                        document.WUPQ8(gn.Lookup.DateFormat);
-                        document.__ne2304aa79d13676e3e48afbd(gn.Lookup.TimeFormat);
-                        __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489 xConverter = new __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489();
-                        document.SetDefaultTaxonomyFetchCount(xConverter.YI8x8Z());
-                        bay = xConverter.__n75f75c089f39007b2e097d60();
+                        // throws, the conversion value falls back to 100 and UseDistinuguisedNameForSecurityDistributionGroupInSP2010 is forced true.
+                        document.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
+                        document.SetDateFormat(_taskSettings.Lookup.DateFormat);
+                        document.SetTimeFormat(_taskSettings.Lookup.TimeFormat);
+                        __nd696e69bc17857f94b8e2375.TaskManager xConverter = new __nd696e69bc17857f94b8e2375.TaskManager();
+                        document.SetDefaultTaxonomyFetchCount(xConverter.MaxTaxonomyRetrieveCount());
+                        UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = xConverter.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
                     }
                     catch (System.Exception Ex)
                     {
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.ή(), b.y.anq(), fileName, reader.GetObjectUrl(), Ex.Message);
                         document.SetDefaultTaxonomyFetchCount(100);
-                        bay = true;
+                        UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = true;
                     }
                     try
                     {
-                        if (gt != null)
+                        if (_x64updater != null)
                         {
-                            // Only one gt is kept. The previous one is disposed before it is
-                            // replaced, and a failed creation leaves gt null so bau reads false.
-                            gt.Dispose();
-                            gt = null;
+                            // Only one _x64updater is kept. The previous one is disposed before it is
+                            // replaced, and a failed creation leaves _x64updater null so bau reads false.
+                            _x64updater.Dispose();
+                            _x64updater = null;
                         }
-                        gt = new b.rEaQf(reader.GetObjectUrl(), connection);
+                        _x64updater = new b.SPMetadataRemoteUpdater(reader.GetObjectUrl(), connection);
                     }
                     catch (System.Exception t)
                     {
-                        gt = null;
+                        _x64updater = null;
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anr(), fileName, reader.GetObjectUrl(), t.Message);
                     }
                     finally
                     {
-                        // ls runs whether or not gt could be created.
+                        // ls runs whether or not _x64updater could be created.
                         ls();
                     }
                 }
-                // gs is disposed on every path that returns normally, even when no document was
-                // read, so it must be rebuilt (see CwoPMZ) before it is used again.
-                if (gs != null)
+                // _listCache is disposed on every path that returns normally, even when no document was
+                // read, so it must be rebuilt (see CacheList) before it is used again.
+                if (_listCache != null)
                 {
-                    gs.Dispose();
-                    gs = null;
+                    _listCache.Dispose();
+                    _listCache = null;
                 }
                 return document;
             }
@@ -312,14 +312,14 @@ namespace ListUpdaterEngine
             return null;
         }
 
-        private void CwoPMZ()
+        private void CacheList()
         {
-            if (gr != null)
+            if (_destinationList != null)
             {
-                if (gs != null)
+                if (_listCache != null)
                 {
-                    gs.Dispose();
-                    gs = null;
+                    _listCache.Dispose();
+                    _listCache = null;
                 }
                 gp = new System.Collections.Generic.List<string>();
                 HCi25 = new System.Collections.Generic.List<string>();
@@ -351,13 +351,13 @@ namespace ListUpdaterEngine
                         }
                     }
                 }
-                // gs is rebuilt from the current mappings and is processed right away.
-                gs = new eVnf1Z(this.gr, this.gn, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
-                RdqBsZ();
+                // _listCache is rebuilt from the current mappings and is processed right away.
+                _listCache = new eVnf1Z(this._destinationList, this._taskSettings, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
+                PerformLocalCaching();
             }
         }
 
-        private bool baw { get { return Pelvera.Windows.Application.Usage.EvalRestrictor.CanAllowFileImport == true && bba == true && bbb == false; } }
+        private bool CanProceed { get { return Pelvera.Windows.Application.Usage.EvalRestrictor.CanAllowFileImport == true && bba == true && bbb == false; } }
 
         /// <summary>
         /// Converts KB to MB, with at least 1 for any positive size. Examples: -5 or 0 gives 0, 300
@@ -377,36 +377,36 @@ namespace ListUpdaterEngine
             return System.Math.Round(kbytes / 1024);
         }
 
-        private void RdqBsZ()
+        private void PerformLocalCaching()
         {
             try
             {
-                if (gs != null)
+                if (_listCache != null)
                 {
                     // A failure on one value is logged and skipped, so the remaining values are
                     // still processed.
-                    foreach (RemoteSiteModel.RemoteListField value in gs.bbo)
+                    foreach (RemoteSiteModel.RemoteListField value in _listCache.bbo)
                     {
                         try
                         {
-                            jj = b.y.ano();
-                            XPmaEZ = value.GetDisplayName();
-                            // jk must hold ft before eaBt runs. The same ft is then passed to the
+                            _actionName = b.y.ano();
+                            _actionSource = value.GetDisplayName();
+                            // _actionDestination must hold _taskRunUpdationPath before UpdateImportProcessUI runs. The same _taskRunUpdationPath is then passed to the
                             // value.
-                            jk = ft;
-                            eaBt();
-                            value.__n29c2943c8ef53aa50dfb40b3(ft);
+                            _actionDestination = _taskRunUpdationPath;
+                            UpdateImportProcessUI();
+                            value.LocalCacheAllData(_taskRunUpdationPath);
                         }
                         catch(System.Exception ex)
                         {
-                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.anp(), value.BYp5WZ(), gr.GetFullUrl(), ex.Message);
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.anp(), value.BYp5WZ(), _destinationList.GetFullUrl(), ex.Message);
                         }
                     }
 
                     // rj is applied only when _referenceField exists and its check returns true.
                     if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
-                        gs.rj(_referenceField);
+                        _listCache.rj(_referenceField);
                     }
                 }
             }

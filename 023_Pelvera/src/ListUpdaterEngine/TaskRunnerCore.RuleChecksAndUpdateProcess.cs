@@ -23,12 +23,12 @@ namespace ListUpdaterEngine
     public partial class TaskRunnerCore : n, C0mct
     {
         /// <summary>
-        /// Loads only the current row qFzLeZ into RuleConditionTable, then checks whether a row filter matches
+        /// Loads only the current row _metadataRuleRow into RuleConditionTable, then checks whether a row filter matches
         /// it. Exactly one match gives Satisfied, anything else gives NotSatisfied. ErrorOccurred
         /// is returned when RuleConditionTable is null, when the mode or action has no filter branch, or when
         /// the filter throws.
         /// </summary>
-        private MetadataRuleValidationResult kr(out string message)
+        private MetadataRuleValidationResult ValidateMetadataRule(out string message)
         {
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
@@ -39,16 +39,16 @@ namespace ListUpdaterEngine
                     // The table must hold only this row, otherwise Select could count matches from
                     // earlier rows.
                     RuleConditionTable.Rows.Clear();
-                    if (qFzLeZ != null)
+                    if (_metadataRuleRow != null)
                     {
-                        RuleConditionTable.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(_metadataRuleRow);
                         // AcceptChanges leaves the row in the Unchanged state, so the state filter
                         // that Select uses by default still returns it.
-                        qFzLeZ.AcceptChanges();
+                        _metadataRuleRow.AcceptChanges();
                     }
-                    if (ZLQ3L == b.y.Ћ())
+                    if (_taskType == b.y.Ћ())
                     {
-                        if (gz == ItemActionOptions.UpdateAll || gz == ItemActionOptions.UpdateOrCreate)
+                        if (_action == ItemActionOptions.UpdateAll || _action == ItemActionOptions.UpdateOrCreate)
                         {
                             // With an empty filter result stays ErrorOccurred, because no filter
                             // branch runs.
@@ -65,7 +65,7 @@ namespace ListUpdaterEngine
                                 }
                             }
                         }
-                        else if (gz == ItemActionOptions.Delete && deleteRuleFilter != string.Empty)
+                        else if (_action == ItemActionOptions.Delete && deleteRuleFilter != string.Empty)
                         {
                             DataRow[] rows = RuleConditionTable.Select(deleteRuleFilter);
                             if ((rows != null) && (rows.Length == 1))
@@ -115,10 +115,10 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Delete-only form of kr. Outside the ZLQ3L == Ћ mode, or when deleteRuleFilter is empty, it returns
+        /// Delete-only form of ValidateMetadataRule. Outside the _taskType == Ћ mode, or when deleteRuleFilter is empty, it returns
         /// ErrorOccurred.
         /// </summary>
-        private MetadataRuleValidationResult ks(out string message)
+        private MetadataRuleValidationResult ValidateDeleteRule(out string message)
         {
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
@@ -127,13 +127,13 @@ namespace ListUpdaterEngine
                 try
                 {
                     RuleConditionTable.Rows.Clear();
-                    if (qFzLeZ != null)
+                    if (_metadataRuleRow != null)
                     {
-                        RuleConditionTable.Rows.Add(qFzLeZ);
-                        qFzLeZ.AcceptChanges();
+                        RuleConditionTable.Rows.Add(_metadataRuleRow);
+                        _metadataRuleRow.AcceptChanges();
                     }
 
-                    if (ZLQ3L == b.y.Ћ())
+                    if (_taskType == b.y.Ћ())
                     {
                         if (deleteRuleFilter != string.Empty)
                         {
@@ -179,20 +179,20 @@ namespace ListUpdaterEngine
             gf = new string[] { b.y.asa(), b.y.asb(), b.y.asc(), b.y.amj(), b.y.asd() };
             gg = new Regex(b.y.ase(), RegexOptions.IgnoreCase);
             gh = new char[] { '"', '/', ' ' };
-            gk = string.Empty;
+            _destinationPath = string.Empty;
             gl = string.Empty;
             metadataFileStatus = string.Empty;
             DHnxq = "";
             verifySystemUserUpdate = "";
-            gv = "";
-            gw = "";
-            gx = "";
-            gy = "";
+            _prepareInternalRuleError = "";
+            _referenceColumnDisplayName = "";
+            _referenceValue = "";
+            _referenceColumnInternalName = "";
             actionColumnName = "";
             rowAction = "";
             attachmentColumn = "";
             rowAttachment = "";
-            gz = ItemActionOptions.UpdateOrCreate;
+            _action = ItemActionOptions.UpdateOrCreate;
             ha = FolderDeleteOption.None;
             yHLRAZ = true;
             B7msN = string.Empty;
@@ -202,10 +202,10 @@ namespace ListUpdaterEngine
             createdDateUtc = DateTime.MinValue;
             hp = DateTime.Now;
             hq = DateTime.MinValue;
-            qPBhn = DateTime.Now;
-            hr = DateTime.MinValue;
-            hs = DateTime.Now;
-            ht = DateTime.MinValue;
+            _folderTimeCreated = DateTime.Now;
+            _folderTimeCreatedUtc = DateTime.MinValue;
+            _folderTimeLastModified = DateTime.Now;
+            _folderTimeLastModifiedUtc = DateTime.MinValue;
             itemCreatedDate = DateTime.Now;
             hu = DateTime.MinValue;
             hv = string.Empty;
@@ -250,22 +250,22 @@ namespace ListUpdaterEngine
             _eventSource = new ExportEventSource();
             TBRI1Z = string.Empty;
             jh = string.Empty;
-            jo = "";
-            jp = "";
-            kg = true;
+            _actionBaseUrl = "";
+            _actionReferenceValue = "";
+            _canIncludeInOverallProgress = true;
             nh();
             nj();
             ProductStatisticsManager.CreateInstance();
         }
 
-        internal override void __nbb30a77463b4d9f9b2dba59f()
+        internal override void OnBeforeExport()
         {
         }
 
-        internal override bool __n5c1e09783da1c7be7dfb7583()
+        internal override bool PrepareUpdateProcess()
         {
-            nf();
-            nk();
+            ClearTrackEntries();
+            TrackListItemProcessCount();
             return true;
         }
 
@@ -273,19 +273,19 @@ namespace ListUpdaterEngine
         {
             // The mapping settings are rebuilt on every call, so any earlier mapping is replaced.
             hd = Pelvera.DocKIT.Controls.MappingSettings.__n7c6805c69d6f2747d1d935f8("");
-            hd.MetadataSettings = gn.cy();
-            hd.ColumnMapping = gn.cz();
+            hd.MetadataSettings = _taskSettings.cy();
+            hd.ColumnMapping = _taskSettings.cz();
             try
             {
-                if (gn.Lookup.MetadataFile != "")
+                if (_taskSettings.Lookup.MetadataFile != "")
                 {
                     metadataFileStatus = "";
 
-                    // When the batch file also serves as the lookup file, lb sets kf. In update
-                    // modes kf is read again below, so that value is replaced there.
-                    if (gn.IsBatchFileUsedAsLookupFile)
+                    // When the batch file also serves as the lookup file, lb sets _importSourceCount. In update
+                    // modes _importSourceCount is read again below, so that value is replaced there.
+                    if (_taskSettings.IsBatchFileUsedAsLookupFile)
                     {
-                        lb(out kf);
+                        lb(out _importSourceCount);
                     }
                     else
                     {
@@ -304,13 +304,13 @@ namespace ListUpdaterEngine
             }
             try
             {
-                if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                 {
                     string tmpMessage = string.Empty;
-                    kf = gn.UpdateItems.GetTotalRowCount(out tmpMessage);
+                    _importSourceCount = _taskSettings.UpdateItems.GetTotalRowCount(out tmpMessage);
                     // -1 with a message means the count failed. The exception is caught right
-                    // below, and kf stays -1, so the row loop does not run.
-                    if (kf == -1 && !string.IsNullOrEmpty(tmpMessage))
+                    // below, and _importSourceCount stays -1, so the row loop does not run.
+                    if (_importSourceCount == -1 && !string.IsNullOrEmpty(tmpMessage))
                     {
                         throw new Exception(tmpMessage);
                     }
@@ -320,54 +320,54 @@ namespace ListUpdaterEngine
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.arx(), b.y.arz(), error.Message);
             }
-            nk();
+            TrackListItemProcessCount();
             W1Lgh();
             // ke starts at -1 and goes up by one each time a row reaches kw, so after the first
             // completed row it is 0.
             ke = -1;
-            // kf comes from the lookup or update file and is never checked for zero before this
-            // division, so kf = 0 makes 1.0 / kf positive infinity and the step is Infinity rather
-            // than an exception. Example: kf = 400 gives 0.25 percent per row.
-            percentPerStep = (1.0 / kf) * 100.0;
+            // _importSourceCount comes from the lookup or update file and is never checked for zero before this
+            // division, so _importSourceCount = 0 makes 1.0 / _importSourceCount positive infinity and the step is Infinity rather
+            // than an exception. Example: _importSourceCount = 400 gives 0.25 percent per row.
+            percentPerStep = (1.0 / _importSourceCount) * 100.0;
             return true;
         }
 
-        internal override void __nd4f19ef5d6c4534da34a22ef()
+        internal override void UpdateProcess()
         {
             string parentListItemFolderPath = string.Empty;
             string message = string.Empty;
 
-            if (__n5c1e09783da1c7be7dfb7583() && BeginUpdateProcess())
+            if (PrepareUpdateProcess() && BeginUpdateProcess())
             {
-                for (int rowIndex = 0; rowIndex < kf; rowIndex++)
+                for (int rowIndex = 0; rowIndex < _importSourceCount; rowIndex++)
                 {
                     DataRow dr = null;
 
-                    jn = b.y.aiv();
+                    _actionDestinationFileVersion = b.y.aiv();
                     ResultRemarks = "";
-                    jl = "";
+                    _actionStatus = "";
                     ResultNumber = 0;
 
                     try
                     {
                         // In metadata mode dr is only set when the batch file is the lookup.
                         // Otherwise dr stays null and every row is logged and skipped.
-                        if (ZLQ3L == b.y.aec())
+                        if (_taskType == b.y.aec())
                         {
-                            if (gn.IsBatchFileUsedAsLookupFile)
+                            if (_taskSettings.IsBatchFileUsedAsLookupFile)
                             {
-                                XPmaEZ = gn.Lookup.MetadataFile;
+                                _actionSource = _taskSettings.Lookup.MetadataFile;
                                 // Each pass reads a page of a single row at rowIndex, so only one
                                 // row is held in memory at a time.
-                                gn.Lookup.ReadPage(rowIndex, 1, false);
-                                dr = gn.Lookup.bam.Rows[0];
+                                _taskSettings.Lookup.ReadPage(rowIndex, 1, false);
+                                dr = _taskSettings.Lookup.bam.Rows[0];
                             }
                         }
-                        else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                        else if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                         {
-                            XPmaEZ = gn.DestinationSite.TargetLibraryUrl.Trim();
-                            gn.UpdateItems.ReadPage(rowIndex, 1, false);
-                            dr = gn.UpdateItems.bas.Rows[0];
+                            _actionSource = _taskSettings.DestinationSite.TargetLibraryUrl.Trim();
+                            _taskSettings.UpdateItems.ReadPage(rowIndex, 1, false);
+                            dr = _taskSettings.UpdateItems.bas.Rows[0];
                         }
                     }
                     catch (Exception error)
@@ -381,26 +381,26 @@ namespace ListUpdaterEngine
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqg(), rowIndex.ToString());
                         continue;
                     }
-                    // baw being false stops the whole loop, not just this row.
-                    if (!baw)
+                    // CanProceed being false stops the whole loop, not just this row.
+                    if (!CanProceed)
                     {
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqh(), rowIndex.ToString());
                         break;
                     }
 
-                    kg = false;
-                    ji = rowIndex;
+                    _canIncludeInOverallProgress = false;
+                    _sourceIndex = rowIndex;
 
                     fileLocation = string.Empty;
                     B7msN = string.Empty;
 
-                    if (ZLQ3L == b.y.aec())
+                    if (_taskType == b.y.aec())
                     {
                         try
                         {
-                            gw = gn.Metadata.ReferenceColumn;
-                            actionColumnName = gn.Metadata.ActionColumn;
-                            attachmentColumn = gn.Metadata.AttachmentColumn;
+                            _referenceColumnDisplayName = _taskSettings.Metadata.ReferenceColumn;
+                            actionColumnName = _taskSettings.Metadata.ActionColumn;
+                            attachmentColumn = _taskSettings.Metadata.AttachmentColumn;
                             // The Љ and Ј columns are optional. When a column is absent, its field
                             // keeps the empty value it was reset to above.
                             if (dr.Table.Columns.IndexOf(b.y.Љ()) != -1)
@@ -412,29 +412,29 @@ namespace ListUpdaterEngine
                                 fileLocation = (DBNull.Value.Equals(dr[b.y.Ј()]) ? "" : dr[b.y.Ј()].ToString());
                             }
 
-                            if (gn.Metadata.ReferenceOption)
+                            if (_taskSettings.Metadata.ReferenceOption)
                             {
-                                jp = string.Empty;
-                                if (dr.Table.Columns.IndexOf(gw) != -1)
+                                _actionReferenceValue = string.Empty;
+                                if (dr.Table.Columns.IndexOf(_referenceColumnDisplayName) != -1)
                                 {
-                                    gx = (DBNull.Value.Equals(dr[gw]) ? "" : dr[gw].ToString());
-                                    jp = gx;
+                                    _referenceValue = (DBNull.Value.Equals(dr[_referenceColumnDisplayName]) ? "" : dr[_referenceColumnDisplayName].ToString());
+                                    _actionReferenceValue = _referenceValue;
                                 }
                             }
                             else
                             {
-                                gx = "";
-                                jp = "";
+                                _referenceValue = "";
+                                _actionReferenceValue = "";
                             }
 
                             // rowAction and rowAttachment are not reset for each row. When the column is
                             // missing or the option is off, the value from the previous row
                             // carries over.
-                            if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(actionColumnName) != -1)
+                            if (_taskSettings.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(actionColumnName) != -1)
                             {
                                 rowAction = (DBNull.Value.Equals(dr[actionColumnName]) ? "" : dr[actionColumnName].ToString());
                             }
-                            if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(attachmentColumn) != -1)
+                            if (_taskSettings.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(attachmentColumn) != -1)
                             {
                                 rowAttachment = (DBNull.Value.Equals(dr[attachmentColumn]) ? "" : dr[attachmentColumn].ToString());
                             }
@@ -446,83 +446,83 @@ namespace ListUpdaterEngine
 
                         try
                         {
-                            if (gn.Metadata.MixedActionOption)
+                            if (_taskSettings.Metadata.MixedActionOption)
                             {
                                 // Version suppression is reset on every row, so only the action
                                 // matched by aqt or aqu turns it on for that row alone.
-                                gn.FileOptions.VersionSuppressRequired = false;
-                                // An empty action cell leaves gz unchanged, so the row runs with
+                                _taskSettings.FileOptions.VersionSuppressRequired = false;
+                                // An empty action cell leaves _action unchanged, so the row runs with
                                 // the previous row's action.
                                 if (!string.IsNullOrEmpty(rowAction))
                                 {
                                     if (string.Compare(rowAction, b.y.aqj(), true) == 0 || string.Compare(rowAction, b.y.aqk(), true) == 0 || string.Compare(rowAction, b.y.aql(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.Update;
+                                        _action = ItemActionOptions.Update;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqm(), true) == 0 || string.Compare(rowAction, b.y.aqn(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.UpdateOrCreate;
+                                        _action = ItemActionOptions.UpdateOrCreate;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqo(), true) == 0 || string.Compare(rowAction, b.y.aqp(), true) == 0 || string.Compare(rowAction, b.y.aqq(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.CreateNew;
+                                        _action = ItemActionOptions.CreateNew;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqr(), true) == 0 || string.Compare(rowAction, b.y.aqs(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.OverwriteItem;
+                                        _action = ItemActionOptions.OverwriteItem;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqt(), true) == 0 || string.Compare(rowAction, b.y.aqu(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.Update;
-                                        gn.FileOptions.VersionSuppressRequired = true;
+                                        _action = ItemActionOptions.Update;
+                                        _taskSettings.FileOptions.VersionSuppressRequired = true;
                                     }
                                     else if (string.Compare(rowAction, b.y.aqv(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.Delete;
+                                        _action = ItemActionOptions.Delete;
                                     }
                                     else if (string.Compare(rowAction, b.y.aoj(), true) == 0)
                                     {
-                                        gz = ItemActionOptions.DeleteAttachments;
+                                        _action = ItemActionOptions.DeleteAttachments;
                                     }
                                     else
                                     {
-                                        gz = ItemActionOptions.None;
+                                        _action = ItemActionOptions.None;
                                     }
                                 }
                             }
                             else
                             {
-                                switch (gn.Metadata.ItemAction)
+                                switch (_taskSettings.Metadata.ItemAction)
                                 {
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.CreateNew:
-                                        gz = ItemActionOptions.CreateNew;
+                                        _action = ItemActionOptions.CreateNew;
                                         break;
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.UpdateOrCreate:
-                                        gz = ItemActionOptions.UpdateOrCreate;
+                                        _action = ItemActionOptions.UpdateOrCreate;
                                         break;
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteItem:
-                                        gz = ItemActionOptions.OverwriteItem;
+                                        _action = ItemActionOptions.OverwriteItem;
                                         break;
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteVersion:
-                                        gz = ItemActionOptions.Update;
+                                        _action = ItemActionOptions.Update;
                                         break;
                                     case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.Delete:
-                                        gz = ItemActionOptions.Delete;
+                                        _action = ItemActionOptions.Delete;
                                         break;
                                     // When the configured action is not mapped, the action falls
                                     // back to the base action type from GetActionType.
                                     default:
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqw());
-                                        switch (gn.GetActionType())
+                                        switch (_taskSettings.GetActionType())
                                         {
                                             case BaseActionType.Update:
-                                                gz = ItemActionOptions.Update;
+                                                _action = ItemActionOptions.Update;
                                                 break;
                                             case BaseActionType.Delete:
-                                                gz = ItemActionOptions.Delete;
+                                                _action = ItemActionOptions.Delete;
                                                 break;
                                             default:
-                                                gz = ItemActionOptions.None;
+                                                _action = ItemActionOptions.None;
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqx());
                                                 break;
                                         }
@@ -535,7 +535,7 @@ namespace ListUpdaterEngine
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqy(), error.Message);
                         }
                     }
-                    else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                    else if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
                     {
                         // This column is read without the IndexOf check used in metadata mode, so
                         // the update file must contain it.
@@ -545,48 +545,48 @@ namespace ListUpdaterEngine
                             // ZISES picks single-item Delete. When it is false, DeleteAll is used.
                             if (ZISES)
                             {
-                                gz = ItemActionOptions.Delete;
+                                _action = ItemActionOptions.Delete;
                             }
                             else
                             {
-                                gz = ItemActionOptions.DeleteAll;
+                                _action = ItemActionOptions.DeleteAll;
                             }
                         }
                         else
                         {
-                            gz = ItemActionOptions.UpdateAll;
+                            _action = ItemActionOptions.UpdateAll;
                         }
                     }
 
                     try
                     {
-                        if (ZLQ3L == b.y.Ћ())
+                        if (_taskType == b.y.Ћ())
                         {
-                            // When the mode is not Ћ, the folder rule comes from gx, the value of
-                            // the reference column. An unrecognised gx falls back to the same
+                            // When the mode is not Ћ, the folder rule comes from _referenceValue, the value of
+                            // the reference column. An unrecognised _referenceValue falls back to the same
                             // defaults used when it is empty.
-                            if (gz == ItemActionOptions.Delete || gz == ItemActionOptions.DeleteAll)
+                            if (_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll)
                             {
                                 ha = FolderDeleteOption.DeleteFolderItemsInstantly;
                             }
                         }
                         else
                         {
-                            if (gz == ItemActionOptions.Delete || gz == ItemActionOptions.DeleteAll)
+                            if (_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll)
                             {
-                                if (gx == b.y.ara())
+                                if (_referenceValue == b.y.ara())
                                 {
                                     ha = FolderDeleteOption.DeleteFolderItemsInstantly;
                                 }
-                                else if (gx == b.y.aij())
+                                else if (_referenceValue == b.y.aij())
                                 {
                                     ha = FolderDeleteOption.DeleteTopLevelItemsOnly;
                                 }
-                                else if (gx == b.y.arb())
+                                else if (_referenceValue == b.y.arb())
                                 {
                                     ha = FolderDeleteOption.DeleteFolderItems;
                                 }
-                                else if (gx == b.y.arc())
+                                else if (_referenceValue == b.y.arc())
                                 {
                                     ha = FolderDeleteOption.DeleteItemButKeepFoldersIntact;
                                 }
@@ -597,40 +597,40 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                if (gx == b.y.ara())
+                                if (_referenceValue == b.y.ara())
                                 {
-                                    gn.FolderOptions.ProcessAllFolders = true;
-                                    gn.FolderOptions.ProcessFolderItems = true;
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gn.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }
-                                else if (gx == b.y.aij())
+                                else if (_referenceValue == b.y.aij())
                                 {
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = true;
-                                    gn.FolderOptions.ProcessTopLevelOnly = true;
-                                    gn.FolderOptions.ProcessAllFolders = false;
-                                    gn.FolderOptions.ProcessFolderItems = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = true;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
-                                else if (gx == b.y.arb())
+                                else if (_referenceValue == b.y.arb())
                                 {
-                                    gn.FolderOptions.ProcessAllFolders = true;
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gn.FolderOptions.ProcessTopLevelOnly = false;
-                                    gn.FolderOptions.ProcessFolderItems = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
-                                else if (gx == b.y.arc())
+                                else if (_referenceValue == b.y.arc())
                                 {
-                                    gn.FolderOptions.ProcessFolderItems = true;
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gn.FolderOptions.ProcessTopLevelOnly = false;
-                                    gn.FolderOptions.ProcessAllFolders = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = false;
                                 }
                                 else
                                 {
-                                    gn.FolderOptions.ProcessAllFolders = true;
-                                    gn.FolderOptions.ProcessFolderItems = true;
-                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gn.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }
                             }
                         }
@@ -642,16 +642,16 @@ namespace ListUpdaterEngine
 
                     try
                     {
-                        gk = (DBNull.Value.Equals(dr[b.y.abu()]) ? "" : dr[b.y.abu()].ToString());
-                        // gk is normalised by lk before it serves as the path key for this row.
-                        gk = lk(gk);
-                        jo = gk;
-                        jk = gk;
-                        eaBt();
+                        _destinationPath = (DBNull.Value.Equals(dr[b.y.abu()]) ? "" : dr[b.y.abu()].ToString());
+                        // _destinationPath is normalised by UnescapeDataString before it serves as the path key for this row.
+                        _destinationPath = UnescapeDataString(_destinationPath);
+                        _actionBaseUrl = _destinationPath;
+                        _actionDestination = _destinationPath;
+                        UpdateImportProcessUI();
 
                         // DBNull.Value.Equals on a string is always false here, so only an empty
                         // path skips the row.
-                        if (DBNull.Value.Equals(gk) || string.IsNullOrEmpty(gk))
+                        if (DBNull.Value.Equals(_destinationPath) || string.IsNullOrEmpty(_destinationPath))
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.are(), rowIndex.ToString());
                             continue;
@@ -663,80 +663,80 @@ namespace ListUpdaterEngine
                         continue;
                     }
 
-                    jj = b.y.arh();
+                    _actionName = b.y.arh();
 
-                    jk = gk;
-                    jo = gk;
+                    _actionDestination = _destinationPath;
+                    _actionBaseUrl = _destinationPath;
                     // && binds tighter than ||, so the list is reopened when no list is open yet,
-                    // or when gk differs from the cached path and is not like that path plus the
-                    // ari suffix. Rows under the same parent path reuse the open list gr.
-                    if (parentListItemFolderPath == string.Empty || string.Compare(parentListItemFolderPath, gk, true, CultureInfo.InvariantCulture) != 0
-                        && !StringFormat.IsLike(gk.ToLower(), parentListItemFolderPath.ToLower() + b.y.ari()))
+                    // or when _destinationPath differs from the cached path and is not like that path plus the
+                    // ari suffix. Rows under the same parent path reuse the open list _destinationList.
+                    if (parentListItemFolderPath == string.Empty || string.Compare(parentListItemFolderPath, _destinationPath, true, CultureInfo.InvariantCulture) != 0
+                        && !StringFormat.IsLike(_destinationPath.ToLower(), parentListItemFolderPath.ToLower() + b.y.ari()))
                     {
                         message = string.Empty;
                         try
                         {
-                            // The previous list is handed to UpdateListFieldDefinitions together with gs and fw before
+                            // The previous list is handed to UpdateListFieldDefinitions together with _listCache and _destinationCredentials before
                             // it is disposed, so it is still usable during that call and only
                             // released after it.
-                            if (gr != null)
+                            if (_destinationList != null)
                             {
-                                UpdateListFieldDefinitions(gs, fw);
-                                gr.Dispose();
-                                gr = null;
+                                UpdateListFieldDefinitions(_listCache, _destinationCredentials);
+                                _destinationList.Dispose();
+                                _destinationList = null;
                             }
 
                             // Paired with the false call after the try block. Every failure path
                             // in between leaves by continue, so that false call never runs for
                             // them.
                             TaskRunnerEventSource.ShowServerBusy(true);
-                            eaBt();
+                            UpdateImportProcessUI();
 
-                            gm = new RemoteConnection.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
-                            gm.UseClientObjectModel(gn.DestinationSite.UseCsomApi);
-                            gr = wcqjtZ(gk, gm, ref message);
-                            // A result of 1 from this call is treated here as unusable. LDJZb
+                            _destinationRequestManager = new RemoteConnection.WebConnection(_destinationCredentials, GetRequestParity(), _authentication, _taskSettings.DestinationSite.Provider, null);
+                            _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
+                            _destinationList = GetList(_destinationPath, _destinationRequestManager, ref message);
+                            // A result of 1 from this call is treated here as unusable. PerformDefaultReferenceFieldAssociation
                             // picks a different field name when it is 1, so the same value changes
                             // how the field is looked up.
-                            if (gr != null && gr.__n44743630dc4ac83e8f128480() != 1)
+                            if (_destinationList != null && _destinationList.__n44743630dc4ac83e8f128480() != 1)
                             {
-                                if (ZLQ3L == b.y.Ћ())
+                                if (_taskType == b.y.Ћ())
                                 {
-                                    mu(gr);
+                                    GatherDestinationListInformation(_destinationList);
                                     PrepareCustomMetadataRuleTableStructure();
-                                    LDJZb();
+                                    PerformDefaultReferenceFieldAssociation();
                                 }
                                 else
                                 {
-                                    // gv is cleared first so CheckMetadataRules can set it. If it stays empty,
+                                    // _prepareInternalRuleError is cleared first so CheckMetadataRules can set it. If it stays empty,
                                     // PrepareCustomMetadataRuleTableStructure runs as the fallback.
-                                    gv = "";
-                                    mu(gr);
+                                    _prepareInternalRuleError = "";
+                                    GatherDestinationListInformation(_destinationList);
                                     CheckMetadataRules();
-                                    if (string.IsNullOrEmpty(gv))
+                                    if (string.IsNullOrEmpty(_prepareInternalRuleError))
                                     {
                                         PrepareCustomMetadataRuleTableStructure();
                                     }
-                                    LDJZb();
+                                    PerformDefaultReferenceFieldAssociation();
 
-                                    // CreateNew needs no reference field, so the lookup by gw is
-                                    // skipped. _referenceField is also kept when it already matches gw, to
+                                    // CreateNew needs no reference field, so the lookup by _referenceColumnDisplayName is
+                                    // skipped. _referenceField is also kept when it already matches _referenceColumnDisplayName, to
                                     // avoid walking the field collection again.
-                                    if (gz != ItemActionOptions.CreateNew)
+                                    if (_action != ItemActionOptions.CreateNew)
                                     {
-                                        if (_referenceField == null || string.Compare(gw, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0)
+                                        if (_referenceField == null || string.Compare(_referenceColumnDisplayName, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0)
                                         {
                                             // In this case the reference option is switched off on
-                                            // the shared settings object gn, so every later row in
+                                            // the shared settings object _taskSettings, so every later row in
                                             // the batch runs without it.
-                                            if (_referenceField != null && _referenceField.GetInternalName() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
+                                            if (_referenceField != null && _referenceField.GetInternalName() == b.y.adw() && string.Compare(_referenceColumnDisplayName, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
                                             {
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arj());
-                                                gn.Metadata.ReferenceOption = false;
+                                                _taskSettings.Metadata.ReferenceOption = false;
                                             }
                                             else
                                             {
-                                                _referenceField = kt(gw);
+                                                _referenceField = GetReferenceField(_referenceColumnDisplayName);
                                             }
                                         }
                                     }
@@ -744,14 +744,14 @@ namespace ListUpdaterEngine
 
                                 if (_referenceField != null)
                                 {
-                                    // gw and gy are taken from the field that was found, so later
+                                    // _referenceColumnDisplayName and _referenceColumnInternalName are taken from the field that was found, so later
                                     // rows compare against its real name and not the spelling from
                                     // the file.
-                                    gw = _referenceField.GetDisplayName();
-                                    gy = _referenceField.GetInternalName();
+                                    _referenceColumnDisplayName = _referenceField.GetDisplayName();
+                                    _referenceColumnInternalName = _referenceField.GetInternalName();
                                     if (_referenceField.__ncf41e033f3c781e2bc94b62d())
                                     {
-                                        _referenceField.__n35d335074b2cd36341ea26db(ft);
+                                        _referenceField.ProcessOptionCXBXTV(_taskRunUpdationPath);
                                     }
                                 }
                                 else
@@ -760,26 +760,26 @@ namespace ListUpdaterEngine
                                     // failed with -700 and skipped.
                                     ResultNumber = -700;
                                     ResultRemarks = "";
-                                    jl = b.y.ark();
-                                    ju++;
+                                    _actionStatus = b.y.ark();
+                                    _fileErrors++;
                                     WriteItemResult();
-                                    nk();
+                                    TrackListItemProcessCount();
                                     continue;
                                 }
 
-                                CwoPMZ();
+                                CacheList();
 
-                                parentListItemFolderPath = gr.GetFullUrl();
-                                jo = gr.GetFullUrl();
-                                FgEbh(gr);
-                                jk = gk;
-                                jn = b.y.aiv();
+                                parentListItemFolderPath = _destinationList.GetFullUrl();
+                                _actionBaseUrl = _destinationList.GetFullUrl();
+                                UpdateExportLibrarySettings(_destinationList);
+                                _actionDestination = _destinationPath;
+                                _actionDestinationFileVersion = b.y.aiv();
                                 ResultRemarks = "";
-                                jl = "";
+                                _actionStatus = "";
                                 ResultNumber = 0;
-                                XqWYD();
+                                SerializeLibrarySettings();
 
-                                nf();
+                                ClearTrackEntries();
                             }
                             else
                             {
@@ -789,9 +789,9 @@ namespace ListUpdaterEngine
                                 parentListItemFolderPath = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = localMessage;
-                                jl = b.y.arm();
-                                ju++;
-                                nk();
+                                _actionStatus = b.y.arm();
+                                _fileErrors++;
+                                TrackListItemProcessCount();
                                 WriteItemResult();
                                 continue;
                             }
@@ -804,48 +804,48 @@ namespace ListUpdaterEngine
                             parentListItemFolderPath = string.Empty;
                             ResultNumber = -700;
                             ResultRemarks = error.Message;
-                            jl = b.y.arm();
-                            ju++;
-                            nk();
+                            _actionStatus = b.y.arm();
+                            _fileErrors++;
+                            TrackListItemProcessCount();
                             WriteItemResult();
                             continue;
                         }
                         TaskRunnerEventSource.ShowServerBusy(false);
                     }
 
-                    // ku locates the target for gk within the open list gr and sets js to its
+                    // ku locates the target for _destinationPath within the open list _destinationList and sets js to its
                     // object type.
-                    jr = ku(gk, dr, ref js);
+                    jr = ku(_destinationPath, dr, ref js);
 
                     if (jr == null)
                     {
-                        if (ZLQ3L == b.y.Ћ())
+                        if (_taskType == b.y.Ћ())
                         {
                             // Clearing the cached path here means the next row opens its list
                             // again even if it shares this row's path.
                             parentListItemFolderPath = string.Empty;
                             ResultNumber = -700;
                             ResultRemarks = b.y.aro();
-                            jl = b.y.arp();
-                            ju++;
+                            _actionStatus = b.y.arp();
+                            _fileErrors++;
                             WriteItemResult();
                             continue;
                         }
-                        else if (gz == ItemActionOptions.CreateNew || gz == ItemActionOptions.UpdateOrCreate || gz == ItemActionOptions.OverwriteItem || bax)
+                        else if (_action == ItemActionOptions.CreateNew || _action == ItemActionOptions.UpdateOrCreate || _action == ItemActionOptions.OverwriteItem || bax)
                         {
                             string tmpFileDirectory = string.Empty;
                             // When the directory value equals the separator µ, the directory part
-                            // is taken by cutting off the root prefix from gk. Otherwise it is
-                            // built from the list's own base plus the rest of gk after the cached
+                            // is taken by cutting off the root prefix from _destinationPath. Otherwise it is
+                            // built from the list's own base plus the rest of _destinationPath after the cached
                             // folder path.
-                            if (string.Equals(gr.GetServerRelativePath(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(_destinationList.GetServerRelativePath(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                tmpFileDirectory = gk.Substring(gr.GetWeb().GetObjectUrl().Length);
+                                tmpFileDirectory = _destinationPath.Substring(_destinationList.GetWeb().GetObjectUrl().Length);
                             }
                             else
                             {
-                                gr.GetFullUrl();
-                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + gk.Substring(gr.GetFullUrl().Length);
+                                _destinationList.GetFullUrl();
+                                tmpFileDirectory = _destinationList.GetRootFolder() + _destinationPath.Substring(_destinationList.GetFullUrl().Length);
                             }
                             // A trailing separator is cut off at its last occurrence, so a path
                             // ending in µ loses only that final separator.
@@ -854,17 +854,17 @@ namespace ListUpdaterEngine
                                 tmpFileDirectory = tmpFileDirectory.Substring(0, tmpFileDirectory.LastIndexOf(b.y.µ()));
                             }
 
-                            RemoteSiteModel.LibraryFolder newList = gr.Ifpm9(tmpFileDirectory);
+                            RemoteSiteModel.LibraryFolder newList = _destinationList.Ifpm9(tmpFileDirectory);
                             // A missing folder is only created when the CreateUnavailableFolders
                             // option is on. If ky cannot create it, the row gets -2 and the handle
                             // is disposed before the loop moves on.
-                            if (!newList.ObjectExists() && gn.FolderOptions.CreateUnavailableFolders)
+                            if (!newList.ObjectExists() && _taskSettings.FolderOptions.CreateUnavailableFolders)
                             {
                                 if (!ky(ref newList))
                                 {
                                     ResultNumber = -2;
                                     ResultRemarks = b.y.arq();
-                                    jl = b.y.aqa();
+                                    _actionStatus = b.y.aqa();
                                     WriteItemResult();
                                     newList.Dispose();
                                     newList = null;
@@ -882,11 +882,11 @@ namespace ListUpdaterEngine
 
                     // Metadata mode needs a target object. Update mode with a null jr has already
                     // left the row above.
-                    if (ZLQ3L == b.y.aec() && jr == null)
+                    if (_taskType == b.y.aec() && jr == null)
                     {
                         ResultNumber = -2;
                         ResultRemarks = b.y.aro();
-                        jl = b.y.arr();
+                        _actionStatus = b.y.arr();
                         WriteItemResult();
                         continue;
                     }
@@ -901,31 +901,31 @@ namespace ListUpdaterEngine
                             {
                                 if (failedCount > 0 && updateResult == UpdateResult.None)
                                 {
-                                    jl = b.y.bcb();
+                                    _actionStatus = b.y.bcb();
                                 }
                                 else
                                 {
-                                    jl = b.y.ars();
+                                    _actionStatus = b.y.ars();
                                 }
                             }
                             else if (updateResult == UpdateResult.CouldntContinue)
                             {
-                                jl = b.y.bcb();
+                                _actionStatus = b.y.bcb();
                             }
                             else if (updateResult == UpdateResult.InCompleteByEvalLimit)
                             {
-                                jl = b.y.art();
+                                _actionStatus = b.y.art();
                             }
                             else if (updateResult == UpdateResult.InCompleteByCancellation)
                             {
-                                jl = b.y.aru();
+                                _actionStatus = b.y.aru();
                             }
 
-                            kg = true;
+                            _canIncludeInOverallProgress = true;
                             currentStepPercent = 100;
                             ke = (ke + 1);
-                            eaBt();
-                            nk();
+                            UpdateImportProcessUI();
+                            TrackListItemProcessCount();
                             // Eval-limit and cancellation results stop the whole batch, not just
                             // this row.
                             if (updateResult == UpdateResult.InCompleteByEvalLimit || updateResult == UpdateResult.InCompleteByCancellation)
@@ -950,21 +950,21 @@ namespace ListUpdaterEngine
         /// Otherwise К is tried first, then aqd. _referenceField is null when nothing is found or the lookup
         /// throws.
         /// </summary>
-        private void LDJZb()
+        private void PerformDefaultReferenceFieldAssociation()
         {
             try
             {
                 _referenceField = null;
-                if (gr.__n44743630dc4ac83e8f128480() == 1)
+                if (_destinationList.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.adw());
+                    _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.adw());
                 }
                 else
                 {
-                    _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.К());
+                    _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.К());
                     if (_referenceField == null)
                     {
-                        _referenceField = gr.GetListFields().GetByInternalNameOrTitle(b.y.aqd());
+                        _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(b.y.aqd());
                     }
                 }
             }
@@ -979,14 +979,14 @@ namespace ListUpdaterEngine
         /// comparison does not trim fieldName. Returns the first match, or null when none matches
         /// or the lookup throws.
         /// </summary>
-        private RemoteSiteModel.RemoteListField kt(string fieldName)
+        private RemoteSiteModel.RemoteListField GetReferenceField(string fieldName)
         {
             RemoteSiteModel.RemoteListField foundField = null;
             try
             {
-                if (gr != null)
+                if (_destinationList != null)
                 {
-                    foreach (RemoteSiteModel.RemoteListField field in gr.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                     {
                         try
                         {

@@ -20,8 +20,8 @@ namespace ListUpdaterEngine
             {
                 // The two flags are read once here, and CopySourceRow, kp, kq and FillRuleRow all do nothing
                 // unless at least one of them is set.
-                fy = gn.UpdateRuleSettings.ApplyImportCondition;
-                ZISES = gn.DeleteRuleSettings.ApplyImportCondition;
+                fy = _taskSettings.UpdateRuleSettings.ApplyImportCondition;
+                ZISES = _taskSettings.DeleteRuleSettings.ApplyImportCondition;
                 if (fy || ZISES)
                 {
                     // The table is built only when an update or delete rule uses the import
@@ -68,17 +68,17 @@ namespace ListUpdaterEngine
                     bool fzUpdate = true;
                     try
                     {
-                        if (gn.metadataRules != null && gn.metadataRules.Count > 0)
+                        if (_taskSettings.metadataRules != null && _taskSettings.metadataRules.Count > 0)
                         {
                             // kl runs before km. Both reset fz, so when both rule lists are
                             // present, the update result is kept and combined with the delete one.
-                            kl(gn.metadataRules);
+                            kl(_taskSettings.metadataRules);
                             fzUpdate = fz;
                         }
 
-                        if (gn.deleteRules != null && gn.deleteRules.Count > 0)
+                        if (_taskSettings.deleteRules != null && _taskSettings.deleteRules.Count > 0)
                         {
-                            km(gn.deleteRules);
+                            km(_taskSettings.deleteRules);
                             fz = fz && fzUpdate;
                         }
                     }
@@ -164,7 +164,7 @@ namespace ListUpdaterEngine
                         }
                     }
 
-                    fz = fz && (gn.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
+                    fz = fz && (_taskSettings.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
                     // ga is assigned on every pass, so after the loop it holds the full joined
                     // text, trimmed of the trailing separator.
                     ga = sb.ToString().Trim();
@@ -207,7 +207,7 @@ namespace ListUpdaterEngine
                             fz = false;
                         }
                     }
-                    fz = fz && (gn.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
+                    fz = fz && (_taskSettings.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
                     deleteRuleFilter = sb.ToString().Trim();
                 }
             }
@@ -230,7 +230,7 @@ namespace ListUpdaterEngine
             {
                 if (RuleConditionTable != null)
                 {
-                    foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField code in _destinationList.GetListFields())
                     {
                         if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                         {
@@ -303,7 +303,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Checks every update rule against the mapped columns and builds the filter text for rules
         /// that have no InternalRule yet. Any mismatch sets umLokZ to false and adds a message to
-        /// gv. Unlike kl, this always overwrites ga with the rebuilt text.
+        /// _prepareInternalRuleError. Unlike kl, this always overwrites ga with the rebuilt text.
         /// </summary>
         private void CheckMetadataRules()
         {
@@ -314,14 +314,14 @@ namespace ListUpdaterEngine
             try
             {
                 umLokZ = true;
-                List<UpdateRules> metadataRules = gn.metadataRules;
+                List<UpdateRules> metadataRules = _taskSettings.metadataRules;
                 foreach (UpdateRules rule in metadataRules)
                 {
                     if (rule.SubRules != null)
                     {
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField code in _destinationList.GetListFields())
                             {
                                 // Rules are matched to columns by display name. The built text
                                 // points at the suffixed internal name, which is the column PrepareCustomMetadataRuleTableStructure
@@ -413,7 +413,7 @@ namespace ListUpdaterEngine
                                     else
                                     {
                                         umLokZ = false;
-                                        gv += b.y.aua() + rule.SubRules.DisplayName + b.y.aub();
+                                        _prepareInternalRuleError += b.y.aua() + rule.SubRules.DisplayName + b.y.aub();
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(),
                                                 b.y.auc(),
                                                 b.y.aua() + rule.SubRules.DisplayName + b.y.aub());
@@ -452,7 +452,7 @@ namespace ListUpdaterEngine
                         if (!columnavail)
                         {
                             umLokZ = false;
-                            gv += b.y.auf() + rule.SubRules.DisplayName + b.y.aug();
+                            _prepareInternalRuleError += b.y.auf() + rule.SubRules.DisplayName + b.y.aug();
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(),
                                     b.y.auc(),
                                     b.y.auf() + rule.SubRules.DisplayName + b.y.aug());
@@ -460,7 +460,7 @@ namespace ListUpdaterEngine
                         if (!checkvalues)
                         {
                             umLokZ = false;
-                            gv += b.y.auf() + rule.SubRules.Value + b.y.auh();
+                            _prepareInternalRuleError += b.y.auf() + rule.SubRules.Value + b.y.auh();
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(),
                                    b.y.auc(),
                                    b.y.auf() + rule.SubRules.Value + b.y.aui());
@@ -550,7 +550,7 @@ namespace ListUpdaterEngine
             {
                 qyHdm = false;
                 // The row is dropped so that the next fill method creates a new one with NewRow.
-                if (qFzLeZ != null) { qFzLeZ.Delete(); qFzLeZ = null; }
+                if (_metadataRuleRow != null) { _metadataRuleRow.Delete(); _metadataRuleRow = null; }
                 if (RuleConditionTable != null) { RuleConditionTable.Rows.Clear(); }
                 rowFilter = ga;
             }
@@ -638,13 +638,13 @@ namespace ListUpdaterEngine
                 {
                     if (RuleConditionTable != null)
                     {
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
                         if (sourceRow != null)
                         {
-                            qFzLeZ.ItemArray = sourceRow.ItemArray;
+                            _metadataRuleRow.ItemArray = sourceRow.ItemArray;
                         }
                     }
                 }
@@ -672,51 +672,51 @@ namespace ListUpdaterEngine
                 {
                     if (RuleConditionTable != null)
                     {
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
 
                         // The offset from b3xyB is subtracted in minutes. For example, with an
                         // offset of 330, 10:00 becomes 04:30, which can move the short date back
                         // by one day.
-                        createddate = created.AddMinutes(-gr.b3xyB());
-                        modifieddate = modified.AddMinutes(-gr.b3xyB());
+                        createddate = created.AddMinutes(-_destinationList.b3xyB());
+                        modifieddate = modified.AddMinutes(-_destinationList.b3xyB());
                         // These DateTime columns are given short date strings, so the time part is
                         // dropped and the DataColumn parses the string back using the current
                         // culture.
-                        qFzLeZ[b.y.asq()] = createddate.ToShortDateString();
-                        qFzLeZ[b.y.asr()] = modifieddate.ToShortDateString();
+                        _metadataRuleRow[b.y.asq()] = createddate.ToShortDateString();
+                        _metadataRuleRow[b.y.asr()] = modifieddate.ToShortDateString();
 
                         // When modBy is empty, both full timestamp columns get DateTime.MinValue
                         // instead of the item's dates.
                         if (string.IsNullOrEmpty(modBy))
                         {
-                            qFzLeZ[b.y.ass()] = DateTime.MinValue.ToString(b.y.afs());
-                            qFzLeZ[b.y.ast()] = DateTime.MinValue.ToString(b.y.afs());
+                            _metadataRuleRow[b.y.ass()] = DateTime.MinValue.ToString(b.y.afs());
+                            _metadataRuleRow[b.y.ast()] = DateTime.MinValue.ToString(b.y.afs());
                         }
                         else
                         {
-                            qFzLeZ[b.y.ass()] = createddate.ToString(b.y.afs());
-                            qFzLeZ[b.y.ast()] = modifieddate.ToString(b.y.afs());
+                            _metadataRuleRow[b.y.ass()] = createddate.ToString(b.y.afs());
+                            _metadataRuleRow[b.y.ast()] = modifieddate.ToString(b.y.afs());
                         }
 
-                        qFzLeZ[b.y.asu()] = le(size);
+                        _metadataRuleRow[b.y.asu()] = le(size);
                         // Both columns are cleared first, so only one of them ever holds modBy:
                         // asw for an added item and asv otherwise.
-                        qFzLeZ[b.y.asv()] = string.Empty;
-                        qFzLeZ[b.y.asw()] = string.Empty;
+                        _metadataRuleRow[b.y.asv()] = string.Empty;
+                        _metadataRuleRow[b.y.asw()] = string.Empty;
                         if (isAdd)
-                            qFzLeZ[b.y.asw()] = modBy;
+                            _metadataRuleRow[b.y.asw()] = modBy;
                         else
-                            qFzLeZ[b.y.asv()] = modBy;
-                        qFzLeZ[b.y.bcc()] = appBy;
-                        qFzLeZ[b.y.asx()] = Status;
-                        qFzLeZ[b.y.asy()] = FileName;
-                        qFzLeZ[b.y.asz()] = ListGroup;
-                        qFzLeZ[b.y.ata()] = FileRef;
-                        qFzLeZ[b.y.atb()] = libName;
-                        qFzLeZ[b.y.atc()] = SiteUrl;
+                            _metadataRuleRow[b.y.asv()] = modBy;
+                        _metadataRuleRow[b.y.bcc()] = appBy;
+                        _metadataRuleRow[b.y.asx()] = Status;
+                        _metadataRuleRow[b.y.asy()] = FileName;
+                        _metadataRuleRow[b.y.asz()] = ListGroup;
+                        _metadataRuleRow[b.y.ata()] = FileRef;
+                        _metadataRuleRow[b.y.atb()] = libName;
+                        _metadataRuleRow[b.y.atc()] = SiteUrl;
                     }
                 }
                 catch (Exception er)
@@ -743,13 +743,13 @@ namespace ListUpdaterEngine
                 {
                     if (RuleConditionTable != null)
                     {
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
 
                         #region
-                        foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField code in _destinationList.GetListFields())
                         {
                             if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                             {
@@ -761,10 +761,10 @@ namespace ListUpdaterEngine
                                     // value.
                                     if (DateTime.TryParse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                     {
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                     #endregion
                                 }
                                 else if (code.GetFieldTypeName() == b.y.asl())
@@ -774,10 +774,10 @@ namespace ListUpdaterEngine
                                     {
                                         // double.Parse uses the current culture. Text that is not
                                         // numeric throws, and the rest of the row is skipped.
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString());
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString());
                                     }
                                     else
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = 0;
                                     #endregion
                                 }
                                 else if (code.GetFieldTypeName() == b.y.asm())
@@ -787,10 +787,10 @@ namespace ListUpdaterEngine
                                     {
                                         // Empty values become 0.0, so an empty field and a real
                                         // zero look the same to the filter.
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString());
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString());
                                     }
                                     else
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = 0.0;
                                     #endregion
                                 }
                                 else if (code.GetFieldTypeName() == b.y.adm())
@@ -801,12 +801,12 @@ namespace ListUpdaterEngine
                                         // Only an exact match with aiv is mapped to arw. Any other
                                         // non-empty text becomes anu, and empty text stays empty.
                                         if (sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString() == b.y.aiv())
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.arw();
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = b.y.arw();
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.anu();
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = b.y.anu();
                                     }
                                     else
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = "";
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = "";
                                     #endregion Boolean
                                 }
                                 else
@@ -814,7 +814,7 @@ namespace ListUpdaterEngine
                                     #region
                                     // All other types are copied as text. A missing column name in
                                     // the source record throws, and the catch below logs it.
-                                    qFzLeZ[code.GetInternalName() + b.y.ask()] = sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString();
+                                    _metadataRuleRow[code.GetInternalName() + b.y.ask()] = sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString();
                                     #endregion All
                                 }
                             }
@@ -832,7 +832,7 @@ namespace ListUpdaterEngine
             #endregion Fill Row
         }
 
-        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b liveRow)
+        private void FillRuleRow(RemoteSiteModel.ExportItem liveRow)
         {
             DateTime dtVal = DateTime.MinValue;
 
@@ -844,9 +844,9 @@ namespace ListUpdaterEngine
                 {
                     if (RuleConditionTable != null)
                     {
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
 
                         // If the live row has no field data, the item is logged and none of the
@@ -854,7 +854,7 @@ namespace ListUpdaterEngine
                         if (liveRow.GetListItemProperties() != null)
                         {
                             #region
-                            foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField code in _destinationList.GetListFields())
                             {
                                 if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                                 {
@@ -863,10 +863,10 @@ namespace ListUpdaterEngine
                                         #region
                                         if (DateTime.TryParse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                         {
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                         }
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                         #endregion
                                     }
                                     else if (code.GetFieldTypeName() == b.y.asl())
@@ -876,10 +876,10 @@ namespace ListUpdaterEngine
                                         {
                                             // Same conversion rule as in kq: parsing in the
                                             // current culture.
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString());
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString());
                                         }
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = 0;
                                         #endregion
                                     }
                                     else if (code.GetFieldTypeName() == b.y.asm())
@@ -887,10 +887,10 @@ namespace ListUpdaterEngine
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
                                         {
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString());
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString());
                                         }
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = 0.0;
                                         #endregion
                                     }
                                     else if (code.GetFieldTypeName() == b.y.adm())
@@ -899,18 +899,18 @@ namespace ListUpdaterEngine
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
                                         {
                                             if (liveRow.GetListItemProperties()[code.GetInternalName()].ToString() == b.y.aiv())
-                                                qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.arw();
+                                                _metadataRuleRow[code.GetInternalName() + b.y.ask()] = b.y.arw();
                                             else
-                                                qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.anu();
+                                                _metadataRuleRow[code.GetInternalName() + b.y.ask()] = b.y.anu();
                                         }
                                         else
-                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = "";
+                                            _metadataRuleRow[code.GetInternalName() + b.y.ask()] = "";
                                         #endregion Boolean
                                     }
                                     else
                                     {
                                         #region
-                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = liveRow.GetListItemProperties()[code.GetInternalName()].ToString();
+                                        _metadataRuleRow[code.GetInternalName() + b.y.ask()] = liveRow.GetListItemProperties()[code.GetInternalName()].ToString();
                                         #endregion All
                                     }
                                 }

@@ -408,16 +408,16 @@ namespace ListUpdaterEngine
 			this.el = "";
 			this.en = null;
 			this.go = new List<RemoteSiteModel.RemoteListField>();
-			// The default approval status is Pending, or Draft when the gp check passes.
+			// The default approval status is Pending, or Draft when the _destinationList check passes.
 			// ApplyItemMetadata can later override this.
 			this.eo = SPContentApprovalStatusType.Pending;
-			if (this.gp.__n1c5b1d8e326d96069b1abf1a())
+			if (this._destinationList.__n1c5b1d8e326d96069b1abf1a())
 			{
 				this.eo = SPContentApprovalStatusType.Draft;
 			}
 			this.ep = "";
 			this.approvalStatusError = "";
-			this.fh = a.y.adh();
+			this._actionDestinationFileVersion = a.y.adh();
 		}
 
 		/// <summary>
@@ -425,7 +425,7 @@ namespace ListUpdaterEngine
 		/// fails the check below, or an exception part way through, still leaves defined values
 		/// (for example, dates set to now and empty strings).
 		/// </summary>
-		private void LoadFileProperties(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private void LoadFileProperties(RemoteSiteModel.ExportItem item)
 		{
 			this.y0wycZ = string.Empty;
 			this.dk = 0.0;
@@ -474,12 +474,12 @@ namespace ListUpdaterEngine
 				{
 					// Rows[0] throws if the lookup table is empty. The catch logs the error along
 					// with itemKey and returns null.
-					if (this.gl.IsBatchFileUsedAsLookupFile)
+					if (this._taskSettings.IsBatchFileUsedAsLookupFile)
 					{
-						rows = new DataRow[] { this.gl.Lookup.axl.Rows[0] };
+						rows = new DataRow[] { this._taskSettings.Lookup.axl.Rows[0] };
 					}
 				}
-				else if (this.ZLQ3L == a.y.ώ() && this._fileMetadataTable != null && this._fileMetadataTable.Rows.Count > 0)
+				else if (this._taskType == a.y.ώ() && this._fileMetadataTable != null && this._fileMetadataTable.Rows.Count > 0)
 				{
 					rows = new DataRow[] { this._fileMetadataTable.Rows[0] };
 				}
@@ -497,7 +497,7 @@ namespace ListUpdaterEngine
 		/// Messages from each step are appended to MetadataValidationMessage, and ubryP latches true once any message
 		/// exists.
 		/// </summary>
-		private void ApplyItemMetadata(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string itemKey)
+		private void ApplyItemMetadata(RemoteSiteModel.ExportItem item, string itemKey)
 		{
 			DataRow[] rows = null;
 			string extraColumnsResult = string.Empty;
@@ -506,11 +506,11 @@ namespace ListUpdaterEngine
 			rows = this.GetMetadataRows(itemKey);
 			if (item.ObjectExists())
 			{
-				item.__nbcc0a91c7bd58cc4d081c7cc();
+				item.AddDefaultProperties();
 			}
 			// In the um mode, the row is also passed to CopySourceRow before hq runs. The other two modes
 			// only record the row.
-			if (this.ZLQ3L == a.y.um())
+			if (this._taskType == a.y.um())
 			{
 				if (rows != null && rows.Length != 0)
 				{
@@ -521,7 +521,7 @@ namespace ListUpdaterEngine
 				this.hq(this.createdDate, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
 				this.FillRuleRow(item);
 			}
-			else if (this.ZLQ3L == a.y.ώ() || this.ZLQ3L == a.y.Э())
+			else if (this._taskType == a.y.ώ() || this._taskType == a.y.Э())
 			{
 				if (rows != null && rows.Length != 0)
 				{
@@ -533,16 +533,16 @@ namespace ListUpdaterEngine
 			}
 			// Delete actions skip every metadata step; only the file properties gathered above
 			// apply to them.
-			if (this.gx != TaskRunnerCore.ItemActionOptions.Delete && this.gx != TaskRunnerCore.ItemActionOptions.DeleteAll)
+			if (this._action != TaskRunnerCore.ItemActionOptions.Delete && this._action != TaskRunnerCore.ItemActionOptions.DeleteAll)
 			{
-				if (this.gl.GetTaskType() == a.y.ώ())
+				if (this._taskSettings.GetTaskType() == a.y.ώ())
 				{
 					this.Hd6Am(item, false);
 				}
 				else if (this.cz != null)
 				{
-					this.gl.Metadata.FileContentTypeOption = this.cz.MetadataSettings.FileContentTypeOption;
-					this.gl.Metadata.FileContentType = this.cz.MetadataSettings.FileContentType;
+					this._taskSettings.Metadata.FileContentTypeOption = this.cz.MetadataSettings.FileContentTypeOption;
+					this._taskSettings.Metadata.FileContentType = this.cz.MetadataSettings.FileContentType;
 					this.Hd6Am(item, false);
 				}
 				if (this.de && this.en != null)
@@ -553,32 +553,32 @@ namespace ListUpdaterEngine
 					// by a later step that adds nothing.
 					this.ubryP = (this.ubryP || this.MetadataValidationMessage != string.Empty);
 				}
-				if (this.ZLQ3L == a.y.ώ())
+				if (this._taskType == a.y.ώ())
 				{
 					this.il(item);
 				}
 				else if (this.cz != null)
 				{
-					this.gl.Metadata.ImportFileCreatedDate = this.cz.MetadataSettings.ImportFileCreatedDate;
-					this.gl.Metadata.FileCreatedDateOptions = this.cz.MetadataSettings.FileCreatedDateOptions;
-					this.gl.Metadata.FileCreatedDate = this.cz.MetadataSettings.FileCreatedDate;
-					this.gl.Metadata.ImportFileModifiedDate = this.cz.MetadataSettings.ImportFileModifiedDate;
-					this.gl.Metadata.FileModifiedDateOptions = this.cz.MetadataSettings.FileModifiedDateOptions;
-					this.gl.Metadata.FileModifiedDate = this.cz.MetadataSettings.FileModifiedDate;
+					this._taskSettings.Metadata.ImportFileCreatedDate = this.cz.MetadataSettings.ImportFileCreatedDate;
+					this._taskSettings.Metadata.FileCreatedDateOptions = this.cz.MetadataSettings.FileCreatedDateOptions;
+					this._taskSettings.Metadata.FileCreatedDate = this.cz.MetadataSettings.FileCreatedDate;
+					this._taskSettings.Metadata.ImportFileModifiedDate = this.cz.MetadataSettings.ImportFileModifiedDate;
+					this._taskSettings.Metadata.FileModifiedDateOptions = this.cz.MetadataSettings.FileModifiedDateOptions;
+					this._taskSettings.Metadata.FileModifiedDate = this.cz.MetadataSettings.FileModifiedDate;
 					this.il(item);
 				}
-				if (this.ZLQ3L == a.y.ώ())
+				if (this._taskType == a.y.ώ())
 				{
 					this.im(item);
 				}
 				else if (this.cz != null)
 				{
-					this.gl.Metadata.ImportFileCreatedBy = this.cz.MetadataSettings.ImportFileCreatedBy;
-					this.gl.Metadata.FileCreatedByOptions = this.cz.MetadataSettings.FileCreatedByOptions;
-					this.gl.Metadata.FileCreatedBy = this.cz.MetadataSettings.FileCreatedBy;
-					this.gl.Metadata.ImportFileModifiedBy = this.cz.MetadataSettings.ImportFileModifiedBy;
-					this.gl.Metadata.FileModifiedByOptions = this.cz.MetadataSettings.FileModifiedByOptions;
-					this.gl.Metadata.FileModifiedBy = this.cz.MetadataSettings.FileModifiedBy;
+					this._taskSettings.Metadata.ImportFileCreatedBy = this.cz.MetadataSettings.ImportFileCreatedBy;
+					this._taskSettings.Metadata.FileCreatedByOptions = this.cz.MetadataSettings.FileCreatedByOptions;
+					this._taskSettings.Metadata.FileCreatedBy = this.cz.MetadataSettings.FileCreatedBy;
+					this._taskSettings.Metadata.ImportFileModifiedBy = this.cz.MetadataSettings.ImportFileModifiedBy;
+					this._taskSettings.Metadata.FileModifiedByOptions = this.cz.MetadataSettings.FileModifiedByOptions;
+					this._taskSettings.Metadata.FileModifiedBy = this.cz.MetadataSettings.FileModifiedBy;
 					this.im(item);
 				}
 				// Approval state is reset here so that each item's approval result starts from
@@ -586,24 +586,24 @@ namespace ListUpdaterEngine
 				this.approvalStatusError = "";
 				this.dj = false;
 				this.qsvqbZ = false;
-				if (this.ZLQ3L == a.y.ώ())
+				if (this._taskType == a.y.ώ())
 				{
-					this.approvalStatusError = this.iy(true, this.gp);
+					this.approvalStatusError = this.iy(true, this._destinationList);
 				}
 				else if (this.cz != null)
 				{
-					this.gl.Metadata.FileContentApprovalStatus = this.cz.MetadataSettings.FileContentApprovalStatus;
-					this.gl.Metadata.FileContentApprovalStatusColumnName = this.cz.MetadataSettings.FileContentApprovalStatusColumnName;
-					this.gl.Metadata.FileApproverCommentsOption = this.cz.MetadataSettings.FileApproverCommentsOption;
-					this.gl.Metadata.FileContentApprovalStatusComment = this.cz.MetadataSettings.FileContentApprovalStatusComment;
-					this.approvalStatusError = this.iy(true, this.gp);
+					this._taskSettings.Metadata.FileContentApprovalStatus = this.cz.MetadataSettings.FileContentApprovalStatus;
+					this._taskSettings.Metadata.FileContentApprovalStatusColumnName = this.cz.MetadataSettings.FileContentApprovalStatusColumnName;
+					this._taskSettings.Metadata.FileApproverCommentsOption = this.cz.MetadataSettings.FileApproverCommentsOption;
+					this._taskSettings.Metadata.FileContentApprovalStatusComment = this.cz.MetadataSettings.FileContentApprovalStatusComment;
+					this.approvalStatusError = this.iy(true, this._destinationList);
 				}
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
 				// or when the list's version family is RealTime and cz is set. When approvalStatusError is
 				// empty on entry, cz may be null.
 				if (this.approvalStatusError == "" || item.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.RealTime && this.cz != null)
 				{
-					switch (this.gl.Metadata.FileContentApprovalStatus)
+					switch (this._taskSettings.Metadata.FileContentApprovalStatus)
 					{
 					case ContentApprovalStatusOptions.None:
 						this.approvalStatusError = "";
@@ -613,19 +613,19 @@ namespace ListUpdaterEngine
 					case ContentApprovalStatusOptions.FromColumnInTheSubsiteFile:
 						if (rows != null && rows.Length != 0)
 						{
-							if (rows[0].Table.Columns.Contains(this.gl.Metadata.FileContentApprovalStatusColumnName))
+							if (rows[0].Table.Columns.Contains(this._taskSettings.Metadata.FileContentApprovalStatusColumnName))
 							{
 								// The status is taken from the named column of the metadata row.
 								// If that column is missing, a message naming the column is built
 								// instead.
-								this.approvalStatusError = this.it(rows[0][this.gl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+								this.approvalStatusError = this.it(rows[0][this._taskSettings.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
 							}
 							else
 							{
 								this.approvalStatusError = string.Concat(new string[]
 								{
 									a.y.yo(),
-									this.gl.Metadata.FileContentApprovalStatusColumnName,
+									this._taskSettings.Metadata.FileContentApprovalStatusColumnName,
 									a.y.yp()
 								});
 							}
@@ -634,15 +634,15 @@ namespace ListUpdaterEngine
 						break;
 					default:
 						this.approvalStatusError = "";
-						this.eo = this.gl.Metadata.FileContentApprovalStatus;
+						this.eo = this._taskSettings.Metadata.FileContentApprovalStatus;
 						this.ep = "";
 						break;
 					}
 					// Approver comments are only considered when an approval status is being
 					// applied at all.
-					if (this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
+					if (this._taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
 					{
-						switch (this.gl.Metadata.FileApproverCommentsOption)
+						switch (this._taskSettings.Metadata.FileApproverCommentsOption)
 						{
 						case ApproverCommentOptions.None:
 							this.ep = "";
@@ -650,20 +650,20 @@ namespace ListUpdaterEngine
 						case ApproverCommentOptions.FromColumnInTheSubsiteFile:
 							if (rows != null && rows.Length != 0)
 							{
-								if (rows[0].Table.Columns.Contains(this.gl.Metadata.FileContentApprovalStatusComment))
+								if (rows[0].Table.Columns.Contains(this._taskSettings.Metadata.FileContentApprovalStatusComment))
 								{
-									this.ep = rows[0][this.gl.Metadata.FileContentApprovalStatusComment].ToString();
+									this.ep = rows[0][this._taskSettings.Metadata.FileContentApprovalStatusComment].ToString();
 								}
 							}
 							break;
 						default:
-							this.ep = this.iz(this.gl.Metadata.FileContentApprovalStatusComment, true);
+							this.ep = this.iz(this._taskSettings.Metadata.FileContentApprovalStatusComment, true);
 							break;
 						}
 					}
 					// A non-empty approvalStatusError here means the requested status could not be used. An
 					// alternate status other than the aje value is tried next when cz is set; if no
-					// alternate is configured, a fixed message is chosen based on gp. In both cases
+					// alternate is configured, a fixed message is chosen based on _destinationList. In both cases
 					// dj marks the result as a final message.
 					if (!string.IsNullOrEmpty(this.approvalStatusError) && this.cz != null)
 					{
@@ -684,7 +684,7 @@ namespace ListUpdaterEngine
 						else
 						{
 							this.dj = true;
-							if (this.gp.__n1c5b1d8e326d96069b1abf1a())
+							if (this._destinationList.__n1c5b1d8e326d96069b1abf1a())
 							{
 								this.approvalStatusError = a.y.anf();
 							}
@@ -702,7 +702,7 @@ namespace ListUpdaterEngine
 					}
 					// The status and comment are written to the item only when the item's list
 					// passes the GetWeb check and a status option is selected.
-					if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
+					if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && this._taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
 					{
 						item.StageMetadataValue(a.y.Υ(), this.eo.ToString());
 						item.StageMetadataValue(a.y.Λ(), this.ep);
@@ -760,9 +760,9 @@ namespace ListUpdaterEngine
 		/// <summary>
 		/// Reports required fields that are still empty on the item, appending one message per
 		/// field to MetadataValidationMessage and setting dd. Fields are skipped when they fail q4CKF, when their name
-		/// is not in gs's set, when GetDefaultValue is non-empty, or when they are already mapped in gq.ayi.
+		/// is not in gs's set, when GetDefaultValue is non-empty, or when they are already mapped in _listCache.ayi.
 		/// </summary>
-		private void CheckRequiredFields(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private void CheckRequiredFields(RemoteSiteModel.ExportItem item)
 		{
 			// The existing message is terminated with aag before any required-field messages are
 			// appended after it.
@@ -774,9 +774,9 @@ namespace ListUpdaterEngine
 			{
 				try
 				{
-					foreach (RemoteSiteModel.RemoteListField field in this.gp.GetListFields())
+					foreach (RemoteSiteModel.RemoteListField field in this._destinationList.GetListFields())
 					{
-						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
+						if (field != null && field.q4CKF() && this.gs.FieldNames.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this._listCache.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{
 							this.dd = true;
 							if (this.MetadataValidationMessage != string.Empty && !this.MetadataValidationMessage.EndsWith(a.y.ε()))
@@ -805,7 +805,7 @@ namespace ListUpdaterEngine
 		/// Treats null, an empty string, and any failure to read the value as empty. A read error
 		/// therefore makes the field count as missing instead of aborting the check.
 		/// </summary>
-		private bool IsFieldValueEmpty(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string fieldName)
+		private bool IsFieldValueEmpty(RemoteSiteModel.ExportItem item, string fieldName)
 		{
 			bool isEmpty = true;
 			try

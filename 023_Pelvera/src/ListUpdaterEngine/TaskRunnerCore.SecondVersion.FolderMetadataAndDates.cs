@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
             matchingRows = AfjeB(e.GetFullUrl());
             // Both branches record the match the same way; only this branch also passes the row to
             // CopySourceRow before hq runs.
-            if (ZLQ3L == a.y.um())
+            if (_taskType == a.y.um())
             {
                 if (((matchingRows != null) 
                             && (matchingRows.Length != 0)))
@@ -59,11 +59,11 @@ namespace ListUpdaterEngine
             }
             this.hr(e);
             // A folder being deleted needs no metadata, so none of the steps below run for it.
-            if ((this.gx != TaskRunnerCore.ItemActionOptions.Delete))
+            if ((this._action != TaskRunnerCore.ItemActionOptions.Delete))
             {
-                // In the other mode the content type settings are first copied from cz into gl,
+                // In the other mode the content type settings are first copied from cz into _taskSettings,
                 // and nothing is applied when cz is null.
-                if ((this.gl.GetTaskType() == a.y.ώ()))
+                if ((this._taskSettings.GetTaskType() == a.y.ώ()))
                 {
                     this.Hd6Am(e);
                 }
@@ -71,8 +71,8 @@ namespace ListUpdaterEngine
                 {
                     if ((null != this.cz))
                     {
-                        this.gl.Metadata.FolderContentTypeOption = this.cz.MetadataSettings.FolderContentTypeOption;
-                        this.gl.Metadata.FolderContentType = this.cz.MetadataSettings.FolderContentType;
+                        this._taskSettings.Metadata.FolderContentTypeOption = this.cz.MetadataSettings.FolderContentTypeOption;
+                        this._taskSettings.Metadata.FolderContentType = this.cz.MetadataSettings.FolderContentType;
                         this.Hd6Am(e);
                     }
                 }
@@ -86,7 +86,7 @@ namespace ListUpdaterEngine
                     this.ubryP = ((this.ubryP 
                                 || (this.MetadataValidationMessage != string.Empty)));
                 }
-                if ((ZLQ3L == a.y.ώ()))
+                if ((_taskType == a.y.ώ()))
                 {
                     this.SetFolderDates(e);
                 }
@@ -95,17 +95,17 @@ namespace ListUpdaterEngine
                     if ((null != this.cz))
                     {
                         // The created and modified date settings are copied from cz before
-                        // SetFolderDates reads them from gl.
-                        this.gl.Metadata.ImportFolderCreatedDate = this.cz.MetadataSettings.ImportFolderCreatedDate;
-                        this.gl.Metadata.FolderCreatedDateOptions = this.cz.MetadataSettings.FolderCreatedDateOptions;
-                        this.gl.Metadata.FolderCreatedDate = this.cz.MetadataSettings.FolderCreatedDate;
-                        this.gl.Metadata.ImportFolderModifiedDate = this.cz.MetadataSettings.ImportFolderModifiedDate;
-                        this.gl.Metadata.FolderModifiedDateOptions = this.cz.MetadataSettings.FolderModifiedDateOptions;
-                        this.gl.Metadata.FolderModifiedDate = this.cz.MetadataSettings.FolderModifiedDate;
+                        // SetFolderDates reads them from _taskSettings.
+                        this._taskSettings.Metadata.ImportFolderCreatedDate = this.cz.MetadataSettings.ImportFolderCreatedDate;
+                        this._taskSettings.Metadata.FolderCreatedDateOptions = this.cz.MetadataSettings.FolderCreatedDateOptions;
+                        this._taskSettings.Metadata.FolderCreatedDate = this.cz.MetadataSettings.FolderCreatedDate;
+                        this._taskSettings.Metadata.ImportFolderModifiedDate = this.cz.MetadataSettings.ImportFolderModifiedDate;
+                        this._taskSettings.Metadata.FolderModifiedDateOptions = this.cz.MetadataSettings.FolderModifiedDateOptions;
+                        this._taskSettings.Metadata.FolderModifiedDate = this.cz.MetadataSettings.FolderModifiedDate;
                         this.SetFolderDates(e);
                     }
                 }
-                if ((ZLQ3L == a.y.ώ()))
+                if ((_taskType == a.y.ώ()))
                 {
                     this.im(e);
                 }
@@ -113,14 +113,14 @@ namespace ListUpdaterEngine
                 {
                     if ((null != this.cz))
                     {
-                        this.gl.Metadata.ImportFolderCreatedBy = this.cz.MetadataSettings.ImportFolderCreatedBy;
-                        this.gl.Metadata.FolderCreatedByOptions = this.cz.MetadataSettings.FolderCreatedByOptions;
-                        this.gl.Metadata.FolderCreatedBy = this.cz.MetadataSettings.FolderCreatedBy;
+                        this._taskSettings.Metadata.ImportFolderCreatedBy = this.cz.MetadataSettings.ImportFolderCreatedBy;
+                        this._taskSettings.Metadata.FolderCreatedByOptions = this.cz.MetadataSettings.FolderCreatedByOptions;
+                        this._taskSettings.Metadata.FolderCreatedBy = this.cz.MetadataSettings.FolderCreatedBy;
                         // The modified-by import flag is taken from the folder setting
                         // ImportFolderModifiedBy.
-                        this.gl.Metadata.ImportFolderModifiedBy = this.cz.MetadataSettings.ImportFolderModifiedBy;
-                        this.gl.Metadata.FolderModifiedByOptions = this.cz.MetadataSettings.FolderModifiedByOptions;
-                        this.gl.Metadata.FolderModifiedBy = this.cz.MetadataSettings.FolderModifiedBy;
+                        this._taskSettings.Metadata.ImportFolderModifiedBy = this.cz.MetadataSettings.ImportFolderModifiedBy;
+                        this._taskSettings.Metadata.FolderModifiedByOptions = this.cz.MetadataSettings.FolderModifiedByOptions;
+                        this._taskSettings.Metadata.FolderModifiedBy = this.cz.MetadataSettings.FolderModifiedBy;
                         this.im(e);
                     }
                 }
@@ -129,19 +129,19 @@ namespace ListUpdaterEngine
                 this.approvalStatusError = "";
                 this.dj = false;
                 this.qsvqbZ = false;
-                if ((ZLQ3L == a.y.ώ()))
+                if ((_taskType == a.y.ώ()))
                 {
-                    this.approvalStatusError = this.iy(true, this.gp);
+                    this.approvalStatusError = this.iy(true, this._destinationList);
                 }
                 else
                 {
                     if ((null != this.cz))
                     {
-                        this.approvalStatusError = this.iy(true, this.gp);
-                        this.gl.Metadata.FolderContentApprovalStatus = this.cz.MetadataSettings.FolderContentApprovalStatus;
-                        this.gl.Metadata.FolderContentApprovalStatusColumnName = this.cz.MetadataSettings.FolderContentApprovalStatusColumnName;
-                        this.gl.Metadata.FolderApproverCommentsOption = this.cz.MetadataSettings.FolderApproverCommentsOption;
-                        this.gl.Metadata.FolderContentApprovalStatusComment = this.cz.MetadataSettings.FolderContentApprovalStatusComment;
+                        this.approvalStatusError = this.iy(true, this._destinationList);
+                        this._taskSettings.Metadata.FolderContentApprovalStatus = this.cz.MetadataSettings.FolderContentApprovalStatus;
+                        this._taskSettings.Metadata.FolderContentApprovalStatusColumnName = this.cz.MetadataSettings.FolderContentApprovalStatusColumnName;
+                        this._taskSettings.Metadata.FolderApproverCommentsOption = this.cz.MetadataSettings.FolderApproverCommentsOption;
+                        this._taskSettings.Metadata.FolderContentApprovalStatusComment = this.cz.MetadataSettings.FolderContentApprovalStatusComment;
                     }
                 }
                 try
@@ -150,7 +150,7 @@ namespace ListUpdaterEngine
                     // non-empty result from iy is treated as an error and prefixed below.
                     if ((this.approvalStatusError == ""))
                     {
-                        switch (this.gl.Metadata.FolderContentApprovalStatus)
+                        switch (this._taskSettings.Metadata.FolderContentApprovalStatus)
                         {
                             case Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending:
                                 this.approvalStatusError = "";
@@ -165,14 +165,14 @@ namespace ListUpdaterEngine
                                 {
                                     // A missing status column gives an error message naming that
                                     // column instead of throwing on the row indexer.
-                                    if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusColumnName))
+                                    if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusColumnName))
                                     {
-                                        this.approvalStatusError = this.it(matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
+                                        this.approvalStatusError = this.it(matchingRows[0][this._taskSettings.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
                                     }
                                     else
                                     {
                                         this.approvalStatusError = ((a.y.yo() 
-                                                    + (this.gl.Metadata.FolderContentApprovalStatusColumnName 
+                                                    + (this._taskSettings.Metadata.FolderContentApprovalStatusColumnName 
                                                     + a.y.yp())));
                                     }
                                     this.ep = "";
@@ -180,15 +180,15 @@ namespace ListUpdaterEngine
                                 break;
                             default:
                                 this.approvalStatusError = "";
-                                this.eo = this.gl.Metadata.FolderContentApprovalStatus;
+                                this.eo = this._taskSettings.Metadata.FolderContentApprovalStatus;
                                 this.ep = "";
                                 break;
                         }
                         // Pending status never carries an approver comment, so the comment is only
                         // read for the other statuses.
-                        if ((this.gl.Metadata.FolderContentApprovalStatus != Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending))
+                        if ((this._taskSettings.Metadata.FolderContentApprovalStatus != Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending))
                         {
-                            switch (this.gl.Metadata.FolderApproverCommentsOption)
+                            switch (this._taskSettings.Metadata.FolderApproverCommentsOption)
                             {
                                 case Pelvera.DocKIT.Controls.ApproverCommentOptions.None:
                                     this.ep = "";
@@ -198,13 +198,13 @@ namespace ListUpdaterEngine
                                     // set by the status switch above.
                                     if ((((matchingRows != null) 
                                                     && ((matchingRows.Length != 0) 
-                                                    && this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusComment)))))
+                                                    && this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusComment)))))
                                     {
-                                        this.ep = matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusComment].ToString();
+                                        this.ep = matchingRows[0][this._taskSettings.Metadata.FolderContentApprovalStatusComment].ToString();
                                     }
                                     break;
                                 default:
-                                    this.ep = this.iz(this.gl.Metadata.FolderContentApprovalStatusComment, true);
+                                    this.ep = this.iz(this._taskSettings.Metadata.FolderContentApprovalStatusComment, true);
                                     break;
                             }
                         }
@@ -227,7 +227,7 @@ namespace ListUpdaterEngine
                             else
                             {
                                 this.dj = true;
-                                if (this.gp.__n1c5b1d8e326d96069b1abf1a())
+                                if (this._destinationList.__n1c5b1d8e326d96069b1abf1a())
                                 {
                                     this.approvalStatusError = a.y.alo();
                                 }
@@ -327,16 +327,16 @@ namespace ListUpdaterEngine
             {
                 if ((this.gs != null))
                 {
-                    foreach (RemoteSiteModel.RemoteListField mappedColumn in this.gp.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField mappedColumn in this._destinationList.GetListFields())
                     {
                         // A column is checked only if it is non-null, q4CKF() is true, it is
                         // listed in gs, GetDefaultValue() is empty, and it is not already a value in
-                        // gq.ayi.
+                        // _listCache.ayi.
                         if (((((mappedColumn != null) 
                                         && (mappedColumn.q4CKF() == true)) 
-                                        && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.GetInternalName()) == true) 
+                                        && (((this.gs.FieldNames.Contains(mappedColumn.GetInternalName()) == true) 
                                         && (string.Equals(mappedColumn.GetDefaultValue(), string.Empty, StringComparison.Ordinal) == true)))) 
-                                        && (this.gq.ayi.ContainsValue(mappedColumn) == false)))
+                                        && (this._listCache.ayi.ContainsValue(mappedColumn) == false)))
                         {
                             if (((e != null) 
                                         && (this.IsFieldValueEmpty(e, mappedColumn.GetInternalName()) == true)))
@@ -390,7 +390,7 @@ namespace ListUpdaterEngine
         
         /// <summary>
         /// Runs the whole preparation for one folder item. Returns false when the item must be
-        /// skipped; the skip paths call WriteItemResult and eaBt before returning.
+        /// skipped; the skip paths call WriteItemResult and UpdateImportProcessUI before returning.
         /// </summary>
         private System.Boolean PrepareFolderItem(RemoteSiteModel.LibraryFolder e)
         {
@@ -417,8 +417,8 @@ namespace ListUpdaterEngine
                     {
                         // The Satisfied case looks at both rule settings together, whatever the
                         // current action.
-                        if (((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == true) 
-                                    || (this.gl.DeleteRuleSettings.ImportIfRuleSatisfied == true)))
+                        if (((this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied == true) 
+                                    || (this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied == true)))
                         {
                             this.db = true;
                         }
@@ -427,18 +427,18 @@ namespace ListUpdaterEngine
                     {
                         // Only this mode picks the delete or update rule by action. The other mode
                         // always uses the update rule.
-                        if ((ZLQ3L == a.y.ώ()))
+                        if ((_taskType == a.y.ώ()))
                         {
-                            if ((this.gx == TaskRunnerCore.ItemActionOptions.Delete))
+                            if ((this._action == TaskRunnerCore.ItemActionOptions.Delete))
                             {
-                                if ((this.gl.DeleteRuleSettings.ImportIfRuleSatisfied == false))
+                                if ((this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied == false))
                                 {
                                     this.db = true;
                                 }
                             }
                             else
                             {
-                                if ((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == false))
+                                if ((this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied == false))
                                 {
                                     this.db = true;
                                 }
@@ -446,7 +446,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            if ((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == false))
+                            if ((this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied == false))
                             {
                                 this.db = true;
                             }
@@ -474,20 +474,20 @@ namespace ListUpdaterEngine
                 if ((ruleResult == TaskRunnerCore.MetadataRuleValidationResult.ErrorOccurred))
                 {
                     this.ResultNumber = -704;
-                    this.ff = a.y.ald();
+                    this._actionStatus = a.y.ald();
                     if ((this.umLokZ == true))
                     {
                         this.ResultRemarks = ruleMessage;
                     }
                     else
                     {
-                        this.ResultRemarks = this.gt;
+                        this.ResultRemarks = this._prepareInternalRuleError;
                     }
                 }
                 else
                 {
                     this.ResultNumber = 20;
-                    this.ff = a.y.ale();
+                    this._actionStatus = a.y.ale();
                     this.fq = (this.fq + 1);
                 }
             }
@@ -537,21 +537,21 @@ namespace ListUpdaterEngine
             if (((this.db == false) 
                         || (this.HasBlockingWarnings == true))) {
                 this.WriteItemResult();
-                this.eaBt();
+                this.UpdateImportProcessUI();
                 return false;
             }
             else {
-                // A missing required value rejects the item with code -800 and counts it in fo.
+                // A missing required value rejects the item with code -800 and counts it in _fileErrors.
                 // Warnings gathered so far are replaced by a fixed message.
                 if ((this.dd == true))
                 {
-                    this.fo = (this.fo + 1);
+                    this._fileErrors = (this._fileErrors + 1);
                     this.ResultNumber = -800;
-                    this.ff = a.y.ack();
+                    this._actionStatus = a.y.ack();
                     this.ResultRemarks = a.y.ali();
                     this.errorDetails = string.Empty;
                     this.WriteItemResult();
-                    this.eaBt();
+                    this.UpdateImportProcessUI();
                     return false;
                 }
             }
@@ -592,7 +592,7 @@ namespace ListUpdaterEngine
                                 result = (result + a.y.aky());
                             }
                             columnTypeText = (a.y.akz() + importedColumnType);
-                            e.__n1c6492379ec0332392778fe9(column.GetInternalName(), columnTypeText);
+                            e.SetPropertyValue(column.GetInternalName(), columnTypeText);
                         }
                         else
                         {
@@ -605,7 +605,7 @@ namespace ListUpdaterEngine
                                             || ((columnType == a.y.ala()) 
                                             || (columnType == a.y.alb()))))
                                 {
-                                    e.__na8e3d726f580eb7071e9ef5a(column.GetInternalName(), System.DateTimeKind.Local);
+                                    e.SetSpecialFieldValue(column.GetInternalName(), System.DateTimeKind.Local);
                                 }
                             }
                             result = column.GetCompiledValue(value, ref importedColumnType, ref columnTypeText, false);
@@ -629,7 +629,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void SetFolderDates(RemoteSiteModel.LibraryFolder e)
         {
-            if ((this.gl.Metadata.ImportFolderCreatedDate == true))
+            if ((this._taskSettings.Metadata.ImportFolderCreatedDate == true))
             {
                 System.String createdValue = "";
                 System.String createdError = "";
@@ -641,72 +641,72 @@ namespace ListUpdaterEngine
                 createdError = this.CheckServiceStatusForSystemDate(false, true);
                 if ((System.String.IsNullOrEmpty(createdError) == true))
                 {
-                    switch (this.gl.Metadata.FolderCreatedDateOptions)
+                    switch (this._taskSettings.Metadata.FolderCreatedDateOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Now:
-                            this.qPBhn = System.DateTime.Now;
+                            this._folderTimeCreated = System.DateTime.Now;
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Manual:
-                            this.qPBhn = System.DateTime.MinValue;
+                            this._folderTimeCreated = System.DateTime.MinValue;
                             try
                             {
                                 // The manual date is parsed with the current culture, so the same
                                 // text can give different dates on machines with different
                                 // regional settings.
-                                this.qPBhn = System.DateTime.Parse(this.gl.Metadata.FolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this._folderTimeCreated = System.DateTime.Parse(this._taskSettings.Metadata.FolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
                             }
                             catch (System.Exception ex)
                             {
                                 createdError = ((a.y.akj() 
                                             + (ex.Message 
                                             + (a.y.akk() 
-                                            + (this.gl.Metadata.FolderCreatedDate + a.y.yt())))));
-                                this.qPBhn = System.DateTime.Now;
+                                            + (this._taskSettings.Metadata.FolderCreatedDate + a.y.yt())))));
+                                this._folderTimeCreated = System.DateTime.Now;
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FromColumn:
-                            // With no matched row, qPBhn stays MinValue. Later this writes
+                            // With no matched row, _folderTimeCreated stays MinValue. Later this writes
                             // MinValue as the created date.
-                            this.qPBhn = System.DateTime.MinValue;
+                            this._folderTimeCreated = System.DateTime.MinValue;
                             if ((null != this.en))
                             {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderCreatedDate))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderCreatedDate))
                                 {
-                                    createdValue = this.en[this.gl.Metadata.FolderCreatedDate].ToString();
+                                    createdValue = this.en[this._taskSettings.Metadata.FolderCreatedDate].ToString();
                                 }
                                 else
                                 {
                                     createdValue = System.DateTime.Now.ToString();
                                     createdError = ((a.y.yo() 
-                                                + (this.gl.Metadata.FolderCreatedDate 
+                                                + (this._taskSettings.Metadata.FolderCreatedDate 
                                                 + a.y.yp())));
                                 }
                                 // With a date format "dd/MM/yyyy" and a time format "HH:mm", and
                                 // zd() as the joiner, the exact pattern is the two joined. If both
                                 // are blank only the joiner is left, and Trim turns it into empty,
                                 // which falls back to a culture parse.
-                                System.String createdFormat = (this.gl.Lookup.DateFormat 
-                                            + (a.y.zd() + this.gl.Lookup.TimeFormat));
+                                System.String createdFormat = (this._taskSettings.Lookup.DateFormat 
+                                            + (a.y.zd() + this._taskSettings.Lookup.TimeFormat));
                                 try
                                 {
                                     if ((createdFormat.Trim() == string.Empty))
                                     {
-                                        this.qPBhn = System.DateTime.Parse(createdValue, System.Globalization.CultureInfo.CurrentCulture);
+                                        this._folderTimeCreated = System.DateTime.Parse(createdValue, System.Globalization.CultureInfo.CurrentCulture);
                                     }
                                     else
                                     {
-                                        this.qPBhn = System.DateTime.ParseExact(createdValue, createdFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
+                                        this._folderTimeCreated = System.DateTime.ParseExact(createdValue, createdFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
                                     }
                                 }
                                 catch (System.Exception ex)
                                 {
                                     createdError = ((a.y.ys() 
-                                                + (this.gl.Metadata.FolderCreatedDate 
+                                                + (this._taskSettings.Metadata.FolderCreatedDate 
                                                 + (a.y.akl() 
                                                 + (ex.Message 
                                                 + (a.y.zd() 
                                                 + Pelvera.Windows.Application.Text.StringFormat.Quotes(createdValue)))))));
-                                    this.qPBhn = System.DateTime.Now;
+                                    this._folderTimeCreated = System.DateTime.Now;
                                 }
                             }
                             break;
@@ -717,7 +717,7 @@ namespace ListUpdaterEngine
                             System.String createdFieldText = "";
                             try
                             {
-                                this.dn = e.GetTimeCreated();
+                                this._folderTimeCreatedUtc = e.GetTimeCreated();
                             }
                             catch (System.Exception ex)
                             {
@@ -725,30 +725,30 @@ namespace ListUpdaterEngine
                                             + (ex.Message 
                                             + (a.y.akk() 
                                             + (createdFieldText + a.y.yt())))));
-                                this.dn = System.DateTime.MinValue;
+                                this._folderTimeCreatedUtc = System.DateTime.MinValue;
                             }
                             break;
                         default:
                             createdError = (a.y.ajt() 
-                                        + (this.gl.Metadata.FolderCreatedDateOptions.ToString() + a.y.akm()));
+                                        + (this._taskSettings.Metadata.FolderCreatedDateOptions.ToString() + a.y.akm()));
                             break;
                     }
                     // The alternate date from cz is only used in the um() mode.
                     if ((((false == System.String.IsNullOrEmpty(createdError)) 
                                 && (null != this.cz) 
-                                && (ZLQ3L == a.y.um()))))
+                                && (_taskType == a.y.um()))))
                     {
                         if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderCreatedDate, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
                         {
-                            this.qPBhn = System.DateTime.MinValue;
+                            this._folderTimeCreated = System.DateTime.MinValue;
                             try
                             {
-                                this.qPBhn = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this._folderTimeCreated = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
                                 createdError = string.Empty;
                             }
                             catch (System.Exception ex)
                             {
-                                this.qPBhn = System.DateTime.MinValue;
+                                this._folderTimeCreated = System.DateTime.MinValue;
                                 createdError = ((a.y.akj() 
                                             + (ex.Message 
                                             + (a.y.akk() 
@@ -782,21 +782,21 @@ namespace ListUpdaterEngine
                             this.dg = true;
                         }
                     }
-                    // When dn is MinValue the created value is written as Unspecified and the kind
+                    // When _folderTimeCreatedUtc is MinValue the created value is written as Unspecified and the kind
                     // is then reset to Utc. A field value is written as Utc.
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        RemoteSiteModel.RemoteListField createdColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
-                        if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
+                        RemoteSiteModel.RemoteListField createdColumn = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
+                        if ((this._folderTimeCreatedUtc.CompareTo(System.DateTime.MinValue) == 0))
                         {
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
-                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.qPBhn.ToString(a.y.akq()));
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                            e.GetListItems().StageMetadataValue(createdColumn, this._folderTimeCreated.ToString(a.y.akq()));
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else
                         {
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
-                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.dn.ToString(a.y.akq()));
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
+                            e.GetListItems().StageMetadataValue(createdColumn, this._folderTimeCreatedUtc.ToString(a.y.akq()));
                         }
                     }
                 }
@@ -806,7 +806,7 @@ namespace ListUpdaterEngine
                     this.dg = true;
                 }
             }
-            if ((this.gl.Metadata.ImportFolderModifiedDate == true))
+            if ((this._taskSettings.Metadata.ImportFolderModifiedDate == true))
             {
                 System.String modifiedValue = "";
                 System.String modifiedError = "";
@@ -816,65 +816,65 @@ namespace ListUpdaterEngine
                 modifiedError = this.CheckServiceStatusForSystemDate(false, false);
                 if ((System.String.IsNullOrEmpty(modifiedError) == true))
                 {
-                    switch (this.gl.Metadata.FolderModifiedDateOptions)
+                    switch (this._taskSettings.Metadata.FolderModifiedDateOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Now:
-                            this.dp = System.DateTime.Now;
+                            this._folderTimeLastModified = System.DateTime.Now;
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Manual:
-                            this.dp = System.DateTime.MinValue;
+                            this._folderTimeLastModified = System.DateTime.MinValue;
                             try
                             {
-                                this.dp = System.DateTime.Parse(this.gl.Metadata.FolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this._folderTimeLastModified = System.DateTime.Parse(this._taskSettings.Metadata.FolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
                             }
                             catch (System.Exception ex)
                             {
                                 modifiedError = ((a.y.akj() 
                                             + (ex.Message 
                                             + (a.y.akk() 
-                                            + (this.gl.Metadata.FolderModifiedDate + a.y.yt())))));
-                                this.dp = System.DateTime.Now;
+                                            + (this._taskSettings.Metadata.FolderModifiedDate + a.y.yt())))));
+                                this._folderTimeLastModified = System.DateTime.Now;
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FromColumn:
                             // Unlike the created date, a missing row leaves the modified date at
                             // Now; a parse failure also falls back to Now.
-                            this.dp = System.DateTime.Now;
+                            this._folderTimeLastModified = System.DateTime.Now;
                             if ((null != this.en))
                             {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderModifiedDate))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderModifiedDate))
                                 {
-                                    modifiedValue = this.en[this.gl.Metadata.FolderModifiedDate].ToString();
+                                    modifiedValue = this.en[this._taskSettings.Metadata.FolderModifiedDate].ToString();
                                 }
                                 else
                                 {
                                     modifiedValue = System.DateTime.Now.ToString();
                                     modifiedError = ((a.y.yo() 
-                                                + (this.gl.Metadata.FolderModifiedDate 
+                                                + (this._taskSettings.Metadata.FolderModifiedDate 
                                                 + a.y.yp())));
                                 }
-                                System.String modifiedFormat = (this.gl.Lookup.DateFormat 
-                                            + (a.y.zd() + this.gl.Lookup.TimeFormat));
+                                System.String modifiedFormat = (this._taskSettings.Lookup.DateFormat 
+                                            + (a.y.zd() + this._taskSettings.Lookup.TimeFormat));
                                 try
                                 {
                                     if ((modifiedFormat.Trim() == string.Empty))
                                     {
-                                        this.dp = System.DateTime.Parse(modifiedValue, System.Globalization.CultureInfo.CurrentCulture);
+                                        this._folderTimeLastModified = System.DateTime.Parse(modifiedValue, System.Globalization.CultureInfo.CurrentCulture);
                                     }
                                     else
                                     {
-                                        this.dp = System.DateTime.ParseExact(modifiedValue, modifiedFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
+                                        this._folderTimeLastModified = System.DateTime.ParseExact(modifiedValue, modifiedFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
                                     }
                                 }
                                 catch (System.Exception ex)
                                 {
                                     modifiedError = ((a.y.ys() 
-                                                + (this.gl.Metadata.FolderModifiedDate 
+                                                + (this._taskSettings.Metadata.FolderModifiedDate 
                                                 + (a.y.akl() 
                                                 + (ex.Message 
                                                 + (a.y.zd() 
                                                 + Pelvera.Windows.Application.Text.StringFormat.Quotes(modifiedValue)))))));
-                                    this.dp = System.DateTime.Now;
+                                    this._folderTimeLastModified = System.DateTime.Now;
                                 }
                             }
                             break;
@@ -883,7 +883,7 @@ namespace ListUpdaterEngine
                             System.String modifiedFieldText = "";
                             try
                             {
-                                this.dq = e.GetTimeModified();
+                                this._folderTimeLastModifiedUtc = e.GetTimeModified();
                             }
                             catch (System.Exception ex)
                             {
@@ -891,29 +891,29 @@ namespace ListUpdaterEngine
                                             + (ex.Message 
                                             + (a.y.akk() 
                                             + (modifiedFieldText + a.y.yt())))));
-                                this.dq = System.DateTime.MinValue;
+                                this._folderTimeLastModifiedUtc = System.DateTime.MinValue;
                             }
                             break;
                         default:
                             modifiedError = (a.y.ajt() 
-                                        + (this.gl.Metadata.FolderModifiedDateOptions.ToString() + a.y.akr()));
+                                        + (this._taskSettings.Metadata.FolderModifiedDateOptions.ToString() + a.y.akr()));
                             break;
                     }
                     if ((((false == System.String.IsNullOrEmpty(modifiedError)) 
                                 && (null != this.cz) 
-                                && (ZLQ3L == a.y.um()))))
+                                && (_taskType == a.y.um()))))
                     {
                         if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderModifiedDate, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
                         {
-                            this.dp = System.DateTime.MinValue;
+                            this._folderTimeLastModified = System.DateTime.MinValue;
                             try
                             {
-                                this.dp = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                this._folderTimeLastModified = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
                                 modifiedError = string.Empty;
                             }
                             catch (System.Exception ex)
                             {
-                                this.dp = System.DateTime.MinValue;
+                                this._folderTimeLastModified = System.DateTime.MinValue;
                                 modifiedError = ((a.y.akj() 
                                             + (ex.Message 
                                             + (a.y.akk() 
@@ -947,17 +947,17 @@ namespace ListUpdaterEngine
                     }
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        RemoteSiteModel.RemoteListField modifiedColumn = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
-                        if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
+                        RemoteSiteModel.RemoteListField modifiedColumn = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ua());
+                        if ((this._folderTimeLastModifiedUtc.CompareTo(System.DateTime.MinValue) == 0))
                         {
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
-                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dp.ToString(a.y.akq()));
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                            e.GetListItems().StageMetadataValue(modifiedColumn, this._folderTimeLastModified.ToString(a.y.akq()));
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
                         }
                         else
                         {
-                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
-                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dq.ToString(a.y.akq()));
+                            this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
+                            e.GetListItems().StageMetadataValue(modifiedColumn, this._folderTimeLastModifiedUtc.ToString(a.y.akq()));
                         }
                     }
                 }

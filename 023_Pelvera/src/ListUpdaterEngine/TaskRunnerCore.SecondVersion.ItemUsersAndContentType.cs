@@ -10,11 +10,11 @@ namespace ListUpdaterEngine
         /// user mapping, then a domain mapping. Each later step runs only while an error is still
         /// pending and no fallback has been accepted.
         /// </summary>
-        private void UpdateSystemUsers(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate)
+        private void UpdateSystemUsers(RemoteSiteModel.ExportItem itemUpdate)
         {
             // The creator and modifier blocks are independent. Either can run without the other,
             // and each resets its own flags and messages before it starts.
-            if (this.gl.Metadata.ImportFileCreatedBy)
+            if (this._taskSettings.Metadata.ImportFileCreatedBy)
             {
                 int createdById = 0;
                 string alternateError = string.Empty;
@@ -31,14 +31,14 @@ namespace ListUpdaterEngine
                 string createdByError = this.ix(true, true);
                 if (string.IsNullOrEmpty(createdByError))
                 {
-                    switch (this.gl.Metadata.FileCreatedByOptions)
+                    switch (this._taskSettings.Metadata.FileCreatedByOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.eKgRG = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
-                            this.eKgRG = this.gl.Metadata.FileCreatedBy;
-                            this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.eKgRG = this._taskSettings.Metadata.FileCreatedBy;
+                            this.dv = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             // The resolver's result is converted to an integer, and any value of
                             // zero or less counts as "user not found".
                             createdById = System.Convert.ToInt32(this.dv);
@@ -55,17 +55,17 @@ namespace ListUpdaterEngine
                             {
                                 // When the column is missing, an error is recorded and the lookup
                                 // below is skipped.
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FileCreatedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileCreatedBy))
                                 {
-                                    this.eKgRG = this.en[this.gl.Metadata.FileCreatedBy].ToString();
+                                    this.eKgRG = this.en[this._taskSettings.Metadata.FileCreatedBy].ToString();
                                 }
                                 else
                                 {
-                                    createdByError = a.y.yo() + this.gl.Metadata.FileCreatedBy + a.y.yp();
+                                    createdByError = a.y.yo() + this._taskSettings.Metadata.FileCreatedBy + a.y.yp();
                                 }
                                 if (string.IsNullOrEmpty(createdByError))
                                 {
-                                    this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                    this.dv = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                     createdById = System.Convert.ToInt32(this.dv);
                                     if (createdById <= 0)
                                     {
@@ -75,22 +75,22 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            createdByError = a.y.ajt() + this.gl.Metadata.FileCreatedByOptions.ToString() + a.y.aju();
+                            createdByError = a.y.ajt() + this._taskSettings.Metadata.FileCreatedByOptions.ToString() + a.y.aju();
                             break;
                     }
                     // This captures the unmapped login before any fallback runs. The user and
                     // domain mappings look up this original value and never the alternate account.
                     createdBy = this.eKgRG;
-                    // Fallbacks apply only when cz is present and ZLQ3L matches the expected mode.
+                    // Fallbacks apply only when cz is present and _taskType matches the expected mode.
                     // In any other mode the first error stands.
-                    if (!string.IsNullOrEmpty(createdByError) && this.cz != null && this.ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(createdByError) && this.cz != null && this._taskType == a.y.um())
                     {
                         // When the alternate equals the marker string from aje, no lookup is made
                         // at all. The item is treated as resolved through co, and the mapping
                         // steps are skipped.
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileCreatedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dv = this.gp.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this._destinationList.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             createdById = System.Convert.ToInt32(this.dv);
                             if (createdById <= 0)
                             {
@@ -119,7 +119,7 @@ namespace ListUpdaterEngine
                         // zero or less, so the error is re-issued.
                         if (!string.IsNullOrEmpty(createdByError) && !this.dj)
                         {
-                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.UserTemplateName, true, false);
+                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingUsers> usersList = this.da.PermissionsMapping.UsersList;
                             string mappedUser = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers userMapping in usersList)
@@ -132,7 +132,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dv = this.gp.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this._destinationList.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -148,10 +148,10 @@ namespace ListUpdaterEngine
                         // error message uses the same text as the user-mapping failure.
                         if (!string.IsNullOrEmpty(createdByError) && !this.dj)
                         {
-                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.DomainTemplateName, false, true);
+                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string domainName = accountParser.GetDomainName(createdBy);
                             string userName = accountParser.umsqI(createdBy);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
@@ -180,7 +180,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dv = this.gp.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this._destinationList.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -208,7 +208,7 @@ namespace ListUpdaterEngine
                     // positive.
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField authorField = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.Ί());
+                        RemoteSiteModel.RemoteListField authorField = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.Ί());
                         // The first clause adds nothing to the second. The write depends only on
                         // createdById > 0, as in the editor block below.
                         if ((string.IsNullOrEmpty(createdByError) && createdById > 0) || createdById > 0)
@@ -225,7 +225,7 @@ namespace ListUpdaterEngine
             }
             // This mirrors the creator block, using dx/dw/dz for the values, di for the failure
             // flag and _modifiedByErrorDescription for the message.
-            if (this.gl.Metadata.ImportFileModifiedBy)
+            if (this._taskSettings.Metadata.ImportFileModifiedBy)
             {
                 int modifiedById = 0;
                 string alternateError = string.Empty;
@@ -236,14 +236,14 @@ namespace ListUpdaterEngine
                 string modifiedByError = this.ix(true, false);
                 if (string.IsNullOrEmpty(modifiedByError))
                 {
-                    switch (this.gl.Metadata.FileModifiedByOptions)
+                    switch (this._taskSettings.Metadata.FileModifiedByOptions)
                     {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.dx = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
-                            this.dx = this.gl.Metadata.FileModifiedBy;
-                            this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dx = this._taskSettings.Metadata.FileModifiedBy;
+                            this.dw = this._destinationList.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -253,17 +253,17 @@ namespace ListUpdaterEngine
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.LookupFile:
                             if (this.en != null)
                             {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FileModifiedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileModifiedBy))
                                 {
-                                    this.dx = this.en[this.gl.Metadata.FileModifiedBy].ToString();
+                                    this.dx = this.en[this._taskSettings.Metadata.FileModifiedBy].ToString();
                                 }
                                 else
                                 {
-                                    modifiedByError = a.y.yo() + this.gl.Metadata.FileModifiedBy + a.y.yp();
+                                    modifiedByError = a.y.yo() + this._taskSettings.Metadata.FileModifiedBy + a.y.yp();
                                 }
                                 if (string.IsNullOrEmpty(modifiedByError))
                                 {
-                                    this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                    this.dw = this._destinationList.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                     modifiedById = System.Convert.ToInt32(this.dw);
                                     if (modifiedById <= 0)
                                     {
@@ -286,15 +286,15 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            modifiedByError = a.y.ajt() + this.gl.Metadata.FileModifiedByOptions.ToString() + a.y.akd();
+                            modifiedByError = a.y.ajt() + this._taskSettings.Metadata.FileModifiedByOptions.ToString() + a.y.akd();
                             break;
                     }
                     modifiedBy = this.dx;
-                    if (!string.IsNullOrEmpty(modifiedByError) && this.cz != null && this.ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(modifiedByError) && this.cz != null && this._taskType == a.y.um())
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileModifiedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dw = this.gp.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this._destinationList.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -317,7 +317,7 @@ namespace ListUpdaterEngine
                         }
                         if (!string.IsNullOrEmpty(modifiedByError) && !this.dj)
                         {
-                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.UserTemplateName, true, false);
+                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingUsers> usersList = this.da.PermissionsMapping.UsersList;
                             string mappedUser = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers userMapping in usersList)
@@ -330,7 +330,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dw = this.gp.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this._destinationList.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -344,10 +344,10 @@ namespace ListUpdaterEngine
                         }
                         if (!string.IsNullOrEmpty(modifiedByError) && !this.dj)
                         {
-                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.gl.Lookup.DomainTemplateName, false, true);
+                            this.da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string domainName = accountParser.GetDomainName(modifiedBy);
                             string userName = accountParser.umsqI(modifiedBy);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
@@ -369,7 +369,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dw = this.gp.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this._destinationList.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                     }
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        RemoteSiteModel.RemoteListField editorField = this.gp.GetListFields().GetByInternalNameOrTitle(a.y.Ώ());
+                        RemoteSiteModel.RemoteListField editorField = this._destinationList.GetListFields().GetByInternalNameOrTitle(a.y.Ώ());
                         // As for the author field, the editor is written only for a strictly
                         // positive id.
                         if ((string.IsNullOrEmpty(modifiedByError) && modifiedById > 0) || modifiedById > 0)
@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
         /// and df marks a failure. Exceptions are logged and swallowed, which leaves el as it
         /// stood.
         /// </summary>
-        private void UpdateContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate, bool isFolder)
+        private void UpdateContentType(RemoteSiteModel.ExportItem itemUpdate, bool isFolder)
         {
             string contentTypeName = "";
             this.dj = false;
@@ -424,22 +424,22 @@ namespace ListUpdaterEngine
             {
                 if (isFolder)
                 {
-                    switch (this.gl.Metadata.FolderContentTypeOption)
+                    switch (this._taskSettings.Metadata.FolderContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
-                            if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
+                            if (this._destinationList.GetContentTypes() != null && this._destinationList.GetContentTypes().Count > 0)
                             {
                                 // The Default option sets gs to the list's first content type and
                                 // writes nothing to the item.
-                                this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
+                                this.gs = this._destinationList.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
-                            this.AddContentTypeSource(this.gl.Metadata.FolderContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Specific);
-                            this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FolderContentType, isFolder);
+                            this.AddContentTypeSource(this._taskSettings.Metadata.FolderContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Specific);
+                            this.el = this.ApplyContentType(itemUpdate, this._taskSettings.Metadata.FolderContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
-                            contentTypeName = this.jy(this.gl.Metadata.FolderContentType, this.en, out this._FunctionerrorMessage);
+                            contentTypeName = this.jy(this._taskSettings.Metadata.FolderContentType, this.en, out this._FunctionerrorMessage);
                             this.AddContentTypeSource(contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Function);
                             this.el = this.ApplyContentType(itemUpdate, contentTypeName, isFolder);
                             // For the Function option, the message is formatted together with the
@@ -450,15 +450,15 @@ namespace ListUpdaterEngine
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
                             if (this.en != null)
                             {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentType))
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentType))
                                 {
-                                    this.ek = this.en[this.gl.Metadata.FolderContentType].ToString();
+                                    this.ek = this.en[this._taskSettings.Metadata.FolderContentType].ToString();
                                     this.AddContentTypeSource(this.ek, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
                                     this.el = this.ApplyContentType(itemUpdate, this.ek, isFolder);
                                 }
                                 else
                                 {
-                                    this.el = a.y.yo() + this.gl.Metadata.FolderContentType + a.y.yp();
+                                    this.el = a.y.yo() + this._taskSettings.Metadata.FolderContentType + a.y.yp();
                                 }
                             }
                             else
@@ -469,10 +469,10 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            this.el = a.y.ajl() + this.gl.Metadata.FolderContentTypeOption.ToString() + a.y.ajm();
+                            this.el = a.y.ajl() + this._taskSettings.Metadata.FolderContentTypeOption.ToString() + a.y.ajm();
                             break;
                     }
-                    if (!string.IsNullOrEmpty(this.el) && this.cz != null && this.ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(this.el) && this.cz != null && this._taskType == a.y.um())
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFolderContentType, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -504,19 +504,19 @@ namespace ListUpdaterEngine
                 {
                     // The file branch has no default case, so an unknown option leaves el empty
                     // and is not reported.
-                    switch (this.gl.Metadata.FileContentTypeOption)
+                    switch (this._taskSettings.Metadata.FileContentTypeOption)
                     {
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Default:
-                            if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
+                            if (this._destinationList.GetContentTypes() != null && this._destinationList.GetContentTypes().Count > 0)
                             {
-                                this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
+                                this.gs = this._destinationList.GetContentTypes().GetByInternalNameOrTitle(0);
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
-                            this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FileContentType, isFolder);
+                            this.el = this.ApplyContentType(itemUpdate, this._taskSettings.Metadata.FileContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
-                            this.el = this.ApplyContentType(itemUpdate, this.jy(this.gl.Metadata.FileContentType, this.en, out this._FunctionerrorMessage), isFolder);
+                            this.el = this.ApplyContentType(itemUpdate, this.jy(this._taskSettings.Metadata.FileContentType, this.en, out this._FunctionerrorMessage), isFolder);
                             this.el = string.Format(a.y.ajk(), this.el, this._FunctionerrorMessage);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
@@ -524,14 +524,14 @@ namespace ListUpdaterEngine
                             {
                                 // Unlike the folder branch, this does not check that the column
                                 // exists. A missing column throws and ends in the catch below.
-                                string lookupContentType = this.en[this.gl.Metadata.FileContentType].ToString();
+                                string lookupContentType = this.en[this._taskSettings.Metadata.FileContentType].ToString();
                                 this.el = this.ApplyContentType(itemUpdate, lookupContentType, isFolder);
                             }
                             else
                             {
-                                if (this.gp.GetContentTypes() != null && this.gp.GetContentTypes().Count > 0)
+                                if (this._destinationList.GetContentTypes() != null && this._destinationList.GetContentTypes().Count > 0)
                                 {
-                                    this.gs = this.gp.GetContentTypes().GetByInternalNameOrTitle(0);
+                                    this.gs = this._destinationList.GetContentTypes().GetByInternalNameOrTitle(0);
                                 }
                                 else
                                 {
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
                             }
                             break;
                     }
-                    if (!string.IsNullOrEmpty(this.el) && this.cz != null && this.ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(this.el) && this.cz != null && this._taskType == a.y.um())
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileContentType, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -558,7 +558,7 @@ namespace ListUpdaterEngine
                             this.dj = true;
                             // This assumes the list has at least one content type. An empty
                             // collection throws here and is logged by the catch.
-                            this.el = a.y.ajn() + this.gp.GetContentTypes().GetByInternalNameOrTitle(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
+                            this.el = a.y.ajn() + this._destinationList.GetContentTypes().GetByInternalNameOrTitle(0).__ne4a280d20f0fb19bff4121a7 + a.y.ajo();
                         }
                     }
                     if (!string.IsNullOrEmpty(this.el) && !this.dj)
@@ -578,7 +578,7 @@ namespace ListUpdaterEngine
         /// writes its identifying values to the item. Returns an error message, or an empty string
         /// on success, when the name is null, or after an exception.
         /// </summary>
-        private string ApplyContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate, string contentTypeName, bool isFolder)
+        private string ApplyContentType(RemoteSiteModel.ExportItem itemUpdate, string contentTypeName, bool isFolder)
         {
             string error = "";
             string firstValue = "";
@@ -591,7 +591,7 @@ namespace ListUpdaterEngine
                 {
                     if (isFolder)
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in _destinationList.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
@@ -602,12 +602,12 @@ namespace ListUpdaterEngine
                                 // an error instead of looking further.
                                 if (this.gs.Id.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
+                                    _listCache.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     // Folders write secondValue from each GetCompiledValue split, while
                                     // files write firstValue.
-                                    itemUpdate.StageMetadataValue(gq.ayd.GetInternalName(), secondValue);
-                                    gq.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
-                                    itemUpdate.StageMetadataValue(gq.BtwH3Z.GetInternalName(), secondValue);
+                                    itemUpdate.StageMetadataValue(_listCache.ayd.GetInternalName(), secondValue);
+                                    _listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
+                                    itemUpdate.StageMetadataValue(_listCache.BtwH3Z.GetInternalName(), secondValue);
                                     break;
                                 }
                                 else
@@ -620,17 +620,17 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in _destinationList.GetContentTypes())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
                                 this.gs = contentType;
                                 if (!this.gs.Id.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
-                                    itemUpdate.StageMetadataValue(gq.ayd.GetInternalName(), firstValue);
-                                    gq.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
-                                    itemUpdate.StageMetadataValue(gq.BtwH3Z.GetInternalName(), firstValue);
+                                    _listCache.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
+                                    itemUpdate.StageMetadataValue(_listCache.ayd.GetInternalName(), firstValue);
+                                    _listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
+                                    itemUpdate.StageMetadataValue(_listCache.BtwH3Z.GetInternalName(), firstValue);
                                     break;
                                 }
                                 else
@@ -677,7 +677,7 @@ namespace ListUpdaterEngine
                         succeeded = listItem.__n751e1d710104b7dcb595cd24(name);
                         if (succeeded)
                         {
-                            this.ff = a.y.aly() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
+                            this._actionStatus = a.y.aly() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
                         }
                     }
                 }
@@ -701,7 +701,7 @@ namespace ListUpdaterEngine
                 if (!succeeded)
                 {
                     ResultNumber = -705;
-                    this.ff = a.y.alz() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
+                    this._actionStatus = a.y.alz() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
                     if (errorDetail != string.Empty)
                     {
                         ResultRemarks = jv(ResultRemarks, errorDetail);
@@ -725,10 +725,10 @@ namespace ListUpdaterEngine
             this.ej = "";
             // The two timestamp pairs start at the current UTC time and at MinValue. MinValue is
             // used as the "not set" marker.
-            qPBhn = System.DateTime.UtcNow;
-            this.dn = System.DateTime.MinValue;
-            this.dp = System.DateTime.UtcNow;
-            this.dq = System.DateTime.MinValue;
+            _folderTimeCreated = System.DateTime.UtcNow;
+            this._folderTimeCreatedUtc = System.DateTime.MinValue;
+            this._folderTimeLastModified = System.DateTime.UtcNow;
+            this._folderTimeLastModifiedUtc = System.DateTime.MinValue;
             this.ee = a.y.afd();
             this.eg = string.Empty;
             this.ef = a.y.afd();
@@ -785,11 +785,11 @@ namespace ListUpdaterEngine
             {
                 if (this.ImportedMetadataTable != null)
                 {
-                    if (this.gl.IsBatchFileUsedAsLookupFile)
+                    if (this._taskSettings.IsBatchFileUsedAsLookupFile)
                     {
                         // When the batch file doubles as the lookup file, its first row is always
                         // used and the key is ignored. An empty table throws and is logged.
-                        result = new DataRow[1] { this.gl.Lookup.axl.Rows[0] };
+                        result = new DataRow[1] { this._taskSettings.Lookup.axl.Rows[0] };
                     }
                     else
                     {
@@ -798,7 +798,7 @@ namespace ListUpdaterEngine
                         result = this.ImportedMetadataTable.Select(string.Format(a.y.alt(), Pelvera.Windows.Application.Text.StringFormat.Quotes(key)));
                     }
                 }
-                else if (this.ZLQ3L == a.y.ώ() && this._folderMetadataTable != null && this._folderMetadataTable.Rows.Count > 0)
+                else if (this._taskType == a.y.ώ() && this._folderMetadataTable != null && this._folderMetadataTable.Rows.Count > 0)
                 {
                     result = new DataRow[1] { this._folderMetadataTable.Rows[0] };
                 }

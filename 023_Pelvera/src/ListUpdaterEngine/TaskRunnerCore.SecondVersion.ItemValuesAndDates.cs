@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// messages, or an empty string when there are none or the whole pass fails. The row
         /// argument is not read here; each value comes from the mapping's source name passed to ii.
         /// </summary>
-        private string BuildMappedValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string BuildMappedValues(RemoteSiteModel.ExportItem item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
@@ -31,13 +31,13 @@ namespace ListUpdaterEngine
             // sets it back to Utc, even after a caught exception.
             try
             {
-                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 columns = null;
                 if (alternateColumns)
-                    columns = gq.ayf;
+                    columns = _listCache.ayf;
                 else
-                    columns = gq.aye;
+                    columns = _listCache.aye;
                 // Each column has its own try block, so a failure on one field is logged and the
                 // loop goes on with the next column.
                 foreach (DataColumn column in columns)
@@ -47,7 +47,7 @@ namespace ListUpdaterEngine
                         // A column is skipped when it has no field, when the field matches one of
                         // the listed names, when the field was already handled, when ij rejects
                         // it, or, in the um mode, when the column is not in gn.
-                        field = gq.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         if (field == null ||
                             string.Compare(a.y.aek(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.Σ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
@@ -60,7 +60,7 @@ namespace ListUpdaterEngine
                             string.Compare(a.y.ajb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.ade(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.Λ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
-                            processedFields.Contains(field) || ij(item, field) || (ZLQ3L == a.y.um() && !gn.Contains(column.ColumnName))) continue;
+                            processedFields.Contains(field) || ij(item, field) || (_taskType == a.y.um() && !gn.Contains(column.ColumnName))) continue;
                         // Recording the field first means that two columns mapped to the same
                         // field write it only once, and the first column wins.
                         processedFields.Add(field);
@@ -104,7 +104,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             // Reached only after an exception in the outer block, which has already been logged.
             return string.Empty;
@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
         /// Variant of the field pass that reads values from the row through jy and maps user-type
         /// fields to site accounts. Only columns listed in HCi25 are processed.
         /// </summary>
-        private string ik(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string ik(RemoteSiteModel.ExportItem item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
@@ -131,26 +131,26 @@ namespace ListUpdaterEngine
             StringBuilder resolvedUsers;
             string lookupResult;
             System.Collections.Generic.List<MappingDomains> domainsList;
-            __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser;
+            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser;
             string domainName;
             string accountName;
             string[] sourceDomains;
             string result;
             try
             {
-                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 // The new list is replaced straight away by one of the two column sets below.
                 columns = new System.Collections.Generic.List<DataColumn>();
                 if (alternateColumns)
-                    columns = gq.ayf;
+                    columns = _listCache.ayf;
                 else
-                    columns = gq.aye;
+                    columns = _listCache.aye;
                 foreach (DataColumn column in columns)
                 {
                     try
                     {
-                        field = gq.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         // The same skip rules as the plain pass, except the column must be in
                         // HCi25 in every mode.
                         if (field == null ||
@@ -205,7 +205,7 @@ namespace ListUpdaterEngine
                         {
                             if (field.GetFieldTypeName() == a.y.tg() || field.GetFieldTypeName() == a.y.ajg())
                             {
-                                da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gl.Lookup.UserTemplateName, true, false);
+                                da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                                 if (da != null && da.PermissionsMapping.UsersList.Count > 0)
                                 {
                                     // The value is split on ';' into names. Empty entries are kept
@@ -234,17 +234,17 @@ namespace ListUpdaterEngine
                                         // The resolved name is checked against the site. The afd
                                         // and ajh results lead to a retry through the domain
                                         // mapping.
-                                        lookupResult = gp.GetWeb().FindUserId(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
+                                        lookupResult = _destinationList.GetWeb().FindUserId(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
                                         if (lookupResult == a.y.afd() || lookupResult == a.y.ajh())
                                         {
                                             // This overwrites da with the domain template. Later
                                             // names in the same value still loop over the
                                             // usersList captured above.
-                                            da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gl.Lookup.DomainTemplateName, false, true);
+                                            da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                                             if (da != null && !string.IsNullOrEmpty(sourceValue))
                                             {
                                                 domainsList = da.PermissionsMapping.DomainsList;
-                                                accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
+                                                accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                                 domainName = accountParser.GetDomainName(sourceUser);
                                                 accountName = accountParser.umsqI(sourceUser);
                                                 // The domain rewrite starts again from the raw
@@ -317,7 +317,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return result;
         }
@@ -326,7 +326,7 @@ namespace ListUpdaterEngine
         /// check with CheckServiceStatusForSystemDate, pick a value by option, fall back to an alternate on error, record
         /// the error, then write it when the item's check passes.
         /// </summary>
-        private void il(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+        private void il(RemoteSiteModel.ExportItem item)
         {
             string createdText;
             string createdError;
@@ -339,7 +339,7 @@ namespace ListUpdaterEngine
             string modifiedFormat;
             string modifiedSource;
             RemoteSiteModel.RemoteListField modifiedField;
-            if (gl.Metadata.ImportFileCreatedDate)
+            if (_taskSettings.Metadata.ImportFileCreatedDate)
             {
                 createdText = "";
                 createdError = "";
@@ -356,7 +356,7 @@ namespace ListUpdaterEngine
                     // source-document date was read, and the write step further down depends on
                     // that.
                     createdDateUtc = minDate;
-                    SystemDateUpdateOptions createdOption = gl.Metadata.FileCreatedDateOptions;
+                    SystemDateUpdateOptions createdOption = _taskSettings.Metadata.FileCreatedDateOptions;
                     switch (createdOption)
                     {
                         case SystemDateUpdateOptions.Now:
@@ -368,7 +368,7 @@ namespace ListUpdaterEngine
                             {
                                 // The fixed date is parsed with the current UI culture. A string
                                 // saved under one culture may fail to parse under another.
-                                createdDate = DateTime.Parse(gl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(_taskSettings.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch (Exception ex)
                             {
@@ -376,7 +376,7 @@ namespace ListUpdaterEngine
                                 parts[0] = a.y.akj();
                                 parts[1] = ex.Message;
                                 parts[2] = a.y.akk();
-                                parts[3] = gl.Metadata.FileCreatedDate;
+                                parts[3] = _taskSettings.Metadata.FileCreatedDate;
                                 parts[4] = a.y.yt();
                                 createdError = string.Concat(parts);
                                 // On a parse failure the time falls back to now and the error is
@@ -390,9 +390,9 @@ namespace ListUpdaterEngine
                             createdDate = DateTime.Now;
                             if (en != null)
                             {
-                                if (ImportedMetadataTable.Columns.Contains(gl.Metadata.FileCreatedDate))
+                                if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileCreatedDate))
                                 {
-                                    createdText = en[gl.Metadata.FileCreatedDate].ToString();
+                                    createdText = en[_taskSettings.Metadata.FileCreatedDate].ToString();
                                 }
                                 else
                                 {
@@ -400,12 +400,12 @@ namespace ListUpdaterEngine
                                     // can also fail the exact-format parse and replace the error
                                     // below.
                                     createdText = DateTime.Now.ToString();
-                                    createdError = string.Concat(a.y.yo(), gl.Metadata.FileCreatedDate, a.y.yp());
+                                    createdError = string.Concat(a.y.yo(), _taskSettings.Metadata.FileCreatedDate, a.y.yp());
                                 }
                                 // The date and time formats are joined with zd. When both are
                                 // empty the trimmed format is empty, and the culture's lenient
                                 // Parse is used instead of ParseExact.
-                                createdFormat = string.Concat(gl.Lookup.DateFormat, a.y.zd(), gl.Lookup.TimeFormat);
+                                createdFormat = string.Concat(_taskSettings.Lookup.DateFormat, a.y.zd(), _taskSettings.Lookup.TimeFormat);
                                 try
                                 {
                                     if (createdFormat.Trim() == "")
@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
                                 {
                                     string[] parts = new string[6];
                                     parts[0] = a.y.ys();
-                                    parts[1] = gl.Metadata.FileCreatedDate;
+                                    parts[1] = _taskSettings.Metadata.FileCreatedDate;
                                     parts[2] = a.y.akl();
                                     parts[3] = ex.Message;
                                     parts[4] = a.y.zd();
@@ -453,13 +453,13 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            createdError = string.Concat(a.y.ajt(), gl.Metadata.FileCreatedDateOptions.ToString(), a.y.akm());
+                            createdError = string.Concat(a.y.ajt(), _taskSettings.Metadata.FileCreatedDateOptions.ToString(), a.y.akm());
                             break;
                     }
                     // The alternate date applies only in the um mode with settings present. An aje
                     // value means "use now": no parse is tried, and dj marks the error as a
                     // warning.
-                    if (!string.IsNullOrEmpty(createdError) && cz != null && ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(createdError) && cz != null && _taskType == a.y.um())
                     {
                         if (!string.Equals(cz.MetadataSettings.AlternateFileCreatedDate, a.y.aje(),
                             StringComparison.InvariantCultureIgnoreCase))
@@ -511,19 +511,19 @@ namespace ListUpdaterEngine
                     }
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        createdField = gp.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
+                        createdField = _destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ahl());
                         // A MinValue createdDateUtc means no source date was read. createdDate is written with
                         // the Unspecified kind so it is not shifted, and the kind is then set back
                         // to Utc.
                         if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(createdField, createdDate.ToString(a.y.akq()));
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(createdField, createdDateUtc.ToString(a.y.akq()));
                         }
                     }
@@ -534,7 +534,7 @@ namespace ListUpdaterEngine
                     RHTEP = jv(a.y.akp(), createdError);
                 }
             }
-            if (gl.Metadata.ImportFileModifiedDate)
+            if (_taskSettings.Metadata.ImportFileModifiedDate)
             {
                 modifiedText = "";
                 modifiedError = "";
@@ -546,7 +546,7 @@ namespace ListUpdaterEngine
                 modifiedError = CheckServiceStatusForSystemDate(true, false);
                 if (string.IsNullOrEmpty(modifiedError))
                 {
-                    switch (gl.Metadata.FileModifiedDateOptions)
+                    switch (_taskSettings.Metadata.FileModifiedDateOptions)
                     {
                         case SystemDateUpdateOptions.Now:
                             dl = DateTime.Now;
@@ -555,7 +555,7 @@ namespace ListUpdaterEngine
                             dl = DateTime.MinValue;
                             try
                             {
-                                dl = DateTime.Parse(gl.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
+                                dl = DateTime.Parse(_taskSettings.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
                             }
                             catch (Exception ex)
                             {
@@ -563,7 +563,7 @@ namespace ListUpdaterEngine
                                 parts[0] = a.y.akj();
                                 parts[1] = ex.Message;
                                 parts[2] = a.y.akk();
-                                parts[3] = gl.Metadata.FileModifiedDate;
+                                parts[3] = _taskSettings.Metadata.FileModifiedDate;
                                 parts[4] = a.y.yt();
                                 modifiedError = string.Concat(parts);
                                 dl = DateTime.Now;
@@ -573,16 +573,16 @@ namespace ListUpdaterEngine
                             dl = DateTime.Now;
                             if (en != null)
                             {
-                                if (ImportedMetadataTable.Columns.Contains(gl.Metadata.FileModifiedDate))
+                                if (ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileModifiedDate))
                                 {
-                                    modifiedText = en[gl.Metadata.FileModifiedDate].ToString();
+                                    modifiedText = en[_taskSettings.Metadata.FileModifiedDate].ToString();
                                 }
                                 else
                                 {
                                     modifiedText = DateTime.Now.ToString();
-                                    modifiedError = string.Concat(a.y.yo(), gl.Metadata.FileModifiedDate, a.y.yp());
+                                    modifiedError = string.Concat(a.y.yo(), _taskSettings.Metadata.FileModifiedDate, a.y.yp());
                                 }
-                                modifiedFormat = string.Concat(gl.Lookup.DateFormat, a.y.zd(), gl.Lookup.TimeFormat);
+                                modifiedFormat = string.Concat(_taskSettings.Lookup.DateFormat, a.y.zd(), _taskSettings.Lookup.TimeFormat);
                                 try
                                 {
                                     if (modifiedFormat.Trim() == "")
@@ -598,7 +598,7 @@ namespace ListUpdaterEngine
                                 {
                                     string[] parts = new string[6];
                                     parts[0] = a.y.ys();
-                                    parts[1] = gl.Metadata.FileModifiedDate;
+                                    parts[1] = _taskSettings.Metadata.FileModifiedDate;
                                     parts[2] = a.y.akl();
                                     parts[3] = ex.Message;
                                     parts[4] = a.y.zd();
@@ -632,10 +632,10 @@ namespace ListUpdaterEngine
                             }
                             break;
                         default:
-                            modifiedError = string.Concat(a.y.ajt(), gl.Metadata.FileModifiedDateOptions.ToString(), a.y.akr());
+                            modifiedError = string.Concat(a.y.ajt(), _taskSettings.Metadata.FileModifiedDateOptions.ToString(), a.y.akr());
                             break;
                     }
-                    if (!string.IsNullOrEmpty(modifiedError) && cz != null && ZLQ3L == a.y.um())
+                    if (!string.IsNullOrEmpty(modifiedError) && cz != null && _taskType == a.y.um())
                     {
                         if (!string.Equals(cz.MetadataSettings.AlternateFileModifiedDate, a.y.aje(),
                             StringComparison.InvariantCultureIgnoreCase))
@@ -683,19 +683,19 @@ namespace ListUpdaterEngine
                     }
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        modifiedField = gp.GetListFields().GetByInternalNameOrTitle(a.y.ua());
+                        modifiedField = _destinationList.GetListFields().GetByInternalNameOrTitle(a.y.ua());
                         // Unlike createdDateUtc, dm is never reset at the start of this method. A value
                         // from an earlier item can still hold, and it makes this branch write that
                         // stale date.
                         if (dm.CompareTo(DateTime.MinValue) == 0)
                         {
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Unspecified);
                             item.StageMetadataValue(modifiedField, dl.ToString(a.y.akq()));
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                         }
                         else
                         {
-                            gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                            _destinationList.SetDateTimeKind(DateTimeKind.Utc);
                             item.StageMetadataValue(modifiedField, dm.ToString(a.y.akq()));
                         }
                     }

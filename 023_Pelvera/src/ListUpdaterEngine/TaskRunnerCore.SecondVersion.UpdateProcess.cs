@@ -22,7 +22,7 @@ namespace ListUpdaterEngine
         /// both checks in the opening condition pass. EndUpdateProcess is called once at the end, even when
         /// no row ran.
         /// </summary>
-        internal override void __nd4f19ef5d6c4534da34a22ef()
+        internal override void UpdateProcess()
         {
             // Holds the URL of the last site that opened. An empty value makes the next row open a
             // site again, so every failure path resets it to empty.
@@ -30,16 +30,16 @@ namespace ListUpdaterEngine
             String siteError = string.Empty;
             String errorMessage = string.Empty;
             
-            if ((  ((__n5c1e09783da1c7be7dfb7583())) && BeginUpdateProcess()))
+            if ((  ((PrepareUpdateProcess())) && BeginUpdateProcess()))
             {
-                for (int  rowIndex = 0 ; rowIndex < fz ; rowIndex ++ )
+                for (int  rowIndex = 0 ; rowIndex < _importSourceCount ; rowIndex ++ )
                 {
                     System.Data.DataRow row = null;
                     // The per-row status fields are reset at the top of each pass so that a row's
                     // result never carries the previous row's message or code.
-                    fh = a.y.adh();
+                    _actionDestinationFileVersion = a.y.adh();
                     ResultRemarks = "";
-                        ff = "";
+                        _actionStatus = "";
                     ResultNumber = 0;
                     
                     try
@@ -48,23 +48,23 @@ namespace ListUpdaterEngine
                         // Mode um with the batch file as lookup reads from the lookup source.
                         // Modes ώ and Э read from the update-items source. Any other mode leaves
                         // row null, and the row is then logged as unreadable.
-                        if ((ZLQ3L == 
+                        if ((_taskType == 
                         a.y.um() && 
-                         gl.IsBatchFileUsedAsLookupFile))
+                         _taskSettings.IsBatchFileUsedAsLookupFile))
                         {
-                            XPmaEZ = gl.Lookup.MetadataFile;
+                            _actionSource = _taskSettings.Lookup.MetadataFile;
                             // Each row is fetched as a one-row page, so Rows[0] is always the row
                             // at rowIndex. A failed read is caught below and also leaves row null.
-                            gl.Lookup.ReadPage(rowIndex,1,false);
-                            row = gl.Lookup.axl.Rows[0];
+                            _taskSettings.Lookup.ReadPage(rowIndex,1,false);
+                            row = _taskSettings.Lookup.axl.Rows[0];
                         }
-                        else if ((ZLQ3L == 
-                         a.y.ώ() || ZLQ3L == 
+                        else if ((_taskType == 
+                         a.y.ώ() || _taskType == 
                          a.y.Э()))
                         {
-                            XPmaEZ = gl.DestinationSite.TargetLibraryUrl.Trim();
-                            gl.UpdateItems.ReadPage(rowIndex,1,false);
-                            row = gl.UpdateItems.axz.Rows[0];
+                            _actionSource = _taskSettings.DestinationSite.TargetLibraryUrl.Trim();
+                            _taskSettings.UpdateItems.ReadPage(rowIndex,1,false);
+                            row = _taskSettings.UpdateItems.axz.Rows[0];
                         }
                        
                     }
@@ -87,7 +87,7 @@ namespace ListUpdaterEngine
                             a.y.adj(),
                             rowIndex.ToString());
                     }
-                    else if ((!axb))
+                    else if ((!CanProceed))
                     {
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                             a.y.xz(), 
@@ -98,20 +98,20 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        ga = false;
+                        _canIncludeInOverallProgress = false;
                         // Records which row is being worked, for the progress and status calls
                         // further down.
-                        fc = rowIndex;
+                        _sourceIndex = rowIndex;
                         fileLocation = string.Empty;
                         B7msN = string.Empty;
                         
-                        if ((ZLQ3L == a.y.um())) 
+                        if ((_taskType == a.y.um())) 
                         {
                                 try
                                 {
-                                    gu = gl.Metadata.ReferenceColumn;
-                                    actionColumnName = gl.Metadata.ActionColumn;
-                                    attachmentColumn = gl.Metadata.AttachmentColumn;
+                                    _referenceColumnDisplayName = _taskSettings.Metadata.ReferenceColumn;
+                                    actionColumnName = _taskSettings.Metadata.ActionColumn;
+                                    attachmentColumn = _taskSettings.Metadata.AttachmentColumn;
 
                                     // Path and FileLoc are optional columns. A missing column or
                                     // DBNull gives an empty string, never null.
@@ -125,27 +125,27 @@ namespace ListUpdaterEngine
                                     }
 
                                     // The reference value is read only when the reference option
-                                    // is on. When it is off, both gv and fj are cleared, so
+                                    // is on. When it is off, both _referenceValue and _actionReferenceValue are cleared, so
                                     // nothing from the previous row stays in them.
-                                    if (gl.Metadata.ReferenceOption)
+                                    if (_taskSettings.Metadata.ReferenceOption)
                                     {
-                                        fj = string.Empty;
-                                        if ( row.Table.Columns.IndexOf(gu) != -1)
+                                        _actionReferenceValue = string.Empty;
+                                        if ( row.Table.Columns.IndexOf(_referenceColumnDisplayName) != -1)
                                         {
-                                            gv = (DBNull.Value.Equals(row[gu])) ? "" : row[gu].ToString();
-                                            fj = gv;
+                                            _referenceValue = (DBNull.Value.Equals(row[_referenceColumnDisplayName])) ? "" : row[_referenceColumnDisplayName].ToString();
+                                            _actionReferenceValue = _referenceValue;
                                         }
                                     }
                                     else
                                     {
-                                        gv = "";
-                                        fj = "";
+                                        _referenceValue = "";
+                                        _actionReferenceValue = "";
                                     }
 
                                     // When the action or attachment column is absent, rowAction or
                                     // rowAttachment keeps whatever the previous row set, because neither
                                     // is reset for each row here.
-                                    if (gl.Metadata.MixedActionOption)
+                                    if (_taskSettings.Metadata.MixedActionOption)
                                     {
                                         if (row.Table.Columns.IndexOf(actionColumnName) != -1)
                                         {
@@ -153,7 +153,7 @@ namespace ListUpdaterEngine
                                         }
                                     }
                                     
-                                    if (gl.Metadata.AttachmentOption)
+                                    if (_taskSettings.Metadata.AttachmentOption)
                                     {
                                         if (row.Table.Columns.IndexOf(attachmentColumn) != -1)
                                         {
@@ -173,13 +173,13 @@ namespace ListUpdaterEngine
                                 try
                                 {
                                     
-                                    if (gl.Metadata.MixedActionOption)
+                                    if (_taskSettings.Metadata.MixedActionOption)
                                     {
                                         // The version-suppress flag is cleared on every
                                         // mixed-action row. Only the minor-version actions set it
                                         // again, so it never carries over from an earlier row.
-                                        gl.FileOptions.VersionSuppressRequired=false;
-                                        // An empty action cell leaves gx as it was, so the row
+                                        _taskSettings.FileOptions.VersionSuppressRequired=false;
+                                        // An empty action cell leaves _action as it was, so the row
                                         // runs with the previous row's action.
                                         if (!string.IsNullOrEmpty(rowAction))
                                         {
@@ -191,36 +191,36 @@ namespace ListUpdaterEngine
                                             case "retag":
                                             case "retag selected (update tag)":
                                             case "retag all (update tag)":
-                                                    gx = ItemActionOptions.Update;
+                                                    _action = ItemActionOptions.Update;
                                                     break;
                                             case "retag na":
                                             case "retag and transfer binary":
-                                                    gx = ItemActionOptions.UpdateOrCreate;
+                                                    _action = ItemActionOptions.UpdateOrCreate;
                                                     break;
                                             case "create new":
                                             case "new":
                                             case "create new only":
-                                                    gx = ItemActionOptions.CreateNew;
+                                                    _action = ItemActionOptions.CreateNew;
                                                     break;
                                             case "add new version":
                                             case "add one version":
-                                                    gx = ItemActionOptions.OverwriteItem;
+                                                    _action = ItemActionOptions.OverwriteItem;
                                                     break;
                                             // Minor-version actions are run as Update with
                                             // versioning suppressed, not as OverwriteItem.
                                             case "add new minor version":
                                             case "save as minor version":
-                                                gx = ItemActionOptions.Update;
-                                                gl.FileOptions.VersionSuppressRequired=true;
+                                                _action = ItemActionOptions.Update;
+                                                _taskSettings.FileOptions.VersionSuppressRequired=true;
                                                 break;
                                             case "delete":
-                                                    gx = ItemActionOptions.Delete;
+                                                    _action = ItemActionOptions.Delete;
                                                     break;
                                             case "delete attachments":
-                                                    gx = ItemActionOptions.DeleteAttachments;
+                                                    _action = ItemActionOptions.DeleteAttachments;
                                                     break;
                                             default:
-                                                    gx = ItemActionOptions.None;
+                                                    _action = ItemActionOptions.None;
                                                     break;
                                         }
                                         }
@@ -229,22 +229,22 @@ namespace ListUpdaterEngine
                                     {
                                     // With one action for all rows, the model's action is turned
                                     // into the update action. OverwriteVersion becomes Update.
-                                    switch(gl.Metadata.ItemAction)
+                                    switch(_taskSettings.Metadata.ItemAction)
                                     {
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.CreateNew:
-                                                gx = ItemActionOptions.CreateNew;
+                                                _action = ItemActionOptions.CreateNew;
                                                 break;
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.UpdateOrCreate:
-                                                gx = ItemActionOptions.UpdateOrCreate;
+                                                _action = ItemActionOptions.UpdateOrCreate;
                                                 break;
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteItem:
-                                                gx = ItemActionOptions.OverwriteItem;
+                                                _action = ItemActionOptions.OverwriteItem;
                                                 break;
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteVersion:
-                                                gx = ItemActionOptions.Update;
+                                                _action = ItemActionOptions.Update;
                                                 break;
                                             case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.Delete:
-                                                gx = ItemActionOptions.Delete;
+                                                _action = ItemActionOptions.Delete;
                                                 break;
                                             default:
                                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
@@ -256,16 +256,16 @@ namespace ListUpdaterEngine
                                                 // ones, the common Action property decides instead.
                                                 // Continue becomes Update and Delete becomes Delete.
                                                 // Anything else gives None.
-                                                switch (gl.GetActionType())
+                                                switch (_taskSettings.GetActionType())
                                                 {
                                                     case BaseActionType.Continue :
-                                                        gx = ItemActionOptions.Update;
+                                                        _action = ItemActionOptions.Update;
                                                         break;
                                                     case BaseActionType.Delete :
-                                                        gx = ItemActionOptions.Delete;
+                                                        _action = ItemActionOptions.Delete;
                                                         break;
                                                     default :
-                                                        gx = ItemActionOptions.None;
+                                                        _action = ItemActionOptions.None;
                                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                                         a.y.xz(), 
                                                         "nxZDiZ.ExecUpdateDataSource",
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
                                         xs.Message);
                                 }
                         }
-                        else if (ZLQ3L == a.y.ώ() || ZLQ3L == a.y.Э() )
+                        else if (_taskType == a.y.ώ() || _taskType == a.y.Э() )
                         {
                                 // Modes ώ and Э take the action from a fixed "Action" column. The
                                 // match to "Delete" is case-sensitive. Any other value, empty
@@ -296,16 +296,16 @@ namespace ListUpdaterEngine
                                     // ZISES picks a single Delete over DeleteAll.
                                     if (ZISES)
                                     {
-                                        gx = ItemActionOptions.Delete;
+                                        _action = ItemActionOptions.Delete;
                                     }
                                     else
                                     {
-                                        gx = ItemActionOptions.DeleteAll;
+                                        _action = ItemActionOptions.DeleteAll;
                                     }
                                 }
                                 else
                                 {
-                                    gx = ItemActionOptions.UpdateAll;
+                                    _action = ItemActionOptions.UpdateAll;
                                 }
                         }
 
@@ -313,37 +313,37 @@ namespace ListUpdaterEngine
                         {
                             // Mode ώ always deletes folder items at once. The reference text is
                             // not used to choose a delete style here.
-                            if (ZLQ3L == a.y.ώ())
+                            if (_taskType == a.y.ώ())
                             {
-                                if ((gx == ItemActionOptions.Delete || gx == ItemActionOptions.DeleteAll))
+                                if ((_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll))
                                 {
                                     gy = FolderDeleteOption.DeleteFolderItemsInstantly;
                                 }
                             }
                             else 
                             { 
-                                // In the other modes the reference text gv doubles as the
+                                // In the other modes the reference text _referenceValue doubles as the
                                 // folder-handling choice. For delete actions it picks gy, and an
                                 // unknown value falls back to deleting folder items at once.
-                                if ((gx == ItemActionOptions.Delete || gx == ItemActionOptions.DeleteAll))
+                                if ((_action == ItemActionOptions.Delete || _action == ItemActionOptions.DeleteAll))
                                 {
                                     // The text labels do not match the enum names they map to. For
                                     // example, "Delete Folder Items Later" maps to
                                     // DeleteTopLevelItemsOnly. The mapping must be kept exactly as
                                     // written.
-                                    if (gv=="Delete Folder Items Instantly")
+                                    if (_referenceValue=="Delete Folder Items Instantly")
                                     {
                                         gy = FolderDeleteOption.DeleteFolderItemsInstantly;
                                     }
-                                    else if (gv=="Delete Folder Items Later")
+                                    else if (_referenceValue=="Delete Folder Items Later")
                                     {
                                         gy = FolderDeleteOption.DeleteTopLevelItemsOnly;
                                     }
-                                    else if (gv=="Delete Top-Level Non-Folder Items")
+                                    else if (_referenceValue=="Delete Top-Level Non-Folder Items")
                                     {
                                         gy = FolderDeleteOption.DeleteFolderItems;
                                     }
-                                    else if (gv=="Delete Item but Keep Folders Intact")
+                                    else if (_referenceValue=="Delete Item but Keep Folders Intact")
                                     {
                                         gy = FolderDeleteOption.DeleteItemButKeepFoldersIntact;
                                     }
@@ -352,40 +352,40 @@ namespace ListUpdaterEngine
                                         gy = FolderDeleteOption.DeleteFolderItemsInstantly;
                                     }
                                 }
-                                else if (gv=="Delete Folder Items Instantly")
+                                else if (_referenceValue=="Delete Folder Items Instantly")
                                 {
-                                    gl.FolderOptions.ProcessAllFolders = true;
-                                    gl.FolderOptions.ProcessFolderItems = true;
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gl.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }
-                                else if (gv=="Delete Folder Items Later")
+                                else if (_referenceValue=="Delete Folder Items Later")
                                 {
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = true;
-                                    gl.FolderOptions.ProcessTopLevelOnly = true;
-                                    gl.FolderOptions.ProcessAllFolders = false;
-                                    gl.FolderOptions.ProcessFolderItems = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = true;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
-                                else if (gv=="Delete Top-Level Non-Folder Items")
+                                else if (_referenceValue=="Delete Top-Level Non-Folder Items")
                                 {
-                                    gl.FolderOptions.ProcessAllFolders = true;
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gl.FolderOptions.ProcessTopLevelOnly = false;
-                                    gl.FolderOptions.ProcessFolderItems = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = false;
                                 }
-                                else if (gv=="Delete Item but Keep Folders Intact")
+                                else if (_referenceValue=="Delete Item but Keep Folders Intact")
                                 {
-                                    gl.FolderOptions.ProcessFolderItems = true;
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gl.FolderOptions.ProcessTopLevelOnly = false;
-                                    gl.FolderOptions.ProcessAllFolders = false;                                
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = false;                                
                                 }
                                 else
                                 {
-                                    gl.FolderOptions.ProcessAllFolders = true;
-                                    gl.FolderOptions.ProcessFolderItems = true;
-                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
-                                    gl.FolderOptions.ProcessTopLevelOnly = false;
+                                    _taskSettings.FolderOptions.ProcessAllFolders = true;
+                                    _taskSettings.FolderOptions.ProcessFolderItems = true;
+                                    _taskSettings.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    _taskSettings.FolderOptions.ProcessTopLevelOnly = false;
                                 }								
                             }
                         }
@@ -402,17 +402,17 @@ namespace ListUpdaterEngine
                         {
                             // Reading row["Path"] throws when the column is absent. That failure
                             // is logged and the row is skipped.
-                            gi = (DBNull.Value.Equals(row["Path"])) ? "" : row["Path"].ToString();
-                            // ka turns the raw path into the form used for the site and target
+                            _destinationPath = (DBNull.Value.Equals(row["Path"])) ? "" : row["Path"].ToString();
+                            // UnescapeDataString turns the raw path into the form used for the site and target
                             // matching below.
-                            gi = ka(gi);
-                            fi = gi;
-                            fe = gi;
-                            eaBt();
+                            _destinationPath = UnescapeDataString(_destinationPath);
+                            _actionBaseUrl = _destinationPath;
+                            _actionDestination = _destinationPath;
+                            UpdateImportProcessUI();
                             
                             // A row with an empty path is logged and skipped before any site is
                             // opened.
-                            if ((DBNull.Value.Equals(gi) || (string.IsNullOrEmpty(gi))))
+                            if ((DBNull.Value.Equals(_destinationPath) || (string.IsNullOrEmpty(_destinationPath))))
                             {
                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                 a.y.xz(), 
@@ -432,17 +432,17 @@ namespace ListUpdaterEngine
                             continue;
                         }
                         
-                        // fe and fi are set to the row's path again here.
-                        fd = a.y.aei();
-                        fe = gi;
-                        fi = gi;
+                        // _actionDestination and _actionBaseUrl are set to the row's path again here.
+                        _actionName = a.y.aei();
+                        _actionDestination = _destinationPath;
+                        _actionBaseUrl = _destinationPath;
 
                         // The site is reopened only when there is no previous site, or when the
                         // path is neither equal to the previous site URL (ignoring case) nor
                         // matched by the previous URL followed by the pattern from aej. Rows under
                         // the same site reuse the open connection.
-                        if ((previousSiteUrl == string.Empty || ((string.Compare(previousSiteUrl, gi, true, CultureInfo.InvariantCulture) != 0)
-                            && (!Pelvera.Windows.Application.Text.StringFormat.IsLike(gi.ToLower(), previousSiteUrl.ToLower() + a.y.aej())))))
+                        if ((previousSiteUrl == string.Empty || ((string.Compare(previousSiteUrl, _destinationPath, true, CultureInfo.InvariantCulture) != 0)
+                            && (!Pelvera.Windows.Application.Text.StringFormat.IsLike(_destinationPath.ToLower(), previousSiteUrl.ToLower() + a.y.aej())))))
                         {
                             siteError = string.Empty;
                             try
@@ -450,70 +450,70 @@ namespace ListUpdaterEngine
                                 // The earlier site object is finished with UpdateListFieldDefinitions and disposed
                                 // before the next one opens, so only one site object is held at a
                                 // time.
-                                if (gp != null)
+                                if (_destinationList != null)
                                 {
-                                    UpdateListFieldDefinitions(gq,cq);                                                 
-                                    gp.Dispose();
-                                    gp = null;
+                                    UpdateListFieldDefinitions(_listCache,_destinationCredentials);                                                 
+                                    _destinationList.Dispose();
+                                    _destinationList = null;
                                 }
                                 TaskRunnerEventSource.ShowServerBusy(true);
-                                eaBt();
+                                UpdateImportProcessUI();
                                 // A new request context is built for each site change. It is told
                                 // whether to use the client object model API before the site is
                                 // opened.
-                                gk = new RemoteConnection.WebConnection(
-                                    cq
-                                    , cr(), IpjYiZ 
-                                    , gl.DestinationSite.Provider, null);
-                                    gk.UseClientObjectModel(gl.DestinationSite.UseCsomApi);
+                                _destinationRequestManager = new RemoteConnection.WebConnection(
+                                    _destinationCredentials
+                                    , GetRequestParity(), _authentication 
+                                    , _taskSettings.DestinationSite.Provider, null);
+                                    _destinationRequestManager.UseClientObjectModel(_taskSettings.DestinationSite.UseCsomApi);
                                     
-                                    // wcqjtZ opens the site for the path. On failure it returns
+                                    // GetList opens the site for the path. On failure it returns
                                     // null and may put a reason into siteError.
-                                    gp = wcqjtZ(gi,gk,ref siteError);
-                                    if ((gp != null))
+                                    _destinationList = GetList(_destinationPath,_destinationRequestManager,ref siteError);
+                                    if ((_destinationList != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
-                                        // modes run CheckMetadataRules first and call PrepareCustomMetadataRuleTableStructure only when gt is
+                                        // modes run CheckMetadataRules first and call PrepareCustomMetadataRuleTableStructure only when _prepareInternalRuleError is
                                         // still empty after it.
-                                        if (ZLQ3L == a.y.ώ())
+                                        if (_taskType == a.y.ώ())
                                         {
-                                            ir(gp);
+                                            GatherDestinationListInformation(_destinationList);
                                             PrepareCustomMetadataRuleTableStructure();
                                             ResolveKeyField();
                                         }
                                         else 
                                         {
-                                            gt = "";
-                                            ir(gp);
+                                            _prepareInternalRuleError = "";
+                                            GatherDestinationListInformation(_destinationList);
                                             CheckMetadataRules();
-                                            if (string.IsNullOrEmpty(gt) )
+                                            if (string.IsNullOrEmpty(_prepareInternalRuleError) )
                                             {
                                                 PrepareCustomMetadataRuleTableStructure();
                                             }
                                             ResolveKeyField();
                                             // For any action other than CreateNew, the key field
-                                            // must match the reference column gu. When it does not
-                                            // match, it is looked up again by name through hu.
-                                            if ((gx != ItemActionOptions.CreateNew))
+                                            // must match the reference column _referenceColumnDisplayName. When it does not
+                                            // match, it is looked up again by name through GetReferenceField.
+                                            if ((_action != ItemActionOptions.CreateNew))
                                             {
-                                                if ((_referenceField == null || string.Compare(gu, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0))
+                                                if ((_referenceField == null || string.Compare(_referenceColumnDisplayName, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0))
                                                 {
                                                     // When the default key is "Reference" but the
                                                     // reference column name is just the placeholder
                                                     // "reference column", reference matching is turned
                                                     // off for the rest of the run instead of looking the
                                                     // column up.
-                                                    if ((_referenceField != null && _referenceField.GetInternalName() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
+                                                    if ((_referenceField != null && _referenceField.GetInternalName() == "Reference" && string.Compare(_referenceColumnDisplayName, "reference column", true, CultureInfo.InvariantCulture) == 0))
                                                     {
                                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                                         a.y.xz(), 
                                                         "nxZDiZ.ExecUpdateDataSource",
                                                         "No Reference Column Found and Duplicate Test Option was Set to Reference" );
-                                                        gl.Metadata.ReferenceOption = false;
+                                                        _taskSettings.Metadata.ReferenceOption = false;
                                                     }
                                                     else
                                                     {
-                                                        _referenceField = hu(gu);
+                                                        _referenceField = GetReferenceField(_referenceColumnDisplayName);
                                                     }
                                                 }
                                             }
@@ -525,49 +525,49 @@ namespace ListUpdaterEngine
                                         // again.
                                         if ((_referenceField != null))
                                         {
-                                            gu = _referenceField.GetDisplayName();
+                                            _referenceColumnDisplayName = _referenceField.GetDisplayName();
                                             gw = _referenceField.GetInternalName();
                                             if ((_referenceField.__ncf41e033f3c781e2bc94b62d()))
                                             {
-                                                _referenceField.__n35d335074b2cd36341ea26db(cn);
+                                                _referenceField.ProcessOptionCXBXTV(cn);
                                             }
                                         }
                                         else
                                         {
                                             ResultNumber = -700;
                                             ResultRemarks = "";
-                                            ff = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
-                                            fo++;
+                                            _actionStatus = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
+                                            _fileErrors++;
                                             WriteItemResult();
-                                            ji();
+                                            TrackListItemProcessCount();
                                             continue;
                                         }
                                         
-                                        CwoPMZ();
+                                        CacheList();
                                         // The site's own URL is remembered here, not the row path.
                                         // Later rows are compared against this URL.
-                                        previousSiteUrl = gp.GetFullUrl(); // To Remember Url
-                                        fi = gp.GetFullUrl();
-                                        FgEbh(gp);
-                                        fe = gi;
-                                        fh = a.y.adh();
+                                        previousSiteUrl = _destinationList.GetFullUrl(); // To Remember Url
+                                        _actionBaseUrl = _destinationList.GetFullUrl();
+                                        UpdateExportLibrarySettings(_destinationList);
+                                        _actionDestination = _destinationPath;
+                                        _actionDestinationFileVersion = a.y.adh();
                                         ResultRemarks = "";
-                                        ff = "";
+                                        _actionStatus = "";
                                         ResultNumber = 0;
-                                        XqWYD();
+                                        SerializeLibrarySettings();
                                         jd();
                                     }
                                     else
                                     {
-                                        // A null site gets a fallback reason when wcqjtZ gave
+                                        // A null site gets a fallback reason when GetList gave
                                         // none, so the status never shows an empty error.
                                         errorMessage = string.IsNullOrEmpty(siteError) ? "Unable to Ascertain Reason that led to Failure" : siteError;
                                         previousSiteUrl = string.Empty;
                                         ResultNumber = -700;
                                         ResultRemarks = errorMessage;
-                                        ff = "Site or Folder not Found";
-                                        fo++;
-                                        ji();
+                                        _actionStatus = "Site or Folder not Found";
+                                        _fileErrors++;
+                                        TrackListItemProcessCount();
                                         WriteItemResult();
                                         continue;
                                     }
@@ -580,13 +580,13 @@ namespace ListUpdaterEngine
                                 a.y.aep(),
                                 xs.Message);                                                           
                                 // Any exception while opening the site is handled like a missing
-                                // site. The row is marked -700, counted in fo, and skipped.
+                                // site. The row is marked -700, counted in _fileErrors, and skipped.
                                 previousSiteUrl = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = xs.Message;
-                                ff = "Site or Folder not Found";                                
-                                fo++;
-                                ji();
+                                _actionStatus = "Site or Folder not Found";                                
+                                _fileErrors++;
+                                TrackListItemProcessCount();
                                 WriteItemResult();
                                 continue;
                             }
@@ -596,33 +596,33 @@ namespace ListUpdaterEngine
                         }
                         // GetTargetObject returns null when the path does not resolve on the open
                         // site. fm receives the kind of object that was found.
-                        fl = GetTargetObject(gi,row,ref fm);
+                        fl = GetTargetObject(_destinationPath,row,ref fm);
                         if ((fl == null))
                         {
                             // if folder not exists then fl will be null
-                            if ((ZLQ3L == a.y.ώ()))
+                            if ((_taskType == a.y.ώ()))
                             {
                                 previousSiteUrl = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
-                                ff = "Target Folder does not Exist For Deletion";
+                                _actionStatus = "Target Folder does not Exist For Deletion";
                                 WriteItemResult();
                                 continue;
                             }
-                            else if ((gx == ItemActionOptions.CreateNew || gx == ItemActionOptions.UpdateOrCreate  || gx == ItemActionOptions.OverwriteItem || axc) )
+                            else if ((_action == ItemActionOptions.CreateNew || _action == ItemActionOptions.UpdateOrCreate  || _action == ItemActionOptions.OverwriteItem || axc) )
                             {
                                 string folderUrl = string.Empty;
                                 // When the site is at the server root, the folder URL is the row
                                 // path with the root prefix removed. Otherwise the site's relative
                                 // URL is put in front of the rest of the path beyond the site URL.
                                 // This assumes the path starts with that prefix.
-                                if (string.Equals(gp.GetServerRelativePath(), "/", StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(_destinationList.GetServerRelativePath(), "/", StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    folderUrl = gi.Substring(gp.GetWeb().GetObjectUrl().Length);
+                                    folderUrl = _destinationPath.Substring(_destinationList.GetWeb().GetObjectUrl().Length);
                                 }
                                 else
                                 {
-                                    folderUrl =  gp.__nd6920f26fbc576f9aa67dc63() + gi.Substring(gp.GetFullUrl().Length);
+                                    folderUrl =  _destinationList.GetRootFolder() + _destinationPath.Substring(_destinationList.GetFullUrl().Length);
                                 }
                                 // One trailing slash is removed so the folder lookup gets a URL
                                 // with no empty last segment.
@@ -630,18 +630,18 @@ namespace ListUpdaterEngine
                                 {
                                     folderUrl = folderUrl.Substring(0,folderUrl.LastIndexOf("/"));
                                 }
-                                RemoteSiteModel.LibraryFolder folder = gp.Ifpm9(folderUrl);
+                                RemoteSiteModel.LibraryFolder folder = _destinationList.Ifpm9(folderUrl);
                                 if (!folder.ObjectExists()) // if not avail then create
                                 {
                                     // When folder creation is off, fl stays null and the row goes
                                     // on to processing with a null target.
-                                    if ((gl.FolderOptions.CreateUnavailableFolders) ) 
+                                    if ((_taskSettings.FolderOptions.CreateUnavailableFolders) ) 
                                     {
                                         if (!(jo(ref folder )))
                                         {
                                             ResultNumber = -2;
                                             ResultRemarks = "Unable to Create Folders along the Specified Path";
-                                            ff = "Folders not Available in Path";
+                                            _actionStatus = "Folders not Available in Path";
                                             WriteItemResult();                                           
                                             folder.Dispose();
                                             folder = null;
@@ -661,11 +661,11 @@ namespace ListUpdaterEngine
                         
                         // In mode um a target that is still missing is reported as a missing
                         // delete folder. The code is -2 here, unlike the -700 used in mode ώ.
-                        if (ZLQ3L == a.y.um() && fl == null)
+                        if (_taskType == a.y.um() && fl == null)
                         {
                             ResultNumber = -2;
                             ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
-                            ff = "Target Folder does not Exist For Deletion";
+                            _actionStatus = "Target Folder does not Exist For Deletion";
                             WriteItemResult();
                         }
                         else if (ProcessTargetObject(fl,fm))
@@ -678,31 +678,31 @@ namespace ListUpdaterEngine
                                     // completed with errors, and not as success.
                                     if (failedCount > 0 && updateResult == UpdateResult.DoneWithoutReport)
                                     {
-                                        ff = "Completed With Errors";
+                                        _actionStatus = "Completed With Errors";
                                     }
                                     else
                                     {
-                                        ff = "Completed Successfully";
+                                        _actionStatus = "Completed Successfully";
                                     }
                                 }
                                 else if (updateResult == UpdateResult.CouldntContinue ) 
                                 {
-                                    ff = "Completed With Errors";
+                                    _actionStatus = "Completed With Errors";
                                 }
                                 else if (updateResult == UpdateResult.InCompleteByEvalLimit ) 
                                 {
-                                    ff = "Job InComplete.. Evaluation Period Expired";
+                                    _actionStatus = "Job InComplete.. Evaluation Period Expired";
                                 }
                                 else if (updateResult == UpdateResult.InCompleteByCancellation ) 
                                 {
-                                    ff = "Job InComplete.. Interrupted By User";
+                                    _actionStatus = "Job InComplete.. Interrupted By User";
                                 }
                                 
-                                ga = true;
+                                _canIncludeInOverallProgress = true;
                                 currentStepPercent = 100;
                                 fy++;
-                                eaBt();
-                                ji();
+                                UpdateImportProcessUI();
+                                TrackListItemProcessCount();
                                 // An expired evaluation period or a user cancel stops the whole
                                 // run after this row's status is written.
                                 if ( updateResult == UpdateResult.InCompleteByEvalLimit || updateResult == UpdateResult.InCompleteByCancellation)
@@ -739,16 +739,16 @@ namespace ListUpdaterEngine
             try
             {
                 _referenceField = null;
-                if (gp.__n44743630dc4ac83e8f128480() == 1)
+                if (_destinationList.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gp.GetListFields().GetByInternalNameOrTitle("Reference"); 
+                    _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle("Reference"); 
                 }
                 else
                 {
-                    _referenceField = gp.GetListFields().GetByInternalNameOrTitle(a.y.tv());
+                    _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(a.y.tv());
                     if ((_referenceField == null))
                     {
-                        _referenceField = gp.GetListFields().GetByInternalNameOrTitle(a.y.adf());
+                        _referenceField = _destinationList.GetListFields().GetByInternalNameOrTitle(a.y.adf());
                     }
                 }
             }
@@ -773,25 +773,25 @@ namespace ListUpdaterEngine
             // All trailing slashes are removed so that "a/b/" and "a/b" hit the same cache entry.
             targetPath = targetPath.TrimEnd("/".ToCharArray());
 
-            if ((gp != null))
+            if ((_destinationList != null))
             {
                 remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown;
                 // The cache is compared ignoring case. When the path matches, the cached object
                 // and its kind are returned without any call to the server.
                 if ((gb == string.Empty || string.Compare(gb,targetPath,true, CultureInfo.InvariantCulture) != 0))
                 {
-                    if ((string.Equals(gp.GetFullUrl().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
+                    if ((string.Equals(_destinationList.GetFullUrl().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
                     {
                         remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList;
                         gb = targetPath;
-                        result = gp;
+                        result = _destinationList;
                         cachedTargetObjectType = remoteObjectType;
                         gc = result;
                     }
                     else
                     {
                         gb = targetPath;
-                        result = gp.GetObjectAtUrl(targetPath,ref remoteObjectType);  
+                        result = _destinationList.GetObjectAtUrl(targetPath,ref remoteObjectType);  
                         cachedTargetObjectType = remoteObjectType;
                         gc = result;
                     }
@@ -804,31 +804,31 @@ namespace ListUpdaterEngine
 
                 // In mode um a list or folder target can widen the action. "Delete Folder Items
                 // Later" turns any action except Delete into UpdateAll. The value "r, ar" turns
-                // Delete into DeleteAll and anything else into UpdateAll. gi is also set to the
+                // Delete into DeleteAll and anything else into UpdateAll. _destinationPath is also set to the
                 // trimmed path.
-                if ((ZLQ3L == a.y.um()))
+                if ((_taskType == a.y.um()))
                 {
                     if (remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList || remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder  )
                     {
-                        if (!string.IsNullOrEmpty(gv) && gx != ItemActionOptions.CreateNew)
+                        if (!string.IsNullOrEmpty(_referenceValue) && _action != ItemActionOptions.CreateNew)
                         {
-                            gi = targetPath;
-                            if (gv == "Delete Folder Items Later")
+                            _destinationPath = targetPath;
+                            if (_referenceValue == "Delete Folder Items Later")
                             {
-                                if (gx != ItemActionOptions.Delete)
+                                if (_action != ItemActionOptions.Delete)
                                 {
-                                    gx = ItemActionOptions.UpdateAll;
+                                    _action = ItemActionOptions.UpdateAll;
                                 }
                             }
-                            else if (gv == "r, ar")
+                            else if (_referenceValue == "r, ar")
                             {
-                                if (gx == ItemActionOptions.Delete)
+                                if (_action == ItemActionOptions.Delete)
                                 {
-                                    gx = ItemActionOptions.DeleteAll;
+                                    _action = ItemActionOptions.DeleteAll;
                                 }
                                 else
                                 {
-                                    gx = ItemActionOptions.UpdateAll;
+                                    _action = ItemActionOptions.UpdateAll;
                                 }
                             }
                         }
@@ -877,25 +877,25 @@ namespace ListUpdaterEngine
             object result = null;
 		  	RemoteSiteModel.LibraryFolder folder = null;
 
-            fj = gv;
+            _actionReferenceValue = _referenceValue;
 					// A target of any other kind leaves folder null, and the row is then reported
 					// as a missing folder.
 					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
 					{            
 						RemoteSiteModel.SiteList list = targetResult as RemoteSiteModel.SiteList;	
 						folder = list.RootFolder();         
-                        fi = folder.GetFullUrl();
+                        _actionBaseUrl = folder.GetFullUrl();
 					}
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder )
 					{            
 						folder = targetResult as RemoteSiteModel.LibraryFolder;	
-						fi = folder.GetFullUrl();
+						_actionBaseUrl = folder.GetFullUrl();
 					}	
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
-						RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;	
+						RemoteSiteModel.ExportItem item = targetResult as RemoteSiteModel.ExportItem;	
 						folder = item.GetList().RootFolder();					
-					    fi = folder.GetFullUrl();
+					    _actionBaseUrl = folder.GetFullUrl();
             }
 
 					if (folder == null)
@@ -912,14 +912,14 @@ namespace ListUpdaterEngine
 						String subFolderUrl = string.Empty;
 
 						subFolderUrl = string.Concat(folder.RelativeUrl, "/", fileLocation);                               
-						folder = gp.Ifpm9(subFolderUrl);
+						folder = _destinationList.Ifpm9(subFolderUrl);
 						if ((!folder.ObjectExists()))
 						{
 							if ((!jo(ref folder)))
 							{
 								ResultNumber = -2;
 								ResultRemarks = a.y.acz();
-								ff = "Folders not Available in Path";
+								_actionStatus = "Folders not Available in Path";
 								WriteItemResult();                        
 								folder.Dispose();
 								folder = null;
@@ -931,14 +931,14 @@ namespace ListUpdaterEngine
                     // Mode ώ works on the resolved target directly. The other modes look the item
                     // up by the key field value under the folder, so objectType is reset to
                     // Unknown first.
-                    if (ZLQ3L == a.y.ώ())
+                    if (_taskType == a.y.ώ())
                     {
                         result = targetResult;
                     }
                     else
                     {
                         objectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown;        
-                        String fieldValue = hv(_referenceField,gv);                    
+                        String fieldValue = hv(_referenceField,_referenceValue);                    
                         result = folder.vcnxQZ(fieldValue, ref objectType, Pelvera.SharePoint.Remoting.SPViewScope.Default);
                     }
                     
@@ -946,7 +946,7 @@ namespace ListUpdaterEngine
                     // folder does not exist the kind stays Unknown, and ApplyUpdateProcess then
                     // reports the folder as missing.
                     if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown || 
-                        gx == ItemActionOptions.CreateNew)
+                        _action == ItemActionOptions.CreateNew)
                     {
                         ResolveFolderItem(folder,ref result,ref objectType);
                     }
@@ -981,7 +981,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void ApplyUpdateProcess(Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType, object targetResult)
         {
-			RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = null;
+			RemoteSiteModel.ExportItem item = null;
 		
             try
             {
@@ -989,8 +989,8 @@ namespace ListUpdaterEngine
                 {
                     // For a list, the handler works on the list's root folder from the open site,
                     // not on the object that was passed in.
-                    RemoteSiteModel.LibraryFolder folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.RootFolder() : (targetResult as RemoteSiteModel.LibraryFolder );
-                    jp( gx,folder,true,true);                        
+                    RemoteSiteModel.LibraryFolder folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? _destinationList.RootFolder() : (targetResult as RemoteSiteModel.LibraryFolder );
+                    jp( _action,folder,true,true);                        
                     if (folder != null && !object.ReferenceEquals(folder, gc))
                     {
                         folder.Dispose();
@@ -999,8 +999,8 @@ namespace ListUpdaterEngine
                 }
                 else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem) 
                 {
-                    item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
-                    SLnl6Z(gx,item,gi);                                              
+                    item = targetResult as RemoteSiteModel.ExportItem;
+                    SLnl6Z(_action,item,_destinationPath);                                              
                     
                     if (item != null)
                     {
@@ -1012,9 +1012,9 @@ namespace ListUpdaterEngine
                 {
                     ResultNumber = -702;
                     ResultRemarks = "Target Folder Not Found on Destination. Use Options To Specify Unavailable Folders to be Created";
-                    ff = "Folder not Available on Destination";
+                    _actionStatus = "Folder not Available on Destination";
                     WriteItemResult();
-                    eaBt();
+                    UpdateImportProcessUI();
                 }
             }
             catch(System.Exception xs)

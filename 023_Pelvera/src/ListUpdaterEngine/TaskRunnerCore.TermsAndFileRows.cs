@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
 							{
 								// new Guid throws FormatException if termGuid is not in GUID form.
 								// That message is then rethrown below as an ApplicationException.
-								termDetails = gt.rjzlR(spWeb.GetOwnerList().GetObjectId(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
+								termDetails = _x64updater.rjzlR(spWeb.GetOwnerList().GetObjectId(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
 							}
 						}
 					}
@@ -137,9 +137,9 @@ namespace ListUpdaterEngine
 		/// Same prefix walk as CreateMissingTermPath, but it works through spWeb. It also carries the parent of
 		/// the last existing term, because the creation call needs both ids.
 		/// </summary>
-		internal static RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 lz(RemoteSiteModel.RemoteListField spWeb, string lookuColumnValue)
+		internal static RemoteSiteModel.RemoteListField.RfL7g.TermRecord lz(RemoteSiteModel.RemoteListField spWeb, string lookuColumnValue)
 		{
-			RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
+			RemoteSiteModel.RemoteListField.RfL7g.TermRecord termDetails = null;
 			string errorMessage = string.Empty;
 			if (spWeb != null)
 			{
@@ -188,7 +188,7 @@ namespace ListUpdaterEngine
 							// This prefix starts with the separator and has no root, unlike
 							// CreateMissingTermPath.
 							currentPath = b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
-							RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.GetTermAtPath(currentPath);
+							RemoteSiteModel.RemoteListField.RfL7g.TermRecord existingTerm = spWeb.GetTermAtPath(currentPath);
 							if (existingTerm == null)
 							{
 								remainingPath = string.Join(b.y.ajn(), pathParts, i, pathParts.Length - i);
@@ -657,23 +657,23 @@ namespace ListUpdaterEngine
 			iq = "";
 			it = null;
 			gq = new List<RemoteSiteModel.RemoteListField>();
-			// Approval defaults to Pending and becomes Draft only when gr's check is true.
+			// Approval defaults to Pending and becomes Draft only when _destinationList's check is true.
 			iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 
-			if (gr.__n1c5b1d8e326d96069b1abf1a())
+			if (_destinationList.__n1c5b1d8e326d96069b1abf1a())
 			{
 				iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
 			}
 			iv = "";
 			approvalStatusError = "";
-			jn = b.y.aiv();
+			_actionDestinationFileVersion = b.y.aiv();
 		}
 
 		/// <summary>
 		/// Loads dates, names and authors from the stored file. If the file check fails or reading
 		/// throws, the dates stay at DateTime.Now and the text fields stay empty.
 		/// </summary>
-		private void ZOFov(RemoteSiteModel.__n5b65c8d2f999be42dfda165b spFile)
+		private void ZOFov(RemoteSiteModel.ExportItem spFile)
 		{
 			y0wycZ = string.Empty;
 			ho = 0;
@@ -718,12 +718,12 @@ namespace ListUpdaterEngine
 			{
 				if (ImportedMetadataTable != null)
 				{
-					if (gn.IsBatchFileUsedAsLookupFile)
+					if (_taskSettings.IsBatchFileUsedAsLookupFile)
 					{
-						rows = new DataRow[] { gn.Lookup.bam.Rows[0] };
+						rows = new DataRow[] { _taskSettings.Lookup.bam.Rows[0] };
 					}
 				}
-				else if (ZLQ3L == b.y.Ћ())
+				else if (_taskType == b.y.Ћ())
 				{
 					if ((_fileMetadataTable != null) && (_fileMetadataTable.Rows.Count > 0))
 					{
@@ -744,7 +744,7 @@ namespace ListUpdaterEngine
 		/// authors, approval, managed metadata, then dependent lists. Each result is merged into
 		/// MetadataValidationMessage, and ubryP records whether any step reported something.
 		/// </summary>
-		private void mg(RemoteSiteModel.__n5b65c8d2f999be42dfda165b spFile, string filePath)
+		private void mg(RemoteSiteModel.ExportItem spFile, string filePath)
 		{
 			DataRow[] rows = null;
 			string dependentListResult = string.Empty;
@@ -754,10 +754,10 @@ namespace ListUpdaterEngine
 
 			if (spFile.ObjectExists())
 			{
-				spFile.__nbcc0a91c7bd58cc4d081c7cc();
+				spFile.AddDefaultProperties();
 			}
 
-			if (ZLQ3L == b.y.aec())
+			if (_taskType == b.y.aec())
 			{
 				if (rows != null && rows.Length != 0)
 				{
@@ -770,7 +770,7 @@ namespace ListUpdaterEngine
 				FillRuleRow(spFile);
 			}
 
-			else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+			else if (_taskType == b.y.Ћ() || _taskType == b.y.aiq())
 			{
 				if (rows != null && rows.Length != 0)
 				{
@@ -783,20 +783,20 @@ namespace ListUpdaterEngine
 
 			// Delete actions skip all metadata updates. Only the file's properties are loaded
 			// above.
-			if (gz != ItemActionOptions.Delete && gz != ItemActionOptions.DeleteAll)
+			if (_action != ItemActionOptions.Delete && _action != ItemActionOptions.DeleteAll)
 			{
-				if (gn.GetTaskType() == b.y.Ћ())
+				if (_taskSettings.GetTaskType() == b.y.Ћ())
 				{
 					Hd6Am(spFile, false);
 				}
 				else
 				{
 					// In the non-Ћ modes, every step below first copies its settings from hd into
-					// gn.Metadata and is skipped entirely when hd is null.
+					// _taskSettings.Metadata and is skipped entirely when hd is null.
 					if (hd != null)
 					{
-						gn.Metadata.FileContentTypeOption = hd.MetadataSettings.FileContentTypeOption;
-						gn.Metadata.FileContentType = hd.MetadataSettings.FileContentType;
+						_taskSettings.Metadata.FileContentTypeOption = hd.MetadataSettings.FileContentTypeOption;
+						_taskSettings.Metadata.FileContentType = hd.MetadataSettings.FileContentType;
 						Hd6Am(spFile, false);
 					}
 				}
@@ -809,7 +809,7 @@ namespace ListUpdaterEngine
 					ubryP = ubryP || MetadataValidationMessage != string.Empty;
 				}
 
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					mp(spFile);
 				}
@@ -817,17 +817,17 @@ namespace ListUpdaterEngine
 				{
 					if (hd != null)
 					{
-						gn.Metadata.ImportFileCreatedDate = hd.MetadataSettings.ImportFileCreatedDate;
-						gn.Metadata.FileCreatedDateOptions = hd.MetadataSettings.FileCreatedDateOptions;
-						gn.Metadata.FileCreatedDate = hd.MetadataSettings.FileCreatedDate;
+						_taskSettings.Metadata.ImportFileCreatedDate = hd.MetadataSettings.ImportFileCreatedDate;
+						_taskSettings.Metadata.FileCreatedDateOptions = hd.MetadataSettings.FileCreatedDateOptions;
+						_taskSettings.Metadata.FileCreatedDate = hd.MetadataSettings.FileCreatedDate;
 
-						gn.Metadata.ImportFileModifiedDate = hd.MetadataSettings.ImportFileModifiedDate;
-						gn.Metadata.FileModifiedDateOptions = hd.MetadataSettings.FileModifiedDateOptions;
-						gn.Metadata.FileModifiedDate = hd.MetadataSettings.FileModifiedDate;
+						_taskSettings.Metadata.ImportFileModifiedDate = hd.MetadataSettings.ImportFileModifiedDate;
+						_taskSettings.Metadata.FileModifiedDateOptions = hd.MetadataSettings.FileModifiedDateOptions;
+						_taskSettings.Metadata.FileModifiedDate = hd.MetadataSettings.FileModifiedDate;
 						mp(spFile);
 					}
 				}
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
 					mq(spFile);
 				}
@@ -835,12 +835,12 @@ namespace ListUpdaterEngine
 				{
 					if (hd != null)
 					{
-						gn.Metadata.ImportFileCreatedBy = hd.MetadataSettings.ImportFileCreatedBy;
-						gn.Metadata.FileCreatedByOptions = hd.MetadataSettings.FileCreatedByOptions;
-						gn.Metadata.FileCreatedBy = hd.MetadataSettings.FileCreatedBy;
-						gn.Metadata.ImportFileModifiedBy = hd.MetadataSettings.ImportFileModifiedBy;
-						gn.Metadata.FileModifiedByOptions = hd.MetadataSettings.FileModifiedByOptions;
-						gn.Metadata.FileModifiedBy = hd.MetadataSettings.FileModifiedBy;
+						_taskSettings.Metadata.ImportFileCreatedBy = hd.MetadataSettings.ImportFileCreatedBy;
+						_taskSettings.Metadata.FileCreatedByOptions = hd.MetadataSettings.FileCreatedByOptions;
+						_taskSettings.Metadata.FileCreatedBy = hd.MetadataSettings.FileCreatedBy;
+						_taskSettings.Metadata.ImportFileModifiedBy = hd.MetadataSettings.ImportFileModifiedBy;
+						_taskSettings.Metadata.FileModifiedByOptions = hd.MetadataSettings.FileModifiedByOptions;
+						_taskSettings.Metadata.FileModifiedBy = hd.MetadataSettings.FileModifiedBy;
 						mq(spFile);
 					}
 				}
@@ -849,19 +849,19 @@ namespace ListUpdaterEngine
 				approvalStatusError = "";
 				hn = false;
 				qsvqbZ = false;
-				if (ZLQ3L == b.y.Ћ())
+				if (_taskType == b.y.Ћ())
 				{
-					approvalStatusError = na(true, gr);
+					approvalStatusError = na(true, _destinationList);
 				}
 				else
 				{
 					if (hd != null)
 					{
-						gn.Metadata.FileContentApprovalStatus = hd.MetadataSettings.FileContentApprovalStatus;
-						gn.Metadata.FileContentApprovalStatusColumnName = hd.MetadataSettings.FileContentApprovalStatusColumnName;
-						gn.Metadata.FileApproverCommentsOption = hd.MetadataSettings.FileApproverCommentsOption;
-						gn.Metadata.FileContentApprovalStatusComment = hd.MetadataSettings.FileContentApprovalStatusComment;
-						approvalStatusError = na(true, gr);
+						_taskSettings.Metadata.FileContentApprovalStatus = hd.MetadataSettings.FileContentApprovalStatus;
+						_taskSettings.Metadata.FileContentApprovalStatusColumnName = hd.MetadataSettings.FileContentApprovalStatusColumnName;
+						_taskSettings.Metadata.FileApproverCommentsOption = hd.MetadataSettings.FileApproverCommentsOption;
+						_taskSettings.Metadata.FileContentApprovalStatusComment = hd.MetadataSettings.FileContentApprovalStatusComment;
+						approvalStatusError = na(true, _destinationList);
 					}
 				}
 
@@ -869,7 +869,7 @@ namespace ListUpdaterEngine
 				// a mapping it is always resolved here, even when na returned text.
 				if (approvalStatusError == "" || (spFile.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
 				{
-					switch (gn.Metadata.FileContentApprovalStatus)
+					switch (_taskSettings.Metadata.FileContentApprovalStatus)
 					{
 						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft:
 							approvalStatusError = "";
@@ -882,14 +882,14 @@ namespace ListUpdaterEngine
 							// as they were.
 							if (rows != null && rows.Length != 0)
 							{
-								if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusColumnName))
+								if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
 								{
-									approvalStatusError = mv(rows[0][gn.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+									approvalStatusError = mv(rows[0][_taskSettings.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
 								}
 								else
 								{
 									// A missing column produces a message instead of a status.
-									approvalStatusError = b.y.aek() + gn.Metadata.FileContentApprovalStatusColumnName + b.y.ael();
+									approvalStatusError = b.y.aek() + _taskSettings.Metadata.FileContentApprovalStatusColumnName + b.y.ael();
 								}
 								iv = "";
 							}
@@ -898,16 +898,16 @@ namespace ListUpdaterEngine
 						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.AlternateOnly:
 						default:
 							approvalStatusError = "";
-							iu = gn.Metadata.FileContentApprovalStatus;
+							iu = _taskSettings.Metadata.FileContentApprovalStatus;
 							iv = "";
 							break;
 					}
 
 					// Draft has no approver comment, so comments are resolved only for other
 					// statuses.
-					if (gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
+					if (_taskSettings.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
 					{
-						switch (gn.Metadata.FileApproverCommentsOption)
+						switch (_taskSettings.Metadata.FileApproverCommentsOption)
 						{
 							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.Empty:
 								iv = "";
@@ -916,16 +916,16 @@ namespace ListUpdaterEngine
 							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.ColumnName:
 								if (rows != null && rows.Length != 0)
 								{
-									if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusComment))
+									if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusComment))
 									{
-										iv = rows[0][gn.Metadata.FileContentApprovalStatusComment].ToString();
+										iv = rows[0][_taskSettings.Metadata.FileContentApprovalStatusComment].ToString();
 									}
 								}
 								break;
 
 							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.CustomText:
 							default:
-								iv = nb(gn.Metadata.FileContentApprovalStatusComment, true);
+								iv = nb(_taskSettings.Metadata.FileContentApprovalStatusComment, true);
 								break;
 						}
 					}
@@ -948,7 +948,7 @@ namespace ListUpdaterEngine
 						else
 						{
 							hn = true;
-							if (gr.__n1c5b1d8e326d96069b1abf1a())
+							if (_destinationList.__n1c5b1d8e326d96069b1abf1a())
 							{
 								approvalStatusError = b.y.ais();
 							}
@@ -969,7 +969,7 @@ namespace ListUpdaterEngine
 
 					// Status and comment fields are written only when the library's check passes
 					// and the status is not Draft.
-					if (spFile.GetWeb().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
+					if (spFile.GetWeb().__n3bb7b983834f2523ff7a01f9() && _taskSettings.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
 					{
 						spFile.StageMetadataValue(b.y.к(), iu.ToString());
 						spFile.StageMetadataValue(b.y.в(), iv);

@@ -10,7 +10,7 @@ namespace ListUpdaterEngine
     /// </summary>
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
-        private string BuildFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildFieldValues(RemoteSiteModel.DocumentRecord item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
@@ -24,20 +24,20 @@ namespace ListUpdaterEngine
             {
                 // The kind is switched to Local for the whole pass and put back to Utc in the
                 // finally block, so it is restored even when a column or the whole loop throws.
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
 
-                foreach (DataColumn column in fp.awb)
+                foreach (DataColumn column in _listCache.awb)
                 {
                     field = null;
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         // A column is skipped when it has no field, when the field matches one of
                         // the fixed names checked here, when its field was already filled by an
                         // earlier column, or when jl excludes it. With several columns bound to
-                        // one field, only the first one in fp.awb is written. When ZLQ3L equals
+                        // one field, only the first one in _listCache.awb is written. When _taskType equals
                         // u.ua(), only columns listed in fm are used.
-                        if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fm.Contains(column))
+                        if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || _taskType == u.ua() && !fm.Contains(column))
                         {
                             continue;
                         }
@@ -47,12 +47,12 @@ namespace ListUpdaterEngine
 
                         value = string.Empty;
                         mapping = null;
-                        if (ZLQ3L == u.ua())
+                        if (_taskType == u.ua())
                         {
                             // With MappingOption 0 and a row column of the same name, the raw cell
                             // is used as it is and is not trimmed. Every other case goes through
                             // the column mappings.
-                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)_taskSettings.Lookup.MappingOption == 0)
                             {
                                 value = row[column.ColumnName].ToString();
                             }
@@ -111,7 +111,7 @@ namespace ListUpdaterEngine
                         {
                             // The user template is loaded again for each failing field and stored
                             // in this.dx. A null result skips user mapping.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                             if (this.dx != null)
                             {
                                 var users = this.dx.PermissionsMapping.UsersList;
@@ -138,12 +138,12 @@ namespace ListUpdaterEngine
                         {
                             // If the field still fails, the domain template is loaded. The value
                             // is split by the helper into a domain part and an account part.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                             if (this.dx != null)
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
-                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
@@ -211,7 +211,7 @@ namespace ListUpdaterEngine
             {
                 // This runs on every exit path, including the early returns, so the Local setting
                 // never outlasts this call.
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -220,7 +220,7 @@ namespace ListUpdaterEngine
         /// Writes each mapped field using the mapping's Source text itself as the value, not a cell
         /// from the row. There is no default, user or domain fallback here.
         /// </summary>
-        private string BuildFieldValuesFromMappingSource(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildFieldValuesFromMappingSource(RemoteSiteModel.DocumentRecord item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
@@ -229,17 +229,17 @@ namespace ListUpdaterEngine
             string value, sourceValue, resultValue, error;
             try
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
 
-                foreach (DataColumn column in fp.awb)
+                foreach (DataColumn column in _listCache.awb)
                 {
                     field = null;
                     try
                     {
-                        field = fp.FieldsByColumn[column];
-                        // Same skip rules as the other builders, except that with ZLQ3L equal to
+                        field = _listCache.FieldsByColumn[column];
+                        // Same skip rules as the other builders, except that with _taskType equal to
                         // u.ua() the column name must be listed in fn.
-                        if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fn.Contains(column.ColumnName))
+                        if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || _taskType == u.ua() && !fn.Contains(column.ColumnName))
                         {
                             continue;
                         }
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
         /// Handles only the columns named in HCi25, taking each value from ku. The default, user
         /// and domain fallbacks then run as in BuildFieldValues.
         /// </summary>
-        private string BuildModifiedFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildModifiedFieldValues(RemoteSiteModel.DocumentRecord item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
@@ -304,15 +304,15 @@ namespace ListUpdaterEngine
             string value, resultValue, error = string.Empty;
             try
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
 
-                foreach (DataColumn column in fp.awb)
+                foreach (DataColumn column in _listCache.awb)
                 {
                     field = null;
                     mapping = null;
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || !HCi25.Contains(column.ColumnName))
                         {
                             continue;
@@ -350,7 +350,7 @@ namespace ListUpdaterEngine
                         }
                         if (!string.IsNullOrEmpty(error))
                         {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                             if (this.dx != null)
                             {
                                 var users = this.dx.PermissionsMapping.UsersList;
@@ -372,12 +372,12 @@ namespace ListUpdaterEngine
 
                         if (!string.IsNullOrEmpty(error))
                         {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                             if (this.dx != null)
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
-                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
@@ -425,7 +425,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -439,10 +439,10 @@ namespace ListUpdaterEngine
             outputValue = null;
             try
             {
-                if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
+                if (typeof(RemoteSiteModel.DocumentRecord).Equals(item.GetType()))
                 {
-                    RemoteSiteModel.__n39ffb7a14bf91d51421f087a typedItem = null;
-                    typedItem = item as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+                    RemoteSiteModel.DocumentRecord typedItem = null;
+                    typedItem = item as RemoteSiteModel.DocumentRecord;
                     // The error string returned by ApplyFieldValue is not passed back to the
                     // caller. Only outputValue reaches the caller, and failures inside the call
                     // are logged only.
@@ -456,10 +456,10 @@ namespace ListUpdaterEngine
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
-                else if (typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
+                else if (typeof(RemoteSiteModel.ExportItem).Equals(item.GetType()))
                 {
-                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b typedItem = null;
-                    typedItem = item as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                    RemoteSiteModel.ExportItem typedItem = null;
+                    typedItem = item as RemoteSiteModel.ExportItem;
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
@@ -474,7 +474,7 @@ namespace ListUpdaterEngine
         /// conversion error, or the exception message if writing throws. The empty string means
         /// success.
         /// </summary>
-        private string ApplyFieldValue(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.DocumentRecord item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             return error;
         }
 
-        private string ApplyFieldValue(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.ExportItem item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -636,13 +636,13 @@ namespace ListUpdaterEngine
         /// Returns true only for the reference column, and only when the current action says it
         /// must not be written. Every other field returns false and is processed.
         /// </summary>
-        private bool jl(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, RemoteSiteModel.RemoteListField field)
+        private bool jl(RemoteSiteModel.ExportItem item, RemoteSiteModel.RemoteListField field)
         {
             try
             {
                 if (field != null)
                 {
-                    if (string.Compare(fl.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                    if (string.Compare(_taskSettings.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                     {
                         // CreateNew and OverwriteItem write the reference column. For
                         // UpdateOrCreate the item decides. Any other action value falls through
@@ -675,9 +675,9 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Same flow as the BuildFieldValues above, for this item type. useSecondaryColumns selects
-        /// fp.awc instead of fp.awb.
+        /// _listCache.awc instead of _listCache.awb.
         /// </summary>
-        private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildFieldValues(RemoteSiteModel.ExportItem item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
@@ -688,7 +688,7 @@ namespace ListUpdaterEngine
             string error = string.Empty;
             try
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
 
                 // The flag is cleared before the loop, so after the call it shows only whether
                 // this row touched a u.akw() field.
@@ -697,30 +697,30 @@ namespace ListUpdaterEngine
                 System.Collections.Generic.List<DataColumn> columns = null;
                 if (useSecondaryColumns)
                 {
-                    columns = fp.awc;
+                    columns = _listCache.awc;
                 }
                 else
                 {
-                    columns = fp.awb;
+                    columns = _listCache.awb;
                 }
                 foreach (DataColumn column in columns)
                 {
                     mapping = null;
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         // field is not reset per column. If the lookup throws, the catch below
                         // logs the exception with no further effect.
-                        if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fm.Contains(column))
+                        if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || _taskType == u.ua() && !fm.Contains(column))
                         {
                             continue;
                         }
                         processedFields.Add(field);
                         string value = string.Empty;
 
-                        if (ZLQ3L == u.ua())
+                        if (_taskType == u.ua())
                         {
-                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)_taskSettings.Lookup.MappingOption == 0)
                             {
                                 value = row[column.ColumnName].ToString();
                             }
@@ -772,7 +772,7 @@ namespace ListUpdaterEngine
                         }
                         if (!string.IsNullOrEmpty(error))
                         {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                             if (this.dx != null)
                             {
                                 var users = this.dx.PermissionsMapping.UsersList;
@@ -794,12 +794,12 @@ namespace ListUpdaterEngine
 
                         if (!string.IsNullOrEmpty(error))
                         {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                             if (this.dx != null)
                             {
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
-                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
@@ -853,7 +853,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }

@@ -16,7 +16,7 @@ namespace ListUpdaterEngine
         /// authors, approval status, check-in comment, mapped columns, lookup columns. A Delete
         /// action stops after the first stage and applies none of the later steps.
         /// </summary>
-        private void ApplyMetadata(__n39ffb7a14bf91d51421f087a file, string key)
+        private void ApplyMetadata(DocumentRecord file, string key)
         {
             // The rows may be null or empty when the key has no match in the source. Every read of
             // rows[0] below is guarded by a length check or by eb and fe.
@@ -29,16 +29,16 @@ namespace ListUpdaterEngine
                 // The reset applies only when the user chose to overwrite, either for existing
                 // files or for files checked out by others. With any other option the current
                 // state is kept.
-                if (fl.FileOptions.Option == ExistingFileSettingsOptions.Overwrite ||
-                    fl.FileOptions.UserCheckedOutAction == CheckedOutUserOptions.Overwrite)
+                if (_taskSettings.FileOptions.Option == ExistingFileSettingsOptions.Overwrite ||
+                    _taskSettings.FileOptions.UserCheckedOutAction == CheckedOutUserOptions.Overwrite)
                 {
-                    file.__nbcc0a91c7bd58cc4d081c7cc();
+                    file.AddDefaultProperties();
                 }
             }
 
             // Only this branch calls CopySourceRow with the matched row. The branch below records the row
             // but skips that call.
-            if (ZLQ3L == u.ua())
+            if (_taskType == u.ua())
             {
                 if (rows != null && rows.Length != 0)
                 {
@@ -51,7 +51,7 @@ namespace ListUpdaterEngine
                 lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 lg(file);
             }
-            else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
+            else if (_taskType == u.º() || _taskType == u.tz())
             {
                 if (rows != null && rows.Length != 0)
                 {
@@ -67,16 +67,16 @@ namespace ListUpdaterEngine
                 return;
             }
 
-            // In this mode the settings already in fl are used as they stand. In other modes dv's
-            // settings are first copied into fl, and the step is skipped when dv is null.
-            if (fl.GetTaskType() == u.º())
+            // In this mode the settings already in _taskSettings are used as they stand. In other modes dv's
+            // settings are first copied into _taskSettings, and the step is skipped when dv is null.
+            if (_taskSettings.GetTaskType() == u.º())
             {
                 Hd6Am(file);
             }
             else if (dv != null)
             {
-                fl.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
-                fl.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
+                _taskSettings.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
+                _taskSettings.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
                 Hd6Am(file);
             }
 
@@ -90,49 +90,49 @@ namespace ListUpdaterEngine
                 ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 jp(file);
             }
             else if (dv != null)
             {
-                fl.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
-                fl.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
-                fl.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
-                fl.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
-                fl.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
-                fl.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
+                _taskSettings.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
+                _taskSettings.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
+                _taskSettings.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
+                _taskSettings.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
+                _taskSettings.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
+                _taskSettings.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
                 jp(file);
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 jq(file);
             }
             else if (dv != null)
             {
-                fl.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
-                fl.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
-                fl.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
-                fl.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
-                fl.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
-                fl.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
+                _taskSettings.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
+                _taskSettings.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
+                _taskSettings.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
+                _taskSettings.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
+                _taskSettings.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
+                _taskSettings.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
                 jq(file);
             }
 
             // approvalStatusError holds the approval-status error text. It is cleared first so that only errors
             // from this pass are reported later.
             approvalStatusError = "";
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 approvalStatusError = jw(true);
             }
             else if (dv != null)
             {
-                fl.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
-                fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
-                fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
-                fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
+                _taskSettings.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
+                _taskSettings.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
+                _taskSettings.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
+                _taskSettings.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
                 approvalStatusError = jw(true);
             }
 
@@ -140,7 +140,7 @@ namespace ListUpdaterEngine
             // fg keep their earlier values.
             if (approvalStatusError == "")
             {
-                switch (fl.Metadata.FileContentApprovalStatus)
+                switch (_taskSettings.Metadata.FileContentApprovalStatus)
                 {
                     case ContentApprovalStatusOptions.Default:
                         approvalStatusError = "";
@@ -153,13 +153,13 @@ namespace ListUpdaterEngine
                             // If the configured column is missing from the source table, an error
                             // naming the column is built instead of reading the row. A blank
                             // column name can therefore end up in the message.
-                            if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            if (rows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
                             {
-                                approvalStatusError = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                                approvalStatusError = js(rows[0][_taskSettings.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
                             else
                             {
-                                approvalStatusError = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                                approvalStatusError = string.Concat(u.aaq(), _taskSettings.Metadata.FileContentApprovalStatusColumnName, u.aar());
                             }
                             fg = "";
                         }
@@ -169,16 +169,16 @@ namespace ListUpdaterEngine
                         // Any value other than Default or MapFromColumn is cast straight to
                         // SPContentApprovalStatusType. The two enums must therefore keep matching
                         // numeric values.
-                        ff = (SPContentApprovalStatusType)fl.Metadata.FileContentApprovalStatus;
+                        ff = (SPContentApprovalStatusType)_taskSettings.Metadata.FileContentApprovalStatus;
                         fg = "";
                         break;
                 }
 
                 // Default forces Pending with an empty comment, so approver comments are evaluated
                 // only for explicit statuses.
-                if (fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                if (_taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
-                    switch (fl.Metadata.FileApproverCommentsOption)
+                    switch (_taskSettings.Metadata.FileApproverCommentsOption)
                     {
                         case ApproverCommentOptions.None:
                             fg = "";
@@ -187,26 +187,26 @@ namespace ListUpdaterEngine
                             // If the comment column is missing or no row matched, fg keeps
                             // whatever the status switch set, which is an empty string in every
                             // branch that ran.
-                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusComment))
                             {
-                                fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
+                                fg = rows[0][_taskSettings.Metadata.FileContentApprovalStatusComment].ToString();
                             }
                             break;
                         default:
-                            fg = jx(fl.Metadata.FileContentApprovalStatusComment, true);
+                            fg = jx(_taskSettings.Metadata.FileContentApprovalStatusComment, true);
                             break;
                     }
                 }
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 RNqCc(file);
             }
             else if (dv != null)
             {
-                fl.FileOptions.DefaultCheckInCommentOption = dv.MetadataSettings.CheckInCommentOption;
-                fl.FileOptions.CheckInComments = dv.MetadataSettings.CheckInComments;
+                _taskSettings.FileOptions.DefaultCheckInCommentOption = dv.MetadataSettings.CheckInCommentOption;
+                _taskSettings.FileOptions.CheckInComments = dv.MetadataSettings.CheckInComments;
                 RNqCc(file);
             }
 
@@ -265,7 +265,7 @@ namespace ListUpdaterEngine
         /// of overwriting them. On SharePoint Online with a dv, it also writes the approval fields
         /// directly onto the item.
         /// </summary>
-        private void ApplyMetadata(__n5b65c8d2f999be42dfda165b item, string key)
+        private void ApplyMetadata(ExportItem item, string key)
         {
             string lookupResult = string.Empty;
             string mappedResult = string.Empty;
@@ -276,10 +276,10 @@ namespace ListUpdaterEngine
             // No overwrite option is checked here.
             if (item.ObjectExists() && !ee)
             {
-                item.__nbcc0a91c7bd58cc4d081c7cc();
+                item.AddDefaultProperties();
             }
 
-            if (ZLQ3L == u.ua())
+            if (_taskType == u.ua())
             {
                 if (rows != null && rows.Length != 0)
                 {
@@ -290,7 +290,7 @@ namespace ListUpdaterEngine
                 lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 FillRuleRow(item);
             }
-            else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
+            else if (_taskType == u.º() || _taskType == u.tz())
             {
                 if (rows != null && rows.Length != 0)
                 {
@@ -306,14 +306,14 @@ namespace ListUpdaterEngine
                 return;
             }
 
-            if (fl.GetTaskType() == u.º())
+            if (_taskSettings.GetTaskType() == u.º())
             {
                 Hd6Am(item, false);
             }
             else if (dv != null)
             {
-                fl.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
-                fl.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
+                _taskSettings.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
+                _taskSettings.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
                 Hd6Am(item, false);
             }
 
@@ -326,48 +326,48 @@ namespace ListUpdaterEngine
                 ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 jp(item);
             }
             else if (dv != null)
             {
-                fl.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
-                fl.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
-                fl.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
-                fl.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
-                fl.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
-                fl.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
+                _taskSettings.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
+                _taskSettings.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
+                _taskSettings.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
+                _taskSettings.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
+                _taskSettings.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
+                _taskSettings.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
                 jp(item);
             }
 
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 jq(item);
             }
             else if (dv != null)
             {
-                fl.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
-                fl.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
-                fl.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
-                fl.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
-                fl.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
-                fl.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
+                _taskSettings.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
+                _taskSettings.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
+                _taskSettings.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
+                _taskSettings.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
+                _taskSettings.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
+                _taskSettings.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
                 jq(item);
             }
 
             approvalStatusError = "";
-            if (ZLQ3L == u.º())
+            if (_taskType == u.º())
             {
                 approvalStatusError = jw(true);
             }
             else if (dv != null)
             {
-                fl.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
-                fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
-                fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
-                fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
-                // Here jw runs after dv's approval settings are copied into fl, as in the file
+                _taskSettings.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
+                _taskSettings.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
+                _taskSettings.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
+                _taskSettings.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
+                // Here jw runs after dv's approval settings are copied into _taskSettings, as in the file
                 // overload.
                 approvalStatusError = jw(true);
             }
@@ -377,7 +377,7 @@ namespace ListUpdaterEngine
             bool isOnline = item.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePointOnline;
             if (approvalStatusError == "" || (isOnline && dv != null))
             {
-                switch (fl.Metadata.FileContentApprovalStatus)
+                switch (_taskSettings.Metadata.FileContentApprovalStatus)
                 {
                     case ContentApprovalStatusOptions.Default:
                         approvalStatusError = "";
@@ -387,39 +387,39 @@ namespace ListUpdaterEngine
                     case ContentApprovalStatusOptions.MapFromColumn:
                         if (rows != null && rows.Length != 0)
                         {
-                            if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            if (rows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
                             {
-                                approvalStatusError = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                                approvalStatusError = js(rows[0][_taskSettings.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
                             else
                             {
-                                approvalStatusError = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                                approvalStatusError = string.Concat(u.aaq(), _taskSettings.Metadata.FileContentApprovalStatusColumnName, u.aar());
                             }
                             fg = "";
                         }
                         break;
                     default:
                         approvalStatusError = "";
-                        ff = (SPContentApprovalStatusType)fl.Metadata.FileContentApprovalStatus;
+                        ff = (SPContentApprovalStatusType)_taskSettings.Metadata.FileContentApprovalStatus;
                         fg = "";
                         break;
                 }
 
-                if (fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                if (_taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
-                    switch (fl.Metadata.FileApproverCommentsOption)
+                    switch (_taskSettings.Metadata.FileApproverCommentsOption)
                     {
                         case ApproverCommentOptions.None:
                             fg = "";
                             break;
                         case ApproverCommentOptions.MapFromColumn:
-                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusComment))
                             {
-                                fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
+                                fg = rows[0][_taskSettings.Metadata.FileContentApprovalStatusComment].ToString();
                             }
                             break;
                         default:
-                            fg = jx(fl.Metadata.FileContentApprovalStatusComment, true);
+                            fg = jx(_taskSettings.Metadata.FileContentApprovalStatusComment, true);
                             break;
                     }
                 }
@@ -427,7 +427,7 @@ namespace ListUpdaterEngine
                 // The status and comment are written as item fields only when this check on the
                 // item passes and the status is explicit. A Default status leaves the fields
                 // untouched.
-                if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && _taskSettings.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
                     item.StageMetadataValue(u.τ(), ff.ToString());
                     item.StageMetadataValue(u.μ(), fg);
@@ -482,7 +482,7 @@ namespace ListUpdaterEngine
         /// is applied, and sets ea when any are found. Errors are logged rather than thrown, so a
         /// failure here never stops the item.
         /// </summary>
-        private void ReportEmptyRequiredFields(__n5b65c8d2f999be42dfda165b item)
+        private void ReportEmptyRequiredFields(ExportItem item)
         {
             // This makes sure the existing text ends with the separator before more text is added.
             // That way every field message starts on its own entry.
@@ -500,15 +500,15 @@ namespace ListUpdaterEngine
 
             try
             {
-                foreach (RemoteListField field in fq.GetListFields())
+                foreach (RemoteListField field in _destinationList.GetListFields())
                 {
                     // A field counts only if it passes q4CKF, is in fw's set, has an empty GetDefaultValue
-                    // value, is not already mapped in fp.awf, and is empty on the item. All of
+                    // value, is not already mapped in _listCache.awf, and is empty on the item. All of
                     // these conditions must hold.
                     if (field != null && field.q4CKF() &&
-                        fw.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) &&
+                        fw.FieldNames.Contains(field.GetInternalName()) &&
                         field.GetDefaultValue() == string.Empty &&
-                        !fp.awf.ContainsValue(field) &&
+                        !_listCache.awf.ContainsValue(field) &&
                         item != null &&
                         IsFieldValueEmpty(item, field.GetInternalName()))
                     {
@@ -536,7 +536,7 @@ namespace ListUpdaterEngine
         /// missing field) as empty. A failed read is therefore reported as a missing required
         /// value.
         /// </summary>
-        private bool IsFieldValueEmpty(__n5b65c8d2f999be42dfda165b item, string fieldName)
+        private bool IsFieldValueEmpty(ExportItem item, string fieldName)
         {
             bool isEmpty = true;
             try
@@ -556,13 +556,13 @@ namespace ListUpdaterEngine
         /// skipped, after recording the status code, message and progress; returns true when
         /// processing continues.
         /// </summary>
-        private bool PrepareFile(__n39ffb7a14bf91d51421f087a file, string key, double progress)
+        private bool PrepareFile(DocumentRecord file, string key, double progress)
         {
             // The start time and reset state are set first, so each file's timings and messages
             // start fresh.
             hb = DateTime.Now;
             ih();
-            gz = file.GetFullUrl();
+            _actionDestination = file.GetFullUrl();
             ls(file);
             MtVniZ(file);
             // ed records whether the file already exists before metadata is applied. hd is set
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             le();
             // This must run after ApplyMetadata and le, because it reads the values they have set
             // on the item.
-            ReportEmptyRequiredFields(file.__n0e1977c003de40bf4804af25());
+            ReportEmptyRequiredFields(file.GetListItems());
 
             // The default stays ErrorOccurred when no rule check runs. The skip branch below
             // treats that default as a rule error.
@@ -594,7 +594,7 @@ namespace ListUpdaterEngine
                     {
                         // A satisfied rule sets dy only if the setting that matches the action
                         // imports on satisfaction. Otherwise dy keeps its prior value.
-                        if ((ZLQ3L == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        if ((_taskType == u.º() && gc == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -603,21 +603,21 @@ namespace ListUpdaterEngine
                     {
                         // Only in this mode does a Delete action consult the delete rule's
                         // setting. All other cases use the update rule's setting.
-                        if (ZLQ3L == u.º())
+                        if (_taskType == u.º())
                         {
                             if (gc == ItemActionOptions.Delete)
                             {
-                                if (!fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                                if (!_taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
                                 {
                                     dy = true;
                                 }
                             }
-                            else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                            else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                             {
                                 dy = true;
                             }
                         }
-                        else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -683,7 +683,7 @@ namespace ListUpdaterEngine
                 {
                     ha += u.aco();
                 }
-                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adt() : u.adu();
+                ha += (_taskType == u.º() || _taskType == u.ua()) ? u.adt() : u.adu();
             }
 
             if (ea)
@@ -697,7 +697,7 @@ namespace ListUpdaterEngine
                 {
                     ha += u.aco();
                 }
-                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adv() : u.adw();
+                ha += (_taskType == u.º() || _taskType == u.ua()) ? u.adv() : u.adw();
             }
 
             // Blocking warnings set their own header only when no earlier message exists.
@@ -740,20 +740,20 @@ namespace ListUpdaterEngine
                 // return below does not add it.
                 awv += progress;
                 WriteItemResult();
-                eaBt();
+                UpdateImportProcessUI();
                 return false;
             }
 
             // In this mode, an empty _fileMetadataTable table skips every action except Delete and
             // DeleteAttachments, with status 20.
-            if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
+            if (_taskType == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
                 _fileMetadataTable != null && _fileMetadataTable.Rows.Count <= 0)
             {
                 ResultNumber = 20;
                 ha = u.adx();
                 ha += u.aou();
                 WriteItemResult();
-                eaBt();
+                UpdateImportProcessUI();
                 return false;
             }
 
@@ -764,11 +764,11 @@ namespace ListUpdaterEngine
         /// Mirrors PrepareFile for list items. It uses ZOFov instead of MtVniZ, passes the item
         /// itself to the required-field check, and uses different delete-rule error messages.
         /// </summary>
-        private bool PrepareListItem(__n5b65c8d2f999be42dfda165b item, string key, double progress)
+        private bool PrepareListItem(ExportItem item, string key, double progress)
         {
             hb = DateTime.Now;
             ih();
-            gz = item.GetFullUrl();
+            _actionDestination = item.GetFullUrl();
             ls(item);
             ZOFov(item);
             ed = item.ObjectExists();
@@ -790,28 +790,28 @@ namespace ListUpdaterEngine
                     ruleResult = lh(out ruleMessage);
                     if (ruleResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        if ((ZLQ3L == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        if ((_taskType == u.º() && gc == ItemActionOptions.Delete) ? _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
                     }
                     else if (ruleResult == MetadataRuleValidationResult.NotSatisfied)
                     {
-                        if (ZLQ3L == u.º())
+                        if (_taskType == u.º())
                         {
                             if (gc == ItemActionOptions.Delete)
                             {
-                                if (!fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                                if (!_taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
                                 {
                                     dy = true;
                                 }
                             }
-                            else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                            else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                             {
                                 dy = true;
                             }
                         }
-                        else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        else if (!_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -871,7 +871,7 @@ namespace ListUpdaterEngine
                 {
                     ha += u.aco();
                 }
-                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adt() : u.adu();
+                ha += (_taskType == u.º() || _taskType == u.ua()) ? u.adt() : u.adu();
             }
 
             if (ea)
@@ -885,7 +885,7 @@ namespace ListUpdaterEngine
                 {
                     ha += u.aco();
                 }
-                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adv() : u.adw();
+                ha += (_taskType == u.º() || _taskType == u.ua()) ? u.adv() : u.adw();
             }
 
             if (HasBlockingWarnings && ha == "")
@@ -921,18 +921,18 @@ namespace ListUpdaterEngine
                 }
                 awv += progress;
                 WriteItemResult();
-                eaBt();
+                UpdateImportProcessUI();
                 return false;
             }
 
-            if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
+            if (_taskType == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
                 _fileMetadataTable != null && _fileMetadataTable.Rows.Count <= 0)
             {
                 ResultNumber = 20;
                 ha = u.adx();
                 ha += u.aou();
                 WriteItemResult();
-                eaBt();
+                UpdateImportProcessUI();
                 return false;
             }
 
@@ -946,7 +946,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return !fl.Metadata.DoesContinueWithWarnings && ubryP;
+                return !_taskSettings.Metadata.DoesContinueWithWarnings && ubryP;
             }
         }
 
@@ -955,7 +955,7 @@ namespace ListUpdaterEngine
         /// must be skipped because of a failed action, with the status and progress recorded. A
         /// file that does not exist gets status 1 and goes ahead.
         /// </summary>
-        private bool HandleExistingFile(__n39ffb7a14bf91d51421f087a file, double progress)
+        private bool HandleExistingFile(DocumentRecord file, double progress)
         {
             if (!file.ObjectExists())
             {
@@ -970,7 +970,7 @@ namespace ListUpdaterEngine
             if (!ee)
             {
                 ee = true;
-                switch (fl.FileOptions.Option)
+                switch (_taskSettings.FileOptions.Option)
                 {
                     case ExistingFileSettingsOptions.DontOverwrite:
                         // DontOverwrite returns true with status 2 and adds the progress share.
@@ -979,7 +979,7 @@ namespace ListUpdaterEngine
                         {
                             ResultNumber = 2;
                             awv += progress;
-                            eaBt();
+                            UpdateImportProcessUI();
                             return true;
                         }
                         break;
@@ -989,7 +989,7 @@ namespace ListUpdaterEngine
                             string checkedOutMessage = "";
                             // The checked-out note is built before jh runs. It is used only if jh
                             // fails, and is then put in front of the existing details.
-                            if (file.__n3a58cf484cbab43c1b6169c8() && file.__nc5d083ef33fc02f11b0e801c().Count > 0 && !je(file))
+                            if (file.__n3a58cf484cbab43c1b6169c8() && file.GetVersions().Count > 0 && !je(file))
                             {
                                 checkedOutMessage = string.Concat(ResultRemarks, string.Format(u.aom(), file.__n9c8149752d0f8225007932f0()));
                             }
@@ -1003,7 +1003,7 @@ namespace ListUpdaterEngine
                                 }
                                 WriteItemResult();
                                 awv += progress;
-                                eaBt();
+                                UpdateImportProcessUI();
                                 ef = true;
                                 return false;
                             }
@@ -1019,7 +1019,7 @@ namespace ListUpdaterEngine
                     case ExistingFileSettingsOptions.CreateNewVersion:
                         if (file.__n3a58cf484cbab43c1b6169c8())
                         {
-                            switch (fl.FileOptions.UserCheckedOutAction)
+                            switch (_taskSettings.FileOptions.UserCheckedOutAction)
                             {
                                 case CheckedOutUserOptions.LeaveAsIs:
                                     // LeaveAsIs skips the file and counts it in hl. This branch
@@ -1031,7 +1031,7 @@ namespace ListUpdaterEngine
                                         hl++;
                                         WriteItemResult();
                                         awv += progress;
-                                        eaBt();
+                                        UpdateImportProcessUI();
                                         return false;
                                     }
                                     break;
@@ -1046,7 +1046,7 @@ namespace ListUpdaterEngine
                                         ha = u.aor();
                                         WriteItemResult();
                                         awv += progress;
-                                        eaBt();
+                                        UpdateImportProcessUI();
                                         ef = true;
                                         return false;
                                     }
@@ -1069,7 +1069,7 @@ namespace ListUpdaterEngine
                     ha = u.aor();
                     WriteItemResult();
                     awv += progress;
-                    eaBt();
+                    UpdateImportProcessUI();
                     ef = true;
                     return false;
                 }
@@ -1084,7 +1084,7 @@ namespace ListUpdaterEngine
         /// List items have no overwrite options. A missing item is recorded as status 1, and this
         /// method always returns true.
         /// </summary>
-        private bool HandleExistingListItem(__n5b65c8d2f999be42dfda165b item, double progress)
+        private bool HandleExistingListItem(ExportItem item, double progress)
         {
             if (!item.ObjectExists())
             {

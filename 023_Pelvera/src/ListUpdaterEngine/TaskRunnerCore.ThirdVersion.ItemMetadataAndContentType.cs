@@ -14,22 +14,22 @@ namespace ListUpdaterEngine {
         /// lacks the named column. Errors are only logged, so ev may keep the previous item's
         /// comment.
         /// </summary>
-        private void SetCheckInComment(RemoteSiteModel.__n39ffb7a14bf91d51421f087a document)
+        private void SetCheckInComment(RemoteSiteModel.DocumentRecord document)
         {
             try
             {
-                switch (this.fl.FileOptions.DefaultCheckInCommentOption)
+                switch (this._taskSettings.FileOptions.DefaultCheckInCommentOption)
                 {
                     case Pelvera.DocKIT.Controls.CheckInCommentOptions.CommentsFromXml:
                         this.ev = document.__n53024a1aa48d930a7d22293a();
                         break;
                     case Pelvera.DocKIT.Controls.CheckInCommentOptions.FixedValue:
-                        this.ev = this.fl.FileOptions.CheckInComments;
+                        this.ev = this._taskSettings.FileOptions.CheckInComments;
                         break;
                     case Pelvera.DocKIT.Controls.CheckInCommentOptions.FromMetadataColumn:
-                        if (this.ImportedMetadataTable.Columns.Contains(this.fl.FileOptions.CheckInComments))
+                        if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.FileOptions.CheckInComments))
                         {
-                            this.ev = this.fe[this.fl.FileOptions.CheckInComments].ToString();
+                            this.ev = this.fe[this._taskSettings.FileOptions.CheckInComments].ToString();
                         }
                         break;
                 }
@@ -47,14 +47,14 @@ namespace ListUpdaterEngine {
         /// </summary>
         private void AddContentTypeSource(string contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource source)
         {
-            if ((this.fp.ContentTypeSources.ContainsKey(contentTypeName) == false))
+            if ((this._listCache.ContentTypeSources.ContainsKey(contentTypeName) == false))
             {
-                this.fp.ContentTypeSources.Add(contentTypeName, source);
+                this._listCache.ContentTypeSources.Add(contentTypeName, source);
             }
         }
         
         /// <summary>
-        /// Runs one item through update, delete and folder traversal. Status fields (gy, gz, ResultNumber,
+        /// Runs one item through update, delete and folder traversal. Status fields (_actionName, _actionDestination, ResultNumber,
         /// ResultRemarks, ha, hb) are reset at the start so nothing carries over from the previous item. hj
         /// counts every call and hk counts only successful updates. Returns false to stop the
         /// caller when a delete or folder option says this item ends the run.
@@ -64,19 +64,19 @@ namespace ListUpdaterEngine {
             bool success = true;
             string errorMessage;
             string itemUrl = item.GetFullUrl();
-            RemoteSiteModel.__n5b65c8d2f999be42dfda165b file = null;
-            this.gy = u.aiy();
-            this.gz = item.GetFullUrl();
+            RemoteSiteModel.ExportItem file = null;
+            this._actionName = u.aiy();
+            this._actionDestination = item.GetFullUrl();
             this.ResultNumber = 0;
             this.ResultRemarks = "";
             this.ha = "";
             this.hb = System.DateTime.Now;
-            this.eaBt();
+            this.UpdateImportProcessUI();
             this.hj++;
             // The update block is skipped for delete actions and when the item's value from this
-            // method equals fq's. Deletion is handled further down instead.
+            // method equals _destinationList's. Deletion is handled further down instead.
             if (((this.gc != ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
-                        && (this.fq.GetFullUrl() != item.GetFullUrl())))
+                        && (this._destinationList.GetFullUrl() != item.GetFullUrl())))
             {
                 this.ls(item);
                 // jc decides whether this item takes part at all. Items it rejects get no status,
@@ -98,21 +98,21 @@ namespace ListUpdaterEngine {
                             {
                                 if (isLibrary)
                                 {
-                                    file = item.__n0e1977c003de40bf4804af25();
+                                    file = item.GetListItems();
                                     // With VersionSuppressRequired, qu is called instead of SaveMetadata,
                                     // so success stays true and the later steps still run. Without
                                     // it but with UUlxKZ, SaveMetadata runs first and qu is called
                                     // afterwards with true, even if SaveMetadata failed.
-                                    if (this.fl.FileOptions.VersionSuppressRequired == true)
+                                    if (this._taskSettings.FileOptions.VersionSuppressRequired == true)
                                     {
-                                        this.fs.qu(file, this.fl.FileOptions.VersionSuppressRequired);
+                                        this._x64updater.qu(file, this._taskSettings.FileOptions.VersionSuppressRequired);
                                     }
                                     else
                                     {
                                         if (this.UUlxKZ == true)
                                         {
                                             success = file.SaveMetadata();
-                                            this.fs.qu(file, true);
+                                            this._x64updater.qu(file, true);
                                         }
                                         else
                                         {
@@ -125,7 +125,7 @@ namespace ListUpdaterEngine {
                                     if (((success == true) 
                                                 && this.ix(item, this.B7msN)))
                                     {
-                                        file = item.__n0e1977c003de40bf4804af25();
+                                        file = item.GetListItems();
                                     }
                                     if (success == true)
                                     {
@@ -224,7 +224,7 @@ namespace ListUpdaterEngine {
             // This is the ua mode handling. When ga differs from to, a delete runs hu first. If hu
             // returns false the item is removed with jk; if it returns true the item is marked
             // with -800 and the ajc/ajd texts instead.
-            if ((this.ZLQ3L == u.ua()))
+            if ((this._taskType == u.ua()))
             {
                 if ((this.ga != u.to()))
                 {
@@ -244,7 +244,7 @@ namespace ListUpdaterEngine {
                     }
                     // With ReferenceOption set, processing stops after the first item in this
                     // mode. Traversal, disposal and the progress step below are not reached.
-                    if ((this.fl.Metadata.ReferenceOption == true))
+                    if ((this._taskSettings.Metadata.ReferenceOption == true))
                     {
                         return false;
                     }
@@ -255,7 +255,7 @@ namespace ListUpdaterEngine {
                     // folder traversal for delete is on. The result of jk is returned, so child
                     // handling is skipped.
                     if (((item.Equals(this.VfFML) == false) 
-                                    && (this.fl.FolderOptions.TraverseFolderForDeleteAction == 0)))
+                                    && (this._taskSettings.FolderOptions.TraverseFolderForDeleteAction == 0)))
                     {
                         if (this.jc(item, item.GetFullUrl(), isLibrary))
                         {
@@ -277,18 +277,18 @@ namespace ListUpdaterEngine {
             // With ProcessTopLevelOnly set, the descent into hv is stopped in ua mode only when
             // traversal for delete is on. In other modes it is stopped only when
             // ProcessRootFolderOnly is also set. Otherwise nZeH5 is cleared before descending.
-            if ((this.fl.FolderOptions.ProcessTopLevelOnly == true))
+            if ((this._taskSettings.FolderOptions.ProcessTopLevelOnly == true))
             {
-                if ((this.ZLQ3L == u.ua()))
+                if ((this._taskType == u.ua()))
                 {
-                    if ((this.fl.FolderOptions.TraverseFolderForDeleteAction != 0))
+                    if ((this._taskSettings.FolderOptions.TraverseFolderForDeleteAction != 0))
                     {
                         return false;
                     }
                 }
                 else
                 {
-                    if ((this.fl.FolderOptions.ProcessRootFolderOnly == true))
+                    if ((this._taskSettings.FolderOptions.ProcessRootFolderOnly == true))
                     {
                         return false;
                     }
@@ -299,7 +299,7 @@ namespace ListUpdaterEngine {
             // With ProcessWithFolderStructure set, the folder itself is deleted after hv has
             // handled its contents. VfFML is never deleted here and jc must accept the item. The
             // same hu test and -800 marking are used as above.
-            if (((this.fl.FolderOptions.ProcessWithFolderStructure == true) 
+            if (((this._taskSettings.FolderOptions.ProcessWithFolderStructure == true) 
                         && ((this.gc == ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
                         && ((item.Equals(this.VfFML) == false) 
                         && this.jc(item, item.GetFullUrl(), isLibrary)))))
@@ -325,7 +325,7 @@ namespace ListUpdaterEngine {
             // awv accumulates the progress steps. For example, four items with a step of 2.5 add
             // 10.
             this.awv = (this.awv + progressStep);
-            this.eaBt();
+            this.UpdateImportProcessUI();
             return success;
         }
         
@@ -342,7 +342,7 @@ namespace ListUpdaterEngine {
                 {
                     // The name comparison ignores case and uses the invariant culture, so "Ref"
                     // and "REF" match.
-                    if ((string.Compare(this.fl.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                    if ((string.Compare(this._taskSettings.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                     {
                         switch (this.gc)
                         {
@@ -381,23 +381,23 @@ namespace ListUpdaterEngine {
             string mappedUser;
             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList;
             string mappedDomain;
-            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser;
+            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser;
             string domainName;
             string userName;
             string[] sourceDomains;
             try
             {
-                // fq is switched to Unspecified date handling while values are converted, and
+                // _destinationList is switched to Unspecified date handling while values are converted, and
                 // finally restores Utc. This also happens after an exception or an early return.
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
                 // Every column is tried on its own. An exception in one column is logged and the
                 // loop moves on to the next column.
-                foreach (System.Data.DataColumn column in this.fp.awc)
+                foreach (System.Data.DataColumn column in this._listCache.awc)
                 {
                     try
                     {
                         field = null;
-                        field = this.fp.FieldsByColumn[column];
+                        field = this._listCache.FieldsByColumn[column];
                         // Columns are skipped when they have no field, match either of the two
                         // excluded internal names, or have one of the excluded field types. They
                         // are also skipped when their field was already handled or
@@ -417,7 +417,7 @@ namespace ListUpdaterEngine {
                                     || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
-                                    || ((this.ZLQ3L == u.ua()) 
+                                    || ((this._taskType == u.ua()) 
                                     && (this.fm.Contains(column) == false)))
                         {
                             continue;
@@ -426,10 +426,10 @@ namespace ListUpdaterEngine {
                         // writes it, and the later ones hit the processedFields check.
                         processedFields.Add(field);
                         value = string.Empty;
-                        if ((this.ZLQ3L == u.ua()))
+                        if ((this._taskType == u.ua()))
                         {
                             if (((this.ImportedMetadataTable.Columns.Contains(column.ColumnName) == true) 
-                                        && (this.fl.Lookup.MappingOption == 0)))
+                                        && (this._taskSettings.Lookup.MappingOption == 0)))
                             {
                                 // The row's column names use '#' where field names have '.'. For
                                 // example, field "Doc.Type" is read from row column "Doc#Type".
@@ -492,7 +492,7 @@ namespace ListUpdaterEngine {
                             // After a failed conversion the user template is loaded again for each
                             // field. The raw value is looked up case-insensitively. With no match,
                             // nothing is retried and the error stands.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             if ((this.dx != null))
                             {
                                 usersList = this.dx.PermissionsMapping.UsersList;
@@ -515,12 +515,12 @@ namespace ListUpdaterEngine {
                         {
                             // The domain template is tried last, only when the user mapping did
                             // not clear the error.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             if ((this.dx != null))
                             {
                                 domainsList = this.dx.PermissionsMapping.DomainsList;
                                 mappedDomain = string.Empty;
-                                accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 domainName = accountParser.GetDomainName(value);
                                 userName = accountParser.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
@@ -576,7 +576,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -598,13 +598,13 @@ namespace ListUpdaterEngine {
             string error;
             try
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
-                foreach (System.Data.DataColumn column in this.fp.awc)
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                foreach (System.Data.DataColumn column in this._listCache.awc)
                 {
                     try
                     {
                         field = null;
-                        field = this.fp.FieldsByColumn[column];
+                        field = this._listCache.FieldsByColumn[column];
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -619,7 +619,7 @@ namespace ListUpdaterEngine {
                                     || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
-                                    || ((this.ZLQ3L == u.ua()) 
+                                    || ((this._taskType == u.ua()) 
                                     && (this.fn.Contains(column.ColumnName) == false)))
                         {
                             continue;
@@ -659,7 +659,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -682,18 +682,18 @@ namespace ListUpdaterEngine {
             string mappedUser;
             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList;
             string mappedDomain;
-            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser;
+            __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser;
             string domainName;
             string userName;
             try
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
-                foreach (System.Data.DataColumn column in this.fp.awc)
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Unspecified);
+                foreach (System.Data.DataColumn column in this._listCache.awc)
                 {
                     try
                     {
                         field = null;
-                        field = this.fp.FieldsByColumn[column];
+                        field = this._listCache.FieldsByColumn[column];
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -775,12 +775,12 @@ namespace ListUpdaterEngine {
                         {
                             // dx is replaced with the domain template here, so the next column's
                             // user step works with the domain template's settings.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             if ((this.dx != null))
                             {
                                 domainsList = this.dx.PermissionsMapping.DomainsList;
                                 mappedDomain = string.Empty;
-                                accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 domainName = accountParser.GetDomainName(value);
                                 userName = accountParser.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
@@ -823,7 +823,7 @@ namespace ListUpdaterEngine {
             }
             finally
             {
-                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                this._destinationList.SetDateTimeKind(System.DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -835,11 +835,11 @@ namespace ListUpdaterEngine {
         /// </summary>
         private bool IsMetadataColumn(bool isFolder, System.Data.DataColumn column)
         {
-            if ((this.ZLQ3L == u.º()))
+            if ((this._taskType == u.º()))
             {
                 if ((isFolder == true))
                 {
-                    foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this.fl.FolderMetadataColumns)
+                    foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this._taskSettings.FolderMetadataColumns)
                     {
                         if ((column.ColumnName.Trim() == folderColumn.ColumnName.Trim()))
                         {
@@ -848,7 +848,7 @@ namespace ListUpdaterEngine {
                     }
                     return false;
                 }
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this.fl.FileMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this._taskSettings.FileMetadataColumns)
                 {
                     if ((column.ColumnName.Trim() == fileColumn.ColumnName.Trim()))
                     {
@@ -865,9 +865,9 @@ namespace ListUpdaterEngine {
         /// </summary>
         private bool IsFolderMetadataColumn(System.Data.DataColumn column)
         {
-            if ((this.ZLQ3L == u.º()))
+            if ((this._taskType == u.º()))
             {
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this.fl.FolderMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this._taskSettings.FolderMetadataColumns)
                 {
                     if ((column.ColumnName.Trim() == folderColumn.ColumnName.Trim()))
                     {
@@ -884,9 +884,9 @@ namespace ListUpdaterEngine {
         /// </summary>
         private bool IsFileMetadataColumn(System.Data.DataColumn column)
         {
-            if ((this.ZLQ3L == u.º()))
+            if ((this._taskType == u.º()))
             {
-                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this.fl.FileMetadataColumns)
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this._taskSettings.FileMetadataColumns)
                 {
                     if ((column.ColumnName.Trim() == fileColumn.ColumnName.Trim()))
                     {
@@ -922,7 +922,7 @@ namespace ListUpdaterEngine {
         /// Returns an empty string on success or when the name is null, and a formatted message
         /// otherwise. Exceptions are logged and also return an empty string.
         /// </summary>
-        private string SetContentType(RemoteSiteModel.__n39ffb7a14bf91d51421f087a document, string contentTypeName)
+        private string SetContentType(RemoteSiteModel.DocumentRecord document, string contentTypeName)
         {
             string message = "";
             string fieldName = "";
@@ -934,7 +934,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
+                    foreach (RemoteSiteModel.ContentTypeInfo contentType in this._destinationList.GetContentTypes())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
@@ -943,10 +943,10 @@ namespace ListUpdaterEngine {
                             // matching name with that prefix gives the aiq message instead.
                             if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                             {
-                                this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                document.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
-                                this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                document.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                this._listCache.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                document.StageMetadataValue(this._listCache.awa.GetInternalName(), fieldValue);
+                                this._listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                document.StageMetadataValue(this._listCache.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aiq(), contentTypeName);
@@ -972,7 +972,7 @@ namespace ListUpdaterEngine {
         /// For folders, only content types whose Id starts with aij are applied. For files,
         /// only those that do not start with it. A name match of the other kind gives ain or aio.
         /// </summary>
-        private string SetContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
+        private string SetContentType(RemoteSiteModel.ExportItem file, string contentTypeName, bool isFolder)
         {
             string message = "";
             string fieldName = "";
@@ -984,17 +984,17 @@ namespace ListUpdaterEngine {
                 {
                     if ((isFolder == true))
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in this._destinationList.GetContentTypes())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
                                 this.fw = contentType;
                                 if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
-                                    this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
-                                    this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                    file.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                    this._listCache.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                    file.StageMetadataValue(this._listCache.awa.GetInternalName(), fieldValue);
+                                    this._listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                    file.StageMetadataValue(this._listCache.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.ain(), contentTypeName);
@@ -1004,17 +1004,17 @@ namespace ListUpdaterEngine {
                     }
                     else
                     {
-                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
+                        foreach (RemoteSiteModel.ContentTypeInfo contentType in this._destinationList.GetContentTypes())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
                                 this.fw = contentType;
                                 if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
-                                    this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
-                                    this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                    file.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                    this._listCache.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                    file.StageMetadataValue(this._listCache.awa.GetInternalName(), fieldValue);
+                                    this._listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                    file.StageMetadataValue(this._listCache.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.aio(), contentTypeName);
@@ -1050,17 +1050,17 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.GetContentTypes())
+                    foreach (RemoteSiteModel.ContentTypeInfo contentType in this._destinationList.GetContentTypes())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
                             this.fw = contentType;
                             if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                             {
-                                this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                item.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
-                                this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                item.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                this._listCache.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                item.StageMetadataValue(this._listCache.awa.GetInternalName(), fieldValue);
+                                this._listCache.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                item.StageMetadataValue(this._listCache.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aik(), contentTypeName);

@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// than from the row, and returns the collected messages, or an empty string when there are
         /// none. Errors per column are logged and skipped, so one bad column never stops the rest.
         /// </summary>
-        private string BuildMappedValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string BuildMappedValues(RemoteSiteModel.ExportItem target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
@@ -27,17 +27,17 @@ namespace ListUpdaterEngine
                 // Date handling switches to local time only for the length of this pass. The
                 // finally block below sets it back to UTC on every exit path, including a return
                 // from inside the try.
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 
                 List<DataColumn> columns = null;
                 if(useAlternateColumns)
                 {
-                    columns = fp.awc;
+                    columns = _listCache.awc;
                 }
                 else
                 {
-                    columns = fp.awb;
+                    columns = _listCache.awb;
                 }
                 
                 // Which column list is walked depends on the flag. Both lists are read as they
@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         
                         // Columns are skipped when they have no mapped field, when the field
                         // matches one of the listed internal names or types, when the field was
@@ -66,7 +66,7 @@ namespace ListUpdaterEngine
                             string.Compare(u.μ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             processedFields.Contains(field) || 
                             jl(target, field) ||
-                            (ZLQ3L == u.ua() && !fn.Contains(column.ColumnName))) continue;
+                            (_taskType == u.ua() && !fn.Contains(column.ColumnName))) continue;
                         
                         // A field is recorded before it is written. A second column that maps to
                         // the same field is then skipped, so the first column in list order wins.
@@ -109,7 +109,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             // Reached only after the outer catch has logged an exception. Any messages collected
             // up to that point are dropped.
@@ -121,7 +121,7 @@ namespace ListUpdaterEngine
         /// value is retried first through the user mapping template and then through the domain
         /// mapping template. Only columns named in HCi25 are processed.
         /// </summary>
-        private string jm(RemoteSiteModel.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string jm(RemoteSiteModel.ExportItem target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
@@ -130,24 +130,24 @@ namespace ListUpdaterEngine
             
             try
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+                _destinationList.SetDateTimeKind(DateTimeKind.Local);
                 UUlxKZ = false;
                 
                 List<DataColumn> columns = new List<DataColumn>();
                 if(useAlternateColumns)
                 {
-                    columns = fp.awc;
+                    columns = _listCache.awc;
                 }
                 else
                 {
-                    columns = fp.awb;
+                    columns = _listCache.awb;
                 }
                 
                 foreach(DataColumn column in columns)
                 {
                     try
                     {
-                        field = fp.FieldsByColumn[column];
+                        field = _listCache.FieldsByColumn[column];
                         
                         if(field == null ||
                             string.Compare(u.vp(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
@@ -194,7 +194,7 @@ namespace ListUpdaterEngine
                         // user matches, jn is not called again and the earlier error stands.
                         if(! String.IsNullOrEmpty(errorMessage))
                         {
-                            dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.UserTemplateName, true, false);
                             
                             if(dx != null)
                             {
@@ -221,13 +221,13 @@ namespace ListUpdaterEngine
                         // the mapped user.
                         if(! String.IsNullOrEmpty(errorMessage))
                         {
-                            dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(_taskSettings.Lookup.DomainTemplateName, false, true);
                             
                             if(dx != null)
                             {
                                 List<MappingDomains> domainsList = dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
-                                __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                __nd696e69bc17857f94b8e2375.NTFSAttributeReader accountParser = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                                 string domainName = accountParser.GetDomainName(mappedValue);
                                 string logonName = accountParser.umsqI(mappedValue);
                                 
@@ -275,7 +275,7 @@ namespace ListUpdaterEngine
             }
             finally
             {
-                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+                _destinationList.SetDateTimeKind(DateTimeKind.Utc);
             }
             return string.Empty;
         }
@@ -294,9 +294,9 @@ namespace ListUpdaterEngine
             {
                 result = value;
                 
-                if(fp.awe.ContainsKey(field))
+                if(_listCache.awe.ContainsKey(field))
                 {
-                    StringCollection allowedValues = fp.awe[field];
+                    StringCollection allowedValues = _listCache.awe[field];
                     
                     // A value that both starts and ends with u.ajs() is treated as delimited by
                     // u.ajs() and split by disuv. Any other value is split on ';' and rebuilt with
@@ -306,7 +306,7 @@ namespace ListUpdaterEngine
                     string[] parts = null;
                     if(value.StartsWith(u.ajs()) && value.EndsWith(u.ajs()))
                     {
-                        parts = TextUtilities.__n66bd94bb5555c071efd6c080.disuv(value);
+                        parts = TextUtilities.FieldNameEncoder.disuv(value);
                     }
                     else
                     {
@@ -372,9 +372,9 @@ namespace ListUpdaterEngine
             {
                 result = value.Trim();
                 
-                if(fp.awe.ContainsKey(field))
+                if(_listCache.awe.ContainsKey(field))
                 {
-                    StringCollection allowedValues = fp.awe[field];
+                    StringCollection allowedValues = _listCache.awe[field];
                     
                     if(! string.IsNullOrEmpty(value))
                     {
@@ -411,7 +411,7 @@ namespace ListUpdaterEngine
         /// options. Problems go into MetadataValidationMessage through kp, and ubryP is set when any error text has
         /// built up.
         /// </summary>
-        private void jp(RemoteSiteModel.__n39ffb7a14bf91d51421f087a sourceFile)
+        private void jp(RemoteSiteModel.DocumentRecord sourceFile)
         {
             string validationError = "";
             // Validation runs first. Dates are worked out only when it returns an empty string.
@@ -420,11 +420,11 @@ namespace ListUpdaterEngine
             bool alternateDateApplied = false;
             if(validationError == "")
             {
-                if(fl.Metadata.ImportFileCreatedDate)
+                if(_taskSettings.Metadata.ImportFileCreatedDate)
                 {
                     string createdDateValue = "";
                     string createdDateError = "";
-                    switch(fl.Metadata.FileCreatedDateOptions)
+                    switch(_taskSettings.Metadata.FileCreatedDateOptions)
                     {
                         case SystemDateUpdateOptions.None:
                             
@@ -441,11 +441,11 @@ namespace ListUpdaterEngine
                                 // Custom dates are parsed with the current culture, so the same
                                 // text can give a different date on machines with different
                                 // regional settings.
-                                createdDate = DateTime.Parse(fl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(_taskSettings.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch(Exception ex)
                             {
-                                createdDateError = u.akk() + ex.Message + u.akl() + fl.Metadata.FileCreatedDate + u.aaf();
+                                createdDateError = u.akk() + ex.Message + u.akl() + _taskSettings.Metadata.FileCreatedDate + u.aaf();
                                 createdDate = DateTime.MinValue;
                             }
                             break;
@@ -459,21 +459,21 @@ namespace ListUpdaterEngine
                                 // When the configured column is missing, the current time is used
                                 // as the text to parse, and an error is still recorded. That error
                                 // can start the alternate-date fallback below.
-                                if(ImportedMetadataTable.Columns.Contains(fl.Metadata.FileCreatedDate))
+                                if(ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileCreatedDate))
                                 {
-                                    createdDateValue = fe[fl.Metadata.FileCreatedDate].ToString();
+                                    createdDateValue = fe[_taskSettings.Metadata.FileCreatedDate].ToString();
                                 }
                                 else
                                 {
                                     createdDateValue = DateTime.Now.ToString();
-                                    createdDateError = u.aaq() + fl.Metadata.FileCreatedDate + u.aar();
+                                    createdDateError = u.aaq() + _taskSettings.Metadata.FileCreatedDate + u.aar();
                                 }
                                 
                                 // Date and time formats are joined with u.vz(). When the result
                                 // trims to empty, a culture-aware parse is used. Otherwise
                                 // ParseExact with the invariant culture requires the text to match
                                 // the format exactly.
-                                string dateTimeFormat = fl.Lookup.DateFormat + u.vz() + fl.Lookup.TimeFormat;
+                                string dateTimeFormat = _taskSettings.Lookup.DateFormat + u.vz() + _taskSettings.Lookup.TimeFormat;
                                 
                                 try
                                 {
@@ -488,7 +488,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(createdDateValue);
+                                    createdDateError = u.zh() + _taskSettings.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.FilterQuoter.Quotes(createdDateValue);
                                     createdDate = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
@@ -517,14 +517,14 @@ namespace ListUpdaterEngine
                             
                         default:
                             
-                            createdDateError = u.ajw() + fl.Metadata.FileCreatedDateOptions.ToString() + u.akn();
+                            createdDateError = u.ajw() + _taskSettings.Metadata.FileCreatedDateOptions.ToString() + u.akn();
                             break;
                     }
                     
                     // The alternate created date is tried only when there was an error, the dv
                     // settings exist, and the mode equals u.ua(). A configured value equal to
                     // u.aiv() means there is no alternate, and a note is appended instead.
-                    if(!string.IsNullOrEmpty(createdDateError) && dv != null && ZLQ3L == u.ua())
+                    if(!string.IsNullOrEmpty(createdDateError) && dv != null && _taskType == u.ua())
                     {
                         if(!string.Equals(dv.MetadataSettings.AlternateFileCreatedDate, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -557,11 +557,11 @@ namespace ListUpdaterEngine
                 
                 // The modified date follows the same rules as the created date, using the
                 // FileModifiedDate settings and writing to ei.
-                if(fl.Metadata.ImportFileModifiedDate)
+                if(_taskSettings.Metadata.ImportFileModifiedDate)
                 {
                     string modifiedDateValue = "";
                     string modifiedDateError = "";
-                    switch(fl.Metadata.FileModifiedDateOptions)
+                    switch(_taskSettings.Metadata.FileModifiedDateOptions)
                     {
                         case SystemDateUpdateOptions.None:
                             ei = DateTime.MinValue;
@@ -570,11 +570,11 @@ namespace ListUpdaterEngine
                             ei = DateTime.MinValue;
                             try
                             {
-                                ei = DateTime.Parse(fl.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
+                                ei = DateTime.Parse(_taskSettings.Metadata.FileModifiedDate, CultureInfo.CurrentCulture);
                             }
                             catch(Exception ex)
                             {
-                                modifiedDateError = u.akk() + ex.Message + u.akl() + fl.Metadata.FileModifiedDate + u.aaf();
+                                modifiedDateError = u.akk() + ex.Message + u.akl() + _taskSettings.Metadata.FileModifiedDate + u.aaf();
                                 ei = DateTime.MinValue;
                             }
                             break;
@@ -583,17 +583,17 @@ namespace ListUpdaterEngine
                             ei = DateTime.MinValue;
                             if(fe != null)
                             {
-                                if(ImportedMetadataTable.Columns.Contains(fl.Metadata.FileModifiedDate))
+                                if(ImportedMetadataTable.Columns.Contains(_taskSettings.Metadata.FileModifiedDate))
                                 {
-                                    modifiedDateValue = fe[fl.Metadata.FileModifiedDate].ToString();
+                                    modifiedDateValue = fe[_taskSettings.Metadata.FileModifiedDate].ToString();
                                 }
                                 else
                                 {
                                     modifiedDateValue = DateTime.Now.ToString();
-                                    modifiedDateError = u.aaq() + fl.Metadata.FileModifiedDate + u.aar();
+                                    modifiedDateError = u.aaq() + _taskSettings.Metadata.FileModifiedDate + u.aar();
                                 }
                                 
-                                string modifiedDateFormat = fl.Lookup.DateFormat + u.vz() + fl.Lookup.TimeFormat;
+                                string modifiedDateFormat = _taskSettings.Lookup.DateFormat + u.vz() + _taskSettings.Lookup.TimeFormat;
                                 
                                 try
                                 {
@@ -608,7 +608,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(modifiedDateValue);
+                                    modifiedDateError = u.zh() + _taskSettings.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.FilterQuoter.Quotes(modifiedDateValue);
                                     ei = DateTime.MinValue;
                                     
                                     MetadataValidationMessage = kp(MetadataValidationMessage, modifiedDateError);
@@ -633,11 +633,11 @@ namespace ListUpdaterEngine
                             break;
                             
                         default:
-                            modifiedDateError = u.ajw() + fl.Metadata.FileModifiedDateOptions.ToString() + u.akq();
+                            modifiedDateError = u.ajw() + _taskSettings.Metadata.FileModifiedDateOptions.ToString() + u.akq();
                             break;
                     }
                     
-                    if(!string.IsNullOrEmpty(modifiedDateError) && dv != null && ZLQ3L == u.ua())
+                    if(!string.IsNullOrEmpty(modifiedDateError) && dv != null && _taskType == u.ua())
                     {
                         if(!string.Equals(dv.MetadataSettings.AlternateFileModifiedDate, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {

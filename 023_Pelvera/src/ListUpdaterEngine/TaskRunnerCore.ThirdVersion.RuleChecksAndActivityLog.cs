@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Copies the field values of the item into the row used for rule evaluation
         /// </summary>
-        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e)
+        private void FillRuleRow(RemoteSiteModel.ExportItem e)
         {
             // Parsed date value; it stays DateTime.MinValue until a date field parses.
             DateTime tempDate = DateTime.MinValue;
@@ -34,16 +34,16 @@ namespace ListUpdaterEngine
                         // One row is created and reused for every item. Each mapped field
                         // overwrites its own column, so a column that no field writes keeps the
                         // value from the previous item.
-                        if (qFzLeZ == null)
+                        if (_metadataRuleRow == null)
                         {
-                            qFzLeZ = RuleConditionTable.NewRow();
+                            _metadataRuleRow = RuleConditionTable.NewRow();
                         }
 
                         // When the item has no values, the row is left as it was and the item name
                         // is logged instead.
                         if (e.GetListItemProperties() != null)
                         {
-                            foreach (RemoteSiteModel.RemoteListField f in fq.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField f in _destinationList.GetListFields())
                             {
                                 if (f.q4CKF())
                                 {
@@ -53,7 +53,7 @@ namespace ListUpdaterEngine
                                         if (f.GetFieldTypeName() == u.xo())
                                         {
                                             // The text is read as UTC with the invariant culture.
-                                            // It is then moved back by fq.b3xyB() minutes and cut
+                                            // It is then moved back by _destinationList.b3xyB() minutes and cut
                                             // to a short date string in the current culture. For
                                             // example, 2020-03-01T00:30:00Z with a value of 60
                                             // gives 2020-02-29 23:30, which is stored as the date
@@ -61,14 +61,14 @@ namespace ListUpdaterEngine
                                             if (DateTime.TryParse(e.GetListItemProperties()[f.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                                             out tempDate))
                                             {
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = (tempDate.AddMinutes(-fq.b3xyB())).ToShortDateString();
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = (tempDate.AddMinutes(-_destinationList.b3xyB())).ToShortDateString();
                                             }
                                             else
                                             {
                                                 // An unparseable or empty date is stored as
                                                 // DateTime.MinValue, so a rule compares against the
                                                 // minimum date rather than failing.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = DateTime.MinValue;
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = DateTime.MinValue;
                                             }
                                         }
                                         else if (f.GetFieldTypeName() == u.xq())
@@ -77,13 +77,13 @@ namespace ListUpdaterEngine
                                             {
                                                 // The text is parsed as a double in the current
                                                 // culture, so a fractional part is kept.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
                                             }
                                             else
                                             {
                                                 // An empty number is stored as 0, so a rule cannot
                                                 // tell an empty value from a real zero.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = 0;
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = 0;
                                             }
                                         }
                                         else if (f.GetFieldTypeName() == u.xr())
@@ -92,11 +92,11 @@ namespace ListUpdaterEngine
                                             {
                                                 // This is parsed with the current culture, so the
                                                 // decimal separator of the machine applies.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
                                             }
                                             else
                                             {
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = 0d;
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = 0d;
                                             }
                                         }
                                         else if (f.GetFieldTypeName() == u.xt())
@@ -108,24 +108,24 @@ namespace ListUpdaterEngine
                                                 // u.xv().
                                                 if (e.GetListItemProperties()[f.GetInternalName()].ToString() == u.vr())
                                                 {
-                                                    qFzLeZ[f.GetInternalName() + u.xp()] = u.xu();
+                                                    _metadataRuleRow[f.GetInternalName() + u.xp()] = u.xu();
                                                 }
                                                 else
                                                 {
-                                                    qFzLeZ[f.GetInternalName() + u.xp()] = u.xv();
+                                                    _metadataRuleRow[f.GetInternalName() + u.xp()] = u.xv();
                                                 }
                                             }
                                             else
                                             {
                                                 // An empty value becomes an empty string here, not a
                                                 // false value.
-                                                qFzLeZ[f.GetInternalName() + u.xp()] = "";
+                                                _metadataRuleRow[f.GetInternalName() + u.xp()] = "";
                                             }
                                         }
                                         else
                                         {
                                             // Other field types are copied as their text.
-                                            qFzLeZ[f.GetInternalName() + u.xp()] = e.GetListItemProperties()[f.GetInternalName()].ToString();
+                                            _metadataRuleRow[f.GetInternalName() + u.xp()] = e.GetListItemProperties()[f.GetInternalName()].ToString();
                                         }
                                     }
                                 }
@@ -162,13 +162,13 @@ namespace ListUpdaterEngine
                     // The table always holds at most this one row. Select therefore returns one
                     // row exactly when the current item meets the expression.
                     RuleConditionTable.Rows.Clear();
-                    if (qFzLeZ != null)
+                    if (_metadataRuleRow != null)
                     {
-                        RuleConditionTable.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(_metadataRuleRow);
                         // The row is marked unchanged after it is added to the table.
-                        qFzLeZ.AcceptChanges();
+                        _metadataRuleRow.AcceptChanges();
                     }
-                    if (ZLQ3L == u.º())
+                    if (_taskType == u.º())
                     {
                         // An action value of 0 is treated the same as UpdateAll.
                         if((gc == 0) || (gc == ItemActionOptions.UpdateAll))
@@ -262,14 +262,14 @@ namespace ListUpdaterEngine
                 try
                 {
                     RuleConditionTable.Rows.Clear();
-                    if (qFzLeZ != null)
+                    if (_metadataRuleRow != null)
                     {
-                        RuleConditionTable.Rows.Add(qFzLeZ);
-                        qFzLeZ.AcceptChanges();
+                        RuleConditionTable.Rows.Add(_metadataRuleRow);
+                        _metadataRuleRow.AcceptChanges();
                     }
                     // The delete rule is evaluated only in this mode. In any other mode the method
                     // returns ErrorOccurred.
-                    if (ZLQ3L == u.º())
+                    if (_taskType == u.º())
                     {
                         if (deleteRuleFilter != string.Empty)
                         {
@@ -307,9 +307,9 @@ namespace ListUpdaterEngine
 
             try
             {
-                if (fq != null)
+                if (_destinationList != null)
                 {
-                    foreach (RemoteSiteModel.RemoteListField item in fq.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField item in _destinationList.GetListFields())
                     {
                         try
                         {
@@ -373,10 +373,10 @@ namespace ListUpdaterEngine
             bool result = false;
             try
             {
-                // The folder path and the dn path are both built from the given log path by
+                // The folder path and the _taskRunUpdationPath path are both built from the given log path by
                 // appending fixed suffixes.
                 taskLogFolder = activityLogPath + u.wv();
-                dn = activityLogPath + u.ww();
+                _taskRunUpdationPath = activityLogPath + u.ww();
                 
                 if (!Directory.Exists(taskLogFolder))
                 {
@@ -394,13 +394,13 @@ namespace ListUpdaterEngine
                 // The file is overwritten, not appended, and written as UTF-16. The header has
                 // eight columns, in the same order as the values written in WriteItemResult and WriteFailureFileRow.
                 gj = new StreamWriter(taskLogFolder + u.wx(), false, Encoding.Unicode);
-                gj.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
-                            + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
+                gj.WriteLine((TextUtilities.FilterQuoter.sfiqp(u.wy()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.О()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.wz()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xa())
+                            + delimiter + TextUtilities.FilterQuoter.sfiqp(u.Ы()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xb()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.ts()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xc())));
                 gj.Flush();
 
                 gk = new StreamWriter(taskLogFolder + u.xd(), false, Encoding.Unicode);
-                gk.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
-                               + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
+                gk.WriteLine((TextUtilities.FilterQuoter.sfiqp(u.wy()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.О()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.wz()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xa())
+                               + delimiter + TextUtilities.FilterQuoter.sfiqp(u.Ы()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xb()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.ts()) + delimiter + TextUtilities.FilterQuoter.sfiqp(u.xc())));
                 gk.Flush();
 
                 // The problematic items file gets no header here. Its header depends on the row's
@@ -489,12 +489,12 @@ namespace ListUpdaterEngine
         {
             try
             {
-                // Only errors listed in fl.ErrorNumbers are counted, and only while
-                // fl.Metadata.CountAsError holds. Any other result restarts the count at this
+                // Only errors listed in _taskSettings.ErrorNumbers are counted, and only while
+                // _taskSettings.Metadata.CountAsError holds. Any other result restarts the count at this
                 // error.
-                if (fl.ErrorNumbers.Contains(ResultNumber))
+                if (_taskSettings.ErrorNumbers.Contains(ResultNumber))
                 {
-                    if (gr == ResultNumber && fl.Metadata.CountAsError)
+                    if (gr == ResultNumber && _taskSettings.Metadata.CountAsError)
                     {
                         sameErrorCount++;
                     }
@@ -589,9 +589,9 @@ namespace ListUpdaterEngine
 
                 if (gj != null)
                 {
-                    gj.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),  
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
+                    gj.WriteLine(u.wq(), Delimiter, TextUtilities.FilterQuoter.sfiqp(hb), TextUtilities.FilterQuoter.sfiqp(_actionDestination),
+                        TextUtilities.FilterQuoter.sfiqp(hd), TextUtilities.FilterQuoter.sfiqp(ResultNumber), TextUtilities.FilterQuoter.sfiqp(ResultRemarks),  
+                        TextUtilities.FilterQuoter.sfiqp(ha), TextUtilities.FilterQuoter.sfiqp(he), TextUtilities.FilterQuoter.sfiqp(hf));
                     gj.Flush();
 
                     // A negative result code or any message text counts as a failure. Such an item
@@ -641,9 +641,9 @@ namespace ListUpdaterEngine
 
                 if (gk != null)
                 {
-                    gk.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), 
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
+                    gk.WriteLine(u.wq(), Delimiter, TextUtilities.FilterQuoter.sfiqp(hb), TextUtilities.FilterQuoter.sfiqp(_actionDestination),
+                        TextUtilities.FilterQuoter.sfiqp(hd), TextUtilities.FilterQuoter.sfiqp(ResultNumber), TextUtilities.FilterQuoter.sfiqp(ResultRemarks), 
+                        TextUtilities.FilterQuoter.sfiqp(ha), TextUtilities.FilterQuoter.sfiqp(he), TextUtilities.FilterQuoter.sfiqp(hf));
                     gk.Flush();
                 }
             }
@@ -677,20 +677,20 @@ namespace ListUpdaterEngine
                     {
                         foreach (DataColumn dc in dr.Table.Columns)
                         {
-                            gl.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(dc.ColumnName) + Delimiter);
+                            gl.Write(TextUtilities.FilterQuoter.sfiqp(dc.ColumnName) + Delimiter);
                         }
-                        gl.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()));
+                        gl.WriteLine(TextUtilities.FilterQuoter.sfiqp(u.Ы()));
 
                         gn = false;
                     }
 
                     foreach (DataColumn dc in dr.Table.Columns)
                     {
-                        gl.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(dr[dc]) + Delimiter);
+                        gl.Write(TextUtilities.FilterQuoter.sfiqp(dr[dc]) + Delimiter);
                     }
 
                     // The exception message fills the last column, under the u.Ы() header.
-                    gl.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(exceptionMsg));
+                    gl.WriteLine(TextUtilities.FilterQuoter.sfiqp(exceptionMsg));
                     gl.Flush();
                 }
             }
@@ -729,20 +729,20 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Calculate percentage of the progress done and report it.
         /// </summary>
-        private void eaBt()
+        private void UpdateImportProcessUI()
         {
             string activity = "";
             try
             {
-                if (hr)
+                if (_canIncludeInOverallProgress)
                 {
                     // Overall progress equals the completed share plus this step's percentage
-                    // divided by hq. For example, with percentPerStep 2, hp 25, currentStepPercent 50 and hq 4, the
+                    // divided by _importSourceCount. For example, with percentPerStep 2, _importSourceIndex 25, currentStepPercent 50 and _importSourceCount 4, the
                     // result is 62.5, which is reported as 62.
-                    progressPercentage = percentPerStep * hp + (currentStepPercent / (double)hq);
+                    progressPercentage = percentPerStep * _importSourceIndex + (currentStepPercent / (double)_importSourceCount);
                 }
-                activity = XPmaEZ;
-                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, currentStepPercent, (int)progressPercentage);
+                activity = _actionSource;
+                _eventSource.OnTaskRunnerStatusUpdate(_actionName, activity, _actionDestination, currentStepPercent, (int)progressPercentage);
             }
             catch (Exception ex)
             {
@@ -767,13 +767,13 @@ namespace ListUpdaterEngine
                     if (typeof(RemoteSiteModel.LibraryFolder).Equals(e.GetType()))
                     {
                         RemoteSiteModel.LibraryFolder sitem = e as RemoteSiteModel.LibraryFolder;
-                        // The library's own root item takes its location, name and hd from fq
+                        // The library's own root item takes its location, name and hd from _destinationList
                         // instead of from item values.
-                        if (sitem.Equals(fq.GetRootFolder()))
+                        if (sitem.Equals(_destinationList.GetRootFolder()))
                         {
-                            he = fq.GetWeb().GetObjectUrl();
-                            hf = fq.BYp5WZ();
-                            hd = fq.GetObjectVersion().ToString();
+                            he = _destinationList.GetWeb().GetObjectUrl();
+                            hf = _destinationList.BYp5WZ();
+                            hd = _destinationList.GetObjectVersion().ToString();
                         }
                         else
                         {
@@ -793,9 +793,9 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    else if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(e.GetType()))
+                    else if (typeof(RemoteSiteModel.DocumentRecord).Equals(e.GetType()))
                     {
-                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a ditem = e as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+                        RemoteSiteModel.DocumentRecord ditem = e as RemoteSiteModel.DocumentRecord;
 
                         he = ditem.__nd8854e557838932bfe799d76().GetFullUrl();
 
@@ -810,9 +810,9 @@ namespace ListUpdaterEngine
                         }
 
                     }
-                    else if (typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(e.GetType()))
+                    else if (typeof(RemoteSiteModel.ExportItem).Equals(e.GetType()))
                     {
-                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b oitem = e as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                        RemoteSiteModel.ExportItem oitem = e as RemoteSiteModel.ExportItem;
 
                         he = oitem.__nd8854e557838932bfe799d76().GetFullUrl();
 
@@ -903,7 +903,7 @@ namespace ListUpdaterEngine
                                 // escaped, so the update keeps the current definition and only
                                 // changes the listed values.
                                 batch.Append((attribute.Name + u.vy()
-                                    + TextUtilities.__nf9f807550aebec68990221df.Quotes(attribute.Value) + u.vz()));
+                                    + TextUtilities.FilterQuoter.Quotes(attribute.Value) + u.vz()));
                             }
 
                             batch.Append(u.wa());
@@ -974,7 +974,7 @@ namespace ListUpdaterEngine
             hb = DateTime.Now;
             hc = u.vr();
 
-            gz = sourceString;
+            _actionDestination = sourceString;
             hd = "";
 
             ResultRemarks = "";
@@ -1011,7 +1011,7 @@ namespace ListUpdaterEngine
                         e.__ne8c9393ff2519c6b3e0ef511(), e.rlHaW(), e.__n1c5b1d8e326d96069b1abf1a(), e.__n44743630dc4ac83e8f128480().ToString(), e.gZyGOZ(), awl);
 
                     bool isfirstItem = true;
-                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 rc in e.GetContentTypes())
+                    foreach (RemoteSiteModel.ContentTypeInfo rc in e.GetContentTypes())
                     {
                         // Only the first content type in the library's order is passed true.
                         lOsF0Z.AddContentTypeRow(librowItem, rc.__ne4a280d20f0fb19bff4121a7, isfirstItem);
@@ -1062,14 +1062,14 @@ namespace ListUpdaterEngine
                     // The library row is added only together with a new pair.
                     lu(e);
 
-                    if (fp != null)
+                    if (_listCache != null)
                     {
-                        foreach (DataColumn item in fp.FieldsByColumn.Keys)
+                        foreach (DataColumn item in _listCache.FieldsByColumn.Keys)
                         {
                             RemoteSiteModel.RemoteListField cabitem = null;
                             try
                             {
-                                cabitem = fp.FieldsByColumn[item];
+                                cabitem = _listCache.FieldsByColumn[item];
                                 if (cabitem != null)
                                 {
                                     _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.GetFieldTypeName(), true, cabitem.IsValueRequired(), 1);
@@ -1083,7 +1083,7 @@ namespace ListUpdaterEngine
                                         continue;
                                     }
 
-                                    // This logs a failed rule item and overwrites ResultNumber, gz, hd,
+                                    // This logs a failed rule item and overwrites ResultNumber, _actionDestination, hd,
                                     // ha and ResultRemarks for the current item.
                                     A0qkz(e.GetFullUrl(), item.ColumnName, "");
                                     _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);
@@ -1112,11 +1112,11 @@ namespace ListUpdaterEngine
                     exLibRow.Remarks = ha;
                     exLibRow.AcceptChanges();
 
-                    if (fp != null)
+                    if (_listCache != null)
                     {
                         // External content types are added on every call, including when the pair
                         // already existed.
-                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in fp.ContentTypeSources)
+                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in _listCache.ContentTypeSources)
                         {
                             gv.AddExternalContentTypeRow(exLibRow, cts.Key, (int)cts.Value);
                         }

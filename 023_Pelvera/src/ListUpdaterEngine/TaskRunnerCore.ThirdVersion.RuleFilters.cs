@@ -20,8 +20,8 @@ namespace ListUpdaterEngine
             {
                 // Either flag turns on the whole import-condition path. The row setters check the
                 // same pair.
-                this.ge = this.fl.UpdateRuleSettings.ApplyImportCondition;
-                this.ZISES = this.fl.DeleteRuleSettings.ApplyImportCondition;
+                this.ge = this._taskSettings.UpdateRuleSettings.ApplyImportCondition;
+                this.ZISES = this._taskSettings.DeleteRuleSettings.ApplyImportCondition;
 
                 if (this.ge || this.ZISES)
                 {
@@ -56,8 +56,8 @@ namespace ListUpdaterEngine
 
                     try
                     {
-                        List<UpdateRules> updateRules = this.fl.metadataRules;
-                        List<DeleteRules> deleteRules = this.fl.deleteRules;
+                        List<UpdateRules> updateRules = this._taskSettings.metadataRules;
+                        List<DeleteRules> deleteRules = this._taskSettings.deleteRules;
 
                         // A null or empty rule list leaves the filter for that action unset.
                         // When both are present, the update result is kept and combined with
@@ -133,13 +133,13 @@ namespace ListUpdaterEngine
                         }
                         // The built expression is written back onto the rule object, so later
                         // passes see a filled InternalRule and take the first branch instead.
-                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                         filter.Append(updateRules.InternalRule + u.vz());
                     }
 
                     // This runs on every pass, so gf also stays false whenever the folder content
                     // type option is DoNotShowContentType.
-                    this.gf = this.gf && fl.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
+                    this.gf = this.gf && _taskSettings.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
                     // gg is rewritten on every pass with the filter built so far. After the loop
                     // it holds the full expression. After an exception it holds only the rules
                     // that completed.
@@ -177,7 +177,7 @@ namespace ListUpdaterEngine
                             this.gf = false;
                         }
                     }
-                    this.gf = this.gf && fl.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
+                    this.gf = this.gf && _taskSettings.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
                     // The delete expression is kept in deleteRuleFilter, apart from the update expression in
                     // gg.
                     this.deleteRuleFilter = filter.ToString().Trim();
@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
             {
                 if (this.RuleConditionTable != null)
                 {
-                    foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                     {
                         if (field.q4CKF() && field.GetInternalName() != u.xn() && !this.RuleConditionTable.Columns.Contains(field.GetInternalName() + u.xp()))
                         {
@@ -231,7 +231,7 @@ namespace ListUpdaterEngine
             try
             {
                 this.umLokZ = true;
-                List<UpdateRules> updateRules = this.fl.metadataRules;
+                List<UpdateRules> updateRules = this._taskSettings.metadataRules;
                 foreach (UpdateRules rule in updateRules)
                 {
                     if (rule.SubRules != null)
@@ -240,7 +240,7 @@ namespace ListUpdaterEngine
                         // already carry an expression are appended to the filter unchanged.
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                             {
                                 // Matching is by display name. The first field that matches is
                                 // used, and the break below ends the search.
@@ -265,22 +265,22 @@ namespace ListUpdaterEngine
                                             // the start, or at both ends, depending on the
                                             // operator. All three use the same comparison text,
                                             // u.zk().
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value + u.to());
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(subRules.Value + u.to());
                                         }
                                         else if (subRules.Operator == u.zl())
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value);
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(u.to() + subRules.Value);
                                         }
                                         else if (subRules.Operator == u.zm())
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value + u.to());
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(u.to() + subRules.Value + u.to());
                                         }
                                         else if (subRules.Operator == u.zn())
                                         {
                                             // This builds three alternatives in one group, each
                                             // testing the same column against a differently
                                             // wrapped value.
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.Quotes(u.to() + subRules.Value + u.to()) + u.zt();
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + TextUtilities.FilterQuoter.Quotes(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + TextUtilities.FilterQuoter.Quotes(u.to() + subRules.Value + u.to()) + u.zt();
                                         }
                                         else if (field.GetFieldTypeName() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
                                         {
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                                         }
                                         else
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRules.Value);
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + TextUtilities.FilterQuoter.Quotes(subRules.Value);
                                         }
                                     }
                                     else
@@ -485,12 +485,12 @@ namespace ListUpdaterEngine
             try
             {
                 this.qyHdm = false;
-                if (this.qFzLeZ != null)
+                if (this._metadataRuleRow != null)
                 {
                     // The row came from NewRow and was never added, so Delete only discards it.
                     // Setting it to null makes the next setter create a fresh row.
-                    this.qFzLeZ.Delete();
-                    this.qFzLeZ = null;
+                    this._metadataRuleRow.Delete();
+                    this._metadataRuleRow = null;
                 }
                 if (this.RuleConditionTable != null)
                 {
@@ -523,7 +523,7 @@ namespace ListUpdaterEngine
                     {
                         if (dateRule.nq)
                         {
-                            string createdToken = u.yr() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateRule.np);
+                            string createdToken = u.yr() + TextUtilities.FilterQuoter.Quotes(dateRule.np);
                             if (expression.Contains(createdToken))
                             {
                                 DateTime CreatedDate = DateTime.Now;
@@ -543,7 +543,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            string modifiedToken = u.yt() + TextUtilities.__nf9f807550aebec68990221df.Quotes(dateRule.np);
+                            string modifiedToken = u.yt() + TextUtilities.FilterQuoter.Quotes(dateRule.np);
                             if (expression.Contains(modifiedToken))
                             {
                                 DateTime ModifiedDate = DateTime.Now;
@@ -577,8 +577,8 @@ namespace ListUpdaterEngine
                 {
                     if (this.RuleConditionTable != null)
                     {
-                        if (this.qFzLeZ == null)
-                            this.qFzLeZ = this.RuleConditionTable.NewRow();
+                        if (this._metadataRuleRow == null)
+                            this._metadataRuleRow = this.RuleConditionTable.NewRow();
 
                         if (dr != null)
                         {
@@ -587,7 +587,7 @@ namespace ListUpdaterEngine
                             // was cloned from ImportedMetadataTable, so the imported columns come first and in the
                             // same order. The file-property and custom columns after them are left
                             // as they were.
-                            this.qFzLeZ.ItemArray = itemArray;
+                            this._metadataRuleRow.ItemArray = itemArray;
                         }
                     }
                 }
@@ -609,53 +609,53 @@ namespace ListUpdaterEngine
                 {
                     if (this.RuleConditionTable != null)
                     {
-                        if (this.qFzLeZ == null)
+                        if (this._metadataRuleRow == null)
                         {
-                            this.qFzLeZ = this.RuleConditionTable.NewRow();
+                            this._metadataRuleRow = this.RuleConditionTable.NewRow();
                         }
 
-                        // Both dates are moved back by the offset in minutes from fq.b3xyB(). For
+                        // Both dates are moved back by the offset in minutes from _destinationList.b3xyB(). For
                         // example, an offset of 60 turns 10:30 into 9:30.
-                        new_createddate = createddate.AddMinutes(-fq.b3xyB());
-                        new_modifiedddate =  modifieddate.AddMinutes(-fq.b3xyB());
+                        new_createddate = createddate.AddMinutes(-_destinationList.b3xyB());
+                        new_modifiedddate =  modifieddate.AddMinutes(-_destinationList.b3xyB());
 
                         // These columns get only the date part. The short date string is converted
                         // back to a DateTime at midnight when stored.
-                        qFzLeZ[u.ya()] = new_createddate.ToShortDateString();
-                        qFzLeZ[u.yb()] = new_modifiedddate.ToShortDateString();
+                        _metadataRuleRow[u.ya()] = new_createddate.ToShortDateString();
+                        _metadataRuleRow[u.yb()] = new_modifiedddate.ToShortDateString();
 
                         // With no author, the full date-time columns are set to DateTime.MinValue
                         // and not the real dates.
                         if (string.IsNullOrEmpty(createdBy))
                         {
-                            qFzLeZ[u.yc()] = DateTime.MinValue.ToString(u.yd());
-                            qFzLeZ[u.ye()] = DateTime.MinValue.ToString(u.yd());
+                            _metadataRuleRow[u.yc()] = DateTime.MinValue.ToString(u.yd());
+                            _metadataRuleRow[u.ye()] = DateTime.MinValue.ToString(u.yd());
                         }
                         else
                         {
-                            qFzLeZ[u.yc()] = new_createddate.ToString(u.yd());
-                            qFzLeZ[u.ye()] = new_modifiedddate.ToString(u.yd());
+                            _metadataRuleRow[u.yc()] = new_createddate.ToString(u.yd());
+                            _metadataRuleRow[u.ye()] = new_modifiedddate.ToString(u.yd());
                         }
 
                         // The size is stored as the result of kn, not the raw byte count.
-                        qFzLeZ[u.yf()] = kn(fileSize);
+                        _metadataRuleRow[u.yf()] = kn(fileSize);
                         // Both author columns are cleared first, so only the one picked by flag
                         // holds createdBy and the other stays empty.
-                        qFzLeZ[u.yg()] = string.Empty;
-                        qFzLeZ[u.yh()] = string.Empty;
+                        _metadataRuleRow[u.yg()] = string.Empty;
+                        _metadataRuleRow[u.yh()] = string.Empty;
 
                         if (flag)
-                            qFzLeZ[u.yh()] = createdBy;
+                            _metadataRuleRow[u.yh()] = createdBy;
                         else
-                            qFzLeZ[u.yg()] = createdBy;
+                            _metadataRuleRow[u.yg()] = createdBy;
 
-                        qFzLeZ[u.yj()] = internalurl;
-                        qFzLeZ[u.ym()] = externalUrl;
-                        qFzLeZ[u.yl()] = fileName;
-                        qFzLeZ[u.yn()] = title;
-                        qFzLeZ[u.yi()] = modifiedBy;
-                        qFzLeZ[u.yo()] = documentversion;
-                        qFzLeZ[u.yk()] = documentrelativerurl;
+                        _metadataRuleRow[u.yj()] = internalurl;
+                        _metadataRuleRow[u.ym()] = externalUrl;
+                        _metadataRuleRow[u.yl()] = fileName;
+                        _metadataRuleRow[u.yn()] = title;
+                        _metadataRuleRow[u.yi()] = modifiedBy;
+                        _metadataRuleRow[u.yo()] = documentversion;
+                        _metadataRuleRow[u.yk()] = documentrelativerurl;
                     }
                 }
                 catch (Exception ex)
@@ -670,7 +670,7 @@ namespace ListUpdaterEngine
         /// column types chosen in AddCustomFieldColumns. This overload and the one below hold the
         /// same logic for two item types.
         /// </summary>
-        private void SetFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
+        private void SetFieldValues(RemoteSiteModel.DocumentRecord item)
         {
             DateTime dateTime = DateTime.MinValue;
 
@@ -680,12 +680,12 @@ namespace ListUpdaterEngine
                 {
                     if (this.RuleConditionTable != null)
                     {
-                        if (this.qFzLeZ == null)
+                        if (this._metadataRuleRow == null)
                         {
-                            this.qFzLeZ = this.RuleConditionTable.NewRow();
+                            this._metadataRuleRow = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
@@ -695,13 +695,13 @@ namespace ListUpdaterEngine
                                     {
                                         // The date is parsed as UTC and moved back by the same
                                         // minute offset as the file dates, then kept as date only.
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
                                     {
                                         // A date that does not parse is stored as
                                         // DateTime.MinValue and not left empty.
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
                                 else if (field.GetFieldTypeName() == u.xq())
@@ -709,18 +709,18 @@ namespace ListUpdaterEngine
                                     // The value is parsed as double, so a fractional part is
                                     // kept. An empty value stores 0.
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = 0;
                                 }
                                 else if (field.GetFieldTypeName() == u.xr())
                                 {
                                     // double.Parse uses the current culture. An empty value stores
                                     // 0.0.
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = 0.0;
                                 }
                                 else if (field.GetFieldTypeName() == u.xt())
                                 {
@@ -729,15 +729,15 @@ namespace ListUpdaterEngine
                                         // Only an exact match with u.vr() maps to u.xu(). Every
                                         // other non-empty value maps to u.xv().
                                         if (item.GetListItemProperties()[field.GetInternalName()].ToString() == u.vr())
-                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xu();
+                                            this._metadataRuleRow[field.GetInternalName() + u.xp()] = u.xu();
                                         else
-                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xv();
+                                            this._metadataRuleRow[field.GetInternalName() + u.xp()] = u.xv();
                                     }
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = "";
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = "";
                                 }
                                 else
-                                    this.qFzLeZ[field.GetInternalName() + u.xp()] = item.GetListItemProperties()[field.GetInternalName()].ToString();
+                                    this._metadataRuleRow[field.GetInternalName() + u.xp()] = item.GetListItemProperties()[field.GetInternalName()].ToString();
                             }
                         }
                     }
@@ -763,12 +763,12 @@ namespace ListUpdaterEngine
                 {
                     if (this.RuleConditionTable != null)
                     {
-                        if (this.qFzLeZ == null)
+                        if (this._metadataRuleRow == null)
                         {
-                            this.qFzLeZ = this.RuleConditionTable.NewRow();
+                            this._metadataRuleRow = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField field in _destinationList.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
@@ -777,42 +777,42 @@ namespace ListUpdaterEngine
                                     if (DateTime.TryParse(item.GetListItemProperties()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
                                         // Same offset and date-only rule as the other overload.
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-_destinationList.b3xyB()).ToShortDateString();
                                     }
                                     else
                                     {
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
                                 else if (field.GetFieldTypeName() == u.xq())
                                 {
                                     // Same rule: the value is parsed as double.
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = 0;
                                 }
                                 else if (field.GetFieldTypeName() == u.xr())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = 0.0;
                                 }
                                 else if (field.GetFieldTypeName() == u.xt())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
                                     {
                                         if (item.GetListItemProperties()[field.GetInternalName()].ToString() == u.vr())
-                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xu();
+                                            this._metadataRuleRow[field.GetInternalName() + u.xp()] = u.xu();
                                         else
-                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xv();
+                                            this._metadataRuleRow[field.GetInternalName() + u.xp()] = u.xv();
                                     }
                                     else
-                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = "";
+                                        this._metadataRuleRow[field.GetInternalName() + u.xp()] = "";
                                 }
                                 else
-                                    this.qFzLeZ[field.GetInternalName() + u.xp()] = item.GetListItemProperties()[field.GetInternalName()].ToString();
+                                    this._metadataRuleRow[field.GetInternalName() + u.xp()] = item.GetListItemProperties()[field.GetInternalName()].ToString();
                             }
                         }
                     }

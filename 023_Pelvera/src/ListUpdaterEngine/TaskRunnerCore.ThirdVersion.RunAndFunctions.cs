@@ -33,7 +33,7 @@ namespace ListUpdaterEngine
 
                 dr = _folderMetadataTable.NewRow();
 
-                foreach (FolderMetadata folderColumn in fl.FolderMetadataColumns)
+                foreach (FolderMetadata folderColumn in _taskSettings.FolderMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = folderColumn.ColumnName;
@@ -43,21 +43,21 @@ namespace ListUpdaterEngine
                 }
                 // The value row is added only when columns exist, so a table with no columns has
                 // no rows.
-                if (fl.FolderMetadataColumns != null && fl.FolderMetadataColumns.Count > 0)
+                if (_taskSettings.FolderMetadataColumns != null && _taskSettings.FolderMetadataColumns.Count > 0)
                 {
                     _folderMetadataTable.Rows.Add(dr);
                 }
 
 
                 dr = _fileMetadataTable.NewRow();
-                foreach (FileMetadata fileColumn in fl.FileMetadataColumns)
+                foreach (FileMetadata fileColumn in _taskSettings.FileMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = fileColumn.ColumnName;
                     _fileMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = fileColumn.Value;
                 }
-                if (fl.FileMetadataColumns != null && fl.FileMetadataColumns.Count > 0)
+                if (_taskSettings.FileMetadataColumns != null && _taskSettings.FileMetadataColumns.Count > 0)
                 {
                     _fileMetadataTable.Rows.Add(dr);
 
@@ -90,14 +90,14 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Reads the batch sheet into hq and sets the status text fu. Returns true only on a
+        /// Reads the batch sheet into _importSourceCount and sets the status text fu. Returns true only on a
         /// successful read.
         /// </summary>
         private bool LoadBatchItems()
         {
             try
             {
-                if (fl.UpdateItems.ry(fl.BatchOptions.BatchFileName, fl.BatchOptions.BatchSheetName, out hq))
+                if (_taskSettings.UpdateItems.ry(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out _importSourceCount))
                 {
 
                     fu = u.xv();
@@ -123,7 +123,7 @@ namespace ListUpdaterEngine
                   ex.Message);
                 // A missing batch file gets its own status text. Other read errors show the
                 // exception message.
-                if (!File.Exists(fl.BatchOptions.BatchFileName))
+                if (!File.Exists(_taskSettings.BatchOptions.BatchFileName))
                 {
                     fu = u.ada();
                 }
@@ -142,7 +142,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return fs != null && fs.axc;
+                return _x64updater != null && _x64updater.axc;
             }
         }
 
@@ -161,8 +161,8 @@ namespace ListUpdaterEngine
             try
             {
                 site = processor.ConnectToWeb(listUrl, ref errorMessage);
-                site.xv51Z(fl.Metadata.AllowFillInSettings);
-                listObject = site.wcqjtZ(listUrl);
+                site.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
+                listObject = site.GetList(listUrl);
 
                 if (listObject != null)
                 {
@@ -171,10 +171,10 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            listObject.xv51Z(fl.Metadata.AllowFillInSettings);
-                            __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489 bvc = new __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489();
-                            listObject.SetDefaultTaxonomyFetchCount(bvc.YI8x8Z());
-                            awk = bvc.__n75f75c089f39007b2e097d60();
+                            listObject.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
+                            __nd696e69bc17857f94b8e2375.TaskManager bvc = new __nd696e69bc17857f94b8e2375.TaskManager();
+                            listObject.SetDefaultTaxonomyFetchCount(bvc.MaxTaxonomyRetrieveCount());
+                            UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = bvc.UseDistinuguisedNameForSecurityDistributionGroupInSP2010();
                         }
                         catch (System.Exception ex)
                         {
@@ -183,28 +183,28 @@ namespace ListUpdaterEngine
                                u.ҝ(),
                                u.act(), listUrl, site.GetObjectUrl(), ex.Message);
                             // If the batch setting cannot be applied, the list falls back to 100
-                            // and awk is forced to true, so processing can continue.
+                            // and UseDistinuguisedNameForSecurityDistributionGroupInSP2010 is forced to true, so processing can continue.
                             listObject.SetDefaultTaxonomyFetchCount(100);
-                            awk = true;
+                            UseDistinuguisedNameForSecurityDistributionGroupInSP2010 = true;
                         }
 
                         try
                         {
                             // The previous reader is disposed before it is replaced, so only one
-                            // is ever held. If construction fails, fs stays null and
+                            // is ever held. If construction fails, _x64updater stays null and
                             // IsListReaderReady reports false.
-                            if (fs != null)
+                            if (_x64updater != null)
                             {
-                                fs.Dispose();
-                                fs = null;
+                                _x64updater.Dispose();
+                                _x64updater = null;
                             }
 
-                            fs = new b.rEaQf(site.GetObjectUrl(), processor);
+                            _x64updater = new b.SPMetadataRemoteUpdater(site.GetObjectUrl(), processor);
 
                         }
                         catch (System.Exception ex)
                         {
-                            fs = null;
+                            _x64updater = null;
                             ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                  u.ui(),
                                  u.acu(),
@@ -221,11 +221,11 @@ namespace ListUpdaterEngine
 
                     // The list parses dates with the lookup date format, then u.vz(), then the
                     // time format.
-                    listObject.__n9d60999e0873437f81ae32ae(fl.Lookup.DateFormat + u.vz() + fl.Lookup.TimeFormat);
+                    listObject.__n9d60999e0873437f81ae32ae(_taskSettings.Lookup.DateFormat + u.vz() + _taskSettings.Lookup.TimeFormat);
                     
                     // Any item processor from an earlier list is dropped. PrepareItemProcessor
                     // builds a new one for this list.
-                    if (fp != null) { fp.Dispose(); fp = null; }
+                    if (_listCache != null) { _listCache.Dispose(); _listCache = null; }
 
 
                     return listObject;
@@ -271,20 +271,20 @@ namespace ListUpdaterEngine
         }
         /// <summary>
         /// Collects the trimmed, distinct destination columns for files and folders, skipping those
-        /// ending in u.to(). It then builds a fresh processor and runs it. Nothing happens while fq
+        /// ending in u.to(). It then builds a fresh processor and runs it. Nothing happens while _destinationList
         /// is null.
         /// </summary>
         private void PrepareItemProcessor()
         {
 
            
-            if (this.fq != null)
+            if (this._destinationList != null)
             {
 
-                if (fp != null)
+                if (_listCache != null)
                 {
-                    fp.Dispose();
-                    fp = null;
+                    _listCache.Dispose();
+                    _listCache = null;
                 }
                 this.fn = new System.Collections.Generic.List<string>();
                 this.HCi25 = new System.Collections.Generic.List<string>();
@@ -329,8 +329,8 @@ namespace ListUpdaterEngine
                     }
 
                 }
-                fp = new eVnf1Z(
-                    this.fq, this.fl,
+                _listCache = new eVnf1Z(
+                    this._destinationList, this._taskSettings,
                      this.fm, this.fn, this.HCi25, DHnxq, verifySystemUserUpdate);
                 // The flag is cleared after the processor exists and before items run.
                 // ProcessItems depends on that fresh state.
@@ -383,19 +383,19 @@ namespace ListUpdaterEngine
 
             try
             {
-                if (fp != null)
+                if (_listCache != null)
                 {
 
                     // Each item has its own try block, so one failing item is logged and the rest
                     // still run.
-                    foreach (RemoteSiteModel.RemoteListField item in fp.awg)
+                    foreach (RemoteSiteModel.RemoteListField item in _listCache.awg)
                         try
                         {
-                            gy = u.acp();
-                            XPmaEZ = item.GetDisplayName();
-                            gz = dn;
-                            eaBt();
-                            item.__n29c2943c8ef53aa50dfb40b3(dn);
+                            _actionName = u.acp();
+                            _actionSource = item.GetDisplayName();
+                            _actionDestination = _taskRunUpdationPath;
+                            UpdateImportProcessUI();
+                            item.LocalCacheAllData(_taskRunUpdationPath);
                         }
 
                         catch (System.Exception ex)
@@ -403,13 +403,13 @@ namespace ListUpdaterEngine
                             ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                u.ut(),
                                u.acq(),
-                               item.BYp5WZ(), fq.GetFullUrl(), ex.Message);
+                               item.BYp5WZ(), _destinationList.GetFullUrl(), ex.Message);
                         }
                     // After all items are handled, the collected results are passed to the
                     // processor, but only when _referenceField reports it has any.
                     if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
-                        fp.cr(_referenceField);
+                        _listCache.cr(_referenceField);
                     }
 
                 }
@@ -854,9 +854,9 @@ namespace ListUpdaterEngine
                 string value = functionRow[u.abn()].ToString();
                 string dateFormat = string.Empty;
 
-                if (fl != null)
+                if (_taskSettings != null)
                 {
-                    dateFormat = fl.Lookup.DateFormat;
+                    dateFormat = _taskSettings.Lookup.DateFormat;
 
                 }
                 if (value != null && value.Contains(u.abo()))
@@ -885,9 +885,9 @@ namespace ListUpdaterEngine
                 string monthFormat = functionRow[u.abq()].ToString();
                 string dateFormat = string.Empty;
 
-                if (fl != null)
+                if (_taskSettings != null)
                 {
-                    dateFormat = fl.Lookup.DateFormat;
+                    dateFormat = _taskSettings.Lookup.DateFormat;
                 }
 
                 string month = string.Empty;
@@ -1003,7 +1003,7 @@ namespace ListUpdaterEngine
                 DateTime secondDate = DateTime.Now;
                 string firstValue = functionRow[u.abn()].ToString();
                 string secondValue = functionRow[u.abq()].ToString();
-                string dateFormat = fl.Lookup.DateFormat;
+                string dateFormat = _taskSettings.Lookup.DateFormat;
 
                 // A field without a column reference is parsed as a date here. Column references
                 // are read and parsed below.
@@ -1212,7 +1212,7 @@ namespace ListUpdaterEngine
             {
                 // Version suppression applies only under the update-version policy, and only when
                 // the file options request it.
-                return this.gc == VersioningPolicyOptions.UpdateVersion && this.fl.FileOptions.VersionSuppressRequired;
+                return this.gc == VersioningPolicyOptions.UpdateVersion && this._taskSettings.FileOptions.VersionSuppressRequired;
             }
         }
 

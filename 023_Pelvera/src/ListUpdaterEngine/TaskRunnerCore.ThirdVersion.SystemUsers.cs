@@ -6,8 +6,8 @@ namespace ListUpdaterEngine {
     
     /// <summary>
     /// Decides the created-by and modified-by users for the current migrated file. Settings come
-    /// from fl.Metadata, fallback settings come from dv, and the mapping templates come from
-    /// fl.Lookup. The resolved names and lookup results are kept in eKgRG/er (created by) and et/es
+    /// from _taskSettings.Metadata, fallback settings come from dv, and the mapping templates come from
+    /// _taskSettings.Lookup. The resolved names and lookup results are kept in eKgRG/er (created by) and et/es
     /// (modified by).
     /// </summary>
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct {
@@ -17,7 +17,7 @@ namespace ListUpdaterEngine {
         /// nothing to the item and does not log the created-by or modified-by error text. The
         /// overload below is the one that sets the fields.
         /// </summary>
-        private void UpdateSystemUsers(RemoteSiteModel.__n39ffb7a14bf91d51421f087a e) {
+        private void UpdateSystemUsers(RemoteSiteModel.DocumentRecord e) {
             string preCheckMessage = "";
             // Any text from jv(true) means the pre-check failed. In that case no user is resolved,
             // and the message is logged in the else branch instead.
@@ -27,42 +27,42 @@ namespace ListUpdaterEngine {
             this.eg = false;
             string createdByUser = "";
             if ((preCheckMessage == "")) {
-                if (this.fl.Metadata.ImportFileCreatedBy) {
+                if (this._taskSettings.Metadata.ImportFileCreatedBy) {
                     string createdByError = "";
-                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions createdByOption = this.fl.Metadata.FileCreatedByOptions;
+                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions createdByOption = this._taskSettings.Metadata.FileCreatedByOptions;
                     switch (createdByOption) {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.eKgRG = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
-                            this.eKgRG = this.fl.Metadata.FileCreatedBy;
+                            this.eKgRG = this._taskSettings.Metadata.FileCreatedBy;
                             // A lookup result equal to u.ahc() counts as "user not found" in this
                             // overload. The overload below treats any result of zero or less as
                             // not found.
-                            this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.er == u.ahc())) {
                                 createdByError = (u.ajv() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
+                                            + TextUtilities.FilterQuoter.Quotes(this.eKgRG));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             // When fe is null, nothing runs here. There is no lookup and no error,
                             // and eKgRG keeps whatever value it already held.
                             if ((this.fe != null)) {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileCreatedBy)) {
-                                    this.eKgRG = this.fe[this.fl.Metadata.FileCreatedBy].ToString();
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileCreatedBy)) {
+                                    this.eKgRG = this.fe[this._taskSettings.Metadata.FileCreatedBy].ToString();
                                 }
                                 else {
                                     // A missing column does not stop the lookup on the next line.
                                     // That lookup uses whatever eKgRG already holds, and if it
                                     // fails, its error replaces this message.
                                     createdByError = (u.aaq() 
-                                                + (this.fl.Metadata.FileCreatedBy + u.aar()));
+                                                + (this._taskSettings.Metadata.FileCreatedBy + u.aar()));
                                 }
-                                this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
+                                                + TextUtilities.FilterQuoter.Quotes(this.eKgRG));
                                 }
                             }
                             break;
@@ -70,23 +70,23 @@ namespace ListUpdaterEngine {
                             // MigrationUser has no case for created by, so choosing it ends up
                             // here as an error.
                             createdByError = (u.ajw() 
-                                        + (this.fl.Metadata.FileCreatedByOptions.ToString() + u.ajx()));
+                                        + (this._taskSettings.Metadata.FileCreatedByOptions.ToString() + u.ajx()));
                             break;
                     }
                     // The originally resolved name is captured before any fallback. The user and
                     // domain mappings match against this name, not against the alternate user.
                     createdByUser = this.eKgRG;
-                    // The fallbacks run only when resolution failed, dv is present and ZLQ3L
+                    // The fallbacks run only when resolution failed, dv is present and _taskType
                     // equals u.ua(). Otherwise the error stays as it is.
-                    if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
+                    if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         // An alternate setting equal to u.aiv() (case-insensitive) means no
                         // alternate is configured. The alternate lookup is skipped and u.ajl() is
                         // appended instead.
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.er = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.er == u.ahc())) {
                                 createdByError = (u.ajy() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
+                                            + TextUtilities.FilterQuoter.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
                             }
                             // When the alternate user resolves, the error becomes an informational
                             // note naming that user. Setting eg to true keeps both mappings from
@@ -104,7 +104,7 @@ namespace ListUpdaterEngine {
                         if ((!string.IsNullOrEmpty(createdByError) && (this.eg == false))) {
                             // The user mapping is tried only while an error remains and the
                             // alternate user was not used.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             List<Pelvera.DocKIT.Controls.MappingUsers> lstMappingUser = this.dx.PermissionsMapping.UsersList;
                             string destinationUserName = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers user in lstMappingUser) {
@@ -117,10 +117,10 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.er = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(destinationUserName));
+                                                + TextUtilities.FilterQuoter.Quotes(destinationUserName));
                                 }
                                 else {
                                     createdByError = "";
@@ -130,10 +130,10 @@ namespace ListUpdaterEngine {
                         if ((!string.IsNullOrEmpty(createdByError) && (this.eg == false))) {
                             // The domain mapping is the last fallback and runs under the same
                             // condition as the user mapping.
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             // GetDomainName and umsqI split the original name into the parts that are
                             // matched and rebuilt below.
                             string actualDomainValue = objCreatedBy.GetDomainName(createdByUser);
@@ -163,47 +163,47 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.er = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(DestinationDomain));
+                                                + TextUtilities.FilterQuoter.Quotes(DestinationDomain));
                                 }
                             }
                         }
                     }
                 }
-                if (this.fl.Metadata.ImportFileModifiedBy) {
+                if (this._taskSettings.Metadata.ImportFileModifiedBy) {
                     string modifiedByError = "";
                     // Created-by and modified-by resolve independently, so eg is reset here before
                     // the modified-by fallbacks.
                     this.eg = false;
                     string modifiedByUser = "";
-                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions modifiedByOption = this.fl.Metadata.FileModifiedByOptions;
+                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions modifiedByOption = this._taskSettings.Metadata.FileModifiedByOptions;
                     switch (modifiedByOption) {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.et = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
-                            this.et = this.fl.Metadata.FileModifiedBy;
-                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.et = this._taskSettings.Metadata.FileModifiedBy;
+                            this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                            + TextUtilities.FilterQuoter.Quotes(this.et));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileModifiedBy)) {
-                                    this.et = this.fe[this.fl.Metadata.FileModifiedBy].ToString();
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileModifiedBy)) {
+                                    this.et = this.fe[this._taskSettings.Metadata.FileModifiedBy].ToString();
                                 }
                                 else {
                                     modifiedByError = (u.aaq() 
-                                                + (this.fl.Metadata.FileModifiedBy + u.aar()));
+                                                + (this._taskSettings.Metadata.FileModifiedBy + u.aar()));
                                 }
-                                this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.es == u.ahc())) {
                                     modifiedByError = (u.akc() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                                + TextUtilities.FilterQuoter.Quotes(this.et));
                                 }
                             }
                             break;
@@ -211,26 +211,26 @@ namespace ListUpdaterEngine {
                             // MigrationUser takes the name from e, the migration account. This
                             // option exists only for modified by.
                             this.et = e.GetLastModifiedBy();
-                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                            + TextUtilities.FilterQuoter.Quotes(this.et));
                             }
                             break;
                         default:
                             modifiedByError = (u.ajw() 
-                                        + (this.fl.Metadata.FileModifiedByOptions.ToString() + u.akd()));
+                                        + (this._taskSettings.Metadata.FileModifiedByOptions.ToString() + u.akd()));
                             break;
                     }
                     modifiedByUser = this.et;
                     // The same fallback order applies as for created by: alternate user, then user
                     // mapping, then domain mapping.
-                    if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
+                    if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.es = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
+                                            + TextUtilities.FilterQuoter.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
                             }
                             if ((this.es != u.ahc())) {
                                 modifiedByError = (modifiedByError 
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine {
                             modifiedByError = (modifiedByError + u.ajl());
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             List<Pelvera.DocKIT.Controls.MappingUsers> lstMappingUser = this.dx.PermissionsMapping.UsersList;
                             string destinationUserName = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers user in lstMappingUser) {
@@ -253,7 +253,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.es = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 if ((this.es != u.ahc())) {
                                     modifiedByError = "";
                                 }
@@ -262,14 +262,14 @@ namespace ListUpdaterEngine {
                             // still holds the result of the previous lookup.
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(destinationUserName));
+                                            + TextUtilities.FilterQuoter.Quotes(destinationUserName));
                             }
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string actualDomainValue = objCreatedBy.GetDomainName(modifiedByUser);
                             string actualUsername = objCreatedBy.umsqI(modifiedByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
@@ -288,11 +288,11 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.es = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             }
                             if ((this.es == u.ahc())) {
                                 modifiedByError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(DestinationDomain));
+                                            + TextUtilities.FilterQuoter.Quotes(DestinationDomain));
                                 // Returning here ends the method. It is the last step of this
                                 // overload, so nothing after it is skipped.
                                 return;
@@ -308,7 +308,7 @@ namespace ListUpdaterEngine {
                 this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                 // With the TakeAction fail-safe, dz is also set. What dz triggers is handled
                 // elsewhere.
-                if ((this.fl.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
+                if ((this._taskSettings.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
                     this.dz = true;
                 }
             }
@@ -319,11 +319,11 @@ namespace ListUpdaterEngine {
         /// greater than zero. It logs each error and writes the resolved user onto the item's
         /// field.
         /// </summary>
-        private void UpdateSystemUsers(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e) {
+        private void UpdateSystemUsers(RemoteSiteModel.ExportItem e) {
             string preCheckMessage = "";
             preCheckMessage = jv(true);
             if ((preCheckMessage == "")) {
-                if (this.fl.Metadata.ImportFileCreatedBy) {
+                if (this._taskSettings.Metadata.ImportFileCreatedBy) {
                     string createdByError = "";
                     // The ID keeps the result of the latest successful lookup. If a later fallback
                     // makes no lookup, the earlier ID is still the one checked and written.
@@ -331,56 +331,56 @@ namespace ListUpdaterEngine {
                     string alternateError = string.Empty;
                     this.eg = false;
                     string createdByUser = "";
-                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions createdByOption = this.fl.Metadata.FileCreatedByOptions;
+                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions createdByOption = this._taskSettings.Metadata.FileCreatedByOptions;
                     switch (createdByOption) {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.eKgRG = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
-                            this.eKgRG = this.fl.Metadata.FileCreatedBy;
-                            this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.eKgRG = this._taskSettings.Metadata.FileCreatedBy;
+                            this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             // A result that converts to zero or less means the user was not found.
                             createdByUserId = Convert.ToInt32(this.er);
                             if ((createdByUserId <= 0)) {
                                 createdByError = (u.ajv() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
+                                            + TextUtilities.FilterQuoter.Quotes(this.eKgRG));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileCreatedBy)) {
-                                    this.eKgRG = this.fe[this.fl.Metadata.FileCreatedBy].ToString();
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileCreatedBy)) {
+                                    this.eKgRG = this.fe[this._taskSettings.Metadata.FileCreatedBy].ToString();
                                 }
                                 else {
                                     createdByError = (u.aaq() 
-                                                + (this.fl.Metadata.FileCreatedBy + u.aar()));
+                                                + (this._taskSettings.Metadata.FileCreatedBy + u.aar()));
                                 }
-                                this.er = this.fq.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                                 if ((createdByUserId <= 0)) {
                                     createdByError = (u.ajy() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.eKgRG));
+                                                + TextUtilities.FilterQuoter.Quotes(this.eKgRG));
                                 }
                             }
                             break;
                         default:
                             createdByError = (u.ajw() 
-                                        + (this.fl.Metadata.FileCreatedByOptions.ToString() + u.ajx()));
+                                        + (this._taskSettings.Metadata.FileCreatedByOptions.ToString() + u.ajx()));
                             break;
                     }
                     createdByUser = this.eKgRG;
-                    // The fallback chain runs only when resolution failed, dv is present and ZLQ3L
+                    // The fallback chain runs only when resolution failed, dv is present and _taskType
                     // equals u.ua().
-                    if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
+                    if ((!string.IsNullOrEmpty(createdByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.er = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.er = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             createdByUserId = Convert.ToInt32(this.er);
                             // A failure of the alternate user is collected separately in
                             // alternateError. That keeps a failed lookup from being taken as a
                             // success on the next line.
                             if ((createdByUserId <= 0)) {
                                 alternateError = (u.akh() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
+                                            + TextUtilities.FilterQuoter.Quotes(this.dv.MetadataSettings.AlternateFileCreatedBy));
                             }
                             // On success, the note naming the alternate user is appended to the
                             // existing error. Setting eg to true stops the mapping fallbacks.
@@ -406,7 +406,7 @@ namespace ListUpdaterEngine {
                             createdByError = (createdByError + u.akj());
                         }
                         if ((!string.IsNullOrEmpty(createdByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             List<Pelvera.DocKIT.Controls.MappingUsers> lstMappingUser = this.dx.PermissionsMapping.UsersList;
                             string destinationUserName = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers user in lstMappingUser) {
@@ -418,7 +418,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.er = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                                 if ((createdByUserId > 0)) {
                                     createdByError = "";
@@ -434,10 +434,10 @@ namespace ListUpdaterEngine {
                             }
                         }
                         if ((!string.IsNullOrEmpty(createdByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string actualDomainValue = objCreatedBy.GetDomainName(createdByUser);
                             string actualUsername = objCreatedBy.umsqI(createdByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
@@ -463,7 +463,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.er = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.er = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
                             }
                             // If no domain entry matched, the ID from the earlier steps is checked
@@ -481,7 +481,7 @@ namespace ListUpdaterEngine {
                     // The field is written only when the check on e passes. Otherwise the user is
                     // resolved and logged but never stored.
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        RemoteSiteModel.RemoteListField SharePointUser = this.fq.GetListFields().GetByInternalNameOrTitle(u.έ());
+                        RemoteSiteModel.RemoteListField SharePointUser = this._destinationList.GetListFields().GetByInternalNameOrTitle(u.έ());
                         // Both halves require an ID above zero, so any resolved ID is written,
                         // including when a note about the alternate user is present.
                         if (((string.IsNullOrEmpty(createdByError) && (createdByUserId > 0)) 
@@ -494,7 +494,7 @@ namespace ListUpdaterEngine {
                 }
                 // Modified by follows the same steps as created by, with its own eg reset, its own
                 // messages, and the extra MigrationUser option.
-                if (this.fl.Metadata.ImportFileModifiedBy) {
+                if (this._taskSettings.Metadata.ImportFileModifiedBy) {
                     string modifiedByError = "";
                     int modifiedByUserId = 0;
                     // A failure of the alternate user is kept apart here, so a failed alternate
@@ -502,36 +502,36 @@ namespace ListUpdaterEngine {
                     string alternateModifiedError = string.Empty;
                     this.eg = false;
                     string modifiedByUser = "";
-                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions modifiedByOption = this.fl.Metadata.FileModifiedByOptions;
+                    Pelvera.DocKIT.Controls.SystemUserUpdateOptions modifiedByOption = this._taskSettings.Metadata.FileModifiedByOptions;
                     switch (modifiedByOption) {
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None:
                             this.et = "";
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.Specific:
-                            this.et = this.fl.Metadata.FileModifiedBy;
-                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.et = this._taskSettings.Metadata.FileModifiedBy;
+                            this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                            + TextUtilities.FilterQuoter.Quotes(this.et));
                             }
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileModifiedBy)) {
-                                    this.et = this.fe[this.fl.Metadata.FileModifiedBy].ToString();
+                                if (this.ImportedMetadataTable.Columns.Contains(this._taskSettings.Metadata.FileModifiedBy)) {
+                                    this.et = this.fe[this._taskSettings.Metadata.FileModifiedBy].ToString();
                                 }
                                 else {
                                     modifiedByError = (u.aaq() 
-                                                + (this.fl.Metadata.FileModifiedBy + u.aar()));
+                                                + (this._taskSettings.Metadata.FileModifiedBy + u.aar()));
                                 }
-                                this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 // A result of zero or less counts as not found, just as for
                                 // created by.
                                 modifiedByUserId = Convert.ToInt32(this.es);
                                 if ((modifiedByUserId <= 0)) {
                                     modifiedByError = (u.akc() 
-                                                + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                                + TextUtilities.FilterQuoter.Quotes(this.et));
                                 }
                             }
                             break;
@@ -539,28 +539,28 @@ namespace ListUpdaterEngine {
                             // MigrationUser resolves to the account running the migration, taken
                             // from e.
                             this.et = e.GetLastModifiedBy();
-                            this.es = this.fq.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.et, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             if ((modifiedByUserId <= 0)) {
                                 modifiedByError = (u.akc() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.et));
+                                            + TextUtilities.FilterQuoter.Quotes(this.et));
                             }
                             break;
                         default:
                             modifiedByError = (u.ajw() 
-                                        + (this.fl.Metadata.FileModifiedByOptions.ToString() + u.akd()));
+                                        + (this._taskSettings.Metadata.FileModifiedByOptions.ToString() + u.akd()));
                             break;
                     }
                     modifiedByUser = this.et;
-                    if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this.ZLQ3L == u.ua())))) {
+                    if ((!string.IsNullOrEmpty(modifiedByError) && ((this.dv != null) && (this._taskType == u.ua())))) {
                         if ((0 != String.Compare(this.dv.MetadataSettings.AlternateFileModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))) {
-                            this.es = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                            this.es = this._destinationList.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                             modifiedByUserId = Convert.ToInt32(this.es);
                             // A failed alternate leads to the message replacement below, and the
                             // mappings are still tried.
                             if ((modifiedByUserId <= 0)) {
                                 alternateModifiedError = (u.ake() 
-                                            + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
+                                            + TextUtilities.FilterQuoter.Quotes(this.dv.MetadataSettings.AlternateFileModifiedBy));
                             }
                             // A resolved alternate sets eg and skips both mappings, leaving only
                             // an informational note.
@@ -583,7 +583,7 @@ namespace ListUpdaterEngine {
                             modifiedByError = (modifiedByError + u.akj());
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.UserTemplateName, true, false);
                             List<Pelvera.DocKIT.Controls.MappingUsers> lstMappingUser = this.dx.PermissionsMapping.UsersList;
                             string destinationUserName = string.Empty;
                             foreach (Pelvera.DocKIT.Controls.MappingUsers user in lstMappingUser) {
@@ -595,7 +595,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
-                                this.es = this.fq.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 modifiedByUserId = Convert.ToInt32(this.es);
                                 if ((modifiedByUserId > 0)) {
                                     modifiedByError = "";
@@ -609,10 +609,10 @@ namespace ListUpdaterEngine {
                             }
                         }
                         if ((!string.IsNullOrEmpty(modifiedByError) && (this.eg == false))) {
-                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this._taskSettings.Lookup.DomainTemplateName, false, true);
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
-                            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                            __nd696e69bc17857f94b8e2375.NTFSAttributeReader objCreatedBy = new __nd696e69bc17857f94b8e2375.NTFSAttributeReader();
                             string actualDomainValue = objCreatedBy.GetDomainName(modifiedByUser);
                             string actualUsername = objCreatedBy.umsqI(modifiedByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
@@ -637,7 +637,7 @@ namespace ListUpdaterEngine {
                                 }
                             }
                             if ((string.IsNullOrEmpty(DestinationDomain) == false)) {
-                                this.es = this.fq.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                this.es = this._destinationList.GetWeb().FindUserId(DestinationDomain, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 modifiedByUserId = Convert.ToInt32(this.es);
                             }
                             // If no domain entry matched, the earlier ID still applies.
@@ -652,7 +652,7 @@ namespace ListUpdaterEngine {
                     this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, modifiedByError);
                     this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        RemoteSiteModel.RemoteListField modifiedByField = this.fq.GetListFields().GetByInternalNameOrTitle(u.ΰ());
+                        RemoteSiteModel.RemoteListField modifiedByField = this._destinationList.GetListFields().GetByInternalNameOrTitle(u.ΰ());
                         // The condition reduces to modifiedByUserId > 0. Any positive ID is
                         // written, whether or not a note was logged.
                         if (((string.IsNullOrEmpty(modifiedByError) && (modifiedByUserId > 0)) 
@@ -669,7 +669,7 @@ namespace ListUpdaterEngine {
                 // TakeAction, dz is set.
                 this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, preCheckMessage);
                 this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
-                if ((this.fl.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
+                if ((this._taskSettings.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
                     this.dz = true;
                 }
             }

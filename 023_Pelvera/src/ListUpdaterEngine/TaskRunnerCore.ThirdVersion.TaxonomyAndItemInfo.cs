@@ -28,7 +28,7 @@ namespace ListUpdaterEngine {
                     // A leading ';' passes this check and is looked up as part of the label.
                     if (trimmed.IndexOf(';') > 0) {
                         error = string.Concat(u.apm(), field.GetDisplayName(), u.ajk());
-                    } else if (fs != null && fs.axc) {
+                    } else if (_x64updater != null && _x64updater.axc) {
                         Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = FindTerm(field, trimmed, lcid);
                         if (term == null && field.AllowsFillIn()) {
                             try {
@@ -73,7 +73,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                     } else if ((object)field != null) {
-                        RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(trimmed);
+                        RemoteSiteModel.RemoteListField.RfL7g.TermRecord term = field.GetTermAtPath(trimmed);
                         if ((object)term == null && field.AllowsFillIn()) {
                             try {
                                 term = ig(field, trimmed);
@@ -123,7 +123,7 @@ namespace ListUpdaterEngine {
                     // fixed prefix. No term lookup happens.
                     if (field.GetInternalName().Equals(u.apv(), System.StringComparison.InvariantCultureIgnoreCase)) {
                         uqd8VZ(listItem, u.apw(), string.Concat(u.alb(), trimmed));
-                    } else if (fs != null && fs.axc) {
+                    } else if (_x64updater != null && _x64updater.axc) {
                         // Empty entries are dropped, so "A;;B" and "A;B;" both give two labels.
                         // Each label is resolved on its own, and one failing label does not stop
                         // the rest.
@@ -183,7 +183,7 @@ namespace ListUpdaterEngine {
                     } else if ((object)field != null) {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
-                            RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(label);
+                            RemoteSiteModel.RemoteListField.RfL7g.TermRecord term = field.GetTermAtPath(label);
                             if ((object)term == null && field.AllowsFillIn()) {
                                 try {
                                     term = ig(field, label);
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine {
             string parentPath = string.Empty;
             string candidatePath = string.Empty;
             try {
-                if (fs != null && fs.axc) {
+                if (_x64updater != null && _x64updater.axc) {
                     text = termText.Trim();
                     label = text;
                     // The text is split at the last separator only. For "A/B/C" (using "/" here
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                             parentPath = text.Substring(0, separatorIndex).Trim();
                         }
                     }
-                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.GetOwnerList().GetObjectId(), field.GetInternalName(), label, lcid);
+                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = _x64updater.ra(field.GetOwnerList().GetObjectId(), field.GetInternalName(), label, lcid);
                     if (terms != null && terms.Length > 0) {
                         if (hasPath) {
                             foreach (Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term in terms) {
@@ -363,7 +363,7 @@ namespace ListUpdaterEngine {
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = fs.rjzlR(field.GetOwnerList().GetObjectId(), field.GetInternalName(), new System.Guid(parentId), missingPath);
+                        created = _x64updater.rjzlR(field.GetOwnerList().GetObjectId(), field.GetInternalName(), new System.Guid(parentId), missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;
@@ -379,8 +379,8 @@ namespace ListUpdaterEngine {
         /// Same walk as CreateMissingTermPath, but using the field's own lookup and create calls. The parent
         /// starts at Guid.Empty, so a fully missing path is created under that empty id.
         /// </summary>
-        internal static RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 ig(RemoteSiteModel.RemoteListField field, string termPath) {
-            RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
+        internal static RemoteSiteModel.RemoteListField.RfL7g.TermRecord ig(RemoteSiteModel.RemoteListField field, string termPath) {
+            RemoteSiteModel.RemoteListField.RfL7g.TermRecord created = null;
             string failure = string.Empty;
             if ((object)field != null && field.AllowsFillIn()) {
                 string[] parts = termPath.Split(new string[] { u.apc() }, System.StringSplitOptions.RemoveEmptyEntries);
@@ -411,7 +411,7 @@ namespace ListUpdaterEngine {
                         // Prefixes here start with a bare separator rather than the field's root
                         // value.
                         string partialPath = string.Concat(u.apc(), string.Join(u.apc(), parts, 0, index + 1));
-                        RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.GetTermAtPath(partialPath);
+                        RemoteSiteModel.RemoteListField.RfL7g.TermRecord existing = field.GetTermAtPath(partialPath);
                         if ((object)existing == null) {
                             missingPath = string.Join(u.apc(), parts, index, parts.Length - index);
                             break;
@@ -459,7 +459,7 @@ namespace ListUpdaterEngine {
             // A fresh list per item. The ie methods add each field to it at most once.
             fo = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
-            if (fq.__n1c5b1d8e326d96069b1abf1a()) {
+            if (_destinationList.__n1c5b1d8e326d96069b1abf1a()) {
                 ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
             }
             fg = "";
@@ -482,7 +482,7 @@ namespace ListUpdaterEngine {
         /// Defaults keep the log fields usable when the file is not loaded: size 0, both times set
         /// to now, and empty strings.
         /// </summary>
-        private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a file) {
+        private void MtVniZ(RemoteSiteModel.DocumentRecord file) {
             y0wycZ = "";
             eh = 0d;
             createdDate = System.DateTime.Now;
@@ -515,7 +515,7 @@ namespace ListUpdaterEngine {
         /// Same as MtVniZ, but for a list item. The size is always 0 here because it is never read
         /// from the item.
         /// </summary>
-        private void ZOFov(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item) {
+        private void ZOFov(RemoteSiteModel.ExportItem item) {
             y0wycZ = "";
             eh = 0d;
             createdDate = System.DateTime.Now;
@@ -555,10 +555,10 @@ namespace ListUpdaterEngine {
             eo = string.Empty;
             Rvpqe = string.Empty;
             eq = string.Empty;
-            RemoteSiteModel.__n5b65c8d2f999be42dfda165b listItem = null;
+            RemoteSiteModel.ExportItem listItem = null;
             try {
                 if (useListItem) {
-                    listItem = source.__n0e1977c003de40bf4804af25();
+                    listItem = source.GetListItems();
                     // A null list item throws into the catch below, and the defaults set above
                     // stay in place.
                     if (listItem.ObjectExists()) {
@@ -591,12 +591,12 @@ namespace ListUpdaterEngine {
             System.Data.DataRow[] rows = null;
             try {
                 if (ImportedMetadataTable != null) {
-                    if (fl.IsBatchFileUsedAsLookupFile) {
+                    if (_taskSettings.IsBatchFileUsedAsLookupFile) {
                         // The first table wins when present. If its flag is off, the second table
                         // is not tried and null is returned.
                         rows = new System.Data.DataRow[] { ImportedMetadataTable.Rows[0] };
                     }
-                } else if (ZLQ3L == u.º() && _fileMetadataTable != null && _fileMetadataTable.Rows.Count > 0) {
+                } else if (_taskType == u.º() && _fileMetadataTable != null && _fileMetadataTable.Rows.Count > 0) {
                     rows = new System.Data.DataRow[] { _fileMetadataTable.Rows[0] };
                 }
             } catch (System.Exception error) {

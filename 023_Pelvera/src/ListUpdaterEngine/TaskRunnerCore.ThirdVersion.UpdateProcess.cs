@@ -24,12 +24,12 @@ namespace ListUpdaterEngine
 {
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
-        internal override void __nd4f19ef5d6c4534da34a22ef()
+        internal override void UpdateProcess()
         {
             string connectedSiteUrl = string.Empty;
             string tempCompletionStatement = string.Empty;
             System.Data.DataRow itemToUpdate = null;
-            if (__n5c1e09783da1c7be7dfb7583() && BeginUpdateProcess())
+            if (PrepareUpdateProcess() && BeginUpdateProcess())
             {
                 int rowCounter = 0;
                 int pageRowCounter = 0;
@@ -193,7 +193,7 @@ namespace ListUpdaterEngine
                             // the check on the lower-cased URLs against the connected URL plus the
                             // suffix from u.agl() also fails. Rows that pass that check reuse the
                             // current connection.
-                            if (connectedSiteUrl == string.Empty || string.Compare(connectedSiteUrl, this.contextUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !TextUtilities.__nf9f807550aebec68990221df.StartsWithOrdinal(this.contextUrl.ToLower(), string.Concat(connectedSiteUrl.ToLower(), u.agl())))
+                            if (connectedSiteUrl == string.Empty || string.Compare(connectedSiteUrl, this.contextUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !TextUtilities.FilterQuoter.StartsWithOrdinal(this.contextUrl.ToLower(), string.Concat(connectedSiteUrl.ToLower(), u.agl())))
                             {
                                 siteConnectionRequired = true;
                                 if (this.progressDocKITAPI != null)
@@ -971,8 +971,8 @@ namespace ListUpdaterEngine
         private bool ProcessTarget(RemoteSiteModel.LibraryFolder folderObject, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType, object targetPathInstance, bool isTopLevelItemsOnly)
         {
             bool fileProcessStatus = true;
-            RemoteSiteModel.__n39ffb7a14bf91d51421f087a retrievedFolder = null;
-            RemoteSiteModel.__n5b65c8d2f999be42dfda165b retrievedSite = null;
+            RemoteSiteModel.DocumentRecord retrievedFolder = null;
+            RemoteSiteModel.ExportItem retrievedSite = null;
             try
             {
                 if (sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Folder || sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Site)
@@ -1000,7 +1000,7 @@ namespace ListUpdaterEngine
                     // Single-item targets restart per-item progress at zero of one step.
                     trackElementProgress = 1;
                     currentProgressValue = 0;
-                    retrievedFolder = targetPathInstance as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+                    retrievedFolder = targetPathInstance as RemoteSiteModel.DocumentRecord;
                     ProcessRetrievedFolder(this.itemActionOptions, retrievedFolder);
                     if (!this.processInProgress)
                     { this.updateResult = UpdateResult.CouldntContinue; }
@@ -1017,7 +1017,7 @@ namespace ListUpdaterEngine
                 {
                     trackElementProgress = 1;
                     currentProgressValue = 0;
-                    retrievedSite = targetPathInstance as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+                    retrievedSite = targetPathInstance as RemoteSiteModel.ExportItem;
                     ProcessRetrievedSite(this.itemActionOptions, retrievedSite);
                     if (!this.processInProgress)
                     { this.updateResult = UpdateResult.CouldntContinue; }

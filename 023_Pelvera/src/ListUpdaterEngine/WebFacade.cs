@@ -83,7 +83,7 @@ namespace ListUpdaterEngine
 
             if (isFolder)
             {
-                UpdateFolderColumns(Item.__n0e1977c003de40bf4804af25());
+                UpdateFolderColumns(Item.GetListItems());
             }
             else
             {
@@ -100,7 +100,7 @@ namespace ListUpdaterEngine
                 {
                     if (isFolder)
                     {
-                        CreateVersionsTable(Item.__n0e1977c003de40bf4804af25(), true);
+                        CreateVersionsTable(Item.GetListItems(), true);
                     }
                     else
                     {
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine
                         _MdRule.Metadata.FolderContentType = _remoteEvent.MetadataSettings.FolderContentType;
                         if (isFolder)
                         {
-                            CreateVersionsTable(Item.__n0e1977c003de40bf4804af25(), true);
+                            CreateVersionsTable(Item.GetListItems(), true);
                         }
                         else
                         {
@@ -137,7 +137,7 @@ namespace ListUpdaterEngine
                     {
                         // The out parameter overwrites _hasConflictingColumns, so a later reset
                         // step that also writes it decides the final value.
-                        strParentFullPath = UpdateContentApprovalStatus(Item.__n0e1977c003de40bf4804af25(), CurrentItem, out _hasConflictingColumns, true);
+                        strParentFullPath = UpdateContentApprovalStatus(Item.GetListItems(), CurrentItem, out _hasConflictingColumns, true);
                         _UpdateStatus = JoinString(_UpdateStatus, strParentFullPath);
                     }
                     else
@@ -292,8 +292,8 @@ namespace ListUpdaterEngine
                         {
                             if (isFolder)
                             {
-                                Item.__n0e1977c003de40bf4804af25().StageMetadataValue("OverrideApprovalStatus", _ApprovalStatus.ToString());
-                                Item.__n0e1977c003de40bf4804af25().StageMetadataValue("OverrideApprovalComments", _ApproverComments);
+                                Item.GetListItems().StageMetadataValue("OverrideApprovalStatus", _ApprovalStatus.ToString());
+                                Item.GetListItems().StageMetadataValue("OverrideApprovalComments", _ApproverComments);
                             }
                         }
                     }
@@ -326,7 +326,7 @@ namespace ListUpdaterEngine
                     {
                         // CurrentItem may be null here, because this step, unlike the approval
                         // step, does not check _isFileItem.
-                        strUpdated = ResetFolderToApproved(Item.__n0e1977c003de40bf4804af25(), CurrentItem, out _hasConflictingColumns, true);
+                        strUpdated = ResetFolderToApproved(Item.GetListItems(), CurrentItem, out _hasConflictingColumns, true);
                         _UpdateStatus = JoinString(_UpdateStatus, strUpdated);
                     }
                     else
@@ -358,7 +358,7 @@ namespace ListUpdaterEngine
                     string strUpdated = string.Empty;
                     if (isFolder)
                     {
-                        strUpdated = ResetFolderToDraft(Item.__n0e1977c003de40bf4804af25(), CurrentItem, out _hasConflictingColumns, true);
+                        strUpdated = ResetFolderToDraft(Item.GetListItems(), CurrentItem, out _hasConflictingColumns, true);
                         _UpdateStatus = JoinString(_UpdateStatus, strUpdated);
                     }
                     else
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
                         {
                             if (metaData.q4CKF())
                             {
-                                if (_metadataColumnsList.__n52f93d682d7c9df3b8bd9705.Contains(metaData.GetInternalName()))
+                                if (_metadataColumnsList.FieldNames.Contains(metaData.GetInternalName()))
                                 {
                                     if (metaData.GetDefaultValue() == string.Empty)
                                     {
@@ -706,14 +706,14 @@ namespace ListUpdaterEngine
         /// Loads the item form through the call on colItem; on failure or an exception it returns
         /// false and sets _exceptionMessage, adding the error text when there is any.
         /// </summary>
-        private bool SharepointMetadataInitializeUpdateFile(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SharepointMetadataInitializeUpdateFile(RemoteSiteModel.DocumentRecord colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
 
             try
             {
-                boolVal = colItem.__nf22d5e8c1c3e0d020680362b();
+                boolVal = colItem.CheckOut();
             }
             catch (Exception ex)
             {
@@ -739,14 +739,14 @@ namespace ListUpdaterEngine
         /// Undoes a loaded form. For a SOAP fault, the detail text is used instead of the exception
         /// message.
         /// </summary>
-        private bool SharepointMetadataRevertUpdateFile(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SharepointMetadataRevertUpdateFile(RemoteSiteModel.DocumentRecord colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
 
             try
             {
-                boolVal = colItem.__nb35b0913b14336cc9dd2c929();
+                boolVal = colItem.UndoCheckOut();
             }
             catch (System.Web.Services.Protocols.SoapException soapEx)
             {
@@ -778,7 +778,7 @@ namespace ListUpdaterEngine
         /// with false and tries once more; the first error text is kept only when the retry fails
         /// too.
         /// </summary>
-        private bool SetUpdatedMetadata(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SetUpdatedMetadata(RemoteSiteModel.DocumentRecord colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -791,7 +791,7 @@ namespace ListUpdaterEngine
                     _xmlMetadata = GeneratePropertiesXml(_UpdatedModifiedByUserID, true);
                 }
 
-                colItem.__n36ae2ca89cc5856aeffc43a5(_xmlMetadata, true);
+                colItem.CheckIn(_xmlMetadata, true);
             }
             catch (Exception ex)
             {
@@ -801,7 +801,7 @@ namespace ListUpdaterEngine
                 _xmlMetadata = GeneratePropertiesXml(_UpdatedModifiedByUserID, false);
                 try
                 {
-                    colItem.__n36ae2ca89cc5856aeffc43a5(_xmlMetadata, false);
+                    colItem.CheckIn(_xmlMetadata, false);
                     boolVal = true;
                 }
                 catch (Exception)
@@ -828,7 +828,7 @@ namespace ListUpdaterEngine
         /// A single attempt with the false-flag XML; a failure is both logged and stored in
         /// _exceptionMessage.
         /// </summary>
-        private bool SetUpdatedMetadataProperties(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SetUpdatedMetadataProperties(RemoteSiteModel.DocumentRecord colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -840,7 +840,7 @@ namespace ListUpdaterEngine
                     _xmlMetadata = GeneratePropertiesXml(_UpdatedModifiedByUserID, false);
                 }
 
-                colItem.__n778109c20e81a12f59e8cadf(_xmlMetadata);
+                colItem.OverwriteCheckIn(_xmlMetadata);
             }
             catch (Exception ex)
             {
@@ -871,7 +871,7 @@ namespace ListUpdaterEngine
         /// Resets the item status and runs JDuol; success adds to _successRecords, while failure
         /// sets a no-permission message with the error text.
         /// </summary>
-        private bool PrepareUpdateItem(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
+        private bool PrepareUpdateItem(RemoteSiteModel.DocumentRecord colItem)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -920,7 +920,7 @@ namespace ListUpdaterEngine
         /// was loaded is reverted if the update fails, or gets its user info written if it
         /// succeeds.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem, out string _UpdateSuccessMsg, out string _exceptionMsg)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.DocumentRecord colItem, out string _UpdateSuccessMsg, out string _exceptionMsg)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1014,7 +1014,7 @@ namespace ListUpdaterEngine
         /// manager when it was updated recently and _supportSPO is set; older sites take the qu
         /// path for recent updates and also write a version log.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File, out string _UpdateSuccessMsg, out string _exceptionMsg)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.ExportItem File, out string _UpdateSuccessMsg, out string _exceptionMsg)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1145,7 +1145,7 @@ namespace ListUpdaterEngine
         /// titles, or from all version fields when none are given. Any lines produced are appended
         /// to _exceptionMessage.
         /// </summary>
-        private void WriteLogMessage(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File)
+        private void WriteLogMessage(RemoteSiteModel.ExportItem File)
         {
             string _retLogMsg = string.Empty;
             StringBuilder _sbLog = new StringBuilder();
@@ -1197,7 +1197,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     // No explicit version settings given, so add all version fields to User defined log message
-                    _colItem = File.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f();
+                    _colItem = File.GetAttachmentList().GetNames();
                     // This branch always reads the fields through the file, even when
                     // _UpdatedRecently is set.
                     foreach (string _val in _colItem)
@@ -1250,7 +1250,7 @@ namespace ListUpdaterEngine
         /// Resets the status and saves system properties; success adds to _successRecords and
         /// clears the messages.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.ExportItem File)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1358,7 +1358,7 @@ namespace ListUpdaterEngine
         /// and any other action gives true. A null column, a different name or an exception gives
         /// false.
         /// </summary>
-        private bool ValidateMetadataRule(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem, RemoteSiteModel.RemoteListField _MappingColumn)
+        private bool ValidateMetadataRule(RemoteSiteModel.DocumentRecord colItem, RemoteSiteModel.RemoteListField _MappingColumn)
         {
             try
             {

@@ -564,7 +564,7 @@ Namespace SiteManagement
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.hnl(), ResourceStrings.hnm(), ResourceStrings.hnn())
                             End Try
                         Else
-                            fieldValue = CType(resultData.XSqnWZ.Rows(0).Item(_ownerScope._owner.Name), String)
+                            fieldValue = CType(resultData.MetadataTable.Rows(0).Item(_ownerScope._owner.Name), String)
                         End If
 
 
@@ -593,11 +593,11 @@ Namespace SiteManagement
                         itemStarted = True
                         ' write the id
                         _ownerScope._pageXmlWriter.WriteStartElement(ResourceStrings.eof())
-                        _ownerScope._pageXmlWriter.WriteValue(resultData.ovUPTZ)
+                        _ownerScope._pageXmlWriter.WriteValue(resultData.ItemUrl)
                         _ownerScope._pageXmlWriter.WriteEndElement()
                         ' write the fileref
                         _ownerScope._pageXmlWriter.WriteStartElement(ResourceStrings.ebn())
-                        _ownerScope._pageXmlWriter.WriteValue(resultData.vqXKL)
+                        _ownerScope._pageXmlWriter.WriteValue(resultData.ItemID)
                         _ownerScope._pageXmlWriter.WriteEndElement()
 
                         ' write the folder
@@ -627,7 +627,7 @@ Namespace SiteManagement
                         ' match overwrites the folder key and the request id.
                         If (Not _ownerScope._requestManager.IsCorrelationPending) Then
                             If (String.Compare(fieldValue, _ownerScope._targetFolderTitle, True, Globalization.CultureInfo.InvariantCulture) = 0) Then
-                                _ownerScope._folderKey = resultData.vqXKL
+                                _ownerScope._folderKey = resultData.ItemID
                                 _ownerScope._isCollected = True
                                 _ownerScope._collectRequestId = _ownerScope._requestManager.CreateRequestId(RequestType.CollectFolderContent)
                             End If

@@ -68,7 +68,7 @@ namespace App.Importing
 				logInfo = retCtxObject.Result;
 				if (retCtxObject.ShowProgress)
 				{
-					if (Iok3gZ)
+					if (_isTaskValidationRun)
 					{
 						if (spTargetItem.ObjectExists())
 						{
@@ -91,7 +91,7 @@ namespace App.Importing
 					}
 					try
 					{
-						fileSystemInfo = (RemoteSiteModel.ContentTypeId) retCtxObject.Sources[0].wcGBFZ;
+						fileSystemInfo = (RemoteSiteModel.ContentTypeId) retCtxObject.Sources[0].FieldValue;
 						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bpc(), Export.Data.ImportMessages.bpd());
 						if (!spTargetItem.ObjectExists())
 						{
@@ -111,7 +111,7 @@ namespace App.Importing
 									}
 									else
 									{
-										isImported = spTargetItem.__n7bf6b133ee96f69c07841dbc(fileSystemInfo.Id);
+										isImported = spTargetItem.CreateRemoteDocumentSet(fileSystemInfo.Id);
 									}
 								}
 								catch (Exception docSetError)
@@ -158,7 +158,7 @@ namespace App.Importing
 									{
 										try
 										{
-											isImported = spTargetItem.__n99518296cf579e4019b8e3b2(startImportPath);
+											isImported = spTargetItem.CreateRemoteFolder(startImportPath);
 										}
 										catch (Exception levelError)
 										{
@@ -172,13 +172,13 @@ namespace App.Importing
 										// manager's level, cast to int, is at least 2.
 										if ((int) spIdentity.GetWeb().RequestManager.xFLKoZ() >= 2)
 										{
-											spTargetItem.__nbcc0a91c7bd58cc4d081c7cc();
+											spTargetItem.AddDefaultProperties();
 										}
 										if (fileSystemInfo != null && !fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
 										{
 											try
 											{
-												isImported = spTargetItem.__n99518296cf579e4019b8e3b2(startImportPath);
+												isImported = spTargetItem.CreateRemoteFolder(startImportPath);
 												logInfo.Label = string.Empty;
 												logInfo.Category = string.Empty;
 											}
@@ -192,7 +192,7 @@ namespace App.Importing
 										{
 											try
 											{
-												isImported = spTargetItem.__n99518296cf579e4019b8e3b2(Export.Data.ImportMessages.bpf());
+												isImported = spTargetItem.CreateRemoteFolder(Export.Data.ImportMessages.bpf());
 												logInfo.Label = string.Empty;
 												logInfo.Category = string.Empty;
 											}
@@ -233,9 +233,9 @@ namespace App.Importing
 									});
 								}
 							}
-							// cCiCT becomes true if either flag is set. It is written before the
+							// _isNewFolderCreated becomes true if either flag is set. It is written before the
 							// call to le and the progress report that follow.
-							cCiCT = isProcessed ? true : isUnderLimitLevel;
+							_isNewFolderCreated = isProcessed ? true : isUnderLimitLevel;
 							le(spTargetItem.GetFullUrl(), parentPath, fv, fu);
 							ReportProgress(Export.Data.ImportMessages.bpb(), 0L, updateStateAtStart);
 						}
@@ -459,7 +459,7 @@ namespace App.Importing
 				retCtxObject = SaveFile(spCtxObject);
 				if (retCtxObject.ShowProgress)
 				{
-					if (!Iok3gZ)
+					if (!_isTaskValidationRun)
 					{
 						retCtxObject = ProcessImportItem(retCtxObject);
 						RunItemImport(retCtxObject);
@@ -479,7 +479,7 @@ namespace App.Importing
 				errorLog.Name = context.Title;
 				errorLog.Description = context.Source;
 				errorLog.Priority = -10;
-				if (Iok3gZ)
+				if (_isTaskValidationRun)
 				{
 					errorLog.Tag = Export.Data.ImportMessages.boy();
 				}
@@ -493,7 +493,7 @@ namespace App.Importing
 				// In that case the file item is counted without a name.
 				CountFileItem(folderLibIDAsFlId, identity != null ? identity.GetFullUrl() : null, timeUsed);
 			}
-			if (Iok3gZ)
+			if (_isTaskValidationRun)
 			{
 				ReportProgress(Export.Data.ImportMessages.bpa(), spCtxObject.Count, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 			}
@@ -535,7 +535,7 @@ namespace App.Importing
 				exErrorMsg = llCtxObj.Folder;
 				nwCurPath = GetRelativePath(identity, exErrorMsg);
 				llItemProps = GetDataRowValues(exErrorMsg, exErrorMsg, llCtxObj.MaxItems, true);
-				wbObj = identity.FFk8VZ(nwCurPath);
+				wbObj = identity.GetFile(nwCurPath);
 				if (!wbObj.ObjectExists())
 				{
 					try
@@ -544,7 +544,7 @@ namespace App.Importing
 						// When the path is the list root and only the top folder is to be updated,
 						// a priority-0 entry is written and the method stops without processing
 						// the list.
-						if (string.Equals(identity.__nd6920f26fbc576f9aa67dc63(), nwCurPath, StringComparison.InvariantCultureIgnoreCase) && llCtxObj.FolderMode == FolderOption.UpdateTopFolderOnly)
+						if (string.Equals(identity.GetRootFolder(), nwCurPath, StringComparison.InvariantCultureIgnoreCase) && llCtxObj.FolderMode == FolderOption.UpdateTopFolderOnly)
 						{
 							ItemInfo errorLog = new ItemInfo();
 							errorLog.Modified = DateTime.Now;
@@ -624,7 +624,7 @@ namespace App.Importing
 						webObj = entry as RemoteSiteModel.ContentFile;
 						if (retObj.ShowProgress && ProcessFile(webObj, string.Empty, "", itemId))
 						{
-							if (Iok3gZ)
+							if (_isTaskValidationRun)
 							{
 								WriteEntryLine(retObj.Result);
 								CountMigratedItem(itemId, webObj.GetList().GetFullUrl(), 0);
@@ -642,7 +642,7 @@ namespace App.Importing
 						lstObj = entry as RemoteSiteModel.ContentItem;
 						if (retObj.ShowProgress && ProcessFolderItem(lstObj, Export.Data.ImportMessages.beb(), "", itemId, true))
 						{
-							if (Iok3gZ)
+							if (_isTaskValidationRun)
 							{
 								WriteEntryLine(retObj.Result);
 								CountFailedItem(itemId, lstObj.GetList().GetFullUrl(), false);
@@ -725,7 +725,7 @@ namespace App.Importing
 					strVl = Export.Data.ImportMessages.bog();
 					// Column index 7 of the source rows is read directly. If the array has fewer
 					// than 8 entries, this throws and the outer catch sets priority -15.
-					errMsg = fbrTblRow[7].wcGBFZ.ToString();
+					errMsg = fbrTblRow[7].FieldValue.ToString();
 					try
 					{
 						// The && operators bind tighter than ||. The document is checked out when

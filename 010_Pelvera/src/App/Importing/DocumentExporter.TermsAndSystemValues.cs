@@ -321,7 +321,7 @@ namespace App.Importing
                             if (string.IsNullOrEmpty(errorMessage))
                             {
                                 // When the alternate resolves, isErrorMessage marks the text as a
-                                // note about the substitute value. It is stored in hq89AZ, not in
+                                // note about the substitute value. It is stored in Warning, not in
                                 // the error field.
                                 isErrorMessage = true;
                                 errorMessage = ImportMessages.che() + ef.MetadataSettings.AlternateFileContentType + ImportMessages.ciq();
@@ -345,7 +345,7 @@ namespace App.Importing
                         }
                         else
                         {
-                            contentTypeMetadata.hq89AZ = errorMessage;
+                            contentTypeMetadata.Warning = errorMessage;
                         }
                     }
                 }
@@ -363,7 +363,7 @@ namespace App.Importing
             // Set outside the try block, so even after an exception the id found so far is
             // returned. contentTypeMetadata is created first so it is not null here unless that
             // constructor threw.
-            contentTypeMetadata.wcGBFZ = contentTypeId;
+            contentTypeMetadata.FieldValue = contentTypeId;
             return contentTypeMetadata;
         }
         /// <summary>
@@ -476,7 +476,7 @@ namespace App.Importing
                             }
                             else
                             {
-                                contentApprovalStatusMetadata.hq89AZ = errorMessage;
+                                contentApprovalStatusMetadata.Warning = errorMessage;
                             }
                         }
                     }
@@ -490,7 +490,7 @@ namespace App.Importing
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cii(), ex.Message);
             }
-            contentApprovalStatusMetadata.wcGBFZ = approvalStatusType;
+            contentApprovalStatusMetadata.FieldValue = approvalStatusType;
             return contentApprovalStatusMetadata;
         }
         /// <summary>
@@ -542,12 +542,12 @@ namespace App.Importing
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cii(), ex.Message);
             }
 
-            approverCommentMetadata.wcGBFZ = approverComment;
+            approverCommentMetadata.FieldValue = approverComment;
             return approverCommentMetadata;
         }
         /// <summary>
-        /// This works out the created date for one file. wcGBFZ carries the date to set, and
-        /// MinValue there means none was chosen. __n177e6b117fd93ebea0765df1 carries an existing
+        /// This works out the created date for one file. FieldValue carries the date to set, and
+        /// MinValue there means none was chosen. DestinationDateLocal carries an existing
         /// file date in UTC, and only the existing-date option sets it.
         /// </summary>
         private ImportFileMetadata BuildCreatedDateValue(Dictionary<string, object> properties, string filePath)
@@ -754,7 +754,7 @@ namespace App.Importing
                             {
                                 if (isErrorMessage)
                                 {
-                                    fileCreatedMetadata.hq89AZ = errorMessage;
+                                    fileCreatedMetadata.Warning = errorMessage;
                                 }
                                 else
                                 {
@@ -776,8 +776,8 @@ namespace App.Importing
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cig(), ex.Message);
             }
-            fileCreatedMetadata.wcGBFZ = createdDate;
-            fileCreatedMetadata.__n177e6b117fd93ebea0765df1 = systemCreatedDate;
+            fileCreatedMetadata.FieldValue = createdDate;
+            fileCreatedMetadata.DestinationDateLocal = systemCreatedDate;
             return fileCreatedMetadata;
         }
     }

@@ -65,7 +65,7 @@ namespace App.Migration
                         itemOwner = documentFile.__na9ab47c819acd40444456dc7();
                         itemDescription = documentFile.__n4c7869d08b6753c8fb8f4e0c();
                         t8jNQZ = documentFile.__n0d3891ea263c6e4fd46ec63c();
-                        itemPropertyValues = documentFile.__n90d944290d5a871ef9c998ce();
+                        itemPropertyValues = documentFile.GetItemProperties();
                         // A file counts as large only when it exceeds dvw and gnRTuZ is false.
                         // Large files are fetched as an HTTP response instead of a stream, except
                         // on SharePoint 2010 and later, where a stream is always used.
@@ -107,7 +107,7 @@ namespace App.Migration
                         itemModified = listItem.GetCreated();
                         itemTitle = listItem.zer9I().nQbPw();
                         itemDisplayName = listItem.__n0d26c979d233b36a5ede87a3();
-                        itemPropertyValues = listItem.__n90d944290d5a871ef9c998ce();
+                        itemPropertyValues = listItem.GetItemProperties();
                         itemVersion = listItem.zer9I().PFGFDZ();
                         string userName = string.Empty;
                         isPublished = listItem.lgpjUZ();
@@ -172,7 +172,7 @@ namespace App.Migration
                 else
                     fileName = km;
 
-                RemoteSiteModel.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.__n67ac09b0dd1dbc46bcbe3dee() + Strings.bme() + fileName);
+                RemoteSiteModel.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.GetRelativeUrl() + Strings.bme() + fileName);
 
                 targetName = fileName;
 
@@ -307,15 +307,15 @@ namespace App.Migration
                     {
                         if ((object)listItem != null)
                         {
-                            if (listItem.__n90d944290d5a871ef9c998ce().ContainsKey(Strings.cgq()) && listItem.__n90d944290d5a871ef9c998ce()[Strings.cgq()] != null)
-                                fieldValue = listItem.__n90d944290d5a871ef9c998ce()[Strings.cgq()].ToString();
+                            if (listItem.GetItemProperties().ContainsKey(Strings.cgq()) && listItem.GetItemProperties()[Strings.cgq()] != null)
+                                fieldValue = listItem.GetItemProperties()[Strings.cgq()].ToString();
                         }
                         else if ((object)documentFile != null &&
-                            documentFile.__n90d944290d5a871ef9c998ce().ContainsKey(Strings.cgq()) &&
-                            documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()] != null)
-                            fieldValue = documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()].ToString();
+                            documentFile.GetItemProperties().ContainsKey(Strings.cgq()) &&
+                            documentFile.GetItemProperties()[Strings.cgq()] != null)
+                            fieldValue = documentFile.GetItemProperties()[Strings.cgq()].ToString();
 
-                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().GetObjectUrl()))
+                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.GetNewClientContext(SiteSettings.GetWeb().GetObjectUrl()))
                         {
                             Microsoft.SharePoint.Client.List list = context.Web.Lists.GetById(SiteSettings.GetObjectId());
                             context.Load(list);
@@ -438,25 +438,25 @@ namespace App.Migration
                     // The ContainsKey guards let several versions of one item register alert and
                     // workflow mappings once, and the first registration is kept.
                     if (ExportConfig.SharePointContentOptions.AlertOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.AlertOptions.Migrate
-                        && (object)documentFile != null && (object)targetFile != null && (object)documentFile.__n0e1977c003de40bf4804af25() != null
-                        && (object)targetFile.__n0e1977c003de40bf4804af25() != null && jr != null
-                        && !jr.ContainsKey(documentFile.__n0e1977c003de40bf4804af25().GetObjectId()))
-                        jr.Add(documentFile.__n0e1977c003de40bf4804af25().GetObjectId(), targetFile.__n0e1977c003de40bf4804af25().GetObjectId());
+                        && (object)documentFile != null && (object)targetFile != null && (object)documentFile.GetListItems() != null
+                        && (object)targetFile.GetListItems() != null && jr != null
+                        && !jr.ContainsKey(documentFile.GetListItems().GetObjectId()))
+                        jr.Add(documentFile.GetListItems().GetObjectId(), targetFile.GetListItems().GetObjectId());
 
                     if (ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
-                        && (object)documentFile != null && (object)targetFile != null && (object)documentFile.__n0e1977c003de40bf4804af25() != null
-                        && (object)targetFile.__n0e1977c003de40bf4804af25() != null && ju != null
-                        && !ju.ContainsKey(targetFile.__n0e1977c003de40bf4804af25())
-                        && ((System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c()).Count > 0)
+                        && (object)documentFile != null && (object)targetFile != null && (object)documentFile.GetListItems() != null
+                        && (object)targetFile.GetListItems() != null && ju != null
+                        && !ju.ContainsKey(targetFile.GetListItems())
+                        && ((System.Collections.CollectionBase)documentFile.GetListItems().__n94fdd11cfb912fdac9f4450c()).Count > 0)
                     {
                         System.Collections.Generic.List<RemoteSiteModel.PermissionEntry2> permissionEntries =
                             new System.Collections.Generic.List<RemoteSiteModel.PermissionEntry2>();
                         // Entries are copied into a new list so the stored mapping does not depend
                         // on the source collection.
-                        foreach (RemoteSiteModel.PermissionEntry2 entry in (System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c())
+                        foreach (RemoteSiteModel.PermissionEntry2 entry in (System.Collections.CollectionBase)documentFile.GetListItems().__n94fdd11cfb912fdac9f4450c())
                             permissionEntries.Add(entry);
-                        ju.Add(targetFile.__n0e1977c003de40bf4804af25(), permissionEntries);
+                        ju.Add(targetFile.GetListItems(), permissionEntries);
                     }
 
                     // Active workflow names are recorded only when both ends run SharePoint 2013
@@ -465,12 +465,12 @@ namespace App.Migration
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
                         && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
                         && targetFile.GetList().GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
-                        && (object)documentFile.__n0e1977c003de40bf4804af25() != null && (object)targetFile.__n0e1977c003de40bf4804af25() != null
-                        && jv != null && !jv.ContainsKey(targetFile.__n0e1977c003de40bf4804af25()))
+                        && (object)documentFile.GetListItems() != null && (object)targetFile.GetListItems() != null
+                        && jv != null && !jv.ContainsKey(targetFile.GetListItems()))
                     {
-                        System.Collections.Generic.List<string> workflowNames = GetItemActiveWorkflowNames(documentFile.__n0e1977c003de40bf4804af25());
+                        System.Collections.Generic.List<string> workflowNames = GetItemActiveWorkflowNames(documentFile.GetListItems());
                         if (workflowNames.Count > 0)
-                            jv.Add(targetFile.__n0e1977c003de40bf4804af25(), workflowNames);
+                            jv.Add(targetFile.GetListItems(), workflowNames);
                     }
 
                     if ((object)documentFile != null)
@@ -501,8 +501,8 @@ namespace App.Migration
                                     MigrationRecord record = new MigrationRecord();
                                     record.dwo = documentFile.RpBinZ();
                                     record.EakBAZ = targetFile.RpBinZ();
-                                    record.dwp = documentFile.__nd8854e557838932bfe799d76().__n67ac09b0dd1dbc46bcbe3dee();
-                                    record.JS7vYZ = targetFile.__nd8854e557838932bfe799d76().__n67ac09b0dd1dbc46bcbe3dee();
+                                    record.dwp = documentFile.__nd8854e557838932bfe799d76().GetRelativeUrl();
+                                    record.JS7vYZ = targetFile.__nd8854e557838932bfe799d76().GetRelativeUrl();
                                     record.dwq = approvalStatus;
                                     record.IQWmi = approvalAuthor;
                                     record.SbgasZ = itemStatus;
@@ -616,9 +616,9 @@ namespace App.Migration
                                     if (targetFile.__n3a58cf484cbab43c1b6169c8())
                                     {
                                         if (isPublished)
-                                            targetFile.__n36ae2ca89cc5856aeffc43a5("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
+                                            targetFile.CheckIn("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
                                         else
-                                            targetFile.__n36ae2ca89cc5856aeffc43a5("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.OverwriteCheckIn);
+                                            targetFile.CheckIn("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.OverwriteCheckIn);
                                     }
                                 }
                                 catch (System.Exception ex)
@@ -711,7 +711,7 @@ namespace App.Migration
                         {
                             targetFile.ResetStatus();
                             if (targetFile.__n3a58cf484cbab43c1b6169c8())
-                                targetFile.__n36ae2ca89cc5856aeffc43a5("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
+                                targetFile.CheckIn("", Pelvera.SharePoint.Remoting.RequestManagement.CheckInType.MinorCheckIn);
                         }
 
                         if (succeeded && targetFile.ObjectExists())

@@ -118,18 +118,18 @@ Partial Public Class LookupPage
             suppressEvents = True
             If FileDialog.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
                 ' Reset the directory. - To avoid ExcelReader Error.
-                Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
+                Environment.CurrentDirectory = AppHost.CredentialNameHelper.StartupFolder()
                 Return
             End If
             ' Reset the directory. - To avoid ExcelReader Error.
-            Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
+            Environment.CurrentDirectory = AppHost.CredentialNameHelper.StartupFolder()
             IsDirty = True
             ClearError()
             Me.Refresh()
             FilePathBox.Text = FileDialog.FileName
             ClearButton.Enabled = True
             StatusLabel.Text = ""
-            If __nadd4e7a7ed5025ef5aa647d2(FilePathBox) = "" Then
+            If GetFieldError(FilePathBox) = "" Then
                 LoadLookupData()
             End If
 
@@ -142,15 +142,15 @@ Partial Public Class LookupPage
         End Try
     End Sub
     Private Sub PreviewButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewButton.Click
-        Dim pvf As New PageDialogs.LookupDialog
+        Dim previewDialog As New PageDialogs.LookupDialog
         ' These values are written into the task settings before the dialog opens and stay there
         ' after it closes. The file name is lower-cased, as in TaskRunner_DoWork.
         taskSettings.Lookup.FileName = FilePathBox.Text.ToLower
         taskSettings.Lookup.SheetName = SheetBox.Text.ToString
-        pvf.dty = rowCount
-        pvf.FilePageReader = taskSettings.Lookup
-        pvf.ShowDialog()
-        pvf = Nothing
+        previewDialog.RowCount = rowCount
+        previewDialog.FilePageReader = taskSettings.Lookup
+        previewDialog.ShowDialog()
+        previewDialog = Nothing
         FindForm.Refresh()
     End Sub
     Private Sub ClearButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearButton.Click
@@ -449,7 +449,7 @@ Partial Public Class LookupPage
     Private Sub LoadSheetNames()
         SheetBox.Items.Clear()
         Try
-            SheetBox.Items.AddRange(AppHost.SheetReader.__n27855e2fed64a8b1ecc96c58(FilePathBox.Text).ToArray())
+            SheetBox.Items.AddRange(AppHost.SheetReader.GetSheetNames(FilePathBox.Text).ToArray())
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.blo(), MessageText.blp(), ex.Message)
         End Try
@@ -467,7 +467,7 @@ Partial Public Class LookupPage
             ' lastError and lookupSucceeded are filled by TaskRunner_DoWork for the task started
             ' above.
             If Not String.IsNullOrEmpty(lastError) Then
-                ShowFieldError(FilePathBox, lastError, BYp5WZ(), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                ShowFieldError(FilePathBox, lastError, Title(), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             End If
             succeeded = lookupSucceeded
             Me.Refresh()
@@ -589,10 +589,10 @@ Partial Public Class LookupPage
         Try
             resourceStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(MessageText.blf())
             If resourceStream IsNot Nothing Then
-                If Not Directory.Exists(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438()) Then
-                    Directory.CreateDirectory(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438())
+                If Not Directory.Exists(AppHost.CredentialNameHelper.SampleFolder()) Then
+                    Directory.CreateDirectory(AppHost.CredentialNameHelper.SampleFolder())
                 End If
-                targetStream = New FileStream(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blg(), FileMode.Create, FileAccess.ReadWrite)
+                targetStream = New FileStream(AppHost.CredentialNameHelper.SampleFolder() & MessageText.blg(), FileMode.Create, FileAccess.ReadWrite)
                 reader = New StreamReader(resourceStream)
                 ' StreamReader and StreamWriter decode and re-encode the content, so this path
                 ' suits text; SaveSampleMenuItem_Click copies bytes unchanged.
@@ -604,7 +604,7 @@ Partial Public Class LookupPage
                     ' another application opens it.
                     writer.Flush()
                 End If
-                Process.Start(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blg())
+                Process.Start(AppHost.CredentialNameHelper.SampleFolder() & MessageText.blg())
             End If
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
@@ -630,10 +630,10 @@ Partial Public Class LookupPage
         Try
             resourceStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(MessageText.blb())
             If resourceStream IsNot Nothing Then
-                If Not Directory.Exists(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438()) Then
-                    Directory.CreateDirectory(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438())
+                If Not Directory.Exists(AppHost.CredentialNameHelper.SampleFolder()) Then
+                    Directory.CreateDirectory(AppHost.CredentialNameHelper.SampleFolder())
                 End If
-                targetStream = New FileStream(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blc(), FileMode.Create, FileAccess.ReadWrite)
+                targetStream = New FileStream(AppHost.CredentialNameHelper.SampleFolder() & MessageText.blc(), FileMode.Create, FileAccess.ReadWrite)
                 writer = New BinaryWriter(targetStream)
                 If writer IsNot Nothing Then
                     ' VB array bounds are inclusive, so this holds 4097 bytes. Only the count
@@ -651,7 +651,7 @@ Partial Public Class LookupPage
                     ' another application opens it.
                     writer.Flush()
                 End If
-                Process.Start(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blc())
+                Process.Start(AppHost.CredentialNameHelper.SampleFolder() & MessageText.blc())
             End If
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
@@ -716,18 +716,18 @@ Partial Public Class LookupPage
             suppressEvents = True
             If FileDialog.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
                 ' Reset the directory. - To avoid ExcelReader Error.
-                Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
+                Environment.CurrentDirectory = AppHost.CredentialNameHelper.StartupFolder()
                 Return
             End If
             ' Reset the directory. - To avoid ExcelReader Error.
-            Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
+            Environment.CurrentDirectory = AppHost.CredentialNameHelper.StartupFolder()
             IsDirty = True
             ClearError()
             Me.Refresh()
             FilePathBox.Text = FileDialog.FileName
             ClearButton.Enabled = True
             StatusLabel.Text = ""
-            If __nadd4e7a7ed5025ef5aa647d2(FilePathBox) = "" Then
+            If GetFieldError(FilePathBox) = "" Then
                 LoadLookupData()
             End If
 

@@ -76,7 +76,7 @@ Namespace App.Export
                         Me.currentFolder = currentList.RootFolder
                     Case RemoteObjectType.Folder
                         currentFolder = CType(remoteItem, f.FolderInfo)
-                        Me.currentList = currentFolder.EHXAcZ
+                        Me.currentList = currentFolder.ContainingList
                     Case Else
                         currentFolder = Nothing
                         currentList = Nothing
@@ -296,9 +296,9 @@ Namespace App.Export
                                     ' Only the first row is read. A column name that is missing
                                     ' from the row throws, and the catch then skips both the
                                     ' report and the descent for this folder.
-                                    columnValues.Add(data.XSqnWZ.Rows(0)(fieldName))
+                                    columnValues.Add(data.MetadataTable.Rows(0)(fieldName))
                                 Next
-                                folder = ownerCollector.currentList.asd(data.eto, data.ovUPTZ)
+                                folder = ownerCollector.currentList.asd(data.eto, data.ItemUrl)
 
                                 If ownerCollector.requestSettings.Export = ExportOptions.AbsoluteURL Then
                                     ownerCollector.ItemCollected.Invoke(folder.ezl, columnValues)
@@ -313,9 +313,9 @@ Namespace App.Export
                                 End If
                             End If
                             If ownerCollector.requestSettings.Traversal <> TraversalOptions.CurrentLevel Then
-                                ' The folder's ovUPTZ becomes the relative path of the next level
+                                ' The folder's ItemUrl becomes the relative path of the next level
                                 ' down.
-                                ownerCollector.CollectContent(data.ovUPTZ)
+                                ownerCollector.CollectContent(data.ItemUrl)
                             End If
                         End If
                     Else
@@ -439,20 +439,20 @@ Namespace App.Export
                     ' When Traversal is AllFolders, the first result takes the same path to ZYKeJ
                     ' as a stop request.
                     If ownerCollector.collectFoldersValue And ownerCollector.requestSettings.Traversal <> TraversalOptions.AllFolders Then
-                        ' vqXKL must convert to Integer. If it does not, the cast throws and this
+                        ' ItemID must convert to Integer. If it does not, the cast throws and this
                         ' file is only logged.
-                        fileItem = ownerCollector.currentList.ase(data.eto, data.ovUPTZ, CType(data.vqXKL, Integer))
+                        fileItem = ownerCollector.currentList.ase(data.eto, data.ItemUrl, CType(data.ItemID, Integer))
 
                         For Each fieldName As String In ownerCollector.requestSettings.Files
-                            columnValues.Add(data.XSqnWZ.Rows(0)(fieldName))
+                            columnValues.Add(data.MetadataTable.Rows(0)(fieldName))
                         Next
 
                         If ownerCollector.requestSettings.Export = ExportOptions.AbsoluteURL Then
                             ownerCollector.ItemCollected.Invoke(fileItem.fbl, columnValues)
                         ElseIf ownerCollector.requestSettings.Export = ExportOptions.BaseURL Then
-                            ' For a file, the base address is taken from mmwsJZ.ezl rather than
+                            ' For a file, the base address is taken from ParentFolder.ezl rather than
                             ' cut from the file's own address.
-                            ownerCollector.ItemCollected.Invoke(fileItem.mmwsJZ.ezl, columnValues)
+                            ownerCollector.ItemCollected.Invoke(fileItem.ParentFolder.ezl, columnValues)
                         End If
                     Else
                         ownerCollector.manager.ZYKeJ(RequestType.CollectFilesOnly)

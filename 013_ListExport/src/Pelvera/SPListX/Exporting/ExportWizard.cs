@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the document metadata.
         /// </summary>
         /// <param name="listMetadataDocument">The list metadata document.</param>
-        private void UpdateDocumentMetadata(RemoteSiteModel.__n39ffb7a14bf91d51421f087a listMetadataDocument)
+        private void UpdateDocumentMetadata(RemoteSiteModel.DocumentRecord listMetadataDocument)
         {
             // Every output field is reset before the try block. If the document fails the check
             // below or a getter throws, the fields hold these defaults and not values left over
@@ -102,7 +102,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the list item metadata.
         /// </summary>
         /// <param name="listMetadataDocument">The list metadata document.</param>
-        private void UpdateListItemMetadata(RemoteSiteModel.__n5b65c8d2f999be42dfda165b listMetadataDocument)
+        private void UpdateListItemMetadata(RemoteSiteModel.ExportItem listMetadataDocument)
         {
             // This resets fileTitle but not listTemplateId or listBaseType, which is the opposite
             // of the document variant. Fields that are not reset keep values from the previous
@@ -406,7 +406,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     query.Append(b.ar.Ϊ() +
-                                 TextUtilities.__nf9f807550aebec68990221df.Quotes(searchRule.AllKeywords) + b.ar.Ϋ());
+                                 TextUtilities.FilterQuoter.Quotes(searchRule.AllKeywords) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrEmpty(searchRule.ExactPhrase))
@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting
                     // The exact phrase is passed through two helpers, the inner sfiqp first and
                     // then the outer one, in that order.
                     query.Append(b.ar.ά() +
-                             TextUtilities.__nf9f807550aebec68990221df.Quotes(TextUtilities.__nf9f807550aebec68990221df.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
+                             TextUtilities.FilterQuoter.Quotes(TextUtilities.FilterQuoter.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrWhiteSpace(searchRule.AnyKeyword))
@@ -471,7 +471,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     query.Append(b.ar.α() +
-                                 TextUtilities.__nf9f807550aebec68990221df.Quotes(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
+                                 TextUtilities.FilterQuoter.Quotes(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
                 }
 
                 //// Construction of Refine by site property and DocumentType
@@ -492,8 +492,8 @@ namespace Pelvera.SPListX.Exporting
                 //// Construction of Scope
                 if (!string.IsNullOrEmpty(searchRule.scope) && ValidateSearchScope())
                 {
-                    query.Append(b.ar.β() + TextUtilities.__nf9f807550aebec68990221df.sfiqp(b.ar.γ()) +
-                                 b.ar.δ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(selectedScope) +
+                    query.Append(b.ar.β() + TextUtilities.FilterQuoter.sfiqp(b.ar.γ()) +
+                                 b.ar.δ() + TextUtilities.FilterQuoter.Quotes(selectedScope) +
                                  b.ar.Ϋ());
                 }
             } catch (System.Exception whileConstructingQueryError)
@@ -715,14 +715,14 @@ namespace Pelvera.SPListX.Exporting
                 progress = b.ar.Β();
                 // Progress is reported before the query is sent, and earlier results are cleared
                 // so that pages do not pile up.
-                TaskRunnerEventSource.__nb394c3d17d2110ec285b16dc(b.ar.Γ(), __nebf03ec72cfba04d3cdb36ea.japLs(-734619677), __nebf03ec72cfba04d3cdb36ea.japLs(-531628), 0, 0);
+                TaskRunnerEventSource.OnTaskRunnerStatusUpdate(b.ar.Γ(), __nebf03ec72cfba04d3cdb36ea.japLs(-734619677), __nebf03ec72cfba04d3cdb36ea.japLs(-531628), 0, 0);
                 ClearSearchResults();
                 if (siteConnection != null)
                 {
                     // Get the search results from OSS search
                     if (urlString == SearchServiceType.OSSSearch)
                     {
-                        __nb4d7df16034c50d179745818.TT5nA ossQuery = new __nb4d7df16034c50d179745818.__n1e4b572e26f5558513a053f3(siteConnection, siteConnection.GetSearchService());
+                        __nb4d7df16034c50d179745818.ISearchQuery ossQuery = new __nb4d7df16034c50d179745818.__n1e4b572e26f5558513a053f3(siteConnection, siteConnection.GetSearchService());
                         ossQuery.__n67b6264f96358a36a1900d4c(rowLimit);
                         // The page size here is fixed at 100. The page count and the remainder
                         // check below both use the configured RowLimit.
@@ -736,11 +736,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (string.IsNullOrWhiteSpace(qurey))
                             {
-                                qurey = b.ar.Δ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey = b.ar.Δ() + TextUtilities.FilterQuoter.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                             else
                             {
-                                qurey += b.ar.Ε() + TextUtilities.__nf9f807550aebec68990221df.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey += b.ar.Ε() + TextUtilities.FilterQuoter.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                         }
 
@@ -774,7 +774,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (urlString == SearchServiceType.FASTSearch)
                     {
-                        __nb4d7df16034c50d179745818.TT5nA fastQuery = new __nb4d7df16034c50d179745818.ix77hZ(siteConnection, siteConnection.GetSearchService());
+                        __nb4d7df16034c50d179745818.ISearchQuery fastQuery = new __nb4d7df16034c50d179745818.ix77hZ(siteConnection, siteConnection.GetSearchService());
                         fastQuery.__n67b6264f96358a36a1900d4c(rowLimit);
                         fastQuery.UI6UZ(100);
                         fastQuery.EIYs4(GetSearchResultType());
@@ -789,7 +789,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (allScopes.SearchRuleSettings.SearchScopeLevel != SearchRuleSettings.SearchScopeLevels.Tenant)
                             {
-                                qurey = query.ToString() + b.ar.Ι() + TextUtilities.__nf9f807550aebec68990221df.sfiqp(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey = query.ToString() + b.ar.Ι() + TextUtilities.FilterQuoter.sfiqp(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                             else
                             {
@@ -899,7 +899,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="authenticationMode">The authentication mode.</param>
         private void WriteToTaskLog(string taskVariableType, string variableType, string rowLimit, string authenticationMode)
         {
-            string contextInfoString = OvKoI.GetListDelimiter();
+            string contextInfoString = exportClient.GetListDelimiter();
 
             // An empty context string is replaced by a default, so the log column is never blank.
             if (contextInfoString == string.Empty)
@@ -909,8 +909,8 @@ namespace Pelvera.SPListX.Exporting
 
             try
             {
-                taskLogWriter.WriteLine(b.ar.vk(), contextInfoString, TextUtilities.__nf9f807550aebec68990221df.sfiqp(taskVariableType),
-                                                 TextUtilities.__nf9f807550aebec68990221df.sfiqp(variableType), TextUtilities.__nf9f807550aebec68990221df.sfiqp(rowLimit), TextUtilities.__nf9f807550aebec68990221df.sfiqp(authenticationMode));
+                taskLogWriter.WriteLine(b.ar.vk(), contextInfoString, TextUtilities.FilterQuoter.sfiqp(taskVariableType),
+                                                 TextUtilities.FilterQuoter.sfiqp(variableType), TextUtilities.FilterQuoter.sfiqp(rowLimit), TextUtilities.FilterQuoter.sfiqp(authenticationMode));
                 // The writer is flushed after every line so that entries survive a crash. A write
                 // failure is logged but does not stop the task.
                 taskLogWriter.Flush();

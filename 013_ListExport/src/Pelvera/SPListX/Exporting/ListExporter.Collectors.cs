@@ -25,7 +25,7 @@ namespace Pelvera.SPListX.Exporting
 
     public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
-        private partial class j : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        private partial class j : IListViewRequest, IListItemCollector, IUrlRequest, IResultCollector, IExportRequest
         {            
             #region Internal constructor
             internal j(ListExporter collector, string url, string relativeUrl, 
@@ -62,7 +62,7 @@ namespace Pelvera.SPListX.Exporting
                 // b.ar.ux(). The built text is set on the query whatever branch follows.
                 foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + FilterQuoter.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 mn.p2oXJZ(fieldRefBuilder.ToString());
@@ -253,7 +253,7 @@ namespace Pelvera.SPListX.Exporting
 
             #endregion
 
-            #region uA5kPZ interface members
+            #region IListItemCollector interface members
             /// <summary>
             /// Item collector: asks for items rather than folders only.
             /// </summary>
@@ -291,24 +291,24 @@ namespace Pelvera.SPListX.Exporting
                 get { return RequestResultType.DataTable; }
             }
 
-            Guid uA5kPZ.ListGuid
+            Guid IListItemCollector.ListGuid
             {
                 get { return _listGuid; }
             }
 
             #endregion
 
-            #region dgJFgZ interface members
-            String dgJFgZ.Url
+            #region IUrlRequest interface members
+            String IUrlRequest.Url
             {
                 get { return webUrl; }
             }
             #endregion
 
-            #region __nf0dd661e32956137fd58a1ea interface members
+            #region IResultCollector interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
-                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                ListItemResult collectResult = (ListItemResult)serverResult;
                 Boolean resultsPersisted = true;
                 
                 try
@@ -339,7 +339,7 @@ namespace Pelvera.SPListX.Exporting
 
                     String viewFilesPath = Path.Combine(mi, collectResult.GetResultPath());
 
-                    __n5b65c8d2f999be42dfda165b persistedViews = null;
+                    ExportItem persistedViews = null;
 
                     try
                     {
@@ -407,7 +407,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class k : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        private partial class k : IListViewRequest, IListItemCollector, IUrlRequest, IResultCollector, IExportRequest
         {
             #region Internal constructor
             internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, ListViewInfo viewInformation, double remainingFilesCount, String exportlistName)
@@ -433,7 +433,7 @@ namespace Pelvera.SPListX.Exporting
                 mv = new ItemRequestQuery();
                 if (viewInformation != null)
                 {
-                    // The view object is kept so OnCollect can pass it on to mBsTm.
+                    // The view object is kept so OnCollect can pass it on to ExportListItem.
                     viewGuid = viewInformation.GetObjectId();
                     listView = viewInformation;
                 }
@@ -442,7 +442,7 @@ namespace Pelvera.SPListX.Exporting
 
                 foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + FilterQuoter.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 mv.p2oXJZ(fieldRefBuilder.ToString());
@@ -600,7 +600,7 @@ namespace Pelvera.SPListX.Exporting
 
             #endregion
 
-            #region uA5kPZ interface members
+            #region IListItemCollector interface members
             /// <summary>
             /// Folder collector: asks for folders only.
             /// </summary>
@@ -641,7 +641,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region dgJFgZ interface members
+            #region IUrlRequest interface members
             public String Url
             {
                 get { return webUrl; }
@@ -653,10 +653,10 @@ namespace Pelvera.SPListX.Exporting
                 get { return K9P64Z; }
             }
 
-            #region __nf0dd661e32956137fd58a1ea interface members
+            #region IResultCollector interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
-                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                ListItemResult collectResult = (ListItemResult)serverResult;
                 Boolean resultsPersisted = true;
 
                 LibraryFolder persistedViews = null;
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // A false return counts as one more failure on mr.azs and triggers
                             // mr.Lrplb().
-                            if (!mr.mBsTm(collectResult.GetResultListId(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, listView,
+                            if (!mr.ExportListItem(collectResult.GetResultListId(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, listView,
                                 new i(message)))
                             {
                                 mr.azs += 1;
@@ -747,14 +747,14 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class l : IIPHnZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        private partial class l : ISearchRequest, IUrlRequest, IResultCollector, IExportRequest
         {            
             #region Internal constructor
             /// <summary>
             /// Picks how search hits are handled: with buffering on they become rows in the
             /// collector's table, otherwise they go straight to processing.
             /// </summary>
-            internal l(ListExporter collectorObject, String url, TT5nA searchQuery, SearchServiceType searchServiceType)
+            internal l(ListExporter collectorObject, String url, ISearchQuery searchQuery, SearchServiceType searchServiceType)
             {                
                 mz = collectorObject;
                 webUrl = url;                
@@ -772,9 +772,9 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region IIPHnZ Members
+            #region ISearchRequest Members
 
-            public TT5nA SearchQuery
+            public ISearchQuery SearchQuery
             {
                 get { return my; }
             }
@@ -785,7 +785,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region __nf0dd661e32956137fd58a1ea interface members
+            #region IResultCollector interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 result)
             {
                 SearchResultParameters collectResult = (SearchResultParameters)result;
@@ -800,8 +800,8 @@ namespace Pelvera.SPListX.Exporting
                         // The argument order must stay title, path, created date, modified date,
                         // matching DispatchSearchResult.
                         na.DispatchSearchResult(collectResult.BYp5WZ(), 
-                            collectResult.__n96721c4975aac70a023ed9e8(),
-                            collectResult.__nc946250ae964604b0d3a5acf().ToString(), 
+                            collectResult.Path(),
+                            collectResult.Created().ToString(), 
                             collectResult.Modified().ToString()
                             );
                     }
@@ -869,7 +869,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        private partial class n : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        private partial class n : IListViewRequest, IListItemCollector, IUrlRequest, IResultCollector, IExportRequest
         {
             #region Internal constructor
             /// <summary>
@@ -907,7 +907,7 @@ namespace Pelvera.SPListX.Exporting
 
                 foreach (RemoteListField field in currentList.GetListFields())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.Quotes(field.GetInternalName()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + FilterQuoter.Quotes(field.GetInternalName()) + b.ar.ux());
                 }
 
                 ni.p2oXJZ(fieldRefBuilder.ToString());
@@ -1065,7 +1065,7 @@ namespace Pelvera.SPListX.Exporting
 
             #endregion
 
-            #region uA5kPZ interface members
+            #region IListItemCollector interface members
             public Boolean CollectFolderOnly
             {
                 get { return false; }
@@ -1104,17 +1104,17 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region dgJFgZ interface members
+            #region IUrlRequest interface members
             public String Url
             {
                 get { return webUrl; }
             }
             #endregion
 
-            #region __nf0dd661e32956137fd58a1ea interface members
+            #region IResultCollector interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
             {
-                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                ListItemResult collectResult = (ListItemResult)serverResult;
                 Boolean resultsPersisted = true;
 
                 try
@@ -1138,13 +1138,13 @@ namespace Pelvera.SPListX.Exporting
 
                     String viewFilesPath = Path.Combine(nd, collectResult.GetResultPath());
 
-                    __n39ffb7a14bf91d51421f087a persistedViews = null;
+                    DocumentRecord persistedViews = null;
 
                     try
                     {
                         // Unlike class j, empty data (the check returning false) is logged and not
                         // exported.
-                        persistedViews = currentList.FFk8VZ(collectResult.yOvfbZ());
+                        persistedViews = currentList.GetFile(collectResult.yOvfbZ());
 
                         if (persistedViews != null && persistedViews.ObjectExists())
                         {

@@ -37,7 +37,7 @@ namespace Pelvera.SPListX.Exporting
 
             /// <summary>
             /// Exports one document, and its versions when the version option asks for them, into
-            /// folderPath. The per-item status fields set here are read by rb and pq when the
+            /// folderPath. The per-item status fields set here are read by rb and AddOrUpdateItemRow when the
             /// result row is logged. Failures are caught and recorded in those fields rather than
             /// thrown to the caller.
             /// </summary>
@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                     string packagePath;
                     string versionKey;
                     string folderName;
-                    RemoteSiteModel.__n39ffb7a14bf91d51421f087a file = null;
+                    RemoteSiteModel.DocumentRecord file = null;
 
                     // Placeholders only. Real dates are taken from each version or from the file
                     // just before it is written.
@@ -87,7 +87,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // The caller must pass this document type. Any other object throws
                             // here, and the outer catch logs it as a failure with code -7.
-                            file = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;   
+                            file = (RemoteSiteModel.DocumentRecord)remoteObject;   
 
                             handledItemCount++;  
                             lq++;  
@@ -111,14 +111,14 @@ namespace Pelvera.SPListX.Exporting
                             ld = bg.aek();
                             la = System.DateTime.Now;
                             kv = "";
-                            lt = ot(file.GetObjectSize());
+                            lt = ToKilobyteCount(file.GetObjectSize());
                             
                             versionKey = "";
 
                             
-                            // When nu returns false, the item is filtered out. It then goes to the
+                            // When ShouldExportItem returns false, the item is filtered out. It then goes to the
                             // else branch below, which counts it in mc and records why.
-                            if (nu(file, folderPath, fileName, 1.0))
+                            if (ShouldExportItem(file, folderPath, fileName, 1.0))
                             {
 
 
@@ -200,11 +200,11 @@ namespace Pelvera.SPListX.Exporting
                                 if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion)
                                 {
                                     if (!string.IsNullOrEmpty(hj))
-                                        je = NgjRL();
+                                        je = ParseExportDate();
 
-                                    using (RemoteSiteModel.M6cBz versions = file.__nc5d083ef33fc02f11b0e801c())
+                                    using (RemoteSiteModel.M6cBz versions = file.GetVersions())
                                     {
-                                        foreach (RemoteSiteModel.__n756cad307ad31af100b55407 version in versions)
+                                        foreach (RemoteSiteModel.ExportFileVersion version in versions)
                                         {
 
                                             try
@@ -242,17 +242,17 @@ namespace Pelvera.SPListX.Exporting
                                                     la = System.DateTime.Now;
                                                     jg = false;
 
-                                                    // The parentheses put the ql date and version filter
+                                                    // The parentheses put the IsVersionIncluded date and version filter
                                                     // over every listed type, including type 0.
                                                     if (((int)hw.FileOptions.VersionType == 0 ||
                                                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||    
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                          ql(-1, version.GetObjectId(), version.GetCreated()))
+                                                          IsVersionIncluded(-1, version.GetObjectId(), version.GetCreated()))
                                                     {
                                                         ld = version.GetObjectId().ToString();
-                                                        jc = ot(version.GetObjectSize());
+                                                        jc = ToKilobyteCount(version.GetObjectSize());
                                                         lc = jc.ToString();
 
                                                         // Counts and sizes are raised only for versions that
@@ -280,7 +280,7 @@ namespace Pelvera.SPListX.Exporting
                                                             // land in different folders.
                                                             if (!string.IsNullOrEmpty(hz.Trim()))
                                                             {
-                                                                string versionFolderName = qEIljZ(version.__n90d944290d5a871ef9c998ce(), hz.Trim());
+                                                                string versionFolderName = qEIljZ(version.GetItemProperties(), hz.Trim());
                                                                 // Rebuilt from originalFolderPath, not appended to
                                                                 // folderPath, so the folders do not compound from
                                                                 // one version to the next.
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 jh = permissionTask.Result;
 
                                                             jf += pl(version.zer9I().GetList(), version.zer9I().GetListItemProperties(),
-                                                                    version.__n90d944290d5a871ef9c998ce(), file.GetFullUrl(),
+                                                                    version.GetItemProperties(), file.GetFullUrl(),
                                                                     versionPath, jobId, false, null);
                                                         }
                                                     }
@@ -351,7 +351,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (jg)
                                                 {
                                                     rb();
-                                                    pq(file.GetFullUrl() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
+                                                    AddOrUpdateItemRow(file.GetFullUrl() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
                                                 }
 
                                             }
@@ -377,8 +377,8 @@ namespace Pelvera.SPListX.Exporting
                                 // Reads the version label and size from the item fields. The size
                                 // is converted with Convert.ToInt64, so a non-numeric value throws
                                 // into the catch that records -7.
-                                ld = (string)file.__n90d944290d5a871ef9c998ce()[bg.б()];
-                                jc = ot(System.Convert.ToInt64(file.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
+                                ld = (string)file.GetItemProperties()[bg.б()];
+                                jc = ToKilobyteCount(System.Convert.ToInt64(file.GetItemProperties()[bg.Щ()]));
                                 double versionNumber = 0;
 
                                 // If parsing fails, versionNumber stays 0.
@@ -390,7 +390,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Unlike the history loop, LatestVersion is also accepted here, so
                                 // the current copy is exported in every listed mode that passes
-                                // ql.
+                                // IsVersionIncluded.
                                 if (hw.FileOptions.VersionType == ExportVersionType.LatestVersion ||
                                     (int)hw.FileOptions.VersionType == 0 || 
                                     hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||     
@@ -400,7 +400,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     // latestHandled is set only when the filter passes. A file
                                     // that fails it can still be marked skipped below.
-                                    if (ql(-1, file.GetObjectVersion(), file.GetTimeModified()))
+                                    if (IsVersionIncluded(-1, file.GetObjectVersion(), file.GetTimeModified()))
                                     {
                                         latestHandled = true;
 
@@ -474,7 +474,7 @@ namespace Pelvera.SPListX.Exporting
                                                         jh = permissionTask.Result;
 
                                                 jf+= pl(file.GetList(), file.GetListItemProperties(),
-                                                            file.__n90d944290d5a871ef9c998ce(), file.GetFullUrl(), latestPath, jobId, true, null);
+                                                            file.GetItemProperties(), file.GetFullUrl(), latestPath, jobId, true, null);
 
                                                       if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                                                       {
@@ -484,11 +484,11 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                                 
 
-                                                // po runs only when the status code is 1 at this
+                                                // UpsertFileRow runs only when the status code is 1 at this
                                                 // point, which depends on what the writers set.
                                                 if (ResultNumber == 1)
                                                 {
-                                                    po(file.GetFullUrl(), la, kb, file.GetObjectVersion().ToString());
+                                                    UpsertFileRow(file.GetFullUrl(), la, kb, file.GetObjectVersion().ToString());
                                                 }
 
 
@@ -610,7 +610,7 @@ namespace Pelvera.SPListX.Exporting
                         if (jg)
                         { 
                             rb();
-                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
                         Lrplb();
 
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting
                 bool isSkipped = true;
                 // The caller must pass a list item. A wrong type throws before the try block and
                 // is not logged.
-                RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                RemoteSiteModel.ExportItem item = (RemoteSiteModel.ExportItem)remoteObject;
                 Task<string> permissionTask = null;
                 int attachmentCount = 0;
 
@@ -712,7 +712,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
 
-                    if (s5Kdi(item, folderPath, fileName, 1.0, isNested))
+                    if (ShouldExportFile(item, folderPath, fileName, 1.0, isNested))
                     {
 
                         // Version metadata is only written when the server version code is 1 or
@@ -727,7 +727,7 @@ namespace Pelvera.SPListX.Exporting
                             
                                 using (RemoteSiteModel.pFFjOZ versions = item.SLiTX())
                                 {
-                                    foreach (RemoteSiteModel.__nfa028a25f99557938dbefef6 version in versions)
+                                    foreach (RemoteSiteModel.ExportItemVersion version in versions)
                                     {
                                         try
                                         {   
@@ -752,14 +752,14 @@ namespace Pelvera.SPListX.Exporting
 
 
                                             // By C# precedence, && binds before ||. Type 0
-                                            // therefore passes without the ql filter, and only the
-                                            // grouped types are filtered by ql.
+                                            // therefore passes without the IsVersionIncluded filter, and only the
+                                            // grouped types are filtered by IsVersionIncluded.
                                             if ((int)hw.FileOptions.VersionType == 0 ||
                                                     (hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||   
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||    
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                ql(-1, version.GetObjectId(), version.GetCreated()))
+                                                IsVersionIncluded(-1, version.GetObjectId(), version.GetCreated()))
                                             {
 
                                                 isSkipped = false;
@@ -778,8 +778,8 @@ namespace Pelvera.SPListX.Exporting
                                                 if (permissionTask != null)
                                                     jh = permissionTask.Result;
 
-                                                jf += pl(version.GetByInternalNameOrTitle().GetList(), version.__n90d944290d5a871ef9c998ce(),
-                                                        version.__n90d944290d5a871ef9c998ce(), item.GetFullUrl(),
+                                                jf += pl(version.GetByInternalNameOrTitle().GetList(), version.GetItemProperties(),
+                                                        version.GetItemProperties(), item.GetFullUrl(),
                                                         "", jobId, false, null);
                                             }
 
@@ -804,7 +804,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // Version rows pass zeros for the last four
                                                 // counters, so they are logged without adding file
                                                 // counts.
-                                                pq(LoggedObjectPath + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
+                                                AddOrUpdateItemRow(LoggedObjectPath + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
                                             }
                                         }
                                     }
@@ -818,7 +818,7 @@ namespace Pelvera.SPListX.Exporting
                                 if ( item.GetList().GetWeb().GetObjectVersion().GetServerFamily()==SPVersionFamily.SP2013)
                                 {
                                    rb();
-                                 pq(LoggedObjectPath, ku, 1, 1, 0, 0);   
+                                 AddOrUpdateItemRow(LoggedObjectPath, ku, 1, 1, 0, 0);   
                                 }
                             }
                         }
@@ -827,7 +827,7 @@ namespace Pelvera.SPListX.Exporting
                         string exportedPath = folderPath;
 
 
-                        // The same precedence applies: LatestVersion and type 0 bypass ql, and
+                        // The same precedence applies: LatestVersion and type 0 bypass IsVersionIncluded, and
                         // only the grouped types must pass it.
                         if (hw.FileOptions.VersionType ==
                                 ExportVersionType.LatestVersion ||
@@ -836,7 +836,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                            ql(-1, item.GetObjectVersion(), item.GetTimeModified())) 
+                            IsVersionIncluded(-1, item.GetObjectVersion(), item.GetTimeModified())) 
                         {
 
                                 isSkipped = false;
@@ -864,7 +864,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableAttachmentPackaging)
                                     {
-                                        exportedPath = L65ZJ(item, folderPath, ref attachmentCount);
+                                        exportedPath = ExportAttachments(item, folderPath, ref attachmentCount);
                                     }
                                     else
                                     {
@@ -895,7 +895,7 @@ namespace Pelvera.SPListX.Exporting
 
 
                                     jf += pl(item.GetList(), item.GetListItemProperties(),
-                                            item.__n90d944290d5a871ef9c998ce(), item.GetFullUrl(), exportedPath, jobId, true, item);
+                                            item.GetItemProperties(), item.GetFullUrl(), exportedPath, jobId, true, item);
 
                                     if (MetadataFileWriter != null)
                                         ku = MetadataFileWriter.FileName;
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
 
-                                po(item.GetFullUrl(), la, kb, item.GetObjectVersion().ToString());
+                                UpsertFileRow(item.GetFullUrl(), la, kb, item.GetObjectVersion().ToString());
 
 
                                 lr += 1;
@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && currentList.__n44743630dc4ac83e8f128480() != 1)    
                          {
 
-                            if (item.GetAttachmentList() != null && item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && ResultNumber == 1)
+                            if (item.GetAttachmentList() != null && item.GetAttachmentList().GetNames().Count == 0 && ResultNumber == 1)
                             {
                              
                                 if (isNested == false)
@@ -1014,7 +1014,7 @@ namespace Pelvera.SPListX.Exporting
                             lt = 0;
 
                             rb();
-                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
 
                         Lrplb();
@@ -1040,13 +1040,13 @@ namespace Pelvera.SPListX.Exporting
             /// adk suffix. Returns ku from the last written attachment, or an empty string when
             /// none were written. attachmentCount rises once per written file.
             /// </summary>
-            private string L65ZJ(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string folderPath, ref int attachmentCount)
+            private string ExportAttachments(RemoteSiteModel.ExportItem item, string folderPath, ref int attachmentCount)
             {
                 string exportedPath = string.Empty;
                 bool isWritten = false;
                 bool alreadyExists = false;
 
-                RemoteSiteModel.__n39ffb7a14bf91d51421f087a attachment = null;
+                RemoteSiteModel.DocumentRecord attachment = null;
 
                 ac writer = null;
                 
@@ -1064,7 +1064,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // With no attachments, nothing is packed. The skip reason is logged only when
                     // metadata is off, because otherwise the metadata row covers the item.
-                    if (item.GetAttachmentList() != null && item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
+                    if (item.GetAttachmentList() != null && item.GetAttachmentList().GetNames().Count > 0)
                     {
                         createdDate = item.GetTimeCreated();
                         modifiedDate = item.GetTimeModified();
@@ -1083,7 +1083,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (!string.IsNullOrEmpty(hz.Trim()))
                         {
-                            string folderName = qEIljZ(item.__n90d944290d5a871ef9c998ce(), hz.Trim());
+                            string folderName = qEIljZ(item.GetItemProperties(), hz.Trim());
                             folderPath = folderPath + bg.acq() + folderName;
                             if (!a.l.dt(folderPath))
                                 a.l.lDpGfZ(folderPath);
@@ -1098,15 +1098,15 @@ namespace Pelvera.SPListX.Exporting
                         string stagingPath = folderPath + bg.axw();
 
 
-                        foreach (string attachmentName in item.GetAttachmentList().__n6c1a4fba56a15cfa724cfd8f())
+                        foreach (string attachmentName in item.GetAttachmentList().GetNames())
                         {
 
                             try
                             {
 
-                                attachment = item.GetAttachmentList().QmDoL(attachmentName);
+                                attachment = item.GetAttachmentList().GetAttachment(attachmentName);
                                 LoggedObjectPath = attachment.GetFullUrl();
-                                jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
+                                jc = ToKilobyteCount(System.Convert.ToInt64(attachment.GetItemProperties()[bg.Щ()]));
                                 lc = jc.ToString();
 
                                 totalSize += jc;
@@ -1147,7 +1147,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     // The written-bytes total uses the stored size field, not the
                                     // stream length.
-                                    jf += System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]);
+                                    jf += System.Convert.ToInt64(attachment.GetItemProperties()[bg.Щ()]);
                                     exportedPath = ku;
                                     attachmentCount += 1;
                                 }
@@ -1167,11 +1167,11 @@ namespace Pelvera.SPListX.Exporting
                                 rb();
                                 if (alreadyExists == true && isWritten == false)
                                 {
-                                    pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                    AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                                 }
                                 else
                                 {
-                                    pq(LoggedObjectPath, ku, 0, 0, 1, 1);
+                                    AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 1, 1);
                                 }
                             }
                         }
@@ -1186,7 +1186,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             kx = bg.axv();
                             rb();
-                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
                     }
                 }

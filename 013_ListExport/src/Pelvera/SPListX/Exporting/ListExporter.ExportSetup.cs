@@ -16,7 +16,7 @@ namespace Pelvera.SPListX.Exporting
         /// on to the next one. Returns true in every other case, including when a step throws,
         /// because each try block only logs the exception.
         /// </summary>
-        private bool mBsTm(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, RemoteSiteModel.ListViewInfo parentItem, ListExporter.ah context)
+        private bool ExportListItem(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, RemoteSiteModel.ListViewInfo parentItem, ListExporter.ah context)
         {
             bool filterFailed = false;
             bool folderCreated = false;
@@ -198,7 +198,7 @@ namespace Pelvera.SPListX.Exporting
                                     filterFailed = true;
                                     ResultNumber = -4;
                                     kx = bg.aoz();
-                                    ResultRemarks = ou(bg.apa(), hl);
+                                    ResultRemarks = JoinPath(bg.apa(), hl);
                                     this.lj = string.Concat(bg.apb(), location.GetList().GetFullUrl(), bg.apc());
                                     lw = 0;
                                 }
@@ -214,7 +214,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         OOkLy = 0;
                                         kx = bg.adg();
-                                        pq(location.GetFullUrl(), ku, 0, 0, 0, 0);
+                                        AddOrUpdateItemRow(location.GetFullUrl(), ku, 0, 0, 0, 0);
                                     }
                                     else
                                     {

@@ -18,7 +18,7 @@ namespace Pelvera.SPListX.Exporting
 		/// file name template by replacing placeholders. Returns an empty string when no template
 		/// is configured or when any step throws, so callers must handle an empty name.
 		/// </summary>
-		private string GetVersionFileName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, RemoteSiteModel.__n756cad307ad31af100b55407 version)
+		private string GetVersionFileName(RemoteSiteModel.DocumentRecord item, RemoteSiteModel.ExportFileVersion version)
 		{
 			string configOutFname = string.Empty;
 			try
@@ -165,7 +165,7 @@ namespace Pelvera.SPListX.Exporting
 		/// template is set or the item check fails. An empty template is not null, so it still
 		/// passes this guard.
 		/// </summary>
-		private string GetAttachmentFolderName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private string GetAttachmentFolderName(RemoteSiteModel.ExportItem item)
 		{
 			string strValue = string.Empty;
 			try
@@ -242,7 +242,7 @@ namespace Pelvera.SPListX.Exporting
 		/// version type. A null template throws at the first Replace, which is logged, and an empty
 		/// string is returned.
 		/// </summary>
-		private string GetVersionFolderName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, string versionIdentifier)
+		private string GetVersionFolderName(RemoteSiteModel.DocumentRecord item, string versionIdentifier)
 		{
 			string strValue = string.Empty;
 			try
@@ -286,8 +286,8 @@ namespace Pelvera.SPListX.Exporting
 			DateTime createdDate = DateTime.Now;
 			DateTime modifiedDate = DateTime.Now;
 			string fileURL = string.Empty;
-			RemoteSiteModel.__n39ffb7a14bf91d51421f087a streamExport = null;
-			RemoteSiteModel.__n756cad307ad31af100b55407 streamVersionExport = null;
+			RemoteSiteModel.DocumentRecord streamExport = null;
+			RemoteSiteModel.ExportFileVersion streamVersionExport = null;
 			// Reset before every call. It ends up true only when writing the content failed.
 			exportFailed = false;
 
@@ -298,14 +298,14 @@ namespace Pelvera.SPListX.Exporting
 				{
 					// The exact runtime type is compared, so subclasses of either type fall to the
 					// final branch and are not written.
-					if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(version.GetType()))
+					if (typeof(RemoteSiteModel.DocumentRecord).Equals(version.GetType()))
 					{
-						streamExport = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)version;
+						streamExport = (RemoteSiteModel.DocumentRecord)version;
 
 						fileURL = streamExport.GetFullUrl();
 						dq = fileName;
-						dz = (string)streamExport.__n90d944290d5a871ef9c998ce()[be.adk()];
-						ge = mq(Convert.ToInt64(streamExport.__n90d944290d5a871ef9c998ce()[be.adb()]));
+						dz = (string)streamExport.GetItemProperties()[be.adk()];
+						ge = mq(Convert.ToInt64(streamExport.GetItemProperties()[be.adb()]));
 						dy = ge.ToString();
 
 						// The item's own dates are used only in this mode. Otherwise the current
@@ -335,9 +335,9 @@ namespace Pelvera.SPListX.Exporting
 									be.ajd(), be.bae(), new object[] { sourceEx.Message, fileURL });
 						}
 					}
-					else if (typeof(RemoteSiteModel.__n756cad307ad31af100b55407).Equals(version.GetType()))
+					else if (typeof(RemoteSiteModel.ExportFileVersion).Equals(version.GetType()))
 					{
-						streamVersionExport = (RemoteSiteModel.__n756cad307ad31af100b55407)version;
+						streamVersionExport = (RemoteSiteModel.ExportFileVersion)version;
 						isVersionItem = true;
 						fileURL = streamVersionExport.GetObjectUrl();
 						dq = fileName;
@@ -414,11 +414,11 @@ namespace Pelvera.SPListX.Exporting
 						{
 							if (streamExport != null)
 							{
-								streamExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
+								streamExport.Export(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 							}
 							else if (streamVersionExport != null)
 							{
-								streamVersionExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
+								streamVersionExport.Export(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 							}
 							exportFailed = false;
 							writeSuccessful = true;
@@ -441,11 +441,11 @@ namespace Pelvera.SPListX.Exporting
 								{
 									if (streamExport != null)
 									{
-										streamExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
+										streamExport.Export(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 									}
 									else if (streamVersionExport != null)
 									{
-										streamVersionExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
+										streamVersionExport.Export(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 									}
 									exportFailed = false;
 									writeSuccessful = true;
@@ -754,7 +754,7 @@ namespace Pelvera.SPListX.Exporting
 
 						if (hc.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = MetadataFileWriter.AddColumn(be.ayy(), be.adm(), false);
+							inheritedPermissionColumn = MetadataFileWriter.AddColumn(be.ayy(), be.adm(), false);
 						}
 					}
 
@@ -823,21 +823,21 @@ namespace Pelvera.SPListX.Exporting
 		/// Here the lookup order is the reverse of the overload above, and the value is cast to
 		/// string. A value that is not a string throws, and the catch then returns an empty string.
 		/// </summary>
-		private string GetVersionNumber(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private string GetVersionNumber(RemoteSiteModel.ExportItem item)
 		{
 			string versionNumber = string.Empty;
 
 			try
 			{
-				if (item != null && item.__n90d944290d5a871ef9c998ce() != null)
+				if (item != null && item.GetItemProperties() != null)
 				{
-					if (item.__n90d944290d5a871ef9c998ce().Contains(be.adk()))
+					if (item.GetItemProperties().Contains(be.adk()))
 					{
-						versionNumber = (string)item.__n90d944290d5a871ef9c998ce()[be.adk()];
+						versionNumber = (string)item.GetItemProperties()[be.adk()];
 					}
-					else if (item.__n90d944290d5a871ef9c998ce().ContainsKey(be.adj()))
+					else if (item.GetItemProperties().ContainsKey(be.adj()))
 					{
-						versionNumber = (string)item.__n90d944290d5a871ef9c998ce()[be.adj()];
+						versionNumber = (string)item.GetItemProperties()[be.adj()];
 					}
 					else
 					{
@@ -861,7 +861,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Tries three property sources in order and returns the first one found, or an empty
 		/// string if none is found.
 		/// </summary>
-		private string GetUserFolderRelativePath(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+		private string GetUserFolderRelativePath(RemoteSiteModel.ExportItem item)
 		{
 			string userFileFolderRelativePath = string.Empty;
 
@@ -875,9 +875,9 @@ namespace Pelvera.SPListX.Exporting
 				{
 					userFileFolderRelativePath = item.GetListItemProperties()[be.Ћ()].ToString();
 				}
-				else if (item.__n90d944290d5a871ef9c998ce().Contains(be.azt()))
+				else if (item.GetItemProperties().Contains(be.azt()))
 				{
-					userFileFolderRelativePath = item.__n90d944290d5a871ef9c998ce()[be.azt()].ToString();
+					userFileFolderRelativePath = item.GetItemProperties()[be.azt()].ToString();
 				}
 			}
 			catch (Exception ex)
@@ -910,7 +910,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// An unknown culture name throws before the loop, so no column is filled and only
 				// the outer log records the failure.
-				listCulture = new CultureInfo(item.__n1d5807abc8184973b577bed1(), false);
+				listCulture = new CultureInfo(item.GetLocaleId(), false);
 				foreach (RemoteSiteModel.RemoteListField enmDCol in ColumnSet.bns)
 				{
 					dataColumn = default(aa);
@@ -951,10 +951,10 @@ namespace Pelvera.SPListX.Exporting
 							he[dispName] = dataColumn;
 						}
 					}
-					else if (fileProperties != null && fileProperties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(dataColumn.e3qLTZ)))
+					else if (fileProperties != null && fileProperties.ContainsKey(TextUtilities.FieldNameEncoder.EncodeFieldName(dataColumn.e3qLTZ)))
 					{
 						// Loop through the file/folder properties and get the value.
-						value = fileProperties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(dataColumn.e3qLTZ)];
+						value = fileProperties[TextUtilities.FieldNameEncoder.EncodeFieldName(dataColumn.e3qLTZ)];
 						dataColumn.tc = value;
 
 						try

@@ -23,19 +23,19 @@ namespace Pelvera.SPListX.Exporting
             DateTime sourceCreatedDate = DateTime.Now;
             DateTime sourceModifiedDate = DateTime.Now;
             string sourceUrl = string.Empty;
-            RemoteSiteModel.__n39ffb7a14bf91d51421f087a fileItem = null;
-            RemoteSiteModel.__n756cad307ad31af100b55407 versionItem = null;
+            RemoteSiteModel.DocumentRecord fileItem = null;
+            RemoteSiteModel.ExportFileVersion versionItem = null;
             try
             {
                 if (sourceFile != null)
                 {
-                    if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(sourceFile.GetType()))
+                    if (typeof(RemoteSiteModel.DocumentRecord).Equals(sourceFile.GetType()))
                     {
-                        fileItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)sourceFile;
+                        fileItem = (RemoteSiteModel.DocumentRecord)sourceFile;
                         sourceUrl = fileItem.GetFullUrl();
                         dz = targetPath;
-                        ei = (string)fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
-                        gr = jq(System.Convert.ToInt64(fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acu()]));
+                        ei = (string)fileItem.GetItemProperties()[b.ar.acg()];
+                        gr = ToKilobyteCount(System.Convert.ToInt64(fileItem.GetItemProperties()[b.ar.acu()]));
                         eh = gr.ToString();
                         // Only type 1 reads the created and modified dates from the file item. For
                         // other types the caller's createdDate and modifiedDate are used later.
@@ -58,14 +58,14 @@ namespace Pelvera.SPListX.Exporting
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
                         }
                     }
-                    else if (typeof(RemoteSiteModel.__n756cad307ad31af100b55407).Equals(sourceFile.GetType()))
+                    else if (typeof(RemoteSiteModel.ExportFileVersion).Equals(sourceFile.GetType()))
                     {
-                        versionItem = (RemoteSiteModel.__n756cad307ad31af100b55407)sourceFile;
+                        versionItem = (RemoteSiteModel.ExportFileVersion)sourceFile;
                         isVersion = true;
                         sourceUrl = versionItem.GetObjectUrl();
                         dz = targetPath;
                         ei = versionItem.GetObjectId().ToString();
-                        gr = jq(versionItem.GetObjectSize());
+                        gr = ToKilobyteCount(versionItem.GetObjectSize());
                         eh = gr.ToString();
                         // A version's created date comes from its parent file, while its modified
                         // date is the version's own.
@@ -122,11 +122,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // The first attempt uses the Rest protocol. Soap is tried only in
                                 // the catch below.
-                                fileItem.__nc32e9de7ff69716fc541cbc5(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Rest);
+                                fileItem.Export(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Rest);
                             }
                             else if (versionItem != null)
                             {
-                                versionItem.__nc32e9de7ff69716fc541cbc5(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Rest);
+                                versionItem.Export(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Rest);
                             }
                             // The file is kept only once a protocol has written it completely.
                             deleteOnFailure = false;
@@ -147,11 +147,11 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     if (fileItem != null)
                                     {
-                                        fileItem.__nc32e9de7ff69716fc541cbc5(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Soap);
+                                        fileItem.Export(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Soap);
                                     }
                                     else if (versionItem != null)
                                     {
-                                        versionItem.__nc32e9de7ff69716fc541cbc5(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Soap);
+                                        versionItem.Export(writer, Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Soap);
                                     }
                                     deleteOnFailure = false;
                                     isSaved = true;
@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting
                         gf = MetadataFileWriter.AddColumn(b.ar.acq(), b.ar.vn(), false);
                         if (fz.PermissionOptions.CreateInheritedColumn)
                         {
-                            E9JvAZ = MetadataFileWriter.AddColumn(b.ar.acr(), b.ar.vn(), false);
+                            inheritedPermissionColumn = MetadataFileWriter.AddColumn(b.ar.acr(), b.ar.vn(), false);
                         }
                     }
 
@@ -515,20 +515,20 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// The check order is the reverse of the Hashtable overload: acg first, then ach.
         /// </summary>
-        string GetFileReference(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+        string GetFileReference(RemoteSiteModel.ExportItem item)
         {
             string result = string.Empty;
             try
             {
-                if ((item != null) && (item.__n90d944290d5a871ef9c998ce() != null))
+                if ((item != null) && (item.GetItemProperties() != null))
                 {
-                    if (item.__n90d944290d5a871ef9c998ce().Contains(b.ar.acg()))
+                    if (item.GetItemProperties().Contains(b.ar.acg()))
                     {
-                        result = (string)item.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
+                        result = (string)item.GetItemProperties()[b.ar.acg()];
                     }
-                    else if (item.__n90d944290d5a871ef9c998ce().ContainsKey(b.ar.ach()))
+                    else if (item.GetItemProperties().ContainsKey(b.ar.ach()))
                     {
-                        result = (string)item.__n90d944290d5a871ef9c998ce()[b.ar.ach()];
+                        result = (string)item.GetItemProperties()[b.ar.ach()];
                     }
                     else
                     {
@@ -551,7 +551,7 @@ namespace Pelvera.SPListX.Exporting
         /// Tries two keys in GetListItemProperties first, then one key in the field values. It returns an empty
         /// string if none is found, or if any lookup throws.
         /// </summary>
-        string GetItemName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
+        string GetItemName(RemoteSiteModel.ExportItem item)
         {
             string result = string.Empty;
             try
@@ -564,9 +564,9 @@ namespace Pelvera.SPListX.Exporting
                 {
                     result = item.GetListItemProperties()[b.ar.abp()].ToString();
                 }
-                else if (item.__n90d944290d5a871ef9c998ce().Contains(b.ar.ace()))
+                else if (item.GetItemProperties().Contains(b.ar.ace()))
                 {
-                    result = item.__n90d944290d5a871ef9c998ce()[b.ar.ace()].ToString();
+                    result = item.GetItemProperties()[b.ar.ace()].ToString();
                 }
             }
             catch (System.Exception ex)
@@ -598,7 +598,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The list's locale is used, so day and month order in date strings is read the
                 // way the site formats them.
-                culture = new System.Globalization.CultureInfo(listInfo.__n1d5807abc8184973b577bed1(), false);
+                culture = new System.Globalization.CultureInfo(listInfo.GetLocaleId(), false);
                 foreach (RemoteSiteModel.RemoteListField column in ColumnSet.azk)
                 {
                     field = new ac();
@@ -646,9 +646,9 @@ namespace Pelvera.SPListX.Exporting
 
                     // Property values are keyed by a transformed form of the field's e3qLTZ, not
                     // by fieldKey. The same transform must be used when looking up the value.
-                    if ((propertyValues != null) && (propertyValues.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(field.e3qLTZ))))
+                    if ((propertyValues != null) && (propertyValues.ContainsKey(TextUtilities.FieldNameEncoder.EncodeFieldName(field.e3qLTZ))))
                     {
-                        rawValue = propertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(field.e3qLTZ)];
+                        rawValue = propertyValues[TextUtilities.FieldNameEncoder.EncodeFieldName(field.e3qLTZ)];
                         field.te = rawValue;
                         try
                         {
@@ -715,7 +715,7 @@ namespace Pelvera.SPListX.Exporting
                     // Removes the two characters left after the last appended entry. This relies
                     // on the aca format ending in a two-character separator.
                     errors.Remove(errors.Length - 2, 2);
-                    eb = jr(errors.ToString(), eb);
+                    eb = JoinPath(errors.ToString(), eb);
                 }
             }
         }
@@ -741,11 +741,11 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (uniqueRoleAssignment)
                         {
-                            MetadataFileWriter.SetValue(E9JvAZ, b.ar.abm());
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, b.ar.abm());
                         }
                         else
                         {
-                            MetadataFileWriter.SetValue(E9JvAZ, b.ar.abn());
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, b.ar.abn());
                         }
                     }
                 }
@@ -796,7 +796,7 @@ namespace Pelvera.SPListX.Exporting
                         MetadataFileWriter.SetValue(gh, fileReference);
                         if (MetadataFileWriter.IsSuccessful)
                         {
-                            MetadataFileWriter.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.UpdateStartTag();
                             // ZPW2Q requests a one-off call to kr. The flag is reset right away so
                             // kr runs once per request.
                             if (MetadataFileWriter.ZPW2Q)
@@ -817,14 +817,14 @@ namespace Pelvera.SPListX.Exporting
                                         field = (ac)gb[column.GetInternalName()];
                                         if (field.te != null)
                                         {
-                                            // Size fields are scaled through jq. If the text does
+                                            // Size fields are scaled through ToKilobyteCount. If the text does
                                             // not parse, 0 is written.
                                             if ((string.Equals(field.V5SPPZ, b.ar.abq()) == true) || (string.Equals(field.V5SPPZ, b.ar.abr()) == true))
                                             {
                                                 double size = 0d;
                                                 if (double.TryParse(field.te.ToString(), out size) == true)
                                                 {
-                                                    size = jq(size);
+                                                    size = ToKilobyteCount(size);
                                                 }
                                                 MetadataFileWriter.ButXn(size.ToString());
                                             }
@@ -896,7 +896,7 @@ namespace Pelvera.SPListX.Exporting
                 if (eb != string.Empty)
                 {
                     ec = b.ar.abw();
-                    ResultRemarks = jr(ResultRemarks, b.ar.abz() + eb);
+                    ResultRemarks = JoinPath(ResultRemarks, b.ar.abz() + eb);
                 }
             }
         }

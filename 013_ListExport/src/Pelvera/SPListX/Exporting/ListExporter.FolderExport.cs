@@ -16,7 +16,7 @@ namespace Pelvera.SPListX.Exporting {
         /// that an item exported before its folders still lands in a full local tree. Folder paths
         /// already written are kept in jq, so each folder is exported at most once per run.
         /// </summary>
-        private void ExportParentFolders(RemoteSiteModel.__n39ffb7a14bf91d51421f087a listItem, string folderPath, string relativeUrl, System.Guid listId) {
+        private void ExportParentFolders(RemoteSiteModel.DocumentRecord listItem, string folderPath, string relativeUrl, System.Guid listId) {
             OOkLy = 1;
             // Runs only when empty top-level folders are not being made up front and the list type
             // check returns 1. In any other case the folders are expected to come from the normal
@@ -129,8 +129,8 @@ namespace Pelvera.SPListX.Exporting {
                         try {
                             folderCreated = false;
                             contentTypeName = string.Empty;
-                            if (entry.Value.__n1fd7df15d30aa2581820c364() != null) {
-                                contentTypeName = entry.Value.__n1fd7df15d30aa2581820c364().Id;
+                            if (entry.Value.GetContentType() != null) {
+                                contentTypeName = entry.Value.GetContentType().Id;
                             }
                             // Folders whose content type name starts with the bg.apd() prefix get
                             // the extra document-set handling: an optional package folder and a
@@ -198,8 +198,8 @@ namespace Pelvera.SPListX.Exporting {
                         try {
                             pendingCreated = false;
                             pendingContentType = string.Empty;
-                            if (pendingEntry.Value.__n1fd7df15d30aa2581820c364() != null) {
-                                pendingContentType = pendingEntry.Value.__n1fd7df15d30aa2581820c364().Id;
+                            if (pendingEntry.Value.GetContentType() != null) {
+                                pendingContentType = pendingEntry.Value.GetContentType().Id;
                             }
                             if (pendingContentType.StartsWith(bg.apd(), System.StringComparison.InvariantCultureIgnoreCase) && hw.Metadata.CreateMetadataFile) {
                                 ob(pendingEntry.Value, listId, pendingEntry.Key);
@@ -246,7 +246,7 @@ namespace Pelvera.SPListX.Exporting {
                                 a.l.lDpGfZ(folderPath, folderName);
                                 folderCreated = true;
                                 pendingReport = true;
-                                po(folder.GetFullUrl(), la, kb, bg.aps());
+                                UpsertFileRow(folder.GetFullUrl(), la, kb, bg.aps());
                                 succeeded = true;
                             }
                         } catch (System.Exception ex) {
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting {
                             kx = "";
                             lc = bg.aek();
                             ld = bg.aek();
-                            // la is the start time for this folder's row. po() uses it later for
+                            // la is the start time for this folder's row. UpsertFileRow() uses it later for
                             // the child folders and items.
                             la = System.DateTime.Now;
                             oy();
@@ -427,11 +427,11 @@ namespace Pelvera.SPListX.Exporting {
                     }
                 } else {
                     // ResultNumber of -1 marks a failed row. The error text is merged into ResultRemarks through
-                    // ou() and does not overwrite it.
+                    // JoinPath() and does not overwrite it.
                     ResultNumber = -1;
                     kx = bg.apw();
                     if (errorMessage != string.Empty) {
-                        ResultRemarks = ou(errorMessage, ResultRemarks);
+                        ResultRemarks = JoinPath(errorMessage, ResultRemarks);
                     }
                 }
             }
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting {
         private bool ExportFolderItem(RemoteSiteModel.LibraryFolder folder, string folderPath, string folderUrl, System.Guid listId) {
             bool exportAsItem;
             System.Threading.Tasks.Task<string> permissionTask;
-            RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType;
+            RemoteSiteModel.ContentTypeInfo contentType;
             string itemName;
             System.Func<string> permissionReader = null;
             ListExporter.be closure = new ListExporter.be();
@@ -480,8 +480,8 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         if (rulesValid) {
                             if (exportAsItem) {
-                                itemName = pj(closure.folder.__n0e1977c003de40bf4804af25());
-                                ExportItemAndAttachments(folderPath, itemName, 1d, closure.folder.__n0e1977c003de40bf4804af25(), true, listId);
+                                itemName = pj(closure.folder.GetListItems());
+                                ExportItemAndAttachments(folderPath, itemName, 1d, closure.folder.GetListItems(), true, listId);
                                 CZZm0Z(folderUrl);
                                 LoggedObjectPath = string.Concat(folderUrl, bg.җ());
                                 OOkLy = 1;
@@ -494,9 +494,9 @@ namespace Pelvera.SPListX.Exporting {
                                     jh = permissionTask.Result;
                                 }
                                 if (hw.Metadata.CreateMetadataFile) {
-                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.__n90d944290d5a871ef9c998ce(), closure.folder.GetFullUrl(), folderPath, listId, true, (RemoteConnection.__n9d3725be7786878e408922eb)null);
+                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.GetItemProperties(), closure.folder.GetFullUrl(), folderPath, listId, true, (RemoteConnection.__n9d3725be7786878e408922eb)null);
                                 }
-                                po(closure.folder.GetFullUrl(), la, kb, bg.aps());
+                                UpsertFileRow(closure.folder.GetFullUrl(), la, kb, bg.aps());
                             }
                         }
                     }
@@ -514,7 +514,7 @@ namespace Pelvera.SPListX.Exporting {
         }
         /// <summary>
         /// Sends the item request for one folder, and then the subfolder request. Each request
-        /// reports its own counters through pp(), or through the folder request handler. It returns
+        /// reports its own counters through UpdateItemRow(), or through the folder request handler. It returns
         /// false when content import is turned off or limited to the top level, and true otherwise.
         /// </summary>
         private bool ExportListContents(RemoteSiteModel.LibraryFolder folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, RemoteSiteModel.ListViewInfo list, double progressShare, ListExporter.ah location) {
@@ -536,7 +536,7 @@ namespace Pelvera.SPListX.Exporting {
                     hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
                 }
                 if (hw.ItemRuleSettings.ApplyExportCondition && hw.ItemMetadataRules.Count > 0 && hw.ItemRuleSettings.ExportIfRuleSatisfied) {
-                    wknLd(hw.ItemMetadataRules, hg, false);
+                    ApplyFilterRules(hw.ItemMetadataRules, hg, false);
                     // io set means the rules produced no usable filter, so the query filter is
                     // cleared. hi then shows whether a filter is active.
                     if (io) {
@@ -561,12 +561,12 @@ namespace Pelvera.SPListX.Exporting {
                     }
                 } finally {
                     // Filter state is cleared after every request so it cannot leak into the next
-                    // folder's query. pp() reports the item counts even if the request failed.
+                    // folder's query. UpdateItemRow() reports the item counts even if the request failed.
                     itemRequest = null;
                     clImz = string.Empty;
                     lg = false;
                     hi = false;
-                    pp(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
+                    UpdateItemRow(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
                     lq = 0;
                     lr = 0;
                 }
@@ -582,7 +582,7 @@ namespace Pelvera.SPListX.Exporting {
                         hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
                     }
                     if (hw.ItemRuleSettings.ApplyExportCondition && hw.ItemMetadataRules.Count > 0 && hw.ItemRuleSettings.ExportIfRuleSatisfied) {
-                        wknLd(hw.ItemMetadataRules, hg, false);
+                        ApplyFilterRules(hw.ItemMetadataRules, hg, false);
                         if (io) {
                             clImz = string.Empty;
                         }
@@ -608,7 +608,7 @@ namespace Pelvera.SPListX.Exporting {
                         clImz = string.Empty;
                         lg = false;
                         hi = false;
-                        pp(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
+                        UpdateItemRow(folder.GetFullUrl(), folderPath, lq, lr, lt, ls);
                         lq = 0;
                         lr = 0;
                     }
@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting {
                     hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                 }
                 if (hw.FolderRuleSettings.ApplyExportCondition && hw.FolderMetadataRules.Count > 0 && hw.FolderRuleSettings.ExportIfRuleSatisfied) {
-                    wknLd(hw.FolderMetadataRules, hf, true);
+                    ApplyFilterRules(hw.FolderMetadataRules, hf, true);
                     if (io) {
                         clImz = string.Empty;
                     }

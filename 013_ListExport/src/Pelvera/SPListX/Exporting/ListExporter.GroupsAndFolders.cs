@@ -224,7 +224,7 @@ namespace Pelvera.SPListX.Exporting
             bool hasItems = true;
             Task<string> permissionTask;
             bool exportListDirectly;
-            RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 listSettings;
+            RemoteSiteModel.ContentTypeInfo listSettings;
             string listFileName, itemFolderName;
             ListExporter.j itemRequest;
             ListExporter.n alternateItemRequest;
@@ -321,8 +321,8 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     if (exportListDirectly)
                                     {
-                                        listFileName = kg(folder.__n0e1977c003de40bf4804af25());
-                                        ExportItemAndAttachments(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
+                                        listFileName = kg(folder.GetListItems());
+                                        ExportItemAndAttachments(targetPath, listFileName, 1d, folder.GetListItems(), true, itemId);
                                         CZZm0Z(folderTitle);
                                         LoggedObjectPath = folderTitle + b.ar.vp();
                                         OOkLy = 1;
@@ -338,7 +338,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (fz.Metadata.CreateMetadataFile)
                                         {
                                             if (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
-                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.GetFullUrl(), targetPath, itemId, true);
+                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.GetItemProperties(), folder.GetFullUrl(), targetPath, itemId, true);
                                         }
                                         kj(folder.GetFullUrl(), ef, df);
                                     }
@@ -548,7 +548,7 @@ namespace Pelvera.SPListX.Exporting
                                         ec = b.ar.wd();
                                         if (errorMessage != string.Empty)
                                         {
-                                            ResultRemarks = jr(errorMessage, ResultRemarks);
+                                            ResultRemarks = JoinPath(errorMessage, ResultRemarks);
                                         }
                                     }
                                 }
@@ -559,7 +559,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     folderProcessed = true;
                                     ec = b.ar.we();
-                                    ResultRemarks = jr(b.ar.wf(), ib);
+                                    ResultRemarks = JoinPath(b.ar.wf(), ib);
                                     ResultNumber = -4;
                                     eo = b.ar.wg() + folder.GetList().GetFullUrl() + b.ar.wh();
                                     fb = 0;
@@ -599,7 +599,7 @@ namespace Pelvera.SPListX.Exporting
                             Lrplb();
                             if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
                             {
-                                wknLd(fz.ItemMetadataRules, hw);
+                                ApplyFilterRules(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
                                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wl(), clImz);
                             }
@@ -638,7 +638,7 @@ namespace Pelvera.SPListX.Exporting
                             Lrplb();
                             if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
                             {
-                                wknLd(fz.ItemMetadataRules, hw);
+                                ApplyFilterRules(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
                                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wp(), clImz);
                             }
@@ -683,7 +683,7 @@ namespace Pelvera.SPListX.Exporting
                         Lrplb();
                         if (fz.FolderRuleSettings.ApplyExportCondition && fz.FolderMetadataRules.Count > 0 && fz.FolderRuleSettings.ExportIfRuleSatisfied)
                         {
-                            wknLd(fz.FolderMetadataRules, hv);
+                            ApplyFilterRules(fz.FolderMetadataRules, hv);
                             hx = !string.IsNullOrEmpty(clImz);
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wt(), clImz);
                         }

@@ -64,7 +64,7 @@ namespace Pelvera.SPListX.Exporting
 						id = MetadataFileWriter.AddColumn(bg.auv(), bg.з(), false);
 						if (hw.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = MetadataFileWriter.AddColumn(bg.auw(), bg.з(), false);
+							inheritedPermissionColumn = MetadataFileWriter.AddColumn(bg.auw(), bg.з(), false);
 						}
 					}
 					MetadataFileWriter.AddColumnHeaders(ColumnSet.bqy.GetEnumerator());
@@ -125,7 +125,7 @@ namespace Pelvera.SPListX.Exporting
 		{
 			try
 			{
-				CultureInfo provider = new CultureInfo(context.__n1d5807abc8184973b577bed1(), false);
+				CultureInfo provider = new CultureInfo(context.GetLocaleId(), false);
 				if (values != null)
 				{
 					if (values.ContainsKey(bg.Й()))
@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
 						// the user's full name. Values without it are written unchanged.
 						if (secondUser.Contains(bg.awd()))
 						{
-							string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(secondUser);
+							string loginName = DocumentRecord.C5vhlZ(secondUser);
 							secondUser = currentList.GetWeb().ResolveUserName(loginName, UserNameQueryType.FullName);
 						}
 					}
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting
 						firstUser = ((values[bg.О()] != null) ? values[bg.О()].ToString() : "");
 						if (firstUser.Contains(bg.awd()))
 						{
-							string loginName2 = __n39ffb7a14bf91d51421f087a.C5vhlZ(firstUser);
+							string loginName2 = DocumentRecord.C5vhlZ(firstUser);
 							firstUser = currentList.GetWeb().ResolveUserName(loginName2, UserNameQueryType.FullName);
 						}
 					}
@@ -214,23 +214,23 @@ namespace Pelvera.SPListX.Exporting
 				values = null;
 			}
 		}
-		private string GetTitle(__n5b65c8d2f999be42dfda165b listItem)
+		private string GetTitle(ExportItem listItem)
 		{
 			string result = string.Empty;
 			try
 			{
-				if (listItem != null && listItem.__n90d944290d5a871ef9c998ce() != null)
+				if (listItem != null && listItem.GetItemProperties() != null)
 				{
 					// This overload checks the keys in the opposite order to the Hashtable version
 					// and casts the value to string, so a value that is not a string throws and
 					// empty is returned.
-					if (listItem.__n90d944290d5a871ef9c998ce().Contains(bg.б()))
+					if (listItem.GetItemProperties().Contains(bg.б()))
 					{
-						result = (string)listItem.__n90d944290d5a871ef9c998ce()[bg.б()];
+						result = (string)listItem.GetItemProperties()[bg.б()];
 					}
-					else if (listItem.__n90d944290d5a871ef9c998ce().ContainsKey(bg.а()))
+					else if (listItem.GetItemProperties().ContainsKey(bg.а()))
 					{
-						result = (string)listItem.__n90d944290d5a871ef9c998ce()[bg.а()];
+						result = (string)listItem.GetItemProperties()[bg.а()];
 					}
 					else
 					{
@@ -249,7 +249,7 @@ namespace Pelvera.SPListX.Exporting
 				listItem = null;
 			}
 		}
-		private string GetItemPath(__n5b65c8d2f999be42dfda165b listItem)
+		private string GetItemPath(ExportItem listItem)
 		{
 			string result = string.Empty;
 			try
@@ -264,9 +264,9 @@ namespace Pelvera.SPListX.Exporting
 				{
 					result = listItem.GetListItemProperties()[bg.Г()].ToString();
 				}
-				else if (listItem.__n90d944290d5a871ef9c998ce().Contains(bg.awf()))
+				else if (listItem.GetItemProperties().Contains(bg.awf()))
 				{
-					result = listItem.__n90d944290d5a871ef9c998ce()[bg.awf()].ToString();
+					result = listItem.GetItemProperties()[bg.awf()].ToString();
 				}
 				return result;
 			}
@@ -289,7 +289,7 @@ namespace Pelvera.SPListX.Exporting
 			CultureInfo cultureInfo = CultureInfo.InvariantCulture;
 			try
 			{
-				cultureInfo = new CultureInfo(context.__n1d5807abc8184973b577bed1(), false);
+				cultureInfo = new CultureInfo(context.GetLocaleId(), false);
 				foreach (RemoteListField item in ColumnSet.bqy)
 				{
 					// The column struct is copied out of hy, changed, and stored back under the
@@ -362,9 +362,9 @@ namespace Pelvera.SPListX.Exporting
 					// Property keys are the column's e3qLTZ name after encoding through
 					// EncodeFieldName, so the lookup and the read below must use the
 					// same encoded key.
-					if (properties != null && properties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(column.e3qLTZ)))
+					if (properties != null && properties.ContainsKey(TextUtilities.FieldNameEncoder.EncodeFieldName(column.e3qLTZ)))
 					{
-						obj = properties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(column.e3qLTZ)];
+						obj = properties[TextUtilities.FieldNameEncoder.EncodeFieldName(column.e3qLTZ)];
 						column.wu = obj;
 						try
 						{
@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
 								{
 									if (obj.ToString().Contains(bg.awd()))
 									{
-										string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(obj.ToString());
+										string loginName = DocumentRecord.C5vhlZ(obj.ToString());
 										column.wu = currentList.GetWeb().ResolveUserName(loginName, UserNameQueryType.FullName);
 									}
 								}
@@ -450,7 +450,7 @@ namespace Pelvera.SPListX.Exporting
 					// kw. This relies on every append ending that way, and a shorter buffer would
 					// throw here.
 					stringBuilder.Remove(stringBuilder.Length - 2, 2);
-					kw = ou(stringBuilder.ToString(), kw);
+					kw = JoinPath(stringBuilder.ToString(), kw);
 				}
 			}
 		}
@@ -492,7 +492,7 @@ namespace Pelvera.SPListX.Exporting
 					// If the value does not parse, 0 is written, not the original text.
 					if (double.TryParse(column.wu.ToString(), out num))
 					{
-						num = ot(num);
+						num = ToKilobyteCount(num);
 					}
 					MetadataFileWriter.ButXn(num.ToString());
 				}
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							string text3 = string.Empty;
 							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avv(), field.GetDisplayName());
-							text3 = field.rQfWqZ(listItem as __n5b65c8d2f999be42dfda165b);
+							text3 = field.rQfWqZ(listItem as ExportItem);
 							// For list rows (IsList), rich text is HTML-decoded before writing.
 							// Document rows keep the text as stored.
 							if (MetadataFileWriter.IsList)
@@ -647,11 +647,11 @@ namespace Pelvera.SPListX.Exporting
 					{
 						if (itemUniqueRoleAssignment)
 						{
-							MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
+							MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.aux());
 						}
 						else
 						{
-							MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
+							MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.auy());
 						}
 					}
 				}
@@ -708,12 +708,12 @@ namespace Pelvera.SPListX.Exporting
 						}
 						if (MetadataFileWriter.IsSuccessful)
 						{
-							MetadataFileWriter.__na6d1418037554e03621158fd();
+							MetadataFileWriter.UpdateStartTag();
 							// The header row is written once, and the flag is cleared so it is not
 							// repeated.
 							if (MetadataFileWriter.ZPW2Q)
 							{
-								pw(currentList.GetFullUrl(), MetadataFileWriter.bqx);
+								UpdateResultRowCount(currentList.GetFullUrl(), MetadataFileWriter.bqx);
 								MetadataFileWriter.ZPW2Q = false;
 							}
 							FillColumnValues(context, useFieldValues, fieldValues, properties);
@@ -803,7 +803,7 @@ namespace Pelvera.SPListX.Exporting
 				if (kw != string.Empty)
 				{
 					kx = bg.avi();
-					ResultRemarks = ou(ResultRemarks, bg.avl() + kw);
+					ResultRemarks = JoinPath(ResultRemarks, bg.avl() + kw);
 				}
 			}
 			return result;

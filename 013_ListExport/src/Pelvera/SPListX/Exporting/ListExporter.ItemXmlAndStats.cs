@@ -21,23 +21,23 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // Item permissions are written only when both permission options are on and the
-                // check on currentWeb passes; the permission column is then taken out of FBTW2Z so the
+                // check on currentWeb passes; the permission column is then taken out of ColumnList so the
                 // generic column loop below does not write it a second time.
                 if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && currentWeb.__n3bb7b983834f2523ff7a01f9())
                 {
                     MetadataFileWriter.SetValue(id, qb(provider, htItemValues[bg.aac()].ToString()));
-                    MetadataFileWriter.FBTW2Z.Remove(bg.auv());
+                    MetadataFileWriter.ColumnList.Remove(bg.auv());
                     if (hw.PermissionOptions.CreateInheritedColumn)
                     {
-                        MetadataFileWriter.FBTW2Z.Remove(bg.auw());
+                        MetadataFileWriter.ColumnList.Remove(bg.auw());
 
                         if (itemUniqueRoleAssignment)
                         {
-                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.aux());
                         }
                         else
                         {
-                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.auy());
                         }
                      }
                 }
@@ -87,13 +87,13 @@ namespace Pelvera.SPListX.Exporting
                 if (MetadataFileWriter.IsSuccessful)
                 {
                     // Columns in bqw have already been written as fixed fields above, so they are
-                    // dropped from FBTW2Z. This keeps them out of the per-column loop and stops
+                    // dropped from ColumnList. This keeps them out of the per-column loop and stops
                     // duplicate values.
                     foreach (string item in MetadataFileWriter.bqw)
                     {
-                        if (MetadataFileWriter.FBTW2Z.Contains(item))
+                        if (MetadataFileWriter.ColumnList.Contains(item))
                         {
-                            MetadataFileWriter.FBTW2Z.Remove(item);
+                            MetadataFileWriter.ColumnList.Remove(item);
                         }
                     }
 
@@ -175,12 +175,12 @@ namespace Pelvera.SPListX.Exporting
                         MetadataFileWriter.SetValue(im, customReadFormat);
                     }
 
-                    MetadataFileWriter.__na6d1418037554e03621158fd();
+                    MetadataFileWriter.UpdateStartTag();
 
-                    // Exactly one value is written per column in FBTW2Z, in its order. Columns
+                    // Exactly one value is written per column in ColumnList, in its order. Columns
                     // absent from customValues get the bg.Ұ() default, so every row has the same
                     // column count as the header.
-                    foreach (string itemCol in MetadataFileWriter.FBTW2Z)
+                    foreach (string itemCol in MetadataFileWriter.ColumnList)
                     {
                         if (customValues.Keys.Contains(itemCol))
                         {
@@ -267,7 +267,7 @@ namespace Pelvera.SPListX.Exporting
                 ho.Columns.Add(new DataColumn(bg.auc(), typeof(string)));
                 ho.Columns.Add(new DataColumn(bg.aud(), typeof(string)));
                 ho.Columns.Add(new DataColumn(bg.aku(), typeof(string)));
-                // Rows.Find on this table needs this primary key. Rows are unique per URL, so po
+                // Rows.Find on this table needs this primary key. Rows are unique per URL, so UpsertFileRow
                 // updates in place instead of adding duplicates.
                 ho.PrimaryKey = new DataColumn[]{ ho.Columns[bg.atl()]};
             }
@@ -347,7 +347,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="lModified"></param>
         /// <param name="sModifiedBy"></param>
         /// <param name="sCreatedBy"></param>
-        public void po(string webURL, DateTime lModified, string sModifiedBy, string sCreatedBy)
+        public void UpsertFileRow(string webURL, DateTime lModified, string sModifiedBy, string sCreatedBy)
         {
             DataRow dtRow = null;
             try
@@ -417,7 +417,7 @@ namespace Pelvera.SPListX.Exporting
             return dtRow;
         }
 
-        public void pp(string webUrl, string itemUrl, double fileSize, double lItemContentId, double lItemRestartLength, double lItemFileStreamLength)
+        public void UpdateItemRow(string webUrl, string itemUrl, double fileSize, double lItemContentId, double lItemRestartLength, double lItemFileStreamLength)
         {
             DataRow dtRow = null;
             try
@@ -469,7 +469,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        public void pq(string webUrl, string itemUrl, double fileSize, double lItemContentId, double lItemRestartLength, double lItemFileStreamLength)
+        public void AddOrUpdateItemRow(string webUrl, string itemUrl, double fileSize, double lItemContentId, double lItemRestartLength, double lItemFileStreamLength)
         {
             DataRow dtRow =null;
             try
@@ -541,7 +541,7 @@ namespace Pelvera.SPListX.Exporting
                             ? 0
                             : Convert.ToDouble(lc);
                     }
-                    pp(webUrl, itemUrl, fileSize, lItemContentId, lItemRestartLength,
+                    UpdateItemRow(webUrl, itemUrl, fileSize, lItemContentId, lItemRestartLength,
                         lItemFileStreamLength);
                 }
             }
@@ -749,7 +749,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     dataAdapter = new System.Data.OleDb.OleDbDataAdapter(string.Format(bg.aui(), sheetName), connString);
                     // Filling into ho merges rows by its primary key, so loaded rows can be
-                    // updated later by po.
+                    // updated later by UpsertFileRow.
                     dataAdapter.Fill(ho);
                     ho.AcceptChanges();
                 }
@@ -813,10 +813,10 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         /// <param name="folderPath"></param>
         /// <param name="filePath"></param>
-        public void M9kQz(string folderPath, string filePath)
+        public void ExportFileList(string folderPath, string filePath)
         {
 
-            __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f encObj = null;
+            __na963f81adc3205f5338c655e.ExportClient encObj = null;
             try
             {
 
@@ -832,7 +832,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     Directory.CreateDirectory(folderPath);
                 }
-                encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
+                encObj = new __na963f81adc3205f5338c655e.ExportClient();
                 string delimitChar = encObj.GetListDelimiter();
                 // An empty delimiter from the settings object falls back to bg.Τ().
                 if (delimitChar == string.Empty)
@@ -874,14 +874,14 @@ namespace Pelvera.SPListX.Exporting
         public void pu()
         {
 
-            __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f encObj = null;
+            __na963f81adc3205f5338c655e.ExportClient encObj = null;
             try
             {
                 if (!Directory.Exists(taskLogFolder))
                 {
                     Directory.CreateDirectory(taskLogFolder);
                 }
-                encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
+                encObj = new __na963f81adc3205f5338c655e.ExportClient();
                 string delimitChar = encObj.GetListDelimiter();
                 if (delimitChar == string.Empty)
                 {
@@ -917,18 +917,18 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                zTROh = new DataTable();
-                zTROh.Columns.Add(new DataColumn(bg.atc(), typeof(string)));
-                zTROh.Columns.Add(new DataColumn(bg.atd(), typeof(string)));
-                zTROh.Columns.Add(new DataColumn(bg.ate(), typeof(string)));
-                zTROh.Columns.Add(new DataColumn(bg.atg(), typeof(string)));
-                zTROh.Columns.Add(new DataColumn(bg.ata(), typeof(int)));
-                zTROh.Columns.Add(new DataColumn(bg.atf(), typeof(System.Guid)));
+                attachmentTable = new DataTable();
+                attachmentTable.Columns.Add(new DataColumn(bg.atc(), typeof(string)));
+                attachmentTable.Columns.Add(new DataColumn(bg.atd(), typeof(string)));
+                attachmentTable.Columns.Add(new DataColumn(bg.ate(), typeof(string)));
+                attachmentTable.Columns.Add(new DataColumn(bg.atg(), typeof(string)));
+                attachmentTable.Columns.Add(new DataColumn(bg.ata(), typeof(int)));
+                attachmentTable.Columns.Add(new DataColumn(bg.atf(), typeof(System.Guid)));
                 // Key order is (atc, atf, atd). The Find below passes URL, item Guid and name in
                 // that order.
-                zTROh.PrimaryKey = new DataColumn[]
-                {zTROh.Columns[bg.atc()], zTROh.Columns[bg.atf()],
-                    zTROh.Columns[bg.atd()]};
+                attachmentTable.PrimaryKey = new DataColumn[]
+                {attachmentTable.Columns[bg.atc()], attachmentTable.Columns[bg.atf()],
+                    attachmentTable.Columns[bg.atd()]};
             }
             catch (Exception ex)
             {
@@ -944,28 +944,28 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="sCTID"></param>
         /// <param name="gItemId"></param>
         /// <param name="sListURL"></param>
-        public void oENLoZ(string sURL, string sCTName, string sCTID, Guid gItemId, string sListURL)
+        public void UpsertResultRow(string sURL, string sCTName, string sCTID, Guid gItemId, string sListURL)
         {
             DataRow drRow = null;
             try
             {
                 // An empty table is handled like a row that was not found: a new row is added.
-                if (zTROh.Rows.Count > 0)
+                if (attachmentTable.Rows.Count > 0)
                 {
-                    drRow = zTROh.Rows.Find(new object[] { sURL, (object)gItemId, sCTName });
+                    drRow = attachmentTable.Rows.Find(new object[] { sURL, (object)gItemId, sCTName });
                     if (drRow == null)
                     {
-                        ji = zTROh.NewRow();
+                        ji = attachmentTable.NewRow();
                         ji[bg.atc()] = sURL;
                         ji[bg.atd()] = sCTName;
                         ji[bg.ate()] = sCTID;
                         ji[bg.atf()] = gItemId;
                         ji[bg.atg()] = sListURL;
                         // New rows start with a folder-content count of 1. Existing rows keep
-                        // their count, which pw sets.
+                        // their count, which UpdateResultRowCount sets.
                         ji[bg.ata()] = 1;
-                        zTROh.Rows.Add(ji);
-                        zTROh.AcceptChanges();
+                        attachmentTable.Rows.Add(ji);
+                        attachmentTable.AcceptChanges();
                     }
                     else
                     {
@@ -974,20 +974,20 @@ namespace Pelvera.SPListX.Exporting
                         ji[bg.ate()] = sCTID;
                         ji[bg.atf()] = gItemId;
                         ji[bg.atg()] = sListURL;
-                        zTROh.AcceptChanges();
+                        attachmentTable.AcceptChanges();
                     }
                 }
                 else
                 {
-                    ji = zTROh.NewRow();
+                    ji = attachmentTable.NewRow();
                     ji[bg.atc()] = sURL;
                     ji[bg.atd()] = sCTName;
                     ji[bg.ate()] = sCTID;
                     ji[bg.atf()] = gItemId;
                     ji[bg.atg()] = sListURL;
                     ji[bg.ata()] = 1;
-                    zTROh.Rows.Add(ji);
-                    zTROh.AcceptChanges();
+                    attachmentTable.Rows.Add(ji);
+                    attachmentTable.AcceptChanges();
                 }
             }
             catch (Exception ex)
@@ -1001,16 +1001,16 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         /// <param name="sURL"></param>
         /// <param name="iFolderContent">Holds the total number of Folders below tree</param>
-        public void pw(string sURL, int iFolderContent)
+        public void UpdateResultRowCount(string sURL, int iFolderContent)
         {
             DataRow drRow = null;
             try
             {
-                if (zTROh.Rows.Count > 0)
+                if (attachmentTable.Rows.Count > 0)
                 {
                     // Linear scan that stops at the first row whose URL matches exactly, with case
                     // counting. Only that row is updated, even if other rows share the URL.
-                    foreach (DataRow row in zTROh.Rows)
+                    foreach (DataRow row in attachmentTable.Rows)
                     {
                         if (object.Equals(row[bg.atc()], sURL))
                         {
@@ -1022,7 +1022,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ji = drRow;
                         ji[bg.ata()] = iFolderContent;
-                        zTROh.AcceptChanges();
+                        attachmentTable.AcceptChanges();
                     }
                 }
             }
@@ -1039,7 +1039,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
 
-                // Depending on the view options, metadata is either exported once through mBsTm,
+                // Depending on the view options, metadata is either exported once through ExportListItem,
                 // or once per column set returned by px.
                 if (!hw.ViewOptions.IsViewOnly)
                 {
@@ -1049,7 +1049,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else
                     {
-                        blnReturn = this.mBsTm(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, null, new ah(gContentId));
+                        blnReturn = this.ExportListItem(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, null, new ah(gContentId));
                     }
                 }
                 else if (hw.ViewOptions.IsViewOnly && hw.ViewOptions.ViewOptionType != Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataViewColumnType.ExportSchemaOnly)
@@ -1058,7 +1058,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else
                 {
-                    blnReturn = this.mBsTm(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, null, new ah(gContentId));
+                    blnReturn = this.ExportListItem(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, null, new ah(gContentId));
                 }
                 if (SPDFolderListofListCol.Count > 0)
                 {
@@ -1066,7 +1066,7 @@ namespace Pelvera.SPListX.Exporting
                     foreach (RemoteSiteModel.ListViewInfo columns in SPDFolderListofListCol)
                     {
                         // Before each view, XewKZ is reset and the writer is closed and cleared,
-                        // so mBsTm opens a fresh writer for that view.
+                        // so ExportListItem opens a fresh writer for that view.
                         XewKZ = 0;
                         if (MetadataFileWriter != null)
                         {
@@ -1076,7 +1076,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // View numbers start at 1. The result returned is that of the last view
                         // written.
-                        blnReturn = this.mBsTm(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, columns, new ah(++viewNumber, gContentId));
+                        blnReturn = this.ExportListItem(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, columns, new ah(++viewNumber, gContentId));
 
                         if (MetadataFileWriter != null)
                         {

@@ -30,7 +30,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // Only an empty string triggers the fallback; a null result is passed through to
                 // the log line unchanged.
-                string IpAddress = OvKoI.GetListDelimiter();
+                string IpAddress = exportClient.GetListDelimiter();
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -51,8 +51,8 @@ namespace Pelvera.SPListX.Exporting
                     // the format string of bg.akk() in this exact order.
                     jy.WriteLine(
                         bg.akk(), IpAddress,
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq), TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx), TextUtilities.__nf9f807550aebec68990221df.sfiqp(OOkLy));
+                        TextUtilities.FilterQuoter.sfiqp(la), TextUtilities.FilterQuoter.sfiqp(kq), TextUtilities.FilterQuoter.sfiqp(LoggedObjectPath), TextUtilities.FilterQuoter.sfiqp(kt), TextUtilities.FilterQuoter.sfiqp(lf), TextUtilities.FilterQuoter.sfiqp(ku), TextUtilities.FilterQuoter.sfiqp(ld),
+                        TextUtilities.FilterQuoter.sfiqp(lc), TextUtilities.FilterQuoter.sfiqp(ResultNumber), TextUtilities.FilterQuoter.sfiqp(ResultRemarks), TextUtilities.FilterQuoter.sfiqp(lj), TextUtilities.FilterQuoter.sfiqp(kx), TextUtilities.FilterQuoter.sfiqp(OOkLy));
 
                     jy.Flush();
                     // A negative ResultNumber or a non-empty ResultRemarks marks the list as failed. That bumps
@@ -91,18 +91,18 @@ namespace Pelvera.SPListX.Exporting
             try
             {
 
-                string IpAddress = OvKoI.GetListDelimiter();
+                string IpAddress = exportClient.GetListDelimiter();
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
                 if (jz != null)
                 {
                     jz.WriteLine(bg.akh(),
-                    IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld.Replace(bg.aki(), "")),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx));
+                    IpAddress, TextUtilities.FilterQuoter.sfiqp(la), TextUtilities.FilterQuoter.sfiqp(kq),
+                    TextUtilities.FilterQuoter.sfiqp(LoggedObjectPath), TextUtilities.FilterQuoter.sfiqp(kt), TextUtilities.FilterQuoter.sfiqp(lf),
+                    TextUtilities.FilterQuoter.sfiqp(ku), TextUtilities.FilterQuoter.sfiqp(ld.Replace(bg.aki(), "")),
+                    TextUtilities.FilterQuoter.sfiqp(lc), TextUtilities.FilterQuoter.sfiqp(ResultNumber), TextUtilities.FilterQuoter.sfiqp(ResultRemarks),
+                    TextUtilities.FilterQuoter.sfiqp(lj), TextUtilities.FilterQuoter.sfiqp(kx));
                     jz.Flush();
                 }
             }
@@ -121,7 +121,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
 
-                string IpAddress = OvKoI.GetListDelimiter(); ;
+                string IpAddress = exportClient.GetListDelimiter(); ;
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
@@ -136,9 +136,9 @@ namespace Pelvera.SPListX.Exporting
                             // Each name and value is followed by the IpAddress string, and the
                             // line ends with a final field (bg.aip() for the header, the file for
                             // data rows).
-                            ka.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(col.ColumnName) + IpAddress);
+                            ka.Write(TextUtilities.FilterQuoter.sfiqp(col.ColumnName) + IpAddress);
                         }
-                        ka.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(bg.aip()));
+                        ka.WriteLine(TextUtilities.FilterQuoter.sfiqp(bg.aip()));
                         kd = false;
                     }
 
@@ -146,9 +146,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Values are taken in the table's column order, so they line up with the
                         // header written from the same table.
-                        ka.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(row[col]) + IpAddress);
+                        ka.Write(TextUtilities.FilterQuoter.sfiqp(row[col]) + IpAddress);
                     }
-                    ka.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(file));
+                    ka.WriteLine(TextUtilities.FilterQuoter.sfiqp(file));
                     ka.Flush();
                 }
             }
@@ -167,16 +167,16 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The summary line carries fewer fields than the list event line, with QHQfc and
                 // lk in place of the error fields.
-                string IpAddress = OvKoI.GetListDelimiter(); ;
+                string IpAddress = exportClient.GetListDelimiter(); ;
                 if (IpAddress == string.Empty)
                     IpAddress = bg.Τ();
 
                 if (YPqf0Z != null)
                 {
                     YPqf0Z.WriteLine(bg.ake(),
-                        IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(QHQfc),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lk));
+                        IpAddress, TextUtilities.FilterQuoter.sfiqp(la), TextUtilities.FilterQuoter.sfiqp(QHQfc),
+                        TextUtilities.FilterQuoter.sfiqp(LoggedObjectPath), TextUtilities.FilterQuoter.sfiqp(kt),
+                        TextUtilities.FilterQuoter.sfiqp(ku), TextUtilities.FilterQuoter.sfiqp(lk));
                     YPqf0Z.Flush();
                 }
             }
@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
                 // When taskMode matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
                 if (taskMode == bg.aex())
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.OnTaskRunnerStatusUpdate(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.OnTaskRunnerStatusUpdate(ks, LoggedObjectPath, path, currentStepPercent, (int)progressPercentage, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {
@@ -666,8 +666,8 @@ namespace Pelvera.SPListX.Exporting
 
         public string bqu
         {
-            get { return NAS0d; }
-            set { NAS0d = value; }
+            get { return listsettingspagelink_pp; }
+            set { listsettingspagelink_pp = value; }
         }
         #endregion
 
@@ -677,9 +677,9 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         public void TrackMetadata()
         {
-            // The metadata text is built from km and kn and passed to ou together with the current
+            // The metadata text is built from km and kn and passed to JoinPath together with the current
             // kw.
-            kw = ou(kw, km + bg.ahj() + kn + bg.ү());
+            kw = JoinPath(kw, km + bg.ahj() + kn + bg.ү());
         }
 
         /// <summary>

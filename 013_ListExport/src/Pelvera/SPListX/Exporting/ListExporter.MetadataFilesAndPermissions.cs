@@ -117,7 +117,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             // The column set is replaced with one limited to exactly the view's
                             // columns, so later writers see the same columns as metadataColumns.
-                            ColumnSet = new eVnf1Z(list, viewColumns.AsReadOnly());
+                            ColumnSet = new ColumnCollectionView(list, viewColumns.AsReadOnly());
                         }
                     }
                     else
@@ -150,7 +150,7 @@ namespace Pelvera.SPListX.Exporting
                     // Rebuilding the column set here also closes any open writer and disposes the
                     // previous column set. For that reason it must run before the writer is
                     // created below.
-                    CwoPMZ(currentList, ref ColumnSet, false);
+                    InitializeExport(currentList, ref ColumnSet, false);
                     hy = new Hashtable();
                     foreach (RemoteSiteModel.RemoteListField column in ColumnSet.bqy)
                     {
@@ -361,7 +361,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         metadataFilePath = string.Format(bg.aez(), hw.Metadata.MetadataFileExportPath, metadataFileName, hw.Metadata.MetadataFileFormat);
                                         // Append mode reopens an existing file without resetting
-                                        // counters or recording the file through oENLoZ. Only a
+                                        // counters or recording the file through UpsertResultRow. Only a
                                         // newly created file gets those.
                                         if (hw.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFilePath))
                                         {
@@ -372,7 +372,7 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     {
                                                         var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
-                                                        xmlFileWriter.vLxPR();
+                                                        xmlFileWriter.ExportAll();
                                                         xmlFileWriter.SaveDocument();
                                                     }
                                                 }
@@ -391,14 +391,14 @@ namespace Pelvera.SPListX.Exporting
                                                 ph(list);
                                                 var relativePath = null as string;
                                                 lh = MetadataFileWriter.FileName;
-                                                if (!string.IsNullOrEmpty(NAS0d))
+                                                if (!string.IsNullOrEmpty(listsettingspagelink_pp))
                                                 {
                                                     {
                                                         // Keeps the part after the first separator and then
                                                         // cuts at the last occurrence of the second marker.
                                                         // When the first separator is absent, IndexOf
                                                         // returns -1 and the whole string is kept.
-                                                        relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                        relativePath = listsettingspagelink_pp.Substring(listsettingspagelink_pp.IndexOf(bg.adl()) + 1);
                                                         var index = relativePath.LastIndexOf(bg.azj());
                                                         if (index > -1)
                                                         {
@@ -408,12 +408,12 @@ namespace Pelvera.SPListX.Exporting
                                                         }
                                                     }
                                                 }
-                                                oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
+                                                UpsertResultRow(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
                                                     {
                                                         var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
-                                                        xmlFileWriter.vLxPR();
+                                                        xmlFileWriter.ExportAll();
                                                         xmlFileWriter.SaveDocument();
                                                     }
                                                 }
@@ -655,10 +655,10 @@ namespace Pelvera.SPListX.Exporting
                                                         }
                                                         var relativePath = null as string;
                                                         lh = MetadataFileWriter.FileName;
-                                                        if (!string.IsNullOrEmpty(NAS0d))
+                                                        if (!string.IsNullOrEmpty(listsettingspagelink_pp))
                                                         {
                                                             {
-                                                                relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                                relativePath = listsettingspagelink_pp.Substring(listsettingspagelink_pp.IndexOf(bg.adl()) + 1);
                                                                 var index = relativePath.LastIndexOf(bg.azj());
                                                                 if (index > -1)
                                                                 {
@@ -668,12 +668,12 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        UpsertResultRow(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
                                                                 var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
-                                                                xmlFileWriter.vLxPR();
+                                                                xmlFileWriter.ExportAll();
                                                                 xmlFileWriter.SaveDocument();
                                                             }
                                                         }
@@ -686,10 +686,10 @@ namespace Pelvera.SPListX.Exporting
                                                         ph(list);
                                                         var relativePath = null as string;
                                                         lh = MetadataFileWriter.FileName;
-                                                        if (!string.IsNullOrEmpty(NAS0d))
+                                                        if (!string.IsNullOrEmpty(listsettingspagelink_pp))
                                                         {
                                                             {
-                                                                relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                                relativePath = listsettingspagelink_pp.Substring(listsettingspagelink_pp.IndexOf(bg.adl()) + 1);
                                                                 var index = relativePath.LastIndexOf(bg.azj());
                                                                 if (index > -1)
                                                                 {
@@ -699,12 +699,12 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        UpsertResultRow(list.GetFullUrl(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
                                                                 var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
-                                                                xmlFileWriter.vLxPR();
+                                                                xmlFileWriter.ExportAll();
                                                                 xmlFileWriter.SaveDocument();
                                                             }
                                                         }
@@ -769,7 +769,7 @@ namespace Pelvera.SPListX.Exporting
 
         /// <summary>
         /// Writes up to two permission rows: one for the site and one for the list. The id and
-        /// E9JvAZ columns are cleared after each row so their values do not carry over into the
+        /// inheritedPermissionColumn columns are cleared after each row so their values do not carry over into the
         /// next data row. Errors are logged and never rethrown.
         /// </summary>
         private void op(RemoteSiteModel.SiteList list)
@@ -789,23 +789,23 @@ namespace Pelvera.SPListX.Exporting
                                     if (siteandlistuniqueRoleAssignment)
                                     {
                                         {
-                                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
+                                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.aux());
                                         }
                                     }
                                     else
                                     {
                                         {
-                                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
+                                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.auy());
                                         }
                                     }
                                 }
                             }
                             // The values must be set before the row is committed by these two
                             // calls. The fields are cleared only after the commit.
-                            MetadataFileWriter.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.UpdateStartTag();
                             MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
-                            MetadataFileWriter.SetValue(E9JvAZ, "");
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, "");
                         }
                     }
                     if (hw.PermissionOptions.ExportListPermissions)
@@ -820,21 +820,21 @@ namespace Pelvera.SPListX.Exporting
                                     if (siteandlistuniqueRoleAssignment)
                                     {
                                         {
-                                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
+                                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.aux());
                                         }
                                     }
                                     else
                                     {
                                         {
-                                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
+                                            MetadataFileWriter.SetValue(inheritedPermissionColumn, bg.auy());
                                         }
                                     }
                                 }
                             }
-                            MetadataFileWriter.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.UpdateStartTag();
                             MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
-                            MetadataFileWriter.SetValue(E9JvAZ, "");
+                            MetadataFileWriter.SetValue(inheritedPermissionColumn, "");
                         }
                     }
                 }
@@ -858,10 +858,10 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 {
-                    if (zTROh.Rows.Count > 0)
+                    if (attachmentTable.Rows.Count > 0)
                     {
                         {
-                            var dataRow = zTROh.Rows.Find(new object[]
+                            var dataRow = attachmentTable.Rows.Find(new object[]
                             {
                                 listName,
                                 viewId,
@@ -926,7 +926,7 @@ namespace Pelvera.SPListX.Exporting
         /// column set. reset also runs re first. columnSet is passed by ref so that the caller's
         /// field is replaced.
         /// </summary>
-        private void CwoPMZ(RemoteSiteModel.SiteList list, ref eVnf1Z columnSet, bool reset)
+        private void InitializeExport(RemoteSiteModel.SiteList list, ref ColumnCollectionView columnSet, bool reset)
         {
             if (reset)
             {
@@ -960,13 +960,13 @@ namespace Pelvera.SPListX.Exporting
             if (hw.Metadata.MetadataType == MetadataOptions.ExportMetadataType.View || (hw.FileOptions.ExportPhysicalFile && !hw.Metadata.CreateMetadataFile && hw.ViewOptions.ViewOptionType != 0))
             {
                 {
-                    columnSet = new eVnf1Z(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, true);
+                    columnSet = new ColumnCollectionView(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, true);
                 }
             }
             else
             {
                 {
-                    columnSet = new eVnf1Z(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, false);
+                    columnSet = new ColumnCollectionView(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, false);
                 }
             }
             le = columnSet.Eeava;
@@ -1013,7 +1013,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // This is in finally so that a non-empty Eeava message is recorded even if
                         // building the map failed. ResultRemarks is set again after rb, so the same text
-                        // reaches pq.
+                        // reaches AddOrUpdateItemRow.
                         if (!string.IsNullOrEmpty(le))
                         {
                             {
@@ -1026,7 +1026,7 @@ namespace Pelvera.SPListX.Exporting
                                 lj = string.Concat(bg.azd(), list.GetFullUrl(), bg.ο());
                                 rb();
                                 ResultRemarks = le;
-                                pq(LoggedObjectPath, ku, 0.0, 0.0, 0.0, 0.0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0.0, 0.0, 0.0, 0.0);
                             }
                         }
                     }
@@ -1047,7 +1047,7 @@ namespace Pelvera.SPListX.Exporting
         /// less gives 0, 500 gives 1, 1024 gives 1, 1536 gives 2 (1.5 rounds to even), 2560 gives
         /// 2, 3584 gives 4.
         /// </summary>
-        private double ot(double size)
+        private double ToKilobyteCount(double size)
         {
             double result;
             if (size <= 0.0)
@@ -1083,7 +1083,7 @@ namespace Pelvera.SPListX.Exporting
         /// with one. For example, a base of "a" becomes "a" followed by the separator and then the
         /// name.
         /// </summary>
-        private string ou(string basePath, string name)
+        private string JoinPath(string basePath, string name)
         {
             var text = basePath;
             if (text != string.Empty && !text.EndsWith(bg.ү()))
@@ -1128,7 +1128,7 @@ namespace Pelvera.SPListX.Exporting
         /// back to form-style decoding, in which "+" also becomes a space. If that fails too, it
         /// returns an empty string.
         /// </summary>
-        private string ov(string value)
+        private string UnescapeValue(string value)
         {
             string result = string.Empty;
             try

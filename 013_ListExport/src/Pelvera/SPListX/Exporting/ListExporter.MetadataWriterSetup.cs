@@ -85,7 +85,7 @@ namespace Pelvera.SPListX.Exporting
 								lstMetadataHeaders.Insert(1, bg.afe());
 								st.TargetPathColumn = st.MetadataFileWriter.AddColumn(bg.afe(), bg.afd(), true);
 							}
-							st.MetadataFileWriter.FBTW2Z = lstMetadataHeaders;
+							st.MetadataFileWriter.ColumnList = lstMetadataHeaders;
 							st.MetadataFileWriter.AddColumnHeaders(null);
 						}
 					}
@@ -113,7 +113,7 @@ namespace Pelvera.SPListX.Exporting
 					// only set when physical files are exported.
 					st.MetadataFileWriter.SetValue(st.SourcePathColumn, numParam1);
 					st.MetadataFileWriter.SetValue(st.TargetPathColumn, numParam2);
-					st.MetadataFileWriter.__na6d1418037554e03621158fd();
+					st.MetadataFileWriter.UpdateStartTag();
 					st.MetadataFileWriter.ButXn(strParam1);
 					st.MetadataFileWriter.ButXn(strParam2);
 					st.MetadataFileWriter.SaveMetadata();

@@ -355,7 +355,7 @@ namespace Pelvera.SPListX.Exporting
             /// </summary>
             ///
             /// <param name="itemResult"> The item result.</param>
-            public void Export(RemoteConnection.__nd9172e51a80f0712c934a77b itemResult)
+            public void Export(RemoteConnection.ListItemResult itemResult)
             {
                 // Items flagged this way are skipped before any bookkeeping. The same check is
                 // repeated after the first-item setup and the continue check.
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting
                               itemResult.GetResultPath()
                           );
 
-                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b xmlNode = null;
+                    RemoteSiteModel.ExportItem xmlNode = null;
 
                     try
                     {
@@ -605,10 +605,10 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private partial class ag : __nb4d7df16034c50d179745818.IIPHnZ, RemoteConnection.dgJFgZ,
-                           RemoteConnection.__nf0dd661e32956137fd58a1ea, RemoteConnection.weXdf
+        private partial class ag : __nb4d7df16034c50d179745818.ISearchRequest, RemoteConnection.IUrlRequest,
+                           RemoteConnection.IResultCollector, RemoteConnection.IExportRequest
         {
-            internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.TT5nA query,
+            internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.ISearchQuery query,
                         Pelvera.SharePoint.Remoting.Search.SearchServiceType serviceType)
             {
                 ud = core;
@@ -635,7 +635,7 @@ namespace Pelvera.SPListX.Exporting
             /// </summary>
             ///
             /// <value> The search query.</value>
-            public __nb4d7df16034c50d179745818.TT5nA SearchQuery
+            public __nb4d7df16034c50d179745818.ISearchQuery SearchQuery
             {
                 get { return uc; }
             }
@@ -675,15 +675,15 @@ namespace Pelvera.SPListX.Exporting
                                                         new object[]
                                                         {
                                                             searchData.BYp5WZ(),
-                                                            searchData.__n96721c4975aac70a023ed9e8(),
-                                                            searchData.__nc946250ae964604b0d3a5acf().ToString(),
+                                                            searchData.Path(),
+                                                            searchData.Created().ToString(),
                                                             searchData.Modified().ToString()
                                                         });
 
                         ue.DispatchSearchResult(
                             searchData.BYp5WZ(),
-                            searchData.__n96721c4975aac70a023ed9e8(),
-                            searchData.__nc946250ae964604b0d3a5acf().ToString(),
+                            searchData.Path(),
+                            searchData.Created().ToString(),
                             searchData.Modified().ToString()
                         );
                     }
@@ -947,7 +947,7 @@ namespace Pelvera.SPListX.Exporting
                 // entry is null.
                 return parentExporter.qb(
                     parentExporter.currentList,
-                    folder.__n90d944290d5a871ef9c998ce()[bg.aac()].ToString()
+                    folder.GetItemProperties()[bg.aac()].ToString()
                 );
             }
         }

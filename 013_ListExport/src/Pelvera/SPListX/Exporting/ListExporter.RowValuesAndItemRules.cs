@@ -90,7 +90,7 @@ namespace Pelvera.SPListX.Exporting
         /// name and converted by column type. A failure is logged and stops filling the remaining
         /// fields.
         /// </summary>
-        private void ns(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
+        private void ns(RemoteSiteModel.DocumentRecord item)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -368,7 +368,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same conversion as for list items, but it reads from the file and takes lookup values
         /// from the file's XML element.
         /// </summary>
-        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file)
+        private void FillRuleRow(RemoteSiteModel.ExportItem file)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -566,7 +566,7 @@ namespace Pelvera.SPListX.Exporting
         /// set, the item is exported. When hl is non-empty, no rule is evaluated and the item is
         /// not exported.
         /// </summary>
-        public bool nu(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, string targetPath, string fileName, double fileSize)
+        public bool ShouldExportItem(RemoteSiteModel.DocumentRecord item, string targetPath, string fileName, double fileSize)
         {
             bool export = false;
             MtVniZ(item);
@@ -630,7 +630,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Decides whether a file is exported. forceExport skips every rule check.
         /// </summary>
-        public bool s5Kdi(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file, string targetPath, string fileName, double fileSize, bool forceExport)
+        public bool ShouldExportFile(RemoteSiteModel.ExportItem file, string targetPath, string fileName, double fileSize, bool forceExport)
         {
             bool export = false;
             ZOFov(file);
@@ -773,9 +773,9 @@ namespace Pelvera.SPListX.Exporting
                 }
                 // The content type id is kept from the previous folder when this folder reports
                 // none.
-                if (folder.__n1fd7df15d30aa2581820c364() != null)
+                if (folder.GetContentType() != null)
                 {
-                    iy = folder.__n1fd7df15d30aa2581820c364().Id;
+                    iy = folder.GetContentType().Id;
                 }
                 var folderPath = System.IO.Path.Combine(targetFolder, gp);
                 // This block runs whatever the rule decided, so the packaging folder and metadata
@@ -1018,7 +1018,7 @@ namespace Pelvera.SPListX.Exporting
         /// Reads the item's properties into the fields used by nr. The date fields default to now,
         /// and they are only set from the item when item.ObjectExists() is true.
         /// </summary>
-        private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
+        private void MtVniZ(RemoteSiteModel.DocumentRecord item)
         {
             y0wycZ = string.Empty;
             WHr13Z = System.DateTime.Now;

@@ -7,8 +7,8 @@ using System.Threading.Tasks;
 using Model = Pelvera.SPListX.Exporting.Model;
 using Log = LogAccess.ErrorLogAccess;
 using ExportList = RemoteSiteModel.SiteList;
-using ExportItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
-using ItemVersion = RemoteSiteModel.__n756cad307ad31af100b55407;
+using ExportItem = RemoteSiteModel.DocumentRecord;
+using ItemVersion = RemoteSiteModel.ExportFileVersion;
 using VersionCollection = RemoteSiteModel.M6cBz;
 using ListField = RemoteSiteModel.RemoteListField;
 using ExportSession = __na963f81adc3205f5338c655e.__nb572e6d50f507556cf64d7e2;
@@ -112,7 +112,7 @@ namespace Pelvera.SPListX.Exporting
                             if (File.Exists(metadataFilePath) && this.jo(p_list, Guid.Empty, metadataFilePath))
                             {
                                 // Unlike the two branches below, this branch does not set em, call
-                                // oENLoZ or write the field definition file.
+                                // UpsertResultRow or write the field definition file.
                                 this.MetadataFileWriter.azn = this.resumeRowNumber;
                                 this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, this.fv, p_list.BYp5WZ(), FileMode.Open, true, this.QjnIy);
                                 this.ke(p_list);
@@ -129,27 +129,27 @@ namespace Pelvera.SPListX.Exporting
                                     this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.taskMode);
                                     this.ke(p_list);
                                 }
-                                // sourceName keeps the part of NAS0d after the first b.ar.м() and
+                                // sourceName keeps the part of listsettingspagelink_pp after the first b.ar.м() and
                                 // before the last b.ar.agn() of what remains. When the first
                                 // marker is absent, IndexOf gives -1 and the +1 starts the
                                 // substring at 0, so the whole string is kept. When the second is
                                 // absent, nothing is cut.
                                 String sourceName = null;
                                 this.em = this.MetadataFileWriter.FileName;
-                                if (!String.IsNullOrEmpty(this.NAS0d))
+                                if (!String.IsNullOrEmpty(this.listsettingspagelink_pp))
                                 {
-                                    sourceName = this.NAS0d.Substring(this.NAS0d.IndexOf(b.ar.м()) + 1);
+                                    sourceName = this.listsettingspagelink_pp.Substring(this.listsettingspagelink_pp.IndexOf(b.ar.м()) + 1);
                                     int separatorIndex = sourceName.LastIndexOf(b.ar.agn());
                                     if (separatorIndex > -1)
                                     {
                                         sourceName = sourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
+                                this.UpsertResultRow(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
-                                    definitionWriter.vLxPR();
+                                    definitionWriter.ExportAll();
                                     definitionWriter.SaveDocument();
                                 }
                             }
@@ -159,20 +159,20 @@ namespace Pelvera.SPListX.Exporting
                                 this.ke(p_list);
                                 String newSourceName = null;
                                 this.em = this.MetadataFileWriter.FileName;
-                                if (!String.IsNullOrEmpty(this.NAS0d))
+                                if (!String.IsNullOrEmpty(this.listsettingspagelink_pp))
                                 {
-                                    newSourceName = this.NAS0d.Substring(this.NAS0d.IndexOf(b.ar.м()) + 1);
+                                    newSourceName = this.listsettingspagelink_pp.Substring(this.listsettingspagelink_pp.IndexOf(b.ar.м()) + 1);
                                     int separatorIndex = newSourceName.LastIndexOf(b.ar.agn());
                                     if (separatorIndex > -1)
                                     {
                                         newSourceName = newSourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
+                                this.UpsertResultRow(p_list.GetFullUrl(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
-                                    definitionWriter.vLxPR();
+                                    definitionWriter.ExportAll();
                                     definitionWriter.SaveDocument();
                                 }
 
@@ -236,17 +236,17 @@ namespace Pelvera.SPListX.Exporting
                    {
                        // uniqueRoleAssignment is read after kv has run for this scope.
                        if (uniqueRoleAssignment)
-                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abm());
+                           this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abm());
                        else
-                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
+                           this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abn());
                    }
-                   this.MetadataFileWriter.__na6d1418037554e03621158fd();
+                   this.MetadataFileWriter.UpdateStartTag();
                    this.MetadataFileWriter.SaveMetadata();
-                   // gf and E9JvAZ are cleared after the row so later rows written through MetadataFileWriter
+                   // gf and inheritedPermissionColumn are cleared after the row so later rows written through MetadataFileWriter
                    // do not carry this row's permission text. ge and gg are overwritten by the
                    // next row instead.
                    this.MetadataFileWriter.SetValue(this.gf, "");
-                   this.MetadataFileWriter.SetValue(this.E9JvAZ, "");
+                   this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, "");
                }
                if (this.fz.PermissionOptions.ExportListPermissions)
                {
@@ -256,14 +256,14 @@ namespace Pelvera.SPListX.Exporting
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
                    {
                        if (uniqueRoleAssignment)
-                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abm());
+                           this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abm());
                        else
-                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
+                           this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, b.ar.abn());
                    }
-                   this.MetadataFileWriter.__na6d1418037554e03621158fd();
+                   this.MetadataFileWriter.UpdateStartTag();
                    this.MetadataFileWriter.SaveMetadata();
                    this.MetadataFileWriter.SetValue(this.gf, "");
-                   this.MetadataFileWriter.SetValue(this.E9JvAZ, "");
+                   this.MetadataFileWriter.SetValue(this.inheritedPermissionColumn, "");
 
                }
            }
@@ -277,16 +277,16 @@ namespace Pelvera.SPListX.Exporting
        //loadOffsetMetaInformation
        private Boolean jo(ExportList p_list, Guid p_guid, String p_filePath)
         {
-            // Returns true when zTROh holds a row keyed by list name, p_guid and file path, after
+            // Returns true when attachmentTable holds a row keyed by list name, p_guid and file path, after
             // copying fv, QjnIy and resumeRowNumber from it. Returns false when the table is empty, no row
             // matches, or the lookup throws. Rows.Find needs a three-column primary key in that
             // order.
             Boolean result = false;
             try
             {
-                if (this.zTROh.Rows.Count > 0 )
+                if (this.attachmentTable.Rows.Count > 0 )
                 {
-                    DataRow dr = this.zTROh.Rows.Find(new object[] { p_list.GetFullUrl(), p_guid, p_filePath });
+                    DataRow dr = this.attachmentTable.Rows.Find(new object[] { p_list.GetFullUrl(), p_guid, p_filePath });
                     if (dr != null) 
                     {
                         this.fv = dr[b.ar.zl()].ToString();
@@ -328,7 +328,7 @@ namespace Pelvera.SPListX.Exporting
        /// Resets per-list state before a list is exported. p_listSchema is passed by ref, so the
        /// caller's schema is disposed and replaced.
        /// </summary>
-       private void CwoPMZ(ExportList p_list, ref eVnf1Z p_listSchema, Boolean p_flush)
+       private void InitializeExport(ExportList p_list, ref ColumnCollectionView p_listSchema, Boolean p_flush)
        {
            if (p_flush)
            {
@@ -359,11 +359,11 @@ namespace Pelvera.SPListX.Exporting
            if (this.fz.Metadata.MetadataType == Model.MetadataOptions.ExportMetadataType.View
                    || (this.fz.FileOptions.ExportPhysicalFile && !this.fz.Metadata.CreateMetadataFile && this.fz.ViewOptions.ViewOptionType != Model.ViewOptions.ExportViewOptionType.GenerateAllListColumns))
            {
-               p_listSchema = new eVnf1Z(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, true);
+               p_listSchema = new ColumnCollectionView(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, true);
            }
            else
            {
-               p_listSchema = new eVnf1Z(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, false);
+               p_listSchema = new ColumnCollectionView(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, false);
            }
            this.ej = p_listSchema.Eeava;
            // gb is built only when read-only columns are excluded. It is keyed by GetInternalName(), and
@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
        /// and 1024 both give 1 and 1536 gives 2. Math.Round rounds halves to even, so 2560 (2.5)
        /// gives 2.
        /// </summary>
-       private double jq(double e)
+       private double ToKilobyteCount(double e)
        {
            if (e <= 0)
            {
@@ -453,7 +453,7 @@ namespace Pelvera.SPListX.Exporting
        /// <summary>
        /// Construct sub folder relative path string
        /// </summary>
-        private string jr(string p_RootFolder, string p_SubFolder)
+        private string JoinPath(string p_RootFolder, string p_SubFolder)
         {
 
             // p_RootFolder must not be null, because only the empty string is checked and EndsWith
@@ -594,10 +594,10 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (!String.IsNullOrEmpty(this.hz))
                             {
-                                this.gt = NgjRL();
+                                this.gt = ParseExportDate();
                             }
 
-                            using (VersionCollection t_versionCollection = t_ItemSPListX.__nc5d083ef33fc02f11b0e801c())
+                            using (VersionCollection t_versionCollection = t_ItemSPListX.GetVersions())
                             {
                                 // Elements come back as object through CollectionBase, and the
                                 // foreach casts each one to ItemVersion.
@@ -655,7 +655,7 @@ namespace Pelvera.SPListX.Exporting
                                                     versionExportPath = p_itemExportPath;
                                                 }
                                                 this.ei = t_versionItemSPListX.GetObjectId().ToString();
-                                                this.gr = jq(t_versionItemSPListX.GetObjectSize());
+                                                this.gr = ToKilobyteCount(t_versionItemSPListX.GetObjectSize());
                                                 this.eh = this.gr.ToString();
                                                 fd++;
                                                 this.totalSize = this.totalSize + this.gr;
@@ -710,7 +710,7 @@ namespace Pelvera.SPListX.Exporting
                                                         // gv holds its value before kh writes the row.
                                                         this.gv = permTask.Result;
                                                     }
-                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.GetFullUrl(), versionFilePath, p_uniqueId, false);
+                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.GetItemProperties(), t_ItemSPListX.GetFullUrl(), versionFilePath, p_uniqueId, false);
                                                 }
                                             }
                                         }
@@ -754,10 +754,10 @@ namespace Pelvera.SPListX.Exporting
                         this.ei = b.ar.Ѕ();
                         this.ef = DateTime.Now;
                         this.gu = false;
-                        this.ei = (string)t_ItemSPListX.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
+                        this.ei = (string)t_ItemSPListX.GetItemProperties()[b.ar.acg()];
                         // Convert.ToInt64 turns a null field into 0, giving gr 0. A non-numeric
                         // value throws and is caught below with status -7.
-                        this.gr = jq(Convert.ToInt64(t_ItemSPListX.__n90d944290d5a871ef9c998ce()[b.ar.acu()]));
+                        this.gr = ToKilobyteCount(Convert.ToInt64(t_ItemSPListX.GetItemProperties()[b.ar.acu()]));
                         exportedFileName = t_ItemSPListX.BYp5WZ();
                         double versionNumber = 0;
                         double.TryParse(this.ei.Replace(b.ar.acj(), ""), out versionNumber);
@@ -825,7 +825,7 @@ namespace Pelvera.SPListX.Exporting
                                         // The path given to kh mirrors the one jw builds below. A
                                         // change to a folder or naming rule in one place needs the
                                         // same change in the other.
-                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.GetFullUrl(), latestFilePath, p_uniqueId, true);
+                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.GetItemProperties(), t_ItemSPListX.GetFullUrl(), latestFilePath, p_uniqueId, true);
                                         // kj runs only when kh leaves ResultNumber at 1.
                                         if (this.ResultNumber == 1)
                                             this.kj(t_ItemSPListX.GetFullUrl(), this.ef, this.df);

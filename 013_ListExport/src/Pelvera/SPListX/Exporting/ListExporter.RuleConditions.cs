@@ -17,7 +17,7 @@ namespace Pelvera.SPListX.Exporting
         /// the call. Any exception is logged and swallowed, which leaves hf holding whatever had
         /// been built so far.
         /// </summary>
-        private void nn(List<ExportRules> rules)
+        private void BuildCamlFilter(List<ExportRules> rules)
         {
             hg = "";
             hf = "";
@@ -95,11 +95,11 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else if (subRule.Operator == bg.bgr())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value + bg.adj());
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(subRule.Value + bg.adj());
                                     }
                                     else if (subRule.Operator == bg.bgt())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + subRule.Value);
                                     }
                                     else if (subRule.Operator == bg.bgu())
                                     {
@@ -119,7 +119,7 @@ namespace Pelvera.SPListX.Exporting
                                                     // every item is empty, the condition stays empty.
                                                     if (!string.IsNullOrEmpty(value))
                                                     {
-                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
+                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
                                                     }
                                                 }
                                             }
@@ -130,12 +130,12 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value + bg.adj());
+                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + subRule.Value + bg.adj());
                                         }
                                     }
                                     else if (subRule.Operator == bg.bgx())
                                     {
-                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value) + bg.Ќ();
+                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.FilterQuoter.Quotes(subRule.Value) + bg.Ќ();
                                     }
                                     else if (subRule.Type == bg.alj())
                                     {
@@ -162,11 +162,11 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value + bg.bhe();
                                         }
 
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     // The rule objects are changed in place, so running this
                                     // method again on the same rules would find the condition
@@ -244,11 +244,11 @@ namespace Pelvera.SPListX.Exporting
             }
         }
         /// <summary>
-        /// Does the same work as nn but writes to hg and logs under bg.bhh(). It also has extra
-        /// branches for the types bg.aoe() and bg.ali(). Like nn, it starts each condition with
+        /// Does the same work as BuildCamlFilter but writes to hg and logs under bg.bhh(). It also has extra
+        /// branches for the types bg.aoe() and bg.ali(). Like BuildCamlFilter, it starts each condition with
         /// relation, which carries the open bracket.
         /// </summary>
-        private void no(List<ExportRules> rules)
+        private void BuildCamlFilterDisplay(List<ExportRules> rules)
         {
             hg = "";
             int missingCount = 0;
@@ -311,11 +311,11 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else if (subRule.Operator == bg.bgr())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value + bg.adj());
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(subRule.Value + bg.adj());
                                     }
                                     else if (subRule.Operator == bg.bgt())
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + subRule.Value);
                                     }
                                     else if (subRule.Operator == bg.bgu())
                                     {
@@ -329,7 +329,7 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     if (!string.IsNullOrEmpty(value))
                                                     {
-                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
+                                                        condition += relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + value + bg.adj()) + bg.bgw();
                                                     }
                                                 }
                                             }
@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         else
                                         {
-                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.adj() + subRule.Value + bg.adj());
+                                            condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.adj() + subRule.Value + bg.adj());
                                         }
                                     }
                                     else if (subRule.Operator == bg.bgx())
@@ -345,7 +345,7 @@ namespace Pelvera.SPListX.Exporting
                                         // Produces a compound condition on the same field. One
                                         // part wraps the value with bg.bgz()/bg.bha(), and the
                                         // other uses the raw value, closed by bg.Ќ().
-                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.__nf9f807550aebec68990221df.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value) + bg.Ќ();
+                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + TextUtilities.FilterQuoter.Quotes(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + TextUtilities.FilterQuoter.Quotes(subRule.Value) + bg.Ќ();
                                     }
                                     else if (subRule.Type == bg.alj())
                                     {
@@ -367,7 +367,7 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value.Substring(subRule.Value.IndexOf(bg.acq()) + 1);
 
                                         }
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     else if (subRule.Type == bg.ali())
                                     {
@@ -375,7 +375,7 @@ namespace Pelvera.SPListX.Exporting
                                         // recognise, so an unknown value still produces a
                                         // condition, with an empty value.
                                         string mappedValue = np(subRule.Value);
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(mappedValue);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(mappedValue);
                                     }
                                     else if (subRule.DisplayName.ToLower() == bg.ava() && subRule.Type == bg.з())
                                     {
@@ -385,11 +385,11 @@ namespace Pelvera.SPListX.Exporting
                                             subRule.Value = subRule.Value + bg.bhe();
                                         }
 
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + TextUtilities.FilterQuoter.Quotes(subRule.Value);
                                     }
                                     if (rule.InternalRule.Contains(condition))
                                     {
@@ -569,7 +569,7 @@ namespace Pelvera.SPListX.Exporting
         /// previous export. qFzLeZ and RuleConditionTable are cleared first so no earlier result is mixed with
         /// the new one. hasDatePlaceholders is set when any placeholder was present.
         /// </summary>
-        private void pXiaR(RemoteSiteModel.__n39ffb7a14bf91d51421f087a source)
+        private void pXiaR(RemoteSiteModel.DocumentRecord source)
         {            
             LEjUr = string.Empty;
             
@@ -616,7 +616,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         // The previous export is used only when exactly one row matches this
                         // list's name. Zero rows or several rows fall back to DateTime.MinValue.
                         if (matchingRows != null && matchingRows.Length == 1)
@@ -675,7 +675,7 @@ namespace Pelvera.SPListX.Exporting
                     string lastValue;
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -704,7 +704,7 @@ namespace Pelvera.SPListX.Exporting
         /// Works like the overload above for this source type, but uses the bg.bfm(), bg.bfs() and
         /// bg.bfn()/bg.bfr() variants. Here LEjUr stays empty when no single row matches.
         /// </summary>
-        private void pXiaR(RemoteSiteModel.__n5b65c8d2f999be42dfda165b source)
+        private void pXiaR(RemoteSiteModel.ExportItem source)
         {
             LEjUr = string.Empty;
             try
@@ -743,7 +743,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -790,7 +790,7 @@ namespace Pelvera.SPListX.Exporting
 
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -817,7 +817,7 @@ namespace Pelvera.SPListX.Exporting
         }
 
         /// <summary>
-        /// Fills the placeholders in hf, which nn builds, and writes the result into hk. It does
+        /// Fills the placeholders in hf, which BuildCamlFilter builds, and writes the result into hk. It does
         /// not touch LEjUr and adds no extra column-3 value.
         /// </summary>
         private void pXiaR(RemoteSiteModel.LibraryFolder source)
@@ -860,7 +860,7 @@ namespace Pelvera.SPListX.Exporting
                     source.ResetStatus();
                     if (source.ObjectExists())
                     {
-                        matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;
@@ -897,7 +897,7 @@ namespace Pelvera.SPListX.Exporting
                     hasDatePlaceholders = true;
                     if (source.ObjectExists())
                     {
-                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(source.GetFullUrl()));
+                        DataRow[] matchingRows = ho.Select(bg.bfp() + TextUtilities.FilterQuoter.Quotes(source.GetFullUrl()));
                         if (matchingRows != null && matchingRows.Length == 1)
                         {
                             object[] rowValues = matchingRows[0].ItemArray;

@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
         /// ImportTopLevelOnly is set, or when the folder-structure flag blocks a non-view export.
         /// It returns true otherwise, including when the outer catch has swallowed an exception.
         /// </summary>
-        private bool mBsTm(string folderUrl, string exportDirectory, bool createItemFolder, double folderLevel, object obj, RemoteSiteModel.ListViewInfo listItemHasFolderStructureInformationFlag, l createFolderStructureAction)
+        private bool ExportListItem(string folderUrl, string exportDirectory, bool createItemFolder, double folderLevel, object obj, RemoteSiteModel.ListViewInfo listItemHasFolderStructureInformationFlag, l createFolderStructureAction)
         {
             bool status = true;
             bool isFileExceptionOccurred = false;
@@ -167,7 +167,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 fileCreationReponse = true;
                                 dp = listItem.__nd8854e557838932bfe799d76().GetFullUrl();
-                                RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.GetContentTypes().GetByInternalNameOrTitle(listItem.__na9ab47c819acd40444456dc7());
+                                RemoteSiteModel.ContentTypeInfo recurrenceData = currentList.GetContentTypes().GetByInternalNameOrTitle(listItem.__na9ab47c819acd40444456dc7());
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
                                 // leave it false, so those items take the metadata-file path
@@ -188,8 +188,8 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     if (status1)
                                     {
-                                        string folderPath = lc(listItem.__n0e1977c003de40bf4804af25());
-                                        ExportItemAndAttachments(saveDirectory, folderPath, 1, listItem.__n0e1977c003de40bf4804af25(), true, id);
+                                        string folderPath = lc(listItem.GetListItems());
+                                        ExportItemAndAttachments(saveDirectory, folderPath, 1, listItem.GetListItems(), true, id);
                                         CZZm0Z(tempList);
 
                                         LoggedObjectPath = tempList + be.afq();
@@ -208,7 +208,7 @@ namespace Pelvera.SPListX.Exporting
                                         {
                                             if (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                             {
-                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.GetFullUrl(), saveDirectory, id, true);
+                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.GetItemProperties(), listItem.GetFullUrl(), saveDirectory, id, true);
                                             }
                                         }
 
@@ -921,11 +921,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 gr.Add(joinOperater);
                             }
-                            // Only gr[0] and gr[1] are joined. b.ae.INMlK compared with be.Ш()
-                            // picks bm over bl, and bz over xTt9XZ in the single-group case.
+                            // Only gr[0] and gr[1] are joined. b.ae.TrimmedMatch compared with be.Ш()
+                            // picks bm over bl, and bz over JoinOr in the single-group case.
                             if (gr.Count > 1)
                             {
-                                if (string.Equals(b.ae.INMlK, be.Ш()))
+                                if (string.Equals(b.ae.TrimmedMatch, be.Ш()))
                                 {
                                     joinOperater = b.f.bm(gr[0], gr[1]);
                                 }
@@ -940,13 +940,13 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // With a single group, gr[0] is combined with the pending
                                 // andOperater, which may still be null if no rule set one.
-                                if (string.Equals(b.ae.INMlK, be.Ш()))
+                                if (string.Equals(b.ae.TrimmedMatch, be.Ш()))
                                 {
                                     joinOperater = b.g.bz(new b.f[] { gr[0], andOperater });
                                 }
                                 else
                                 {
-                                    joinOperater = b.g.xTt9XZ(new b.f[] { gr[0], andOperater });
+                                    joinOperater = b.g.JoinOr(new b.f[] { gr[0], andOperater });
                                 }
 
                                 clImz = be.abo() + joinOperater.ToCaml() + be.abp();
@@ -1096,7 +1096,7 @@ namespace Pelvera.SPListX.Exporting
         /// shift falls outside the DateTime range, the exception is logged and DateTime.MinValue is
         /// returned.
         /// </summary>
-        private DateTime lz(DateTime value)
+        private DateTime ConvertToLocalDate(DateTime value)
         {
             try
             {

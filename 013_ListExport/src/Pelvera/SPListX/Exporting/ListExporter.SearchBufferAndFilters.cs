@@ -117,13 +117,13 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         /// <value>fetch metadata</value>
         /// <returns>status to be used</returns>
-        public string azx { get { return NAS0d; } set { NAS0d = value; } }
+        public string azx { get { return listsettingspagelink_pp; } set { listsettingspagelink_pp = value; } }
 
         public void TrackMetadata()
         {
             // Appends the site and web names, joined with fixed separators, to the metadata
             // tracking string held in eb.
-            eb = jr(eb, dr + b.ar.aka() + ds + b.ar.agd());
+            eb = JoinPath(eb, dr + b.ar.aka() + ds + b.ar.agd());
         }
 
         /// <summary>
@@ -246,7 +246,7 @@ namespace Pelvera.SPListX.Exporting
             // This overwrites the default given to u8iPj a few lines above, so the caller's folder
             // URL wins.
             u8iPj = folderRelativeURL;
-            OvKoI = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
+            exportClient = new __na963f81adc3205f5338c655e.ExportClient();
             // ix and iz run last so they see every field set above, including the constructor
             // arguments.
             ix();
@@ -255,14 +255,14 @@ namespace Pelvera.SPListX.Exporting
 
         #region Protected Member Functions
 
-        internal override void __nbb30a77463b4d9f9b2dba59f()
+        internal override void OnBeforeExport()
         {
         }
         /// <summary>
         /// First preparation step of an export run. The per-item counter taskErrorCount is reset before the
         /// first tracking row is written.
         /// </summary>
-        internal override bool __n92d49c1e3ff8a0b7422cdc8d()
+        internal override bool PrepareExport2()
         {
             taskErrorCount = 0;
 
@@ -277,7 +277,7 @@ namespace Pelvera.SPListX.Exporting
         /// Second preparation step. It resolves the batch or search input, writes an initial
         /// tracking row, counts the items to export, and prepares the temp folders and rules.
         /// </summary>
-        internal override bool __nea064646647e5a532acb3855()
+        internal override bool InitializeExport()
         {
             // Because && binds tighter than ||, this branch runs whenever a batch sheet name is
             // set, whatever the export type. The first part applies only when the type is the aaq
@@ -378,8 +378,8 @@ namespace Pelvera.SPListX.Exporting
 
         internal void je()
         {
-            // kq runs only once, while zTROh is still null.
-            if (zTROh == null)
+            // kq runs only once, while attachmentTable is still null.
+            if (attachmentTable == null)
             {
                 kq();
             }
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
         /// goes either to search export or to list, library, folder or file export, with its
         /// outcome recorded in tracking.
         /// </summary>
-        internal override void __n4298f007b9e97f2cb81a2057()
+        internal override void beginExport()
         {
             String listName = string.Empty;
             String url = string.Empty;
@@ -401,7 +401,7 @@ namespace Pelvera.SPListX.Exporting
 
             // Short-circuit evaluation means the second preparation step is skipped if the first
             // returns false, though both currently always return true.
-            if (__n92d49c1e3ff8a0b7422cdc8d() && __nea064646647e5a532acb3855())
+            if (PrepareExport2() && InitializeExport())
             {
                 // iExportCounter counts items actually processed, and iResultIndex is the source
                 // row read. They split only when an empty path decrements the counter, so skipped
@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
                                 // loaded already.
                                 if (listName == string.Empty || (((string.Compare(listName, ObjectUrl, true,
                                     CultureInfo.InvariantCulture) != 0) &&
-                                    !TextUtilities.__nf9f807550aebec68990221df.StartsWithOrdinal(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
+                                    !TextUtilities.FilterQuoter.StartsWithOrdinal(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
                                 {
                                     TaskRunnerEventSource.ShowServerBusy(true);
                                     dw = b.ar.ais();
@@ -892,7 +892,7 @@ namespace Pelvera.SPListX.Exporting
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
-                                                RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
+                                                RemoteSiteModel.DocumentRecord folder = (RemoteSiteModel.DocumentRecord)remoteObject;
                                                 currentList = folder.GetList();
                                                 currentWeb = currentList.GetWeb();
                                             }
@@ -904,7 +904,7 @@ namespace Pelvera.SPListX.Exporting
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
-                                                RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                                                RemoteSiteModel.ExportItem documentSetVersion = (RemoteSiteModel.ExportItem)remoteObject;
                                                 currentList = documentSetVersion.GetList();
                                                 currentWeb = currentList.GetWeb();
                                             }
@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
                                             // and the item is skipped.
                                             if (currentList != null)
                                             {
-                                                CwoPMZ(currentList, ref ColumnSet, true);
+                                                InitializeExport(currentList, ref ColumnSet, true);
                                                 listName = currentList.GetFullUrl();
 
                                                 if (fz.ListRuleSettings.ApplyExportCondition ||
@@ -957,7 +957,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     PrepareCustomMetadataRuleTableStructure();
                                     listColumns = currentList.GetListFields();
-                                    b.x.jYmgP = currentList.b3xyB();
+                                    b.x.TimeOffsetMinutes = currentList.b3xyB();
                                     b.x.baf = currentList.__n44743630dc4ac83e8f128480();
                                     b.x.bae = currentList.GetWeb();
                                     if (jk(filterParam) == ProcessState.Break)
@@ -967,11 +967,11 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (currentWeb != null)
                                 {
-                                    RemoteSiteModel.__na19a8af2e4d59f1f55aa12f5 documentSetProperties = currentWeb.B6Xkh();
+                                    RemoteSiteModel.FolderNode documentSetProperties = currentWeb.B6Xkh();
 
                                     if (documentSetProperties != null && !Guid.Equals(documentSetProperties.gXBce(), Guid.Empty))
                                     {
-                                        arbOG(documentSetProperties, gc, ref url, ref listName, filterParam);
+                                        ExportFolderNode(documentSetProperties, gc, ref url, ref listName, filterParam);
                                     }
                                     else
                                     {
@@ -1060,7 +1060,7 @@ namespace Pelvera.SPListX.Exporting
 
                     if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                     {
-                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remotelist;
+                        RemoteSiteModel.ExportItem documentSetVersion = (RemoteSiteModel.ExportItem)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.GetWeb().BYp5WZ());
@@ -1074,7 +1074,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (remoteObjectType == RemoteObjectType.Folder)
                     {
-                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remotelist;
+                        RemoteSiteModel.DocumentRecord folder = (RemoteSiteModel.DocumentRecord)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), folder.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), folder.GetWeb().BYp5WZ());

@@ -21,7 +21,7 @@ namespace Pelvera.SPListX.Exporting
         /// expressions. Otherwise the saved query text is used, with display field names replaced
         /// by internal names.
         /// </summary>
-        private void wknLd(System.Collections.Generic.List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, string filterQuery, bool isFolderFilter)
+        private void ApplyFilterRules(System.Collections.Generic.List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, string filterQuery, bool isFolderFilter)
         {
             try
             {
@@ -94,13 +94,13 @@ namespace Pelvera.SPListX.Exporting
                             this.jr.Add(parserTree);
                         }
                         // When there are two or more groups, they are joined in order with the
-                        // operator chosen in INMlK, either cp or co.
+                        // operator chosen in TrimmedMatch, either cp or co.
                         if (this.jr.Count > 1)
                         {
                             booleanExpression = this.jr[0];
                             for (int k = 1; k < this.jr.Count; k++)
                             {
-                                if (string.Equals(b.f.INMlK, bg.aop()))
+                                if (string.Equals(b.f.TrimmedMatch, bg.aop()))
                                 {
                                     booleanExpression = b.i.cp(booleanExpression, this.jr[k]);
                                 }
@@ -115,13 +115,13 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // With a single stored group, it is combined with the tree that is
                             // still open after the loop.
-                            if (string.Equals(b.f.INMlK, bg.aop()))
+                            if (string.Equals(b.f.TrimmedMatch, bg.aop()))
                             {
                                 booleanExpression = b.r.fp(new b.i[] { jr[0], parserTree });
                             }
                             else
                             {
-                                booleanExpression = b.r.xTt9XZ(new b.i[] { jr[0], parserTree });
+                                booleanExpression = b.r.JoinOr(new b.i[] { jr[0], parserTree });
                             }
                             this.clImz = bg.aoq() + booleanExpression.ToCaml() + bg.aor();
                             booleanExpression = null;
@@ -243,7 +243,7 @@ namespace Pelvera.SPListX.Exporting
             // If an exception occurs, this holds only the rules added before it.
             return returnRules;
         }
-        private DateTime qk(DateTime date)
+        private DateTime ConvertToLocalDate(DateTime date)
         {
             System.DateTime localDate;
             try
@@ -266,7 +266,7 @@ namespace Pelvera.SPListX.Exporting
         /// when it is no newer than je and its number is no higher than the stored app version
         /// LEjUr. Otherwise the export version setting applies. An unknown setting returns false.
         /// </summary>
-        internal bool ql(int ItemType, System.Version vn, DateTime dt)
+        internal bool IsVersionIncluded(int ItemType, System.Version vn, DateTime dt)
         {
             bool bProceed = true;
             if (hg.Contains(bg.anz()))
@@ -304,13 +304,13 @@ namespace Pelvera.SPListX.Exporting
             {
                 if (hw.FileOptions.ExportVersionWithEndDate)
                 {
-                    qk(hw.FileOptions.VersionEndDate);
+                    ConvertToLocalDate(hw.FileOptions.VersionEndDate);
 
-                    // Compares whole days. Both bounds are shifted by the offset in qk before the
+                    // Compares whole days. Both bounds are shifted by the offset in ConvertToLocalDate before the
                     // comparison.
-                    return (dt.Date >= qk(hw.FileOptions.VersionStartDate) && dt.Date <= qk(hw.FileOptions.VersionEndDate));
+                    return (dt.Date >= ConvertToLocalDate(hw.FileOptions.VersionStartDate) && dt.Date <= ConvertToLocalDate(hw.FileOptions.VersionEndDate));
                 }
-                return dt.Date >= qk(hw.FileOptions.VersionStartDate);
+                return dt.Date >= ConvertToLocalDate(hw.FileOptions.VersionStartDate);
             }
             else if (bProceed && hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions)
             {
@@ -332,7 +332,7 @@ namespace Pelvera.SPListX.Exporting
         /// Reads the date that hj holds between its first and last '#', parsed with the invariant
         /// culture. If the marker is missing or the parse fails, today's date is returned.
         /// </summary>
-        private DateTime NgjRL()
+        private DateTime ParseExportDate()
         {
             DateTime exportEndDate = System.DateTime.Today;
             CultureInfo provider = CultureInfo.InvariantCulture;
@@ -567,7 +567,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.ang() + TextUtilities.__nf9f807550aebec68990221df.Quotes(rule.AllKeywords) + bg.Ќ());
+                    ib.Append(bg.ang() + TextUtilities.FilterQuoter.Quotes(rule.AllKeywords) + bg.Ќ());
                 }
                 if (!string.IsNullOrEmpty(rule.ExactPhrase))
                 {
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.anh() + TextUtilities.__nf9f807550aebec68990221df.Quotes(TextUtilities.__nf9f807550aebec68990221df.sfiqp(rule.ExactPhrase)) + bg.Ќ());
+                    ib.Append(bg.anh() + TextUtilities.FilterQuoter.Quotes(TextUtilities.FilterQuoter.sfiqp(rule.ExactPhrase)) + bg.Ќ());
                 }
                 if (!string.IsNullOrWhiteSpace(rule.AnyKeyword))
                 {
@@ -614,7 +614,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ib.Append(bg.anf());
                     }
-                    ib.Append(bg.anm() + TextUtilities.__nf9f807550aebec68990221df.Quotes(rule.NoneOfTheseWords) + bg.Ќ());
+                    ib.Append(bg.anm() + TextUtilities.FilterQuoter.Quotes(rule.NoneOfTheseWords) + bg.Ќ());
                 }
                 if (rule.Rules.Count > 0)
                 {
@@ -634,7 +634,7 @@ namespace Pelvera.SPListX.Exporting
                 if (!string.IsNullOrEmpty(rule.Scope) && IsActiveScope())
                 {
                     ib.Append(bg.ann()
-                        + TextUtilities.__nf9f807550aebec68990221df.sfiqp(bg.ano()) + bg.anp() + TextUtilities.__nf9f807550aebec68990221df.Quotes(this.jt) + bg.Ќ());
+                        + TextUtilities.FilterQuoter.sfiqp(bg.ano()) + bg.anp() + TextUtilities.FilterQuoter.Quotes(this.jt) + bg.Ќ());
                 }
             }
             catch (Exception ex)

@@ -78,16 +78,16 @@ namespace Pelvera.SPListX.Exporting
                                     else if (hw.appendCustomCamlQuery == false && listInfo.GetListTemplateId() != 101)
                                         of();
                                 }
-                                nn(hw.FolderMetadataRules);
-                                no(hw.ItemMetadataRules);
+                                BuildCamlFilter(hw.FolderMetadataRules);
+                                BuildCamlFilterDisplay(hw.ItemMetadataRules);
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
-                                CwoPMZ(listInfo, ref ColumnSet, true);
+                                InitializeExport(listInfo, ref ColumnSet, true);
                                 ObjectUrl = listInfo.GetFullUrl();
                                 currentUrl = listInfo.GetFullUrl();
                                 LoggedObjectPath = listInfo.GetFullUrl();
                                 listColumns = listInfo.GetListFields();
-                                b.f.jYmgP = listInfo.b3xyB();
+                                b.f.TimeOffsetMinutes = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
                                 // Root folder creation is forced on while this site is exported;
                                 // the task setting is restored afterwards for the later entries.
@@ -114,7 +114,7 @@ namespace Pelvera.SPListX.Exporting
                                 kx = bg.agj();
                                 lj = bg.agl();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                                 ri();
                                 kx = bg.bar();
                                 rj();
@@ -183,7 +183,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         // The order of these checks sets priority: a false bqm outranks
                         // cancellation, and cancellation outranks the evaluation check. Only one
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         if (bqm == false)
                         { mh = ExportResult.CouldntContinue; }
@@ -234,7 +234,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPFolder)
                     {
                         // Processing Folder
-                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        RemoteSiteModel.DocumentRecord folder = (RemoteSiteModel.DocumentRecord)remoteObject;
                         ObjectUrl = folder.GetFullUrl();
                         lg = true;
                         lo = true;
@@ -273,7 +273,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         // The local reference is dropped once the folder has been handled.
@@ -290,7 +290,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPListItem)
                     {
                         // Establish Item for Processing
-                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        RemoteSiteModel.ExportItem item = (RemoteSiteModel.ExportItem)remoteObject;
                         ObjectUrl = item.GetFullUrl();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -342,7 +342,7 @@ namespace Pelvera.SPListX.Exporting
                         ResultNumber = -3;
                         kx = bg.bao();
                         rb();
-                        pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                        AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                     }
                 }
                 TaskRunnerEventSource.ShowServerBusy(false);
@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
                             kx = bg.agf();
                             ResultRemarks = bg.agg();
                             rb();
-                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             ri();
                             rj();
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), ObjectUrl);
@@ -454,7 +454,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         if (bqm == false)
                         { mh = ExportResult.CouldntContinue; }
@@ -497,7 +497,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPFolder)
                     {
                         lk = bg.afv();
-                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        RemoteSiteModel.DocumentRecord folder = (RemoteSiteModel.DocumentRecord)remoteObject;
                         ObjectUrl = folder.GetFullUrl();
                         lo = true;
                         string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
@@ -530,7 +530,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -547,7 +547,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         lk = bg.afv();
                         // Establish Item for Processing
-                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        RemoteSiteModel.ExportItem item = (RemoteSiteModel.ExportItem)remoteObject;
                         ObjectUrl = item.GetFullUrl();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -659,7 +659,7 @@ namespace Pelvera.SPListX.Exporting
                     catch (Exception ex)
                     {
                         isClosed = false;
-                        iq = ou(iq, bg.bae() + ex.Message);
+                        iq = JoinPath(iq, bg.bae() + ex.Message);
                         // Each close failure is counted, which later downgrades a Complete result.
                         taskErrorCount++;
                         LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.baf(), ex.Message);
@@ -677,7 +677,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 if (ho != null)
                 {
-                    M9kQz(hm, hn);
+                    ExportFileList(hm, hn);
                 }
                 if (hp != null)
                 {
@@ -724,7 +724,7 @@ namespace Pelvera.SPListX.Exporting
             RunTaskResult runResult = RunTaskResult.Incomplete;
             try
             {
-                TaskRunnerEventSource.__nb394c3d17d2110ec285b16dc(bg.bab(), "", "", 0, 0, 0UL, 0UL, 0UL, 0UL, 0UL);
+                TaskRunnerEventSource.OnTaskRunnerStatusUpdate(bg.bab(), "", "", 0, 0, 0UL, 0UL, 0UL, 0UL, 0UL);
                 // The output folder must exist before the settings files are copied into it.
                 if (!a.l.dt(gd))
                 {
@@ -742,10 +742,10 @@ namespace Pelvera.SPListX.Exporting
                 // File.Copy without overwrite throws if the target already exists or the source is
                 // missing. That exception lands in the catch, and the run reports Incomplete. Only
                 // the second copy is guarded by a File.Exists check.
-                File.Copy(hw.__nf3b3e284c7396f679a235f15(), gd + bg.bac());
-                if (File.Exists(hw.__n935c461d61014fb1406ceab9()))
+                File.Copy(hw.GetTaskFilePath(), gd + bg.bac());
+                if (File.Exists(hw.GetOptionsFilePath()))
                 {
-                    File.Copy(hw.__n935c461d61014fb1406ceab9(), gd + bg.bad());
+                    File.Copy(hw.GetOptionsFilePath(), gd + bg.bad());
                 }
                 iv = hw.FileOptions.MaxAllowedFileNameLength;
                 // A configured length of zero or less disables file name truncation. The folder
@@ -753,7 +753,7 @@ namespace Pelvera.SPListX.Exporting
                 iu = iv > 0;
                 ix = hw.FolderOptions.MaxAllowedFolderNameLength;
                 iw = ix > 0;
-                __n4298f007b9e97f2cb81a2057();
+                beginExport();
                 jn.Clear();
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
                 if (mh == ExportResult.Complete)

@@ -42,7 +42,7 @@ namespace Pelvera.SPListX.Exporting
         /// Any exception is logged and the method returns None, with fl left at whatever it held
         /// when the exception was thrown.
         /// </summary>
-        internal ProcessState EB7MJZ(string RootFolder)
+        internal ProcessState ExportRemoteObject(string RootFolder)
         {
             try
             {
@@ -176,7 +176,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == (RemoteObjectType)4)
                     {
                         ep = b.ar.ahl();
-                        var folderListItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)requestObject;
+                        var folderListItem = (RemoteSiteModel.DocumentRecord)requestObject;
                         ObjectUrl = folderListItem.GetFullUrl();
 
                         et = true;
@@ -228,7 +228,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == (RemoteObjectType)5)
                     {
                         ep = b.ar.ahl();
-                        var fileListItem = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)requestObject;
+                        var fileListItem = (RemoteSiteModel.ExportItem)requestObject;
                         ObjectUrl = fileListItem.GetFullUrl();
 
                         et = true;
@@ -357,7 +357,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception ex)
                     {
-                        gl = jr(gl, b.ar.ahf() + ex.Message);
+                        gl = JoinPath(gl, b.ar.ahf() + ex.Message);
                         taskErrorCount++;
                         LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
                     }
@@ -375,7 +375,7 @@ namespace Pelvera.SPListX.Exporting
 
                 if (fr != null)
                 {
-                    M9kQz(fp, fq);
+                    ExportFileList(fp, fq);
                 }
 
                 if (fs != null)
@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
             #region Ensure temp directory
             try
             {
-                TaskRunnerEventSource.__nb394c3d17d2110ec285b16dc(b.ar.ahb(), "", "", 0, 0);
+                TaskRunnerEventSource.OnTaskRunnerStatusUpdate(b.ar.ahb(), "", "", 0, 0);
 
                 // The temp directory is created only when it is missing.
                 if (!a.u.pg(cx)) a.u.lDpGfZ(cx);
@@ -450,10 +450,10 @@ namespace Pelvera.SPListX.Exporting
                 // File.Copy without overwrite throws IOException when the destination already
                 // exists. The exception is caught below and the result stays
                 // InCompleteByException.
-                System.IO.File.Copy(fz.__nf3b3e284c7396f679a235f15(), cx + b.ar.ahc());
+                System.IO.File.Copy(fz.GetTaskFilePath(), cx + b.ar.ahc());
                 // The second file is optional and is copied only when it exists.
-                if (System.IO.File.Exists(fz.__n935c461d61014fb1406ceab9()))
-                    System.IO.File.Copy(fz.__n935c461d61014fb1406ceab9(), cx + b.ar.ahd());
+                if (System.IO.File.Exists(fz.GetOptionsFilePath()))
+                    System.IO.File.Copy(fz.GetOptionsFilePath(), cx + b.ar.ahd());
                 #endregion
 
                 #region Set Output File Name/Directory/Directory Name Convention
@@ -466,7 +466,7 @@ namespace Pelvera.SPListX.Exporting
                 gp = gq > 0;
 
                 #endregion
-                __n4298f007b9e97f2cb81a2057();
+                beginExport();
                 hb.Clear();
 
                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), fl.ToString());
@@ -694,7 +694,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         availableColumnsList.Add(new MetadataColumn(field));
                     }
-                    ColumnSet = new eVnf1Z(eListManager, viewFields.AsReadOnly());
+                    ColumnSet = new ColumnCollectionView(eListManager, viewFields.AsReadOnly());
                 }
                 else
                 {
@@ -717,7 +717,7 @@ namespace Pelvera.SPListX.Exporting
             else
             {
                 // With no view, ColumnSet is refreshed from currentList before its fields are read.
-                CwoPMZ(currentList, ref ColumnSet, false);
+                InitializeExport(currentList, ref ColumnSet, false);
 
                 gb = new Hashtable();
                 foreach (RemoteSiteModel.RemoteListField field in ColumnSet.azk)
@@ -805,7 +805,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (fz.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML)
                                 {
                                     d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
-                                    xmlMgr.vLxPR();
+                                    xmlMgr.ExportAll();
                                     xmlMgr.SaveDocument();
                                 }
                             }
@@ -817,23 +817,23 @@ namespace Pelvera.SPListX.Exporting
                                 ke(eListManager);
                                 string metadataFileTitle = null;
                                 em = MetadataFileWriter.FileName;
-                                if (!string.IsNullOrEmpty(NAS0d))
+                                if (!string.IsNullOrEmpty(listsettingspagelink_pp))
                                 {
                                     // When the м separator is absent, IndexOf gives -1 and the +1
-                                    // keeps the whole NAS0d string. The part from the last agn
+                                    // keeps the whole listsettingspagelink_pp string. The part from the last agn
                                     // occurrence onward is then removed.
-                                    metadataFileTitle = NAS0d.Substring(NAS0d.IndexOf(b.ar.м()) + 1);
+                                    metadataFileTitle = listsettingspagelink_pp.Substring(listsettingspagelink_pp.IndexOf(b.ar.м()) + 1);
                                     var indexOfExtension = metadataFileTitle.LastIndexOf(b.ar.agn());
                                     if (indexOfExtension > -1)
                                     {
                                         metadataFileTitle = metadataFileTitle.Remove(indexOfExtension);
                                     }
                                 }
-                                oENLoZ(eListManager.GetFullUrl(), MetadataFileWriter.FileName, fileScope.metadataFileName, ViewId, metadataFileTitle);
+                                UpsertResultRow(eListManager.GetFullUrl(), MetadataFileWriter.FileName, fileScope.metadataFileName, ViewId, metadataFileTitle);
                                 if (fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
-                                    xmlMgr.vLxPR();
+                                    xmlMgr.ExportAll();
                                     xmlMgr.SaveDocument();
                                 }
 

@@ -140,7 +140,7 @@ namespace Pelvera.SPListX.Exporting
 			///   Export files stream data and write into packages / files in the disk.
 			/// </summary>
 			/// <param name="itemResult">The item result.</param>
-			public void Export(__nd9172e51a80f0712c934a77b itemResult)
+			public void Export(ListItemResult itemResult)
 			{
 				// This handler returns at once for items the check flags, which the folder handler
 				// keeps instead.
@@ -150,7 +150,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 
 				bool success = true;
-				__n39ffb7a14bf91d51421f087a listItem = null;
+				DocumentRecord listItem = null;
 
 				try
 				{
@@ -178,7 +178,7 @@ namespace Pelvera.SPListX.Exporting
 						// Get spListItem
 						if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
 						{
-							listItem = currentList.FFk8VZ(itemResult.yOvfbZ());
+							listItem = currentList.GetFile(itemResult.yOvfbZ());
 						}
 						else
 						{
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
 			///   Export files stream data and write into packages / files in the disk.
 			/// </summary>
 			/// <param name="itemResult">The item result.</param>
-			public void Export(__nd9172e51a80f0712c934a77b itemResult)
+			public void Export(ListItemResult itemResult)
 			{
 				bool success = true;
 				LibraryFolder foldeListItemr = null;
@@ -570,9 +570,9 @@ namespace Pelvera.SPListX.Exporting
 							// tl is never reset, so numbers stay unique within this handler.
 							string currentENodePath = string.Format(bg.Ҹ(), parentEntryPath, tl += 1);
 
-							// When mBsTm returns false, bqp is increased here so the processed
+							// When ExportListItem returns false, bqp is increased here so the processed
 							// count still moves on.
-							if (!tj.mBsTm(itemResult.GetResultListId(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, listView, new ah(currentENodePath)))
+							if (!tj.ExportListItem(itemResult.GetResultListId(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, listView, new ah(currentENodePath)))
 							{
 								tj.bqp++;
 								tj.Lrplb();

@@ -10,7 +10,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// status text, ResultRemarks the message, and cs and NNjy9 the running totals. If kr rejects the
         /// item, only fd is set; progress is not advanced and nothing is reported.
         /// </summary>
-        private void kx(string sourceName, double progressStep, bool useUpdatedMessage, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem)
+        private void kx(string sourceName, double progressStep, bool useUpdatedMessage, ref r61hVZ.ExportItem listItem)
         {
             bool succeeded = false;
             if (kr(listItem, sourceName, progressStep))
@@ -165,7 +165,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// and the remote service is reachable, targetFolder is reassigned to the path of
         /// sourceFolder joined with fr.
         /// </summary>
-        private void G6XRp(string sourceName, r61hVZ.LibraryFolder sourceFolder, double progressStep, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem, ref r61hVZ.LibraryFolder targetFolder)
+        private void G6XRp(string sourceName, r61hVZ.LibraryFolder sourceFolder, double progressStep, ref r61hVZ.ExportItem listItem, ref r61hVZ.LibraryFolder targetFolder)
         {
             bool succeeded = false;
             if (kr(listItem, sourceName, progressStep))
@@ -202,7 +202,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         {
                                             // fr is set by la when the field named Ι is assigned,
                                             // so this path depends on that assignment having run.
-                                            targetFolder = dv.Ifpm9(sourceFolder.__n67ac09b0dd1dbc46bcbe3dee() + s8MOg.p.wv() + fr);
+                                            targetFolder = dv.Ifpm9(sourceFolder.GetRelativeUrl() + s8MOg.p.wv() + fr);
                                         }
 
                                         cn = s8MOg.p.afi();
@@ -293,18 +293,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Prepares metadata for one item before it is written: picks the lookup row for key,
         /// applies lookup and source-library values, and then decides the content-approval status.
         /// </summary>
-        private void jr(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, string key)
+        private void jr(r61hVZ.ExportItem listItem, string key)
         {
             System.Data.DataRow[] rows = null;
             rowAttachment = "";
             rows = jq(key);
-            // An existing entry is handled with __nbcc0a91c7bd58cc4d081c7cc only when either
+            // An existing entry is handled with AddDefaultProperties only when either
             // overwrite option is chosen, and never when fc is set.
             if (listItem.ObjectExists() && !fc)
             {
                 if (dr.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.Overwrite || dr.FileOptions.UserCheckedOutAction == Pelvera.XPlica.Exporting.Model.FileOptions.CheckedOutUserOptions.Overwrite)
                 {
-                    listItem.__nbcc0a91c7bd58cc4d081c7cc();
+                    listItem.AddDefaultProperties();
                 }
             }
 
@@ -401,7 +401,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// tests for, it is checked out first; only a check-out made by this call is undone (kj) on
         /// failure or completed (kk) on success.
         /// </summary>
-        private bool ky(r61hVZ.__n39ffb7a14bf91d51421f087a file, out string itemStatus, out string itemVersion)
+        private bool ky(r61hVZ.DocumentRecord file, out string itemStatus, out string itemVersion)
         {
             bool succeeded = true;
             string errorMessage = string.Empty;
@@ -477,7 +477,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// SaveMetadata. Failure sets status -800 and adds the error to the existing message without
         /// replacing it.
         /// </summary>
-        private bool ky(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, out string itemStatus, out string itemVersion)
+        private bool ky(r61hVZ.ExportItem listItem, out string itemStatus, out string itemVersion)
         {
             bool succeeded = true;
             string errorMessage = string.Empty;
@@ -620,7 +620,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// first. When UUlxKZ is not set, a new item is saved locally with Һ taken from
         /// __n99d790ba6c131d657552087c instead.
         /// </summary>
-        private bool kz(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, out string itemStatus, out string itemVersion)
+        private bool kz(r61hVZ.ExportItem listItem, out string itemStatus, out string itemVersion)
         {
             bool succeeded = true;
             string errorMessage = string.Empty;
@@ -693,7 +693,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Applies one lookup row to a file and returns the change summary, or an empty string when
         /// nothing was recorded. Fields that are null or match acz, ada or adb are skipped.
         /// </summary>
-        private string ApplyLookupRow(r61hVZ.__n39ffb7a14bf91d51421f087a file, System.Data.DataRow row, out bool hasChanges)
+        private string ApplyLookupRow(r61hVZ.DocumentRecord file, System.Data.DataRow row, out bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
 
@@ -742,7 +742,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return string.Empty;
         }
 
-        private string ApplyLookupRow(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, System.Data.DataRow row, out bool hasChanges)
+        private string ApplyLookupRow(r61hVZ.ExportItem listItem, System.Data.DataRow row, out bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
 
@@ -801,10 +801,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             AssignMetadataFrom source = AssignMetadataFrom.SharePoint;
             try
             {
-                if (typeof(r61hVZ.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
+                if (typeof(r61hVZ.DocumentRecord).Equals(item.GetType()))
                 {
-                    r61hVZ.__n39ffb7a14bf91d51421f087a file = null;
-                    file = item as r61hVZ.__n39ffb7a14bf91d51421f087a;
+                    r61hVZ.DocumentRecord file = null;
+                    file = item as r61hVZ.DocumentRecord;
                     la(file, field, value, out assignedValue, source);
                     file = null;
                 }
@@ -815,10 +815,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     la(folder, field, value, out assignedValue, source);
                     folder = null;
                 }
-                else if (typeof(r61hVZ.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
+                else if (typeof(r61hVZ.ExportItem).Equals(item.GetType()))
                 {
-                    r61hVZ.__n5b65c8d2f999be42dfda165b listItem = null;
-                    listItem = item as r61hVZ.__n5b65c8d2f999be42dfda165b;
+                    r61hVZ.ExportItem listItem = null;
+                    listItem = item as r61hVZ.ExportItem;
                     la(listItem, field, value, out assignedValue, source);
                     listItem = null;
                 }
@@ -834,7 +834,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// and for types aek and ael the value is set by the helper; every other type stores
         /// storedValue.
         /// </summary>
-        private string la(r61hVZ.__n39ffb7a14bf91d51421f087a file, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.DocumentRecord file, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -955,7 +955,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return message;
         }
 
-        private string la(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.ExportItem listItem, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -1107,7 +1107,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return result;
         }
 
-        private void AkzZAZ(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, string value)
+        private void AkzZAZ(r61hVZ.ExportItem listItem, string value)
         {
             try
             {
@@ -1125,7 +1125,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <summary>
         /// Copies source-library column values onto a file and returns the change summary.
         /// </summary>
-        private string lc(r61hVZ.__n39ffb7a14bf91d51421f087a file, ref bool hasChanges)
+        private string lc(r61hVZ.DocumentRecord file, ref bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
             System.Globalization.CultureInfo culture;
@@ -1137,7 +1137,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // The date format and user-ID query type are switched to the source culture
                     // only while reading the values; the finally block restores the lookup
                     // settings even when the method returns normally.
-                    culture = new System.Globalization.CultureInfo(currentList.__n1d5807abc8184973b577bed1(), false);
+                    culture = new System.Globalization.CultureInfo(currentList.GetLocaleId(), false);
                     dv.__n9d60999e0873437f81ae32ae(culture.DateTimeFormat.ShortDatePattern + s8MOg.p.acx() + culture.DateTimeFormat.LongTimePattern);
                     dv.__n4390fbaffb518faa00719c01(default(Pelvera.Office.SharePoint.Remoting.RequestManagement.UserIDQueryType));
 

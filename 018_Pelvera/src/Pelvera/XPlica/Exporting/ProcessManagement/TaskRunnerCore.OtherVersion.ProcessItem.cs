@@ -15,7 +15,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// and may be redirected by checkwhethercanimport or ProceedCopyingItem. If iscurrent is
         /// false, nothing is copied and the item counts as handled.
         /// </summary>
-        void ProcessItem(r61hVZ.LibraryFolder s_source, r61hVZ.__n5b65c8d2f999be42dfda165b s_list, r61hVZ.LibraryFolder s_root_dest, bool iscurrent, double total, out r61hVZ.LibraryFolder s_out_dest) {
+        void ProcessItem(r61hVZ.LibraryFolder s_source, r61hVZ.ExportItem s_list, r61hVZ.LibraryFolder s_root_dest, bool iscurrent, double total, out r61hVZ.LibraryFolder s_out_dest) {
             bool result = false;
             bool is_error = false;
             bool is_folder_import_error = false;
@@ -84,7 +84,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                         startindex = startindex - sMigrationSettings.FileOptions.VersionNRange;
                                         startindex = startindex + 1;
                                     }
-                                    foreach (r61hVZ.__nfa028a25f99557938dbefef6 version in versions) {
+                                    foreach (r61hVZ.ExportItemVersion version in versions) {
                                         try {
                                             // Cancellation and a forced suspend are checked before
                                             // each version, so a stop request takes effect between
@@ -123,7 +123,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                                 // The version is put on the ignore list before it is
                                                 // copied, so the copy is not picked up again as new
                                                 // source content.
-                                                AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), version.__n90d944290d5a871ef9c998ce());
+                                                AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), version.GetItemProperties());
                                                 result = ProceedCopyingItem(s_root_dest, version, ref sTargetItem, ref s_out_dest);
                                                 is_folder_import_error = false;
                                             }
@@ -161,7 +161,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                     if (CanProceed && !forcesuspendreqqueted) {
                                         processedprogress += currentimportingitemid;
                                         sIsCurrentVersion = true;
-                                        AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), s_list.__n90d944290d5a871ef9c998ce());
+                                        AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), s_list.GetItemProperties());
                                         result = ProceedCopyingItem(s_root_dest, s_list, ref sTargetItem, ref s_out_dest);
                                         is_folder_import_error = false;
                                         // Attachments are handled only after a successful copy,
@@ -249,10 +249,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// Same lookup as FindMatchingItem, but compares with GetName. The first match wins, and the
         /// result is null on no match or on error.
         /// </summary>
-        r61hVZ.__na19a8af2e4d59f1f55aa12f5 FindMatchingListItem(r61hVZ.__na19a8af2e4d59f1f55aa12f5 s_current_this_list_item, r61hVZ.__na19a8af2e4d59f1f55aa12f5 s_selected_list_item) {
-            r61hVZ.__na19a8af2e4d59f1f55aa12f5 arg_settings = null;
+        r61hVZ.FolderNode FindMatchingListItem(r61hVZ.FolderNode s_current_this_list_item, r61hVZ.FolderNode s_selected_list_item) {
+            r61hVZ.FolderNode arg_settings = null;
             try {
-                foreach (r61hVZ.__na19a8af2e4d59f1f55aa12f5 item in s_selected_list_item.GetSubFolderNodes()) {
+                foreach (r61hVZ.FolderNode item in s_selected_list_item.GetSubFolderNodes()) {
                     if (string.Equals(item.GetName(), s_current_this_list_item.GetName(), StringComparison.InvariantCultureIgnoreCase)) {
                         arg_settings = item;
                         break;
@@ -356,7 +356,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// <summary>
         /// Handle attachments if any.
         /// </summary>
-        void HandleAttachmentsIfAny(r61hVZ.__n5b65c8d2f999be42dfda165b s_spitemad) {
+        void HandleAttachmentsIfAny(r61hVZ.ExportItem s_spitemad) {
             try {
                 if (sMigrationSettings.AttachmentSettings.AttachmentOption == Pelvera.XPlica.Exporting.Model.MigrateAttachmentOptions.Both) {
                     if (sMigrationSettings.AttachmentSettings.MigrationOrder == Pelvera.XPlica.Exporting.Model.AttachmentSettings.AttachmentsMigrationOrder.AttachmentsBeforeMetadataFile) {
@@ -516,7 +516,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// <summary>
         /// Resolve the value of the given column.
         /// </summary>
-        void ResolveColumnValue(r61hVZ.__n5b65c8d2f999be42dfda165b s_spitemad, string sColumnName) {
+        void ResolveColumnValue(r61hVZ.ExportItem s_spitemad, string sColumnName) {
             sColumnValue = "";
             string hResolvedUserLoginName = string.Empty;
             try {
@@ -576,7 +576,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// Same resolution as the overload above, for the other item type. The two bodies must be
         /// kept in step.
         /// </summary>
-        void ResolveColumnValue(r61hVZ.__n39ffb7a14bf91d51421f087a s_spitemad, string sColumnName) {
+        void ResolveColumnValue(r61hVZ.DocumentRecord s_spitemad, string sColumnName) {
             sColumnValue = "";
             string hResolvedUserLoginName = string.Empty;
             try {
@@ -668,16 +668,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string item_Name = "";
             string item_Path = "";
             bool bskip_sharepoint_attachments = false;
-            r61hVZ.__n39ffb7a14bf91d51421f087a spfile = null;
-            r61hVZ.__n756cad307ad31af100b55407 spversion_f = null;
+            r61hVZ.DocumentRecord spfile = null;
+            r61hVZ.ExportFileVersion spversion_f = null;
             try {
                 if (spitemad != null) {
                     sVersionCreatedTime = System.DateTime.MinValue;
                     sVersionModifiedTime = System.DateTime.MinValue;
                     // The check is on the exact runtime type, so subclasses of either type fall to
                     // the else branch and no content is copied.
-                    if (typeof(r61hVZ.__n39ffb7a14bf91d51421f087a).Equals(spitemad.GetType())) {
-                        spfile = spitemad as r61hVZ.__n39ffb7a14bf91d51421f087a;
+                    if (typeof(r61hVZ.DocumentRecord).Equals(spitemad.GetType())) {
+                        spfile = spitemad as r61hVZ.DocumentRecord;
                         item_Name = spfile.RpBinZ();
                         item_Path = spfile.GetFullUrl();
                         sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwxbZ;
@@ -700,8 +700,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             bskip_sharepoint_attachments = true;
                             ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
                         }
-                    } else if (typeof(r61hVZ.__n756cad307ad31af100b55407).Equals(spitemad.GetType())) {
-                        spversion_f = spitemad as r61hVZ.__n756cad307ad31af100b55407;
+                    } else if (typeof(r61hVZ.ExportFileVersion).Equals(spitemad.GetType())) {
+                        spversion_f = spitemad as r61hVZ.ExportFileVersion;
                         item_Name = spversion_f.zer9I().RpBinZ();
                         item_Path = spversion_f.zer9I().GetFullUrl();
                         sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ + spversion_f.GetObjectId().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxabZ;
@@ -740,7 +740,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         // The name is changed before the target lookup, so the existence and date
                         // checks run against the name that will actually be written.
                         item_Name = sanitizeitemname_withversion(item_Name);
-                        r61hVZ.__n39ffb7a14bf91d51421f087a spftp_currentserveritem = sTargetList.r0cFN(item_Name, itemsettings.__n67ac09b0dd1dbc46bcbe3dee() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + item_Name);
+                        r61hVZ.DocumentRecord spftp_currentserveritem = sTargetList.r0cFN(item_Name, itemsettings.GetRelativeUrl() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + item_Name);
                         // With NewVersions, an existing target file is overwritten only when the
                         // source is strictly newer. Equal times skip it.
                         if (spftp_currentserveritem.ObjectExists() && sMigrationSettings.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions) {
@@ -786,7 +786,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// Gets the destination path, following the routing rules of the target list when they apply.
         /// </summary>
         string GetRoutedDestinationPath(string s_designated_path, string nonascii_char_path) {
-            r61hVZ.__n39ffb7a14bf91d51421f087a spfilead = null;
+            r61hVZ.DocumentRecord spfilead = null;
             string dest_path = nonascii_char_path;
             string ssite_url = string.Empty;
             string srelative_url = string.Empty;
