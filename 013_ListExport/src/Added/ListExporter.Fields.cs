@@ -462,7 +462,7 @@ namespace ListExport
         private DataTable fileTable;
         private string filterQuery;
         private string camlFilterText;
-        private string camlFilterDisplay;
+        private string itemCamlFilter;
         private string ruleErrorMessage;
         private bool hasBrowserModeSyntax;
         private string IFolderListItemName;

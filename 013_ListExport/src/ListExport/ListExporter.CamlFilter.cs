@@ -75,7 +75,7 @@ namespace ListExport
 		/// </summary>
 		private void BuildCamlFilter(List<ExportRules> rules)
 		{
-			this.camlFilterDisplay = "";
+			this.itemCamlFilter = "";
 			this.camlFilterText = "";
 			int missingCount = 0;
 			string condition = string.Empty;
@@ -397,12 +397,12 @@ namespace ListExport
 		}
 
 		/// <summary>
-		/// Builds the display form of the filter into camlFilterDisplay. The flow is the same as BuildCamlFilter,
+		/// Builds the item rules' filter into itemCamlFilter. The flow is the same as BuildCamlFilter,
 		/// with extra handling for some column types.
 		/// </summary>
 		private void BuildCamlFilterDisplay(List<ExportRules> rules)
 		{
-			this.camlFilterDisplay = "";
+			this.itemCamlFilter = "";
 			int missingCount = 0;
 			string missingFields = string.Empty;
 			MetadataSubRules subRules = null;
@@ -700,7 +700,7 @@ namespace ListExport
 							}
 						}
 						stringBuilder.Append(rule.InternalRule + StringTable.ж());
-						this.camlFilterDisplay = stringBuilder.ToString().Trim();
+						this.itemCamlFilter = stringBuilder.ToString().Trim();
 					}
 				}
 			}
@@ -883,7 +883,7 @@ namespace ListExport
 		}
 
 		/// <summary>
-		/// Copies camlFilterDisplay into resolvedCamlFilter and replaces each date placeholder with a bound taken from the record.
+		/// Copies itemCamlFilter into resolvedCamlFilter and replaces each date placeholder with a bound taken from the record.
 		/// hasDatePlaceholders is set if any placeholder was found.
 		/// </summary>
 		private void ResolveDateTokens(DocumentRecord record)
@@ -901,7 +901,7 @@ namespace ListExport
 				{
 					this.RuleConditionTable.Rows.Clear();
 				}
-				this.resolvedCamlFilter = this.camlFilterDisplay.ToString();
+				this.resolvedCamlFilter = this.itemCamlFilter.ToString();
 				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1742()))
 				{
 					this.hasDatePlaceholders = true;
@@ -1028,7 +1028,7 @@ namespace ListExport
 				{
 					this.RuleConditionTable.Rows.Clear();
 				}
-				this.resolvedCamlFilter = this.camlFilterDisplay.ToString();
+				this.resolvedCamlFilter = this.itemCamlFilter.ToString();
 				if (this.resolvedCamlFilter.Contains(StringTable.ReadText1642()))
 				{
 					this.hasDatePlaceholders = true;

@@ -109,7 +109,7 @@ namespace ListExport
                                 }
                                 else
                                 {
-                                    this.ownerExporter.camlFilterDisplay = "";
+                                    this.ownerExporter.itemCamlFilter = "";
                                     this.ownerExporter.eh = StringTable.ReadText017();
 
                                     // Each branch below sets currentList, currentWeb and ObjectUrl from the
