@@ -174,7 +174,7 @@ namespace ListExport
         private void mm()
         {
             BuildCamlFilter(ExportSettings.FolderMetadataRules);
-            BuildCamlFilterDisplay(ExportSettings.ItemMetadataRules);
+            BuildItemCamlFilter(ExportSettings.ItemMetadataRules);
         }
 
         // ---- Status and progress ----

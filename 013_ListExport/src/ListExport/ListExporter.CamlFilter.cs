@@ -400,7 +400,7 @@ namespace ListExport
 		/// Builds the item rules' filter into itemCamlFilter. The flow is the same as BuildCamlFilter,
 		/// with extra handling for some column types.
 		/// </summary>
-		private void BuildCamlFilterDisplay(List<ExportRules> rules)
+		private void BuildItemCamlFilter(List<ExportRules> rules)
 		{
 			this.itemCamlFilter = "";
 			int missingCount = 0;

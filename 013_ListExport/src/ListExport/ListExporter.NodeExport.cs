@@ -275,7 +275,7 @@ namespace ListExport
                                 }
 
                                 BuildCamlFilter(ExportSettings.FolderMetadataRules);
-                                BuildCamlFilterDisplay(ExportSettings.ItemMetadataRules);
+                                BuildItemCamlFilter(ExportSettings.ItemMetadataRules);
                                 hv = "";
                                 AddExportColumns();
                                 InitializeExport(currentList, ref ColumnSet, true);

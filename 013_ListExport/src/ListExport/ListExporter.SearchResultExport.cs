@@ -163,7 +163,7 @@ namespace ListExport
                                     {
                                         this.ownerExporter.ruleErrorMessage = "";
                                         this.ownerExporter.BuildCamlFilter(this.ownerExporter.taskSettings.FolderMetadataRules);
-                                        this.ownerExporter.BuildCamlFilterDisplay(this.ownerExporter.taskSettings.ItemMetadataRules);
+                                        this.ownerExporter.BuildItemCamlFilter(this.ownerExporter.taskSettings.ItemMetadataRules);
                                     }
 
                                     if (this.ownerExporter.taskSettings.Metadata.LateMetadateFileCreation)

@@ -248,7 +248,7 @@ namespace Pelvera.SPListX.Exporting
         /// branches for the types bg.aoe() and bg.ali(). Like BuildCamlFilter, it starts each condition with
         /// relation, which carries the open bracket.
         /// </summary>
-        private void BuildCamlFilterDisplay(List<ExportRules> rules)
+        private void BuildItemCamlFilter(List<ExportRules> rules)
         {
             hg = "";
             int missingCount = 0;

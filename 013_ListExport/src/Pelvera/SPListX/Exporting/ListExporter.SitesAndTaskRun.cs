@@ -79,7 +79,7 @@ namespace Pelvera.SPListX.Exporting
                                         of();
                                 }
                                 BuildCamlFilter(hw.FolderMetadataRules);
-                                BuildCamlFilterDisplay(hw.ItemMetadataRules);
+                                BuildItemCamlFilter(hw.ItemMetadataRules);
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
                                 InitializeExport(listInfo, ref ColumnSet, true);
