@@ -46,7 +46,7 @@ namespace DocumentImport
                 // The header row with headers on has three extra columns, which match the extra
                 // fields WriteMainEntry writes in that mode. The summary header stays short
                 // because summary rows never carry those columns.
-                if (IncludeHeaders)
+                if (IsTaskValidationRun)
                 {
                     mainWriter.WriteLine("" +
                                             p.DoubleQuotes(Messages.dow()) +
@@ -641,7 +641,7 @@ namespace DocumentImport
                 {
                     // With headers on, positive status codes other than 20 get a fixed message in
                     // place of their own.
-                    if (IncludeHeaders && activityData.StatusCode > 0 && activityData.StatusCode != 20)
+                    if (IsTaskValidationRun && activityData.StatusCode > 0 && activityData.StatusCode != 20)
                     {
                         activityData.Message = Messages.bhm();
                     }
@@ -664,7 +664,7 @@ namespace DocumentImport
                     // The format with headers adds the file count, folder count and size columns.
                     // It must stay aligned with the longer header row written in
                     // CreateTaskActivityPersistance.
-                    if (IncludeHeaders)
+                    if (IsTaskValidationRun)
                     {
                         activityData.Activity = defaultActivity;
                         // Fills in the file count, folder count and size for the path just before

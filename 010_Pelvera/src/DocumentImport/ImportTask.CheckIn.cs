@@ -18,7 +18,7 @@ namespace DocumentImport
         /// status, a StatusCode, Details and Notes. Only failed or skipped items are written to the
         /// log, in the finally block. Codes used here: 1 is a new file or a file metadata update, 2
         /// is an overwrite or a folder metadata update, 3 is a new version, 20 is a skip, 8 is a
-        /// skip when IncludeHeaders is set, -1 is a field failure, -2 is a missing folder, -4 is a
+        /// skip when IsTaskValidationRun is set, -1 is a field failure, -2 is a missing folder, -4 is a
         /// bad check-in user or an unexpected error, and -5 is a refused checked-out overwrite. An
         /// ImportOutcome is always returned, even after an exception.
         /// </summary>
@@ -238,7 +238,7 @@ namespace DocumentImport
                         if (!string.IsNullOrEmpty(invalidFields) || !string.IsNullOrEmpty(missingFields))
                         {
                             // An existing folder with bad metadata is reported as skipped (20, or
-                            // 8 when IncludeHeaders is set), not as failed. The folder is already
+                            // 8 when IsTaskValidationRun is set), not as failed. The folder is already
                             // there, so nothing is created. succeeded stays true here, so this
                             // entry is not written by the finally block.
                             if (isFolder && folderExists)
@@ -246,7 +246,7 @@ namespace DocumentImport
                                 activity.Status = Messages.FolderAlreadyExists();
                                 activity.StatusCode = 20;
 
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     activity.Details = activity.Status;
                                     activity.StatusCode = 8;
@@ -278,9 +278,9 @@ namespace DocumentImport
                                     activity.Details = invalidFields;
                                 }
 
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
-                                    // When IncludeHeaders is set, the Simulated message variants
+                                    // When IsTaskValidationRun is set, the Simulated message variants
                                     // are used throughout this method. The same pattern repeats in
                                     // every status branch.
                                     activity.Status = string.Concat(Messages.StatusPrefix(), itemLabel, Messages.SimulatedFailedSuffix(), operationText);
@@ -308,9 +308,9 @@ namespace DocumentImport
                             if (typeof(FileItem).Equals(item.GetType()))
                             {
                                 // The mapping note is added only for AssignFromMapping, a web
-                                // version level above 1, IncludeHeaders set and skipMappingNote
+                                // version level above 1, IsTaskValidationRun set and skipMappingNote
                                 // clear. All four must hold.
-                                if (IncludeHeaders && MappingOption == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)fileItem.GetWeb().GetVersion().GetLevel() > 1 && !skipMappingNote)
+                                if (IsTaskValidationRun && MappingOption == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)fileItem.GetWeb().GetVersion().GetLevel() > 1 && !skipMappingNote)
                                 {
                                     activity.Notes = CombinePath(activity.Notes, string.Concat(Messages.MappingNotePrefix(), MappingFileName, Messages.MappingNoteSuffix()));
                                 }
@@ -326,7 +326,7 @@ namespace DocumentImport
                                     {
                                         activity.StatusCode = 1;
 
-                                        if (IncludeHeaders)
+                                        if (IsTaskValidationRun)
                                         {
                                             activity.Status = Messages.SimulatedNewFile();
                                         }
@@ -346,7 +346,7 @@ namespace DocumentImport
                                                 activity.Status = Messages.FileSkipped();
                                                 activity.Details = string.Empty;
 
-                                                if (IncludeHeaders)
+                                                if (IsTaskValidationRun)
                                                 {
                                                     activity.Details = activity.Status;
                                                     activity.StatusCode = 8;
@@ -364,11 +364,11 @@ namespace DocumentImport
                                                     string checkOutMessage = string.Empty;
                                                     string overwriteDetails = string.Empty;
 
-                                                    if (IncludeHeaders)
+                                                    if (IsTaskValidationRun)
                                                     {
                                                         activity.StatusCode = 2;
                                                         activity.Status = Messages.SimulatedOverwrite();
-                                                        // With IncludeHeaders set, this stops before
+                                                        // With IsTaskValidationRun set, this stops before
                                                         // VerifyAccount, so no account check is made and
                                                         // Details is left unchanged.
                                                         break;
@@ -406,7 +406,7 @@ namespace DocumentImport
                                                 // CreateNewFile needs a source file name or source
                                                 // folder. Without either, the existing file is
                                                 // skipped like DontOverwrite. In this branch, when
-                                                // IncludeHeaders is set, StatusCode stays 20, not 8.
+                                                // IsTaskValidationRun is set, StatusCode stays 20, not 8.
                                                 if (!string.IsNullOrEmpty(SourceFileName) || !string.IsNullOrEmpty(SourceFolder))
                                                 {
                                                     // The file is checked again because the earlier
@@ -416,7 +416,7 @@ namespace DocumentImport
                                                     {
                                                         activity.StatusCode = 1;
 
-                                                        if (IncludeHeaders)
+                                                        if (IsTaskValidationRun)
                                                         {
                                                             activity.Status = Messages.SimulatedNewFile();
                                                         }
@@ -432,7 +432,7 @@ namespace DocumentImport
                                                     activity.Status = Messages.FileSkipped();
                                                     activity.Details = string.Empty;
 
-                                                    if (IncludeHeaders)
+                                                    if (IsTaskValidationRun)
                                                     {
                                                         activity.Details = activity.Status;
                                                     }
@@ -452,7 +452,7 @@ namespace DocumentImport
                                                     {
                                                         activity.StatusCode = 3;
 
-                                                        if (IncludeHeaders)
+                                                        if (IsTaskValidationRun)
                                                         {
                                                             activity.Status = Messages.SimulatedNewVersion();
                                                         }
@@ -463,7 +463,7 @@ namespace DocumentImport
 
                                                         // The connection is checked only on a real run
                                                         // against a list that requires check-out.
-                                                        if (!IncludeHeaders && parentList.IsCheckOutRequired())
+                                                        if (!IsTaskValidationRun && parentList.IsCheckOutRequired())
                                                         {
                                                             CheckConnection(fileItem);
                                                         }
@@ -482,13 +482,13 @@ namespace DocumentImport
                                                         {
                                                             case ImportOptions.CheckedOutUserOptions.LeaveAsIs:
                                                                 activity.StatusCode = 20;
-                                                                // When IncludeHeaders is set, Details copies the
+                                                                // When IsTaskValidationRun is set, Details copies the
                                                                 // status but the code stays 20. The matching lenient
                                                                 // branch uses 8.
                                                                 activity.Status = Messages.CheckedOutSkipped();
                                                                 activity.Details = string.Empty;
 
-                                                                if (IncludeHeaders)
+                                                                if (IsTaskValidationRun)
                                                                 {
                                                                     activity.Details = activity.Status;
                                                                 }
@@ -501,7 +501,7 @@ namespace DocumentImport
                                                                 {
                                                                     string accountMessage = string.Empty;
 
-                                                                    if (IncludeHeaders)
+                                                                    if (IsTaskValidationRun)
                                                                     {
                                                                         activity.StatusCode = 2;
                                                                         activity.Status = Messages.SimulatedCheckedOutOverwrite();
@@ -523,7 +523,7 @@ namespace DocumentImport
                                                                 }
 
                                                             case ImportOptions.CheckedOutUserOptions.CheckIn:
-                                                                if (IncludeHeaders)
+                                                                if (IsTaskValidationRun)
                                                                 {
                                                                     activity.StatusCode = 3;
                                                                     activity.Status = Messages.SimulatedNewVersion();
@@ -565,7 +565,7 @@ namespace DocumentImport
                                                     activity.Status = Messages.VersioningDisabled();
                                                     activity.Details = string.Empty;
 
-                                                    if (IncludeHeaders)
+                                                    if (IsTaskValidationRun)
                                                     {
                                                         activity.Details = activity.Status;
                                                     }
@@ -579,7 +579,7 @@ namespace DocumentImport
                                 }
                                 else if (!fileItem.IsCheckedOut())
                                 {
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         activity.Status = Messages.SimulatedMetadataUpdate();
                                     }
@@ -600,7 +600,7 @@ namespace DocumentImport
                                         case ImportOptions.CheckedOutUserOptions.LeaveAsIs:
                                             activity.StatusCode = 20;
 
-                                            if (IncludeHeaders)
+                                            if (IsTaskValidationRun)
                                             {
                                                 activity.Status = Messages.SimulatedCheckedOutLeft();
                                             }
@@ -622,13 +622,13 @@ namespace DocumentImport
                                                 string accountMessage = string.Empty;
 
                                                 // In the Update path, VerifyAccount runs even when
-                                                // IncludeHeaders is set. A simulated run can
+                                                // IsTaskValidationRun is set. A simulated run can
                                                 // therefore still report -5.
                                                 if (VerifyAccount(fileItem, ref accountMessage))
                                                 {
                                                     activity.StatusCode = 2;
 
-                                                    if (IncludeHeaders)
+                                                    if (IsTaskValidationRun)
                                                     {
                                                         activity.Status = Messages.SimulatedCheckedOutOverwrite();
                                                     }
@@ -667,7 +667,7 @@ namespace DocumentImport
                                                 }
                                                 else
                                                 {
-                                                    if (IncludeHeaders)
+                                                    if (IsTaskValidationRun)
                                                     {
                                                         activity.Status = Messages.SimulatedMetadataUpdate();
                                                     }
@@ -687,7 +687,7 @@ namespace DocumentImport
                             {
                                 // The folder branch uses the same four-part mapping-note condition
                                 // as files.
-                                if (IncludeHeaders && MappingOption == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)folderItem.GetWeb().GetVersion().GetLevel() > 1 && !skipMappingNote)
+                                if (IsTaskValidationRun && MappingOption == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)folderItem.GetWeb().GetVersion().GetLevel() > 1 && !skipMappingNote)
                                 {
                                     activity.Notes = CombinePath(activity.Notes, string.Concat(Messages.MappingNotePrefix(), MappingFileName, Messages.MappingNoteSuffix()));
                                 }
@@ -698,7 +698,7 @@ namespace DocumentImport
                                 {
                                     if (folderItem.Exists())
                                     {
-                                        if (IncludeHeaders)
+                                        if (IsTaskValidationRun)
                                         {
                                             activity.Status = Messages.SimulatedMetadataUpdate();
                                         }
@@ -713,7 +713,7 @@ namespace DocumentImport
                                     }
                                     else
                                     {
-                                        if (IncludeHeaders)
+                                        if (IsTaskValidationRun)
                                         {
                                             activity.Status = Messages.SimulatedFolderMissing();
                                         }
@@ -742,7 +742,7 @@ namespace DocumentImport
                             activity.Status = Messages.FolderAlreadyExists();
                             activity.StatusCode = 20;
 
-                            if (IncludeHeaders)
+                            if (IsTaskValidationRun)
                             {
                                 activity.Details = activity.Status;
                                 activity.StatusCode = 8;
@@ -755,7 +755,7 @@ namespace DocumentImport
                             activity.Details = CombinePath(Messages.InvalidFieldsLabel(), invalidFields);
                             activity.StatusCode = -1;
 
-                            if (IncludeHeaders)
+                            if (IsTaskValidationRun)
                             {
                                 activity.Status = string.Concat(Messages.StatusPrefix(), itemLabel, Messages.SimulatedFailedSuffix(), operationText);
                             }
@@ -790,7 +790,7 @@ namespace DocumentImport
 
                         if (typeof(FileItem).Equals(item.GetType()))
                         {
-                            if (IncludeHeaders && MappingOption == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)fileItem.GetWeb().GetVersion().GetLevel() > 1 && !skipMappingNote)
+                            if (IsTaskValidationRun && MappingOption == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)fileItem.GetWeb().GetVersion().GetLevel() > 1 && !skipMappingNote)
                             {
                                 activity.Notes = CombinePath(activity.Notes, string.Concat(Messages.MappingNotePrefix(), MappingFileName, Messages.MappingNoteSuffix()));
                             }
@@ -801,7 +801,7 @@ namespace DocumentImport
                                 {
                                     activity.StatusCode = 1;
 
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         activity.Status = Messages.SimulatedNewFile();
                                     }
@@ -819,7 +819,7 @@ namespace DocumentImport
                                             activity.Status = Messages.FileSkipped();
                                             activity.Details = string.Empty;
 
-                                            if (IncludeHeaders)
+                                            if (IsTaskValidationRun)
                                             {
                                                 activity.Details = activity.Status;
                                                 activity.StatusCode = 8;
@@ -834,7 +834,7 @@ namespace DocumentImport
                                                 string checkOutMessage = string.Empty;
                                                 string overwriteDetails = string.Empty;
 
-                                                if (IncludeHeaders)
+                                                if (IsTaskValidationRun)
                                                 {
                                                     activity.StatusCode = 2;
                                                     activity.Status = Messages.SimulatedOverwrite();
@@ -877,7 +877,7 @@ namespace DocumentImport
                                                 {
                                                     activity.StatusCode = 1;
 
-                                                    if (IncludeHeaders)
+                                                    if (IsTaskValidationRun)
                                                     {
                                                         activity.Status = Messages.SimulatedNewFile();
                                                     }
@@ -893,7 +893,7 @@ namespace DocumentImport
                                                 activity.Status = Messages.FileSkipped();
                                                 activity.Details = string.Empty;
 
-                                                if (IncludeHeaders)
+                                                if (IsTaskValidationRun)
                                                 {
                                                     activity.Details = activity.Status;
                                                     activity.StatusCode = 8;
@@ -917,7 +917,7 @@ namespace DocumentImport
                                                     {
                                                         activity.StatusCode = 3;
 
-                                                        if (IncludeHeaders)
+                                                        if (IsTaskValidationRun)
                                                         {
                                                             activity.Status = Messages.SimulatedNewVersion();
                                                         }
@@ -931,7 +931,7 @@ namespace DocumentImport
                                                     // check. The strict branch sets it after.
                                                     outcome.NeedsCheckIn = true;
 
-                                                    if (!IncludeHeaders && parentList.IsCheckOutRequired())
+                                                    if (!IsTaskValidationRun && parentList.IsCheckOutRequired())
                                                     {
                                                         CheckConnection(fileItem);
                                                     }
@@ -945,11 +945,11 @@ namespace DocumentImport
                                                             activity.Status = Messages.CheckedOutSkipped();
                                                             activity.Details = string.Empty;
 
-                                                            if (IncludeHeaders)
+                                                            if (IsTaskValidationRun)
                                                             {
                                                                 activity.Details = activity.Status;
                                                                 // The lenient path uses 8 for a checked-out skip
-                                                                // when IncludeHeaders is set, while the strict path
+                                                                // when IsTaskValidationRun is set, while the strict path
                                                                 // keeps 20.
                                                                 activity.StatusCode = 8;
                                                             }
@@ -962,7 +962,7 @@ namespace DocumentImport
                                                             {
                                                                 string accountMessage = string.Empty;
 
-                                                                if (IncludeHeaders)
+                                                                if (IsTaskValidationRun)
                                                                 {
                                                                     activity.StatusCode = 2;
                                                                     activity.Status = Messages.SimulatedCheckedOutOverwrite();
@@ -984,7 +984,7 @@ namespace DocumentImport
                                                             }
 
                                                         case ImportOptions.CheckedOutUserOptions.CheckIn:
-                                                            if (IncludeHeaders)
+                                                            if (IsTaskValidationRun)
                                                             {
                                                                 activity.StatusCode = 3;
                                                                 activity.Status = Messages.SimulatedNewVersion();
@@ -1017,7 +1017,7 @@ namespace DocumentImport
                                                 activity.Status = Messages.VersioningDisabled();
                                                 activity.Details = string.Empty;
 
-                                                if (IncludeHeaders)
+                                                if (IsTaskValidationRun)
                                                 {
                                                     activity.Details = activity.Status;
                                                 }
@@ -1031,7 +1031,7 @@ namespace DocumentImport
                             }
                             else if (!fileItem.IsCheckedOut())
                             {
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     activity.Status = Messages.SimulatedMetadataUpdate();
                                 }
@@ -1040,10 +1040,10 @@ namespace DocumentImport
                                     activity.Status = Messages.MetadataUpdated();
                                 }
 
-                                // When IncludeHeaders is set, lenient success branches copy the
+                                // When IsTaskValidationRun is set, lenient success branches copy the
                                 // status into Details. Any missing-field warning set above is
                                 // overwritten.
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     activity.Details = activity.Status;
                                 }
@@ -1057,7 +1057,7 @@ namespace DocumentImport
                                     case ImportOptions.CheckedOutUserOptions.LeaveAsIs:
                                         activity.StatusCode = 20;
 
-                                        if (IncludeHeaders)
+                                        if (IsTaskValidationRun)
                                         {
                                             activity.Status = Messages.SimulatedCheckedOutLeft();
                                         }
@@ -1079,7 +1079,7 @@ namespace DocumentImport
                                             {
                                                 activity.StatusCode = 2;
 
-                                                if (IncludeHeaders)
+                                                if (IsTaskValidationRun)
                                                 {
                                                     activity.Status = Messages.SimulatedCheckedOutOverwrite();
                                                 }
@@ -1088,7 +1088,7 @@ namespace DocumentImport
                                                     activity.Status = Messages.CheckedOutOverwritten();
                                                 }
 
-                                                if (IncludeHeaders)
+                                                if (IsTaskValidationRun)
                                                 {
                                                     activity.Details = activity.Status;
                                                 }
@@ -1121,7 +1121,7 @@ namespace DocumentImport
                                             }
                                             else
                                             {
-                                                if (IncludeHeaders)
+                                                if (IsTaskValidationRun)
                                                 {
                                                     activity.Status = Messages.SimulatedMetadataUpdate();
                                                 }
@@ -1130,7 +1130,7 @@ namespace DocumentImport
                                                     activity.Status = Messages.MetadataUpdated();
                                                 }
 
-                                                if (IncludeHeaders)
+                                                if (IsTaskValidationRun)
                                                 {
                                                     activity.Details = activity.Status;
                                                 }
@@ -1144,7 +1144,7 @@ namespace DocumentImport
                         }
                         else
                         {
-                            if (IncludeHeaders && MappingOption == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)folderItem.GetWeb().GetVersion().GetLevel() > 1 && !skipMappingNote)
+                            if (IsTaskValidationRun && MappingOption == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)folderItem.GetWeb().GetVersion().GetLevel() > 1 && !skipMappingNote)
                             {
                                 activity.Notes = CombinePath(activity.Notes, string.Concat(Messages.MappingNotePrefix(), MappingFileName, Messages.MappingNoteSuffix()));
                             }
@@ -1153,7 +1153,7 @@ namespace DocumentImport
                             {
                                 if (folderItem.Exists())
                                 {
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         activity.Status = Messages.SimulatedMetadataUpdate();
                                     }
@@ -1166,7 +1166,7 @@ namespace DocumentImport
                                 }
                                 else
                                 {
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         activity.Status = Messages.SimulatedFolderMissing();
                                     }

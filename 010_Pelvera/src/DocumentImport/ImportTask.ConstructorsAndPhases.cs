@@ -98,7 +98,7 @@ namespace DocumentImport
             StartTime = DateTime.Now;
             Settings = new ExportContracts.ExportSettings();
             IsEnabled2 = true;
-            IncludeHeaders = includeLookupValueInEXport;
+            IsTaskValidationRun = includeLookupValueInEXport;
             OverwriteExisting = includePermissions;
             // This overwrites the empty value assigned to SourcePath above.
             SourcePath = taskExecutionFolder;
@@ -160,7 +160,7 @@ namespace DocumentImport
             StartTime = DateTime.Now;
             Settings = new ExportContracts.ExportSettings();
             IsEnabled2 = true;
-            IncludeHeaders = includeLookupValueInEXport;
+            IsTaskValidationRun = includeLookupValueInEXport;
             OverwriteExisting = includePermissions;
             SourcePath = taskExecutionFolder;
             ImportTag = importTag;

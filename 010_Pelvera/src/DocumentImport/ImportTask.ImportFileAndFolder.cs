@@ -71,7 +71,7 @@ namespace DocumentImport
                 if (outcome.SUCCESS) {
                     // In header mode no folder is created or changed; only the record and the
                     // progress count are written, and the method returns true early.
-                    if (IncludeHeaders) {
+                    if (IsTaskValidationRun) {
                         if (targetSource.ObjectExists()) {
                             // A retry writes no new entry for a folder that already exists, so it
                             // is not listed twice.
@@ -79,9 +79,9 @@ namespace DocumentImport
                                 ScanFolderWithDepth(itemId,parentSet.GetFullUrl(),"","","");
                                 record.Status = Resources.Messages.bpz();
                                 // The status is set to 20 and then overwritten with 8 because
-                                // IncludeHeaders is already known to be true here.
+                                // IsTaskValidationRun is already known to be true here.
                                 record.Result = 20;
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     record.Remarks = record.Status;
                                     record.Result = 8;
@@ -550,7 +550,7 @@ namespace DocumentImport
                 outcome = ProcessCheckIn(context); 
                 if (outcome.SUCCESS)
                 {
-                    if (!IncludeHeaders)
+                    if (!IsTaskValidationRun)
                     {
                         outcome = ProcessImportItem2(outcome);
                         ProcessExportItem(outcome);
@@ -571,7 +571,7 @@ namespace DocumentImport
                 record.SourcePath = e.SourcePath;
                 record.DestinationPath= e.DestinationPath;
                 record.Result = -10;
-                if(IncludeHeaders)
+                if(IsTaskValidationRun)
                 {
                     record.Status = Resources.Messages.bfq();
                 }
@@ -585,7 +585,7 @@ namespace DocumentImport
                 // throws out of the catch block.
                 RecordFileWithSize(itemId, parentSet.GetFullUrl(),fileSize);
             }
-            if(IncludeHeaders)
+            if(IsTaskValidationRun)
             {
                 ReportProgress(Resources.Messages.bpx(), context.EntryIndex, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 
@@ -646,7 +646,7 @@ namespace DocumentImport
                             record.Remarks = "";
                             record.Result = -200;
                             record.Status = Resources.Messages.bpp();
-                            if (IncludeHeaders)
+                            if (IsTaskValidationRun)
                             {
                                 record.Status = Resources.Messages.bpp();
                                 record.Remarks = Resources.Messages.bpp(); 
@@ -715,7 +715,7 @@ namespace DocumentImport
                     if (typeof(FileItem).Equals(session.GetType())) {
                         fileItem = session as FileItem;
                         if (outcome.SUCCESS == true && IndexFile(fileItem,string.Empty, "", itemId)) {
-                            if (IncludeHeaders) {
+                            if (IsTaskValidationRun) {
                                 WriteMainEntry(outcome.Tracker);
                                 RecordItemWithSize(itemId, fileItem.GetList().GetFullUrl(), 0);
                             }
@@ -729,7 +729,7 @@ namespace DocumentImport
                     else if (typeof(DocumentSource).Equals(session.GetType())) {
                         folderSource = session as DocumentSource;
                         if (outcome.SUCCESS == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
-                            if (IncludeHeaders) {
+                            if (IsTaskValidationRun) {
                                 WriteMainEntry(outcome.Tracker);
                                 RecordMissingItem(itemId, folderSource.GetList().GetFullUrl(), false);
                             }

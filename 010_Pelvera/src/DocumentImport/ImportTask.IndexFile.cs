@@ -315,7 +315,7 @@ namespace DocumentImport
                                     // Code -2 is shared by the extension, size and quota skips.
                                     // Only Remarks tells the three apart.
                                     record.Result = -2;
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         record.Status = Resources.Messages.bfq();
                                     }
@@ -350,7 +350,7 @@ namespace DocumentImport
                                     if ((maxSizeMb * 1024) < sizeKb)
                                     {
                                         record.Result = -2;
-                                        if (IncludeHeaders)
+                                        if (IsTaskValidationRun)
                                         {
                                             record.Status = Resources.Messages.bfq();
                                         }
@@ -386,7 +386,7 @@ namespace DocumentImport
                                 if (quotaExceeded)
                                 {
                                     record.Result = -2;
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         record.Status = Resources.Messages.bfq();
                                     }
@@ -431,7 +431,7 @@ namespace DocumentImport
 
                         record.Result = 20;
                         record.Status = Resources.Messages.byc();
-                        if (IncludeHeaders)
+                        if (IsTaskValidationRun)
                         {
                             record.Remarks = record.Status;
                             record.Result = 8;
@@ -465,7 +465,7 @@ namespace DocumentImport
                         record.dmo = System.DateTime.Now;
                         record.Result = -7;
                         record.Remarks = Resources.Messages.bwj();
-                        if (IncludeHeaders)
+                        if (IsTaskValidationRun)
                         {
                             record.Status = Resources.Messages.bfq();
                         }
@@ -491,7 +491,7 @@ namespace DocumentImport
                         record.Result = -8;
                         record.dmo = System.DateTime.Now;
 
-                        if (IncludeHeaders)
+                        if (IsTaskValidationRun)
                         {
                             record.Status = Resources.Messages.byd();
                         }
@@ -636,7 +636,7 @@ namespace DocumentImport
                                 if ((ImportSettings.dkv.dih))
                                 {
                                     record.Status = Resources.Messages.bfn();
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         record.Remarks = record.Status;
                                     }
@@ -644,7 +644,7 @@ namespace DocumentImport
                                 else
                                 {
                                     record.Status = Resources.Messages.bfn();
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         record.Remarks = record.Status;
                                     }

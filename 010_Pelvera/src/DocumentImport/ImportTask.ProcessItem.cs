@@ -126,7 +126,7 @@ namespace DocumentImport
                         if (!isValidName)
                         {
                             record.Result = -41;
-                            if (IncludeHeaders)
+                            if (IsTaskValidationRun)
                             {
                                 record.Status = Messages.bfq();
                             }
@@ -187,7 +187,7 @@ namespace DocumentImport
                                         {
                                             record.Result = -31;
                                             record.Remarks = Messages.btt();
-                                            if (IncludeHeaders)
+                                            if (IsTaskValidationRun)
                                             {
                                                 record.Status = Messages.bfq();
                                             }
@@ -400,7 +400,7 @@ namespace DocumentImport
                                         {
                                             record.Result = -32;
                                             record.Remarks = Messages.btt();
-                                            if (IncludeHeaders)
+                                            if (IsTaskValidationRun)
                                             {
                                                 record.Status = Messages.bfr();
                                             }
@@ -417,7 +417,7 @@ namespace DocumentImport
                                         // when its Id does not start with the bqf prefix.
                                         // Otherwise later segments and the folder are placed under
                                         // the previous target.
-                                        if (IncludeHeaders || (object)segmentSource.GetContentType() == null || (object)segmentSource.GetContentType() != null && !segmentSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (IsTaskValidationRun || (object)segmentSource.GetContentType() == null || (object)segmentSource.GetContentType() != null && !segmentSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             parentSource = segmentSource;
                                             targetUrl = segmentSource.RelativeUrl;
@@ -621,7 +621,7 @@ namespace DocumentImport
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.buk(), itemPath, ex.Message);
                                         }
                                     }
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         if (createFolder)
                                         {
@@ -798,7 +798,7 @@ namespace DocumentImport
                     record.SourcePath = itemPath;
                     record.DestinationPath = targetName;
                     record.Result = -100;
-                    if (IncludeHeaders)
+                    if (IsTaskValidationRun)
                     {
                         statusMessage = Messages.buo();
                         detailMessage = Messages.bup();

@@ -112,7 +112,7 @@ namespace DocumentImport
                                 // removes admin rights only when this row granted them, never when
                                 // the user already had them.
                                 siteAdminAlreadyAssigned = false;
-                                if (!IncludeHeaders)
+                                if (!IsTaskValidationRun)
                                 {
                                     if (!CheckSiteAdmin(currentSite.GetUrl(), siteConnection, out _authenticatedUser))
                                     {
@@ -590,7 +590,7 @@ namespace DocumentImport
 
                 if (TaskType != Messages.SourceExportTask() && TaskType != Messages.SourceExportTaskV2())
                 {
-                    if (IncludeHeaders)
+                    if (IsTaskValidationRun)
                     {
                         ReportProgress(Messages.IncludeHeadersStatus(), 0, UIUpdateState.Migration);
                     }
@@ -632,12 +632,12 @@ namespace DocumentImport
                     string _selectionPath = string.Empty;
                     if (TaskType == Messages.SourceExportTask() || TaskType == Messages.SourceExportTaskV2())
                     {
-                        if (IncludeHeaders)
+                        if (IsTaskValidationRun)
                             _selectionPath = ImportSettings.HeaderSelectionPath;
                         else
                             _selectionPath = ImportSettings.GetSelectionPath();
                     }
-                    else if (IncludeHeaders)
+                    else if (IsTaskValidationRun)
                     {
                         _selectionPath = ImportSettings.HeaderMappingPath;
                     }
@@ -713,7 +713,7 @@ namespace DocumentImport
                                         if (!_isSelected)
                                         {
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ApplicationName(), Messages.ImportRowsLogCategory(), Messages.RowSkippedPrefix() + _recordIndex + Messages.RowSkippedSuffix());
-                                            if (IncludeHeaders)
+                                            if (IsTaskValidationRun)
                                             {
                                                 ReportProgress(Messages.IncludeHeadersStatus(), 0, UIUpdateState.Migration);
                                             }
@@ -756,7 +756,7 @@ namespace DocumentImport
                                         // Admin rights are revoked only when this task granted
                                         // them, checked again after the row so that a failed check
                                         // does not trigger a revoke. A revoke error is ignored.
-                                        if (!IncludeHeaders && !siteAdminAlreadyAssigned)
+                                        if (!IsTaskValidationRun && !siteAdminAlreadyAssigned)
                                         {
                                             string _authenticatedUser = string.Empty;
                                             if (CheckSiteAdmin(currentSite.GetUrl(), siteConnection, out _authenticatedUser))
@@ -784,7 +784,7 @@ namespace DocumentImport
 
                                 if (ImportSettings.GetTaskType() == Messages.SourceExportTask() || TaskType == Messages.SourceExportTaskV2())
                                 {
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         ReportProgress(Messages.IncludeHeadersStatus(), _recordIndex, UIUpdateState.Updating);
                                     }
@@ -793,7 +793,7 @@ namespace DocumentImport
                                         ReportProgress(Messages.UpdatingRowStatus(), _recordIndex, UIUpdateState.Updating);
                                     }
                                 }
-                                else if (IncludeHeaders)
+                                else if (IsTaskValidationRun)
                                 {
                                     ReportProgress(Messages.IncludeHeadersStatus(), 0, UIUpdateState.Migration);
                                 }

@@ -888,7 +888,7 @@ namespace DocumentImport
         /// Returns the note for imported created and modified dates. It is added only when date
         /// import is enabled for this item kind and _x64updater is absent or has neither CanUpdateSystemMetadata nor CanUpdateSystemMetadataByCsom set.
         /// Otherwise it returns "". Whether the item runs under the system account chooses between
-        /// chi and chj, and IncludeHeaders chooses the ending.
+        /// chi and chj, and IsTaskValidationRun chooses the ending.
         /// </summary>
         private string BuildDateMetadataSuffix(bool IsFiles, bool isSystemAccount)
         {
@@ -917,7 +917,7 @@ namespace DocumentImport
                                 {
                                     fileMetadata = Resources.Messages.chj();
                                 }
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     fileMetadata += (Resources.Messages.chf());
                                 }
@@ -944,7 +944,7 @@ namespace DocumentImport
                                 {
                                     fileMetadata = Resources.Messages.chj();
                                 }
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     fileMetadata += (Resources.Messages.chf());
                                 }
@@ -961,7 +961,7 @@ namespace DocumentImport
             {
                 // A failure still returns the ending alone, so the log line keeps its layout.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.chl(), ex.Message);
-                if (IncludeHeaders)
+                if (IsTaskValidationRun)
                 {
                     fileMetadata += (Resources.Messages.chf());
                 }
@@ -1004,7 +1004,7 @@ namespace DocumentImport
                                 {
                                     fileAccount = Resources.Messages.che();
                                 }
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     fileAccount += (Resources.Messages.chf());
                                 }
@@ -1029,7 +1029,7 @@ namespace DocumentImport
                                 {
                                     fileAccount = Resources.Messages.che();
                                 }
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     fileAccount += (Resources.Messages.chf());
                                 }
@@ -1045,7 +1045,7 @@ namespace DocumentImport
             catch (Exception ex)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.chh(), ex.Message);
-                if (IncludeHeaders)
+                if (IsTaskValidationRun)
                 {
                     fileAccount += (Resources.Messages.chf());
                 }
@@ -1084,7 +1084,7 @@ namespace DocumentImport
                         {
                             if (connInfoTemp.__ne8c9393ff2519c6b3e0ef511())
                             {
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     fileApprovalStatus = Resources.Messages.cgw();
                                 }
@@ -1095,7 +1095,7 @@ namespace DocumentImport
                             }
                             else
                             {
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     fileApprovalStatus = Resources.Messages.cgy();
                                 }
@@ -1115,7 +1115,7 @@ namespace DocumentImport
                         {
                             if (connInfoTemp.__ne8c9393ff2519c6b3e0ef511())
                             {
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     fileApprovalStatus = Resources.Messages.cgw();
                                 }
@@ -1126,7 +1126,7 @@ namespace DocumentImport
                             }
                             else
                             {
-                                if (IncludeHeaders)
+                                if (IsTaskValidationRun)
                                 {
                                     fileApprovalStatus = Resources.Messages.cgy();
                                 }
@@ -1142,7 +1142,7 @@ namespace DocumentImport
             catch (Exception ex)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ben(), Resources.Messages.cha(), ex.Message);
-                if (IncludeHeaders)
+                if (IsTaskValidationRun)
                 {
                     fileApprovalStatus = Resources.Messages.chb();
                 }

@@ -633,12 +633,12 @@ namespace DocumentImport
         }
 
         /// <summary>
-        /// Does nothing unless IncludeHeaders is true. The final data-set call also accepts the
+        /// Does nothing unless IsTaskValidationRun is true. The final data-set call also accepts the
         /// column table, which is not listed on its own.
         /// </summary>
         private void CommitChanges()
         {
-            if (IncludeHeaders == true)
+            if (IsTaskValidationRun == true)
             {
                 systemInformationTable.AcceptChanges();
                 libraryDetailsTable.AcceptChanges();
@@ -647,12 +647,12 @@ namespace DocumentImport
             }
         }
         /// <summary>
-        /// Writes the result data set as UTF-16 XML, only when IncludeHeaders is true.
+        /// Writes the result data set as UTF-16 XML, only when IsTaskValidationRun is true.
         /// </summary>
         private void SaveXml()
         {
             
-            if (IncludeHeaders == true)
+            if (IsTaskValidationRun == true)
             {
                 XmlTextWriter xlWriter = null;
                 try
@@ -691,7 +691,7 @@ namespace DocumentImport
         {           
             // The system table holds exactly one row. It is created on the first update, and later
             // updates overwrite single columns in it.
-            if (IncludeHeaders == true)
+            if (IsTaskValidationRun == true)
             {
                 if ((systemInformationTable != null))
                 {
@@ -780,7 +780,7 @@ namespace DocumentImport
         /// </summary>
         public void UpdateTaskLibraryActivity(TaskLibraryActivityType activityName, string libraryName, string activityValue)
         {
-            if (IncludeHeaders == true)
+            if (IsTaskValidationRun == true)
             {
                 DataRow infoTableRow = null;
                 // Column mismatches and failed locations can each add many rows per library. The
