@@ -305,7 +305,7 @@ namespace DocumentImport
                                 {
                                     keepPermissions = false;
                                 }
-                                ExclusionRules.CaptureDocumentSetVersion(_docSetFolder.GetList(), _docSetFolder.GetList().GetObjectId(), _docSetFolder.RelativeUrl, keepPermissions, "");
+                                MetadataUpdater.CaptureDocumentSetVersion(_docSetFolder.GetList(), _docSetFolder.GetList().GetObjectId(), _docSetFolder.RelativeUrl, keepPermissions, "");
                                 ErrorMessage = _docSetFolder.RelativeUrl;
                             }
                         }
@@ -728,7 +728,7 @@ namespace DocumentImport
                                 {
                                     if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        ExclusionRules.CaptureDocumentSetVersion(folderSource.GetList(), folderSource.GetList().GetObjectId(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
+                                        MetadataUpdater.CaptureDocumentSetVersion(folderSource.GetList(), folderSource.GetList().GetObjectId(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
                                         ErrorMessage = folderSource.RelativeUrl;
                                     }
                                 }

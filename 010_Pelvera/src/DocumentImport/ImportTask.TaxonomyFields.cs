@@ -196,9 +196,9 @@ namespace DocumentImport
                                             term = column.GetWebContext().GetConnection().GetTermByLabel(column.GetTermSetId(), item, new Guid(column.GetAnchorId()));
                                             if (term == null)
                                             {
-                                                if (ExclusionRules != null && ExclusionRules.UseManagedMetadata) // Use DK Managed Metadata only if Term GUID is not found.
+                                                if (MetadataUpdater != null && MetadataUpdater.UseManagedMetadata) // Use DK Managed Metadata only if Term GUID is not found.
                                                 {
-                                                    TermDetails[] terms = ExclusionRules.GetTerms(column.GetSiteContext().GetSiteUrl(), column.GetTermSetId(), searchLabel, languageId);
+                                                    TermDetails[] terms = MetadataUpdater.GetTerms(column.GetSiteContext().GetSiteUrl(), column.GetTermSetId(), searchLabel, languageId);
                                                     TermDetails match = null;
                                                     if (terms != null && terms.Length > 0)
                                                     {
@@ -404,7 +404,7 @@ namespace DocumentImport
 
             try
             {
-                if (ExclusionRules != null && ExclusionRules.UseManagedMetadata)
+                if (MetadataUpdater != null && MetadataUpdater.UseManagedMetadata)
                 {
                     path = termPath.Trim();
 
@@ -424,7 +424,7 @@ namespace DocumentImport
                         }
                     }
 
-                    TermDetails[] terms = ExclusionRules.GetTerms(column.GetSiteContext().GetSiteUrl(), column.GetTermSetId(), label, languageId);
+                    TermDetails[] terms = MetadataUpdater.GetTerms(column.GetSiteContext().GetSiteUrl(), column.GetTermSetId(), label, languageId);
                     if (terms != null && terms.Length > 0)
                     {
                         if (hasParent)
@@ -590,7 +590,7 @@ namespace DocumentImport
                     {
                         // The parent id starts as an empty GUID, so creation begins at the term
                         // set when the first level is missing. Failures here set error, so the method throws.
-                        result = ExclusionRules.CreateTerms(column.GetSiteContext().GetSiteUrl(), column.GetInternalName(), new Guid(parentId), remainingPath, out error);
+                        result = MetadataUpdater.CreateTerms(column.GetSiteContext().GetSiteUrl(), column.GetInternalName(), new Guid(parentId), remainingPath, out error);
                     }
                 }
                 catch (Exception createException)
