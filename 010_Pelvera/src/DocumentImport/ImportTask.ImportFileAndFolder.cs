@@ -60,7 +60,7 @@ namespace DocumentImport
                 context.EntryIndex = itemId;
                 context.RemoteObject = targetSource;
                 context.ParentFolder = parentSource;
-                context.DoNotImportWithErrors = isAsync;
+                context.DoNotImportWithErrors = _isDonotImportWithError;
                 context.IsEntry = isTopLevel;
                 // Everything below depends on this check-in outcome; when SUCCESS is false nothing
                 // is written and success stays false.
@@ -708,7 +708,7 @@ namespace DocumentImport
                     context.EntryIndex = itemId;
                     context.RemoteObject = session;
                     context.Values = properties;
-                    context.DoNotImportWithErrors = isAsync;
+                    context.DoNotImportWithErrors = _isDonotImportWithError;
                     ImportOutcome outcome = ProcessCheckIn(context);
                     // An exact type match is used, so subclasses of FileItem or DocumentSource
                     // fall through and are not processed.

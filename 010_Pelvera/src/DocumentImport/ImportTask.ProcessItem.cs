@@ -276,7 +276,7 @@ namespace DocumentImport
                         context.Tracker = record;
                         context.FileSizeKb = fileSizeKb;
                         context.Values = fields;
-                        context.DoNotImportWithErrors = isAsync;
+                        context.DoNotImportWithErrors = _isDonotImportWithError;
                         context.ParentFolder = parentSource;
                         context.IsEntry = isRootItem;
                         context.DocumentVersion = itemTag;
