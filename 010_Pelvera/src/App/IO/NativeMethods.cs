@@ -43,7 +43,7 @@ namespace g
             internal int nFileSizeLow;
             internal int reserved0;
             internal int reserved1;
-            [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
+            [MarshalAs(UnmanagedType.ByValTStr, SizeConst = MaxPath)]
             internal string cFileName;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 14)]
             internal string cAlternateFileName;
