@@ -338,7 +338,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             Public hIcon As IntPtr
             Public iIcon As Integer
             Public dwAttributes As UInteger
-            <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
+            <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=MAX_PATH)> Public szDisplayName As String
             <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
         End Structure
 
