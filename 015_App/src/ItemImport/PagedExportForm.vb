@@ -182,7 +182,7 @@ Public Class PagedExportForm
                     ' Overshooting the total moves back one page from the end. Example:
                     ' RecordCount 2500 and index 2000; Next gives 3000, which becomes 1500. A
                     ' negative result is clamped to 0 below.
-                    currentPageIndex = RecordCount - 1000
+                    currentPageIndex = RecordCount - DEFAULT_PAGE_READ_COUNT
                 End If
 
                 'checks is current page index with 0
@@ -415,7 +415,7 @@ Public Class PagedExportForm
         BackButton.Enabled = Not (currentPageIndex = 0 AndAlso RecordCount <> 0)
         ' Next stays enabled while this page ends before the total. Example: index 1000 and
         ' RecordCount 2500 gives 2000 < 2500.
-        NextButton.Enabled = currentPageIndex + 1000 < RecordCount
+        NextButton.Enabled = currentPageIndex + DEFAULT_PAGE_READ_COUNT < RecordCount
         ' This divides the total by the page size and rounds any fraction up.
         ' Example: 2500 / 1000 = 2.5, which shows as 3.
         recordcal = RecordCount / DEFAULT_PAGE_READ_COUNT
@@ -430,7 +430,7 @@ Public Class PagedExportForm
         End If
         'to set the Status of the page being displayed
 
-        StatusLabel.Text = CStr(currentPageIndex + 1 & StringTable.DecodeAt1820Len6() & IIf(Me.NextButton.Enabled = True, currentPageIndex + 1000, RecordCount) & StringTable.DecodeAt4990Len8() & recordcal)
+        StatusLabel.Text = CStr(currentPageIndex + 1 & StringTable.DecodeAt1820Len6() & IIf(Me.NextButton.Enabled = True, currentPageIndex + DEFAULT_PAGE_READ_COUNT, RecordCount) & StringTable.DecodeAt4990Len8() & recordcal)
     End Sub
 
     Private Sub RepeatTask()
@@ -442,7 +442,7 @@ Public Class PagedExportForm
     Private Sub MetadataDataGridView_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles MetadataDataGridView.CellClick
         ' This shows the clicked row's 1-based position within the current page, not its position
         ' in the whole list.
-        Me.StatusLabel.Text = CStr(MetadataDataGridView.CurrentCell.RowIndex + 1 & StringTable.DecodeAt1820Len6() & IIf(Me.NextButton.Enabled = True, currentPageIndex + 1000, RecordCount) & StringTable.DecodeAt4990Len8() & recordcal)
+        Me.StatusLabel.Text = CStr(MetadataDataGridView.CurrentCell.RowIndex + 1 & StringTable.DecodeAt1820Len6() & IIf(Me.NextButton.Enabled = True, currentPageIndex + DEFAULT_PAGE_READ_COUNT, RecordCount) & StringTable.DecodeAt4990Len8() & recordcal)
     End Sub
 
     Private Delegate Function AddColumnDelegate(ByVal columnName As String, ByVal caption As String) As Integer
