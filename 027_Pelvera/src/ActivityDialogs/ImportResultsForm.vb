@@ -625,7 +625,7 @@ Partial Public Class ImportResultsForm
                         ' the floor turns into 0.
                         _ErrorstartLine = _ErrorstartLine + pageSize
                         If _ErrorstartLine > _DataErrorRowCount Then
-                            _ErrorstartLine = _DataErrorRowCount - 50
+                            _ErrorstartLine = _DataErrorRowCount - pageSize
                         End If
                         If _ErrorstartLine < 0 Then
                             _ErrorstartLine = 0
@@ -634,7 +634,7 @@ Partial Public Class ImportResultsForm
                         ' Same stepping as for the error grid, on the details offset and total.
                         _uiStartLine = _uiStartLine + pageSize
                         If _uiStartLine > _DataRowCount Then
-                            _uiStartLine = _DataRowCount - 50
+                            _uiStartLine = _DataRowCount - pageSize
                         End If
                         If _uiStartLine < 0 Then
                             _uiStartLine = 0
@@ -657,19 +657,19 @@ Partial Public Class ImportResultsForm
                 ElseIf Filter = ResourceStrings.egi() Then
                     'btn last
                     If dFilter Then
-                        If (_ErrorstartLine < 0 Or rowTotalCount < 50) Then
+                        If (_ErrorstartLine < 0 Or rowTotalCount < pageSize) Then
                             _ErrorstartLine = 0
-                        ElseIf rowTotalCount > 50 Then
+                        ElseIf rowTotalCount > pageSize Then
                             ' Jumps to the start of the last page: 130 rows give 129 - 29
                             ' = 100, showing rows 101–130.
-                            _ErrorstartLine = (rowTotalCount - 1) - ((rowTotalCount - 1) Mod 50)
+                            _ErrorstartLine = (rowTotalCount - 1) - ((rowTotalCount - 1) Mod pageSize)
                         End If
                     Else
-                        If (_uiStartLine < 0 Or rowTotalCount < 50) Then
+                        If (_uiStartLine < 0 Or rowTotalCount < pageSize) Then
                             _uiStartLine = 0
 
-                        ElseIf rowTotalCount > 50 Then
-                            _uiStartLine = (rowTotalCount - 1) - ((rowTotalCount - 1) Mod 50)
+                        ElseIf rowTotalCount > pageSize Then
+                            _uiStartLine = (rowTotalCount - 1) - ((rowTotalCount - 1) Mod pageSize)
                         End If
                     End If
                 ElseIf Filter = ResourceStrings.egj() Then
