@@ -173,7 +173,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
 						' full page shows. For 2500 rows from index 2000: 3000 > 2500, so the
 						' start becomes 1500. With fewer than 1000 rows the result is negative and
 						' is floored to 0 below.
-						_rowIndex = CInt(_rowCount - 1000)
+						_rowIndex = CInt(_rowCount - PAGE_ROW_COUNT)
 					End If
 					If _rowIndex < 0 Then
 						_rowIndex = 0
