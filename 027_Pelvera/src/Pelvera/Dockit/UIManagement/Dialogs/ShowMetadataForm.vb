@@ -257,7 +257,7 @@ Public Class ShowMetadataForm
                         ' keeps it at zero or more. Example: 2,500 records and index 3000 gives
                         ' 1500.
                         If _recordIndex > _recordCount Then
-                            _recordIndex = _recordCount - 1000
+                            _recordIndex = _recordCount - PAGE_RECORD_COUNT
                         End If
                         If _recordIndex < 0 Then
                             _recordIndex = 0
