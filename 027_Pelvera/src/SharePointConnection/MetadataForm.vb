@@ -138,7 +138,7 @@ Public Class MetadataForm
             If e.ProcessName = ResourceDictionary.PROCESS_NAME_NEXT Then
                 pageStartRowIndex += pageRowCount
                 If pageStartRowIndex > Me.fileRowCount Then
-                    pageStartRowIndex = Me.fileRowCount - 1000
+                    pageStartRowIndex = Me.fileRowCount - pageRowCount
                 End If
                 If pageStartRowIndex < 0 Then
                     pageStartRowIndex = 0
