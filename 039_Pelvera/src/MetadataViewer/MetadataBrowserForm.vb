@@ -224,7 +224,7 @@ Partial Public Class MetadataBrowserForm
                 ' with a total of 2500 and an offset of 2000, next gives 3000, which is clamped to
                 ' 1500.
                 If currentpage > totalrecord Then
-                    currentpage = CInt(totalrecord - 1000)
+                    currentpage = CInt(totalrecord - ROWSPERPAGE)
                 End If
                 ' When the total is under 1000 the clamp above goes negative, so it is floored
                 ' here. For example, 400 - 1000 = -600 becomes 0.
