@@ -126,7 +126,7 @@ namespace DocumentImport
                         if (!isValidName)
                         {
                             record.Result = -41;
-                            if (IncludeHeaders)
+                            if (IsTaskValidationRun)
                             {
                                 record.Status = Messages.bfq();
                             }
@@ -187,7 +187,7 @@ namespace DocumentImport
                                         {
                                             record.Result = -31;
                                             record.Remarks = Messages.btt();
-                                            if (IncludeHeaders)
+                                            if (IsTaskValidationRun)
                                             {
                                                 record.Status = Messages.bfq();
                                             }
@@ -276,7 +276,7 @@ namespace DocumentImport
                         context.Tracker = record;
                         context.FileSizeKb = fileSizeKb;
                         context.Values = fields;
-                        context.DoNotImportWithErrors = isAsync;
+                        context.DoNotImportWithErrors = _isDonotImportWithError;
                         context.ParentFolder = parentSource;
                         context.IsEntry = isRootItem;
                         context.DocumentVersion = itemTag;
@@ -305,7 +305,7 @@ namespace DocumentImport
                                 {
                                     keepPermissions = false;
                                 }
-                                ExclusionRules.CaptureDocumentSetVersion(_docSetFolder.GetList(), _docSetFolder.GetList().GetObjectId(), _docSetFolder.RelativeUrl, keepPermissions, "");
+                                MetadataUpdater.CaptureDocumentSetVersion(_docSetFolder.GetList(), _docSetFolder.GetList().GetObjectId(), _docSetFolder.RelativeUrl, keepPermissions, "");
                                 ErrorMessage = _docSetFolder.RelativeUrl;
                             }
                         }
@@ -400,7 +400,7 @@ namespace DocumentImport
                                         {
                                             record.Result = -32;
                                             record.Remarks = Messages.btt();
-                                            if (IncludeHeaders)
+                                            if (IsTaskValidationRun)
                                             {
                                                 record.Status = Messages.bfr();
                                             }
@@ -417,7 +417,7 @@ namespace DocumentImport
                                         // when its Id does not start with the bqf prefix.
                                         // Otherwise later segments and the folder are placed under
                                         // the previous target.
-                                        if (IncludeHeaders || (object)segmentSource.GetContentType() == null || (object)segmentSource.GetContentType() != null && !segmentSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (IsTaskValidationRun || (object)segmentSource.GetContentType() == null || (object)segmentSource.GetContentType() != null && !segmentSource.GetContentType().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             parentSource = segmentSource;
                                             targetUrl = segmentSource.RelativeUrl;
@@ -621,7 +621,7 @@ namespace DocumentImport
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bto(), Messages.buk(), itemPath, ex.Message);
                                         }
                                     }
-                                    if (IncludeHeaders)
+                                    if (IsTaskValidationRun)
                                     {
                                         if (createFolder)
                                         {
@@ -728,7 +728,7 @@ namespace DocumentImport
                                 {
                                     if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        ExclusionRules.CaptureDocumentSetVersion(folderSource.GetList(), folderSource.GetList().GetObjectId(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
+                                        MetadataUpdater.CaptureDocumentSetVersion(folderSource.GetList(), folderSource.GetList().GetObjectId(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
                                         ErrorMessage = folderSource.RelativeUrl;
                                     }
                                 }
@@ -798,7 +798,7 @@ namespace DocumentImport
                     record.SourcePath = itemPath;
                     record.DestinationPath = targetName;
                     record.Result = -100;
-                    if (IncludeHeaders)
+                    if (IsTaskValidationRun)
                     {
                         statusMessage = Messages.buo();
                         detailMessage = Messages.bup();
