@@ -45,6 +45,17 @@ Public Class AdvancedSearchQueryTests
     End Sub
 
     <Fact>
+    Public Sub FullTextQuery_AnyKeywordWithAnApostrophe_StaysOneQuotedWord()
+        Dim rules As New SearchRules()
+        rules.AnyKeyword = "o'brien smith"
+        Dim errorMessage As String = String.Empty
+
+        Dim query As String = AdvancedSearch.PrepareSearchQuery(rules, Nothing, Nothing, errorMessage, New List(Of PropertyCollection)())
+
+        Assert.Equal("contains('o''brien') or contains('smith')", query)
+    End Sub
+
+    <Fact>
     Public Sub ManagedPropertiesDialog_OnA2007Site_TakesANewPropertyName()
         Using dialog As New AddManagedPropertiesDialog(New SearchRules(), Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007)
             dialog.FieldNameTextBox.Text = "ProjectCode"

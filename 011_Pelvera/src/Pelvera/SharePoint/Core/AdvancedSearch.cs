@@ -63,6 +63,7 @@ namespace Pelvera.SharePoint.Core
                         }
                         anyKeywords.Append(")");
                     }
+                    workString = workString.Replace("'", "''");
                     if (workString.Contains(" "))
                     {
                         string[] tempStrArray = workString.Split(new char[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);

@@ -712,7 +712,7 @@ Public Class AdvancedSearch
 
             'Make query and append it to FullTextQuery.
             If Not String.IsNullOrEmpty(searchRulesSettings.AnyKeyword) Then
-                Dim val As String = searchRulesSettings.AnyKeyword
+                Dim val As String = searchRulesSettings.AnyKeyword.Replace("'", "''")
                 Dim tempQueryBuilder As New StringBuilder
                 ' The leading " And " appears only when earlier clauses exist; otherwise a single
                 ' space is used.
