@@ -5,7 +5,7 @@ using Xunit;
 namespace SharePointCore.Tests
 {
     /// <summary>
-    /// The full-text query the advanced search builds from its keyword boxes.
+    /// The search queries built from the advanced search's settings.
     /// </summary>
     public class SearchQueryTests
     {
@@ -18,6 +18,14 @@ namespace SharePointCore.Tests
             string query = AdvancedSearch.PrepareSearchQuery(rules, null, ref error, null, new List<PropertyCollection>());
 
             Assert.Equal("contains('o''brien') or contains('smith')", query);
+        }
+
+        [Fact]
+        public void FastQuery_ResultTypeSetByTheCaller_PicksTheFilter()
+        {
+            var query = new FastQueryLanguage(null, null) { ResultType = FastQueryLanguage.SearchResultType.WordDocuments };
+
+            Assert.Equal("FileExtension:OR(doc,docx,dot,docm,odt)", query.GetResultType());
         }
     }
 }

@@ -78,8 +78,6 @@ namespace Pelvera.SharePoint.Core
         public string GetResultType()
         {
             string resultType = string.Empty;
-            // Switches on _resultType, not the public ResultType field, so setting ResultType has
-            // no effect here.
             switch (this._resultType)
             {
                 case SearchResultType.AllDocuments:
@@ -217,7 +215,7 @@ namespace Pelvera.SharePoint.Core
 
         public StringBuilder _searchQuery;
 
-        public SearchResultType ResultType;
+        public SearchResultType ResultType { get { return this._resultType; } set { this._resultType = value; } }
 
         public string _queryString = string.Empty;
         public string _allKeyword = string.Empty;
