@@ -81,5 +81,14 @@ namespace Importer.Tests
                 Assert.All(_libraryActivities, name => Assert.Equal("Documents", name));
             }
         }
+
+        [Fact]
+        public void NoLibraryIsReportedAsNotReadInsteadOfFailing()
+        {
+            // Both versions of the field map take a missing library in their else branch.
+            new App.Importing.MappingSet(null, null, null, null, "", "");
+            new ListDetailsCache(null, null, null, null, "", "");
+            Assert.Equal(new[] { "", "", "", "" }, _libraryActivities);
+        }
     }
 }

@@ -1571,9 +1571,9 @@ namespace App.Importing
                 }
                 else
                 {
-                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.GetFullUrl(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, string.Empty, ImportMessages.awn());
 
-                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.GetFullUrl(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, string.Empty, ImportMessages.awn());
                 }
             }
             catch (Exception ex)

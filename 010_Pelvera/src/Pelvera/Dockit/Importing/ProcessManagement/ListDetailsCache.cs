@@ -653,8 +653,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
                 else
                 {
-                    TaskValidator.CheckSumUpdater.UpdateTaskLibraryActivity(TaskLibraryActivityType.LibraryColumnsRead, list.TaskLibraryId, TaskValidationStatus.Error);
-                    TaskValidator.CheckSumUpdater.UpdateTaskLibraryActivity(TaskLibraryActivityType.LibraryContentTypeRead, list.TaskLibraryId, TaskValidationStatus.Error);
+                    TaskValidator.CheckSumUpdater.UpdateTaskLibraryActivity(TaskLibraryActivityType.LibraryColumnsRead, string.Empty, TaskValidationStatus.Error);
+                    TaskValidator.CheckSumUpdater.UpdateTaskLibraryActivity(TaskLibraryActivityType.LibraryContentTypeRead, string.Empty, TaskValidationStatus.Error);
                 }
 
             }
