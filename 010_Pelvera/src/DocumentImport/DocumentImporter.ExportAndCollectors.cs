@@ -41,10 +41,9 @@ namespace DocumentImport
                 {
                     delimiter = ResourceStrings.DefaultDelimiter();
                 }
-                // FileMode.Create overwrites any existing file. The file is opened by fileName
-                // exactly as given, and folderPath is only created above. Encoding.Unicode writes
-                // UTF-16 with a byte order mark.
-                using (filestream = new FileStream(fileName, FileMode.Create))
+                // FileMode.Create overwrites any existing file. The file is opened in folderPath,
+                // created above. Encoding.Unicode writes UTF-16 with a byte order mark.
+                using (filestream = new FileStream(System.IO.Path.Combine(folderPath, fileName), FileMode.Create))
                 {
                     using (streamwriter = new StreamWriter(filestream, System.Text.Encoding.Unicode))
                     {
