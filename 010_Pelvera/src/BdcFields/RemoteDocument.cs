@@ -232,6 +232,11 @@ namespace BdcFields
             return site.CheckIn(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MajorCheckin);
         }
 
+        public bool CheckOut()
+        {
+            return site.CheckOut(path);
+        }
+
         public bool UndoCheckOut()
         {
             return site.Authenticator.SendOneParamRequest(path);

@@ -841,7 +841,7 @@ namespace DocumentImport {
             return result;
         }
 		/// <summary>
-		/// Runs Delete on the document. Failure sets the message field and returns false, and
+		/// Checks the document out. Failure sets the message field and returns false, and
 		/// nothing is thrown.
 		/// </summary>
 		private bool TryPrepareFolder(BdcFields.RemoteDocument document)
@@ -850,7 +850,7 @@ namespace DocumentImport {
             string errorText = string.Empty;
             try
             {
-                result = document.Delete();
+                result = document.CheckOut();
             }
             catch (global::System.Web.Services.Protocols.SoapException ex)
             {
