@@ -124,6 +124,29 @@ namespace Importer.Tests
         }
 
         /// <summary>
+        /// A SharePoint task's item list as Save writes it (twelve fields: personal site, list id and title last) is read
+        /// back as it was saved.
+        /// </summary>
+        [Fact]
+        public void SharePointItemListIsReadBackAsSaved()
+        {
+            string file = Path.Combine(_folder, "items.csv");
+            ItemsToImport saved = new TaskSettings("", Res.TASK_SHAREPOINT1013).ItemsToImport;
+            long size;
+            saved.Add(null, _folder, "http://site/Shared Documents", true, "True", Res.TRAVERSAL_NONE, "Folder", out size, "{list-id}", "Documents", "http://site/personal/user");
+            saved.ContentFileName = file;
+            saved.Save();
+
+            ItemsToImport read = new TaskSettings("", Res.TASK_SHAREPOINT1013).ItemsToImport;
+            read.ContentFileName = file;
+            Assert.True(read.Read());
+            DataRow row = read.ContentTable.Rows[0];
+            Assert.Equal("http://site/personal/user", row[Res.COL_PERSONAL_SITE]);
+            Assert.Equal("{list-id}", row[Res.COL_LIST_ID]);
+            Assert.Equal("Documents", row[Res.COL_LIST_TITLE]);
+        }
+
+        /// <summary>
         /// A re-import takes its entries from the task's re-import item list and, entry by entry, the items and
         /// results of the earlier run's activity log (read in ascending entry order).
         /// </summary>

@@ -185,8 +185,9 @@ namespace Pelvera.Dockit.Importing.Model
                                 }
                                 // With 11 fields, fields 9 and 10 are the list id and title, while
                                 // a SharePoint task also takes field 10 as the personal site. With
-                                // 12 fields only the personal site is read, and with 9 or 10 no
-                                // list fields are read.
+                                // 12 fields (Save's SharePoint layout) fields 9 to 11 are the
+                                // personal site, list id and title, and with 9 or 10 no list fields
+                                // are read.
                                 if (values.Count() == 9 || values.Count() == 10 || values.Count() == 11 || values.Count() == 12)
                                 {
                                     row[Res.COL_CHECK] = this.setBoolean(values[2]);
@@ -202,7 +203,9 @@ namespace Pelvera.Dockit.Importing.Model
                                     }
                                     if (m_TaskType == Res.TASK_SHAREPOINT1013 && values.Count() == 12)
                                     {
-                                        row[Res.COL_PERSONAL_SITE] = values[11].Trim();
+                                        row[Res.COL_PERSONAL_SITE] = values[9].Trim();
+                                        row[Res.COL_LIST_ID] = values[10].Trim();
+                                        row[Res.COL_LIST_TITLE] = values[11].Trim();
                                     }
 
                                     if (values.Count() == 11)

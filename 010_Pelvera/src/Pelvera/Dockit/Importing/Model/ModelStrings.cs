@@ -302,8 +302,9 @@ namespace Pelvera.Dockit.Importing.Model
         public const string TRAVERSAL_FILE2 = "TRAVERSAL_FILE2";
         public const string TRAVERSAL_FOLDER = "TRAVERSAL_FOLDER";
         public const string TRAVERSAL_NONE = "TRAVERSAL_NONE";
-        public const string VALUE_FALSE = "VALUE_FALSE";
-        public const string VALUE_TRUE = "VALUE_TRUE";
+        // The item list's check column as Save writes it (a Boolean's text), which Read keeps only in this form.
+        public const string VALUE_FALSE = "False";
+        public const string VALUE_TRUE = "True";
         public const string VALUE_ZERO = "VALUE_ZERO";
     }
 
