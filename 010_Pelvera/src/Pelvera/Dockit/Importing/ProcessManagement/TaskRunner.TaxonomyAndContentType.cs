@@ -249,6 +249,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                                 {
                                                     if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
                                                     {
+                                                        assignValueTemp = itemValue.Split('|').Last().Trim();
                                                         var terms = _x64updater.GetTermsByLabel(tempField.GetParentList().GetID(), tempField.GetInternalName(), assignValueTemp, resultCollectionSize);
                                                         Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails selectedTerm1 = null;
                                                         if (terms != null && terms.Length > 0)
