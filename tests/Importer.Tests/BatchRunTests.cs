@@ -62,6 +62,27 @@ namespace Importer.Tests
         }
 
         /// <summary>
+        /// "Create a new file" with no prefix or suffix text: the file the library holds already can't be given another
+        /// name, so the run skips it and ends.
+        /// </summary>
+        [Fact]
+        public void CreateNewFileWithoutRenameTextsSkipsTheExistingFile()
+        {
+            string plan = _site.SourceFile("plan.txt", "the new plan");
+            _site.UploadFile("plan.txt", "the plan");
+            string batch = Path.Combine(_site.Root, "batch.csv");
+            ImporterSite.WriteEntries(batch, new[] { plan, _site.LibraryFullUrl });
+            TaskSettings task = _site.NewTask("NewFile1", TaskTypeValue.ContentImport);
+            task.BatchFile.BatchFileName = batch;
+            task.FileOptions.Option = Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.CreateNewFile;
+            Assert.True(task.Save(true));
+
+            var run = System.Threading.Tasks.Task.Run(() => _site.Run("NewFile1", TaskTypeValue.ContentImport));
+            Assert.True(run.Wait(TimeSpan.FromMinutes(1)));
+            Assert.Equal("the plan", _site.FileText(ImporterSite.LibraryUrl + "/plan.txt"));
+        }
+
+        /// <summary>
         /// The run's activity log (TaskActivity.jet), read as the results viewer reads it (020's MetadataFileHelper): each
         /// row's values stand in its header's columns, the logging time, the entry's number, its source and destination.
         /// </summary>

@@ -567,14 +567,14 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public const string ExceptionCategory = nameof(ExceptionCategory);
         public const string ExportFolderMatchMigration = nameof(ExportFolderMatchMigration);
         public const string FORWARDSLASH = nameof(FORWARDSLASH);
-        public const string FileSeperator = nameof(FileSeperator);
+        public const string FileSeperator = "/"; // the separator of an item's relative URL (TaskRunner.ImportProcess joins it with Path.Separator2), which the new-file name is cut at
         public const string MetaDataFileSuffix = nameof(MetaDataFileSuffix);
         public const string MetadataFileValidationString = nameof(MetadataFileValidationString);
         public const string MetadataSchema = nameof(MetadataSchema);
         public const string MigrationCountPlaceHolder = nameof(MigrationCountPlaceHolder);
         public const string NA = nameof(NA);
         public const string OldMetaDataFileSuffix = nameof(OldMetaDataFileSuffix);
-        public const string PREPEND_APPEND_FORMAT = nameof(PREPEND_APPEND_FORMAT);
+        public const string PREPEND_APPEND_FORMAT = "{0}{1}{2}"; // prefix text, name, suffix text, as the new-file name is put together (as 018's twin)
         public const string PackageAllMigrationv10 = nameof(PackageAllMigrationv10);
         public const string PackageMigrationv10 = nameof(PackageMigrationv10);
         public const string SelfContainedPackageMigration = nameof(SelfContainedPackageMigration);

@@ -80,10 +80,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     string myFileName = myRelativeSource.Substring(myRelativeSource.LastIndexOf(ApplicationConstants.FileSeperator) + 1);
                     string myFileFolder = myRelativeSource.Substring(0, myRelativeSource.LastIndexOf(ApplicationConstants.FileSeperator));
 
-                    // A new name is only searched for when folder overwrite is off and a file
-                    // already sits at the destination. Otherwise the original ClientFile is kept
-                    // and the upload goes to the same path.
-                    if (!_isFolderOverWrite && myClientFile.Exists)
+                    // A new name is only searched for when folder overwrite is off, a file
+                    // already sits at the destination and a prefix or suffix text can change the
+                    // name. Otherwise the original ClientFile is kept; PrepareProcess skips an
+                    // existing file that no text can rename.
+                    if (!_isFolderOverWrite && myClientFile.Exists && (!string.IsNullOrEmpty(_appendText) || !string.IsNullOrEmpty(_prepandText)))
                     {
                         string myActualName = myFileName;
                         int counter = 0;
