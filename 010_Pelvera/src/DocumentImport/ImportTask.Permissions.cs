@@ -191,13 +191,13 @@ namespace DocumentImport
 
                             if (isFile)
                             {
-                                DirectorySecurity directoryAccessControl = Directory.GetAccessControl(filePath, AccessControlSections.Access);
-                                isEmptyFileAccessRules = directoryAccessControl.AreAccessRulesProtected;
+                                FileSecurity fileAccessControl = System.IO.File.GetAccessControl(filePath, AccessControlSections.Access);
+                                isEmptyFileAccessRules = fileAccessControl.AreAccessRulesProtected;
                             }
                             else
                             {
-                                FileSecurity fileAccessControl = System.IO.File.GetAccessControl(filePath, AccessControlSections.Access);
-                                isEmptyFileAccessRules = fileAccessControl.AreAccessRulesProtected;
+                                DirectorySecurity directoryAccessControl = Directory.GetAccessControl(filePath, AccessControlSections.Access);
+                                isEmptyFileAccessRules = directoryAccessControl.AreAccessRulesProtected;
                             }
                             // A protected ACL (inheritance blocked at the source) is always
                             // processed, even if every rule on it is inherited.

@@ -633,16 +633,16 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                                 bool isAccessRulesProtected = false;
 
-                                // File tasks read the directory ACL and folder tasks read the file
-                                // ACL. A path of the other kind makes the call throw, and the
-                                // catch then logs the error without skipping the item.
+                                // A file reads the file ACL and a folder the directory ACL
+                                // (isFileTask is set for a RemoteFile above). A read that fails
+                                // is logged in the catch without skipping the item.
                                 if (isFileTask)
                                 {
-                                    isAccessRulesProtected = Directory.GetAccessControl(sourcepath, AccessControlSections.Access).AreAccessRulesProtected;
+                                    isAccessRulesProtected = File.GetAccessControl(sourcepath, AccessControlSections.Access).AreAccessRulesProtected;
                                 }
                                 else
                                 {
-                                    isAccessRulesProtected = File.GetAccessControl(sourcepath, AccessControlSections.Access).AreAccessRulesProtected;
+                                    isAccessRulesProtected = Directory.GetAccessControl(sourcepath, AccessControlSections.Access).AreAccessRulesProtected;
                                 }
 
                                 if (isAccessRulesProtected)
