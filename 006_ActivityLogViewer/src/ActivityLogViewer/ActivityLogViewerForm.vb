@@ -504,7 +504,7 @@ Partial Public Class ActivityLogViewerForm
                 table.Dispose()
                 table = Nothing
             End If
-            If LogGrid.Rows.Count > 0 Then LogGrid.Rows(0).Selected = True
+            If LogGrid.Rows.Count > 0 Then LogGrid.Invoke(New InvokeCallback(Sub() LogGrid.Rows(0).Selected = True))
             GridUpdateHelper.LockWindowPainting(IntPtr.Zero)
             UpdateStatus()
         End Try
