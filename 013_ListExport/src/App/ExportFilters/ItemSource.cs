@@ -253,7 +253,7 @@ namespace App.ExportFilters
             bool failed = false;
             string message = "";
             long count = 0;
-            StringBuilder builder = new StringBuilder();
+            StringBuilder builder = new StringBuilder(ExportHostModel.ConnectionBuilder.GetConnectionString(StringTable.Б(), ref tableName));
             if (!File.Exists(StringTable.Б()))
             {
                 failed = true;
