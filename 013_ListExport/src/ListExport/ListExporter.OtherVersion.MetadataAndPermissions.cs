@@ -337,8 +337,8 @@ namespace ListExport
 
                             metadataFile = string.Format(ExportStrings.л(), ExportSettings.Metadata.MetadataFileExportPath, callbacks.FileName, ExportSettings.Metadata.MetadataFileFormat);
                             // An existing file is appended to when appending is enabled or this is
-                            // a fresh run. Otherwise the file is opened in CreateNew mode.
-                            if ((ExportSettings.Metadata.AppendMetadataFile || !IsContinuedRun) && File.Exists(metadataFile))
+                            // a continued run. Otherwise the file is opened in CreateNew mode.
+                            if ((ExportSettings.Metadata.AppendMetadataFile || IsContinuedRun) && File.Exists(metadataFile))
                             {
                                 // The last argument tells the writer whether this is a fresh run.
                                 // Columns are resolved with the continued-run flag so that a
