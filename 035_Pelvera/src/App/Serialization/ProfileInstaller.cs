@@ -88,7 +88,7 @@ namespace App.Serialization
             DirectorySecurity dSecurity = dInfo.GetAccessControl();
 
             FileSystemAccessRule fpRule = new FileSystemAccessRule(new SecurityIdentifier(WellKnownSidType.WorldSid, null),
-                FileSystemRights.FullControl,
+                FileSystemRights.Modify,
                 InheritanceFlags.ContainerInherit | InheritanceFlags.ObjectInherit,
                 PropagationFlags.InheritOnly,
                 AccessControlType.Allow);

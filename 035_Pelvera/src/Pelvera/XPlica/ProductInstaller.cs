@@ -97,7 +97,7 @@ namespace Pelvera.XPlica
             DirectorySecurity dSecurity = dInfo.GetAccessControl();
 
             SecurityIdentifier Everyone = new SecurityIdentifier(WellKnownSidType.WorldSid, null);
-            FileSystemAccessRule rule = new FileSystemAccessRule(Everyone, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit | InheritanceFlags.ObjectInherit, PropagationFlags.InheritOnly, AccessControlType.Allow);
+            FileSystemAccessRule rule = new FileSystemAccessRule(Everyone, FileSystemRights.Modify, InheritanceFlags.ContainerInherit | InheritanceFlags.ObjectInherit, PropagationFlags.InheritOnly, AccessControlType.Allow);
 
             dSecurity.AddAccessRule(rule);
             dInfo.SetAccessControl(dSecurity);
