@@ -774,13 +774,16 @@ Namespace App.Lists
                             RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).NodeUrl, node.NodeUrl, True)
                         End If
                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnp() & node.NodeUrl & ResourceStrings.λ())
-                        If MaxLoadLevel >= SPTreeNodeType.Library Then
-                            CollectLists(node, web)
-                        End If
-                        If adminAdded Then
-                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.NodeUrl & ResourceStrings.λ())
-                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).NodeUrl, node.NodeUrl, False)
-                        End If
+                        Try
+                            If MaxLoadLevel >= SPTreeNodeType.Library Then
+                                CollectLists(node, web)
+                            End If
+                        Finally
+                            If adminAdded Then
+                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.NodeUrl & ResourceStrings.λ())
+                                RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).NodeUrl, node.NodeUrl, False)
+                            End If
+                        End Try
                         processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
