@@ -578,11 +578,11 @@ namespace ListExport
                             }
                         }
                         // The scope is looked up by display name ignoring case, and its ScopeName
-                        // (not its display name) goes into the query.
+                        // (not its display name) goes into the query; with no match, empty text.
                         if (!string.IsNullOrEmpty(ExportSettings.SearchRuleSettings.Scope))
                         {
                             var validScopes = scopeItems.Cast<ScopeItem>().Where(scope => string.Compare(scope.GetDisplayName(), ExportSettings.SearchRuleSettings.Scope, true) == 0).Select(scope => scope.ScopeName);
-                            whereCondition1 = string.Format(ExportStrings.ScopeQueryFormat(), whereCondition1, validScopes.FirstOrDefault().ToString());
+                            whereCondition1 = string.Format(ExportStrings.ScopeQueryFormat(), whereCondition1, validScopes.FirstOrDefault());
                         }
                         // The final query is logged before it is sent, and the total is logged
                         // after the request returns.
