@@ -18,8 +18,8 @@ namespace App.Resources
             {
                 int position = 0;
                 string value = DefaultValue;
-                // If no choice matches, position ends at the choice count. For example, an
-                // unmatched value among 3 choices gives 3, the same as the last choice.
+                // If no choice matches, position is 0, as for a multi-choice value that is not
+                // among the choices; the choices count from 1.
                 foreach (var choice in Field.GetChoices())
                 {
                     position++;
@@ -28,6 +28,7 @@ namespace App.Resources
                         break;
                     }
                 }
+                if (!Field.GetChoices().Contains(value)) position = 0;
                 return ReplaceTokens(position.ToString(), value, customFormat.customFormat);
             }
             catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt35440Len36(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }

@@ -596,16 +596,16 @@ namespace App.Resources
                 foreach (string text2 in choices)
                 {
                     // The counter goes up before the comparison, so the result is one-based. When
-                    // nothing matches, the loop runs to the end and the count equals the number of
-                    // choices, not zero. With no choices the result is 0.
+                    // nothing matches, the result is 0 (set below), as with no choices.
                     num++;
                     if (text == text2)
                     {
                         break;
                     }
                 }
+                if (!Field.GetChoices().Contains(text)) num = 0;
                 // The comparison above is ordinal and case-sensitive, so a stored value that
-                // differs from a choice only in case takes the not-found count.
+                // differs from a choice only in case takes the not-found 0.
                 return ReplacePlaceholders(num.ToString(), text, formatDetails.customFormat);
             }
             catch (Exception exc)
