@@ -66,6 +66,33 @@ namespace ListExporter.Tests
             Assert.Equal(new[] { "TEST\\bob", "TEST\\carol" }, group.Descendants("Member").Select(m => (string)m.Attribute("Name")).ToArray());
         }
 
+        [Fact]
+        public async Task SitePermissions_RolesTextListsEachPrincipalWithItsRoles()
+        {
+            var credentials = new NetworkCredential(StandInSite.Login, StandInSite.Password, StandInSite.Domain);
+            using (var seed = new ClientContext(site.SiteUrl) { Credentials = credentials })
+            {
+                Microsoft.SharePoint.Client.Group auditors = seed.Web.SiteGroups.Add(new GroupCreationInformation { Title = "Auditors" });
+                var bindings = new RoleDefinitionBindingCollection(seed);
+                bindings.Add(seed.Web.RoleDefinitions.GetByType(RoleType.Reader));
+                seed.Web.RoleAssignments.Add(auditors, bindings);
+                seed.ExecuteQuery();
+            }
+            SharePointListExporter.TaskSettings = new TaskSettings();
+            SharePointListExporter.TaskSettings.PermissionOptions.UserRoleFormat = true;
+
+            Dictionary<string, Dictionary<string, string>> result;
+            using (var context = new SPClaimsContext(new Uri(site.SiteUrl), new HttpClientHandler { Credentials = credentials, PreAuthenticate = true }))
+            {
+                await context.MountAsync();
+                // A 2010 site: the client object model exporter builds the roles text.
+                typeof(SPClaimsContext).GetField("_versionFamily", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(context, SPVersionFamily.SharePoint2010);
+                result = await new PermissionsExporter(new ExportApi.ExportContext(context.Web), folder).GetPermissionsAsync();
+            }
+
+            Assert.Contains(Assert.Single(result).Value.Values, v => v.Contains("Auditors") && v.Contains("Read"));
+        }
+
         public void Dispose()
         {
             if (Directory.Exists(folder)) Directory.Delete(folder, true);

@@ -412,9 +412,9 @@ namespace PermissionExport
                     string userRoleForCSV = string.Empty;
                     using (Microsoft.SharePoint.Client.ClientContext clientContext = versionInfo.CreateClientContext(context.GetWebUrl()))
                     {
-                        // Include limits the load to PrincipalId and Member, so one round trip
-                        // fetches all assignments without their role bindings.
-                        IEnumerable<Microsoft.SharePoint.Client.RoleAssignment> roleAssignments = clientContext.LoadQuery(clientContext.Web.RoleAssignments.Include((Microsoft.SharePoint.Client.RoleAssignment d) => d.PrincipalId, (Microsoft.SharePoint.Client.RoleAssignment d) => d.Member));
+                        // Include limits the load to PrincipalId, Member and the role bindings, so
+                        // one round trip fetches all assignments with their role names.
+                        IEnumerable<Microsoft.SharePoint.Client.RoleAssignment> roleAssignments = clientContext.LoadQuery(clientContext.Web.RoleAssignments.Include((Microsoft.SharePoint.Client.RoleAssignment d) => d.PrincipalId, (Microsoft.SharePoint.Client.RoleAssignment d) => d.Member, (Microsoft.SharePoint.Client.RoleAssignment d) => d.RoleDefinitionBindings));
                         await clientContext.ExecuteQueryAsync();
                         if (roleAssignments != null)
                         {
@@ -428,6 +428,27 @@ namespace PermissionExport
                                     // LoadGroupAsync logs its own failures, so one bad principal
                                     // does not stop the loop.
                                     await LoadGroupAsync(userRoleAssignment.PrincipalId, userRoleAssignment.Member.PrincipalType.ToString(), membershipInformation);
+                                    // SharePoint groups are listed by title instead of login name,
+                                    // as in the XPath exporter.
+                                    string loginName = userRoleAssignment.Member.PrincipalType == Microsoft.SharePoint.Client.Utilities.PrincipalType.SharePointGroup ? userRoleAssignment.Member.Title : userRoleAssignment.Member.LoginName;
+                                    if (loginName.Contains(StringTable.ReadText020()))
+                                    {
+                                        loginName = loginName.Substring(loginName.LastIndexOf(StringTable.ReadText020()) + 1);
+                                    }
+                                    string roles = string.Empty;
+                                    foreach (Microsoft.SharePoint.Client.RoleDefinition role in userRoleAssignment.RoleDefinitionBindings)
+                                    {
+                                        roles = roles + role.Name + StringTable.RoleSeparator();
+                                    }
+                                    roles = roles.TrimEnd(',');
+                                    if (SharePointListExporter.TaskSettings.PermissionOptions.UserRoleFormat)
+                                    {
+                                        userRoleForCSV = userRoleForCSV + System.Environment.NewLine + loginName + StringTable.RoleEntryDelimiter() + roles + StringTable.RoleEntryTerminator();
+                                    }
+                                    else
+                                    {
+                                        userRoleForCSV = userRoleForCSV + System.Environment.NewLine + roles + StringTable.RoleEntryDelimiter() + loginName + StringTable.RoleEntryTerminator();
+                                    }
                                 }
                             }
                         }
