@@ -234,8 +234,8 @@ namespace PermissionExport
 						XPathNavigator xPathNavigator = xPathNodeIterator.Current;
 						int num = xPathNavigator.SelectSingleNode(StringTable.PrincipalIdPath(), ExportApi.ExportHooks.DefaultNamespaces).ValueAsInt;
 						XPathNavigator xPathNavigator2 = (await xmlClient.GetXmlAsync(string.Format(StringTable.MemberUrlFormat(), siteContext.GetList().GetWeb().GetUrl(), siteContext.GetList().GetId().ToString(), siteContext.GetItemId(), num)))?.CreateNavigator();
-						string value = xPathNavigator2?.SelectSingleNode(StringTable.LoginNamePath(), ExportApi.ExportHooks.DefaultNamespaces).Value;
-						string value2 = xPathNavigator2?.SelectSingleNode(StringTable.TitlePath(), ExportApi.ExportHooks.DefaultNamespaces).Value;
+						string value = xPathNavigator2?.SelectSingleNode(StringTable.LoginNamePath(), ExportApi.ExportHooks.DefaultNamespaces)?.Value;
+						string value2 = xPathNavigator2?.SelectSingleNode(StringTable.TitlePath(), ExportApi.ExportHooks.DefaultNamespaces)?.Value;
 						XPathNavigator xPathNavigator3 = xPathNavigator2;
 						string value3;
 						if (xPathNavigator3 == null)
@@ -257,11 +257,16 @@ namespace PermissionExport
 						{
 							principalName = value;
 						}
+						// When the member document or its name node is missing (e.g. a deleted
+						// principal), principalName is null and this role assignment is skipped,
+						// so the remaining ones are still read.
+						if (principalName == null)
+						{
+							continue;
+						}
 						// Keeps only the part after the last separator, so a claims-style login
 						// yields the bare account name; if the separator is absent the name is
-						// used unchanged. When the member document is missing, principalName is
-						// null here and the Contains call throws, which the outer catch logs and
-						// ends the whole loop.
+						// used unchanged.
 						if (principalName.Contains(StringTable.ReadText020()))
 						{
 							principalName = principalName.Substring(principalName.LastIndexOf(StringTable.ReadText020()) + 1);
