@@ -1,7 +1,11 @@
 using System;
 using System.Collections.Generic;
+using System.Data.SQLite;
 using System.IO;
 using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Threading.Tasks;
 using System.Xml;
 using System.Xml.Linq;
 using DocumentFormat.OpenXml.Spreadsheet;
@@ -107,6 +111,42 @@ namespace ListExporter.Tests
                     // Every cell ends with the delimiter; it is read from the header line.
                     string delimiter = lines[0].Substring(5, lines[0].IndexOf("Modified", StringComparison.Ordinal) - 5);
                     return lines.Select(line => line.Split(new[] { delimiter }, StringSplitOptions.None).Take(2).ToArray()).ToArray();
+            }
+        }
+
+        [Fact]
+        public async Task Database_FlushDuringABatchWaitsForItsCommit()
+        {
+            Directory.CreateDirectory(folder);
+            string path = Path.Combine(folder, "log.db");
+            // The test runner loads the assemblies from a shadow copy, where Mono looks for SQLite's native library.
+            string native = Path.Combine(Path.GetDirectoryName(typeof(SQLiteConnection).Assembly.Location), "SQLite.Interop.dll");
+            if (!File.Exists(native)) File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SQLite.Interop.dll"), native);
+            SQLiteConnection.CreateFile(path);
+            using (var other = new SQLiteConnection("Data Source=" + path))
+            {
+                other.Open();
+                new SQLiteCommand("CREATE TABLE Log (Id INTEGER)", other).ExecuteNonQuery();
+                var writer = new SqliteWriter(path, CancellationToken.None);
+                var connection = new SQLiteConnection("Data Source=" + path);
+                connection.Open();
+                typeof(SqliteWriter).GetField("connection", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(writer, connection);
+
+                // Another connection holds the write lock, so the batch waits for it at its start.
+                SQLiteTransaction held = other.BeginTransaction();
+                var command = new SQLiteCommand("INSERT INTO Log (Id) VALUES (1)");
+                await writer.SubmitCommandAsync(command);
+                Task first = writer.EnqueueWriteAsync(command);
+                await Task.Delay(500);
+                Task second = writer.EnqueueWriteAsync(null);
+                await Task.WhenAny(Task.WhenAll(first, second), Task.Delay(500));
+                Assert.False(first.IsCompleted || second.IsCompleted);
+
+                held.Rollback();
+                await Task.WhenAll(first, second);
+                Assert.Equal(1L, new SQLiteCommand("SELECT COUNT(*) FROM Log", other).ExecuteScalar());
+                await writer.CompleteAsync();
+                connection.Close();
             }
         }
 

@@ -65,13 +65,6 @@ namespace ExportTasks
             {
                 try
                 {
-                    // The count was raised once per command when it was submitted, so it is
-                    // lowered here by the batch size. A negative result means more commands
-                    // arrived here than were counted, and that is only logged.
-                    if (Interlocked.Add(ref pendingCount, -commands.Length) < 0L)
-                    {
-                        DiagnosticLogger.GetWriter().WriteWarning(sessionId, StringTable.ReadText224(), StringTable.ReadText226(), new[] { databasePath, StringTable.ReadText239() });
-                    }
                     SQLiteCommand headCommand = null;
                     if (flushWaiters.TryPeek(out headWaiter) && headWaiter != null)
                     {
@@ -117,6 +110,14 @@ namespace ExportTasks
                         {
                             DiagnosticLogger.GetWriter().WriteError(Guid.Empty, StringTable.ReadText224(), StringTable.ReadText226(), new[] { databasePath, ex.Message });
                         }
+                    }
+                    // The count was raised once per command when it was submitted, so it is
+                    // lowered here by the batch size, once the batch has run, so that a flush
+                    // during the batch still waits for it. A negative result means more commands
+                    // arrived here than were counted, and that is only logged.
+                    if (Interlocked.Add(ref pendingCount, -commands.Length) < 0L)
+                    {
+                        DiagnosticLogger.GetWriter().WriteWarning(sessionId, StringTable.ReadText224(), StringTable.ReadText226(), new[] { databasePath, StringTable.ReadText239() });
                     }
                     if (!releaseHead)
                     {
