@@ -21,15 +21,6 @@ namespace FileSystem
         static SafeFileHandle source = null;
         static bool isLongPathTurned = false;
 
-        /// <summary>
-        /// The three values are shared by SetCreationTime and SetLastWriteTime and are passed
-        /// together to SetFileTime, so each call also writes back whatever the other method stored
-        /// last.
-        /// </summary>
-        static long Timestamp = DateTime.UtcNow.ToFileTimeUtc();
-        static long Timestamp2 = DateTime.UtcNow.ToFileTimeUtc();
-        static long Timestamp3 = DateTime.UtcNow.ToFileTimeUtc();
-
         internal static void CreateDirectory(string sPath)
         {
             if (sPath.Length >= NativeFileMethods.MinLengthToUseLongPath)
@@ -354,9 +345,9 @@ namespace FileSystem
         {
             try
             {
-                // Only the creation slot is updated here; the other two slots keep the values last
-                // stored in the class, or the values taken when the class was first loaded.
-                Timestamp = dtCreationTime.ToFileTimeUtc();
+                // Only the creation time is set here; a zero time leaves the file's last-access
+                // and last-write times unchanged.
+                long creationTime = dtCreationTime.ToFileTimeUtc(), unchangedTime = 0;
                 SafeFileHandle handle = null;
 
                 if (sPath.Length >= NativeFileMethods.MinLengthToUseLongPath)
@@ -365,7 +356,7 @@ namespace FileSystem
                     // false and the failure is logged through the branch below.
                     GetLongPathSourceFile(sPath, ref handle);
 
-                    if (!NativeFileMethods.SetFileTime(handle, ref Timestamp, ref Timestamp2, ref Timestamp3))
+                    if (!NativeFileMethods.SetFileTime(handle, ref creationTime, ref unchangedTime, ref unchangedTime))
                     {
                         int nErrorCode = Marshal.GetLastWin32Error();
                         Diagnostics2.DiagnosticLogger.GetOperationLogger().WriteError(Guid.NewGuid(), StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt28640Length36(), new string[] { (new Win32Exception(nErrorCode)).Message });
@@ -390,16 +381,16 @@ namespace FileSystem
         {
             try
             {
-                // Only the last-write slot is updated here; the creation slot keeps the value from
-                // the last SetCreationTime call, or from class load if there was none.
-                Timestamp3 = dtLastWriteTime.ToFileTimeUtc();
+                // Only the last-write time is set here; a zero time leaves the file's creation and
+                // last-access times unchanged.
+                long lastWriteTime = dtLastWriteTime.ToFileTimeUtc(), unchangedTime = 0;
                 SafeFileHandle handle = null;
 
                 if (sPath.Length >= NativeFileMethods.MinLengthToUseLongPath)
                 {
                     GetLongPathSourceFile(sPath, ref handle);
 
-                    if (!NativeFileMethods.SetFileTime(handle, ref Timestamp, ref Timestamp2, ref Timestamp3))
+                    if (!NativeFileMethods.SetFileTime(handle, ref unchangedTime, ref unchangedTime, ref lastWriteTime))
                     {
                         int nErrorCode = Marshal.GetLastWin32Error();
                         Diagnostics2.DiagnosticLogger.GetOperationLogger().WriteError(Guid.NewGuid(), StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(), new string[] { (new Win32Exception(nErrorCode)).Message });
