@@ -92,13 +92,14 @@ namespace FileSystem
                         fileaccess = NativeFileMethods.FileAccess.FileAppend;
                     else
                         fileaccess = NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write;
-                    // The FileMode value is cast directly to the native creation disposition. The
-                    // opened file is not shared with any other opener.
+                    // The FileMode value is cast directly to the native creation disposition, except
+                    // Append, which has none: it opens the file or creates it. The opened file is not
+                    // shared with any other opener.
                     FileHandle = NativeFileMethods.CreateFile(ToExtendedPath(filepath),
                          fileaccess,
                          NativeFileMethods.FileShare.None,
                          IntPtr.Zero,
-                         (NativeFileMethods.CreationDisposition)filemode,
+                         filemode == System.IO.FileMode.Append ? NativeFileMethods.CreationDisposition.OpenAlways : (NativeFileMethods.CreationDisposition)filemode,
                          NativeFileMethods.FileAttributes.Normal,
                          IntPtr.Zero);
                     // Read at once after the native call, before anything else can overwrite the
