@@ -120,9 +120,10 @@ Partial Public Class ActivityLogView
                                 processStatusUpdater1.UpdateProgress(e.ProcessText, CInt((rowStart / rowCount) * 100))
 
 
-                                ' Exit Try leaves only the current page. The Finally still calls
-                                ' OnEndPage, and the outer loop condition is checked again.
+                                ' Clearing the flag ends the paging loop after this page, Exit Try
+                                ' leaves the current page, and the Finally still calls OnEndPage.
                                 If (processStatusUpdater1.IsCancelRequested()) Then
+                                    dataAvailable = False
                                     Exit Try
                                 End If
                             End While
@@ -165,6 +166,7 @@ Partial Public Class ActivityLogView
 
 
                                 If (processStatusUpdater1.IsCancelRequested()) Then
+                                    dataAvailable = False
                                     Exit Try
                                 End If
                             End While
