@@ -124,6 +124,9 @@ Namespace ActivityReports
 
             sqlString = ReportStrings.SelectEventsAfter()
             TotalEvents = ReportStrings.EventsTitle()
+            ' alDr gives each event row its field value; TotalEvents is its count query, which sets
+            ' alRowCount. alDr and alConn are closed in the last Finally.
+            alDr = OpenReader(ActivityLogPath & ReportStrings.ActivityIndexFile(), alCmd, sqlString, TotalEvents, alConn, alRowCount)
 
             Try
             xmlDocument = New System.Xml.XmlDocument()
