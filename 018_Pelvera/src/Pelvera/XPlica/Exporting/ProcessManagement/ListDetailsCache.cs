@@ -216,12 +216,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             bool @override = this._taskSettings.Metadata.OverrideSharePointColumns;
             foreach (SPField field in fieldCollection)
             {
-                // The pairing is recorded before any check is made. Taxonomy-hidden and special
-                // fields skip the removal below and keep this entry. Add throws on a duplicate
-                // field, and the catch below logs that case.
-                this._copyExternalSourceAssociatedFields.Add(field, column);
                 try
                 {
+                    // The pairing is recorded before any check is made. Taxonomy-hidden and special
+                    // fields skip the removal below and keep this entry. Add throws on a duplicate
+                    // field, and the catch below logs that case.
+                    this._copyExternalSourceAssociatedFields.Add(field, column);
                     // Taxonomy hidden-text fields and special fields are never queued for update
                     // from an external column.
                     if (this.TaxHTFields.Contains(field))
