@@ -372,5 +372,18 @@ namespace Migrator.Tests
             Assert.False(runner.CanExportFile(-1, new Version(1, 9), DateTime.Now.AddDays(-1)));
             Assert.True(runner.CanExportFile(-1, new Version(1, 10), DateTime.Now.AddDays(-1)));
         }
+
+        // A workflow page with no list ID to replace (TaskRunnerCore.WorkflowFileRewrite) is handed back to be saved with its own content.
+        [Fact]
+        public void WorkflowPageWithoutListIdsIsSavedWhole()
+        {
+            const string page = "<%@ Page Language=\"C#\" %><WebPartPages:WebPartZone runat=\"server\" ID=\"Main\" />";
+            TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            Stream content = (Stream)typeof(TaskRunnerCore).GetMethod("ReplaceListIdsInWebPartForWorkflows", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                .Invoke(runner, new object[] { null, "Approval", new MemoryStream(System.Text.Encoding.UTF8.GetBytes(page)) });
+
+            using (StreamReader reader = new StreamReader(content))
+                Assert.Equal(page, reader.ReadToEnd());
+        }
     }
 }

@@ -341,8 +341,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 string str = string.Empty;
                 bool bFileChanged = false;
 
-                // Read the file into a string
-                using (var reader = new StreamReader(conten))
+                // Read the file into a string; the reader leaves the stream open, as it may be returned
+                using (var reader = new StreamReader(conten, Encoding.UTF8, true, 1024, true))
                 {
                     str = reader.ReadToEnd();
 
@@ -414,11 +414,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                 }
 
+                conten.Position = 0;
                 // File has been updated, so need to replace a FileStream with a MemoryStream to trigger the file save
                 if (bFileChanged)
                 {
                     // A new stream is built only when at least one ID was replaced. Otherwise the
-                    // stream passed in is returned unchanged.
+                    // stream passed in is returned unchanged, rewound to its first byte.
                     conten = new MemoryStream(Encoding.UTF8.GetBytes(str));
                 }
             }
