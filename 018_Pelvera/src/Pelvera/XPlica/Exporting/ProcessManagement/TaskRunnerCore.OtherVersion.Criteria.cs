@@ -488,11 +488,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     else if (string.Equals(condtion, DyFields.GreaterThanorEqual))
                     {
-                        tempexp = Operator.And(camlExp, Criteria.Leq(displayStr, displayCondition, value));
+                        tempexp = Operator.And(camlExp, Criteria.Geq(displayStr, displayCondition, value));
                     }
                     else if (string.Equals(condtion, DyFields.LessThanOrEqual))
                     {
-                        tempexp = Operator.And(camlExp, Criteria.Geq(displayStr, displayCondition, value));
+                        tempexp = Operator.And(camlExp, Criteria.Leq(displayStr, displayCondition, value));
                     }
                     else if (string.Equals(condtion, DyFields.NotEqual))
                     {
@@ -543,11 +543,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     else if (string.Equals(condtion, DyFields.GreaterThanorEqual))
                     {
-                        tempexp = Operator.Or(camlExp, Criteria.Leq(displayStr, displayCondition, value));
+                        tempexp = Operator.Or(camlExp, Criteria.Geq(displayStr, displayCondition, value));
                     }
                     else if (string.Equals(condtion, DyFields.LessThanOrEqual))
                     {
-                        tempexp = Operator.Or(camlExp, Criteria.Geq(displayStr, displayCondition, value));
+                        tempexp = Operator.Or(camlExp, Criteria.Leq(displayStr, displayCondition, value));
                     }
                     else if (string.Equals(condtion, DyFields.NotEqual))
                     {
