@@ -766,6 +766,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
           batchFolderRelativeUrl = batchFilePath.Substring(batchFileRemotingOperator.GetSite().GetSiteUrl().Length + 1);
 
           batchDestinationFile = batchFileRemotingOperator.GetFile(batchRelativeFileName, batchDestinationFolder.GetServerRelativeUrl() + MessageConstants.ROOT_FOLDER + batchRelativeFileName);
+          // The batch file is uploaded with the content of the source file.
+          batchStream = System.IO.File.Open(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read);
         }
         else
         {
@@ -790,6 +792,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
       {
         result = true;
         batchFile = batchDestinationFile;
+      }
+
+      if (batchStream != null)
+      {
+        batchStream.Close();
       }
 
       return result;
