@@ -8,7 +8,7 @@ Namespace WizardViews
     Public Interface IMetadataFileView
         ReadOnly Property UserName As String
         ReadOnly Property DomainName As String
-        ReadOnly Property Password As Integer
+        ReadOnly Property Password As String
     End Interface
 
     ''' <summary>The key and argument of the work the batch page's status dialog runs.</summary>

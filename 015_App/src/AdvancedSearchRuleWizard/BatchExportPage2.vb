@@ -282,9 +282,9 @@ Partial Public Class BatchExportPage2
         End Get
     End Property
 
-    Public ReadOnly Property Password As Integer Implements WizardViews.IMetadataFileView.Password
+    Public ReadOnly Property Password As String Implements WizardViews.IMetadataFileView.Password
         Get
-            Return CInt(m_password)
+            Return m_password
         End Get
     End Property
 

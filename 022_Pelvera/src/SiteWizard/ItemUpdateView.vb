@@ -134,10 +134,10 @@ Namespace SiteWizard
 
         End Property
         Private m_domainName As String
-        Public ReadOnly Property Password() As Integer
+        Public ReadOnly Property Password() As String
 
             Get
-                Return CInt(Me.m_password)
+                Return Me.m_password
             End Get
 
         End Property

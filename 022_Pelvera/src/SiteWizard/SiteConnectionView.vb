@@ -93,9 +93,9 @@ Namespace SiteWizard
                 Return DestinationSiteDomain
             End Get
         End Property
-        Public ReadOnly Property Password As Integer
+        Public ReadOnly Property Password As String
             Get
-                Return CInt(DestinationSitePassword)
+                Return DestinationSitePassword
             End Get
         End Property
         Public ReadOnly Property Web As RemoteWeb

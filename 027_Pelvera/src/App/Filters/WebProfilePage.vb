@@ -69,9 +69,9 @@ Partial Friend Class WebProfilePage
         End Get
     End Property
 
-    Public ReadOnly Property Password() As Integer
+    Public ReadOnly Property Password() As String
         Get
-            Return CInt(m_password)
+            Return m_password
         End Get
     End Property
 

@@ -166,9 +166,9 @@ Partial Friend Class CredentialsPage
         End Get
     End Property
 
-    Public ReadOnly Property Password() As Integer
+    Public ReadOnly Property Password() As String
         Get
-            Return CInt(storedPassword)
+            Return storedPassword
         End Get
     End Property
 

@@ -81,9 +81,9 @@ Partial Public Class CredentialsView
         End Get
     End Property
 
-    Public ReadOnly Property Password() As Integer
+    Public ReadOnly Property Password() As String
         Get
-            Return CInt(mUpdatedPasswordView)
+            Return mUpdatedPasswordView
         End Get
     End Property
 

@@ -1035,9 +1035,9 @@ Public Class CredentialsWizardView
         End Get
     End Property
 
-    Public ReadOnly Property Password() As Integer
+    Public ReadOnly Property Password() As String
         Get
-            Return CInt(strPassword)
+            Return strPassword
         End Get
     End Property
 

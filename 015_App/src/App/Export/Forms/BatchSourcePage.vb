@@ -243,7 +243,7 @@ Public Class BatchSourcePage
 
     Dim ipPassword As String
     <[ReadOnly](True)> _
-    Public ReadOnly Property Password() As Integer Implements WizardViews.IMetadataFileView.Password
+    Public ReadOnly Property Password() As String Implements WizardViews.IMetadataFileView.Password
         Get
             Return ipPassword
         End Get

@@ -85,9 +85,9 @@ Public Class SiteConnectionPage
             Return Me.currentDomainName
         End Get
     End Property
-    Public ReadOnly Property Password As Integer
+    Public ReadOnly Property Password As String
         Get
-            Return CInt(Me.passwordValue)
+            Return Me.passwordValue
         End Get
     End Property
     Public ReadOnly Property Web As SiteWebContext
