@@ -94,7 +94,7 @@ Public Class SiteCredentialsPage
         End Get
     End Property
 
-    Public ReadOnly Property Password() As Integer
+    Public ReadOnly Property Password() As String
         Get
             Return _password
         End Get
