@@ -76,7 +76,7 @@ Public Class SourceSitePage
     End Property
 
     Dim passwordStr As String
-    ReadOnly Property Password As Integer
+    ReadOnly Property Password As String
         Get
             Return passwordStr
         End Get
