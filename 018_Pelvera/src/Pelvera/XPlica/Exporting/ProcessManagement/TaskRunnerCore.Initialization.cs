@@ -122,13 +122,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // present, their own satisfied or unsatisfied setting is kept.
                     _taskSettings.FolderRuleSettings.MigrateIfRuleSatisfied = true;
                     folderRule = new Pelvera.XPlica.Exporting.Model.MigrationRules(Resources.LL_IsCheckedOut, string.Empty);
-                    folderSubRule = new MetadataSubRules(Resources.FIELD_IsCheckedOutField, Resources.CONDITION_NotEqualto, Resources.OPERATOR_AND, Resources.FALSE, BuiltInFieldType.Boolean, string.Empty);
+                    folderSubRule = new MetadataSubRules(Resources.FIELD_IsCheckedOutField, Resources.CONDITION_NotEqualto, Resources.OPERATOR_AND, Resources.TRUE, BuiltInFieldType.Boolean, string.Empty);
                 }
                 else
                 {
                     _taskSettings.FolderRuleSettings.ApplyMigrationCondition = true;
                     folderRule = new Pelvera.XPlica.Exporting.Model.MigrationRules(Resources.FO_IsCheckedOut, string.Empty);
-                    folderSubRule = new MetadataSubRules(Resources.FIELD_IsCheckedOutField, Resources.CONDITION_NotEqualto, Resources.OPERATOR_AND, Resources.FALSE, BuiltInFieldType.Boolean, Resources.OPERATOR_AND);
+                    folderSubRule = new MetadataSubRules(Resources.FIELD_IsCheckedOutField, Resources.CONDITION_NotEqualto, Resources.OPERATOR_AND, Resources.TRUE, BuiltInFieldType.Boolean, Resources.OPERATOR_AND);
                 }
 
                 folderRule.SubRules = folderSubRule;
@@ -176,12 +176,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 if (_taskSettings.FolderMetadataRules.Count == 1)
                 {
                    folderRule = new Pelvera.XPlica.Exporting.Model.MigrationRules(Resources.LL_IsCheckedOut, string.Empty);
-                   folderSubRule = new MetadataSubRules(Resources.FIELD_IsCheckedOutField, Resources.CONDITION_NotEqualto, Resources.OPERATOR_AND, Resources.FALSE, BuiltInFieldType.Boolean, string.Empty);
+                   folderSubRule = new MetadataSubRules(Resources.FIELD_IsCheckedOutField, Resources.CONDITION_NotEqualto, Resources.OPERATOR_AND, Resources.TRUE, BuiltInFieldType.Boolean, string.Empty);
                 }
                 else
                 {
                         folderRule = new Pelvera.XPlica.Exporting.Model.MigrationRules(Resources.FO_IsCheckedOut, string.Empty);
-                        folderSubRule = new MetadataSubRules(Resources.FIELD_IsCheckedOutField, Resources.CONDITION_NotEqualto, Resources.OPERATOR_AND, Resources.FALSE, BuiltInFieldType.Boolean, Resources.OPERATOR_AND);
+                        folderSubRule = new MetadataSubRules(Resources.FIELD_IsCheckedOutField, Resources.CONDITION_NotEqualto, Resources.OPERATOR_AND, Resources.TRUE, BuiltInFieldType.Boolean, Resources.OPERATOR_AND);
                     
                 }
 
