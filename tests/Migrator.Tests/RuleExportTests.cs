@@ -103,5 +103,23 @@ namespace Migrator.Tests
             Assert.False(ExportsFolder("A", Resource.SOURCEDEPTH + " >=", false));
             Assert.True(ExportsFolder("", Resource.SOURCEDEPTH + " >=", true));
         }
+
+        // CAML has no negated Contains: a does-not-contain rule gives no query condition (the rule is then checked on the
+        // rule table), neither as the first condition nor joined to another, and never the Contains condition it negates.
+        [Fact]
+        public void DoesNotContainRuleBuildsNoContainsCondition()
+        {
+            TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            string notContain = LocalizedResources.Operator_NotContainOperator_Value();
+            object first = typeof(TaskRunnerCore).GetMethod("CreateSimpleCAMLQueryString", Flags)
+                .Invoke(runner, new object[] { notContain, "Title", "Text", "Draft", false });
+            Criteria title = Criteria.Eq("Title", "Text", "Report");
+            object joined = typeof(TaskRunnerCore).GetMethod("CreateComplexCAMLQueryString", Flags, null,
+                    new[] { typeof(Criteria), typeof(string), typeof(string), typeof(string), typeof(string), typeof(string), typeof(bool) }, null)
+                .Invoke(runner, new object[] { title, "and", notContain, "Title", "Text", "Draft", false });
+
+            Assert.Null(first);
+            Assert.Null(joined);
+        }
     }
 }

@@ -5,7 +5,7 @@
 // names). Built from the main version's own pieces: each rule is split into relation, column, type, operator and value
 // by CAMLSettings.GetCAMLProperties against the list's columns, and joined into one condition by .FileImportSetup's simple and
 // complex CAML builders (the ones its reference query uses). A rule those pieces cannot put into CAML (no column of the
-// list, an operator they do not know) leaves the whole check to the rule table.
+// list, an operator they do not know or CAML can't express, as does-not-contain) leaves the whole check to the rule table.
 #if MAIN_TASKRUNNERCORE
 using System;
 using System.Collections.Generic;

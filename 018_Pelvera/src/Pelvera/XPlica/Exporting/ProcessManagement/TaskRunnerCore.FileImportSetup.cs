@@ -24,7 +24,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		/// <summary>
 		/// Wraps the existing criteria in one more condition, joined by And or Or according to
 		/// relation. Returns null when relation is neither "and" nor "or", when operatorName
-		/// matches no known operator, or when building the condition throws.
+		/// matches no known operator or is the does-not-contain operator, or when building the
+		/// condition throws.
 		/// </summary>
 		private Expression CreateComplexCAMLQueryString
 			(
@@ -94,12 +95,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 					else if (String.Equals(operatorName, LocalizedResources.Operator_NotContainOperator_Value()))
 					{
-						// This operator produces the same Contains condition as the one above.
-						extendedExportCriteria = Operator.And(exportCriteria, Criteria.Contains(fieldName, fieldType, fieldValue, DoesIncludeUTC));
+						// CAML has no negated Contains: no condition is built, so the caller checks
+						// the rule on the rule table.
+						extendedExportCriteria = null;
 					}
 					else if (String.Equals(operatorName, LocalizedResources.Operator_IncludesOperator_Value()))
 					{
-						// This operator also produces a Contains condition.
+						// This operator produces a Contains condition, as Contains above does.
 						extendedExportCriteria = Operator.And(exportCriteria, Criteria.Contains(fieldName, fieldType, fieldValue, DoesIncludeUTC));
 					}
 				}
@@ -150,9 +152,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 					else if (String.Equals(operatorName, LocalizedResources.Operator_NotContainOperator_Value()))
 					{
-						// Both this operator and the next one produce the same Contains condition
-						// as the Contains case.
-						extendedExportCriteria = Operator.Or(exportCriteria, Criteria.Contains(fieldName, fieldType, fieldValue, DoesIncludeUTC));
+						// No condition, as in the And branch; the next operator produces the same
+						// Contains condition as the Contains case.
+						extendedExportCriteria = null;
 					}
 					else if (String.Equals(operatorName, LocalizedResources.Operator_IncludesOperator_Value()))
 					{
@@ -236,8 +238,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 					else if (String.Equals(operatorName, LocalizedResources.Operator_NotContainOperator_Value()))
 					{
-						// This operator and Includes below both produce a Contains condition.
-						extendedExportExpression = Operator.And(exportExpression, Criteria.Contains(fieldName, fieldType, fieldValue, DoesIncludeUTC));
+						// CAML has no negated Contains: no condition, so the caller checks the rule
+						// on the rule table. Includes below produces a Contains condition.
+						extendedExportExpression = null;
 					}
 					else if (String.Equals(operatorName, LocalizedResources.Operator_IncludesOperator_Value()))
 					{
@@ -288,7 +291,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 					else if (String.Equals(operatorName, LocalizedResources.Operator_NotContainOperator_Value()))
 					{
-						extendedExportExpression = Operator.Or(exportExpression, Criteria.Contains(fieldName, fieldType, fieldValue, DoesIncludeUTC));
+						extendedExportExpression = null;
 					}
 					else if (String.Equals(operatorName, LocalizedResources.Operator_IncludesOperator_Value()))
 					{
@@ -314,8 +317,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 		/// <summary>
 		/// Builds a single condition with no joining operator, typically the first term that the
-		/// complex overloads then extend. Returns null for an unknown operatorName or when
-		/// construction throws.
+		/// complex overloads then extend. Returns null for an unknown operatorName, for the
+		/// does-not-contain operator, or when construction throws.
 		/// </summary>
 		private Criteria CreateSimpleCAMLQueryString
 			(
@@ -375,9 +378,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				}
 				else if (String.Equals(operatorName, LocalizedResources.Operator_NotContainOperator_Value()))
 				{
-					// This produces the same Contains condition as the Contains case; Includes
-					// below does too.
-					simpleCriteria = Criteria.Contains(fieldName, fieldType, fieldValue, DoesIncludeUTC);
+					// CAML has no negated Contains: no condition is built, so the caller checks
+					// the rule on the rule table. Includes below produces a Contains condition.
+					simpleCriteria = null;
 				}
 				else if (String.Equals(operatorName, LocalizedResources.Operator_IncludesOperator_Value()))
 				{
