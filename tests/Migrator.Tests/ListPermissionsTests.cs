@@ -13,7 +13,9 @@ using Pelvera.Windows.Application.Logging;
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.ProcessManagement;
 using Xunit;
+using AssociationType = Pelvera.XPlica.Exporting.XPlicaListManagement12.AssociationType;
 using IXPlicaList = RemoteSiteModel.SiteList;
+using WorkflowDetails = Pelvera.XPlica.Exporting.XPlicaListManagement12.WorkflowDetails;
 
 namespace Migrator.Tests
 {
@@ -139,6 +141,47 @@ namespace Migrator.Tests
             }
             MigrateListPermissions(SPPermissionSettings.ListInheritanceOption.AsInSource);
             Assert.True(HasUniqueRoleAssignments(_destinationUrl));
+        }
+
+        // A workflow whose replacement template is missing on the destination (a 2010 source's approval workflow on a 2013
+        // destination) fails alone: the next workflow of the list is still associated.
+        [Fact]
+        public void WorkflowWithoutReplacementTemplateLeavesTheNextOneAssociated()
+        {
+            using (ClientContext context = Context(_sourceUrl))
+            {
+                context.Web.Lists.Add(new ListCreationInformation { Title = "Workflow History", TemplateType = (int)ListTemplateType.WorkflowHistory });
+                context.Web.Lists.Add(new ListCreationInformation { Title = "Workflow Tasks", TemplateType = (int)ListTemplateType.WorkflowTask });
+                context.ExecuteQuery();
+            }
+            SPWeb sourceWeb = ConnectWeb(_sourceUrl);
+            SPWeb destinationWeb = ConnectWeb(_destinationUrl);
+            typeof(HttpRequestManager).GetField("_sharepointAuthenticationType", Flags).SetValue(sourceWeb.RequestManager, SPVersionFamily.SharePoint2010);
+            typeof(HttpRequestManager).GetField("_sharepointAuthenticationType", Flags).SetValue(destinationWeb.RequestManager, SPVersionFamily.SharePoint2013);
+            TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            Action<string, object> set = (name, value) => typeof(TaskRunnerCore).GetField(name, Flags).SetValue(runner, value);
+            set("_taskSettings", TaskSettings.CreateInstance("", ""));
+            set("_sourceWeb", sourceWeb);
+            set("_destinationWeb", destinationWeb);
+            set("_sourceRequestManager", sourceWeb.RequestManager);
+            set("_destinationRequestManager", destinationWeb.RequestManager);
+            set("_destinationList", new IXPlicaList(destinationWeb.Lists["Contracts"]));
+            var workflows = new System.Collections.Generic.List<WorkflowDetails>
+            {
+                new WorkflowDetails { Type = AssociationType.Site, Name = "Approve",
+                    BaseTemplateName = "Approval - SharePoint 2010", TemplateId = new Guid("c6964bff-bf8d-41ac-ad5e-b61ec111731a"), HistoryListTitle = "Workflow History", TaskListTitle = "Workflow Tasks" },
+                new WorkflowDetails { Type = AssociationType.Site, Name = "Feedback",
+                    BaseTemplateName = "Collect Feedback - SharePoint 2010", TemplateId = new Guid("46c389a4-6e18-476c-aa17-289b0c79fb8f"), HistoryListTitle = "Workflow History", TaskListTitle = "Workflow Tasks" },
+            };
+
+            typeof(TaskRunnerCore).GetMethod("AssociateWorkflows", Flags, null, new[] { workflows.GetType(), typeof(Web) }, null).Invoke(runner, new object[] { workflows, null });
+
+            using (ClientContext context = Context(_destinationUrl))
+            {
+                var associations = context.LoadQuery(context.Web.WorkflowAssociations.Include(wf => wf.Name));
+                context.ExecuteQuery();
+                Assert.Contains("Feedback", associations.Select(wf => wf.Name));
+            }
         }
 
         // The task leaves two views out: the list cache takes neither of them for the destination, and each other view once.

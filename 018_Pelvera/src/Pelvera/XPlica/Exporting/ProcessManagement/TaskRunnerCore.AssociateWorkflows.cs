@@ -112,15 +112,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         Resources.EXPORTING_WORKFLOW_REPLACEMENT, workflowBaseName, workflowdetails.Name);
                                 }
                             }
-                            // Only queues the load. Name and Id are fetched by the next
-                            // ExecuteQuery, which comes before wfInformation.Template.Name is read
-                            // after the Add.
-                            ccontext.Load(workflowTemplateCollection.First(), wfb => wfb.Name, wfb => wfb.Id);
                             IEnumerable<ContentType> targetContentTypes = null;
-                            // Any exception thrown inside the switch or during the commit is
-                            // caught per entry, so the foreach moves on to the next workflow.
+                            // Any exception thrown by First() below, inside the switch or during
+                            // the commit is caught per entry, so the foreach moves on to the next
+                            // workflow.
                             try
                             {
+                                // Only queues the load. Name and Id are fetched by the next
+                                // ExecuteQuery, which comes before wfInformation.Template.Name is
+                                // read after the Add.
+                                ccontext.Load(workflowTemplateCollection.First(), wfb => wfb.Name, wfb => wfb.Id);
                                 // Inside this switch, break leaves only the switch and continue
                                 // moves the foreach to the next entry. A break in a catch
                                 // therefore skips the association for this entry but still reaches
