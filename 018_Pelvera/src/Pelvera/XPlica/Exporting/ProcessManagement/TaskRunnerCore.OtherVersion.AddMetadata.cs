@@ -876,7 +876,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         #region ValidateMetadata
         /// <summary>
         /// Moves the pending row into metadataTable so it can be checked. The table is cleared
-        /// first, so it only ever holds the current row.
+        /// first, so it only ever holds the current row. Returns Satisfied when the move succeeds,
+        /// and ErrorOccurred when there is no table or the move fails.
         /// </summary>
         private MetadataRuleValidationResult ValidateMetadata(out string errmessage)
         {
@@ -899,6 +900,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // state do not see it as a new insert.
                         row.AcceptChanges();
                     }
+                    Result = MetadataRuleValidationResult.Satisfied;
                 }
                 catch (Exception Ex)
                 {
@@ -909,7 +911,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
             }
 
-            // Result starts as ErrorOccurred, and no path here sets any other value.
+            // Result is still ErrorOccurred when metadataTable is null.
             return Result;
         }
         #endregion
