@@ -137,4 +137,19 @@ Public Class FormulaBuilderTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The list updater's function help (Pelvera.Dockit.AllList.UIManagement.FunctionMessager): a function chosen from its
+    ''' list and shown with the details button has a value text beside its first parameter's name.
+    ''' </summary>
+    <Fact>
+    Public Sub FunctionHelpShowsAValueForTheChosenFunctionsFirstParameter()
+        Using help As New Pelvera.Dockit.AllList.UIManagement.FunctionMessager()
+            help.Show()
+            help.FunctionShower.SelectedItem = "AddDate"
+            help.DetailsButton.PerformClick()
+            Assert.True(help.lblOneValue.Visible)
+            Assert.NotEqual(String.Empty, help.lblOneValue.Text)
+        End Using
+    End Sub
+
 End Class

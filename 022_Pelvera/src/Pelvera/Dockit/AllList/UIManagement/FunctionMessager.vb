@@ -262,12 +262,13 @@ Public Class FunctionMessager
         ''' <summary>
         ''' Fields a branch does not assign keep their previous value. An unrecognised name
         ''' therefore leaves the syntax, description, example and result of the previous call in
-        ''' place. Only the first and second parameter texts are cleared on each call.
+        ''' place. Only the first and second parameter texts are reset to their defaults on each
+        ''' call; the branches below overwrite the second where a function needs other text.
         ''' </summary>
         Public Shared Sub LoadFormula(ByVal formula As String)
             _formula = formula
-            _firstparamter = String.Empty
-            _secondParameter = String.Empty
+            _firstparamter = "Value or field to work on"
+            _secondParameter = "Value to use"
             If (String.Equals(_formula, "AddDate", System.StringComparison.InvariantCultureIgnoreCase)) Then
                 _syntax = "Formula [DayInMonth] = AddDate(Date , NumericValue#)"
                 _description = "Adds the number of days to the Date passed"
