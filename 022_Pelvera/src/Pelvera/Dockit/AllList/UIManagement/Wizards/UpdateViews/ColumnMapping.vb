@@ -856,12 +856,12 @@ Public Class ColumnMapping
                         ' rows still load.
                         If Not String.IsNullOrEmpty(_mappingSettings.MetadataSettings.FileContentType) AndAlso String.IsNullOrEmpty(Me.m_TaskSettings.Metadata.FileContentType) Then
                             Me.m_TaskSettings.Metadata.FileContentType = _mappingSettings.MetadataSettings.FileContentType
-                            Me.m_TaskSettings.Metadata.FileContentTypeOption = CInt(_mappingSettings.MetadataSettings.FileContentType)
+                            Me.m_TaskSettings.Metadata.FileContentTypeOption = CInt(_mappingSettings.MetadataSettings.FileContentTypeOption)
 
                         End If
                         If Not String.IsNullOrEmpty(_mappingSettings.MetadataSettings.FolderContentType) AndAlso String.IsNullOrEmpty(Me.m_TaskSettings.Metadata.FolderContentType) Then
                             Me.m_TaskSettings.Metadata.FolderContentType = _mappingSettings.MetadataSettings.FolderContentType
-                            Me.m_TaskSettings.Metadata.FolderContentTypeOption = CInt(_mappingSettings.MetadataSettings.FolderContentType)
+                            Me.m_TaskSettings.Metadata.FolderContentTypeOption = CInt(_mappingSettings.MetadataSettings.FolderContentTypeOption)
                         End If
                     Catch ex As Exception
 
