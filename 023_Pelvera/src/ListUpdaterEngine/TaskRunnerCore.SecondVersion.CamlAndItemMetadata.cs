@@ -461,9 +461,9 @@ namespace ListUpdaterEngine
 		}
 
 		/// <summary>
-		/// Returns at most one metadata row, always the first row of its source table. It returns
-		/// null when no source applies, when the batch-file-as-lookup option is off, or when the
-		/// table is empty.
+		/// Returns the metadata rows of an item: the first row of the lookup when the batch file is
+		/// the lookup, else the rows whose path is itemKey (as GetLookupRows finds a folder's). It
+		/// returns null when no source applies or when the table is empty.
 		/// </summary>
 		private DataRow[] GetMetadataRows(string itemKey)
 		{
@@ -477,6 +477,10 @@ namespace ListUpdaterEngine
 					if (this._taskSettings.IsBatchFileUsedAsLookupFile)
 					{
 						rows = new DataRow[] { this._taskSettings.Lookup.axl.Rows[0] };
+					}
+					else
+					{
+						rows = this.ImportedMetadataTable.Select(string.Format(a.y.alt(), Pelvera.Windows.Application.Text.StringFormat.Quotes(itemKey)));
 					}
 				}
 				else if (this._taskType == a.y.ώ() && this._fileMetadataTable != null && this._fileMetadataTable.Rows.Count > 0)

@@ -446,26 +446,29 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
 
         /// <summary>
-        /// Picks the metadata row for one file; returns null when nothing applies. The path is used
-        /// only in the error log, never to select a row.
+        /// Picks the metadata rows for one file; returns null when nothing applies. With a separate
+        /// lookup file the rows are those whose path is the file's, as GetMetadataRowForFolder
+        /// finds a folder's.
         /// </summary>
         private DataRow[] GetMetadataRowForFile(string absoluteSourceFilePath)
         {
             DataRow[] metadataRows = null;
             try
             {
-                // A loaded _metadataTable takes precedence: when it is present but the batch-file
-                // setting is off, the task-type branch below is not tried and the result stays
-                // null.
+                // A loaded _metadataTable takes precedence: when it is present, the task-type
+                // branch below is not tried.
                 if (_metadataTable != null)
                 {
                     if (_taskSettings.IsBatchFileUsedAsLookupFile)
                     {
-                        // When a metadata table exists, the row always comes from the lookup's
-                        // content table rather than from _metadataTable, and only its first row is
-                        // used. An empty content table throws here and the catch turns it into a
-                        // logged null result.
+                        // When the batch file is the lookup file, the row always comes from the
+                        // lookup's content table, and only its first row is used. An empty content
+                        // table throws here and the catch turns it into a logged null result.
                         metadataRows = new DataRow[] { _taskSettings.Lookup.ContentTable.Rows[0] };
+                    }
+                    else
+                    {
+                        metadataRows = _metadataTable.Select(string.Format(i.pd(), Pelvera.Windows.Application.Text.StringFormat.Quotes(absoluteSourceFilePath)));
                     }
                 }
                 else if (_taskType == LM.Property3())
