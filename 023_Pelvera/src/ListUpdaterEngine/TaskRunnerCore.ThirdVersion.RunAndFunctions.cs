@@ -639,16 +639,17 @@ namespace ListUpdaterEngine
                     if (!string.IsNullOrEmpty(value))
                     {
                         // The search types differ by anchor. Some count from the index of a marker
-                        // found in the value, others from a numeric position. The length used is
-                        // the whole value's length.
-                        result = value.Substring(value.IndexOf(position), length);
+                        // found in the value, others from a numeric position. Forward types take
+                        // the rest of the value from the anchor, backward ones the value up to and
+                        // including it.
+                        result = value.Substring(value.IndexOf(position), length - value.IndexOf(position));
                     }
                 }
                 else if (searchType == u.zl())
                 {
                     if (!string.IsNullOrEmpty(value))
                     {
-                        result = value.Substring(value.IndexOf(position) - length + 1, length);
+                        result = value.Substring(0, value.IndexOf(position) + 1);
 
                     }
                 }
@@ -656,7 +657,7 @@ namespace ListUpdaterEngine
                 {
                     if (!string.IsNullOrEmpty(value))
                     {
-                        result = value.Substring(int.Parse(position), length);
+                        result = value.Substring(int.Parse(position), length - int.Parse(position));
 
                     }
                 }
@@ -664,7 +665,7 @@ namespace ListUpdaterEngine
                 {
                     if (!string.IsNullOrEmpty(value))
                     {
-                        result = value.Substring(int.Parse(position) - length + 1, length);
+                        result = value.Substring(0, int.Parse(position) + 1);
                     }
                 }
             }
