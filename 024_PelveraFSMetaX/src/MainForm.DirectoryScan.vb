@@ -38,7 +38,7 @@ Partial Public Class MainForm
         Dim fileCount As Long
         Dim dirCount As Long
 
-        If String.Compare(sDir, sDir, True, CultureInfo.InvariantCulture) = 0 Then
+        If String.Compare(sDir, SourceFolder, True, CultureInfo.InvariantCulture) = 0 Then
             fileCount = CLng(IIf((Not fileList Is Nothing), fileList.Length, 0))
             dirCount = CLng(IIf((Not dirList Is Nothing), dirList.Length, 0))
             Me.TotalAmount = fileCount + dirCount
@@ -221,7 +221,7 @@ Partial Public Class MainForm
         Catch ex As Exception
         End Try
         'if root directory
-        If String.Compare(sDir, sDir, True, CultureInfo.InvariantCulture) = 0 Then
+        If String.Compare(sDir, SourceFolder, True, CultureInfo.InvariantCulture) = 0 Then
             Dim fileCount As Long = CLng(If((Not fileData Is Nothing), fileData.Length, 0))
             Dim dirCount As Long = CLng(If((Not dirList Is Nothing), dirList.Length, 0))
             Me.TotalAmount = fileCount + dirCount

@@ -212,6 +212,29 @@ Public Class FSMetaXTests
     End Sub
 
     <Fact>
+    Public Sub FolderScanProgressDoesNotFallBackInTheNextSubFolder()
+        Dim source As String = Path.Combine(_folder, "scan")
+        For Each name As String In New String() {Path.Combine("a", "1.txt"), Path.Combine("a", "2.log"), Path.Combine("b", "3.txt"), Path.Combine("b", "4.log")}
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(source, name)))
+            File.WriteAllText(Path.Combine(source, name), name)
+        Next
+        Dim form As MainForm = ShowMainForm()
+        Try
+            form.FileTypeComboBox.DataSource = New List(Of String) From {".txt", ".log"}
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            GetType(MainForm).GetField("SourceFolder", flags).SetValue(form, source)
+            Dim updater As Object = GetType(MainForm).GetProperty("processStatusUpdater", flags).GetValue(form)
+            Dim percentages As New List(Of Integer)
+            AddHandler DirectCast(updater.GetType().GetField("eventSource", flags).GetValue(updater), Pelvera.Windows.Application.UI.IProcessStatusUpdatable).ProcessStatusUpdate, Sub(sender, e) percentages.Add(e.PercentageCompleted)
+            GetType(MainForm).GetMethod("ProcessDirectory", flags, Nothing, New Type() {GetType(String), GetType(Double), GetType(Boolean)}, Nothing).Invoke(form, New Object() {source, 1.0, True})
+            ' Each sub-folder is half of the run and each of its files a quarter.
+            Assert.Equal(New Integer() {25, 50, 75, 100}, percentages.ToArray())
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CustomPropertyDialogAddsNamesAndRefusesAnEmptyOne()
         Dim dialog As New CustomPropertyDialog()
         dialog.Show()
