@@ -279,7 +279,7 @@ Partial Public Class MainForm
                     DetailsListView.Items.AddRange(New ListViewItem() {item})
                     ExportListView.SelectedItems(totalitems).Remove()
                 ElseIf FileTypeValue = StringTable.FileType47() Then
-                    Dim item As New ListViewItem(itemCollection(totalitems).Text, 46, DetailsListView.Groups(StringTable.FileType47()))
+                    Dim item As New ListViewItem(itemCollection(totalitems).Text, 46, DetailsListView.Groups(StringTable.Group47()))
                     item.Name = itemCollection(totalitems).Text
                     DetailsListView.Items.AddRange(New ListViewItem() {item})
                     ExportListView.SelectedItems(totalitems).Remove()

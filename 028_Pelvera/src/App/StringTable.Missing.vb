@@ -569,6 +569,9 @@ Namespace App
         Friend Shared Function Group46() As String
             Return NameOf(Group46)
         End Function
+        Friend Shared Function Group47() As String
+            Return NameOf(Group47)
+        End Function
         Friend Shared Function IncludeSubFoldersOption() As String
             Return NameOf(IncludeSubFoldersOption)
         End Function
