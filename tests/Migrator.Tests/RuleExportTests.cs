@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Net;
@@ -9,6 +10,7 @@ using Newtonsoft.Json.Linq;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
+using Pelvera.Windows.Application.Text;
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.ProcessManagement;
 using Xunit;
@@ -120,6 +122,24 @@ namespace Migrator.Tests
 
             Assert.Null(first);
             Assert.Null(joined);
+        }
+
+        // A user rule on a column puts the wildcard where its operator says: before the value for ends-with, after it for
+        // starts-with (.UserColumnRules's PrepareItemInternalRuleForUserDefinedColumn, on the library's Title column).
+        [Fact]
+        public void UserColumnRulePutsTheWildcardByItsOperator()
+        {
+            Func<string, string> condition = op =>
+            {
+                TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+                typeof(TaskRunnerCore).GetField("_taskSettings", Flags).SetValue(runner, TaskSettings.CreateInstance("", ""));
+                typeof(TaskRunnerCore).GetField("_sourceList", Flags).SetValue(runner, new RemoteSiteModel.SiteList(ListPermissionsTests.ConnectWeb(_sourceUrl).Lists["Docs"]));
+                MigrationRules rule = new MigrationRules { SubRules = new MetadataSubRules("Title", "Title", op, "abc", "Text", "") };
+                typeof(TaskRunnerCore).GetMethod("PrepareItemInternalRuleForUserDefinedColumn", Flags).Invoke(runner, new object[] { new List<MigrationRules> { rule } });
+                return (string)typeof(TaskRunnerCore).GetField("_itemConditionQuery", Flags).GetValue(runner);
+            };
+            Assert.Contains(StringFormat.Quotes(DataTypeOperatorConstants.ESCAPEVALUE + "abc"), condition(DataTypeOperatorConstants.ENDSWITH));
+            Assert.Contains(StringFormat.Quotes("abc" + DataTypeOperatorConstants.ESCAPEVALUE), condition(DataTypeOperatorConstants.STARTSWITH));
         }
     }
 }

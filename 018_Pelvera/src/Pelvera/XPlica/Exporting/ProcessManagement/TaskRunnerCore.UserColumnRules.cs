@@ -128,13 +128,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         // For Ends With
                                         tempRule = relation + ParenthesesConstants.OPENPARENTHESES
-                                            + ruleRow.InternalName + DataTypeOperatorConstants.CONTAINS + StringFormat.Quotes(ruleRow.Value + DataTypeOperatorConstants.ESCAPEVALUE);
+                                            + ruleRow.InternalName + DataTypeOperatorConstants.CONTAINS + StringFormat.Quotes(DataTypeOperatorConstants.ESCAPEVALUE + ruleRow.Value);
                                     }
                                     else if (ruleRow.Operator == DataTypeOperatorConstants.STARTSWITH)
                                     {
                                         // For Starts With.
                                         tempRule = relation + ParenthesesConstants.OPENPARENTHESES
-                                            + ruleRow.InternalName + DataTypeOperatorConstants.CONTAINS + StringFormat.Quotes(DataTypeOperatorConstants.ESCAPEVALUE + ruleRow.Value);
+                                            + ruleRow.InternalName + DataTypeOperatorConstants.CONTAINS + StringFormat.Quotes(ruleRow.Value + DataTypeOperatorConstants.ESCAPEVALUE);
                                     }
                                     else if (ruleRow.Operator == DataTypeOperatorConstants.INVALUE)
                                     {
