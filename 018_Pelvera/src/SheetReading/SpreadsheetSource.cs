@@ -158,10 +158,8 @@ namespace SheetReading {
 				dr[App.Migration.Strings.btz()] = App.Migration.Strings.bsd();
 				dr[App.Migration.Strings.ªє()] = attributeValue1;
 				dr[App.Migration.Strings.ªѕ()] = attributeValue2;
-				// The third and fourth attribute values are stored crosswise. attributeValue4 goes
-				// to the Strings.ªі() column and attributeValue3 to the Strings.ªї() column.
-				dr[App.Migration.Strings.ªі()] = attributeValue4;
-				dr[App.Migration.Strings.ªї()] = attributeValue3;
+				dr[App.Migration.Strings.ªі()] = attributeValue3;
+				dr[App.Migration.Strings.ªї()] = attributeValue4;
 				dr[App.Migration.Strings.ªј()] = attributeValue5;
 				dr[App.Migration.Strings.ªљ()] = attributeValue6;
 				
