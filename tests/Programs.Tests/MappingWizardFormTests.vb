@@ -232,4 +232,21 @@ Public Class MappingWizardFormTests
         Assert.Equal(formula, selectedAfterSet)
     End Sub
 
+    ''' <summary>
+    ''' Applying the list's rows to the template (as Save does, MappingWizardForm.UI.vb): an approval status row that takes
+    ''' its value from a CAML field sets the file approval status to that option.
+    ''' </summary>
+    <Fact>
+    Public Sub TheCamlFieldOptionOfTheApprovalStatusRowIsAppliedAsTheStatus()
+        Using window As New MappingWizard.MappingWizardForm(True)
+            Dim row As ListViewItem = window.ItemsToMapListView.Items.Add(TaskWizard.ResourceStrings.ContentApprovalStatusKey(), "Approval status", 1)
+            row.SubItems.AddRange({TaskWizard.ResourceStrings.CamlFieldValueOption(), "_ModerationStatus", ""})
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            GetType(MappingWizard.MappingWizardForm).GetMethod("ApplyContentApprovalStatus", flags).Invoke(window, Nothing)
+            Dim applied = CType(GetType(MappingWizard.MappingWizardForm).GetField("DocumentMetadata", flags).GetValue(window), Pelvera.DocKIT.Controls.MappingSettings).MetadataSettings
+            Assert.Equal(CInt(MappingWizard.MetadataContentApprovalStatusOptions.ContentApprovalsStatus_ValueInCamlField), CInt(applied.FileContentApprovalStatus))
+            Assert.Equal("_ModerationStatus", applied.FileContentApprovalStatusColumnName)
+        End Using
+    End Sub
+
 End Class

@@ -912,6 +912,7 @@ Namespace MappingWizard
         UseFileName
         UseFolderCorrespondingMetadataValue
         UseFolderName
+        ContentApprovalsStatus_ValueInCamlField
     End Enum
 
     Public Enum MetadataCheckInCommentOptions

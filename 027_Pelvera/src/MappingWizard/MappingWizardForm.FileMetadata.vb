@@ -284,7 +284,7 @@ Partial Public Class MappingWizardForm
                             DocumentMetadata.MetadataSettings.FileContentApprovalStatus = MetadataContentApprovalStatusOptions.ContentApprovalsStatus_Document_SharePointValue
                             DocumentMetadata.MetadataSettings.FileContentApprovalStatusColumnName = sValue
                         Case TaskWizard.ResourceStrings.CamlFieldValueOption()
-                            DocumentMetadata.MetadataSettings.FileApproverCommentsOption = MetadataApproverCommentOptions.ValueInCamlField
+                            DocumentMetadata.MetadataSettings.FileContentApprovalStatus = MetadataContentApprovalStatusOptions.ContentApprovalsStatus_ValueInCamlField
                             DocumentMetadata.MetadataSettings.FileContentApprovalStatusColumnName = sValue
                         Case Else
                             DocumentMetadata.MetadataSettings.FileContentApprovalStatus = MetadataContentApprovalStatusOptions.No_Change
