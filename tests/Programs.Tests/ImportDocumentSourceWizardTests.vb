@@ -138,4 +138,53 @@ Public Class ImportDocumentSourceWizardTests
         Assert.False(task.WizardContext.GetCredentials().UseCredentials())
     End Sub
 
+    ''' <summary>
+    ''' SummaryPageSet's mapping page left with no mapping selected (as after the selected mapping was removed in the
+    ''' settings dialog): Next tells of it and stays on the page.
+    ''' </summary>
+    <Fact>
+    Public Sub MappingPageRefusesNextWithNoMappingSelected()
+        Dim task As New ImportModel.ContentSource(String.Empty, TaskType)
+        task.TaskName = "Invoices"
+        task.MetadataFileName = _metadataFile.ToLower()
+        task.Save()
+        task = New ImportModel.ContentSource("Invoices", TaskType)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "Invoices", .TaskType = TaskType, .ApplicationPath = _root}
+        Dim pageSet As New PageSets.SummaryPageSet(task.WizardContext)
+
+        Using host As New Form()
+            Dim panel As New Panel With {.Dock = DockStyle.Fill}
+            host.Controls.Add(panel)
+            host.Show()
+            pageSet.Initialize()
+            pageSet.Owner = task.WizardContext
+            pageSet.SetWizardBaseObject(session)
+            pageSet.PopulatePageContainerPanelControls(panel)
+            While pageSet.CurrentPage.GetType().Name <> "ImportMappingPage"
+                Application.DoEvents()
+                Assert.True(pageSet.Navigate(Pelvera.DocKIT.PageNavigation.Next), pageSet.CurrentPage.GetType().Name & " did not let the wizard on")
+            End While
+            Dim page As App.Credentials.ImportMappingPage = CType(pageSet.CurrentPage, App.Credentials.ImportMappingPage)
+            Application.DoEvents()
+            page.MappingComboBox.SelectedIndex = -1
+
+            Dim messages As Integer = 0
+            Using closer As New Timer With {.Interval = 100}
+                AddHandler closer.Tick,
+                    Sub()
+                        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                            If open.GetType().Name = "MessageBoxForm" Then
+                                messages += 1
+                                open.Close()
+                            End If
+                        Next
+                    End Sub
+                closer.Start()
+                Assert.False(pageSet.Navigate(Pelvera.DocKIT.PageNavigation.Next))
+            End Using
+            Assert.Equal(1, messages)
+            Assert.Same(page, pageSet.CurrentPage)
+        End Using
+    End Sub
+
 End Class

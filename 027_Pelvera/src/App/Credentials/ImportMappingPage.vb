@@ -143,9 +143,14 @@ Partial Friend Class ImportMappingPage
 	''' <returns>
 	''' <b>True</b> if page does contains valid data, <b>False</b> Otherwise.</returns>
 	Public Overrides Function DoesPageContainValidData() As Boolean
-		' Each checked count must parse and lie in 1 to 128. The first failure shows a message and
-		' stops; ValidateCounts then checks both again and moves focus to the bad box.
+		' A mapping must be selected, and each checked count must parse and lie in 1 to 128. The
+		' first failure shows a message and stops; ValidateCounts then checks both counts again and
+		' moves focus to the bad box.
 		If MyBase.DoesPageContainValidData = False Then Return False
+		If MappingComboBox.SelectedItem Is Nothing Then
+			ShowError(MappingComboBox, "")
+			Return False
+		End If
 
 		If FirstRowCheckBox.Checked Then
 			Dim firstError As String = GetCountError(FirstRowTextBox)
