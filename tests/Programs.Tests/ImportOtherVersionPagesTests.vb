@@ -218,4 +218,35 @@ Public Class ImportOtherVersionPagesTests
         Assert.True(saved.FileOptions.VersionSuppressRequired)
     End Sub
 
+    ''' <summary>
+    ''' Job 6 on a saved task that maps permissions (MainTaskNavigator): No on the mapping templates view stops the mapping.
+    ''' </summary>
+    <Fact>
+    Public Sub MappingViewSetToNoStopsThePermissionMapping()
+        Directory.CreateDirectory(Path.Combine(Pelvera.DMS.TaskManager.TasksFolderPath, "Contoso shares"))
+        Dim savedTask As New App2.TaskSettings2("", TaskTypes.MigrationTask) With {.TaskName = "Contoso shares"}
+        savedTask.Site.URL = "http://intranet/sites/records"
+        savedTask.PermissionsMappingOptions.NTFSPermissionsMappingOptions = Pelvera.Dockit.NTFSMappingOptions.MapPermissions
+        savedTask.Save()
+        Dim task As New App2.TaskSettings2("Contoso shares", TaskTypes.MigrationTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "Contoso shares", .TaskType = TaskTypes.MigrationTask, .ISNewTask = False, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New TaskNavigation.MainTaskNavigator(panel, task),
+            Sub(page)
+                Select Case page.GetType().Name
+                    Case "MappingWizardView"
+                        CType(Find(page, "NoToPermission"), RadioButton).Checked = True
+                    Case "ScheduleTaskPage"
+                        Find(page, "InteractiveProfileList").Text = "CONTOSO\importer"
+                        Find(page, "PasswordTextBox").Text = "importer-pw"
+                End Select
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Contains("MappingWizardView", pages)
+        Assert.Equal(Pelvera.Dockit.NTFSMappingOptions.DoNotAssignNTFSPermissions,
+                     New TaskSettings("Contoso shares", TaskTypes.MigrationTask).PermissionsMappingOptions.NTFSPermissionsMappingOptions)
+    End Sub
+
 End Class

@@ -198,9 +198,10 @@ Friend Class MappingWizardView
                     m_Tasksettings.GetMappingSettings().SetAssignmentOption(AssignmentOption.Default)
                     m_Tasksettings.GetMappingSettings().SetSharePermissionsOption(SharePermissionsOptions.Remain)
                 Else
-                    ' When No is chosen, only the mapping name is cleared. The NTFS, assignment
-                    ' and share options keep whatever they held before.
+                    ' When No is chosen, the mapping name is cleared and permissions are no longer
+                    ' mapped. The assignment and share options keep whatever they held before.
                     m_Tasksettings.GetMappingSettings().SetPermissionMapping("")
+                    m_Tasksettings.GetMappingSettings().SetNTFSMappingOption(NTFSMappingOptions.DonotMigrateNTFSSettings)
                 End If
             End If
 

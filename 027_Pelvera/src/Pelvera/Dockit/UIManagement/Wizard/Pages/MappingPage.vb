@@ -223,13 +223,14 @@ Friend Class MappingPage
                 End If
 
                 If YesToPermission.Checked Then
-                    ' Yes sets these three options together. No clears only the template name and
-                    ' leaves these options as they were.
+                    ' Yes sets these three options together. No clears the template name and stops
+                    ' the mapping; the assignment and share options stay as they were.
                     m_TaskSettings.PermissionsMappingOptions.NTFSPermissionsMappingOptions = NTFSMappingOptions.MapByNameWithDestSharePermissions
                     m_TaskSettings.PermissionsMappingOptions.AssignmentOption = AssignmentOption.DirectFromSource
                     m_TaskSettings.PermissionsMappingOptions.SharePermissionsOptions = SharePermissionsOptions.FromSource
                 Else
                     m_TaskSettings.PermissionsMappingOptions.PermissionsTemplateName = ""
+                    m_TaskSettings.PermissionsMappingOptions.NTFSPermissionsMappingOptions = NTFSMappingOptions.DoNoMigrateNTFSPermission
                 End If
             End If
         End If
