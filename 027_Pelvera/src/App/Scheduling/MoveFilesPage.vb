@@ -298,7 +298,7 @@ Friend Class MoveFilesPage
                 Dim destinationText As String = CurrentRow.Cells("Destination").Value.ToString
                 Dim errorsText As String = CurrentRow.Cells("Errors").Value.ToString
                 Dim completedText As String = CurrentRow.Cells("Completed").Value.ToString
-                Dim sourceFilePath As String = CurrentRow.Cells(ResourceStrings.SourceFilePathField()).Value.ToString
+                Dim sourceFilePath As String = CurrentRow.Cells("Unprocessed").Value.ToString
                 ViewToolStripMenuItem_Click(itemIndex, sourceText, destinationText, completedText, errorsText, sourceFilePath)
             End If
         Catch Ex As Exception
