@@ -76,4 +76,18 @@ Partial Public Class ImporterMappingRunTests
         Assert.Equal("File checked by legal", saved.AlternateFileContentApprovalStatusComment)
     End Sub
 
+    ''' <summary>
+    ''' Job 6: the copy-template dialog (SharePointConnection.RenameDocumentForm, as the mapping templates window's
+    ''' CopyTemplateNode opens it for a column mapping template) takes a new name that no template has.
+    ''' </summary>
+    <Fact>
+    Public Sub CopyTemplateDialogTakesAFreeName()
+        Using dialog As New SharePointConnection.RenameDocumentForm("Contracts", False, 0)
+            dialog.Show()
+            CType(dialog.GetType().GetProperty("txtDestinationName", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dialog), TextBox).Text = "Contracts copy"
+            CType(dialog.AcceptButton, Button).PerformClick()
+            Assert.Equal("Contracts copy", dialog.DestinationName)
+        End Using
+    End Sub
+
 End Class

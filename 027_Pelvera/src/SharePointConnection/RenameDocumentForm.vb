@@ -69,7 +69,7 @@ Public Class RenameDocumentForm
             MessageBox.Show(TaskWizard.UiText.dlj(), TaskWizard.UiText.eon(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         ElseIf String.Compare(strDestinationName, txtSourceName.Text, True) = 0 Then
             MessageBox.Show(TaskWizard.UiText.eoo(), TaskWizard.UiText.eon(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        ElseIf (Not (List Is Nothing) AndAlso List.NamedItem(strDestinationName)) Or (Not (mMappingSettings Is Nothing) And mMappingSettings.Contains(strDestinationName)) Or (Not (mPermissionsMappingSettings Is Nothing) And mPermissionsMappingSettings.Contains(strDestinationName, IIf(mintSelectionQues = 2, True, False), IIf(mintSelectionQues = 1, True, False))) Then
+        ElseIf (Not (List Is Nothing) AndAlso List.NamedItem(strDestinationName)) Or (Not (mMappingSettings Is Nothing) AndAlso mMappingSettings.Contains(strDestinationName)) Or (Not (mPermissionsMappingSettings Is Nothing) AndAlso mPermissionsMappingSettings.Contains(strDestinationName, IIf(mintSelectionQues = 2, True, False), IIf(mintSelectionQues = 1, True, False))) Then
             MessageBox.Show(TaskWizard.UiText.dlk() & strDestinationName & TaskWizard.UiText.dll(), TaskWizard.UiText.eon(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         ElseIf strDestinationName = TaskWizard.UiText.dlm() Or strDestinationName = TaskWizard.UiText.dln() Then
             MessageBox.Show(TaskWizard.UiText.dlo(), TaskWizard.UiText.eon(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
