@@ -47,6 +47,11 @@ Partial Public Class ContentSynchronizer
                     clientContext.Load(webs)
                     Web_Collection = clientContext.LoadQuery(webs.Include(Function(tw) tw.Title, Function(tw) tw.ServerRelativeUrl))
                     clientContext.ExecuteQuery()
+                    If isStart Then
+                        Dim SiteCollectionName As String = New System.Uri(SharePointConnection.SafeUnescapeUrl(siteCollectionUrl)).GetLeftPart(UriPartial.Authority)
+                        operationDialog.OnCollect(New CollectResultBatch(String.Format(LogMessages.UrlFormat(), SiteCollectionName.Trim.TrimEnd("/"), site.ServerRelativeUrl), "", 0, 0, 0))
+                        CollectWebProperty(operationDialog, String.Format(LogMessages.UrlFormat(), SiteCollectionName.Trim.TrimEnd("/"), site.ServerRelativeUrl), isOnlySiteListener)
+                    End If
                 End If
             End Try
             Try
